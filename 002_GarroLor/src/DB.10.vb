@@ -1,0 +1,269 @@
+Imports System.Data.SQLite
+
+Partial Public Class DB
+
+#Region "Property"
+#End Region
+
+#Region "Field"
+    Private TableNames() As String
+#End Region
+
+    ''' <summary>
+    ''' Fills rdata(1..DiaNumber) with each diameter's material settings and returns 0 on success,
+    ''' 10000 when nothing was read, or the SQLite error code. Slot 0 of InitData is never filled.
+    ''' TableNames must hold at least DiaNumber entries, because slot i takes TableNames(i - 1).
+    ''' </summary>
+    Public Function ReadMATETKSTD(DiaNumber As Integer,
+                                  ByRef rdata() As FileFormat.MATETKSTDxStructure) _
+                                  As Integer
+
+        Dim XBarNo As Integer
+        Dim ReadDiaNumber As Integer
+        Dim RetVal As Integer = 0
+        Dim i As Integer
+        Dim SbiMaterialKeyCode As String
+
+        Dim HintiSiteiID As String = ""
+
+        Dim HintiSiteiNameStart As String = ""
+        Dim HintiSiteiNameEnd As String = ""
+
+        ' The previous row's group name. A change in the group name starts a new rdata slot.
+        Dim HintiSiteiNameStartOld As String = String.Empty
+
+        Dim BukkenNo As String = ""
+
+        Dim InitData(DiaNumber) As FileFormat.MATETKSTDxStructure
+
+        For i = 1 To DiaNumber
+            InitData(i) = New FileFormat.MATETKSTDxStructure
+            InitData(i).SpecialMaterial.BarKei = TableNames(i - 1)
+            ' Only SpecialMaterial gets a default material. Every other class gets only its
+            ' diameter name.
+            InitData(i).SpecialMaterial.BarMate = Queries.SqlQueryText.IntVoidDataPtn()
+
+            InitData(i).DetailClass01.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass01.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass01.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass02.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass02.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass02.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass03.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass03.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass03.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass04.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass04.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass04.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass05.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass05.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass05.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass06.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass06.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass06.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass07.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass07.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass07.Other.BarKei = TableNames(i - 1)
+
+            InitData(i).DetailClass08.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass08.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass08.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass08.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass08.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass08.OtherY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass09.OtherY.BarKei = TableNames(i - 1)
+
+            InitData(i).DetailClass10.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass10.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass10.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass10.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass10.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass10.OtherY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass11.OtherY.BarKei = TableNames(i - 1)
+
+            InitData(i).DetailClass12.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass12.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass12.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass12.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass12.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass12.OtherY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass13.OtherY.BarKei = TableNames(i - 1)
+
+            InitData(i).DetailClass14.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass14.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass14.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass14.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass14.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass14.OtherY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.HokyoX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.HokyoY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.MainX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.MainY.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.OtherX.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass15.OtherY.BarKei = TableNames(i - 1)
+
+            InitData(i).DetailClass16.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass16.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass16.Other.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass17.Hokyo.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass17.Main.BarKei = TableNames(i - 1)
+            InitData(i).DetailClass17.Other.BarKei = TableNames(i - 1)
+
+            InitData(i).SteelClass.BarKei = TableNames(i - 1)
+            InitData(i).SteelFrameClass.BarKei = TableNames(i - 1)
+            InitData(i).VOID.BarKei = TableNames(i - 1)
+
+        Next i
+
+        ReDim rdata(DiaNumber)
+        ' rdata now refers to the same array as InitData, not a copy, so later writes to rdata
+        ' also change InitData.
+        rdata = InitData
+        Dim WkMtKinds(0) As FileFormat.MateTkCtrlxStructure
+
+        ReDim WkMtKinds(0)
+
+        ' Only the first material set with UseFlag on is used, and WkMtKinds(0) is skipped. Its
+        ' entries are cloned from index 0 upward and overwrite the defaults.
+        If (ReadMateTkAll(WkMtKinds) = 0) Then
+            For ki As Integer = 1 To UBound(WkMtKinds)
+                If WkMtKinds(ki).UseFlag = Queries.SqlQueryText.UseFlagOn() Then
+                    For l As Integer = 0 To UBound(WkMtKinds(ki).MateTKStd, 1)
+                        rdata(l) = WkMtKinds(ki).MateTKStd(l).Clone()
+                    Next l
+                    Exit For
+                End If
+            Next ki
+        End If
+
+        If AutoAccess = True Then Open()
+
+        Dim rc As SQLiteDataReader
+
+        XBarNo = GetRecordNumber(Queries.SqlQueryText.MateTkStdTableName(), "")
+
+        ' An empty table is not an error. The defaults and the active set are kept and 0 is
+        ' returned.
+        If XBarNo < 1 Then
+            If AutoAccess = True Then Close()
+            Return 0
+        End If
+
+        SbiMaterialKeyCode = Queries.SqlQueryText.SelectMateTkStdSql()
+
+        Try
+
+            _command.CommandText = SbiMaterialKeyCode
+            rc = _command.ExecuteReader
+            ' XBarNo is reused here as the slot counter, so the first group lands in slot 1.
+            XBarNo = 0
+
+            Do While True
+                rc.Read()
+                If Not rc.HasRows() Then
+                    Exit Do
+                End If
+
+                For i = 0 To rc.FieldCount - 1
+                    ' A NULL column is skipped, so the variable keeps the value from an earlier
+                    ' row.
+                    If rc.IsDBNull(i) = False Then
+                        Select Case rc.GetName(i)
+                            Case Queries.SqlQueryText.ColDiaNumber()
+                                ReadDiaNumber = rc.Item(Queries.SqlQueryText.ColDiaNumber())
+                            Case Queries.SqlQueryText.ColNameStart()
+                                HintiSiteiNameStart = rc.Item(Queries.SqlQueryText.ColNameStart())
+                            Case Queries.SqlQueryText.ColSiteiId()
+                                HintiSiteiID = rc.Item(Queries.SqlQueryText.ColSiteiId())
+                            Case Queries.SqlQueryText.ColNameEnd()
+                                HintiSiteiNameEnd = rc.Item(Queries.SqlQueryText.ColNameEnd())
+                            Case Queries.SqlQueryText.ColBukkenNo()
+                                BukkenNo = rc.Item(Queries.SqlQueryText.ColBukkenNo())
+                        End Select
+                    End If
+                Next
+
+                ' Rows are grouped by consecutive equal NameEnd values, so the query's row order
+                ' decides the slots. For example, rows A, A, B go to slots 1, 1, 2. A name that
+                ' shows up again after another name gets a new slot. A group count above DiaNumber
+                ' indexes past rdata, and the general Catch turns that into 10000.
+                If String.Compare(HintiSiteiNameEnd, HintiSiteiNameStartOld) <> 0 Then
+                    XBarNo += 1
+                    HintiSiteiNameStartOld = HintiSiteiNameEnd
+                End If
+
+                Call AssignBarValues(rdata(XBarNo), ReadDiaNumber, HintiSiteiNameStart, HintiSiteiID, HintiSiteiNameEnd, BukkenNo)
+
+            Loop
+
+            ' Rows were read but none started a group.
+            If XBarNo < 1 Then RetVal = 10000
+            rc.Close()
+
+        Catch ex1 As SQLiteException
+            RetVal = ex1.ErrorCode
+        Catch ex As Exception
+            _lastErrorMessage = ex.Message
+            RetVal = 10000
+        End Try
+
+        ' On any failure rdata is set back to the InitData array and _succeeded is cleared.
+        If RetVal <> 0 Then
+            _succeeded = False
+            ReDim rdata(DiaNumber)
+            rdata = InitData
+        End If
+
+        If AutoAccess = True Then Close()
+
+        Return RetVal
+
+    End Function
+    ''' <summary>
+    ''' Runs the stored update on the already open command. No Open or Close happens here.
+    ''' </summary>
+    Private Function ExecuteUpdate() As Boolean
+
+        Dim sql As String
+        Dim RetVal As Boolean = True
+        sql = Queries.SqlQueryText.UpdateSql1()
+        ' The parts are joined with no separator, so each part must carry its own spacing and
+        ' statement ends.
+        sql = sql & Queries.SqlQueryText.UpdateSql2()
+        sql = sql & Queries.SqlQueryText.UpdateSql3()
+        sql = sql & Queries.SqlQueryText.UpdateSql4()
+        sql = sql & Queries.SqlQueryText.UpdateSql5()
+        sql = sql & Queries.SqlQueryText.UpdateSql6()
+        sql = sql & Queries.SqlQueryText.UpdateSql7()
+
+        Try
+            _command.CommandText = sql
+
+            ' A negative result clears the whole material table. The function still returns True
+            ' in that case. Only an exception makes it return False.
+            If _command.ExecuteNonQuery() < 0 Then
+                Call DeleteFrom(Queries.SqlQueryText.MateTkStdTableName())
+            End If
+
+        Catch ex As Exception
+            RetVal = False
+        End Try
+
+        Return RetVal
+    End Function
+End Class

@@ -1,0 +1,921 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using Autodesk.Revit.DB;
+using Autodesk.Revit.DB.Structure;
+using DiffCommon;
+using GarroLor.JobData;
+using DalraVik;
+
+namespace App.Conversion
+{
+	internal partial class FoundationBuilder
+	{
+		internal static readonly List<string> SharedParamNames = new List<string>
+	{
+		"_SBIM_Version",
+		"_SBIM_DateExport",
+		"_SBIM_Code",
+		"_SBIM_ClassId",
+		"_SBIM_Name"
+	};
+
+		internal static EnumChangeInstance ChangeMode = EnumChangeInstance.move;
+
+		internal static string NormalizeName(string s)
+		{
+			bool flag = s != "";
+			string result;
+			if (flag)
+			{
+				result = s;
+			}
+			else
+			{
+				result = "-";
+			}
+			return result;
+		}
+
+		internal static string NormalizeLabel(string s)
+		{
+			bool flag = s != "";
+			string result;
+			if (flag)
+			{
+				result = s;
+			}
+			else
+			{
+				result = "-";
+			}
+			return result;
+		}
+
+		internal static bool InitializeProjectParameters()
+		{
+			Transaction transaction = new Transaction(RevitModelHelper.Document, "ProjectInfo");
+			bool result = true;
+			try
+			{
+				transaction.Start();
+				DefinitionGroup definitionGroup = RevitModelHelper.Document.Application.OpenSharedParameterFile().Groups.get_Item("SBIM");
+				CategorySet categorySet = RevitModelHelper.Document.Application.Create.NewCategorySet();
+				categorySet.Insert(RevitModelHelper.Document.Settings.Categories.get_Item(BuiltInCategory.OST_ProjectInformation));
+				InstanceBinding instanceBinding = RevitModelHelper.Document.Application.Create.NewInstanceBinding(categorySet);
+				using (List<string>.Enumerator enumerator = FoundationBuilder.SharedParamNames.GetEnumerator())
+				{
+					while (enumerator.MoveNext())
+					{
+						string text = enumerator.Current;
+						Definition definition = definitionGroup.Definitions.get_Item(text);
+						bool flag = definition == null;
+						if (flag)
+						{
+							ExternalDefinitionCreationOptions externalDefinitionCreationOptions = new ExternalDefinitionCreationOptions(text, SpecTypeId.String.Text);
+							externalDefinitionCreationOptions.Visible = true;
+							definitionGroup.Definitions.Create(externalDefinitionCreationOptions);
+							definition = definitionGroup.Definitions.get_Item(text);
+						}
+						RevitModelHelper.Document.ParameterBindings.Insert(definition, instanceBinding);
+					}
+				}
+				// Regenerate so the newly bound parameters are visible on ProjectInformation
+				// before they are looked up.
+				RevitModelHelper.Document.Regenerate();
+				Element projectInformation = RevitModelHelper.Document.ProjectInformation;
+				using (IEnumerator<ValueTuple<string, int>> enumerator2 = FoundationBuilder.SharedParamNames.Select((string x, int i) => new ValueTuple<string, int>(x, i)).GetEnumerator())
+				{
+					while (enumerator2.MoveNext())
+					{
+						ValueTuple<string, int> item = enumerator2.Current;
+						string item2 = item.Item1;
+						int item3 = item.Item2;
+						Parameter parameter = projectInformation.LookupParameter(item2);
+						bool flag2 = parameter != null;
+						if (flag2)
+						{
+							int num = item3;
+							int num2 = num;
+							string text;
+							// The index in SharedParamNames decides the value, so that list order
+							// must stay in step with these cases.
+							switch (num2)
+							{
+								case 0:
+									// Format "yyyy/mm/dd" uses mm, which is minutes in .NET, not
+									// month.
+									text = Path.GetFileName(AppState.Settings.bkf) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
+									parameter.Set(text);
+									break;
+								case 1:
+									parameter.Set(AppState.Settings.bkt.X.ToString() + "_" + AppState.Settings.bkt.Y.ToString());
+									break;
+								case 2:
+									parameter.Set((AppState.Settings.h ? "DB" : "XML") + "_" + AppState.Settings.bky);
+									break;
+								case 3:
+									parameter.Set(CommonHelpers.AssemblyVersion);
+									break;
+								default:
+									if (num2 == 4)
+									{
+										parameter.Set(DalraVik.ClsMain.SystemName2);
+									}
+									break;
+							}
+						}
+					}
+				}
+				transaction.Commit();
+			}
+			catch (Exception e)
+			{
+				transaction.RollBack();
+				CommonHelpers.LogException(e, "");
+				result = false;
+			}
+			return result;
+		}
+
+		internal static string GetParameterText(int g)
+		{
+			Element projectInformation = RevitModelHelper.Document.ProjectInformation;
+			// Out-of-range indices and missing or unset parameters all give an empty string.
+			bool flag = g < 0 || g >= FoundationBuilder.SharedParamNames.Count;
+			string result;
+			if (flag)
+			{
+				result = "";
+			}
+			else
+			{
+				Parameter parameter = projectInformation.LookupParameter(FoundationBuilder.SharedParamNames[g]);
+				result = ((parameter != null) ? parameter.AsString() : null) ?? "";
+			}
+			return result;
+		}
+
+		internal static bool MoveFamilyInstance(ref FamilyInstance i, List<XYZ> l, List<XYZ> n, List<XYZ> m, List<XYZ> k)
+		{
+			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
+			// ChangeMode is forced to move just above, so this branch and the copy/delete path
+			// below never run; callers always get the move behaviour.
+			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				// Offset of each end from its current to its target position. The element is moved
+				// only when both ends shift by the same vector (within 0.01), i.e. a pure
+				// translation; a stretched or rotated member returns false.
+				XYZ a = -n[0] + l[0];
+				XYZ a2 = -n[1] + l[1];
+				double num = 0.01;
+				bool flag2 = a.DistanceTo(a2) < num;
+				if (flag2)
+				{
+					bool flag3 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
+					if (flag3)
+					{
+						// Coordinates are converted with Toft before reaching the Revit API, which
+						// works in internal feet.
+						ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)i).Id, DalraVik.Ext.Toft(a));
+						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember((Element)i);
+						bool flag4 = analyticalMember == null;
+						if (flag4)
+						{
+							// The physical member has already been moved when this returns false,
+							// so the move is not undone here.
+							return false;
+						}
+						// The analytical curve is set directly to the target end points rather
+						// than moved, so it lands on m even if it did not follow the physical
+						// member exactly.
+						analyticalMember.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(m[0]), DalraVik.Ext.Toft(m[1])));
+					}
+					else
+					{
+						ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)i).Id, DalraVik.Ext.Toft(a));
+						RevitModelHelper.Document.Delete(((Element)i).Id);
+						// Copy then delete changes the element id, so the caller's reference is
+						// replaced through ref.
+						i = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember((Element)i);
+						bool flag6 = analyticalMember2 != null;
+						if (flag6)
+						{
+							XYZ a3 = -k[0] + m[0];
+							XYZ a4 = -k[1] + m[1];
+							bool flag7 = a3.DistanceTo(a4) < num;
+							if (flag7)
+							{
+								try
+								{
+									ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)analyticalMember2).Id, DalraVik.Ext.Toft(a3));
+								}
+								catch
+								{
+									num += 0.0;
+								}
+							}
+							else
+							{
+								analyticalMember2.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(m[0]), DalraVik.Ext.Toft(m[1])));
+							}
+						}
+					}
+					result = true;
+				}
+				else
+				{
+					result = false;
+				}
+			}
+			return result;
+		}
+
+		internal static bool MovePanelInstance(ref Element e, List<XYZ> l2, List<XYZ> n2, List<XYZ> m2, List<XYZ> k2)
+		{
+			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
+			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				XYZ s;
+				// ComputeOffset matches the two outlines as rigid copies; if no vertex order gives
+				// one common shift, the panel is left untouched and false is returned.
+				bool flag2 = !FoundationBuilder.ComputeOffset(n2, l2, out s);
+				if (flag2)
+				{
+					result = false;
+				}
+				else
+				{
+					// Shifts under 0.1 count as zero and the element is not moved, but the
+					// analytical outline is still refreshed below.
+					bool flag3 = !GeometryFuncs.GeometryUtils.lc(s, new XYZ(), 0.1);
+					if (flag3)
+					{
+						bool flag4 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
+						if (flag4)
+						{
+							ElementTransformUtils.MoveElement(RevitModelHelper.Document, e.Id, DalraVik.Ext.Toft(s));
+							AnalyticalPanel analyticalPanel = RevitModelHelper.GetAnalyticalPanel(e);
+							bool flag5 = analyticalPanel == null;
+							if (!flag5)
+							{
+								List<Curve> list = new List<Curve>();
+								// Closes the polygon by joining the last vertex back to the first.
+								// Edges not longer than the application's ShortCurveTolerance are
+								// dropped so CurveLoop.Create does not get degenerate lines;
+								// consecutive duplicate points therefore collapse to one edge.
+								for (int i = 0; i < m2.Count; i++)
+								{
+									XYZ xyz = m2[i];
+									XYZ xyz2 = (i == m2.Count - 1) ? m2[0] : m2[i + 1];
+									bool flag6 = DalraVik.Ext.Toft(xyz.DistanceTo(xyz2)) > RevitModelHelper.Document.Application.ShortCurveTolerance;
+									if (flag6)
+									{
+										list.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz), DalraVik.Ext.Toft(xyz2)));
+									}
+								}
+								analyticalPanel.SetOuterContour(CurveLoop.Create(list));
+								// After a real move the contour was rebuilt from m2, so the
+								// analytical follow-up below is skipped.
+								return true;
+							}
+						}
+						else
+						{
+							ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, e.Id, DalraVik.Ext.Toft(s));
+							RevitModelHelper.Document.Delete(e.Id);
+							e = RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+						}
+					}
+					AnalyticalPanel analyticalPanel2 = RevitModelHelper.GetAnalyticalPanel(e);
+					bool flag8 = analyticalPanel2 != null;
+					if (flag8)
+					{
+						XYZ t;
+						// When the analytical outline k2 matches m2 by a pure shift it is moved;
+						// otherwise its contour is rebuilt from m2.
+						bool flag9 = FoundationBuilder.ComputeOffset(k2, m2, out t);
+						if (flag9)
+						{
+							bool flag10 = !GeometryFuncs.GeometryUtils.lc(t, new XYZ(), 0.1);
+							if (flag10)
+							{
+								try
+								{
+									// A failed analytical move is ignored and the method still
+									// reports success.
+									ElementTransformUtils.MoveElement(RevitModelHelper.Document, analyticalPanel2.Id, DalraVik.Ext.Toft(t));
+								}
+								catch
+								{
+								}
+							}
+						}
+						else
+						{
+							List<Curve> list2 = new List<Curve>();
+							for (int j = 0; j < m2.Count; j++)
+							{
+								XYZ xyz3 = m2[j];
+								XYZ xyz4 = (j == m2.Count - 1) ? m2[0] : m2[j + 1];
+								bool flag11 = DalraVik.Ext.Toft(xyz3.DistanceTo(xyz4)) > RevitModelHelper.Document.Application.ShortCurveTolerance;
+								if (flag11)
+								{
+									list2.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz3), DalraVik.Ext.Toft(xyz4)));
+								}
+							}
+							analyticalPanel2.SetOuterContour(CurveLoop.Create(list2));
+						}
+					}
+					result = true;
+				}
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Finds a translation that maps tmp1 onto tmp2, allowing any starting vertex and either
+		/// winding. For example, a square listed from a different corner and clockwise instead of
+		/// anticlockwise still matches after one rotation of the reversed list. Lists of different
+		/// length never match. The offset is taken from the first matched pair.
+		/// </summary>
+		internal static bool ComputeOffset(List<XYZ> tmp1, List<XYZ> tmp2, out XYZ offset)
+		{
+			offset = new XYZ();
+			SearchTolerance tolerance;
+			tolerance.Tolerance = 0.1;
+			bool flag = tmp1.Count != tmp2.Count;
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				// Pass 0 tries the original order, pass 1 the reversed order; within each, every
+				// cyclic rotation by j is tried.
+				for (int i = 0; i <= 1; i++)
+				{
+					List<XYZ> list = (i == 0) ? tmp1 : tmp1.Reverse<XYZ>().ToList<XYZ>();
+					for (int j = 0; j < list.Count; j++)
+					{
+						List<XYZ> list2 = list.Skip(j).ToList<XYZ>();
+						List<XYZ> list3 = list.Take(j).ToList<XYZ>();
+						list2.AddRange(list3);
+						bool flag2 = FoundationBuilder.IsWithinTolerance(list2, tmp2, ref tolerance);
+						if (flag2)
+						{
+							offset = -list2[0] + tmp2[0];
+							return true;
+						}
+					}
+				}
+				result = false;
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// True when every pair differs by the same vector as the first pair, within the tolerance.
+		/// Expects tmp2 to have at least as many points as tmp1.
+		/// </summary>
+		private static bool IsWithinTolerance(List<XYZ> tmp1, List<XYZ> tmp2, ref SearchTolerance tolerance)
+		{
+			XYZ first = -tmp1[0] + tmp2[0];
+			for (int i = 1; i < tmp1.Count; i++)
+			{
+				XYZ current = -tmp1[i] + tmp2[i];
+				bool flag = first.DistanceTo(current) >= tolerance.Tolerance;
+				if (flag)
+				{
+					return false;
+				}
+			}
+			return true;
+		}
+
+		internal static bool MoveFamilyBy(ref FamilyInstance x, XYZ s3, XYZ e3)
+		{
+			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
+			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				// Moves by s3 − e3, i.e. from e3 to s3.
+				XYZ s4 = -e3 + s3;
+				bool flag2 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
+				if (flag2)
+				{
+					ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)x).Id, DalraVik.Ext.Toft(s4));
+				}
+				else
+				{
+					ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)x).Id, DalraVik.Ext.Toft(s4));
+					RevitModelHelper.Document.Delete(((Element)x).Id);
+					x = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+				}
+				result = true;
+			}
+			return result;
+		}
+
+		private static FoundationBuilder.EnumSBeamRotate ClassifyRotation(double z, bool isBeam = false)
+		{
+			bool flag = !isBeam;
+			FoundationBuilder.EnumSBeamRotate result;
+			if (flag)
+			{
+				result = FoundationBuilder.EnumSBeamRotate.Otherwise;
+			}
+			else
+			{
+				// Exact equality on degrees: 90.0000001 falls to Otherwise. Negative angles are
+				// folded with Math.Abs.
+				bool flag2 = Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0;
+				if (flag2)
+				{
+					result = FoundationBuilder.EnumSBeamRotate.Rot90or270;
+				}
+				else
+				{
+					bool flag3 = Math.Abs(z) == 180.0;
+					if (flag3)
+					{
+						result = FoundationBuilder.EnumSBeamRotate.Rot180;
+					}
+					else
+					{
+						result = FoundationBuilder.EnumSBeamRotate.Otherwise;
+					}
+				}
+			}
+			return result;
+		}
+
+		private static FoundationBuilder.EnumSBeamRotate AdjustForRotation(ref XYZ aa, ref XYZ ee, double h, double z, EnumFamily en, bool isOblique = false)
+		{
+			// Only oblique members turned by 90 or 270 are lowered by half their depth at both
+			// ends; for the three listed families the depth is doubled first, so they drop by the
+			// full h.
+			bool flag = isOblique && (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0);
+			if (flag)
+			{
+				if (en == EnumFamily.S梁Lip2C || en == EnumFamily.S梁Roll2C || en == EnumFamily.S梁Roll2L)
+				{
+					h *= 2.0;
+				}
+				aa -= h / 2.0 * new XYZ(0.0, 0.0, 1.0);
+				ee -= h / 2.0 * new XYZ(0.0, 0.0, 1.0);
+			}
+			// The classification uses isOblique as the beam flag, so non-oblique members always
+			// come back as Otherwise and get Top justification.
+			return FoundationBuilder.ClassifyRotation(z, isOblique);
+		}
+
+		private static void ApplyZJustification(FoundationBuilder.EnumSBeamRotate enr, FamilyInstance x)
+		{
+			ZJustification zjustification;
+			// Rot180 maps to Bottom, Rot90or270 to Center, everything else to Top.
+			if (enr != FoundationBuilder.EnumSBeamRotate.Rot180)
+			{
+				if (enr != FoundationBuilder.EnumSBeamRotate.Rot90or270)
+				{
+					zjustification = ZJustification.Top;
+				}
+				else
+				{
+					zjustification = ZJustification.Center;
+				}
+			}
+			else
+			{
+				zjustification = ZJustification.Bottom;
+			}
+			ZJustification val = zjustification;
+			RevitModelHelper.SetParameterValue(((Element)x).get_Parameter(BuiltInParameter.Z_JUSTIFICATION), val, true, false, false);
+		}
+
+		internal static Level FindLevel(string name)
+		{
+			return RevitModelHelper.GetLevels().Find((Level x) => x.Name == name);
+		}
+
+		private static string BuildLabel(string name, int ashiba, bool isOmit = false, EnumOCI oci = EnumOCI.no)
+		{
+			string text = "";
+			bool flag = !isOmit;
+			if (flag)
+			{
+				// Takes the text after the first "(" in the floor name; with no "(" IndexOf gives
+				// −1 and the whole name is kept. An empty remainder falls back to "F" plus the
+				// index, e.g. "F3".
+				string text2 = JikuName.Zname[ashiba].Substring(JikuName.Zname[ashiba].IndexOf("(") + 1);
+				bool flag2 = text2 == "";
+				if (flag2)
+				{
+					text2 = string.Format("F{0}", ashiba);
+				}
+				bool h = AppState.Settings.h;
+				if (h)
+				{
+					// In DB mode the bky text is stripped from the floor label.
+					text2 = text2.Replace(AppState.Settings.bky, "");
+				}
+				text += text2;
+			}
+			text += name;
+			bool flag3 = oci != EnumOCI.no;
+			if (flag3)
+			{
+				text += oci.ToText();
+			}
+			return text;
+		}
+
+		internal static void ResolveCoverType()
+		{
+			string SSC_KaburiName = "0kabutyo";
+			List<RebarCoverType> list = RevitModelHelper.GetRebarCoverTypes();
+			FoundationBuilder.coverType = list.Find((RebarCoverType t) => t.Name == SSC_KaburiName);
+			bool flag = FoundationBuilder.coverType == null;
+			if (flag)
+			{
+				// When the cover type is missing, the first existing one is duplicated under the
+				// new name; this throws if the document has no rebar cover types.
+				FoundationBuilder.coverType = (RebarCoverType)list.First<RebarCoverType>().Duplicate(SSC_KaburiName);
+			}
+			// Cover distance is always reset to zero, even on an existing type.
+			FoundationBuilder.coverType.CoverDistance = RevitModelHelper.MmToFeet(0.0, 0);
+		}
+
+		internal static int FindDiffIndex(double z)
+		{
+			List<double> diffList = (from x in FrameBuilder.Grid.bwx
+									 select Math.Abs(x.Item2 - z)).ToList<double>();
+			// One-based index of the grid entry whose Item2 is closest to z; ties go to the first.
+			// Returns 0 when the grid list is empty, since FindIndex gives −1.
+			return diffList.FindIndex((double x) => x == diffList.Min()) + 1;
+		}
+
+		internal static EnumFamily FindFamilyByMapping(string name, EnumMappingBuzai enumMappingBuzai)
+		{
+			foreach (KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> keyValuePair in MappingTable.MappingsByFamily.Where((KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> x) => x.Key.Item2 == enumMappingBuzai))
+			{
+				bool flag = keyValuePair.Value.FamilyName == name;
+				if (flag)
+				{
+					return keyValuePair.Key.Item1;
+				}
+			}
+			// EnumFamily.no when no mapping of this kind has the given family name.
+			return EnumFamily.no;
+		}
+
+		internal static int GetBuzaiCode(EnumBuzai m)
+		{
+			int result;
+			switch (m)
+			{
+				case EnumBuzai.大梁:
+					result = 10;
+					break;
+				case EnumBuzai.片持大梁:
+					result = 11;
+					break;
+				case EnumBuzai.基礎大梁:
+					result = 8;
+					break;
+				case EnumBuzai.片持基礎大梁:
+					result = 9;
+					break;
+				case EnumBuzai.小梁:
+					result = 14;
+					break;
+				case EnumBuzai.片持小梁:
+					result = 15;
+					break;
+				case EnumBuzai.基礎小梁:
+					result = 12;
+					break;
+				case EnumBuzai.片持基礎小梁:
+					result = 13;
+					break;
+				default:
+					// Unlisted member kinds share code 8 with 基礎大梁.
+					result = 8;
+					break;
+			}
+			return result;
+		}
+
+		internal static void ComputeDirectionalOffsets(EnumOCI nx, EnumKind en, FrameBuilder.MemberEnd sc, FrameBuilder.MemberEnd ec, double nx264, double ny, out double eo, out double en2)
+		{
+			// The two distances may be swapped according to orientation before the signs are
+			// chosen.
+			FoundationBuilder.SwapByOrientation<double>(nx, ref ny, ref nx264);
+			// Same first grid index, or both indices rising or both falling together, counts as
+			// one diagonal sense and takes a negative eo; any other pairing takes a positive eo.
+			// The en2 sign flips between Start and End.
+			bool flag = sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2);
+			if (flag)
+			{
+				bool flag2 = en == EnumKind.Start;
+				if (flag2)
+				{
+					eo = -nx264;
+					en2 = -ny;
+				}
+				else
+				{
+					eo = -nx264;
+					en2 = ny;
+				}
+			}
+			else
+			{
+				bool flag3 = en == EnumKind.Start;
+				if (flag3)
+				{
+					eo = nx264;
+					en2 = ny;
+				}
+				else
+				{
+					eo = nx264;
+					en2 = -ny;
+				}
+			}
+		}
+
+		internal static void ComputeVectorOffsets(EnumKind en, XYZ sc, XYZ ec, double nx264, double ny, out double eo, out double en2)
+		{
+			// Same rule as the grid version but with coordinates: ends closer than 50 in X count
+			// as vertical.
+			bool flag = Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y);
+			if (flag)
+			{
+				bool flag2 = en == EnumKind.Start;
+				if (flag2)
+				{
+					eo = -nx264;
+					en2 = -ny;
+				}
+				else
+				{
+					eo = -nx264;
+					en2 = ny;
+				}
+			}
+			else
+			{
+				bool flag3 = en == EnumKind.Start;
+				if (flag3)
+				{
+					eo = nx264;
+					en2 = ny;
+				}
+				else
+				{
+					eo = nx264;
+					en2 = -ny;
+				}
+			}
+		}
+
+		private static double ToRadiansAdjusted(double tmp, string s, EnumFamily ef)
+		{
+			bool flag = !s.StartsWith("!");
+			if (flag)
+			{
+				// For these column families, a section whose name equals the mapped S柱 family of
+				// the base type is turned a further 90 degrees, wrapped into 0–360. Names starting
+				// with "!" skip this. Only the upper bound is wrapped: 300 becomes 30, but a
+				// negative input stays negative.
+				bool flag2 = ef == EnumFamily.HR型X_2 || ef == EnumFamily.BH型X_2 || ef == EnumFamily.BR型X_CFT || ef == EnumFamily.BR型X_2 || ef == EnumFamily.B型X_CFT || ef == EnumFamily.B型X_2;
+				if (flag2)
+				{
+					string a = s;
+					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
+					bool flag3 = a == item;
+					if (flag3)
+					{
+						tmp += 90.0;
+						bool flag4 = tmp > 360.0;
+						if (flag4)
+						{
+							tmp -= 360.0;
+						}
+					}
+				}
+			}
+			return tmp.ToRad();
+		}
+
+		internal class RebarRecord
+		{
+			internal string Title;
+
+			internal string Code;
+
+			internal int FloorIndex;
+
+			internal EnumBuzai BuzaiType;
+
+			internal List<FoundationBuilder.RebarRecord.ParameterSet> Families;
+
+			internal string FloorName
+			{
+				get
+				{
+					// −1 means no floor and gives an empty name.
+					bool flag = FloorIndex != -1;
+					string result;
+					if (flag)
+					{
+						result = JikuName.Zname[FloorIndex];
+					}
+					else
+					{
+						result = "";
+					}
+					return result;
+				}
+			}
+
+			internal RebarRecord(string ng, string en, EnumBuzai en2, int nt = -1)
+			{
+				Title = ng;
+				Code = en;
+				FloorIndex = nt;
+				BuzaiType = en2;
+				Families = new List<FoundationBuilder.RebarRecord.ParameterSet>();
+			}
+
+			internal class ParameterSet
+			{
+				internal EnumFamily Family;
+
+				internal List<FoundationBuilder.ParamEntry> Parameters;
+
+				internal ParameterSet(EnumFamily un)
+				{
+					Family = un;
+					Parameters = new List<FoundationBuilder.ParamEntry>();
+				}
+			}
+		}
+
+		internal class ParamEntry
+		{
+			internal EnumParamType ParamType;
+
+			internal List<ValueTuple<string, object>> Entries;
+
+			internal bool IsHidden;
+
+			internal EnumKind Kind;
+
+			internal bool KeepExisting;
+
+			internal bool IncludeInExport;
+
+			internal ParamEntry(MappingTable.MappingEntry bcf, string cr, object gi, EnumParamType en, EnumKind en2, bool nz = false, bool nx = false, bool ng2 = true)
+			{
+				this.OriginalName = cr;
+				// One entry for every component name that the mapping lists under cr, all sharing
+				// the same value gi; throws if cr is not in ComponentLists.
+				List<ValueTuple<string, object>> list = (from x in bcf.ComponentLists[cr].Item1
+														 select new ValueTuple<string, object>(x, gi)).ToList<ValueTuple<string, object>>();
+				this.Entries = list;
+				this.IsHidden = nz;
+				this.ParamType = en;
+				this.Kind = en2;
+				this.KeepExisting = nx;
+				this.IncludeInExport = ng2;
+			}
+
+			internal ParamEntry(string cr, object gi, EnumParamType en, EnumKind en2 = EnumKind.no, bool nz = false, bool nx = false, bool ng2 = true)
+			{
+				this.OriginalName = cr;
+				this.Entries = new List<ValueTuple<string, object>>
+				{
+					new ValueTuple<string, object>(cr, gi)
+				};
+				this.IsHidden = nz;
+				this.ParamType = en;
+				this.Kind = en2;
+				this.KeepExisting = nx;
+				this.IncludeInExport = ng2;
+			}
+
+			internal ParamEntry(string cr, List<ValueTuple<string, object>> u2, EnumParamType en, bool nz = false, EnumKind en2 = EnumKind.no, bool nx = false, bool ng2 = true)
+			{
+				this.OriginalName = cr;
+				this.Entries = u2;
+				this.IsHidden = nz;
+				this.ParamType = en;
+				this.Kind = en2;
+				this.KeepExisting = nx;
+				this.IncludeInExport = ng2;
+			}
+
+			internal string OriginalName { get; private set; }
+
+			internal string paramNameText
+			{
+				get
+				{
+					return (from x in this.Entries
+							select x.Item1).ToList<string>().ConcatWith(", ");
+				}
+			}
+
+			internal object[] Values
+			{
+				get
+				{
+					return (from x in this.Entries
+							select x.Item2).ToArray<object>();
+				}
+			}
+
+			internal object ExportValue
+			{
+				get
+				{
+					// ExportValue is the first entry's value; throws on an empty Entries list.
+					return this.Entries[0].Item2;
+				}
+			}
+
+			internal double ExportValueDbl
+			{
+				get
+				{
+					bool flag = this.ExportValue != null;
+					double result;
+					if (flag)
+					{
+						// Unboxing cast; a value that is not a boxed double, e.g. an int, throws.
+						result = (double)this.ExportValue;
+					}
+					else
+					{
+						result = 0.0;
+					}
+					return result;
+				}
+			}
+
+			internal string ExportValueStr
+			{
+				get
+				{
+					bool flag = this.ExportValue != null;
+					string result;
+					if (flag)
+					{
+						result = (string)this.ExportValue;
+					}
+					else
+					{
+						result = "";
+					}
+					return result;
+				}
+			}
+
+			internal void ApplyToElement(Element e)
+			{
+				using (List<ValueTuple<string, object>>.Enumerator enumerator = this.Entries.GetEnumerator())
+				{
+					while (enumerator.MoveNext())
+					{
+						ValueTuple<string, object> param = enumerator.Current;
+						// Every entry is written by name; KeepExisting is passed through to
+						// SetParameterValue.
+						RevitModelHelper.SetParameterValue(e.LookupParameter(param.Item1), param.Item2, true, this.KeepExisting, false);
+					}
+				}
+			}
+		}
+	}
+}

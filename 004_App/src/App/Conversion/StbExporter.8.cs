@@ -1,0 +1,768 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
+namespace App.Conversion
+{
+    internal partial class StbExporter
+    {
+        internal static string DefaultPrefix = kz.ReadTextAt4606Length12();
+        internal static int ElementCounter = 1;
+
+        static int nextMemberId = 1;
+
+        private string AddRollAngle(SectionDims f)
+        {
+             var g = new AngleRollState();
+            g.paramS = f;
+            // The section tree is created lazily, level by level, so this works on a fresh model
+            // and on one that already holds sections. Each level is created only when it is null.
+            if (StbData.StbModel.StbSections == null)
+            { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
+            if (StbData.StbModel.StbSections.StbSecSteel == null)
+            { StbData.StbModel.StbSections.StbSecSteel = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class(); }
+            if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L == null)
+            { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class>(); }
+            // The name joins the section name with all six dimensions, so two angles that differ
+            // in any dimension get different names and both get registered.
+            g.name = $"{g.paramS.SectionName}{kz.Fragment4704Len2()}{g.paramS.WidthValue}{kz.ReadTextAt178Length2()}{g.paramS.DepthValue}{kz.ReadTextAt178Length2()}{g.paramS.FlangeValue}{kz.ReadTextAt178Length2()}{g.paramS.WebValue}{kz.ReadTextAt178Length2()}{g.paramS.LengthValue}{kz.ReadTextAt178Length2()}{g.paramS.SpareValue}";
+            // The name is the only dedup key: an angle whose name already exists is not added
+            // again, and the existing entry's dimensions are left unchanged. The name is returned
+            // either way, so callers can reference it.
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Any(g.MatchesRollLName))
+            {
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class()
+                {
+                    type = g.paramS.SectionName,
+                    name = g.name,
+                    A = g.paramS.WidthValue,
+                    B = g.paramS.DepthValue,
+                    t1 = g.paramS.FlangeValue,
+                    t2 = g.paramS.WebValue,
+                    r1 = g.paramS.LengthValue,
+                    r2 = g.paramS.SpareValue,
+                };
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Add(b);
+            }
+            return g.name;
+        }
+
+        private string AddRollLipChannel(SectionDims f)
+        {
+            var g = new LipChannelRollState();
+            if (StbData.StbModel.StbSections == null)
+            { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
+            if (StbData.StbModel.StbSections.StbSecSteel == null)
+            { StbData.StbModel.StbSections.StbSecSteel = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class(); }
+            if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC == null)
+            { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class>(); }
+            // Only four dimensions go into the lipped channel name. Any other dimension is neither
+            // named nor stored for this shape.
+            g.name = $"{kz.ReadTextAt4794Length6()}{f.SectionName}{kz.Fragment4704Len2()}{f.WidthValue}{kz.ReadTextAt178Length2()}{f.DepthValue}{kz.ReadTextAt178Length2()}{f.FlangeValue}{kz.ReadTextAt178Length2()}{f.WebValue}";
+
+            // As with angles, a matching name is treated as the same section, and the first
+            // registration wins.
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Any(g.MatchesLippedCName))
+            {
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class()
+                {
+                    type = f.SectionName,
+                    name = g.name,
+                    H = f.WidthValue,
+                    A = f.DepthValue,
+                    C = f.FlangeValue,
+                    t = f.WebValue,
+                };
+                // The side flag is set only when the section name equals this one fixed text. It
+                // is recorded only on the first registration of the name.
+                if (f.SectionName == kz.ReadTextAt4814Length4()) { b.side = true; }
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Add(b);
+            }
+            return g.name;
+        }
+
+        private string AddRollBar(SectionDims f)
+        {
+            var g = new BarRollState();
+            if (StbData.StbModel.StbSections == null)
+            { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
+            if (StbData.StbModel.StbSections.StbSecSteel == null)
+            { StbData.StbModel.StbSections.StbSecSteel = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class(); }
+            if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar == null)
+            { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class>(); }
+            // A round bar is keyed by WidthValue alone, which is also stored as R.
+            g.name = $"{kz.ReadTextAt4742Length4()}{f.WidthValue}";
+
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Any(g.MatchesRollBarName))
+            {
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class()
+                {
+                    name = g.name,
+                    R = f.WidthValue,
+                };
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Add(b);
+            }
+            return g.name;
+        }
+
+        private string AddRollFlatBar(SectionDims f)
+        {
+            var g = new FlatBarMatcher();
+            if (StbData.StbModel.StbSections == null)
+            { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
+            if (StbData.StbModel.StbSections.StbSecSteel == null)
+            { StbData.StbModel.StbSections.StbSecSteel = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class(); }
+            if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB == null)
+            { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class>(); }
+            // A flat bar is keyed by WidthValue and DepthValue, which are stored as B and t.
+            g.name = $"{kz.ReadTextAt4700Length6()}{f.WidthValue}{kz.ReadTextAt178Length2()}{f.DepthValue}";
+
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Any(g.MatchesFlatBarName))
+            {
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class()
+                {
+                    name = g.name,
+                    B = f.WidthValue,
+                    t = f.DepthValue,
+                };
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Add(b);
+            }
+            return g.name;
+        }
+        /// <summary>
+        /// This returns the first entry's value for the first parameter whose name matches, or the
+        /// default when none matches. The cast is an unboxing, so an entry of a different runtime
+        /// type throws instead of converting.
+        /// </summary>
+        internal static double GetDoubleParam(List<FoundationBuilder.ParamEntry> f, string g, double h = 0.0)
+
+        {
+            var k = new DoubleParamFinder();
+            k.paramName = g;
+            // When names are duplicated, List.Find takes the first match.
+            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameA);
+            if (i == null)
+            {
+                return h;
+            }
+            // An entry with an empty Entries list throws here, not falling back to the default.
+            return (double)i.Entries[0].Item2;
+        }
+        /// <summary>
+        /// Same lookup as GetDoubleParam. A boxed double or long will not unbox to int and throws.
+        /// </summary>
+        internal static int GetIntParam(List<FoundationBuilder.ParamEntry> f, string g, int h = 0)
+
+        {
+            var k = new IntParamFinder();
+            k.paramName = g;
+            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameB);
+            if (i == null)
+            {
+                return h;
+            }
+            return (int)i.Entries[0].Item2;
+        }
+        internal static string GetStringParam(List<FoundationBuilder.ParamEntry> f, string g, string h = "")
+
+        {
+            var k = new ParamOriginalNameMatcherC();
+            k.paramName = g;
+            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameC);
+            if (i == null)
+            {
+                return h;
+            }
+            return (string)i.Entries[0].Item2;
+        }
+        /// <summary>
+        /// A missing boolean parameter defaults to true, not false, unless the caller passes a
+        /// default.
+        /// </summary>
+        internal static bool GetBoolParam(List<FoundationBuilder.ParamEntry> f, string g, bool h = true)
+
+        {
+            var k = new BoolParamFinder();
+            k.paramName = g;
+            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameD);
+            if (i == null)
+            {
+                return h;
+            }
+            return (bool)i.Entries[0].Item2;
+        }
+
+        /// <summary>
+        /// 文字列のGUIDを生成する
+        /// </summary>
+        /// <returns></returns>
+        private static string NewGuidString(string f = "N")
+        {
+            return Guid.NewGuid().ToString(f);
+        }
+
+        /// <summary>
+        /// GUIDが生成される
+        /// </summary>
+        /// <param name="f"></param>
+        /// <param name="g"></param>
+        private static void AssignSharedGuid(ref string f, List<Autodesk.Revit.DB.Element> g)
+        {
+            // A GUID is created only when the id is still empty. It is then written to every given
+            // element, so they all share it. A non-empty id is left as is and nothing is written.
+            if (f == "")
+            {
+                f = NewGuidString(kz.з());
+                foreach (var e in g)
+                {
+                    // LookupParameter returns null when the element has no parameter of that name.
+                    // What happens then depends on SetParameterValue.
+                    Autodesk.Revit.DB.Parameter p = e.LookupParameter(kz.Θ());
+                    RevitModelHelper.SetParameterValue(p, f, true, false, false);
+                }
+            }
+        }
+
+        /// <summary>
+        /// 重複名を排除
+        /// </summary>
+        /// <param name="f"></param>
+        /// <param name="g"></param>
+        /// <returns></returns>
+        internal static string NextUniqueName(string f, List<string> g)
+
+        {
+            string h = "";
+            for (int j = 0; j < NameSuffixes.Length; j++)
+            {
+                h = $"{f}{NameSuffixes[j]}";
+                if (g.Contains(h) == false)
+                {
+                    return h;
+                }
+            }
+            for (int j = 0; j < NameSuffixes.Length; j++)
+            {
+                for (int l = 0; l < NameSuffixes.Length; l++)
+                {
+                    h = $"{f}{NameSuffixes[j]}{NameSuffixes[l]}";
+                    if (g.Contains(h) == false)
+                    {
+                        return h;
+                    }
+                }
+            }
+            for (int j = 0; j < NameSuffixes.Length; j++)
+            {
+                for (int l = 0; l < NameSuffixes.Length; l++)
+                {
+                    for (int m = 0; m < NameSuffixes.Length; m++)
+                    {
+                        h = $"{f}{NameSuffixes[j]}{NameSuffixes[l]}{NameSuffixes[m]}";
+                        if (g.Contains(h) == false)
+                        {
+                            return h;
+                        }
+                    }
+                }
+            }
+            // When every candidate is taken, the event is logged and the last candidate tried is
+            // returned. That name is already in the list, so it is a duplicate.
+            CommonHelpers.LogException(null, kz.ReadTextAt21466Length14());
+            return h;
+        }
+
+        /// <summary>
+        /// The order here sets the order in which suffixes are tried. Reordering it changes which
+        /// names get generated.
+        /// </summary>
+        private static readonly string[] NameSuffixes = {
+            kz.ReadTextAt188Length2(),
+            kz.ReadTextAt186Length2(),
+            kz.ReadTextAt212Length2(),
+            kz.ReadTextAt1872Length2(),
+            kz.ReadTextAt184Length2(),
+            kz.ReadTextAt1260Length2(),
+            kz.ReadTextAt944Length2(),
+            kz.ReadTextAt208Length2(),
+            kz.ReadTextAt244Length2(),
+            kz.ReadTextAt1958Length2(),
+            kz.ReadTextAt214Length2(),
+            kz.ReadTextAt452Length2(),
+            kz.ReadTextAt456Length2(),
+            kz.ReadTextAt246Length2(),
+            kz.ReadTextAt168Length2(),
+            kz.ReadTextAt172Length2(),
+            kz.ReadTextAt20986Length2(),
+            kz.ReadTextAt166Length2(),
+            kz.ReadTextAt454Length2(),
+            kz.ReadTextAt672Length2(),
+            kz.ReadTextAt170Length2(),
+            kz.ReadTextAt810Length2(),
+            kz.ReadTextAt1054Length2(),
+            kz.ReadTextAt178Length2(),
+            kz.ReadTextAt1962Length2(),
+            kz.ReadTextAt964Length2()
+            };
+
+        /// <summary>
+        /// Only these four families count as columns. Any family not listed here is reported as not
+        /// a column.
+        /// </summary>
+        internal static bool IsColumnFamily(DalraVik.EnumFamily fa)
+        {
+            switch (fa)
+            {
+                case DalraVik.EnumFamily.RC角柱:
+                case DalraVik.EnumFamily.SRC角柱H形鋼:
+                case DalraVik.EnumFamily.SRC角柱H形鋼_クロス:
+                case DalraVik.EnumFamily.SRC角柱T型:
+                    return true;
+                default:
+                    return false;
+            }
+        }
+        internal static bool IsFoundationBeam(DalraVik.EnumBuzai enumKind)
+        {
+            // This is true for the four foundation beam kinds, plain and cantilever, large and
+            // small.
+            var KisoBuzai = (enumKind == DalraVik.EnumBuzai.基礎大梁 || enumKind == DalraVik.EnumBuzai.片持基礎大梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁);
+            return KisoBuzai;
+
+        }
+        internal static bool IsCantileverBeam(DalraVik.EnumBuzai enumKind)
+        {
+            switch (enumKind)
+            {
+                case DalraVik.EnumBuzai.片持大梁:
+                case DalraVik.EnumBuzai.片持基礎大梁:
+                case DalraVik.EnumBuzai.片持小梁:
+                case DalraVik.EnumBuzai.片持基礎小梁:
+                    return true;
+                default:
+                    return false;
+            }
+        }
+        /// <summary>
+        /// This is true for small beams, including foundation and cantilever ones. GetBuzaiLabel
+        /// uses it to pick between the two labels.
+        /// </summary>
+        internal static bool IsSmallBeam(DalraVik.EnumBuzai enumKind)
+        {
+            var ko = (enumKind == DalraVik.EnumBuzai.小梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁 || enumKind == DalraVik.EnumBuzai.片持小梁);
+
+            return ko;
+        }
+        internal static string GetBuzaiLabel(DalraVik.EnumBuzai enumKind)
+        {
+            return IsSmallBeam(enumKind) ? kz.ReadTextAt4362Length8() : kz.ReadTextAt4540Length12();
+        }
+
+        /// <summary>
+        /// Each of the four values falls back to 40.0 when its parameter is missing.
+        /// </summary>
+        internal static (double x, double y, double z, double w) GetDefaultDimensions(List<FoundationBuilder.ParamEntry> paramDatas)
+        {
+            return (StbExporter.GetDoubleParam(paramDatas, kz.Ξ(), 40.0),
+                StbExporter.GetDoubleParam(paramDatas, kz.Ο(), 40.0),
+                 StbExporter.GetDoubleParam(paramDatas, kz.Μ(), 40.0),
+                 StbExporter.GetDoubleParam(paramDatas, kz.Π(), 40.0));
+        }
+        internal class SectionInfo
+        {
+
+            internal int Serial;
+
+            internal DalraVik.EnumFamily[] Families;
+            internal string TypeName
+            {
+                get;
+                private set;
+            }
+
+            internal DalraVik.EnumMappingBuzai enumMappingBuzai
+            {
+                get;
+                private set;
+            }
+            internal DalraVik.EnumBuzai EnumBuzai
+            {
+                get; private set;
+            }
+            internal List<FoundationBuilder.ParamEntry> SecParamList
+            {
+                get;
+                private set;
+            }
+            internal List<Autodesk.Revit.DB.Element> SecElements
+            {
+                get;
+                private set;
+            }
+
+            internal FamilyKey Key;
+
+            internal class FamilyKey
+            {
+                internal string PrimaryKey;
+                internal string SecondaryKey;
+
+                internal string Fgo_Origin
+                {
+                    get;
+                    private set;
+                }
+                /// <summary>
+                /// Only Primary and Secondary keys are compared. Fgo_Origin keeps the constructor's
+                /// first argument even if PrimaryKey is later reassigned.
+                /// </summary>
+                internal bool SameKeyAs(FamilyKey f)
+                {
+                    if (f.PrimaryKey != PrimaryKey)
+                    {
+                        return false;
+                    }
+                    if (f.SecondaryKey != SecondaryKey)
+                    {
+                        return false;
+                    }
+                    return true;
+                }
+                internal FamilyKey(string f, string g)
+                {
+                    Fgo_Origin = f;
+                    PrimaryKey = f;
+                    SecondaryKey = g;
+                }
+            }
+
+            internal SectionInfo(FamilyKey f, DalraVik.EnumFamily[] g, string h, DalraVik.EnumBuzai i, bool j = false, List<FoundationBuilder.ParamEntry> k = null, List<Autodesk.Revit.DB.Element> l = null)
+            {
+                // Serial comes from a static counter shared by all instances, and it is never
+                // reset here. Serials keep rising across exports in the same session and are not
+                // thread safe.
+                Serial = ElementCounter;
+
+                ElementCounter++;
+                Key = f;
+                Families = g;
+                TypeName = h;
+                // The mapping uses only the first family, so an empty family array throws here.
+                enumMappingBuzai = DalraVik.ExtEnum.GetMappintBuzai(Families[0], j);
+                SecParamList 	= k == null ? new List<FoundationBuilder.ParamEntry>() : k;
+                EnumBuzai 		= i;
+                SecElements		= l;
+            }
+
+            /// <summary>
+            /// A match needs equal keys, the same families in the same order, and the same type
+            /// name. Reordering the families counts as a different section.
+            /// </summary>
+            internal bool MatchesKey(DalraVik.EnumFamily[] f, FamilyKey g, string h)
+            {
+                if (Key.PrimaryKey != g.PrimaryKey)
+                {
+                    return false;
+                }
+                if (Key.SecondaryKey != g.SecondaryKey)
+                {
+                    return false;
+                }
+
+                if (Families.Count() != f.Count())
+                {
+                    return false;
+                }
+
+                for (int j = 0; j < Families.Count(); j++)
+                {
+                    if (Families[j] != f[j]) { return false; }
+                }
+
+                if (TypeName != h)
+                {
+                    return false;
+                }
+                return true;
+            }
+            internal DalraVik.EnumBuzaiSB BuzaiEnum
+            {
+                get
+                {
+                    switch (enumMappingBuzai)
+                    {
+                        case DalraVik.EnumMappingBuzai.RC柱:
+                        case DalraVik.EnumMappingBuzai.S柱:
+                        case DalraVik.EnumMappingBuzai.SRC柱:
+                            return DalraVik.EnumBuzaiSB.柱;
+                        case DalraVik.EnumMappingBuzai.RC梁:
+                        case DalraVik.EnumMappingBuzai.S梁:
+                        case DalraVik.EnumMappingBuzai.SRC梁:
+                            return DalraVik.EnumBuzaiSB.大梁;
+                        case DalraVik.EnumMappingBuzai.RC小梁:
+                        case DalraVik.EnumMappingBuzai.S小梁:
+                        case DalraVik.EnumMappingBuzai.SRC小梁:
+                            return DalraVik.EnumBuzaiSB.小梁;
+                        case DalraVik.EnumMappingBuzai.ブレース:
+                            return DalraVik.EnumBuzaiSB.ブレース;
+                        case DalraVik.EnumMappingBuzai.基礎杭:
+                            return DalraVik.EnumBuzaiSB.基礎杭;
+                        case DalraVik.EnumMappingBuzai.壁:
+                            return DalraVik.EnumBuzaiSB.壁;
+                        case DalraVik.EnumMappingBuzai.床:
+                            return DalraVik.EnumBuzaiSB.床;
+                        default:
+                            return DalraVik.EnumBuzaiSB.Otherwise;
+                    }
+                }
+            }
+
+            internal string DebugText
+            {
+                get
+                {
+                    // Families[0] is read, so an empty family array throws.
+                    return $"{Serial}{kz.Ю()}{Families.Length}{kz.Ю()}{DalraVik.ExtEnum.ToText(Families[0])}{kz.Ю()}{TypeName}{kz.Ю()}{Key.SecondaryKey}{kz.Ю()}{Key.Fgo_Origin}{kz.Ю()}{Key.PrimaryKey}";
+                }
+            }
+            /// <summary>
+            /// One family takes its kind from ExtEnum.IsRc. Two families are SRC. Any other count,
+            /// including zero, is RC.
+            /// </summary>
+            internal DalraVik.EnumKind EnumKind
+            {
+                get
+                {
+                    switch (Families.Count())
+                    {
+                        case 1:
+                            return DalraVik.ExtEnum.IsRc(Families[0]);
+                        case 2:
+                            return DalraVik.EnumKind.SRC;
+                        default:
+                            return DalraVik.EnumKind.RC;
+
+                    }
+                }
+            }
+        }
+        private class GridPoint
+        {
+            internal double X2
+            {
+                get
+                {
+                    return Position.X;
+                }
+            }
+            internal double Y2
+            {
+                get
+                {
+                    return Position.Y;
+                }
+            }
+            internal double Z2
+            {
+                get
+                {
+                    return Position.Z;
+                }
+            }
+            internal List<int> Indices = new List<int>();
+            internal bool Flag;
+            internal Autodesk.Revit.DB.XYZ Position = new Autodesk.Revit.DB.XYZ();
+            internal double Weight;
+        }
+
+        private class RebarLayout
+        {
+            internal int Ordinal;
+            internal bool IsClosed;
+            internal int Level;
+            internal double OffsetA;
+            internal double OffsetB;
+            internal double OffsetC;
+            internal List<IndexPair> StirrupsTop;
+            internal List<IndexPair> StirrupsBottom;
+            internal List<IndexPair> StirrupsLeft;
+            internal List<IndexPair> StirrupsRight;
+            internal List<IndexPair> MainTop;
+            internal List<IndexPair> MainBottom;
+            internal List<IndexPair> MainSides;
+            internal int MainCount;
+            internal int TopCount;
+            internal int BottomCount;
+            internal int SideCount;
+            internal int HoopCount;
+
+            internal RebarLayout()
+            {
+                Ordinal = 0;
+                OffsetA = 0;
+                OffsetB = 0;
+                OffsetC = 0;
+                StirrupsTop = new List<IndexPair>();
+                StirrupsBottom = new List<IndexPair>();
+                StirrupsLeft = new List<IndexPair>();
+                StirrupsRight = new List<IndexPair>();
+                MainTop = new List<IndexPair>();
+                MainBottom = new List<IndexPair>();
+                MainSides = new List<IndexPair>();
+                TopCount = 0;
+                BottomCount = 0;
+                SideCount = 0;
+                HoopCount = 0;
+            }
+            internal class IndexPair
+            {
+                internal int First;
+                internal int Second;
+                internal IndexPair(int f, int g)
+                {
+                    First = f;
+                    Second = g;
+                }
+            }
+        }
+        private class AxisLine
+        {
+            internal string Label = "";
+            internal int Index;
+            internal bool IsDouble;
+            internal int Rank;
+            internal double Span;
+            internal List<int> Sequence;
+            internal double Height;
+        }
+
+        internal class ColumnParams
+        {
+            internal string Family;
+            internal string Grade;
+            internal string SteelGrade;
+            internal string Shape;
+            internal int Depth;
+            internal int Width;
+            internal int WebThickness;
+            internal int FlangeThickness;
+            internal int Radius;
+            internal int Length;
+            internal int Pitch;
+            internal int Count;
+            internal string Material;
+            internal string Finish;
+            internal int Rows;
+            internal int Columns;
+            internal double Cover;
+
+            internal ColumnParams(bool f, List<FoundationBuilder.ParamEntry> g)
+            {
+            }
+
+            internal bool MatchesRecord(ColumnParams f)
+            {
+                return this.Family == f.Family
+                && this.Grade == f.Grade
+                && this.SteelGrade == f.SteelGrade
+                && this.Shape == f.Shape
+                && this.Depth == f.Depth
+                && this.Width == f.Width
+                && this.WebThickness == f.WebThickness
+                && this.FlangeThickness == f.FlangeThickness
+                && this.Radius == f.Radius
+                && this.Length == f.Length
+                && this.Pitch == f.Pitch
+                && this.Count == f.Count
+                && this.Material == f.Material
+                && this.Finish == f.Finish
+                && this.Rows == f.Rows
+                && this.Columns == f.Columns
+                && this.Cover == f.Cover;
+            }
+
+            internal int MainNum
+            {
+                get
+                {
+                    // Count is passed in two argument positions.
+                    return StbExporter.CalcRebarLength(Depth, Width, WebThickness, Count, Radius, Length, Pitch, Count);
+                }
+            }
+        }
+        internal partial class BarLayout
+        {
+            internal System.ValueTuple<string, string> MainBarNames;
+            internal System.ValueTuple<string, string> ShearBarNames;
+            internal System.ValueTuple<int, int> BarSizes;
+            internal System.ValueTuple<int, int> SpacingPair;
+            internal System.ValueTuple<int, int> LengthPair;
+            internal System.ValueTuple<int, int> OffsetPair;
+            internal System.ValueTuple<int, int> ExtraPair;
+            internal System.ValueTuple<int, int> CountPair;
+            internal string Label;
+            internal string ShearBarName;
+            internal int Layers;
+            internal double Pitch;
+
+            internal BarLayout(List<FoundationBuilder.ParamEntry> f, int g, string h, DalraVik.EnumBuzai i)
+            {
+                var j = new RebarFilter();
+                j.fName = h;
+                j.enumBuzai = i;
+                j.Owner = this;
+                string k = null;
+                // The group index chooses the parameter name prefix. Index 0 and 1 have their own
+                // prefixes, and every other value shares the third one.
+                switch (g)
+                {
+                    case 0:
+                        k = kz.Л();
+                        break;
+                    case 1:
+                        k = kz.К();
+                        break;
+                    default:
+                        k = kz.Й();
+                        break;
+                }
+
+                //主筋の鉄筋種類
+                this.MainBarNames = (ReadParamText(f, k + kz.М(), ""), ReadParamText(f, k + kz.Н(), ""));
+                this.BarSizes = (GetIntParam(f, k + kz.О(), 0), GetIntParam(f, k + kz.П(), 0));
+                this.SpacingPair = (GetIntParam(f, k + kz.Р(), 0), GetIntParam(f, k + kz.С(), 0));
+                this.LengthPair = (GetIntParam(f, k + kz.Т(), 0), GetIntParam(f, k + kz.У(), 0));
+                this.OffsetPair = (GetIntParam(f, k + kz.Ф(), 0), GetIntParam(f, k + kz.Ч(), 0));
+                this.ExtraPair = (GetIntParam(f, k + kz.Ц(), 0), GetIntParam(f, k + kz.Fragment3032Len18(), 0));
+                this.CountPair = (GetIntParam(f, k + kz.Ш(), 0), GetIntParam(f, k + kz.Щ(), 0));
+                //帯筋の鉄筋種類
+                this.Label = ReadParamText(f, k + kz.Ъ(), k + kz.Ы());
+                //帯筋の本数
+                this.Layers = GetIntParam(f, k + kz.Ь(), 0);
+                this.Pitch = GetDoubleParam(f, k + kz.Э(), 0.0);
+                j.EnumRebarBui = DalraVik.EnumRebarBui.主筋;
+                // EnumRebarBui must be set before each Find, because the filter reads it when
+                // called. Main bar lookups use main bar placement, and the next lookup switches to
+                // shear reinforcement. A missing group gives an empty string.
+                this.ShearBarNames = (RebarCollector.RebarGroups.Find(j.MatchesRebar)?.bip ?? "", RebarCollector.RebarGroups.Find(j.MatchesPrimary)?.bip ?? "");
+                j.EnumRebarBui = DalraVik.EnumRebarBui.せん断補強筋;
+                this.ShearBarName = RebarCollector.RebarGroups.Find(j.MatchesSecondary)?.bip ?? "";
+            }
+
+            internal sealed partial class RebarFilter
+            {
+                public BarLayout Owner;
+                public string fName;
+                public DalraVik.EnumBuzai enumBuzai;
+                public DalraVik.EnumRebarBui EnumRebarBui;
+
+                internal bool MatchesRebar(RebarCollector.RebarGroup f)
+                {
+                    // This matches against the first main bar name, so MainBarNames must already
+                    // be filled in when the filter runs.
+                    return f.bit.cnm(Owner.MainBarNames.Item1, EnumRebarBui, fName, enumBuzai);
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,135 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Windows.Media.Imaging;
+using App.Conversion;
+using App.Project;
+using Autodesk.Revit.Attributes;
+using Autodesk.Revit.UI;
+
+namespace DalraVik;
+
+[Transaction(TransactionMode.Manual)]
+[Regeneration(RegenerationOption.Manual)]
+[Journaling(JournalingMode.NoCommandData)]
+public class RevitLNK : IExternalApplication
+{
+	internal const string ConfigFolder = "\\Configuration";
+
+	/// <summary>
+	/// The data folder is cleared only when at most one process with that name remains, so other
+	/// running instances keep their data; cleanup errors are ignored so shutdown still succeeds.
+	/// </summary>
+	public Result OnShutdown(UIControlledApplication application)
+	{
+		LicenseManager.ReleaseLicense(false);
+		ClsMain.Conf.Save();
+		try
+		{
+			if (Process.GetProcessesByName(StringTable.Fragment806Len10()).Length <= 1)
+			{
+				DataFolderManager.ClearDataFolder();
+			}
+		}
+		catch (Exception)
+		{
+		}
+		return Result.Succeeded;
+	}
+
+	public Result OnStartup(UIControlledApplication application)
+	{
+		string rbnName = ModelViewer.ElevationLabel;
+		string location = GetType().Assembly.Location;
+		string text = Path.GetDirectoryName(location) + Path.DirectorySeparatorChar;
+		string text2 = text + ModelViewer.RotateLabel;
+		LicenseManager.ResetFeatureFlags();
+		// The icon is taken from a form that is created only to read it and is disposed right
+		// away.
+		using (FrmConfInitial FrmConfInitial = new FrmConfInitial())
+		{
+			ClsMain.AppIcon = FrmConfInitial.Icon;
+		}
+		// If a panel with this name already exists it is reused, with a separator added before the
+		// new items.
+		RibbonPanel val = application.GetRibbonPanels().Find(a => a.Name == rbnName)!;
+		if (val == null)
+		{
+			val = application.CreateRibbonPanel(rbnName);
+		}
+		else
+		{
+			val.AddSeparator();
+		}
+		// Each tuple gives the button text, the command class name used to build the full class
+		// name, the tooltip, the long description, the icon path, and whether a separator follows.
+		List<(string pbName, string ClassName, string infoText, string tooltip, string icon, bool isSeparated)> list = new List<(string, string, string, string, string, bool)>();
+		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "InitialConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", text2, true));
+		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "DiffConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", text2, true));
+		list.Add(("ﾊﾞｰｼﾞｮﾝ", "ShowMessageCommand", "バージョン表記", "", "", true));
+		list.Add(("ｲｸｽﾎﾟｰﾄ", "OpenManualCommand", "使い方マニュアル (PDF)", "", "", false));
+		list.Add(("ﾄﾞｸﾞﾅ", "AboutCommand", "プラグインについて", "", "", true));
+		list.Add(("report", "ToggleLogCommand", "とりあえず", "", "", false));
+		PulldownButton obj = val.AddItem(new PulldownButtonData(rbnName, rbnName)) as PulldownButton;
+		obj.ToolTip = rbnName;
+		if (File.Exists(text2))
+		{
+			BitmapImage val2 = new BitmapImage(new Uri(text2));
+			obj.LargeImage = val2;
+		}
+		// flag never changes, so every button goes into the pulldown and none goes straight onto
+		// the panel.
+		bool flag = false;
+		foreach (var item in list)
+		{
+			string item2 = item.pbName;
+			string item3 = item.ClassName;
+			string item4 = item.infoText;
+			string item5 = item.tooltip;
+			string item6 = item.icon;
+			bool item7 = item.isSeparated;
+			PushButton val3 = null;
+			if (!flag)
+			{
+				val3 = obj.AddPushButton(new PushButtonData(item2, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3));
+			}
+			else
+			{
+				val3 = val.AddItem(new PushButtonData(item2, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3)) as PushButton;
+			}
+			// The separator is always added to the pulldown, after the button.
+			if (item7)
+			{
+				obj.AddSeparator();
+			}
+			val3.ToolTip = item4;
+			val3.LongDescription = item5;
+			if (item6 != "")
+			{
+				// Any non-empty icon entry loads the shared image text2, not the path given in the
+				// tuple.
+				string text3 = text2;
+				if (File.Exists(text3))
+				{
+					BitmapImage val4 = new BitmapImage(new Uri(text3));
+					val3.LargeImage = val4;
+				}
+			}
+			else
+			{
+				// Buttons without an icon get an empty 32x8 image to fill the image slot.
+				BitmapImage largeImage = new BitmapImage
+				{
+					DecodePixelHeight = 8,
+					DecodePixelWidth = 32
+				};
+				val3.LargeImage = largeImage;
+			}
+		}
+		// The data folder and configuration are prepared only after the ribbon is built.
+		DataFolderManager.EnsureDataFolder();
+		ClsMain.Conf.Load();
+		return Result.Succeeded;
+	}
+}
