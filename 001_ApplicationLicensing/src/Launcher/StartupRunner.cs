@@ -1,6 +1,5 @@
 using ApplicationLicensing;
 using System;
-using System.ComponentModel;
 using System.Windows.Forms;
 
 namespace Launcher
