@@ -62,7 +62,7 @@ namespace App.Conversion
             int retry = -1;
             ProcessStartInfo info1 = new();
             info1.FileName = sirbimappPath + @"SJapp.exe";
-            info1.Arguments = BuildProcessArguments(out int r, @"/O");
+            info1.Arguments = BuildProcessArguments(out int r, @"IN");
             info1.UseShellExecute = true;
             using (var process1 = System.Diagnostics.Process.Start(info1))
             {
