@@ -12,7 +12,7 @@ public partial class STBclass20
 
         // With no matching elements nothing is read or reported, and the final 100% step is not
         // sent either.
-        XmlNodeList xmlNodeList = ValueGetXmlDocument(xmlDocument, "StbSecBrace_S");
+        XmlNodeList xmlNodeList = getElementsByTagName(xmlDocument, "StbSecBrace_S");
         if (xmlNodeList.Count > 0)
         {
             // The list is created only when absent, so entries from an earlier read are kept and

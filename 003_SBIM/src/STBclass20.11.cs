@@ -34,7 +34,7 @@ public partial class STBclass20
 
         ReadStatus_Progress(aq + " 読み込み", 0);
 
-        XmlNodeList StbSecSlab_RCs = this.XPathSelectElements(doc, "StbSecSlab_RC");
+        XmlNodeList StbSecSlab_RCs = this.getElementsByTagName(doc, "StbSecSlab_RC");
 
         // Nothing is created and no progress is reported when the file has no StbSecSlab_RC
         // elements. The final 100% report inside this block is also skipped.

@@ -17,7 +17,7 @@ public partial class STBclass20
 		TitleUpdate(title + " 読み込み", 0);
 
 		// ノードリスト取得
-		XmlNodeList nodeList = GetNodeList(doc, "StbSecSlabDeck");
+		XmlNodeList nodeList = getElementsByTagName(doc, "StbSecSlabDeck");
 
 		// With no StbSecSlabDeck entries, nothing is read, no list is created and the progress is
 		// not set to 100.
@@ -40,7 +40,7 @@ public partial class STBclass20
 				// クラス
 				StbModelClass.StbSectionsClass.StbSecSlabDeck stb_node = new StbModelClass.StbSectionsClass.StbSecSlabDeck
 				{
-					id = GetNodeAttributeInt(nodeList[i], "id"),                    // id属性
+					id = getNodeAttributeInt(nodeList[i], "id"),                    // id属性
 					guid = GetNodeAttributeStr(nodeList[i], "guid"),                // guid属性
 					name = GetNodeAttributeStr(nodeList[i], "name"),                // name属性
 					product_type = GetNodeAttributeStr(nodeList[i], "product_type"),// product_type属性

@@ -16,7 +16,7 @@ public partial class STBclass20 {
 
         Stb_ReadProgressBar_Show(aq + " 読み込み", 0);
 
-        System.Xml.XmlNodeList cn = Stb_CheckNode_Multi(xml, "StbSecSlabPrecast");
+        System.Xml.XmlNodeList cn = getElementsByTagName(xml, "StbSecSlabPrecast");
 
         // With no matching elements, nothing is added and the final 100% progress call is skipped,
         // leaving the bar at 0.
@@ -32,7 +32,7 @@ public partial class STBclass20 {
                 Stb_ReadProgressBar_Show(aq + " 読み込み", (int)(((double)(n + 1) / (double)cn.Count) * 100));
 
                 StbModelClass.StbSectionsClass.StbSecSlabPrecast addStbSecPrecast = new StbModelClass.StbSectionsClass.StbSecSlabPrecast() {
-                    id = Stb_GetIntAttribute(cn[n], "id"),
+                    id = getNodeAttributeInt(cn[n], "id"),
                     guid = Stb_GetStringAttribute(cn[n], "guid"),
 
                     name = Stb_GetStringAttribute(cn[n], "name"),

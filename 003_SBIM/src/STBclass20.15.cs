@@ -14,7 +14,7 @@ public partial class STBclass20
         progress(message1 + " 読み込み", 0);
         // When the file has no such elements, the count is zero and the method does nothing more,
         // not even the final 100% progress report.
-        XmlNodeList xn = parent(doc, "StbSecFoundation_RC");
+        XmlNodeList xn = getElementsByTagName(doc, "StbSecFoundation_RC");
         if (xn.Count > 0)
         {
             // The list is created only when it is still null, so a second call appends to the

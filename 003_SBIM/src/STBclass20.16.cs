@@ -19,7 +19,7 @@ public partial class STBclass20
 
         // When the file has no StbSecPile_RC element, the whole method does nothing beyond the 0%
         // progress message: the list is not created and the closing 100% message is not sent.
-        XmlNodeList xmlStbSecPile_RC = getElementsFromName(xmlDoc, "StbSecPile_RC");
+        XmlNodeList xmlStbSecPile_RC = getElementsByTagName(xmlDoc, "StbSecPile_RC");
         if (xmlStbSecPile_RC.Count > 0)
         {
             // An existing list is kept and appended to, so calling this method twice on the same
@@ -217,7 +217,7 @@ public partial class STBclass20
                         // values.
                         StbSecPile_RC.StbSecBarArrangementPile_RC.depth_cover = getAttributeDouble(csubnode, "depth_cover");
                         StbSecPile_RC.StbSecBarArrangementPile_RC.depth_cover_top = getAttributeDouble(csubnode, "depth_cover_top");
-                        StbSecPile_RC.StbSecBarArrangementPile_RC.isSpiral = getAttributeBool(csubnode, "isSpiral", false);
+                        StbSecPile_RC.StbSecBarArrangementPile_RC.isSpiral = getNodeAttributeBoolean(csubnode, "isSpiral", false);
                         subnodelist = xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes;
                         // The arrays for TopBottom and TopCenterBottom must be allocated in a
                         // separate loop before any element is read. If allocation and filling were

@@ -17,7 +17,7 @@ public partial class STBclass20
         // 杭断面リスト
         aq = "S杭断面(StbSecPile_S)";
         ReportProgress(aq + " 読み込み", 0);
-        XmlNodeList nod = GetNode(doc, "StbSecPile_S");
+        XmlNodeList nod = getElementsByTagName(doc, "StbSecPile_S");
         if (nod.Count > 0)
         {
             // The list is created only when absent, so piles read here are appended after any

@@ -13,7 +13,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 	aq="RC開口断面(StbSecOpen_RC)";// 進捗表示文字列
 	func_StatusBarSet(aq + " 読み込み", 0);
 	XmlNodeList xnl_selections0_nodes;
-	xnl_selections0_nodes = func_GetAllTagsNodes_v201(xdoc, "StbSecOpen_RC");
+	xnl_selections0_nodes = getElementsByTagName(xdoc, "StbSecOpen_RC");
 	// When the file has no open sections, the list is left as it was and no final progress is
 	// shown.
 	if(xnl_selections0_nodes.Count>0)

@@ -15,7 +15,7 @@ public partial class STBclass20
     {
         aq = "鉄骨断面(StbSecSteel)";
         DevelopmentLibrarySetProcessValue(aq + " 読み込み", 0);
-        XmlNodeList items = DevelopmentLibrarySetElementLoopStart(xmlDoc, "StbSecSteel");
+        XmlNodeList items = getElementsByTagName(xmlDoc, "StbSecSteel");
         int increment = 0, count = 0;
         // Every child is visited once in the list-creation pass and once in the fill pass, so the
         // progress total counts each child twice. For example, 5 children give increment 10, and

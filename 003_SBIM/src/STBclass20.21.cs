@@ -496,7 +496,7 @@ public partial class STBclass20
             {
                 ar = form;
                 progStackWatch.Start();
-                start_Progress();
+                pGaugeStart();
             }
 
             // Any existing file at the path is removed before the document is built. A later
@@ -550,32 +550,30 @@ public partial class STBclass20
                 XmlElement StbMembers = XmlStb.CreateElement("StbMembers");
 
                 // ★杭(StbPiles)
-                write_StbPiles(XmlStb, StbMembers);
-                // ★基礎梁(StbFoundationBeams)
-                write_StbFoundationBeams(XmlStb, StbMembers);
+                WriteStbPiles(XmlStb, StbMembers);
+                WriteStbFoundationColumns(XmlStb, StbMembers);
                 // ★基礎(StbFootings)
-                write_StbFootings(XmlStb, StbMembers);
+                WriteStbFootings(XmlStb, StbMembers);
+                WriteStbStripFootings(XmlStb, StbMembers);
                 // ★スラブ(StbSlabs)
-                write_StbSlabs(XmlStb, StbMembers);
+                WriteStbSlabs(XmlStb, StbMembers);
                 // ★柱(StbColumns)
-                write_StbColumns(XmlStb, StbMembers);
+                writeStbColumns(XmlStb, StbMembers);
                 // ★間柱(StbPosts)
-                write_StbPosts(XmlStb, StbMembers);
+                writeStbPosts(XmlStb, StbMembers);
                 // ★梁(StbGirders)
-                write_StbGirders(XmlStb, StbMembers);
+                writeStbGirders(XmlStb, StbMembers);
                 // ★小梁(StbBeams)
-                write_StbBeams(XmlStb, StbMembers);
+                writeStbBeams(XmlStb, StbMembers);
                 // ★ブレース(StbBraces)
-                write_StbBraces(XmlStb, StbMembers);
+                WriteStbBraces(XmlStb, StbMembers);
                 // ★壁(StbWalls)
-                write_StbWalls(XmlStb, StbMembers);
+                WriteStbWalls(XmlStb, StbMembers);
                 // ★開口(StbOpens)
-                write_StbOpens(XmlStb, StbMembers);
+                writeOpens(XmlStb, StbMembers);
 
-                // 参照属性
-                write_StbSecondaries(XmlStb, StbMembers);
                 // ★パラペット(StbParapets)
-                write_StbParapets(XmlStb, StbMembers);
+                writeParapets(XmlStb, StbMembers);
 
                 StbModel.AppendChild(StbMembers);
             }
@@ -585,47 +583,42 @@ public partial class STBclass20
                 // 各断面情報
                 XmlElement StbSections = XmlStb.CreateElement("StbSections");
 
-                // ★コンクリート杭形状(StbSecPileSRC)
-                write_StbSecPileSRC(XmlStb, StbSections);
                 // ★コンクリート杭形状(StbSecPileRC)
-                write_StbSecPileRC(XmlStb, StbSections);
+                k(XmlStb, StbSections);
                 // ★鋼管杭形状(StbSecPileSteel)
-                write_StbSecPileSteel(XmlStb, StbSections);
+                q(XmlStb, StbSections);
                 // ★既製杭形状(StbSecPileSteel)
-                write_StbSecPileCFT(XmlStb, StbSections);
+                Q(XmlStb, StbSections);
 
-                // ★基礎梁形状(StbSecFoundationBeam)
-                write_StbSecFoundationBeam(XmlStb, StbSections);
 
                 // ★基礎形状(StbSecFootingStep)
-                write_StbSecFootingStep(XmlStb, StbSections);
-                // ★基礎形状(StbSecFootingSlope)
-                write_StbSecFootingSlope(XmlStb, StbSections);
-                // ★基礎形状(StbSecFootingSrup)
-                write_StbSecFootingSrup(XmlStb, StbSections);
+                section_foundation(XmlStb, StbSections);
                 // ★スラブ形状(StbSecSlab)
-                write_StbSecSlab(XmlStb, StbSections);
+                writeStbSlabElementList_RC(XmlStb, StbSections);
+                writeStbSlabDeckElementList(XmlStb, StbSections);
+                STBWritePlaneSlabPrecast(XmlStb, StbSections);
                 // ★コンクリート柱および間柱形状
-                write_StbSecColumnSRC(XmlStb, StbSections);
-                write_StbSecColumnRC(XmlStb, StbSections);
+                E(XmlStb, StbSections);
+                Write_StbSecColumn_RC(XmlStb, StbSections);
                 // ★鉄骨柱および間柱形状
-                write_StbSecColumnS(XmlStb, StbSections);
+                AgWirteStbSecColumn_S(XmlStb, StbSections);
+                StbSecColumnCFT_write(XmlStb, StbSections);
                 // ★柱・鉄骨材料
-                write_StbSecParenSteel(XmlStb, StbSections);
+                L(XmlStb, StbSections);
 
                 // ★コンクリート梁形状（小梁）
-                write_StbSecBeamRC(XmlStb, StbSections);
+                F(XmlStb, StbSections);
                 // ★S梁形状
-                write_StbSecBeamS(XmlStb, StbSections);
+                Xw_StbSecBeamSteelSets_S(XmlStb, StbSections);
+                G(XmlStb, StbSections);
                 // ★ブレース材料
-                write_StbSecBrace(XmlStb, StbSections);
+                writeStbBraceElementList(XmlStb, StbSections);
                 // ★壁形状
-                write_StbSecWallRC(XmlStb, StbSections);
+                STBWritePlaneWall_RC(XmlStb, StbSections);
 
-                // ★スリットタグ
-                write_StbSecSlit(XmlStb, StbSections);
                 // ★開口タグ
-                write_StbSecOpen(XmlStb, StbSections);
+                K(XmlStb, StbSections);
+                l(XmlStb, StbSections);
 
                 // Sections are appended after members, so they follow StbMembers inside StbModel.
                 StbModel.AppendChild(StbSections);
@@ -636,15 +629,13 @@ public partial class STBclass20
                 // 継手情報
                 XmlElement StbJoints = XmlStb.CreateElement("StbJoints");
 
-                // ★柱継手・ボルト情報(StbBoltList)
-                write_StbBoltList(XmlStb, StbJoints);
                 // ★Ｓ柱継手(StbJointColumnSize)
-                write_StbJointColumnSize(XmlStb, StbJoints);
+                N(XmlStb, StbJoints);
+                n(XmlStb, StbJoints);
 
                 // ★Ｓ柱継手・＋形(StbJointColumnShapeCross)
-                write_StbJointColumnShapeCross(XmlStb, StbJoints);
-                // ★追加情報
-                write_StbExtensions(XmlStb, StbJoints);
+                WriteStbJointColumnsShapeCross(XmlStb, StbJoints);
+                WriteStbJointColumnsShapeT(XmlStb, StbJoints);
 
                 StbModel.AppendChild(StbJoints);
             }
@@ -655,7 +646,7 @@ public partial class STBclass20
             
             // 追加情報
             // 拡張
-            write_StbExtensionsAll(XmlStb, StbST_Bridge);
+            WriteStbExtensions(XmlStb, StbST_Bridge);
             // 保存
             XmlStb.Save(stbFile);
             // The document is released right after a successful save.
@@ -681,7 +672,7 @@ public partial class STBclass20
                 } while (progStackWatch.ElapsedMilliseconds <= 1000);
                 progStackWatch.Stop();
                 // The progress form is closed on both success and failure.
-                close_Progress();
+                pGaugeEnd();
             }
         }
 

@@ -2,7 +2,6 @@ using System;
 using System.Xml;
 using static System.Convert;
 using static System.Math;
-using GLIB;
 
 /* ST-Bridge Ver2.0 書き込みクラス */
 public partial class STBclass20

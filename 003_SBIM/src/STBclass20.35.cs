@@ -5,8 +5,7 @@ using System;
 /// </summary>
 public partial class STBclass20
 {
-	public STBclass20.StbModelClass StbModel;
-	string text;
+	string text { get => elmName; set => elmName = value; }
 
 	#region StbModelの書き込み
 	/// <summary>

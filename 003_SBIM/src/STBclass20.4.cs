@@ -5,12 +5,11 @@ using System.Windows.Forms;
 
 public partial class STBclass20
 {
-    public StbModelClass StbModel;
     /// <summary>
     /// Holds the label of the section being read; each StbRead_ method overwrites it, and it
     /// prefixes both the progress text and the warning messages.
     /// </summary>
-    String cmdName;
+    String cmdName { get => elmName; set => elmName = value; }
     /// <summary>
     /// Reads every StbPile element into StbModel.StbMembers.StbPiles, then warns about any
     /// attribute it does not know. StbModel and its StbMembers must already exist before this is

@@ -15,7 +15,7 @@ public partial class STBclass20
 
         _ShowProgress(aq + " 読み込み", 0);
 
-        XmlNodeList xmlList = funcXelList(xmlDoc, "StbSecBeam_S");
+        XmlNodeList xmlList = getElementsByTagName(xmlDoc, "StbSecBeam_S");
 
         // When the file has no section elements, the model list is left untouched and the closing
         // 100% progress call is never made.

@@ -29,7 +29,7 @@ public partial class STBclass20
 
         // When the list is empty nothing is created, and StbSecBeams_SRC keeps whatever value it
         // already had, which may be null.
-        XmlNodeList list = GetList(stb_doc, "StbSecBeam_SRC");
+        XmlNodeList list = getElementsByTagName(stb_doc, "StbSecBeam_SRC");
         if (list.Count > 0)
         {
             // The list is created only when it is missing and is otherwise appended to. Calling

@@ -208,7 +208,7 @@ public partial class STBclass20
 						string pos = SATAXS(xtp, "pos");
 						// A new conventional base object is created each time, so its Plate,
 						// AnchorBolt and RibPlate are filled only from this child's own children.
-						dc.StbSecBaseConventional_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass() { height_mortar = SATAXX(xtp, "height_mortar") };
+						dc.StbSecBaseConventional_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass() { height_mortar = STAXML(xtp, "height_mortar") };
 
 						for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes.Count; k++)
 						{
@@ -270,8 +270,8 @@ public partial class STBclass20
 							};
 							else if (srp) dc.StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass.StbSecBaseConventional_CFT_RibPlateClass()
 							{
-								A1 = SATAXX(xtp, "A1"),
-								A2 = SATAXX(xtp, "A2"),
+								A1 = STAXML(xtp, "A1"),
+								A2 = STAXML(xtp, "A2"),
 								B1 = STAXML(xtp, "B1"),
 								B2 = STAXML(xtp, "B2"),
 								t = STAXML(xtp, "t"),

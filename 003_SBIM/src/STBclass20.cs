@@ -146,8 +146,8 @@ public partial class STBclass20
                 // finally depends on it.
                 stopwatch.Start();
 
-                readStart();
-                Text_PrograssBar2("" + Path.GetFileName(stbFile) + " 読み込み中", 0);
+                pGaugeStart();
+                pGauge("" + Path.GetFileName(stbFile) + " 読み込み中", 0);
             }
 
 
@@ -188,9 +188,7 @@ public partial class STBclass20
             version = readVer;
 
 
-            stbRoot_StbCommon(doc);
-            StbCommon_ReinforcementStrengthList(doc);
-            StbCommon_ApplyConditionsList(doc);
+            bb(doc);
             StbModel_StbAxes_StbStories(doc);
 
 
@@ -199,42 +197,45 @@ public partial class STBclass20
             StbModel.StbMembers = new StbModelClass.StbMembersClass();
 
             // Nodes are read before the members that follow them.
-            StbModel_StbNodes(doc);
-            StbModel_StbColumns(doc);
-            StbModel_StbPosts(doc);
-            StbModel_StbGirders(doc);
-            StbModel_StbBeams(doc);
-            StbModel_StbBraces(doc);
-            StbModel_StbSlabs(doc);
-            StbModel_StbWalls(doc);
-            StbModel_StbStripFootings(doc);
-            StbModel_StbFootings(doc);
-            StbModel_StbPiles(doc);
-            StbModel_StbParapets(doc);
-            StbModel_StbOpens(doc);
+            mSetsutenyomikomi(doc);
+            ReadColumns(doc);
+            ReadPosts(doc);
+            ReadGirders(doc);
+            ReadBeams(doc);
+            ReadBraces(doc);
+            ReadStbSlabs(doc);
+            ReadStbWalls(doc);
+            ReadStbStripFootings(doc);
+            ReadStbFootings(doc);
+            StbRead_Piles(doc);
+            StbRead_FoundationColumns(doc);
+            StbRead_Parapets(doc);
+            StbRead_Opens(doc);
 
             // Sections are replaced before reading, for the same reason as members.
             StbModel.StbSections = new StbModelClass.StbSectionsClass();
 
-            StbSec_StbSecColumn_S(doc);
-            StbSec_StbSecColumn_RC(doc);
-            StbSec_StbSecColumn_SRC(doc);
-            StbSec_StbSecColumn_CFT(doc);
+            S柱断面(doc);
+            d(doc);
+            e(doc);
+            E(doc);
             StbSec_StbSecPost_S(doc);
-            StbSec_StbSecBeam_S(doc);
-            StbSec_StbSecBeam_RC(doc);
-            StbSec_StbSecBeam_SRC(doc);
-            StbSec_StbSecSlab_RC(doc);
-            StbSec_StbSecSlab_Deck(doc);
-            StbSec_StbSecWall_RC(doc);
+            ReadStbSecBeam_S(doc);
+            f(doc);
+            ReadStRcBeam(doc);
+            Read_StbSecSlab_RC(doc);
+            SlabDeck(doc);
+            ReadSlabPrecast(doc);
+            I(doc);
             StbSec_StbSecStripFooting_RC(doc);
-            StbSec_StbSecFoundation_RC(doc);
-            StbSec_StbSecBrace_S(doc);
-            StbSec_StbSecPile_RC(doc);
-            StbSec_StbSecPile_S(doc);
-            StbSec_StbSecPile_Product(doc);
-            StbSec_StbSecParapet_RC(doc);
-            StbSec_StbSecOpen(doc);
+            readStbSecFoundation_RC(doc);
+            StbSecBrace_Read(doc);
+            ReadStbSecPile_RC(doc);
+            P(doc);
+            ReadXml_SecPileProduct(doc);
+            K(doc);
+            func_LoadSec01_RC_OPEN(doc);
+            ReadSecSteel(doc);
 
 
             // Joints are replaced before reading, for the same reason as members.
@@ -242,7 +243,7 @@ public partial class STBclass20
 
             StbModel_StbJoints(doc);
 
-            StbExtensions_StbWeight(doc);
+            StbExtensions_Read(doc);
             StbExtensions_StbAxisLines(doc);
             StbExtensions_StbMemberLaterals(doc);
             StbExtensions_StbSecondaryStructureMembers(doc);
@@ -264,7 +265,7 @@ public partial class STBclass20
             // This runs on a normal finish, an error, and the early return for a non-ST_BRIDGE
             // file. It pumps messages until at least 1000 ms have passed since the stopwatch
             // started, so the progress form stays up for about a second even on fast reads.
-            // readEnd runs only after that wait.
+            // pGaugeEnd runs only after that wait.
             if (form != null)
             {
                 do
@@ -273,7 +274,7 @@ public partial class STBclass20
                 } while (stopwatch.ElapsedMilliseconds <= 1000);
                 stopwatch.Stop();
 
-                readEnd();
+                pGaugeEnd();
             }
         }
 

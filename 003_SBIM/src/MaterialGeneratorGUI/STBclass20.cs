@@ -2,8 +2,6 @@ using System;
 using System.Xml;
 using System.Windows.Forms;
 
-namespace MaterialGeneratorGUI
-{
     public partial class STBclass20
     {
         // 書き込み_____________________________________________________________
@@ -174,4 +172,3 @@ namespace MaterialGeneratorGUI
             }
         }
     }
-}

@@ -1,8 +1,6 @@
 using System;
 using System.Xml;
 using System.Windows.Forms;
-namespace SBIM
-{
 	/// <summary>
 	/// スキーマ2.0を扱うクラス
 	/// </summary>
@@ -430,4 +428,3 @@ namespace SBIM
 		}
 
 	}
-}

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Xml;
 
-namespace SBIM_tool {
     public partial class STBclass20
     {
         private void ReadXml_SecPileProduct(XmlDocument xd)
@@ -795,4 +794,3 @@ namespace SBIM_tool {
 
         }
     }
-}

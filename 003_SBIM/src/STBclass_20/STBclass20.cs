@@ -2,8 +2,6 @@ using System.Xml.Schema;
 using System.Xml.Serialization;
 using System.Windows.Forms;
 
-namespace STBclass_20
-{
     public partial class STBclass20
     {
         public partial class StbModelClass
@@ -942,4 +940,3 @@ namespace STBclass_20
             }
         }
     }
-}

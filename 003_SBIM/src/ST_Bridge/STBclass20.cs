@@ -1,5 +1,3 @@
-namespace ST_Bridge
-{
     using System;
     using System.Collections.Generic;
     using System.Windows.Forms;
@@ -736,4 +734,3 @@ namespace ST_Bridge
 
         }
     }
-}

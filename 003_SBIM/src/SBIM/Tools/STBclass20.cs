@@ -4,8 +4,6 @@ using System.IO.Compression;
 using System.Xml;
 using System.Windows.Forms;
 
-namespace SBIM.Tools
-{
 /// <summary>
 /// STBのクラス
 /// </summary>
@@ -822,4 +820,3 @@ public partial class STBclass20
 
 
     }
-}

@@ -1,0 +1,109 @@
+using System;
+using System.IO;
+using Xunit;
+
+public class STBclass20Tests : IDisposable
+{
+    // A small ST-Bridge 2.0.1 model: two nodes, one axis, two stories, an RC column with its
+    // section, an H steel shape and a CFT section with a conventional base.
+    const string Sample = @"<?xml version=""1.0"" encoding=""utf-8""?>
+<ST_BRIDGE version=""2.0.1"" xmlns=""https://www.building-smart.or.jp/dl"">
+  <StbCommon guid=""g"" project_name=""P"" app_name=""A"" strength_concrete=""Fc24"">
+    <StbReinforcementStrengthList><StbReinforcementStrength D=""D10"" strength=""SD295A""/></StbReinforcementStrengthList>
+  </StbCommon>
+  <StbModel>
+    <StbNodes><StbNode id=""1"" X=""0"" Y=""0"" Z=""0"" kind=""ON_COLUMN""/><StbNode id=""2"" X=""0"" Y=""0"" Z=""3000"" kind=""ON_COLUMN""/></StbNodes>
+    <StbAxes><StbParallelAxes group_name=""X"" X=""0"" Y=""0"" angle=""0"">
+      <StbParallelAxis id=""10"" name=""X1"" distance=""0""><StbNodeIdList><StbNodeId id=""1""/></StbNodeIdList></StbParallelAxis>
+    </StbParallelAxes></StbAxes>
+    <StbStories>
+      <StbStory id=""20"" name=""1F"" height=""0"" kind=""GENERAL""><StbNodeIdList><StbNodeId id=""1""/></StbNodeIdList></StbStory>
+      <StbStory id=""21"" name=""2F"" height=""3000"" kind=""GENERAL""><StbNodeIdList><StbNodeId id=""2""/></StbNodeIdList></StbStory>
+    </StbStories>
+    <StbMembers><StbColumns><StbColumn id=""100"" name=""C1"" id_node_bottom=""1"" id_node_top=""2"" id_section=""200"" kind_structure=""RC""/></StbColumns></StbMembers>
+    <StbSections>
+      <StbSecColumn_RC id=""200"" name=""C1"" strength_concrete=""Fc24"">
+        <StbSecFigureColumn_RC><StbSecColumn_RC_Rect width_X=""600"" width_Y=""650""/></StbSecFigureColumn_RC>
+        <StbSecBarArrangementColumn_RC depth_cover_start_X=""40"" depth_cover_end_X=""40"" depth_cover_start_Y=""40"" depth_cover_end_Y=""40"">
+          <StbSecBarColumn_RC_RectSame D_main=""D22"" N_main_X_1st=""4"" N_main_Y_1st=""4"" D_band=""D10"" pitch_band=""100"" N_band_direction_X=""2"" N_band_direction_Y=""2""/>
+        </StbSecBarArrangementColumn_RC>
+      </StbSecColumn_RC>
+      <StbSecColumn_CFT id=""300"" name=""P1"" strength_concrete=""Fc36"">
+        <StbSecBaseConventional_CFT height_mortar=""25.5""/>
+      </StbSecColumn_CFT>
+      <StbSecSteel><StbSecRoll-H name=""H-400x200x8x13"" type=""H"" A=""400"" B=""200"" t1=""8"" t2=""13"" r=""16""/></StbSecSteel>
+    </StbSections>
+  </StbModel>
+</ST_BRIDGE>";
+
+    readonly string dir = Path.Combine(Path.GetTempPath(), "stb20-" + Guid.NewGuid().ToString("N"));
+
+    public STBclass20Tests() { Directory.CreateDirectory(dir); }
+
+    public void Dispose() { Directory.Delete(dir, true); }
+
+    string Save(string name, string text)
+    {
+        string path = Path.Combine(dir, name);
+        File.WriteAllText(path, text);
+        return path;
+    }
+
+    static void AssertSample(STBclass20 stb)
+    {
+        var m = stb.StbModel;
+        Assert.Equal(new[] { 0.0, 3000.0 }, new[] { m.StbNodes.StbNode[0].Z, m.StbNodes.StbNode[1].Z });
+        Assert.Equal("X1", m.StbAxes.StbParallelAxes[0].StbParallelAxis[0].name);
+        Assert.Equal(2, m.StbStories.StbStory.Count);
+        Assert.Equal(3000.0, m.StbStories.StbStory[1].height);
+        var col = Assert.Single(m.StbMembers.StbColumns);
+        Assert.Equal(200, col.id_section);
+        var rc = Assert.Single(m.StbSections.StbSecColumns_RC);
+        Assert.Equal(650.0, rc.StbSecFigureColumn_RC.StbSecColumn_RC_Rect.width_Y);
+        Assert.Equal("D22", rc.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_main);
+        Assert.Equal(4, rc.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_X_1st);
+        var h = Assert.Single(m.StbSections.StbSecSteel.StbSecRoll_H);
+        Assert.Equal(new[] { 400.0, 200.0, 13.0 }, new[] { h.A, h.B, h.t2 });
+        // height_mortar is a decimal value: it must come through the double getter.
+        Assert.Equal(25.5, Assert.Single(m.StbSections.StbSecColumns_CFT).StbSecBaseConventional_CFT.height_mortar);
+        Assert.Equal("SD295A", Assert.Single(stb.StbCommon.StbReinforcementStrengthList.StbReinforcementStrength).strength);
+    }
+
+    [Fact]
+    public void ReadFile_FillsTheModel()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Sample)));
+        AssertSample(stb);
+        Assert.Empty(stb.unknownList);
+    }
+
+    [Fact]
+    public void WriteFile_ThenReadFile_GivesTheSameModel()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Sample)));
+        string outFile = Path.Combine(dir, "out.stb");
+        Assert.Equal("", stb.WriteFile(outFile));
+
+        var back = new STBclass20();
+        Assert.Equal("", back.ReadFile(outFile));
+        AssertSample(back);
+    }
+
+    [Fact]
+    public void ReadFile_ReportsAFileThatIsNotStBridgeOrIsMissing()
+    {
+        var stb = new STBclass20();
+        Assert.Contains("ST-Bridge のファイルではありません", stb.ReadFile(Save("other.xml", "<OTHER/>")));
+        Assert.Contains("ファイルが見つかりません", stb.ReadFile(Path.Combine(dir, "none.stb")));
+    }
+
+    [Fact]
+    public void ReadFile_ListsAnUnknownAttribute()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Sample.Replace(@"<StbNode id=""1""", @"<StbNode bogus=""x"" id=""1"""))));
+        Assert.Contains(stb.unknownList, s => s.Contains("[bogus]"));
+    }
+}
