@@ -1,0 +1,129 @@
+// Stands in for Revit as the host of the add-in, and does Revit's part and no more: loads the add-in
+// assembly, starts its external application (OnStartup) and prints the ribbon it built, runs each
+// command named on the command line by full class name (as Revit runs a command an .addin manifest
+// names) on one stand-in document, prints what each returned and what the document then holds,
+// and shuts the application down (OnShutdown).
+// Usage: RevitHost [ADD-IN.dll] [Namespace.CommandClass ...]
+// Without a .dll argument the add-in is the assembly next to RevitHost.exe that holds an external
+// application.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using Autodesk.Revit.DB;
+using Autodesk.Revit.UI;
+
+internal static class Program
+{
+    [STAThread]
+    private static int Main(string[] args)
+    {
+        List<string> commands = args.ToList();
+        string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
+        commands.Remove(addinPath);
+        Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
+        Type applicationType = addin == null ? null : LoadableTypes(addin).FirstOrDefault(t => typeof(IExternalApplication).IsAssignableFrom(t) && !t.IsAbstract);
+        if (applicationType == null)
+        {
+            Console.Error.WriteLine("No add-in with an external application found.");
+            return 2;
+        }
+        Console.WriteLine($"Add-in: {addin.Location}");
+
+        var application = (IExternalApplication)Activator.CreateInstance(applicationType);
+        var controlled = new UIControlledApplication();
+        Console.WriteLine($"{applicationType.FullName}.OnStartup: {application.OnStartup(controlled)}");
+        PrintRibbon(controlled);
+
+        var document = new Document(new Autodesk.Revit.ApplicationServices.Application());
+        var commandData = new ExternalCommandData(new UIApplication(new UIDocument(document)));
+        foreach (string className in commands)
+        {
+            Type commandType = addin.GetType(className);
+            if (commandType == null || !typeof(IExternalCommand).IsAssignableFrom(commandType))
+            {
+                Console.WriteLine($"{className}: no such external command");
+                continue;
+            }
+            string message = "";
+            try
+            {
+                Result result = ((IExternalCommand)Activator.CreateInstance(commandType)).Execute(commandData, ref message, new ElementSet());
+                Console.WriteLine($"{className}: {result}" + (message == "" ? "" : $" ({message})"));
+            }
+            catch (Exception e)
+            {
+                // Revit reports a command that throws as failed and carries on.
+                Console.WriteLine($"{className}: failed: {(e as TargetInvocationException)?.InnerException ?? e}");
+            }
+            List<Element> elements = new FilteredElementCollector(document).ToList();
+            Console.WriteLine($"  The document holds {elements.Count} elements:");
+            foreach (Element element in elements) Console.WriteLine($"    {element}");
+        }
+
+        Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
+        return 0;
+    }
+
+    private static Assembly FindAddin()
+    {
+        string here = Path.GetDirectoryName(typeof(Program).Assembly.Location);
+        foreach (string path in Directory.GetFiles(here, "*.dll").Where(p => Path.GetFileName(p) != "RevitAPI.dll"))
+        {
+            try
+            {
+                Assembly assembly = Assembly.LoadFrom(path);
+                if (LoadableTypes(assembly).Any(t => typeof(IExternalApplication).IsAssignableFrom(t) && !t.IsAbstract)) return assembly;
+            }
+            catch (BadImageFormatException)
+            {
+            }
+        }
+        return null;
+    }
+
+    private static IEnumerable<Type> LoadableTypes(Assembly assembly)
+    {
+        try
+        {
+            return assembly.GetTypes();
+        }
+        catch (ReflectionTypeLoadException e)
+        {
+            return e.Types.Where(t => t != null);
+        }
+    }
+
+    private static void PrintRibbon(UIControlledApplication controlled)
+    {
+        foreach (RibbonPanel panel in controlled.GetRibbonPanels())
+        {
+            Console.WriteLine($"Ribbon panel \"{panel.Name}\"");
+            PrintItems(panel.GetItems(), "  ");
+        }
+    }
+
+    private static void PrintItems(IEnumerable<RibbonItem> items, string indent)
+    {
+        foreach (RibbonItem item in items)
+        {
+            switch (item)
+            {
+                case null:
+                    Console.WriteLine(indent + "----");
+                    break;
+                case PulldownButton pulldown:
+                    Console.WriteLine($"{indent}Pulldown \"{pulldown.Name}\" \"{pulldown.ItemText}\" tooltip \"{pulldown.ToolTip}\"{Image(pulldown)}");
+                    PrintItems(pulldown.GetItems(), indent + "  ");
+                    break;
+                case PushButton button:
+                    Console.WriteLine($"{indent}Button \"{button.Name}\" \"{button.ItemText}\" -> {button.ClassName} in {Path.GetFileName(button.AssemblyName)}, tooltip \"{button.ToolTip}\"{Image(button)}");
+                    break;
+            }
+        }
+    }
+
+    private static string Image(RibbonButton button) =>
+        button.LargeImage is System.Windows.Media.Imaging.BitmapImage image && image.UriSource != null ? $", image {image.UriSource.LocalPath}" : "";
+}
