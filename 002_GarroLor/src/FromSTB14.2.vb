@@ -1,6 +1,6 @@
 Partial Public Module FromSTB14
     Dim result As Integer
-    Dim stb As SBIMtool.STBclass14
+    Dim stb As STBclass14
     Dim msg() As String
     Dim elev As Double
     Dim wori As ab.b.ce

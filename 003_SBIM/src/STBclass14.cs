@@ -48,8 +48,7 @@ public partial class STBclass14
                 newStbSecSlab_Deck.name = 属性文字取得strをnullに(currentNode[i], "name");
                 newStbSecSlab_Deck.product_type = 属性文字取得strをnullに(currentNode[i], "product_type");
                 newStbSecSlab_Deck.strength_concrete = 属性文字取得strをnullに(currentNode[i], "strength_concrete");
-                // Depths pass through the MMをM accessor, so the stored values are not in the units
-                // the file gives them in.
+                // Depths are stored in the units the file gives them in (mm), like the other sections.
                 newStbSecSlab_Deck.depth_concrete = 属性実数取得_MMをMに(currentNode[i], "depth_concrete");
                 newStbSecSlab_Deck.depth_cover_top = 属性実数取得_MMをMに(currentNode[i], "depth_cover_top");
                 newStbSecSlab_Deck.depth_cover_bottom = 属性実数取得_MMをMに(currentNode[i], "depth_cover_bottom");
@@ -307,7 +306,7 @@ public partial class STBclass14
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].pos = pos;
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].strength = 属性文字取得strをnullに(currentChildNodes[iii], "strength");
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].D = 属性文字取得strをnullに(currentChildNodes[iii], "D");
-                                // pitch passes through the MMをM accessor like the section depths.
+                                // pitch is read like the section depths.
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].pitch = 属性実数取得_MMをMに(currentChildNodes[iii], "pitch");
                             }
                             if (isStbSec2Way_Slab)

@@ -1,7 +1,5 @@
 using System.Xml;
 
-namespace SBIMtool
-{
     public partial class STBclass14
     {
         private void STBClasswrite( XmlDocument stb_xml, XmlElement root_node)
@@ -629,4 +627,3 @@ namespace SBIMtool
         }
 
     }
-}

@@ -1,6 +1,5 @@
 using App.Project;
 using GarroLor.FileFormat;
-using SBIMtool;
 using DalraVik;
 using System;
 using System.Collections.Generic;

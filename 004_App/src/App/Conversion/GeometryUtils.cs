@@ -1,5 +1,4 @@
 using Autodesk.Revit.DB;
-using SBIMtool;
 using System.Collections.Generic;
 using System;
 using System.Linq;

@@ -1,7 +1,7 @@
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using DalraVik;
-using STBclass14;
+using static STBclass14;
 using System.Collections.Generic;
 using System.Linq;
 
