@@ -22,7 +22,7 @@ Partial Public Class DB
         With denpyou
             Select Case Kubun
                 ' -1 is the only negative Kubun with a Case, so it is the only negative value that
-                ' writes anything. It executes once, from SpecialMaterial.
+                ' writes anything. It executes once, from TKSTD.
                 Case -1
                     ' The same _command object is reused for every execution in this function. Add
                     ' appends, so without Clear the previous group's parameters would remain and
@@ -47,9 +47,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = ""
                     ' iiy always carries BarKei and hqe always carries BarMate, in every case.
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .SpecialMaterial.BarKei
+                        .TKSTD.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .SpecialMaterial.BarMate
+                        .TKSTD.BarMate
                     ' CommandText is set after the parameters and again for every execution. The
                     ' same sqlText serves every group and every case, so it must accept the same
                     ' parameter names throughout: ψг when cnt is supplied, and ΠΎ, iix, Ρª, iiy
@@ -69,7 +69,7 @@ Partial Public Class DB
                         result = 0
                     End If
 
-                ' Case 1 writes three groups from DetailClass01 in the order Main, Hokyo, Other.
+                ' Case 1 writes three groups from FFF in the order Main, Hokyo, Other.
                 ' iix takes aky, ami and akz respectively. Ρª takes abk for all three, since these
                 ' members have no X or Y split.
                 Case 1
@@ -85,9 +85,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass01.Main.BarKei
+                        .FFF.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass01.Main.BarMate
+                        .FFF.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -104,9 +104,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass01.Hokyo.BarKei
+                        .FFF.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass01.Hokyo.BarMate
+                        .FFF.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -123,16 +123,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass01.Other.BarKei
+                        .FFF.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass01.Other.BarMate
+                        .FFF.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
                 ' Case 2 has the same three-execution layout and keys as case 1, reading
-                ' DetailClass02 instead.
+                ' KUI instead.
                 Case 2
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -142,9 +142,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass02.Main.BarKei
+                        .KUI.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass02.Main.BarMate
+                        .KUI.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -159,9 +159,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass02.Hokyo.BarKei
+                        .KUI.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass02.Hokyo.BarMate
+                        .KUI.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -176,16 +176,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass02.Other.BarKei
+                        .KUI.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass02.Other.BarMate
+                        .KUI.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
 
-                ' Case 3 has the same layout as case 1, reading DetailClass03.
+                ' Case 3 has the same layout as case 1, reading NNN.
                 Case 3
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -195,9 +195,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass03.Main.BarKei
+                        .NNN.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass03.Main.BarMate
+                        .NNN.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -212,9 +212,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass03.Hokyo.BarKei
+                        .NNN.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass03.Hokyo.BarMate
+                        .NNN.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -229,16 +229,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass03.Other.BarKei
+                        .NNN.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass03.Other.BarMate
+                        .NNN.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
 
-                ' Case 4 has the same layout as case 1, reading DetailClass04.
+                ' Case 4 has the same layout as case 1, reading CCC.
                 Case 4
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -248,9 +248,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass04.Main.BarKei
+                        .CCC.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass04.Main.BarMate
+                        .CCC.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -265,9 +265,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass04.Hokyo.BarKei
+                        .CCC.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass04.Hokyo.BarMate
+                        .CCC.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -282,16 +282,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass04.Other.BarKei
+                        .CCC.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass04.Other.BarMate
+                        .CCC.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
 
-                ' Case 5 has the same layout as case 1, reading DetailClass05.
+                ' Case 5 has the same layout as case 1, reading CFT.
                 Case 5
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -301,9 +301,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass05.Main.BarKei
+                        .CFT.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass05.Main.BarMate
+                        .CFT.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -318,9 +318,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass05.Hokyo.BarKei
+                        .CFT.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass05.Hokyo.BarMate
+                        .CFT.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -335,15 +335,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass05.Other.BarKei
+                        .CFT.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass05.Other.BarMate
+                        .CFT.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 6 has the same layout as case 1, reading DetailClass06.
+                ' Case 6 has the same layout as case 1, reading FCC.
                 Case 6
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -353,9 +353,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass06.Main.BarKei
+                        .FCC.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass06.Main.BarMate
+                        .FCC.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -370,9 +370,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass06.Hokyo.BarKei
+                        .FCC.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass06.Hokyo.BarMate
+                        .FCC.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -387,16 +387,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass06.Other.BarKei
+                        .FCC.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass06.Other.BarMate
+                        .FCC.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
                 ' Case 7 is the last undirected case before the X/Y cases, with the same layout as
-                ' case 1, reading DetailClass07.
+                ' case 1, reading PPP.
                 Case 7
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -406,9 +406,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass07.Main.BarKei
+                        .PPP.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass07.Main.BarMate
+                        .PPP.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -423,9 +423,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass07.Hokyo.BarKei
+                        .PPP.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass07.Hokyo.BarMate
+                        .PPP.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -440,9 +440,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass07.Other.BarKei
+                        .PPP.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass07.Other.BarMate
+                        .PPP.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -464,9 +464,9 @@ Partial Public Class DB
                     ' cases.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.MainX.BarKei
+                        .GGG.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.MainX.BarMate
+                        .GGG.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -484,9 +484,9 @@ Partial Public Class DB
                     ' of Main apart.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.MainY.BarKei
+                        .GGG.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.MainY.BarMate
+                        .GGG.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -503,9 +503,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.HokyoX.BarKei
+                        .GGG.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.HokyoX.BarMate
+                        .GGG.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -521,9 +521,9 @@ Partial Public Class DB
                     ' HokyoY differs from HokyoX only in Ρª (Ћ) and its source member.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.HokyoY.BarKei
+                        .GGG.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.HokyoY.BarMate
+                        .GGG.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -539,9 +539,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.OtherX.BarKei
+                        .GGG.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.OtherX.BarMate
+                        .GGG.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -556,9 +556,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass08.OtherY.BarKei
+                        .GGG.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass08.OtherY.BarMate
+                        .GGG.OtherY.BarMate
                     ' This is the sixth and last execution of case 8, so the OtherY result is what
                     ' the function returns for Kubun 8.
                     _command.CommandText = sqlText
@@ -566,7 +566,7 @@ Partial Public Class DB
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 9 repeats the six-execution X/Y layout of case 8, reading DetailClass09.
+                ' Case 9 repeats the six-execution X/Y layout of case 8, reading FGG.
                 Case 9
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -576,9 +576,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.MainX.BarKei
+                        .FGG.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.MainX.BarMate
+                        .FGG.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -593,9 +593,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.MainY.BarKei
+                        .FGG.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.MainY.BarMate
+                        .FGG.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -610,9 +610,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.HokyoX.BarKei
+                        .FGG.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.HokyoX.BarMate
+                        .FGG.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -627,9 +627,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.HokyoY.BarKei
+                        .FGG.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.HokyoY.BarMate
+                        .FGG.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -644,9 +644,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.OtherX.BarKei
+                        .FGG.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.OtherX.BarMate
+                        .FGG.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -661,15 +661,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass09.OtherY.BarKei
+                        .FGG.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass09.OtherY.BarMate
+                        .FGG.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 10 repeats the layout of case 8, reading DetailClass10.
+                ' Case 10 repeats the layout of case 8, reading CGG.
                 Case 10
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -679,9 +679,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.MainX.BarKei
+                        .CGG.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.MainX.BarMate
+                        .CGG.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -696,9 +696,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.MainY.BarKei
+                        .CGG.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.MainY.BarMate
+                        .CGG.MainY.BarMate
 
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
@@ -715,9 +715,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.HokyoX.BarKei
+                        .CGG.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.HokyoX.BarMate
+                        .CGG.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -732,9 +732,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.HokyoY.BarKei
+                        .CGG.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.HokyoY.BarMate
+                        .CGG.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -749,9 +749,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.OtherX.BarKei
+                        .CGG.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.OtherX.BarMate
+                        .CGG.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -766,15 +766,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass10.OtherY.BarKei
+                        .CGG.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass10.OtherY.BarMate
+                        .CGG.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 11 repeats the layout of case 8, reading DetailClass11.
+                ' Case 11 repeats the layout of case 8, reading CFG.
                 Case 11
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -784,9 +784,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.MainX.BarKei
+                        .CFG.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.MainX.BarMate
+                        .CFG.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -801,9 +801,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.MainY.BarKei
+                        .CFG.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.MainY.BarMate
+                        .CFG.MainY.BarMate
 
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
@@ -820,9 +820,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.HokyoX.BarKei
+                        .CFG.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.HokyoX.BarMate
+                        .CFG.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -837,9 +837,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.HokyoY.BarKei
+                        .CFG.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.HokyoY.BarMate
+                        .CFG.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -854,9 +854,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.OtherX.BarKei
+                        .CFG.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.OtherX.BarMate
+                        .CFG.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -871,16 +871,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass11.OtherY.BarKei
+                        .CFG.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass11.OtherY.BarMate
+                        .CFG.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
 
-                ' Case 12 repeats the layout of case 8, reading DetailClass12.
+                ' Case 12 repeats the layout of case 8, reading BBB.
                 Case 12
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -890,9 +890,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.MainX.BarKei
+                        .BBB.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.MainX.BarMate
+                        .BBB.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -907,9 +907,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.MainY.BarKei
+                        .BBB.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.MainY.BarMate
+                        .BBB.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -924,9 +924,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.HokyoX.BarKei
+                        .BBB.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.HokyoX.BarMate
+                        .BBB.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -941,9 +941,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.HokyoY.BarKei
+                        .BBB.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.HokyoY.BarMate
+                        .BBB.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -958,9 +958,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.OtherX.BarKei
+                        .BBB.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.OtherX.BarMate
+                        .BBB.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -975,15 +975,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass12.OtherY.BarKei
+                        .BBB.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass12.OtherY.BarMate
+                        .BBB.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 13 repeats the layout of case 8, reading DetailClass13.
+                ' Case 13 repeats the layout of case 8, reading FBB.
                 Case 13
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -993,9 +993,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.MainX.BarKei
+                        .FBB.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.MainX.BarMate
+                        .FBB.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1010,9 +1010,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.MainY.BarKei
+                        .FBB.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.MainY.BarMate
+                        .FBB.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1027,9 +1027,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.HokyoX.BarKei
+                        .FBB.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.HokyoX.BarMate
+                        .FBB.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1044,9 +1044,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.HokyoY.BarKei
+                        .FBB.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.HokyoY.BarMate
+                        .FBB.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1061,9 +1061,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.OtherX.BarKei
+                        .FBB.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.OtherX.BarMate
+                        .FBB.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1078,15 +1078,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass13.OtherY.BarKei
+                        .FBB.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass13.OtherY.BarMate
+                        .FBB.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 14 repeats the layout of case 8, reading DetailClass14.
+                ' Case 14 repeats the layout of case 8, reading CBB.
                 Case 14
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -1096,9 +1096,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.MainX.BarKei
+                        .CBB.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.MainX.BarMate
+                        .CBB.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1113,9 +1113,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.MainY.BarKei
+                        .CBB.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.MainY.BarMate
+                        .CBB.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1130,9 +1130,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.HokyoX.BarKei
+                        .CBB.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.HokyoX.BarMate
+                        .CBB.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1147,9 +1147,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.HokyoY.BarKei
+                        .CBB.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.HokyoY.BarMate
+                        .CBB.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1164,9 +1164,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.OtherX.BarKei
+                        .CBB.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.OtherX.BarMate
+                        .CBB.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1181,16 +1181,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass14.OtherY.BarKei
+                        .CBB.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass14.OtherY.BarMate
+                        .CBB.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
                 ' Case 15 is the last X/Y case and repeats the layout of case 8, reading
-                ' DetailClass15.
+                ' CFB.
                 Case 15
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -1200,9 +1200,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.MainX.BarKei
+                        .CFB.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.MainX.BarMate
+                        .CFB.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1217,9 +1217,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.MainY.BarKei
+                        .CFB.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.MainY.BarMate
+                        .CFB.MainY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1234,9 +1234,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.HokyoX.BarKei
+                        .CFB.HokyoX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.HokyoX.BarMate
+                        .CFB.HokyoX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1251,9 +1251,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.HokyoY.BarKei
+                        .CFB.HokyoY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.HokyoY.BarMate
+                        .CFB.HokyoY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1268,9 +1268,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.OtherX.BarKei
+                        .CFB.OtherX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.OtherX.BarMate
+                        .CFB.OtherX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1285,9 +1285,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass15.OtherY.BarKei
+                        .CFB.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass15.OtherY.BarMate
+                        .CFB.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1297,7 +1297,7 @@ Partial Public Class DB
                         result = 0
                     End If
                 ' Case 16 returns to the undirected three-execution layout of cases 1 to 7,
-                ' binding abk to Ρª and reading DetailClass16.
+                ' binding abk to Ρª and reading WWW.
                 Case 16
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -1307,9 +1307,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass16.Main.BarKei
+                        .WWW.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass16.Main.BarMate
+                        .WWW.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1324,9 +1324,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass16.Hokyo.BarKei
+                        .WWW.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass16.Hokyo.BarMate
+                        .WWW.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1341,15 +1341,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass16.Other.BarKei
+                        .WWW.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass16.Other.BarMate
+                        .WWW.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 17 has the same undirected layout as case 16, reading DetailClass17.
+                ' Case 17 has the same undirected layout as case 16, reading BWW.
                 Case 17
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -1359,9 +1359,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass17.Main.BarKei
+                        .BWW.Main.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass17.Main.BarMate
+                        .BWW.Main.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1376,9 +1376,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass17.Hokyo.BarKei
+                        .BWW.Hokyo.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass17.Hokyo.BarMate
+                        .BWW.Hokyo.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -1393,16 +1393,16 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .DetailClass17.Other.BarKei
+                        .BWW.Other.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .DetailClass17.Other.BarMate
+                        .BWW.Other.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
                 ' Cases 18, 19 and 20 each execute once and bind abk to both iix and Ρª. They read
-                ' BarKei and BarMate directly from SteelClass, SteelFrameClass and VOID, which
+                ' BarKei and BarMate directly from SSS, SSF and VOID, which
                 ' have no Main, Hokyo or Other level beneath them.
                 Case 18
                     _command.Parameters.Clear()
@@ -1415,15 +1415,15 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .SteelClass.BarKei
+                        .SSS.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .SteelClass.BarMate
+                        .SSS.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 19 has the same single-execution form as case 18, reading SteelFrameClass.
+                ' Case 19 has the same single-execution form as case 18, reading SSF.
                 Case 19
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
@@ -1433,9 +1433,9 @@ Partial Public Class DB
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.abk()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .SteelFrameClass.BarKei
+                        .SSF.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .SteelFrameClass.BarMate
+                        .SSF.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then

@@ -7,7 +7,7 @@ Partial Public Class DB
     ''' found, 10000 when none matched or a non-SQLite exception occurred, and the SQLite error code
     ''' on a database error. A return of 10000 does not show which of those cases happened.
     ''' </summary>
-    Private Function LoadZumenTekkinName(id As Integer, ByRef data As FileFormat.EstZumenTekkinNamexStructure, ByVal useAltTable As Boolean) As Integer
+    Private Function LoadTekkinName(id As Integer, ByRef data As FileFormat.EstZumenTekkinNamexStructure, ByVal useAltTable As Boolean) As Integer
         Dim result As Integer = 0
 
         '検索してみる
@@ -92,7 +92,7 @@ Partial Public Class DB
             result = 10000
         End Try
 
-        LoadZumenTekkinName = result
+        LoadTekkinName = result
     End Function
 
     ''' <summary>

@@ -9,7 +9,7 @@ Partial Public Class DB
 #Region "MATETKZS"
     ''' <summary>
     ''' Copies barKei and barMate into the slot of data chosen by barType, role and, for types 8 to
-    ''' 15, axis. barType -1 selects SpecialMaterial, and any barType without a case leaves data
+    ''' 15, axis. barType -1 selects TKSTD, and any barType without a case leaves data
     ''' untouched. The DetailClass or other sub-object for barType must already exist, because its
     ''' members are written through it.
     ''' </summary>
@@ -20,333 +20,333 @@ Partial Public Class DB
                 ' In VB, Nothing compares equal to "", so both an empty and a Nothing barMate are
                 ' replaced with amx(). barKei is stored as given either way.
                 If barMate <> "" Then
-                    data.SpecialMaterial.BarKei = barKei
-                    data.SpecialMaterial.BarMate = barMate
+                    data.TKSTD.BarKei = barKei
+                    data.TKSTD.BarMate = barMate
                 Else
-                    data.SpecialMaterial.BarKei = barKei
-                    data.SpecialMaterial.BarMate = Queries.SqlQueryText.amx()
+                    data.TKSTD.BarKei = barKei
+                    data.TKSTD.BarMate = Queries.SqlQueryText.amx()
                 End If
             Case 1
                 ' Role matching uses String.Compare, which is case-sensitive and
                 ' culture-sensitive. aky() selects Main, ami() selects Hokyo, and any other role,
                 ' including Nothing, falls to Other.
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass01.Main.BarKei = barKei
-                    data.DetailClass01.Main.BarMate = barMate
+                    data.FFF.Main.BarKei = barKei
+                    data.FFF.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass01.Hokyo.BarKei = barKei
-                    data.DetailClass01.Hokyo.BarMate = barMate
+                    data.FFF.Hokyo.BarKei = barKei
+                    data.FFF.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass01.Other.BarKei = barKei
-                    data.DetailClass01.Other.BarMate = barMate
+                    data.FFF.Other.BarKei = barKei
+                    data.FFF.Other.BarMate = barMate
                 End If
             Case 2
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass02.Main.BarKei = barKei
-                    data.DetailClass02.Main.BarMate = barMate
+                    data.KUI.Main.BarKei = barKei
+                    data.KUI.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass02.Hokyo.BarKei = barKei
-                    data.DetailClass02.Hokyo.BarMate = barMate
+                    data.KUI.Hokyo.BarKei = barKei
+                    data.KUI.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass02.Other.BarKei = barKei
-                    data.DetailClass02.Other.BarMate = barMate
+                    data.KUI.Other.BarKei = barKei
+                    data.KUI.Other.BarMate = barMate
                 End If
             Case 3
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass03.Main.BarKei = barKei
-                    data.DetailClass03.Main.BarMate = barMate
+                    data.NNN.Main.BarKei = barKei
+                    data.NNN.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass03.Hokyo.BarKei = barKei
-                    data.DetailClass03.Hokyo.BarMate = barMate
+                    data.NNN.Hokyo.BarKei = barKei
+                    data.NNN.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass03.Other.BarKei = barKei
-                    data.DetailClass03.Other.BarMate = barMate
+                    data.NNN.Other.BarKei = barKei
+                    data.NNN.Other.BarMate = barMate
                 End If
             Case 4
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass04.Main.BarKei = barKei
-                    data.DetailClass04.Main.BarMate = barMate
+                    data.CCC.Main.BarKei = barKei
+                    data.CCC.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass04.Hokyo.BarKei = barKei
-                    data.DetailClass04.Hokyo.BarMate = barMate
+                    data.CCC.Hokyo.BarKei = barKei
+                    data.CCC.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass04.Other.BarKei = barKei
-                    data.DetailClass04.Other.BarMate = barMate
+                    data.CCC.Other.BarKei = barKei
+                    data.CCC.Other.BarMate = barMate
                 End If
             Case 5
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass05.Main.BarKei = barKei
-                    data.DetailClass05.Main.BarMate = barMate
+                    data.CFT.Main.BarKei = barKei
+                    data.CFT.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass05.Hokyo.BarKei = barKei
-                    data.DetailClass05.Hokyo.BarMate = barMate
+                    data.CFT.Hokyo.BarKei = barKei
+                    data.CFT.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass05.Other.BarKei = barKei
-                    data.DetailClass05.Other.BarMate = barMate
+                    data.CFT.Other.BarKei = barKei
+                    data.CFT.Other.BarMate = barMate
                 End If
             Case 6
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass06.Main.BarKei = barKei
-                    data.DetailClass06.Main.BarMate = barMate
+                    data.FCC.Main.BarKei = barKei
+                    data.FCC.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass06.Hokyo.BarKei = barKei
-                    data.DetailClass06.Hokyo.BarMate = barMate
+                    data.FCC.Hokyo.BarKei = barKei
+                    data.FCC.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass06.Other.BarKei = barKei
-                    data.DetailClass06.Other.BarMate = barMate
+                    data.FCC.Other.BarKei = barKei
+                    data.FCC.Other.BarMate = barMate
                 End If
             Case 7
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass07.Main.BarKei = barKei
-                    data.DetailClass07.Main.BarMate = barMate
+                    data.PPP.Main.BarKei = barKei
+                    data.PPP.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass07.Hokyo.BarKei = barKei
-                    data.DetailClass07.Hokyo.BarMate = barMate
+                    data.PPP.Hokyo.BarKei = barKei
+                    data.PPP.Hokyo.BarMate = barMate
                 Else
-                    data.DetailClass07.Other.BarKei = barKei
-                    data.DetailClass07.Other.BarMate = barMate
+                    data.PPP.Other.BarKei = barKei
+                    data.PPP.Other.BarMate = barMate
                 End If
             Case 8
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     ' For types 8 to 15 the axis also splits each role: Њ() selects the X slot,
                     ' and anything else, including an empty axis, selects the Y slot.
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass08.MainX.BarKei = barKei
-                        data.DetailClass08.MainX.BarMate = barMate
+                        data.GGG.MainX.BarKei = barKei
+                        data.GGG.MainX.BarMate = barMate
                     Else
-                        data.DetailClass08.MainY.BarKei = barKei
-                        data.DetailClass08.MainY.BarMate = barMate
+                        data.GGG.MainY.BarKei = barKei
+                        data.GGG.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass08.HokyoX.BarKei = barKei
-                        data.DetailClass08.HokyoX.BarMate = barMate
+                        data.GGG.HokyoX.BarKei = barKei
+                        data.GGG.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass08.HokyoY.BarKei = barKei
-                        data.DetailClass08.HokyoY.BarMate = barMate
+                        data.GGG.HokyoY.BarKei = barKei
+                        data.GGG.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass08.OtherX.BarKei = barKei
-                        data.DetailClass08.OtherX.BarMate = barMate
+                        data.GGG.OtherX.BarKei = barKei
+                        data.GGG.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass08.OtherY.BarKei = barKei
-                        data.DetailClass08.OtherY.BarMate = barMate
+                        data.GGG.OtherY.BarKei = barKei
+                        data.GGG.OtherY.BarMate = barMate
                     End If
                 End If
             Case 9
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass09.MainX.BarKei = barKei
-                        data.DetailClass09.MainX.BarMate = barMate
+                        data.FGG.MainX.BarKei = barKei
+                        data.FGG.MainX.BarMate = barMate
                     Else
-                        data.DetailClass09.MainY.BarKei = barKei
-                        data.DetailClass09.MainY.BarMate = barMate
+                        data.FGG.MainY.BarKei = barKei
+                        data.FGG.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass09.HokyoX.BarKei = barKei
-                        data.DetailClass09.HokyoX.BarMate = barMate
+                        data.FGG.HokyoX.BarKei = barKei
+                        data.FGG.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass09.HokyoY.BarKei = barKei
-                        data.DetailClass09.HokyoY.BarMate = barMate
+                        data.FGG.HokyoY.BarKei = barKei
+                        data.FGG.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass09.OtherX.BarKei = barKei
-                        data.DetailClass09.OtherX.BarMate = barMate
+                        data.FGG.OtherX.BarKei = barKei
+                        data.FGG.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass09.OtherY.BarKei = barKei
-                        data.DetailClass09.OtherY.BarMate = barMate
+                        data.FGG.OtherY.BarKei = barKei
+                        data.FGG.OtherY.BarMate = barMate
                     End If
                 End If
             Case 10
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass10.MainX.BarKei = barKei
-                        data.DetailClass10.MainX.BarMate = barMate
+                        data.CGG.MainX.BarKei = barKei
+                        data.CGG.MainX.BarMate = barMate
                     Else
-                        data.DetailClass10.MainY.BarKei = barKei
-                        data.DetailClass10.MainY.BarMate = barMate
+                        data.CGG.MainY.BarKei = barKei
+                        data.CGG.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass10.HokyoX.BarKei = barKei
-                        data.DetailClass10.HokyoX.BarMate = barMate
+                        data.CGG.HokyoX.BarKei = barKei
+                        data.CGG.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass10.HokyoY.BarKei = barKei
-                        data.DetailClass10.HokyoY.BarMate = barMate
+                        data.CGG.HokyoY.BarKei = barKei
+                        data.CGG.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass10.OtherX.BarKei = barKei
-                        data.DetailClass10.OtherX.BarMate = barMate
+                        data.CGG.OtherX.BarKei = barKei
+                        data.CGG.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass10.OtherY.BarKei = barKei
-                        data.DetailClass10.OtherY.BarMate = barMate
+                        data.CGG.OtherY.BarKei = barKei
+                        data.CGG.OtherY.BarMate = barMate
                     End If
                 End If
             Case 11
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass11.MainX.BarKei = barKei
-                        data.DetailClass11.MainX.BarMate = barMate
+                        data.CFG.MainX.BarKei = barKei
+                        data.CFG.MainX.BarMate = barMate
                     Else
-                        data.DetailClass11.MainY.BarKei = barKei
-                        data.DetailClass11.MainY.BarMate = barMate
+                        data.CFG.MainY.BarKei = barKei
+                        data.CFG.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass11.HokyoX.BarKei = barKei
-                        data.DetailClass11.HokyoX.BarMate = barMate
+                        data.CFG.HokyoX.BarKei = barKei
+                        data.CFG.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass11.HokyoY.BarKei = barKei
-                        data.DetailClass11.HokyoY.BarMate = barMate
+                        data.CFG.HokyoY.BarKei = barKei
+                        data.CFG.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass11.OtherX.BarKei = barKei
-                        data.DetailClass11.OtherX.BarMate = barMate
+                        data.CFG.OtherX.BarKei = barKei
+                        data.CFG.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass11.OtherY.BarKei = barKei
-                        data.DetailClass11.OtherY.BarMate = barMate
+                        data.CFG.OtherY.BarKei = barKei
+                        data.CFG.OtherY.BarMate = barMate
                     End If
                 End If
             Case 12
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass12.MainX.BarKei = barKei
-                        data.DetailClass12.MainX.BarMate = barMate
+                        data.BBB.MainX.BarKei = barKei
+                        data.BBB.MainX.BarMate = barMate
                     Else
-                        data.DetailClass12.MainY.BarKei = barKei
-                        data.DetailClass12.MainY.BarMate = barMate
+                        data.BBB.MainY.BarKei = barKei
+                        data.BBB.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass12.HokyoX.BarKei = barKei
-                        data.DetailClass12.HokyoX.BarMate = barMate
+                        data.BBB.HokyoX.BarKei = barKei
+                        data.BBB.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass12.HokyoY.BarKei = barKei
-                        data.DetailClass12.HokyoY.BarMate = barMate
+                        data.BBB.HokyoY.BarKei = barKei
+                        data.BBB.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass12.OtherX.BarKei = barKei
-                        data.DetailClass12.OtherX.BarMate = barMate
+                        data.BBB.OtherX.BarKei = barKei
+                        data.BBB.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass12.OtherY.BarKei = barKei
-                        data.DetailClass12.OtherY.BarMate = barMate
+                        data.BBB.OtherY.BarKei = barKei
+                        data.BBB.OtherY.BarMate = barMate
                     End If
                 End If
             Case 13
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass13.MainX.BarKei = barKei
-                        data.DetailClass13.MainX.BarMate = barMate
+                        data.FBB.MainX.BarKei = barKei
+                        data.FBB.MainX.BarMate = barMate
                     Else
-                        data.DetailClass13.MainY.BarKei = barKei
-                        data.DetailClass13.MainY.BarMate = barMate
+                        data.FBB.MainY.BarKei = barKei
+                        data.FBB.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass13.HokyoX.BarKei = barKei
-                        data.DetailClass13.HokyoX.BarMate = barMate
+                        data.FBB.HokyoX.BarKei = barKei
+                        data.FBB.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass13.HokyoY.BarKei = barKei
-                        data.DetailClass13.HokyoY.BarMate = barMate
+                        data.FBB.HokyoY.BarKei = barKei
+                        data.FBB.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass13.OtherX.BarKei = barKei
-                        data.DetailClass13.OtherX.BarMate = barMate
+                        data.FBB.OtherX.BarKei = barKei
+                        data.FBB.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass13.OtherY.BarKei = barKei
-                        data.DetailClass13.OtherY.BarMate = barMate
+                        data.FBB.OtherY.BarKei = barKei
+                        data.FBB.OtherY.BarMate = barMate
                     End If
                 End If
             Case 14
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass14.MainX.BarKei = barKei
-                        data.DetailClass14.MainX.BarMate = barMate
+                        data.CBB.MainX.BarKei = barKei
+                        data.CBB.MainX.BarMate = barMate
                     Else
-                        data.DetailClass14.MainY.BarKei = barKei
-                        data.DetailClass14.MainY.BarMate = barMate
+                        data.CBB.MainY.BarKei = barKei
+                        data.CBB.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass14.HokyoX.BarKei = barKei
-                        data.DetailClass14.HokyoX.BarMate = barMate
+                        data.CBB.HokyoX.BarKei = barKei
+                        data.CBB.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass14.HokyoY.BarKei = barKei
-                        data.DetailClass14.HokyoY.BarMate = barMate
+                        data.CBB.HokyoY.BarKei = barKei
+                        data.CBB.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass14.OtherX.BarKei = barKei
-                        data.DetailClass14.OtherX.BarMate = barMate
+                        data.CBB.OtherX.BarKei = barKei
+                        data.CBB.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass14.OtherY.BarKei = barKei
-                        data.DetailClass14.OtherY.BarMate = barMate
+                        data.CBB.OtherY.BarKei = barKei
+                        data.CBB.OtherY.BarMate = barMate
                     End If
                 End If
             Case 15
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass15.MainX.BarKei = barKei
-                        data.DetailClass15.MainX.BarMate = barMate
+                        data.CFB.MainX.BarKei = barKei
+                        data.CFB.MainX.BarMate = barMate
                     Else
-                        data.DetailClass15.MainY.BarKei = barKei
-                        data.DetailClass15.MainY.BarMate = barMate
+                        data.CFB.MainY.BarKei = barKei
+                        data.CFB.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass15.HokyoX.BarKei = barKei
-                        data.DetailClass15.HokyoX.BarMate = barMate
+                        data.CFB.HokyoX.BarKei = barKei
+                        data.CFB.HokyoX.BarMate = barMate
                     Else
-                        data.DetailClass15.HokyoY.BarKei = barKei
-                        data.DetailClass15.HokyoY.BarMate = barMate
+                        data.CFB.HokyoY.BarKei = barKei
+                        data.CFB.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.DetailClass15.OtherX.BarKei = barKei
-                        data.DetailClass15.OtherX.BarMate = barMate
+                        data.CFB.OtherX.BarKei = barKei
+                        data.CFB.OtherX.BarMate = barMate
                     Else
-                        data.DetailClass15.OtherY.BarKei = barKei
-                        data.DetailClass15.OtherY.BarMate = barMate
+                        data.CFB.OtherY.BarKei = barKei
+                        data.CFB.OtherY.BarMate = barMate
                     End If
                 End If
             ' Types 16 and 17 have no catch-all. Other needs the akz() role, and a role matching
             ' none of aky(), akz() or ami() writes nothing.
             Case 16
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass16.Main.BarKei = barKei
-                    data.DetailClass16.Main.BarMate = barMate
+                    data.WWW.Main.BarKei = barKei
+                    data.WWW.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.akz()) = 0 Then
-                    data.DetailClass16.Other.BarKei = barKei
-                    data.DetailClass16.Other.BarMate = barMate
+                    data.WWW.Other.BarKei = barKei
+                    data.WWW.Other.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass16.Hokyo.BarKei = barKei
-                    data.DetailClass16.Hokyo.BarMate = barMate
+                    data.WWW.Hokyo.BarKei = barKei
+                    data.WWW.Hokyo.BarMate = barMate
                 End If
             Case 17
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    data.DetailClass17.Main.BarKei = barKei
-                    data.DetailClass17.Main.BarMate = barMate
+                    data.BWW.Main.BarKei = barKei
+                    data.BWW.Main.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.akz()) = 0 Then
-                    data.DetailClass17.Other.BarKei = barKei
-                    data.DetailClass17.Other.BarMate = barMate
+                    data.BWW.Other.BarKei = barKei
+                    data.BWW.Other.BarMate = barMate
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    data.DetailClass17.Hokyo.BarKei = barKei
-                    data.DetailClass17.Hokyo.BarMate = barMate
+                    data.BWW.Hokyo.BarKei = barKei
+                    data.BWW.Hokyo.BarMate = barMate
                 End If
             Case 18
                 ' Types 18 to 20 have a single slot each, so role and axis are ignored.
-                data.SteelClass.BarKei = barKei
-                data.SteelClass.BarMate = barMate
+                data.SSS.BarKei = barKei
+                data.SSS.BarMate = barMate
             Case 19
-                data.SteelFrameClass.BarKei = barKei
-                data.SteelFrameClass.BarMate = barMate
+                data.SSF.BarKei = barKei
+                data.SSF.BarMate = barMate
             Case 20
                 data.VOID.BarKei = barKei
                 data.VOID.BarMate = barMate
@@ -423,82 +423,82 @@ Partial Public Class DB
                     Else
 
                         ' The codes 1 to 20 passed here must stay in step with the cases in
-                        ' AssignBarValues: 1 to 17 for DetailClass01 to DetailClass17, 18 for
-                        ' SteelClass, 19 for SteelFrameClass and 20 for VOID. A sub-object that is
+                        ' AssignBarValues: 1 to 17 for FFF to BWW, 18 for
+                        ' SSS, 19 for SSF and 20 for VOID. A sub-object that is
                         ' Nothing gets no command.
-                        If Not wdata(j, i).DetailClass01 Is Nothing Then
+                        If Not wdata(j, i).FFF Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 1, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass02 Is Nothing Then
+                        If Not wdata(j, i).KUI Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 2, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass03 Is Nothing Then
+                        If Not wdata(j, i).NNN Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 3, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass04 Is Nothing Then
+                        If Not wdata(j, i).CCC Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 4, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass05 Is Nothing Then
+                        If Not wdata(j, i).CFT Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 5, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass06 Is Nothing Then
+                        If Not wdata(j, i).FCC Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 6, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass07 Is Nothing Then
+                        If Not wdata(j, i).PPP Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 7, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass08 Is Nothing Then
+                        If Not wdata(j, i).GGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 8, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass09 Is Nothing Then
+                        If Not wdata(j, i).FGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 9, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass10 Is Nothing Then
+                        If Not wdata(j, i).CGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 10, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass11 Is Nothing Then
+                        If Not wdata(j, i).CFG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 11, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass12 Is Nothing Then
+                        If Not wdata(j, i).BBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 12, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass13 Is Nothing Then
+                        If Not wdata(j, i).FBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 13, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass14 Is Nothing Then
+                        If Not wdata(j, i).CBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 14, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass15 Is Nothing Then
+                        If Not wdata(j, i).CFB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 15, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass16 Is Nothing Then
+                        If Not wdata(j, i).WWW Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 16, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).DetailClass17 Is Nothing Then
+                        If Not wdata(j, i).BWW Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 17, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).SteelClass Is Nothing Then
+                        If Not wdata(j, i).SSS Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 18, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).SteelFrameClass Is Nothing Then
+                        If Not wdata(j, i).SSF Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 19, wdata(j, i), j)
                         End If
 
@@ -515,70 +515,70 @@ Partial Public Class DB
                 ' start at 0.
                 j = -1
                 For i = 1 To x2 - 1
-                    If Not Basedata(i).DetailClass01 Is Nothing Then
+                    If Not Basedata(i).FFF Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 1, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass02 Is Nothing Then
+                    If Not Basedata(i).KUI Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 2, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass03 Is Nothing Then
+                    If Not Basedata(i).NNN Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 3, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass04 Is Nothing Then
+                    If Not Basedata(i).CCC Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 4, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass05 Is Nothing Then
+                    If Not Basedata(i).CFT Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 5, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass06 Is Nothing Then
+                    If Not Basedata(i).FCC Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 6, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass07 Is Nothing Then
+                    If Not Basedata(i).PPP Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 7, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass08 Is Nothing Then
+                    If Not Basedata(i).GGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 8, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass09 Is Nothing Then
+                    If Not Basedata(i).FGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 9, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass10 Is Nothing Then
+                    If Not Basedata(i).CGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 10, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass11 Is Nothing Then
+                    If Not Basedata(i).CFG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 11, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).DetailClass12 Is Nothing Then
+                    If Not Basedata(i).BBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 12, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass13 Is Nothing Then
+                    If Not Basedata(i).FBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 13, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass14 Is Nothing Then
+                    If Not Basedata(i).CBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 14, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass15 Is Nothing Then
+                    If Not Basedata(i).CFB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 15, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass16 Is Nothing Then
+                    If Not Basedata(i).WWW Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 16, Basedata(i), j)
                     End If
-                    If Not Basedata(i).DetailClass17 Is Nothing Then
+                    If Not Basedata(i).BWW Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 17, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).SteelClass Is Nothing Then
+                    If Not Basedata(i).SSS Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 18, Basedata(i), j)
                     End If
-                    If Not Basedata(i).SteelFrameClass Is Nothing Then
+                    If Not Basedata(i).SSF Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 19, Basedata(i), j)
                     End If
 
@@ -703,8 +703,8 @@ Partial Public Class DB
                 ' Parameters are cleared and rebound for every row, so values from the previous
                 ' row are never sent.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.ΣЗ(), DbType.String).Value = wdata(i).DiameterName
-                _command.Parameters.Add(Queries.SqlQueryText.ΣИ(), DbType.Double).Value = wdata(i).Diameter7
+                _command.Parameters.Add(Queries.SqlQueryText.ΣЗ(), DbType.String).Value = wdata(i).KeiM
+                _command.Parameters.Add(Queries.SqlQueryText.ΣИ(), DbType.Double).Value = wdata(i).KeiS
                 _command.Parameters.Add(Queries.SqlQueryText.ΣЙ(), DbType.String).Value = wdata(i).Mate
                 _command.Parameters.Add(Queries.SqlQueryText.ΣК(), DbType.Double).Value = wdata(i).Area
                 _command.Parameters.Add(Queries.SqlQueryText.Ίº(), DbType.Double).Value = wdata(i).Weight
@@ -811,9 +811,9 @@ Partial Public Class DB
                         ' sends the whole read to defaults.
                         Select Case wdr.GetName(i)
                             Case Queries.SqlQueryText.ΣЉ()
-                                rdata(rcnt).DiameterName = CStr(wdr(Queries.SqlQueryText.ΣЉ()))
+                                rdata(rcnt).KeiM = CStr(wdr(Queries.SqlQueryText.ΣЉ()))
                             Case Queries.SqlQueryText.ΣЊ()
-                                rdata(rcnt).Diameter7 = CDbl(wdr(Queries.SqlQueryText.ΣЊ()))
+                                rdata(rcnt).KeiS = CDbl(wdr(Queries.SqlQueryText.ΣЊ()))
                             Case Queries.SqlQueryText.Έҗ()
                                 rdata(rcnt).Mate = CStr(wdr(Queries.SqlQueryText.Έҗ()))
                             Case Queries.SqlQueryText.ΣЋ()

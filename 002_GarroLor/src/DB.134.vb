@@ -8,7 +8,7 @@ Partial Public Class DB
     ''' matches or a non-SQLite error occurs, and the SQLiteException error code otherwise. tagData
     ''' is always replaced first, so on any failure the caller gets a freshly constructed structure.
     ''' </summary>
-    Private Function ReadSekoTag(siteId As Integer,
+    Private Function ReadEstSekoTagSet(siteId As Integer,
                     ByRef tagData As FileFormat.EstSekoTagxStructure,
                     propertyKind As Integer,
                     isPropertyTable As Boolean) As Integer
@@ -131,9 +131,9 @@ Partial Public Class DB
 
     ''' <summary>
     ''' Writes one site's tag settings to the table chosen by propertyKind and isPropertyTable, as
-    ''' in ReadSekoTag. Returns 0 on success, otherwise an error code.
+    ''' in ReadEstSekoTagSet. Returns 0 on success, otherwise an error code.
     ''' </summary>
-    Private Function WriteSekoTag(siteId As Integer,
+    Private Function WriteEstSekoTagSet(siteId As Integer,
                      tagData As FileFormat.EstSekoTagxStructure,
                      propertyKind As Integer,
                      isPropertyTable As Boolean) As Integer

@@ -306,8 +306,8 @@ Lp1:
             ' added twice to the shared command.
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ale()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FlangeFlangeKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FlangeFlangeKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FFF.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FFF.Comment
             _command.CommandText = Sql
             ' Ec is overwritten by each category's statement, so the value returned reflects the
             ' last statement that ran. An exception stops the sequence, and later categories are
@@ -323,8 +323,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alg()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FlangeColumnKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FlangeColumnKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FCC.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FCC.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -335,8 +335,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ali()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.NutNutKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.NutNutKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.NNN.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.NNN.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -347,8 +347,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alj()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.ColumnColumnKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.ColumnColumnKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CCC.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.CCC.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -359,8 +359,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.all()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.PlatePlateKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.PlatePlateKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.PPP.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.PPP.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -371,8 +371,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aln()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FlangeGirderKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FlangeGirderKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FGG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FGG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -383,8 +383,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alp()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.ColumnFlangeGirderKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.ColumnFlangeGirderKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.CFG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -395,8 +395,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alq()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.GirderGirderKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.GirderGirderKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.GGG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.GGG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -407,8 +407,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.als()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.ColumnGirderKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.ColumnGirderKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CGG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.CGG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -419,8 +419,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alu()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FlangeBeamKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FlangeBeamKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FBB.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FBB.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -431,8 +431,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alw()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.ColumnFlangeBeamKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.ColumnFlangeBeamKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFB.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.CFB.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -443,8 +443,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aly()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BeamBeamKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.BeamBeamKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BBB.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.BBB.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -455,8 +455,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.jyv()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.ColumnBeamKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.ColumnBeamKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CBB.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.CBB.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -467,8 +467,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amb()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.WebWebKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.WebWebKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.WWW.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.WWW.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -479,8 +479,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amd()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BeamWebKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.BeamWebKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BWW.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.BWW.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -491,8 +491,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amf()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KeyKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.KeyKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KKK.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.KKK.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -515,8 +515,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amj()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.SlabSlabKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.SlabSlabKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.SSS.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.SSS.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -539,8 +539,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amm()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FloorSlabKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FloorSlabKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.YUKAG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.YUKAG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -563,8 +563,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amq()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VerticalBracingKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.VerticalBracingKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VBRA.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.VBRA.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -575,8 +575,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ams()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JointColumnKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JointColumnKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JCC.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JCC.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -587,8 +587,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amu()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JointGirderKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JointGirderKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JGG.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JGG.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then
@@ -599,8 +599,8 @@ Lp1:
 
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amw()
-            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JointBeamKey.BuzaiKey
-            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JointBeamKey.Comment
+            _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JBB.BuzaiKey
+            _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.JBB.Comment
             _command.CommandText = Sql
             Ec = _command.ExecuteNonQuery()
             If Ec > 0 Then

@@ -78,80 +78,80 @@ Partial Public Class DB
                 ' overwrites an earlier one.
                 Select Case w1
                     Case FileFormat.StructureType.FFF.ToString
-                        rdata.FlangeFlangeKey.BuzaiKey = w2
-                        rdata.FlangeFlangeKey.Comment = w3
+                        rdata.FFF.BuzaiKey = w2
+                        rdata.FFF.Comment = w3
                     Case FileFormat.StructureType.FCC.ToString
-                        rdata.FlangeColumnKey.BuzaiKey = w2
-                        rdata.FlangeColumnKey.Comment = w3
+                        rdata.FCC.BuzaiKey = w2
+                        rdata.FCC.Comment = w3
                     Case FileFormat.StructureType.NNN.ToString
-                        rdata.NutNutKey.BuzaiKey = w2
-                        rdata.NutNutKey.Comment = w3
+                        rdata.NNN.BuzaiKey = w2
+                        rdata.NNN.Comment = w3
                     Case FileFormat.StructureType.CCC.ToString
-                        rdata.ColumnColumnKey.BuzaiKey = w2
-                        rdata.ColumnColumnKey.Comment = w3
+                        rdata.CCC.BuzaiKey = w2
+                        rdata.CCC.Comment = w3
                     Case FileFormat.StructureType.PPP.ToString
-                        rdata.PlatePlateKey.BuzaiKey = w2
-                        rdata.PlatePlateKey.Comment = w3
+                        rdata.PPP.BuzaiKey = w2
+                        rdata.PPP.Comment = w3
                     Case FileFormat.StructureType.FGG.ToString
-                        rdata.FlangeGirderKey.BuzaiKey = w2
-                        rdata.FlangeGirderKey.Comment = w3
+                        rdata.FGG.BuzaiKey = w2
+                        rdata.FGG.Comment = w3
                     Case FileFormat.StructureType.CFG.ToString
-                        rdata.ColumnFlangeGirderKey.BuzaiKey = w2
-                        rdata.ColumnFlangeGirderKey.Comment = w3
+                        rdata.CFG.BuzaiKey = w2
+                        rdata.CFG.Comment = w3
                     Case FileFormat.StructureType.GGG.ToString
-                        rdata.GirderGirderKey.BuzaiKey = w2
-                        rdata.GirderGirderKey.Comment = w3
+                        rdata.GGG.BuzaiKey = w2
+                        rdata.GGG.Comment = w3
                     Case FileFormat.StructureType.CGG.ToString
-                        rdata.ColumnGirderKey.BuzaiKey = w2
-                        rdata.ColumnGirderKey.Comment = w3
+                        rdata.CGG.BuzaiKey = w2
+                        rdata.CGG.Comment = w3
                     Case FileFormat.StructureType.FBB.ToString
-                        rdata.FlangeBeamKey.BuzaiKey = w2
-                        rdata.FlangeBeamKey.Comment = w3
+                        rdata.FBB.BuzaiKey = w2
+                        rdata.FBB.Comment = w3
                     Case FileFormat.StructureType.CFB.ToString
-                        rdata.ColumnFlangeBeamKey.BuzaiKey = w2
-                        rdata.ColumnFlangeBeamKey.Comment = w3
+                        rdata.CFB.BuzaiKey = w2
+                        rdata.CFB.Comment = w3
                     Case FileFormat.StructureType.BBB.ToString
-                        rdata.BeamBeamKey.BuzaiKey = w2
-                        rdata.BeamBeamKey.Comment = w3
+                        rdata.BBB.BuzaiKey = w2
+                        rdata.BBB.Comment = w3
                     Case FileFormat.StructureType.CBB.ToString
-                        rdata.ColumnBeamKey.BuzaiKey = w2
-                        rdata.ColumnBeamKey.Comment = w3
+                        rdata.CBB.BuzaiKey = w2
+                        rdata.CBB.Comment = w3
                     Case FileFormat.StructureType.WWW.ToString
-                        rdata.WebWebKey.BuzaiKey = w2
-                        rdata.WebWebKey.Comment = w3
+                        rdata.WWW.BuzaiKey = w2
+                        rdata.WWW.Comment = w3
                     Case FileFormat.StructureType.BWW.ToString
-                        rdata.BeamWebKey.BuzaiKey = w2
-                        rdata.BeamWebKey.Comment = w3
+                        rdata.BWW.BuzaiKey = w2
+                        rdata.BWW.Comment = w3
                     Case FileFormat.StructureType.KKK.ToString
-                        rdata.KeyKey.BuzaiKey = w2
-                        rdata.KeyKey.Comment = w3
+                        rdata.KKK.BuzaiKey = w2
+                        rdata.KKK.Comment = w3
                     Case FileFormat.StructureType.BRAC.ToString
                         rdata.BRAC.BuzaiKey = w2
                         rdata.BRAC.Comment = w3
                     Case FileFormat.StructureType.SSS.ToString
-                        rdata.SlabSlabKey.BuzaiKey = w2
-                        rdata.SlabSlabKey.Comment = w3
+                        rdata.SSS.BuzaiKey = w2
+                        rdata.SSS.Comment = w3
                     Case FileFormat.StructureType.VOID.ToString
                         rdata.VOID.BuzaiKey = w2
                         rdata.VOID.Comment = w3
                     Case FileFormat.StructureType.YUKAG.ToString
-                        rdata.FloorSlabKey.BuzaiKey = w2
-                        rdata.FloorSlabKey.Comment = w3
+                        rdata.YUKAG.BuzaiKey = w2
+                        rdata.YUKAG.Comment = w3
                     Case FileFormat.StructureType.KABEG.ToString
                         rdata.KABEG.BuzaiKey = w2
                         rdata.KABEG.Comment = w3
                     Case FileFormat.StructureType.VBRA.ToString
-                        rdata.VerticalBracingKey.BuzaiKey = w2
-                        rdata.VerticalBracingKey.Comment = w3
+                        rdata.VBRA.BuzaiKey = w2
+                        rdata.VBRA.Comment = w3
                     Case FileFormat.StructureType.JCC.ToString
-                        rdata.JointColumnKey.BuzaiKey = w2
-                        rdata.JointColumnKey.Comment = w3
+                        rdata.JCC.BuzaiKey = w2
+                        rdata.JCC.Comment = w3
                     Case FileFormat.StructureType.JGG.ToString
-                        rdata.JointGirderKey.BuzaiKey = w2
-                        rdata.JointGirderKey.Comment = w3
+                        rdata.JGG.BuzaiKey = w2
+                        rdata.JGG.Comment = w3
                     Case FileFormat.StructureType.JBB.ToString
-                        rdata.JointBeamKey.BuzaiKey = w2
-                        rdata.JointBeamKey.Comment = w3
+                        rdata.JBB.BuzaiKey = w2
+                        rdata.JBB.Comment = w3
                 End Select
 
                 rcount = rcount + 1

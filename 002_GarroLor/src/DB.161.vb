@@ -164,7 +164,7 @@ Partial Public Class DB
     End Function
 
     '   レイヤ制御　Ｔ型コーナーデータ読み込み用　
-    Private Function LoadTcornerLayerCtrls(tblId As Integer, ByRef data() As FileFormat.ScadLayerCtrlxStructure, _
+    Private Function LoadLayerCtrls(tblId As Integer, ByRef data() As FileFormat.ScadLayerCtrlxStructure, _
                         Optional relative As Boolean = False) As Integer
         Dim result As Integer
         Dim status As Integer = 0

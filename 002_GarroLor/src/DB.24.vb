@@ -7,19 +7,19 @@ Partial Public Class DB
 
     Private Function AppendChangeHistory(ByVal tablename As String, ByVal updatedate As String, ByVal oldstr As FileFormat.GGGSTAxStructure, ByVal newstr As FileFormat.GGGSTAxStructure, ByRef history() As FileFormat.HISTORYINFOxStructure, ByRef historycnt As Integer, Optional ByVal gid As Integer = 0, Optional ByVal sx As Integer = 0, Optional ByVal sy As Integer = 0, Optional ByVal sz As Integer = 0, Optional ByVal ex As Integer = 0, Optional ByVal ey As Integer = 0, Optional ByVal ez As Integer = 0) As Integer
 
-        ' stz and enz hold the entry's BlockIndex and TypeIndex. They are used only as the
+        ' stz and enz hold the entry's Bkai and Tkai. They are used only as the
         ' fallback values for sz and ez.
         Dim stz, enz As Integer
 
         ' This is the added-entry case. newstr is read here without a check, so callers must not
         ' pass Nothing for both entries. When both are Nothing this branch is still taken, and
-        ' reading newstr.BlockIndex fails.
+        ' reading newstr.Bkai fails.
         If oldstr Is Nothing Then
-            stz = newstr.BlockIndex
-            enz = newstr.TypeIndex
-            ' A zero sz or ez stands for "not supplied" and is replaced by the entry's BlockIndex
-            ' or TypeIndex. For example, sz = 0 with BlockIndex 7 gives STZ 7, while sz = 4 gives
-            ' STZ 4 whatever BlockIndex is. As a result, a real z coordinate of 0 cannot be
+            stz = newstr.Bkai
+            enz = newstr.Tkai
+            ' A zero sz or ez stands for "not supplied" and is replaced by the entry's Bkai
+            ' or Tkai. For example, sz = 0 with Bkai 7 gives STZ 7, while sz = 4 gives
+            ' STZ 4 whatever Bkai is. As a result, a real z coordinate of 0 cannot be
             ' recorded through these parameters. sx, sy, ex and ey have no such fallback and stay
             ' 0 when omitted.
             If sz = 0 Then sz = stz
@@ -63,8 +63,8 @@ Partial Public Class DB
             ' oldstr is already known to be non-Nothing here, so this branch is reached exactly
             ' when newstr is Nothing, which is the removed-entry case. The z fallbacks are taken
             ' from the entry that still exists.
-            stz = oldstr.BlockIndex
-            enz = oldstr.TypeIndex
+            stz = oldstr.Bkai
+            enz = oldstr.Tkai
             If sz = 0 Then sz = stz
             If ez = 0 Then ez = enz
             ReDim Preserve history(historycnt)
@@ -84,11 +84,11 @@ Partial Public Class DB
             Exit Function
         Else
             ' In the both-present case the z fallbacks come from oldstr, not newstr. For example,
-            ' if old BlockIndex is 2, new BlockIndex is 3 and sz is 0, STZ is 2 on every row of
+            ' if old Bkai is 2, new Bkai is 3 and sz is 0, STZ is 2 on every row of
             ' this call. sz and ez are ByVal, so the substitution stays local to this call. It is
             ' made once here and then applies to the key row and to every field row below.
-            stz = oldstr.BlockIndex
-            enz = oldstr.TypeIndex
+            stz = oldstr.Bkai
+            enz = oldstr.Tkai
             If sz = 0 Then sz = stz
             If ez = 0 Then ez = enz
             ' In the both-present case the key row is written unconditionally, even when no member
@@ -126,7 +126,7 @@ Partial Public Class DB
             ' Nothing and an empty string as equal, so that change writes no row. For a
             ' floating-point member the comparison is exact, so any difference in the last bit
             ' writes a row.
-            If oldstr.Stage <> newstr.Stage Then
+            If oldstr.ST <> newstr.ST Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
@@ -137,8 +137,8 @@ Partial Public Class DB
                 ' conversion under Option Strict Off. If those fields are Strings and the member
                 ' is numeric, the text follows the current culture's number format, so the same
                 ' value can read differently on machines with different regional settings.
-                history(historycnt).OldContents = oldstr.Stage
-                history(historycnt).NewContents = newstr.Stage
+                history(historycnt).OldContents = oldstr.ST
+                history(historycnt).NewContents = newstr.ST
                 historycnt += 1
             End If
             ' KIND is filed under KeyKIND with comment key KeyComMemb, so the comment key does not
@@ -157,101 +157,101 @@ Partial Public Class DB
 
             ' Widths and depths are compared left, center, right, with width before depth on each
             ' side, and the rows come out in that order.
-            If oldstr.LeftWidth <> newstr.LeftWidth Then
+            If oldstr.LBB <> newstr.LBB Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLBB() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLBB() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftWidth
-                history(historycnt).NewContents = newstr.LeftWidth
+                history(historycnt).OldContents = oldstr.LBB
+                history(historycnt).NewContents = newstr.LBB
                 historycnt += 1
             End If
 
-            If oldstr.LeftDepth <> newstr.LeftDepth Then
+            If oldstr.LDD <> newstr.LDD Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLDD() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLDD() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftDepth
-                history(historycnt).NewContents = newstr.LeftDepth
+                history(historycnt).OldContents = oldstr.LDD
+                history(historycnt).NewContents = newstr.LDD
                 historycnt += 1
             End If
 
-            If oldstr.CenterWidth <> newstr.CenterWidth Then
+            If oldstr.CBB <> newstr.CBB Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCBB() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCBB() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterWidth
-                history(historycnt).NewContents = newstr.CenterWidth
+                history(historycnt).OldContents = oldstr.CBB
+                history(historycnt).NewContents = newstr.CBB
                 historycnt += 1
             End If
 
-            If oldstr.CenterDepth <> newstr.CenterDepth Then
+            If oldstr.CDD <> newstr.CDD Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCDD() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCDD() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterDepth
-                history(historycnt).NewContents = newstr.CenterDepth
+                history(historycnt).OldContents = oldstr.CDD
+                history(historycnt).NewContents = newstr.CDD
                 historycnt += 1
             End If
 
-            If oldstr.RightWidth <> newstr.RightWidth Then
+            If oldstr.RBB <> newstr.RBB Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRBB() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRBB() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightWidth
-                history(historycnt).NewContents = newstr.RightWidth
+                history(historycnt).OldContents = oldstr.RBB
+                history(historycnt).NewContents = newstr.RBB
                 historycnt += 1
             End If
 
-            If oldstr.RightDepth <> newstr.RightDepth Then
+            If oldstr.RDD <> newstr.RDD Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRDD() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRDD() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightDepth
-                history(historycnt).NewContents = newstr.RightDepth
+                history(historycnt).OldContents = oldstr.RDD
+                history(historycnt).NewContents = newstr.RDD
                 historycnt += 1
             End If
 
             ' The left ratio maps to KeyLLLRC and the right ratio to KeyRLLRC. There is no center
             ' ratio block between them.
-            If oldstr.LeftLengthRatio <> newstr.LeftLengthRatio Then
+            If oldstr.LLLRC <> newstr.LLLRC Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLLLRC() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLLLRC() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftLengthRatio
-                history(historycnt).NewContents = newstr.LeftLengthRatio
+                history(historycnt).OldContents = oldstr.LLLRC
+                history(historycnt).NewContents = newstr.LLLRC
                 historycnt += 1
             End If
 
-            If oldstr.RightLengthRatio <> newstr.RightLengthRatio Then
+            If oldstr.RLLRC <> newstr.RLLRC Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRLLRC() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRLLRC() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightLengthRatio
-                history(historycnt).NewContents = newstr.RightLengthRatio
+                history(historycnt).OldContents = oldstr.RLLRC
+                history(historycnt).NewContents = newstr.RLLRC
                 historycnt += 1
             End If
 
@@ -736,140 +736,140 @@ Partial Public Class DB
 
             ' Each side's stiffener block is compared in the order KEI, NUM, TYPS, PIT, filed
             ' under KeyLSTP, KeyLSTPC, KeyLSTPT and KeyLSTPP. The center and right blocks use the
-            ' same letter pattern with C and R. LeftStiffener must be set on both entries whenever
+            ' same letter pattern with C and R. LSTP must be set on both entries whenever
             ' both are present, because its members are read directly.
-            If oldstr.LeftStiffener.KEI <> newstr.LeftStiffener.KEI Then
+            If oldstr.LSTP.KEI <> newstr.LSTP.KEI Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLSTP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLSTP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftStiffener.KEI
-                history(historycnt).NewContents = newstr.LeftStiffener.KEI
+                history(historycnt).OldContents = oldstr.LSTP.KEI
+                history(historycnt).NewContents = newstr.LSTP.KEI
                 historycnt += 1
             End If
-            ' The per-side NUM is compared on its own here. StiffenerCount below is a separate
+            ' The per-side NUM is compared on its own here. STPS below is a separate
             ' member with its own row, so a change that touches both produces two rows.
-            If oldstr.LeftStiffener.NUM <> newstr.LeftStiffener.NUM Then
+            If oldstr.LSTP.NUM <> newstr.LSTP.NUM Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLSTPC() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLSTPC() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftStiffener.NUM
-                history(historycnt).NewContents = newstr.LeftStiffener.NUM
+                history(historycnt).OldContents = oldstr.LSTP.NUM
+                history(historycnt).NewContents = newstr.LSTP.NUM
                 historycnt += 1
             End If
-            If oldstr.LeftStiffener.TYPS <> newstr.LeftStiffener.TYPS Then
+            If oldstr.LSTP.TYPS <> newstr.LSTP.TYPS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLSTPT() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLSTPT() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftStiffener.TYPS
-                history(historycnt).NewContents = newstr.LeftStiffener.TYPS
+                history(historycnt).OldContents = oldstr.LSTP.TYPS
+                history(historycnt).NewContents = newstr.LSTP.TYPS
                 historycnt += 1
             End If
-            If oldstr.LeftStiffener.PIT <> newstr.LeftStiffener.PIT Then
+            If oldstr.LSTP.PIT <> newstr.LSTP.PIT Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLSTPP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLSTPP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftStiffener.PIT
-                history(historycnt).NewContents = newstr.LeftStiffener.PIT
+                history(historycnt).OldContents = oldstr.LSTP.PIT
+                history(historycnt).NewContents = newstr.LSTP.PIT
                 historycnt += 1
             End If
-            If oldstr.CenterStiffener.KEI <> newstr.CenterStiffener.KEI Then
+            If oldstr.CSTP.KEI <> newstr.CSTP.KEI Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCSTP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCSTP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterStiffener.KEI
-                history(historycnt).NewContents = newstr.CenterStiffener.KEI
+                history(historycnt).OldContents = oldstr.CSTP.KEI
+                history(historycnt).NewContents = newstr.CSTP.KEI
                 historycnt += 1
             End If
-            If oldstr.CenterStiffener.NUM <> newstr.CenterStiffener.NUM Then
+            If oldstr.CSTP.NUM <> newstr.CSTP.NUM Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCSTPC() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCSTPC() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterStiffener.NUM
-                history(historycnt).NewContents = newstr.CenterStiffener.NUM
+                history(historycnt).OldContents = oldstr.CSTP.NUM
+                history(historycnt).NewContents = newstr.CSTP.NUM
                 historycnt += 1
             End If
-            If oldstr.CenterStiffener.TYPS <> newstr.CenterStiffener.TYPS Then
+            If oldstr.CSTP.TYPS <> newstr.CSTP.TYPS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCSTPT() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCSTPT() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterStiffener.TYPS
-                history(historycnt).NewContents = newstr.CenterStiffener.TYPS
+                history(historycnt).OldContents = oldstr.CSTP.TYPS
+                history(historycnt).NewContents = newstr.CSTP.TYPS
                 historycnt += 1
             End If
-            If oldstr.CenterStiffener.PIT <> newstr.CenterStiffener.PIT Then
+            If oldstr.CSTP.PIT <> newstr.CSTP.PIT Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCSTPP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCSTPP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterStiffener.PIT
-                history(historycnt).NewContents = newstr.CenterStiffener.PIT
+                history(historycnt).OldContents = oldstr.CSTP.PIT
+                history(historycnt).NewContents = newstr.CSTP.PIT
                 historycnt += 1
             End If
-            If oldstr.RightStiffener.KEI <> newstr.RightStiffener.KEI Then
+            If oldstr.RSTP.KEI <> newstr.RSTP.KEI Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRSTP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRSTP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightStiffener.KEI
-                history(historycnt).NewContents = newstr.RightStiffener.KEI
+                history(historycnt).OldContents = oldstr.RSTP.KEI
+                history(historycnt).NewContents = newstr.RSTP.KEI
                 historycnt += 1
             End If
-            If oldstr.RightStiffener.NUM <> newstr.RightStiffener.NUM Then
+            If oldstr.RSTP.NUM <> newstr.RSTP.NUM Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRSTPC() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRSTPC() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightStiffener.NUM
-                history(historycnt).NewContents = newstr.RightStiffener.NUM
+                history(historycnt).OldContents = oldstr.RSTP.NUM
+                history(historycnt).NewContents = newstr.RSTP.NUM
                 historycnt += 1
             End If
-            If oldstr.RightStiffener.TYPS <> newstr.RightStiffener.TYPS Then
+            If oldstr.RSTP.TYPS <> newstr.RSTP.TYPS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRSTPT() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRSTPT() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightStiffener.TYPS
-                history(historycnt).NewContents = newstr.RightStiffener.TYPS
+                history(historycnt).OldContents = oldstr.RSTP.TYPS
+                history(historycnt).NewContents = newstr.RSTP.TYPS
                 historycnt += 1
             End If
-            If oldstr.RightStiffener.PIT <> newstr.RightStiffener.PIT Then
+            If oldstr.RSTP.PIT <> newstr.RSTP.PIT Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRSTPP() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRSTPP() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightStiffener.PIT
-                history(historycnt).NewContents = newstr.RightStiffener.PIT
+                history(historycnt).OldContents = oldstr.RSTP.PIT
+                history(historycnt).NewContents = newstr.RSTP.PIT
                 historycnt += 1
             End If
             ' HARD and HARK are separate members with separate keys. A change to both writes two
@@ -896,17 +896,17 @@ Partial Public Class DB
                 history(historycnt).NewContents = newstr.HARK
                 historycnt += 1
             End If
-            ' StiffenerCount is filed under KeySTPS and KeyComSTPS, not under a key built from its
+            ' STPS is filed under KeySTPS and KeyComSTPS, not under a key built from its
             ' own name.
-            If oldstr.StiffenerCount <> newstr.StiffenerCount Then
+            If oldstr.STPS <> newstr.STPS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeySTPS() : history(historycnt).Comment = Queries.SqlQueryText.KeyComSTPS() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.StiffenerCount
-                history(historycnt).NewContents = newstr.StiffenerCount
+                history(historycnt).OldContents = oldstr.STPS
+                history(historycnt).NewContents = newstr.STPS
                 historycnt += 1
             End If
             ' SCUTOFF is compared before ECUTOFF, and each has its own key pair.
@@ -1189,94 +1189,94 @@ Partial Public Class DB
             ' Span members are filed under KeyLLLS and KeyRLLS. These are separate from the ratio
             ' members compared earlier under KeyLLLRC and KeyRLLRC, so a change to a span and to
             ' its ratio produces two rows.
-            If oldstr.LeftLengthSpan <> newstr.LeftLengthSpan Then
+            If oldstr.LLLS <> newstr.LLLS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLLLS() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLLLS() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftLengthSpan
-                history(historycnt).NewContents = newstr.LeftLengthSpan
+                history(historycnt).OldContents = oldstr.LLLS
+                history(historycnt).NewContents = newstr.LLLS
                 historycnt += 1
             End If
-            If oldstr.RightLengthSpan <> newstr.RightLengthSpan Then
+            If oldstr.RLLS <> newstr.RLLS Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRLLS() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRLLS() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightLengthSpan
-                history(historycnt).NewContents = newstr.RightLengthSpan
+                history(historycnt).OldContents = oldstr.RLLS
+                history(historycnt).NewContents = newstr.RLLS
                 historycnt += 1
             End If
             ' The end values are compared as e1 then e2 for the left, center and right sides in
             ' turn, filed under the KeyLKbre, KeyCKbre and KeyRKbre pairs with the matching digit.
-            If oldstr.LeftEndValues.e1 <> newstr.LeftEndValues.e1 Then
+            If oldstr.LKbr.e1 <> newstr.LKbr.e1 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLKbre1() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLKbre1() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftEndValues.e1
-                history(historycnt).NewContents = newstr.LeftEndValues.e1
+                history(historycnt).OldContents = oldstr.LKbr.e1
+                history(historycnt).NewContents = newstr.LKbr.e1
                 historycnt += 1
             End If
-            If oldstr.LeftEndValues.e2 <> newstr.LeftEndValues.e2 Then
+            If oldstr.LKbr.e2 <> newstr.LKbr.e2 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyLKbre2() : history(historycnt).Comment = Queries.SqlQueryText.KeyComLKbre2() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.LeftEndValues.e2
-                history(historycnt).NewContents = newstr.LeftEndValues.e2
+                history(historycnt).OldContents = oldstr.LKbr.e2
+                history(historycnt).NewContents = newstr.LKbr.e2
                 historycnt += 1
             End If
-            If oldstr.CenterEndValues.e1 <> newstr.CenterEndValues.e1 Then
+            If oldstr.CKbr.e1 <> newstr.CKbr.e1 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCKbre1() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCKbre1() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterEndValues.e1
-                history(historycnt).NewContents = newstr.CenterEndValues.e1
+                history(historycnt).OldContents = oldstr.CKbr.e1
+                history(historycnt).NewContents = newstr.CKbr.e1
                 historycnt += 1
             End If
-            If oldstr.CenterEndValues.e2 <> newstr.CenterEndValues.e2 Then
+            If oldstr.CKbr.e2 <> newstr.CKbr.e2 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyCKbre2() : history(historycnt).Comment = Queries.SqlQueryText.KeyComCKbre2() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.CenterEndValues.e2
-                history(historycnt).NewContents = newstr.CenterEndValues.e2
+                history(historycnt).OldContents = oldstr.CKbr.e2
+                history(historycnt).NewContents = newstr.CKbr.e2
                 historycnt += 1
             End If
-            If oldstr.RightEndValues.e1 <> newstr.RightEndValues.e1 Then
+            If oldstr.RKbr.e1 <> newstr.RKbr.e1 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRKbre1() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRKbre1() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightEndValues.e1
-                history(historycnt).NewContents = newstr.RightEndValues.e1
+                history(historycnt).OldContents = oldstr.RKbr.e1
+                history(historycnt).NewContents = newstr.RKbr.e1
                 historycnt += 1
             End If
-            If oldstr.RightEndValues.e2 <> newstr.RightEndValues.e2 Then
+            If oldstr.RKbr.e2 <> newstr.RKbr.e2 Then
                 ReDim Preserve history(historycnt)
                 history(historycnt) = New FileFormat.HISTORYINFOxStructure
                 history(historycnt).GID = gid
                 history(historycnt).STX = sx : history(historycnt).STY = sy : history(historycnt).STZ = sz
                 history(historycnt).ENX = ex : history(historycnt).ENY = ey : history(historycnt).ENZ = ez
                 history(historycnt).TableName = tablename : history(historycnt).ColumnName = Queries.SqlQueryText.KeyRKbre2() : history(historycnt).Comment = Queries.SqlQueryText.KeyComRKbre2() : history(historycnt).UpdateDate = updatedate : history(historycnt).PcName = System.Environment.MachineName : history(historycnt).NickName = System.Environment.UserName
-                history(historycnt).OldContents = oldstr.RightEndValues.e2
-                history(historycnt).NewContents = newstr.RightEndValues.e2
+                history(historycnt).OldContents = oldstr.RKbr.e2
+                history(historycnt).NewContents = newstr.RKbr.e2
                 historycnt += 1
             End If
             ' ActiveFlag is compared last, so its row is always the final one for this entry.

@@ -4,7 +4,7 @@ Partial Public Class DB
 
     ''' <summary>
     ''' Builds change-history entries by comparing each structure with the stored row that has the
-    ''' same Fugo, KIND, BlockIndex and TypeIndex, then writes them in one call. Returns 0 for empty
+    ''' same Fugo, KIND, Bkai and Tkai, then writes them in one call. Returns 0 for empty
     ''' input, 10000 when no entry was collected, and otherwise the result of WriteHISTORYINFO.
     ''' </summary>
     Private Function SaveStructureHistory(tableName As String,
@@ -38,9 +38,9 @@ Partial Public Class DB
                 current(1) = Nothing
             Else
                 ' Fugo and KIND are embedded in the query text, so EscapeFrom is replaced by
-                ' EscapeTo in both before concatenation. BlockIndex and TypeIndex are numbers and
+                ' EscapeTo in both before concatenation. Bkai and Tkai are numbers and
                 ' are appended as they are.
-                whereClause = Queries.SqlQueryText.GggStaWhereFugo() & structures(index).Fugo.Replace(Queries.SqlQueryText.EscapeFrom(), Queries.SqlQueryText.EscapeTo()) & Queries.SqlQueryText.GggStaWhereKind() & Replace(structures(index).KIND, Queries.SqlQueryText.EscapeFrom(), Queries.SqlQueryText.EscapeTo()) & Queries.SqlQueryText.GggStaWhereBlockIndex() & structures(index).BlockIndex & Queries.SqlQueryText.GggStaWhereTypeIndex() & structures(index).TypeIndex
+                whereClause = Queries.SqlQueryText.GggStaWhereFugo() & structures(index).Fugo.Replace(Queries.SqlQueryText.EscapeFrom(), Queries.SqlQueryText.EscapeTo()) & Queries.SqlQueryText.GggStaWhereKind() & Replace(structures(index).KIND, Queries.SqlQueryText.EscapeFrom(), Queries.SqlQueryText.EscapeTo()) & Queries.SqlQueryText.GggStaWhereBlockIndex() & structures(index).Bkai & Queries.SqlQueryText.GggStaWhereTypeIndex() & structures(index).Tkai
                 result = ReadGGGSTA(0, current, whereClause)
                 ' 10000 from the read means no matching row. The structure is then treated as new,
                 ' with nothing to compare against.
@@ -120,7 +120,7 @@ Partial Public Class DB
         ' between executions.
         sql = Queries.SqlQueryText.InsertInto() & tableName & Queries.SqlQueryText.InsertColumnsOpen()
         sql = sql & Queries.SqlQueryText.ColRowNumber()
-        ' BlockIndex and TypeIndex columns exist only for the girder table. The values part and
+        ' Bkai and Tkai columns exist only for the girder table. The values part and
         ' the parameter binding test the same condition.
         If (tableName = Queries.SqlQueryText.GirderStaTable()) Then
             sql = sql & Queries.SqlQueryText.ColBlockIndex()
@@ -391,21 +391,21 @@ Partial Public Class DB
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRowNumber(), DbType.Int16).Value = rowNumber
                 If (tableName = Queries.SqlQueryText.GirderStaTable()) Then
-                    _command.Parameters.Add(Queries.SqlQueryText.ParamBlockIndex(), DbType.Int16).Value = structures(index).BlockIndex
-                    _command.Parameters.Add(Queries.SqlQueryText.ParamTypeIndex(), DbType.Int16).Value = structures(index).TypeIndex
+                    _command.Parameters.Add(Queries.SqlQueryText.ParamBlockIndex(), DbType.Int16).Value = structures(index).Bkai
+                    _command.Parameters.Add(Queries.SqlQueryText.ParamTypeIndex(), DbType.Int16).Value = structures(index).Tkai
                 End If
                 _command.Parameters.Add(Queries.SqlQueryText.ParamFugo(), DbType.String).Value = structures(index).Fugo
                 _command.Parameters.Add(Queries.SqlQueryText.ParamKind(), DbType.String).Value = structures(index).KIND
-                _command.Parameters.Add(Queries.SqlQueryText.ParamStage(), DbType.Int16).Value = structures(index).Stage
+                _command.Parameters.Add(Queries.SqlQueryText.ParamStage(), DbType.Int16).Value = structures(index).ST
                 _command.Parameters.Add(Queries.SqlQueryText.ParamTypeRC(), DbType.String).Value = structures(index).TypeRC
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftWidth(), DbType.Double).Value = structures(index).LeftWidth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftDepth(), DbType.Double).Value = structures(index).LeftDepth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterWidth(), DbType.Double).Value = structures(index).CenterWidth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterDepth(), DbType.Double).Value = structures(index).CenterDepth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightWidth(), DbType.Double).Value = structures(index).RightWidth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightDepth(), DbType.Double).Value = structures(index).RightDepth
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftLengthRatio(), DbType.Double).Value = structures(index).LeftLengthRatio
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightLengthRatio(), DbType.Double).Value = structures(index).RightLengthRatio
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftWidth(), DbType.Double).Value = structures(index).LBB
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftDepth(), DbType.Double).Value = structures(index).LDD
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterWidth(), DbType.Double).Value = structures(index).CBB
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterDepth(), DbType.Double).Value = structures(index).CDD
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightWidth(), DbType.Double).Value = structures(index).RBB
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightDepth(), DbType.Double).Value = structures(index).RDD
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftLengthRatio(), DbType.Double).Value = structures(index).LLLRC
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightLengthRatio(), DbType.Double).Value = structures(index).RLLRC
                 _command.Parameters.Add(Queries.SqlQueryText.ParamLtekFkei(), DbType.String).Value = structures(index).LTEK.FKEI
                 _command.Parameters.Add(Queries.SqlQueryText.ParamLtekHkei(), DbType.String).Value = structures(index).LTEK.HKEI
                 _command.Parameters.Add(Queries.SqlQueryText.ParamLtekU1Futo(), DbType.Int16).Value = structures(index).LTEK.u1futo
@@ -448,21 +448,21 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRtekD2Hoso(), DbType.Int16).Value = structures(index).RTEK.d2hoso
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRtekD3Futo(), DbType.Int16).Value = structures(index).RTEK.d3futo
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRtekD3Hoso(), DbType.Int16).Value = structures(index).RTEK.d3hoso
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerKei(), DbType.String).Value = structures(index).LeftStiffener.KEI
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerNum(), DbType.Int16).Value = structures(index).LeftStiffener.NUM
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerTyps(), DbType.String).Value = structures(index).LeftStiffener.TYPS
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerPit(), DbType.Double).Value = structures(index).LeftStiffener.PIT
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerKei(), DbType.String).Value = structures(index).CenterStiffener.KEI
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerNum(), DbType.Int16).Value = structures(index).CenterStiffener.NUM
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerTyps(), DbType.String).Value = structures(index).CenterStiffener.TYPS
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerPit(), DbType.Double).Value = structures(index).CenterStiffener.PIT
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerKei(), DbType.String).Value = structures(index).RightStiffener.KEI
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerNum(), DbType.Int16).Value = structures(index).RightStiffener.NUM
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerTyps(), DbType.String).Value = structures(index).RightStiffener.TYPS
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerPit(), DbType.Double).Value = structures(index).RightStiffener.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerKei(), DbType.String).Value = structures(index).LSTP.KEI
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerNum(), DbType.Int16).Value = structures(index).LSTP.NUM
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerTyps(), DbType.String).Value = structures(index).LSTP.TYPS
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftStiffenerPit(), DbType.Double).Value = structures(index).LSTP.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerKei(), DbType.String).Value = structures(index).CSTP.KEI
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerNum(), DbType.Int16).Value = structures(index).CSTP.NUM
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerTyps(), DbType.String).Value = structures(index).CSTP.TYPS
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterStiffenerPit(), DbType.Double).Value = structures(index).CSTP.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerKei(), DbType.String).Value = structures(index).RSTP.KEI
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerNum(), DbType.Int16).Value = structures(index).RSTP.NUM
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerTyps(), DbType.String).Value = structures(index).RSTP.TYPS
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightStiffenerPit(), DbType.Double).Value = structures(index).RSTP.PIT
                 _command.Parameters.Add(Queries.SqlQueryText.ParamHard(), DbType.Int16).Value = structures(index).HARD
                 _command.Parameters.Add(Queries.SqlQueryText.ParamHark(), DbType.String).Value = structures(index).HARK
-                _command.Parameters.Add(Queries.SqlQueryText.ParamStiffenerCount(), DbType.Int16).Value = structures(index).StiffenerCount
+                _command.Parameters.Add(Queries.SqlQueryText.ParamStiffenerCount(), DbType.Int16).Value = structures(index).STPS
                 _command.Parameters.Add(Queries.SqlQueryText.ParamStartCutoff(), DbType.Double).Value = structures(index).SCUTOFF
                 _command.Parameters.Add(Queries.SqlQueryText.ParamEndCutoff(), DbType.Double).Value = structures(index).ECUTOFF
                 _command.Parameters.Add(Queries.SqlQueryText.ParamTypeS(), DbType.String).Value = structures(index).TypeS
@@ -487,21 +487,21 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRightShapeTF(), DbType.Double).Value = structures(index).RShape.TF
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRightShapeRR(), DbType.Double).Value = structures(index).RShape.RR
                 _command.Parameters.Add(Queries.SqlQueryText.ParamRightShapeMM(), DbType.Int16).Value = structures(index).RShape.MM
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftLengthSpan(), DbType.Double).Value = structures(index).LeftLengthSpan
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightLengthSpan(), DbType.Double).Value = structures(index).RightLengthSpan
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftEndE1(), DbType.Double).Value = structures(index).LeftEndValues.e1
-                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftEndE2(), DbType.Double).Value = structures(index).LeftEndValues.e2
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterEndE1(), DbType.Double).Value = structures(index).CenterEndValues.e1
-                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterEndE2(), DbType.Double).Value = structures(index).CenterEndValues.e2
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightEndE1(), DbType.Double).Value = structures(index).RightEndValues.e1
-                _command.Parameters.Add(Queries.SqlQueryText.ParamRightEndE2(), DbType.Double).Value = structures(index).RightEndValues.e2
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftLengthSpan(), DbType.Double).Value = structures(index).LLLS
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightLengthSpan(), DbType.Double).Value = structures(index).RLLS
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftEndE1(), DbType.Double).Value = structures(index).LKbr.e1
+                _command.Parameters.Add(Queries.SqlQueryText.ParamLeftEndE2(), DbType.Double).Value = structures(index).LKbr.e2
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterEndE1(), DbType.Double).Value = structures(index).CKbr.e1
+                _command.Parameters.Add(Queries.SqlQueryText.ParamCenterEndE2(), DbType.Double).Value = structures(index).CKbr.e2
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightEndE1(), DbType.Double).Value = structures(index).RKbr.e1
+                _command.Parameters.Add(Queries.SqlQueryText.ParamRightEndE2(), DbType.Double).Value = structures(index).RKbr.e2
                 _command.Parameters.Add(Queries.SqlQueryText.ParamActiveFlag(), DbType.Int16).Value = structures(index).ActiveFlag
                 ' The parameters bound here must match the placeholders picked by the same flags
                 ' when the statement text was built. ActiveFlag is always bound, SRot is always
                 ' bound for beams, and the mark columns only when their flag is on.
                 If (tableName = Queries.SqlQueryText.GirderStaTable()) Then
                     If (BasicTool.DevelopmentFlag.ColGirJointSTA) Then
-                        _command.Parameters.Add(Queries.SqlQueryText.ParamJointGroupMark(), DbType.String).Value = structures(index).JointGroupMark
+                        _command.Parameters.Add(Queries.SqlQueryText.ParamJointGroupMark(), DbType.String).Value = structures(index).JGFugo
                     End If
                 Else
                     ' SRot is bound for every beam row, matching the ActiveFlag-then-SRot column

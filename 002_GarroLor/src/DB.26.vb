@@ -160,12 +160,12 @@ Partial Public Class DB
                         Select Case ColName
 
                             Case Queries.SqlQueryText.νш
-                                ' BlockIndex, TypeIndex and JointGroupMark are filled only when
+                                ' Bkai, Tkai and JGFugo are filled only when
                                 ' yfinf equals ΐ. SRot and JointBoltMark are filled only for other
                                 ' values.
-                                If yfinf = Queries.SqlQueryText.ΐ Then JOINT(JNO).BlockIndex = reader(Queries.SqlQueryText.νш)
+                                If yfinf = Queries.SqlQueryText.ΐ Then JOINT(JNO).Bkai = reader(Queries.SqlQueryText.νш)
                             Case Queries.SqlQueryText.νщ
-                                If yfinf = Queries.SqlQueryText.ΐ Then JOINT(JNO).TypeIndex = reader(Queries.SqlQueryText.νщ)
+                                If yfinf = Queries.SqlQueryText.ΐ Then JOINT(JNO).Tkai = reader(Queries.SqlQueryText.νщ)
                             Case Queries.SqlQueryText.Έδ '符号
                                 ' With Option Strict Off, each value converts from Object
                                 ' implicitly. A stored type that can't convert to the field
@@ -174,25 +174,25 @@ Partial Public Class DB
                             Case Queries.SqlQueryText.ΗҚ '種別
                                 JOINT(JNO).KIND = reader(Queries.SqlQueryText.ΗҚ)
                             Case Queries.SqlQueryText.πұ  'ST
-                                JOINT(JNO).Stage = reader(Queries.SqlQueryText.πұ)
+                                JOINT(JNO).ST = reader(Queries.SqlQueryText.πұ)
                             Case Queries.SqlQueryText.πҲ 'RC断面の仮定断面種別
                                 JOINT(JNO).TypeRC = reader(Queries.SqlQueryText.πҲ)
                             Case Queries.SqlQueryText.πҳ '仮定断面（外形）LBB
-                                JOINT(JNO).LeftWidth = reader(Queries.SqlQueryText.πҳ)
+                                JOINT(JNO).LBB = reader(Queries.SqlQueryText.πҳ)
                             Case Queries.SqlQueryText.πҸ '仮定断面（外形）LDD
-                                JOINT(JNO).LeftDepth = reader(Queries.SqlQueryText.πҸ)
+                                JOINT(JNO).LDD = reader(Queries.SqlQueryText.πҸ)
                             Case Queries.SqlQueryText.arp
-                                JOINT(JNO).CenterWidth = reader(Queries.SqlQueryText.arp)
+                                JOINT(JNO).CBB = reader(Queries.SqlQueryText.arp)
                             Case Queries.SqlQueryText.πҹ '仮定断面（外形）CDD
-                                JOINT(JNO).CenterDepth = reader(Queries.SqlQueryText.πҹ)
+                                JOINT(JNO).CDD = reader(Queries.SqlQueryText.πҹ)
                             Case Queries.SqlQueryText.πҺ '仮定断面（外形）RBB
-                                JOINT(JNO).RightWidth = reader(Queries.SqlQueryText.πҺ)
+                                JOINT(JNO).RBB = reader(Queries.SqlQueryText.πҺ)
                             Case Queries.SqlQueryText.πһ '仮定断面（外形）RDD
-                                JOINT(JNO).RightDepth = reader(Queries.SqlQueryText.πһ)
+                                JOINT(JNO).RDD = reader(Queries.SqlQueryText.πһ)
                             Case Queries.SqlQueryText.πӘ 'コンクリートのd
-                                JOINT(JNO).LeftLengthRatio = reader(Queries.SqlQueryText.πӘ)
+                                JOINT(JNO).LLLRC = reader(Queries.SqlQueryText.πӘ)
                             Case Queries.SqlQueryText.πә 'RC梁のd
-                                JOINT(JNO).RightLengthRatio = reader(Queries.SqlQueryText.πә)
+                                JOINT(JNO).RLLRC = reader(Queries.SqlQueryText.πә)
 
                             '鉄骨部分==========================================================================================
                                 '柱の鉄骨断面形状
@@ -287,33 +287,33 @@ Partial Public Class DB
 
                                 '柱の鉄骨仕口部
                             Case Queries.SqlQueryText.ρΖ '柱の符号(NULL=ベースプレート、"ア"=柱頭、"ハ"=柱脚)
-                                JOINT(JNO).LeftStiffener.KEI = reader(Queries.SqlQueryText.ρΖ)
+                                JOINT(JNO).LSTP.KEI = reader(Queries.SqlQueryText.ρΖ)
                             Case Queries.SqlQueryText.ρΗ '柱の端部番号
-                                JOINT(JNO).LeftStiffener.NUM = reader(Queries.SqlQueryText.ρΗ)
+                                JOINT(JNO).LSTP.NUM = reader(Queries.SqlQueryText.ρΗ)
                             Case Queries.SqlQueryText.ρΘ '柱の端部種別
-                                JOINT(JNO).LeftStiffener.TYPS = reader(Queries.SqlQueryText.ρΘ)
+                                JOINT(JNO).LSTP.TYPS = reader(Queries.SqlQueryText.ρΘ)
                             Case Queries.SqlQueryText.ρΙ '柱の仕口のpitch
-                                JOINT(JNO).LeftStiffener.PIT = reader(Queries.SqlQueryText.ρΙ)
+                                JOINT(JNO).LSTP.PIT = reader(Queries.SqlQueryText.ρΙ)
 
                                 '梁の鉄骨仕口部
                             Case Queries.SqlQueryText.ρΚ '梁の符号(NULL=ベースプレート、"ア"=他端、"ハ"=当端)
-                                JOINT(JNO).CenterStiffener.KEI = reader(Queries.SqlQueryText.ρΚ)
+                                JOINT(JNO).CSTP.KEI = reader(Queries.SqlQueryText.ρΚ)
                             Case Queries.SqlQueryText.ρΛ '梁の端部番号
-                                JOINT(JNO).CenterStiffener.NUM = reader(Queries.SqlQueryText.ρΛ)
+                                JOINT(JNO).CSTP.NUM = reader(Queries.SqlQueryText.ρΛ)
                             Case Queries.SqlQueryText.ρΜ '梁の端部種別
-                                JOINT(JNO).CenterStiffener.TYPS = reader(Queries.SqlQueryText.ρΜ)
+                                JOINT(JNO).CSTP.TYPS = reader(Queries.SqlQueryText.ρΜ)
                             Case Queries.SqlQueryText.ρΞ '梁の仕口のpitch
-                                JOINT(JNO).CenterStiffener.PIT = reader(Queries.SqlQueryText.ρΞ)
+                                JOINT(JNO).CSTP.PIT = reader(Queries.SqlQueryText.ρΞ)
 
                                 '梁貫の鉄骨仕口部
                             Case Queries.SqlQueryText.ρΟ '梁の符号(NULL=ベースプレート、"ア"=他端、"ハ"=当端)
-                                JOINT(JNO).RightStiffener.KEI = reader(Queries.SqlQueryText.ρΟ)
+                                JOINT(JNO).RSTP.KEI = reader(Queries.SqlQueryText.ρΟ)
                             Case Queries.SqlQueryText.ρΠ '梁の端部番号
-                                JOINT(JNO).RightStiffener.NUM = reader(Queries.SqlQueryText.ρΠ)
+                                JOINT(JNO).RSTP.NUM = reader(Queries.SqlQueryText.ρΠ)
                             Case Queries.SqlQueryText.ρΡ  '梁の端部種別
-                                JOINT(JNO).RightStiffener.TYPS = reader(Queries.SqlQueryText.ρΡ)
+                                JOINT(JNO).RSTP.TYPS = reader(Queries.SqlQueryText.ρΡ)
                             Case Queries.SqlQueryText.ρΣ '梁の仕口のpitch
-                                JOINT(JNO).RightStiffener.PIT = reader(Queries.SqlQueryText.ρΣ)
+                                JOINT(JNO).RSTP.PIT = reader(Queries.SqlQueryText.ρΣ)
 
                             Case Queries.SqlQueryText.imh
                                 JOINT(JNO).HARD = reader(Queries.SqlQueryText.imh)
@@ -321,7 +321,7 @@ Partial Public Class DB
                                 JOINT(JNO).HARK = reader(Queries.SqlQueryText.imi)
 
                             Case Queries.SqlQueryText.ρΤ  '拘束数
-                                JOINT(JNO).StiffenerCount = reader(Queries.SqlQueryText.ρΤ)
+                                JOINT(JNO).STPS = reader(Queries.SqlQueryText.ρΤ)
                             Case Queries.SqlQueryText.ρΥ '始端集中バネ定数
                                 JOINT(JNO).SCUTOFF = reader(Queries.SqlQueryText.ρΥ)
                             Case Queries.SqlQueryText.ρΦ  '終端集中バネ定数
@@ -372,27 +372,27 @@ Partial Public Class DB
                                 JOINT(JNO).RShape.MM = reader(Queries.SqlQueryText.ρμ)
 
                             Case Queries.SqlQueryText.ρν  '柱の有効座屈長（強軸まわり）
-                                JOINT(JNO).LeftLengthSpan = reader(Queries.SqlQueryText.ρν)
+                                JOINT(JNO).LLLS = reader(Queries.SqlQueryText.ρν)
                             Case Queries.SqlQueryText.ρξ '柱の有効座屈長（弱軸まわり）
-                                JOINT(JNO).RightLengthSpan = reader(Queries.SqlQueryText.ρξ)
+                                JOINT(JNO).RLLS = reader(Queries.SqlQueryText.ρξ)
 
                                 '柱のアンカーボルト群
                             Case Queries.SqlQueryText.ρο
-                                JOINT(JNO).LeftEndValues.e1 = reader(Queries.SqlQueryText.ρο)
+                                JOINT(JNO).LKbr.e1 = reader(Queries.SqlQueryText.ρο)
                             Case Queries.SqlQueryText.ρπ
-                                JOINT(JNO).LeftEndValues.e2 = reader(Queries.SqlQueryText.ρπ)
+                                JOINT(JNO).LKbr.e2 = reader(Queries.SqlQueryText.ρπ)
 
                                 '梁のアンカーボルト群
                             Case Queries.SqlQueryText.ρρ
-                                JOINT(JNO).CenterEndValues.e1 = reader(Queries.SqlQueryText.ρρ)
+                                JOINT(JNO).CKbr.e1 = reader(Queries.SqlQueryText.ρρ)
                             Case Queries.SqlQueryText.ρς
-                                JOINT(JNO).CenterEndValues.e2 = reader(Queries.SqlQueryText.ρς)
+                                JOINT(JNO).CKbr.e2 = reader(Queries.SqlQueryText.ρς)
 
                                 '梁貫のアンカーボルト群
                             Case Queries.SqlQueryText.ρσ
-                                JOINT(JNO).RightEndValues.e1 = reader(Queries.SqlQueryText.ρσ)
+                                JOINT(JNO).RKbr.e1 = reader(Queries.SqlQueryText.ρσ)
                             Case Queries.SqlQueryText.ρτ
-                                JOINT(JNO).RightEndValues.e2 = reader(Queries.SqlQueryText.ρτ)
+                                JOINT(JNO).RKbr.e2 = reader(Queries.SqlQueryText.ρτ)
 
                             Case Queries.SqlQueryText.ΣЌ
                                 JOINT(JNO).ActiveFlag = reader(Queries.SqlQueryText.ΣЌ)
@@ -407,7 +407,7 @@ Partial Public Class DB
                                     ' development flag is set. Otherwise it keeps its initial
                                     ' value.
                                     If BasicTool.DevelopmentFlag.ColGirJointSTA = True Then
-                                        JOINT(JNO).JointGroupMark = reader(Queries.SqlQueryText.ίћ)
+                                        JOINT(JNO).JGFugo = reader(Queries.SqlQueryText.ίћ)
                                     End If
                                 End If
 

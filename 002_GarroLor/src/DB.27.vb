@@ -104,13 +104,13 @@ Partial Public Class DB
                 _command.Parameters.Add(BasicTool.COMMON.SMSHAPETF.ToString, DbType.Double).Value = wdata(i).Shape.TF
                 _command.Parameters.Add(BasicTool.COMMON.SMSHAPERR.ToString, DbType.Double).Value = wdata(i).Shape.RR
                 _command.Parameters.Add(BasicTool.COMMON.SMSHAPEMM.ToString, DbType.Int16).Value = wdata(i).Shape.MM
-                _command.Parameters.Add(BasicTool.COMMON.SMTYP.ToString, DbType.String).Value = wdata(i).Type2
-                _command.Parameters.Add(BasicTool.COMMON.SMBN.ToString, DbType.Int16).Value = wdata(i).BoltCount
-                _command.Parameters.Add(BasicTool.COMMON.SMBKEI.ToString, DbType.Int16).Value = wdata(i).BoltGrade
-                _command.Parameters.Add(BasicTool.COMMON.SMBND.ToString, DbType.Double).Value = wdata(i).BoltDiameter
-                _command.Parameters.Add(BasicTool.COMMON.SMT1.ToString, DbType.Double).Value = wdata(i).Thickness1
-                _command.Parameters.Add(BasicTool.COMMON.SMT2.ToString, DbType.Double).Value = wdata(i).Thickness2
-                _command.Parameters.Add(BasicTool.COMMON.SMPIT.ToString, DbType.Double).Value = wdata(i).Pitch7
+                _command.Parameters.Add(BasicTool.COMMON.SMTYP.ToString, DbType.String).Value = wdata(i).TYP
+                _command.Parameters.Add(BasicTool.COMMON.SMBN.ToString, DbType.Int16).Value = wdata(i).BN
+                _command.Parameters.Add(BasicTool.COMMON.SMBKEI.ToString, DbType.Int16).Value = wdata(i).BKEI
+                _command.Parameters.Add(BasicTool.COMMON.SMBND.ToString, DbType.Double).Value = wdata(i).BND
+                _command.Parameters.Add(BasicTool.COMMON.SMT1.ToString, DbType.Double).Value = wdata(i).T1
+                _command.Parameters.Add(BasicTool.COMMON.SMT2.ToString, DbType.Double).Value = wdata(i).T2
+                _command.Parameters.Add(BasicTool.COMMON.SMPIT.ToString, DbType.Double).Value = wdata(i).PIT
                 _command.Parameters.Add(BasicTool.COMMON.ACTIVEFLAG.ToString, DbType.Int16).Value = wdata(i).ActiveFlag
                 _command.CommandText = sqlCom
                 ret = _command.ExecuteNonQuery()
@@ -239,19 +239,19 @@ Partial Public Class DB
                         Case BasicTool.COMMON.COLSHAPEMM.ToString
                             rdata(cnt).Shape.MM = CType(dr.Item(BasicTool.COMMON.COLSHAPEMM.ToString), Integer)
                         Case BasicTool.COMMON.COLTYP.ToString
-                            rdata(cnt).Type2 = CType(dr.Item(BasicTool.COMMON.COLTYP.ToString), String)
+                            rdata(cnt).TYP = CType(dr.Item(BasicTool.COMMON.COLTYP.ToString), String)
                         Case BasicTool.COMMON.COLBN.ToString
-                            rdata(cnt).BoltCount = CType(dr.Item(BasicTool.COMMON.COLBN.ToString), Integer)
+                            rdata(cnt).BN = CType(dr.Item(BasicTool.COMMON.COLBN.ToString), Integer)
                         Case BasicTool.COMMON.COLBKEI.ToString
-                            rdata(cnt).BoltGrade = CType(dr.Item(BasicTool.COMMON.COLBKEI.ToString), Integer)
+                            rdata(cnt).BKEI = CType(dr.Item(BasicTool.COMMON.COLBKEI.ToString), Integer)
                         Case BasicTool.COMMON.COLBND.ToString
-                            rdata(cnt).BoltDiameter = CType(dr.Item(BasicTool.COMMON.COLBND.ToString), Double)
+                            rdata(cnt).BND = CType(dr.Item(BasicTool.COMMON.COLBND.ToString), Double)
                         Case BasicTool.COMMON.COLT1.ToString
-                            rdata(cnt).Thickness1 = CType(dr.Item(BasicTool.COMMON.COLT1.ToString), Double)
+                            rdata(cnt).T1 = CType(dr.Item(BasicTool.COMMON.COLT1.ToString), Double)
                         Case BasicTool.COMMON.COLT2.ToString
-                            rdata(cnt).Thickness2 = CType(dr.Item(BasicTool.COMMON.COLT2.ToString), Double)
+                            rdata(cnt).T2 = CType(dr.Item(BasicTool.COMMON.COLT2.ToString), Double)
                         Case BasicTool.COMMON.COLPIT.ToString
-                            rdata(cnt).Pitch7 = CType(dr.Item(BasicTool.COMMON.COLPIT.ToString), Double)
+                            rdata(cnt).PIT = CType(dr.Item(BasicTool.COMMON.COLPIT.ToString), Double)
                         Case BasicTool.COMMON.COLACTIVEFLAG.ToString
                             rdata(cnt).ActiveFlag = CType(dr.Item(BasicTool.COMMON.COLACTIVEFLAG.ToString), Integer)
                         Case Else

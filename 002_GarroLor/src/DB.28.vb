@@ -311,25 +311,25 @@ Partial Public Class DB
                         _command.Parameters.Add(Queries.SqlQueryText.PrmSlice(), DbType.Int16).Value = iSlice
                         _command.Parameters.Add(Queries.SqlQueryText.PrmFugo(), DbType.String).Value = wdata(idx).Fugo
                         _command.Parameters.Add(Queries.SqlQueryText.PrmKind(), DbType.String).Value = wdata(idx).KIND
-                        _command.Parameters.Add(Queries.SqlQueryText.PrmRegion(), DbType.String).Value = wdata(idx).Region
-                        _command.Parameters.Add(Queries.SqlQueryText.PrmThickness(), DbType.Double).Value = wdata(idx).Thickness
+                        _command.Parameters.Add(Queries.SqlQueryText.PrmRegion(), DbType.String).Value = wdata(idx).OIB
+                        _command.Parameters.Add(Queries.SqlQueryText.PrmThickness(), DbType.Double).Value = wdata(idx).ATU
                         _command.Parameters.Add(Queries.SqlQueryText.PrmLength4(), DbType.Double).Value = wdata(idx).Length4
-                        _command.Parameters.Add(Queries.SqlQueryText.PrmHeadType(), DbType.String).Value = wdata(idx).HeadType
+                        _command.Parameters.Add(Queries.SqlQueryText.PrmHeadType(), DbType.String).Value = wdata(idx).HTyp
                         ' Flags 0 and 1 bind the first-phase parameters, matching the columns
                         ' appended for those flags.
                         If (Flag <> 2) Then '二次検診以外
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTotekKei1(), DbType.String).Value = wdata(idx).TOTEK.KEI1
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTotekKei2(), DbType.String).Value = wdata(idx).TOTEK.KEI2
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTotekPit(), DbType.Double).Value = wdata(idx).TOTEK.PIT
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekKei1(), DbType.String).Value = wdata(idx).SideOuterPlate.KEI1
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekKei2(), DbType.String).Value = wdata(idx).SideOuterPlate.KEI2
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekPit(), DbType.Double).Value = wdata(idx).SideOuterPlate.PIT
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekKei1(), DbType.String).Value = wdata(idx).YOTEK.KEI1
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekKei2(), DbType.String).Value = wdata(idx).YOTEK.KEI2
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYotekPit(), DbType.Double).Value = wdata(idx).YOTEK.PIT
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTitekKei1(), DbType.String).Value = wdata(idx).TITEK.KEI1
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTitekKei2(), DbType.String).Value = wdata(idx).TITEK.KEI2
                             _command.Parameters.Add(Queries.SqlQueryText.PrmTitekPit(), DbType.Double).Value = wdata(idx).TITEK.PIT
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekKei1(), DbType.String).Value = wdata(idx).SideInnerPlate.KEI1
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekKei2(), DbType.String).Value = wdata(idx).SideInnerPlate.KEI2
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekPit(), DbType.Double).Value = wdata(idx).SideInnerPlate.PIT
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekKei1(), DbType.String).Value = wdata(idx).YITEK.KEI1
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekKei2(), DbType.String).Value = wdata(idx).YITEK.KEI2
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmYitekPit(), DbType.Double).Value = wdata(idx).YITEK.PIT
                             'オプション#################################################
                             _command.Parameters.Add(Queries.SqlQueryText.PrmOpenTNum(), DbType.Int16).Value = wdata(idx).OpenTTEK.NUM
                             _command.Parameters.Add(Queries.SqlQueryText.PrmOpenTKei(), DbType.String).Value = wdata(idx).OpenTTEK.KEI
@@ -343,7 +343,7 @@ Partial Public Class DB
                         ' Flags 0 and 2 bind the second-phase parameters, so Flag 0 binds both
                         ' blocks, matching its combined column list.
                         If (Flag <> 1) Then '一次検診以外
-                            _command.Parameters.Add(Queries.SqlQueryText.PrmSyu(), DbType.String).Value = wdata(idx).Category
+                            _command.Parameters.Add(Queries.SqlQueryText.PrmSyu(), DbType.String).Value = wdata(idx).SYU
                             _command.Parameters.Add(Queries.SqlQueryText.PrmT1OtekKei1(), DbType.String).Value = wdata(idx).T1OTEK.KEI1
                             _command.Parameters.Add(Queries.SqlQueryText.PrmT1OtekKei2(), DbType.String).Value = wdata(idx).T1OTEK.KEI2
                             _command.Parameters.Add(Queries.SqlQueryText.PrmT1OtekPit(), DbType.Double).Value = wdata(idx).T1OTEK.PIT

@@ -90,17 +90,17 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.KindFieldName
                                     rdata(datCnt).KIND = r(FileFormat.WWWSTAxStructure.KindFieldName)
                                 Case FileFormat.WWWSTAxStructure.SyoFieldName
-                                    rdata(datCnt).Region = r(FileFormat.WWWSTAxStructure.SyoFieldName)
+                                    rdata(datCnt).OIB = r(FileFormat.WWWSTAxStructure.SyoFieldName)
                                 Case FileFormat.WWWSTAxStructure.AtuFieldName
-                                    rdata(datCnt).Thickness = r(FileFormat.WWWSTAxStructure.AtuFieldName)
+                                    rdata(datCnt).ATU = r(FileFormat.WWWSTAxStructure.AtuFieldName)
                                 Case FileFormat.WWWSTAxStructure.JyuFieldName
                                     rdata(datCnt).Length4 = r(FileFormat.WWWSTAxStructure.JyuFieldName)
                                 Case FileFormat.WWWSTAxStructure.HTypFieldName
-                                    rdata(datCnt).HeadType = r(FileFormat.WWWSTAxStructure.HTypFieldName)
+                                    rdata(datCnt).HTyp = r(FileFormat.WWWSTAxStructure.HTypFieldName)
                                 Case FileFormat.WWWSTAxStructure.FlagFieldName
                                     rdata(datCnt).ActiveFlag = r(FileFormat.WWWSTAxStructure.FlagFieldName)
                                 Case FileFormat.WWWSTAxStructure.SyubetuFieldName
-                                    rdata(datCnt).Category = r(FileFormat.WWWSTAxStructure.SyubetuFieldName)
+                                    rdata(datCnt).SYU = r(FileFormat.WWWSTAxStructure.SyubetuFieldName)
                                 Case FileFormat.WWWSTAxStructure.T1OKei1FieldName
                                     rdata(datCnt).T1OTEK.KEI1 = r(FileFormat.WWWSTAxStructure.T1OKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.T1OKei2FieldName
@@ -184,13 +184,13 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.KindFieldName
                                     rdata(datCnt).KIND = r(FileFormat.WWWSTAxStructure.KindFieldName)
                                 Case FileFormat.WWWSTAxStructure.SyoFieldName
-                                    rdata(datCnt).Region = r(FileFormat.WWWSTAxStructure.SyoFieldName)
+                                    rdata(datCnt).OIB = r(FileFormat.WWWSTAxStructure.SyoFieldName)
                                 Case FileFormat.WWWSTAxStructure.AtuFieldName
-                                    rdata(datCnt).Thickness = r(FileFormat.WWWSTAxStructure.AtuFieldName)
+                                    rdata(datCnt).ATU = r(FileFormat.WWWSTAxStructure.AtuFieldName)
                                 Case FileFormat.WWWSTAxStructure.JyuFieldName
                                     rdata(datCnt).Length4 = r(FileFormat.WWWSTAxStructure.JyuFieldName)
                                 Case FileFormat.WWWSTAxStructure.HTypFieldName
-                                    rdata(datCnt).HeadType = r(FileFormat.WWWSTAxStructure.HTypFieldName)
+                                    rdata(datCnt).HTyp = r(FileFormat.WWWSTAxStructure.HTypFieldName)
                                 Case FileFormat.WWWSTAxStructure.TOKei1FieldName
                                     rdata(datCnt).TOTEK.KEI1 = r(FileFormat.WWWSTAxStructure.TOKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.TOKei2FieldName
@@ -198,11 +198,11 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.TOPitchFieldName
                                     rdata(datCnt).TOTEK.PIT = r(FileFormat.WWWSTAxStructure.TOPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.YOKei1FieldName
-                                    rdata(datCnt).SideOuterPlate.KEI1 = r(FileFormat.WWWSTAxStructure.YOKei1FieldName)
+                                    rdata(datCnt).YOTEK.KEI1 = r(FileFormat.WWWSTAxStructure.YOKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.YOKei2FieldName
-                                    rdata(datCnt).SideOuterPlate.KEI2 = r(FileFormat.WWWSTAxStructure.YOKei2FieldName)
+                                    rdata(datCnt).YOTEK.KEI2 = r(FileFormat.WWWSTAxStructure.YOKei2FieldName)
                                 Case FileFormat.WWWSTAxStructure.YOPitchFieldName
-                                    rdata(datCnt).SideOuterPlate.PIT = r(FileFormat.WWWSTAxStructure.YOPitchFieldName)
+                                    rdata(datCnt).YOTEK.PIT = r(FileFormat.WWWSTAxStructure.YOPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.TIKei1FieldName
                                     rdata(datCnt).TITEK.KEI1 = r(FileFormat.WWWSTAxStructure.TIKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.TIKei2FieldName
@@ -210,11 +210,11 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.TIPitchFieldName
                                     rdata(datCnt).TITEK.PIT = r(FileFormat.WWWSTAxStructure.TIPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.YIKei1FieldName
-                                    rdata(datCnt).SideInnerPlate.KEI1 = r(FileFormat.WWWSTAxStructure.YIKei1FieldName)
+                                    rdata(datCnt).YITEK.KEI1 = r(FileFormat.WWWSTAxStructure.YIKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.YIKei2FieldName
-                                    rdata(datCnt).SideInnerPlate.KEI2 = r(FileFormat.WWWSTAxStructure.YIKei2FieldName)
+                                    rdata(datCnt).YITEK.KEI2 = r(FileFormat.WWWSTAxStructure.YIKei2FieldName)
                                 Case FileFormat.WWWSTAxStructure.YIPitchFieldName
-                                    rdata(datCnt).SideInnerPlate.PIT = r(FileFormat.WWWSTAxStructure.YIPitchFieldName)
+                                    rdata(datCnt).YITEK.PIT = r(FileFormat.WWWSTAxStructure.YIPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.TenOpenFieldName
                                     rdata(datCnt).OpenTTEK.NUM = r(FileFormat.WWWSTAxStructure.TenOpenFieldName)
                                 Case FileFormat.WWWSTAxStructure.OpenKei1FieldName
@@ -239,13 +239,13 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.KindFieldName
                                     rdata(datCnt).KIND = r(FileFormat.WWWSTAxStructure.KindFieldName)
                                 Case FileFormat.WWWSTAxStructure.SyoFieldName
-                                    rdata(datCnt).Region = r(FileFormat.WWWSTAxStructure.SyoFieldName)
+                                    rdata(datCnt).OIB = r(FileFormat.WWWSTAxStructure.SyoFieldName)
                                 Case FileFormat.WWWSTAxStructure.AtuFieldName
-                                    rdata(datCnt).Thickness = r(FileFormat.WWWSTAxStructure.AtuFieldName)
+                                    rdata(datCnt).ATU = r(FileFormat.WWWSTAxStructure.AtuFieldName)
                                 Case FileFormat.WWWSTAxStructure.JyuFieldName
                                     rdata(datCnt).Length4 = r(FileFormat.WWWSTAxStructure.JyuFieldName)
                                 Case FileFormat.WWWSTAxStructure.HTypFieldName
-                                    rdata(datCnt).HeadType = r(FileFormat.WWWSTAxStructure.HTypFieldName)
+                                    rdata(datCnt).HTyp = r(FileFormat.WWWSTAxStructure.HTypFieldName)
                                 Case FileFormat.WWWSTAxStructure.TOKei1FieldName
                                     rdata(datCnt).TOTEK.KEI1 = r(FileFormat.WWWSTAxStructure.TOKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.TOKei2FieldName
@@ -253,11 +253,11 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.TOPitchFieldName
                                     rdata(datCnt).TOTEK.PIT = r(FileFormat.WWWSTAxStructure.TOPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.YOKei1FieldName
-                                    rdata(datCnt).SideOuterPlate.KEI1 = r(FileFormat.WWWSTAxStructure.YOKei1FieldName)
+                                    rdata(datCnt).YOTEK.KEI1 = r(FileFormat.WWWSTAxStructure.YOKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.YOKei2FieldName
-                                    rdata(datCnt).SideOuterPlate.KEI2 = r(FileFormat.WWWSTAxStructure.YOKei2FieldName)
+                                    rdata(datCnt).YOTEK.KEI2 = r(FileFormat.WWWSTAxStructure.YOKei2FieldName)
                                 Case FileFormat.WWWSTAxStructure.YOPitchFieldName
-                                    rdata(datCnt).SideOuterPlate.PIT = r(FileFormat.WWWSTAxStructure.YOPitchFieldName)
+                                    rdata(datCnt).YOTEK.PIT = r(FileFormat.WWWSTAxStructure.YOPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.TIKei1FieldName
                                     rdata(datCnt).TITEK.KEI1 = r(FileFormat.WWWSTAxStructure.TIKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.TIKei2FieldName
@@ -265,11 +265,11 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.TIPitchFieldName
                                     rdata(datCnt).TITEK.PIT = r(FileFormat.WWWSTAxStructure.TIPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.YIKei1FieldName
-                                    rdata(datCnt).SideInnerPlate.KEI1 = r(FileFormat.WWWSTAxStructure.YIKei1FieldName)
+                                    rdata(datCnt).YITEK.KEI1 = r(FileFormat.WWWSTAxStructure.YIKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.YIKei2FieldName
-                                    rdata(datCnt).SideInnerPlate.KEI2 = r(FileFormat.WWWSTAxStructure.YIKei2FieldName)
+                                    rdata(datCnt).YITEK.KEI2 = r(FileFormat.WWWSTAxStructure.YIKei2FieldName)
                                 Case FileFormat.WWWSTAxStructure.YIPitchFieldName
-                                    rdata(datCnt).SideInnerPlate.PIT = r(FileFormat.WWWSTAxStructure.YIPitchFieldName)
+                                    rdata(datCnt).YITEK.PIT = r(FileFormat.WWWSTAxStructure.YIPitchFieldName)
                                 Case FileFormat.WWWSTAxStructure.TenOpenFieldName
                                     rdata(datCnt).OpenTTEK.NUM = r(FileFormat.WWWSTAxStructure.TenOpenFieldName)
                                 Case FileFormat.WWWSTAxStructure.OpenKei1FieldName
@@ -285,7 +285,7 @@ Partial Public Class DB
                                 Case FileFormat.WWWSTAxStructure.FlagFieldName
                                     rdata(datCnt).ActiveFlag = r(FileFormat.WWWSTAxStructure.FlagFieldName)
                                 Case FileFormat.WWWSTAxStructure.SyubetuFieldName
-                                    rdata(datCnt).Category = r(FileFormat.WWWSTAxStructure.SyubetuFieldName)
+                                    rdata(datCnt).SYU = r(FileFormat.WWWSTAxStructure.SyubetuFieldName)
                                 Case FileFormat.WWWSTAxStructure.T1OKei1FieldName
                                     rdata(datCnt).T1OTEK.KEI1 = r(FileFormat.WWWSTAxStructure.T1OKei1FieldName)
                                 Case FileFormat.WWWSTAxStructure.T1OKei2FieldName

@@ -3,6 +3,20 @@ Imports System.Data.SQLite
 Imports GarroLor.FileFormat
 Partial Public Class DB
 
+    ' KEI401 and KEI402 are both KEI401-format tables; these pass each one's table name.
+    Public Function WriteKEI401(ByVal wdata() As KEI401xStructure) As Integer
+        Return WriteKei401Records(Queries.SqlQueryText.Kei401Table, wdata)
+    End Function
+    Public Function WriteKEI402(ByVal wdata() As KEI401xStructure) As Integer
+        Return WriteKei401Records(Queries.SqlQueryText.Kei402Table, wdata)
+    End Function
+    Public Function ReadKEI401(ByRef rdata() As KEI401xStructure, Optional ByVal whereInfo As String = "") As Integer
+        Return ReadKei401Records(Queries.SqlQueryText.Kei401Table, rdata, whereInfo)
+    End Function
+    Public Function ReadKEI402(ByRef rdata() As KEI401xStructure, Optional ByVal whereInfo As String = "") As Integer
+        Return ReadKei401Records(Queries.SqlQueryText.Kei402Table, rdata, whereInfo)
+    End Function
+
     '機　能：KEI401形式データテーブルへの書込み（内ループ用）
     '引　数：tableName   (I) テーブル名
     '        data()      (I) 書込みデータ

@@ -269,11 +269,11 @@ Partial Public Class DB
 
                 _command.Parameters.Add(Queries.SqlQueryText.Parameter_Fugo(), System.Data.DbType.String).Value = wdata(i).Fugo
 
-                _command.Parameters.Add(Queries.SqlQueryText.Parameter_SYU(), System.Data.DbType.String).Value = wdata(i).Category
-                _command.Parameters.Add(Queries.SqlQueryText.Parameter_SSTAATU(), System.Data.DbType.Double).Value = wdata(i).Thickness
+                _command.Parameters.Add(Queries.SqlQueryText.Parameter_SYU(), System.Data.DbType.String).Value = wdata(i).SYU
+                _command.Parameters.Add(Queries.SqlQueryText.Parameter_SSTAATU(), System.Data.DbType.Double).Value = wdata(i).ATU
                 _command.Parameters.Add(Queries.SqlQueryText.Parameter_SSTAJYU(), System.Data.DbType.Double).Value = wdata(i).Length3
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterHType(), System.Data.DbType.String).Value = wdata(i).HeadType
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterHType(), System.Data.DbType.String).Value = wdata(i).HTyp
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterHOKO(), System.Data.DbType.String).Value = wdata(i).HOKO
 
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMEUTEK1(), System.Data.DbType.String).Value = wdata(i).MEUTEK.KEI1
@@ -288,17 +288,17 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMCUTEK2(), System.Data.DbType.String).Value = wdata(i).MCUTEK.KEI2
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMCUTEK3(), System.Data.DbType.Double).Value = wdata(i).MCUTEK.PIT
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK1(), System.Data.DbType.String).Value = wdata(i).MainCenterLower.KEI1
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK2(), System.Data.DbType.String).Value = wdata(i).MainCenterLower.KEI2
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK3(), System.Data.DbType.Double).Value = wdata(i).MainCenterLower.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK1(), System.Data.DbType.String).Value = wdata(i).MCDTEK.KEI1
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK2(), System.Data.DbType.String).Value = wdata(i).MCDTEK.KEI2
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMCDTEK3(), System.Data.DbType.Double).Value = wdata(i).MCDTEK.PIT
 
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXUTEK1(), System.Data.DbType.String).Value = wdata(i).MAXUTEK.KEI1
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXUTEK2(), System.Data.DbType.String).Value = wdata(i).MAXUTEK.KEI2
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXUTEK3(), System.Data.DbType.Double).Value = wdata(i).MAXUTEK.PIT
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK1(), System.Data.DbType.String).Value = wdata(i).MaxLower.KEI1
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK2(), System.Data.DbType.String).Value = wdata(i).MaxLower.KEI2
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK3(), System.Data.DbType.Double).Value = wdata(i).MaxLower.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK1(), System.Data.DbType.String).Value = wdata(i).MAXDTEK.KEI1
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK2(), System.Data.DbType.String).Value = wdata(i).MAXDTEK.KEI2
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterMAXDTEK3(), System.Data.DbType.Double).Value = wdata(i).MAXDTEK.PIT
 
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSEUTEK1(), System.Data.DbType.String).Value = wdata(i).SEUTEK.KEI1
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSEUTEK2(), System.Data.DbType.String).Value = wdata(i).SEUTEK.KEI2
@@ -312,21 +312,21 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSCUTEK2(), System.Data.DbType.String).Value = wdata(i).SCUTEK.KEI2
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSCUTEK3(), System.Data.DbType.Double).Value = wdata(i).SCUTEK.PIT
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK1(), System.Data.DbType.String).Value = wdata(i).SubCenterLower.KEI1
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK2(), System.Data.DbType.String).Value = wdata(i).SubCenterLower.KEI2
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK3(), System.Data.DbType.Double).Value = wdata(i).SubCenterLower.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK1(), System.Data.DbType.String).Value = wdata(i).SCDTEK.KEI1
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK2(), System.Data.DbType.String).Value = wdata(i).SCDTEK.KEI2
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSCDTEK3(), System.Data.DbType.Double).Value = wdata(i).SCDTEK.PIT
 
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYUTEK1(), System.Data.DbType.String).Value = wdata(i).SAYUTEK.KEI1
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYUTEK2(), System.Data.DbType.String).Value = wdata(i).SAYUTEK.KEI2
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYUTEK3(), System.Data.DbType.Double).Value = wdata(i).SAYUTEK.PIT
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK1(), System.Data.DbType.String).Value = wdata(i).SideLower.KEI1
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK2(), System.Data.DbType.String).Value = wdata(i).SideLower.KEI2
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK3(), System.Data.DbType.Double).Value = wdata(i).SideLower.PIT
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK1(), System.Data.DbType.String).Value = wdata(i).SAYDTEK.KEI1
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK2(), System.Data.DbType.String).Value = wdata(i).SAYDTEK.KEI2
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterSAYDTEK3(), System.Data.DbType.Double).Value = wdata(i).SAYDTEK.PIT
 
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterHN1ATU(), System.Data.DbType.Double).Value = wdata(i).Hanger1Thickness
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterHN1ATU(), System.Data.DbType.Double).Value = wdata(i).HN1ATU
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterHN1LNG(), System.Data.DbType.Double).Value = wdata(i).HN1LNG
-                _command.Parameters.Add(Queries.SqlQueryText.ParameterHN2ATU(), System.Data.DbType.Double).Value = wdata(i).Hanger2Thickness
+                _command.Parameters.Add(Queries.SqlQueryText.ParameterHN2ATU(), System.Data.DbType.Double).Value = wdata(i).HN2ATU
                 _command.Parameters.Add(Queries.SqlQueryText.ParameterHN2LNG(), System.Data.DbType.Double).Value = wdata(i).HN2LNG
 
                 ' ActiveFlag and DeckWay are bound as Int16 like the ID, while the thickness,

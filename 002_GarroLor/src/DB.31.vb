@@ -188,10 +188,10 @@ Partial Public Class DB
 				_command.Parameters.Add(SqlQueryText.ctq, DbType.Int16).Value = i
 				_command.Parameters.Add(SqlQueryText.ΈЖ, DbType.String).Value = wdata(i).Fugo
 				_command.Parameters.Add(SqlQueryText.ου, DbType.Double).Value = wdata(i).HATU
-				_command.Parameters.Add(SqlQueryText.ΥҲ, DbType.String).Value = wdata(i).HeadType
+				_command.Parameters.Add(SqlQueryText.ΥҲ, DbType.String).Value = wdata(i).HTyp
 				_command.Parameters.Add(SqlQueryText.οφ, DbType.String).Value = wdata(i).VPAT
-				_command.Parameters.Add(SqlQueryText.οχ, DbType.Double).Value = wdata(i).VoidWidth
-				_command.Parameters.Add(SqlQueryText.οψ, DbType.Double).Value = wdata(i).VoidDepth
+				_command.Parameters.Add(SqlQueryText.οχ, DbType.Double).Value = wdata(i).VBBB
+				_command.Parameters.Add(SqlQueryText.οψ, DbType.Double).Value = wdata(i).VDDD
 				_command.Parameters.Add(SqlQueryText.οω, DbType.Double).Value = wdata(i).VPIT
 				' Counts go in as Int16, spacings and dimensions as Double, and layout codes as
 				' String. The types must stay in step with the columns.
@@ -203,9 +203,9 @@ Partial Public Class DB
 				_command.Parameters.Add(SqlQueryText.οЁ, DbType.String).Value = wdata(i).SEDS.KEI1
 				_command.Parameters.Add(SqlQueryText.οЂ, DbType.Int16).Value = wdata(i).SEDS.NUM2
 				_command.Parameters.Add(SqlQueryText.οЃ, DbType.String).Value = wdata(i).SEDS.KEI2
-				_command.Parameters.Add(SqlQueryText.οЄ, DbType.String).Value = wdata(i).SideEdgeUpperPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οЅ, DbType.String).Value = wdata(i).SideEdgeUpperPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οІ, DbType.Double).Value = wdata(i).SideEdgeUpperPlate.PIT
+				_command.Parameters.Add(SqlQueryText.οЄ, DbType.String).Value = wdata(i).SEUH.KEI1
+				_command.Parameters.Add(SqlQueryText.οЅ, DbType.String).Value = wdata(i).SEUH.KEI2
+				_command.Parameters.Add(SqlQueryText.οІ, DbType.Double).Value = wdata(i).SEUH.PIT
 				_command.Parameters.Add(SqlQueryText.οЇ, DbType.String).Value = wdata(i).SEDH.KEI1
 				_command.Parameters.Add(SqlQueryText.οЈ, DbType.String).Value = wdata(i).SEDH.KEI2
 				_command.Parameters.Add(SqlQueryText.οЉ, DbType.Double).Value = wdata(i).SEDH.PIT
@@ -213,16 +213,16 @@ Partial Public Class DB
 				_command.Parameters.Add(SqlQueryText.οЋ, DbType.String).Value = wdata(i).SCUS.KEI1
 				_command.Parameters.Add(SqlQueryText.οЌ, DbType.Int16).Value = wdata(i).SCUS.NUM2
 				_command.Parameters.Add(SqlQueryText.οЎ, DbType.String).Value = wdata(i).SCUS.KEI2
-				_command.Parameters.Add(SqlQueryText.οЏ, DbType.Int16).Value = wdata(i).SideCenterLowerStiffener.NUM1
-				_command.Parameters.Add(SqlQueryText.οА, DbType.String).Value = wdata(i).SideCenterLowerStiffener.KEI1
-				_command.Parameters.Add(SqlQueryText.οБ, DbType.Int16).Value = wdata(i).SideCenterLowerStiffener.NUM2
-				_command.Parameters.Add(SqlQueryText.οВ, DbType.String).Value = wdata(i).SideCenterLowerStiffener.KEI2
-				_command.Parameters.Add(SqlQueryText.οГ, DbType.String).Value = wdata(i).SideCenterUpperPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οД, DbType.String).Value = wdata(i).SideCenterUpperPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οЕ, DbType.Double).Value = wdata(i).SideCenterUpperPlate.PIT
-				_command.Parameters.Add(SqlQueryText.οЖ, DbType.String).Value = wdata(i).SideCenterLowerPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οЗ, DbType.String).Value = wdata(i).SideCenterLowerPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οИ, DbType.Double).Value = wdata(i).SideCenterLowerPlate.PIT
+				_command.Parameters.Add(SqlQueryText.οЏ, DbType.Int16).Value = wdata(i).SCDS.NUM1
+				_command.Parameters.Add(SqlQueryText.οА, DbType.String).Value = wdata(i).SCDS.KEI1
+				_command.Parameters.Add(SqlQueryText.οБ, DbType.Int16).Value = wdata(i).SCDS.NUM2
+				_command.Parameters.Add(SqlQueryText.οВ, DbType.String).Value = wdata(i).SCDS.KEI2
+				_command.Parameters.Add(SqlQueryText.οГ, DbType.String).Value = wdata(i).SCUH.KEI1
+				_command.Parameters.Add(SqlQueryText.οД, DbType.String).Value = wdata(i).SCUH.KEI2
+				_command.Parameters.Add(SqlQueryText.οЕ, DbType.Double).Value = wdata(i).SCUH.PIT
+				_command.Parameters.Add(SqlQueryText.οЖ, DbType.String).Value = wdata(i).SCDH.KEI1
+				_command.Parameters.Add(SqlQueryText.οЗ, DbType.String).Value = wdata(i).SCDH.KEI2
+				_command.Parameters.Add(SqlQueryText.οИ, DbType.Double).Value = wdata(i).SCDH.PIT
 				_command.Parameters.Add(SqlQueryText.οЙ, DbType.Int16).Value = wdata(i).LEUS.NUM1
 				_command.Parameters.Add(SqlQueryText.οК, DbType.String).Value = wdata(i).LEUS.KEI1
 				_command.Parameters.Add(SqlQueryText.οЛ, DbType.Int16).Value = wdata(i).LEUS.NUM2
@@ -231,9 +231,9 @@ Partial Public Class DB
 				_command.Parameters.Add(SqlQueryText.οО, DbType.String).Value = wdata(i).LEDS.KEI1
 				_command.Parameters.Add(SqlQueryText.οП, DbType.Int16).Value = wdata(i).LEDS.NUM2
 				_command.Parameters.Add(SqlQueryText.οР, DbType.String).Value = wdata(i).LEDS.KEI2
-				_command.Parameters.Add(SqlQueryText.οС, DbType.String).Value = wdata(i).LowerEdgeUpperPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οТ, DbType.String).Value = wdata(i).LowerEdgeUpperPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οУ, DbType.Double).Value = wdata(i).LowerEdgeUpperPlate.PIT
+				_command.Parameters.Add(SqlQueryText.οС, DbType.String).Value = wdata(i).LEUH.KEI1
+				_command.Parameters.Add(SqlQueryText.οТ, DbType.String).Value = wdata(i).LEUH.KEI2
+				_command.Parameters.Add(SqlQueryText.οУ, DbType.Double).Value = wdata(i).LEUH.PIT
 				_command.Parameters.Add(SqlQueryText.οФ, DbType.String).Value = wdata(i).LEDH.KEI1
 				_command.Parameters.Add(SqlQueryText.οЧ, DbType.String).Value = wdata(i).LEDH.KEI2
 				_command.Parameters.Add(SqlQueryText.οЦ, DbType.Double).Value = wdata(i).LEDH.PIT
@@ -241,16 +241,16 @@ Partial Public Class DB
 				_command.Parameters.Add(SqlQueryText.οШ, DbType.String).Value = wdata(i).LCUS.KEI1
 				_command.Parameters.Add(SqlQueryText.οЩ, DbType.Int16).Value = wdata(i).LCUS.NUM2
 				_command.Parameters.Add(SqlQueryText.οЪ, DbType.String).Value = wdata(i).LCUS.KEI2
-				_command.Parameters.Add(SqlQueryText.οЫ, DbType.Int16).Value = wdata(i).LowerCenterLowerStiffener.NUM1
-				_command.Parameters.Add(SqlQueryText.οЬ, DbType.String).Value = wdata(i).LowerCenterLowerStiffener.KEI1
-				_command.Parameters.Add(SqlQueryText.οЭ, DbType.Int16).Value = wdata(i).LowerCenterLowerStiffener.NUM2
-				_command.Parameters.Add(SqlQueryText.οЮ, DbType.String).Value = wdata(i).LowerCenterLowerStiffener.KEI2
-				_command.Parameters.Add(SqlQueryText.οЯ, DbType.String).Value = wdata(i).LowerCenterUpperPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οа, DbType.String).Value = wdata(i).LowerCenterUpperPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οб, DbType.Double).Value = wdata(i).LowerCenterUpperPlate.PIT
-				_command.Parameters.Add(SqlQueryText.οв, DbType.String).Value = wdata(i).LowerCenterLowerPlate.KEI1
-				_command.Parameters.Add(SqlQueryText.οг, DbType.String).Value = wdata(i).LowerCenterLowerPlate.KEI2
-				_command.Parameters.Add(SqlQueryText.οд, DbType.Double).Value = wdata(i).LowerCenterLowerPlate.PIT
+				_command.Parameters.Add(SqlQueryText.οЫ, DbType.Int16).Value = wdata(i).LCDS.NUM1
+				_command.Parameters.Add(SqlQueryText.οЬ, DbType.String).Value = wdata(i).LCDS.KEI1
+				_command.Parameters.Add(SqlQueryText.οЭ, DbType.Int16).Value = wdata(i).LCDS.NUM2
+				_command.Parameters.Add(SqlQueryText.οЮ, DbType.String).Value = wdata(i).LCDS.KEI2
+				_command.Parameters.Add(SqlQueryText.οЯ, DbType.String).Value = wdata(i).LCUH.KEI1
+				_command.Parameters.Add(SqlQueryText.οа, DbType.String).Value = wdata(i).LCUH.KEI2
+				_command.Parameters.Add(SqlQueryText.οб, DbType.Double).Value = wdata(i).LCUH.PIT
+				_command.Parameters.Add(SqlQueryText.οв, DbType.String).Value = wdata(i).LCDH.KEI1
+				_command.Parameters.Add(SqlQueryText.οг, DbType.String).Value = wdata(i).LCDH.KEI2
+				_command.Parameters.Add(SqlQueryText.οд, DbType.Double).Value = wdata(i).LCDH.PIT
 				' SATU is read at indexes 1 to 9, so each entry's SATU must have an upper bound of
 				' at least 9.
 				_command.Parameters.Add(SqlQueryText.οе, DbType.Double).Value = wdata(i).SATU(1)

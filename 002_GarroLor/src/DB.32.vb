@@ -71,13 +71,13 @@ Partial Public Class DB
                             Case VOIDSTA.HATU
                                 rdata(n).HATU = CDbl(dr.Item(VOIDSTA.HATU))
                             Case VOIDSTA.HTyp
-                                rdata(n).HeadType = CStr(dr.Item(VOIDSTA.HTyp))
+                                rdata(n).HTyp = CStr(dr.Item(VOIDSTA.HTyp))
                             Case VOIDSTA.VPAT
                                 rdata(n).VPAT = CStr(dr.Item(VOIDSTA.VPAT))
                             Case VOIDSTA.VBBB
-                                rdata(n).VoidWidth = CDbl(dr.Item(VOIDSTA.VBBB))
+                                rdata(n).VBBB = CDbl(dr.Item(VOIDSTA.VBBB))
                             Case VOIDSTA.VDDD
-                                rdata(n).VoidDepth = CDbl(dr.Item(VOIDSTA.VDDD))
+                                rdata(n).VDDD = CDbl(dr.Item(VOIDSTA.VDDD))
                             Case VOIDSTA.VPIT
                                 rdata(n).VPIT = CDbl(dr.Item(VOIDSTA.VPIT))
                             Case VOIDSTA.SEUS_NUM1
@@ -97,11 +97,11 @@ Partial Public Class DB
                             Case VOIDSTA.SEDS_KEI2
                                 rdata(n).SEDS.KEI2 = CStr(dr.Item(VOIDSTA.SEDS_KEI2))
                             Case VOIDSTA.SEUH_KEI1
-                                rdata(n).SideEdgeUpperPlate.KEI1 = CStr(dr.Item(VOIDSTA.SEUH_KEI1))
+                                rdata(n).SEUH.KEI1 = CStr(dr.Item(VOIDSTA.SEUH_KEI1))
                             Case VOIDSTA.SEUH_KEI2
-                                rdata(n).SideEdgeUpperPlate.KEI2 = CStr(dr.Item(VOIDSTA.SEUH_KEI2))
+                                rdata(n).SEUH.KEI2 = CStr(dr.Item(VOIDSTA.SEUH_KEI2))
                             Case VOIDSTA.SEUH_PIT
-                                rdata(n).SideEdgeUpperPlate.PIT = CDbl(dr.Item(VOIDSTA.SEUH_PIT))
+                                rdata(n).SEUH.PIT = CDbl(dr.Item(VOIDSTA.SEUH_PIT))
                             Case VOIDSTA.SEDH_KEI1
                                 rdata(n).SEDH.KEI1 = CStr(dr.Item(VOIDSTA.SEDH_KEI1))
                             Case VOIDSTA.SEDH_KEI2
@@ -117,25 +117,25 @@ Partial Public Class DB
                             Case VOIDSTA.SCUS_KEI2
                                 rdata(n).SCUS.KEI2 = CStr(dr.Item(VOIDSTA.SCUS_KEI2))
                             Case VOIDSTA.SCDS_NUM1
-                                rdata(n).SideCenterLowerStiffener.NUM1 = CInt(dr.Item(VOIDSTA.SCDS_NUM1))
+                                rdata(n).SCDS.NUM1 = CInt(dr.Item(VOIDSTA.SCDS_NUM1))
                             Case VOIDSTA.SCDS_KEI1
-                                rdata(n).SideCenterLowerStiffener.KEI1 = CStr(dr.Item(VOIDSTA.SCDS_KEI1))
+                                rdata(n).SCDS.KEI1 = CStr(dr.Item(VOIDSTA.SCDS_KEI1))
                             Case VOIDSTA.SCDS_NUM2
-                                rdata(n).SideCenterLowerStiffener.NUM2 = CInt(dr.Item(VOIDSTA.SCDS_NUM2))
+                                rdata(n).SCDS.NUM2 = CInt(dr.Item(VOIDSTA.SCDS_NUM2))
                             Case VOIDSTA.SCDS_KEI2
-                                rdata(n).SideCenterLowerStiffener.KEI2 = CStr(dr.Item(VOIDSTA.SCDS_KEI2))
+                                rdata(n).SCDS.KEI2 = CStr(dr.Item(VOIDSTA.SCDS_KEI2))
                             Case VOIDSTA.SCUH_KEI1
-                                rdata(n).SideCenterUpperPlate.KEI1 = CStr(dr.Item(VOIDSTA.SCUH_KEI1))
+                                rdata(n).SCUH.KEI1 = CStr(dr.Item(VOIDSTA.SCUH_KEI1))
                             Case VOIDSTA.SCUH_KEI2
-                                rdata(n).SideCenterUpperPlate.KEI2 = CStr(dr.Item(VOIDSTA.SCUH_KEI2))
+                                rdata(n).SCUH.KEI2 = CStr(dr.Item(VOIDSTA.SCUH_KEI2))
                             Case VOIDSTA.SCUH_PIT
-                                rdata(n).SideCenterUpperPlate.PIT = CDbl(dr.Item(VOIDSTA.SCUH_PIT))
+                                rdata(n).SCUH.PIT = CDbl(dr.Item(VOIDSTA.SCUH_PIT))
                             Case VOIDSTA.SCDH_KEI1
-                                rdata(n).SideCenterLowerPlate.KEI1 = CStr(dr.Item(VOIDSTA.SCDH_KEI1))
+                                rdata(n).SCDH.KEI1 = CStr(dr.Item(VOIDSTA.SCDH_KEI1))
                             Case VOIDSTA.SCDH_KEI2
-                                rdata(n).SideCenterLowerPlate.KEI2 = CStr(dr.Item(VOIDSTA.SCDH_KEI2))
+                                rdata(n).SCDH.KEI2 = CStr(dr.Item(VOIDSTA.SCDH_KEI2))
                             Case VOIDSTA.SCDH_PIT
-                                rdata(n).SideCenterLowerPlate.PIT = CDbl(dr.Item(VOIDSTA.SCDH_PIT))
+                                rdata(n).SCDH.PIT = CDbl(dr.Item(VOIDSTA.SCDH_PIT))
                             Case VOIDSTA.LEUS_NUM1
                                 rdata(n).LEUS.NUM1 = CInt(dr.Item(VOIDSTA.LEUS_NUM1))
                             Case VOIDSTA.LEUS_KEI1
@@ -153,11 +153,11 @@ Partial Public Class DB
                             Case VOIDSTA.LEDS_KEI2
                                 rdata(n).LEDS.KEI2 = CStr(dr.Item(VOIDSTA.LEDS_KEI2))
                             Case VOIDSTA.LEUH_KEI1
-                                rdata(n).LowerEdgeUpperPlate.KEI1 = CStr(dr.Item(VOIDSTA.LEUH_KEI1))
+                                rdata(n).LEUH.KEI1 = CStr(dr.Item(VOIDSTA.LEUH_KEI1))
                             Case VOIDSTA.LEUH_KEI2
-                                rdata(n).LowerEdgeUpperPlate.KEI2 = CStr(dr.Item(VOIDSTA.LEUH_KEI2))
+                                rdata(n).LEUH.KEI2 = CStr(dr.Item(VOIDSTA.LEUH_KEI2))
                             Case VOIDSTA.LEUH_PIT
-                                rdata(n).LowerEdgeUpperPlate.PIT = CDbl(dr.Item(VOIDSTA.LEUH_PIT))
+                                rdata(n).LEUH.PIT = CDbl(dr.Item(VOIDSTA.LEUH_PIT))
                             Case VOIDSTA.LEDH_KEI1
                                 rdata(n).LEDH.KEI1 = CStr(dr.Item(VOIDSTA.LEDH_KEI1))
                             Case VOIDSTA.LEDH_KEI2
@@ -173,25 +173,25 @@ Partial Public Class DB
                             Case VOIDSTA.LCUS_KEI2
                                 rdata(n).LCUS.KEI2 = CStr(dr.Item(VOIDSTA.LCUS_KEI2))
                             Case VOIDSTA.LCDS_NUM1
-                                rdata(n).LowerCenterLowerStiffener.NUM1 = CInt(dr.Item(VOIDSTA.LCDS_NUM1))
+                                rdata(n).LCDS.NUM1 = CInt(dr.Item(VOIDSTA.LCDS_NUM1))
                             Case VOIDSTA.LCDS_KEI1
-                                rdata(n).LowerCenterLowerStiffener.KEI1 = CStr(dr.Item(VOIDSTA.LCDS_KEI1))
+                                rdata(n).LCDS.KEI1 = CStr(dr.Item(VOIDSTA.LCDS_KEI1))
                             Case VOIDSTA.LCDS_NUM2
-                                rdata(n).LowerCenterLowerStiffener.NUM2 = CInt(dr.Item(VOIDSTA.LCDS_NUM2))
+                                rdata(n).LCDS.NUM2 = CInt(dr.Item(VOIDSTA.LCDS_NUM2))
                             Case VOIDSTA.LCDS_KEI2
-                                rdata(n).LowerCenterLowerStiffener.KEI2 = CStr(dr.Item(VOIDSTA.LCDS_KEI2))
+                                rdata(n).LCDS.KEI2 = CStr(dr.Item(VOIDSTA.LCDS_KEI2))
                             Case VOIDSTA.LCUH_KEI1
-                                rdata(n).LowerCenterUpperPlate.KEI1 = CStr(dr.Item(VOIDSTA.LCUH_KEI1))
+                                rdata(n).LCUH.KEI1 = CStr(dr.Item(VOIDSTA.LCUH_KEI1))
                             Case VOIDSTA.LCUH_KEI2
-                                rdata(n).LowerCenterUpperPlate.KEI2 = CStr(dr.Item(VOIDSTA.LCUH_KEI2))
+                                rdata(n).LCUH.KEI2 = CStr(dr.Item(VOIDSTA.LCUH_KEI2))
                             Case VOIDSTA.LCUH_PIT
-                                rdata(n).LowerCenterUpperPlate.PIT = CDbl(dr.Item(VOIDSTA.LCUH_PIT))
+                                rdata(n).LCUH.PIT = CDbl(dr.Item(VOIDSTA.LCUH_PIT))
                             Case VOIDSTA.LCDH_KEI1
-                                rdata(n).LowerCenterLowerPlate.KEI1 = CStr(dr.Item(VOIDSTA.LCDH_KEI1))
+                                rdata(n).LCDH.KEI1 = CStr(dr.Item(VOIDSTA.LCDH_KEI1))
                             Case VOIDSTA.LCDH_KEI2
-                                rdata(n).LowerCenterLowerPlate.KEI2 = CStr(dr.Item(VOIDSTA.LCDH_KEI2))
+                                rdata(n).LCDH.KEI2 = CStr(dr.Item(VOIDSTA.LCDH_KEI2))
                             Case VOIDSTA.LCDH_PIT
-                                rdata(n).LowerCenterLowerPlate.PIT = CDbl(dr.Item(VOIDSTA.LCDH_PIT))
+                                rdata(n).LCDH.PIT = CDbl(dr.Item(VOIDSTA.LCDH_PIT))
                             Case VOIDSTA.SATU1
                                 ' SATU is written only at indices 1 to 9. Any index 0 it has is
                                 ' left untouched.

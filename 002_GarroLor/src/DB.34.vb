@@ -200,7 +200,7 @@ Partial Public Class DB
                 ' positions and GUID.
                 _command.Parameters.Clear()
 
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.GID, DbType.Int32).Value = wdata(ic).GroupId3  'FFF_FFF1/GID
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.GID, DbType.Int32).Value = wdata(ic).GID  'FFF_FFF1/GID
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.NodeID, DbType.Int32).Value = wdata(ic).NodeID  '親への外部キー
 
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.Fugo, DbType.String).Value = wdata(ic).Fugo  'FFF_FFF1/配管記号
@@ -210,14 +210,14 @@ Partial Public Class DB
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.OffsetY, DbType.Double).Value = wdata(ic).Offset.Y  'オフセットY
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.OffsetZ, DbType.Double).Value = wdata(ic).Offset.Z  'オフセットZ
 
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmL, DbType.Double).Value = wdata(ic).Depths.LW       'ローカル座標系長さ
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmD, DbType.Double).Value = wdata(ic).Depths.DW
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmR, DbType.Double).Value = wdata(ic).Depths.RW
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmU, DbType.Double).Value = wdata(ic).Depths.UW
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmL, DbType.Double).Value = wdata(ic).Fks.LW       'ローカル座標系長さ
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmD, DbType.Double).Value = wdata(ic).Fks.DW
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmR, DbType.Double).Value = wdata(ic).Fks.RW
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.ArmU, DbType.Double).Value = wdata(ic).Fks.UW
 
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrCom, DbType.Double).Value = wdata(ic).Cover.Com      'FFF_FFF2
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrTop, DbType.Double).Value = wdata(ic).Cover.Top
-                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrBtm, DbType.Double).Value = wdata(ic).Cover.Btm
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrCom, DbType.Double).Value = wdata(ic).Kbr.Com      'FFF_FFF2
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrTop, DbType.Double).Value = wdata(ic).Kbr.Top
+                _command.Parameters.Add(CmnDB.TB_FFFHAIx.KbrBtm, DbType.Double).Value = wdata(ic).Kbr.Btm
 
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.FuseUFlag, DbType.String).Value = wdata(ic).FugoPos.FuseU.Flag  'FFF_FFF3
                 _command.Parameters.Add(CmnDB.TB_FFFHAIx.FuseUXp, DbType.Double).Value = wdata(ic).FugoPos.FuseU.Xpos
@@ -317,7 +317,7 @@ Partial Public Class DB
                         data = Reader.GetName(idx)
                         Select Case data
                             Case CmnDB.TB_FFFHAIx.GID
-                                rdatas(icount).GroupId3 = CType(Reader.Item(CmnDB.TB_FFFHAIx.GID), Int32)
+                                rdatas(icount).GID = CType(Reader.Item(CmnDB.TB_FFFHAIx.GID), Int32)
 
                             Case CmnDB.TB_FFFHAIx.NodeID
                                 rdatas(icount).NodeID = CType(Reader.Item(CmnDB.TB_FFFHAIx.NodeID), Int32)
@@ -346,25 +346,25 @@ Partial Public Class DB
                                 rdatas(icount).Offset.Z = CType(Reader.Item(CmnDB.TB_FFFHAIx.OffsetZ), Double)
 
                             Case CmnDB.TB_FFFHAIx.ArmL
-                                rdatas(icount).Depths.LW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmL), Double)
+                                rdatas(icount).Fks.LW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmL), Double)
 
                             Case CmnDB.TB_FFFHAIx.ArmD
-                                rdatas(icount).Depths.DW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmD), Double)
+                                rdatas(icount).Fks.DW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmD), Double)
 
                             Case CmnDB.TB_FFFHAIx.ArmR
-                                rdatas(icount).Depths.RW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmR), Double)
+                                rdatas(icount).Fks.RW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmR), Double)
 
                             Case CmnDB.TB_FFFHAIx.ArmU
-                                rdatas(icount).Depths.UW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmU), Double)
+                                rdatas(icount).Fks.UW = CType(Reader.Item(CmnDB.TB_FFFHAIx.ArmU), Double)
 
                             Case CmnDB.TB_FFFHAIx.KbrCom
-                                rdatas(icount).Cover.Com = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrCom), Double)
+                                rdatas(icount).Kbr.Com = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrCom), Double)
 
                             Case CmnDB.TB_FFFHAIx.KbrTop
-                                rdatas(icount).Cover.Top = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrTop), Double)
+                                rdatas(icount).Kbr.Top = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrTop), Double)
 
                             Case CmnDB.TB_FFFHAIx.KbrBtm
-                                rdatas(icount).Cover.Btm = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrBtm), Double)
+                                rdatas(icount).Kbr.Btm = CType(Reader.Item(CmnDB.TB_FFFHAIx.KbrBtm), Double)
 
 
                             Case CmnDB.TB_FFFHAIx.FuseUFlag

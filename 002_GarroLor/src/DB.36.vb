@@ -210,26 +210,26 @@ Partial Public Class DB
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KLVL2, DbType.Double).Value = wdata(i).Level.KLVL2
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_OFFSET_X, DbType.Double).Value = wdata(i).Offset.X
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_OFFSET_Y, DbType.Double).Value = wdata(i).Offset.Y
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_LW, DbType.Double).Value = wdata(i).Thickness.LW
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_DW, DbType.Double).Value = wdata(i).Thickness.DW
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_RW, DbType.Double).Value = wdata(i).Thickness.RW
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_UW, DbType.Double).Value = wdata(i).Thickness.UW
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_MW, DbType.Double).Value = wdata(i).Thickness.MW
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1KEI, DbType.String).Value = wdata(i).Thickness.TekM1.KEI
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1NUM, DbType.Int16).Value = wdata(i).Thickness.TekM1.NUM
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1LENG, DbType.Double).Value = wdata(i).Thickness.TekM1.LENG
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2KEI, DbType.String).Value = wdata(i).Thickness.TekM2.KEI
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2NUM, DbType.Int16).Value = wdata(i).Thickness.TekM2.NUM
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2LENG, DbType.Double).Value = wdata(i).Thickness.TekM2.LENG
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3KEI, DbType.String).Value = wdata(i).Thickness.TekM3.KEI
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3NUM, DbType.Int16).Value = wdata(i).Thickness.TekM3.NUM
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3LENG, DbType.Double).Value = wdata(i).Thickness.TekM3.LENG
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1KEI, DbType.String).Value = wdata(i).Thickness.TekS1.KEI
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1NUM, DbType.Int16).Value = wdata(i).Thickness.TekS1.NUM
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1LENG, DbType.Double).Value = wdata(i).Thickness.TekS1.LENG
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2KEI, DbType.String).Value = wdata(i).Thickness.TekS2.KEI
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2NUM, DbType.Int16).Value = wdata(i).Thickness.TekS2.NUM
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2LENG, DbType.Double).Value = wdata(i).Thickness.TekS2.LENG
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_LW, DbType.Double).Value = wdata(i).Fks.LW
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_DW, DbType.Double).Value = wdata(i).Fks.DW
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_RW, DbType.Double).Value = wdata(i).Fks.RW
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_UW, DbType.Double).Value = wdata(i).Fks.UW
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_MW, DbType.Double).Value = wdata(i).Fks.MW
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1KEI, DbType.String).Value = wdata(i).Fks.TekM1.KEI
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1NUM, DbType.Int16).Value = wdata(i).Fks.TekM1.NUM
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M1LENG, DbType.Double).Value = wdata(i).Fks.TekM1.LENG
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2KEI, DbType.String).Value = wdata(i).Fks.TekM2.KEI
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2NUM, DbType.Int16).Value = wdata(i).Fks.TekM2.NUM
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M2LENG, DbType.Double).Value = wdata(i).Fks.TekM2.LENG
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3KEI, DbType.String).Value = wdata(i).Fks.TekM3.KEI
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3NUM, DbType.Int16).Value = wdata(i).Fks.TekM3.NUM
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_M3LENG, DbType.Double).Value = wdata(i).Fks.TekM3.LENG
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1KEI, DbType.String).Value = wdata(i).Fks.TekS1.KEI
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1NUM, DbType.Int16).Value = wdata(i).Fks.TekS1.NUM
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S1LENG, DbType.Double).Value = wdata(i).Fks.TekS1.LENG
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2KEI, DbType.String).Value = wdata(i).Fks.TekS2.KEI
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2NUM, DbType.Int16).Value = wdata(i).Fks.TekS2.NUM
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FKS_S2LENG, DbType.Double).Value = wdata(i).Fks.TekS2.LENG
 
                 '初回１994対応 2014/01/20 Insert Start
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_TEICHAKU_T_KEI, DbType.Int16).Value = wdata(i).Teichaku.Top.KEI
@@ -254,11 +254,11 @@ Partial Public Class DB
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_TEICHAKU_B_R2, DbType.Int16).Value = wdata(i).Teichaku.Btm.R2
                 '初回１994対応 2014/01/20 Insert End
 
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_L, DbType.Double).Value = wdata(i).Cover.L
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_D, DbType.Double).Value = wdata(i).Cover.D
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_R, DbType.Double).Value = wdata(i).Cover.R
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_U, DbType.Double).Value = wdata(i).Cover.U
-                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_M, DbType.Double).Value = wdata(i).Cover.M
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_L, DbType.Double).Value = wdata(i).Kbr.L
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_D, DbType.Double).Value = wdata(i).Kbr.D
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_R, DbType.Double).Value = wdata(i).Kbr.R
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_U, DbType.Double).Value = wdata(i).Kbr.U
+                _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_KBR_M, DbType.Double).Value = wdata(i).Kbr.M
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FUGOPOS_FUSEU_FLG, DbType.String).Value = wdata(i).FugoPos.FuseU.Flag
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FUGOPOS_FUSEU_XPOS, DbType.Double).Value = wdata(i).FugoPos.FuseU.Xpos
                 _command.Parameters.Add(DefDBSource.Def_T_FCCHAIx.FLD_FUGOPOS_FUSEU_YPOS, DbType.Double).Value = wdata(i).FugoPos.FuseU.Ypos

@@ -120,50 +120,50 @@ Partial Public Class DB
                                 rdatas(cy).Yori.Y = rdatas(cy).Offset.Y
 
                             Case CHAI.Fks.LW
-                                rdatas(cy).Thickness.LW = CDbl(myReader(CHAI.Fks.LW))
+                                rdatas(cy).Fks.LW = CDbl(myReader(CHAI.Fks.LW))
                             Case CHAI.Fks.DW
-                                rdatas(cy).Thickness.DW = CDbl(myReader(CHAI.Fks.DW))
+                                rdatas(cy).Fks.DW = CDbl(myReader(CHAI.Fks.DW))
                             Case CHAI.Fks.RW
-                                rdatas(cy).Thickness.RW = CDbl(myReader(CHAI.Fks.RW))
+                                rdatas(cy).Fks.RW = CDbl(myReader(CHAI.Fks.RW))
                             Case CHAI.Fks.UW
-                                rdatas(cy).Thickness.UW = CDbl(myReader(CHAI.Fks.UW))
+                                rdatas(cy).Fks.UW = CDbl(myReader(CHAI.Fks.UW))
                             Case CHAI.Fks.MW
-                                rdatas(cy).Thickness.MW = CDbl(myReader(CHAI.Fks.MW))
+                                rdatas(cy).Fks.MW = CDbl(myReader(CHAI.Fks.MW))
 
                             Case CHAI.Fks.TekM1.KEI
-                                rdatas(cy).Thickness.TekM1.KEI = CStr(myReader(CHAI.Fks.TekM1.KEI))
+                                rdatas(cy).Fks.TekM1.KEI = CStr(myReader(CHAI.Fks.TekM1.KEI))
                             Case CHAI.Fks.TekM1.NUM
-                                rdatas(cy).Thickness.TekM1.NUM = CInt(myReader(CHAI.Fks.TekM1.NUM))
+                                rdatas(cy).Fks.TekM1.NUM = CInt(myReader(CHAI.Fks.TekM1.NUM))
                             Case CHAI.Fks.TekM1.LENG
-                                rdatas(cy).Thickness.TekM1.LENG = CDbl(myReader(CHAI.Fks.TekM1.LENG))
+                                rdatas(cy).Fks.TekM1.LENG = CDbl(myReader(CHAI.Fks.TekM1.LENG))
 
                             Case CHAI.Fks.TekM2.KEI
-                                rdatas(cy).Thickness.TekM2.KEI = CStr(myReader(CHAI.Fks.TekM2.KEI))
+                                rdatas(cy).Fks.TekM2.KEI = CStr(myReader(CHAI.Fks.TekM2.KEI))
                             Case CHAI.Fks.TekM2.NUM
-                                rdatas(cy).Thickness.TekM2.NUM = CInt(myReader(CHAI.Fks.TekM2.NUM))
+                                rdatas(cy).Fks.TekM2.NUM = CInt(myReader(CHAI.Fks.TekM2.NUM))
                             Case CHAI.Fks.TekM2.LENG
-                                rdatas(cy).Thickness.TekM2.LENG = CDbl(myReader(CHAI.Fks.TekM2.LENG))
+                                rdatas(cy).Fks.TekM2.LENG = CDbl(myReader(CHAI.Fks.TekM2.LENG))
 
                             Case CHAI.Fks.TekM3.KEI
-                                rdatas(cy).Thickness.TekM3.KEI = CStr(myReader(CHAI.Fks.TekM3.KEI))
+                                rdatas(cy).Fks.TekM3.KEI = CStr(myReader(CHAI.Fks.TekM3.KEI))
                             Case CHAI.Fks.TekM3.NUM
-                                rdatas(cy).Thickness.TekM3.NUM = CInt(myReader(CHAI.Fks.TekM3.NUM))
+                                rdatas(cy).Fks.TekM3.NUM = CInt(myReader(CHAI.Fks.TekM3.NUM))
                             Case CHAI.Fks.TekM3.LENG
-                                rdatas(cy).Thickness.TekM3.LENG = CDbl(myReader(CHAI.Fks.TekM3.LENG))
+                                rdatas(cy).Fks.TekM3.LENG = CDbl(myReader(CHAI.Fks.TekM3.LENG))
 
                             Case CHAI.Fks.TekS1.KEI
-                                rdatas(cy).Thickness.TekS1.KEI = CStr(myReader(CHAI.Fks.TekS1.KEI))
+                                rdatas(cy).Fks.TekS1.KEI = CStr(myReader(CHAI.Fks.TekS1.KEI))
                             Case CHAI.Fks.TekS1.NUM
-                                rdatas(cy).Thickness.TekS1.NUM = CInt(myReader(CHAI.Fks.TekS1.NUM))
+                                rdatas(cy).Fks.TekS1.NUM = CInt(myReader(CHAI.Fks.TekS1.NUM))
                             Case CHAI.Fks.TekS1.LENG
-                                rdatas(cy).Thickness.TekS1.LENG = CDbl(myReader(CHAI.Fks.TekS1.LENG))
+                                rdatas(cy).Fks.TekS1.LENG = CDbl(myReader(CHAI.Fks.TekS1.LENG))
 
                             Case CHAI.Fks.TekS2.KEI
-                                rdatas(cy).Thickness.TekS2.KEI = CStr(myReader(CHAI.Fks.TekS2.KEI))
+                                rdatas(cy).Fks.TekS2.KEI = CStr(myReader(CHAI.Fks.TekS2.KEI))
                             Case CHAI.Fks.TekS2.NUM
-                                rdatas(cy).Thickness.TekS2.NUM = CInt(myReader(CHAI.Fks.TekS2.NUM))
+                                rdatas(cy).Fks.TekS2.NUM = CInt(myReader(CHAI.Fks.TekS2.NUM))
                             Case CHAI.Fks.TekS2.LENG
-                                rdatas(cy).Thickness.TekS2.LENG = CDbl(myReader(CHAI.Fks.TekS2.LENG))
+                                rdatas(cy).Fks.TekS2.LENG = CDbl(myReader(CHAI.Fks.TekS2.LENG))
 
                             Case CHAI.Teichaku.Top.KEI
                                 rdatas(cy).Teichaku.Top.KEI = CInt(myReader(CHAI.Teichaku.Top.KEI))
@@ -208,15 +208,15 @@ Partial Public Class DB
                                 rdatas(cy).Teichaku.Btm.R2 = CInt(myReader(CHAI.Teichaku.Btm.R2))
 
                             Case CHAI.Kbr.L
-                                rdatas(cy).Cover.L = CInt(myReader(CHAI.Kbr.L))
+                                rdatas(cy).Kbr.L = CInt(myReader(CHAI.Kbr.L))
                             Case CHAI.Kbr.D
-                                rdatas(cy).Cover.D = CInt(myReader(CHAI.Kbr.D))
+                                rdatas(cy).Kbr.D = CInt(myReader(CHAI.Kbr.D))
                             Case CHAI.Kbr.R
-                                rdatas(cy).Cover.R = CInt(myReader(CHAI.Kbr.R))
+                                rdatas(cy).Kbr.R = CInt(myReader(CHAI.Kbr.R))
                             Case CHAI.Kbr.U
-                                rdatas(cy).Cover.U = CInt(myReader(CHAI.Kbr.U))
+                                rdatas(cy).Kbr.U = CInt(myReader(CHAI.Kbr.U))
                             Case CHAI.Kbr.M
-                                rdatas(cy).Cover.M = CInt(myReader(CHAI.Kbr.M))
+                                rdatas(cy).Kbr.M = CInt(myReader(CHAI.Kbr.M))
 
                             Case CHAI.FugoPos.FuseU.Flag
                                 rdatas(cy).FugoPos.FuseU.Flag = CStr(myReader(CHAI.FugoPos.FuseU.Flag))

@@ -100,56 +100,56 @@ Partial Public Class DB
               rdata(loopI).OffsetRC.BZ = dt(ColumnNames.オフセット終点Ｚ)
 
             Case ColumnNames.先端Ｌ幅
-              rdata(loopI).Thickness.LW = dt(ColumnNames.先端Ｌ幅)
+              rdata(loopI).Fks.LW = dt(ColumnNames.先端Ｌ幅)
             Case ColumnNames.先端Ｄ幅
-              rdata(loopI).Thickness.DW = dt(ColumnNames.先端Ｄ幅)
+              rdata(loopI).Fks.DW = dt(ColumnNames.先端Ｄ幅)
             Case ColumnNames.先端Ｒ幅
-              rdata(loopI).Thickness.RW = dt(ColumnNames.先端Ｒ幅)
+              rdata(loopI).Fks.RW = dt(ColumnNames.先端Ｒ幅)
             Case ColumnNames.先端ｕ幅
-              rdata(loopI).Thickness.UW = dt(ColumnNames.先端ｕ幅)
+              rdata(loopI).Fks.UW = dt(ColumnNames.先端ｕ幅)
             Case ColumnNames.先端Ｍ幅
-              rdata(loopI).Thickness.MW = dt(ColumnNames.先端Ｍ幅)
+              rdata(loopI).Fks.MW = dt(ColumnNames.先端Ｍ幅)
             Case ColumnNames.先端Ｍ１記号
-              rdata(loopI).Thickness.TekM1.KEI = dt(ColumnNames.先端Ｍ１記号)
+              rdata(loopI).Fks.TekM1.KEI = dt(ColumnNames.先端Ｍ１記号)
             Case ColumnNames.先端Ｍ１本数
-              rdata(loopI).Thickness.TekM1.NUM = dt(ColumnNames.先端Ｍ１本数)
+              rdata(loopI).Fks.TekM1.NUM = dt(ColumnNames.先端Ｍ１本数)
             Case ColumnNames.先端Ｍ１長さ
-              rdata(loopI).Thickness.TekM1.LENG = dt(ColumnNames.先端Ｍ１長さ)
+              rdata(loopI).Fks.TekM1.LENG = dt(ColumnNames.先端Ｍ１長さ)
             Case ColumnNames.先端Ｍ２記号
-              rdata(loopI).Thickness.TekM2.KEI = dt(ColumnNames.先端Ｍ２記号)
+              rdata(loopI).Fks.TekM2.KEI = dt(ColumnNames.先端Ｍ２記号)
             Case ColumnNames.先端Ｍ２本数
-              rdata(loopI).Thickness.TekM2.NUM = dt(ColumnNames.先端Ｍ２本数)
+              rdata(loopI).Fks.TekM2.NUM = dt(ColumnNames.先端Ｍ２本数)
             Case ColumnNames.先端Ｍ２長さ
-              rdata(loopI).Thickness.TekM2.LENG = dt(ColumnNames.先端Ｍ２長さ)
+              rdata(loopI).Fks.TekM2.LENG = dt(ColumnNames.先端Ｍ２長さ)
             Case ColumnNames.先端Ｍ３記号
-              rdata(loopI).Thickness.TekM3.KEI = dt(ColumnNames.先端Ｍ３記号)
+              rdata(loopI).Fks.TekM3.KEI = dt(ColumnNames.先端Ｍ３記号)
             Case ColumnNames.先端Ｍ３本数
-              rdata(loopI).Thickness.TekM3.NUM = dt(ColumnNames.先端Ｍ３本数)
+              rdata(loopI).Fks.TekM3.NUM = dt(ColumnNames.先端Ｍ３本数)
             Case ColumnNames.先端Ｍ３長さ
-              rdata(loopI).Thickness.TekM3.LENG = dt(ColumnNames.先端Ｍ３長さ)
+              rdata(loopI).Fks.TekM3.LENG = dt(ColumnNames.先端Ｍ３長さ)
             Case ColumnNames.先端Ｓ１記号
-              rdata(loopI).Thickness.TekS1.KEI = dt(ColumnNames.先端Ｓ１記号)
+              rdata(loopI).Fks.TekS1.KEI = dt(ColumnNames.先端Ｓ１記号)
             Case ColumnNames.先端Ｓ１本数
-              rdata(loopI).Thickness.TekS1.NUM = dt(ColumnNames.先端Ｓ１本数)
+              rdata(loopI).Fks.TekS1.NUM = dt(ColumnNames.先端Ｓ１本数)
             Case ColumnNames.先端Ｓ１長さ
-              rdata(loopI).Thickness.TekS1.LENG = dt(ColumnNames.先端Ｓ１長さ)
+              rdata(loopI).Fks.TekS1.LENG = dt(ColumnNames.先端Ｓ１長さ)
             Case ColumnNames.先端Ｓ２記号
-              rdata(loopI).Thickness.TekS2.KEI = dt(ColumnNames.先端Ｓ２記号)
+              rdata(loopI).Fks.TekS2.KEI = dt(ColumnNames.先端Ｓ２記号)
             Case ColumnNames.先端Ｓ２本数
-              rdata(loopI).Thickness.TekS2.NUM = dt(ColumnNames.先端Ｓ２本数)
+              rdata(loopI).Fks.TekS2.NUM = dt(ColumnNames.先端Ｓ２本数)
             Case ColumnNames.先端Ｓ２長さ
-              rdata(loopI).Thickness.TekS2.LENG = dt(ColumnNames.先端Ｓ２長さ)
+              rdata(loopI).Fks.TekS2.LENG = dt(ColumnNames.先端Ｓ２長さ)
 
             Case ColumnNames.台付Ｌ幅
-              rdata(loopI).Cover.L = dt(ColumnNames.台付Ｌ幅)
+              rdata(loopI).Kbr.L = dt(ColumnNames.台付Ｌ幅)
             Case ColumnNames.台付Ｄ幅
-              rdata(loopI).Cover.D = dt(ColumnNames.台付Ｄ幅)
+              rdata(loopI).Kbr.D = dt(ColumnNames.台付Ｄ幅)
             Case ColumnNames.台付Ｒ幅
-              rdata(loopI).Cover.R = dt(ColumnNames.台付Ｒ幅)
+              rdata(loopI).Kbr.R = dt(ColumnNames.台付Ｒ幅)
             Case ColumnNames.台付Ｕ幅
-              rdata(loopI).Cover.U = dt(ColumnNames.台付Ｕ幅)
+              rdata(loopI).Kbr.U = dt(ColumnNames.台付Ｕ幅)
             Case ColumnNames.台付Ｍ幅
-              rdata(loopI).Cover.M = dt(ColumnNames.台付Ｍ幅)
+              rdata(loopI).Kbr.M = dt(ColumnNames.台付Ｍ幅)
 
             Case ColumnNames.着色グラフィック記号上段
               rdata(loopI).Teichaku.Top.KEI = dt(ColumnNames.着色グラフィック記号上段)

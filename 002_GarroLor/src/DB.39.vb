@@ -325,7 +325,7 @@ Partial Public Class DB
             End If
             ' The Thickness values LW, DW, RW, UW and MW are compared separately, giving up to
             ' five entries.
-            If oldData.Thickness.LW <> newData.Thickness.LW Then
+            If oldData.Fks.LW <> newData.Fks.LW Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -342,13 +342,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.LW,
-                    .NewContents = newData.Thickness.LW
+                    .OldContents = oldData.Fks.LW,
+                    .NewContents = newData.Fks.LW
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.DW <> newData.Thickness.DW Then
+            If oldData.Fks.DW <> newData.Fks.DW Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -365,13 +365,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.DW,
-                    .NewContents = newData.Thickness.DW
+                    .OldContents = oldData.Fks.DW,
+                    .NewContents = newData.Fks.DW
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.RW <> newData.Thickness.RW Then
+            If oldData.Fks.RW <> newData.Fks.RW Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -388,13 +388,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.RW,
-                    .NewContents = newData.Thickness.RW
+                    .OldContents = oldData.Fks.RW,
+                    .NewContents = newData.Fks.RW
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.UW <> newData.Thickness.UW Then
+            If oldData.Fks.UW <> newData.Fks.UW Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -411,13 +411,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.UW,
-                    .NewContents = newData.Thickness.UW
+                    .OldContents = oldData.Fks.UW,
+                    .NewContents = newData.Fks.UW
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.MW <> newData.Thickness.MW Then
+            If oldData.Fks.MW <> newData.Fks.MW Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -434,8 +434,8 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.MW,
-                    .NewContents = newData.Thickness.MW
+                    .OldContents = oldData.Fks.MW,
+                    .NewContents = newData.Fks.MW
                 }
                 historyCount = historyCount + 1
                 result = 0
@@ -443,7 +443,7 @@ Partial Public Class DB
             ' Each bar group (TekM1 to TekM3, then TekS1 to TekS2) compares KEI, NUM and LENG
             ' separately. One group can therefore yield up to three entries, and the five groups
             ' up to fifteen.
-            If oldData.Thickness.TekM1.KEI <> newData.Thickness.TekM1.KEI Then
+            If oldData.Fks.TekM1.KEI <> newData.Fks.TekM1.KEI Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -460,13 +460,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM1.KEI,
-                    .NewContents = newData.Thickness.TekM1.KEI
+                    .OldContents = oldData.Fks.TekM1.KEI,
+                    .NewContents = newData.Fks.TekM1.KEI
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM1.NUM <> newData.Thickness.TekM1.NUM Then
+            If oldData.Fks.TekM1.NUM <> newData.Fks.TekM1.NUM Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -483,13 +483,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM1.NUM,
-                    .NewContents = newData.Thickness.TekM1.NUM
+                    .OldContents = oldData.Fks.TekM1.NUM,
+                    .NewContents = newData.Fks.TekM1.NUM
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM1.LENG <> newData.Thickness.TekM1.LENG Then
+            If oldData.Fks.TekM1.LENG <> newData.Fks.TekM1.LENG Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -506,13 +506,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM1.LENG,
-                    .NewContents = newData.Thickness.TekM1.LENG
+                    .OldContents = oldData.Fks.TekM1.LENG,
+                    .NewContents = newData.Fks.TekM1.LENG
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM2.KEI <> newData.Thickness.TekM2.KEI Then
+            If oldData.Fks.TekM2.KEI <> newData.Fks.TekM2.KEI Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -529,13 +529,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM2.KEI,
-                    .NewContents = newData.Thickness.TekM2.KEI
+                    .OldContents = oldData.Fks.TekM2.KEI,
+                    .NewContents = newData.Fks.TekM2.KEI
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM2.NUM <> newData.Thickness.TekM2.NUM Then
+            If oldData.Fks.TekM2.NUM <> newData.Fks.TekM2.NUM Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -552,13 +552,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM2.NUM,
-                    .NewContents = newData.Thickness.TekM2.NUM
+                    .OldContents = oldData.Fks.TekM2.NUM,
+                    .NewContents = newData.Fks.TekM2.NUM
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM2.LENG <> newData.Thickness.TekM2.LENG Then
+            If oldData.Fks.TekM2.LENG <> newData.Fks.TekM2.LENG Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -575,13 +575,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM2.LENG,
-                    .NewContents = newData.Thickness.TekM2.LENG
+                    .OldContents = oldData.Fks.TekM2.LENG,
+                    .NewContents = newData.Fks.TekM2.LENG
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM3.KEI <> newData.Thickness.TekM3.KEI Then
+            If oldData.Fks.TekM3.KEI <> newData.Fks.TekM3.KEI Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -598,13 +598,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM3.KEI,
-                    .NewContents = newData.Thickness.TekM3.KEI
+                    .OldContents = oldData.Fks.TekM3.KEI,
+                    .NewContents = newData.Fks.TekM3.KEI
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM3.NUM <> newData.Thickness.TekM3.NUM Then
+            If oldData.Fks.TekM3.NUM <> newData.Fks.TekM3.NUM Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -621,13 +621,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM3.NUM,
-                    .NewContents = newData.Thickness.TekM3.NUM
+                    .OldContents = oldData.Fks.TekM3.NUM,
+                    .NewContents = newData.Fks.TekM3.NUM
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekM3.LENG <> newData.Thickness.TekM3.LENG Then
+            If oldData.Fks.TekM3.LENG <> newData.Fks.TekM3.LENG Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -644,15 +644,15 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekM3.LENG,
-                    .NewContents = newData.Thickness.TekM3.LENG
+                    .OldContents = oldData.Fks.TekM3.LENG,
+                    .NewContents = newData.Fks.TekM3.LENG
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
             ' The TekS groups follow the TekM groups and keep the same KEI, NUM, LENG order within
             ' each group.
-            If oldData.Thickness.TekS1.KEI <> newData.Thickness.TekS1.KEI Then
+            If oldData.Fks.TekS1.KEI <> newData.Fks.TekS1.KEI Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -669,13 +669,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS1.KEI,
-                    .NewContents = newData.Thickness.TekS1.KEI
+                    .OldContents = oldData.Fks.TekS1.KEI,
+                    .NewContents = newData.Fks.TekS1.KEI
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekS1.NUM <> newData.Thickness.TekS1.NUM Then
+            If oldData.Fks.TekS1.NUM <> newData.Fks.TekS1.NUM Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -692,13 +692,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS1.NUM,
-                    .NewContents = newData.Thickness.TekS1.NUM
+                    .OldContents = oldData.Fks.TekS1.NUM,
+                    .NewContents = newData.Fks.TekS1.NUM
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekS1.LENG <> newData.Thickness.TekS1.LENG Then
+            If oldData.Fks.TekS1.LENG <> newData.Fks.TekS1.LENG Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -715,13 +715,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS1.LENG,
-                    .NewContents = newData.Thickness.TekS1.LENG
+                    .OldContents = oldData.Fks.TekS1.LENG,
+                    .NewContents = newData.Fks.TekS1.LENG
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekS2.KEI <> newData.Thickness.TekS2.KEI Then
+            If oldData.Fks.TekS2.KEI <> newData.Fks.TekS2.KEI Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -738,13 +738,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS2.KEI,
-                    .NewContents = newData.Thickness.TekS2.KEI
+                    .OldContents = oldData.Fks.TekS2.KEI,
+                    .NewContents = newData.Fks.TekS2.KEI
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekS2.NUM <> newData.Thickness.TekS2.NUM Then
+            If oldData.Fks.TekS2.NUM <> newData.Fks.TekS2.NUM Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -761,13 +761,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS2.NUM,
-                    .NewContents = newData.Thickness.TekS2.NUM
+                    .OldContents = oldData.Fks.TekS2.NUM,
+                    .NewContents = newData.Fks.TekS2.NUM
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Thickness.TekS2.LENG <> newData.Thickness.TekS2.LENG Then
+            If oldData.Fks.TekS2.LENG <> newData.Fks.TekS2.LENG Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -784,15 +784,15 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Thickness.TekS2.LENG,
-                    .NewContents = newData.Thickness.TekS2.LENG
+                    .OldContents = oldData.Fks.TekS2.LENG,
+                    .NewContents = newData.Fks.TekS2.LENG
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
             ' The five Cover sides L, D, R, U and M are compared separately, each producing its
             ' own entry.
-            If oldData.Cover.L <> newData.Cover.L Then
+            If oldData.Kbr.L <> newData.Kbr.L Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -809,13 +809,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Cover.L,
-                    .NewContents = newData.Cover.L
+                    .OldContents = oldData.Kbr.L,
+                    .NewContents = newData.Kbr.L
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Cover.D <> newData.Cover.D Then
+            If oldData.Kbr.D <> newData.Kbr.D Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -832,13 +832,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Cover.D,
-                    .NewContents = newData.Cover.D
+                    .OldContents = oldData.Kbr.D,
+                    .NewContents = newData.Kbr.D
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Cover.R <> newData.Cover.R Then
+            If oldData.Kbr.R <> newData.Kbr.R Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -855,13 +855,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Cover.R,
-                    .NewContents = newData.Cover.R
+                    .OldContents = oldData.Kbr.R,
+                    .NewContents = newData.Kbr.R
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Cover.U <> newData.Cover.U Then
+            If oldData.Kbr.U <> newData.Kbr.U Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -878,13 +878,13 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Cover.U,
-                    .NewContents = newData.Cover.U
+                    .OldContents = oldData.Kbr.U,
+                    .NewContents = newData.Kbr.U
                 }
                 historyCount = historyCount + 1
                 result = 0
             End If
-            If oldData.Cover.M <> newData.Cover.M Then
+            If oldData.Kbr.M <> newData.Kbr.M Then
                 '配列追加
                 ReDim Preserve historyInfo(historyCount)
                 historyInfo(historyCount) = New FileFormat.HISTORYINFOxStructure With {
@@ -901,8 +901,8 @@ Partial Public Class DB
                     .UpdateDate = updateDate,
                     .PcName = Environment.MachineName,
                     .NickName = Environment.UserName,
-                    .OldContents = oldData.Cover.M,
-                    .NewContents = newData.Cover.M
+                    .OldContents = oldData.Kbr.M,
+                    .NewContents = newData.Kbr.M
                 }
                 historyCount = historyCount + 1
                 result = 0

@@ -87,7 +87,7 @@ Partial Public Class DB
                     ' When the first stored match has a different Category and a second match
                     ' exists, the second one is used as the old record; any further matches are
                     ' not looked at.
-                    If orgdata(1) IsNot Nothing AndAlso orgdata(1).Category <> wdata(i).Category And UBound(orgdata) > 1 Then
+                    If orgdata(1) IsNot Nothing AndAlso orgdata(1).Ho <> wdata(i).Ho And UBound(orgdata) > 1 Then
                         orgdata(1) = orgdata(2)
                     End If
                     ' orgdata(1) is Nothing for a record with no stored row, so RecordChanges gets
@@ -374,12 +374,12 @@ Partial Public Class DB
                     _command.Parameters.Add(ITEM11.KeyGID, DbType.Int32).Value = wdata(i).GID
                     _command.Parameters.Add(ITEM01.SNodeID, DbType.Int32).Value = wdata(i).SNodeID
                     _command.Parameters.Add(ITEM01.ENodeID, DbType.Int32).Value = wdata(i).ENodeID
-                    _command.Parameters.Add(ITEM01.Ho, DbType.Int16).Value = wdata(i).Category
+                    _command.Parameters.Add(ITEM01.Ho, DbType.Int16).Value = wdata(i).Ho
                     _command.Parameters.Add(ITEM01.TempID, DbType.String).Value = wdata(i).Fugo
                     _command.Parameters.Add(ITEM11.HeightType, DbType.Int16).Value = wdata(i).Attribute.Flag
                     _command.Parameters.Add(ITEM11.HeightSetFlag, DbType.Int32).Value = wdata(i).Attribute.HVID
-                    _command.Parameters.Add(ITEM11.SUIHEIRC_S, DbType.Double).Value = wdata(i).HorizontalRC.S
-                    _command.Parameters.Add(ITEM11.SUIHEIRC_E, DbType.Double).Value = wdata(i).HorizontalRC.E
+                    _command.Parameters.Add(ITEM11.SUIHEIRC_S, DbType.Double).Value = wdata(i).SUIHEIRC.S
+                    _command.Parameters.Add(ITEM11.SUIHEIRC_E, DbType.Double).Value = wdata(i).SUIHEIRC.E
                     _command.Parameters.Add(ITEM11.Length, DbType.Double).Value = wdata(i).DeLengRC
                     _command.Parameters.Add(ITEM11.BasePointZ01, DbType.Double).Value = wdata(i).OffsetRC.SX
                     _command.Parameters.Add(ITEM11.BasePointZ02, DbType.Double).Value = wdata(i).OffsetRC.SY
@@ -391,32 +391,32 @@ Partial Public Class DB
                     _command.Parameters.Add(ITEM11.FirstOutCutOff_E, DbType.Double).Value = wdata(i).Cutoff.E
                     _command.Parameters.Add(ITEM11.OutIn_S, DbType.String).Value = wdata(i).OutIn.S
                     _command.Parameters.Add(ITEM11.OutIn_E, DbType.String).Value = wdata(i).OutIn.E
-                    _command.Parameters.Add(ITEM11.FirstOutL, DbType.Double).Value = wdata(i).Thickness.LW
-                    _command.Parameters.Add(ITEM11.FirstOutD, DbType.Double).Value = wdata(i).Thickness.DW
-                    _command.Parameters.Add(ITEM11.FirstOutR, DbType.Double).Value = wdata(i).Thickness.RW
-                    _command.Parameters.Add(ITEM11.FirstOutU, DbType.Double).Value = wdata(i).Thickness.UW
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_S, DbType.String).Value = wdata(i).Thickness.TekM1.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_S, DbType.Int16).Value = wdata(i).Thickness.TekM1.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_S, DbType.Double).Value = wdata(i).Thickness.TekM1.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_E, DbType.String).Value = wdata(i).Thickness.TekM2.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_E, DbType.Int16).Value = wdata(i).Thickness.TekM2.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_E, DbType.Double).Value = wdata(i).Thickness.TekM2.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_M1, DbType.String).Value = wdata(i).Thickness.TekM3.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_M1, DbType.Int16).Value = wdata(i).Thickness.TekM3.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_M1, DbType.Double).Value = wdata(i).Thickness.TekM3.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_M2, DbType.String).Value = wdata(i).Thickness.TekS1.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_M2, DbType.Int16).Value = wdata(i).Thickness.TekS1.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_M2, DbType.Double).Value = wdata(i).Thickness.TekS1.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_M3, DbType.String).Value = wdata(i).Thickness.TekS2.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_M3, DbType.Int16).Value = wdata(i).Thickness.TekS2.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_M3, DbType.Double).Value = wdata(i).Thickness.TekS2.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutMatName_H, DbType.String).Value = wdata(i).Thickness.TekH.KEI
-                    _command.Parameters.Add(ITEM11.FirstOutCnt_H, DbType.Int16).Value = wdata(i).Thickness.TekH.NUM
-                    _command.Parameters.Add(ITEM11.FirstOutL_H, DbType.Double).Value = wdata(i).Thickness.TekH.LENG
-                    _command.Parameters.Add(ITEM11.FirstOutParts, DbType.Double).Value = wdata(i).Cover.L
-                    _command.Parameters.Add(ITEM11.FirstOutPartsNo, DbType.Double).Value = wdata(i).Cover.D
-                    _command.Parameters.Add(ITEM11.FirstOutS1, DbType.Double).Value = wdata(i).Cover.R
-                    _command.Parameters.Add(ITEM11.FirstOutSCnt1, DbType.Double).Value = wdata(i).Cover.U
+                    _command.Parameters.Add(ITEM11.FirstOutL, DbType.Double).Value = wdata(i).Fks.LW
+                    _command.Parameters.Add(ITEM11.FirstOutD, DbType.Double).Value = wdata(i).Fks.DW
+                    _command.Parameters.Add(ITEM11.FirstOutR, DbType.Double).Value = wdata(i).Fks.RW
+                    _command.Parameters.Add(ITEM11.FirstOutU, DbType.Double).Value = wdata(i).Fks.UW
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_S, DbType.String).Value = wdata(i).Fks.TekM1.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_S, DbType.Int16).Value = wdata(i).Fks.TekM1.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_S, DbType.Double).Value = wdata(i).Fks.TekM1.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_E, DbType.String).Value = wdata(i).Fks.TekM2.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_E, DbType.Int16).Value = wdata(i).Fks.TekM2.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_E, DbType.Double).Value = wdata(i).Fks.TekM2.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_M1, DbType.String).Value = wdata(i).Fks.TekM3.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_M1, DbType.Int16).Value = wdata(i).Fks.TekM3.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_M1, DbType.Double).Value = wdata(i).Fks.TekM3.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_M2, DbType.String).Value = wdata(i).Fks.TekS1.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_M2, DbType.Int16).Value = wdata(i).Fks.TekS1.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_M2, DbType.Double).Value = wdata(i).Fks.TekS1.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_M3, DbType.String).Value = wdata(i).Fks.TekS2.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_M3, DbType.Int16).Value = wdata(i).Fks.TekS2.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_M3, DbType.Double).Value = wdata(i).Fks.TekS2.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutMatName_H, DbType.String).Value = wdata(i).Fks.TekH.KEI
+                    _command.Parameters.Add(ITEM11.FirstOutCnt_H, DbType.Int16).Value = wdata(i).Fks.TekH.NUM
+                    _command.Parameters.Add(ITEM11.FirstOutL_H, DbType.Double).Value = wdata(i).Fks.TekH.LENG
+                    _command.Parameters.Add(ITEM11.FirstOutParts, DbType.Double).Value = wdata(i).Kbr.L
+                    _command.Parameters.Add(ITEM11.FirstOutPartsNo, DbType.Double).Value = wdata(i).Kbr.D
+                    _command.Parameters.Add(ITEM11.FirstOutS1, DbType.Double).Value = wdata(i).Kbr.R
+                    _command.Parameters.Add(ITEM11.FirstOutSCnt1, DbType.Double).Value = wdata(i).Kbr.U
                     _command.Parameters.Add(ITEM11.FirstOutMCnt1, DbType.Int16).Value = wdata(i).Teichaku.St.Flag
                     _command.Parameters.Add(ITEM11.FirstOutMCnt2, DbType.Int16).Value = wdata(i).Teichaku.En.Flag
                     _command.Parameters.Add(ITEM11.FirstOutMCnt3, DbType.Int16).Value = wdata(i).Teichaku.St.KEI

@@ -86,7 +86,7 @@ Partial Public Class DB
                             Case TABLE_GGGHAI_ENODEID
                                 rdatas(rwcnt).ENodeID = CType(dr.Item(TABLE_GGGHAI_ENODEID), Integer)
                             Case TABLE_GGGHAI_HO
-                                rdatas(rwcnt).Category = CType(dr.Item(TABLE_GGGHAI_HO), Integer)
+                                rdatas(rwcnt).Ho = CType(dr.Item(TABLE_GGGHAI_HO), Integer)
                             Case TABLE_GGGHAI_FUGO
                                 rdatas(rwcnt).Fugo = CType(dr.Item(TABLE_GGGHAI_FUGO), String)
 
@@ -96,9 +96,9 @@ Partial Public Class DB
                                 rdatas(rwcnt).Attribute.HVID = CType(dr.Item(TABLE_GGGHAI_ATT_HVID), Integer)
 
                             Case TABLE_GGGHAI_SUIHEIRC_S
-                                rdatas(rwcnt).HorizontalRC.S = CType(dr.Item(TABLE_GGGHAI_SUIHEIRC_S), Double)
+                                rdatas(rwcnt).SUIHEIRC.S = CType(dr.Item(TABLE_GGGHAI_SUIHEIRC_S), Double)
                             Case TABLE_GGGHAI_SUIHEIRC_E
-                                rdatas(rwcnt).HorizontalRC.E = CType(dr.Item(TABLE_GGGHAI_SUIHEIRC_E), Double)
+                                rdatas(rwcnt).SUIHEIRC.E = CType(dr.Item(TABLE_GGGHAI_SUIHEIRC_E), Double)
 
                             Case TABLE_GGGHAI_DELENGRC
                                 rdatas(rwcnt).DeLengRC = CType(dr.Item(TABLE_GGGHAI_DELENGRC), Double)
@@ -127,63 +127,63 @@ Partial Public Class DB
                                 rdatas(rwcnt).OutIn.E = CType(dr.Item(TABLE_GGGHAI_OUT_IN_E), String)
 
                             Case TABLE_GGGHAI_FKS_LW
-                                rdatas(rwcnt).Thickness.LW = CType(dr.Item(TABLE_GGGHAI_FKS_LW), Double)
+                                rdatas(rwcnt).Fks.LW = CType(dr.Item(TABLE_GGGHAI_FKS_LW), Double)
                             Case TABLE_GGGHAI_FKS_DW
-                                rdatas(rwcnt).Thickness.DW = CType(dr.Item(TABLE_GGGHAI_FKS_DW), Double)
+                                rdatas(rwcnt).Fks.DW = CType(dr.Item(TABLE_GGGHAI_FKS_DW), Double)
                             Case TABLE_GGGHAI_FKS_RW
-                                rdatas(rwcnt).Thickness.RW = CType(dr.Item(TABLE_GGGHAI_FKS_RW), Double)
+                                rdatas(rwcnt).Fks.RW = CType(dr.Item(TABLE_GGGHAI_FKS_RW), Double)
                             Case TABLE_GGGHAI_FKS_UW
-                                rdatas(rwcnt).Thickness.UW = CType(dr.Item(TABLE_GGGHAI_FKS_UW), Double)
+                                rdatas(rwcnt).Fks.UW = CType(dr.Item(TABLE_GGGHAI_FKS_UW), Double)
                             Case TABLE_GGGHAI_FKS_TEKM1_KEI
-                                rdatas(rwcnt).Thickness.TekM1.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_KEI), String)
+                                rdatas(rwcnt).Fks.TekM1.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKM1_NUM
-                                rdatas(rwcnt).Thickness.TekM1.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekM1.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKM1_LENG
-                                rdatas(rwcnt).Thickness.TekM1.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_LENG), Double)
+                                rdatas(rwcnt).Fks.TekM1.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM1_LENG), Double)
 
                             Case TABLE_GGGHAI_FKS_TEKM2_KEI
-                                rdatas(rwcnt).Thickness.TekM2.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_KEI), String)
+                                rdatas(rwcnt).Fks.TekM2.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKM2_NUM
-                                rdatas(rwcnt).Thickness.TekM2.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekM2.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKM2_LENG
-                                rdatas(rwcnt).Thickness.TekM2.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_LENG), Double)
+                                rdatas(rwcnt).Fks.TekM2.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM2_LENG), Double)
 
                             Case TABLE_GGGHAI_FKS_TEKM3_KEI
-                                rdatas(rwcnt).Thickness.TekM3.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_KEI), String)
+                                rdatas(rwcnt).Fks.TekM3.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKM3_NUM
-                                rdatas(rwcnt).Thickness.TekM3.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekM3.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKM3_LENG
-                                rdatas(rwcnt).Thickness.TekM3.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_LENG), Double)
+                                rdatas(rwcnt).Fks.TekM3.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKM3_LENG), Double)
 
                             Case TABLE_GGGHAI_FKS_TEKS1_KEI
-                                rdatas(rwcnt).Thickness.TekS1.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_KEI), String)
+                                rdatas(rwcnt).Fks.TekS1.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKS1_NUM
-                                rdatas(rwcnt).Thickness.TekS1.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekS1.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKS1_LENG
-                                rdatas(rwcnt).Thickness.TekS1.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_LENG), Double)
+                                rdatas(rwcnt).Fks.TekS1.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS1_LENG), Double)
 
                             Case TABLE_GGGHAI_FKS_TEKS2_KEI
-                                rdatas(rwcnt).Thickness.TekS2.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_KEI), String)
+                                rdatas(rwcnt).Fks.TekS2.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKS2_NUM
-                                rdatas(rwcnt).Thickness.TekS2.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekS2.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKS2_LENG
-                                rdatas(rwcnt).Thickness.TekS2.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_LENG), Double)
+                                rdatas(rwcnt).Fks.TekS2.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKS2_LENG), Double)
 
                             Case TABLE_GGGHAI_FKS_TEKH_KEI
-                                rdatas(rwcnt).Thickness.TekH.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_KEI), String)
+                                rdatas(rwcnt).Fks.TekH.KEI = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_KEI), String)
                             Case TABLE_GGGHAI_FKS_TEKH_NUM
-                                rdatas(rwcnt).Thickness.TekH.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_NUM), Integer)
+                                rdatas(rwcnt).Fks.TekH.NUM = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_NUM), Integer)
                             Case TABLE_GGGHAI_FKS_TEKH_LENG
-                                rdatas(rwcnt).Thickness.TekH.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_LENG), Double)
+                                rdatas(rwcnt).Fks.TekH.LENG = CType(dr.Item(TABLE_GGGHAI_FKS_TEKH_LENG), Double)
 
                             Case TABLE_GGGHAI_KBR_L
-                                rdatas(rwcnt).Cover.L = CType(dr.Item(TABLE_GGGHAI_KBR_L), Double)
+                                rdatas(rwcnt).Kbr.L = CType(dr.Item(TABLE_GGGHAI_KBR_L), Double)
                             Case TABLE_GGGHAI_KBR_D
-                                rdatas(rwcnt).Cover.D = CType(dr.Item(TABLE_GGGHAI_KBR_D), Double)
+                                rdatas(rwcnt).Kbr.D = CType(dr.Item(TABLE_GGGHAI_KBR_D), Double)
                             Case TABLE_GGGHAI_KBR_R
-                                rdatas(rwcnt).Cover.R = CType(dr.Item(TABLE_GGGHAI_KBR_R), Double)
+                                rdatas(rwcnt).Kbr.R = CType(dr.Item(TABLE_GGGHAI_KBR_R), Double)
                             Case TABLE_GGGHAI_KBR_U
-                                rdatas(rwcnt).Cover.U = CType(dr.Item(TABLE_GGGHAI_KBR_U), Double)
+                                rdatas(rwcnt).Kbr.U = CType(dr.Item(TABLE_GGGHAI_KBR_U), Double)
 
                             Case TABLE_GGGHAI_TEICHAKU_ST_FLAG
                                 rdatas(rwcnt).Teichaku.St.Flag = CType(dr.Item(TABLE_GGGHAI_TEICHAKU_ST_FLAG), Integer)

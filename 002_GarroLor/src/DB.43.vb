@@ -104,22 +104,22 @@ Partial Public Class DB
             ' Each property below is checked on its own and adds at most one entry, so the entries
             ' come out in the order of these checks. A new property needs its own block with a
             ' matching column and comment.
-            If oldData.HorizontalRC.S <> newData.HorizontalRC.S Then
+            If oldData.SUIHEIRC.S <> newData.SUIHEIRC.S Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.λº(), .Comment = SqlQueryText.jhl(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.HorizontalRC.S), .NewContents = CStr(newData.HorizontalRC.S)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.SUIHEIRC.S), .NewContents = CStr(newData.SUIHEIRC.S)}
                 historyCount += 1
                 result = 0
             End If
 
-            If oldData.HorizontalRC.E <> newData.HorizontalRC.E Then
+            If oldData.SUIHEIRC.E <> newData.SUIHEIRC.E Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.jhm(), .Comment = SqlQueryText.jhn(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.HorizontalRC.E), .NewContents = CStr(newData.HorizontalRC.E)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.SUIHEIRC.E), .NewContents = CStr(newData.SUIHEIRC.E)}
                 historyCount += 1
                 result = 0
             End If
@@ -236,42 +236,42 @@ Partial Public Class DB
                 result = 0
             End If
 
-            If oldData.Thickness.LW <> newData.Thickness.LW Then
+            If oldData.Fks.LW <> newData.Fks.LW Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.ις(), .Comment = SqlQueryText.λΘ(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Thickness.LW), .NewContents = CStr(newData.Thickness.LW)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Fks.LW), .NewContents = CStr(newData.Fks.LW)}
                 historyCount += 1
                 result = 0
             End If
 
-            If oldData.Thickness.DW <> newData.Thickness.DW Then
+            If oldData.Fks.DW <> newData.Fks.DW Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.θе(), .Comment = SqlQueryText.λΙ(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Thickness.DW), .NewContents = CStr(newData.Thickness.DW)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Fks.DW), .NewContents = CStr(newData.Fks.DW)}
                 historyCount += 1
                 result = 0
             End If
 
-            If oldData.Thickness.RW <> newData.Thickness.RW Then
+            If oldData.Fks.RW <> newData.Fks.RW Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.ισ(), .Comment = SqlQueryText.λΚ(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Thickness.RW), .NewContents = CStr(newData.Thickness.RW)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Fks.RW), .NewContents = CStr(newData.Fks.RW)}
                 historyCount += 1
                 result = 0
             End If
 
-            If oldData.Thickness.UW <> newData.Thickness.UW Then
+            If oldData.Fks.UW <> newData.Fks.UW Then
                 ReDim Preserve histories(historyCount)
                 histories(historyCount) = New FileFormat.HISTORYINFOxStructure With {
                     .GID = newData.GID, .STX = startX, .STY = startY, .STZ = startZ, .ENX = endX, .ENY = endY, .ENZ = endZ,
                     .TableName = SqlQueryText.Β(), .ColumnName = SqlQueryText.θд(), .Comment = SqlQueryText.λΛ(), .UpdateDate = updateDate,
-                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Thickness.UW), .NewContents = CStr(newData.Thickness.UW)}
+                    .PcName = Environment.MachineName, .NickName = Environment.UserName, .OldContents = CStr(oldData.Fks.UW), .NewContents = CStr(newData.Fks.UW)}
                 historyCount += 1
                 result = 0
             End If

@@ -56,7 +56,7 @@ Partial Public Class DB
                 ' The same command object is reused for every row and by WritePoints, so the
                 ' parameters are cleared before each row.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.ParamGid, Data.DbType.Int32).Value = wdata(i).GroupId6
+                _command.Parameters.Add(Queries.SqlQueryText.ParamGid, Data.DbType.Int32).Value = wdata(i).GID
                 _command.Parameters.Add(Queries.SqlQueryText.ParamBhid, Data.DbType.Int32).Value = wdata(i).BHID
                 _command.Parameters.Add(Queries.SqlQueryText.ParamThid, Data.DbType.Int32).Value = wdata(i).THID
                 _command.Parameters.Add(Queries.SqlQueryText.ParamWFugo, Data.DbType.String).Value = wdata(i).WFugo
@@ -68,8 +68,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParamSlitSodeEflag, Data.DbType.Int16).Value = wdata(i).Slit.SodeEflag
                 _command.Parameters.Add(Queries.SqlQueryText.ParamSlitOpenSflag, Data.DbType.Int16).Value = wdata(i).Slit.OpenSflag
                 _command.Parameters.Add(Queries.SqlQueryText.ParamSlitOpenEflag, Data.DbType.Int16).Value = wdata(i).Slit.OpenEflag
-                _command.Parameters.Add(Queries.SqlQueryText.ParamFinishLw, Data.DbType.Double).Value = wdata(i).Finish.LW
-                _command.Parameters.Add(Queries.SqlQueryText.ParamFinishRw, Data.DbType.Double).Value = wdata(i).Finish.RW
+                _command.Parameters.Add(Queries.SqlQueryText.ParamFinishLw, Data.DbType.Double).Value = wdata(i).Fks.LW
+                _command.Parameters.Add(Queries.SqlQueryText.ParamFinishRw, Data.DbType.Double).Value = wdata(i).Fks.RW
                 _command.Parameters.Add(Queries.SqlQueryText.ParamFuseUFlag, Data.DbType.String).Value = wdata(i).FugoPos.FuseU.Flag
                 _command.Parameters.Add(Queries.SqlQueryText.ParamFuseUXpos, Data.DbType.Double).Value = wdata(i).FugoPos.FuseU.Xpos
                 _command.Parameters.Add(Queries.SqlQueryText.ParamFuseUYpos, Data.DbType.Double).Value = wdata(i).FugoPos.FuseU.Ypos
@@ -83,11 +83,11 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.ParamJikuYXpos, Data.DbType.Double).Value = wdata(i).FugoPos.JikuY.Xpos
                 _command.Parameters.Add(Queries.SqlQueryText.ParamJikuYYpos, Data.DbType.Double).Value = wdata(i).FugoPos.JikuY.Ypos
                 _command.Parameters.Add(Queries.SqlQueryText.ParamGuid, Data.DbType.String).Value = wdata(i).GUID
-                _command.Parameters.Add(Queries.SqlQueryText.ParamAttFlag, Data.DbType.Int16).Value = wdata(i).Attribute.Flag
-                _command.Parameters.Add(Queries.SqlQueryText.ParamAttHvid, Data.DbType.Int32).Value = wdata(i).Attribute.HVID
+                _command.Parameters.Add(Queries.SqlQueryText.ParamAttFlag, Data.DbType.Int16).Value = wdata(i).ATT.Flag
+                _command.Parameters.Add(Queries.SqlQueryText.ParamAttHvid, Data.DbType.Int32).Value = wdata(i).ATT.HVID
                 ' Building is bound in both flag modes; only the column text differs between
                 ' ColBuilding and ColBuildingLast.
-                _command.Parameters.Add(Queries.SqlQueryText.ParamBuilding, Data.DbType.Int32).Value = wdata(i).Building
+                _command.Parameters.Add(Queries.SqlQueryText.ParamBuilding, Data.DbType.Int32).Value = wdata(i).BUI
                 If BasicTool.DevelopmentFlag.WallSideOutIn Then
                     _command.Parameters.Add(Queries.SqlQueryText.ParamSideLeft, Data.DbType.Int32).Value = wdata(i).SideType.Left
                     _command.Parameters.Add(Queries.SqlQueryText.ParamSideRight, Data.DbType.Int32).Value = wdata(i).SideType.Right
@@ -97,8 +97,8 @@ Partial Public Class DB
                 _command.CommandText = udata
                 ans = _command.ExecuteNonQuery
                 If ans > 0 Then ans = 0 Else ans = 10000
-                ' The wall's points are inserted right after its row, keyed by the same GroupId6.
-                ans = WritePoints(wdata(i).GroupId6, wdata(i).Point)
+                ' The wall's points are inserted right after its row, keyed by the same GID.
+                ans = WritePoints(wdata(i).GID, wdata(i).Point)
             Next
         Catch ex1 As SQLiteException
             ans = ex1.ErrorCode
@@ -220,7 +220,7 @@ Partial Public Class DB
                         Select Case colName               'カラム名で判定
                             'Table:WWWHAI ------------------------------------------
                             Case Queries.SqlQueryText.NameGid
-                                rdatas(i).GroupId6 = bdr(Queries.SqlQueryText.NameGid)
+                                rdatas(i).GID = bdr(Queries.SqlQueryText.NameGid)
                             Case Queries.SqlQueryText.NameBhid
                                 rdatas(i).BHID = bdr(Queries.SqlQueryText.NameBhid)
                             Case Queries.SqlQueryText.NameThid
@@ -246,9 +246,9 @@ Partial Public Class DB
                                 rdatas(i).Slit.OpenEflag = bdr(Queries.SqlQueryText.NameSlitOpenEflag)
 
                             Case Queries.SqlQueryText.NameFinishLw
-                                rdatas(i).Finish.LW = bdr(Queries.SqlQueryText.NameFinishLw)
+                                rdatas(i).Fks.LW = bdr(Queries.SqlQueryText.NameFinishLw)
                             Case Queries.SqlQueryText.NameFinishRw
-                                rdatas(i).Finish.RW = bdr(Queries.SqlQueryText.NameFinishRw)
+                                rdatas(i).Fks.RW = bdr(Queries.SqlQueryText.NameFinishRw)
 
                             Case Queries.SqlQueryText.NameFuseUFlag
                                 rdatas(i).FugoPos.FuseU.Flag = bdr(Queries.SqlQueryText.NameFuseUFlag)
@@ -281,11 +281,11 @@ Partial Public Class DB
                             Case Queries.SqlQueryText.NameGuid
                                 rdatas(i).GUID = bdr(Queries.SqlQueryText.NameGuid)
                             Case Queries.SqlQueryText.NameAttFlag
-                                rdatas(i).Attribute.Flag = bdr(Queries.SqlQueryText.NameAttFlag)
+                                rdatas(i).ATT.Flag = bdr(Queries.SqlQueryText.NameAttFlag)
                             Case Queries.SqlQueryText.NameAttHvid
-                                rdatas(i).Attribute.HVID = bdr(Queries.SqlQueryText.NameAttHvid)
+                                rdatas(i).ATT.HVID = bdr(Queries.SqlQueryText.NameAttHvid)
                             Case Queries.SqlQueryText.NameBuilding
-                                rdatas(i).Building = bdr(Queries.SqlQueryText.NameBuilding)
+                                rdatas(i).BUI = bdr(Queries.SqlQueryText.NameBuilding)
                             Case Queries.SqlQueryText.NameSideLeft
                                 rdatas(i).SideType.Left = bdr(Queries.SqlQueryText.NameSideLeft)
                             Case Queries.SqlQueryText.NameSideRight
@@ -305,7 +305,7 @@ Partial Public Class DB
                     ' Points are loaded only when Corner is above 1. Other records keep Point as
                     ' created above.
                     If rdatas(ii).Corner > 1 Then       'Wallの場合はPOINT座標を取得する
-                        bi = LoadNodePoints(rdatas(ii).GroupId6, rdatas(ii).Point)
+                        bi = LoadNodePoints(rdatas(ii).GID, rdatas(ii).Point)
                         ' A point failure stops the loop, so later records get neither points nor
                         ' openings.
                         If bi <> 0 Then
@@ -314,8 +314,8 @@ Partial Public Class DB
                         End If
                     End If
                     ' Openings are looked up for every record, whatever its Corner, by its
-                    ' GroupId6.
-                    Dim searchString As String = Queries.SqlQueryText.WhereWgidFrom & rdatas(ii).GroupId6
+                    ' GID.
+                    Dim searchString As String = Queries.SqlQueryText.WhereWgidFrom & rdatas(ii).GID
                     LoadRecords(rdatas(ii).Open, searchString)
                 Next
             End If

@@ -250,25 +250,25 @@ Partial Public Class DB
         stSQL &= Queries.SqlQueryText.OpenNTekLengthValue()
 
         Try
-            ' Slot 0 is never written, and entries with GroupId5 = 0 are skipped. Each row is a
+            ' Slot 0 is never written, and entries with GID = 0 are skipped. Each row is a
             ' separate statement with no transaction here, so an exception stops the loop and
             ' leaves earlier rows inserted.
             For lngN = 1 To UBound(OPN, 1)
-                If OPN(lngN).GroupId5 <> 0 Then
+                If OPN(lngN).GID <> 0 Then
                     ' The command object is shared and the same parameter names are added for
                     ' every row, so the list is cleared each time.
                     _command.Parameters.Clear()
-                    _command.Parameters.Add(Queries.SqlQueryText.GidParam(), DbType.Int32).Value = OPN(lngN).GroupId5
+                    _command.Parameters.Add(Queries.SqlQueryText.GidParam(), DbType.Int32).Value = OPN(lngN).GID
                     _command.Parameters.Add(Queries.SqlQueryText.WallIdParam(), DbType.Int32).Value = OPN(lngN).WallID
                     _command.Parameters.Add(Queries.SqlQueryText.FugoParam(), DbType.String).Value = OPN(lngN).Fugo
-                    _command.Parameters.Add(Queries.SqlQueryText.CategoryParam(), DbType.String).Value = OPN(lngN).Category
-                    _command.Parameters.Add(Queries.SqlQueryText.TypeCodeParam(), DbType.Int16).Value = OPN(lngN).TypeCode
-                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftXParam(), DbType.Double).Value = CDbl(OPN(lngN).LowerLeftX)
-                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftYParam(), DbType.Double).Value = CDbl(OPN(lngN).LowerLeftY)
-                    _command.Parameters.Add(Queries.SqlQueryText.XLabelParam(), DbType.String).Value = OPN(lngN).XLabel
-                    _command.Parameters.Add(Queries.SqlQueryText.YLabelParam(), DbType.String).Value = OPN(lngN).YLabel
-                    _command.Parameters.Add(Queries.SqlQueryText.WidthParam(), DbType.Double).Value = CDbl(OPN(lngN).Width17)
-                    _command.Parameters.Add(Queries.SqlQueryText.HeightParam(), DbType.Double).Value = CDbl(OPN(lngN).Height15)
+                    _command.Parameters.Add(Queries.SqlQueryText.CategoryParam(), DbType.String).Value = OPN(lngN).SYU
+                    _command.Parameters.Add(Queries.SqlQueryText.TypeCodeParam(), DbType.Int16).Value = OPN(lngN).KTYP
+                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftXParam(), DbType.Double).Value = CDbl(OPN(lngN).XLL)
+                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftYParam(), DbType.Double).Value = CDbl(OPN(lngN).YLL)
+                    _command.Parameters.Add(Queries.SqlQueryText.XLabelParam(), DbType.String).Value = OPN(lngN).XIT
+                    _command.Parameters.Add(Queries.SqlQueryText.YLabelParam(), DbType.String).Value = OPN(lngN).YIT
+                    _command.Parameters.Add(Queries.SqlQueryText.WidthParam(), DbType.Double).Value = CDbl(OPN(lngN).WWW)
+                    _command.Parameters.Add(Queries.SqlQueryText.HeightParam(), DbType.Double).Value = CDbl(OPN(lngN).HHH)
                     _command.Parameters.Add(Queries.SqlQueryText.GuidParam(), DbType.String).Value = OPN(lngN).GUID
                     _command.Parameters.Add(Queries.SqlQueryText.OpenTTekNumParam(), DbType.Int16).Value = OPN(lngN).OpenTTEK.NUM
                     _command.Parameters.Add(Queries.SqlQueryText.OpenTTekKeiParam(), DbType.String).Value = OPN(lngN).OpenTTEK.KEI
@@ -341,27 +341,27 @@ Partial Public Class DB
                     If rc.IsDBNull(i) Then Continue For
                     Select Case rc.GetName(i)
                         Case Queries.SqlQueryText.GidColumn()
-                            OPN(lngN).GroupId5 = CType(rc.Item(Queries.SqlQueryText.GidColumn()), Integer)
+                            OPN(lngN).GID = CType(rc.Item(Queries.SqlQueryText.GidColumn()), Integer)
                         Case Queries.SqlQueryText.WallIdColumn()
                             OPN(lngN).WallID = CType(rc.Item(Queries.SqlQueryText.WallIdColumn()), Integer)
                         Case Queries.SqlQueryText.FugoColumn()
                             OPN(lngN).Fugo = CType(rc.Item(Queries.SqlQueryText.FugoColumn()), String)
                         Case Queries.SqlQueryText.CategoryColumn()
-                            OPN(lngN).Category = CType(rc.Item(Queries.SqlQueryText.CategoryColumn()), String)
+                            OPN(lngN).SYU = CType(rc.Item(Queries.SqlQueryText.CategoryColumn()), String)
                         Case Queries.SqlQueryText.TypeCodeColumn()
-                            OPN(lngN).TypeCode = CType(rc.Item(Queries.SqlQueryText.TypeCodeColumn()), Integer)
+                            OPN(lngN).KTYP = CType(rc.Item(Queries.SqlQueryText.TypeCodeColumn()), Integer)
                         Case Queries.SqlQueryText.LowerLeftXColumn()
-                            OPN(lngN).LowerLeftX = CType(rc.Item(Queries.SqlQueryText.LowerLeftXColumn()), Double)
+                            OPN(lngN).XLL = CType(rc.Item(Queries.SqlQueryText.LowerLeftXColumn()), Double)
                         Case Queries.SqlQueryText.LowerLeftYColumn()
-                            OPN(lngN).LowerLeftY = CType(rc.Item(Queries.SqlQueryText.LowerLeftYColumn()), Double)
+                            OPN(lngN).YLL = CType(rc.Item(Queries.SqlQueryText.LowerLeftYColumn()), Double)
                         Case Queries.SqlQueryText.XLabelColumn()
-                            OPN(lngN).XLabel = CType(rc.Item(Queries.SqlQueryText.XLabelColumn()), String)
+                            OPN(lngN).XIT = CType(rc.Item(Queries.SqlQueryText.XLabelColumn()), String)
                         Case Queries.SqlQueryText.YLabelColumn()
-                            OPN(lngN).YLabel = CType(rc.Item(Queries.SqlQueryText.YLabelColumn()), String)
+                            OPN(lngN).YIT = CType(rc.Item(Queries.SqlQueryText.YLabelColumn()), String)
                         Case Queries.SqlQueryText.WidthColumn()
-                            OPN(lngN).Width17 = CType(rc.Item(Queries.SqlQueryText.WidthColumn()), Double)
+                            OPN(lngN).WWW = CType(rc.Item(Queries.SqlQueryText.WidthColumn()), Double)
                         Case Queries.SqlQueryText.HeightColumn()
-                            OPN(lngN).Height15 = CType(rc.Item(Queries.SqlQueryText.HeightColumn()), Double)
+                            OPN(lngN).HHH = CType(rc.Item(Queries.SqlQueryText.HeightColumn()), Double)
                         Case Queries.SqlQueryText.GuidColumn()
                             OPN(lngN).GUID = CType(rc.Item(Queries.SqlQueryText.GuidColumn()), String)
                         Case Queries.SqlQueryText.OpenTTekNumColumn()

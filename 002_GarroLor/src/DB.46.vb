@@ -100,13 +100,13 @@ Partial Public Class DB
                 ' Clearing is needed because the command still holds the node point parameters
                 ' from the previous wall.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(AccessStrings.Xwwhai.PrmGID, System.Data.DbType.Int32).Value = wdata(i).GroupId8
+                _command.Parameters.Add(AccessStrings.Xwwhai.PrmGID, System.Data.DbType.Int32).Value = wdata(i).GID
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmBHID, System.Data.DbType.Int32).Value = wdata(i).BHID
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmTHID, System.Data.DbType.Int32).Value = wdata(i).THID
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmWFugo, System.Data.DbType.String).Value = wdata(i).WFugo
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmCorner, System.Data.DbType.Int16).Value = wdata(i).Corner
-                _command.Parameters.Add(AccessStrings.Xwwhai.PrmLW, System.Data.DbType.Double).Value = wdata(i).Finish.LW
-                _command.Parameters.Add(AccessStrings.Xwwhai.PrmRW, System.Data.DbType.Double).Value = wdata(i).Finish.RW
+                _command.Parameters.Add(AccessStrings.Xwwhai.PrmLW, System.Data.DbType.Double).Value = wdata(i).Fks.LW
+                _command.Parameters.Add(AccessStrings.Xwwhai.PrmRW, System.Data.DbType.Double).Value = wdata(i).Fks.RW
 
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmFuseUFlag, System.Data.DbType.String).Value = wdata(i).FugoPos.FuseU.Flag
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmFuseUX, System.Data.DbType.Double).Value = wdata(i).FugoPos.FuseU.Xpos
@@ -121,7 +121,7 @@ Partial Public Class DB
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmJikuYX, System.Data.DbType.Double).Value = wdata(i).FugoPos.JikuY.Xpos
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmJikuYY, System.Data.DbType.Double).Value = wdata(i).FugoPos.JikuY.Ypos
                 _command.Parameters.Add(AccessStrings.Xwwhai.PrmGUID, System.Data.DbType.String).Value = wdata(i).GUID
-                _command.Parameters.Add(AccessStrings.Xwwhai.PrmBui, System.Data.DbType.Int32).Value = wdata(i).Building
+                _command.Parameters.Add(AccessStrings.Xwwhai.PrmBui, System.Data.DbType.Int32).Value = wdata(i).BUI
                 If BasicTool.DevelopmentFlag.WallSideOutIn Then
                     _command.Parameters.Add(AccessStrings.Xwwhai.PrmSideTypeL, System.Data.DbType.Int32).Value = wdata(i).SideType.Left
                     _command.Parameters.Add(AccessStrings.Xwwhai.PrmSideTypeR, System.Data.DbType.Int32).Value = wdata(i).SideType.Right
@@ -134,8 +134,8 @@ Partial Public Class DB
                 Else
                     retnum = 10000
                 End If
-                ' Node points are written right after their wall, keyed by the same GroupId8.
-                retnum = WriteNodePoints(wdata(i).GroupId8, wdata(i).Point)
+                ' Node points are written right after their wall, keyed by the same GID.
+                retnum = WriteNodePoints(wdata(i).GID, wdata(i).Point)
 
             Next
         Catch ex As SQLiteException
@@ -294,7 +294,7 @@ Partial Public Class DB
                         Select Case FieldName
 
                             Case AccessStrings.Xwwhai.FldGID
-                                rdatas(cnt).GroupId8 = rs.Item(AccessStrings.Xwwhai.FldGID)
+                                rdatas(cnt).GID = rs.Item(AccessStrings.Xwwhai.FldGID)
                             Case AccessStrings.Xwwhai.FldBHID
                                 rdatas(cnt).BHID = rs.Item(AccessStrings.Xwwhai.FldBHID)
                             Case AccessStrings.Xwwhai.FldTHID
@@ -304,9 +304,9 @@ Partial Public Class DB
                             Case AccessStrings.Xwwhai.FldCorner
                                 rdatas(cnt).Corner = rs.Item(AccessStrings.Xwwhai.FldCorner)
                             Case AccessStrings.Xwwhai.FldLW
-                                rdatas(cnt).Finish.LW = rs.Item(AccessStrings.Xwwhai.FldLW)
+                                rdatas(cnt).Fks.LW = rs.Item(AccessStrings.Xwwhai.FldLW)
                             Case AccessStrings.Xwwhai.FldRW
-                                rdatas(cnt).Finish.RW = rs.Item(AccessStrings.Xwwhai.FldRW)
+                                rdatas(cnt).Fks.RW = rs.Item(AccessStrings.Xwwhai.FldRW)
 
                             Case AccessStrings.Xwwhai.FldFuseUFlag
                                 rdatas(cnt).FugoPos.FuseU.Flag = rs.Item(AccessStrings.Xwwhai.FldFuseUFlag)
@@ -337,7 +337,7 @@ Partial Public Class DB
                             Case AccessStrings.Xwwhai.FldGUID
                                 rdatas(cnt).GUID = rs.Item(AccessStrings.Xwwhai.FldGUID)
                             Case AccessStrings.Xwwhai.FldBui
-                                rdatas(cnt).Building = rs.Item(AccessStrings.Xwwhai.FldBui)
+                                rdatas(cnt).BUI = rs.Item(AccessStrings.Xwwhai.FldBui)
                             Case AccessStrings.Xwwhai.FldSideTypeL
                                 rdatas(cnt).SideType.Left = rs.Item(AccessStrings.Xwwhai.FldSideTypeL)
                             Case AccessStrings.Xwwhai.FldSideTypeR
@@ -364,13 +364,13 @@ Partial Public Class DB
                     ' with no stored points fails the whole read, because ReadNodePoints returns
                     ' 10000 for none.
                     If rdatas(j).Corner > 1 Then
-                        rtn = ReadNodePoints(rdatas(j).GroupId8, rdatas(j).Point)
+                        rtn = ReadNodePoints(rdatas(j).GID, rdatas(j).Point)
                         If rtn <> 0 Then
                             rtn = 10000
                             Exit For
                         End If
                     End If
-                    Dim sk2 As String = AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GroupId8)
+                    Dim sk2 As String = AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GID)
                     Me.LoadXwkhaiRecords(rdatas(j).Open, sk2)
 
 

@@ -117,17 +117,17 @@ Partial Public Class DB
                 ' The same command object is reused for every record, so the previous record's
                 ' parameters must be removed before adding this one's.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(ColumnNames.θь(), DbType.Int32).Value = records(i).GroupId7
+                _command.Parameters.Add(ColumnNames.θь(), DbType.Int32).Value = records(i).GID
                 _command.Parameters.Add(ColumnNames.κЦ(), DbType.Int32).Value = records(i).WallID
                 _command.Parameters.Add(ColumnNames.ΈЖ(), DbType.String).Value = records(i).Fugo
-                _command.Parameters.Add(ColumnNames.Υү(), DbType.String).Value = records(i).Category
-                _command.Parameters.Add(ColumnNames.kei(), DbType.Int16).Value = records(i).TypeCode
-                _command.Parameters.Add(ColumnNames.κШ(), DbType.Double).Value = CDbl(records(i).LowerLeftX)
-                _command.Parameters.Add(ColumnNames.κЩ(), DbType.Double).Value = CDbl(records(i).LowerLeftY)
-                _command.Parameters.Add(ColumnNames.κЪ(), DbType.String).Value = records(i).XLabel
-                _command.Parameters.Add(ColumnNames.κЫ(), DbType.String).Value = records(i).YLabel
-                _command.Parameters.Add(ColumnNames.κЬ(), DbType.Double).Value = CDbl(records(i).Width18)
-                _command.Parameters.Add(ColumnNames.κЭ(), DbType.Double).Value = CDbl(records(i).Height16)
+                _command.Parameters.Add(ColumnNames.Υү(), DbType.String).Value = records(i).SYU
+                _command.Parameters.Add(ColumnNames.kei(), DbType.Int16).Value = records(i).KTYP
+                _command.Parameters.Add(ColumnNames.κШ(), DbType.Double).Value = CDbl(records(i).XLL)
+                _command.Parameters.Add(ColumnNames.κЩ(), DbType.Double).Value = CDbl(records(i).YLL)
+                _command.Parameters.Add(ColumnNames.κЪ(), DbType.String).Value = records(i).XIT
+                _command.Parameters.Add(ColumnNames.κЫ(), DbType.String).Value = records(i).YIT
+                _command.Parameters.Add(ColumnNames.κЬ(), DbType.Double).Value = CDbl(records(i).WWW)
+                _command.Parameters.Add(ColumnNames.κЭ(), DbType.Double).Value = CDbl(records(i).HHH)
                 _command.Parameters.Add(ColumnNames.ΫЌ(), DbType.String).Value = records(i).GUID
                 _command.Parameters.Add(ColumnNames.Φо(), DbType.Int16).Value = records(i).OpenTTEK.NUM
                 _command.Parameters.Add(ColumnNames.Φп(), DbType.String).Value = records(i).OpenTTEK.KEI
@@ -219,27 +219,27 @@ Partial Public Class DB
                         fieldName = reader.GetName(fieldIndex)
                         Select Case fieldName
                             Case ColumnNames.θа()
-                                records(row).GroupId7 = CType(reader(ColumnNames.θа()), Integer)
+                                records(row).GID = CType(reader(ColumnNames.θа()), Integer)
                             Case ColumnNames.κЄ()
                                 records(row).WallID = CType(reader(ColumnNames.κЄ()), Integer)
                             Case ColumnNames.Έδ()
                                 records(row).Fugo = CType(reader(ColumnNames.Έδ()), String)
                             Case ColumnNames.Υΰ()
-                                records(row).Category = CType(reader(ColumnNames.Υΰ()), String)
+                                records(row).SYU = CType(reader(ColumnNames.Υΰ()), String)
                             Case ColumnNames.κЅ()
-                                records(row).TypeCode = CType(reader(ColumnNames.κЅ()), Integer)
+                                records(row).KTYP = CType(reader(ColumnNames.κЅ()), Integer)
                             Case ColumnNames.κІ()
-                                records(row).LowerLeftX = CType(reader(ColumnNames.κІ()), Double)
+                                records(row).XLL = CType(reader(ColumnNames.κІ()), Double)
                             Case ColumnNames.κЇ()
-                                records(row).LowerLeftY = CType(reader(ColumnNames.κЇ()), Double)
+                                records(row).YLL = CType(reader(ColumnNames.κЇ()), Double)
                             Case ColumnNames.κЈ()
-                                records(row).XLabel = CType(reader(ColumnNames.κЈ()), String)
+                                records(row).XIT = CType(reader(ColumnNames.κЈ()), String)
                             Case ColumnNames.κЉ()
-                                records(row).YLabel = CType(reader(ColumnNames.κЉ()), String)
+                                records(row).YIT = CType(reader(ColumnNames.κЉ()), String)
                             Case ColumnNames.aui()
-                                records(row).Width18 = CType(reader(ColumnNames.aui()), Double)
+                                records(row).WWW = CType(reader(ColumnNames.aui()), Double)
                             Case ColumnNames.κЊ()
-                                records(row).Height16 = CType(reader(ColumnNames.κЊ()), Double)
+                                records(row).HHH = CType(reader(ColumnNames.κЊ()), Double)
                             Case ColumnNames.ΫΣ()
                                 records(row).GUID = CType(reader(ColumnNames.ΫΣ()), String)
                             Case ColumnNames.ΦЃ()
@@ -435,7 +435,7 @@ Partial Public Class DB
                 ' Clearing is required because the single shared command is reused for each
                 ' member.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(ColumnNames.θь(), DbType.Int32).Value = wdata(i).GroupId2
+                _command.Parameters.Add(ColumnNames.θь(), DbType.Int32).Value = wdata(i).GID
                 _command.Parameters.Add(ColumnNames.ιф(), DbType.Int32).Value = wdata(i).SNodeID
                 _command.Parameters.Add(ColumnNames.ιч(), DbType.Int32).Value = wdata(i).ENodeID
                 _command.Parameters.Add(ColumnNames.κΰ(), DbType.Double).Value = wdata(i).Offset.SX
@@ -445,8 +445,8 @@ Partial Public Class DB
                 _command.Parameters.Add(ColumnNames.κδ(), DbType.Double).Value = wdata(i).Offset.SZ
                 _command.Parameters.Add(ColumnNames.κε(), DbType.Double).Value = wdata(i).Offset.EZ
                 _command.Parameters.Add(ColumnNames.ΈЖ(), DbType.String).Value = wdata(i).Fugo
-                _command.Parameters.Add(ColumnNames.κζ(), DbType.Int16).Value = wdata(i).Attribute.Flag
-                _command.Parameters.Add(ColumnNames.κη(), DbType.Int32).Value = wdata(i).Attribute.HVID
+                _command.Parameters.Add(ColumnNames.κζ(), DbType.Int16).Value = wdata(i).ATT.Flag
+                _command.Parameters.Add(ColumnNames.κη(), DbType.Int32).Value = wdata(i).ATT.HVID
                 _command.Parameters.Add(ColumnNames.ιю(), DbType.Int16).Value = wdata(i).Sigu.S
                 _command.Parameters.Add(ColumnNames.ιя(), DbType.Int16).Value = wdata(i).Sigu.E
                 _command.Parameters.Add(ColumnNames.ιё(), DbType.Double).Value = wdata(i).Angle
@@ -468,8 +468,8 @@ Partial Public Class DB
                 _command.Parameters.Add(ColumnNames.ιѓ(), DbType.Int16).Value = wdata(i).AutoFlagS
                 _command.Parameters.Add(ColumnNames.ιє(), DbType.Int16).Value = wdata(i).AutoFlagE
                 _command.Parameters.Add(ColumnNames.eef(), DbType.Int16).Value = wdata(i).Kind
-                _command.Parameters.Add(ColumnNames.κπ(), DbType.Int16).Value = wdata(i).Shape2
-                ' Two group numbers are stored per member: GroupId2 under one name and GroupID
+                _command.Parameters.Add(ColumnNames.κπ(), DbType.Int16).Value = wdata(i).KEIJYO
+                ' Two group numbers are stored per member: GID under one name and GroupID
                 ' under another. They are separate fields, not duplicates.
                 _command.Parameters.Add(ColumnNames.κρ(), DbType.Int32).Value = wdata(i).GroupID
 

@@ -54,9 +54,9 @@ Partial Public Class DB
                         Dim sName As String = dr.GetName(cntC)
                         Select Case sName
                             Case Queries.SqlQueryText.GID_
-                                ' GID fills GroupId2, while GroupID_ fills GroupID. These are two
+                                ' GID fills GID, while GroupID_ fills GroupID. These are two
                                 ' separate fields.
-                                rdatas(cntR).GroupId2 = dr(Queries.SqlQueryText.GID_)
+                                rdatas(cntR).GID = dr(Queries.SqlQueryText.GID_)
                             Case Queries.SqlQueryText.SNodeID_
                                 rdatas(cntR).SNodeID = dr(Queries.SqlQueryText.SNodeID_)
                             Case Queries.SqlQueryText.ENodeID_
@@ -76,9 +76,9 @@ Partial Public Class DB
                             Case Queries.SqlQueryText.Fugo_
                                 rdatas(cntR).Fugo = dr(Queries.SqlQueryText.Fugo_)
                             Case Queries.SqlQueryText.ATT_Flag
-                                rdatas(cntR).Attribute.Flag = dr(Queries.SqlQueryText.ATT_Flag)
+                                rdatas(cntR).ATT.Flag = dr(Queries.SqlQueryText.ATT_Flag)
                             Case Queries.SqlQueryText.ATT_HVID
-                                rdatas(cntR).Attribute.HVID = dr(Queries.SqlQueryText.ATT_HVID)
+                                rdatas(cntR).ATT.HVID = dr(Queries.SqlQueryText.ATT_HVID)
                             Case Queries.SqlQueryText.Sigu_S
                                 rdatas(cntR).Sigu.S = dr(Queries.SqlQueryText.Sigu_S)
                             Case Queries.SqlQueryText.Sigu_E
@@ -122,8 +122,8 @@ Partial Public Class DB
                             Case Queries.SqlQueryText.Kind_
                                 rdatas(cntR).Kind = dr(Queries.SqlQueryText.Kind_)
                             Case Queries.SqlQueryText.Keijyo_
-                                ' The KEIJYO column is stored in Shape2.
-                                rdatas(cntR).Shape2 = dr(Queries.SqlQueryText.Keijyo_)
+                                ' The KEIJYO column is stored in KEIJYO.
+                                rdatas(cntR).KEIJYO = dr(Queries.SqlQueryText.Keijyo_)
                             Case Queries.SqlQueryText.GroupID_
                                 rdatas(cntR).GroupID = dr(Queries.SqlQueryText.GroupID_)
                         End Select

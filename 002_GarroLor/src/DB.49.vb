@@ -153,7 +153,7 @@ Partial Public Class DB
                 ' Each parameter name comes from SqlQueryText and must match a placeholder in the
                 ' concatenated INSERT text. A name with no placeholder, or a placeholder with no
                 ' value, makes the insert fail for that row.
-                _command.Parameters.Add(ab.SqlQueryText.ParamGroupId(), DbType.Int32).Value = wdata(n).GroupId4
+                _command.Parameters.Add(ab.SqlQueryText.ParamGroupId(), DbType.Int32).Value = wdata(n).GID
                 _command.Parameters.Add(ab.SqlQueryText.ParamStartNodeId(), DbType.Int32).Value = wdata(n).SNodeID
                 _command.Parameters.Add(ab.SqlQueryText.ParamEndNodeId(), DbType.Int32).Value = wdata(n).ENodeID
                 _command.Parameters.Add(ab.SqlQueryText.ParamFugo(), DbType.String).Value = wdata(n).Fugo
@@ -163,10 +163,10 @@ Partial Public Class DB
                 _command.Parameters.Add(ab.SqlQueryText.ParamOffsetEndX(), DbType.Double).Value = wdata(n).OffsetRC.EX
                 _command.Parameters.Add(ab.SqlQueryText.ParamOffsetEndY(), DbType.Double).Value = wdata(n).OffsetRC.EY
                 _command.Parameters.Add(ab.SqlQueryText.ParamOffsetEndZ(), DbType.Double).Value = wdata(n).OffsetRC.EZ
-                _command.Parameters.Add(ab.SqlQueryText.ParamFinishLeft(), DbType.Double).Value = wdata(n).Finish.LW
-                _command.Parameters.Add(ab.SqlQueryText.ParamFinishDown(), DbType.Double).Value = wdata(n).Finish.DW
-                _command.Parameters.Add(ab.SqlQueryText.ParamFinishRight(), DbType.Double).Value = wdata(n).Finish.RW
-                _command.Parameters.Add(ab.SqlQueryText.ParamFinishUp(), DbType.Double).Value = wdata(n).Finish.UW
+                _command.Parameters.Add(ab.SqlQueryText.ParamFinishLeft(), DbType.Double).Value = wdata(n).Fks.LW
+                _command.Parameters.Add(ab.SqlQueryText.ParamFinishDown(), DbType.Double).Value = wdata(n).Fks.DW
+                _command.Parameters.Add(ab.SqlQueryText.ParamFinishRight(), DbType.Double).Value = wdata(n).Fks.RW
+                _command.Parameters.Add(ab.SqlQueryText.ParamFinishUp(), DbType.Double).Value = wdata(n).Fks.UW
                 _command.Parameters.Add(ab.SqlQueryText.ParamSiguStart(), DbType.Int16).Value = wdata(n).Sigu.S
                 _command.Parameters.Add(ab.SqlQueryText.ParamSiguEnd(), DbType.Int16).Value = wdata(n).Sigu.E
                 _command.Parameters.Add(ab.SqlQueryText.ParamAngle(), DbType.Double).Value = wdata(n).Angle
@@ -180,10 +180,10 @@ Partial Public Class DB
                 _command.Parameters.Add(ab.SqlQueryText.ParamGuid(), DbType.String).Value = wdata(n).GUID
                 _command.Parameters.Add(ab.SqlQueryText.ParamAutoFlagStart(), DbType.Int16).Value = wdata(n).AutoFlagS
                 _command.Parameters.Add(ab.SqlQueryText.ParamAutoFlagEnd(), DbType.Int16).Value = wdata(n).AutoFlagE
-                _command.Parameters.Add(ab.SqlQueryText.ParamCoverLeft(), DbType.Double).Value = wdata(n).Cover.L
-                _command.Parameters.Add(ab.SqlQueryText.ParamCoverDown(), DbType.Double).Value = wdata(n).Cover.D
-                _command.Parameters.Add(ab.SqlQueryText.ParamCoverRight(), DbType.Double).Value = wdata(n).Cover.R
-                _command.Parameters.Add(ab.SqlQueryText.ParamCoverUp(), DbType.Double).Value = wdata(n).Cover.U
+                _command.Parameters.Add(ab.SqlQueryText.ParamCoverLeft(), DbType.Double).Value = wdata(n).Kbr.L
+                _command.Parameters.Add(ab.SqlQueryText.ParamCoverDown(), DbType.Double).Value = wdata(n).Kbr.D
+                _command.Parameters.Add(ab.SqlQueryText.ParamCoverRight(), DbType.Double).Value = wdata(n).Kbr.R
+                _command.Parameters.Add(ab.SqlQueryText.ParamCoverUp(), DbType.Double).Value = wdata(n).Kbr.U
                 _command.Parameters.Add(ab.SqlQueryText.ParamNigeStartU1(), DbType.Double).Value = wdata(n).Rebar.NigeS.U1
                 _command.Parameters.Add(ab.SqlQueryText.ParamNigeStartU2(), DbType.Double).Value = wdata(n).Rebar.NigeS.U2
                 _command.Parameters.Add(ab.SqlQueryText.ParamNigeStartU3(), DbType.Double).Value = wdata(n).Rebar.NigeS.U3

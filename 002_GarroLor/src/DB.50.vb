@@ -70,7 +70,7 @@ RDRLOOP:
                     ' and, for older files, an UpdateFieldWhere call.
                     Select Case selectreader.GetName(i)
                         Case BDC.GID
-                            rdatas(siyoukensuu).GroupId4 = selectreader(BDC.GID)
+                            rdatas(siyoukensuu).GID = selectreader(BDC.GID)
                         Case BDC.SNodeID
                             rdatas(siyoukensuu).SNodeID = selectreader(BDC.SNodeID)
                         Case BDC.ENodeID
@@ -93,13 +93,13 @@ RDRLOOP:
                             rdatas(siyoukensuu).OffsetRC.EZ = selectreader(BDC.OffsetEZ)
 
                         Case BDC.FKSLW
-                            rdatas(siyoukensuu).Finish.LW = selectreader(BDC.FKSLW)
+                            rdatas(siyoukensuu).Fks.LW = selectreader(BDC.FKSLW)
                         Case BDC.FKSDW
-                            rdatas(siyoukensuu).Finish.DW = selectreader(BDC.FKSDW)
+                            rdatas(siyoukensuu).Fks.DW = selectreader(BDC.FKSDW)
                         Case BDC.FKSRW
-                            rdatas(siyoukensuu).Finish.RW = selectreader(BDC.FKSRW)
+                            rdatas(siyoukensuu).Fks.RW = selectreader(BDC.FKSRW)
                         Case BDC.FKSUW
-                            rdatas(siyoukensuu).Finish.UW = selectreader(BDC.FKSUW)
+                            rdatas(siyoukensuu).Fks.UW = selectreader(BDC.FKSUW)
 
                         Case BDC.IGS
                             rdatas(siyoukensuu).Sigu.S = selectreader(BDC.IGS)
@@ -132,13 +132,13 @@ RDRLOOP:
                             rdatas(siyoukensuu).AutoFlagE = selectreader(BDC.AutoFlagE)
 
                         Case BDC.KBRL
-                            rdatas(siyoukensuu).Cover.L = selectreader(BDC.KBRL)
+                            rdatas(siyoukensuu).Kbr.L = selectreader(BDC.KBRL)
                         Case BDC.KBRD
-                            rdatas(siyoukensuu).Cover.D = selectreader(BDC.KBRD)
+                            rdatas(siyoukensuu).Kbr.D = selectreader(BDC.KBRD)
                         Case BDC.KBRR
-                            rdatas(siyoukensuu).Cover.R = selectreader(BDC.KBRR)
+                            rdatas(siyoukensuu).Kbr.R = selectreader(BDC.KBRR)
                         Case BDC.KBRU
-                            rdatas(siyoukensuu).Cover.U = selectreader(BDC.KBRU)
+                            rdatas(siyoukensuu).Kbr.U = selectreader(BDC.KBRU)
 
                         Case BDC.NigeS.U1
                             rdatas(siyoukensuu).Rebar.NigeS.U1 = selectreader(BDC.NigeS.U1)

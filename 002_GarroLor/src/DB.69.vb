@@ -62,9 +62,9 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.PrmKey, DbType.Int32).Value = DetailKey
                 _command.Parameters.Add(SqlQueryText.PrmDetailKey, DbType.Int32).Value = DetailFlag
                 _command.Parameters.Add(SqlQueryText.PrmPointNo, DbType.Int16).Value = i
-                _command.Parameters.Add(SqlQueryText.PrmPointX, DbType.Double).Value = Polygonss(i).CoordX
-                _command.Parameters.Add(SqlQueryText.PrmPointY, DbType.Double).Value = Polygonss(i).CoordY
-                _command.Parameters.Add(SqlQueryText.PrmPointZ, DbType.Double).Value = Polygonss(i).CoordZ
+                _command.Parameters.Add(SqlQueryText.PrmPointX, DbType.Double).Value = Polygonss(i).x
+                _command.Parameters.Add(SqlQueryText.PrmPointY, DbType.Double).Value = Polygonss(i).y
+                _command.Parameters.Add(SqlQueryText.PrmPointZ, DbType.Double).Value = Polygonss(i).z
                 _command.CommandText = cmdtext
 
                 retc = _command.ExecuteNonQuery
@@ -345,15 +345,15 @@ Partial Public Class DB
 
                             Case SqlQueryText.FieldPointX    '部品配置座標X軸
 
-                                Polygonss(j).CoordX = CDbl(myReader(SqlQueryText.FieldPointX))
+                                Polygonss(j).x = CDbl(myReader(SqlQueryText.FieldPointX))
 
                             Case SqlQueryText.FieldPointY    '部品配置座標Y軸
 
-                                Polygonss(j).CoordY = CDbl(myReader(SqlQueryText.FieldPointY))
+                                Polygonss(j).y = CDbl(myReader(SqlQueryText.FieldPointY))
 
                             Case SqlQueryText.FieldPointZ    '部品配置座標Z軸
 
-                                Polygonss(j).CoordZ = CDbl(myReader(SqlQueryText.FieldPointZ))
+                                Polygonss(j).z = CDbl(myReader(SqlQueryText.FieldPointZ))
 
                         End Select
 

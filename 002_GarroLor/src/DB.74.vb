@@ -328,11 +328,11 @@ Partial Public Class DB
                         ColumnName = SQLRdr.GetName(i)
                         Select Case ColumnName
                             Case SqlQueryText.Њ
-                                PointList(RecordKensu).CoordX = Val(SQLRdr.Item(SqlQueryText.Њ))
+                                PointList(RecordKensu).x = Val(SQLRdr.Item(SqlQueryText.Њ))
                             Case SqlQueryText.Ћ
-                                PointList(RecordKensu).CoordY = Val(SQLRdr.Item(SqlQueryText.Ћ))
+                                PointList(RecordKensu).y = Val(SQLRdr.Item(SqlQueryText.Ћ))
                             Case SqlQueryText.ans
-                                PointList(RecordKensu).CoordZ = Val(SQLRdr.Item(SqlQueryText.ans))
+                                PointList(RecordKensu).z = Val(SQLRdr.Item(SqlQueryText.ans))
                         End Select
                     End If
                 Next

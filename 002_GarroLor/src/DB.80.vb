@@ -102,7 +102,7 @@ Partial Public Class DB
                         ' The kind code keeps the four groups apart within one Howkx, and
                         ' LoadHarakinRows reads the same codes back.
                         _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = 1
-                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.GGGHara(index).Diameter8
+                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.GGGHara(index).DD
                         _command.Parameters.Add(SqlQueryText.ΥΙ(), DbType.Int16).Value = Soilx.GGGHara(index).HARD
                         _command.Parameters.Add(SqlQueryText.ΥΚ(), DbType.String).Value = Soilx.GGGHara(index).HARK
                         ' The four on/off flags belong to the whole structure but are repeated
@@ -134,7 +134,7 @@ Partial Public Class DB
                         _command.Parameters.Add(SqlQueryText.ctq(), DbType.Int16).Value = index
 
                         _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = 2
-                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.FGGHara(index).Diameter8
+                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.FGGHara(index).DD
                         _command.Parameters.Add(SqlQueryText.ΥΙ(), DbType.Int16).Value = Soilx.FGGHara(index).HARD
                         _command.Parameters.Add(SqlQueryText.ΥΚ(), DbType.String).Value = Soilx.FGGHara(index).HARK
                         _command.Parameters.Add(SqlQueryText.ΥΛ(), DbType.Int16).Value = Soilx.GGGHaraOnOff
@@ -160,7 +160,7 @@ Partial Public Class DB
                         _command.Parameters.Add(SqlQueryText.ctq(), DbType.Int16).Value = index
 
                         _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = 3
-                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.BBBHara(index).Diameter8
+                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.BBBHara(index).DD
                         _command.Parameters.Add(SqlQueryText.ΥΙ(), DbType.Int16).Value = Soilx.BBBHara(index).HARD
                         _command.Parameters.Add(SqlQueryText.ΥΚ(), DbType.String).Value = Soilx.BBBHara(index).HARK
                         _command.Parameters.Add(SqlQueryText.ΥΛ(), DbType.Int16).Value = Soilx.GGGHaraOnOff
@@ -186,7 +186,7 @@ Partial Public Class DB
                         _command.Parameters.Add(SqlQueryText.ctq(), DbType.Int16).Value = index
 
                         _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = 4
-                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.FBBHara(index).Diameter8
+                        _command.Parameters.Add(SqlQueryText.Ίя(), DbType.Double).Value = Soilx.FBBHara(index).DD
                         _command.Parameters.Add(SqlQueryText.ΥΙ(), DbType.Int16).Value = Soilx.FBBHara(index).HARD
                         _command.Parameters.Add(SqlQueryText.ΥΚ(), DbType.String).Value = Soilx.FBBHara(index).HARK
                         _command.Parameters.Add(SqlQueryText.ΥΛ(), DbType.Int16).Value = Soilx.GGGHaraOnOff
@@ -316,13 +316,13 @@ Partial Public Class DB
                             Case SqlQueryText.Ίϊ()
                                 ' A kind outside 1 to 4 leaves every array untouched.
                                 If kind = 1 Then
-                                    Soilx.GGGHara(rowNo).Diameter8 = reader.Item(SqlQueryText.Ίϊ())
+                                    Soilx.GGGHara(rowNo).DD = reader.Item(SqlQueryText.Ίϊ())
                                 ElseIf kind = 2 Then
-                                    Soilx.FGGHara(rowNo).Diameter8 = reader.Item(SqlQueryText.Ίϊ())
+                                    Soilx.FGGHara(rowNo).DD = reader.Item(SqlQueryText.Ίϊ())
                                 ElseIf kind = 3 Then
-                                    Soilx.BBBHara(rowNo).Diameter8 = reader.Item(SqlQueryText.Ίϊ())
+                                    Soilx.BBBHara(rowNo).DD = reader.Item(SqlQueryText.Ίϊ())
                                 ElseIf kind = 4 Then
-                                    Soilx.FBBHara(rowNo).Diameter8 = reader.Item(SqlQueryText.Ίϊ())
+                                    Soilx.FBBHara(rowNo).DD = reader.Item(SqlQueryText.Ίϊ())
                                 End If
 
                             Case SqlQueryText.imh()

@@ -39,8 +39,8 @@ Partial Public Class DB
             ' The item name tells ReadTblDefKey which field of the record the row belongs to, so
             ' it must match a Case there or the row is never read back.
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFFF
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FlangeFlangeKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FlangeFlangeKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FFF.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FFF.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             ' A positive count becomes 0 and zero becomes 10000. A negative count is kept and
@@ -53,8 +53,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFCC
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FlangeColumnKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FlangeColumnKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FCC.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FCC.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -64,8 +64,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyNNN
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.NutNutKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.NutNutKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.NNN.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.NNN.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -75,8 +75,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCCC
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.ColumnColumnKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.ColumnColumnKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CCC.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.CCC.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -86,8 +86,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyPPP
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.PlatePlateKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.PlatePlateKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.PPP.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.PPP.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -97,8 +97,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFGG
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FlangeGirderKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FlangeGirderKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FGG.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FGG.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -108,8 +108,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCFG
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.ColumnFlangeGirderKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.ColumnFlangeGirderKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CFG.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.CFG.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -119,8 +119,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyGGG
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.GirderGirderKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.GirderGirderKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.GGG.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.GGG.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -130,8 +130,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCGG
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.ColumnGirderKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.ColumnGirderKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CGG.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.CGG.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -141,8 +141,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFBB
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FlangeBeamKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FlangeBeamKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FBB.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FBB.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -152,8 +152,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCFB
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.ColumnFlangeBeamKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.ColumnFlangeBeamKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CFB.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.CFB.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -163,8 +163,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyBBB
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BeamBeamKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.BeamBeamKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BBB.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.BBB.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -174,8 +174,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCBB
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.ColumnBeamKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.ColumnBeamKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CBB.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.CBB.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -185,8 +185,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyWWW
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.WebWebKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.WebWebKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.WWW.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.WWW.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -196,8 +196,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyBWW
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BeamWebKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.BeamWebKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BWW.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.BWW.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -207,8 +207,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyKKK
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.KeyKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.KeyKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.KKK.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.KKK.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -229,8 +229,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeySSS
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.SlabSlabKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.SlabSlabKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.SSS.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.SSS.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -251,8 +251,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyYUKAG
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FloorSlabKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.FloorSlabKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.YUKAG.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.YUKAG.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -273,8 +273,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyVBRA
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.VerticalBracingKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.VerticalBracingKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.VBRA.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.VBRA.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -288,8 +288,8 @@ Partial Public Class DB
             If BasicTool.DevelopmentFlag.ColGirJointSTA Then
                 _command.Parameters.Clear()
                 _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJCC
-                _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JointColumnKey.BuzaiKey
-                _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JointColumnKey.Comment
+                _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JCC.BuzaiKey
+                _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JCC.Comment
                 _command.CommandText = sqlstr
                 ret = _command.ExecuteNonQuery()
                 If ret > 0 Then
@@ -299,8 +299,8 @@ Partial Public Class DB
                 End If
                 _command.Parameters.Clear()
                 _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJGG
-                _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JointGirderKey.BuzaiKey
-                _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JointGirderKey.Comment
+                _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JGG.BuzaiKey
+                _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JGG.Comment
                 _command.CommandText = sqlstr
                 ret = _command.ExecuteNonQuery()
                 If ret > 0 Then
@@ -311,8 +311,8 @@ Partial Public Class DB
             End If
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJBB
-            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JointBeamKey.BuzaiKey
-            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JointBeamKey.Comment
+            _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JBB.BuzaiKey
+            _command.Parameters.Add(RDB.SQLParam2, DbType.String).Value = wdata.JBB.Comment
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             If ret > 0 Then
@@ -393,80 +393,80 @@ Partial Public Class DB
                 ' rows, the later row wins.
                 Select Case ik
                     Case RDB.DefKeyFFF
-                        rdata.FlangeFlangeKey.BuzaiKey = bk
-                        rdata.FlangeFlangeKey.Comment = cm
+                        rdata.FFF.BuzaiKey = bk
+                        rdata.FFF.Comment = cm
                     Case RDB.DefKeyFCC
-                        rdata.FlangeColumnKey.BuzaiKey = bk
-                        rdata.FlangeColumnKey.Comment = cm
+                        rdata.FCC.BuzaiKey = bk
+                        rdata.FCC.Comment = cm
                     Case RDB.DefKeyNNN
-                        rdata.NutNutKey.BuzaiKey = bk
-                        rdata.NutNutKey.Comment = cm
+                        rdata.NNN.BuzaiKey = bk
+                        rdata.NNN.Comment = cm
                     Case RDB.DefKeyCCC
-                        rdata.ColumnColumnKey.BuzaiKey = bk
-                        rdata.ColumnColumnKey.Comment = cm
+                        rdata.CCC.BuzaiKey = bk
+                        rdata.CCC.Comment = cm
                     Case RDB.DefKeyPPP
-                        rdata.PlatePlateKey.BuzaiKey = bk
-                        rdata.PlatePlateKey.Comment = cm
+                        rdata.PPP.BuzaiKey = bk
+                        rdata.PPP.Comment = cm
                     Case RDB.DefKeyFGG
-                        rdata.FlangeGirderKey.BuzaiKey = bk
-                        rdata.FlangeGirderKey.Comment = cm
+                        rdata.FGG.BuzaiKey = bk
+                        rdata.FGG.Comment = cm
                     Case RDB.DefKeyCFG
-                        rdata.ColumnFlangeGirderKey.BuzaiKey = bk
-                        rdata.ColumnFlangeGirderKey.Comment = cm
+                        rdata.CFG.BuzaiKey = bk
+                        rdata.CFG.Comment = cm
                     Case RDB.DefKeyGGG
-                        rdata.GirderGirderKey.BuzaiKey = bk
-                        rdata.GirderGirderKey.Comment = cm
+                        rdata.GGG.BuzaiKey = bk
+                        rdata.GGG.Comment = cm
                     Case RDB.DefKeyCGG
-                        rdata.ColumnGirderKey.BuzaiKey = bk
-                        rdata.ColumnGirderKey.Comment = cm
+                        rdata.CGG.BuzaiKey = bk
+                        rdata.CGG.Comment = cm
                     Case RDB.DefKeyFBB
-                        rdata.FlangeBeamKey.BuzaiKey = bk
-                        rdata.FlangeBeamKey.Comment = cm
+                        rdata.FBB.BuzaiKey = bk
+                        rdata.FBB.Comment = cm
                     Case RDB.DefKeyCFB
-                        rdata.ColumnFlangeBeamKey.BuzaiKey = bk
-                        rdata.ColumnFlangeBeamKey.Comment = cm
+                        rdata.CFB.BuzaiKey = bk
+                        rdata.CFB.Comment = cm
                     Case RDB.DefKeyBBB
-                        rdata.BeamBeamKey.BuzaiKey = bk
-                        rdata.BeamBeamKey.Comment = cm
+                        rdata.BBB.BuzaiKey = bk
+                        rdata.BBB.Comment = cm
                     Case RDB.DefKeyCBB
-                        rdata.ColumnBeamKey.BuzaiKey = bk
-                        rdata.ColumnBeamKey.Comment = cm
+                        rdata.CBB.BuzaiKey = bk
+                        rdata.CBB.Comment = cm
                     Case RDB.DefKeyWWW
-                        rdata.WebWebKey.BuzaiKey = bk
-                        rdata.WebWebKey.Comment = cm
+                        rdata.WWW.BuzaiKey = bk
+                        rdata.WWW.Comment = cm
                     Case RDB.DefKeyBWW
-                        rdata.BeamWebKey.BuzaiKey = bk
-                        rdata.BeamWebKey.Comment = cm
+                        rdata.BWW.BuzaiKey = bk
+                        rdata.BWW.Comment = cm
                     Case RDB.DefKeyKKK
-                        rdata.KeyKey.BuzaiKey = bk
-                        rdata.KeyKey.Comment = cm
+                        rdata.KKK.BuzaiKey = bk
+                        rdata.KKK.Comment = cm
                     Case RDB.DefKeyBRAC
                         rdata.BRAC.BuzaiKey = bk
                         rdata.BRAC.Comment = cm
                     Case RDB.DefKeySSS
-                        rdata.SlabSlabKey.BuzaiKey = bk
-                        rdata.SlabSlabKey.Comment = cm
+                        rdata.SSS.BuzaiKey = bk
+                        rdata.SSS.Comment = cm
                     Case RDB.DefKeyVOID
                         rdata.VOID.BuzaiKey = bk
                         rdata.VOID.Comment = cm
                     Case RDB.DefKeyYUKAG
-                        rdata.FloorSlabKey.BuzaiKey = bk
-                        rdata.FloorSlabKey.Comment = cm
+                        rdata.YUKAG.BuzaiKey = bk
+                        rdata.YUKAG.Comment = cm
                     Case RDB.DefKeyKABEG
                         rdata.KABEG.BuzaiKey = bk
                         rdata.KABEG.Comment = cm
                     Case RDB.DefKeyVBRA
-                        rdata.VerticalBracingKey.BuzaiKey = bk
-                        rdata.VerticalBracingKey.Comment = cm
+                        rdata.VBRA.BuzaiKey = bk
+                        rdata.VBRA.Comment = cm
                     Case RDB.DefKeyJCC
-                        rdata.JointColumnKey.BuzaiKey = bk
-                        rdata.JointColumnKey.Comment = cm
+                        rdata.JCC.BuzaiKey = bk
+                        rdata.JCC.Comment = cm
                     Case RDB.DefKeyJGG
-                        rdata.JointGirderKey.BuzaiKey = bk
-                        rdata.JointGirderKey.Comment = cm
+                        rdata.JGG.BuzaiKey = bk
+                        rdata.JGG.Comment = cm
                     Case RDB.DefKeyJBB
-                        rdata.JointBeamKey.BuzaiKey = bk
-                        rdata.JointBeamKey.Comment = cm
+                        rdata.JBB.BuzaiKey = bk
+                        rdata.JBB.Comment = cm
                 End Select
                 n += 1
             End While

@@ -812,12 +812,12 @@ Partial Public Class DB
                 ' from the database.
                 _command.Parameters.Add(フィールド名_テーブルリンクID, DbType.Int16).Value = intTblID    'tblID
                 _command.Parameters.Add(フィールド名_鉄骨情報ID, DbType.Int16).Value = i                      'ID
-                _command.Parameters.Add(フィールド名_部品名, DbType.String).Value = RolH(i).Designation                      '形状
-                _command.Parameters.Add(フィールド名_高さ, DbType.Double).Value = RolH(i).Height11                     '高さ
-                _command.Parameters.Add(フィールド名_幅, DbType.Double).Value = RolH(i).Width11       '幅
-                _command.Parameters.Add(フィールド名_Web厚み, DbType.Double).Value = RolH(i).WebThickness          'Web厚
-                _command.Parameters.Add(フィールド名_フランジ厚み, DbType.Double).Value = RolH(i).FlangeThickness     'フランジ厚
-                _command.Parameters.Add(フィールド名_面取り半径, DbType.Double).Value = RolH(i).RootRadius   'C
+                _command.Parameters.Add(フィールド名_部品名, DbType.String).Value = RolH(i).KEI                      '形状
+                _command.Parameters.Add(フィールド名_高さ, DbType.Double).Value = RolH(i).HH                     '高さ
+                _command.Parameters.Add(フィールド名_幅, DbType.Double).Value = RolH(i).BB       '幅
+                _command.Parameters.Add(フィールド名_Web厚み, DbType.Double).Value = RolH(i).TW          'Web厚
+                _command.Parameters.Add(フィールド名_フランジ厚み, DbType.Double).Value = RolH(i).TF     'フランジ厚
+                _command.Parameters.Add(フィールド名_面取り半径, DbType.Double).Value = RolH(i).RR   'C
                 ' Category is bound as Int16 like the IDs, so it must lie between -32768 and
                 ' 32767.
                 _command.Parameters.Add(フィールド名_材料指定, DbType.Int16).Value = RolH(i).Category       '材料指定
@@ -873,12 +873,12 @@ Partial Public Class DB
                 _command.Parameters.Clear()
                 _command.Parameters.Add(フィールド名_テーブルリンクID, DbType.Int16).Value = intTblID    'tblID
                 _command.Parameters.Add(フィールド名_鉄骨情報ID, DbType.Int16).Value = i                      'ID
-                _command.Parameters.Add(フィールド名_部品名, DbType.String).Value = RolH(i).Designation                      '形状
-                _command.Parameters.Add(フィールド名_高さ, DbType.Double).Value = RolH(i).Height11                     '高さ
-                _command.Parameters.Add(フィールド名_幅, DbType.Double).Value = RolH(i).Width11       '幅
-                _command.Parameters.Add(フィールド名_Web厚み, DbType.Double).Value = RolH(i).WebThickness          'Web厚
-                _command.Parameters.Add(フィールド名_フランジ厚み, DbType.Double).Value = RolH(i).FlangeThickness     'フランジ厚
-                _command.Parameters.Add(フィールド名_面取り半径, DbType.Double).Value = RolH(i).RootRadius   'C
+                _command.Parameters.Add(フィールド名_部品名, DbType.String).Value = RolH(i).KEI                      '形状
+                _command.Parameters.Add(フィールド名_高さ, DbType.Double).Value = RolH(i).HH                     '高さ
+                _command.Parameters.Add(フィールド名_幅, DbType.Double).Value = RolH(i).BB       '幅
+                _command.Parameters.Add(フィールド名_Web厚み, DbType.Double).Value = RolH(i).TW          'Web厚
+                _command.Parameters.Add(フィールド名_フランジ厚み, DbType.Double).Value = RolH(i).TF     'フランジ厚
+                _command.Parameters.Add(フィールド名_面取り半径, DbType.Double).Value = RolH(i).RR   'C
                 _command.Parameters.Add(フィールド名_材料指定, DbType.Int16).Value = RolH(i).Category       '材料指定
                 _command.CommandText = sqlstr
                 ' Only the last row's result is kept. An exception stops the remaining rows, and

@@ -147,11 +147,11 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.TblIdParamName, DbType.Int16).Value = tableId
                 _command.Parameters.Add(SqlQueryText.RecNoParamName, DbType.Int16).Value = recordNo        'レコードNo.
 
-                _command.Parameters.Add(SqlQueryText.DesignationParamName, DbType.String).Value = records(recordNo).Designation
-                _command.Parameters.Add(SqlQueryText.HeightParamName, DbType.Double).Value = records(recordNo).Height5
-                _command.Parameters.Add(SqlQueryText.WidthParamName, DbType.Double).Value = records(recordNo).Width2
-                _command.Parameters.Add(SqlQueryText.WebThicknessParamName, DbType.Double).Value = records(recordNo).WebThickness
-                _command.Parameters.Add(SqlQueryText.FlangeThicknessParamName, DbType.Double).Value = records(recordNo).FlangeThickness
+                _command.Parameters.Add(SqlQueryText.DesignationParamName, DbType.String).Value = records(recordNo).KEI
+                _command.Parameters.Add(SqlQueryText.HeightParamName, DbType.Double).Value = records(recordNo).HH
+                _command.Parameters.Add(SqlQueryText.WidthParamName, DbType.Double).Value = records(recordNo).BB
+                _command.Parameters.Add(SqlQueryText.WebThicknessParamName, DbType.Double).Value = records(recordNo).TW
+                _command.Parameters.Add(SqlQueryText.FlangeThicknessParamName, DbType.Double).Value = records(recordNo).TF
                 _command.Parameters.Add(SqlQueryText.CategoryParamName, DbType.Int16).Value = records(recordNo).Category
 
                 _command.CommandText = sql
@@ -208,11 +208,11 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.TblIdParamName, DbType.Int16).Value = tableId
                 _command.Parameters.Add(SqlQueryText.RecNoParamName, DbType.Int16).Value = recordNo        'レコードNo.
 
-                _command.Parameters.Add(SqlQueryText.DesignationParamName, DbType.String).Value = records(recordNo).Designation
-                _command.Parameters.Add(SqlQueryText.HeightParamName, DbType.Double).Value = records(recordNo).Height5
-                _command.Parameters.Add(SqlQueryText.WidthParamName, DbType.Double).Value = records(recordNo).Width2
-                _command.Parameters.Add(SqlQueryText.WebThicknessParamName, DbType.Double).Value = records(recordNo).WebThickness
-                _command.Parameters.Add(SqlQueryText.FlangeThicknessParamName, DbType.Double).Value = records(recordNo).FlangeThickness
+                _command.Parameters.Add(SqlQueryText.DesignationParamName, DbType.String).Value = records(recordNo).KEI
+                _command.Parameters.Add(SqlQueryText.HeightParamName, DbType.Double).Value = records(recordNo).HH
+                _command.Parameters.Add(SqlQueryText.WidthParamName, DbType.Double).Value = records(recordNo).BB
+                _command.Parameters.Add(SqlQueryText.WebThicknessParamName, DbType.Double).Value = records(recordNo).TW
+                _command.Parameters.Add(SqlQueryText.FlangeThicknessParamName, DbType.Double).Value = records(recordNo).TF
                 _command.Parameters.Add(SqlQueryText.CategoryParamName, DbType.Int16).Value = records(recordNo).Category
 
                 _command.CommandText = sql
@@ -273,15 +273,15 @@ Partial Public Class DB
                     If reader.IsDBNull(i) = False Then
                         Select Case reader.GetName(i)
                             Case SqlQueryText.DesignationColumn
-                                records(row).Designation = CStr(reader.Item(SqlQueryText.DesignationColumn))
+                                records(row).KEI = CStr(reader.Item(SqlQueryText.DesignationColumn))
                             Case SqlQueryText.HeightColumn
-                                records(row).Height5 = CDbl(reader.Item(SqlQueryText.HeightColumn))
+                                records(row).HH = CDbl(reader.Item(SqlQueryText.HeightColumn))
                             Case SqlQueryText.WidthColumn
-                                records(row).Width2 = CDbl(reader.Item(SqlQueryText.WidthColumn))
+                                records(row).BB = CDbl(reader.Item(SqlQueryText.WidthColumn))
                             Case SqlQueryText.WebThicknessColumn
-                                records(row).WebThickness = CDbl(reader.Item(SqlQueryText.WebThicknessColumn))
+                                records(row).TW = CDbl(reader.Item(SqlQueryText.WebThicknessColumn))
                             Case SqlQueryText.FlangeThicknessColumn
-                                records(row).FlangeThickness = CDbl(reader.Item(SqlQueryText.FlangeThicknessColumn))
+                                records(row).TF = CDbl(reader.Item(SqlQueryText.FlangeThicknessColumn))
                             Case SqlQueryText.CategoryColumn
                                 records(row).Category = CInt(reader.Item(SqlQueryText.CategoryColumn))
                         End Select
@@ -346,15 +346,15 @@ Partial Public Class DB
                     If reader.IsDBNull(i) = False Then
                         Select Case reader.GetName(i)
                             Case SqlQueryText.DesignationColumn
-                                records(row).Designation = CStr(reader.Item(SqlQueryText.DesignationColumn))
+                                records(row).KEI = CStr(reader.Item(SqlQueryText.DesignationColumn))
                             Case SqlQueryText.HeightColumn
-                                records(row).Height5 = CDbl(reader.Item(SqlQueryText.HeightColumn))
+                                records(row).HH = CDbl(reader.Item(SqlQueryText.HeightColumn))
                             Case SqlQueryText.WidthColumn
-                                records(row).Width2 = CDbl(reader.Item(SqlQueryText.WidthColumn))
+                                records(row).BB = CDbl(reader.Item(SqlQueryText.WidthColumn))
                             Case SqlQueryText.WebThicknessColumn
-                                records(row).WebThickness = CDbl(reader.Item(SqlQueryText.WebThicknessColumn))
+                                records(row).TW = CDbl(reader.Item(SqlQueryText.WebThicknessColumn))
                             Case SqlQueryText.FlangeThicknessColumn
-                                records(row).FlangeThickness = CDbl(reader.Item(SqlQueryText.FlangeThicknessColumn))
+                                records(row).TF = CDbl(reader.Item(SqlQueryText.FlangeThicknessColumn))
                             Case SqlQueryText.CategoryColumn
                                 records(row).Category = CInt(reader.Item(SqlQueryText.CategoryColumn))
                         End Select

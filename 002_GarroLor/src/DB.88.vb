@@ -585,28 +585,28 @@ Partial Public Class DB
     End Function
     Private Function SetMateFcValue(ByRef MateFc As MATESTDxStructure, sRecordID As Integer, sFcShu As String, sFc As Double) As Integer
         Dim sRet As Integer = SQLITE_OK
-        ' Record IDs 1-19 map to ConcreteClass01-19 and 20 maps to VOID, the same numbering
+        ' Record IDs 1-19 map to FFF to SSF (slots 01-19) and 20 maps to VOID, the same numbering
         ' WriteMateFcRecords uses. Any other ID is ignored and still returns SQLITE_OK.
         Select Case sRecordID
-            Case 1 : MateFc.ConcreteClass01.FcShu = sFcShu : MateFc.ConcreteClass01.Fc = sFc
-            Case 2 : MateFc.ConcreteClass02.FcShu = sFcShu : MateFc.ConcreteClass02.Fc = sFc
-            Case 3 : MateFc.ConcreteClass03.FcShu = sFcShu : MateFc.ConcreteClass03.Fc = sFc
-            Case 4 : MateFc.ConcreteClass04.FcShu = sFcShu : MateFc.ConcreteClass04.Fc = sFc
-            Case 5 : MateFc.ConcreteClass05.FcShu = sFcShu : MateFc.ConcreteClass05.Fc = sFc
-            Case 6 : MateFc.ConcreteClass06.FcShu = sFcShu : MateFc.ConcreteClass06.Fc = sFc
-            Case 7 : MateFc.ConcreteClass07.FcShu = sFcShu : MateFc.ConcreteClass07.Fc = sFc
-            Case 8 : MateFc.ConcreteClass08.FcShu = sFcShu : MateFc.ConcreteClass08.Fc = sFc
-            Case 9 : MateFc.ConcreteClass09.FcShu = sFcShu : MateFc.ConcreteClass09.Fc = sFc
-            Case 10 : MateFc.ConcreteClass10.FcShu = sFcShu : MateFc.ConcreteClass10.Fc = sFc
-            Case 11 : MateFc.ConcreteClass11.FcShu = sFcShu : MateFc.ConcreteClass11.Fc = sFc
-            Case 12 : MateFc.ConcreteClass12.FcShu = sFcShu : MateFc.ConcreteClass12.Fc = sFc
-            Case 13 : MateFc.ConcreteClass13.FcShu = sFcShu : MateFc.ConcreteClass13.Fc = sFc
-            Case 14 : MateFc.ConcreteClass14.FcShu = sFcShu : MateFc.ConcreteClass14.Fc = sFc
-            Case 15 : MateFc.ConcreteClass15.FcShu = sFcShu : MateFc.ConcreteClass15.Fc = sFc
-            Case 16 : MateFc.ConcreteClass16.FcShu = sFcShu : MateFc.ConcreteClass16.Fc = sFc
-            Case 17 : MateFc.ConcreteClass17.FcShu = sFcShu : MateFc.ConcreteClass17.Fc = sFc
-            Case 18 : MateFc.ConcreteClass18.FcShu = sFcShu : MateFc.ConcreteClass18.Fc = sFc
-            Case 19 : MateFc.ConcreteClass19.FcShu = sFcShu : MateFc.ConcreteClass19.Fc = sFc
+            Case 1 : MateFc.FFF.FcShu = sFcShu : MateFc.FFF.Fc = sFc
+            Case 2 : MateFc.KUI.FcShu = sFcShu : MateFc.KUI.Fc = sFc
+            Case 3 : MateFc.NNN.FcShu = sFcShu : MateFc.NNN.Fc = sFc
+            Case 4 : MateFc.CCC.FcShu = sFcShu : MateFc.CCC.Fc = sFc
+            Case 5 : MateFc.CFT.FcShu = sFcShu : MateFc.CFT.Fc = sFc
+            Case 6 : MateFc.FCC.FcShu = sFcShu : MateFc.FCC.Fc = sFc
+            Case 7 : MateFc.PPP.FcShu = sFcShu : MateFc.PPP.Fc = sFc
+            Case 8 : MateFc.GGG.FcShu = sFcShu : MateFc.GGG.Fc = sFc
+            Case 9 : MateFc.FGG.FcShu = sFcShu : MateFc.FGG.Fc = sFc
+            Case 10 : MateFc.CGG.FcShu = sFcShu : MateFc.CGG.Fc = sFc
+            Case 11 : MateFc.CFG.FcShu = sFcShu : MateFc.CFG.Fc = sFc
+            Case 12 : MateFc.BBB.FcShu = sFcShu : MateFc.BBB.Fc = sFc
+            Case 13 : MateFc.FBB.FcShu = sFcShu : MateFc.FBB.Fc = sFc
+            Case 14 : MateFc.CBB.FcShu = sFcShu : MateFc.CBB.Fc = sFc
+            Case 15 : MateFc.CFB.FcShu = sFcShu : MateFc.CFB.Fc = sFc
+            Case 16 : MateFc.WWW.FcShu = sFcShu : MateFc.WWW.Fc = sFc
+            Case 17 : MateFc.BWW.FcShu = sFcShu : MateFc.BWW.Fc = sFc
+            Case 18 : MateFc.SSS.FcShu = sFcShu : MateFc.SSS.Fc = sFc
+            Case 19 : MateFc.SSF.FcShu = sFcShu : MateFc.SSF.Fc = sFc
             Case 20 : MateFc.VOID.FcShu = sFcShu : MateFc.VOID.Fc = sFc
         End Select
         Return sRet
@@ -634,25 +634,25 @@ Partial Public Class DB
         Try
             ' Members that are Nothing are skipped, so a table can have gaps in RecordNameID. sRet
             ' keeps only the last inserted member's status.
-            If TblMateFc.ConcreteClass01 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 1, TblMateFc.ConcreteClass01.FcShu, TblMateFc.ConcreteClass01.Fc)
-            If TblMateFc.ConcreteClass02 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.ConcreteClass02.FcShu, TblMateFc.ConcreteClass02.Fc)
-            If TblMateFc.ConcreteClass03 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.ConcreteClass03.FcShu, TblMateFc.ConcreteClass03.Fc)
-            If TblMateFc.ConcreteClass04 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.ConcreteClass04.FcShu, TblMateFc.ConcreteClass04.Fc)
-            If TblMateFc.ConcreteClass05 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.ConcreteClass05.FcShu, TblMateFc.ConcreteClass05.Fc)
-            If TblMateFc.ConcreteClass06 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.ConcreteClass06.FcShu, TblMateFc.ConcreteClass06.Fc)
-            If TblMateFc.ConcreteClass07 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.ConcreteClass07.FcShu, TblMateFc.ConcreteClass07.Fc)
-            If TblMateFc.ConcreteClass08 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.ConcreteClass08.FcShu, TblMateFc.ConcreteClass08.Fc)
-            If TblMateFc.ConcreteClass09 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.ConcreteClass09.FcShu, TblMateFc.ConcreteClass09.Fc)
-            If TblMateFc.ConcreteClass10 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.ConcreteClass10.FcShu, TblMateFc.ConcreteClass10.Fc)
-            If TblMateFc.ConcreteClass11 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.ConcreteClass11.FcShu, TblMateFc.ConcreteClass11.Fc)
-            If TblMateFc.ConcreteClass12 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.ConcreteClass12.FcShu, TblMateFc.ConcreteClass12.Fc)
-            If TblMateFc.ConcreteClass13 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.ConcreteClass13.FcShu, TblMateFc.ConcreteClass13.Fc)
-            If TblMateFc.ConcreteClass14 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.ConcreteClass14.FcShu, TblMateFc.ConcreteClass14.Fc)
-            If TblMateFc.ConcreteClass15 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.ConcreteClass15.FcShu, TblMateFc.ConcreteClass15.Fc)
-            If TblMateFc.ConcreteClass16 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.ConcreteClass16.FcShu, TblMateFc.ConcreteClass16.Fc)
-            If TblMateFc.ConcreteClass17 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.ConcreteClass17.FcShu, TblMateFc.ConcreteClass17.Fc)
-            If TblMateFc.ConcreteClass18 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.ConcreteClass18.FcShu, TblMateFc.ConcreteClass18.Fc)
-            If TblMateFc.ConcreteClass19 IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.ConcreteClass19.FcShu, TblMateFc.ConcreteClass19.Fc)
+            If TblMateFc.FFF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 1, TblMateFc.FFF.FcShu, TblMateFc.FFF.Fc)
+            If TblMateFc.KUI IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.KUI.FcShu, TblMateFc.KUI.Fc)
+            If TblMateFc.NNN IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.NNN.FcShu, TblMateFc.NNN.Fc)
+            If TblMateFc.CCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.CCC.FcShu, TblMateFc.CCC.Fc)
+            If TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
+            If TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
+            If TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
+            If TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
+            If TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
+            If TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
+            If TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
+            If TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
+            If TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
+            If TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
+            If TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
+            If TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
+            If TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
+            If TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)
+            If TblMateFc.SSF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.SSF.FcShu, TblMateFc.SSF.Fc)
             If TblMateFc.VOID IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 20, TblMateFc.VOID.FcShu, TblMateFc.VOID.Fc)
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode

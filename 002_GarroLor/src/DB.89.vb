@@ -33,27 +33,27 @@ Partial Public Class DB
             sql &= Queries.SqlQueryText.Ρΐ()
             sql &= Queries.SqlQueryText.Ίэ()
             Try
-                ' ConcreteClass01 to ConcreteClass19 are stored as slot numbers 1 to 19. Slots
+                ' FFF to SSF are stored as slot numbers 1 to 19. Slots
                 ' that are Nothing get no row, so the stored numbers can have gaps.
-                If stdData.ConcreteClass01 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 1, stdData.ConcreteClass01.FcShu, stdData.ConcreteClass01.Fc)
-                If stdData.ConcreteClass02 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 2, stdData.ConcreteClass02.FcShu, stdData.ConcreteClass02.Fc)
-                If stdData.ConcreteClass03 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 3, stdData.ConcreteClass03.FcShu, stdData.ConcreteClass03.Fc)
-                If stdData.ConcreteClass04 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 4, stdData.ConcreteClass04.FcShu, stdData.ConcreteClass04.Fc)
-                If stdData.ConcreteClass05 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 5, stdData.ConcreteClass05.FcShu, stdData.ConcreteClass05.Fc)
-                If stdData.ConcreteClass06 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 6, stdData.ConcreteClass06.FcShu, stdData.ConcreteClass06.Fc)
-                If stdData.ConcreteClass07 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 7, stdData.ConcreteClass07.FcShu, stdData.ConcreteClass07.Fc)
-                If stdData.ConcreteClass08 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 8, stdData.ConcreteClass08.FcShu, stdData.ConcreteClass08.Fc)
-                If stdData.ConcreteClass09 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 9, stdData.ConcreteClass09.FcShu, stdData.ConcreteClass09.Fc)
-                If stdData.ConcreteClass10 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 10, stdData.ConcreteClass10.FcShu, stdData.ConcreteClass10.Fc)
-                If stdData.ConcreteClass11 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 11, stdData.ConcreteClass11.FcShu, stdData.ConcreteClass11.Fc)
-                If stdData.ConcreteClass12 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 12, stdData.ConcreteClass12.FcShu, stdData.ConcreteClass12.Fc)
-                If stdData.ConcreteClass13 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 13, stdData.ConcreteClass13.FcShu, stdData.ConcreteClass13.Fc)
-                If stdData.ConcreteClass14 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 14, stdData.ConcreteClass14.FcShu, stdData.ConcreteClass14.Fc)
-                If stdData.ConcreteClass15 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 15, stdData.ConcreteClass15.FcShu, stdData.ConcreteClass15.Fc)
-                If stdData.ConcreteClass16 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 16, stdData.ConcreteClass16.FcShu, stdData.ConcreteClass16.Fc)
-                If stdData.ConcreteClass17 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 17, stdData.ConcreteClass17.FcShu, stdData.ConcreteClass17.Fc)
-                If stdData.ConcreteClass18 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 18, stdData.ConcreteClass18.FcShu, stdData.ConcreteClass18.Fc)
-                If stdData.ConcreteClass19 IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 19, stdData.ConcreteClass19.FcShu, stdData.ConcreteClass19.Fc)
+                If stdData.FFF IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 1, stdData.FFF.FcShu, stdData.FFF.Fc)
+                If stdData.KUI IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 2, stdData.KUI.FcShu, stdData.KUI.Fc)
+                If stdData.NNN IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 3, stdData.NNN.FcShu, stdData.NNN.Fc)
+                If stdData.CCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 4, stdData.CCC.FcShu, stdData.CCC.Fc)
+                If stdData.CFT IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 5, stdData.CFT.FcShu, stdData.CFT.Fc)
+                If stdData.FCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 6, stdData.FCC.FcShu, stdData.FCC.Fc)
+                If stdData.PPP IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 7, stdData.PPP.FcShu, stdData.PPP.Fc)
+                If stdData.GGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 8, stdData.GGG.FcShu, stdData.GGG.Fc)
+                If stdData.FGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 9, stdData.FGG.FcShu, stdData.FGG.Fc)
+                If stdData.CGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 10, stdData.CGG.FcShu, stdData.CGG.Fc)
+                If stdData.CFG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 11, stdData.CFG.FcShu, stdData.CFG.Fc)
+                If stdData.BBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 12, stdData.BBB.FcShu, stdData.BBB.Fc)
+                If stdData.FBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 13, stdData.FBB.FcShu, stdData.FBB.Fc)
+                If stdData.CBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 14, stdData.CBB.FcShu, stdData.CBB.Fc)
+                If stdData.CFB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 15, stdData.CFB.FcShu, stdData.CFB.Fc)
+                If stdData.WWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 16, stdData.WWW.FcShu, stdData.WWW.Fc)
+                If stdData.BWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 17, stdData.BWW.FcShu, stdData.BWW.Fc)
+                If stdData.SSS IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 18, stdData.SSS.FcShu, stdData.SSS.Fc)
+                If stdData.SSF IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 19, stdData.SSF.FcShu, stdData.SSF.Fc)
                 ' VOID is stored as slot 20, after the numbered classes.
                 If stdData.VOID IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 20, stdData.VOID.FcShu, stdData.VOID.Fc)
 
@@ -222,7 +222,7 @@ Partial Public Class DB
                     ' A positive affected-row count means success and becomes 0. The next line
                     ' then replaces it with the status of the section write.
                     If ret > 0 Then ret = 0
-                    ret = WriteMateFcRecords(i, TblMateTkCtrlData(i).MateTKStd)
+                    ret = SaveStructures(i, TblMateTkCtrlData(i).MateTKStd)
                 Next i
 
             Catch ex As SQLiteException
@@ -297,7 +297,7 @@ Partial Public Class DB
                 ' Sections are read for each loaded entry by its stored TblID. Only the status of
                 ' the last entry survives in ret.
                 For i = 1 To count - 1
-                    ret = ReadTblStdSections(TblMateTkCtrlData(i).TblID, TblMateTkCtrlData(i).MateTKStd)
+                    ret = LoadStructures(TblMateTkCtrlData(i).TblID, TblMateTkCtrlData(i).MateTKStd)
                 Next i
             End If
 
@@ -415,7 +415,7 @@ Partial Public Class DB
                     _command.CommandText = sql
                     ret = _command.ExecuteNonQuery()
                     If ret > 0 Then ret = 0
-                    ret = WriteStdSections(i, MateTkCtrlData(i).MateTKStd)
+                    ret = SaveStructuresByKey(i, MateTkCtrlData(i).MateTKStd)
                 Next i
 
             Catch ex As SQLiteException
@@ -479,7 +479,7 @@ Partial Public Class DB
             Else
                 ret = 0
                 For i = 1 To count - 1
-                    ret = ReadStdSections(MateTkCtrlData(i).TblID, MateTkCtrlData(i).MateTKStd)
+                    ret = LoadStructuresIndexed(MateTkCtrlData(i).TblID, MateTkCtrlData(i).MateTKStd)
                 Next i
             End If
 

@@ -33,64 +33,64 @@ Partial Public Class DB
 
         Try
 
-            ' Category numbers 1 to 19 map to ConcreteClass01 to ConcreteClass19, and 20 maps to
+            ' Category numbers 1 to 19 map to FFF to SSF, and 20 maps to
             ' VOID. FillMatestdRow uses the same mapping, so both must change together.
-            If wdata.ConcreteClass01 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 1, wdata.ConcreteClass01.FcShu, wdata.ConcreteClass01.Fc)
+            If wdata.FFF IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 1, wdata.FFF.FcShu, wdata.FFF.Fc)
             End If
-            If wdata.ConcreteClass02 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 2, wdata.ConcreteClass02.FcShu, wdata.ConcreteClass02.Fc)
+            If wdata.KUI IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 2, wdata.KUI.FcShu, wdata.KUI.Fc)
             End If
-            If wdata.ConcreteClass03 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 3, wdata.ConcreteClass03.FcShu, wdata.ConcreteClass03.Fc)
+            If wdata.NNN IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 3, wdata.NNN.FcShu, wdata.NNN.Fc)
             End If
-            If wdata.ConcreteClass04 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 4, wdata.ConcreteClass04.FcShu, wdata.ConcreteClass04.Fc)
+            If wdata.CCC IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 4, wdata.CCC.FcShu, wdata.CCC.Fc)
             End If
-            If wdata.ConcreteClass05 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 5, wdata.ConcreteClass05.FcShu, wdata.ConcreteClass05.Fc)
+            If wdata.CFT IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 5, wdata.CFT.FcShu, wdata.CFT.Fc)
             End If
-            If wdata.ConcreteClass06 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 6, wdata.ConcreteClass06.FcShu, wdata.ConcreteClass06.Fc)
+            If wdata.FCC IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 6, wdata.FCC.FcShu, wdata.FCC.Fc)
             End If
-            If wdata.ConcreteClass07 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 7, wdata.ConcreteClass07.FcShu, wdata.ConcreteClass07.Fc)
+            If wdata.PPP IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 7, wdata.PPP.FcShu, wdata.PPP.Fc)
             End If
-            If wdata.ConcreteClass08 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.ConcreteClass08.FcShu, wdata.ConcreteClass08.Fc)
+            If wdata.GGG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.GGG.FcShu, wdata.GGG.Fc)
             End If
-            If wdata.ConcreteClass09 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.ConcreteClass09.FcShu, wdata.ConcreteClass09.Fc)
+            If wdata.FGG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.FGG.FcShu, wdata.FGG.Fc)
             End If
-            If wdata.ConcreteClass10 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.ConcreteClass10.FcShu, wdata.ConcreteClass10.Fc)
+            If wdata.CGG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.CGG.FcShu, wdata.CGG.Fc)
             End If
-            If wdata.ConcreteClass11 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.ConcreteClass11.FcShu, wdata.ConcreteClass11.Fc)
+            If wdata.CFG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.CFG.FcShu, wdata.CFG.Fc)
             End If
-            If wdata.ConcreteClass12 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.ConcreteClass12.FcShu, wdata.ConcreteClass12.Fc)
+            If wdata.BBB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.BBB.FcShu, wdata.BBB.Fc)
             End If
-            If wdata.ConcreteClass13 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.ConcreteClass13.FcShu, wdata.ConcreteClass13.Fc)
+            If wdata.FBB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.FBB.FcShu, wdata.FBB.Fc)
             End If
-            If wdata.ConcreteClass14 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.ConcreteClass14.FcShu, wdata.ConcreteClass14.Fc)
+            If wdata.CBB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.CBB.FcShu, wdata.CBB.Fc)
             End If
-            If wdata.ConcreteClass15 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.ConcreteClass15.FcShu, wdata.ConcreteClass15.Fc)
+            If wdata.CFB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.CFB.FcShu, wdata.CFB.Fc)
             End If
-            If wdata.ConcreteClass16 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 16, wdata.ConcreteClass16.FcShu, wdata.ConcreteClass16.Fc)
+            If wdata.WWW IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 16, wdata.WWW.FcShu, wdata.WWW.Fc)
             End If
-            If wdata.ConcreteClass17 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 17, wdata.ConcreteClass17.FcShu, wdata.ConcreteClass17.Fc)
+            If wdata.BWW IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 17, wdata.BWW.FcShu, wdata.BWW.Fc)
             End If
-            If wdata.ConcreteClass18 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 18, wdata.ConcreteClass18.FcShu, wdata.ConcreteClass18.Fc)
+            If wdata.SSS IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 18, wdata.SSS.FcShu, wdata.SSS.Fc)
             End If
-            If wdata.ConcreteClass19 IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 19, wdata.ConcreteClass19.FcShu, wdata.ConcreteClass19.Fc)
+            If wdata.SSF IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 19, wdata.SSF.FcShu, wdata.SSF.Fc)
             End If
             If wdata.VOID IsNot Nothing Then
                 DbCtrlErrCode = InsertMatestdRow(wSQL, 20, wdata.VOID.FcShu, wdata.VOID.Fc)
@@ -277,62 +277,62 @@ Partial Public Class DB
 
         Select Case iiNum
             Case 1
-                rtn.ConcreteClass01.FcShu = wFact
-                rtn.ConcreteClass01.Fc = wFcy
+                rtn.FFF.FcShu = wFact
+                rtn.FFF.Fc = wFcy
             Case 2
-                rtn.ConcreteClass02.FcShu = wFact
-                rtn.ConcreteClass02.Fc = wFcy
+                rtn.KUI.FcShu = wFact
+                rtn.KUI.Fc = wFcy
             Case 3
-                rtn.ConcreteClass03.FcShu = wFact
-                rtn.ConcreteClass03.Fc = wFcy
+                rtn.NNN.FcShu = wFact
+                rtn.NNN.Fc = wFcy
             Case 4
-                rtn.ConcreteClass04.FcShu = wFact
-                rtn.ConcreteClass04.Fc = wFcy
+                rtn.CCC.FcShu = wFact
+                rtn.CCC.Fc = wFcy
             Case 5
-                rtn.ConcreteClass05.FcShu = wFact
-                rtn.ConcreteClass05.Fc = wFcy
+                rtn.CFT.FcShu = wFact
+                rtn.CFT.Fc = wFcy
             Case 6
-                rtn.ConcreteClass06.FcShu = wFact
-                rtn.ConcreteClass06.Fc = wFcy
+                rtn.FCC.FcShu = wFact
+                rtn.FCC.Fc = wFcy
             Case 7
-                rtn.ConcreteClass07.FcShu = wFact
-                rtn.ConcreteClass07.Fc = wFcy
+                rtn.PPP.FcShu = wFact
+                rtn.PPP.Fc = wFcy
             Case 8
-                rtn.ConcreteClass08.FcShu = wFact
-                rtn.ConcreteClass08.Fc = wFcy
+                rtn.GGG.FcShu = wFact
+                rtn.GGG.Fc = wFcy
             Case 9
-                rtn.ConcreteClass09.FcShu = wFact
-                rtn.ConcreteClass09.Fc = wFcy
+                rtn.FGG.FcShu = wFact
+                rtn.FGG.Fc = wFcy
             Case 10
-                rtn.ConcreteClass10.FcShu = wFact
-                rtn.ConcreteClass10.Fc = wFcy
+                rtn.CGG.FcShu = wFact
+                rtn.CGG.Fc = wFcy
             Case 11
-                rtn.ConcreteClass11.FcShu = wFact
-                rtn.ConcreteClass11.Fc = wFcy
+                rtn.CFG.FcShu = wFact
+                rtn.CFG.Fc = wFcy
             Case 12
-                rtn.ConcreteClass12.FcShu = wFact
-                rtn.ConcreteClass12.Fc = wFcy
+                rtn.BBB.FcShu = wFact
+                rtn.BBB.Fc = wFcy
             Case 13
-                rtn.ConcreteClass13.FcShu = wFact
-                rtn.ConcreteClass13.Fc = wFcy
+                rtn.FBB.FcShu = wFact
+                rtn.FBB.Fc = wFcy
             Case 14
-                rtn.ConcreteClass14.FcShu = wFact
-                rtn.ConcreteClass14.Fc = wFcy
+                rtn.CBB.FcShu = wFact
+                rtn.CBB.Fc = wFcy
             Case 15
-                rtn.ConcreteClass15.FcShu = wFact
-                rtn.ConcreteClass15.Fc = wFcy
+                rtn.CFB.FcShu = wFact
+                rtn.CFB.Fc = wFcy
             Case 16
-                rtn.ConcreteClass16.FcShu = wFact
-                rtn.ConcreteClass16.Fc = wFcy
+                rtn.WWW.FcShu = wFact
+                rtn.WWW.Fc = wFcy
             Case 17
-                rtn.ConcreteClass17.FcShu = wFact
-                rtn.ConcreteClass17.Fc = wFcy
+                rtn.BWW.FcShu = wFact
+                rtn.BWW.Fc = wFcy
             Case 18
-                rtn.ConcreteClass18.FcShu = wFact
-                rtn.ConcreteClass18.Fc = wFcy
+                rtn.SSS.FcShu = wFact
+                rtn.SSS.Fc = wFcy
             Case 19
-                rtn.ConcreteClass19.FcShu = wFact
-                rtn.ConcreteClass19.Fc = wFcy
+                rtn.SSF.FcShu = wFact
+                rtn.SSF.Fc = wFcy
             Case 20
                 rtn.VOID.FcShu = wFact
                 rtn.VOID.Fc = wFcy
@@ -379,62 +379,62 @@ Partial Public Class DB
             If wdata IsNot Nothing Then
                 For ll As Integer = 0 To UBound(wdata)
 
-                    If wdata(ll).ConcreteClass01 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, wdata(ll).ConcreteClass01.FcShu, wdata(ll).ConcreteClass01.Fc)
+                    If wdata(ll).FFF IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, wdata(ll).FFF.FcShu, wdata(ll).FFF.Fc)
                     End If
-                    If wdata(ll).ConcreteClass02 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, wdata(ll).ConcreteClass02.FcShu, wdata(ll).ConcreteClass02.Fc)
+                    If wdata(ll).KUI IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, wdata(ll).KUI.FcShu, wdata(ll).KUI.Fc)
                     End If
-                    If wdata(ll).ConcreteClass03 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, wdata(ll).ConcreteClass03.FcShu, wdata(ll).ConcreteClass03.Fc)
+                    If wdata(ll).NNN IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, wdata(ll).NNN.FcShu, wdata(ll).NNN.Fc)
                     End If
-                    If wdata(ll).ConcreteClass04 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, wdata(ll).ConcreteClass04.FcShu, wdata(ll).ConcreteClass04.Fc)
+                    If wdata(ll).CCC IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, wdata(ll).CCC.FcShu, wdata(ll).CCC.Fc)
                     End If
-                    If wdata(ll).ConcreteClass05 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, wdata(ll).ConcreteClass05.FcShu, wdata(ll).ConcreteClass05.Fc)
+                    If wdata(ll).CFT IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, wdata(ll).CFT.FcShu, wdata(ll).CFT.Fc)
                     End If
-                    If wdata(ll).ConcreteClass06 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, wdata(ll).ConcreteClass06.FcShu, wdata(ll).ConcreteClass06.Fc)
+                    If wdata(ll).FCC IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, wdata(ll).FCC.FcShu, wdata(ll).FCC.Fc)
                     End If
-                    If wdata(ll).ConcreteClass07 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, wdata(ll).ConcreteClass07.FcShu, wdata(ll).ConcreteClass07.Fc)
+                    If wdata(ll).PPP IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, wdata(ll).PPP.FcShu, wdata(ll).PPP.Fc)
                     End If
-                    If wdata(ll).ConcreteClass08 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).ConcreteClass08.FcShu, wdata(ll).ConcreteClass08.Fc)
+                    If wdata(ll).GGG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).GGG.FcShu, wdata(ll).GGG.Fc)
                     End If
-                    If wdata(ll).ConcreteClass09 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).ConcreteClass09.FcShu, wdata(ll).ConcreteClass09.Fc)
+                    If wdata(ll).FGG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).FGG.FcShu, wdata(ll).FGG.Fc)
                     End If
-                    If wdata(ll).ConcreteClass10 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).ConcreteClass10.FcShu, wdata(ll).ConcreteClass10.Fc)
+                    If wdata(ll).CGG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).CGG.FcShu, wdata(ll).CGG.Fc)
                     End If
-                    If wdata(ll).ConcreteClass11 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).ConcreteClass11.FcShu, wdata(ll).ConcreteClass11.Fc)
+                    If wdata(ll).CFG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).CFG.FcShu, wdata(ll).CFG.Fc)
                     End If
-                    If wdata(ll).ConcreteClass12 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).ConcreteClass12.FcShu, wdata(ll).ConcreteClass12.Fc)
+                    If wdata(ll).BBB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).BBB.FcShu, wdata(ll).BBB.Fc)
                     End If
-                    If wdata(ll).ConcreteClass13 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).ConcreteClass13.FcShu, wdata(ll).ConcreteClass13.Fc)
+                    If wdata(ll).FBB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).FBB.FcShu, wdata(ll).FBB.Fc)
                     End If
-                    If wdata(ll).ConcreteClass14 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).ConcreteClass14.FcShu, wdata(ll).ConcreteClass14.Fc)
+                    If wdata(ll).CBB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).CBB.FcShu, wdata(ll).CBB.Fc)
                     End If
-                    If wdata(ll).ConcreteClass15 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).ConcreteClass15.FcShu, wdata(ll).ConcreteClass15.Fc)
+                    If wdata(ll).CFB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).CFB.FcShu, wdata(ll).CFB.Fc)
                     End If
-                    If wdata(ll).ConcreteClass16 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, wdata(ll).ConcreteClass16.FcShu, wdata(ll).ConcreteClass16.Fc)
+                    If wdata(ll).WWW IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, wdata(ll).WWW.FcShu, wdata(ll).WWW.Fc)
                     End If
-                    If wdata(ll).ConcreteClass17 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, wdata(ll).ConcreteClass17.FcShu, wdata(ll).ConcreteClass17.Fc)
+                    If wdata(ll).BWW IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, wdata(ll).BWW.FcShu, wdata(ll).BWW.Fc)
                     End If
-                    If wdata(ll).ConcreteClass18 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, wdata(ll).ConcreteClass18.FcShu, wdata(ll).ConcreteClass18.Fc)
+                    If wdata(ll).SSS IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, wdata(ll).SSS.FcShu, wdata(ll).SSS.Fc)
                     End If
-                    If wdata(ll).ConcreteClass19 IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, wdata(ll).ConcreteClass19.FcShu, wdata(ll).ConcreteClass19.Fc)
+                    If wdata(ll).SSF IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, wdata(ll).SSF.FcShu, wdata(ll).SSF.Fc)
                     End If
                     If wdata(ll).VOID IsNot Nothing Then
                         DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, wdata(ll).VOID.FcShu, wdata(ll).VOID.Fc)
@@ -447,62 +447,62 @@ Partial Public Class DB
                 ' into Basedata.
                 Dim ll As Integer = -1
 
-                If Basedata.ConcreteClass01 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, Basedata.ConcreteClass01.FcShu, Basedata.ConcreteClass01.Fc)
+                If Basedata.FFF IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, Basedata.FFF.FcShu, Basedata.FFF.Fc)
                 End If
-                If Basedata.ConcreteClass02 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, Basedata.ConcreteClass02.FcShu, Basedata.ConcreteClass02.Fc)
+                If Basedata.KUI IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, Basedata.KUI.FcShu, Basedata.KUI.Fc)
                 End If
-                If Basedata.ConcreteClass03 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, Basedata.ConcreteClass03.FcShu, Basedata.ConcreteClass03.Fc)
+                If Basedata.NNN IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, Basedata.NNN.FcShu, Basedata.NNN.Fc)
                 End If
-                If Basedata.ConcreteClass04 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, Basedata.ConcreteClass04.FcShu, Basedata.ConcreteClass04.Fc)
+                If Basedata.CCC IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, Basedata.CCC.FcShu, Basedata.CCC.Fc)
                 End If
-                If Basedata.ConcreteClass05 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, Basedata.ConcreteClass05.FcShu, Basedata.ConcreteClass05.Fc)
+                If Basedata.CFT IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, Basedata.CFT.FcShu, Basedata.CFT.Fc)
                 End If
-                If Basedata.ConcreteClass06 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, Basedata.ConcreteClass06.FcShu, Basedata.ConcreteClass06.Fc)
+                If Basedata.FCC IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, Basedata.FCC.FcShu, Basedata.FCC.Fc)
                 End If
-                If Basedata.ConcreteClass07 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, Basedata.ConcreteClass07.FcShu, Basedata.ConcreteClass07.Fc)
+                If Basedata.PPP IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, Basedata.PPP.FcShu, Basedata.PPP.Fc)
                 End If
-                If Basedata.ConcreteClass08 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.ConcreteClass08.FcShu, Basedata.ConcreteClass08.Fc)
+                If Basedata.GGG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.GGG.FcShu, Basedata.GGG.Fc)
                 End If
-                If Basedata.ConcreteClass09 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.ConcreteClass09.FcShu, Basedata.ConcreteClass09.Fc)
+                If Basedata.FGG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.FGG.FcShu, Basedata.FGG.Fc)
                 End If
-                If Basedata.ConcreteClass10 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.ConcreteClass10.FcShu, Basedata.ConcreteClass10.Fc)
+                If Basedata.CGG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.CGG.FcShu, Basedata.CGG.Fc)
                 End If
-                If Basedata.ConcreteClass11 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.ConcreteClass11.FcShu, Basedata.ConcreteClass11.Fc)
+                If Basedata.CFG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.CFG.FcShu, Basedata.CFG.Fc)
                 End If
-                If Basedata.ConcreteClass12 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.ConcreteClass12.FcShu, Basedata.ConcreteClass12.Fc)
+                If Basedata.BBB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.BBB.FcShu, Basedata.BBB.Fc)
                 End If
-                If Basedata.ConcreteClass13 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.ConcreteClass13.FcShu, Basedata.ConcreteClass13.Fc)
+                If Basedata.FBB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.FBB.FcShu, Basedata.FBB.Fc)
                 End If
-                If Basedata.ConcreteClass14 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.ConcreteClass14.FcShu, Basedata.ConcreteClass14.Fc)
+                If Basedata.CBB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.CBB.FcShu, Basedata.CBB.Fc)
                 End If
-                If Basedata.ConcreteClass15 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.ConcreteClass15.FcShu, Basedata.ConcreteClass15.Fc)
+                If Basedata.CFB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.CFB.FcShu, Basedata.CFB.Fc)
                 End If
-                If Basedata.ConcreteClass16 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, Basedata.ConcreteClass16.FcShu, Basedata.ConcreteClass16.Fc)
+                If Basedata.WWW IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, Basedata.WWW.FcShu, Basedata.WWW.Fc)
                 End If
-                If Basedata.ConcreteClass17 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, Basedata.ConcreteClass17.FcShu, Basedata.ConcreteClass17.Fc)
+                If Basedata.BWW IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, Basedata.BWW.FcShu, Basedata.BWW.Fc)
                 End If
-                If Basedata.ConcreteClass18 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, Basedata.ConcreteClass18.FcShu, Basedata.ConcreteClass18.Fc)
+                If Basedata.SSS IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, Basedata.SSS.FcShu, Basedata.SSS.Fc)
                 End If
-                If Basedata.ConcreteClass19 IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, Basedata.ConcreteClass19.FcShu, Basedata.ConcreteClass19.Fc)
+                If Basedata.SSF IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, Basedata.SSF.FcShu, Basedata.SSF.Fc)
                 End If
                 If Basedata.VOID IsNot Nothing Then
                     DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, Basedata.VOID.FcShu, Basedata.VOID.Fc)
@@ -764,68 +764,68 @@ Partial Public Class DB
 
             For ll As Integer = 1 To UBound(wdata)
 
-                ' Category -1 is SpecialMaterial, 1 to 17 are DetailClass01 to DetailClass17, 18
-                ' is SteelClass, 19 is SteelFrameClass and 20 is VOID. Each call passes the whole
+                ' Category -1 is TKSTD, 1 to 17 are FFF to BWW, 18
+                ' is SSS, 19 is SSF and 20 is VOID. Each call passes the whole
                 ' record and the same -100.
-                If wdata(ll).SpecialMaterial IsNot Nothing Then
+                If wdata(ll).TKSTD IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, -1, wdata(ll), -100)
                 End If
 
-                If wdata(ll).DetailClass01 IsNot Nothing Then
+                If wdata(ll).FFF IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 1, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass02 IsNot Nothing Then
+                If wdata(ll).KUI IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 2, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass03 IsNot Nothing Then
+                If wdata(ll).NNN IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 3, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass04 IsNot Nothing Then
+                If wdata(ll).CCC IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 4, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass05 IsNot Nothing Then
+                If wdata(ll).CFT IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 5, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass06 IsNot Nothing Then
+                If wdata(ll).FCC IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 6, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass07 IsNot Nothing Then
+                If wdata(ll).PPP IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 7, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass08 IsNot Nothing Then
+                If wdata(ll).GGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 8, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass09 IsNot Nothing Then
+                If wdata(ll).FGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 9, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass10 IsNot Nothing Then
+                If wdata(ll).CGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 10, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass11 IsNot Nothing Then
+                If wdata(ll).CFG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 11, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass12 IsNot Nothing Then
+                If wdata(ll).BBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 12, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass13 IsNot Nothing Then
+                If wdata(ll).FBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 13, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass14 IsNot Nothing Then
+                If wdata(ll).CBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 14, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass15 IsNot Nothing Then
+                If wdata(ll).CFB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 15, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass16 IsNot Nothing Then
+                If wdata(ll).WWW IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 16, wdata(ll), -100)
                 End If
-                If wdata(ll).DetailClass17 IsNot Nothing Then
+                If wdata(ll).BWW IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 17, wdata(ll), -100)
                 End If
-                If wdata(ll).SteelClass IsNot Nothing Then
+                If wdata(ll).SSS IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 18, wdata(ll), -100)
                 End If
-                If wdata(ll).SteelFrameClass IsNot Nothing Then
+                If wdata(ll).SSF IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 19, wdata(ll), -100)
                 End If
                 If wdata(ll).VOID IsNot Nothing Then

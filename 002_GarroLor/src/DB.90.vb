@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim rc As Integer = 0
 
         ' Only the member of bar that belongs to bid is read. The DetailClass members of the other
-        ' classes, SteelClass, SteelFrameClass, VOID and SpecialMaterial are not touched for that
+        ' classes, SSS, SSF, VOID and TKSTD are not touched for that
         ' id. A null bar, or a null member for the chosen case, raises a NullReferenceException at
         ' the first row that reads it. Rows executed before that point stay executed. An id that
         ' matches no Case, such as 0, 21 or -2, runs no statement at all.
@@ -36,10 +36,10 @@ Partial Public Class DB
                 ' these same empty keys, not on NoneValue().
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = ""
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = ""
-                ' Only bid -1 reads SpecialMaterial. BarKei and BarMate of a row always come from
+                ' Only bid -1 reads TKSTD. BarKei and BarMate of a row always come from
                 ' one and the same member.
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.SpecialMaterial.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.SpecialMaterial.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.TKSTD.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.TKSTD.BarMate
                 ' CommandText is set again on every row, so the statement does not depend on what
                 ' the command held before this call. All rows of one call run the same sql and
                 ' differ only in their bound values.
@@ -69,10 +69,10 @@ Partial Public Class DB
                 ' row.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                ' The diameter and material here both come from DetailClass01.Main. The next row
-                ' reads DetailClass01.Other for the same two fields.
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass01.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass01.Main.BarMate
+                ' The diameter and material here both come from FFF.Main. The next row
+                ' reads FFF.Other for the same two fields.
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FFF.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FFF.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -85,24 +85,24 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass01.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass01.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FFF.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FFF.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Same two-row layout as class 1, with values read from DetailClass02.Main and
-            ' DetailClass02.Other.
+            ' Same two-row layout as class 1, with values read from KUI.Main and
+            ' KUI.Other.
             Case 2
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass02.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass02.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.KUI.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.KUI.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -113,8 +113,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass02.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass02.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.KUI.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.KUI.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -123,7 +123,7 @@ Partial Public Class DB
 
             ' Classes 3 to 7 put a Hokyo row between Main and Other, which gives three executions,
             ' all with the NoneValue() range. For example, bid 5 writes (MainGroup, NoneValue),
-            ' (HokyoGroup, NoneValue) and (OtherGroup, NoneValue), taken from DetailClass05.Main,
+            ' (HokyoGroup, NoneValue) and (OtherGroup, NoneValue), taken from CFT.Main,
             ' Hokyo and Other in that order.
             Case 3
                 _command.Parameters.Clear()
@@ -131,8 +131,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass03.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass03.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.NNN.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.NNN.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -145,8 +145,8 @@ Partial Public Class DB
                 ' member, which the class 1 and 2 members are not read for.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass03.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass03.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.NNN.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.NNN.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -157,23 +157,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass03.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass03.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.NNN.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.NNN.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Three-row layout as for class 3, read from DetailClass04.
+            ' Three-row layout as for class 3, read from CCC.
             Case 4
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass04.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass04.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CCC.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CCC.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -184,8 +184,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass04.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass04.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CCC.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CCC.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -196,23 +196,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass04.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass04.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CCC.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CCC.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Three-row layout as for class 3, read from DetailClass05.
+            ' Three-row layout as for class 3, read from CFT.
             Case 5
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass05.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass05.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFT.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFT.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -223,8 +223,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass05.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass05.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFT.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFT.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -235,23 +235,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass05.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass05.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFT.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFT.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Three-row layout as for class 3, read from DetailClass06.
+            ' Three-row layout as for class 3, read from FCC.
             Case 6
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass06.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass06.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FCC.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FCC.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -262,8 +262,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass06.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass06.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FCC.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FCC.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -274,23 +274,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass06.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass06.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FCC.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FCC.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Three-row layout as for class 3, read from DetailClass07.
+            ' Three-row layout as for class 3, read from PPP.
             Case 7
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass07.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass07.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.PPP.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.PPP.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -301,8 +301,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass07.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass07.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.PPP.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.PPP.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -313,8 +313,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass07.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass07.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.PPP.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.PPP.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -333,8 +333,8 @@ Partial Public Class DB
                 ' The range is RangeX() here and RangeY() in the next row. Exchanging them would
                 ' store the X bar settings under the Y key and the Y settings under the X key.
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -347,8 +347,8 @@ Partial Public Class DB
                 ' Same group as the row above, now with RangeY(), read from MainY. Only the range
                 ' separates these two rows.
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -361,8 +361,8 @@ Partial Public Class DB
                 ' HokyoY.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -373,8 +373,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -387,8 +387,8 @@ Partial Public Class DB
                 ' the one this method returns for bid 8.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -399,23 +399,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass08.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass08.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass09.
+            ' Six-row layout as for class 8, read from FGG.
             Case 9
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -426,8 +426,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -438,8 +438,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -450,8 +450,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -462,8 +462,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -474,23 +474,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass09.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass09.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass10.
+            ' Six-row layout as for class 8, read from CGG.
             Case 10
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -501,8 +501,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -513,8 +513,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -525,8 +525,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -537,8 +537,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -549,23 +549,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass10.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass10.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass11.
+            ' Six-row layout as for class 8, read from CFG.
             Case 11
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -576,8 +576,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -588,8 +588,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -600,8 +600,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -612,8 +612,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -624,23 +624,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass11.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass11.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFG.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass12.
+            ' Six-row layout as for class 8, read from BBB.
             Case 12
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -651,8 +651,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -663,8 +663,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -675,8 +675,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -687,8 +687,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -699,23 +699,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass12.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass12.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass13.
+            ' Six-row layout as for class 8, read from FBB.
             Case 13
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -726,8 +726,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -738,8 +738,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -750,8 +750,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -762,8 +762,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -774,23 +774,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass13.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass13.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FBB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FBB.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass14.
+            ' Six-row layout as for class 8, read from CBB.
             Case 14
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -801,8 +801,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -813,8 +813,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -825,8 +825,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -837,8 +837,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -849,23 +849,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass14.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass14.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from DetailClass15.
+            ' Six-row layout as for class 8, read from CFB.
             Case 15
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -876,8 +876,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -888,8 +888,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -900,8 +900,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -912,8 +912,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -924,8 +924,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass15.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass15.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -943,8 +943,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass16.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass16.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.WWW.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.WWW.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -955,8 +955,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass16.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass16.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.WWW.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.WWW.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -967,23 +967,23 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass16.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass16.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.WWW.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.WWW.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Three-row layout as for class 16, read from DetailClass17.
+            ' Three-row layout as for class 16, read from BWW.
             Case 17
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass17.Main.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass17.Main.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BWW.Main.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BWW.Main.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -994,8 +994,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass17.Hokyo.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass17.Hokyo.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BWW.Hokyo.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BWW.Hokyo.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -1006,8 +1006,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.DetailClass17.Other.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.DetailClass17.Other.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BWW.Other.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BWW.Other.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -1015,7 +1015,7 @@ Partial Public Class DB
                 End If
 
             ' Classes 18 to 20 write a single row with both group and range set to NoneValue().
-            ' The values come from SteelClass, SteelFrameClass and VOID respectively, not from a
+            ' The values come from SSS, SSF and VOID respectively, not from a
             ' DetailClass member.
             Case 18
                 _command.Parameters.Clear()
@@ -1025,23 +1025,23 @@ Partial Public Class DB
                 ' instead, so the two kinds of single-row class are keyed differently.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.SteelClass.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.SteelClass.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.SSS.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.SSS.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
                     rc = 0
                 End If
 
-            ' Single row as for class 18, read from SteelFrameClass.
+            ' Single row as for class 18, read from SSF.
             Case 19
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.NoneValue()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.SteelFrameClass.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.SteelFrameClass.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.SSF.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.SSF.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then

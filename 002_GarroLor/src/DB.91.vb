@@ -42,67 +42,67 @@ Partial Public Class DB
             ' the value returned is that of the last call made, and the loop goes on after a
             ' nonzero return.
             For i = 1 To UBound(structures)
-                If Not (structures(i).SpecialMaterial Is Nothing) Then
+                If Not (structures(i).TKSTD Is Nothing) Then
                     ' Class numbers sent per member are -1 for the special material, 1 to 17 for
-                    ' DetailClass01 to 17, 18 for steel, 19 for steel frame and 20 for void. A
+                    ' FFF to 17, 18 for steel, 19 for steel frame and 20 for void. A
                     ' member left Nothing writes no row.
                     result = ExecuteBarUpdate(sql, keyNo, -1, structures(i))
                 End If
-                If Not (structures(i).DetailClass01 Is Nothing) Then
+                If Not (structures(i).FFF Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 1, structures(i))
                 End If
-                If Not (structures(i).DetailClass02 Is Nothing) Then
+                If Not (structures(i).KUI Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 2, structures(i))
                 End If
-                If Not (structures(i).DetailClass03 Is Nothing) Then
+                If Not (structures(i).NNN Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 3, structures(i))
                 End If
-                If Not (structures(i).DetailClass04 Is Nothing) Then
+                If Not (structures(i).CCC Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 4, structures(i))
                 End If
-                If Not (structures(i).DetailClass05 Is Nothing) Then
+                If Not (structures(i).CFT Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 5, structures(i))
                 End If
-                If Not (structures(i).DetailClass06 Is Nothing) Then
+                If Not (structures(i).FCC Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 6, structures(i))
                 End If
-                If Not (structures(i).DetailClass07 Is Nothing) Then
+                If Not (structures(i).PPP Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 7, structures(i))
                 End If
-                If Not (structures(i).DetailClass08 Is Nothing) Then
+                If Not (structures(i).GGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 8, structures(i))
                 End If
-                If Not (structures(i).DetailClass09 Is Nothing) Then
+                If Not (structures(i).FGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 9, structures(i))
                 End If
-                If Not (structures(i).DetailClass10 Is Nothing) Then
+                If Not (structures(i).CGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 10, structures(i))
                 End If
-                If Not (structures(i).DetailClass11 Is Nothing) Then
+                If Not (structures(i).CFG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 11, structures(i))
                 End If
-                If Not (structures(i).DetailClass12 Is Nothing) Then
+                If Not (structures(i).BBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 12, structures(i))
                 End If
-                If Not (structures(i).DetailClass13 Is Nothing) Then
+                If Not (structures(i).FBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 13, structures(i))
                 End If
-                If Not (structures(i).DetailClass14 Is Nothing) Then
+                If Not (structures(i).CBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 14, structures(i))
                 End If
-                If Not (structures(i).DetailClass15 Is Nothing) Then
+                If Not (structures(i).CFB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 15, structures(i))
                 End If
-                If Not (structures(i).DetailClass16 Is Nothing) Then
+                If Not (structures(i).WWW Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 16, structures(i))
                 End If
-                If Not (structures(i).DetailClass17 Is Nothing) Then
+                If Not (structures(i).BWW Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 17, structures(i))
                 End If
-                If Not (structures(i).SteelClass Is Nothing) Then
+                If Not (structures(i).SSS Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 18, structures(i))
                 End If
-                If Not (structures(i).SteelFrameClass Is Nothing) Then
+                If Not (structures(i).SSF Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 19, structures(i))
                 End If
                 If Not (structures(i).VOID Is Nothing) Then
@@ -154,64 +154,64 @@ Partial Public Class DB
             ' Same member order and class numbers as SaveStructures. Keep the two loops in step
             ' when a class is added or renumbered.
             For i = 1 To UBound(structures)
-                If Not (structures(i).SpecialMaterial Is Nothing) Then
+                If Not (structures(i).TKSTD Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, -1, structures(i))
                 End If
-                If Not (structures(i).DetailClass01 Is Nothing) Then
+                If Not (structures(i).FFF Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 1, structures(i))
                 End If
-                If Not (structures(i).DetailClass02 Is Nothing) Then
+                If Not (structures(i).KUI Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 2, structures(i))
                 End If
-                If Not (structures(i).DetailClass03 Is Nothing) Then
+                If Not (structures(i).NNN Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 3, structures(i))
                 End If
-                If Not (structures(i).DetailClass04 Is Nothing) Then
+                If Not (structures(i).CCC Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 4, structures(i))
                 End If
-                If Not (structures(i).DetailClass05 Is Nothing) Then
+                If Not (structures(i).CFT Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 5, structures(i))
                 End If
-                If Not (structures(i).DetailClass06 Is Nothing) Then
+                If Not (structures(i).FCC Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 6, structures(i))
                 End If
-                If Not (structures(i).DetailClass07 Is Nothing) Then
+                If Not (structures(i).PPP Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 7, structures(i))
                 End If
-                If Not (structures(i).DetailClass08 Is Nothing) Then
+                If Not (structures(i).GGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 8, structures(i))
                 End If
-                If Not (structures(i).DetailClass09 Is Nothing) Then
+                If Not (structures(i).FGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 9, structures(i))
                 End If
-                If Not (structures(i).DetailClass10 Is Nothing) Then
+                If Not (structures(i).CGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 10, structures(i))
                 End If
-                If Not (structures(i).DetailClass11 Is Nothing) Then
+                If Not (structures(i).CFG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 11, structures(i))
                 End If
-                If Not (structures(i).DetailClass12 Is Nothing) Then
+                If Not (structures(i).BBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 12, structures(i))
                 End If
-                If Not (structures(i).DetailClass13 Is Nothing) Then
+                If Not (structures(i).FBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 13, structures(i))
                 End If
-                If Not (structures(i).DetailClass14 Is Nothing) Then
+                If Not (structures(i).CBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 14, structures(i))
                 End If
-                If Not (structures(i).DetailClass15 Is Nothing) Then
+                If Not (structures(i).CFB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 15, structures(i))
                 End If
-                If Not (structures(i).DetailClass16 Is Nothing) Then
+                If Not (structures(i).WWW Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 16, structures(i))
                 End If
-                If Not (structures(i).DetailClass17 Is Nothing) Then
+                If Not (structures(i).BWW Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 17, structures(i))
                 End If
-                If Not (structures(i).SteelClass Is Nothing) Then
+                If Not (structures(i).SSS Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 18, structures(i))
                 End If
-                If Not (structures(i).SteelFrameClass Is Nothing) Then
+                If Not (structures(i).SSF Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 19, structures(i))
                 End If
                 If Not (structures(i).VOID Is Nothing) Then
@@ -251,89 +251,89 @@ Partial Public Class DB
         Dim defaults(TableCount) As FileFormat.MATETKSTDxStructure
         For i = 1 To TableCount
             defaults(i) = New FileFormat.MATETKSTDxStructure
-            defaults(i).SpecialMaterial.BarKei = TableNames(i - 1)
+            defaults(i).TKSTD.BarKei = TableNames(i - 1)
             ' Only the special material gets a default material. Every other member gets only its
             ' diameter.
-            defaults(i).SpecialMaterial.BarMate = Queries.SqlQueryText.DefaultBarMate()
-            defaults(i).DetailClass01.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass01.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass01.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Other.BarKei = TableNames(i - 1)
+            defaults(i).TKSTD.BarMate = Queries.SqlQueryText.DefaultBarMate()
+            defaults(i).FFF.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).FFF.Main.BarKei = TableNames(i - 1)
+            defaults(i).FFF.Other.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Main.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Other.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Main.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Other.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Main.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Other.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Main.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Other.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Main.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Other.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Main.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Other.BarKei = TableNames(i - 1)
             ' Classes 08 to 15 carry X and Y pairs for each role, while the other detail classes
             ' carry a single Hokyo, Main and Other.
-            defaults(i).DetailClass08.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Other.BarKei = TableNames(i - 1)
-            defaults(i).SteelClass.BarKei = TableNames(i - 1)
-            defaults(i).SteelFrameClass.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Main.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Other.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Main.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Other.BarKei = TableNames(i - 1)
+            defaults(i).SSS.BarKei = TableNames(i - 1)
+            defaults(i).SSF.BarKei = TableNames(i - 1)
             defaults(i).VOID.BarKei = TableNames(i - 1)
         Next i
 
@@ -458,85 +458,85 @@ Partial Public Class DB
 
         For i = 1 To TableCount
             defaults(i) = New FileFormat.MATETKSTDxStructure
-            defaults(i).SpecialMaterial.BarKei = TableNames(i - 1)
-            defaults(i).SpecialMaterial.BarMate = Queries.SqlQueryText.DefaultBarMate()
-            defaults(i).DetailClass01.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass01.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass01.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass02.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass03.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass04.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass05.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass06.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass07.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass08.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass09.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass10.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass11.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass12.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass13.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass14.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.MainX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.MainY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass15.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass16.Other.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Hokyo.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Main.BarKei = TableNames(i - 1)
-            defaults(i).DetailClass17.Other.BarKei = TableNames(i - 1)
-            defaults(i).SteelClass.BarKei = TableNames(i - 1)
-            defaults(i).SteelFrameClass.BarKei = TableNames(i - 1)
+            defaults(i).TKSTD.BarKei = TableNames(i - 1)
+            defaults(i).TKSTD.BarMate = Queries.SqlQueryText.DefaultBarMate()
+            defaults(i).FFF.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).FFF.Main.BarKei = TableNames(i - 1)
+            defaults(i).FFF.Other.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Main.BarKei = TableNames(i - 1)
+            defaults(i).KUI.Other.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Main.BarKei = TableNames(i - 1)
+            defaults(i).NNN.Other.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Main.BarKei = TableNames(i - 1)
+            defaults(i).CCC.Other.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Main.BarKei = TableNames(i - 1)
+            defaults(i).CFT.Other.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Main.BarKei = TableNames(i - 1)
+            defaults(i).FCC.Other.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Main.BarKei = TableNames(i - 1)
+            defaults(i).PPP.Other.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).FGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).FGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CFG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CFG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).FBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).FBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CFB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CFB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Main.BarKei = TableNames(i - 1)
+            defaults(i).WWW.Other.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Hokyo.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Main.BarKei = TableNames(i - 1)
+            defaults(i).BWW.Other.BarKei = TableNames(i - 1)
+            defaults(i).SSS.BarKei = TableNames(i - 1)
+            defaults(i).SSF.BarKei = TableNames(i - 1)
             defaults(i).VOID.BarKei = TableNames(i - 1)
             ' Each slot gets its own clone, so rows written into structures do not change
             ' defaults. The failure paths below still need defaults as they were built.

@@ -41,8 +41,8 @@ Partial Public Class DB
                 ' Parameters are cleared and re-added per row, so each execution carries only that
                 ' row's values.
                 _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamKeiKigoM, DbType.String).Value = wdata(I).DiameterName
-                _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamKeiKigoS, DbType.Double).Value = wdata(I).Diameter7
+                _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamKeiKigoM, DbType.String).Value = wdata(I).KeiM
+                _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamKeiKigoS, DbType.Double).Value = wdata(I).KeiS
                 _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamMate, DbType.String).Value = wdata(I).Mate
                 _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamArea, DbType.Double).Value = wdata(I).Area
                 _command.Parameters.Add(Queries.SqlQueryText.TblHighBarParamWeight, DbType.Double).Value = wdata(I).Weight
@@ -114,9 +114,9 @@ Partial Public Class DB
                     ' and unknown columns are ignored.
                     Select Case dr.GetName(I)
                         Case Queries.SqlQueryText.TblHighBarColmKeiKigoM
-                            rdata(J).DiameterName = dr(Queries.SqlQueryText.TblHighBarColmKeiKigoM)
+                            rdata(J).KeiM = dr(Queries.SqlQueryText.TblHighBarColmKeiKigoM)
                         Case Queries.SqlQueryText.TblHighBarColmKeiKigoS
-                            rdata(J).Diameter7 = dr(Queries.SqlQueryText.TblHighBarColmKeiKigoS)
+                            rdata(J).KeiS = dr(Queries.SqlQueryText.TblHighBarColmKeiKigoS)
                         Case Queries.SqlQueryText.TblHighBarColmMate
                             rdata(J).Mate = dr(Queries.SqlQueryText.TblHighBarColmMate)
                         Case Queries.SqlQueryText.TblHighBarColmArea

@@ -70,14 +70,14 @@ Partial Public Class DB
                                 Case .Fugo
                                     rdata(i).Fugo = CStr(Rd_SQLite.Item(.Fugo))
                                 Case .SYU
-                                    rdata(i).Category = CStr(Rd_SQLite.Item(.SYU))
+                                    rdata(i).SYU = CStr(Rd_SQLite.Item(.SYU))
 
                                 Case .ATU
-                                    rdata(i).Thickness = CDbl(Rd_SQLite.Item(.ATU))
+                                    rdata(i).ATU = CDbl(Rd_SQLite.Item(.ATU))
                                 Case .JYU
                                     rdata(i).Length3 = CDbl(Rd_SQLite.Item(.JYU))
                                 Case .HTyp
-                                    rdata(i).HeadType = CStr(Rd_SQLite.Item(.HTyp))
+                                    rdata(i).HTyp = CStr(Rd_SQLite.Item(.HTyp))
                                 Case .HOKO
                                     rdata(i).HOKO = CStr(Rd_SQLite.Item(.HOKO))
                                 Case .MEUT1
@@ -99,11 +99,11 @@ Partial Public Class DB
                                 Case .MCUT3
                                     rdata(i).MCUTEK.PIT = CDbl(Rd_SQLite.Item(.MCUT3))
                                 Case .MCDT1
-                                    rdata(i).MainCenterLower.KEI1 = CStr(Rd_SQLite.Item(.MCDT1))
+                                    rdata(i).MCDTEK.KEI1 = CStr(Rd_SQLite.Item(.MCDT1))
                                 Case .MCDT2
-                                    rdata(i).MainCenterLower.KEI2 = CStr(Rd_SQLite.Item(.MCDT2))
+                                    rdata(i).MCDTEK.KEI2 = CStr(Rd_SQLite.Item(.MCDT2))
                                 Case .MCDT3
-                                    rdata(i).MainCenterLower.PIT = CDbl(Rd_SQLite.Item(.MCDT3))
+                                    rdata(i).MCDTEK.PIT = CDbl(Rd_SQLite.Item(.MCDT3))
                                 Case .MAUT1
                                     rdata(i).MAXUTEK.KEI1 = CStr(Rd_SQLite.Item(.MAUT1))
                                 Case .MAUT2
@@ -111,11 +111,11 @@ Partial Public Class DB
                                 Case .MAUT3
                                     rdata(i).MAXUTEK.PIT = CDbl(Rd_SQLite.Item(.MAUT3))
                                 Case .MADT1
-                                    rdata(i).MaxLower.KEI1 = CStr(Rd_SQLite.Item(.MADT1))
+                                    rdata(i).MAXDTEK.KEI1 = CStr(Rd_SQLite.Item(.MADT1))
                                 Case .MADT2
-                                    rdata(i).MaxLower.KEI2 = CStr(Rd_SQLite.Item(.MADT2))
+                                    rdata(i).MAXDTEK.KEI2 = CStr(Rd_SQLite.Item(.MADT2))
                                 Case .MADT3
-                                    rdata(i).MaxLower.PIT = CDbl(Rd_SQLite.Item(.MADT3))
+                                    rdata(i).MAXDTEK.PIT = CDbl(Rd_SQLite.Item(.MADT3))
                                 Case .SEUT1
                                     rdata(i).SEUTEK.KEI1 = CStr(Rd_SQLite.Item(.SEUT1))
                                 Case .SEUT2
@@ -135,11 +135,11 @@ Partial Public Class DB
                                 Case .SCUT3
                                     rdata(i).SCUTEK.PIT = CDbl(Rd_SQLite.Item(.SCUT3))
                                 Case .SCDT1
-                                    rdata(i).SubCenterLower.KEI1 = CStr(Rd_SQLite.Item(.SCDT1))
+                                    rdata(i).SCDTEK.KEI1 = CStr(Rd_SQLite.Item(.SCDT1))
                                 Case .SCDT2
-                                    rdata(i).SubCenterLower.KEI2 = CStr(Rd_SQLite.Item(.SCDT2))
+                                    rdata(i).SCDTEK.KEI2 = CStr(Rd_SQLite.Item(.SCDT2))
                                 Case .SCDT3
-                                    rdata(i).SubCenterLower.PIT = CDbl(Rd_SQLite.Item(.SCDT3))
+                                    rdata(i).SCDTEK.PIT = CDbl(Rd_SQLite.Item(.SCDT3))
                                 Case .SAUT1
                                     rdata(i).SAYUTEK.KEI1 = CStr(Rd_SQLite.Item(.SAUT1))
                                 Case .SAUT2
@@ -147,17 +147,17 @@ Partial Public Class DB
                                 Case .SAUT3
                                     rdata(i).SAYUTEK.PIT = CDbl(Rd_SQLite.Item(.SAUT3))
                                 Case .SADT1
-                                    rdata(i).SideLower.KEI1 = CStr(Rd_SQLite.Item(.SADT1))
+                                    rdata(i).SAYDTEK.KEI1 = CStr(Rd_SQLite.Item(.SADT1))
                                 Case .SADT2
-                                    rdata(i).SideLower.KEI2 = CStr(Rd_SQLite.Item(.SADT2))
+                                    rdata(i).SAYDTEK.KEI2 = CStr(Rd_SQLite.Item(.SADT2))
                                 Case .SADT3
-                                    rdata(i).SideLower.PIT = CDbl(Rd_SQLite.Item(.SADT3))
+                                    rdata(i).SAYDTEK.PIT = CDbl(Rd_SQLite.Item(.SADT3))
                                 Case .HN1ATU
-                                    rdata(i).Hanger1Thickness = CDbl(Rd_SQLite.Item(.HN1ATU))
+                                    rdata(i).HN1ATU = CDbl(Rd_SQLite.Item(.HN1ATU))
                                 Case .HN1LNGα
                                     rdata(i).HN1LNG = CDbl(Rd_SQLite.Item(.HN1LNGα))
                                 Case .HN2ATU
-                                    rdata(i).Hanger2Thickness = CDbl(Rd_SQLite.Item(.HN2ATU))
+                                    rdata(i).HN2ATU = CDbl(Rd_SQLite.Item(.HN2ATU))
                                 Case .HN2LNGα
                                     rdata(i).HN2LNG = CDbl(Rd_SQLite.Item(.HN2LNGα))
 

@@ -370,20 +370,20 @@ Partial Public Class FileFormat
             <Serializable()> _
             Public Class EstmSetxRebarxTugitexStructure
                 Public Default_ As EstmSetxRebarxTugite1xStructure    '主筋デフォルト設定
-                Public SpliceOneA As EstmSetxRebarxTugite1xStructure
-                Public SpliceOneB As EstmSetxRebarxTugite1xStructure
-                Public SpliceTwoA As EstmSetxRebarxTugite2xStructure
-                Public SpliceTwoB As EstmSetxRebarxTugite2xStructure
+                Public GGG As EstmSetxRebarxTugite1xStructure
+                Public FGG As EstmSetxRebarxTugite1xStructure
+                Public BBB As EstmSetxRebarxTugite2xStructure
+                Public FBB As EstmSetxRebarxTugite2xStructure
 
                 ''' <summary>
                 ''' All five entries are created here, so none is Nothing on a new record.
                 ''' </summary>
                 Public Sub New()
                     Default_ = New EstmSetxRebarxTugite1xStructure
-                    SpliceOneA = New EstmSetxRebarxTugite1xStructure
-                    SpliceOneB = New EstmSetxRebarxTugite1xStructure
-                    SpliceTwoA = New EstmSetxRebarxTugite2xStructure
-                    SpliceTwoB = New EstmSetxRebarxTugite2xStructure
+                    GGG = New EstmSetxRebarxTugite1xStructure
+                    FGG = New EstmSetxRebarxTugite1xStructure
+                    BBB = New EstmSetxRebarxTugite2xStructure
+                    FBB = New EstmSetxRebarxTugite2xStructure
                 End Sub
 
                 <Serializable()> _

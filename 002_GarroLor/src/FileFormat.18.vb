@@ -12,8 +12,8 @@ Partial Public Class FileFormat
         Partial Public Class TugiteBozaixStructure
             Public Hoko As Integer = 0 '0 1 2
             Public Sunpo As String = ""
-            Public Height3 As Double = 0
-            Public Height4 As Double = 0
+            Public h3 As Double = 0
+            Public h4 As Double = 0
             Public Mate As String = ""
         End Class
 
@@ -31,10 +31,10 @@ Partial Public Class FileFormat
             <Serializable()>
             Public Class ItemxStructure
                 Public Sunpo As String = ""
-                Public Thickness As Double = 0
+                Public T As Double = 0
                 Public Mate As String = ""
                 Public WeiPlate As Double = 0
-                Public Quantity As Integer = 0
+                Public NN As Integer = 0
                 Public Weight As Double = 0
             End Class
         End Class
@@ -49,12 +49,12 @@ Partial Public Class FileFormat
             ''' </summary>
             <Serializable()>
             Public Class ItemxStructure
-                Public Spec As String = ""
+                Public KEI As String = ""
                 Public KubiLen As Double = 0
                 Public Mate As String = ""
                 Public Matrix As String = ""
                 Public MatrixFlag As Integer = 0
-                Public Quantity As Integer = 0
+                Public NN As Integer = 0
             End Class
         End Class
     End Class
@@ -303,151 +303,151 @@ Partial Public Class FileFormat
             MaterialDisplay = New ScadDwMsizexBuzaiHyojixStructure
             ItemHyoji = New ScadDwMsizexItemHyojixStructure
             '-----------------------Title
-            Title.Fuse.KanjiSize.Tate = 5.5
-            Title.Fuse.KanjiSize.Aida = 5.5
-            Title.Fuse.KanjiSize.Height14 = 100
-            ' AxisTitle takes 5 for its kanji size while the other four title kinds take 5.5.
+            Title.Fuse.Kanji.Tate = 5.5
+            Title.Fuse.Kanji.Aida = 5.5
+            Title.Fuse.Kanji.Hi = 100
+            ' Jiku takes 5 for its kanji size while the other four title kinds take 5.5.
             ' Alphanumeric sizes are 5 for all five.
-            Title.AxisTitle.KanjiSize.Tate = 5
-            Title.AxisTitle.KanjiSize.Aida = 5
-            Title.AxisTitle.KanjiSize.Height14 = 100
-            Title.FuseColumn.KanjiSize.Tate = 5.5
-            Title.FuseColumn.KanjiSize.Aida = 5.5
-            Title.FuseColumn.KanjiSize.Height14 = 100
-            Title.JikuDetail.KanjiSize.Tate = 5.5
-            Title.JikuDetail.KanjiSize.Aida = 5.5
-            Title.JikuDetail.KanjiSize.Height14 = 100
-            Title.List.KanjiSize.Tate = 5.5
-            Title.List.KanjiSize.Aida = 5.5
-            Title.List.KanjiSize.Height14 = 100
-            Title.Fuse.AlphanumericSize.Tate = 5
-            Title.Fuse.AlphanumericSize.Aida = 5
-            Title.Fuse.AlphanumericSize.Height14 = 100
-            Title.AxisTitle.AlphanumericSize.Tate = 5
-            Title.AxisTitle.AlphanumericSize.Aida = 5
-            Title.AxisTitle.AlphanumericSize.Height14 = 100
-            Title.FuseColumn.AlphanumericSize.Tate = 5
-            Title.FuseColumn.AlphanumericSize.Aida = 5
-            Title.FuseColumn.AlphanumericSize.Height14 = 100
-            Title.JikuDetail.AlphanumericSize.Tate = 5
-            Title.JikuDetail.AlphanumericSize.Aida = 5
-            Title.JikuDetail.AlphanumericSize.Height14 = 100
-            Title.List.AlphanumericSize.Tate = 5
-            Title.List.AlphanumericSize.Aida = 5
-            Title.List.AlphanumericSize.Height14 = 100
+            Title.Jiku.Kanji.Tate = 5
+            Title.Jiku.Kanji.Aida = 5
+            Title.Jiku.Kanji.Hi = 100
+            Title.FuseColumn.Kanji.Tate = 5.5
+            Title.FuseColumn.Kanji.Aida = 5.5
+            Title.FuseColumn.Kanji.Hi = 100
+            Title.JikuDetail.Kanji.Tate = 5.5
+            Title.JikuDetail.Kanji.Aida = 5.5
+            Title.JikuDetail.Kanji.Hi = 100
+            Title.List.Kanji.Tate = 5.5
+            Title.List.Kanji.Aida = 5.5
+            Title.List.Kanji.Hi = 100
+            Title.Fuse.AN.Tate = 5
+            Title.Fuse.AN.Aida = 5
+            Title.Fuse.AN.Hi = 100
+            Title.Jiku.AN.Tate = 5
+            Title.Jiku.AN.Aida = 5
+            Title.Jiku.AN.Hi = 100
+            Title.FuseColumn.AN.Tate = 5
+            Title.FuseColumn.AN.Aida = 5
+            Title.FuseColumn.AN.Hi = 100
+            Title.JikuDetail.AN.Tate = 5
+            Title.JikuDetail.AN.Aida = 5
+            Title.JikuDetail.AN.Hi = 100
+            Title.List.AN.Tate = 5
+            Title.List.AN.Aida = 5
+            Title.List.AN.Hi = 100
             '-----------------------Scale
-            Scale.Fuse.AlphanumericSize.Tate = 3
-            Scale.Fuse.AlphanumericSize.Aida = 3
-            Scale.Fuse.AlphanumericSize.Height14 = 100
-            Scale.Axis.AlphanumericSize.Tate = 3
-            Scale.Axis.AlphanumericSize.Aida = 3
-            Scale.Axis.AlphanumericSize.Height14 = 100
-            Scale.FuseColumn.AlphanumericSize.Tate = 3
-            Scale.FuseColumn.AlphanumericSize.Aida = 3
-            Scale.FuseColumn.AlphanumericSize.Height14 = 100
-            Scale.JikuDetail.AlphanumericSize.Tate = 3
-            Scale.JikuDetail.AlphanumericSize.Aida = 3
-            Scale.JikuDetail.AlphanumericSize.Height14 = 100
-            Scale.List.AlphanumericSize.Tate = 3
-            Scale.List.AlphanumericSize.Aida = 3
-            Scale.List.AlphanumericSize.Height14 = 100
+            Scale.Fuse.AN.Tate = 3
+            Scale.Fuse.AN.Aida = 3
+            Scale.Fuse.AN.Hi = 100
+            Scale.Jiku.AN.Tate = 3
+            Scale.Jiku.AN.Aida = 3
+            Scale.Jiku.AN.Hi = 100
+            Scale.FuseColumn.AN.Tate = 3
+            Scale.FuseColumn.AN.Aida = 3
+            Scale.FuseColumn.AN.Hi = 100
+            Scale.JikuDetail.AN.Tate = 3
+            Scale.JikuDetail.AN.Aida = 3
+            Scale.JikuDetail.AN.Hi = 100
+            Scale.List.AN.Tate = 3
+            Scale.List.AN.Aida = 3
+            Scale.List.AN.Hi = 100
             '---------------------ToriSunpo
-            ToriSunpo.Fuse.AlphanumericSize.Tate = 0
-            ToriSunpo.Fuse.AlphanumericSize.Aida = 0
-            ToriSunpo.Fuse.AlphanumericSize.Height14 = 0
-            ToriSunpo.Axis.AlphanumericSize.Tate = 0
-            ToriSunpo.Axis.AlphanumericSize.Aida = 0
-            ToriSunpo.Axis.AlphanumericSize.Height14 = 0
-            ToriSunpo.FuseColumn.AlphanumericSize.Tate = 0
-            ToriSunpo.FuseColumn.AlphanumericSize.Aida = 0
-            ToriSunpo.FuseColumn.AlphanumericSize.Height14 = 0
-            ToriSunpo.JikuDetail.AlphanumericSize.Tate = 0
-            ToriSunpo.JikuDetail.AlphanumericSize.Aida = 0
-            ToriSunpo.JikuDetail.AlphanumericSize.Height14 = 0
+            ToriSunpo.Fuse.AN.Tate = 0
+            ToriSunpo.Fuse.AN.Aida = 0
+            ToriSunpo.Fuse.AN.Hi = 0
+            ToriSunpo.Jiku.AN.Tate = 0
+            ToriSunpo.Jiku.AN.Aida = 0
+            ToriSunpo.Jiku.AN.Hi = 0
+            ToriSunpo.FuseColumn.AN.Tate = 0
+            ToriSunpo.FuseColumn.AN.Aida = 0
+            ToriSunpo.FuseColumn.AN.Hi = 0
+            ToriSunpo.JikuDetail.AN.Tate = 0
+            ToriSunpo.JikuDetail.AN.Aida = 0
+            ToriSunpo.JikuDetail.AN.Hi = 0
             '-------------------------------ToriFugo
-            ToriFugo.Fuse.AlphanumericSize.Tate = 3
-            ToriFugo.Fuse.AlphanumericSize.Aida = 3
-            ToriFugo.Fuse.AlphanumericSize.Height14 = 100
-            ToriFugo.Axis.AlphanumericSize.Tate = 3
-            ToriFugo.Axis.AlphanumericSize.Aida = 3
-            ToriFugo.Axis.AlphanumericSize.Height14 = 100
-            ToriFugo.FuseColumn.AlphanumericSize.Tate = 3
-            ToriFugo.FuseColumn.AlphanumericSize.Aida = 3
-            ToriFugo.FuseColumn.AlphanumericSize.Height14 = 100
-            ToriFugo.JikuDetail.AlphanumericSize.Tate = 3
-            ToriFugo.JikuDetail.AlphanumericSize.Aida = 3
-            ToriFugo.JikuDetail.AlphanumericSize.Height14 = 100
+            ToriFugo.Fuse.AN.Tate = 3
+            ToriFugo.Fuse.AN.Aida = 3
+            ToriFugo.Fuse.AN.Hi = 100
+            ToriFugo.Jiku.AN.Tate = 3
+            ToriFugo.Jiku.AN.Aida = 3
+            ToriFugo.Jiku.AN.Hi = 100
+            ToriFugo.FuseColumn.AN.Tate = 3
+            ToriFugo.FuseColumn.AN.Aida = 3
+            ToriFugo.FuseColumn.AN.Hi = 100
+            ToriFugo.JikuDetail.AN.Tate = 3
+            ToriFugo.JikuDetail.AN.Aida = 3
+            ToriFugo.JikuDetail.AN.Hi = 100
             '-------------------KaiFugo
-            KaiFugo.List.KanjiSize.Tate = 3
-            KaiFugo.List.KanjiSize.Aida = 3
-            KaiFugo.List.KanjiSize.Height14 = 100
-            KaiFugo.Axis.AlphanumericSize.Tate = 3
-            KaiFugo.Axis.AlphanumericSize.Aida = 3
-            KaiFugo.Axis.AlphanumericSize.Height14 = 100
-            KaiFugo.JikuDetail.AlphanumericSize.Tate = 3
-            KaiFugo.JikuDetail.AlphanumericSize.Aida = 3
-            KaiFugo.JikuDetail.AlphanumericSize.Height14 = 100
-            KaiFugo.List.AlphanumericSize.Tate = 3
-            KaiFugo.List.AlphanumericSize.Aida = 3
-            KaiFugo.List.AlphanumericSize.Height14 = 100
+            KaiFugo.List.Kanji.Tate = 3
+            KaiFugo.List.Kanji.Aida = 3
+            KaiFugo.List.Kanji.Hi = 100
+            KaiFugo.Jiku.AN.Tate = 3
+            KaiFugo.Jiku.AN.Aida = 3
+            KaiFugo.Jiku.AN.Hi = 100
+            KaiFugo.JikuDetail.AN.Tate = 3
+            KaiFugo.JikuDetail.AN.Aida = 3
+            KaiFugo.JikuDetail.AN.Hi = 100
+            KaiFugo.List.AN.Tate = 3
+            KaiFugo.List.AN.Aida = 3
+            KaiFugo.List.AN.Hi = 100
             '-------------------BuzaiFugo
-            BuzaiFugo.Fuse.AlphanumericSize.Tate = 2.5
-            BuzaiFugo.Fuse.AlphanumericSize.Aida = 2.5
-            BuzaiFugo.Fuse.AlphanumericSize.Height14 = 100
-            BuzaiFugo.Axis.AlphanumericSize.Tate = 2.5
-            BuzaiFugo.Axis.AlphanumericSize.Aida = 2.5
-            BuzaiFugo.Axis.AlphanumericSize.Height14 = 100
-            BuzaiFugo.FuseColumn.AlphanumericSize.Tate = 2.5
-            BuzaiFugo.FuseColumn.AlphanumericSize.Aida = 2.5
-            BuzaiFugo.FuseColumn.AlphanumericSize.Height14 = 100
-            BuzaiFugo.JikuDetail.AlphanumericSize.Tate = 2.5
-            BuzaiFugo.JikuDetail.AlphanumericSize.Aida = 2.5
-            BuzaiFugo.JikuDetail.AlphanumericSize.Height14 = 100
-            BuzaiFugo.List.AlphanumericSize.Tate = 2.5
-            BuzaiFugo.List.AlphanumericSize.Aida = 2.5
-            BuzaiFugo.List.AlphanumericSize.Height14 = 100
+            BuzaiFugo.Fuse.AN.Tate = 2.5
+            BuzaiFugo.Fuse.AN.Aida = 2.5
+            BuzaiFugo.Fuse.AN.Hi = 100
+            BuzaiFugo.Jiku.AN.Tate = 2.5
+            BuzaiFugo.Jiku.AN.Aida = 2.5
+            BuzaiFugo.Jiku.AN.Hi = 100
+            BuzaiFugo.FuseColumn.AN.Tate = 2.5
+            BuzaiFugo.FuseColumn.AN.Aida = 2.5
+            BuzaiFugo.FuseColumn.AN.Hi = 100
+            BuzaiFugo.JikuDetail.AN.Tate = 2.5
+            BuzaiFugo.JikuDetail.AN.Aida = 2.5
+            BuzaiFugo.JikuDetail.AN.Hi = 100
+            BuzaiFugo.List.AN.Tate = 2.5
+            BuzaiFugo.List.AN.Aida = 2.5
+            BuzaiFugo.List.AN.Hi = 100
             '-------------------BuzaiSunpo
-            BuzaiSunpo.Fuse.AlphanumericSize.Tate = 2.5
-            BuzaiSunpo.Fuse.AlphanumericSize.Aida = 2.5
-            BuzaiSunpo.Fuse.AlphanumericSize.Height14 = 100
-            BuzaiSunpo.Axis.AlphanumericSize.Tate = 2.5
-            BuzaiSunpo.Axis.AlphanumericSize.Aida = 2.5
-            BuzaiSunpo.Axis.AlphanumericSize.Height14 = 100
-            BuzaiSunpo.FuseColumn.AlphanumericSize.Tate = 2.5
-            BuzaiSunpo.FuseColumn.AlphanumericSize.Aida = 2.5
-            BuzaiSunpo.FuseColumn.AlphanumericSize.Height14 = 100
-            BuzaiSunpo.JikuDetail.AlphanumericSize.Tate = 2.5
-            BuzaiSunpo.JikuDetail.AlphanumericSize.Aida = 2.5
-            BuzaiSunpo.JikuDetail.AlphanumericSize.Height14 = 100
-            BuzaiSunpo.List.AlphanumericSize.Tate = 2.5
-            BuzaiSunpo.List.AlphanumericSize.Aida = 2.5
-            BuzaiSunpo.List.AlphanumericSize.Height14 = 100
+            BuzaiSunpo.Fuse.AN.Tate = 2.5
+            BuzaiSunpo.Fuse.AN.Aida = 2.5
+            BuzaiSunpo.Fuse.AN.Hi = 100
+            BuzaiSunpo.Jiku.AN.Tate = 2.5
+            BuzaiSunpo.Jiku.AN.Aida = 2.5
+            BuzaiSunpo.Jiku.AN.Hi = 100
+            BuzaiSunpo.FuseColumn.AN.Tate = 2.5
+            BuzaiSunpo.FuseColumn.AN.Aida = 2.5
+            BuzaiSunpo.FuseColumn.AN.Hi = 100
+            BuzaiSunpo.JikuDetail.AN.Tate = 2.5
+            BuzaiSunpo.JikuDetail.AN.Aida = 2.5
+            BuzaiSunpo.JikuDetail.AN.Hi = 100
+            BuzaiSunpo.List.AN.Tate = 2.5
+            BuzaiSunpo.List.AN.Aida = 2.5
+            BuzaiSunpo.List.AN.Hi = 100
             '-----BuzaiHyoji
-            MaterialDisplay.FuseColumn.KanjiSize.Tate = 2.5
-            MaterialDisplay.FuseColumn.KanjiSize.Aida = 2.5
-            MaterialDisplay.FuseColumn.KanjiSize.Height14 = 100
-            MaterialDisplay.JikuDetail.KanjiSize.Tate = 2.5
-            MaterialDisplay.JikuDetail.KanjiSize.Aida = 2.5
-            MaterialDisplay.JikuDetail.KanjiSize.Height14 = 100
-            MaterialDisplay.List.KanjiSize.Tate = 2.5
-            MaterialDisplay.List.KanjiSize.Aida = 2.5
-            MaterialDisplay.List.KanjiSize.Height14 = 100
-            MaterialDisplay.FuseColumn.AlphanumericSize.Tate = 2.5
-            MaterialDisplay.FuseColumn.AlphanumericSize.Aida = 2.5
-            MaterialDisplay.FuseColumn.AlphanumericSize.Height14 = 100
-            MaterialDisplay.JikuDetail.AlphanumericSize.Tate = 2.5
-            MaterialDisplay.JikuDetail.AlphanumericSize.Aida = 2.5
-            MaterialDisplay.JikuDetail.AlphanumericSize.Height14 = 100
-            MaterialDisplay.List.AlphanumericSize.Tate = 2.5
-            MaterialDisplay.List.AlphanumericSize.Aida = 2.5
-            MaterialDisplay.List.AlphanumericSize.Height14 = 100
+            MaterialDisplay.FuseColumn.Kanji.Tate = 2.5
+            MaterialDisplay.FuseColumn.Kanji.Aida = 2.5
+            MaterialDisplay.FuseColumn.Kanji.Hi = 100
+            MaterialDisplay.JikuDetail.Kanji.Tate = 2.5
+            MaterialDisplay.JikuDetail.Kanji.Aida = 2.5
+            MaterialDisplay.JikuDetail.Kanji.Hi = 100
+            MaterialDisplay.List.Kanji.Tate = 2.5
+            MaterialDisplay.List.Kanji.Aida = 2.5
+            MaterialDisplay.List.Kanji.Hi = 100
+            MaterialDisplay.FuseColumn.AN.Tate = 2.5
+            MaterialDisplay.FuseColumn.AN.Aida = 2.5
+            MaterialDisplay.FuseColumn.AN.Hi = 100
+            MaterialDisplay.JikuDetail.AN.Tate = 2.5
+            MaterialDisplay.JikuDetail.AN.Aida = 2.5
+            MaterialDisplay.JikuDetail.AN.Hi = 100
+            MaterialDisplay.List.AN.Tate = 2.5
+            MaterialDisplay.List.AN.Aida = 2.5
+            MaterialDisplay.List.AN.Hi = 100
             '-----ItemHyoji
-            ItemHyoji.List.KanjiSize.Tate = 2.5
-            ItemHyoji.List.KanjiSize.Aida = 2.5
-            ItemHyoji.List.KanjiSize.Height14 = 100
-            ItemHyoji.List.AlphanumericSize.Tate = 2.5
-            ItemHyoji.List.AlphanumericSize.Aida = 2.5
-            ItemHyoji.List.AlphanumericSize.Height14 = 100
+            ItemHyoji.List.Kanji.Tate = 2.5
+            ItemHyoji.List.Kanji.Aida = 2.5
+            ItemHyoji.List.Kanji.Hi = 100
+            ItemHyoji.List.AN.Tate = 2.5
+            ItemHyoji.List.AN.Aida = 2.5
+            ItemHyoji.List.AN.Hi = 100
             '-------Mark
             HopStpMarkW = 100
             HopStpMarkH = 100
@@ -472,13 +472,13 @@ Partial Public Class FileFormat
     Public Class ScadDwMsizexItemxStructure
         Public Tate As Double
         Public Aida As Double
-        Public Height14 As Double
+        Public Hi As Double
         Public Sub New()
             Tate = 0
             Aida = 0
-            ' Height14 defaults to 100 while Tate and Aida default to 0. A record built here that
-            ' only gets Tate and Aida set keeps Height14 at 100.
-            Height14 = 100
+            ' Hi defaults to 100 while Tate and Aida default to 0. A record built here that
+            ' only gets Tate and Aida set keeps Hi at 100.
+            Hi = 100
         End Sub
         ''' <summary>
         ''' All fields are Double, so the copy carries plain values. It is a separate instance the
@@ -498,11 +498,11 @@ Partial Public Class FileFormat
     <Serializable()>
     Public Class ScadDwMsizexKanjiANxStructure
         ''' <summary>
-        ''' Each field gets its own instance, so changing KanjiSize never changes AlphanumericSize
+        ''' Each field gets its own instance, so changing Kanji never changes AN
         ''' of the same record.
         ''' </summary>
-        Public KanjiSize As New ScadDwMsizexItemxStructure
-        Public AlphanumericSize As New ScadDwMsizexItemxStructure
+        Public Kanji As New ScadDwMsizexItemxStructure
+        Public AN As New ScadDwMsizexItemxStructure
         ''' <summary>
         ''' Copies both size records together. The clone shares no item with the original.
         ''' </summary>
@@ -519,7 +519,7 @@ Partial Public Class FileFormat
     End Class
     <Serializable()>
     Public Class ScadDwMsizexANxStructure
-        Public AlphanumericSize As New ScadDwMsizexItemxStructure
+        Public AN As New ScadDwMsizexItemxStructure
         Public Overloads Function Clone() As ScadDwMsizexANxStructure
             Dim cloneObj As ScadDwMsizexANxStructure
             Using ms As New MemoryStream()
@@ -539,7 +539,7 @@ Partial Public Class FileFormat
         ''' ScadDwMsizexStructure.Clone, which relies on its &lt;Serializable()&gt; attribute.
         ''' </summary>
         Public Fuse As New ScadDwMsizexKanjiANxStructure
-        Public AxisTitle As New ScadDwMsizexKanjiANxStructure
+        Public Jiku As New ScadDwMsizexKanjiANxStructure
         Public FuseColumn As New ScadDwMsizexKanjiANxStructure
         Public JikuDetail As New ScadDwMsizexKanjiANxStructure
         Public List As New ScadDwMsizexKanjiANxStructure

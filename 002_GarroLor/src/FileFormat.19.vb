@@ -43,7 +43,7 @@ Public Partial Class FileFormat
         ''' Changing Fuse never changes Axis, and Clone keeps that separation in the copy.
         ''' </summary>
         Public Fuse As New ScadDwMsizexANxStructure             ' 不通り用
-        Public Axis As New ScadDwMsizexANxStructure             ' 軸側用（軸一覧？）
+        Public Jiku As New ScadDwMsizexANxStructure             ' 軸側用（軸一覧？）
         Public FuseColumn As New ScadDwMsizexANxStructure       ' 不通り柱脚用（無し）
         Public JikuDetail As New ScadDwMsizexANxStructure       ' 軸詳細用（軸一覧？）
         Public List As New ScadDwMsizexANxStructure             ' 節リスト用（軸一覧？）
@@ -67,7 +67,7 @@ Public Partial Class FileFormat
     ''' </summary>
     <Serializable> Public Class ScadDwMsizexToriSunpoxStructure
         Public Fuse As New ScadDwMsizexANxStructure             ' 不通り用
-        Public Axis As New ScadDwMsizexANxStructure             ' 軸一覧用
+        Public Jiku As New ScadDwMsizexANxStructure             ' 軸一覧用
         Public FuseColumn As New ScadDwMsizexANxStructure       ' 不通り柱脚用（無し）
         Public JikuDetail As New ScadDwMsizexANxStructure       ' 軸詳細用（軸一覧？）
         Public Function Clone() As ScadDwMsizexToriSunpoxStructure
@@ -85,7 +85,7 @@ Public Partial Class FileFormat
     ''' </summary>
     <Serializable> Public Class ScadDwMsizexToriFugoxStructure
         Public Fuse As New ScadDwMsizexANxStructure             ' 不通り用
-        Public Axis As New ScadDwMsizexANxStructure             ' 軸一覧用
+        Public Jiku As New ScadDwMsizexANxStructure             ' 軸一覧用
         Public FuseColumn As New ScadDwMsizexANxStructure       ' 不通り柱脚用（無し）
         Public JikuDetail As New ScadDwMsizexANxStructure       ' 軸詳細用（軸一覧？）
 
@@ -103,7 +103,7 @@ Public Partial Class FileFormat
     ''' SCADデータ構造階符号表示用
     ''' </summary>
     <Serializable> Public Class ScadDwMsizexKaiFugoxStructure
-        Public Axis As New ScadDwMsizexANxStructure
+        Public Jiku As New ScadDwMsizexANxStructure
         Public JikuDetail As New ScadDwMsizexANxStructure
         ''' <summary>
         ''' List uses ScadDwMsizexKanjiANxStructure, unlike Axis and JikuDetail. Code that assigns
@@ -126,7 +126,7 @@ Public Partial Class FileFormat
     ''' </summary>
     <Serializable> Public Class ScadDwMsizexBuzaiFugoxStructure
         Public Fuse As New ScadDwMsizexANxStructure
-        Public Axis As New ScadDwMsizexANxStructure
+        Public Jiku As New ScadDwMsizexANxStructure
         Public FuseColumn As New ScadDwMsizexANxStructure
         Public JikuDetail As New ScadDwMsizexANxStructure
         Public List As New ScadDwMsizexANxStructure
@@ -145,7 +145,7 @@ Public Partial Class FileFormat
     ''' </summary>
     <Serializable> Public Class ScadDwMsizexBuzaiSunpoxStructure
         Public Fuse As New ScadDwMsizexANxStructure
-        Public Axis As New ScadDwMsizexANxStructure
+        Public Jiku As New ScadDwMsizexANxStructure
         Public FuseColumn As New ScadDwMsizexANxStructure
         Public JikuDetail As New ScadDwMsizexANxStructure
         Public List As New ScadDwMsizexANxStructure
@@ -227,82 +227,82 @@ Public Partial Class FileFormat
             Title.Kanji.Style = 0
             Title.Kanji.UnderLine = 0
             Title.Kanji.Strikethrough = 0
-            Title.Alphanumeric.FontName = gcFontGothic
-            Title.Alphanumeric.Style = 0
-            Title.Alphanumeric.UnderLine = 0
-            Title.Alphanumeric.Strikethrough = 0
+            Title.AN.FontName = gcFontGothic
+            Title.AN.Style = 0
+            Title.AN.UnderLine = 0
+            Title.AN.Strikethrough = 0
             Scale.Kanji.FontName = gcFontGothic          ' スケール
             Scale.Kanji.Style = 0
             Scale.Kanji.UnderLine = 0
             Scale.Kanji.Strikethrough = 0
-            Scale.Alphanumeric.FontName = gcFontGothic
-            Scale.Alphanumeric.Style = 0
-            Scale.Alphanumeric.UnderLine = 0
-            Scale.Alphanumeric.Strikethrough = 0
+            Scale.AN.FontName = gcFontGothic
+            Scale.AN.Style = 0
+            Scale.AN.UnderLine = 0
+            Scale.AN.Strikethrough = 0
             ToriSunpo.Kanji.FontName = gcFontGothic          ' 通り寸法表示
             ToriSunpo.Kanji.Style = 0
             ToriSunpo.Kanji.UnderLine = 0
             ToriSunpo.Kanji.Strikethrough = 0
-            ToriSunpo.Alphanumeric.FontName = gcFontGothic
-            ToriSunpo.Alphanumeric.Style = 0
-            ToriSunpo.Alphanumeric.UnderLine = 0
-            ToriSunpo.Alphanumeric.Strikethrough = 0
+            ToriSunpo.AN.FontName = gcFontGothic
+            ToriSunpo.AN.Style = 0
+            ToriSunpo.AN.UnderLine = 0
+            ToriSunpo.AN.Strikethrough = 0
             ToriFugo.Kanji.FontName = gcFontGothic           ' 通り符号表示
             ToriFugo.Kanji.Style = 0
             ToriFugo.Kanji.UnderLine = 0
             ToriFugo.Kanji.Strikethrough = 0
-            ToriFugo.Alphanumeric.FontName = gcFontGothic
-            ToriFugo.Alphanumeric.Style = 0
-            ToriFugo.Alphanumeric.UnderLine = 0
-            ToriFugo.Alphanumeric.Strikethrough = 0
+            ToriFugo.AN.FontName = gcFontGothic
+            ToriFugo.AN.Style = 0
+            ToriFugo.AN.UnderLine = 0
+            ToriFugo.AN.Strikethrough = 0
             KaiFugo.Kanji.FontName = gcFontGothic           ' 階符号表示
             KaiFugo.Kanji.Style = 0
             KaiFugo.Kanji.UnderLine = 0
             KaiFugo.Kanji.Strikethrough = 0
-            KaiFugo.Alphanumeric.FontName = gcFontGothic
-            KaiFugo.Alphanumeric.Style = 0
-            KaiFugo.Alphanumeric.UnderLine = 0
-            KaiFugo.Alphanumeric.Strikethrough = 0
+            KaiFugo.AN.FontName = gcFontGothic
+            KaiFugo.AN.Style = 0
+            KaiFugo.AN.UnderLine = 0
+            KaiFugo.AN.Strikethrough = 0
             BuzaiFugo.Kanji.FontName = gcFontGothic           ' 部材符号表示
             BuzaiFugo.Kanji.Style = 0
             BuzaiFugo.Kanji.UnderLine = 0
             BuzaiFugo.Kanji.Strikethrough = 0
-            BuzaiFugo.Alphanumeric.FontName = gcFontGothic
-            BuzaiFugo.Alphanumeric.Style = 0
-            BuzaiFugo.Alphanumeric.UnderLine = 0
-            BuzaiFugo.Alphanumeric.Strikethrough = 0
+            BuzaiFugo.AN.FontName = gcFontGothic
+            BuzaiFugo.AN.Style = 0
+            BuzaiFugo.AN.UnderLine = 0
+            BuzaiFugo.AN.Strikethrough = 0
             BuzaiSunpo.Kanji.FontName = gcFontGothic           ' 部材寸法表示
             BuzaiSunpo.Kanji.Style = 0
             BuzaiSunpo.Kanji.UnderLine = 0
             BuzaiSunpo.Kanji.Strikethrough = 0
-            BuzaiSunpo.Alphanumeric.FontName = gcFontGothic
-            BuzaiSunpo.Alphanumeric.Style = 0
-            BuzaiSunpo.Alphanumeric.UnderLine = 0
-            BuzaiSunpo.Alphanumeric.Strikethrough = 0
+            BuzaiSunpo.AN.FontName = gcFontGothic
+            BuzaiSunpo.AN.Style = 0
+            BuzaiSunpo.AN.UnderLine = 0
+            BuzaiSunpo.AN.Strikethrough = 0
             BuzaiHyoji.Kanji.FontName = gcFontGothic           '　部材表示リスト
             BuzaiHyoji.Kanji.Style = 0
             BuzaiHyoji.Kanji.UnderLine = 0
             BuzaiHyoji.Kanji.Strikethrough = 0
-            BuzaiHyoji.Alphanumeric.FontName = gcFontGothic
-            BuzaiHyoji.Alphanumeric.Style = 0
-            BuzaiHyoji.Alphanumeric.UnderLine = 0
-            BuzaiHyoji.Alphanumeric.Strikethrough = 0
+            BuzaiHyoji.AN.FontName = gcFontGothic
+            BuzaiHyoji.AN.Style = 0
+            BuzaiHyoji.AN.UnderLine = 0
+            BuzaiHyoji.AN.Strikethrough = 0
             ItemHyoji.Kanji.FontName = gcFontGothic           ' 項目表示リスト
             ItemHyoji.Kanji.Style = 0
             ItemHyoji.Kanji.UnderLine = 0
             ItemHyoji.Kanji.Strikethrough = 0
-            ItemHyoji.Alphanumeric.FontName = gcFontGothic
-            ItemHyoji.Alphanumeric.Style = 0
-            ItemHyoji.Alphanumeric.UnderLine = 0
-            ItemHyoji.Alphanumeric.Strikethrough = 0
+            ItemHyoji.AN.FontName = gcFontGothic
+            ItemHyoji.AN.Style = 0
+            ItemHyoji.AN.UnderLine = 0
+            ItemHyoji.AN.Strikethrough = 0
             Comment.Kanji.FontName = gcFontGothic           ' コメント
             Comment.Kanji.Style = 0
             Comment.Kanji.UnderLine = 0
             Comment.Kanji.Strikethrough = 0
-            Comment.Alphanumeric.FontName = gcFontGothic
-            Comment.Alphanumeric.Style = 0
-            Comment.Alphanumeric.UnderLine = 0
-            Comment.Alphanumeric.Strikethrough = 0
+            Comment.AN.FontName = gcFontGothic
+            Comment.AN.Style = 0
+            Comment.AN.UnderLine = 0
+            Comment.AN.Strikethrough = 0
         End Sub
 
         Public Function Clone() As ScadDwMfontxStructure
@@ -347,7 +347,7 @@ Public Partial Class FileFormat
         ''' different fonts and styles within one category.
         ''' </summary>
         Public Kanji As New ScadDwMfontxItemxStructure
-        Public Alphanumeric As New ScadDwMfontxItemxStructure
+        Public AN As New ScadDwMfontxItemxStructure
 
         Public Function Clone() As ScadDwMfontxKanjiANxStructure
             Using memStream As MemoryStream = New MemoryStream()
@@ -377,37 +377,37 @@ Public Partial Class FileFormat
         ''' unchanged.
         ''' </summary>
         Public Sub New()
-            Fuse.Frame.Horizontal = 2.5               ' 不通り - 梁せい上端（横）
-            Fuse.Frame.Tate = 1                       ' 不通り - 梁せい上端（高）
-            Fuse.Cell.Horizontal = 0.5                ' 不通り - 梁中心（横）
-            Fuse.Cell.Tate = 0.5                      ' 不通り - 梁中心（高）
-            Fuse.GapX.Horizontal = 1.2                ' 不通り - 火打ち開先（横上）
-            Fuse.GapX.Tate = 0.2                      ' 不通り - 火打ち開先（横下）
-            Fuse.GapY.Horizontal = 1.2                ' 不通り - 火打ち開先（高上）
-            Fuse.GapY.Tate = 0.2                      ' 不通り - 火打ち開先（高下）
-            Fuse.WidthX.Horizontal = 2.3              ' 不通り - 火打ち割付（横上）
-            Fuse.WidthX.Tate = 0.2                    ' 不通り - 火打ち割付（横下）
-            Fuse.WidthY.Horizontal = 2.3              ' 不通り - 火打ち割付（高上）
-            Fuse.WidthY.Tate = 0.2                    ' 不通り - 火打ち割付（高下）
-            Axis.Frame.Horizontal = 2.5               ' 軸表示 - 梁せい上端（横）
-            Axis.Frame.Tate = 1                       ' 軸表示 - 梁せい上端（高）
-            Axis.Cell.Horizontal = 2                  ' 軸表示 - 梁中心（横）
-            Axis.Cell.Tate = 1.2                      ' 軸表示 - 梁中心（高）
-            Axis.Gap.Horizontal = 1.2                 ' 軸表示 - 開先形状（横）
-            Axis.Gap.Tate = 0.2                       ' 軸表示 - 開先形状（高）
-            Axis.Width15.Horizontal = 2.3             ' 軸表示 - 割付表示（横）
-            Axis.Width15.Tate = 2.3                   ' 軸表示 - 割付表示（高）
+            Fuse.F.Yoko = 2.5               ' 不通り - 梁せい上端（横）
+            Fuse.F.Tate = 1                       ' 不通り - 梁せい上端（高）
+            Fuse.C.Yoko = 0.5                ' 不通り - 梁中心（横）
+            Fuse.C.Tate = 0.5                      ' 不通り - 梁中心（高）
+            Fuse.GX.Yoko = 1.2                ' 不通り - 火打ち開先（横上）
+            Fuse.GX.Tate = 0.2                      ' 不通り - 火打ち開先（横下）
+            Fuse.GY.Yoko = 1.2                ' 不通り - 火打ち開先（高上）
+            Fuse.GY.Tate = 0.2                      ' 不通り - 火打ち開先（高下）
+            Fuse.WX.Yoko = 2.3              ' 不通り - 火打ち割付（横上）
+            Fuse.WX.Tate = 0.2                    ' 不通り - 火打ち割付（横下）
+            Fuse.WY.Yoko = 2.3              ' 不通り - 火打ち割付（高上）
+            Fuse.WY.Tate = 0.2                    ' 不通り - 火打ち割付（高下）
+            Axis.F.Yoko = 2.5               ' 軸表示 - 梁せい上端（横）
+            Axis.F.Tate = 1                       ' 軸表示 - 梁せい上端（高）
+            Axis.C.Yoko = 2                  ' 軸表示 - 梁中心（横）
+            Axis.C.Tate = 1.2                      ' 軸表示 - 梁中心（高）
+            Axis.G.Yoko = 1.2                 ' 軸表示 - 開先形状（横）
+            Axis.G.Tate = 0.2                       ' 軸表示 - 開先形状（高）
+            Axis.W.Yoko = 2.3             ' 軸表示 - 割付表示（横）
+            Axis.W.Tate = 2.3                   ' 軸表示 - 割付表示（高）
             ' FuseColumn has only a Cell item. This is its whole default.
-            FuseColumn.Cell.Horizontal = 2.5          ' 不通り柱脚 - 柱中心（横）
-            FuseColumn.Cell.Tate = 2.5                ' 不通り柱脚 - 柱中心（高）
-            JikuDetail.Frame.Horizontal = 2.5         ' 軸詳細表示 - 梁せい上端（横）
-            JikuDetail.Frame.Tate = 1                 ' 軸詳細表示 - 梁せい上端（高）
-            JikuDetail.Cell.Horizontal = 2            ' 軸詳細表示 - 梁中心（横）
-            JikuDetail.Cell.Tate = 1.2                ' 軸詳細表示 - 梁中心（高）
-            JikuDetail.Gap.Horizontal = 1.2           ' 軸詳細表示 - 開先形状（横）
-            JikuDetail.Gap.Tate = 0.2                 ' 軸詳細表示 - 開先形状（高）
-            JikuDetail.Width14.Horizontal = 2.3       ' 軸詳細表示 - 割付表示（横）
-            JikuDetail.Width14.Tate = 2.3             ' 軸詳細表示 - 割付表示（高）
+            FuseColumn.C.Yoko = 2.5          ' 不通り柱脚 - 柱中心（横）
+            FuseColumn.C.Tate = 2.5                ' 不通り柱脚 - 柱中心（高）
+            JikuDetail.F.Yoko = 2.5         ' 軸詳細表示 - 梁せい上端（横）
+            JikuDetail.F.Tate = 1                 ' 軸詳細表示 - 梁せい上端（高）
+            JikuDetail.C.Yoko = 2            ' 軸詳細表示 - 梁中心（横）
+            JikuDetail.C.Tate = 1.2                ' 軸詳細表示 - 梁中心（高）
+            JikuDetail.G.Yoko = 1.2           ' 軸詳細表示 - 開先形状（横）
+            JikuDetail.G.Tate = 0.2                 ' 軸詳細表示 - 開先形状（高）
+            JikuDetail.W.Yoko = 2.3       ' 軸詳細表示 - 割付表示（横）
+            JikuDetail.W.Tate = 2.3             ' 軸詳細表示 - 割付表示（高）
         End Sub
 
         Public Function Clone() As ScadDwMichixItemxStructure
@@ -427,7 +427,7 @@ Public Partial Class FileFormat
         ''' <summary>
         ''' Any item not set in ScadDwMichixStructure.New keeps 0.0 for both values.
         ''' </summary>
-        Public Horizontal As Double = 0.0
+        Public Yoko As Double = 0.0
         Public Tate As Double = 0.0
 
         Public Function Clone() As ScadDwMichixItemxStructure
@@ -448,12 +448,12 @@ Public Partial Class FileFormat
         ''' Gap and width are split into X and Y here, so code reading Fuse cannot use the Gap and
         ''' Width names that Axis and JikuDetail use.
         ''' </summary>
-        Public Frame As New ScadDwMichixItemxStructure
-        Public Cell As New ScadDwMichixItemxStructure
-        Public GapX As New ScadDwMichixItemxStructure
-        Public GapY As New ScadDwMichixItemxStructure
-        Public WidthX As New ScadDwMichixItemxStructure
-        Public WidthY As New ScadDwMichixItemxStructure
+        Public F As New ScadDwMichixItemxStructure
+        Public C As New ScadDwMichixItemxStructure
+        Public GX As New ScadDwMichixItemxStructure
+        Public GY As New ScadDwMichixItemxStructure
+        Public WX As New ScadDwMichixItemxStructure
+        Public WY As New ScadDwMichixItemxStructure
 
         Public Function Clone() As ScadDwMichixFusexStructure
             Using memStream As MemoryStream = New MemoryStream()
@@ -469,14 +469,14 @@ Public Partial Class FileFormat
     ''' SCADデータ構造間火打ち軸一覧データ
     ''' </summary>
     <Serializable> Public Class ScadDwMichixJikuxStructure
-        Public Frame As New ScadDwMichixItemxStructure
-        Public Cell As New ScadDwMichixItemxStructure
-        Public Gap As New ScadDwMichixItemxStructure
+        Public F As New ScadDwMichixItemxStructure
+        Public C As New ScadDwMichixItemxStructure
+        Public G As New ScadDwMichixItemxStructure
         ''' <summary>
-        ''' The member is named Width15 here but Width14 in ScadDwMichixJikuDetailxStructure. Code
+        ''' The member is named W here but W in ScadDwMichixJikuDetailxStructure. Code
         ''' copying between the two must map one name to the other by hand.
         ''' </summary>
-        Public Width15 As New ScadDwMichixItemxStructure
+        Public W As New ScadDwMichixItemxStructure
 
         Public Function Clone() As ScadDwMichixJikuxStructure
             Using memStream As MemoryStream = New MemoryStream()
@@ -492,7 +492,7 @@ Public Partial Class FileFormat
     ''' SCADデータ構造間火打ち不通り柱脚用データ
     ''' </summary>
     <Serializable> Public Class ScadDwMichixFuseColumnxStructure
-        Public Cell As New ScadDwMichixItemxStructure
+        Public C As New ScadDwMichixItemxStructure
 
         Public Function Clone() As ScadDwMichixFuseColumnxStructure
             Using memStream As MemoryStream = New MemoryStream()
@@ -508,10 +508,10 @@ Public Partial Class FileFormat
     ''' SCADデータ構造間火打ち軸詳細用データ
     ''' </summary>
     <Serializable> Public Class ScadDwMichixJikuDetailxStructure
-        Public Frame As New ScadDwMichixItemxStructure
-        Public Cell As New ScadDwMichixItemxStructure
-        Public Gap As New ScadDwMichixItemxStructure
-        Public Width14 As New ScadDwMichixItemxStructure
+        Public F As New ScadDwMichixItemxStructure
+        Public C As New ScadDwMichixItemxStructure
+        Public G As New ScadDwMichixItemxStructure
+        Public W As New ScadDwMichixItemxStructure
 
         Public Function Clone() As ScadDwMichixJikuDetailxStructure
             Using memStream As MemoryStream = New MemoryStream()

@@ -145,63 +145,63 @@ Partial Public Class FileFormat
 
     <Serializable()> _
     Public Class DEFKEYxStructure
-        Public FlangeFlangeKey As DEFKEYxVALUE
-        Public FlangeColumnKey As DEFKEYxVALUE
-        Public NutNutKey As DEFKEYxVALUE
-        Public ColumnColumnKey As DEFKEYxVALUE
-        Public PlatePlateKey As DEFKEYxVALUE
-        Public FlangeGirderKey As DEFKEYxVALUE
-        Public ColumnFlangeGirderKey As DEFKEYxVALUE
-        Public GirderGirderKey As DEFKEYxVALUE
-        Public ColumnGirderKey As DEFKEYxVALUE
-        Public FlangeBeamKey As DEFKEYxVALUE
-        Public ColumnFlangeBeamKey As DEFKEYxVALUE
-        Public BeamBeamKey As DEFKEYxVALUE
-        Public ColumnBeamKey As DEFKEYxVALUE
-        Public WebWebKey As DEFKEYxVALUE
-        Public BeamWebKey As DEFKEYxVALUE
-        Public KeyKey As DEFKEYxVALUE
+        Public FFF As DEFKEYxVALUE
+        Public FCC As DEFKEYxVALUE
+        Public NNN As DEFKEYxVALUE
+        Public CCC As DEFKEYxVALUE
+        Public PPP As DEFKEYxVALUE
+        Public FGG As DEFKEYxVALUE
+        Public CFG As DEFKEYxVALUE
+        Public GGG As DEFKEYxVALUE
+        Public CGG As DEFKEYxVALUE
+        Public FBB As DEFKEYxVALUE
+        Public CFB As DEFKEYxVALUE
+        Public BBB As DEFKEYxVALUE
+        Public CBB As DEFKEYxVALUE
+        Public WWW As DEFKEYxVALUE
+        Public BWW As DEFKEYxVALUE
+        Public KKK As DEFKEYxVALUE
         Public BRAC As DEFKEYxVALUE
-        Public SlabSlabKey As DEFKEYxVALUE
+        Public SSS As DEFKEYxVALUE
         Public VOID As DEFKEYxVALUE
-        Public FloorSlabKey As DEFKEYxVALUE
+        Public YUKAG As DEFKEYxVALUE
         Public KABEG As DEFKEYxVALUE
-        Public VerticalBracingKey As DEFKEYxVALUE
-        Public JointColumnKey As DEFKEYxVALUE
-        Public JointGirderKey As DEFKEYxVALUE
-        Public JointBeamKey As DEFKEYxVALUE
+        Public VBRA As DEFKEYxVALUE
+        Public JCC As DEFKEYxVALUE
+        Public JGG As DEFKEYxVALUE
+        Public JBB As DEFKEYxVALUE
 
 
         Public Sub New()
             ' Each key gets its own DEFKEYxVALUE instance, so changing one entry's BuzaiKey or
             ' Comment never changes another entry.
-            FlangeFlangeKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_SHAPE_KEY, .Comment = "普通の架構"}
-            FlangeColumnKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._TF_SHAPE_KEY, .Comment = "ＳＲＣ柱梁が鉄骨"}
-            NutNutKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._BRACE_SHAPE_KEY, .Comment = "鉄骨ブレース"}
-            ColumnColumnKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RC_SHAPE_KEY, .Comment = "RC柱及び梁"}
-            PlatePlateKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._STN_SHAPE_KEY, .Comment = "ＳＲＣブレース"}
-            FlangeGirderKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_WALL_KEY, .Comment = "ＲＣ架構に取り付く腰壁"}
-            ColumnFlangeGirderKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._CF_WALL_KEY, .Comment = "コンクリート打ち充填鋼管"}
-            GirderGirderKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WW_WALL_KEY, .Comment = "ＭＡＣも壁もＲＣ"}
-            ColumnGirderKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RCW_WALL_KEY, .Comment = "RC壁"}
-            FlangeBeamKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_BEAM_KEY, .Comment = ""}
-            ColumnFlangeBeamKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._CF_BEAM_KEY, .Comment = ""}
-            BeamBeamKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._STN_BEAM_KEY, .Comment = ""}
-            ColumnBeamKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RC_BEAM_KEY, .Comment = ""}
-            WebWebKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._W_WALL_KEY, .Comment = "RC壁のようなもの"}
-            BeamWebKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._W_BEAM_KEY, .Comment = ""}
-            KeyKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._KAIDAN_KEY, .Comment = ""}
+            FFF = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_SHAPE_KEY, .Comment = "普通の架構"}
+            FCC = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._TF_SHAPE_KEY, .Comment = "ＳＲＣ柱梁が鉄骨"}
+            NNN = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._BRACE_SHAPE_KEY, .Comment = "鉄骨ブレース"}
+            CCC = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RC_SHAPE_KEY, .Comment = "RC柱及び梁"}
+            PPP = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._STN_SHAPE_KEY, .Comment = "ＳＲＣブレース"}
+            FGG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_WALL_KEY, .Comment = "ＲＣ架構に取り付く腰壁"}
+            CFG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._CF_WALL_KEY, .Comment = "コンクリート打ち充填鋼管"}
+            GGG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WW_WALL_KEY, .Comment = "ＭＡＣも壁もＲＣ"}
+            CGG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RCW_WALL_KEY, .Comment = "RC壁"}
+            FBB = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WF_BEAM_KEY, .Comment = ""}
+            CFB = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._CF_BEAM_KEY, .Comment = ""}
+            BBB = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._STN_BEAM_KEY, .Comment = ""}
+            CBB = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RC_BEAM_KEY, .Comment = ""}
+            WWW = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._W_WALL_KEY, .Comment = "RC壁のようなもの"}
+            BWW = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._W_BEAM_KEY, .Comment = ""}
+            KKK = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._KAIDAN_KEY, .Comment = ""}
             BRAC = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._BRACEC_KEY, .Comment = "なんだこりゃ"}
-            SlabSlabKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._FLAME_KEY, .Comment = "    :本当の架構"}
+            SSS = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._FLAME_KEY, .Comment = "    :本当の架構"}
             VOID = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._VOID_KEY, .Comment = ""}
 
-            FloorSlabKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._YUKA_KEY, .Comment = "床レベル"}
+            YUKAG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._YUKA_KEY, .Comment = "床レベル"}
             KABEG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._KABE_KEY, .Comment = "壁レベル"}
-            VerticalBracingKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._VBRACE_KEY, .Comment = "水平ブレース"}
+            VBRA = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._VBRACE_KEY, .Comment = "水平ブレース"}
 
-            JointColumnKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RCJOINT_KEY, .Comment = ""}
-            JointGirderKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WALLJOINT_KEY, .Comment = ""}
-            JointBeamKey = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._BEAMJOINT_KEY, .Comment = ""}
+            JCC = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._RCJOINT_KEY, .Comment = ""}
+            JGG = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._WALLJOINT_KEY, .Comment = ""}
+            JBB = New DEFKEYxVALUE With {.BuzaiKey = KEYDEF._BEAMJOINT_KEY, .Comment = ""}
         End Sub
 
         ''' <summary>
@@ -267,6 +267,8 @@ Partial Public Class FileFormat
         Public Typ As String        '2017/08/29 追加
         Public KSOU As String       '2017/06/14 追加
         Public KLVL As Double       '2017/06/14 追加
+        Public SS7PileCnt, SS7PosType, SS7CutCorner, SS7Fdir As Integer
+        Public SS7Px, SS7Py, SS7Ex, SS7Ey As Double
 
         Public ActiveFlag As Integer    'オーナーＩＤのビット制御
 
@@ -359,8 +361,13 @@ Partial Public Class FileFormat
         Public BKIN As KUISTAxMAINTEK
         Public THOOP As KUISTAxHOOP
         Public BHOOP As KUISTAxHOOP
-        Public TKINSTD As PostStandardPlate
-        Public BKINSTD As PostStandardPlate
+        Public TKINSTD As KUISTAxSTDTEK
+        Public BKINSTD As KUISTAxSTDTEK
+        Public KuiType As Integer
+        Public TBMat As String = ""
+        Public TBpt, TBpl, TLeng, TKEI, CLeng, CKEI, BLeng, BKEI, BSKEI, KuiLeng As Double
+        Public CKIN As New KUISTAxMAINTEK
+        Public CHOOP As New KUISTAxHOOP
 
         Public ActiveFlag As Integer    'オーナーＩＤのビット制御
 
@@ -377,8 +384,8 @@ Partial Public Class FileFormat
             Me.BKIN = New KUISTAxMAINTEK
             Me.THOOP = New KUISTAxHOOP
             Me.BHOOP = New KUISTAxHOOP
-            Me.TKINSTD = New PostStandardPlate
-            Me.BKINSTD = New PostStandardPlate
+            Me.TKINSTD = New KUISTAxSTDTEK
+            Me.BKINSTD = New KUISTAxSTDTEK
             Me.ActiveFlag = 0
         End Sub
 
@@ -400,7 +407,7 @@ Partial Public Class FileFormat
         End Function
 
         ''' <summary>
-        ''' KUISTAxMAINTEK, KUISTAxHOOP and PostStandardPlate have no Clone. They are copied only
+        ''' KUISTAxMAINTEK, KUISTAxHOOP and KUISTAxSTDTEK have no Clone. They are copied only
         ''' through KUISTAxStructure.Clone.
         ''' </summary>
         <Serializable()> _
@@ -430,7 +437,7 @@ Partial Public Class FileFormat
         End Class
 
         <Serializable()> _
-        Public Class PostStandardPlate
+        Public Class KUISTAxSTDTEK
             Public NUM As Integer
             Public KEI As String
 
@@ -965,31 +972,31 @@ Partial Public Class FileFormat
 
     <Serializable()> _
 Partial Public Class GGGSTAxStructure
-        Public BlockIndex As Integer
-        Public TypeIndex As Integer
+        Public Bkai As Integer
+        Public Tkai As Integer
         Public Fugo As String
         Public KIND As String
-        Public Stage As Integer
+        Public ST As Integer
         Public TypeRC As String
 
-        Public LeftWidth As Double
-        Public LeftDepth As Double
-        Public CenterWidth As Double
-        Public CenterDepth As Double
-        Public RightWidth As Double
-        Public RightDepth As Double
-        Public LeftLengthRatio As Double
-        Public RightLengthRatio As Double
+        Public LBB As Double
+        Public LDD As Double
+        Public CBB As Double
+        Public CDD As Double
+        Public RBB As Double
+        Public RDD As Double
+        Public LLLRC As Double
+        Public RLLRC As Double
 
         Public LTEK As RGGSTAxMAINTEK
         Public CTEK As RGGSTAxMAINTEK
         Public RTEK As RGGSTAxMAINTEK
 
-        Public LeftStiffener As GirderStiffener
-        Public CenterStiffener As GirderStiffener
-        Public RightStiffener As GirderStiffener
+        Public LSTP As RGGSTAxSTP
+        Public CSTP As RGGSTAxSTP
+        Public RSTP As RGGSTAxSTP
 
-        Public StiffenerCount As Integer '2018/11/22 追加 0:両端にある  1:片方のみ有り
+        Public STPS As Integer '2018/11/22 追加 0:両端にある  1:片方のみ有り
         Public HARD As Integer
         Public HARK As String
 
@@ -1000,15 +1007,15 @@ Partial Public Class GGGSTAxStructure
         Public LShape As SGGSTAxSHAPE
         Public CShape As SGGSTAxSHAPE
         Public RShape As SGGSTAxSHAPE
-        Public LeftLengthSpan As Double
-        Public RightLengthSpan As Double
-        Public LeftEndValues As SGGSTAxKABURI
-        Public CenterEndValues As SGGSTAxKABURI
-        Public RightEndValues As SGGSTAxKABURI
+        Public LLLS As Double
+        Public RLLS As Double
+        Public LKbr As SGGSTAxKABURI
+        Public CKbr As SGGSTAxKABURI
+        Public RKbr As SGGSTAxKABURI
 
         Public ActiveFlag As Integer    'オーナーＩＤのビット制御
         Public SRot As Double           'Strip Rotation 2016/04/11
-        Public JointGroupMark As String '2017/01/21 ADD
+        Public JGFugo As String '2017/01/21 ADD
         Public JointBoltMark As String '2017/01/21 ADD
 
     End Class

@@ -10,29 +10,29 @@ Partial Public Class FileFormat
     Partial Public Class GGGSTAxStructure
         '20210526 間詰め施工図対応
         Public Sub New()
-            BlockIndex = 0
-            TypeIndex = 0
+            Bkai = 0
+            Tkai = 0
             Fugo = ""
             KIND = ""
-            Stage = 0
+            ST = 0
             TypeRC = ""
-            LeftWidth = 0.0#
-            LeftDepth = 0.0#
-            CenterWidth = 0.0#
-            CenterDepth = 0.0#
-            RightWidth = 0.0#
-            RightDepth = 0.0#
-            LeftLengthRatio = 0.0#
-            RightLengthRatio = 0.0#
+            LBB = 0.0#
+            LDD = 0.0#
+            CBB = 0.0#
+            CDD = 0.0#
+            RBB = 0.0#
+            RDD = 0.0#
+            LLLRC = 0.0#
+            RLLRC = 0.0#
             ' Each of the three positions gets its own instance, so editing the left reinforcement
             ' or stiffener never alters the centre or right one.
             LTEK = New RGGSTAxMAINTEK()
-            LeftStiffener = New GirderStiffener()
+            LSTP = New RGGSTAxSTP()
             CTEK = New RGGSTAxMAINTEK()
-            CenterStiffener = New GirderStiffener()
+            CSTP = New RGGSTAxSTP()
             RTEK = New RGGSTAxMAINTEK()
-            RightStiffener = New GirderStiffener()
-            StiffenerCount = 0
+            RSTP = New RGGSTAxSTP()
+            STPS = 0
             HARD = 0
             HARK = ""
             SCUTOFF = 0.0#
@@ -43,14 +43,14 @@ Partial Public Class FileFormat
             LShape = New SGGSTAxSHAPE()
             CShape = New SGGSTAxSHAPE()
             RShape = New SGGSTAxSHAPE()
-            LeftLengthSpan = 0.0#
-            RightLengthSpan = 0.0#
-            LeftEndValues = New SGGSTAxKABURI()
-            CenterEndValues = New SGGSTAxKABURI()
-            RightEndValues = New SGGSTAxKABURI()
+            LLLS = 0.0#
+            RLLS = 0.0#
+            LKbr = New SGGSTAxKABURI()
+            CKbr = New SGGSTAxKABURI()
+            RKbr = New SGGSTAxKABURI()
             ActiveFlag = 0
             SRot = 0.0#
-            JointGroupMark = ""
+            JGFugo = ""
             JointBoltMark = ""
         End Sub
         ''' <summary>
@@ -76,8 +76,8 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class RGGSTAxMAINTEK
-            Public FrontGrade As String
-            Public BackGrade As String
+            Public FKEI As String
+            Public HKEI As String
             Public u1futo As Integer
             Public u1hoso As Integer
             Public u2futo As Integer
@@ -91,8 +91,8 @@ Partial Public Class FileFormat
             Public d3futo As Integer
             Public d3hoso As Integer
             Public Sub New()
-                FrontGrade = ""
-                BackGrade = ""
+                FKEI = ""
+                HKEI = ""
                 u1futo = 0
                 u1hoso = 0
                 u2futo = 0
@@ -109,44 +109,44 @@ Partial Public Class FileFormat
         End Class
 
         <Serializable()> _
-        Public Class GirderStiffener
+        Public Class RGGSTAxSTP
             '20210722 間詰め施工図対応
-            Public Grade As String
+            Public KEI As String
             Public NUM As Integer
             Public TYPS As String
-            Public Pitch5 As Double
+            Public PIT As Double
             Public Sub New()
-                Grade = ""
+                KEI = ""
                 NUM = 0
                 TYPS = ""
-                Pitch5 = 0.0#
+                PIT = 0.0#
             End Sub
         End Class
 
         <Serializable()> _
         Public Class SGGSTAxSHAPE
-            Public Grade As String
-            Public Height7 As Double
-            Public Width6 As Double
-            Public WebThickness As Double
-            Public FlangeThickness As Double
-            Public Radius3 As Double
+            Public KEI As String
+            Public HH As Double
+            Public BB As Double
+            Public TW As Double
+            Public TF As Double
+            Public RR As Double
             ''' <summary>
             ''' Variant is a reserved word in Visual Basic, so the brackets are needed; the field's
             ''' name is still plain Variant.
             ''' </summary>
-            Public [Variant] As Integer
+            Public [MM] As Integer
             Public Sub New()
-                Grade = ""
-                Height7 = 0.0#
-                Width6 = 0.0#
-                WebThickness = 0.0#
-                FlangeThickness = 0.0#
-                Radius3 = 0.0#
-                [Variant] = 0
+                KEI = ""
+                HH = 0.0#
+                BB = 0.0#
+                TW = 0.0#
+                TF = 0.0#
+                RR = 0.0#
+                [MM] = 0
             End Sub
             ''' <summary>
-            ''' Copies only this shape. RGGSTAxMAINTEK, GirderStiffener and SGGSTAxKABURI have no
+            ''' Copies only this shape. RGGSTAxMAINTEK, RGGSTAxSTP and SGGSTAxKABURI have no
             ''' Clone of their own and are copied only through the parent girder's Clone.
             ''' </summary>
             Public Function Clone() As SGGSTAxSHAPE
@@ -161,11 +161,11 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class SGGSTAxKABURI
-            Public First As Double
-            Public Second As Double
+            Public e1 As Double
+            Public e2 As Double
             Public Sub New()
-                First = 0.0#
-                Second = 0.0#
+                e1 = 0.0#
+                e2 = 0.0#
             End Sub
         End Class
 
@@ -181,26 +181,26 @@ Partial Public Class FileFormat
         Public KIND As String
         Public Stage As Integer
         Public Shape As SBBSGSTAxSHAPE
-        Public Type2 As String
-        Public BoltCount As Integer
-        Public BoltGrade As Integer
-        Public BoltDiameter As Double
-        Public Thickness1 As Double
-        Public Thickness2 As Double
-        Public Pitch7 As Double
+        Public TYP As String
+        Public BN As Integer
+        Public BKEI As Integer
+        Public BND As Double
+        Public T1 As Double
+        Public T2 As Double
+        Public PIT As Double
         Public ActiveFlag As Integer
         Public Sub New()
             Fugo = ""
             KIND = ""
             Stage = 0
             Shape = New SBBSGSTAxSHAPE()
-            Type2 = ""
-            BoltCount = 0
-            BoltGrade = 0
-            BoltDiameter = 0.0#
-            Thickness1 = 0.0#
-            Thickness2 = 0.0#
-            Pitch7 = 0.0#
+            TYP = ""
+            BN = 0
+            BKEI = 0
+            BND = 0.0#
+            T1 = 0.0#
+            T2 = 0.0#
+            PIT = 0.0#
             ActiveFlag = 0
         End Sub
         ''' <summary>
@@ -218,21 +218,21 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class SBBSGSTAxSHAPE
-            Public Grade As String
-            Public Height12 As Double
-            Public Width12 As Double
-            Public WebThickness As Double
-            Public FlangeThickness As Double
-            Public Radius4 As Double
-            Public [Variant] As Integer
+            Public KEI As String
+            Public HH As Double
+            Public BB As Double
+            Public TW As Double
+            Public TF As Double
+            Public RR As Double
+            Public [MM] As Integer
             Public Sub New()
-                Grade = ""
-                Height12 = 0.0#
-                Width12 = 0.0#
-                WebThickness = 0.0#
-                FlangeThickness = 0.0#
-                Radius4 = 0.0#
-                [Variant] = 0
+                KEI = ""
+                HH = 0.0#
+                BB = 0.0#
+                TW = 0.0#
+                TF = 0.0#
+                RR = 0.0#
+                [MM] = 0
             End Sub
         End Class
 
@@ -267,21 +267,21 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class BRACSTAxSHAPE
-            Public Grade As String
-            Public Parameter1 As Double
-            Public Parameter2 As Double
-            Public Parameter3 As Double
-            Public Parameter4 As Double
-            Public Parameter5 As Double
-            Public [Variant] As Integer
+            Public KEI As String
+            Public P1 As Double
+            Public P2 As Double
+            Public P3 As Double
+            Public P4 As Double
+            Public P5 As Double
+            Public [MM] As Integer
             Public Sub New()
-                Grade = ""
-                Parameter1 = 0
-                Parameter2 = 0
-                Parameter3 = 0
-                Parameter4 = 0
-                Parameter5 = 0
-                [Variant] = 0
+                KEI = ""
+                P1 = 0
+                P2 = 0
+                P3 = 0
+                P4 = 0
+                P5 = 0
+                [MM] = 0
             End Sub
         End Class
     End Class
@@ -289,20 +289,20 @@ Partial Public Class FileFormat
     Public Class WWWSTAxStructure
         Public Fugo As String
         Public KIND As String
-        Public Region As String
-        Public Thickness As Double
+        Public OIB As String
+        Public ATU As Double
         Public Length4 As Double
-        Public HeadType As String
+        Public HTyp As String
         Public TOTEK As WWWSTAxTEKIN
-        Public SideOuterPlate As WWWSTAxTEKIN
+        Public YOTEK As WWWSTAxTEKIN
         Public TITEK As WWWSTAxTEKIN
-        Public SideInnerPlate As WWWSTAxTEKIN
+        Public YITEK As WWWSTAxTEKIN
         Public OpenTTEK As WWWSTAxOPENTEK
         Public OpenYTEK As WWWSTAxOPENTEK
         Public OpenNTEK As WWWSTAxOPENTEK
         Public ActiveFlag As Integer
         '20201002 複合ウェブ対応
-        Public Category As String
+        Public SYU As String
         Public T1OTEK As WWWSTAxTEKIN
         Public T2OTEK As WWWSTAxTEKIN
         Public T3OTEK As WWWSTAxTEKIN
@@ -322,20 +322,20 @@ Partial Public Class FileFormat
         Public Sub New()
             Fugo = ""
             KIND = ""
-            Thickness = 0.0#
-            HeadType = ""
+            ATU = 0.0#
+            HTyp = ""
             ActiveFlag = 0
-            Region = "" ' 20200630 上部躯体工事追加 改良版
+            OIB = "" ' 20200630 上部躯体工事追加 改良版
             Length4 = 0.0#
             TOTEK = New WWWSTAxTEKIN()
-            SideOuterPlate = New WWWSTAxTEKIN()
+            YOTEK = New WWWSTAxTEKIN()
             TITEK = New WWWSTAxTEKIN()
-            SideInnerPlate = New WWWSTAxTEKIN()
+            YITEK = New WWWSTAxTEKIN()
             OpenTTEK = New WWWSTAxOPENTEK()
             OpenYTEK = New WWWSTAxOPENTEK()
             OpenNTEK = New WWWSTAxOPENTEK()
             '20201002 複合ウェブ対応
-            Category = ""
+            SYU = ""
             T1OTEK = New WWWSTAxTEKIN()
             T2OTEK = New WWWSTAxTEKIN()
             T3OTEK = New WWWSTAxTEKIN()
@@ -364,23 +364,23 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class WWWSTAxTEKIN
-            Public Grade1 As String
-            Public Grade2 As String
-            Public Pitch11 As Double
+            Public KEI1 As String
+            Public KEI2 As String
+            Public PIT As Double
             Public Sub New()
-                Grade1 = ""
-                Grade2 = ""
-                Pitch11 = 0.0#
+                KEI1 = ""
+                KEI2 = ""
+                PIT = 0.0#
             End Sub
         End Class
 
         <Serializable()> _
         Public Class WWWSTAxOPENTEK
             Public NUM As Integer
-            Public Grade As String
+            Public KEI As String
             Public Sub New()
                 NUM = 0
-                Grade = ""
+                KEI = ""
             End Sub
         End Class
     End Class
@@ -388,10 +388,10 @@ Partial Public Class FileFormat
     <Serializable()> _
     Public Class SSSSTAxStructure
         Public Fugo As String
-        Public Category As String			'鋼材種類
-        Public Thickness As Double
+        Public SYU As String			'鋼材種類
+        Public ATU As Double
         Public Length3 As Double
-        Public HeadType As String
+        Public HTyp As String
         ''' <summary>
         ''' HOKO starts as "", which matches none of the marks listed in the comment.
         ''' </summary>
@@ -399,19 +399,19 @@ Partial Public Class FileFormat
         Public MEUTEK As SSSSTAxTEKIN
         Public MEDTEK As SSSSTAxTEKIN
         Public MCUTEK As SSSSTAxTEKIN
-        Public MainCenterLower As SSSSTAxTEKIN
+        Public MCDTEK As SSSSTAxTEKIN
         Public MAXUTEK As SSSSTAxTEKIN
-        Public MaxLower As SSSSTAxTEKIN
+        Public MAXDTEK As SSSSTAxTEKIN
         Public SEUTEK As SSSSTAxTEKIN
         Public SEDTEK As SSSSTAxTEKIN
         Public SCUTEK As SSSSTAxTEKIN
-        Public SubCenterLower As SSSSTAxTEKIN
+        Public SCDTEK As SSSSTAxTEKIN
         '20200226 鋼板関連修正
         Public SAYUTEK As SSSSTAxTEKIN
-        Public SideLower As SSSSTAxTEKIN
-        Public Hanger1Thickness As Double
+        Public SAYDTEK As SSSSTAxTEKIN
+        Public HN1ATU As Double
         Public HN1LNG As Double
-        Public Hanger2Thickness As Double
+        Public HN2ATU As Double
         ''' <summary>
         ''' Hanger lengths and thicknesses default to 0 here and are kept as stored by Clone.
         ''' </summary>
@@ -427,26 +427,26 @@ Partial Public Class FileFormat
         Public DeckWay As Integer  'デッキ筋配置方向 :1=並列,2=千鳥
         Public Sub New()
             Fugo = ""
-            Category = ""
-            Thickness = 0.0#
+            SYU = ""
+            ATU = 0.0#
             Length3 = 0.0#
-            HeadType = ""
+            HTyp = ""
             HOKO = ""
             MEUTEK = New SSSSTAxTEKIN()
             MEDTEK = New SSSSTAxTEKIN()
             MCUTEK = New SSSSTAxTEKIN()
-            MainCenterLower = New SSSSTAxTEKIN()
+            MCDTEK = New SSSSTAxTEKIN()
             MAXUTEK = New SSSSTAxTEKIN()
-            MaxLower = New SSSSTAxTEKIN()
+            MAXDTEK = New SSSSTAxTEKIN()
             SEUTEK = New SSSSTAxTEKIN()
             SEDTEK = New SSSSTAxTEKIN()
             SCUTEK = New SSSSTAxTEKIN()
-            SubCenterLower = New SSSSTAxTEKIN()
+            SCDTEK = New SSSSTAxTEKIN()
             SAYUTEK = New SSSSTAxTEKIN()
-            SideLower = New SSSSTAxTEKIN()
-            Hanger1Thickness = 0.0#
+            SAYDTEK = New SSSSTAxTEKIN()
+            HN1ATU = 0.0#
             HN1LNG = 0.0#
-            Hanger2Thickness = 0.0#
+            HN2ATU = 0.0#
             HN2LNG = 0.0#
             ActiveFlag = 0
             DeckDepth = 0.0          'デッキ筋傾斜勾配
@@ -468,13 +468,13 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class SSSSTAxTEKIN
-            Public Grade1 As String
-            Public Grade2 As String
-            Public Pitch8 As Double
+            Public KEI1 As String
+            Public KEI2 As String
+            Public PIT As Double
             Public Sub New()
-                Grade1 = ""
-                Grade2 = ""
-                Pitch8 = 0.0#
+                KEI1 = ""
+                KEI2 = ""
+                PIT = 0.0#
             End Sub
         End Class
     End Class
@@ -482,33 +482,33 @@ Partial Public Class FileFormat
     Public Class VOIDSTAxStructure
         Public Fugo As String
         Public HATU As Double
-        Public HeadType As String
+        Public HTyp As String
         Public VPAT As String
-        Public VoidWidth As Double
-        Public VoidDepth As Double
+        Public VBBB As Double
+        Public VDDD As Double
         Public VPIT As Double
         '20200302 梁貫通対応
         Public SEUS As VOIDSTAxSTEK
         Public SEDS As VOIDSTAxSTEK
-        Public SideEdgeUpperPlate As VOIDSTAxHTEK
+        Public SEUH As VOIDSTAxHTEK
         Public SEDH As VOIDSTAxHTEK
         Public SCUS As VOIDSTAxSTEK
-        Public SideCenterLowerStiffener As VOIDSTAxSTEK
-        Public SideCenterUpperPlate As VOIDSTAxHTEK
-        Public SideCenterLowerPlate As VOIDSTAxHTEK
+        Public SCDS As VOIDSTAxSTEK
+        Public SCUH As VOIDSTAxHTEK
+        Public SCDH As VOIDSTAxHTEK
         Public LEUS As VOIDSTAxSTEK
         Public LEDS As VOIDSTAxSTEK
-        Public LowerEdgeUpperPlate As VOIDSTAxHTEK
+        Public LEUH As VOIDSTAxHTEK
         Public LEDH As VOIDSTAxHTEK
         Public LCUS As VOIDSTAxSTEK
-        Public LowerCenterLowerStiffener As VOIDSTAxSTEK
-        Public LowerCenterUpperPlate As VOIDSTAxHTEK
-        Public LowerCenterLowerPlate As VOIDSTAxHTEK
+        Public LCDS As VOIDSTAxSTEK
+        Public LCUH As VOIDSTAxHTEK
+        Public LCDH As VOIDSTAxHTEK
         Public SATU() As Double ' 20200319 スタッド対応
         Public ActiveFlag As Integer ' 20200630 上部躯体工事追加
         ''' <summary>
         ''' Only SATU and the sixteen nested stiffener and plate records are set here, so Fugo,
-        ''' HeadType and VPAT stay Nothing and HATU, VoidWidth, VoidDepth, VPIT and ActiveFlag stay
+        ''' HTyp and VPAT stay Nothing and HATU, VBBB, VDDD, VPIT and ActiveFlag stay
         ''' 0. String fields need a Nothing check before use.
         ''' </summary>
         Public Sub New()
@@ -517,20 +517,20 @@ Partial Public Class FileFormat
             ReDim Me.SATU(EstZumenCtrlxTableVersion - 1)
             SEUS = New VOIDSTAxSTEK()
             SEDS = New VOIDSTAxSTEK()
-            SideEdgeUpperPlate = New VOIDSTAxHTEK()
+            SEUH = New VOIDSTAxHTEK()
             SEDH = New VOIDSTAxHTEK()
             SCUS = New VOIDSTAxSTEK()
-            SideCenterLowerStiffener = New VOIDSTAxSTEK()
-            SideCenterUpperPlate = New VOIDSTAxHTEK()
-            SideCenterLowerPlate = New VOIDSTAxHTEK()
+            SCDS = New VOIDSTAxSTEK()
+            SCUH = New VOIDSTAxHTEK()
+            SCDH = New VOIDSTAxHTEK()
             LEUS = New VOIDSTAxSTEK()
             LEDS = New VOIDSTAxSTEK()
-            LowerEdgeUpperPlate = New VOIDSTAxHTEK()
+            LEUH = New VOIDSTAxHTEK()
             LEDH = New VOIDSTAxHTEK()
             LCUS = New VOIDSTAxSTEK()
-            LowerCenterLowerStiffener = New VOIDSTAxSTEK()
-            LowerCenterUpperPlate = New VOIDSTAxHTEK()
-            LowerCenterLowerPlate = New VOIDSTAxHTEK()
+            LCDS = New VOIDSTAxSTEK()
+            LCUH = New VOIDSTAxHTEK()
+            LCDH = New VOIDSTAxHTEK()
         End Sub
         ''' <summary>
         ''' SATU is copied as a new array of the same length, so writes to the copy's SATU do not
@@ -548,26 +548,26 @@ Partial Public Class FileFormat
         <Serializable()> _
         Public Class VOIDSTAxSTEK
             Public NUM1 As Integer
-            Public Grade1 As String
+            Public KEI1 As String
             Public NUM2 As Integer
-            Public Grade2 As String
+            Public KEI2 As String
             Public Sub New()
                 NUM1 = 0
-                Grade1 = ""
+                KEI1 = ""
                 NUM2 = 0
-                Grade2 = ""
+                KEI2 = ""
             End Sub
         End Class
 
         <Serializable()> _
         Public Class VOIDSTAxHTEK
-            Public Grade1 As String
-            Public Grade2 As String
-            Public Pitch10 As Double
+            Public KEI1 As String
+            Public KEI2 As String
+            Public PIT As Double
             Public Sub New()
-                Grade1 = ""
-                Grade2 = ""
-                Pitch10 = 0.0#
+                KEI1 = ""
+                KEI2 = ""
+                PIT = 0.0#
             End Sub
         End Class
 
@@ -685,25 +685,25 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class SiguxStructure
-            Public Start As Integer
+            Public S As Integer
             ''' <summary>
             ''' End is a reserved word, hence the brackets; code reading the field uses .End the
             ''' same way.
             ''' </summary>
-            Public [End] As Integer
+            Public [E] As Integer
             Public Sub New()
-                Start = 0
-                [End] = 0
+                S = 0
+                [E] = 0
             End Sub
         End Class
 
         <Serializable()> _
         Public Class StretchxStructure
-            Public Start As Double
-            Public [End] As Double
+            Public S As Double
+            Public [E] As Double
             Public Sub New()
-                Start = 0.0#
-                [End] = 0.0#
+                S = 0.0#
+                [E] = 0.0#
             End Sub
         End Class
     End Class
@@ -763,7 +763,7 @@ Partial Public Class FileFormat
     ''' </summary>
     <Serializable()> _
     Public Class FFFHAIxStructure
-        Public GroupId3 As Integer
+        Public GID As Integer
         Public NodeID As Integer
         ''' <summary>
         ''' With Option Strict Off, a Double assigned to X, Y or Z is silently rounded to the
@@ -778,12 +778,12 @@ Partial Public Class FileFormat
         Public Angle As Double	'符号の角度
         Public Level As LevelxStructure
         Public Offset As OffsetxStructure
-        Public Depths As FUKASIxStructure
-        Public Cover As KABURIxStructure
+        Public Fks As FUKASIxStructure
+        Public Kbr As KABURIxStructure
         Public FugoPos As FUGOPOSxStructure
         Public GUID As String	'20170427 追加
         Public Sub New()
-            GroupId3 = 0
+            GID = 0
             NodeID = 0
             X = 0
             Y = 0
@@ -793,8 +793,8 @@ Partial Public Class FileFormat
             Angle = 0.0#
             Level = New LevelxStructure()
             Offset = New OffsetxStructure()
-            Depths = New FUKASIxStructure()
-            Cover = New KABURIxStructure()
+            Fks = New FUKASIxStructure()
+            Kbr = New KABURIxStructure()
             FugoPos = New FUGOPOSxStructure()
             GUID = "" '20170427 追加
         End Sub
@@ -814,15 +814,15 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class YORIxStructure
-            Public XLabel As String
-            Public YLabel As String
-            Public XValue As Double
-            Public YValue As Double
+            Public FX As String
+            Public FY As String
+            Public X As Double
+            Public Y As Double
             Public Sub New()
-                XLabel = ""
-                XValue = 0.0#
-                YLabel = ""
-                YValue = 0.0#
+                FX = ""
+                X = 0.0#
+                FY = ""
+                Y = 0.0#
             End Sub
         End Class
 
@@ -852,27 +852,27 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class FUKASIxStructure
-            Public LeftWidth As Double
-            Public DownWidth As Double
-            Public RightWidth As Double
-            Public UpWidth As Double
+            Public LW As Double
+            Public DW As Double
+            Public RW As Double
+            Public UW As Double
             Public Sub New()
-                LeftWidth = 0.0#
-                DownWidth = 0.0#
-                RightWidth = 0.0#
-                UpWidth = 0.0#
+                LW = 0.0#
+                DW = 0.0#
+                RW = 0.0#
+                UW = 0.0#
             End Sub
         End Class
 
         <Serializable()> _
         Public Class KABURIxStructure
-            Public Common2 As Double
+            Public Com As Double
             Public Top As Double
-            Public Bottom As Double
+            Public Btm As Double
             Public Sub New()
-                Common2 = 0.0#
+                Com = 0.0#
                 Top = 0.0#
-                Bottom = 0.0#
+                Btm = 0.0#
             End Sub
         End Class
 
@@ -880,13 +880,13 @@ Partial Public Class FileFormat
         Public Class FUGOPOSxStructure '20121211追加
             Public FuseU As FUGOPOSxSUB
             Public FuseD As FUGOPOSxSUB
-            Public AxisXMark As FUGOPOSxSUB
-            Public AxisYMark As FUGOPOSxSUB
+            Public JikuX As FUGOPOSxSUB
+            Public JikuY As FUGOPOSxSUB
             Public Sub New()
                 FuseU = New FUGOPOSxSUB()
                 FuseD = New FUGOPOSxSUB()
-                AxisXMark = New FUGOPOSxSUB()
-                AxisYMark = New FUGOPOSxSUB()
+                JikuX = New FUGOPOSxSUB()
+                JikuY = New FUGOPOSxSUB()
             End Sub
 
             <Serializable()> _

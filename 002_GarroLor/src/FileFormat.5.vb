@@ -19,8 +19,8 @@ Partial Public Class FileFormat
         Public Yori As New YORIxStructure
         <Serializable()>
         Class YORIxStructure
-            Public XText As String = ""
-            Public YText As String = ""
+            Public FX As String = ""
+            Public FY As String = ""
             Public X As Double = 0
             Public Y As Double = 0
         End Class
@@ -42,11 +42,11 @@ Partial Public Class FileFormat
         Public Thickness As New FUKASIxStructure
         <Serializable()>
         Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public DownWidth As Double = 0
-            Public RightWidth As Double = 0
-            Public UpWidth As Double = 0
-            Public MiddleWidth As Double = 0
+            Public LW As Double = 0
+            Public DW As Double = 0
+            Public RW As Double = 0
+            Public UW As Double = 0
+            Public MW As Double = 0
         End Class
         Public Cover As New KABURIxStructure
         <Serializable()>
@@ -60,8 +60,8 @@ Partial Public Class FileFormat
         Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             ''' <summary>
             ''' Each outer record declares its own FUGOPOSxSUB. Nested classes with the same name in
@@ -117,13 +117,13 @@ Partial Public Class FileFormat
         ''' <summary>
         ''' With no initializer this starts at 0. Clone carries it over like every other field.
         ''' </summary>
-        Public Status As Integer
+        Public ST As Integer
         Public Yori As New YORIxStructure
         <Serializable()>
         Class YORIxStructure
-            Public XText As String = ""
+            Public FX As String = ""
             Public X As Double = 0
-            Public YText As String = ""
+            Public FY As String = ""
             Public Y As Double = 0
         End Class
         Public Angle As Double = 0
@@ -131,9 +131,9 @@ Partial Public Class FileFormat
         Public Level As New LevelxStructure
         <Serializable()>
         Class LevelxStructure
-            Public FloorNumber As Integer = 0
-            Public Elevation As Double = 0
-            Public SecondElevation As Double = 0 'マンフォール用インバート位置
+            Public KKAI As Integer = 0
+            Public KLVL As Double = 0
+            Public KLVL2 As Double = 0 'マンフォール用インバート位置
         End Class
         Public Offset As New OffsetxStructure
         <Serializable()>
@@ -142,57 +142,57 @@ Partial Public Class FileFormat
             Public Y As Double = 0
             Public Z As Double = 0
         End Class
-        Public Thickness As New FUKASIxStructure
+        Public Fks As New FUKASIxStructure
         <Serializable()>
         Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public DownWidth As Double = 0
-            Public RightWidth As Double = 0
-            Public UpWidth As Double = 0
-            Public MiddleWidth As Double = 0
+            Public LW As Double = 0
+            Public DW As Double = 0
+            Public RW As Double = 0
+            Public UW As Double = 0
+            Public MW As Double = 0
             ''' <summary>
-            ''' Each of these five slots is its own object, so changing MainThickness1 never changes
-            ''' MainThickness2. Clone copies each slot separately.
+            ''' Each of these five slots is its own object, so changing TekM1 never changes
+            ''' TekM2. Clone copies each slot separately.
             ''' </summary>
-            Public MainThickness1 As New FUKASIxSURYO
-            Public MainThickness2 As New FUKASIxSURYO
-            Public MainThickness3 As New FUKASIxSURYO
-            Public SubThickness1 As New FUKASIxSURYO
-            Public SubThickness2 As New FUKASIxSURYO
+            Public TekM1 As New FUKASIxSURYO
+            Public TekM2 As New FUKASIxSURYO
+            Public TekM3 As New FUKASIxSURYO
+            Public TekS1 As New FUKASIxSURYO
+            Public TekS2 As New FUKASIxSURYO
             <Serializable()>
             Class FUKASIxSURYO
-                Public Kind4 As String = ""
+                Public KEI As String = ""
                 Public NUM As Integer = 0
                 Public LENG As Double = 0
             End Class
         End Class
-        Public Cover As New KABURIxStructure
+        Public Kbr As New KABURIxStructure
         <Serializable()>
         Class KABURIxStructure
-            Public Left5 As Double = 0
-            Public Down As Double = 0
-            Public Right5 As Double = 0
-            Public Up As Double = 0
-            Public Middle As Double = 0
+            Public L As Double = 0
+            Public D As Double = 0
+            Public R As Double = 0
+            Public U As Double = 0
+            Public M As Double = 0
         End Class
         Public Teichaku As New TEKTEICHAKUxStructure
         <Serializable()>
         Class TEKTEICHAKUxStructure
             Public Top As New TEKTEICHAKUxStructureTB
-            Public BottomEnd As New TEKTEICHAKUxStructureTB
+            Public Btm As New TEKTEICHAKUxStructureTB
 
             <Serializable()>
             Class TEKTEICHAKUxStructureTB
-                Public Kind5 As Integer = 0 '型枠基礎コンボボックス
-                Public EndNumber As Integer = 0 '円コンボボックス
-                Public Up1 As Integer = 0
-                Public Up2 As Integer = 0
-                Public Down1 As Integer = 0
-                Public Down2 As Integer = 0
-                Public Left1 As Integer = 0
-                Public Left2 As Integer = 0
-                Public Right1 As Integer = 0
-                Public Right2 As Integer = 0
+                Public KEI As Integer = 0 '型枠基礎コンボボックス
+                Public EN As Integer = 0 '円コンボボックス
+                Public U1 As Integer = 0
+                Public U2 As Integer = 0
+                Public D1 As Integer = 0
+                Public D2 As Integer = 0
+                Public L1 As Integer = 0
+                Public L2 As Integer = 0
+                Public R1 As Integer = 0
+                Public R2 As Integer = 0
             End Class
         End Class
         Public FugoPos As New FUGOPOSxStructure
@@ -200,8 +200,8 @@ Partial Public Class FileFormat
         Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             <Serializable()>
             Class FUGOPOSxSUB
@@ -236,20 +236,20 @@ Partial Public Class FileFormat
         Public BNodeID As Integer = 0
         Public X As Integer = 0
         Public Y As Integer = 0
-        Public TopFloor As Integer = 0
-        Public BottomFloor As Integer = 0
+        Public Tkai As Integer = 0
+        Public Bkai As Integer = 0
         Public Fugo As String = ""
-        Public Status As Integer
+        Public ST As Integer
         'Fugo 10:BOX01直角柱　20：円形柱
         Public YoriRC As New YoriRCxStructure
         <Serializable()>
         Class YoriRCxStructure
-            Public XText As String = ""
-            Public TopX As Double = 0
-            Public BottomX As Double = 0
-            Public YText As String = ""
-            Public TopY As Double = 0
-            Public BottomY As Double = 0
+            Public FX As String = ""
+            Public TX As Double = 0
+            Public BX As Double = 0
+            Public FY As String = ""
+            Public TY As Double = 0
+            Public BY As Double = 0
         End Class
         ''' <summary>
         ''' AngleRC is a single value shared by both ends, unlike the per-end fields in YoriRC and
@@ -259,60 +259,60 @@ Partial Public Class FileFormat
         Public OffsetRC As New OFFSETxStructure
         <Serializable()>
         Class OFFSETxStructure
-            Public TopX As Double = 0
-            Public TopY As Double = 0
-            Public TopZ As Double = 0
-            Public BottomX As Double = 0
-            Public BottomY As Double = 0
-            Public BottomZ As Double = 0
+            Public TX As Double = 0
+            Public TY As Double = 0
+            Public TZ As Double = 0
+            Public BX As Double = 0
+            Public BY As Double = 0
+            Public BZ As Double = 0
         End Class
-        Public Thickness As New FUKASIxStructure
+        Public Fks As New FUKASIxStructure
         <Serializable()>
         Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public DownWidth As Double = 0
-            Public RightWidth As Double = 0
-            Public UpWidth As Double = 0
-            Public MiddleWidth As Double = 0
-            Public MainThickness1 As New FUKASIxSURYO
-            Public MainThickness2 As New FUKASIxSURYO
-            Public MainThickness3 As New FUKASIxSURYO
-            Public SubThickness1 As New FUKASIxSURYO
-            Public SubThickness2 As New FUKASIxSURYO
+            Public LW As Double = 0
+            Public DW As Double = 0
+            Public RW As Double = 0
+            Public UW As Double = 0
+            Public MW As Double = 0
+            Public TekM1 As New FUKASIxSURYO
+            Public TekM2 As New FUKASIxSURYO
+            Public TekM3 As New FUKASIxSURYO
+            Public TekS1 As New FUKASIxSURYO
+            Public TekS2 As New FUKASIxSURYO
             <Serializable()>
             Class FUKASIxSURYO
-                Public Kind2 As String = ""
+                Public KEI As String = ""
                 Public NUM As Integer = 0
                 Public LENG As Double = 0
             End Class
         End Class
-        Public Cover As New KABURIxStructure
+        Public Kbr As New KABURIxStructure
         <Serializable()>
         Class KABURIxStructure
-            Public Left3 As Double = 0
-            Public Down As Double = 0
-            Public Right3 As Double = 0
-            Public Up As Double = 0
-            Public Middle As Double = 0
+            Public L As Double = 0
+            Public D As Double = 0
+            Public R As Double = 0
+            Public U As Double = 0
+            Public M As Double = 0
         End Class
         Public Teichaku As New TEKTEICHAKUxStructure
         <Serializable()>
         Class TEKTEICHAKUxStructure
             Public Top As New TEKTEICHAKUxStructureTB
-            Public BottomEnd As New TEKTEICHAKUxStructureTB
+            Public Btm As New TEKTEICHAKUxStructureTB
 
             <Serializable()>
             Class TEKTEICHAKUxStructureTB
-                Public Kind3 As Integer = 0 '型枠基礎コンボボックス
-                Public EndNumber As Integer = 0 '円コンボボックス
-                Public Up1 As Integer = 0
-                Public Up2 As Integer = 0
-                Public Down1 As Integer = 0
-                Public Down2 As Integer = 0
-                Public Left1 As Integer = 0
-                Public Left2 As Integer = 0
-                Public Right1 As Integer = 0
-                Public Right2 As Integer = 0
+                Public KEI As Integer = 0 '型枠基礎コンボボックス
+                Public EN As Integer = 0 '円コンボボックス
+                Public U1 As Integer = 0
+                Public U2 As Integer = 0
+                Public D1 As Integer = 0
+                Public D2 As Integer = 0
+                Public L1 As Integer = 0
+                Public L2 As Integer = 0
+                Public R1 As Integer = 0
+                Public R2 As Integer = 0
             End Class
         End Class
         Public AngleS As New AnglexStructure
@@ -331,16 +331,16 @@ Partial Public Class FileFormat
         Public Sigu As New SiguxStructure
         <Serializable()>
         Class SiguxStructure
-            Public Top2 As Integer = 0
-            Public Bottom As Integer = 0
+            Public T As Integer = 0
+            Public B As Integer = 0
         End Class
         Public FugoPos As New FUGOPOSxStructure
         <Serializable()>
         Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             <Serializable()>
             Class FUGOPOSxSUB
@@ -381,8 +381,8 @@ Partial Public Class FileFormat
 
         Public X As Integer = 0
         Public Y As Integer = 0
-        Public TopFloor As Integer = 0
-        Public BottomFloor As Integer = 0
+        Public Tkai As Integer = 0
+        Public Bkai As Integer = 0
         Public Fugo As String = ""
         Public YoriRC As New YoriRCxStructure
         <Serializable()>
@@ -394,12 +394,12 @@ Partial Public Class FileFormat
         Public OffsetRC As New OFFSETxStructure
         <Serializable()>
         Class OFFSETxStructure
-            Public TopX As Double = 0
-            Public TopY As Double = 0
-            Public TopZ As Double = 0
-            Public BottomX As Double = 0
-            Public BottomY As Double = 0
-            Public BottomZ As Double = 0
+            Public TX As Double = 0
+            Public TY As Double = 0
+            Public TZ As Double = 0
+            Public BX As Double = 0
+            Public BY As Double = 0
+            Public BZ As Double = 0
         End Class
 
         Public AngleS As New AnglexStructure
@@ -412,12 +412,8 @@ Partial Public Class FileFormat
         Public Sigu As New SiguxStructure
         <Serializable()>
         Class SiguxStructure
-            ''' <summary>
-            ''' The field is named Top3 here and Top2 in CCCHAIxStructure. Code that copies Sigu
-            ''' between the two records must map these names by hand.
-            ''' </summary>
-            Public Top3 As Integer = 0
-            Public Bottom As Integer = 0
+            Public T As Integer = 0
+            Public B As Integer = 0
         End Class
 
         Public FugoPos As New FUGOPOSxStructure
@@ -425,8 +421,8 @@ Partial Public Class FileFormat
         Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             <Serializable()>
             Class FUGOPOSxSUB
@@ -460,12 +456,12 @@ Partial Public Class FileFormat
         Public GID As Integer = 0
         Public SNodeID As Integer = 0
         Public ENodeID As Integer = 0
-        Public StartX As Integer = 0
-        Public StartY As Integer = 0
-        Public EndX As Integer = 0
-        Public EndY As Integer = 0
+        Public STX As Integer = 0
+        Public STY As Integer = 0
+        Public ENX As Integer = 0
+        Public ENY As Integer = 0
         Public Z As Integer = 0
-        Public Category As Integer = 0
+        Public Ho As Integer = 0
         Public Fugo As String = ""
         Public Attribute As New ATTxStructure
         <Serializable()>
@@ -488,7 +484,7 @@ Partial Public Class FileFormat
             Public T As String = vbEmpty
             Public S As Double = 0
         End Class
-        Public HorizontalRC As New SUIHEIxStructure
+        Public SUIHEIRC As New SUIHEIxStructure
         <Serializable()>
         Class SUIHEIxStructure
             Public S As Double = 0
@@ -512,7 +508,7 @@ Partial Public Class FileFormat
             Public E As Double = 0
         End Class
 
-        Public Thickness As New FUKASIxStructure
+        Public Fks As New FUKASIxStructure
         <Serializable()>
         Class FUKASIxStructure
             Public LW As Double = 0
@@ -524,7 +520,7 @@ Partial Public Class FileFormat
             Public TekM3 As New FUKASIxSURYO
             Public TekS1 As New FUKASIxSURYO
             Public TekS2 As New FUKASIxSURYO
-            Public HaunchThickness As New FUKASIxSURYO
+            Public TekH As New FUKASIxSURYO
 
             <Serializable()>
             Class FUKASIxSURYO
@@ -533,7 +529,7 @@ Partial Public Class FileFormat
                 Public LENG As Double = 0
             End Class
         End Class
-        Public Cover As New KABURIxStructure
+        Public Kbr As New KABURIxStructure
         <Serializable()> Partial Class KABURIxStructure
         End Class
 
@@ -545,7 +541,7 @@ Partial Public Class FileFormat
         Public Rebar As New RebarxStructure
         Public StartPressing As String = ""
         ''' <summary>
-        ''' SUIHEIS and HorizontalRC are separate instances of the same type. Writing to one leaves
+        ''' SUIHEIS and SUIHEIRC are separate instances of the same type. Writing to one leaves
         ''' the other unchanged.
         ''' </summary>
         Public SUIHEIS As New SUIHEIxStructure

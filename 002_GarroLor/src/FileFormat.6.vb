@@ -813,27 +813,27 @@ Partial Public Class FileFormat
 
             ''' <summary>総ボルト本数</summary>
             ''' <remarks></remarks>
-            Public Ratio As Double = 0
+            Public A As Double = 0
 
             ''' <summary>縦列数</summary>
             ''' <remarks></remarks>
-            Public CheckCount As Integer = 0
+            Public n As Integer = 0
 
             ''' <summary>最終縦列のボルト本数</summary>
             ''' <remarks></remarks>
-            Public WeightedRatio As Double = 0
+            Public Aw As Double = 0
 
             ''' <summary>スプライスプレートとフランジ接触部の幅b2</summary>
             ''' <remarks></remarks>
-            Public Bias As Double = 0
+            Public B As Double = 0
 
             ''' <summary>列間隔</summary>
             ''' <remarks></remarks>
-            Public Demand As Double = 0
+            Public X As Double = 0
 
             ''' <summary>最終縦列の列間隔</summary>
             ''' <remarks></remarks>
-            Public PenaltyWeight As Double = 0
+            Public Pw As Double = 0
 
             ''' <summary>検定比</summary>
             ''' <remarks></remarks>
@@ -1025,7 +1025,7 @@ Partial Public Class FileFormat
 
         ''' <summary>
         ''' This is a different type from CJJSTAxStructure.ShapexStructure despite the same name. It
-        ''' adds Dimension3, Dimension4 and BltMei, and neither can be assigned to the other.
+        ''' adds h3, h4 and BltMei, and neither can be assigned to the other.
         ''' </summary>
         <Serializable()> _
             Class ShapexStructure
@@ -1060,11 +1060,11 @@ Partial Public Class FileFormat
 
             ''' <summary>スチフナーからのスプライスPL間隔（Ｘ方向）</summary>
             ''' <remarks></remarks>
-            Public Dimension3 As Double = 0
+            Public h3 As Double = 0
 
             ''' <summary>スチフナーからのスプライスPL間隔（Ｙ方向）</summary>
             ''' <remarks></remarks>
-            Public Dimension4 As Double = 0
+            Public h4 As Double = 0
 
             ''' <summary>下段部材名</summary>
             ''' <remarks></remarks>

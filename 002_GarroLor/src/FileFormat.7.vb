@@ -31,24 +31,24 @@ Partial Public Class FileFormat
         ''' </summary>
         <Serializable()>
         Public Class WebH4xStructure
-            Public WebBoltColumns As Integer
-            Public WebBoltRows As Integer
-            Public NeckLength As Double
-            Public PitchColumn As Double
-            Public PitchRow As Double
-            Public EdgeDistance As Double
+            Public mw As Integer
+            Public nw As Integer
+            Public KubiL As Double
+            Public pC As Double
+            Public pL As Double
+            Public e1 As Double
 
             Public PlateThickness As Double
             Public PlateWidth As Double
             Public PlateLength As Double
 
             Public Sub New()
-                WebBoltColumns = 0
-                WebBoltRows = 0
-                NeckLength = 0.0
-                PitchColumn = 0.0
-                PitchRow = 0.0
-                EdgeDistance = 0.0
+                mw = 0
+                nw = 0
+                KubiL = 0.0
+                pC = 0.0
+                pL = 0.0
+                e1 = 0.0
 
                 PlateThickness = 0.0
                 PlateWidth = 0.0
@@ -98,69 +98,69 @@ Partial Public Class FileFormat
 
         ''' <summary>
         ''' This class is separate from GJJSTAxStructure.ShapexStructure. The two differ in field
-        ''' names and in BoltName, so values cannot be assigned across them.
+        ''' names and in BltMei, so values cannot be assigned across them.
         ''' </summary>
         <Serializable()> _
         Public Class ShapexStructure
-            Public SectionKind As String
-            Public Height8 As Double
-            Public Width7 As Double
-            Public WebThickness As Double
-            Public FlangeThickness As Double
-            Public FilletRadius As Double
-            Public Millimeter As Integer
-            Public BoltName As String
+            Public KEI As String
+            Public HH As Double
+            Public BB As Double
+            Public TW As Double
+            Public TF As Double
+            Public RR As Double
+            Public MM As Integer
+            Public BltMei As String
 
             Public Sub New()
-                SectionKind = ""
-                Height8 = 0
-                Width7 = 0
-                WebThickness = 0 : FlangeThickness = 0
-                FilletRadius = 0 : Millimeter = 0 : BoltName = ""
+                KEI = ""
+                HH = 0
+                BB = 0
+                TW = 0 : TF = 0
+                RR = 0 : MM = 0 : BltMei = ""
             End Sub
         End Class
 
         <Serializable()> _
         Public Class FRANGExStructure
-            Public FlangeBoltRows As Integer
-            Public FlangeBoltColumns As Integer
+            Public Blt_nf As Integer
+            Public Blt_mf As Integer
             Public KubiLen As Double
-            Public GaugeInner As Double
-            Public GaugeOuter As Double
-            Public Pitch6 As Double
-            Public Clearance2 As Double
+            Public g1 As Double
+            Public g2 As Double
+            Public PIT As Double
+            Public Aki As Double
             Public chidori As Integer
-            Public PlateThickness1 As Double
-            Public PlateWidth1 As Double
+            Public pl_Atu1 As Double
+            Public pl_Wid1 As Double
             Public pl_Len1 As Double
-            Public PlateThickness2 As Double
-            Public PlateWidth2 As Double
+            Public pl_Atu2 As Double
+            Public pl_Wid2 As Double
             Public pl_Len2 As Double
 
             Public Sub New()
-                FlangeBoltRows = 0 : FlangeBoltColumns = 0 : KubiLen = 0 : GaugeInner = 0
-                GaugeOuter = 0 : Pitch6 = 0 : Clearance2 = 0 : chidori = 0
-                PlateThickness1 = 0 : PlateWidth1 = 0 : pl_Len1 = 0 : PlateThickness2 = 0 : PlateWidth2 = 0 : pl_Len2 = 0
+                Blt_nf = 0 : Blt_mf = 0 : KubiLen = 0 : g1 = 0
+                g2 = 0 : PIT = 0 : Aki = 0 : chidori = 0
+                pl_Atu1 = 0 : pl_Wid1 = 0 : pl_Len1 = 0 : pl_Atu2 = 0 : pl_Wid2 = 0 : pl_Len2 = 0
             End Sub
         End Class
 
         <Serializable()> _
         Public Class WEBxStructure
-            Public BoltColumns As Integer
-            Public BoltRows As Integer
+            Public Blt_mw As Integer
+            Public Blt_nw As Integer
             Public KubiLen As Double
-            Public PitchColumn As Double
-            Public PitchRow As Double
-            Public Clearance3 As Double
-            Public ClearanceBase As Double
-            Public PlateThickness3 As Double
-            Public PlateWidth3 As Double
+            Public Pc As Double
+            Public pL As Double
+            Public Aki As Double
+            Public Aki0 As Double
+            Public pl_Atu As Double
+            Public pl_Wid As Double
             Public pl_Len As Double
 
             Public Sub New()
-                BoltColumns = 0 : BoltRows = 0 : KubiLen = 0.0 : PitchColumn = 0
-                PitchRow = 0 : Clearance3 = 0 : ClearanceBase = 0.0
-                PlateThickness3 = 0 : PlateWidth3 = 0 : pl_Len = 0
+                Blt_mw = 0 : Blt_nw = 0 : KubiLen = 0.0 : Pc = 0
+                pL = 0 : Aki = 0 : Aki0 = 0.0
+                pl_Atu = 0 : pl_Wid = 0 : pl_Len = 0
             End Sub
         End Class
 
@@ -197,20 +197,20 @@ Partial Public Class FileFormat
         Public ActiveFlag As Integer
 
         ''' <summary>
-        ''' This class is separate from GJJPLANxStructure.ShapexStructure and has no BoltName field.
+        ''' This class is separate from GJJPLANxStructure.ShapexStructure and has no BltMei field.
         ''' </summary>
         <Serializable()> _
         Public Class ShapexStructure
-            Public SectionKind As String
-            Public Height9 As Double
-            Public Width8 As Double
-            Public WebThickness As Double
-            Public FlangeThickness As Double
-            Public FilletRadius As Double
-            Public Millimeter As Integer
+            Public KEI As String
+            Public HH As Double
+            Public BB As Double
+            Public TW As Double
+            Public TF As Double
+            Public RR As Double
+            Public MM As Integer
 
             Public Sub New()
-                SectionKind = "" : Height9 = 0 : Width8 = 0 : WebThickness = 0 : FlangeThickness = 0 : Millimeter = 0 : FilletRadius = 0
+                KEI = "" : HH = 0 : BB = 0 : TW = 0 : TF = 0 : MM = 0 : RR = 0
 
             End Sub
         End Class
@@ -218,26 +218,26 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class JOINxStructure
-            Public FlangeBoltRows As Integer
-            Public FlangeBoltColumns As Integer
-            Public FlangeBoltKind As String
-            Public FlangeThickness1 As Double
-            Public FlangeThickness2 As Double
-            Public FlangePitchCount As Integer
-            Public FlangePitch As Double
-            Public FlangePitchEdge As Double
-            Public FlangePitchEdgeSecond As Double
-            Public FlangeGaugeCount As Integer
-            Public FlangeGauge As Double
-            Public FlangeGaugeEdge As Double
-            Public FlangeGaugeEdgeSecond As Double
-            Public FlangeBoltHeight As Double
+            Public FNN As Integer
+            Public FBN As Integer
+            Public FBKEI As String
+            Public FT1 As Double
+            Public FT2 As Double
+            Public FlaPN As Integer
+            Public FlaPP As Double
+            Public FlaPE As Double
+            Public FlaPES As Double
+            Public FlaGN As Integer
+            Public FlaGP As Double
+            Public FlaGE As Double
+            Public FlaGES As Double
+            Public FlaBH As Double
 
-            Public WebBoltRows As Integer
-            Public WebBoltColumns As Integer
-            Public WebBoltKind As String
-            Public WebPitch3 As Double
-            Public WebThickness3 As Double
+            Public WNN As Integer
+            Public WBN As Integer
+            Public WBKei As String
+            Public WP3 As Double
+            Public WT3 As Double
             Public WebPN As Integer
             Public WebPP As Double
             Public WebPE As Double
@@ -249,9 +249,9 @@ Partial Public Class FileFormat
             Public WebBH As Double
 
             Public Sub New()
-                FlangeBoltRows = 0 : FlangeBoltColumns = 0 : FlangeBoltKind = "" : FlangeThickness1 = 0 : FlangeThickness2 = 0 : FlangePitchCount = 0 : FlangePitch = 0 : FlangePitchEdge = 0 : FlangePitchEdgeSecond = 0
-                FlangeGaugeCount = 0 : FlangeGauge = 0 : FlangeGaugeEdge = 0 : FlangeGaugeEdgeSecond = 0 : FlangeBoltHeight = 0
-                WebBoltRows = 0 : WebBoltColumns = 0 : WebBoltKind = "" : WebPitch3 = 0 : WebThickness3 = 0 : WebPN = 0 : WebPP = 0 : WebPE = 0 : WebPES = 0
+                FNN = 0 : FBN = 0 : FBKEI = "" : FT1 = 0 : FT2 = 0 : FlaPN = 0 : FlaPP = 0 : FlaPE = 0 : FlaPES = 0
+                FlaGN = 0 : FlaGP = 0 : FlaGE = 0 : FlaGES = 0 : FlaBH = 0
+                WNN = 0 : WBN = 0 : WBKei = "" : WP3 = 0 : WT3 = 0 : WebPN = 0 : WebPP = 0 : WebPE = 0 : WebPES = 0
                 WebGN = 0 : WebGP = 0 : WebGE = 0 : WebGES = 0 : WebBH = 0
             End Sub
         End Class
@@ -291,13 +291,13 @@ Partial Public Class FileFormat
         <Serializable()> _
         Public Class FlangexStructure
             Public isZigzag As Integer
-            Public BoltRows As Integer
-            Public BoltColumns As Integer
-            Public NeckLength As Double
-            Public GaugeInner As Double
-            Public GaugeOuter As Double
+            Public nf As Integer
+            Public mf As Integer
+            Public KubiL As Double
+            Public g1 As Double
+            Public g2 As Double
             Public pitch As Double
-            Public EdgeDistance As Double
+            Public e1 As Double
 
 
             Public OutsideThickness As Double
@@ -309,13 +309,13 @@ Partial Public Class FileFormat
             Public InsideLength As Double
             Public Sub New()
                 isZigzag = 0
-                BoltRows = 0
-                BoltColumns = 0
-                NeckLength = 0.0
-                GaugeInner = 0.0
-                GaugeOuter = 0.0
+                nf = 0
+                mf = 0
+                KubiL = 0.0
+                g1 = 0.0
+                g2 = 0.0
                 pitch = 0.0
-                EdgeDistance = 0.0
+                e1 = 0.0
 
                 OutsideThickness = 0.0
                 OutsideWidth = 0.0
@@ -329,24 +329,24 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class WebxStructure
-            Public BoltColumns As Integer
-            Public BoltRows As Integer
-            Public NeckLength As Double
-            Public PitchColumn As Double
-            Public PitchRow As Double
-            Public EdgeDistance As Double
+            Public mw As Integer
+            Public nw As Integer
+            Public KubiL As Double
+            Public pC As Double
+            Public pL As Double
+            Public e1 As Double
 
             Public PlateThickness As Double
             Public PlateWidth As Double
             Public PlateLength As Double
 
             Public Sub New()
-                BoltColumns = 0
-                BoltRows = 0
-                NeckLength = 0.0
-                PitchColumn = 0.0
-                PitchRow = 0.0
-                EdgeDistance = 0.0
+                mw = 0
+                nw = 0
+                KubiL = 0.0
+                pC = 0.0
+                pL = 0.0
+                e1 = 0.0
 
                 PlateThickness = 0.0
                 PlateWidth = 0.0
@@ -392,26 +392,26 @@ Partial Public Class FileFormat
             Public Bolt As BoltxStructure
             Public Clearance As Double
             Public flangecut As Double
-            Public Edge1 As Double
-            Public Edge2 As Double
-            Public Edge3 As Double
-            Public Edge4 As Double
-            Public Height1 As Double
-            Public Height2 As Double
-            Public EdgeY As Double
-            Public EdgeZ As Double
-            Public Radius2 As Double
+            Public e1 As Double
+            Public e2 As Double
+            Public e3 As Double
+            Public e4 As Double
+            Public h1 As Double
+            Public h2 As Double
+            Public EY As Double
+            Public EZ As Double
+            Public R As Double
             <Serializable()> _
             Public Class BoltxStructure
                 Public name As String
                 Public strength As String
-                Public Rows As Integer
-                Public PitchColumn As Double
-                Public Columns As Integer
-                Public PitchRow As Double
-                Public NeckLength As Double
+                Public n As Integer
+                Public pC As Double
+                Public M As Integer
+                Public pL As Double
+                Public KubiL As Double
                 Public Sub New()
-                    strength = "" : name = "" : Rows = 0 : PitchColumn = 0 : Columns = 0 : PitchRow = 0 : NeckLength = 0
+                    strength = "" : name = "" : n = 0 : pC = 0 : M = 0 : pL = 0 : KubiL = 0
                 End Sub
             End Class
             Public Sub New()
@@ -424,7 +424,7 @@ Partial Public Class FileFormat
                 ' Clearance starts at 10, while the other gusset dimensions start at 0.
                 Clearance = 10
                 flangecut = 0
-                Edge1 = 0 : Edge2 = 0 : Edge3 = 0 : Edge4 = 0 : Height1 = 0 : Height2 = 0 : EdgeY = 0 : EdgeZ = 0 : Radius2 = 0
+                e1 = 0 : e2 = 0 : e3 = 0 : e4 = 0 : h1 = 0 : h2 = 0 : EY = 0 : EZ = 0 : R = 0
             End Sub
         End Class
         <Serializable()> _
@@ -556,23 +556,23 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class Polygon3DPoint
-            Public CoordX As Double
-            Public CoordY As Double
-            Public CoordZ As Double
+            Public x As Double
+            Public y As Double
+            Public z As Double
 
             Public Sub New()
-                CoordX = 0
-                CoordY = 0
-                CoordZ = 0
+                x = 0
+                y = 0
+                z = 0
             End Sub
 
             ''' <summary>
             ''' This stores the three coordinates as given, with no rounding or checks.
             ''' </summary>
             Public Sub New(ByVal px As Double, ByVal py As Double, ByVal pz As Double)
-                CoordX = px
-                CoordY = py
-                CoordZ = pz
+                x = px
+                y = py
+                z = pz
             End Sub
         End Class
 
@@ -711,22 +711,22 @@ Partial Public Class FileFormat
 
         <Serializable()> _
         Public Class Detail3DArrayxDanm
-            Public Width4 As Double
-            Public Depth As Double
+            Public BB As Double
+            Public DD As Double
 
             Public Sub New()
-                Width4 = 0 : Depth = 0
+                BB = 0 : DD = 0
             End Sub
         End Class
         <Serializable()> _
         Public Class Detail3DArrayxKbr
             Public Top As Integer
-            Public Bottom As Integer
-            Public Left4 As Integer
-            Public Right4 As Integer
+            Public Btm As Integer
+            Public Lft As Integer
+            Public Rgt As Integer
 
             Public Sub New()
-                Top = 0 : Bottom = 0 : Left4 = 0 : Right4 = 0
+                Top = 0 : Btm = 0 : Lft = 0 : Rgt = 0
             End Sub
         End Class
         Public Sub New()

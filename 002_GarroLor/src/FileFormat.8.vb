@@ -73,9 +73,9 @@ Partial Public Class FileFormat
 
     <Serializable()>
     Public Class Detail3DPointxStructure
-        Public CoordX As Double = 0
-        Public CoordY As Double = 0
-        Public CoordZ As Double = 0
+        Public x As Double = 0
+        Public y As Double = 0
+        Public z As Double = 0
         ''' <summary>
         ''' An explicit empty constructor is needed because declaring the three-argument constructor
         ''' removes the implicit one. Every "New Detail3DPointxStructure" initializer in this file
@@ -84,9 +84,9 @@ Partial Public Class FileFormat
         Public Sub New()
         End Sub
         Public Sub New(ByVal px As Double, ByVal py As Double, ByVal pz As Double)
-            CoordX = px
-            CoordY = py
-            CoordZ = pz
+            x = px
+            y = py
+            z = pz
         End Sub
         Public Function Clone() As Detail3DPointxStructure
             Clone = Nothing

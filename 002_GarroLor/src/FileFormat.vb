@@ -227,6 +227,7 @@ Partial Public Class FileFormat
         Public MaxNID As Integer
         Public MaxVID As Integer
         Public MaxHID As Integer
+        Public BaseXjikuNo, BaseYjikuNo As Integer
 
         Public Sub New()
             Title = ""
@@ -708,83 +709,83 @@ Partial Public Class FileFormat
             '柱配筋要領
             ColumnFukasi = New BLDSTDxCOLUMNFUKASI With {
                 .Hokyo = New BLDSTDxFUKASIxHOKYO With {
-                    .Thickness1 = 70,
-                    .Thickness2 = 200,
-                    .Diameter1 = 16,
+                    .Atu1 = 70,
+                    .Atu2 = 200,
+                    .KEI1 = 16,
                     .Pitch1 = 300,
-                    .Diameter2 = 16,
+                    .KEI2 = 16,
                     .Pitch2 = 300,
-                    .Diameter3 = 16,
+                    .Kei3 = 16,
                     .Pitch3 = 300,
                     .TeiType = 1,
-                    .AnchorDiameter = 20,
-                    .AnchorLength = 320
+                    .TeiD = 20,
+                    .TeiMM = 320
                 },
                 .Hoop = New BLDSTDxFUKASIxSUB With {
                     .KeiFlag = 1,
-                    .Diameter5 = 16,
+                    .KEI = 16,
                     .PitchFlag = 0,
                     .Pitch = 200,
                     .TeiType = 1,
-                    .AnchorDiameter = 15,
-                    .AnchorLength = 200,
+                    .TeiD = 15,
+                    .TeiMM = 200,
                     .Kaburi = 40
                 }
             }
             '大梁配筋要領
             GirderFukasi = New BLDSTDxGIRDERFUKASI With {
                 .Hokyo = New BLDSTDxFUKASIxHOKYO With {
-                    .Thickness1 = 70,
-                    .Thickness2 = 200,
-                    .Diameter1 = 16,
+                    .Atu1 = 70,
+                    .Atu2 = 200,
+                    .KEI1 = 16,
                     .Pitch1 = 300,
-                    .Diameter2 = 16,
+                    .KEI2 = 16,
                     .Pitch2 = 300,
-                    .Diameter3 = 16,
+                    .Kei3 = 16,
                     .Pitch3 = 300,
                     .TeiType = 1,
-                    .AnchorDiameter = 20,
-                    .AnchorLength = 320
+                    .TeiD = 20,
+                    .TeiMM = 320
                 },
-                .Stirrup = New BLDSTDxFUKASIxSUB With {
+                .Stp = New BLDSTDxFUKASIxSUB With {
                     .KeiFlag = 1,
-                    .Diameter5 = 16,
+                    .KEI = 16,
                     .PitchFlag = 0,
                     .Pitch = 200,
                     .TeiType = 1,
-                    .AnchorDiameter = 15,
-                    .AnchorLength = 200,
+                    .TeiD = 15,
+                    .TeiMM = 200,
                     .Kaburi = 40
                 },
                 .Hara = New BLDSTDxFUKASIxHARA With {
                     .KeiFlag = 1,
-                    .Diameter4 = 16
+                    .KEI = 16
                 }
             }
 
             'バージョン6.0.58追加
             'バーの継ぎ手　継ぎ手定着使用区分
             BarJoint = New BLDSTDxBARJOINT With {
-                .Diameter1 = 19,
-                .Diameter2 = 41
+                .KEI1 = 19,
+                .KEI2 = 41
             }
 
             'バージョン6.2.36追加
             '基礎梁定着方法　上端筋は標準、下端筋は折り返し定着
             GBtmAnc = New BLDSTDxGBTMANC With {
                 .Top = 2,
-                .Bottom = 1
+                .Btm = 1
             }
 
             '梁配筋要領初期値
             GirderRebar = New BLDSTDxHARIHAIKIN With {
                 .Nige = New BLDSTDxHARIHAIKIN.BLDSTDxHARIHAIKINxNIGE With {
-                    .UpperLength1 = 150.0#,
-                    .UpperLength2 = 220.0#,
-                    .UpperLength3 = 250.0#,
-                    .LowerLength3 = 250.0#,
-                    .LowerLength2 = 220.0#,
-                    .LowerLength1 = 150.0#
+                    .U1 = 150.0#,
+                    .U2 = 220.0#,
+                    .U3 = 250.0#,
+                    .D3 = 250.0#,
+                    .D2 = 220.0#,
+                    .D1 = 150.0#
                 },
                 .TopYocho = New BLDSTDxHARIHAIKIN.BLDSTDxHARIHAIKINxTOPYOCHO With {
                     .Tanbu = 15.0#,
@@ -801,12 +802,12 @@ Partial Public Class FileFormat
             '小梁配筋要領初期値
             BeamRebar = New BLDSTDxHARIHAIKIN With {
                 .Nige = New BLDSTDxHARIHAIKIN.BLDSTDxHARIHAIKINxNIGE With {
-                    .UpperLength1 = 100.0#,
-                    .UpperLength2 = 155.0#,
-                    .UpperLength3 = 210.0#,
-                    .LowerLength3 = 210.0#,
-                    .LowerLength2 = 155.0#,
-                    .LowerLength1 = 100.0#
+                    .U1 = 100.0#,
+                    .U2 = 155.0#,
+                    .U3 = 210.0#,
+                    .D3 = 210.0#,
+                    .D2 = 155.0#,
+                    .D1 = 100.0#
                 },
                 .TopYocho = New BLDSTDxHARIHAIKIN.BLDSTDxHARIHAIKINxTOPYOCHO With {
                     .Tanbu = 15.0#,

@@ -5,10 +5,10 @@ Partial Public Class FileFormat
 
     Partial Public Class GGGHAIxStructure
         Partial Public Class KABURIxStructure
-            Public Left6 As Double = 0
-            Public Down As Double = 0
-            Public Right6 As Double = 0
-            Public Up As Double = 0
+            Public L As Double = 0
+            Public D As Double = 0
+            Public R As Double = 0
+            Public U As Double = 0
         End Class
 
         <Serializable()>
@@ -17,19 +17,19 @@ Partial Public Class FileFormat
             ''' Start and End are separate instances created with each record, so changing one end
             ''' never alters the other.
             ''' </summary>
-            Public Start As New TEKTEICHAKUxStructureSE
-            Public [End] As New TEKTEICHAKUxStructureSE
+            Public ST As New TEKTEICHAKUxStructureSE
+            Public [En] As New TEKTEICHAKUxStructureSE
 
             <Serializable()>
             Public Class TEKTEICHAKUxStructureSE
                 Public Flag As Integer = 0
-                Public Diameter6 As Integer = 0
-                Public Upper1 As Integer = 0
-                Public Upper2 As Integer = 0
-                Public Upper3 As Integer = 0
-                Public Lower1 As Integer = 0
-                Public Lower2 As Integer = 0
-                Public Lower3 As Integer = 0
+                Public KEI As Integer = 0
+                Public U1 As Integer = 0
+                Public U2 As Integer = 0
+                Public U3 As Integer = 0
+                Public D1 As Integer = 0
+                Public D2 As Integer = 0
+                Public D3 As Integer = 0
             End Class
         End Class
         '
@@ -47,17 +47,17 @@ Partial Public Class FileFormat
             <Serializable()>
             Public Class RebarxNigexStructure
                 ''' <summary>上段の第１鉄筋位置</summary>
-                Public Upper1 As Double = 0
+                Public U1 As Double = 0
                 ''' <summary>上段の第２鉄筋位置</summary>
-                Public Upper2 As Double = 0
+                Public U2 As Double = 0
                 ''' <summary>上段の第３鉄筋位置</summary>
-                Public Upper3 As Double = 0
+                Public U3 As Double = 0
                 ''' <summary>下段の第１鉄筋位置</summary>
-                Public Lower1 As Double = 0
+                Public D1 As Double = 0
                 ''' <summary>下段の第２鉄筋位置</summary>
-                Public Lower2 As Double = 0
+                Public D2 As Double = 0
                 ''' <summary>下段の第３鉄筋位置</summary>
-                Public Lower3 As Double = 0
+                Public D3 As Double = 0
             End Class
             <Serializable()>
             Public Class RebarxTopYochoxStructure
@@ -74,15 +74,15 @@ Partial Public Class FileFormat
         End Class
         <Serializable()>
         Public Class JointxStructure
-            Public StartFlag As Integer = 0
-            Public StartLength As Double = 0
-            Public EndFlag As Integer = 0
-            Public EndLength As Double = 0
+            Public SF As Integer = 0
+            Public SL As Double = 0
+            Public EF As Integer = 0
+            Public EL As Double = 0
         End Class
         <Serializable()>
         Public Class SiguxStructure
-            Public Start As Integer = 0
-            Public [End] As Integer = 0
+            Public S As Integer = 0
+            Public [E] As Integer = 0
         End Class
         <Serializable>
         Public Class FUGOPOSxStructure
@@ -92,8 +92,8 @@ Partial Public Class FileFormat
             ''' </summary>
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             ''' <summary>
             ''' Flag defaults to an empty string rather than Nothing, so string comparisons on a new
@@ -112,8 +112,8 @@ Partial Public Class FileFormat
 #Region "壁２０１１構造－－－－－－－－－－－－－－－－－－－－－－－－－－－－－－－－－"
     <Serializable()>
     Public Class WWWHAIxStructure
-        Public GroupId6 As Integer = 0
-        Public Building As Integer = 0
+        Public GID As Integer = 0
+        Public BUI As Integer = 0
         Public BHID As Integer = 0
         Public THID As Integer = 0
         Public WFugo As String = ""
@@ -124,9 +124,9 @@ Partial Public Class FileFormat
         Public Open() As WWKHAIxStructure = New WWKHAIxStructure(0) {}
         Public Corner As Integer = 0
         Public Point() As WWWPOINTxStructure = New WWWPOINTxStructure(0) {}
-        Public Attribute As New ATTxStructure
+        Public ATT As New ATTxStructure
         Public Slit As New SLITxStructure
-        Public Finish As New FUKASIxStructure
+        Public Fks As New FUKASIxStructure
         Public SideType As New SideTypexStructure
         Public FugoPos As New FUGOPOSxStructure
         Public GUID As String = ""
@@ -225,8 +225,8 @@ Partial Public Class FileFormat
         End Class
         <Serializable()>
         Public Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public RightWidth As Double = 0
+            Public LW As Double = 0
+            Public RW As Double = 0
         End Class
         <Serializable()>
         Public Class SideTypexStructure
@@ -241,8 +241,8 @@ Partial Public Class FileFormat
         Public Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             <Serializable()>
             Public Class FUGOPOSxSUB
@@ -254,22 +254,22 @@ Partial Public Class FileFormat
     End Class
     <Serializable()>
     Public Class WWKHAIxStructure
-        Public GroupId5 As Integer = 0
+        Public GID As Integer = 0
         Public WallID As Integer = 0
         Public Fugo As String = ""
-        Public Category As String = ""
-        Public TypeCode As Integer = 0
-        Public LowerLeftX As Double = 0
-        Public LowerLeftY As Double = 0
+        Public SYU As String = ""
+        Public KTYP As Integer = 0
+        Public XLL As Double = 0
+        Public YLL As Double = 0
         ''' <summary>
         ''' DefaultLabel is called once for each newly constructed opening. Clone does not call it
         ''' again: deserialization restores the stored label without running field initializers or
         ''' constructors.
         ''' </summary>
-        Public XLabel As String = Queries.ColumnNames.DefaultLabel()
-        Public YLabel As String = Queries.ColumnNames.DefaultLabel()
-        Public Width17 As Double = 0
-        Public Height15 As Double = 0
+        Public XIT As String = Queries.ColumnNames.DefaultLabel()
+        Public YIT As String = Queries.ColumnNames.DefaultLabel()
+        Public WWW As Double = 0
+        Public HHH As Double = 0
         Public OpenTTEK As New WWWHAIxOPENTEK
         Public OpenYTEK As New WWWHAIxOPENTEK
         Public OpenNTEK As New WWWHAIxOPENTEK
@@ -290,7 +290,7 @@ Partial Public Class FileFormat
         <Serializable()>
         Public Class WWWHAIxOPENTEK
             Public NUM As Integer = 0
-            Public Size As String = ""
+            Public KEI As String = ""
             Public Length As Double = 0
         End Class
     End Class
@@ -299,8 +299,8 @@ Partial Public Class FileFormat
     <Serializable()>
     Public Class XWTHAIxStructure
         ''グループID
-        Public GroupId8 As Integer = 0
-        Public Building As Integer = 0
+        Public GID As Integer = 0
+        Public BUI As Integer = 0
         Public BHID As Integer = 0
         Public THID As Integer = 0
         Public WFugo As String = ""
@@ -310,7 +310,7 @@ Partial Public Class FileFormat
         Public Open() As XWKHAIxStructure
         Public Corner As Integer = 0
         Public Point() As XWWPOINTxStructure = New XWWPOINTxStructure(0) {}
-        Public Finish As New FUKASIxStructure
+        Public Fks As New FUKASIxStructure
         Public SideType As New SideTypexStructure
         Public FugoPos As New FUGOPOSxStructure
         Public GUID As String = ""
@@ -362,8 +362,8 @@ Partial Public Class FileFormat
 
         <Serializable()>
         Public Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public RightWidth As Double = 0
+            Public LW As Double = 0
+            Public RW As Double = 0
         End Class
         <Serializable()>
         Public Class SideTypexStructure
@@ -374,8 +374,8 @@ Partial Public Class FileFormat
         Public Class FUGOPOSxStructure
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
             <Serializable()>
             Public Class FUGOPOSxSUB
                 Public Flag As String = ""
@@ -387,17 +387,17 @@ Partial Public Class FileFormat
     End Class
     <Serializable()>
     Public Class XWKHAIxStructure
-        Public GroupId7 As Integer = 0
+        Public GID As Integer = 0
         Public WallID As Integer = 0
         Public Fugo As String = ""
-        Public Category As String = ""
-        Public TypeCode As Integer = 0
-        Public LowerLeftX As Double = 0
-        Public LowerLeftY As Double = 0
-        Public XLabel As String = Queries.ColumnNames.DefaultLabel()
-        Public YLabel As String = Queries.ColumnNames.DefaultLabel()
-        Public Width18 As Double = 0
-        Public Height16 As Double = 0
+        Public SYU As String = ""
+        Public KTYP As Integer = 0
+        Public XLL As Double = 0
+        Public YLL As Double = 0
+        Public XIT As String = Queries.ColumnNames.DefaultLabel()
+        Public YIT As String = Queries.ColumnNames.DefaultLabel()
+        Public WWW As Double = 0
+        Public HHH As Double = 0
         Public OpenTTEK As New XWWHAIxOPENTEK
         Public OpenYTEK As New XWWHAIxOPENTEK
         Public OpenNTEK As New XWWHAIxOPENTEK
@@ -419,7 +419,7 @@ Partial Public Class FileFormat
         <Serializable()>
         Public Class XWWHAIxOPENTEK
             Public NUM As Integer = 0
-            Public Size As String = ""
+            Public KEI As String = ""
             Public Length As Double = 0
         End Class
     End Class
@@ -427,21 +427,21 @@ Partial Public Class FileFormat
 
     <Serializable()>
     Public Class BRATHAIxStructure
-        Public GroupId2 As Integer = 0
+        Public GID As Integer = 0
         Public SNodeID As Integer = 0
         Public ENodeID As Integer = 0
-        Public StartX As Integer = 0
-        Public StartY As Integer = 0
-        Public EndX As Integer = 0
-        Public EndY As Integer = 0
+        Public STX As Integer = 0
+        Public STY As Integer = 0
+        Public ENX As Integer = 0
+        Public ENY As Integer = 0
         Public Skai As Integer = 0
-        Public EndLevel As Integer = 0
+        Public Ekai As Integer = 0
         Public Fugo As String = ""
         Public Kind As Integer = 0
-        Public Shape2 As Integer = 0
+        Public KEIJYO As Integer = 0
         Public GroupID As Integer
         Public Offset As New OFFSETxStructure  ''オフセット
-        Public Attribute As New ATTxStructure
+        Public ATT As New ATTxStructure
         Public Level As New LevelxStructure
         Public Sigu As New SiguxStructure
         Public Angle As Double = 0
@@ -470,12 +470,12 @@ Partial Public Class FileFormat
 
         <Serializable()>
         Public Class OFFSETxStructure
-            Public StartX As Double = 0
-            Public StartY As Double = 0
-            Public StartZ As Double = 0     '天端レベル
-            Public EndX As Double = 0
-            Public EndY As Double = 0
-            Public EndZ As Double = 0     '天端レベル
+            Public SX As Double = 0
+            Public SY As Double = 0
+            Public SZ As Double = 0     '天端レベル
+            Public EX As Double = 0
+            Public EY As Double = 0
+            Public EZ As Double = 0     '天端レベル
         End Class
         <Serializable()>
         Public Class ATTxStructure
@@ -484,27 +484,27 @@ Partial Public Class FileFormat
         End Class
         <Serializable()>
         Public Class LevelxStructure
-            Public Hold As String = ""
-            Public Start As Double = 0
-            Public [End] As Double = 0
+            Public Osae As String = ""
+            Public S As Double = 0
+            Public [E] As Double = 0
         End Class
         <Serializable()>
         Public Class SiguxStructure
-            Public Start As Integer = 0
-            Public [End] As Integer = 0
+            Public S As Integer = 0
+            Public [E] As Integer = 0
         End Class
         <Serializable()>
         Public Class StretchxStructure
-            Public Start As Double = 0
-            Public [End] As Double = 0
+            Public S As Double = 0
+            Public [E] As Double = 0
         End Class
         <Serializable>
         Public Class FUGOPOSxStructure
 
             Public FuseU As New FUGOPOSxSUB
             Public FuseD As New FUGOPOSxSUB
-            Public AxisX As New FUGOPOSxSUB
-            Public AxisY As New FUGOPOSxSUB
+            Public JikuX As New FUGOPOSxSUB
+            Public JikuY As New FUGOPOSxSUB
 
             <Serializable()>
             Public Class FUGOPOSxSUB
@@ -518,14 +518,14 @@ Partial Public Class FileFormat
 
     <Serializable()>
     Public Class KOBTHAIxStructure
-        Public GroupId4 As Integer = 0
+        Public GID As Integer = 0
         Public SNodeID As Integer = 0
         Public ENodeID As Integer = 0
-        Public StartX As Integer = 0
-        Public StartY As Integer = 0
-        Public EndX As Integer = 0
-        Public EndY As Integer = 0
-        Public ZLevel As Integer = 0
+        Public STX As Integer = 0
+        Public STY As Integer = 0
+        Public ENX As Integer = 0
+        Public ENY As Integer = 0
+        Public Z As Integer = 0
         Public StartXPos As Double = 0
         Public STYP As Double = 0
         Public ENXP As Double = 0
@@ -534,8 +534,8 @@ Partial Public Class FileFormat
         Public YoriRC As New YORIxStructure
         Public Level As Double = 0
         Public OffsetRC As New OFFSETxStructure
-        Public Finish As New FUKASIxStructure
-        Public Cover As New KABURIxStructure
+        Public Fks As New FUKASIxStructure
+        Public Kbr As New KABURIxStructure
         Public Rebar As New RebarxStructure
         Public Sigu As New SiguxStructure
         Public Angle As Double = 0
@@ -569,26 +569,26 @@ Partial Public Class FileFormat
         End Class
         <Serializable()>
         Public Class OFFSETxStructure
-            Public StartX As Double = 0
-            Public StartY As Double = 0
-            Public StartZ As Double = 0
-            Public EndX As Double = 0
-            Public EndY As Double = 0
-            Public EndZ As Double = 0
+            Public SX As Double = 0
+            Public SY As Double = 0
+            Public SZ As Double = 0
+            Public EX As Double = 0
+            Public EY As Double = 0
+            Public EZ As Double = 0
         End Class
         <Serializable()>
         Public Class FUKASIxStructure
-            Public LeftWidth As Double = 0
-            Public DownWidth As Double = 0
-            Public RightWidth As Double = 0
-            Public UpWidth As Double = 0
+            Public LW As Double = 0
+            Public DW As Double = 0
+            Public RW As Double = 0
+            Public UW As Double = 0
         End Class
         <Serializable()>
         Public Class KABURIxStructure
-            Public Left7 As Double = 0
-            Public Down As Double = 0
-            Public Right7 As Double = 0
-            Public Up As Double = 0
+            Public L As Double = 0
+            Public D As Double = 0
+            Public R As Double = 0
+            Public U As Double = 0
         End Class
         <Serializable()>
         Public Class RebarxStructure
@@ -600,17 +600,17 @@ Partial Public Class FileFormat
             <Serializable()>
             Public Class RebarxNigexStructure
                 ''' <summary>上段の第１鉄筋位置</summary>
-                Public Upper1 As Double = 0
+                Public U1 As Double = 0
                 ''' <summary>上段の第２鉄筋位置</summary>
-                Public Upper2 As Double = 0
+                Public U2 As Double = 0
                 ''' <summary>上段の第３鉄筋位置</summary>
-                Public Upper3 As Double = 0
+                Public U3 As Double = 0
                 ''' <summary>下段の第１鉄筋位置</summary>
-                Public Lower1 As Double = 0
+                Public D1 As Double = 0
                 ''' <summary>下段の第２鉄筋位置</summary>
-                Public Lower2 As Double = 0
+                Public D2 As Double = 0
                 ''' <summary>下段の第３鉄筋位置</summary>
-                Public Lower3 As Double = 0
+                Public D3 As Double = 0
             End Class
             <Serializable()>
             Public Class RebarxTopYochoxStructure
@@ -626,12 +626,12 @@ Partial Public Class FileFormat
         End Class
         <Serializable()>
         Public Class SiguxStructure
-            Public Start As Integer = 0
-            Public [End] As Integer = 0
+            Public S As Integer = 0
+            Public [E] As Integer = 0
         End Class
         ''' <summary>
         ''' This FUGOPOSxStructure holds only FuseU and FuseD, while the same-named types in the
-        ''' other records also have AxisX and AxisY. Each nested type is a separate type, so label
+        ''' other records also have JikuX and JikuY. Each nested type is a separate type, so label
         ''' positions move between records field by field, not by assignment.
         ''' </summary>
         <Serializable>

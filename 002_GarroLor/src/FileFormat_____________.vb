@@ -46,7 +46,7 @@ Partial Public Class FileFormat
         End Function
 
         <System.Serializable()> Public Class HarakinxStructure
-            Public Diameter8 As Double = 0
+            Public DD As Double = 0
             Public HARD As Integer = 0
             Public HARK As String = ""
 
@@ -54,10 +54,10 @@ Partial Public Class FileFormat
             End Sub
 
             ''' <summary>
-            ''' Arguments map by position: HariD to Diameter8, Dan to HARD, Kei to HARK.
+            ''' Arguments map by position: HariD to DD, Dan to HARD, Kei to HARK.
             ''' </summary>
             Public Sub New(ByVal HariD As Double, ByVal Dan As Integer, ByVal Kei As String)
-                Diameter8 = HariD
+                DD = HariD
                 HARD = Dan
                 HARK = Kei
             End Sub
@@ -132,23 +132,23 @@ Partial Public Class FileFormat
     ''' unlike the Double dimensions.
     ''' </summary>
     <System.Serializable()> Public Class RolHxStructure
-        Public Designation As String
-        Public Height11 As Double
-        Public Width11 As Double
-        Public WebThickness As Double
-        Public FlangeThickness As Double
-        Public RootRadius As Double
+        Public KEI As String
+        Public HH As Double
+        Public BB As Double
+        Public TW As Double
+        Public TF As Double
+        Public RR As Double
         Public Category As Integer
 
         '2017/02/23 ----------------------------------------------------------->
         '                               シムデータモデル追加
         Public Sub New()
-            Designation = ""
-            Height11 = 0
-            Width11 = 0
-            WebThickness = 0
-            FlangeThickness = 0
-            RootRadius = 0
+            KEI = ""
+            HH = 0
+            BB = 0
+            TW = 0
+            TF = 0
+            RR = 0
             Category = 0
         End Sub
         '2017/02/23 -----------------------------------------------------------<
@@ -199,26 +199,26 @@ Partial Public Class FileFormat
     End Class
 
     ''' <summary>
-    ''' Same layout as RolHxStructure apart from the Height5 and Width2 names, and the same zero
+    ''' Same layout as RolHxStructure apart from the HH and BB names, and the same zero
     ''' defaults.
     ''' </summary>
     <System.Serializable()> Public Class BldHxStructure
-        Public Designation As String
-        Public Height5 As Double
-        Public Width2 As Double
-        Public WebThickness As Double
-        Public FlangeThickness As Double
+        Public KEI As String
+        Public HH As Double
+        Public BB As Double
+        Public TW As Double
+        Public TF As Double
         Public RootRadius As Double
         Public Category As Integer
 
         '2017/02/23 ----------------------------------------------------------->
         '                               シムデータモデル追加
         Public Sub New()
-            Designation = ""
-            Height5 = 0
-            Width2 = 0
-            WebThickness = 0
-            FlangeThickness = 0
+            KEI = ""
+            HH = 0
+            BB = 0
+            TW = 0
+            TF = 0
             RootRadius = 0
             Category = 0
         End Sub
@@ -561,25 +561,25 @@ Partial Public Class FileFormat
         ''' Counts and diameters are Integers, and the two multipliers are Doubles. All start at 0.
         ''' </summary>
         <System.Serializable()> Public Class L123xStructure
-            Public Level1Count As Integer
-            Public Level2Count As Integer
-            Public Level3Bars As Integer
-            Public Level3SpacingDiameter As Integer
-            Public Level3SpacingMultiplier As Double
-            Public Level2Vertical As Integer
-            Public Level3VerticalDiameter As Integer
-            Public Level3VerticalMultiplier As Double
+            Public L1 As Integer
+            Public L2 As Integer
+            Public L3B As Integer
+            Public L3Sd As Integer
+            Public L3Sm As Double
+            Public L2V As Integer
+            Public L3Vd As Integer
+            Public L3Vm As Double
             '2017/02/25 ------------------------------------------------------------
             '                       シムデータモデル追加
             Public Sub New()
-                Level1Count = 0
-                Level2Count = 0
-                Level3Bars = 0
-                Level3SpacingDiameter = 0
-                Level3SpacingMultiplier = 0
-                Level2Vertical = 0
-                Level3VerticalDiameter = 0
-                Level3VerticalMultiplier = 0
+                L1 = 0
+                L2 = 0
+                L3B = 0
+                L3Sd = 0
+                L3Sm = 0
+                L2V = 0
+                L3Vd = 0
+                L3Vm = 0
             End Sub
             '2017/02/25 ------------------------------------------------------------<
         End Class

@@ -1,6 +1,6 @@
 Partial Public Module FromSTB14
     '【Read:STB>>SBD】柱配置 /2019/08/19一部追加
-    Private Sub J()
+    Private Sub StbColumnPlacement()
         Dim Mn0 As Integer                   '１番目の節点のメモリ位置
         Dim Mn1 As Integer                   '２番目の節点のメモリ位置
         Dim MnX0 As Integer                  '１番目の節点のＸ方向格子座標

@@ -9,7 +9,7 @@ Partial Public Module FromSTB14
 
 
 #Region "基礎柱データコピー"
-    Private Sub K()
+    Private Sub CopyFoundationColumns()
         Dim iNode As Integer
         Dim jNode As Integer
         Dim itdan As Integer = 0  'ｉ端節点の通し番号

@@ -8,7 +8,7 @@ Partial Public Module FromSTB14
     ''' in step with the posts, so entry i belongs to post i - 1. If the file has no posts, nothing
     ''' is read, set or written.
     ''' </summary>
-    Private Sub l()
+    Private Sub ReadPostPlacements()
         Dim bottomNodeId As Integer
         Dim topNodeId As Integer
         Dim idx As Integer

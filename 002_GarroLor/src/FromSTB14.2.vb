@@ -1,7 +1,6 @@
 Partial Public Module FromSTB14
     Dim result As Integer
     Dim stb As STBclass14
-    Dim msg() As String
     Dim elev As Double
     Dim wori As ab.b.ce
     Dim nodenum() As Integer
@@ -137,7 +136,7 @@ Partial Public Module FromSTB14
 
     ''' <summary>
     ''' Places each model node on the grid, shifts and corrects the grid in ab.b.node, and saves
-    ''' moved points as correction records. stb, elev and msg, with at least four entries, must be
+    ''' moved points as correction records. stb, elev and GaugeMsg, with at least four entries, must be
     ''' set first. wori, nodenum and rimanNodeid are left filled.
     ''' </summary>
     Private Sub FromSTB14_Nodes()
@@ -171,7 +170,7 @@ Partial Public Module FromSTB14
 
         cntNode = 0
 
-        BasicTool.GaugeProgress.GaugePercent(cntNode, msg(3))
+        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeMsg(3))
 
         cntAll = stb.StbModel.StbAxes.StbX_Axis.Count + stb.StbModel.StbAxes.StbY_Axis.Count + stb.StbModel.StbStories.StbStory.Count
 
@@ -215,7 +214,7 @@ Partial Public Module FromSTB14
 
         For q = 0 To stb.StbModel.StbAxes.StbX_Axis.Count - 1
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             For r = 0 To stb.StbModel.StbAxes.StbX_Axis(q).StbNodeid_List.Count - 1
                 id = stb.StbModel.StbAxes.StbX_Axis(q).StbNodeid_List(r).id
@@ -236,7 +235,7 @@ Partial Public Module FromSTB14
         For q = 0 To stb.StbModel.StbAxes.StbY_Axis.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             For r = 0 To stb.StbModel.StbAxes.StbY_Axis(q).StbNodeid_List.Count - 1
 
@@ -260,7 +259,7 @@ Partial Public Module FromSTB14
         For q = 0 To stb.StbModel.StbStories.StbStory.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             For r = 0 To stb.StbModel.StbStories.StbStory(q).StbNodeid_List.Count - 1
 
@@ -311,7 +310,7 @@ Partial Public Module FromSTB14
             For p = 0 To stb.StbModel.StbNodes.Count - 1
 
                 cntNode += 1
-                BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+                BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
                 p_before = wori.Xpos(p)
                 q_before = wori.Ypos(p)
@@ -405,7 +404,7 @@ Partial Public Module FromSTB14
 
         For p = 0 To stb.StbModel.StbNodes.Count - 1 Step 1
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             p_before = wori.Xpos(p)
             q_before = wori.Ypos(p)
@@ -518,7 +517,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             p_before = wori.Xpos(p)
             q_before = wori.Ypos(p)
@@ -601,7 +600,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
 
             p_before = wori.Xpos(p)
@@ -696,7 +695,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, msg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
             p_before = wori.Xpos(p)
             q_before = wori.Ypos(p)
@@ -911,7 +910,7 @@ Partial Public Module FromSTB14
         JobData.KeiTori = Nothing
 
         cntNode = 100
-        BasicTool.GaugeProgress.GaugePercent(cntNode, msg(3))
+        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeMsg(3))
 
     End Sub
 

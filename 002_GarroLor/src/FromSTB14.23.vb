@@ -591,7 +591,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Rebuilds the bolted joint table for steel H beams from the model's joint list.
     ''' </summary>
-    Private Sub M()
+    Private Sub RebuildSteelBeamJoints()
         ' With no joints in the model, the routine leaves JobData.GJTSTA and xh exactly as they
         ' were.
         If ws.StbModel.StbJoints Is Nothing Then Exit Sub

@@ -5,7 +5,7 @@ Partial Public Module FromSTB14
     ''' writes them to the job database. The first pile found for a mark wins; later piles with the
     ''' same mark are skipped.
     ''' </summary>
-    Private Sub O()
+    Private Sub BuildPileSchedule()
         Dim SKAZU As Integer = 0
         ' KUISTA is used from index 1 up to SKAZU. Index 0 is a placeholder element that is never
         ' filled, so SKAZU always equals the number of real records.

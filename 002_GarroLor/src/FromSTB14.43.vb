@@ -260,7 +260,7 @@ Partial Public Module FromSTB14
     ''' Imports the RC, S and SRC beam sections into the job file, split into four lists by record
     ''' KIND.
     ''' </summary>
-    Private Sub Q()
+    Private Sub ImportBeamSections()
         Dim recordCount As Integer
         Dim records(0) As FileFormat.GGGSTAxStructure
         records(0) = New FileFormat.GGGSTAxStructure

@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Module FromSTB14
 	
 	'　梁要素
-	Private Sub r()
+	Private Sub StbBeamElements()
 		
 		Dim i, idX, idY As Integer
 		Dim jsX, jsY, jsZ As Integer

@@ -9,7 +9,7 @@ Partial Public Module FromSTB14
 
 	''' <summary>Export slabs
 	''' </summary>
-	Private Sub s()
+	Private Sub ExportSlabs()
 
 		Dim NodeNo() As Integer '節点番号
 		Dim NodeXn() As Integer '工区番号

@@ -7,10 +7,6 @@ Imports SBIMtool
 
 Partial Public Class JikuTool
 
-    ''' <summary>
-    ''' Distance that places outer dummy nodes beyond the nearest grid node or level.
-    ''' </summary>
-    Public Const JikuAki = 2000.0#
 
     Public Class VHXYZ
         Public Tno As Integer

@@ -8,7 +8,6 @@ Imports SCLib4.WORD
 Imports SQLite
 
 Partial Public Class JikuTool
-    Public Const JikuAki = 2000.0
 
     Shared Work1 As Double
     Shared Work2 As Double

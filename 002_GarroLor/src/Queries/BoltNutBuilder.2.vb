@@ -69,9 +69,9 @@ Partial Friend Class BoltNutBuilder
                     ' Each solid may hold at most 8 points, at indexes 1 to 8. A larger Points
                     ' array overruns column 8 and throws.
                     For cnt As Integer = 1 To UBound(plyData.Solids(lpCnt).Points)
-                        polyX(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).CoordX
-                        polyY(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).CoordY
-                        polyZ(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).CoordZ
+                        polyX(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).x
+                        polyY(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).y
+                        polyZ(lpCnt, cnt) = plyData.Solids(lpCnt).Points(cnt).z
                     Next
                 Next
                 ' These are declared with upper bound 0. If ComputeSurfacePatches leaves them that
@@ -101,9 +101,9 @@ Partial Friend Class BoltNutBuilder
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
-                            ply.Points(ii).CoordX = Sx(i, ii)
-                            ply.Points(ii).CoordY = Sy(i, ii)
-                            ply.Points(ii).CoordZ = Sz(i, ii)
+                            ply.Points(ii).x = Sx(i, ii)
+                            ply.Points(ii).y = Sy(i, ii)
+                            ply.Points(ii).z = Sz(i, ii)
                         Next
                         CalcSub.CoordToCollisionData(sCode, ply, retData.Simple)
                     End If
@@ -122,9 +122,9 @@ Partial Friend Class BoltNutBuilder
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
-                            ply.Points(ii).CoordX = polyX(i, ii)
-                            ply.Points(ii).CoordY = polyY(i, ii)
-                            ply.Points(ii).CoordZ = polyZ(i, ii)
+                            ply.Points(ii).x = polyX(i, ii)
+                            ply.Points(ii).y = polyY(i, ii)
+                            ply.Points(ii).z = polyZ(i, ii)
                         Next
                         CalcSub.CoordToCollisionData(sCode, ply, retData.Detail)
                     End If
@@ -163,8 +163,8 @@ Partial Friend Class BoltNutBuilder
         Dim retData As New Poly3D.PolyDataArrangeDraw
         For cnt As Integer = 1 To plyData.SolidNum
             Dim p(0 To 8) As CoordTool.Point3D
-            Dim p1 As New CoordTool.Point3D(plyData.Solids(cnt).Points(1).CoordX, plyData.Solids(cnt).Points(1).CoordY, plyData.Solids(cnt).Points(1).CoordZ)
-            Dim p2 As New CoordTool.Point3D(plyData.Solids(cnt).Points(2).CoordX, plyData.Solids(cnt).Points(2).CoordY, plyData.Solids(cnt).Points(2).CoordZ)
+            Dim p1 As New CoordTool.Point3D(plyData.Solids(cnt).Points(1).x, plyData.Solids(cnt).Points(1).y, plyData.Solids(cnt).Points(1).z)
+            Dim p2 As New CoordTool.Point3D(plyData.Solids(cnt).Points(2).x, plyData.Solids(cnt).Points(2).y, plyData.Solids(cnt).Points(2).z)
             Dim w As Double = plyData.Solids(cnt).PointFlag
             '従来形状
             CalcSub.CoordWidth3D(p1, p2, w, p)
@@ -238,18 +238,18 @@ Partial Friend Class BoltNutBuilder
                 SapoData(1) = New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(4)
                 SapoData(1).PointNum = -1
                 SapoData(1).PointFlag = FileFormat.ColumnStaticData.DY / 2
-                SapoData(1).Points(1).CoordX = sKijyun.x
-                SapoData(1).Points(1).CoordY = sKijyun.y
-                SapoData(1).Points(1).CoordZ = sKijyun.z
-                SapoData(1).Points(2).CoordX = eKijyun.x
-                SapoData(1).Points(2).CoordY = eKijyun.y
-                SapoData(1).Points(2).CoordZ = eKijyun.z
-                SapoData(1).Points(3).CoordX = 0
-                SapoData(1).Points(3).CoordY = 0
-                SapoData(1).Points(3).CoordZ = 1
-                SapoData(1).Points(4).CoordX = 0
-                SapoData(1).Points(4).CoordY = 0
-                SapoData(1).Points(4).CoordZ = 1
+                SapoData(1).Points(1).x = sKijyun.x
+                SapoData(1).Points(1).y = sKijyun.y
+                SapoData(1).Points(1).z = sKijyun.z
+                SapoData(1).Points(2).x = eKijyun.x
+                SapoData(1).Points(2).y = eKijyun.y
+                SapoData(1).Points(2).z = eKijyun.z
+                SapoData(1).Points(3).x = 0
+                SapoData(1).Points(3).y = 0
+                SapoData(1).Points(3).z = 1
+                SapoData(1).Points(4).x = 0
+                SapoData(1).Points(4).y = 0
+                SapoData(1).Points(4).z = 1
                 '皿部の算出(堤防)
                 If FileFormat.ColumnHaiData.Fks.MW > 0 Then
                     '部材の法線方向幅(堤防)
@@ -258,18 +258,18 @@ Partial Friend Class BoltNutBuilder
                     SapoData2(1) = New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(4)
                     SapoData2(1).PointNum = -1
                     SapoData2(1).PointFlag = FileFormat.ColumnStaticData.DY / 2 + (FileFormat.ColumnHaiData.Fks.MW)
-                    SapoData2(1).Points(1).CoordX = sKijyun.x
-                    SapoData2(1).Points(1).CoordY = sKijyun.y
-                    SapoData2(1).Points(1).CoordZ = sKijyun.z
-                    SapoData2(1).Points(2).CoordX = eKijyun.x
-                    SapoData2(1).Points(2).CoordY = eKijyun.y
-                    SapoData2(1).Points(2).CoordZ = eKijyun.z
-                    SapoData2(1).Points(3).CoordX = 0
-                    SapoData2(1).Points(3).CoordY = 0
-                    SapoData2(1).Points(3).CoordZ = 1
-                    SapoData2(1).Points(4).CoordX = 0
-                    SapoData2(1).Points(4).CoordY = 0
-                    SapoData2(1).Points(4).CoordZ = 1
+                    SapoData2(1).Points(1).x = sKijyun.x
+                    SapoData2(1).Points(1).y = sKijyun.y
+                    SapoData2(1).Points(1).z = sKijyun.z
+                    SapoData2(1).Points(2).x = eKijyun.x
+                    SapoData2(1).Points(2).y = eKijyun.y
+                    SapoData2(1).Points(2).z = eKijyun.z
+                    SapoData2(1).Points(3).x = 0
+                    SapoData2(1).Points(3).y = 0
+                    SapoData2(1).Points(3).z = 1
+                    SapoData2(1).Points(4).x = 0
+                    SapoData2(1).Points(4).y = 0
+                    SapoData2(1).Points(4).z = 1
                 End If
             Case Else
                 Dim VecX As New CoordTool.Vector3D
@@ -389,7 +389,7 @@ Partial Friend Class BoltNutBuilder
             For cnt As Integer = 0 To UBound(SapoData(i).Points)
                 ' Every point is copied into a new structure, so the output does not share point
                 ' arrays with the local SapoData.
-                sCollisionData.Solids(i).Points(cnt) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = SapoData(i).Points(cnt).CoordX, .CoordY = SapoData(i).Points(cnt).CoordY, .CoordZ = SapoData(i).Points(cnt).CoordZ}
+                sCollisionData.Solids(i).Points(cnt) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = SapoData(i).Points(cnt).x, .y = SapoData(i).Points(cnt).y, .z = SapoData(i).Points(cnt).z}
             Next
         Next
         '上流端
@@ -411,7 +411,7 @@ Partial Friend Class BoltNutBuilder
                 }
             ReDim dCollisionData.Solids(i).Points(0 To UBound(SapoData2(i).Points))
             For cnt As Integer = 0 To UBound(SapoData2(i).Points)
-                dCollisionData.Solids(i).Points(cnt) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = SapoData2(i).Points(cnt).CoordX, .CoordY = SapoData2(i).Points(cnt).CoordY, .CoordZ = SapoData2(i).Points(cnt).CoordZ}
+                dCollisionData.Solids(i).Points(cnt) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = SapoData2(i).Points(cnt).x, .y = SapoData2(i).Points(cnt).y, .z = SapoData2(i).Points(cnt).z}
             Next
         Next
     End Sub

@@ -259,25 +259,25 @@ padjpouttaku:
 					' udlt 2.
 					Dim udlt As Integer = CInt(Buzai3Dsub(i).PointNum / 2)
 					For j As Integer = 1 To udlt
-						Dim tx As Double = Buzai3Dsub(i).Points(j).CoordX
-						Dim ty As Double = Buzai3Dsub(i).Points(j).CoordY
-						Dim tz As Double = Buzai3Dsub(i).Points(j).CoordZ
+						Dim tx As Double = Buzai3Dsub(i).Points(j).x
+						Dim ty As Double = Buzai3Dsub(i).Points(j).y
+						Dim tz As Double = Buzai3Dsub(i).Points(j).z
 
 						'-----------------------------------
 						'20100219
 						If hijflg Then
 							'------------------------
 							CoordTool.CalcMove3D(
-								Buzai3Dsub(i).Points(j).CoordX, Buzai3Dsub(i).Points(j).CoordY, Buzai3Dsub(i).Points(j).CoordZ,
+								Buzai3Dsub(i).Points(j).x, Buzai3Dsub(i).Points(j).y, Buzai3Dsub(i).Points(j).z,
 								ene.x, ene.y, ene.z,
 								nds.x, nds.y, nds.z, 1, tx, ty, tz)
 
 							'------------------------
 						End If
 						'----------
-						Buzai3Dsub(no).Points(j + udlt).CoordX = tx
-						Buzai3Dsub(no).Points(j + udlt).CoordY = ty
-						Buzai3Dsub(no).Points(j + udlt).CoordZ = tz
+						Buzai3Dsub(no).Points(j + udlt).x = tx
+						Buzai3Dsub(no).Points(j + udlt).y = ty
+						Buzai3Dsub(no).Points(j + udlt).z = tz
 						'-------------------------------------------------
 					Next
 					no = no + 1
@@ -309,9 +309,9 @@ padjpouttaku:
 				ReDim Sin3Dsto.Solids(i).Points(UBound(Buzai3Dsub(i).Points))
 				For j As Integer = 0 To UBound(Buzai3Dsub(i).Points)
 					Sin3Dsto.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {
-						.CoordX = Buzai3Dsub(i).Points(j).CoordX,
-						.CoordY = Buzai3Dsub(i).Points(j).CoordY,
-						.CoordZ = Buzai3Dsub(i).Points(j).CoordZ
+						.x = Buzai3Dsub(i).Points(j).x,
+						.y = Buzai3Dsub(i).Points(j).y,
+						.z = Buzai3Dsub(i).Points(j).z
 					}
 				Next
 			Next
@@ -361,9 +361,9 @@ padjpouttaku:
 					ReDim Sin3Done.Solids(i).Points(UBound(Buzai3Dsta(i).Points))
 					For j As Integer = 0 To UBound(Buzai3Dsta(i).Points)
 						Sin3Done.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {
-							.CoordX = Buzai3Dsta(i).Points(j).CoordX,
-							.CoordY = Buzai3Dsta(i).Points(j).CoordY,
-							.CoordZ = Buzai3Dsta(i).Points(j).CoordZ
+							.x = Buzai3Dsta(i).Points(j).x,
+							.y = Buzai3Dsta(i).Points(j).y,
+							.z = Buzai3Dsta(i).Points(j).z
 						}
 					Next
 				Next
@@ -387,9 +387,9 @@ padjpouttaku:
 					ReDim Sin3DoneHaba.Solids(i).Points(UBound(Buzai3Dend(i).Points))
 					For j As Integer = 0 To UBound(Buzai3Dend(i).Points)
 						Sin3DoneHaba.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {
-							.CoordX = Buzai3Dend(i).Points(j).CoordX,
-							.CoordY = Buzai3Dend(i).Points(j).CoordY,
-							.CoordZ = Buzai3Dend(i).Points(j).CoordZ
+							.x = Buzai3Dend(i).Points(j).x,
+							.y = Buzai3Dend(i).Points(j).y,
+							.z = Buzai3Dend(i).Points(j).z
 						}
 					Next
 				Next
@@ -416,9 +416,9 @@ padjpouttaku:
 					bps(i, 0) = Buzai3Dsub(i).PointFlag
 					tpz1z2(i, 0) = CDbl(Buzai3Dsub(i).PointNot)
 					For j As Integer = 1 To UBound(Buzai3Dsub(i).Points)
-						tps(i, j) = Buzai3Dsub(i).Points(j).CoordX
-						bps(i, j) = Buzai3Dsub(i).Points(j).CoordY
-						tpz1z2(i, j) = Buzai3Dsub(i).Points(j).CoordZ
+						tps(i, j) = Buzai3Dsub(i).Points(j).x
+						bps(i, j) = Buzai3Dsub(i).Points(j).y
+						tpz1z2(i, j) = Buzai3Dsub(i).Points(j).z
 					Next
 				Next
 				' Any other BuzaiChar leaves both surface arrays with only the placeholder, giving
@@ -449,9 +449,9 @@ padjpouttaku:
 					ReDim Kou3Dsta.Solids(i).Points(UBound(Buzai3Dsthaba(i).Points))
 					For j As Integer = 0 To UBound(Buzai3Dsthaba(i).Points)
 						Kou3Dsta.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {
-							.CoordX = Buzai3Dsthaba(i).Points(j).CoordX,
-							.CoordY = Buzai3Dsthaba(i).Points(j).CoordY,
-							.CoordZ = Buzai3Dsthaba(i).Points(j).CoordZ
+							.x = Buzai3Dsthaba(i).Points(j).x,
+							.y = Buzai3Dsthaba(i).Points(j).y,
+							.z = Buzai3Dsthaba(i).Points(j).z
 						}
 					Next
 				Next
@@ -475,9 +475,9 @@ padjpouttaku:
 					ReDim Kou3Dend.Solids(i).Points(UBound(Buzai3Denhaba(i).Points))
 					For j As Integer = 0 To UBound(Buzai3Denhaba(i).Points)
 						Kou3Dend.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {
-							.CoordX = Buzai3Denhaba(i).Points(j).CoordX,
-							.CoordY = Buzai3Denhaba(i).Points(j).CoordY,
-							.CoordZ = Buzai3Denhaba(i).Points(j).CoordZ
+							.x = Buzai3Denhaba(i).Points(j).x,
+							.y = Buzai3Denhaba(i).Points(j).y,
+							.z = Buzai3Denhaba(i).Points(j).z
 						}
 					Next
 				Next

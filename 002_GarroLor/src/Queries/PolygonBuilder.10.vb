@@ -18,7 +18,7 @@ Partial Friend Class PolygonBuilder
         Dim BP1, BP2 As CoordTool.Point3D
         Dim Width As Double
 
-        Dim LL(), PP1() As CoordTool.Line3D
+        Dim LL() As CoordTool.Line3D, PP1() As CoordTool.Point3D
         Dim PP() As CoordTool.Point3D
 
         Dim PL2() As CoordTool.Line3D

@@ -30,10 +30,10 @@ NEXTNO:
                         ' The first two points must exist. A first edge with equal X and Y extent,
                         ' such as 45 degrees, matches neither view and falls to the outline
                         ' branch.
-                        If Kai1 = AxisConstants.正面図名() And Abs(ArrayX.Solids(I).Points(1).CoordY - ArrayX.Solids(I).Points(2).CoordY) < Abs(ArrayX.Solids(I).Points(1).CoordX - ArrayX.Solids(I).Points(2).CoordX) Then
+                        If Kai1 = AxisConstants.正面図名() And Abs(ArrayX.Solids(I).Points(1).y - ArrayX.Solids(I).Points(2).y) < Abs(ArrayX.Solids(I).Points(1).x - ArrayX.Solids(I).Points(2).x) Then
                             CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Simple)
                             CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Detail)
-                        ElseIf Kai1 = AxisConstants.平面図名() And Abs(ArrayX.Solids(I).Points(1).CoordY - ArrayX.Solids(I).Points(2).CoordY) > Abs(ArrayX.Solids(I).Points(1).CoordX - ArrayX.Solids(I).Points(2).CoordX) Then
+                        ElseIf Kai1 = AxisConstants.平面図名() And Abs(ArrayX.Solids(I).Points(1).y - ArrayX.Solids(I).Points(2).y) > Abs(ArrayX.Solids(I).Points(1).x - ArrayX.Solids(I).Points(2).x) Then
                             CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Simple)
                             CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Detail)
                         Else
@@ -49,15 +49,15 @@ NEXTNO:
                                 End If
                                 Select Case Kai1
                                     Case AxisConstants.正面図名()
-                                        XA = ArrayX.Solids(I).Points(KP1).CoordY
-                                        YA = ArrayX.Solids(I).Points(KP1).CoordZ
-                                        XB = ArrayX.Solids(I).Points(KP2).CoordY
-                                        YB = ArrayX.Solids(I).Points(KP2).CoordZ
+                                        XA = ArrayX.Solids(I).Points(KP1).y
+                                        YA = ArrayX.Solids(I).Points(KP1).z
+                                        XB = ArrayX.Solids(I).Points(KP2).y
+                                        YB = ArrayX.Solids(I).Points(KP2).z
                                     Case AxisConstants.平面図名()
-                                        XA = ArrayX.Solids(I).Points(KP1).CoordX
-                                        YA = ArrayX.Solids(I).Points(KP1).CoordZ
-                                        XB = ArrayX.Solids(I).Points(KP2).CoordX
-                                        YB = ArrayX.Solids(I).Points(KP2).CoordZ
+                                        XA = ArrayX.Solids(I).Points(KP1).x
+                                        YA = ArrayX.Solids(I).Points(KP1).z
+                                        XB = ArrayX.Solids(I).Points(KP2).x
+                                        YB = ArrayX.Solids(I).Points(KP2).z
                                 End Select
                                 ' The duplicate check uses Simple alone. Detail receives the same
                                 ' lines, so both keep identical line sets.
@@ -166,14 +166,14 @@ NEXTNO:
             ' KEINUM is the first polygon index in the matching group. It stays 0 when no polygon
             ' matches.
             For I = 1 To Poly3D.DGANum
-                If Poly3D.DGA.PolygonArray(I).HaiRec = WebHaiData.GroupId6 Then
+                If Poly3D.DGA.PolygonArray(I).HaiRec = WebHaiData.GID Then
                     KEINUM = I
                     Exit For
                 End If
             Next
             ' This is a one-solid wrapper around ONode with 1-based points, used only to find the
             ' connected polygons in CDIV.
-            Dim SFG2R As New Polygon3DArrayxStructure With {.FloorStart = KND, .FloorEnd = KDIV, .SolidNum = 1, .HaiRec = WebHaiData.GroupId6}
+            Dim SFG2R As New Polygon3DArrayxStructure With {.FloorStart = KND, .FloorEnd = KDIV, .SolidNum = 1, .HaiRec = WebHaiData.GID}
             ReDim SFG2R.Solids(1)
             SFG2R.Solids(1) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = ONode.Count(), .PointNot = True}
             ReDim SFG2R.Solids(1).Points(SFG2R.Solids(1).PointNum)
@@ -190,7 +190,7 @@ NEXTNO:
             Next
             Dim NF(4), NR(4) As Point3D
             BuildSectionOutlines(AWDPoints, NX, MX, IMX, NF, NR)
-            If WebHaiData.Open IsNot Nothing AndAlso UBound(WebHaiData.Open) <> 0 AndAlso (WebHaiData.Open(1).YLabel = AxisConstants.特定開口名() And UBound(CDIV2) > 0) Then
+            If WebHaiData.Open IsNot Nothing AndAlso UBound(WebHaiData.Open) <> 0 AndAlso (WebHaiData.Open(1).YIT = AxisConstants.特定開口名() And UBound(CDIV2) > 0) Then
                 Dim SPOINTS(ONode.Count() - 1) As Point3D
                 For I = 0 To ONode.Count() - 1
                     SPOINTS(I) = New Point3D(AWDPoints(I))
@@ -213,16 +213,16 @@ NEXTNO:
                 Return False
             End If
 
-            ApplyMoveLayers(ATRN, KIDN, X, Y, Z, ZKIDN, ZP1, ZP2, ZP3, WebHaiData.Finish.LW, WebHaiData.Finish.RW)
+            ApplyMoveLayers(ATRN, KIDN, X, Y, Z, ZKIDN, ZP1, ZP2, ZP3, WebHaiData.Fks.LW, WebHaiData.Fks.RW)
             AdjustSurfacePoints(CodeNo, CYNo, AWDPoints, DG, DL, DL, KIDN, X, Y, Z)
             ' Finish layers sit outside the core. For example, DL 100 with a finish width of 12
             ' gives an offset of 112.
-            If WebHaiData.Finish.LW > 0 OrElse WebHaiData.Finish.RW > 0 Then
-                AdjustSurfacePoints(CodeNo, CYNo, AWDPoints, DG, DL + WebHaiData.Finish.RW, DL + WebHaiData.Finish.LW, ZKIDN, ZP1, ZP2, ZP3)
+            If WebHaiData.Fks.LW > 0 OrElse WebHaiData.Fks.RW > 0 Then
+                AdjustSurfacePoints(CodeNo, CYNo, AWDPoints, DG, DL + WebHaiData.Fks.RW, DL + WebHaiData.Fks.LW, ZKIDN, ZP1, ZP2, ZP3)
             End If
-            BuildGridPoints(NX, DL + WebHaiData.Finish.LW, DL + WebHaiData.Finish.RW, MX, IMX, AWDPoints, NF, NR,
+            BuildGridPoints(NX, DL + WebHaiData.Fks.LW, DL + WebHaiData.Fks.RW, MX, IMX, AWDPoints, NF, NR,
                             ZFM, CP, CT, CZ, ZFI, ZFL, ZGI)
-            TraceSlitSegments(NX, DL + WebHaiData.Finish.LW, DL + WebHaiData.Finish.RW, MX, IMX, AWDPoints,
+            TraceSlitSegments(NX, DL + WebHaiData.Fks.LW, DL + WebHaiData.Fks.RW, MX, IMX, AWDPoints,
                               ZFM, CP, CT, CZ, CKN, CP0, CT0, CZ0)
             SFG1.SinSx = CP1.x
             SFG1.SinSy = CP1.y
@@ -237,7 +237,7 @@ NEXTNO:
                 SFG1.Solids(I) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = CInt(X(I, 0)), .PointFlag = 0, .PointNot = False}
                 ReDim SFG1.Solids(I).Points(CInt(X(I, 0)))
                 For II = 1 To CInt(X(I, 0))
-                    SFG1.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = X(I, II), .CoordY = Y(I, II), .CoordZ = Z(I, II)}
+                    SFG1.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = X(I, II), .y = Y(I, II), .z = Z(I, II)}
                 Next
             Next
             ' The section outline is appended as an extra PointNot solid, and only when at least
@@ -248,7 +248,7 @@ NEXTNO:
                 SFG1.Solids(SFG1.SolidNum) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = AWDPoints.Count(), .PointFlag = 0, .PointNot = True}
                 ReDim SFG1.Solids(SFG1.SolidNum).Points(AWDPoints.Count())
                 For I = 1 To AWDPoints.Count()
-                    SFG1.Solids(SFG1.SolidNum).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = AWDPoints(I - 1).x, .CoordY = AWDPoints(I - 1).y, .CoordZ = AWDPoints(I - 1).z}
+                    SFG1.Solids(SFG1.SolidNum).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = AWDPoints(I - 1).x, .y = AWDPoints(I - 1).y, .z = AWDPoints(I - 1).z}
                 Next
             End If
 
@@ -270,7 +270,7 @@ NEXTNO:
                 SFG2.Solids(I) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = CInt(ZP1(I, 0)), .PointFlag = 0, .PointNot = False}
                 ReDim SFG2.Solids(I).Points(CInt(ZP1(I, 0)))
                 For II = 1 To CInt(ZP1(I, 0))
-                    SFG2.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = ZP1(I, II), .CoordY = ZP2(I, II), .CoordZ = ZP3(I, II)}
+                    SFG2.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = ZP1(I, II), .y = ZP2(I, II), .z = ZP3(I, II)}
                 Next
             Next
             If SFG2.SolidNum <> 0 Then
@@ -279,7 +279,7 @@ NEXTNO:
                 SFG2.Solids(SFG2.SolidNum) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = AWDPoints.Count(), .PointFlag = 0, .PointNot = True}
                 ReDim SFG2.Solids(SFG2.SolidNum).Points(AWDPoints.Count())
                 For I = 1 To AWDPoints.Count()
-                    SFG2.Solids(SFG2.SolidNum).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = AWDPoints(I - 1).x, .CoordY = AWDPoints(I - 1).y, .CoordZ = AWDPoints(I - 1).z}
+                    SFG2.Solids(SFG2.SolidNum).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = AWDPoints(I - 1).x, .y = AWDPoints(I - 1).y, .z = AWDPoints(I - 1).z}
                 Next
             End If
             ReDim SFG2.Connect(UBound(CodeNo))
@@ -307,7 +307,7 @@ NEXTNO:
                     SFG(I).Solids(K) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = CInt(CP(I, 0)), .PointFlag = CT(I, 0), .PointNot = False}
                     ReDim SFG(I).Solids(K).Points(CInt(CP(I, 0)))
                     For J = 1 To CInt(CP(I, 0))
-                        SFG(I).Solids(K).Points(J) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = CP(I, J), .CoordY = CT(I, J), .CoordZ = CZ(I, J)}
+                        SFG(I).Solids(K).Points(J) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = CP(I, J), .y = CT(I, J), .z = CZ(I, J)}
                     Next
                 Next
             Next
@@ -329,7 +329,7 @@ NEXTNO:
                 SFZ.Solids(I) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = CInt(CP0(I, 0)), .PointFlag = CT0(I, 0), .PointNot = True}
                 ReDim SFZ.Solids(I).Points(CInt(CP0(I, 0)))
                 For II = 1 To CInt(CP0(I, 0))
-                    SFZ.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = CP0(I, II), .CoordY = CT0(I, II), .CoordZ = CZ0(I, II)}
+                    SFZ.Solids(I).Points(II) = New Polygon3DArrayxStructure.Polygon3DPoint With {.x = CP0(I, II), .y = CT0(I, II), .z = CZ0(I, II)}
                 Next
             Next
 

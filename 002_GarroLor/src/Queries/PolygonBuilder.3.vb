@@ -129,14 +129,14 @@ Partial Class PolygonBuilder
         Dim polyIndex As Integer = 0
         ' The search starts at 1 and takes the first match. If nothing matches, polyIndex stays 0.
         For idx As Integer = 1 To Poly3D.PolygonMax
-            If Poly3D.PolygonStore.PolygonArray(idx).HaiRec = FileFormat.CrossWebHaiData.GroupId8 Then
+            If Poly3D.PolygonStore.PolygonArray(idx).HaiRec = FileFormat.CrossWebHaiData.GID Then
                 polyIndex = idx
                 Exit For
             End If
         Next
         Dim polygon As New FileFormat.Polygon3DArrayxStructure With {.FloorStart = startFloor, .FloorEnd = endFloor}
         polygon.SolidNum = 1
-        polygon.HaiRec = FileFormat.CrossWebHaiData.GroupId8
+        polygon.HaiRec = FileFormat.CrossWebHaiData.GID
         '箱温度面積計算のため追加-------------------------------------------------
         '箱データのダミーSOLID（０は上面・下面を指している）
         ReDim polygon.Solids(1)
@@ -179,14 +179,14 @@ Partial Class PolygonBuilder
         End If
         '２回目
         '断面マスク計算
-        ApplyMoveLayers(dirFlag, floorCount, sectX, sectY, sectZ, wallCount, wallX, wallY, wallZ, FileFormat.CrossWebHaiData.Finish.LW, FileFormat.CrossWebHaiData.Finish.RW)
+        ApplyMoveLayers(dirFlag, floorCount, sectX, sectY, sectZ, wallCount, wallX, wallY, wallZ, FileFormat.CrossWebHaiData.Fks.LW, FileFormat.CrossWebHaiData.Fks.RW)
         AdjustSurfacePoints(connectEnd, connectStart, offsetPoints, angle, halfWidth, halfWidth, floorCount, sectX, sectY, sectZ)
         ' The outer wall pass runs only when the wall arrays were filled by ApplyMoveLayers.
-        If FileFormat.CrossWebHaiData.Finish.LW > 0 OrElse FileFormat.CrossWebHaiData.Finish.RW > 0 Then
+        If FileFormat.CrossWebHaiData.Fks.LW > 0 OrElse FileFormat.CrossWebHaiData.Fks.RW > 0 Then
             '壁外部計算（構造物一括描画の開始断面算出用）
-            AdjustSurfacePoints(connectEnd, connectStart, offsetPoints, angle, halfWidth + FileFormat.CrossWebHaiData.Finish.RW, halfWidth + FileFormat.CrossWebHaiData.Finish.LW, wallCount, wallX, wallY, wallZ)
+            AdjustSurfacePoints(connectEnd, connectStart, offsetPoints, angle, halfWidth + FileFormat.CrossWebHaiData.Fks.RW, halfWidth + FileFormat.CrossWebHaiData.Fks.LW, wallCount, wallX, wallY, wallZ)
         End If
-        BuildPanelGeometry(normal, halfWidth + FileFormat.CrossWebHaiData.Finish.LW, halfWidth + FileFormat.CrossWebHaiData.Finish.RW, uvnMatrix, invMatrix, offsetPoints, outlineA, outlineB, structCount, structX, structY, structZ, structNames, structRecs, structGuids)
+        BuildPanelGeometry(normal, halfWidth + FileFormat.CrossWebHaiData.Fks.LW, halfWidth + FileFormat.CrossWebHaiData.Fks.RW, uvnMatrix, invMatrix, offsetPoints, outlineA, outlineB, structCount, structX, structY, structZ, structNames, structRecs, structGuids)
         '出力 
         sectionData.SinSx = startPoint.x
         sectionData.SinSy = startPoint.y
@@ -204,7 +204,7 @@ Partial Class PolygonBuilder
             sectionData.Solids(i).PointNot = False
             ReDim sectionData.Solids(i).Points(sectionData.Solids(i).PointNum)
             For j As Integer = 1 To sectionData.Solids(i).PointNum
-                sectionData.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = sectX(i, j), .CoordY = sectY(i, j), .CoordZ = sectZ(i, j)}
+                sectionData.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = sectX(i, j), .y = sectY(i, j), .z = sectZ(i, j)}
             Next
         Next
         'ダミー断面作成
@@ -217,7 +217,7 @@ Partial Class PolygonBuilder
             sectionData.Solids(sectionData.SolidNum).PointNot = True
             ReDim sectionData.Solids(sectionData.SolidNum).Points(offsetPoints.Count)
             For k As Integer = 1 To offsetPoints.Count
-                sectionData.Solids(sectionData.SolidNum).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = offsetPoints(k - 1).x, .CoordY = offsetPoints(k - 1).y, .CoordZ = offsetPoints(k - 1).z}
+                sectionData.Solids(sectionData.SolidNum).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = offsetPoints(k - 1).x, .y = offsetPoints(k - 1).y, .z = offsetPoints(k - 1).z}
             Next
         End If
         ' Connect keeps slot 0 empty, matching the 1-based connection lists.
@@ -242,7 +242,7 @@ Partial Class PolygonBuilder
             wallData.Solids(i).PointNot = False
             ReDim wallData.Solids(i).Points(wallData.Solids(i).PointNum)
             For j As Integer = 1 To wallData.Solids(i).PointNum
-                wallData.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = wallX(i, j), .CoordY = wallY(i, j), .CoordZ = wallZ(i, j)}
+                wallData.Solids(i).Points(j) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = wallX(i, j), .y = wallY(i, j), .z = wallZ(i, j)}
             Next
         Next
         'ダミー断面作成
@@ -255,7 +255,7 @@ Partial Class PolygonBuilder
             wallData.Solids(wallData.SolidNum).PointNot = True
             ReDim wallData.Solids(wallData.SolidNum).Points(offsetPoints.Count)
             For k As Integer = 1 To offsetPoints.Count
-                wallData.Solids(wallData.SolidNum).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = offsetPoints(k - 1).x, .CoordY = offsetPoints(k - 1).y, .CoordZ = offsetPoints(k - 1).z}
+                wallData.Solids(wallData.SolidNum).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = offsetPoints(k - 1).x, .y = offsetPoints(k - 1).y, .z = offsetPoints(k - 1).z}
             Next
         End If
         ReDim wallData.Connect(UBound(connectEnd))
@@ -283,7 +283,7 @@ Partial Class PolygonBuilder
                 structureData(i).Solids(j).PointNot = False
                 ReDim structureData(i).Solids(j).Points(structureData(i).Solids(j).PointNum)
                 For k As Integer = 1 To structureData(i).Solids(j).PointNum
-                    structureData(i).Solids(j).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.CoordX = structX(i, k), .CoordY = structY(i, k), .CoordZ = structZ(i, k)}
+                    structureData(i).Solids(j).Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint With {.x = structX(i, k), .y = structY(i, k), .z = structZ(i, k)}
                 Next
             Next
         Next

@@ -7,7 +7,7 @@ Namespace Global.Queries
 
         ''' <summary>
         ''' Builds one eight-point cut shape per entry of FileFormat.WebHaiData.Open. Each opening's
-        ''' rectangle is placed on the wall from its TypeCode anchor and offsets. Its four corners
+        ''' rectangle is placed on the wall from its KTYP anchor and offsets. Its four corners
         ''' are then written pushed forward by frontDistance and backward by backDistance along
         ''' direction. viewMatrix maps into the view where outline edges are intersected, and
         ''' inverseMatrix must map back from that view.
@@ -189,20 +189,20 @@ Namespace Global.Queries
                 widthVector = New CoordTool.Vector3D
                 heightVector = New CoordTool.Vector3D
 
-                Dim xLabel As String = FileFormat.WebHaiData.Open(itemIndex).XLabel
-                Dim yLabel As String = FileFormat.WebHaiData.Open(itemIndex).YLabel
+                Dim xLabel As String = FileFormat.WebHaiData.Open(itemIndex).XIT
+                Dim yLabel As String = FileFormat.WebHaiData.Open(itemIndex).YIT
                 Dim placedPoint As CoordTool.Point3D
                 Dim facePoints() As CoordTool.Point3D
 
-                Dim kindCode As Integer = FileFormat.WebHaiData.Open(itemIndex).TypeCode
+                Dim kindCode As Integer = FileFormat.WebHaiData.Open(itemIndex).KTYP
 
-                ' The tens digit of TypeCode sets the horizontal rule and the units digit sets the
+                ' The tens digit of KTYP sets the horizontal rule and the units digit sets the
                 ' vertical rule. Tens 1 and 3 anchor on corner 1 or 4, with offsetX taken from
-                ' LowerLeftX; tens 3 subtracts half of Width17. Tens 2 anchors on corner 2 or 3,
-                ' measures width toward corner 1 or 4, and adds Width17. Units 1 uses LowerLeftY,
-                ' units 2 anchors on the 3–4 edge and adds Height15, and units 3 subtracts half of
-                ' Height15. For example, case 33 with LowerLeftX 300, Width17 800, LowerLeftY 200
-                ' and Height15 1200 gives offsetX -100 and offsetY -400.
+                ' XLL; tens 3 subtracts half of WWW. Tens 2 anchors on corner 2 or 3,
+                ' measures width toward corner 1 or 4, and adds WWW. Units 1 uses YLL,
+                ' units 2 anchors on the 3–4 edge and adds HHH, and units 3 subtracts half of
+                ' HHH. For example, case 33 with XLL 300, WWW 800, YLL 200
+                ' and HHH 1200 gives offsetX -100 and offsetY -400.
                 Select Case kindCode
                     ' In all nine cases the labels pick which outline each axis is measured from.
                     ' Both labels equal to ColumnNames.ald() use the outer corner, and neither
@@ -239,8 +239,8 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL
 
                     Case 12
                         '2 左下
@@ -269,8 +269,8 @@ Namespace Global.Queries
                             CoordTool.KeiVec(innerCorners(4).x, innerCorners(4).y, innerCorners(4).z, innerCorners(1).x, innerCorners(1).y, innerCorners(1).z, heightVector.x, heightVector.y, heightVector.z)
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY + FileFormat.WebHaiData.Open(itemIndex).Height15
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL + FileFormat.WebHaiData.Open(itemIndex).HHH
                     ' Case 13 anchors exactly like case 11; only offsetY differs. Case 23 relates
                     ' to case 21 in the same way.
                     Case 13
@@ -301,8 +301,8 @@ Namespace Global.Queries
                             CoordTool.KeiVec(innerCorners(1).x, innerCorners(1).y, innerCorners(1).z, innerCorners(4).x, innerCorners(4).y, innerCorners(4).z, heightVector.x, heightVector.y, heightVector.z)
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY - FileFormat.WebHaiData.Open(itemIndex).Height15 / 2
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL - FileFormat.WebHaiData.Open(itemIndex).HHH / 2
 
                     Case 21
                         '4 おもて上部
@@ -337,8 +337,8 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX + FileFormat.WebHaiData.Open(itemIndex).Width17
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL + FileFormat.WebHaiData.Open(itemIndex).WWW
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL
 
                     Case 22
                         '5 おもて下部
@@ -371,8 +371,8 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX + FileFormat.WebHaiData.Open(itemIndex).Width17
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY + FileFormat.WebHaiData.Open(itemIndex).Height15
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL + FileFormat.WebHaiData.Open(itemIndex).WWW
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL + FileFormat.WebHaiData.Open(itemIndex).HHH
                     Case 23
                         '6 おもて中部
                         If xLabel = ColumnNames.ald() And yLabel = ColumnNames.ald() Then
@@ -402,10 +402,10 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = FileFormat.WebHaiData.Open(itemIndex).LowerLeftX + FileFormat.WebHaiData.Open(itemIndex).Width17
-                        offsetY = FileFormat.WebHaiData.Open(itemIndex).LowerLeftY - FileFormat.WebHaiData.Open(itemIndex).Height15 / 2
+                        offsetX = FileFormat.WebHaiData.Open(itemIndex).XLL + FileFormat.WebHaiData.Open(itemIndex).WWW
+                        offsetY = FileFormat.WebHaiData.Open(itemIndex).YLL - FileFormat.WebHaiData.Open(itemIndex).HHH / 2
                     ' Cases 31 to 33 use the same anchor corners and axes as 11 to 13. Only
-                    ' offsetX differs: it is LowerLeftX minus half of Width17.
+                    ' offsetX differs: it is XLL minus half of WWW.
                     Case 31
                         '7 右上
                         If xLabel = ColumnNames.ald() And yLabel = ColumnNames.ald() Then
@@ -435,8 +435,8 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftX - FileFormat.WebHaiData.Open(itemIndex).Width17 / 2)
-                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftY)
+                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).XLL - FileFormat.WebHaiData.Open(itemIndex).WWW / 2)
+                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).YLL)
 
                     Case 32
                         '8 右下
@@ -464,8 +464,8 @@ Namespace Global.Queries
                             CoordTool.KeiVec(innerCorners(4).x, innerCorners(4).y, innerCorners(4).z, innerCorners(3).x, innerCorners(3).y, innerCorners(3).z, widthVector.x, widthVector.y, widthVector.z)
                             CoordTool.KeiVec(innerCorners(4).x, innerCorners(4).y, innerCorners(4).z, innerCorners(1).x, innerCorners(1).y, innerCorners(1).z, heightVector.x, heightVector.y, heightVector.z)
                         End If
-                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftX - FileFormat.WebHaiData.Open(itemIndex).Width17 / 2)
-                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftY + FileFormat.WebHaiData.Open(itemIndex).Height15)
+                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).XLL - FileFormat.WebHaiData.Open(itemIndex).WWW / 2)
+                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).YLL + FileFormat.WebHaiData.Open(itemIndex).HHH)
 
                     Case 33
                         '9 右中
@@ -496,21 +496,21 @@ Namespace Global.Queries
 
                         End If
 
-                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftX - FileFormat.WebHaiData.Open(itemIndex).Width17 / 2)
-                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).LowerLeftY - FileFormat.WebHaiData.Open(itemIndex).Height15 / 2)
+                        offsetX = (FileFormat.WebHaiData.Open(itemIndex).XLL - FileFormat.WebHaiData.Open(itemIndex).WWW / 2)
+                        offsetY = (FileFormat.WebHaiData.Open(itemIndex).YLL - FileFormat.WebHaiData.Open(itemIndex).HHH / 2)
 
 
                 End Select
 
-                ' A TypeCode other than the nine above reaches here with originPoint and both
+                ' A KTYP other than the nine above reaches here with originPoint and both
                 ' vectors as just constructed. offsetX and offsetY then still hold the previous
-                ' item's Width17 and Height15, or 0 before any item. That item is still counted
+                ' item's WWW and HHH, or 0 before any item. That item is still counted
                 ' and written.
                 workPoint = New CoordTool.Point3D()
                 placedPoint = New CoordTool.Point3D(originPoint)
 
                 ' The width offset is applied first and the height offset second, from the anchor
-                ' chosen for this TypeCode and label combination.
+                ' chosen for this KTYP and label combination.
                 CoordTool.CalcMove3D(originPoint, widthVector, offsetX, workPoint)
                 CoordTool.CalcMove3D(workPoint, heightVector, offsetY, placedPoint)
 
@@ -520,15 +520,15 @@ Namespace Global.Queries
 
                 ' offsetX and offsetY are reused for the opening's size. The placement offsets are
                 ' no longer needed after the two moves above.
-                offsetX = FileFormat.WebHaiData.Open(itemIndex).Width17
-                offsetY = FileFormat.WebHaiData.Open(itemIndex).Height15
+                offsetX = FileFormat.WebHaiData.Open(itemIndex).WWW
+                offsetY = FileFormat.WebHaiData.Open(itemIndex).HHH
 
                 facePoints(1) = New CoordTool.Point3D(placedPoint)
 
                 ' The face is drawn along the line from basePoints(0) to basePoints(1) and along
                 ' the height guide built at the top, not along the per-anchor vectors. So for
-                ' every TypeCode the rectangle spreads from placedPoint by Width17 toward widthEnd
-                ' and by Height15 toward heightEnd.
+                ' every KTYP the rectangle spreads from placedPoint by WWW toward widthEnd
+                ' and by HHH toward heightEnd.
                 CoordTool.CalcMove3D(placedPoint, widthStart, widthEnd, offsetX, facePoints(2))
                 CoordTool.CalcMove3D(facePoints(2), heightStart, heightEnd, offsetY, facePoints(3))
                 ' Corner 4 is built from corner 1, not from corner 3. The corners therefore run 1,
@@ -540,13 +540,13 @@ Namespace Global.Queries
                 count = count + 1
 
                 symbols(count) = FileFormat.WebHaiData.Open(itemIndex).Fugo
-                groupIds(count) = FileFormat.WebHaiData.Open(itemIndex).GroupId5
+                groupIds(count) = FileFormat.WebHaiData.Open(itemIndex).GID
                 guids(count) = FileFormat.WebHaiData.Open(itemIndex).GUID
 
                 ' Column 0 is a row header. xs gets 8, which matches the eight points written in
                 ' columns 1 to 8, and ys gets the group id again. zs column 0 is not written.
                 xs(count, 0) = 8
-                ys(count, 0) = FileFormat.WebHaiData.Open(itemIndex).GroupId5
+                ys(count, 0) = FileFormat.WebHaiData.Open(itemIndex).GID
                 Dim cornerIndex As Integer
                 For cornerIndex = 1 To 4
                     ' Columns 1 to 4 are the face corners moved frontDistance along the vector

@@ -159,8 +159,8 @@ Partial Friend Class PolygonBuilder
             Dim vh2 As New GarroLor.CoordTool.Vector3D()
             Dim x2 As Double
             Dim y2 As Double
-            Dim px As String = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLabel
-            Dim py As String = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLabel
+            Dim px As String = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XIT
+            Dim py As String = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YIT
 
             '←転造型　20190629 ->
             ' 隣の面が反転前提なので反転前の図形に変換する。
@@ -171,13 +171,13 @@ Partial Friend Class PolygonBuilder
             py = AxisConstants.HantaiFront
             '←転造型　20190629
 
-            Select Case GarroLor.FileFormat.CrossWebHaiData.Open(ir).TypeCode
+            Select Case GarroLor.FileFormat.CrossWebHaiData.Open(ir).KTYP
 
                 ' The type code picks the anchor corner and the two directions. Codes 11, 13, 31
                 ' and 33 anchor at corner 1, 12 and 32 at corner 4, 21 and 23 at corner 2, and 22
                 ' at corner 3. It also shifts the lower-left offset. A tens digit of 1 keeps x, 2
-                ' adds Width18 and 3 subtracts half of it. A units digit of 1 keeps y, 2 adds
-                ' Height16 and 3 subtracts half of it. A code matching no Case leaves f2, vt2 and
+                ' adds WWW and 3 subtracts half of it. A units digit of 1 keeps y, 2 adds
+                ' HHH and 3 subtracts half of it. A code matching no Case leaves f2, vt2 and
                 ' vh2 as newly built and x2 and y2 at 0, and the panel is still counted and
                 ' written.
                 Case 11 '長方形
@@ -214,8 +214,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(4).x, ihc(4).y, ihc(4).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL
                 Case 12
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(4))
@@ -250,8 +250,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(1).x, ihc(1).y, ihc(1).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH
                 Case 13
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(1))
@@ -286,11 +286,11 @@ Partial Friend Class PolygonBuilder
                                                  ihc(4).x, ihc(4).y, ihc(4).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX
-                    ' VB's / gives a Double, so an odd height is not truncated. LowerLeftY = 100
-                    ' and Height16 = 45 give y2 = 100 - 22.5 = 77.5. The division binds before the
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL
+                    ' VB's / gives a Double, so an odd height is not truncated. YLL = 100
+                    ' and HHH = 45 give y2 = 100 - 22.5 = 77.5. The division binds before the
                     ' subtraction.
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16 / 2
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH / 2
                 Case 21
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(2))
@@ -325,8 +325,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(3).x, ihc(3).y, ihc(3).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL
                 Case 22
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(3))
@@ -361,8 +361,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(2).x, ihc(2).y, ihc(2).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH
                 Case 23
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(2))
@@ -397,8 +397,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(3).x, ihc(3).y, ihc(3).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16 / 2
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH / 2
                 Case 31
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(1))
@@ -433,9 +433,9 @@ Partial Friend Class PolygonBuilder
                                                  ihc(4).x, ihc(4).y, ihc(4).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    ' Same rule for the width. LowerLeftX = 200 and Width18 = 30 give x2 = 185.
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18 / 2
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY
+                    ' Same rule for the width. XLL = 200 and WWW = 30 give x2 = 185.
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW / 2
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL
                 Case 32
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(4))
@@ -470,8 +470,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(1).x, ihc(1).y, ihc(1).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18 / 2
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY + GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW / 2
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL + GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH
                 Case 33
                     If px = AxisConstants.HantaiFront And py = AxisConstants.HantaiFront Then
                         f2 = New GarroLor.CoordTool.Point3D(ihc1(1))
@@ -506,8 +506,8 @@ Partial Friend Class PolygonBuilder
                                                  ihc(4).x, ihc(4).y, ihc(4).z,
                                                  vh2.x, vh2.y, vh2.z)
                     End If
-                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftX - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18 / 2
-                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).LowerLeftY - GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16 / 2
+                    x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).XLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW / 2
+                    y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).YLL - GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH / 2
             End Select
 
             Dim fpa2 As New GarroLor.CoordTool.Point3D
@@ -520,8 +520,8 @@ Partial Friend Class PolygonBuilder
             Dim goc(4) As GarroLor.CoordTool.Point3D
             ' x2 and y2 are reused. From here they hold the panel's full width and height, not the
             ' anchor offsets.
-            x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).Width18
-            y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).Height16
+            x2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).WWW
+            y2 = GarroLor.FileFormat.CrossWebHaiData.Open(ir).HHH
             goc(1) = New GarroLor.CoordTool.Point3D(fpo2)
             ' The panel's own extent runs along the axis line and the heightStart-heightEnd line,
             ' not along vt2 and vh2, which only place the anchor. goc(1) to goc(4) go round the
@@ -534,12 +534,12 @@ Partial Friend Class PolygonBuilder
             ' of every output array describes the same panel.
             panelCount += 1
             symbols(panelCount) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).Fugo
-            groupIds(panelCount) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).GroupId7
+            groupIds(panelCount) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).GID
             guids(panelCount) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).GUID
             ' Column 0 carries a fixed 8 in resultX and the group id in resultY.
             ' resultZ(panelCount, 0) is not written here.
             resultX(panelCount, 0) = 8
-            resultY(panelCount, 0) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).GroupId7
+            resultY(panelCount, 0) = GarroLor.FileFormat.CrossWebHaiData.Open(ir).GID
             ' Columns 1 to 4 take the corners moved by offsetA along the line from the origin to
             ' direction. The second call swaps those two ends, so columns 5 to 8 take the corners
             ' moved by offsetB the other way. The second dimension of the result arrays must

@@ -204,13 +204,13 @@ Partial Friend Class PolygonBuilder
                                             FileFormat.GirderHaiData = CalcSub.jym(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
-                                            tkBuOutD = (FileFormat.GirderHaiData.OFSETRC.SZ + FileFormat.GirderHaiData.OFSETRC.EZ) / 2
+                                            tkBuOutD = (FileFormat.GirderHaiData.OffsetRC.SZ + FileFormat.GirderHaiData.OffsetRC.EZ) / 2
                                         Case ColumnNames.ano()
                                             '躯体の場合
                                             FileFormat.KobHaiData = CalcSub.jyn(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
-                                            tkBuOutD = (FileFormat.KobHaiData.OFSETRC.SZ + FileFormat.KobHaiData.OFSETRC.EZ) / 2
+                                            tkBuOutD = (FileFormat.KobHaiData.OffsetRC.SZ + FileFormat.KobHaiData.OffsetRC.EZ) / 2
                                     End Select
                                     ' tkBuIn and tkBuOut are always 0, so toffset equals the
                                     ' absolute value of tkBuOutD, the mean of SZ and EZ. For

@@ -1,0 +1,320 @@
+Option Strict Off
+Option Explicit On
+
+Imports GarroLor.CoordTool
+
+''' <summary>
+''' The 3D polygons of the job's members (JobData.PolygonArray): MakePolygon builds them from the
+''' records in memory with the Queries builders, one kind after another, and joins each member
+''' to the members it meets.
+''' </summary>
+Public Class Poly3D
+
+    ''' <summary>A node of the job with its grid numbers.</summary>
+    Public Class PolyNodeClass
+        Public Node As New FileFormat.KEINODExStructure
+        Public X As Integer
+        Public Y As Integer
+        Public Z As Integer
+    End Class
+
+    ''' <summary>Plane lines of a drawing, each (x1, y1)-(x2, y2); a line counts once whichever way it runs.</summary>
+    Public Class ArrangeLines
+        Public ReadOnly Lines As New List(Of Double())
+
+        Private Shared Function Same(ByVal l() As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Boolean
+            Const tol As Double = CalcSub.qp
+            Return (Math.Abs(l(0) - x1) < tol AndAlso Math.Abs(l(1) - y1) < tol AndAlso Math.Abs(l(2) - x2) < tol AndAlso Math.Abs(l(3) - y2) < tol) OrElse
+                   (Math.Abs(l(0) - x2) < tol AndAlso Math.Abs(l(1) - y2) < tol AndAlso Math.Abs(l(2) - x1) < tol AndAlso Math.Abs(l(3) - y1) < tol)
+        End Function
+
+        Public Function Contains(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Boolean
+            Return Lines.Exists(Function(l) Same(l, x1, y1, x2, y2))
+        End Function
+
+        Public Sub AddLine(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
+            Lines.Add({x1, y1, x2, y2})
+        End Sub
+
+        Public Sub RemoveLine(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
+            Lines.RemoveAll(Function(l) Same(l, x1, y1, x2, y2))
+        End Sub
+    End Class
+
+    ''' <summary>A member drawn on a plane: the simple outline and the detailed one.</summary>
+    Public Class PolyDataArrangeDraw
+        Public Simple As New ArrangeLines
+        Public Detail As New ArrangeLines
+    End Class
+
+    ''' <summary>The job's records the builders read, under the names they read them by.</summary>
+    Public Class JobView
+        ''' <summary>With records that gave no polygon, write the rest back to the job (walls).</summary>
+        Public OutAppliedDATA As Boolean
+        Public ReadOnly Property CChai As FileFormat.CCCHAIxStructure()
+            Get
+                Return JobData.CChai
+            End Get
+        End Property
+        Public ReadOnly Property FChai As FileFormat.FCCHAIxStructure()
+            Get
+                Return JobData.FChai
+            End Get
+        End Property
+        Public ReadOnly Property PPhai As FileFormat.PPTHAIxStructure()
+            Get
+                Return JobData.PPhai
+            End Get
+        End Property
+        Public ReadOnly Property WWhai As FileFormat.WWWHAIxStructure()
+            Get
+                Return JobData.WWhai
+            End Get
+        End Property
+        Public ReadOnly Property XWhai As FileFormat.XWTHAIxStructure()
+            Get
+                Return JobData.XWhai
+            End Get
+        End Property
+        Public ReadOnly Property PolygonArray As FileFormat.Polygon3DArrayxStructure()
+            Get
+                Return JobData.PolygonArray
+            End Get
+        End Property
+        Public ReadOnly Property Nspz As Integer
+            Get
+                Return JobData.Nspz
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>Which kinds MakePolygon builds, and the progress labels of each.</summary>
+    Public Class BuildSettings
+        '柱脚, 柱, 杭, 壁, 雑壁
+        Public ug As Boolean = True
+        Public ui As Boolean = True
+        Public uj As Boolean = True
+        Public OutTHSDATA As Boolean = True
+        Public OutXTHSDATA As Boolean = True
+        Public ReadOnly ut As Integer = 1
+        Public ReadOnly uv As Integer = 2
+        Public ReadOnly uw As Integer = 3
+        Public ReadOnly WWWHAI3D As Integer = 4
+        Public ReadOnly XWHAI3D As Integer = 5
+        Public ReadOnly GaugeDispStr(5) As String
+
+        Public Sub New()
+            For i As Integer = 0 To 5
+                GaugeDispStr(i) = ""
+            Next
+        End Sub
+
+        Public Function uq(ByVal Index As Integer) As String
+            Return GaugeDispStr(Index)
+        End Function
+    End Class
+
+    Public Shared ReadOnly rq As New JobView
+    Public Shared ReadOnly Settings As New BuildSettings
+
+    Public Shared ReadOnly Property rt As JobView
+        Get
+            Return rq
+        End Get
+    End Property
+    Public Shared ReadOnly Property DGA As JobView
+        Get
+            Return rq
+        End Get
+    End Property
+    Public Shared ReadOnly Property PolygonStore As JobView
+        Get
+            Return rq
+        End Get
+    End Property
+    Public Shared ReadOnly Property Source As JobView
+        Get
+            Return rq
+        End Get
+    End Property
+    Public Shared ReadOnly Property SqRAt As JobView
+        Get
+            Return rq
+        End Get
+    End Property
+    Public Shared ReadOnly Property rv As BuildSettings
+        Get
+            Return Settings
+        End Get
+    End Property
+
+    ''' <summary>True while MakePolygon shows its progress.</summary>
+    Public Shared GaugePercent As Boolean
+    Public Shared ReadOnly Property ru As Boolean
+        Get
+            Return GaugePercent
+        End Get
+    End Property
+
+    ''' <summary>The number of polygons built so far.</summary>
+    Public Shared ReadOnly Property DGANum As Integer
+        Get
+            Return UBound(JobData.PolygonArray)
+        End Get
+    End Property
+    Public Shared ReadOnly Property PolygonMax As Integer
+        Get
+            Return DGANum
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Orders the polygons of one build (1 to UBound) by floor, keeping the order of equal
+    ''' floors, so a member's companions stay right after it.
+    ''' </summary>
+    Public Shared Sub SortSeq(ByRef Polygons() As FileFormat.Polygon3DArrayxStructure)
+        If Polygons Is Nothing OrElse UBound(Polygons) < 2 Then Exit Sub
+        Dim sorted As List(Of FileFormat.Polygon3DArrayxStructure) = Polygons.Skip(1).OrderBy(Function(p) p.FloorStart).ToList()
+        For i As Integer = 1 To UBound(Polygons)
+            Polygons(i) = sorted(i - 1)
+        Next
+    End Sub
+
+    Public Shared Sub se(ByRef Polygons() As FileFormat.Polygon3DArrayxStructure)
+        SortSeq(Polygons)
+    End Sub
+
+    ''' <summary>
+    ''' Builds the polygons of every member of the job into JobData.PolygonArray: columns,
+    ''' column footings, piles, girders, beams, then walls and cross walls, which are cut against the
+    ''' members built before them. Each column, girder and beam then gets the members it meets as
+    ''' Connect. Owner not Nothing shows the progress. fRead reads JobFile first (empty: the
+    ''' current job). PolyNodes receives every node of the job with its grid numbers. False when
+    ''' the job cannot be read. Every caller passes Target Nothing and bSetAddMove False; neither
+    ''' changes what is built.
+    ''' </summary>
+    Public Shared Function MakePolygon(ByVal Owner As Object, ByVal JobFile As String, ByVal fRead As Boolean, ByVal Target As Object,
+                                       ByRef PolyNodes() As PolyNodeClass, ByVal bSetAddMove As Boolean) As Boolean
+        If fRead AndAlso Not JobData.ReadAllJobData(JobFile, "", 0, -1) Then Return False
+        GaugePercent = Owner IsNot Nothing
+        JobData.PolygonArray = {New FileFormat.Polygon3DArrayxStructure}
+
+        Append(Global.Queries.BoltNutBuilder.BuildCcPolygons())
+        Append(Global.Queries.BoltNutBuilder.BuildFcPolygons())
+        Append(Global.Queries.BoltNutBuilder.BuildPpPolygons())
+        Append(BuildGgPolygons())
+        Append(BuildKobPolygons())
+        Append(Global.Queries.PolygonBuilder.BuildWwhPolygons())
+        Append(Global.Queries.PolygonBuilder.BuildXwhPolygons())
+
+        For i As Integer = 1 To UBound(JobData.PolygonArray)
+            Dim p As FileFormat.Polygon3DArrayxStructure = JobData.PolygonArray(i)
+            If p.LineID = 2302 OrElse p.LineID = 2402 OrElse p.LineID = 2502 Then p.Connect = CalcSub.GetPolygonConnects(i, p, 0)
+        Next
+
+        ReDim PolyNodes(UBound(JobData.KeiNode))
+        For i As Integer = 1 To UBound(JobData.KeiNode)
+            PolyNodes(i) = New PolyNodeClass With {.Node = JobData.KeiNode(i)}
+            CalcSub.GetPolyNodeXYZ(JobData.KeiNode(i), PolyNodes(i).X, PolyNodes(i).Y, PolyNodes(i).Z)
+        Next
+        PolyNodes(0) = New PolyNodeClass
+        GaugePercent = False
+        Return True
+    End Function
+
+    Private Shared Sub Append(ByVal Built() As FileFormat.Polygon3DArrayxStructure)
+        If Built Is Nothing Then Exit Sub
+        For i As Integer = 1 To UBound(Built)
+            If Built(i) Is Nothing Then Continue For
+            ReDim Preserve JobData.PolygonArray(UBound(JobData.PolygonArray) + 1)
+            JobData.PolygonArray(UBound(JobData.PolygonArray)) = Built(i)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Girder polygons (LineID 2402): see BeamPolygon. The section is the one of the girder's
+    ''' symbol on its lower floor.
+    ''' </summary>
+    Private Shared Function BuildGgPolygons() As FileFormat.Polygon3DArrayxStructure()
+        Dim ret As New List(Of FileFormat.Polygon3DArrayxStructure) From {New FileFormat.Polygon3DArrayxStructure}
+        For i As Integer = 1 To UBound(JobData.GGhai)
+            Dim hai As FileFormat.GGGHAIxStructure = JobData.GGhai(i)
+            Dim fugo As String = SCLib4.NoSpc(hai.Fugo)
+            If fugo = "" Then Continue For
+            Dim staFile As String = ""
+            Dim staRec As Integer = SetDataClass.SetGGGstaData(hai, CalcSub.GetPolyNodeStaKai(hai.SNodeID, hai.ENodeID), fugo, staFile)
+            If staRec = 0 Then Continue For
+            Dim poly As FileFormat.Polygon3DArrayxStructure = BeamPolygon(hai.SNodeID, hai.ENodeID, hai.OffsetRC.SX, hai.OffsetRC.SY, hai.OffsetRC.SZ, hai.OffsetRC.EX, hai.OffsetRC.EY, hai.OffsetRC.EZ, FileFormat.GirderStaticData)
+            If poly Is Nothing Then Continue For
+            poly.LineID = 2402 : poly.MarkID = 2401 : poly.HaiFile = Global.Queries.ColumnNames.Β()
+            poly.HaiRec = hai.GID : poly.StaFile = staFile : poly.StaRec = staRec : poly.FgoName = fugo : poly.GUID = hai.GUID
+            ret.Add(poly)
+        Next
+        Return ret.ToArray()
+    End Function
+
+    ''' <summary>Beam polygons (LineID 2502): see BeamPolygon, with the section of the beam's symbol.</summary>
+    Private Shared Function BuildKobPolygons() As FileFormat.Polygon3DArrayxStructure()
+        Dim ret As New List(Of FileFormat.Polygon3DArrayxStructure) From {New FileFormat.Polygon3DArrayxStructure}
+        For i As Integer = 1 To UBound(JobData.KOBAhai)
+            Dim hai As FileFormat.KOBTHAIxStructure = JobData.KOBAhai(i)
+            Dim fugo As String = SCLib4.NoSpc(hai.Fugo)
+            If fugo = "" Then Continue For
+            Dim staFile As String = ""
+            Dim staRec As Integer = SetDataClass.SetBBBstaData(fugo, staFile)
+            If staRec = 0 Then Continue For
+            Dim poly As FileFormat.Polygon3DArrayxStructure = BeamPolygon(hai.SNodeID, hai.ENodeID, hai.OffsetRC.SX, hai.OffsetRC.SY, hai.OffsetRC.SZ, hai.OffsetRC.EX, hai.OffsetRC.EY, hai.OffsetRC.EZ, FileFormat.GirderStaticData)
+            If poly Is Nothing Then Continue For
+            poly.LineID = 2502 : poly.MarkID = 2501 : poly.HaiFile = Global.Queries.ColumnNames.ano()
+            poly.HaiRec = hai.GID : poly.StaFile = staFile : poly.StaRec = staRec : poly.FgoName = fugo : poly.GUID = hai.GUID
+            ret.Add(poly)
+        Next
+        Return ret.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' A box from the start node to the end node, each end moved by its offset, as wide as the
+    ''' section's centre width and hanging its centre depth below the member line; Nothing when a
+    ''' node is missing or has no grid numbers, or the ends meet.
+    ''' </summary>
+    Private Shared Function BeamPolygon(ByVal SNodeID As Integer, ByVal ENodeID As Integer,
+                                        ByVal osx As Double, ByVal osy As Double, ByVal osz As Double, ByVal oex As Double, ByVal oey As Double, ByVal oez As Double,
+                                        ByVal sta As FileFormat.GGGSTAxStructure) As FileFormat.Polygon3DArrayxStructure
+        Dim sNode As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(SNodeID)
+        Dim eNode As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(ENodeID)
+        If sNode.ID = 0 OrElse eNode.ID = 0 Then Return Nothing
+        Dim sx, sy, sz, ex, ey, ez As Integer
+        If Not CalcSub.GetPolyNodeXYZ(sNode, sx, sy, sz) OrElse Not CalcSub.GetPolyNodeXYZ(eNode, ex, ey, ez) Then Return Nothing
+        Dim s As New Point3D(sNode.PosiX + osx, sNode.PosiY + osy, sNode.PosiZ + osz)
+        Dim e As New Point3D(eNode.PosiX + oex, eNode.PosiY + oey, eNode.PosiZ + oez)
+        If PointPointDist3D(s, e) < 0.000001 Then Return Nothing
+        Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
+        CalcSub.Translato(s, e, vx, vy, vz)
+        Dim w As Double = sta.CBB / 2
+        Dim d As Double = sta.CDD
+        Dim p(8) As Point3D
+        p(0) = New Point3D
+        Dim du() As Double = {-w, w, w, -w}
+        Dim dv() As Double = {-d, -d, 0, 0}
+        For side As Integer = 0 To 1
+            Dim b As Point3D = If(side = 0, s, e)
+            For k As Integer = 0 To 3
+                p(1 + k + side * 4) = New Point3D
+                CalcSub.CalcMove3D(b.x, b.y, b.z, du(k), dv(k), vx.x, vx.y, vx.z, vy.x, vy.y, vy.z, p(1 + k + side * 4).x, p(1 + k + side * 4).y, p(1 + k + side * 4).z)
+            Next
+        Next
+        Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
+        CalcSub.CoordToCollisionData(p, solids, 0)
+        Return New FileFormat.Polygon3DArrayxStructure With {
+            .Buzai1 = sta.CBB,
+            .Buzai2 = sta.CDD,
+            .FloorStart = Math.Min(sz, ez),
+            .FloorEnd = Math.Max(sz, ez),
+            .SinSx = s.x, .SinSy = s.y, .SinSz = s.z,
+            .SinEx = e.x, .SinEy = e.y, .SinEz = e.z,
+            .SolidNum = UBound(solids),
+            .Solids = solids
+        }
+    End Function
+
+End Class

@@ -1,0 +1,128 @@
+Imports GarroLor
+Imports Xunit
+
+''' <summary>
+''' A job held in JobData (a node grid, a column, a girder) turned into member polygons by
+''' Poly3D.MakePolygon, as the add-in's JobLoader does after reading the job.
+''' </summary>
+<Collection("JobData")>
+Public Class JobDataPolyTests
+
+    Private Const Tol As Integer = 6
+
+    ''' <summary>
+    ''' Grid X1 (x 0), X2 (x 6000), Y1 (y 0) on floors 1FL (z 0), 2FL (z 3000) and 3FL (z 6000):
+    ''' node 1 at X1/1FL, 2 at X1/2FL, 3 at X2/2FL, 4 at X1/3FL. Column C1 (600 x 500, floors 1 to
+    ''' 2) from node 1 to 2, girder G1 (400 x 700) from node 2 to 3.
+    ''' </summary>
+    Private Shared Sub SetUpJob()
+        JobData.JobDataInitialize()
+        JobData.VerticalPlane = {New FileFormat.VerticalPlanexStructure,
+            New FileFormat.VerticalPlanexStructure With {.VID = 1, .Syu = 1, .Tno = 1, .Tname = "X1"},
+            New FileFormat.VerticalPlanexStructure With {.VID = 2, .Syu = 1, .Tno = 2, .Tname = "X2"},
+            New FileFormat.VerticalPlanexStructure With {.VID = 3, .Syu = 2, .Tno = 1, .Tname = "Y1"}}
+        JobData.HorizontalPlane = {New FileFormat.HorizontalPlanexStructure,
+            New FileFormat.HorizontalPlanexStructure With {.HID = 1, .Zno = 1, .Zname = "1FL"},
+            New FileFormat.HorizontalPlanexStructure With {.HID = 2, .Zno = 2, .Zname = "2FL"},
+            New FileFormat.HorizontalPlanexStructure With {.HID = 3, .Zno = 3, .Zname = "3FL"}}
+        JobData.KeiNode = {New FileFormat.KEINODExStructure,
+            New FileFormat.KEINODExStructure With {.ID = 1, .VID1 = 1, .VID2 = 3, .HID = 1, .PosiX = 0, .PosiY = 0, .PosiZ = 0},
+            New FileFormat.KEINODExStructure With {.ID = 2, .VID1 = 1, .VID2 = 3, .HID = 2, .PosiX = 0, .PosiY = 0, .PosiZ = 3000},
+            New FileFormat.KEINODExStructure With {.ID = 3, .VID1 = 2, .VID2 = 3, .HID = 2, .PosiX = 6000, .PosiY = 0, .PosiZ = 3000},
+            New FileFormat.KEINODExStructure With {.ID = 4, .VID1 = 1, .VID2 = 3, .HID = 3, .PosiX = 0, .PosiY = 0, .PosiZ = 6000}}
+        JobData.CChai = {New FileFormat.CCCHAIxStructure,
+            New FileFormat.CCCHAIxStructure With {.GID = 11, .BNodeID = 1, .TNodeID = 2, .Fugo = "C1", .GUID = "col"}}
+        JobData.CCCSTA = {New FileFormat.CCCSTAxStructure,
+            New FileFormat.CCCSTAxStructure With {.Fugo = "C1", .Bkai = 1, .Tkai = 2, .ST = 1, .KEIJYO = "R", .DX = 600, .DY = 500}}
+        JobData.GGhai = {New FileFormat.GGGHAIxStructure,
+            New FileFormat.GGGHAIxStructure With {.GID = 21, .SNodeID = 2, .ENodeID = 3, .Fugo = "G1", .GUID = "gir"}}
+        JobData.GGGSTA = {New FileFormat.GGGSTAxStructure,
+            New FileFormat.GGGSTAxStructure With {.Fugo = "G1", .Bkai = 1, .Tkai = 3, .CBB = 400, .CDD = 700}}
+    End Sub
+
+    Private Shared Function Built() As FileFormat.Polygon3DArrayxStructure()
+        Dim nodes() As Poly3D.PolyNodeClass = Nothing
+        Assert.True(Poly3D.MakePolygon(Nothing, "", False, Nothing, nodes, False))
+        Return JobData.PolygonArray
+    End Function
+
+    Private Shared Sub AssertPoint(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal p As FileFormat.Polygon3DArrayxStructure.Polygon3DPoint)
+        Assert.Equal(x, p.X, Tol) : Assert.Equal(y, p.Y, Tol) : Assert.Equal(z, p.Z, Tol)
+    End Sub
+
+    <Fact>
+    Public Sub ColumnAndGirderBecomeBoxesJoinedAtTheirNode()
+        SetUpJob()
+        Dim nodes() As Poly3D.PolyNodeClass = Nothing
+        Assert.True(Poly3D.MakePolygon(Nothing, "", False, Nothing, nodes, False))
+        Dim polys() As FileFormat.Polygon3DArrayxStructure = JobData.PolygonArray
+        Assert.Equal(2, UBound(polys))
+
+        Dim col As FileFormat.Polygon3DArrayxStructure = polys.First(Function(p) p IsNot Nothing AndAlso p.LineID = 2302)
+        Assert.Equal(11, col.HaiRec)
+        Assert.Equal(1, col.StaRec)
+        Assert.Equal(1, col.FloorStart) : Assert.Equal(2, col.FloorEnd)
+        Assert.Equal(1, col.SolidNum)
+        Assert.Equal(8, col.Solids(1).PointNum)
+        ' Corners 1 to 4 at the foot going (-x,-y) (+x,-y) (+x,+y) (-x,+y), 5 to 8 at the head.
+        AssertPoint(-300, -250, 0, col.Solids(1).Points(1))
+        AssertPoint(300, -250, 0, col.Solids(1).Points(2))
+        AssertPoint(300, 250, 0, col.Solids(1).Points(3))
+        AssertPoint(-300, 250, 3000, col.Solids(1).Points(8))
+
+        Dim gir As FileFormat.Polygon3DArrayxStructure = polys.First(Function(p) p IsNot Nothing AndAlso p.LineID = 2402)
+        Assert.Equal(21, gir.HaiRec)
+        Assert.Equal(1, gir.StaRec)
+        Assert.Equal(400.0, gir.Buzai1, Tol) : Assert.Equal(700.0, gir.Buzai2, Tol)
+        ' The girder hangs its depth below the member line, its width across it.
+        AssertPoint(0, -200, 2300, gir.Solids(1).Points(1))
+        AssertPoint(0, 200, 3000, gir.Solids(1).Points(3))
+        AssertPoint(6000, 200, 2300, gir.Solids(1).Points(6))
+        AssertPoint(6000, -200, 3000, gir.Solids(1).Points(8))
+
+        ' The girder starts inside the column head: joined at its start (BUI 1).
+        Dim colIndex As Integer = Array.IndexOf(polys, col)
+        Assert.Contains(gir.Connect.Skip(1), Function(c) c.PartIndex = 1 AndAlso c.ConnectHaiRec = colIndex)
+
+        ' Every node comes back with its grid numbers.
+        Assert.Equal(4, UBound(nodes))
+        Assert.Equal(2, nodes(3).X) : Assert.Equal(1, nodes(3).Y) : Assert.Equal(2, nodes(3).Z)
+    End Sub
+
+    <Fact>
+    Public Sub ColumnTakesTheSectionOfItsLowerFloorAndSkipsFloorsWithout()
+        SetUpJob()
+        ' C1 on floor 2 is wider; the column from floor 2 to 3 takes it, the one from 1 to 2 keeps
+        ' the floor 1 section.
+        JobData.CCCSTA(1).Tkai = 1
+        JobData.CCCSTA = JobData.CCCSTA.Concat({New FileFormat.CCCSTAxStructure With {.Fugo = " C1", .Bkai = 2, .Tkai = 2, .ST = 1, .KEIJYO = "R", .DX = 800, .DY = 800}}).ToArray()
+        JobData.CChai = JobData.CChai.Concat({New FileFormat.CCCHAIxStructure With {.GID = 12, .BNodeID = 4, .TNodeID = 2, .Fugo = "C1"}}).ToArray()
+        Dim cols = Built().Where(Function(p) p IsNot Nothing AndAlso p.LineID = 2302).ToList()
+        Assert.Equal(2, cols.Count)
+        Assert.Equal(600.0, cols.First(Function(p) p.HaiRec = 11).Buzai1, Tol)
+        Dim upper = cols.First(Function(p) p.HaiRec = 12)
+        Assert.Equal(800.0, upper.Buzai1, Tol)
+        ' Given top node first, the column still runs upwards from floor 2.
+        AssertPoint(-400, -400, 3000, upper.Solids(1).Points(1))
+
+        ' A column on a floor no section covers gives no polygon.
+        JobData.CCCSTA(2).Tkai = 1
+        JobData.CCCSTA(2).Bkai = 1
+        Assert.DoesNotContain(Built(), Function(p) p IsNot Nothing AndAlso p.HaiRec = 12 AndAlso p.LineID = 2302)
+    End Sub
+
+    <Fact>
+    Public Sub GirderEndsMoveByTheirOffsetsAndOffGridGirdersAreSkipped()
+        SetUpJob()
+        JobData.GGhai(1).OffsetRC.SZ = -100
+        JobData.GGhai(1).OffsetRC.EZ = -100
+        Dim gir = Built().First(Function(p) p IsNot Nothing AndAlso p.LineID = 2402)
+        Assert.Equal(2900.0, gir.SinSz, Tol)
+        AssertPoint(0, -200, 2200, gir.Solids(1).Points(1))
+
+        ' A node on no horizontal plane has no grid numbers: the girder is left out.
+        JobData.KeiNode(3).HID = 9
+        Assert.DoesNotContain(Built(), Function(p) p IsNot Nothing AndAlso p.LineID = 2402)
+    End Sub
+
+End Class
