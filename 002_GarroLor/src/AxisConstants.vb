@@ -112,4 +112,9 @@ Public Class AxisConstants
         Return ""
     End Function
 
+    ' The girder table a polygon's HaiFile names (hidden text, like ano for the small beams).
+    Public Shared Function Β() As String
+        Return ""
+    End Function
+
 End Class

@@ -348,4 +348,40 @@ Partial Public Class DB
 
         WriteFFFSTA = (ErrNumber)
     End Function
+
+    ''' <summary>
+    ''' Every column of the table: the select text RecordExists uses, without its condition.
+    ''' </summary>
+    Private Function CreateSelectStatement(ByVal tableName As String) As String
+        Return My.Resources.CommandSelectFrom + tableName
+    End Function
+
+    ''' <summary>
+    ''' An insert of one row into every column of the table, each value a parameter named after its
+    ''' column (the callers add the parameters under the column names).
+    ''' </summary>
+    Private Function CreateInsertStatement(ByVal tableName As String) As String
+        Dim columns As New List(Of String)
+        ' A table that cannot be read gives an insert without columns, which then fails in the
+        ' caller's Try and is reported there.
+        Try
+            _command.CommandText = CreateSelectStatement(tableName)
+            Using reader As SQLiteDataReader = _command.ExecuteReader(CommandBehavior.SchemaOnly)
+                For i As Integer = 0 To reader.FieldCount - 1
+                    columns.Add(reader.GetName(i))
+                Next
+            End Using
+        Catch ex As Exception
+            _lastErrorMessage = ex.Message
+        End Try
+        Return Sql_INSERT_INTO & tableName & "(" & String.Join(",", columns) & ")" & Sql_VALUES &
+               "(" & String.Join(",", columns.Select(Function(c) "@" & c)) & ")"
+    End Function
+
+    Private NotInheritable Class Utility
+        ''' <summary>The format text with its {0}, {1}... filled in.</summary>
+        Shared Function StringFormatter(ByVal format As String, ParamArray args() As Object) As String
+            Return String.Format(format, args)
+        End Function
+    End Class
 End Class

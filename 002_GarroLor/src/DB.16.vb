@@ -273,7 +273,7 @@ Partial Public Class DB
 
         ' This runs before the wdata checks, so the station table is written even when there are
         ' no piles to insert.
-        Writesokuteisyotable()
+        CreateTables7()
 
         ' A Nothing array is treated as nothing to write and returns 0 after the automatic Close.
         If wdata Is Nothing Then

@@ -691,4 +691,65 @@ Partial Public Class DB
         WriteKEI001 = result
     End Function
 
+    ''' <summary>
+    ''' 工事情報テーブルの1レコードを読み込む. Returns 0 when it was read or the table is empty
+    ''' (rdata then stays a new structure), a SQLite error code or 10000 on failure.
+    ''' </summary>
+    Public Function ReadKEI001(ByRef rdata As FileFormat.KEI001xStructure) As Integer
+        Dim result As Integer = 0
+        rdata = New FileFormat.KEI001xStructure
+        If AutoAccess = True Then Call Open()
+        If Me.GetRecordNumber(DbTables.Kei001.Name, "") < 1 Then
+            If AutoAccess = True Then Call Close()
+            Return result
+        End If
+        Try
+            _command.CommandText = DbTables.Kei001.CreateReadQuery()
+            Using dr As SQLiteDataReader = _command.ExecuteReader()
+                If dr.Read() Then
+                    For i As Integer = 0 To dr.FieldCount - 1
+                        If dr.IsDBNull(i) Then Continue For
+                        Select Case dr.GetName(i)
+                            Case DbTables.Kei001.Title : rdata.Title = CStr(dr(i))
+                            Case DbTables.Kei001.Type : rdata.Type = CInt(dr(i))
+                            Case DbTables.Kei001.Xspan : rdata.Xspan = CInt(dr(i))
+                            Case DbTables.Kei001.Yspan : rdata.Yspan = CInt(dr(i))
+                            Case DbTables.Kei001.Zkai1 : rdata.Zkai1 = CInt(dr(i))
+                            Case DbTables.Kei001.Zkai2 : rdata.Zkai2 = CInt(dr(i))
+                            Case DbTables.Kei001.Zkai3 : rdata.Zkai3 = CInt(dr(i))
+                            Case DbTables.Kei001.Kkai : rdata.KKAI = CInt(dr(i))
+                            Case DbTables.Kei001.GL : rdata.GL = CDbl(dr(i))
+                            Case DbTables.Kei001.NearL : rdata.NearL = CDbl(dr(i))
+                            Case DbTables.Kei001.MaxNID : rdata.MaxNID = CInt(dr(i))
+                            Case DbTables.Kei001.MaxVID : rdata.MaxVID = CInt(dr(i))
+                            Case DbTables.Kei001.MaxHID : rdata.MaxHID = CInt(dr(i))
+                        End Select
+                    Next
+                End If
+            End Using
+        Catch ex As SQLiteException
+            result = ex.ErrorCode
+            _succeeded = False
+        Catch ex As Exception
+            _lastErrorMessage = ex.Message
+            result = 10000
+            _succeeded = False
+        End Try
+        If AutoAccess = True Then Call Close()
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' 工事情報テーブルを作成する (CREATE TABLE IF NOT EXISTS, as ClearMenuOnOff). False on failure.
+    ''' </summary>
+    Private Function CreateKei001Table() As Boolean
+        Try
+            _command.CommandText = DbTables.Kei001.CreateTableIfNotExistQuery()
+            _command.ExecuteNonQuery()
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
+    End Function
+
 End Class

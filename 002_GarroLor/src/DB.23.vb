@@ -190,7 +190,7 @@ Partial Public Class DB
         SQL += CreateTableColumnName.ColumnNames()
         ' The flD and flh column fragments belong only to the GGG table.
         If TableName = GGGSTAx.NameOf_DB_GGG Then
-            SQL += flD
+            SQL += GGGSTAx.flD
             SQL += flh
         End If
         SQL += MGAxLTJoin.Command_CreateTableOption

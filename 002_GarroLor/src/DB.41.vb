@@ -517,4 +517,9 @@ Partial Public Class DB
     End Function
 #End Region
 
+    ''' <summary>Empties the girder placement table, the one whose rows WriteGGGHAI counts.</summary>
+    Private Function DeleteAll() As Boolean
+        Return DeleteFrom(ITEM11.TableName)
+    End Function
+
 End Class

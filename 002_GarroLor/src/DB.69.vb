@@ -620,7 +620,7 @@ Partial Public Class DB
                 End If
                 '端子レコード書き込み
                 If Detail3Ddata(i).Teks IsNot Nothing Then
-                    retc = SaveConnects(i, Detail3Ddata(i).Teks)
+                    retc = SaveKisoKuiSubs(i, Detail3Ddata(i).Teks)
                 End If
 
             Next

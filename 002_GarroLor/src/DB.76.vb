@@ -537,7 +537,7 @@ Partial Public Class DB
                 status = WriteIntSeries(index, wdata(index).ViewRefID)
 
                 'REFERENCE_LAYER_TABLE
-                status = SaveLayers(index, wdata(index).ViewLayer)
+                status = WriteViewStringSeries(index, wdata(index).ViewLayer)
 
             Next
 
@@ -654,7 +654,7 @@ Partial Public Class DB
                     End If
 
                     'REFERENCE_LAYER_TABLE
-                    status = LoadLayers(viewIndex, rdatas(viewIndex).ViewLayer)
+                    status = ReadViewStringSeries(viewIndex, rdatas(viewIndex).ViewLayer)
                     If status <> 0 Then
                         status = 10000
                         Exit For

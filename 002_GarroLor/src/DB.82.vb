@@ -63,7 +63,7 @@ Partial Public Class DB
                         End If
                     Next i
                     '1レコード読込完了
-                    Call SetStructureValue(bn, dn, rdata)
+                    Call SetFieldByKey(bn, dn, ver, rdata)
 
                 End If
             Loop

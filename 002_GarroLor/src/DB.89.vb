@@ -596,4 +596,30 @@ Partial Public Class DB
         End Try
     End Function
 
+    ''' <summary>
+    ''' The bar material detail tables, as CreateTblMateTkTable: the one of the table file
+    ''' (WriteTblMateTkAll) and the one of the job (WriteMateTkAll).
+    ''' </summary>
+    Private Function TryExecuteFirstBatch() As Boolean
+        Dim sql As String = Queries.SqlQueryText.TblMateTkDetailCreate
+        Try
+            _command.CommandText = sql
+            If _command.ExecuteNonQuery() < 0 Then DeleteFrom(Queries.SqlQueryText.TblMateTkDetailName)
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
+    End Function
+
+    Private Function TryExecuteSecondBatch() As Boolean
+        Dim sql As String = Queries.SqlQueryText.MateTkDetailCreate
+        Try
+            _command.CommandText = sql
+            If _command.ExecuteNonQuery() < 0 Then DeleteFrom(Queries.SqlQueryText.MateTkDetailName)
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
+    End Function
+
 End Class

@@ -2682,6 +2682,7 @@ Shared ReadOnly Property L$ = B
 End Class
 Private NotInheritable Class GGGSTAx
 Inherits Global.Queries.HiddenTable
+Shared ReadOnly Property flD$ = B
 Shared ReadOnly Property Command_CreateColumn01$ = B
 Shared ReadOnly Property Command_CreateColumn02$ = B
 Shared ReadOnly Property Command_CreateColumn03$ = B
@@ -2820,6 +2821,9 @@ End Class
 NotInheritable Class Kei001
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property CreateInsertOrReplaceQuery$ = B
+Shared ReadOnly Property CreateReadQuery$ = B
+Shared ReadOnly Property CreateTableIfNotExistQuery$ = B
+Shared ReadOnly Property Name$ = B
 Shared ReadOnly Property GL$ = B
 Shared ReadOnly Property Kkai$ = B
 Shared ReadOnly Property MaxHID$ = B
@@ -3528,10 +3532,57 @@ Shared ReadOnly Property SEUT2$ = B
 Shared ReadOnly Property SEUT3$ = B
 Shared ReadOnly Property SYU$ = B
 End Class
+Shared ReadOnly Property ActiveFlag$ = B
+Shared ReadOnly Property ATU$ = B
 Shared ReadOnly Property DeckDepth$ = B
 Shared ReadOnly Property DeckPit$ = B
 Shared ReadOnly Property DeckWay$ = B
+Shared ReadOnly Property Fugo$ = B
+Shared ReadOnly Property HN1ATU$ = B
+Shared ReadOnly Property HN1LNGα$ = B
+Shared ReadOnly Property HN2ATU$ = B
+Shared ReadOnly Property HN2LNGα$ = B
+Shared ReadOnly Property HOKO$ = B
+Shared ReadOnly Property HTyp$ = B
+Shared ReadOnly Property JYU$ = B
+Shared ReadOnly Property MADT1$ = B
+Shared ReadOnly Property MADT2$ = B
+Shared ReadOnly Property MADT3$ = B
+Shared ReadOnly Property MAUT1$ = B
+Shared ReadOnly Property MAUT2$ = B
+Shared ReadOnly Property MAUT3$ = B
+Shared ReadOnly Property MCDT1$ = B
+Shared ReadOnly Property MCDT2$ = B
+Shared ReadOnly Property MCDT3$ = B
+Shared ReadOnly Property MCUT1$ = B
+Shared ReadOnly Property MCUT2$ = B
+Shared ReadOnly Property MCUT3$ = B
+Shared ReadOnly Property MEDT1$ = B
+Shared ReadOnly Property MEDT2$ = B
+Shared ReadOnly Property MEDT3$ = B
+Shared ReadOnly Property MEUT1$ = B
+Shared ReadOnly Property MEUT2$ = B
+Shared ReadOnly Property MEUT3$ = B
 Shared ReadOnly Property Read$ = B
+Shared ReadOnly Property SADT1$ = B
+Shared ReadOnly Property SADT2$ = B
+Shared ReadOnly Property SADT3$ = B
+Shared ReadOnly Property SAUT1$ = B
+Shared ReadOnly Property SAUT2$ = B
+Shared ReadOnly Property SAUT3$ = B
+Shared ReadOnly Property SCDT1$ = B
+Shared ReadOnly Property SCDT2$ = B
+Shared ReadOnly Property SCDT3$ = B
+Shared ReadOnly Property SCUT1$ = B
+Shared ReadOnly Property SCUT2$ = B
+Shared ReadOnly Property SCUT3$ = B
+Shared ReadOnly Property SEDT1$ = B
+Shared ReadOnly Property SEDT2$ = B
+Shared ReadOnly Property SEDT3$ = B
+Shared ReadOnly Property SEUT1$ = B
+Shared ReadOnly Property SEUT2$ = B
+Shared ReadOnly Property SEUT3$ = B
+Shared ReadOnly Property SYU$ = B
 End Class
 Shared ReadOnly Property TblAccess$ = B
 Shared ReadOnly Property TblAccessCreate$ = B
@@ -5110,6 +5161,11 @@ Private Shared ReadOnly Property CmDeleteData$ = HiddenBlank
 Private NotInheritable Class ExtCmd
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property kkCSTA$ = B
+End Class
+Private NotInheritable Class ContentsMakeDB
+Inherits Global.Queries.HiddenTable
+Shared ReadOnly Property DISTANCE_FX$ = B
+Shared ReadOnly Property DISTANCE_FY$ = B
 End Class
 Private NotInheritable Class YoriKbn
 Inherits Global.Queries.HiddenTable

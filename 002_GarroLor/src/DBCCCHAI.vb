@@ -126,7 +126,7 @@ Partial Public Class DB
         If wdata Is Nothing OrElse UBound(wdata) < 1 Then        'データがない場合
 
             If AutoAccess Then Open()                           ' SQLiteファイルのオープン
-            CreateCCCHAITable()
+            CreateSchema()
             If AutoAccess Then Close()                          ' SQLiteファイルのクローズ
             WriteCCCHAI = d
 
@@ -198,7 +198,7 @@ Partial Public Class DB
         End If
         If AutoAccess Then Open()                           ' SQLiteファイルのオープン
         ' Ensures the table exists before the insert runs.
-        CreateCCCHAITable()                         'テーブルの作成
+        CreateSchema()                         'テーブルの作成
         ' 登録文の生成
         str = SqlQueryText.νΞ
         str = str & SqlQueryText.θо

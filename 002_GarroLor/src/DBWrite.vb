@@ -354,10 +354,10 @@ Partial Public Class DB
 
                 If ret > 0 Then ret = 0
 
-                ' InsertDetails handles its own exceptions and returns a code, so a failing entry
+                ' SaveSlabHaikin handles its own exceptions and returns a code, so a failing entry
                 ' does not stop the loop. ret ends as the last entry's detail result, and the
                 ' control-row count above is discarded.
-                ret = InsertDetails(i, TblSlabHaikinCtrlData(i).TblSlabHaikin)
+                ret = SaveSlabHaikin(i, TblSlabHaikinCtrlData(i).TblSlabHaikin)
             Next
         Catch ex As SQLiteException
             ret = ex.ErrorCode
@@ -460,7 +460,7 @@ Partial Public Class DB
                     ' WriteTblSlabHaikinAll stores each entry's 1-based position as that ID. Each
                     ' call overwrites ret, so only the last entry's result reaches the
                     ' default-data check below.
-                    ret = LoadDetails(TblSlabHaikinCtrlData(i).TblID, TblSlabHaikinCtrlData(i).TblSlabHaikin)
+                    ret = LoadSlabHaikin(TblSlabHaikinCtrlData(i).TblID, TblSlabHaikinCtrlData(i).TblSlabHaikin)
                 Next
 
             End If

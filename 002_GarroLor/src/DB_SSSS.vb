@@ -58,7 +58,7 @@ Partial Public Class DB
                     If Not Rd_SQLite.HasRows Then
                         Exit Do
                     End If
-                    With SQL.SSSSTA
+                    With New SQL.SSSSTA
                         ' Columns are matched by name, not position, so column order in the query
                         ' does not matter and unknown columns are ignored. A NULL column leaves
                         ' the field at whatever the new instance held.

@@ -131,6 +131,49 @@ Public Class DefaultDataSet
     Public Shared Sub Init(ByRef Data As FileFormat.RebarL1L2CtrlxStructure)
         Data = New FileFormat.RebarL1L2CtrlxStructure With {.TblID = 1, .TableName = DefName, .UseFlag = UseOn}
     End Sub
+    ''' <summary>
+    ''' The rolled channel and angle tables: one entry, in use, with no sizes (the sizes come from
+    ''' the table file).
+    ''' </summary>
+    Public Shared Function SetDefaultRolC() As FileFormat.RolCCtrlxStructure()
+        Return {New FileFormat.RolCCtrlxStructure, New FileFormat.RolCCtrlxStructure With {.TblID = 1, .TableName = DefName, .UseFlag = UseOn}}
+    End Function
+
+    Public Shared Function SetDefaultRolL() As FileFormat.RolLCtrlxStructure()
+        Return {New FileFormat.RolLCtrlxStructure, New FileFormat.RolLCtrlxStructure With {.TblID = 1, .TableName = DefName, .UseFlag = UseOn}}
+    End Function
+    Public Shared Function GetTblConvComnDefaultDataSet() As FileFormat.TblConvComnCtrlxStructure()
+        Return {New FileFormat.TblConvComnCtrlxStructure, New FileFormat.TblConvComnCtrlxStructure With {.TblID = 1, .TableName = DefName, .UseFlag = UseOn}}
+    End Function
+
+    ''' <summary>
+    ''' The high-strength bars known without a table: none (the bar list itself is held by no file),
+    ''' so only the placeholder slot.
+    ''' </summary>
+    Public Shared Function ib() As FileFormat.HIGHBARxStructure()
+        Return {New FileFormat.HIGHBARxStructure}
+    End Function
+    ''' <summary>
+    ''' The steel materials known without a table: none (the list itself is held by no file), so
+    ''' only the placeholder slot.
+    ''' </summary>
+    Public Shared Function jxr() As FileFormat.KOZAIxStructure()
+        Return {New FileFormat.KOZAIxStructure}
+    End Function
+
+    ''' <summary>
+    ''' The column bases known without a table: none (the catalogue is held by no file), so only
+    ''' the placeholder slot. ColBase is the same set.
+    ''' </summary>
+    Public Shared Function GetColumnBaseDefaultDataSet() As FileFormat.ColumnBasexStructure()
+        Return {New FileFormat.ColumnBasexStructure}
+    End Function
+
+    Public Shared ReadOnly Property ColBase As FileFormat.ColumnBasexStructure()
+        Get
+            Return GetColumnBaseDefaultDataSet()
+        End Get
+    End Property
 #End Region
 
 End Class

@@ -6,16 +6,6 @@ Imports SBIMtool.SBCODE
 Partial Public Class JikuTool
 
     ''' <summary>
-    ''' While this is Nothing, INDNODE scans JobData.KeiNode instead.
-    ''' </summary>
-    Private Shared kp(,,) As Integer ' KEINODE検索用ノード配列
-
-    ''' <summary>
-    ''' Kept between calls of JikuNameChange.
-    ''' </summary>
-    Private Shared ki As String
-
-    ''' <summary>
     ''' 通り名称ファイルからレイヤ，通り名称を変更する
     ''' </summary>
     Public Shared Sub JikuNameChange(Optional IOjob As String = "")
@@ -95,9 +85,9 @@ Partial Public Class JikuTool
     ''' <param name="Z">Z座標値[mm]</param>
     ''' <returns>接合度情報のインデックス</returns>
     Public Shared Function INDNODE(ByVal X As Integer, ByVal Y As Integer, ByVal Z As Integer) As Integer
-        ' Once kp is filled, its element at (X, Y, Z) is returned unchanged and the KeiNode
-        ' scan is skipped. X, Y and Z must then lie within the bounds of kp.
-        If kp IsNot Nothing Then Return kp(X, Y, Z)
+        ' Once NodeIndex is filled, its element at (X, Y, Z) is returned unchanged and the KeiNode
+        ' scan is skipped. X, Y and Z must then lie within the bounds of NodeIndex.
+        If NodeIndex IsNot Nothing Then Return NodeIndex(X, Y, Z)
 
         Dim NoID As Integer, i As Integer
         Dim IndNo As Integer
@@ -112,9 +102,9 @@ Partial Public Class JikuTool
             Return NoID
         End If
 
-        z1 = lb(Z, 1)
-        x1 = la(X, 1)
-        y1 = la(Y, 2)
+        z1 = INZPLANE(Z, 1)
+        x1 = INXPLANE(X, 1)
+        y1 = INXPLANE(Y, 2)
 
         ' The first row matching all three IDs wins, and later duplicates are never returned.
         For i = 1 To UBound(JobData.KeiNode)
@@ -136,7 +126,7 @@ Partial Public Class JikuTool
     ''' <param name="Z">Z座標値[mm]</param>
     ''' <returns>接合度情報のインデックス</returns>
     Public Shared Function INDNODE(ByVal X As Integer, ByVal Y As Integer, ByVal Z As Integer, ByVal Nsx As Integer, ByVal Nsy As Integer, ByVal Nsz As Integer, ByRef K001 As FileFormat.KEI001xStructure, ByVal Vplane() As FileFormat.VerticalPlanexStructure, ByVal Hplane() As FileFormat.HorizontalPlanexStructure, ByVal Knode() As FileFormat.KEINODExStructure) As Integer
-        ' This overload uses only the arrays passed in and never reads kp, so the result
+        ' This overload uses only the arrays passed in and never reads NodeIndex, so the result
         ' depends on the arguments alone.
         Dim NoID As Integer, I As Integer
         Dim IndNo As Integer
@@ -150,9 +140,9 @@ Partial Public Class JikuTool
             Return NoID
         End If
 
-        z1 = la(Z, 1, Nsz, K001, Hplane)
-        x1 = la(X, 1, Nsx, Nsy, K001, Vplane)
-        y1 = la(Y, 2, Nsx, Nsy, K001, Vplane)
+        z1 = INZPLANE(Z, 1, Nsz, K001, Hplane)
+        x1 = INXPLANE(X, 1, Nsx, Nsy, K001, Vplane)
+        y1 = INXPLANE(Y, 2, Nsx, Nsy, K001, Vplane)
 
 
         For I = 1 To UBound(Knode)
@@ -417,27 +407,27 @@ Partial Public Class JikuTool
                     iu = iu + 1
                     ReDim Preserve stock.GBtmAnc(iu)
                     stock.GBtmAnc(iu) = New FileFormat.GBTMANCxStructure
-                    stock.GBtmAnc(id).BBB = stock.GBtmAnc(index).BBB
-                    stock.GBtmAnc(id).CBB = stock.GBtmAnc(index).CBB
-                    stock.GBtmAnc(id).CFB = stock.GBtmAnc(index).CFB
-                    stock.GBtmAnc(id).CFG = stock.GBtmAnc(index).CFG
-                    stock.GBtmAnc(id).CGG = stock.GBtmAnc(index).CGG
-                    stock.GBtmAnc(id).FBB = stock.GBtmAnc(index).FBB
-                    stock.GBtmAnc(id).FGG = stock.GBtmAnc(index).FGG
-                    stock.GBtmAnc(id).GGG = stock.GBtmAnc(index).GGG
+                    stock.GBtmAnc(id).BeamGapMain = stock.GBtmAnc(index).BeamGapMain
+                    stock.GBtmAnc(id).ColumnBeamGap = stock.GBtmAnc(index).ColumnBeamGap
+                    stock.GBtmAnc(id).ColumnFlangeBeamGap = stock.GBtmAnc(index).ColumnFlangeBeamGap
+                    stock.GBtmAnc(id).ColumnFlangeGirderGap = stock.GBtmAnc(index).ColumnFlangeGirderGap
+                    stock.GBtmAnc(id).ColumnGirderGap = stock.GBtmAnc(index).ColumnGirderGap
+                    stock.GBtmAnc(id).FlangeBeamGap = stock.GBtmAnc(index).FlangeBeamGap
+                    stock.GBtmAnc(id).FlangeGirderGap = stock.GBtmAnc(index).FlangeGirderGap
+                    stock.GBtmAnc(id).GirderGapMain = stock.GBtmAnc(index).GirderGapMain
 
                     ' 間に挿入
                     Dim ic As Integer
                     ' Top down, so no row is overwritten before it is copied.
                     For ic = iu To id + 1 Step -1
-                        stock.GBtmAnc(ic).BBB = stock.GBtmAnc(ic - 1).BBB
-                        stock.GBtmAnc(ic).CBB = stock.GBtmAnc(ic - 1).CBB
-                        stock.GBtmAnc(ic).CFB = stock.GBtmAnc(ic - 1).CFB
-                        stock.GBtmAnc(ic).CFG = stock.GBtmAnc(ic - 1).CFG
-                        stock.GBtmAnc(ic).CGG = stock.GBtmAnc(ic - 1).CGG
-                        stock.GBtmAnc(ic).FBB = stock.GBtmAnc(ic - 1).FBB
-                        stock.GBtmAnc(ic).FGG = stock.GBtmAnc(ic - 1).FGG
-                        stock.GBtmAnc(ic).GGG = stock.GBtmAnc(ic - 1).GGG
+                        stock.GBtmAnc(ic).BeamGapMain = stock.GBtmAnc(ic - 1).BeamGapMain
+                        stock.GBtmAnc(ic).ColumnBeamGap = stock.GBtmAnc(ic - 1).ColumnBeamGap
+                        stock.GBtmAnc(ic).ColumnFlangeBeamGap = stock.GBtmAnc(ic - 1).ColumnFlangeBeamGap
+                        stock.GBtmAnc(ic).ColumnFlangeGirderGap = stock.GBtmAnc(ic - 1).ColumnFlangeGirderGap
+                        stock.GBtmAnc(ic).ColumnGirderGap = stock.GBtmAnc(ic - 1).ColumnGirderGap
+                        stock.GBtmAnc(ic).FlangeBeamGap = stock.GBtmAnc(ic - 1).FlangeBeamGap
+                        stock.GBtmAnc(ic).FlangeGirderGap = stock.GBtmAnc(ic - 1).FlangeGirderGap
+                        stock.GBtmAnc(ic).GirderGapMain = stock.GBtmAnc(ic - 1).GirderGapMain
                     Next
 
                 End If
@@ -455,14 +445,14 @@ Partial Public Class JikuTool
                     ' 間の詰め
                     Dim ic As Integer
                     For ic = index To iu - 1
-                        stock.GBtmAnc(ic).BBB = stock.GBtmAnc(ic + 1).BBB
-                        stock.GBtmAnc(ic).CBB = stock.GBtmAnc(ic + 1).CBB
-                        stock.GBtmAnc(ic).CFB = stock.GBtmAnc(ic + 1).CFB
-                        stock.GBtmAnc(ic).CFG = stock.GBtmAnc(ic + 1).CFG
-                        stock.GBtmAnc(ic).CGG = stock.GBtmAnc(ic + 1).CGG
-                        stock.GBtmAnc(ic).FBB = stock.GBtmAnc(ic + 1).FBB
-                        stock.GBtmAnc(ic).FGG = stock.GBtmAnc(ic + 1).FGG
-                        stock.GBtmAnc(ic).GGG = stock.GBtmAnc(ic + 1).GGG
+                        stock.GBtmAnc(ic).BeamGapMain = stock.GBtmAnc(ic + 1).BeamGapMain
+                        stock.GBtmAnc(ic).ColumnBeamGap = stock.GBtmAnc(ic + 1).ColumnBeamGap
+                        stock.GBtmAnc(ic).ColumnFlangeBeamGap = stock.GBtmAnc(ic + 1).ColumnFlangeBeamGap
+                        stock.GBtmAnc(ic).ColumnFlangeGirderGap = stock.GBtmAnc(ic + 1).ColumnFlangeGirderGap
+                        stock.GBtmAnc(ic).ColumnGirderGap = stock.GBtmAnc(ic + 1).ColumnGirderGap
+                        stock.GBtmAnc(ic).FlangeBeamGap = stock.GBtmAnc(ic + 1).FlangeBeamGap
+                        stock.GBtmAnc(ic).FlangeGirderGap = stock.GBtmAnc(ic + 1).FlangeGirderGap
+                        stock.GBtmAnc(ic).GirderGapMain = stock.GBtmAnc(ic + 1).GirderGapMain
                     Next
 
                     ReDim Preserve stock.GBtmAnc(iu - 1)

@@ -727,12 +727,12 @@ ExitSub:
                             retCode = CoordTool.CalcCircleCircleCrossPoint(Clc, Crc, CP1, CP2)
 
                             If retCode = 1 Then
-                                NID = la(i4, i3, iz, MinX, MinY, MinZ, MinID)
+                                NID = NODEARRAY(i4, i3, iz, MinX, MinY, MinZ, MinID)
                                 JobData.KeiNode(NID).PosiX = CP1.x
                                 JobData.KeiNode(NID).PosiY = CP1.y
                                 JobData.KeiNode(NID).PosiZ = Zst(iz)
                             ElseIf retCode = 2 Then
-                                NID = la(i4, i3, iz, MinX, MinY, MinZ, MinID)
+                                NID = NODEARRAY(i4, i3, iz, MinX, MinY, MinZ, MinID)
                                 JobData.KeiNode(NID).PosiX = CP2.x
                                 JobData.KeiNode(NID).PosiY = CP2.y
                                 JobData.KeiNode(NID).PosiZ = Zst(iz)
@@ -757,7 +757,7 @@ ExitSub:
                             CoordTool.LineCircleCrossPoint(Ln, Crc.cx, Crc.cy, Crc.r, Crc.r1, Crc.r2, CP1, CP2, CrossStatus)
 
                             If (CrossStatus And 4) <> 0 Then
-                                NID = la(i4, i3, iz, MinX, MinY, MinZ, MinID)
+                                NID = NODEARRAY(i4, i3, iz, MinX, MinY, MinZ, MinID)
                                 JobData.KeiNode(NID).PosiX = CP1.x
                                 JobData.KeiNode(NID).PosiY = CP1.y
                                 JobData.KeiNode(NID).PosiZ = Zst(iz)
@@ -785,7 +785,7 @@ ExitSub:
                             CoordTool.LineCircleCrossPoint(Ln, Crc.cx, Crc.cy, Crc.r, Crc.r1, Crc.r2, CP1, CP2, CrossStatus)
 
                             If (CrossStatus And 4) <> 0 Then
-                                NID = la(i4, i3, iz, MinX, MinY, MinZ, MinID)
+                                NID = NODEARRAY(i4, i3, iz, MinX, MinY, MinZ, MinID)
                                 JobData.KeiNode(NID).PosiX = CP1.x
                                 JobData.KeiNode(NID).PosiY = CP1.y
                                 JobData.KeiNode(NID).PosiZ = Zst(iz)
@@ -793,7 +793,7 @@ ExitSub:
 
 
                         Else
-                            NID = la(i4, i3, iz, MinX, MinY, MinZ, MinID)
+                            NID = NODEARRAY(i4, i3, iz, MinX, MinY, MinZ, MinID)
                             JobData.KeiNode(NID).PosiX = Xst(i4)
                             JobData.KeiNode(NID).PosiY = Yst(i3)
                             JobData.KeiNode(NID).PosiZ = Zst(iz)
@@ -810,7 +810,7 @@ ExitSub:
                     If Not (i5 > 0 And i5 < JobData.Nspz + 2 And i6 > 0 And i6 < JobData.Nspy + 2 And i7 > 0 And i7 < JobData.Nspx + 2) Then
                         ' The shell nodes are reset to plain grid coordinates, matching the shell
                         ' that kxo builds.
-                        NID = la(i7, i6, i5, MinX, MinY, MinZ, MinID)
+                        NID = NODEARRAY(i7, i6, i5, MinX, MinY, MinZ, MinID)
                         JobData.KeiNode(NID).PosiX = Xst(i7)
                         JobData.KeiNode(NID).PosiY = Yst(i6)
                         JobData.KeiNode(NID).PosiZ = Zst(i5)

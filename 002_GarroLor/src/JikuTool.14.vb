@@ -405,11 +405,11 @@ Partial Public Class JikuTool
     End Function
 
     ''' <summary>
-    ''' Compares each axis separately against NearDist, so points match within a box, not a sphere.
-    ''' A gap exactly equal to NearDist still counts as the same.
+    ''' Compares each axis separately against KEI001.NearL, so points match within a box, not a sphere.
+    ''' A gap exactly equal to NearL still counts as the same.
     ''' </summary>
     Private Shared Function ISSAME(x1 As Double, Y1 As Double, Z1 As Double, x2 As Double, Y2 As Double, Z2 As Double) As Boolean
-        If Math.Abs(x2 - x1) > NearDist Or Math.Abs(Y2 - Y1) > NearDist Or Math.Abs(Z2 - Z1) > NearDist Then
+        If Math.Abs(x2 - x1) > KEI001.NearL Or Math.Abs(Y2 - Y1) > KEI001.NearL Or Math.Abs(Z2 - Z1) > KEI001.NearL Then
             ISSAME = False
         Else
             ISSAME = True
@@ -420,7 +420,7 @@ Partial Public Class JikuTool
     Private Shared Function NODEARRAY(Xn As Integer, Yn As Integer, Zn As Integer, ByRef Z As Integer, ByRef X As Integer, ByRef Y As Integer, ByRef IDX As Integer) As Integer
         ' X, Y and Z are set from kr, kt and ku on both paths. With no nodes loaded, a new ID is
         ' taken from KEI001.MaxNID (10 gives IDX 11 and MaxNID 11) and 0 is returned. Otherwise
-        ' IDX and the result both equal kp at that position.
+        ' IDX and the result both equal NodeIndex at that position.
         Dim IDXT As Integer
 
         Z = ku(Zn)
@@ -434,7 +434,7 @@ Partial Public Class JikuTool
             NODEARRAY = IDXT
             Exit Function
         End If
-        IDXT = kp(Xn, Yn, Zn)
+        IDXT = NodeIndex(Xn, Yn, Zn)
         IDX = IDXT
         NODEARRAY = IDXT
 
@@ -442,7 +442,7 @@ Partial Public Class JikuTool
 
 
     '2409
-    Private Shared Function ENKOCHECK(i As Integer, j As Integer, k As Integer, ByRef EIDX As Integer) As Integer
+    Private Shared Function la(i As Integer, j As Integer, k As Integer, ByRef EIDX As Integer) As Integer
 
         'neighborhood ID
 

@@ -33,12 +33,12 @@ Partial Public Class JikuTool
         If OffsetX > 0 Then
             ' These are looked up before the planes are renumbered, so HID1 and HID2 are, in the
             ' old numbering, the axes on each side of where the new one goes. They are passed to
-            ' FindNearXY.
-            HID1 = FindHaniID(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-            HID2 = FindHaniID(Xno + 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            ' la.
+            HID1 = INXPLANE(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            HID2 = INXPLANE(Xno + 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         Else
-            HID1 = FindHaniID(Xno - 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-            HID2 = FindHaniID(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            HID1 = INXPLANE(Xno - 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            HID2 = INXPLANE(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         End If
 
         If GaugeFlag = True Then
@@ -196,8 +196,8 @@ Partial Public Class JikuTool
         Dim NewY As Double
         ' After renumbering, NXSpan is the original axis Xno and NVS is the new axis. Nodes on the
         ' first are copied to the second.
-        w_XVID = FindHaniID(NXSpan, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-        w_XVID2 = FindHaniID(NVS, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        w_XVID = INXPLANE(NXSpan, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        w_XVID2 = INXPLANE(NVS, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         Ks = 0
         NV = UBound(JobClone.KeiNode)
         ' NV is fixed before copies are appended, so the loop never revisits the copies.
@@ -213,7 +213,7 @@ Partial Public Class JikuTool
             If JobClone.KeiNode(Nnd).VID1 = w_XVID Then
                 ' A negative result means no nearby point was found, and the copy is then the
                 ' original shifted by OffsetX with the same PosiY.
-                If FindNearXY(JobClone.KeiNode(Nnd).HID, HID1, HID2, JobClone.KeiNode(Nnd).VID2,
+                If la(JobClone.KeiNode(Nnd).HID, HID1, HID2, JobClone.KeiNode(Nnd).VID2,
                                     JobClone.KeiNode(Nnd).PosiX + OffsetX, 1, NewX, NewY,
                                     JobClone.KeiNode) < 0 Then
                     NewX = JobClone.KeiNode(Nnd).PosiX + OffsetX
@@ -266,7 +266,7 @@ Partial Public Class JikuTool
             End If
 
             If JobClone.KeiTori(Nnd).VID1 = w_XVID Then
-                If FindNearXY(JobClone.KeiTori(Nnd).HID, HID1, HID2, JobClone.KeiTori(Nnd).VID2,
+                If la(JobClone.KeiTori(Nnd).HID, HID1, HID2, JobClone.KeiTori(Nnd).VID2,
                                     JobClone.KeiTori(Nnd).PosiX + OffsetX, 1, NewX, NewY,
                                     JobClone.KeiTori) < 0 Then
                     NewX = JobClone.KeiTori(Nnd).PosiX + OffsetX
@@ -409,14 +409,14 @@ Partial Public Class JikuTool
 
         Dim JobClone As JobData.StockData
         JobClone = New JobData.StockData()
-        MakeJobClone(JobClone) 'JobDataのcloneを作成
+        CopyJobData(JobClone) 'JobDataのcloneを作成
 
         ' Deletion runs on the clone. JobData is only overwritten after XJikuDeleteData returns,
-        ' and SetVID_SCOL then runs on the copied data.
+        ' and WRITEJIKUTOOL then saves the copied data.
         XJikuDeleteData(JobClone, Xno, True, GaugeFlag, GaugeTxt, GaugePer)
 
         JobClone.CopyToJobData 'cloneをJobDataにコピー
-        SetVID_SCOL() 'set VID SCOL ToolKei へ
+        WRITEJIKUTOOL() 'set VID SCOL ToolKei へ
         If GaugeFlag Then BasicTool.GaugeProgress.GaugeClose() 'Gauge閉じる
 
     End Sub

@@ -16,11 +16,11 @@ Partial Public Class JikuTool
         Dim GPos As Integer = 0
         Dim GMax As Integer = 100
 
-        ' All three IDs are taken while Nspx still holds the old count, because JikuNoToVID is
+        ' All three IDs are taken while Nspx still holds the old count, because INXPLANE is
         ' given Nspx. Moving them below the decrement would resolve different planes.
-        VID = JikuTool.JikuNoToVID(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-        VID0 = JikuTool.JikuNoToVID(0, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-        VID2 = JikuTool.JikuNoToVID(JobClone.Nspx + 2, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        VID = JikuTool.INXPLANE(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        VID0 = JikuTool.INXPLANE(0, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        VID2 = JikuTool.INXPLANE(JobClone.Nspx + 2, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         '終端が削れれたら左端から一つオフセットする。埋め戻しも同様
         dVal = JobClone.SpanTX(1)
         dVal2 = JobClone.KEI002.Xspan(JobClone.Nspx)
@@ -352,7 +352,7 @@ Partial Public Class JikuTool
 
 
         '各種断面・展開図の横通し再定義--------------------------
-        Call JikuStockToYokoReDefine(JobClone, VID, 1, Nothing)
+        Call la(JobClone, VID, 1)
 
         If GaugeFlag Then
             GaugePer(1) = 100
@@ -401,7 +401,7 @@ Partial Public Class JikuTool
         Dim JobClone As New JobData.StockData
 
         '作業用クローン用配列の初期化
-        Call InitJobClone(JobClone)
+        Call CopyJobData(JobClone)
 
 
         Call JikuTool.YJikuAddData(JobClone, Yno, OffsetY, NewName, True, GaugeFlag, Gtxt, GPer)
@@ -409,7 +409,7 @@ Partial Public Class JikuTool
         'JikuStockコピー
         JobClone.CopyToJobData()
 
-        Call InitRebarGroupSpan()
+        Call WRITEJIKUTOOL()
 
         If GaugeFlag Then
             Call BasicTool.GaugeProgress.GaugeClose()

@@ -15,7 +15,7 @@ Partial Public Class JikuTool
         Dim GomiX As Double, GomiY As Double
         Dim GaugeNow As Integer = 0
         Dim GaugeMaxCount As Integer = 100
-        ' Nspy is raised first because the ReDims, span loops and YToInn calls below all work with
+        ' Nspy is raised first because the ReDims, span loops and INXPLANE calls below all work with
         ' the new count.
         JobClone.Nspy = JobClone.Nspy + 1
         JobClone.KEI001.Yspan = JobClone.Nspy
@@ -28,11 +28,11 @@ Partial Public Class JikuTool
         If OffsetY > 0.0 Then
             ' MinInnY and MaxInnY bracket the span being split. They are taken before the planes
             ' are renumbered.
-            MinInnY = YToInn(Yno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-            MaxInnY = YToInn(Yno + 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            MinInnY = INXPLANE(Yno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            MaxInnY = INXPLANE(Yno + 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         Else
-            MinInnY = YToInn(Yno - 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-            MaxInnY = YToInn(Yno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            MinInnY = INXPLANE(Yno - 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+            MaxInnY = INXPLANE(Yno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         End If
 
         If GaugeFlag = True Then
@@ -165,8 +165,8 @@ Partial Public Class JikuTool
         Next Temp
         ' Both are resolved after the renumbering: StartInnY is the original line and EndInnY is
         ' the new one.
-        StartInnY = YToInn(BaseInnY, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-        EndInnY = YToInn(AddTno, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        StartInnY = INXPLANE(BaseInnY, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        EndInnY = INXPLANE(AddTno, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         AddY = 0
 
         'ノード作成
@@ -182,11 +182,11 @@ Partial Public Class JikuTool
             End If
             '追加するY列のノードを探してくる
             If JobClone.KeiNode(Temp).VID2 = StartInnY Then
-                ' When YjikiChecker returns a negative value, the node is copied straight across
+                ' When la returns a negative value, the node is copied straight across
                 ' by OffsetY. Otherwise the coordinates it returns are used.
                 Temp2 = JobClone.KeiNode(Temp).HID
                 'XYの交点座標を得る
-                If YjikiChecker(Temp2, MinInnY, MaxInnY, JobClone.KeiNode(Temp).VID2, JobClone.KeiNode(Temp).PosiY + OffsetY, 2,
+                If la(Temp2, MinInnY, MaxInnY, JobClone.KeiNode(Temp).VID2, JobClone.KeiNode(Temp).PosiY + OffsetY, 2,
                     GomiX, GomiY, JobClone.KeiNode) < 0 Then
                     GomiY = JobClone.KeiNode(Temp).PosiY + OffsetY
                     GomiX = JobClone.KeiNode(Temp).PosiX
@@ -239,7 +239,7 @@ Partial Public Class JikuTool
             If JobClone.KeiTori(Temp).VID2 = StartInnY Then
                 Temp2 = JobClone.KeiTori(Temp).HID
                 'XYの交点座標を得る
-                If YjikiChecker(Temp2, MinInnY, MaxInnY, JobClone.KeiTori(Temp).VID2, JobClone.KeiTori(Temp).PosiY + OffsetY, 2,
+                If la(Temp2, MinInnY, MaxInnY, JobClone.KeiTori(Temp).VID2, JobClone.KeiTori(Temp).PosiY + OffsetY, 2,
                     GomiX, GomiY, JobClone.KeiTori) < 0 Then
                     GomiY = JobClone.KeiTori(Temp).PosiY + OffsetY
                     GomiX = JobClone.KeiTori(Temp).PosiX
@@ -363,12 +363,12 @@ Partial Public Class JikuTool
         End If
         ' Changes are made on mJobData and copied back only after YJikuDeleteData has finished.
         Dim mJobData As New JobData.StockData
-        Call JobBack(mJobData)
+        Call CopyJobData(mJobData)
 
         YJikuDeleteData(mJobData, Yno, True, GaugeFlag, GaugeTxt, GaugePer)
         mJobData.CopyToJobData()
 
-        Call JobCopyBack()
+        Call WRITEJIKUTOOL()
         If GaugeFlag = True Then
             BasicTool.GaugeProgress.GaugeClose()
         End If

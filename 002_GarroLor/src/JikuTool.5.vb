@@ -25,12 +25,12 @@ Partial Public Class JikuTool
         Dim GaugeALLMake As Integer = 100  'Gauge全体量指定
 
         '指定添字から始まる格子ラインを新規HIDで消去
-        YnoB = HinshuHsearch(Yno, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        YnoB = INXPLANE(Yno, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         ' These lookups, and the first and last spans below, are taken while Nspy still holds its
         ' old value. bf is looked up with old Nspy + 2, and yoff and yoff2 are the spans lost when
         ' the first or last line goes. For spans 3000, 4000, 5000, yoff is 3000 and yoff2 is 5000.
-        YnoC = HinshuHsearch(0, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
-        bf = HinshuHsearch(JobClone.Nspy + 2, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        YnoC = INXPLANE(0, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
+        bf = INXPLANE(JobClone.Nspy + 2, 2, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
 
         yoff = JobClone.KEI002.Yspan(1)
         yoff2 = JobClone.KEI002.Yspan(JobClone.Nspy)
@@ -380,7 +380,7 @@ Partial Public Class JikuTool
         End If
 
         'point配列の更新
-        KarisyouCall(JobClone, YnoB, 2, Nothing)
+        la(JobClone, YnoB, 2)
         If GaugeFlag Then
             GaugePer(1) = 100
             BasicTool.GaugeProgress.GaugePercent(GaugePer(1), GaugeTxt(1))
@@ -423,14 +423,14 @@ Partial Public Class JikuTool
 
         ' All edits go to a cleared clone, and JobData changes only at CopyToJobData.
         Dim JobClone As New JobData.StockData
-        DoClear(JobClone)
+        CopyJobData(JobClone)
 
         ZJikuAddData(JobClone, Zno, OffsetZ, NewName, True, GaugeFlag, GaugeTxt, GaugePer)
 
-        ' The clone is written back before SEKKEI is called and before the gauge closes.
+        ' The clone is written back before WRITEJIKUTOOL is called and before the gauge closes.
         JobClone.CopyToJobData()
 
-        SEKKEI()
+        WRITEJIKUTOOL()
         If GaugeFlag Then
             BasicTool.GaugeProgress.GaugeClose()
         End If

@@ -243,11 +243,11 @@ Partial Public Class JikuTool
 
         '階のNIDを取得(変更後の階)
         Dim TNowID As Integer
-        TNowID = LevelToTID(OffsetZSwapNo, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
+        TNowID = INZPLANE(OffsetZSwapNo, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
 
         '階のNIDを取得(変更前の階)
         Dim BNowID As Integer
-        BNowID = LevelToTID(NewZno, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
+        BNowID = INZPLANE(NewZno, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
 
         UpperTiMaxNo = 0
         ' Stack is taken before appending, so the copies added in the loop are never revisited.
@@ -472,11 +472,11 @@ Jump28:
         End If
 
         ' These receive JobClone with counts, spans, names and planes already updated.
-        Call ADDZTIK010(JobClone, Zno, OffsetZ)
-        Call ADDZTIK011(JobClone, Zno, OffsetZ)
-        Call ADDZTIK012(JobClone, Zno, OffsetZ)
-        Call ZJikuAddDataKEI014(JobClone, Zno, OffsetZ)
-        Call ZJikuAddDataKEI015(JobClone, Zno, OffsetZ)
+        Call le(JobClone, Zno, OffsetZ)
+        Call lc(JobClone, Zno, OffsetZ)
+        Call ld(JobClone, Zno, OffsetZ)
+        Call InsertMateArray(JobClone, Zno, OffsetZ)
+        Call lb(JobClone, Zno, OffsetZ)
 
 
         ' Near-point progress uses gauge slot 2.
@@ -514,16 +514,16 @@ Jump28:
         End If
 
         ' All edits go to WKJobDataClone and reach JobData only through CopyToJobData.
-        ' ZJikuDeleteKEI017 runs after that copy.
+        ' WRITEJIKUTOOL runs after that copy.
         Dim WKJobDataClone As New JobData.StockData
 
-        Call ZJikuDeleteKEI015(WKJobDataClone)
+        Call CopyJobData(WKJobDataClone)
 
         Call ZJikuDeleteData(WKJobDataClone, Zno, True, GaugeFlag, GaugeTxt, GaugePer)
 
         Call WKJobDataClone.CopyToJobData()
 
-        Call ZJikuDeleteKEI017()
+        Call WRITEJIKUTOOL()
 
 
         If GaugeFlag = True Then

@@ -25,9 +25,9 @@ Partial Public Class JikuTool
         Dim GaugeVal100 As Integer = 100
         ' nb, nc and nd are looked up while Nspz still holds the old count, so nd uses the old
         ' Nspz + 2. The node and member shifts below rely on these pre-deletion IDs.
-        nb = FindZnoHorizon(Zno, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
-        nc = FindZnoHorizon(0, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
-        nd = FindZnoHorizon(JobClone.Nspz + 2, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
+        nb = INZPLANE(Zno, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
+        nc = INZPLANE(0, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
+        nd = INZPLANE(JobClone.Nspz + 2, 1, JobClone.Nspz, JobClone.KEI001, JobClone.HorizontalPlane)
 
         ' Read before the spans shift. ZZStart is the first span and ZZEnd the last; they are the
         ' Z offsets taken away when the bottom or top line goes.
@@ -39,7 +39,7 @@ Partial Public Class JikuTool
         NZ2 = JobClone.KEI001.Zkai1 + JobClone.KEI001.Zkai2 + JobClone.KEI001.Zkai3 + 1
         ReDim ZX11(NZ2 + 1)
         ' ZX11 maps each Syu = 1 plane's Zno to its HID under the old numbering, with Zno -1 going
-        ' to slot 0 and -2 to slot NZ2 + 1. HZSearch gets it at the end, so it must be built
+        ' to slot 0 and -2 to slot NZ2 + 1. la gets it at the end, so it must be built
         ' before HorizontalPlane is renumbered.
         For m = 1 To UBound(JobClone.HorizontalPlane) Step 1
             If JobClone.HorizontalPlane(m).Syu = 1 Then
@@ -395,13 +395,13 @@ Partial Public Class JikuTool
         End If
 
         ' These run after the arrays above are compacted and Nspz is reduced.
-        ZZ_ZZDelete(JobClone, Zno)
-        ZX_ZXDelete(JobClone, Zno)
-        ZN_ZNDelete(JobClone, Zno)
-        ZS_ZSDelete(JobClone, Zno)
-        ZL_ZLDelete(JobClone, Zno)
+        le(JobClone, Zno)
+        lc(JobClone, Zno)
+        ld(JobClone, Zno)
+        DeleteMateArray(JobClone, Zno)
+        lb(JobClone, Zno)
 
-        HZSearch(JobClone, nb, 0, ZX11)
+        la(JobClone, nb, 0, ZX11)
 
         If GaugeFlag = True Then
             GaugePer(1) = 100

@@ -7,7 +7,6 @@ Imports System.Data.SQLite
 Imports System.Math
 
 Partial Public Class JikuTool
-    Inherits Tool
 
     '---------------------------------------------------------------------------
     '   機　能：材料データ配列要素を挿入する(材料１軸分)

@@ -17,15 +17,12 @@ Partial Public Class JikuTool
     Shared Work6 As Double
     Shared NodeIndex(,,) As Integer
     Shared NodeXYZ() As XYZNO
-    Shared XIndexVID() As Integer
-    Shared YIndexVID() As Integer
-    Shared ZIndexHID() As Integer
     Shared NumX As Integer
     Shared NumY As Integer
     Shared NumZ As Integer
     Shared VIDIndex() As VHXYZ
     Shared HIDIndex() As VHXYZ
-    Shared JobName As String = BasicTool.JobFile
+    Shared ki As String = BasicTool.JobFile
 
     ''' <summary>
     ''' 道通り番号から座標インデックスを求める
@@ -46,9 +43,9 @@ Partial Public Class JikuTool
 
         ' Each axis has slots 0 to Num+1. Tno -1 maps to slot 0 and -2 to the last slot, so Nspx=3
         ' gives X slots 0 to 5.
-        ReDim XIndexVID(NumX + 1)    'X軸道通り番号(座標インデックス)
-        ReDim YIndexVID(NumY + 1)    'Y軸道通り番号(座標インデックス)
-        ReDim ZIndexHID(NumZ + 1)    'Z軸道通り番号(座標インデックス)
+        ReDim kr(NumX + 1)    'X軸道通り番号(座標インデックス)
+        ReDim kt(NumY + 1)    'Y軸道通り番号(座標インデックス)
+        ReDim ku(NumZ + 1)    'Z軸道通り番号(座標インデックス)
 
         Dim MaxVID As Integer = 0
         Dim MaxHID As Integer = 0
@@ -80,7 +77,7 @@ Partial Public Class JikuTool
                     n3 = NumX + 1
                 End If
 
-                XIndexVID(n3) = n2
+                kr(n3) = n2
                 VIDIndex(n2) = New VHXYZ With {.Tno = n3, .Syu = 1}
             ElseIf JobData.VerticalPlane(i).Syu = 2 Then   'Y通り
                 n3 = JobData.VerticalPlane(i).Tno
@@ -90,7 +87,7 @@ Partial Public Class JikuTool
                     n3 = NumY + 1
                 End If
 
-                YIndexVID(n3) = n2
+                kt(n3) = n2
                 VIDIndex(n2) = New VHXYZ With {.Tno = n3, .Syu = 2}
             End If
         Next
@@ -104,7 +101,7 @@ Partial Public Class JikuTool
                     n3 = NumZ + 1
                 End If
 
-                ZIndexHID(n3) = JobData.HorizontalPlane(i).HID
+                ku(n3) = JobData.HorizontalPlane(i).HID
                 HIDIndex(JobData.HorizontalPlane(i).HID) = New VHXYZ With {.Tno = n3, .Syu = 3}
             End If
         Next
@@ -178,23 +175,23 @@ Partial Public Class JikuTool
     Public Shared Sub CalcJikuAll(Optional ByVal GaugeFlag As Boolean = True, Optional ByVal IOjob As String = "", Optional ByVal NodeUpdate As Boolean = False)
         ' ジョブ名が指定された時に
         If IOjob <> "" Then
-            ' JobName is shared, so this job stays selected for later calls, including the DB used
+            ' ki is shared, so this job stays selected for later calls, including the DB used
             ' by CalcNearPoint.
-            JikuTool.JobName = IOjob
+            JikuTool.ki = IOjob
         End If
 
-        Dim DB As New DB(JikuTool.JobName, "")
+        Dim DB As New DB(JikuTool.ki, "")
 
         'ＤＢのレベル“KEI001”を読み込む
         Dim ret As Integer = 0
         Dim NodeAripj As Boolean = False
 
         'KEI001データの読込み（ＤＢ）
-        ret = ReadKEI001()
+        ret = IN03SPANCMD()
 
         If ret >= 0 Then
             If NodeUpdate Then
-                ' Clearing the nodes here forces the CreateKeiNode branch below.
+                ' Clearing the nodes here forces the kxo branch below.
                 JobData.KeiNode = Nothing           '節点データ
                 JobData.KeiTori = Nothing           '通り芯
             End If
@@ -209,18 +206,18 @@ Partial Public Class JikuTool
 
             ' キー節点データ作成
             If NodeAripj Then
-                ret = CreateKeiNode(GaugeFlag)
+                ret = kxo(GaugeFlag)
                 ' The index built before the nodes were created would be stale. Clearing it makes
                 ' MakeNodeIndex rebuild it.
                 JikuTool.NodeIndex = Nothing
                 MakeNodeIndex(False)
             Else
-                ret = ReReadKeiNode(GaugeFlag)
+                ret = kxp(GaugeFlag)
             End If
 
             '節点Noのセット
             If ret >= 0 Then
-                Call SetNodeNo(GaugeFlag)
+                Call MakeTemporaryNode(GaugeFlag)
 
                 '近傍点のグループ化
                 Call CalcNearPoint(GaugeFlag, JobData.KeiNode)
@@ -258,9 +255,9 @@ Partial Public Class JikuTool
         If UBound(JobData.KeiNode) >= 1 Then
             '　ジョブ名が指定された時に，変更する
             If IOjob <> "" Then
-                JikuTool.JobName = IOjob
+                JikuTool.ki = IOjob
             End If
-            Dim DB As DB = New DB(JikuTool.JobName, "")
+            Dim DB As DB = New DB(JikuTool.ki, "")
 
             Dim GaugeTxt(1) As String
             GaugeTxt(1) = ab.di.bms()
@@ -322,7 +319,7 @@ Partial Public Class JikuTool
         GaugePer2(1) = 0
 
         Dim mIndex As Integer = 1, Showflag As Boolean = True
-        Dim DB As New DB(JobName, "")
+        Dim DB As New DB(ki, "")
 
         ' ゲージ表示
         If GaugeFlag Then
@@ -373,7 +370,7 @@ Partial Public Class JikuTool
             ' 近傍点(同一位置)のグループ化
             '**************************************************
             For j As Integer = i + 1 To Total
-                If IsSamePoints(Knode(i).PosiX, Knode(i).PosiY, Knode(i).PosiZ, Knode(j).PosiX, Knode(j).PosiY, Knode(j).PosiZ) = True Then
+                If ISSAME(Knode(i).PosiX, Knode(i).PosiY, Knode(i).PosiZ, Knode(j).PosiX, Knode(j).PosiY, Knode(j).PosiZ) = True Then
                     ' 同じグループとする(KEI004.FのGNo)
                     ' KEI004_G_No
                     If Knode(i).GroupID = 0 Then
@@ -425,12 +422,12 @@ Partial Public Class JikuTool
             ' Nodes are edited in a copy. The copy is moved back into JobData only after
             ' XJikuAddData returns, and then saved.
             Dim oldjd As New JobData.StockData
-            Call CopyKeiNode(oldjd)
+            Call CopyJobData(oldjd)
             ' Both gauge stages are passed on, so XJikuAddData can advance each of them.
             Call XJikuAddData(oldjd, Xno, OffsetX, NewName, True, GaugeFlag, GaugeTxt, GaugePer)
             Call oldjd.CopyToJobData()
 
-            Call Save()
+            Call WRITEJIKUTOOL()
 
             If GaugeFlag Then
                 BasicTool.GaugeProgress.GaugeClose()

@@ -160,6 +160,7 @@ Public Module JobData
         Try
             jdb.ReadBLDSTD(BLDSTD)
             jdb.ReadDEFKEY(DefKeyFugo)
+            jdb.ReadKEI001(KEI001)
             jdb.ReadKEINODE(KeiNode)
             jdb.ReadKEITORI(KeiTori)
             jdb.ReadKEIENKO(KeiEnko)

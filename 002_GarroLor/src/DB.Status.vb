@@ -1,0 +1,21 @@
+Imports System.Data.SQLite
+
+' Status codes, flag values and names that the DB files use under several names.
+Partial Public Class DB
+    ' Success: SQLite's own result code, under the names the readers and writers use.
+    Private Const SQLITE_OK As Integer = SQLiteErrorCode.Ok
+    Private Const DB_ACCESS_OK As Integer = SQLITE_OK
+    Private Const ERR_OK As Integer = SQLITE_OK
+    ''' <summary>The value a Double field gets when its column holds nothing.</summary>
+    Public Const NO_DATA_DOUBLE As Double = Double.NaN
+
+    ' The shared system database: the table file.
+    Friend Const SharedDBName As String = TableFileName
+
+    ' The "in use" flag of a control table, as DefaultDataSet sets it.
+    Private Shared ReadOnly Property ColumnUse As String = Global.Queries.SqlQueryText.UseFlagOn
+    Private Shared ReadOnly Property DefaultUseFlag As String = Global.Queries.SqlQueryText.UseFlagOn
+    Private NotInheritable Class FG
+        Shared ReadOnly Property USE As String = Global.Queries.SqlQueryText.UseFlagOn
+    End Class
+End Class
