@@ -23,10 +23,10 @@ Partial Public Class DataCheck
         Dim db As New DB(BasicTool.JobFile, "")
 
         '選択肢生成
-        Dim DIACombo As String() = BasicTool.get_RebarDiameterList(False).ToArray
+        Dim DIACombo As String() = BasicTool.RebarDiameterList(False).ToArray
         ' This second diameter list is later widened with the ReadHIGHBAR entries. Only stirrup
         ' symbols are checked against it; main bars and skin bars use DIACombo.
-        Dim DIACombo2 As String() = BasicTool.get_RebarDiameterList(False).ToArray
+        Dim DIACombo2 As String() = BasicTool.RebarDiameterList(False).ToArray
         Dim rekijiku() As FileFormat.HIGHBARxStructure = Nothing
         ' These are the allowed steel section symbols for TypeS di.apj. NomalSymmetry covers the
         ' center and CirclesymmetryFW the other positions. All three must stay in step with the

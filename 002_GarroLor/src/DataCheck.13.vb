@@ -21,7 +21,7 @@ Partial Public Class DataCheck
 
         Dim RET As Integer
 
-        Dim DefRebarDiameter As String() = BasicTool.get_RebarDiameterList(False).ToArray()
+        Dim DefRebarDiameter As String() = BasicTool.RebarDiameterList(False).ToArray()
         ' Accepted HTyp values. Records whose HTyp is the first of these skip the D-side bar
         ' groups below.
         Dim tensionTyp As New List(Of String)(New String() {ab.di.Β(), ab.di.amc(), ab.di.aig()})

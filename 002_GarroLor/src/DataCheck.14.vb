@@ -22,7 +22,7 @@ Partial Public Class DataCheck
         ResMessage = New ReturnMessage
         ' Diameters are matched as exact strings against this list. A value that is not spelled as
         ' a list entry counts as unknown.
-        Dim strKEI() As String = BasicTool.get_RebarDiameterList(False).ToArray
+        Dim strKEI() As String = BasicTool.RebarDiameterList(False).ToArray
         Dim TempKEIY As New List(Of String)({FileFormat.Itigen.RectType1, FileFormat.Itigen.YType2, FileFormat.Itigen.FlangeType2})
         Dim TempKEIX As New List(Of String)({FileFormat.Itigen.XType1, FileFormat.Itigen.XType2})
         ' Fugo and FugoNo, and HATU and HATUNo, are parallel lists. The entry at position k in the

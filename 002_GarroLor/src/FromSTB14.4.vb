@@ -24,7 +24,7 @@ Partial Public Module FromSTB14
         Dim prog As Integer
         Dim TF() As Boolean
         Dim malc As Integer
-        bars = BasicTool.get_RebarDiameterList(True).ToArray
+        bars = BasicTool.RebarDiameterList(True).ToArray
         prog = 0
 
         'DG
