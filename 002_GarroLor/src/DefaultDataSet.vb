@@ -16,8 +16,8 @@ Public Class DefaultDataSet
         ctrl(0) = New FileFormat.MateFcCtrlxStructure
         ctrl(1) = New FileFormat.MateFcCtrlxStructure With {
             .TblID = 1,
-            .TableName = Global.Queries.SqlQueryText.DefaultTableName,
-            .UseFlag = Global.Queries.SqlQueryText.UseFlagOn,
+            .TableName = DefName,
+            .UseFlag = UseOn,
             .MateFC = New FileFormat.MATESTDxStructure
         }
         Return ctrl
@@ -33,8 +33,8 @@ Public Class DefaultDataSet
         ctrl(0) = New FileFormat.MateTkCtrlxStructure
         ctrl(1) = New FileFormat.MateTkCtrlxStructure With {
             .TblID = 1,
-            .TableName = Global.Queries.SqlQueryText.DefaultTableName,
-            .UseFlag = Global.Queries.SqlQueryText.UseFlagOn
+            .TableName = DefName,
+            .UseFlag = UseOn
         }
         ReDim ctrl(1).MateTKStd(diameters.Count)
         For i As Integer = 0 To diameters.Count

@@ -8,15 +8,15 @@ Option Explicit On
 Public Module JobData
 
 #Region "節点・通り"
-    Public KeiNode() As FileFormat.KEINODExStructure = {New FileFormat.KEINODExStructure}
-    Public KeiTori() As FileFormat.KEINODExStructure = {New FileFormat.KEINODExStructure}
-    Public KeiEnko() As FileFormat.KEIENKOxStructure = {New FileFormat.KEIENKOxStructure}
-    Public VerticalPlane() As FileFormat.VerticalPlanexStructure = {New FileFormat.VerticalPlanexStructure}
-    Public HorizontalPlane() As FileFormat.HorizontalPlanexStructure = {New FileFormat.HorizontalPlanexStructure}
-    Public KEI001 As New FileFormat.KEI001xStructure
-    Public KEI002 As New FileFormat.KEI002xStructure
-    Public KEI402() As FileFormat.KEI401xStructure = {New FileFormat.KEI401xStructure}
-    Public JikuName As New FileFormat.DWTNAMExStructure
+    Public KeiNode() As FileFormat.KEINODExStructure
+    Public KeiTori() As FileFormat.KEINODExStructure
+    Public KeiEnko() As FileFormat.KEIENKOxStructure
+    Public VerticalPlane() As FileFormat.VerticalPlanexStructure
+    Public HorizontalPlane() As FileFormat.HorizontalPlanexStructure
+    Public KEI001 As FileFormat.KEI001xStructure
+    Public KEI002 As FileFormat.KEI002xStructure
+    Public KEI402() As FileFormat.KEI401xStructure
+    Public JikuName As FileFormat.DWTNAMExStructure
     Public KijyunKAI As Integer
     'スパン数
     Public Nspx As Integer
@@ -25,62 +25,67 @@ Public Module JobData
 #End Region
 
 #Region "建物基準・材料"
-    Public BLDSTD As New FileFormat.BLDSTDxStructure
-    Public DefKeyFugo As New FileFormat.DEFKEYxStructure
-    Public MateFcZs() As FileFormat.MATESTDxStructure = {New FileFormat.MATESTDxStructure}
-    Public MateFcStd As New FileFormat.MATESTDxStructure
-    Public MateFcZsBase As New FileFormat.MATESTDxStructure
+    Public BLDSTD As FileFormat.BLDSTDxStructure
+    Public DefKeyFugo As FileFormat.DEFKEYxStructure
+    Public MateFcZs() As FileFormat.MATESTDxStructure
+    Public MateFcStd As FileFormat.MATESTDxStructure
+    Public MateFcZsBase As FileFormat.MATESTDxStructure
     Public MateRebarZs(,) As FileFormat.MATETKSTDxStructure
-    Public MateRebarStd() As FileFormat.MATETKSTDxStructure = {New FileFormat.MATETKSTDxStructure}
-    Public MateRebarZsBase() As FileFormat.MATETKSTDxStructure = {New FileFormat.MATETKSTDxStructure}
+    Public MateRebarStd() As FileFormat.MATETKSTDxStructure
+    Public MateRebarZsBase() As FileFormat.MATETKSTDxStructure
 #End Region
 
 #Region "断面"
-    Public CCCSTA() As FileFormat.CCCSTAxStructure = {New FileFormat.CCCSTAxStructure}
-    Public PPPSTA() As FileFormat.CCCSTAxStructure = {New FileFormat.CCCSTAxStructure}
-    Public FCCSTA() As FileFormat.CCCSTAxStructure = {New FileFormat.CCCSTAxStructure}
-    Public GGGSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public FGGSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public CGGSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public CFGSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public BBBSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public FBBSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public CBBSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public CFBSTA() As FileFormat.GGGSTAxStructure = {New FileFormat.GGGSTAxStructure}
-    Public BRACSTA() As FileFormat.BRACSTAxStructure = {New FileFormat.BRACSTAxStructure}
-    Public WWWSTA() As FileFormat.WWWSTAxStructure = {New FileFormat.WWWSTAxStructure}
-    Public OWWSTA() As FileFormat.WWWSTAxStructure = {New FileFormat.WWWSTAxStructure}
-    Public SSSSTA() As FileFormat.SSSSTAxStructure = {New FileFormat.SSSSTAxStructure}
-    Public FFFSTA() As FileFormat.FFFSTAxStructure = {New FileFormat.FFFSTAxStructure}
+    Public CCCSTA() As FileFormat.CCCSTAxStructure
+    Public PPPSTA() As FileFormat.CCCSTAxStructure
+    Public FCCSTA() As FileFormat.CCCSTAxStructure
+    Public GGGSTA() As FileFormat.GGGSTAxStructure
+    Public FGGSTA() As FileFormat.GGGSTAxStructure
+    Public CGGSTA() As FileFormat.GGGSTAxStructure
+    Public CFGSTA() As FileFormat.GGGSTAxStructure
+    Public BBBSTA() As FileFormat.GGGSTAxStructure
+    Public FBBSTA() As FileFormat.GGGSTAxStructure
+    Public CBBSTA() As FileFormat.GGGSTAxStructure
+    Public CFBSTA() As FileFormat.GGGSTAxStructure
+    Public BRACSTA() As FileFormat.BRACSTAxStructure
+    Public WWWSTA() As FileFormat.WWWSTAxStructure
+    Public OWWSTA() As FileFormat.WWWSTAxStructure
+    Public SSSSTA() As FileFormat.SSSSTAxStructure
+    Public FFFSTA() As FileFormat.FFFSTAxStructure
     '杭 (the job file has no reader for it: filled by the conversion only)
-    Public KUISTA() As FileFormat.KUISTAxStructure = {New FileFormat.KUISTAxStructure}
-    Public NNNSTA() As FileFormat.NNNSTAxStructure = {New FileFormat.NNNSTAxStructure}
-    Public VOIDSTA() As FileFormat.VOIDSTAxStructure = {New FileFormat.VOIDSTAxStructure}
-    Public CJTSTA() As FileFormat.CJTSTAxStructure = {New FileFormat.CJTSTAxStructure}
-    Public GJTSTA() As FileFormat.GJTSTAxStructure = {New FileFormat.GJTSTAxStructure}
-    Public CJJSTA() As FileFormat.CJJSTAxStructure = {New FileFormat.CJJSTAxStructure}
-    Public BPLSTA() As FileFormat.BPLSTAxStructure = {New FileFormat.BPLSTAxStructure}
-    Public CBPSTA() As FileFormat.CBPSTAxStructure = {New FileFormat.CBPSTAxStructure}
+    Public KUISTA() As FileFormat.KUISTAxStructure
+    Public NNNSTA() As FileFormat.NNNSTAxStructure
+    Public VOIDSTA() As FileFormat.VOIDSTAxStructure
+    Public CJTSTA() As FileFormat.CJTSTAxStructure
+    Public GJTSTA() As FileFormat.GJTSTAxStructure
+    Public CJJSTA() As FileFormat.CJJSTAxStructure
+    Public BPLSTA() As FileFormat.BPLSTAxStructure
+    Public CBPSTA() As FileFormat.CBPSTAxStructure
 #End Region
 
 #Region "配置"
-    Public CChai() As FileFormat.CCCHAIxStructure = {New FileFormat.CCCHAIxStructure}
-    Public PPhai() As FileFormat.PPTHAIxStructure = {New FileFormat.PPTHAIxStructure}
-    Public FChai() As FileFormat.FCCHAIxStructure = {New FileFormat.FCCHAIxStructure}
-    Public GGhai() As FileFormat.GGGHAIxStructure = {New FileFormat.GGGHAIxStructure}
-    Public KOBAhai() As FileFormat.KOBTHAIxStructure = {New FileFormat.KOBTHAIxStructure}
-    Public WWhai() As FileFormat.WWWHAIxStructure = {New FileFormat.WWWHAIxStructure}
-    Public XWhai() As FileFormat.XWTHAIxStructure = {New FileFormat.XWTHAIxStructure}
-    Public SLABhai() As FileFormat.SLBTHAIxStructure = {New FileFormat.SLBTHAIxStructure}
-    Public FFhai() As FileFormat.FFFHAIxStructure = {New FileFormat.FFFHAIxStructure}
-    Public BRAThai() As FileFormat.BRATHAIxStructure = {New FileFormat.BRATHAIxStructure}
-    Public NNhai() As FileFormat.NNNHAIxStructure = {New FileFormat.NNNHAIxStructure}
+    Public CChai() As FileFormat.CCCHAIxStructure
+    Public PPhai() As FileFormat.PPTHAIxStructure
+    Public FChai() As FileFormat.FCCHAIxStructure
+    Public GGhai() As FileFormat.GGGHAIxStructure
+    Public KOBAhai() As FileFormat.KOBTHAIxStructure
+    Public WWhai() As FileFormat.WWWHAIxStructure
+    Public XWhai() As FileFormat.XWTHAIxStructure
+    Public SLABhai() As FileFormat.SLBTHAIxStructure
+    Public FFhai() As FileFormat.FFFHAIxStructure
+    Public BRAThai() As FileFormat.BRATHAIxStructure
+    Public NNhai() As FileFormat.NNNHAIxStructure
 #End Region
 
 #Region "3D"
-    Public PolygonArray() As FileFormat.Polygon3DArrayxStructure = {New FileFormat.Polygon3DArrayxStructure}
-    Public DetailArray() As FileFormat.Detail3DArrayxStructure = {New FileFormat.Detail3DArrayxStructure}
+    Public PolygonArray() As FileFormat.Polygon3DArrayxStructure
+    Public DetailArray() As FileFormat.Detail3DArrayxStructure
 #End Region
+
+    ''' <summary>The tables start empty, as JobDataInitialize leaves them.</summary>
+    Sub New()
+        JobDataInitialize()
+    End Sub
 
     ''' <summary>
     ''' Empties every table held in memory: each array keeps only its placeholder slot 0.
