@@ -12,11 +12,11 @@ Partial Public Class BasicTool
     ''' <summary>Extension of the settings file written by XmlSerializer.</summary>
     Friend Const XmlExt = ".xml"
     ''' <summary>Folder under the application-data folder made for the tool (ToolName).</summary>
-    Friend Const AppDataFolder = "\DiffTool"
+    Friend Const AppDataFolder = "\" & ToolName
     ''' <summary>Default system table file (in My Documents) when none is set: ToolName and SystemExtension.</summary>
-    Friend Const TableFileName = "DiffTool.sirSys"
+    Friend Const TableFileName = ToolName & SystemExtension
     ''' <summary>Registry key and value that switch on the software-centre functions (absent: off).</summary>
-    Private Const SCKEY = "HKEY_CURRENT_USER\Software\DiffTool"
+    Private Const SCKEY = "HKEY_CURRENT_USER\Software\" & ToolName
     Private Const LICENSE_SC = "SoftwareCenter"
     ''' <summary>Work folder where conversions write the job; the add-in sets it.</summary>
     Public Shared MyWork As String = ""
