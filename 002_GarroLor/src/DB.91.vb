@@ -44,7 +44,7 @@ Partial Public Class DB
             For i = 1 To UBound(structures)
                 If Not (structures(i).TKSTD Is Nothing) Then
                     ' Class numbers sent per member are -1 for the special material, 1 to 17 for
-                    ' FFF to 17, 18 for steel, 19 for steel frame and 20 for void. A
+                    ' FFF to BWW, 18 for steel, 19 for steel frame and 20 for void. A
                     ' member left Nothing writes no row.
                     result = ExecuteBarUpdate(sql, keyNo, -1, structures(i))
                 End If
