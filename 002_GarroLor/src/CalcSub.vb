@@ -197,16 +197,22 @@ Public Class CalcSub
 
     ''' <summary>The eight corners (1 to 8) of a square member of half width w from p1 to p2.</summary>
     Public Shared Sub CoordWidth3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
+        CoordBox3D(p1, p2, {-w, w, w, -w}, {-w, -w, w, w}, p)
+    End Sub
+
+    ''' <summary>
+    ''' The eight corners (1 to 8) of a box from p1 to p2: corner k of each end moved by du(k) along
+    ''' the member's first cross axis and dv(k) along its second.
+    ''' </summary>
+    Friend Shared Sub CoordBox3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal du() As Double, ByVal dv() As Double, ByRef p() As Point3D)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
         Translato(p1, p2, vx, vy, vz)
         If p Is Nothing OrElse UBound(p) < 8 Then ReDim Preserve p(8)
-        Dim du() As Double = {-1, 1, 1, -1}
-        Dim dv() As Double = {-1, -1, 1, 1}
         For side As Integer = 0 To 1
             Dim b As Point3D = If(side = 0, p1, p2)
             For k As Integer = 0 To 3
                 Dim q As New Point3D
-                CalcMove3D(b.x, b.y, b.z, du(k) * w, dv(k) * w, vx.x, vx.y, vx.z, vy.x, vy.y, vy.z, q.x, q.y, q.z)
+                CalcMove3D(b.x, b.y, b.z, du(k), dv(k), vx.x, vx.y, vx.z, vy.x, vy.y, vy.z, q.x, q.y, q.z)
                 p(1 + k + side * 4) = q
             Next
         Next

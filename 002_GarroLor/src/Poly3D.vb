@@ -288,21 +288,10 @@ Public Class Poly3D
         Dim s As New Point3D(sNode.PosiX + osx, sNode.PosiY + osy, sNode.PosiZ + osz)
         Dim e As New Point3D(eNode.PosiX + oex, eNode.PosiY + oey, eNode.PosiZ + oez)
         If PointPointDist3D(s, e) < 0.000001 Then Return Nothing
-        Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
-        CalcSub.Translato(s, e, vx, vy, vz)
         Dim w As Double = sta.CBB / 2
         Dim d As Double = sta.CDD
-        Dim p(8) As Point3D
-        p(0) = New Point3D
-        Dim du() As Double = {-w, w, w, -w}
-        Dim dv() As Double = {-d, -d, 0, 0}
-        For side As Integer = 0 To 1
-            Dim b As Point3D = If(side = 0, s, e)
-            For k As Integer = 0 To 3
-                p(1 + k + side * 4) = New Point3D
-                CalcSub.CalcMove3D(b.x, b.y, b.z, du(k), dv(k), vx.x, vx.y, vx.z, vy.x, vy.y, vy.z, p(1 + k + side * 4).x, p(1 + k + side * 4).y, p(1 + k + side * 4).z)
-            Next
-        Next
+        Dim p() As Point3D = Nothing
+        CalcSub.CoordBox3D(s, e, {-w, w, w, -w}, {-d, -d, 0, 0}, p)
         Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
         CalcSub.CoordToCollisionData(p, solids, 0)
         Return New FileFormat.Polygon3DArrayxStructure With {
