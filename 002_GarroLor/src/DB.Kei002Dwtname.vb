@@ -12,6 +12,7 @@ Partial Public Class DB
         Inherits Global.Queries.HiddenTable
         Shared ReadOnly Property Kei002Table$ = B
         Shared ReadOnly Property DwtnameTable$ = B
+        Shared ReadOnly Property DwthideTable$ = B
         Shared ReadOnly Property CreateTable$ = B
         Shared ReadOnly Property DeleteAll$ = B
         Shared ReadOnly Property Insert$ = B

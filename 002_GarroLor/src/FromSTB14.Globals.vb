@@ -1,0 +1,98 @@
+Option Strict Off
+Option Explicit On
+
+Imports GarroLor.FileFormat
+
+' The state of one ST-Bridge 1.4 import that OnStb14Clicked and its steps share, and the names they
+' give the conversion's options.
+Partial Public Module FromSTB14
+
+    ''' <summary>The options of this import: the ones Convert handed the dialog (ConvData.ConvSettings).</summary>
+    Private ReadOnly Property g_ImportParam As StbConvert.ConvOption
+        Get
+            Return StbConvert.ConvData.ConvSettings
+        End Get
+    End Property
+
+    ''' <summary>The messages of the import, handed to ConvData.ConvLog by the dialog.</summary>
+    Friend g_strErrMsg As List(Of String)
+    ''' <summary>True once every step of the import has run.</summary>
+    Friend g_ImportComplete As Boolean
+
+    ' Which program wrote the file (from StbCommon.app_name).
+    Private g_STB_APP As Boolean
+    Private g_KJY_APP As Boolean
+    Private g_EXT_APP As Boolean
+
+    ' Tables read from the job and system files for the member conversions.
+    Private g_aryKozai() As KOZAIxStructure
+    Private g_aryHighQualityBar() As HIGHBARxStructure
+    Private g_aryColumnBase() As ColumnBasexStructure
+    Private g_aryColumnBaseUser() As ColumnBasexStructure
+    ''' <summary>Bar diameter to its 1-based position in BasicTool.RebarDiameterList.</summary>
+    Private g_aryRebar() As Integer
+    Private g_aryNewkabe() As NewKabe
+    Private g_HasKozai_asParts As Boolean
+    Private g_HasHighBar_asParts As Boolean
+    ' Spans between neighbouring X axes, Y axes and stories, 1-based (KEI002).
+    Private g_dblXSpan() As Double
+    Private g_dblYSpan() As Double
+    Private g_dblZSpan() As Double
+
+    ''' <summary>Axes with no name in the file, hidden in the job (DWTHIDE).</summary>
+    Private JikuHide As DWTHIDExStructure
+
+    ' Files of the import: the work copies in MyWork, then the job folder chosen.
+    Private DataPath As String = ""
+    Private HistoryFile As String = ""
+    Private RealJobFile As String = ""
+    Private RealHistoryFile As String = ""
+    Private RealJobFile_HAIGID As Boolean
+    Private Const Const_Job As String = BasicTool.JobExtension
+    Private ReadOnly Property Const_DB As String
+        Get
+            Return My.Resources.HistoryDBName
+        End Get
+    End Property
+    Private ReadOnly Const_DirectorySeparator As String = IO.Path.DirectorySeparatorChar
+
+    ''' <summary>The DB readers' and writers' success code.</summary>
+    Private Const DB_ERR_OK As Integer = 0
+
+    ' Slots of GaugeTitle while the job header is read.
+    Private Const G1_Kei001 As Integer = 1
+    Private Const G2_DWTNAME As Integer = 2
+    Private Const G3_ConvertCData As Integer = 3
+
+    ''' <summary>ST-Bridge 1.4 story kind of a basement floor (StbStory kind).</summary>
+    Private Const STBKIND_CHIKA As String = "BASEMENT"
+
+    ''' <summary>The slots of ConvOption.cnvFromSTB: which member kinds are converted.</summary>
+    Private Enum eMatePrior
+        Column = 1
+        Girder = 2
+        Foundation = 3
+        Wall_Foundation = 4
+        Shear_Wall = 5
+        Wall = 6
+        BRACE = 7
+    End Enum
+    Private Enum eJoints_STA
+        Column_Girder = 8
+    End Enum
+
+    ''' <summary>Which column-base table is read: the common one or the user's own.</summary>
+    Friend Enum Kouhou
+        Common = 0
+        User = 1
+    End Enum
+
+    ''' <summary>An axis pair of a column: declared by OnStb14Clicked's module, used by no step.</summary>
+    Private Class S_JIKU
+    End Class
+
+    ''' <summary>A wall added by the shear-wall conversion.</summary>
+    Private Class NewKabe
+    End Class
+
+End Module

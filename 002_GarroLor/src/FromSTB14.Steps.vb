@@ -1,0 +1,142 @@
+Option Strict Off
+Option Explicit On
+
+Imports GarroLor.FileFormat
+
+' The steps OnStb14Clicked calls after the job header is written (ReadEotSystem01's WriteKEI001) that
+' no built file holds. Each names where its work stands: a routine of a FromSTB14 file still in
+' GarroLor.vbproj's LeftOut group (join it there and drop the line here), or no file at all. None is
+' reached here: the run stops at WriteKEI001, whose SQL is hidden (see the README).
+Partial Public Module FromSTB14
+
+    ''' <summary>A wall piece of the wall conversion (FromSTB14.39-.43, .54).</summary>
+    Friend Class bq
+    End Class
+
+    Private Function NotJoined(ByVal name As String, ByVal where As String) As Exception
+        Return New NotImplementedException(name & ": " & where)
+    End Function
+
+    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no arguments, no
+    ' result, no table named): they do nothing here, and the README names them.
+    Private Sub SystemTable2JobData(ByVal tableFileName As String)
+    End Sub
+    Private Sub CalcMatrix()
+    End Sub
+    Private Sub GetTableConvertControl()
+    End Sub
+
+    Private Sub SetJikuConvert()
+        Throw NotJoined("SetJikuConvert", "no file holds it")
+    End Sub
+    Private Sub InitConvertData()
+        Throw NotJoined("InitConvertData", "no file holds it")
+    End Sub
+    Private Sub JobData2SystemTable()
+        Throw NotJoined("JobData2SystemTable", "no file holds it")
+    End Sub
+    Private Function ReadSystem01() As Integer
+        Throw NotJoined("ReadSystem01", "no file holds it")
+    End Function
+    Private Function CheckKisokai(ByVal kisokaiHeight As Integer) As Boolean
+        Throw NotJoined("CheckKisokai", "FromSTB14.28 xm(myKisokaiHeight) (inserts the foundation story)")
+    End Function
+    Private Sub CheckColJoGs()
+        Throw NotJoined("CheckColJoGs", "FromSTB14.12 RebuildCJTSTA (column joints, CJTSTA)")
+    End Sub
+    Private Sub CheckGirderJoints()
+        Throw NotJoined("CheckGirderJoints", "FromSTB14.23 RebuildSteelBeamJoints (girder joints, GJTSTA)")
+    End Sub
+    Private Sub GetKisoDefaultKui(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
+        Throw NotJoined("GetKisoDefaultKui", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
+    End Sub
+    Private Sub GetKisoKanagu(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
+        Throw NotJoined("GetKisoKanagu", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
+    End Sub
+    Private Sub ModifyFoundKui()
+        Throw NotJoined("ModifyFoundKui", "no file holds it")
+    End Sub
+    Private Sub AddKabeRec(ByVal walls() As bq, ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure, ByVal wallCount As Integer)
+        Throw NotJoined("AddKabeRec", "FromSTB14.41 MakeWall1 (same parameters)")
+    End Sub
+    Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
+        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
+    End Sub
+    Private Sub TblConv_NKANA(ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure)
+        Throw NotJoined("TblConv_NKANA", "FromSTB14.42 xk(wallCount, wallData) (parapets, same parameters)")
+    End Sub
+    Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
+        Throw NotJoined("RyodangBraceVee", "no file holds it")
+    End Sub
+    Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
+        Throw NotJoined("RyodanBraceH2", "no file holds it")
+    End Sub
+    Private Sub ConvertProgress(ByVal no As Integer, ByVal setcode As Integer)
+        Throw NotJoined("ConvertProgress", "FromSTB14.6 AddMENUONOFF(No, setcode)")
+    End Sub
+    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
+        Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
+    End Sub
+    Private Sub TblConv_Matezs()
+        Throw NotJoined("TblConv_Matezs", "no file holds it")
+    End Sub
+    Private Sub TblConv_Matetkzs()
+        Throw NotJoined("TblConv_Matetkzs", "no file holds it")
+    End Sub
+    Private Sub TblConv_Katazai()
+        Throw NotJoined("TblConv_Katazai", "no file holds it")
+    End Sub
+    Private Sub TblConv_ColumnPrtMark()
+        Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
+    End Sub
+    Private Sub TblConv_Katazai_Column_Syuku()
+        Throw NotJoined("TblConv_Katazai_Column_Syuku", "no file holds it")
+    End Sub
+    Private Sub TblConv_MATETKZS_Column_NEW()
+        Throw NotJoined("TblConv_MATETKZS_Column_NEW", "no file holds it")
+    End Sub
+    Private Sub TblConv_Matezs_Girder_NEW()
+        Throw NotJoined("TblConv_Matezs_Girder_NEW", "no file holds it")
+    End Sub
+    Private Sub TblConv_Katazai_Girder()
+        Throw NotJoined("TblConv_Katazai_Girder", "no file holds it")
+    End Sub
+    Private Sub TblConv_KisoKuiConc()
+        Throw NotJoined("TblConv_KisoKuiConc", "no file holds it")
+    End Sub
+    Private Sub TblConv_FFFstaSS7()
+        Throw NotJoined("TblConv_FFFstaSS7", "no file holds it")
+    End Sub
+    Private Sub TblConv_FFFstaWW7()
+        Throw NotJoined("TblConv_FFFstaWW7", "no file holds it")
+    End Sub
+    Private Sub TblConv_Matezs_Shear_Wall()
+        Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
+    End Sub
+    Private Sub TblConv_XWWXXX7()
+        Throw NotJoined("TblConv_XWWXXX7", "no file holds it")
+    End Sub
+    Private Sub TblConv_Matezs_Wall()
+        Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")
+    End Sub
+    Private Sub TblConv_Katazai_Wall()
+        Throw NotJoined("TblConv_Katazai_Wall", "no file holds it")
+    End Sub
+    Private Sub TblConv_Matezs_Brace()
+        Throw NotJoined("TblConv_Matezs_Brace", "no file holds it")
+    End Sub
+    Private Sub TblConv_Katazai_Brace()
+        Throw NotJoined("TblConv_Katazai_Brace", "no file holds it")
+    End Sub
+    Private Sub TblConv_RankANASUJI_NEW()
+        Throw NotJoined("TblConv_RankANASUJI_NEW", "no file holds it")
+    End Sub
+
+End Module
+
+Partial Public Class DB
+    ''' <summary>The column-base table of one kind (the common or the user's): which table each kind reads no file shows.</summary>
+    Friend Function ReadTblColumnBase(ByRef rdata() As FileFormat.ColumnBasexStructure, ByVal kind As FromSTB14.Kouhou) As Integer
+        Throw New NotImplementedException("ReadTblColumnBase(" & kind.ToString() & "): no file holds it")
+    End Function
+End Class
