@@ -22,7 +22,7 @@ Partial Public Module FromSTB14
         Dim oldPlacementInd As Integer
         Dim jointNo As Integer
         Dim memberTotal As Integer
-        Dim placements As ab.b.cg()
+        Dim placements As ConvData.GirPosInfo()
         Dim baseFugo As String
         Dim floorLabel As String
         Dim product As FileFormat.CBPSTAxStructure
@@ -30,7 +30,7 @@ Partial Public Module FromSTB14
         jointNo = 0
         ' Slot 0 is a placeholder. Placed members fill slots 1 to memberCount.
         ReDim placements(0)
-        placements(0) = New ab.b.cg()
+        placements(0) = New ConvData.GirPosInfo()
         Dim section As New FileFormat.CCCSTAxStructure
         section.ST = structType
 
@@ -58,7 +58,7 @@ Partial Public Module FromSTB14
             If ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor = "" Then
                 bottomStory = 1
                 topStory = JobData.Nspz
-                If ab.b.zo.Kisokai_Flag = 1 Then bottomStory = bottomStory + 1
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then bottomStory = bottomStory + 1
             Else
                 ' The floor matches either by number or by story name, and the first match wins.
                 ' For example, floor "3" gives stories 3 to 4, or 4 to 5 when Kisokai_Flag = 1. If
@@ -67,7 +67,7 @@ Partial Public Module FromSTB14
                     If Val(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor) = i + 1 Or ws.StbModel.StbStories.StbStory(i).name = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor Then
                         bottomStory = i + 1
                         topStory = bottomStory + 1
-                        If ab.b.zo.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             bottomStory = bottomStory + 1
                             topStory = topStory + 1
                         End If
@@ -219,8 +219,8 @@ Partial Public Module FromSTB14
             ' Each shape error is reported. An error on a part that covers both ends stops the
             ' scan of further parts.
             If shapeError <> "" Then
-                ab.b.aar.SecErrorMes = shapeError
-                ab.b.aat(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = shapeError
+                ConvCommon.ConvLog.AddSecLog(0)
                 If partKind = 3 Then Exit For
             End If
         Next
@@ -272,7 +272,7 @@ Partial Public Module FromSTB14
         Next
         baseFugo = section.Fugo
 
-        ab.b.aar.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         ' For example, floors 2 to 5 give "2", the separator, and "5". A single floor gives just
         ' "2".
         floorLabel = bottomFloor
@@ -355,7 +355,7 @@ Partial Public Module FromSTB14
                     Else
                         ' A section with the same symbol but different content makes this one take
                         ' baseFugo plus a letter, and a warning is queued.
-                        ab.b.aar.SecErrorMes = ab.di.apn & floorLabel & baseFugo & ab.di.apl & floorLabel & baseFugo & Chr(Asc("a") + suffixIndex)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn & floorLabel & baseFugo & ab.di.apl & floorLabel & baseFugo & Chr(Asc("a") + suffixIndex)
                         section.Fugo = baseFugo & Chr(Asc("a") + suffixIndex)
                         For i = 1 To memberCount
                             placements(i).DefFugo = section.Fugo
@@ -366,9 +366,9 @@ Partial Public Module FromSTB14
             Next
             ' At most one warning is written per floor, and only when no identical section was
             ' found.
-            If Not sameFound AndAlso ab.b.aar.SecErrorMes <> "" Then
-                ab.b.aat(0)
-                ab.b.aar.SecErrorMes = ""
+            If Not sameFound AndAlso ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
         Next
 
@@ -422,17 +422,17 @@ Partial Public Module FromSTB14
             memberTotal = 0
         End If
 
-        ' STBHaichiInd is zero-based while ab.b.aao is 1-based, which is why i - 1 is compared.
+        ' STBHaichiInd is zero-based while ConvData.gGirPos is 1-based, which is why i - 1 is compared.
         ' Each matching placement overwrites its entry and sets DefST to 2.
         For i = 1 To memberTotal
             For j = 1 To memberCount
                 If i - 1 = placements(j).STBHaichiInd Then
-                    oldPlacementInd = ab.b.aao(i).STBHaichiInd
-                    ab.b.aao(i).STBHaichiInd = placements(j).STBHaichiInd
-                    ab.b.aao(i).STBSectionID = placements(j).STBSectionID
-                    ab.b.aao(i).DefFugo = placements(j).DefFugo
-                    ab.b.aao(i).DefSectionNo = placements(j).DefSectionNo
-                    ab.b.aao(i).DefST = 2
+                    oldPlacementInd = ConvData.gGirPos(i).STBHaichiInd
+                    ConvData.gGirPos(i).STBHaichiInd = placements(j).STBHaichiInd
+                    ConvData.gGirPos(i).STBSectionID = placements(j).STBSectionID
+                    ConvData.gGirPos(i).DefFugo = placements(j).DefFugo
+                    ConvData.gGirPos(i).DefSectionNo = placements(j).DefSectionNo
+                    ConvData.gGirPos(i).DefST = 2
                 End If
             Next j
         Next i
@@ -477,9 +477,9 @@ Partial Public Module FromSTB14
 
                     '類似型鋼の検索を行う
                     If ab.b.aat(products(productCount).ProductName, products(productCount).ModelName, section.BPat) <= 0 Then
-                        ab.b.aar.SecErrorMes = ab.di.aya & section.BPat & ab.di.ayb & products(productCount).ProductName & ab.di.ayc & products(productCount).ModelName & ab.di.ayd
-                        ab.b.aat(0)
-                        ab.b.aar.SecErrorMes = ""
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.aya & section.BPat & ab.di.ayb & products(productCount).ProductName & ab.di.ayc & products(productCount).ModelName & ab.di.ayd
+                        ConvCommon.ConvLog.AddSecLog(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                     End If
                 End If
             Next

@@ -1,8 +1,6 @@
 Imports GarroLor.CoordTool
 
 Partial Public Module FromSTB14
-    Dim wx As ab.b.ce
-    Dim xb As Integer()
 
     ''' <summary>
     ''' Rebuilds JobData.CJTSTA from the H list, then the T list, then the CROSS list. A joint's
@@ -243,8 +241,8 @@ Partial Public Module FromSTB14
         End If
         ' Runs only when at least one joint was read, because index 0 is the placeholder.
         If UBound(JobData.CJTSTA) > 0 Then
-            xk(1392, 1)
-            xk(1391, 1)
+            AddMENUONOFF(1392, 1)
+            AddMENUONOFF(1391, 1)
         End If
     End Sub
 
@@ -253,7 +251,7 @@ Partial Public Module FromSTB14
     ''' members(0) is a blank placeholder, and STBHaichiInd is the zero-based index into StbPosts.
     ''' bottomFloor and topFloor end as the lowest bottom and highest top level among them.
     ''' </summary>
-    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ab.b.cg())
+    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo())
         Dim postNo As Integer
         Dim postSection As Integer
         Dim bottomNode As Integer
@@ -261,7 +259,7 @@ Partial Public Module FromSTB14
         Dim bottomZ As Integer = 0
         Dim topZ As Integer = 0
         ReDim members(0)
-        members(0) = New ab.b.cg
+        members(0) = New ConvData.GirPosInfo
         memberCount = 0
         bottomFloor = 0
         topFloor = 0
@@ -271,7 +269,7 @@ Partial Public Module FromSTB14
                 If postSection = sectionId Then
                     memberCount += 1
                     ReDim Preserve members(memberCount)
-                    members(memberCount) = New ab.b.cg With {.STBHaichiInd = (postNo - 1), .STBSectionID = postSection}
+                    members(memberCount) = New ConvData.GirPosInfo With {.STBHaichiInd = (postNo - 1), .STBSectionID = postSection}
                     bottomNode = ws.StbModel.StbMembers.StbPosts(postNo - 1).idNode_bottom
                     topNode = ws.StbModel.StbMembers.StbPosts(postNo - 1).idNode_top
                     ' Node ids index xb directly, so xb must be sized past the largest node id. A
@@ -315,7 +313,7 @@ Partial Public Module FromSTB14
     ''' columns, and jointId as the first joint id found. isFoundation is only ever set to True
     ''' here, never reset, so the caller must start it as False.
     ''' </summary>
-    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ab.b.cg(), Optional ByRef isFoundation As Boolean = False,
+    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo(), Optional ByRef isFoundation As Boolean = False,
                    Optional ByRef jointId As Integer = 0, Optional ByVal mirrorMode As Integer = 0)
         Dim columnNo As Integer
         Dim columnSection As Integer
@@ -325,7 +323,7 @@ Partial Public Module FromSTB14
         Dim topZ As Integer = 0
         jointId = 0
         ReDim members(0)
-        members(0) = New ab.b.cg
+        members(0) = New ConvData.GirPosInfo
         memberCount = 0
         bottomFloor = 0
         topFloor = 0
@@ -350,7 +348,7 @@ Partial Public Module FromSTB14
                     End If
                     memberCount += 1
                     ReDim Preserve members(memberCount)
-                    members(memberCount) = New ab.b.cg With {.STBHaichiInd = (columnNo - 1), .STBSectionID = columnSection}
+                    members(memberCount) = New ConvData.GirPosInfo With {.STBHaichiInd = (columnNo - 1), .STBSectionID = columnSection}
                     If mirrorMode = 1 And mirror > 0 Then
                         members(memberCount).Colmirror = mirror
                     End If

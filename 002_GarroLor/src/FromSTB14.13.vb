@@ -103,9 +103,9 @@ Partial Public Module FromSTB14
                 ' aas is rebuilt for each column before any error branch, because those branches
                 ' write stbErrorMes into it. aao is indexed from 1, so aao(m) pairs with
                 ' StbColumns(m - 1).
-                ab.b.aas = New ab.b.ck With {.stbBuzai = ab.di.kyu(), .stbId = ws.StbModel.StbMembers.StbColumns(m - 1).id, .stbName = ws.StbModel.StbMembers.StbColumns(m - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbColumns(m - 1).id_section, .stbidnum = 2}
-                ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom                           '柱の開始節点No(FromSTB)
-                ab.b.aas.stbIdNo(2) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top                              '柱の終了節点No(FromSTB)
+                ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.kyu(), .stbId = ws.StbModel.StbMembers.StbColumns(m - 1).id, .stbName = ws.StbModel.StbMembers.StbColumns(m - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbColumns(m - 1).id_section, .stbidnum = 2}
+                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom                           '柱の開始節点No(FromSTB)
+                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top                              '柱の終了節点No(FromSTB)
                 gdx0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_X
                 gdy0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_Y
                 gdx1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_top_X
@@ -130,10 +130,10 @@ Partial Public Module FromSTB14
                 ' An unresolved bottom node marks this column's aao entry with -1. The column is
                 ' then skipped without adding a record or moving CchaixSt.
                 If Mn0 = -1 Then
-                    ab.b.aao(m).STBHaichiInd = -1
-                    ab.b.aao(m).STBSectionID = -1
-                    ab.b.aas.stbErrorMes = ab.di.axh() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom & ab.di.anx()
-                    ab.b.v()
+                    ConvData.gGirPos(m).STBHaichiInd = -1
+                    ConvData.gGirPos(m).STBSectionID = -1
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axh() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom & ab.di.anx()
+                    ConvCommon.ConvLog.AddMemberLog()
                     Continue For
                 End If
                 MnX0 = wx.Xpos(Mn0)             'ソースの節点の格子座標を求める
@@ -157,10 +157,10 @@ Partial Public Module FromSTB14
                 ' The top node gets the same handling, and the bottom offsets already computed are
                 ' dropped with the column.
                 If Mn1 = -1 Then
-                    ab.b.aao(m).STBHaichiInd = -1
-                    ab.b.aao(m).STBSectionID = -1
-                    ab.b.aas.stbErrorMes = ab.di.axi() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top & ab.di.anx()
-                    ab.b.v()
+                    ConvData.gGirPos(m).STBHaichiInd = -1
+                    ConvData.gGirPos(m).STBSectionID = -1
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axi() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top & ab.di.anx()
+                    ConvCommon.ConvLog.AddMemberLog()
                     Continue For
                 End If
                 MnX1 = wx.Xpos(Mn1)           'ソースの節点の格子座標を求める
@@ -174,18 +174,18 @@ Partial Public Module FromSTB14
                 gdy1 = Format(mgCordY1 - JobData.KeiNode(gakai1).PosiY, ab.b.aan)       'CCCHAIxへの転記用に出力精度を定義
                 gdz1 = Format(mgCordZ1 - JobData.KeiNode(gakai1).PosiZ, ab.b.aan)       'CCCHAIxへの転記用に出力精度を定義
                 'ここまででSBD入力に必要なデータの取得はすべて完了したため、SBD追加モードに入る
-                ab.b.aas.Wx(0) = mgCordX                     '上で修正された座標
-                ab.b.aas.Wy(0) = mgCordY                     '上で修正された座標
-                ab.b.aas.Wz(0) = mgCordZ                     '上で修正された座標
-                ab.b.aas.Wx(1) = mgCordX1                     '上で修正された座標
-                ab.b.aas.Wy(1) = mgCordY1                     '上で修正された座標
-                ab.b.aas.Wz(1) = mgCordZ1                     '上で修正された座標
-                ab.b.aas.Jx(0) = MnX0
-                ab.b.aas.Jy(0) = MnY0
-                ab.b.aas.Jz(0) = MnZ0
-                ab.b.aas.Jx(1) = MnX1
-                ab.b.aas.Jy(1) = MnY1
-                ab.b.aas.Jz(1) = MnZ1
+                ConvCommon.ConvLog.MemberRec.Wx(0) = mgCordX                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Wy(0) = mgCordY                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Wz(0) = mgCordZ                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Wx(1) = mgCordX1                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Wy(1) = mgCordY1                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Wz(1) = mgCordZ1                     '上で修正された座標
+                ConvCommon.ConvLog.MemberRec.Jx(0) = MnX0
+                ConvCommon.ConvLog.MemberRec.Jy(0) = MnY0
+                ConvCommon.ConvLog.MemberRec.Jz(0) = MnZ0
+                ConvCommon.ConvLog.MemberRec.Jx(1) = MnX1
+                ConvCommon.ConvLog.MemberRec.Jy(1) = MnY1
+                ConvCommon.ConvLog.MemberRec.Jz(1) = MnZ1
                 ' Segment arrays use indices 1 and 2 only. When Kisokai_Flag is 1 and the column
                 ' starts at z grid 2, it is split into a segment from z grid 1 to 2 and one from 2
                 ' to the top; a column from 2 to 5 becomes 1-2 and 2-5. Otherwise one segment
@@ -197,7 +197,7 @@ Partial Public Module FromSTB14
                 sgt_GaiZ(1) = MnZ0
                 sgt_FinZ(1) = MnZ1
                 '基礎階で分割する条件
-                If ab.b.zo.Kisokai_Flag = 1 And MnZ0 = 2 Then          '基礎伏図での分割
+                If ConvData.ConvSettings.Kisokai_Flag = 1 And MnZ0 = 2 Then          '基礎伏図での分割
                     '柱の基礎にあたるノードを定める
                     sgt_Cnt = 2
                     sgt_GaiZ(1) = 1
@@ -205,7 +205,7 @@ Partial Public Module FromSTB14
                     sgt_GaiZ(2) = MnZ0
                     sgt_FinZ(2) = MnZ1
                 End If
-                If (0 And ab.b.zo.Kisokai_Flag = 1 And MnZ0 = 2) <> 0 Then           '基礎伏図かつ天端(SGT=2)を基礎階始点とする場合)
+                If (0 And ConvData.ConvSettings.Kisokai_Flag = 1 And MnZ0 = 2) <> 0 Then           '基礎伏図かつ天端(SGT=2)を基礎階始点とする場合)
                     If ws.StbModel.StbMembers.StbFoundationColumns Is Nothing = False Then         '基礎柱がある場合
                         'XY座標で一致するFCの有無
                         For k As Integer = 1 To ws.StbModel.StbMembers.StbFoundationColumns.Count()
@@ -231,26 +231,26 @@ Partial Public Module FromSTB14
                     ' The lower segment of a split takes no bottom Z offset.
                     If sgt_Cnt = 2 And v = 1 Then gdz0 = 0
                     'ここから建物データの作成
-                    If ab.b.aao(m).DefFugo = "" Then                           '符号がないーーーーーエラー処理
-                        ab.b.aas.stbErrorMes = ab.di.bcb()                       '資材の断面形状に符号がないエラー
-                        ab.b.v()
+                    If ConvData.gGirPos(m).DefFugo = "" Then                           '符号がないーーーーーエラー処理
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb()                       '資材の断面形状に符号がないエラー
+                        ConvCommon.ConvLog.AddMemberLog()
                         Exit For
                     End If
                     ' DefST 4 is stored as ST 2 in the record. The branches below still select on
                     ' DefST, so CFT columns keep their own concrete handling.
-                    Dim TKa As Integer = ab.b.aao(m).DefST
+                    Dim TKa As Integer = ConvData.gGirPos(m).DefST
                     If TKa = 4 Then TKa = 2
                     ' X, Y and Bkai come from the bottom grid node and Tkai from the top one. The
                     ' floor loops below run from Bkai to Tkai - 1.
                     c2 = New FileFormat.CCCHAIxStructure With {.TNodeID = gakai1, .BNodeID = gakai0, .X = JobData.KeiNode(gakai0).VID1, .Y = JobData.KeiNode(gakai0).VID2, .Bkai = JobData.KeiNode(gakai0).HID,
-                                                             .Tkai = JobData.KeiNode(gakai1).HID, .Fugo = ab.b.aao(m).DefFugo, .ST = TKa, .OffsetRC = New FileFormat.CCCHAIxStructure.OFFSETxStructure With {.TX = gdx1, .TY = gdy1, .TZ = gdz1, .BX = gdx0, .BY = gdy0, .BZ = gdz0}}
+                                                             .Tkai = JobData.KeiNode(gakai1).HID, .Fugo = ConvData.gGirPos(m).DefFugo, .ST = TKa, .OffsetRC = New FileFormat.CCCHAIxStructure.OFFSETxStructure With {.TX = gdx1, .TY = gdy1, .TZ = gdz1, .BX = gdx0, .BY = gdy0, .BZ = gdz0}}
                     '柱頭柱脚の自動設定を行う
                     If gdz0 <> 0 Then c2.AutoFlagB = 0 Else c2.AutoFlagB = 1        '柱頭あり(0)、自動設定(1)
                     If gdz1 <> 0 Then c2.AutoFlagT = 0 Else c2.AutoFlagT = 1        '柱頭あり(0)、自動設定(1)
                     ' The lower segment of a split column is always automatic at its bottom,
                     ' whatever gdz0 was.
                     If sgt_Cnt = 2 And v = 1 Then c2.AutoFlagB = 1                  '柱頭あり(0)、自動設定(1)
-                    Select Case ab.b.aao(m).DefST                                 'CCCHAIxへの転記(共通)
+                    Select Case ConvData.gGirPos(m).DefST                                 'CCCHAIxへの転記(共通)
                         Case 1, 3                                                    '鉄筋コンクリート柱,SRC柱かつBOX柱の場合
                             c2.AngleRC = ws.StbModel.StbMembers.StbColumns(m - 1).rotate
                             Dim flagBox As Boolean = False  'Box柱
@@ -258,10 +258,10 @@ Partial Public Module FromSTB14
                             ' anchorage step below rely on it, and both run only for DefST 1 or 3,
                             ' where it has been set for this column.
                             SectId = ws.StbModel.StbMembers.StbColumns(m - 1).id_section   'セクションID
-                            If ab.b.aao(m).DefST = 1 Then
+                            If ConvData.gGirPos(m).DefST = 1 Then
                                 id_sec = sec_type_columns_RC(SectId)
                                 If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
-                            ElseIf ab.b.aao(m).DefST = 3 Then
+                            ElseIf ConvData.gGirPos(m).DefST = 3 Then
                                 id_sec = sec_type_columns_SRC(SectId)
                                 If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
                             End If
@@ -294,9 +294,9 @@ Partial Public Module FromSTB14
                             ' Section cover values replace the hoop cover default only when
                             ' Kaburi_Flag is 0 and the value is positive. M follows the start-X
                             ' (L) side.
-                            If ab.b.zo.Kaburi_Flag = 0 Then
+                            If ConvData.ConvSettings.Kaburi_Flag = 0 Then
                                 SectId = ws.StbModel.StbMembers.StbColumns(m - 1).id_section
-                                Select Case ab.b.aao(m).DefST
+                                Select Case ConvData.gGirPos(m).DefST
                                     Case 1
                                         id_sec = sec_type_columns_RC(SectId)
                                         If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X > 0 Then KLs = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X
@@ -324,7 +324,7 @@ Partial Public Module FromSTB14
                     ' else leaves 0.
                     If ws.StbModel.StbMembers.StbColumns(m - 1).condition_bottom = ab.di.aqc() Then c2.Sigu.B = 1                'Hinge(1)
                     If ws.StbModel.StbMembers.StbColumns(m - 1).condition_top = ab.di.aqc() Then c2.Sigu.T = 1                'Hinge(1)
-                    Select Case ab.b.aao(m).DefST                                  'CCCHAIxへの転記(共通)
+                    Select Case ConvData.gGirPos(m).DefST                                  'CCCHAIxへの転記(共通)
                         Case 2, 3, 4                                                'S柱,SRC柱かつBOX柱の場合
                             ' Steel rotation uses the same rotate value on both axes.
                             c2.AngleS = New FileFormat.CCCHAIxStructure.AnglexStructure With {.X = ws.StbModel.StbMembers.StbColumns(m - 1).rotate,
@@ -349,7 +349,7 @@ Partial Public Module FromSTB14
                                 End If
                             End If
                     End Select
-                    If ab.b.aao(m).DefST = 3 Then                            'かつSRC柱の場合
+                    If ConvData.gGirPos(m).DefST = 3 Then                            'かつSRC柱の場合
                         If ab.b.zq Then
                             Dim ix As Integer = 0                           'SRCの鉄骨部の場合
                             For n0 As Integer = 1 To ws.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC.Count()
@@ -367,7 +367,7 @@ Partial Public Module FromSTB14
                             Next
                         End If
                     End If
-                    Select Case ab.b.aao(m).DefST                                                'CCCHAIxへの転記の定着の有無(RC造)
+                    Select Case ConvData.gGirPos(m).DefST                                                'CCCHAIxへの転記の定着の有無(RC造)
                         Case 1, 3
                             ' Without plates or nuts, every anchorage length is zero and only KEI
                             ' is set, to MinKei.
@@ -392,7 +392,7 @@ Partial Public Module FromSTB14
                                 c2.Teichaku.Btm.R2 = 0
                             Else
                                 Dim mgBar As String = ""                                           'D
-                                If ab.b.aao(m).DefST = 1 Then
+                                If ConvData.gGirPos(m).DefST = 1 Then
                                     id_sec = sec_type_columns_RC(SectId)
                                     mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_main          'D
                                 Else
@@ -423,7 +423,7 @@ Partial Public Module FromSTB14
                     End Select
                     '以下で鉄筋関連(主筋、帯筋、そのた筋(あばら筋・サイドバー)等)を作成する
                     Dim id As Integer = ws.StbModel.StbMembers.StbColumns(m - 1).id_section             'セクションＩＤ
-                    Select Case ab.b.aao(m).DefST
+                    Select Case ConvData.gGirPos(m).DefST
                         Case 1                                'RC柱の場合
                             'セクション(16)
                             '柱符号のｲﾝﾃﾞｯｸｽに入れる(CCCHAIxへの転記のコンクリート強度をセット)
@@ -458,7 +458,7 @@ Partial Public Module FromSTB14
                             ' Val reads the leading digits of the rest, so "D25" gives 25, and
                             ' text without leading digits gives 0.
                             If mgBar <> "" Then                                                                    '鉄筋種類データがある場合転記
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 ' Only a positive array number from aak is written.
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1                                     '指定スパンの指定開始階から指定終了階まで
@@ -471,7 +471,7 @@ Partial Public Module FromSTB14
                             mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_2nd_main      '２段筋     
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_2nd_main
                             If mgBar <> "" Then                                                                    '鉄筋種類データがある場合転記
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Main.BarMate = mgBsz                  '主筋
@@ -482,7 +482,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_band     '鉄筋強度
                             '帯筋(鉄筋種類にセット)
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then                                                                 '鉄筋種類データがある場合転記
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Hokyo.BarMate = mgBsz                 '帯筋
@@ -497,7 +497,7 @@ Partial Public Module FromSTB14
                             '帯筋間隔に帯筋の情報がある場合 20181121 帯筋間隔の鉄筋種類がある場合記載なし
                             If mgBar <> "" Then
                                 If Mid(mgBar, 1, 1) = ab.di.amc() Then                                                                 '鉄筋種類データがある場合転記
-                                    bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                    bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                     If bari > 0 Then
                                         For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                             JobData.MateRebarZs(k2, bari).CCC.Hokyo.BarMate = mgBsz           '帯筋
@@ -512,7 +512,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_axial     '鉄筋強度
                             '鉄筋種類データがある場合転記
                             If mgBar <> "" Then
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Main.BarMate = mgBsz
@@ -545,7 +545,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_main  '鉄筋強度
                             '主筋データがある場合転記
                             If mgBar <> "" Then
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1                                     '指定スパンの指定開始階から指定終了階まで
                                         JobData.MateRebarZs(k2, bari).CCC.Main.BarMate = mgBsz                   '主筋
@@ -556,7 +556,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_2nd_main
                             '２段筋データがある場合転記
                             If mgBar <> "" Then
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Main.BarMate = mgBsz
@@ -568,7 +568,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_band  '鉄筋強度
                             '鉄筋種類データがある場合転記
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Hokyo.BarMate = mgBsz           '帯筋
@@ -581,7 +581,7 @@ Partial Public Module FromSTB14
                             mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_bar_spacing        '鉄筋強度
                             '帯筋間隔に帯筋の情報がある場合 20181108　帯筋間隔の鉄筋種類にデータがある場合記載なし
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then                                      '鉄筋種類データがある場合転記
-                                bari = ab.b.aak(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
+                                bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1
                                         JobData.MateRebarZs(k2, bari).CCC.Hokyo.BarMate = mgBsz           '帯筋
@@ -695,12 +695,12 @@ Partial Public Module FromSTB14
             End If
             BasicTool.GaugeProgress.GaugePercent(100, wt(3))          '進捗状況
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axt())          '進捗状況
-            ' All records are written in one call. A nonzero result is reported through ab.b.zu
+            ' All records are written in one call. A nonzero result is reported through ConvCommon.ConvLog.ErrorList
             ' and does not stop the method.
             Dim d As New DB(BasicTool.JobFile, "")
             Dim err As Integer = 0
             err = d.WriteCCCHAI(CchaixDt, False)
-            If err <> 0 Then ab.b.zu.Add(d.GetErrorMsg(err))
+            If err <> 0 Then ConvCommon.ConvLog.ErrorList.Add(d.GetErrorMsg(err))
         End If
     End Sub
 End Module

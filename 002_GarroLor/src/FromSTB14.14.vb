@@ -8,12 +8,6 @@ Imports System.security.Cryptography
 
 Partial Public Module FromSTB14
 
-    ''' <summary>S
-    ''' STBクラス
-    ''' </summary>
-    ''' <remarks></remarks>
-    Dim p14 As STBclass14
-
     ''' <summary>
     ''' Sファイルパス
     ''' </summary>

@@ -101,19 +101,19 @@ Partial Public Module FromSTB14
             ' runs.
             BasicTool.GaugeProgress.GaugePercent(CInt(ixCount / ix_end * 100.0), wt(4))
 
-            ab.b.aas = New ab.b.ck With {
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                 .stbBuzai = ab.di.axo,
                 .stbId = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id,
                 .stbName = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).name,
                 .stbIdsec = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section,
                 .stbidnum = 1
                 }
-            ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
             'ID>配列
             If ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section > UBound(aran) Then
                 aran1 = -1
-                ab.b.aas.stbErrorMes = ab.di.bcb
-                ab.b.v()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
             aran1 = aran(ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section)
@@ -136,8 +136,8 @@ Partial Public Module FromSTB14
             ' unknown, so the member is logged and skipped before any position is read.
             colid = xb(iNode)
             If colid = -1 Then
-                ab.b.aas.stbErrorMes = ab.di.anw & iNode & ab.di.anx
-                ab.b.v()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw & iNode & ab.di.anx
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
             ixg = wx.Xpos(colid)
@@ -154,7 +154,7 @@ Partial Public Module FromSTB14
             ityou = CDbl(Format(nx - JobData.KeiNode(itdan).PosiX, ab.b.aan))
             jtyou = CDbl(Format(ny - JobData.KeiNode(itdan).PosiY, ab.b.aan))
             ' With Kisokai_Flag = 1 the vertical offsets are zeroed, so both AutoFlags end up 1.
-            If ab.b.zo.Kisokai_Flag = 1 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                 iZ = 0
             Else
                 iZ = CDbl(Format(nz - JobData.KeiNode(itdan).PosiZ, ab.b.aan))
@@ -172,7 +172,7 @@ Partial Public Module FromSTB14
 
             iX = CDbl(Format(jnx - JobData.KeiNode(jtdan).PosiX, ab.b.aan))
             iY = CDbl(Format(jny - JobData.KeiNode(jtdan).PosiY, ab.b.aan))
-            If ab.b.zo.Kisokai_Flag = 1 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                 jZ = 0
             Else
                 jZ = CDbl(Format(jnz - JobData.KeiNode(jtdan).PosiZ, ab.b.aan))
@@ -180,21 +180,21 @@ Partial Public Module FromSTB14
 
             ' The world and grid positions are stored in aas before the section and length checks,
             ' so the logged error can report where the member is.
-            ab.b.aas.Wx(0) = nx
-            ab.b.aas.Wy(0) = ny
-            ab.b.aas.Wz(0) = nz
-            ab.b.aas.Jx(0) = ixg
-            ab.b.aas.Jy(0) = iyg
-            ab.b.aas.Jz(0) = izg
+            ConvCommon.ConvLog.MemberRec.Wx(0) = nx
+            ConvCommon.ConvLog.MemberRec.Wy(0) = ny
+            ConvCommon.ConvLog.MemberRec.Wz(0) = nz
+            ConvCommon.ConvLog.MemberRec.Jx(0) = ixg
+            ConvCommon.ConvLog.MemberRec.Jy(0) = iyg
+            ConvCommon.ConvLog.MemberRec.Jz(0) = izg
             If aran1 = -1 Then
-                ab.b.aas.stbErrorMes = ab.di.bcb
-                ab.b.v()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
             ' Members of length 1 or less, up or down, are rejected.
             If Math.Abs(ws.StbModel.StbMembers.StbFoundationColumns(n - 1).length) <= 1 Then
-                ab.b.aas.stbErrorMes = ab.di.axp
-                ab.b.v()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axp
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
@@ -287,7 +287,7 @@ Partial Public Module FromSTB14
             If bc1 <> "" Then
                 ' The first character is dropped and Val reads the leading number. For example,
                 ' "D25" gives 25. A result of 0 or less from aak leaves the materials unchanged.
-                gugun = ab.b.aak(CInt(Val(bc1.Substring(1))))
+                gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
                     JobData.MateRebarZs(fi, gugun).CCC.Main.BarMate = bc2
                 End If
@@ -296,7 +296,7 @@ Partial Public Module FromSTB14
             bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_2nd_main
             bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_2nd_main
             If bc1 <> "" Then
-                gugun = ab.b.aak(CInt(Val(bc1.Substring(1))))
+                gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
                     JobData.MateRebarZs(fi, gugun).CCC.Main.BarMate = bc2
                 End If
@@ -307,7 +307,7 @@ Partial Public Module FromSTB14
             If bc1 <> "" Then
                 ' The band bar is applied only when its first character equals ab.di.amc.
                 If Mid(bc1, 1, 1) = ab.di.amc Then
-                    gugun = ab.b.aak(CInt(Val(bc1.Substring(1))))
+                    gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                     If gugun > 0 Then
                         JobData.MateRebarZs(fi, gugun).CCC.Hokyo.BarMate = bc2
                         JobData.MateRebarZs(fi, gugun).CCC.Other.BarMate = bc2
@@ -318,7 +318,7 @@ Partial Public Module FromSTB14
             bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_bar_spacing
             bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_bar_spacing
             If bc1 <> "" Then
-                gugun = ab.b.aak(CInt(Val(bc1.Substring(1))))
+                gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
                     JobData.MateRebarZs(fi, gugun).CCC.Hokyo.BarMate = bc2
                     JobData.MateRebarZs(fi, gugun).CCC.Other.BarMate = bc2
@@ -328,7 +328,7 @@ Partial Public Module FromSTB14
             bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_axial
             bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_axial
             If bc1 <> "" Then
-                gugun = ab.b.aak(CInt(Val(bc1.Substring(1))))
+                gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
                     JobData.MateRebarZs(fi, gugun).CCC.Main.BarMate = bc2
                 End If
@@ -390,12 +390,12 @@ Partial Public Module FromSTB14
         ReDim Preserve sdat(st)
         BasicTool.GaugeProgress.GaugePercent(100, wt(4))
         BasicTool.GaugeProgress.GaugePercent(100, ab.di.axr)
-        ' Write errors are collected in ab.b.zu instead of stopping, so sdat is written even if
+        ' Write errors are collected in ConvCommon.ConvLog.ErrorList instead of stopping, so sdat is written even if
         ' dat fails.
         n1 = DB.WriteCCCHAI(dat, False)
-        If n1 <> 0 Then ab.b.zu.Add(DB.GetErrorMsg(n1))
+        If n1 <> 0 Then ConvCommon.ConvLog.ErrorList.Add(DB.GetErrorMsg(n1))
         n1 = DB.WriteCCCSTA(sdat, False)
-        If n1 <> 0 Then ab.b.zu.Add(DB.GetErrorMsg(n1))
+        If n1 <> 0 Then ConvCommon.ConvLog.ErrorList.Add(DB.GetErrorMsg(n1))
     End Sub
 
 #End Region

@@ -4,7 +4,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Reads every post of the loaded file model ws into a list of column placements, and writes
     ''' that list to the job database in one call. It relies on xb mapping a node id to one index
-    ''' shared by wx and ws.StbModel.StbNodes, with -1 for an unknown node. ab.b.aao is read 1-based
+    ''' shared by wx and ws.StbModel.StbNodes, with -1 for an unknown node. ConvData.gGirPos is read 1-based
     ''' in step with the posts, so entry i belongs to post i - 1. If the file has no posts, nothing
     ''' is read, set or written.
     ''' </summary>
@@ -162,8 +162,8 @@ Partial Public Module FromSTB14
                 ' postNo / postCount gives a Double in VB, so the third of twelve posts shows 25.
                 BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, wt(6))
 
-                ab.b.aas = New ab.b.ck
-                With ab.b.aas
+                ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
+                With ConvCommon.ConvLog.MemberRec
                     .stbBuzai = ab.di.axg()
                     .stbId = ws.StbModel.StbMembers.StbPosts(i - 1).id
                     .stbName = ws.StbModel.StbMembers.StbPosts(i - 1).name
@@ -203,14 +203,14 @@ Partial Public Module FromSTB14
 
                 bottomNodeIndex = xb(bottomNodeId)
                 ' If the bottom node is not found, both aao fields are set to -1, the message is
-                ' set and ab.b.v() is called, and the post is skipped. The top node is then not
+                ' set and ConvCommon.ConvLog.AddMemberLog() is called, and the post is skipped. The top node is then not
                 ' looked up, so the post gives only one message.
                 If bottomNodeIndex = -1 Then
-                    ab.b.aao(i).STBHaichiInd = -1
-                    ab.b.aao(i).STBSectionID = -1
+                    ConvData.gGirPos(i).STBHaichiInd = -1
+                    ConvData.gGirPos(i).STBSectionID = -1
 
-                    ab.b.aas.stbErrorMes = ab.di.axh() & bottomNodeId & ab.di.anx()
-                    ab.b.v()
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axh() & bottomNodeId & ab.di.anx()
+                    ConvCommon.ConvLog.AddMemberLog()
 
                 Else
 
@@ -237,11 +237,11 @@ Partial Public Module FromSTB14
                     ' offsets computed above are used only if this one is found too.
                     topNodeIndex = xb(topNodeId)
                     If topNodeIndex = -1 Then
-                        ab.b.aao(i).STBHaichiInd = -1
-                        ab.b.aao(i).STBSectionID = -1
+                        ConvData.gGirPos(i).STBHaichiInd = -1
+                        ConvData.gGirPos(i).STBSectionID = -1
 
-                        ab.b.aas.stbErrorMes = ab.di.axi() & topNodeId & ab.di.anx()
-                        ab.b.v()
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axi() & topNodeId & ab.di.anx()
+                        ConvCommon.ConvLog.AddMemberLog()
 
                     Else
                         topX = wx.Xpos(topNodeIndex)
@@ -258,32 +258,32 @@ Partial Public Module FromSTB14
                         offsetTY = Format(topWY - JobData.KeiNode(topKeiNode).PosiY, ab.b.aan)
                         offsetTZ = Format(topWZ - JobData.KeiNode(topKeiNode).PosiZ, ab.b.aan)
 
-                        ab.b.aas.Wx(0) = bottomWX
-                        ab.b.aas.Wy(0) = bottomWY
-                        ab.b.aas.Wz(0) = bottomWZ
+                        ConvCommon.ConvLog.MemberRec.Wx(0) = bottomWX
+                        ConvCommon.ConvLog.MemberRec.Wy(0) = bottomWY
+                        ConvCommon.ConvLog.MemberRec.Wz(0) = bottomWZ
 
-                        ab.b.aas.Wx(1) = topWX
-                        ab.b.aas.Wy(1) = topWY
-                        ab.b.aas.Wz(1) = topWZ
+                        ConvCommon.ConvLog.MemberRec.Wx(1) = topWX
+                        ConvCommon.ConvLog.MemberRec.Wy(1) = topWY
+                        ConvCommon.ConvLog.MemberRec.Wz(1) = topWZ
 
 
-                        ab.b.aas.Jx(0) = bottomX
-                        ab.b.aas.Jy(0) = bottomY
-                        ab.b.aas.Jz(0) = bottomZ
+                        ConvCommon.ConvLog.MemberRec.Jx(0) = bottomX
+                        ConvCommon.ConvLog.MemberRec.Jy(0) = bottomY
+                        ConvCommon.ConvLog.MemberRec.Jz(0) = bottomZ
 
-                        ab.b.aas.Jx(1) = topX
-                        ab.b.aas.Jy(1) = topY
-                        ab.b.aas.Jz(1) = topZ
+                        ConvCommon.ConvLog.MemberRec.Jx(1) = topX
+                        ConvCommon.ConvLog.MemberRec.Jy(1) = topY
+                        ConvCommon.ConvLog.MemberRec.Jz(1) = topZ
 
                         ' A post with no DefFugo gets a message and no placement, even though its
-                        ' coordinates are already stored on ab.b.aas.
-                        If ab.b.aao(i).DefFugo = "" Then
-                            ab.b.aas.stbErrorMes = ab.di.bcb()
-                            ab.b.v()
+                        ' coordinates are already stored on ConvCommon.ConvLog.MemberRec.
+                        If ConvData.gGirPos(i).DefFugo = "" Then
+                            ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb()
+                            ConvCommon.ConvLog.AddMemberLog()
                         Else
 
                             Dim defST As Integer
-                            defST = ab.b.aao(i).DefST
+                            defST = ConvData.gGirPos(i).DefST
 
 
                             ' haichi is rebuilt for each post, so no field carries over from the
@@ -300,7 +300,7 @@ Partial Public Module FromSTB14
                                 .Bkai = JobData.KeiNode(bottomKeiNode).HID
                                 .Tkai = JobData.KeiNode(topKeiNode).HID
 
-                                .Fugo = ab.b.aao(i).DefFugo
+                                .Fugo = ConvData.gGirPos(i).DefFugo
 
                                 .OffsetRC = New FileFormat.PPTHAIxStructure.OFFSETxStructure()
                                 .OffsetRC.TX = offsetTX
@@ -317,12 +317,12 @@ Partial Public Module FromSTB14
                             ' reads cftIndex, and 2 reads no section. The rotation goes to AngleRC
                             ' for 1 and 3, and to both axes of AngleS for 2, 3 and 4, so 3 gets
                             ' both.
-                            Select Case ab.b.aao(i).DefST
+                            Select Case ConvData.gGirPos(i).DefST
                                 Case 1, 3
                                     haichi.AngleRC = ws.StbModel.StbMembers.StbPosts(i - 1).rotate
                             End Select
 
-                            Select Case ab.b.aao(i).DefST
+                            Select Case ConvData.gGirPos(i).DefST
                                 Case 2, 3, 4
                                     haichi.AngleS = New FileFormat.PPTHAIxStructure.AnglexStructure
                                     haichi.AngleS.X = ws.StbModel.StbMembers.StbPosts(i - 1).rotate
@@ -388,7 +388,7 @@ Partial Public Module FromSTB14
                                         ' that into an index, and an index not above 0 writes
                                         ' nothing. Main, second-layer and axial bars write Main;
                                         ' band and spacing bars below write both Hokyo and Other.
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -401,7 +401,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_2nd_main
                                     barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_2nd_main
                                     If barDia <> "" Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -417,7 +417,7 @@ Partial Public Module FromSTB14
                                     ' character equals ab.di.amc(), while main bars only need a
                                     ' non-empty value.
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -430,7 +430,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_bar_spacing
                                     barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_bar_spacing
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -444,7 +444,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_axial
                                     barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_axial
                                     If barDia <> "" Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -479,7 +479,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_main
                                     barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_main
                                     If barDia <> "" Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -492,7 +492,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_2nd_main
                                     barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_2nd_main
                                     If barDia <> "" Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -505,7 +505,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_band
                                     barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_band
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -518,7 +518,7 @@ Partial Public Module FromSTB14
                                     barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_bar_spacing
                                     barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_bar_spacing
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
-                                        barIndex = ab.b.aak(Val(barDia.Substring(1)))
+                                        barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
                                             Dim kai As Integer
                                             For kai = haichi.Bkai To haichi.Tkai - 1
@@ -627,13 +627,13 @@ Partial Public Module FromSTB14
             Dim result As Integer
             result = 0
             ' The whole list is written in one call. A non-zero result is turned into text by
-            ' GetErrorMsg and added to ab.b.zu, and the routine carries on.
+            ' GetErrorMsg and added to ConvCommon.ConvLog.ErrorList, and the routine carries on.
             result = jobDb.WritePPTHAI(haichiList, False)
             If result <> 0 Then
-                ab.b.zu.Add(jobDb.GetErrorMsg(result))
+                ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(result))
             End If
 
-            xk(1323, 1)
+            AddMENUONOFF(1323, 1)
 
         End If
 

@@ -5,7 +5,6 @@ Imports System.Data.SQLite
 
 Partial Public Module FromSTB14
 
-    Private GaugeMsg() As String
     Private MaxGID As Integer
 
     '===============================================================================

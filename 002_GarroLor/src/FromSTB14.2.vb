@@ -1,8 +1,6 @@
 Partial Public Module FromSTB14
     Dim result As Integer
-    Dim stb As STBclass14
     Dim elev As Double
-    Dim wori As ab.b.ce
     Dim nodenum() As Integer
     Dim rimanNodeid() As Integer
 
@@ -202,7 +200,7 @@ Partial Public Module FromSTB14
             stb.StbModel.StbNodes(p).z += elev
         Next p
 
-        wori = New ab.b.ce
+        wori = New ConvData.NodeAxisInfo
         ' 0 in Xpos, Ypos or Zpos means the node lies on no axis or storey; matched nodes hold the
         ' 1-based index.
         wori.Xpos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
@@ -385,7 +383,7 @@ Partial Public Module FromSTB14
         If Math.Abs(Xdif) > 0.00001 Or Math.Abs(Ydif) > 0.00001 Then
 
             tmpjyoko = 1
-            If ab.b.zo.Kisokai_Flag = 1 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 
                 tmpjyoko = 2
             End If
@@ -497,7 +495,7 @@ Partial Public Module FromSTB14
 
         ' With Kisokai_Flag 1, storey 1 takes plan position and flag from storey 2; its heights
         ' stay as they are.
-        If ab.b.zo.Kisokai_Flag = 1 Then
+        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 
             tmpjyoko = JobData.Nspx + 1
 
@@ -883,14 +881,14 @@ Partial Public Module FromSTB14
         Next
 
         ' Nothing is written and rimanSet is not called when no grid point moved. A failing write
-        ' adds its message to ab.b.zu, and the next step still runs.
+        ' adds its message to ConvCommon.ConvLog.ErrorList, and the next step still runs.
         If M144count > 0 Then
 
             result = KD.WriteKEI401(A)
 
             If result <> 0 Then
 
-                ab.b.zu.Add(KD.GetErrorMsg(result))
+                ConvCommon.ConvLog.ErrorList.Add(KD.GetErrorMsg(result))
 
             End If
 
@@ -898,7 +896,7 @@ Partial Public Module FromSTB14
 
             If result <> 0 Then
 
-                ab.b.zu.Add(KD.GetErrorMsg(result))
+                ConvCommon.ConvLog.ErrorList.Add(KD.GetErrorMsg(result))
 
             End If
 

@@ -8,15 +8,15 @@ Partial Module FromSTB14
 	''' <summary>
 	''' Builds one section record from RC beam section secNo, which is 1-based and read at secNo -
 	''' 1. It either reuses an identical entry in sections or appends one, adds a mirrored variant
-	''' when needed, and copies the result to the girder records in ab.b.aao. sections is 1-based,
+	''' when needed, and copies the result to the girder records in ConvData.gGirPos. sections is 1-based,
 	''' filled from 1 to sectionCount. sectionCount grows by 0, 1 or 2 per call.
 	''' </summary>
 	Private Sub xm(ByRef sections() As FileFormat.GGGSTAxStructure, ByRef sectionCount As Integer, ByVal stNo As Integer, ByVal secNo As Integer)
 		Dim bNOLG As Boolean = False
 		' The loops below read InfBeams from index 1 to IBARU. Index 0 is never read after this
 		' point.
-		Dim InfBeams(0) As ab.b.cg
-		InfBeams(0) = New ab.b.cg
+		Dim InfBeams(0) As ConvData.GirPosInfo
+		InfBeams(0) = New ConvData.GirPosInfo
 		Dim GG As New FileFormat.GGGSTAxStructure
 		GG.ST = stNo
 		Dim bSecID As Integer = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).id
@@ -53,7 +53,7 @@ Partial Module FromSTB14
 					Next
 				End If
 			Else
-				' Leaves sections, sectionCount and the girder records in ab.b.aao untouched.
+				' Leaves sections, sectionCount and the girder records in ConvData.gGirPos untouched.
 				Exit Sub
 			End If
 		End If
@@ -508,7 +508,7 @@ Partial Module FromSTB14
 		End If
 		' For these two kinds, any type other than ab.di.apj or ab.di.ρ is forced to ab.di.ρ. The
 		' left and center comparison runs before right is overwritten with left, so the stored
-		' section is always symmetric. A message is then raised through ab.b.aat(0).
+		' section is always symmetric. A message is then raised through ConvCommon.ConvLog.AddSecLog(0).
 		Select Case GG.KIND
 			Case ab.di.avg, ab.di.ail
 				'基礎(小梁)梁なら
@@ -550,11 +550,11 @@ Partial Module FromSTB14
 					End If
 
 					If GG.TypeRC = ab.di.apj Then
-						ab.b.aar.SecErrorMes = kindstr + ab.di.aqh
-						Call ab.b.aat(0)
+						ConvCommon.ConvLog.SecLog.SecErrorMes = kindstr + ab.di.aqh
+						Call ConvCommon.ConvLog.AddSecLog(0)
 					Else
-						ab.b.aar.SecErrorMes = kindstr + ab.di.aqi
-						Call ab.b.aat(0)
+						ConvCommon.ConvLog.SecLog.SecErrorMes = kindstr + ab.di.aqi
+						Call ConvCommon.ConvLog.AddSecLog(0)
 					End If
 				End If
 		End Select
@@ -575,7 +575,7 @@ Partial Module FromSTB14
 		Dim kaisou As String
 
 		'符号は重複しないことを確認する
-		ab.b.aar.SecErrorMes = ""
+		ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
 		' kaisou is used only in messages. For example, Bkai 2 and Tkai 4 give "2", then ab.di.ϊ,
 		' then "4". Equal stories give "2".
@@ -663,11 +663,11 @@ Partial Module FromSTB14
 						If GG.KIND = ab.di.avh Or GG.KIND = ab.di.ail Then
 							' For kinds avh and ail the message leaves out the story text, since
 							' their matches ignore story ranges.
-							ab.b.aar.SecErrorMes =
+							ConvCommon.ConvLog.SecLog.SecErrorMes =
 						ab.di.apn() & fugostr & ab.di.apl() & fugostr &
 						CStr(Chr(Asc("a") + oyaku))
 						Else
-							ab.b.aar.SecErrorMes =
+							ConvCommon.ConvLog.SecLog.SecErrorMes =
 						ab.di.apn() & kaisou & fugostr & ab.di.apl() &
 						  kaisou & fugostr & CStr(Chr(Asc("a") + oyaku))
 						End If
@@ -688,9 +688,9 @@ Partial Module FromSTB14
 			Next
 			' Rename messages are shown once per story, then cleared so the next story starts
 			' empty.
-			If ab.b.aar.SecErrorMes <> "" Then
-				Call ab.b.aat(0)
-				ab.b.aar.SecErrorMes = ""
+			If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+				Call ConvCommon.ConvLog.AddSecLog(0)
+				ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 			End If
 NextKai:
 		Next
@@ -839,7 +839,7 @@ NextKai:
 							Next
 							GoTo NextMirrorKai
 						Else
-							ab.b.aar.SecErrorMes =
+							ConvCommon.ConvLog.SecLog.SecErrorMes =
 								ab.di.apn() & kaisou & fugostr & ab.di.apl() &
 							 kaisou & fugostr & CStr(Chr(Asc("a") + oyaku))
 							GG.Fugo = fugostr & CStr(Chr(Asc("a") + oyaku))
@@ -853,9 +853,9 @@ NextKai:
 						End If
 					End If
 				Next
-				If ab.b.aar.SecErrorMes <> "" Then
-					Call ab.b.aat(0)
-					ab.b.aar.SecErrorMes = ""
+				If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+					Call ConvCommon.ConvLog.AddSecLog(0)
+					ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 				End If
 NextMirrorKai:
 			Next
@@ -925,17 +925,17 @@ NextMirrorKai:
 			GNum = ws.StbModel.StbMembers.StbGirders.Count
 		End If
 
-		' ab.b.aao is 1-based by girder, so record i belongs to StbGirders(i - 1), the girder
+		' ConvData.gGirPos is 1-based by girder, so record i belongs to StbGirders(i - 1), the girder
 		' whose STBHaichiInd is i - 1. Every girder of this section is copied with DefST set to 1.
 		For i = 1 To GNum
 			For j = 1 To IBARU
 				If (i - 1 = InfBeams(j).STBHaichiInd) Then
-					ab.b.aao(i).STBHaichiInd = InfBeams(j).STBHaichiInd
-					ab.b.aao(i).STBSectionID = InfBeams(j).STBSectionID
-					ab.b.aao(i).DefFugo = InfBeams(j).DefFugo
-					ab.b.aao(i).DefSectionNo = InfBeams(j).DefSectionNo
-					ab.b.aao(i).DefST = 1
-					ab.b.aao(i).GirKIND = InfBeams(j).GirKIND
+					ConvData.gGirPos(i).STBHaichiInd = InfBeams(j).STBHaichiInd
+					ConvData.gGirPos(i).STBSectionID = InfBeams(j).STBSectionID
+					ConvData.gGirPos(i).DefFugo = InfBeams(j).DefFugo
+					ConvData.gGirPos(i).DefSectionNo = InfBeams(j).DefSectionNo
+					ConvData.gGirPos(i).DefST = 1
+					ConvData.gGirPos(i).GirKIND = InfBeams(j).GirKIND
 				End If
 			Next
 		Next

@@ -2,12 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Partial Public Module FromSTB14
-	Private STB14Instance As STBclass14
 	Private NodeData As UserDefined.NodeCoord
-	''' <summary>
-	''' Maps a node id to its index in NodeData and StbNodes; -1 marks an id without a node.
-	''' </summary>
-	Private NodeIndexTable As Integer()
 
 	'''=========================================================================
 	'''<summary>STBから部材断面情報得る(梁)</summary>

@@ -7,7 +7,7 @@ Partial Public Module FromSTB14
     ''' the 1-based section secIndex. isBeam chooses the shape reader and whether members index
     ''' StbBeams or StbGirders. Entries of members are read from 1 to memberCount.
     ''' </summary>
-    Private Sub xk(ByRef beam As FileFormat.GGGSTAxStructure, ByRef hasHaunch As Boolean, ByRef hasSpecialHaunch As Boolean, ByVal secIndex As Integer, ByVal members() As ab.b.cg, ByVal memberCount As Integer, Optional ByVal isBeam As Boolean = False)
+    Private Sub xk(ByRef beam As FileFormat.GGGSTAxStructure, ByRef hasHaunch As Boolean, ByRef hasSpecialHaunch As Boolean, ByVal secIndex As Integer, ByVal members() As ConvData.GirPosInfo, ByVal memberCount As Integer, Optional ByVal isBeam As Boolean = False)
         'Beam S
         Dim LShapeSection As Boolean = True
 
@@ -52,8 +52,8 @@ Partial Public Module FromSTB14
                         ' A shape error is reported, but processing goes on and the strength key
                         ' is still stored.
                         If sErr <> "" Then
-                            ab.b.aar.SecErrorMes = sErr
-                            Call ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = sErr
+                            Call ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         beam.LShape.MM = pTmpSteelKey
                         beam.CShape = beam.LShape
@@ -68,8 +68,8 @@ Partial Public Module FromSTB14
                         End If
 
                         If sErr <> "" Then
-                            ab.b.aar.SecErrorMes = sErr
-                            Call ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = sErr
+                            Call ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         beam.LShape.MM = pTmpSteelKey
                     ElseIf sSteelPos = ab.di.aoi() Then
@@ -81,8 +81,8 @@ Partial Public Module FromSTB14
                         End If
 
                         If sErr <> "" Then
-                            ab.b.aar.SecErrorMes = sErr
-                            Call ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = sErr
+                            Call ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         beam.CShape.MM = pTmpSteelKey
                     ElseIf sSteelPos = ab.di.aqk() Then
@@ -94,8 +94,8 @@ Partial Public Module FromSTB14
                         End If
 
                         If sErr <> "" Then
-                            ab.b.aar.SecErrorMes = sErr
-                            Call ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = sErr
+                            Call ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         beam.RShape.MM = pTmpSteelKey
                     ElseIf sSteelPos = ab.di.avr() OrElse sSteelPos = ab.di.avs() Then
@@ -108,12 +108,12 @@ Partial Public Module FromSTB14
             ' nothing is reported.
             If FlgHasCShapeMember = False Then
                 If FlgHasLShapeMember = True Then
-                    ab.b.aar.SecErrorMes = ab.di.awb()
-                    Call ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awb()
+                    Call ConvCommon.ConvLog.AddSecLog(0)
                     beam.CShape = beam.LShape
                 ElseIf FlgHasRShapeMember = True Then
-                    ab.b.aar.SecErrorMes = ab.di.awc()
-                    Call ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awc()
+                    Call ConvCommon.ConvLog.AddSecLog(0)
                     beam.CShape = beam.RShape
                 End If
             End If
@@ -130,8 +130,8 @@ Partial Public Module FromSTB14
                 End If
 
                 If sErr <> "" Then
-                    ab.b.aar.SecErrorMes = ab.di.awh() & sErr
-                    Call ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awh() & sErr
+                    Call ConvCommon.ConvLog.AddSecLog(0)
                 End If
             End If
             If FlgHasRShapeMember = False Then
@@ -145,8 +145,8 @@ Partial Public Module FromSTB14
                 End If
 
                 If sErr <> "" Then
-                    ab.b.aar.SecErrorMes = ab.di.awi() & sErr
-                    Call ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awi() & sErr
+                    Call ConvCommon.ConvLog.AddSecLog(0)
                 End If
             End If
 
@@ -207,8 +207,8 @@ Partial Public Module FromSTB14
                                     End If
                                     Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
                                     Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
-                                    Call ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
+                                    Call ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -240,8 +240,8 @@ Partial Public Module FromSTB14
                                     End If
                                     Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
                                     Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
-                                    Call ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
+                                    Call ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         End If
@@ -282,8 +282,8 @@ Partial Public Module FromSTB14
                                     End If
                                     Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
                                     Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
-                                    Call ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
+                                    Call ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -314,8 +314,8 @@ Partial Public Module FromSTB14
                                     End If
                                     Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
                                     Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
-                                    Call ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
+                                    Call ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         End If

@@ -14,7 +14,7 @@ Partial Public Module FromSTB14
     ''' pass in this routine, concrete and steel together.
     ''' </summary>
     Private Sub xl(ByRef sec As FileFormat.GGGSTAxStructure, ByRef hasHaunch As Boolean, ByRef isHaunchKind As Boolean,
-                    secNo As Integer, items() As ab.b.cg, itemCount As Integer, Optional isBeam As Boolean = False)
+                    secNo As Integer, items() As ConvData.GirPosInfo, itemCount As Integer, Optional isBeam As Boolean = False)
         '部材位置座標情報（内法情報）→卯となりも
         Dim x1, y1, z1, x2, y2, z2 As Double
         Dim Same As Boolean = True
@@ -64,8 +64,8 @@ Partial Public Module FromSTB14
                                     Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                     Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
-                                    ab.b.aar.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -85,8 +85,8 @@ Partial Public Module FromSTB14
                                     Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                     Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
-                                    ab.b.aar.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -115,8 +115,8 @@ Partial Public Module FromSTB14
                                     Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                     Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
-                                    ab.b.aar.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         Else
@@ -135,8 +135,8 @@ Partial Public Module FromSTB14
                                     Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                     Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
-                                    ab.b.aar.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -224,8 +224,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
@@ -252,8 +252,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
                         End If
                     End If
@@ -297,8 +297,8 @@ Partial Public Module FromSTB14
                                 xk(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
-                            ab.b.aar.SecErrorMes = Mesm
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
+                            ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         sec.LShape.MM = MM
                         sec.CShape = sec.LShape
@@ -312,8 +312,8 @@ Partial Public Module FromSTB14
                                 xk(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
-                            ab.b.aar.SecErrorMes = Mesm
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
+                            ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         sec.LShape.MM = MM
                     ElseIf I = ab.di.aoi Then
@@ -325,8 +325,8 @@ Partial Public Module FromSTB14
                                 xk(sec.CShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
-                            ab.b.aar.SecErrorMes = Mesm
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
+                            ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         sec.CShape.MM = MM
                     ElseIf I = ab.di.aqk Then
@@ -338,8 +338,8 @@ Partial Public Module FromSTB14
                                 xk(sec.RShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
-                            ab.b.aar.SecErrorMes = Mesm
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
+                            ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         sec.RShape.MM = MM
                     ElseIf I = ab.di.avr OrElse I = ab.di.avs Then
@@ -353,12 +353,12 @@ Partial Public Module FromSTB14
             ' is raised.
             If Not hasCenter Then
                 If hasLeft Then
-                    ab.b.aar.SecErrorMes = ab.di.awb
-                    ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awb
+                    ConvCommon.ConvLog.AddSecLog(0)
                     sec.CShape = sec.LShape
                 ElseIf hasRight Then
-                    ab.b.aar.SecErrorMes = ab.di.awc
-                    ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awc
+                    ConvCommon.ConvLog.AddSecLog(0)
                     sec.CShape = sec.RShape
                 End If
             End If
@@ -377,8 +377,8 @@ Partial Public Module FromSTB14
                         xk(sec.LShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
-                    ab.b.aar.SecErrorMes = ab.di.awh & Mesm
-                    ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awh & Mesm
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
             End If
 
@@ -394,8 +394,8 @@ Partial Public Module FromSTB14
                         xk(sec.RShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
-                    ab.b.aar.SecErrorMes = ab.di.awi & Mesm
-                    ab.b.aat(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awi & Mesm
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
             End If
 
@@ -444,8 +444,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
@@ -472,8 +472,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
                         End If
                     End If
@@ -513,8 +513,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
@@ -541,8 +541,8 @@ Partial Public Module FromSTB14
 
                                 Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
                                 Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
-                                ab.b.aar.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
                         End If
                     End If
@@ -662,8 +662,8 @@ Partial Public Module FromSTB14
         ' An upper bound above 0 means at least one joint was copied past the blank entry at index
         ' 0.
         If UBound(JobData.GJTSTA) > 0 Then
-            xk(1396, 1)
-            xk(1395, 1)
+            AddMENUONOFF(1396, 1)
+            AddMENUONOFF(1395, 1)
         End If
     End Sub
 

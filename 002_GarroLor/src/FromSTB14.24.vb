@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
     ''' StbSecBeams_RC, from the members that use it. Only members(1) to members(memberCount) are
     ''' read. With memberCount 0, no haunch length is set and hasHaunch stays False.
     ''' </summary>
-    Private Sub xm(ByRef beamSection As ccl.GGGSTAxStructure, ByRef hasHaunch As Boolean, ByRef isHaunchKind As Boolean, ByVal sectionNo As Integer, ByVal members() As ab.b.cg, ByVal memberCount As Integer, Optional ByVal isBeam As Boolean = False)
+    Private Sub xm(ByRef beamSection As ccl.GGGSTAxStructure, ByRef hasHaunch As Boolean, ByRef isHaunchKind As Boolean, ByVal sectionNo As Integer, ByVal members() As ConvData.GirPosInfo, ByVal memberCount As Integer, Optional ByVal isBeam As Boolean = False)
         ' The ByRef flags are reset here, so values from an earlier section never carry over.
         hasHaunch = False
         isHaunchKind = False
@@ -57,8 +57,8 @@ Partial Public Module FromSTB14
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     ' The beam path stops at the first mismatch.
                                     Exit For
                                 End If
@@ -79,10 +79,10 @@ Partial Public Module FromSTB14
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
                                     ' The girder path keeps scanning, so every further differing
                                     ' length is reported again and the largest one wins.
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         End If
@@ -109,8 +109,8 @@ Partial Public Module FromSTB14
                                     If dRLLRC < valueHaunchE Then dRLLRC = valueHaunchE
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -130,8 +130,8 @@ Partial Public Module FromSTB14
                                     If dRLLRC < valueHaunchE Then dRLLRC = valueHaunchE
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         End If
@@ -212,8 +212,8 @@ Partial Public Module FromSTB14
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
                                 End If
                             End If
@@ -243,8 +243,8 @@ Partial Public Module FromSTB14
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
                                     Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
                                     Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
-                                    ab.b.aar.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
-                                    ab.b.aat(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         End If
@@ -264,7 +264,7 @@ Partial Public Module FromSTB14
     ''' members(1) to members(memberCount) are read, and the last member that has a matching code
     ''' decides the result.
     ''' </summary>
-    Private Sub xk(ByRef jointType As Integer, ByVal members() As ab.b.cg, ByVal memberCount As Integer)
+    Private Sub xk(ByRef jointType As Integer, ByVal members() As ConvData.GirPosInfo, ByVal memberCount As Integer)
         jointType = 0
         For n As Integer = 1 To memberCount Step 1
             ''始端の接合条件をチェックする

@@ -1,6 +1,6 @@
 Partial Public Module FromSTB14
     Private Sub xk(ByVal girders() As FileFormat.GGGHAIxStructure, ByVal count As Integer, _
-                   ByVal sections() As ab.b.cg, ByVal sectionIndex() As Integer, ByRef levels(,,) As Integer)
+                   ByVal sections() As ConvData.GirPosInfo, ByVal sectionIndex() As Integer, ByRef levels(,,) As Integer)
         Dim k0 As Integer
         Dim fl(count) As Integer
         ReDim levels(Nspx + 1, Nspy + 1, 1)

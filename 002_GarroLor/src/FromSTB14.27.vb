@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
 
     '############################################################################
     '基本柱心々で梁をまとめる
-    Private Sub xk(ByRef GA() As FileFormat.GGGHAIxStructure, ByRef NowGTYP As Integer, ByVal K() As ab.b.cg, ByVal Ind() As Integer _
+    Private Sub xk(ByRef GA() As FileFormat.GGGHAIxStructure, ByRef NowGTYP As Integer, ByVal K() As ConvData.GirPosInfo, ByVal Ind() As Integer _
                    , ByVal P() As CoordTool.Point3D, ByVal Q() As CoordTool.Point3D _
                    , ByVal CA() As FileFormat.CCCHAIxStructure, CailNum As Integer, ByVal TiFugo() As String _
                    )
@@ -453,7 +453,7 @@ DContinue:
         Dim AddBeamCount As Integer = 0
         '追加するものが複数あるときは配列で保持
         Dim TmpGA() As FileFormat.GGGHAIxStructure
-        Dim TmpK() As ab.b.cg
+        Dim TmpK() As ConvData.GirPosInfo
         ReDim TmpGA(0)
         ReDim TmpK(0)
         For i = 1 To UBound(GA)
@@ -649,7 +649,7 @@ DDContinue:
                                     TmpGA(AddBeamCount - 1).OffsetRC.EY = Pc.y
                                     TmpGA(AddBeamCount - 1).OffsetRC.EZ = Pc.z
                                 End If
-                                TmpK(AddBeamCount) = New ab.b.cg
+                                TmpK(AddBeamCount) = New ConvData.GirPosInfo
                                 TmpK(AddBeamCount) = K(Ind(i))
                                 TmpK(AddBeamCount).STBHaichiInd = Ind(i)
                             End If
@@ -808,7 +808,7 @@ DYContinue:
                                     TmpGA(AddBeamCount - 1).OffsetRC.EY = Pc.y
                                     TmpGA(AddBeamCount - 1).OffsetRC.EZ = Pc.z
                                 End If
-                                TmpK(AddBeamCount) = New ab.b.cg
+                                TmpK(AddBeamCount) = New ConvData.GirPosInfo
                                 TmpK(AddBeamCount) = K(Ind(i))
                                 TmpK(AddBeamCount).STBHaichiInd = Ind(i)
                             End If

@@ -83,10 +83,10 @@ Partial Public Module FromSTB14
         girderLevel = ws.StbModel.StbMembers.StbGirders(girderNo - 1).level
         ' With LevelSet_Flag 1, both end Z values and the level are replaced by Standard_Level(0)
         ' before the joint mode is chosen.
-        If ab.b.zo.LevelSet_Flag = 1 Then
-            girderStartZ = ab.b.zo.Standard_Level(0)
-            girderEndZ = ab.b.zo.Standard_Level(0)
-            girderLevel = ab.b.zo.Standard_Level(0)
+        If ConvData.ConvSettings.LevelSet_Flag = 1 Then
+            girderStartZ = ConvData.ConvSettings.Standard_Level(0)
+            girderEndZ = ConvData.ConvSettings.Standard_Level(0)
+            girderLevel = ConvData.ConvSettings.Standard_Level(0)
         End If
 
         ' Absolute values are summed so that components of opposite sign, such as +50 and -50,
@@ -329,7 +329,7 @@ Partial Public Module FromSTB14
     ''' checks them and writes them. Needs at least two stories in the list after the insert, since
     ''' StbStory(1) is read below.
     ''' </summary>
-    Private Function xm(ByVal myKisokaiHeight As Integer) As Boolean
+    Private Function CheckKisokai(ByVal myKisokaiHeight As Integer) As Boolean
         Dim result As Boolean = False
         Dim storyCount As Integer
         Dim storyIdx As Integer
@@ -400,9 +400,9 @@ Partial Public Module FromSTB14
         ' story at 0 and a Kisokai_Height of 1000 give -1000.
         If myKisokaiHeight <> -1 And myKisokaiHeight < ws.StbModel.StbStories.StbStory(1).height Then
             ws.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
-            ab.b.zo.Kisokai_Height = CInt(ws.StbModel.StbStories.StbStory(1).height - ws.StbModel.StbStories.StbStory(0).height)
+            ConvData.ConvSettings.Kisokai_Height = CInt(ws.StbModel.StbStories.StbStory(1).height - ws.StbModel.StbStories.StbStory(0).height)
         Else
-            myKisokaiHeight = CInt(ws.StbModel.StbStories.StbStory(1).height) - ab.b.zo.Kisokai_Height
+            myKisokaiHeight = CInt(ws.StbModel.StbStories.StbStory(1).height) - ConvData.ConvSettings.Kisokai_Height
             ws.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
         End If
         ' ww holds the negated foundation story height, for example 1500 for a height of -1500.
@@ -461,12 +461,12 @@ Partial Public Module FromSTB14
         '入力値チェック
         message = New DataCheck.ReturnMessage
         DataCheck.CheckKEI001(JobData.KEI001, message)
-        ' Check errors are appended to ab.b.zu, and the function returns False before anything is
+        ' Check errors are appended to ConvCommon.ConvLog.ErrorList, and the function returns False before anything is
         ' written to the database.
         If message.ErrorMessage.Count > 0 Then
             'エラー
             For msgNo As Integer = 1 To message.ErrorMessage.Count
-                ab.b.zu.Add(message.ErrorMessage(msgNo - 1))
+                ConvCommon.ConvLog.ErrorList.Add(message.ErrorMessage(msgNo - 1))
             Next
 
             Return result
@@ -479,22 +479,22 @@ Partial Public Module FromSTB14
         wr = db1.WriteKEI001(JobData.KEI001)
         ' KEI001 is written before KEI002, so a later KEI002 failure leaves KEI001 already stored.
         If wr <> 0 Then
-            ab.b.zu.Add(db1.GetErrorMsg(wr))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(wr))
             Return result
         End If
         ' Index 0 is unused. Each span is the difference of truncated story heights: heights
         ' -1500, 0, 3500 give spans 1500 and 3500.
-        ReDim ab.b.aad(JobData.Nspz)
+        ReDim g_dblZSpan(JobData.Nspz)
         For levelNo As Integer = 1 To JobData.Nspz
-            ab.b.aad(levelNo) = CInt(ws.StbModel.StbStories.StbStory(levelNo).height) - CInt(ws.StbModel.StbStories.StbStory(levelNo - 1).height)
+            g_dblZSpan(levelNo) = CInt(ws.StbModel.StbStories.StbStory(levelNo).height) - CInt(ws.StbModel.StbStories.StbStory(levelNo - 1).height)
         Next
         ReDim JobData.KEI002.Zspan(JobData.Nspz)
         For levelNo As Integer = 1 To JobData.Nspz
-            JobData.KEI002.Zspan(levelNo) = CInt(ab.b.aad(levelNo))
+            JobData.KEI002.Zspan(levelNo) = CInt(g_dblZSpan(levelNo))
         Next
         wr = db1.WriteKEI002(JobData.KEI002)
         If wr <> 0 Then
-            ab.b.zu.Add(db1.GetErrorMsg(wr))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(wr))
             Return result
         End If
         '■END

@@ -19,8 +19,8 @@ Partial Public Module FromSTB14
         Dim ProgCnt As Integer = 0
         Dim ProgMax As Integer = 0
         BasicTool.GaugeProgress.GaugePercent(ProgCnt, wt(9))
-        Dim StKousen(0) As ab.b.cg
-        StKousen(0) = New ab.b.cg
+        Dim StKousen(0) As ConvData.GirPosInfo
+        StKousen(0) = New ConvData.GirPosInfo
         Dim staxCnt As Integer = 0
         Dim staxStruct(0) As FileFormat.FFFSTAxStructure
         Dim staxInfo As FileFormat.FFFSTAxStructure
@@ -38,11 +38,11 @@ Partial Public Module FromSTB14
         ' With nothing placed, the method returns before anything is built or written.
         If NrmOnNum + NrmHaNum = 0 Then Return
         If ws.StbModel.StbSections.StbSecFoundations_RC Is Nothing Then Exit Sub
-        ' ab.b.aao is 1-based, with footings in slots 1..NrmOnNum and strip footings after them.
+        ' ConvData.gGirPos is 1-based, with footings in slots 1..NrmOnNum and strip footings after them.
         ' Every slot starts as an empty entry, so members never matched later still have one.
-        ReDim ab.b.aao(NrmOnNum + NrmHaNum)
+        ReDim ConvData.gGirPos(NrmOnNum + NrmHaNum)
         For iNum As Integer = 1 To NrmOnNum + NrmHaNum
-            ab.b.aao(iNum) = New ab.b.cg
+            ConvData.gGirPos(iNum) = New ConvData.GirPosInfo
         Next
 
         Dim flgIkkatsu As Boolean = False  '主筋断面一括の有効化フラグ
@@ -67,10 +67,10 @@ Partial Public Module FromSTB14
             ' sections is 37.5 and shows 38.
             BasicTool.GaugeProgress.GaugePercent(CInt(ProgCnt / ProgMax * 100), wt(9))
 
-            ab.b.aar = New ab.b.cj
-            ab.b.aar.SecID = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id
-            ab.b.aar.SecName = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name
-            ab.b.aar.SecBuzai = "RC"
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
+            ConvCommon.ConvLog.SecLog.SecID = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id
+            ConvCommon.ConvLog.SecLog.SecName = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name
+            ConvCommon.ConvLog.SecLog.SecBuzai = "RC"
 
             Dim dim_id As Integer = 0
 
@@ -303,8 +303,8 @@ Partial Public Module FromSTB14
                              .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 11, .KEI = 600, .KEI2 = 600, .KEI3 = 600,
                              .PIT = 0, .Aki = 0, .KUIL = 10000, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
-                            ab.b.aar.SecErrorMes = p_ValsbArrengeNothing
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeNothing
+                            ConvCommon.ConvLog.AddSecLog(0)
                         Case 1
                             staxInfo = New FileFormat.FFFSTAxStructure With {
                              .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
@@ -315,8 +315,8 @@ Partial Public Module FromSTB14
                              .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
-                            ab.b.aar.SecErrorMes = p_ValsbArrengeSameBar
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeSameBar
+                            ConvCommon.ConvLog.AddSecLog(0)
                     End Select
 
                 Case 4
@@ -337,8 +337,8 @@ Partial Public Module FromSTB14
                              .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 31, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
-                            ab.b.aar.SecErrorMes = p_SIR2
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_SIR2
+                            ConvCommon.ConvLog.AddSecLog(0)
                         Case 3
                             staxInfo = New FileFormat.FFFSTAxStructure With {
                              .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
@@ -349,8 +349,8 @@ Partial Public Module FromSTB14
                       .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                       .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                       .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
-                            ab.b.aar.SecErrorMes = p_SIR4
-                            ab.b.aat(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_SIR4
+                            ConvCommon.ConvLog.AddSecLog(0)
                     End Select
 
                 Case 5
@@ -366,8 +366,8 @@ Partial Public Module FromSTB14
                         staxInfo = New FileFormat.FFFSTAxStructure With {
                          .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 0, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
-                        ab.b.aar.SecErrorMes = p_ValsbArrengeOctagon
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeOctagon
+                        ConvCommon.ConvLog.AddSecLog(0)
                     Else
 
                         staxInfo = New FileFormat.FFFSTAxStructure With {
@@ -379,8 +379,8 @@ Partial Public Module FromSTB14
                             ' bars reports p_Val_ValsbArrange_Angle.
                             Case 11, 12, 21, 31, 32, 33, 41, 71, 101
                             Case Else
-                                ab.b.aar.SecErrorMes = p_Val_ValsbArrange_Angle
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = p_Val_ValsbArrange_Angle
+                                ConvCommon.ConvLog.AddSecLog(0)
                         End Select
                     End If
 
@@ -391,8 +391,8 @@ Partial Public Module FromSTB14
                     ' With no placed strip footings, the record is Type 1 with BB2 = 0 plus a
                     ' message, and the member loop below does not run.
                     If StTekkinCount = 0 Then
-                        ab.b.aar.SecErrorMes = p_ValsbArrengeFoundation
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeFoundation
+                        ConvCommon.ConvLog.AddSecLog(0)
                         staxInfo = New FileFormat.FFFSTAxStructure With {
                          .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 1, .BB1 = BB1Dim, .BB2 = 0, .FH1 = DepthBase, .FH2 = DepthTip,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
@@ -460,8 +460,8 @@ Partial Public Module FromSTB14
                     ' for example. When the layer count differs from it, the message reports both
                     ' numbers.
                     If StTekkinLayerMax <> Int(StError / 10) Then
-                        ab.b.aar.SecErrorMes = p_DiffSection1 & Format(StTekkinLayerMax, "") & p_DiffSection2 & Format(StError, "") & p_DiffSection3
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = p_DiffSection1 & Format(StTekkinLayerMax, "") & p_DiffSection2 & Format(StError, "") & p_DiffSection3
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
             End Select
@@ -619,11 +619,11 @@ Partial Public Module FromSTB14
                 ' With Hakama_Flag = 1, the top bars copy the bottom bar counts and take
                 ' Hakama_KEI as diameter in both directions. This replaces whatever the pos
                 ' entries set for UKIN.
-                If ab.b.zo.Hakama_Flag = 1 Then
+                If ConvData.ConvSettings.Hakama_Flag = 1 Then
                     staxInfo.UKIN.TNUM = staxInfo.DKIN.TNUM
                     staxInfo.UKIN.YNUM = staxInfo.DKIN.YNUM
-                    staxInfo.UKIN.TKEI = ab.b.zo.Hakama_KEI
-                    staxInfo.UKIN.YKEI = ab.b.zo.Hakama_KEI
+                    staxInfo.UKIN.TKEI = ConvData.ConvSettings.Hakama_KEI
+                    staxInfo.UKIN.YKEI = ConvData.ConvSettings.Hakama_KEI
                 End If
 
                 xk(StTekkinCount, StKousen, StSTBTekkinFilterHakama, StBarNo)
@@ -644,7 +644,7 @@ Partial Public Module FromSTB14
                 Dim HeadYfirstNo As Integer = 0
                 Dim IdHantei As Boolean = False
                 Dim HeadFugo As String = staxInfo.Fugo
-                ab.b.aar.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                 Dim 複数Fugo(1) As String
                 複数Fugo(1) = staxInfo.Fugo
                 If dim_id = 6 Then
@@ -713,7 +713,7 @@ Partial Public Module FromSTB14
                             ' HeadYfirstNo), so the first clash gives "a" and the next "b" ("F1"
                             ' becomes "F1a", then "F1b"). The scan goes on with the new mark, so
                             ' the records stored after this one are checked against it too.
-                            ab.b.aar.SecErrorMes = p_Cp22 & HeadFugo & p_Cp20 & HeadFugo & Chr(97 + HeadYfirstNo)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_Cp22 & HeadFugo & p_Cp20 & HeadFugo & Chr(97 + HeadYfirstNo)
                             staxInfo.Fugo = HeadFugo & Chr(97 + HeadYfirstNo)
 
                             If dim_id = 6 Then
@@ -730,13 +730,13 @@ Partial Public Module FromSTB14
                         End If
                     Next
 
-                    If ab.b.aar.SecErrorMes <> "" Then
-                        ab.b.aat(0)
+                    If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
                     If SecStr2 <> "" Then
-                        ab.b.aar.SecErrorMes = SecStr2
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = SecStr2
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
                     ' Pile diameters get a 1-based number in first-seen order, stored as KUIM, and
@@ -852,13 +852,13 @@ NextSection:
                 For StripMount As Integer = 1 To NrmHaNum
                     For KCopy As Integer = 1 To StTekkinCount
                         If StripMount - 1 = StKousen(KCopy).STBHaichiInd Then
-                            ab.b.aao(NrmOnNum + StripMount) = New ab.b.cg
-                            ab.b.aao(NrmOnNum + StripMount).STBHaichiInd = StKousen(KCopy).STBHaichiInd
-                            ab.b.aao(NrmOnNum + StripMount).STBSectionID = StKousen(KCopy).STBSectionID
-                            ab.b.aao(NrmOnNum + StripMount).DefFugo = StKousen(KCopy).DefFugo
-                            ab.b.aao(NrmOnNum + StripMount).DefSectionNo = StKousen(KCopy).DefSectionNo
-                            ab.b.aao(NrmOnNum + StripMount).DefST = StKousen(KCopy).DefST
-                            ab.b.aao(NrmOnNum + StripMount).Rot = StKousen(KCopy).Rot
+                            ConvData.gGirPos(NrmOnNum + StripMount) = New ConvData.GirPosInfo
+                            ConvData.gGirPos(NrmOnNum + StripMount).STBHaichiInd = StKousen(KCopy).STBHaichiInd
+                            ConvData.gGirPos(NrmOnNum + StripMount).STBSectionID = StKousen(KCopy).STBSectionID
+                            ConvData.gGirPos(NrmOnNum + StripMount).DefFugo = StKousen(KCopy).DefFugo
+                            ConvData.gGirPos(NrmOnNum + StripMount).DefSectionNo = StKousen(KCopy).DefSectionNo
+                            ConvData.gGirPos(NrmOnNum + StripMount).DefST = StKousen(KCopy).DefST
+                            ConvData.gGirPos(NrmOnNum + StripMount).Rot = StKousen(KCopy).Rot
                         End If
                     Next
                 Next
@@ -867,13 +867,13 @@ NextSection:
                 For StripMount As Integer = 1 To NrmOnNum
                     For KCopy As Integer = 1 To StTekkinCount
                         If StripMount - 1 = StKousen(KCopy).STBHaichiInd Then
-                            ab.b.aao(StripMount) = New ab.b.cg
-                            ab.b.aao(StripMount).STBHaichiInd = StKousen(KCopy).STBHaichiInd
-                            ab.b.aao(StripMount).STBSectionID = StKousen(KCopy).STBSectionID
-                            ab.b.aao(StripMount).DefFugo = StKousen(KCopy).DefFugo
-                            ab.b.aao(StripMount).DefSectionNo = StKousen(KCopy).DefSectionNo
-                            ab.b.aao(StripMount).DefST = StKousen(KCopy).DefST
-                            ab.b.aao(StripMount).Rot = StKousen(KCopy).Rot
+                            ConvData.gGirPos(StripMount) = New ConvData.GirPosInfo
+                            ConvData.gGirPos(StripMount).STBHaichiInd = StKousen(KCopy).STBHaichiInd
+                            ConvData.gGirPos(StripMount).STBSectionID = StKousen(KCopy).STBSectionID
+                            ConvData.gGirPos(StripMount).DefFugo = StKousen(KCopy).DefFugo
+                            ConvData.gGirPos(StripMount).DefSectionNo = StKousen(KCopy).DefSectionNo
+                            ConvData.gGirPos(StripMount).DefST = StKousen(KCopy).DefST
+                            ConvData.gGirPos(StripMount).Rot = StKousen(KCopy).Rot
                         End If
                     Next
                 Next
@@ -893,14 +893,14 @@ NextSection:
 
         Dim WriteResult As Integer = 0
         WriteResult = dbSTA.WriteFFFSTA(staxStruct, False)
-        ' A nonzero result is an error code. Its message is added to ab.b.zu, and the xk calls
+        ' A nonzero result is an error code. Its message is added to ConvCommon.ConvLog.ErrorList, and the xk calls
         ' below run only after a successful write of at least one record.
         If WriteResult Then
-            ab.b.zu.Add(dbSTA.GetErrorMsg(WriteResult))
+            ConvCommon.ConvLog.ErrorList.Add(dbSTA.GetErrorMsg(WriteResult))
         Else
             If staxCnt > 0 Then
-                xk(1311, 1)
-                xk(1310, 1)
+                AddMENUONOFF(1311, 1)
+                AddMENUONOFF(1310, 1)
             End If
         End If
 

@@ -31,7 +31,7 @@ Partial Public Module FromSTB14
         For i As Integer = 1 To ws.StbModel.StbMembers.StbPiles.Count
 
             For ii As Integer = 1 To ws.StbModel.StbSections.StbSecPiles_RC.Count
-                ab.b.aar = New ab.b.cj With {
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = ws.StbModel.StbSections.StbSecPiles_RC(ii - 1).id,
                     .SecName = ws.StbModel.StbSections.StbSecPiles_RC(ii - 1).name,
                     .SecBuzai = ab.di.atk()}
@@ -45,13 +45,13 @@ Partial Public Module FromSTB14
                         ' Piles and footings are paired only by a shared node id.
                         If ws.StbModel.StbMembers.StbFootings(iii - 1).idNode <> ws.StbModel.StbMembers.StbPiles(i - 1).idNode Then Continue For
 
-                        ' ab.b.aao is indexed with the same 1-based counter as StbFootings(iii -
+                        ' ConvData.gGirPos is indexed with the same 1-based counter as StbFootings(iii -
                         ' 1), so its entries must line up one-to-one with the footings. A footing
                         ' with an empty mark is skipped because the mark is the key for the
                         ' uniqueness check below.
-                        If ab.b.aao(iii).DefFugo = "" Then Continue For
+                        If ConvData.gGirPos(iii).DefFugo = "" Then Continue For
 
-                        kst.Fugo = ab.b.aao(iii).DefFugo
+                        kst.Fugo = ConvData.gGirPos(iii).DefFugo
                         ' An empty section name leaves KuiFugo unchanged rather than clearing it.
                         If ws.StbModel.StbSections.StbSecPiles_RC(ii - 1).name <> "" Then
                             kst.KuiFugo = ws.StbModel.StbSections.StbSecPiles_RC(ii - 1).name
@@ -394,12 +394,12 @@ Partial Public Module FromSTB14
             wr = jobDb.WriteKUISTA(KUISTA, False)
 
             If wr <> 0 Then
-                ' On failure, the error text is added to the ab.b.zu list and the method still
+                ' On failure, the error text is added to the ConvCommon.ConvLog.ErrorList list and the method still
                 ' continues to the xk call.
-                ab.b.zu.Add(jobDb.GetErrorMsg(wr))
+                ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(wr))
             End If
             ' xk is called whenever records were collected, whether or not the write succeeded.
-            xk(1312, 1)
+            AddMENUONOFF(1312, 1)
         End If
     End Sub
 End Module

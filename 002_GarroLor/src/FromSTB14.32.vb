@@ -12,7 +12,7 @@ Partial Public Module FromSTB14
     End Sub
 
     ''' <summary>杭天端からの基礎天端高さ</summary>
-    Private Sub xk(footCount As Integer, footings() As ab.b.cg, ByRef zIndex As Integer, ByRef topLevel As Double)
+    Private Sub xk(footCount As Integer, footings() As ConvData.GirPosInfo, ByRef zIndex As Integer, ByRef topLevel As Double)
         Dim i, io, jo, ko, SttID As Integer
         zIndex = 1
         ' These defaults are returned unchanged on early exit or when no footing node maps to
@@ -42,7 +42,7 @@ Partial Public Module FromSTB14
                 zIndex = wx.Zpos(arrNodeInd)
                 ' With Kisokai_Flag = 1 the grid level index is forced to 1, whatever level
                 ' the node itself sits on.
-                If ab.b.zo.Kisokai_Flag = 1 Then zIndex = 1
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then zIndex = 1
                 If footings(1).DefST <> 6 Then
                     topLevel = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).level_bottom
                 Else
@@ -52,7 +52,7 @@ Partial Public Module FromSTB14
                 ' For example, NodeZ 0, level -1500 and grid z -200 give Dz = -1300.
                 Dim Dz As Double = NodeZ + topLevel - ab.b.aaa(io, jo, zIndex).z
 
-                If ab.b.zo.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     If ko = 1 Then topLevel = Dz
                     ' A zero difference ends the search at once with topLevel = 0.
                     If Dz = 0 Then topLevel = 0 : Exit Sub
@@ -70,7 +70,7 @@ Partial Public Module FromSTB14
     ''' distance, angle and top gap. Strip footings are read only when no isolated footing has
     ''' this section.
     ''' </summary>
-    Private Sub xk(secIndex As Integer, widthX As Double, widthY As Double, faceA() As Double, faceB() As Double, kind As Integer, ByRef pilePattern As Integer, ByRef pileDiaTop As Double, ByRef pileDiaAxial As Double, ByRef pileDiaFoot As Double, ByRef pileSpacing As Double, ByRef edgeDist As Double, ByRef pileLength As Double, ByRef pileCount As Integer, ByRef shapeKind As Integer, ByRef angle As Integer, ByRef footCount As Integer, ByRef footings() As ab.b.cg, ByRef isStrip As Boolean, ByRef pileTopGap As Double, ByRef message As String)
+    Private Sub xk(secIndex As Integer, widthX As Double, widthY As Double, faceA() As Double, faceB() As Double, kind As Integer, ByRef pilePattern As Integer, ByRef pileDiaTop As Double, ByRef pileDiaAxial As Double, ByRef pileDiaFoot As Double, ByRef pileSpacing As Double, ByRef edgeDist As Double, ByRef pileLength As Double, ByRef pileCount As Integer, ByRef shapeKind As Integer, ByRef angle As Integer, ByRef footCount As Integer, ByRef footings() As ConvData.GirPosInfo, ByRef isStrip As Boolean, ByRef pileTopGap As Double, ByRef message As String)
         Dim dimY As Integer  '杭のある面の数
         Dim ei As Integer = -1  'Sec index for tatekizami
         Dim uflag(4) As Integer  'i面に杭があるか
@@ -82,7 +82,7 @@ Partial Public Module FromSTB14
         Dim bolnei2 As Boolean = False
         ' Slot 0 is a placeholder so footings is 1-based and UBound equals footCount.
         ReDim footings(0)
-        footings(0) = New ab.b.cg
+        footings(0) = New ConvData.GirPosInfo
         footCount = 0
         pilePattern = 0
         isStrip = False
@@ -192,7 +192,7 @@ Partial Public Module FromSTB14
                 If ws.StbModel.StbMembers.StbFootings(u - 1).id_section = arrKbnSecID Then
                     footCount = footCount + 1       '同一区分ID内の基礎数 index用に使う
                     ReDim Preserve footings(footCount)
-                    footings(footCount) = New ab.b.cg
+                    footings(footCount) = New ConvData.GirPosInfo
 
                     footings(footCount).STBHaichiInd = u - 1  '基礎のSTB上のindex
                     footings(footCount).STBSectionID = arrKbnSecID '対応する区分ID
@@ -630,7 +630,7 @@ label100:
 
                     footCount = footCount + 1       '同一区分ID内の基礎数
                     ReDim Preserve footings(footCount)
-                    footings(footCount) = New ab.b.cg
+                    footings(footCount) = New ConvData.GirPosInfo
 
                     footings(footCount).STBHaichiInd = u - 1  '基礎のSTB上のindex
                     footings(footCount).STBSectionID = arrKbnSecID '対応する区分ID

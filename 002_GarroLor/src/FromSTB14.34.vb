@@ -27,7 +27,7 @@ Partial Public Module FromSTB14
         Dim endKei As Integer = 0
         If ws.StbModel.StbMembers.StbStrip_Footings Is Nothing Then Exit Sub
 
-        ' Strip footings follow the plain footings in the progress count and in ab.b.aao. With 10
+        ' Strip footings follow the plain footings in the progress count and in ConvData.gGirPos. With 10
         ' footings and 30 strip footings the gauge starts at 25% and each strip footing adds about
         ' 2.5%.
         Dim gaug As Integer = 0
@@ -73,20 +73,20 @@ Partial Public Module FromSTB14
         For footNo As Integer = 1 To ws.StbModel.StbMembers.StbStrip_Footings.Count
             ct = ct + 1
             BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), wt(10))
-            ' ab.b.aao is indexed 1-based, footings first, so strip footing footNo sits at gaug +
+            ' ConvData.gGirPos is indexed 1-based, footings first, so strip footing footNo sits at gaug +
             ' footNo.
-            If ab.b.aao(gaug + footNo).DefFugo = "" Then Continue For
+            If ConvData.gGirPos(gaug + footNo).DefFugo = "" Then Continue For
 
             ' Identifying fields are filled before the node checks so the error message set below
             ' sits on a record that already names the footing and its nodes.
-            ab.b.aas = New ab.b.ck
-            ab.b.aas.stbBuzai = ab.di.atg()
-            ab.b.aas.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
-            ab.b.aas.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
-            ab.b.aas.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
-            ab.b.aas.stbidnum = 2
-            ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
-            ab.b.aas.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
+            ConvCommon.ConvLog.MemberRec.stbBuzai = ab.di.atg()
+            ConvCommon.ConvLog.MemberRec.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
+            ConvCommon.ConvLog.MemberRec.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
+            ConvCommon.ConvLog.MemberRec.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
+            ConvCommon.ConvLog.MemberRec.stbidnum = 2
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
+            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
 
             startId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
             ' xb maps a node id to an index used for both wx and StbNodes. -1 means the node was
@@ -94,10 +94,10 @@ Partial Public Module FromSTB14
             startIdx = xb(startId)
             If startIdx = -1 Then
                 ' Marks the entry as unplaced and drops this footing.
-                ab.b.aao(gaug + footNo).STBHaichiInd = -1
-                ab.b.aao(gaug + footNo).STBSectionID = -1
-                ab.b.aas.stbErrorMes = ab.di.apz() & CStr(startId) & ab.di.anx()
-                ab.b.v()
+                ConvData.gGirPos(gaug + footNo).STBHaichiInd = -1
+                ConvData.gGirPos(gaug + footNo).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.apz() & CStr(startId) & ab.di.anx()
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
                 startGX = wx.Xpos(startIdx)
@@ -105,7 +105,7 @@ Partial Public Module FromSTB14
                 startGZ = wx.Zpos(startIdx)
                 ' With Kisokai_Flag = 1 both ends are taken at grid level 1, whatever their node
                 ' level.
-                If ab.b.zo.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     startGZ = 1
                 End If
                 startKei = ab.b.zv(startGX, startGY, startGZ)
@@ -114,16 +114,16 @@ Partial Public Module FromSTB14
             endId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
             endIdx = xb(endId)
             If endIdx = -1 Then
-                ab.b.aao(gaug + footNo).STBHaichiInd = -1
-                ab.b.aao(gaug + footNo).STBSectionID = -1
-                ab.b.aas.stbErrorMes = ab.di.aqa() & CStr(endId) & ab.di.anx()
-                ab.b.v()
+                ConvData.gGirPos(gaug + footNo).STBHaichiInd = -1
+                ConvData.gGirPos(gaug + footNo).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aqa() & CStr(endId) & ab.di.anx()
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
                 endGX = wx.Xpos(endIdx)
                 endGY = wx.Ypos(endIdx)
                 endGZ = wx.Zpos(endIdx)
-                If ab.b.zo.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     endGZ = 1
                 End If
                 endKei = ab.b.zv(endGX, endGY, endGZ)
@@ -149,30 +149,30 @@ Partial Public Module FromSTB14
 
             ' Rebuilt with the world coordinates, which already include the offsets from kyi, and
             ' the grid indices of both ends.
-            ab.b.aas = New ab.b.ck
-            ab.b.aas.stbBuzai = ab.di.atg()
-            ab.b.aas.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
-            ab.b.aas.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
-            ab.b.aas.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
-            ab.b.aas.stbidnum = 2
-            ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
-            ab.b.aas.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
-            ab.b.aas.Wx(0) = x1
-            ab.b.aas.Wy(0) = y1
-            ab.b.aas.Wz(0) = z1
-            ab.b.aas.Wx(1) = x2
-            ab.b.aas.Wy(1) = y2
-            ab.b.aas.Wz(1) = z2
-            ab.b.aas.Jx(0) = startGX
-            ab.b.aas.Jy(0) = startGY
-            ab.b.aas.Jz(0) = startGZ
-            ab.b.aas.Jx(1) = endGX
-            ab.b.aas.Jy(1) = endGY
-            ab.b.aas.Jz(1) = endGZ
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
+            ConvCommon.ConvLog.MemberRec.stbBuzai = ab.di.atg()
+            ConvCommon.ConvLog.MemberRec.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
+            ConvCommon.ConvLog.MemberRec.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
+            ConvCommon.ConvLog.MemberRec.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
+            ConvCommon.ConvLog.MemberRec.stbidnum = 2
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
+            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
+            ConvCommon.ConvLog.MemberRec.Wx(0) = x1
+            ConvCommon.ConvLog.MemberRec.Wy(0) = y1
+            ConvCommon.ConvLog.MemberRec.Wz(0) = z1
+            ConvCommon.ConvLog.MemberRec.Wx(1) = x2
+            ConvCommon.ConvLog.MemberRec.Wy(1) = y2
+            ConvCommon.ConvLog.MemberRec.Wz(1) = z2
+            ConvCommon.ConvLog.MemberRec.Jx(0) = startGX
+            ConvCommon.ConvLog.MemberRec.Jy(0) = startGY
+            ConvCommon.ConvLog.MemberRec.Jz(0) = startGZ
+            ConvCommon.ConvLog.MemberRec.Jx(1) = endGX
+            ConvCommon.ConvLog.MemberRec.Jy(1) = endGY
+            ConvCommon.ConvLog.MemberRec.Jz(1) = endGZ
 
-            If ab.b.aao(gaug + footNo).DefFugo = "" Then
-                ab.b.aas.stbErrorMes = ab.di.anu()
-                ab.b.v()
+            If ConvData.gGirPos(gaug + footNo).DefFugo = "" Then
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anu()
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
@@ -203,7 +203,7 @@ Partial Public Module FromSTB14
             offZ1 = CDbl(Format(dPosZ - JobData.KeiNode(n3).PosiZ, ab.b.aan))
 
             Dim dat As New FileFormat.FFFHAIxStructure
-            dat.Fugo = ab.b.aao(gaug + footNo).DefFugo
+            dat.Fugo = ConvData.gGirPos(gaug + footNo).DefFugo
             dat.NodeID = n3
             dat.X = JobData.KeiNode(n3).VID1
             dat.Y = JobData.KeiNode(n3).VID2
@@ -250,7 +250,7 @@ Partial Public Module FromSTB14
 
                     ' The size is read after the first character, so "D13" gives 13 before
                     ' ab.b.aak maps it. A result of 0 or less means no table slot.
-                    Dim temp As Integer = ab.b.aak(CInt(Val(c2.Substring(1))))
+                    Dim temp As Integer = g_aryRebar(CInt(Val(c2.Substring(1))))
                     If temp <= 0 Then Continue For
 
                     ' Main, Hokyo and Other all get the same size and grade. A later bar of the

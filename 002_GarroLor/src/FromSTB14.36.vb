@@ -361,11 +361,11 @@ Partial Public Module FromSTB14
 #End Region
 
     '// 20170418 データベースから指定断面の部材を配置する
-    Private Sub sbGetStb(ByVal selname As Integer, ByRef nummem As Integer, ByRef selSec() As ab.b.cg)
+    Private Sub sbGetStb(ByVal selname As Integer, ByRef nummem As Integer, ByRef selSec() As ConvData.GirPosInfo)
         ' selSec(0) is a blank entry and matches start at index 1, so nummem is both the count and
         ' the upper bound. With no match nummem is 0.
         ReDim selSec(0)
-        selSec(0) = New ab.b.cg
+        selSec(0) = New ConvData.GirPosInfo
         nummem = 0
         Dim stbipass As Integer
         Dim pp As Integer
@@ -377,7 +377,7 @@ Partial Public Module FromSTB14
                     nummem += 1
                     ReDim Preserve selSec(nummem)
                     ' STBHaichiInd holds the zero-based position of the brace in StbBraces.
-                    selSec(nummem) = New ab.b.cg With {
+                    selSec(nummem) = New ConvData.GirPosInfo With {
                         .STBHaichiInd = i - 1,
                         .STBSectionID = stbipass
                     }
@@ -451,7 +451,7 @@ Partial Public Module FromSTB14
                 ' CInt rounds the share done, so 1 of 3 braces shows 33. The loop runs only when
                 ' Count is at least 1, so ixe is never 0 here.
                 BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), wt(12))
-                ab.b.aas = New ab.b.ck With {
+                ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                     .stbBuzai = ab.di.brace08,
                     .stbId = ws.StbModel.StbMembers.StbBraces(i - 1).id,
                     .stbName = ws.StbModel.StbMembers.StbBraces(i - 1).name,
@@ -459,8 +459,8 @@ Partial Public Module FromSTB14
                     .stbidnum = 2
                 }
 
-                ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_start
-                ab.b.aas.stbIdNo(2) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_end
+                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_start
+                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_end
                 dxp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_X
                 dyp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_Y
                 dzp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_Z
@@ -479,10 +479,10 @@ Partial Public Module FromSTB14
                 If jsNode = -1 Then
                     ' aao is indexed from 1 in step with i. Setting both ids to -1 marks the brace
                     ' as not placed before it is skipped.
-                    ab.b.aao(i).STBHaichiInd = -1
-                    ab.b.aao(i).STBSectionID = -1
-                    ab.b.aas.stbErrorMes = ab.di.label10 + CStr(sNode) + ab.di.label11
-                    ab.b.v()
+                    ConvData.gGirPos(i).STBHaichiInd = -1
+                    ConvData.gGirPos(i).STBSectionID = -1
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.label10 + CStr(sNode) + ab.di.label11
+                    ConvCommon.ConvLog.AddMemberLog()
                     GoTo nextSB
                 End If
 
@@ -508,10 +508,10 @@ Partial Public Module FromSTB14
 
                 '20170510
                 If jeNode = -1 Then
-                    ab.b.aao(i).STBHaichiInd = -1
-                    ab.b.aao(i).STBSectionID = -1
-                    ab.b.aas.stbErrorMes = ab.di.label12 + CStr(eNode) + ab.di.label11
-                    ab.b.v()
+                    ConvData.gGirPos(i).STBHaichiInd = -1
+                    ConvData.gGirPos(i).STBSectionID = -1
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.label12 + CStr(eNode) + ab.di.label11
+                    ConvCommon.ConvLog.AddMemberLog()
                     GoTo nextSB
                 End If
 
@@ -530,23 +530,23 @@ Partial Public Module FromSTB14
 
                 ' Wx/Wy/Wz hold absolute end points with offsets included, and Jx/Jy/Jz hold the
                 ' grid indices used for them.
-                ab.b.aas.Wx(0) = js_x1
-                ab.b.aas.Wy(0) = js_y1
-                ab.b.aas.Wz(0) = js_z1
-                ab.b.aas.Wx(1) = je_x2
-                ab.b.aas.Wy(1) = je_y2
-                ab.b.aas.Wz(1) = je_z2
-                ab.b.aas.Jx(0) = ixp1
-                ab.b.aas.Jy(0) = iyp1
-                ab.b.aas.Jz(0) = izp1
-                ab.b.aas.Jx(1) = ixp2
-                ab.b.aas.Jy(1) = iyp2
-                ab.b.aas.Jz(1) = izp2
+                ConvCommon.ConvLog.MemberRec.Wx(0) = js_x1
+                ConvCommon.ConvLog.MemberRec.Wy(0) = js_y1
+                ConvCommon.ConvLog.MemberRec.Wz(0) = js_z1
+                ConvCommon.ConvLog.MemberRec.Wx(1) = je_x2
+                ConvCommon.ConvLog.MemberRec.Wy(1) = je_y2
+                ConvCommon.ConvLog.MemberRec.Wz(1) = je_z2
+                ConvCommon.ConvLog.MemberRec.Jx(0) = ixp1
+                ConvCommon.ConvLog.MemberRec.Jy(0) = iyp1
+                ConvCommon.ConvLog.MemberRec.Jz(0) = izp1
+                ConvCommon.ConvLog.MemberRec.Jx(1) = ixp2
+                ConvCommon.ConvLog.MemberRec.Jy(1) = iyp2
+                ConvCommon.ConvLog.MemberRec.Jz(1) = izp2
 
                 '20170510
-                If ab.b.aao(i).DefFugo = "" Then
-                    ab.b.aas.stbErrorMes = ab.di.label13
-                    ab.b.v()
+                If ConvData.gGirPos(i).DefFugo = "" Then
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.label13
+                    ConvCommon.ConvLog.AddMemberLog()
                     GoTo nextSB
                 End If
 
@@ -564,7 +564,7 @@ Partial Public Module FromSTB14
                     Keijyo_Zumen = 2
                 End If
                 bb2 = New FileFormat.BRATHAIxStructure With {
-                    .Fugo = ab.b.aao(i).DefFugo,
+                    .Fugo = ConvData.gGirPos(i).DefFugo,
                     .SNodeID = jsZahyoSN,
                     .ENodeID = jsZahyoEN,
                     .STX = JobData.KeiNode(jsZahyoSN).VID1,
@@ -627,11 +627,11 @@ nextSB:
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.label14)
             Dim BraDB As New DB(BasicTool.JobFile, "")
             Dim ret As Integer = 0
-            ' The write happens once, after the loop. A nonzero result adds its message to ab.b.zu
+            ' The write happens once, after the loop. A nonzero result adds its message to ConvCommon.ConvLog.ErrorList
             ' instead of raising.
             ret = BraDB.WriteBRATHAI(XY_Hcodea)
             If ret <> 0 Then
-                ab.b.zu.Add(BraDB.GetErrorMsg(ret))
+                ConvCommon.ConvLog.ErrorList.Add(BraDB.GetErrorMsg(ret))
             End If
         End If
 

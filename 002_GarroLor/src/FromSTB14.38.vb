@@ -3,11 +3,11 @@ Imports ab.b
 
 Partial Public Module FromSTB14
 
-    Private Sub xl(x As Integer, ByRef id_hc As Integer, ByRef ei_hc() As cg)
+    Private Sub xl(x As Integer, ByRef id_hc As Integer, ByRef ei_hc() As ConvData.GirPosInfo)
         ' Slot 0 is a placeholder so matches start at index 1 and id_hc equals the match count;
         ' with no match, only slot 0 remains.
         ReDim ei_hc(0)
-        ei_hc(0) = New cg
+        ei_hc(0) = New ConvData.GirPosInfo
         id_hc = 0
         If ws.StbModel.StbMembers.StbParapets Is Nothing = False Then
             Dim endInd, wsid As Integer
@@ -19,15 +19,15 @@ Partial Public Module FromSTB14
                     ReDim Preserve ei_hc(id_hc)
                     ' STBHaichiInd keeps the zero-based list position, so the second parapet is
                     ' stored as 1.
-                    ei_hc(id_hc) = New cg With {.STBHaichiInd = i - 1, .STBSectionID = wsid}
+                    ei_hc(id_hc) = New ConvData.GirPosInfo With {.STBHaichiInd = i - 1, .STBSectionID = wsid}
                 End If
             Next
         End If
     End Sub
 
-    Private Sub xk(x As Integer, ByRef id_hc As Integer, ByRef ei_hc() As cg, ByRef isPress As Boolean)
+    Private Sub xk(x As Integer, ByRef id_hc As Integer, ByRef ei_hc() As ConvData.GirPosInfo, ByRef isPress As Boolean)
         ReDim ei_hc(0)
-        ei_hc(0) = New cg
+        ei_hc(0) = New ConvData.GirPosInfo
         isPress = False
         id_hc = 0
         If ws.StbModel.StbMembers.StbWalls Is Nothing = False Then
@@ -42,7 +42,7 @@ Partial Public Module FromSTB14
                         isPress = True
                     End If
                     ReDim Preserve ei_hc(id_hc)
-                    ei_hc(id_hc) = New cg With {.STBHaichiInd = i - 1, .STBSectionID = wsid}
+                    ei_hc(id_hc) = New ConvData.GirPosInfo With {.STBHaichiInd = i - 1, .STBSectionID = wsid}
                 End If
             Next
         End If

@@ -4,14 +4,6 @@ Option Explicit On
 Imports SCLib
 
 Partial Public Module FromSTB14
-    ''' <summary>
-    ''' The loaded model read by every sub here; it must be set before any of them runs.
-    ''' </summary>
-    Private ws As STBclass14
-    ''' <summary>
-    ''' wt(1) is the gauge caption, so wt needs at least two entries.
-    ''' </summary>
-    Private wt() As String
     '鉄筋規格
     Private Sub ReadRebarStandard()
         ' Fills the rebar grade for each listed diameter from the model, gives the rest the

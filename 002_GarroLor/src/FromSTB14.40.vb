@@ -3,7 +3,6 @@ Imports SCLib4.ab.b
 Partial Public Module FromSTB14
 
 #Region "プロパティ"
-    Private SSGdata As ab.b.ce
     ''' <summary>
     ''' ArrayNodeID maps a wall's node id, and ArrayNodeKey a brace loop key, to an index into
     ''' ws.StbModel.StbNodes.
@@ -341,7 +340,7 @@ Partial Public Module FromSTB14
                                                                      .OpenNTEK = New FileFormat.WWKHAIxStructure.WWWHAIxOPENTEK
                                                                      }
                 ' With MadoKaiko_Flag set to 1, every opening gets the alternate type code.
-                If ab.b.zo.MadoKaiko_Flag = 1 Then
+                If ConvData.ConvSettings.MadoKaiko_Flag = 1 Then
                     WxNo.Open(j).SYU = ab.di.aqs()
                 End If
 

@@ -78,8 +78,8 @@ Partial Public Module FromSTB14
 
             ' Filled before any check so each error branch below reports this parapet's id, name
             ' and end nodes.
-            ab.b.aas = New ab.b.ck
-            With ab.b.aas
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
+            With ConvCommon.ConvLog.MemberRec
                 .stbBuzai = ab.di.aqx
                 .stbId = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).id
                 .stbName = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).name
@@ -92,8 +92,8 @@ Partial Public Module FromSTB14
 
             ' パラペットは定義符号に応じたパラペットを求める
             If ab.b.aap(parapetNo).DefFugo = "" Then
-                ab.b.aas.stbErrorMes = ab.di.bcb
-                ab.b.v()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb
+                ConvCommon.ConvLog.AddMemberLog()
             Else
                 ' Unlike the other rejections, a section or placement index of -1 skips the
                 ' parapet without a message.
@@ -108,8 +108,8 @@ Partial Public Module FromSTB14
                         ' the check above.
                         ab.b.aap(parapetNo).STBHaichiInd = -1
                         ab.b.aap(parapetNo).STBSectionID = -1
-                        ab.b.aas.stbErrorMes = ab.di.apz & startNodeId & ab.di.anx
-                        ab.b.v()
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.apz & startNodeId & ab.di.anx
+                        ConvCommon.ConvLog.AddMemberLog()
                     Else
                         startGridX = wx.Xpos(startIndex) : startGridY = wx.Ypos(startIndex) : startGridZ = wx.Zpos(startIndex)
                         startKei = ab.b.zv(startGridX, startGridY, startGridZ)
@@ -118,8 +118,8 @@ Partial Public Module FromSTB14
                         If endIndex = -1 Then
                             ab.b.aap(parapetNo).STBHaichiInd = -1
                             ab.b.aap(parapetNo).STBSectionID = -1
-                            ab.b.aas.stbErrorMes = ab.di.aqa & endNodeId & ab.di.anx
-                            ab.b.v()
+                            ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aqa & endNodeId & ab.di.anx
+                            ConvCommon.ConvLog.AddMemberLog()
                         Else
                             endGridX = wx.Xpos(endIndex) : endGridY = wx.Ypos(endIndex) : endGridZ = wx.Zpos(endIndex)
                             endKei = ab.b.zv(endGridX, endGridY, endGridZ)
@@ -155,8 +155,8 @@ Partial Public Module FromSTB14
                             endOffsetX = CDbl(Format(endPosX - JobData.KeiNode(endKei).PosiX, ab.b.aan)) : endOffsetY = CDbl(Format(endPosY - JobData.KeiNode(endKei).PosiY, ab.b.aan)) : endOffsetZ = CDbl(Format(endPosZ - JobData.KeiNode(endKei).PosiZ, ab.b.aan))
 
                             ' 座標１
-                            ab.b.aas.Wx(0) = startPosX : ab.b.aas.Wy(0) = startPosY : ab.b.aas.Wz(0) = startPosZ
-                            ab.b.aas.Jx(0) = startGridX : ab.b.aas.Jy(0) = startGridY : ab.b.aas.Jz(0) = startGridZ
+                            ConvCommon.ConvLog.MemberRec.Wx(0) = startPosX : ConvCommon.ConvLog.MemberRec.Wy(0) = startPosY : ConvCommon.ConvLog.MemberRec.Wz(0) = startPosZ
+                            ConvCommon.ConvLog.MemberRec.Jx(0) = startGridX : ConvCommon.ConvLog.MemberRec.Jy(0) = startGridY : ConvCommon.ConvLog.MemberRec.Jz(0) = startGridZ
 
                             'パラペット形状
                             Dim sectionIdUsed As Integer
@@ -560,7 +560,7 @@ Partial Public Module FromSTB14
                             ' reinforcement bar; a name like D13 gives 13. Val reads the leading
                             ' digits and yields 0 when there are none. barName is non-empty here,
                             ' so Substring(1) can't throw.
-                            barIndex = ab.b.aak(CInt(Val(barName.Substring(1))))
+                            barIndex = g_aryRebar(CInt(Val(barName.Substring(1))))
                             ' Unlike the main bars, this index is used as is, and it sets Hokyo
                             ' rather than Main.
                             If barIndex > 0 Then

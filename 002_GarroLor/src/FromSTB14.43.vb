@@ -291,13 +291,13 @@ Partial Public Module FromSTB14
         Else
         End If
         If ws.StbModel.StbMembers.StbBeams Is Nothing Then
-            ReDim ab.b.aao(0)
+            ReDim ConvData.gGirPos(0)
         Else
-            ' ab.b.aao is 1-based. Slot 0 is filled too, so no entry is Nothing.
-            ReDim ab.b.aao(ws.StbModel.StbMembers.StbBeams.Count)
-            ab.b.aao(0) = New ab.b.cg
+            ' ConvData.gGirPos is 1-based. Slot 0 is filled too, so no entry is Nothing.
+            ReDim ConvData.gGirPos(ws.StbModel.StbMembers.StbBeams.Count)
+            ConvData.gGirPos(0) = New ConvData.GirPosInfo
             For i = 1 To ws.StbModel.StbMembers.StbBeams.Count
-                ab.b.aao(i) = New ab.b.cg
+                ConvData.gGirPos(i) = New ConvData.GirPosInfo
             Next
         End If
         ' Progress is divided by total only in the Else branch, where total is at least 1.
@@ -306,7 +306,7 @@ Partial Public Module FromSTB14
             For i = 1 To rcCount
                 progress += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
-                ab.b.aar = New ab.b.cj With {
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).id,
                     .SecName = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).floor,
@@ -316,7 +316,7 @@ Partial Public Module FromSTB14
             For i = 1 To sCount
                 progress += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
-                ab.b.aar = New ab.b.cj With {
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = ws.StbModel.StbSections.StbSecBeams_S(i - 1).id,
                     .SecName = ws.StbModel.StbSections.StbSecBeams_S(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_S(i - 1).floor,
@@ -326,7 +326,7 @@ Partial Public Module FromSTB14
             For i = 1 To srcCount
                 progress += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
-                ab.b.aar = New ab.b.cj With {
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id,
                     .SecName = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor,
@@ -379,47 +379,47 @@ Partial Public Module FromSTB14
             Dim jobDb As DB = New DB(BasicTool.JobFile, "")
             Dim result As Integer = 0
             ' Lists are written in the order 1 to 4. The first failing write adds its message to
-            ' ab.b.zu and stops, and lists already written stay in the job file.
+            ' ConvCommon.ConvLog.ErrorList and stops, and lists already written stay in the job file.
             If cnt1 > 0 Then
                 ' The unused tail is cut so only filled slots are written.
                 ReDim Preserve list1(cnt1)
                 result = jobDb.WriteBBBSTA(1, list1)
                 If result <> 0 Then
-                    ab.b.zu.Add(jobDb.GetErrorMsg(result))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(result))
                     Exit Sub
                 End If
-                xk(1343, 1)
+                AddMENUONOFF(1343, 1)
             End If
             If cnt2 > 0 Then
                 ReDim Preserve list2(cnt2)
                 result = jobDb.WriteBBBSTA(2, list2)
                 If result <> 0 Then
-                    ab.b.zu.Add(jobDb.GetErrorMsg(result))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(result))
                     Exit Sub
                 End If
-                xk(1344, 1)
+                AddMENUONOFF(1344, 1)
             End If
             If cnt3 > 0 Then
                 ReDim Preserve list3(cnt3)
                 result = jobDb.WriteBBBSTA(3, list3)
                 If result <> 0 Then
-                    ab.b.zu.Add(jobDb.GetErrorMsg(result))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(result))
                     Exit Sub
                 End If
-                xk(1341, 1)
+                AddMENUONOFF(1341, 1)
             End If
             If cnt4 > 0 Then
                 ReDim Preserve list4(cnt4)
                 result = jobDb.WriteBBBSTA(4, list4)
                 If result <> 0 Then
-                    ab.b.zu.Add(jobDb.GetErrorMsg(result))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(result))
                     Exit Sub
                 End If
-                xk(1342, 1)
+                AddMENUONOFF(1342, 1)
             End If
             ' Runs only when at least one list was written.
             If cnt1 > 0 Or cnt2 > 0 Or cnt3 > 0 Or cnt4 > 0 Then
-                xk(1340, 1)
+                AddMENUONOFF(1340, 1)
             Else
             End If
         End If

@@ -16,13 +16,13 @@ Partial Public Module FromSTB14
     ''' StbSecBeams_RC) with ST set to stNo. It then either reuses an identical entry in sections or
     ''' appends a new one. sections is used from index 1 to sectionCount, and one call can append up
     ''' to two entries when a reversed copy is needed. Every linked placed beam receives its section
-    ''' number, name and kind, and the results are copied into ab.b.aao at the end.
+    ''' number, name and kind, and the results are copied into ConvData.gGirPos at the end.
     ''' </summary>
     Private Sub xp(ByRef sections() As GGGSTAxStructure, ByRef sectionCount As Integer, ByVal stNo As Integer, ByVal beamNo As Integer)
         Dim renumber As Boolean = True
         Dim matched As Boolean = False
         ' Links are read from index 1 to linkCount; element 0 is never read here.
-        Dim beamLinks As ab.b.cg() = {New ab.b.cg}
+        Dim beamLinks As ConvData.GirPosInfo() = {New ConvData.GirPosInfo}
         Dim sec As New GGGSTAxStructure With {.ST = stNo}
 
         'StbModel.StbSecBeams(d).Idの梁断面に紐付く鉄筋コンクリート梁断面(STBSecRC_BEAM)を検索する 'Indexを取得
@@ -614,13 +614,13 @@ Partial Public Module FromSTB14
                     kindLabel = ab.di.aiw
                     If sec.KIND = ab.di.º Then kindLabel = ab.di.ais
                     ' The message names the kind and the chosen type. It is shown through
-                    ' ab.b.aat(0) before the name search clears SecErrorMes.
+                    ' ConvCommon.ConvLog.AddSecLog(0) before the name search clears SecErrorMes.
                     If sec.TypeRC = ab.di.apj Then
-                        ab.b.aar.SecErrorMes = kindLabel & ab.di.aqh
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = kindLabel & ab.di.aqh
+                        ConvCommon.ConvLog.AddSecLog(0)
                     Else
-                        ab.b.aar.SecErrorMes = kindLabel & ab.di.aqi
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = kindLabel & ab.di.aqi
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
                 End If
@@ -658,7 +658,7 @@ Partial Public Module FromSTB14
 
         Dim baseFugo As String = sec.Fugo
         ' Cleared so that the check below reports only renames made by this search.
-        ab.b.aar.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         Dim suffixNo As Integer = 0
         ' Entries are visited in list order and compared against the current sec.Fugo. After a
         ' rename, later entries are checked against the new name, but entries already passed are
@@ -732,7 +732,7 @@ Partial Public Module FromSTB14
                     GoTo SectionDone
 
                 Else
-                    ab.b.aar.SecErrorMes = ab.di.bch & baseFugo & ab.di.apl & baseFugo & Chr(97 + suffixNo)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.bch & baseFugo & ab.di.apl & baseFugo & Chr(97 + suffixNo)
                     ' Suffix letters start at "a": the first clash with different data gives
                     ' baseFugo & "a", the second baseFugo & "b". baseFugo keeps the name before
                     ' any suffix, so letters never pile up.
@@ -752,8 +752,8 @@ Partial Public Module FromSTB14
         Next
         ' The message is shown once after the loop, so when several renames happen only the last
         ' one is reported.
-        If ab.b.aar.SecErrorMes <> "" Then
-            ab.b.aat(0)
+        If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+            ConvCommon.ConvLog.AddSecLog(0)
         End If
 
         '符号が一致していなかった
@@ -963,7 +963,7 @@ SectionDone:
 
                         Else
                             ' Same suffix scheme as the main search, starting again at "a".
-                            ab.b.aar.SecErrorMes = ab.di.bch & baseFugo & ab.di.apl & baseFugo & Chr(97 + mirrorSuffixNo)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.bch & baseFugo & ab.di.apl & baseFugo & Chr(97 + mirrorSuffixNo)
                             sec.Fugo = baseFugo & Chr(97 + mirrorSuffixNo)
                             For linkNo As Integer = 1 To linkCount
                                 If StbModel.StbMembers.StbBeams(beamLinks(linkNo).STBHaichiInd).isMirror = True Then
@@ -975,8 +975,8 @@ SectionDone:
                     End If
                 Next
                 ' As in the main search, only the last rename message is shown.
-                If ab.b.aar.SecErrorMes <> "" Then
-                    ab.b.aat(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
 
                 '符号が一致していなかった
@@ -1086,24 +1086,24 @@ SectionDone:
 
 MirrorDone:
         ' Every link is checked against every placed beam; a beam matched by no link keeps its
-        ' ab.b.aao entry unchanged.
+        ' ConvData.gGirPos entry unchanged.
         If StbModel.StbMembers.StbBeams IsNot Nothing Then
 
             For beamIdx As Integer = 1 To StbModel.StbMembers.StbBeams.Count
 
                 For linkNo As Integer = 1 To linkCount
 
-                    ' STBHaichiInd is a 0-based index into StbBeams while ab.b.aao is used from 1,
-                    ' so a link with STBHaichiInd 0 writes ab.b.aao(1).
+                    ' STBHaichiInd is a 0-based index into StbBeams while ConvData.gGirPos is used from 1,
+                    ' so a link with STBHaichiInd 0 writes ConvData.gGirPos(1).
                     If beamIdx - 1 = beamLinks(linkNo).STBHaichiInd Then
-                        ab.b.aao(beamIdx).STBHaichiInd = beamLinks(linkNo).STBHaichiInd
-                        ab.b.aao(beamIdx).STBSectionID = beamLinks(linkNo).STBSectionID
+                        ConvData.gGirPos(beamIdx).STBHaichiInd = beamLinks(linkNo).STBHaichiInd
+                        ConvData.gGirPos(beamIdx).STBSectionID = beamLinks(linkNo).STBSectionID
 
-                        ab.b.aao(beamIdx).DefFugo = beamLinks(linkNo).DefFugo
-                        ab.b.aao(beamIdx).DefSectionNo = beamLinks(linkNo).DefSectionNo
+                        ConvData.gGirPos(beamIdx).DefFugo = beamLinks(linkNo).DefFugo
+                        ConvData.gGirPos(beamIdx).DefSectionNo = beamLinks(linkNo).DefSectionNo
                         ' DefST is always written as 1 here, whatever stNo is.
-                        ab.b.aao(beamIdx).DefST = 1
-                        ab.b.aao(beamIdx).GirKIND = beamLinks(linkNo).GirKIND
+                        ConvData.gGirPos(beamIdx).DefST = 1
+                        ConvData.gGirPos(beamIdx).GirKIND = beamLinks(linkNo).GirKIND
 
 
                     End If

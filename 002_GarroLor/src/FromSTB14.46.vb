@@ -15,8 +15,8 @@ Partial Public Module FromSTB14
         Dim isSame As Boolean = False
         ' Only slots 1 to lenDTLR are read in this method. Slot 0 is filled so the array holds an
         ' object when passed to FindSTBSectionGirder.
-        Dim DT_LR(0) As ab.b.cg
-        DT_LR(0) = New ab.b.cg
+        Dim DT_LR(0) As ConvData.GirPosInfo
+        DT_LR(0) = New ConvData.GirPosInfo
         Dim dt As New GGGSTAxStructure With {.ST = STIKind}
         Dim isAddCheckFugo As Boolean = False
         Dim isCheckingFugo As Boolean = False
@@ -497,11 +497,11 @@ Partial Public Module FromSTB14
                     ' The message starts with ab.di.ais for KIND º and ab.di.aiw otherwise. It
                     ' ends with aqh when the member came out as apj and aqi otherwise.
                     If dt.TypeRC = ab.di.apj Then
-                        ab.b.aar.SecErrorMes = strMesFukasa & ab.di.aqh
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strMesFukasa & ab.di.aqh
+                        ConvCommon.ConvLog.AddSecLog(0)
                     Else
-                        ab.b.aar.SecErrorMes = strMesFukasa & ab.di.aqi
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strMesFukasa & ab.di.aqi
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
                 End If
@@ -534,7 +534,7 @@ Partial Public Module FromSTB14
         StartFugo = dt.Fugo
         ' Cleared so a message left by the cantilever block does not trigger the call after the
         ' loop. After the loop it holds only the last rename.
-        ab.b.aar.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         Dim Alfa As Integer
         Alfa = 0
 
@@ -679,8 +679,8 @@ Partial Public Module FromSTB14
                     '配置データが一致するか部材芯が一致するときに処理 GEは片方のみに登録済みとする
                     GoTo BeamTypeF
                 Else
-                    ' The message is only stored here. ab.b.aat(0) is called once, after the loop.
-                    ab.b.aar.SecErrorMes = ab.di.bch & StartFugo & ab.di.apl & StartFugo & Chr(97 + Alfa)
+                    ' The message is only stored here. ConvCommon.ConvLog.AddSecLog(0) is called once, after the loop.
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.bch & StartFugo & ab.di.apl & StartFugo & Chr(97 + Alfa)
                     dt.Fugo = StartFugo & Chr(97 + Alfa)
 
                     ' Placed beams take the new name as well, so DefFugo follows the name the
@@ -703,8 +703,8 @@ Partial Public Module FromSTB14
             End If
 
         Next
-        If ab.b.aar.SecErrorMes <> "" Then
-            ab.b.aat(0)
+        If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+            ConvCommon.ConvLog.AddSecLog(0)
         End If
 
         ' DT_GG is used from index 1, and DT_GG_no is the last used slot. When full it grows with
@@ -1044,7 +1044,7 @@ BeamTypeF:
 
                     Else
 
-                        ab.b.aar.SecErrorMes = ab.di.bch & StartFugo & ab.di.apl & StartFugo & Chr(97 + AlfaMir)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.bch & StartFugo & ab.di.apl & StartFugo & Chr(97 + AlfaMir)
                         dt.Fugo = StartFugo & Chr(97 + AlfaMir)
 
                         For I = 1 To lenDTLR
@@ -1060,7 +1060,7 @@ BeamTypeF:
 
             Next
 
-            If ab.b.aar.SecErrorMes <> "" Then ab.b.aat(0)
+            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then ConvCommon.ConvLog.AddSecLog(0)
 
             ' The mirrored record is appended under the same growth rule as above.
             DT_GG_no = DT_GG_no + 1
@@ -1222,13 +1222,13 @@ BeamTypeE:
             For I = 1 To ws.StbModel.StbMembers.StbBeams.Count
                 For w = 1 To lenDTLR
                     If I - 1 = DT_LR(w).STBHaichiInd Then
-                        ab.b.aao(I).STBHaichiInd = DT_LR(w).STBHaichiInd
-                        ab.b.aao(I).STBSectionID = DT_LR(w).STBSectionID
-                        ab.b.aao(I).DefFugo = DT_LR(w).DefFugo
-                        ab.b.aao(I).DefSectionNo = DT_LR(w).DefSectionNo
+                        ConvData.gGirPos(I).STBHaichiInd = DT_LR(w).STBHaichiInd
+                        ConvData.gGirPos(I).STBSectionID = DT_LR(w).STBSectionID
+                        ConvData.gGirPos(I).DefFugo = DT_LR(w).DefFugo
+                        ConvData.gGirPos(I).DefSectionNo = DT_LR(w).DefSectionNo
                         ' DefST is always 3 here, whatever STIKind was passed in.
-                        ab.b.aao(I).DefST = 3
-                        ab.b.aao(I).GirKIND = DT_LR(w).GirKIND
+                        ConvData.gGirPos(I).DefST = 3
+                        ConvData.gGirPos(I).GirKIND = DT_LR(w).GirKIND
                     End If
                 Next
             Next

@@ -5,7 +5,6 @@ Imports ConvCommon
 Partial Public Module FromSTB14
 
 #Region "フィールド"
-    Private ufil As ConvData.NodeAxisInfo
     Private xAllFloor() As FileFormat.TblConvComnCtrlxStructure
     'STB節点ID ==> 通芯IDの変換テーブル
     Private tuusinID() As Integer
@@ -136,16 +135,16 @@ Partial Public Module FromSTB14
             GGGSTOp.RKbr.e2 = GGGSTOp.LKbr.e2
             Dim sKey1 As String = ConvStr.StrCantiMsgHead()
             If GGGSTOp.TypeRC = ConvStr.StrTypeSame() Then
-                ConvData.AppErr.SecErrorMes = sKey1 & ConvStr.StrCantiMsgSame()
-                Call ConvData.roytekikomessages(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = sKey1 & ConvStr.StrCantiMsgSame()
+                Call ConvCommon.ConvLog.AddSecLog(0)
             Else
-                ConvData.AppErr.SecErrorMes = sKey1 & ConvStr.StrCantiMsgDiff()
-                Call ConvData.roytekikomessages(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = sKey1 & ConvStr.StrCantiMsgDiff()
+                Call ConvCommon.ConvLog.AddSecLog(0)
             End If
         End If
 
 
-        GGGSTOp.Fugo = ConvData.roytekikomessages(GGGSTOp.Fugo)
+        GGGSTOp.Fugo = ab.b.aat(GGGSTOp.Fugo)
         ' Symbols whose first character falls in the From to To range, compared as strings, get
         ' the prefix.
         Select Case Left(GGGSTOp.Fugo, 1)
@@ -164,7 +163,7 @@ Partial Public Module FromSTB14
         Dim no_d As String = GGGSTOp.Fugo
         ' Cleared so that only a rename made in this call is reported at the check after the loop.
         ' Each rename overwrites the message, so only the last one is shown.
-        ConvData.AppErr.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         Dim y As Integer = 0
         ' Each clash with an existing entry of the same symbol but different data moves on to the
         ' next letter suffix on the base symbol no_d. For example, "G1" becomes "G1a", then "G1b",
@@ -217,7 +216,7 @@ Partial Public Module FromSTB14
                 End If
 
                 '種類が違う場合は符号の枝番をカウントアップ
-                ConvData.AppErr.SecErrorMes = ConvStr.StrRenameMsg1() & no_d & ConvStr.StrRenameMsg2() & no_d & Chr(97 + y)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ConvStr.StrRenameMsg1() & no_d & ConvStr.StrRenameMsg2() & no_d & Chr(97 + y)
                 GGGSTOp.Fugo = no_d & Chr(97 + y)
                 For l As Integer = 1 To Section_cnt
                     ' With mirror output on, mirrored placements keep their own symbol here. They
@@ -234,8 +233,8 @@ Partial Public Module FromSTB14
             End If
         Next j
 
-        If ConvData.AppErr.SecErrorMes <> "" Then
-            Call ConvData.roytekikomessages(0)
+        If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+            Call ConvCommon.ConvLog.AddSecLog(0)
         End If
 
         'セクションデータの追加(基礎/中間階)
@@ -372,7 +371,7 @@ NextjHairetuCheck:
                         End If
 
                         '種類が違う場合は符号の枝番をカウントアップ
-                        ConvData.AppErr.SecErrorMes = ConvStr.StrRenameMsg1() & no_d & ConvStr.StrRenameMsg2() & no_d & Chr(97 + y)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ConvStr.StrRenameMsg1() & no_d & ConvStr.StrRenameMsg2() & no_d & Chr(97 + y)
                         GGGSTOp.Fugo = no_d & Chr(97 + y)
                         For l As Integer = 1 To Section_cnt
                             If stb.StbModel.StbMembers.StbBeams(gfStbPos(l).STBHaichiInd).isMirror = True Then
@@ -383,8 +382,8 @@ NextjHairetuCheck:
                     End If
                 Next j
 
-                If ConvData.AppErr.SecErrorMes <> "" Then
-                    Call ConvData.roytekikomessages(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    Call ConvCommon.ConvLog.AddSecLog(0)
                 End If
 
                 'セクションデータの追加(基礎/中間階)

@@ -100,14 +100,14 @@ Partial Module FromSTB14
 				' here because the loop runs only when Count is at least 1.
 				BasicTool.GaugeProgress.GaugePercent(CInt(intI / intCnt * 100), wt(18))
 				
-				ab.b.aas = New ab.b.ck() With {
+				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
 					.stbBuzai = ab.di.apy(),
 					.stbId = ws.StbModel.StbMembers.StbBeams(i - 1).id,
 					.stbName = ws.StbModel.StbMembers.StbBeams(i - 1).name,
 					.stbIdsec = ws.StbModel.StbMembers.StbBeams(i - 1).id_section,
 					.stbidnum = 2}
-				ab.b.aas.stbIdNo(1) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_start
-				ab.b.aas.stbIdNo(2) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_end
+				ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_start
+				ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_end
 				idX = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_start
 				idY = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_end
 				
@@ -117,10 +117,10 @@ Partial Module FromSTB14
 				If endIndexS = -1 Then
 					' Only the two node failures mark aao(i) with -1. The later skips leave aao(i)
 					' unchanged. aao is indexed by i, while StbBeams is indexed by i - 1.
-					ab.b.aao(i).STBHaichiInd = -1
-					ab.b.aao(i).STBSectionID = -1
-					ab.b.aas.stbErrorMes = ab.di.apz() & idX & ab.di.anx()
-					Call ab.b.v()
+					ConvData.gGirPos(i).STBHaichiInd = -1
+					ConvData.gGirPos(i).STBSectionID = -1
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.apz() & idX & ab.di.anx()
+					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
 				End If
 				
@@ -131,10 +131,10 @@ Partial Module FromSTB14
 				
 				endIndexE = xb(idY)
 				If endIndexE = -1 Then
-					ab.b.aao(i).STBHaichiInd = -1
-					ab.b.aao(i).STBSectionID = -1
-					ab.b.aas.stbErrorMes = ab.di.aqa() & idY & ab.di.anx()
-					Call ab.b.v()
+					ConvData.gGirPos(i).STBHaichiInd = -1
+					ConvData.gGirPos(i).STBSectionID = -1
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aqa() & idY & ab.di.anx()
+					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
 				End If
 				
@@ -156,34 +156,34 @@ Partial Module FromSTB14
 				wEndY = ws.StbModel.StbNodes(endIndexE).y + wEOffY
 				wEndZ = ws.StbModel.StbNodes(endIndexE).z + wEOffZ
 				
-				ab.b.aas.Wx(0) = wStartX
-				ab.b.aas.Wy(0) = wStartY
-				ab.b.aas.Wz(0) = wStartZ
-				ab.b.aas.Wx(1) = wEndX
-				ab.b.aas.Wy(1) = wEndY
-				ab.b.aas.Wz(1) = wEndZ
+				ConvCommon.ConvLog.MemberRec.Wx(0) = wStartX
+				ConvCommon.ConvLog.MemberRec.Wy(0) = wStartY
+				ConvCommon.ConvLog.MemberRec.Wz(0) = wStartZ
+				ConvCommon.ConvLog.MemberRec.Wx(1) = wEndX
+				ConvCommon.ConvLog.MemberRec.Wy(1) = wEndY
+				ConvCommon.ConvLog.MemberRec.Wz(1) = wEndZ
 				
-				ab.b.aas.Jx(0) = jsX
-				ab.b.aas.Jy(0) = jsY
-				ab.b.aas.Jz(0) = jsZ
+				ConvCommon.ConvLog.MemberRec.Jx(0) = jsX
+				ConvCommon.ConvLog.MemberRec.Jy(0) = jsY
+				ConvCommon.ConvLog.MemberRec.Jz(0) = jsZ
 				
-				ab.b.aas.Jx(1) = jeX
-				ab.b.aas.Jy(1) = jeY
-				ab.b.aas.Jz(1) = jeZ
+				ConvCommon.ConvLog.MemberRec.Jx(1) = jeX
+				ConvCommon.ConvLog.MemberRec.Jy(1) = jeY
+				ConvCommon.ConvLog.MemberRec.Jz(1) = jeZ
 				
 				
 				' A beam without a DefFugo is reported and skipped, after its coordinates have
 				' already been computed.
-				If ab.b.aao(i).DefFugo = "" Then
-					ab.b.aas.stbErrorMes = ab.di.anu()
-					Call ab.b.v()
+				If ConvData.gGirPos(i).DefFugo = "" Then
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anu()
+					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
 				End If
 				
 				Dim dblHeight, dblWidth As Double
 				If ws.StbModel.StbMembers.StbBeams(i - 1).kind_structure = ab.di.Έ() Then
-					ab.b.aas.stbErrorMes = ab.di.bcj()
-					Call ab.b.v()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcj()
+					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
 				End If
 				' Despite the names, dblHeight is the 3D end-to-end length and dblWidth is the
@@ -208,8 +208,8 @@ Partial Module FromSTB14
 				End If
 				
 				If dblHeight_Width_Flg = False Then
-					ab.b.aas.stbErrorMes = ab.di.aqb()
-					Call ab.b.v()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aqb()
+					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
 				End If
 				Dim soffsetXazi, soffsetYazi, soffsetZazi As Double
@@ -258,7 +258,7 @@ Partial Module FromSTB14
 						.ENX = JobData.KeiNode(SpE).VID1,
 						.ENY = JobData.KeiNode(SpE).VID2,
 						.Z = JobData.KeiNode(EpE).HID,
-						.Fugo = ab.b.aao(i).DefFugo,
+						.Fugo = ConvData.gGirPos(i).DefFugo,
 						.OffsetRC = New FileFormat.KOBTHAIxStructure.OFFSETxStructure With {
 							.SX = wEOffX,
 							.SY = wEOffY,
@@ -275,7 +275,7 @@ Partial Module FromSTB14
 						.ENX = JobData.KeiNode(EpE).VID1,
 						.ENY = JobData.KeiNode(EpE).VID2,
 						.Z = JobData.KeiNode(SpE).HID,
-						.Fugo = ab.b.aao(i).DefFugo,
+						.Fugo = ConvData.gGirPos(i).DefFugo,
 						.OffsetRC = New FileFormat.KOBTHAIxStructure.OFFSETxStructure With {
 							.SX = wSOffX,
 							.SY = wSOffY,
@@ -286,7 +286,7 @@ Partial Module FromSTB14
 				End If
 				
 				Dim floorNo, barNo, secNo As Integer
-				sType = ab.b.aao(i).DefST
+				sType = ConvData.gGirPos(i).DefST
 				
 				' Only types 1 and 3 receive the extra thicknesses and the section call.
 				If sType = 1 OrElse sType = 3 Then
@@ -303,7 +303,7 @@ Partial Module FromSTB14
 				
 				' Default end conditions by type: 1 and 3 get 0 at both ends, 2 gets 1. Other
 				' types keep whatever srb already held.
-				Select Case ab.b.aao(i).DefST
+				Select Case ConvData.gGirPos(i).DefST
 					Case 1, 3
 						srb.Sigu.S = 0
 						srb.Sigu.E = 0
@@ -335,7 +335,7 @@ Partial Module FromSTB14
 				
 				' secNo comes from the id lookup built above. Type 1 reads the RC table and type 3
 				' the SRC table. Type 2 records no materials.
-				Select Case ab.b.aao(i).DefST
+				Select Case ConvData.gGirPos(i).DefST
 					Case 1
 						secNo = intSecBeamBN(secId)
 						Dim strFc As String = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_concrete
@@ -347,10 +347,10 @@ Partial Module FromSTB14
 						' 0.
 						floorNo = srb.Z
 						If strFc <> "" Then
-							If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+							If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 								JobData.MateFcZs(floorNo - 1).FBB.FcShu = strFcShu
 								JobData.MateFcZs(floorNo - 1).FBB.Fc = dblFc
-								If ab.b.zo.Kisokai_Flag = 1 Then
+								If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 									If floorNo = 2 Then
 										JobData.MateFcZs(0).FBB.FcShu = strFcShu
 										JobData.MateFcZs(0).FBB.Fc = dblFc
@@ -358,7 +358,7 @@ Partial Module FromSTB14
 								End If
 								JobData.MateFcZs(floorNo - 1).CFB.FcShu = strFcShu
 								JobData.MateFcZs(floorNo - 1).CFB.Fc = dblFc
-								If ab.b.zo.Kisokai_Flag = 1 Then
+								If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 									If floorNo = 2 Then
 										JobData.MateFcZs(0).CFB.FcShu = strFcShu
 										JobData.MateFcZs(0).CFB.Fc = dblFc
@@ -373,10 +373,10 @@ Partial Module FromSTB14
 							' leading digit gives 0. Main bars are taken without checking the
 							' prefix. Stirrup, web and spacing bars below require the first
 							' character to equal amc().
-							barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main.Substring(1))))
+							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
-								If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
 								Else
@@ -387,10 +387,10 @@ Partial Module FromSTB14
 						End If
 						
 						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main <> "" Then
-							barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main.Substring(1))))
+							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
-								If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
 								Else
@@ -402,10 +402,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
 									Else
@@ -418,10 +418,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
 									Else
@@ -434,10 +434,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										' Spacing bars write the same OtherX/OtherY slots as web
 										' bars. When both map to the same barNo, the spacing grade
 										' is the one kept. Likewise the 2nd main grade replaces
@@ -461,10 +461,10 @@ Partial Module FromSTB14
 						' Unlike the RC case, only the FBB concrete grade is written here, not
 						' CFB.
 						If strFc <> "" Then
-							If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+							If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 								JobData.MateFcZs(floorNo - 1).FBB.FcShu = strFcShu
 								JobData.MateFcZs(floorNo - 1).FBB.Fc = dblFc
-								If ab.b.zo.Kisokai_Flag = 1 Then
+								If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 									If floorNo = 2 Then
 										JobData.MateFcZs(0).FBB.FcShu = strFcShu
 										JobData.MateFcZs(0).FBB.Fc = dblFc
@@ -474,10 +474,10 @@ Partial Module FromSTB14
 						End If
 						
 						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main <> "" Then
-							barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main.Substring(1))))
+							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
-								If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
 								Else
@@ -488,10 +488,10 @@ Partial Module FromSTB14
 						End If
 						
 						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main <> "" Then
-							barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main.Substring(1))))
+							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
-								If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
 									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
 								Else
@@ -503,10 +503,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
 									Else
@@ -519,10 +519,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
 									Else
@@ -535,10 +535,10 @@ Partial Module FromSTB14
 						
 						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing <> "" Then
 							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
-								barNo = ab.b.aak(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing.Substring(1))))
+								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
-									If ab.b.aao(i).GirKIND = ab.di.apx() Or ab.b.aao(i).GirKIND = ab.di.º() Then
+									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
 										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
 									Else
@@ -583,7 +583,7 @@ Partial Module FromSTB14
 			' A write error is added to the zu list and does not stop the caller.
 			err = db1.WriteKOBTHAI(SB)
 			If err <> 0 Then
-				ab.b.zu.Add(db1.GetErrorMsg(err))
+				ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(err))
 			End If
 			
 		End If

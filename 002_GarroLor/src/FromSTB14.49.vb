@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
         Dim direction As Integer = xk(member)
 
         'そのかぶりをふんづかむ
-        If ab.b.aao(beamNo).GirKIND = ab.di.apx() Or ab.b.aao(beamNo).GirKIND = ab.di.º() Then
+        If ConvData.gGirPos(beamNo).GirKIND = ab.di.apx() Or ConvData.gGirPos(beamNo).GirKIND = ab.di.º() Then
             If direction = 0 Then
                 coverL = JobData.BLDSTD.Kaburi.FGStpX.L
                 coverR = JobData.BLDSTD.Kaburi.FGStpX.R
@@ -45,14 +45,14 @@ Partial Public Module FromSTB14
         End If
 
         'かぶりはフォーム指定とするかデータ中の設定とするかは選択項目です
-        If ab.b.zo.Kaburi_Flag = 0 Then
+        If ConvData.ConvSettings.Kaburi_Flag = 0 Then
             ' sectionId indexes rcSecIndex and srcSecIndex directly, so those arrays must reach
             ' the largest section id and give that section's position in its list.
             Dim sectionId As Integer = ws.StbModel.StbMembers.StbBeams(beamNo - 1).id_section '断面ID
             Dim secIndex As Integer = 0
             ' DefST 1 reads the RC section list and DefST 3 the SRC one. Any other DefST keeps the
             ' form values.
-            Select Case ab.b.aao(beamNo).DefST
+            Select Case ConvData.gGirPos(beamNo).DefST
                 Case 1
                     secIndex = rcSecIndex(sectionId)
                     If ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left > 0 Then coverL = ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left
@@ -128,10 +128,10 @@ Partial Public Module FromSTB14
         ' With LevelSet_Flag 1 the Z offsets and the level all take Standard_Level(1). If that
         ' value is non-zero, sumStart and sumEnd are non-zero, so the explicit branch at the
         ' bottom is used even for beams with no start or end offsets in the data.
-        If ab.b.zo.LevelSet_Flag = 1 Then
-            offStartZ = ab.b.zo.Standard_Level(1)
-            offEndZ = ab.b.zo.Standard_Level(1)
-            beamLevel = ab.b.zo.Standard_Level(1)
+        If ConvData.ConvSettings.LevelSet_Flag = 1 Then
+            offStartZ = ConvData.ConvSettings.Standard_Level(1)
+            offEndZ = ConvData.ConvSettings.Standard_Level(1)
+            beamLevel = ConvData.ConvSettings.Standard_Level(1)
         End If
 
         Dim sumStart As Double = Math.Abs(offStartX) + Math.Abs(offStartY) + Math.Abs(offStartZ)

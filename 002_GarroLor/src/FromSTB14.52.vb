@@ -13,7 +13,7 @@ Partial Public Module FromSTB14
     Private Sub LXYSET(ByVal ktyp As Integer,
                             ByVal LREGID As Integer,
                             ByRef cnt As Integer,
-                            ByRef LXYD As ab.b.cg())
+                            ByRef LXYD As ConvData.GirPosInfo())
         '
         '************************************************************
         '* 説明   : ゾーンごとのX,Y座標を求める
@@ -23,7 +23,7 @@ Partial Public Module FromSTB14
         Dim ii As Integer
         ' Index 0 is only a placeholder; matches start at 1, and cnt is the last index used.
         ReDim LXYD(0)
-        LXYD(0) = New ab.b.cg
+        LXYD(0) = New ConvData.GirPosInfo
 
         cnt = 0
 
@@ -36,7 +36,7 @@ Partial Public Module FromSTB14
                     If .StbSlabs(ii - 1).id_section = LREGID Then
                         cnt = cnt + 1
                         ReDim Preserve LXYD(cnt)
-                        LXYD(cnt) = New ab.b.cg
+                        LXYD(cnt) = New ConvData.GirPosInfo
                         ' This holds the zero-based position in StbSlabs.
                         LXYD(cnt).STBHaichiInd = ii - 1
 
@@ -54,7 +54,7 @@ Partial Public Module FromSTB14
                                ByRef LXCNT As Integer, _
                                ByRef LYCNT As Integer, _
                             ByRef GCNT As Integer, _
-                            ByRef LXYD As ab.b.cg(), _
+                            ByRef LXYD As ConvData.GirPosInfo(), _
                                ByRef VHKindFalse As Boolean, _
                                ByRef VHKindTrue As Boolean, _
                                ByRef HaunchFRG As Integer)
@@ -78,7 +78,7 @@ Partial Public Module FromSTB14
         ' Index 0 is only a placeholder; matching slabs fill from index 1, so GCNT equals the last
         ' index used.
         ReDim LXYD(0)
-        LXYD(0) = New ab.b.cg
+        LXYD(0) = New ConvData.GirPosInfo
 
         GCNT = 0
         LXCNT = 0
@@ -95,7 +95,7 @@ Partial Public Module FromSTB14
                     If .StbSlabs(ii - 1).id_section = LREGID Then
                         GCNT = GCNT + 1
                         ReDim Preserve LXYD(GCNT)
-                        LXYD(GCNT) = New ab.b.cg
+                        LXYD(GCNT) = New ConvData.GirPosInfo
                         LXYD(GCNT).STBHaichiInd = ii - 1
 
                         LXYD(GCNT).STBSectionID = .StbSlabs(ii - 1).id_section
@@ -115,7 +115,7 @@ Partial Public Module FromSTB14
                                 ' is shown once per call.
                                 If .StbSlabs(ii - 1).type_haunch = DEFINE_str_KS_haunch_none AndAlso aText = "" Then
                                     aText = "ハンチタイプの指定が無い部材が存在します。　床スラブとしてINPUTします。"
-                                    ab.b.aar.SecErrorMes = aText
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = aText
                                     ab.b.SEC_ERROR_Message(0)
                                 End If
                                 LXYD(GCNT).GirKIND = HIKY_NONTYPE

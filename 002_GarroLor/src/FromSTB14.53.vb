@@ -124,7 +124,7 @@ Partial Public Module FromSTB14
 				GaugeProgress.GaugePercent(CInt(GCnt / gc * 100), WriteTitle(20))
 				' 工区番号と節点ＩＤを
 				' 内部データとして格納する
-				ab.b.RData = New ab.b.CReadData() With {
+				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
 				.stbBuzai = ab.di.ant(),
 				.stbId = StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).id,
 				.stbName = StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).name,
@@ -134,8 +134,8 @@ Partial Public Module FromSTB14
 				' is logged and skipped. A slab whose STBSectionID is already -1 is skipped
 				' without a new log entry.
 				If ab.b.TData(IdxSlab).DefFugo = "" And ab.b.TData(IdxSlab).STBSectionID <> -1 Then
-					ab.b.RData.stbErrorMes = ab.di.bcb()
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb()
+					ConvCommon.ConvLog.AddMemberLog()
 					GoTo AfterIdxSlab
 				End If
 				If ab.b.TData(IdxSlab).STBSectionID = -1 Then
@@ -147,8 +147,8 @@ Partial Public Module FromSTB14
 				If StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).StbNodeid_List Is Nothing Then
 					ab.b.TData(IdxSlab).STBHaichiInd = -1
 					ab.b.TData(IdxSlab).STBSectionID = -1
-					ab.b.RData.stbErrorMes = ab.di.anv()
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anv()
+					ConvCommon.ConvLog.AddMemberLog()
 					GoTo AfterIdxSlab
 				End If
 				' A shortage of offsets does not reject the slab. The message is held here and
@@ -202,8 +202,8 @@ Partial Public Module FromSTB14
 					If FromSTB14.NodeIndex(nodeIndex) = -1 Then
 						ab.b.TData(IdxSlab).STBHaichiInd = -1
 						ab.b.TData(IdxSlab).STBSectionID = -1
-						ab.b.RData.stbErrorMes = ab.di.anw() & nodeIndex & ab.di.anx()
-						ab.b.MA2Add()
+						ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw() & nodeIndex & ab.di.anx()
+						ConvCommon.ConvLog.AddMemberLog()
 						GoTo AfterIdxSlab
 					End If
 				Next
@@ -212,8 +212,8 @@ Partial Public Module FromSTB14
 				If SBIM2SLBTHAI2(IdxSlab - 1).id.Count() < 2 Then
 					ab.b.TData(IdxSlab).STBHaichiInd = -1
 					ab.b.TData(IdxSlab).STBSectionID = -1
-					ab.b.RData.stbErrorMes = ab.di.any()
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.any()
+					ConvCommon.ConvLog.AddMemberLog()
 					GoTo AfterIdxSlab
 				End If
 				' maxNode is the upper bound, one less than the corner count. The arrays are
@@ -264,8 +264,8 @@ Partial Public Module FromSTB14
 					' When LevelSet_Flag is 1, the Z offset is forced to Standard_Level(2) and the
 					' absolute Z is rebuilt from the base. For example, base Z 3000 with
 					' Standard_Level(2) of -100 gives nodeKz2 2900.
-					If ab.b.TerminationFlag.LevelSet_Flag = 1 Then
-						Node2Rz(i) = ab.b.TerminationFlag.Standard_Level(2)
+					If ConvData.ConvSettings.LevelSet_Flag = 1 Then
+						Node2Rz(i) = ConvData.ConvSettings.Standard_Level(2)
 						nodeKz2(i) = NodeKz(i) + Node2Rz(i)
 					End If
 				Next i
@@ -301,8 +301,8 @@ Partial Public Module FromSTB14
 
 					ab.b.TData(IdxSlab).STBHaichiInd = -1
 					ab.b.TData(IdxSlab).STBSectionID = -1
-					ab.b.RData.stbErrorMes = ab.di.anz()
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anz()
+					ConvCommon.ConvLog.AddMemberLog()
 					GoTo AfterIdxSlab
 
 				End If
@@ -345,8 +345,8 @@ Partial Public Module FromSTB14
 							Node2Rx(i) = nodeKx2(i) - NodeKx(i)
 							Node2Ry(i) = nodeKy2(i) - NodeKy(i)
 							Node2Rz(i) = nodeKz2(i) - NodeKz(i)
-							If ab.b.TerminationFlag.LevelSet_Flag = 1 Then
-								Node2Rz(i) = ab.b.TerminationFlag.Standard_Level(2)
+							If ConvData.ConvSettings.LevelSet_Flag = 1 Then
+								Node2Rz(i) = ConvData.ConvSettings.Standard_Level(2)
 								nodeKz2(i) = NodeKz(i) + Node2Rz(i)
 							End If
 						Next i
@@ -355,32 +355,32 @@ Partial Public Module FromSTB14
 				End If
 
 				' 各行部材[][]の内容をコピーする
-				ab.b.RData.stbidnum = UBound(SBIM2SLBTHAI2(IdxSlab - 1).id)
+				ConvCommon.ConvLog.MemberRec.stbidnum = UBound(SBIM2SLBTHAI2(IdxSlab - 1).id)
 				' RData is filled after reordering, so it holds the final corner order and the
 				' positions that include offsets.
-				ReDim ab.b.RData.stbIdNo(UBound(SBIM2SLBTHAI2(IdxSlab - 1).id))
+				ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(UBound(SBIM2SLBTHAI2(IdxSlab - 1).id))
 				For iNo = 1 To UBound(SBIM2SLBTHAI2(IdxSlab - 1).id)
-					ab.b.RData.stbIdNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo - 1)
-					ab.b.RData.Wx(iNo - 1) = nodeKx2(iNo - 1)
-					ab.b.RData.Wy(iNo - 1) = nodeKy2(iNo - 1)
-					ab.b.RData.Wz(iNo - 1) = nodeKz2(iNo - 1)
-					ab.b.RData.Jx(iNo - 1) = NodeJx(iNo - 1)
-					ab.b.RData.Jy(iNo - 1) = NodeJy(iNo - 1)
-					ab.b.RData.Jz(iNo - 1) = NodeJz(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.stbIdNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Wx(iNo - 1) = nodeKx2(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Wy(iNo - 1) = nodeKy2(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Wz(iNo - 1) = nodeKz2(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Jx(iNo - 1) = NodeJx(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Jy(iNo - 1) = NodeJy(iNo - 1)
+					ConvCommon.ConvLog.MemberRec.Jz(iNo - 1) = NodeJz(iNo - 1)
 				Next iNo
 
 				' An upper bound below 2 means fewer than three corners. The slab is logged, its
 				' DefFugo is cleared and it is not saved.
 				If UBound(SBIM2SLBTHAI2(IdxSlab - 1).id) < 2 Then
-					ab.b.RData.stbErrorMes = ab.di.aoa()
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aoa()
+					ConvCommon.ConvLog.AddMemberLog()
 					ab.b.TData(IdxSlab).DefFugo = ""
 					GoTo AfterIdxSlab
 				End If
 				' The offset shortage found earlier is logged here without stopping the slab.
 				If ErrorMessageLocalTemp <> "" Then
-					ab.b.RData.stbErrorMes = ErrorMessageLocalTemp
-					ab.b.MA2Add()
+					ConvCommon.ConvLog.MemberRec.stbErrorMes = ErrorMessageLocalTemp
+					ConvCommon.ConvLog.AddMemberLog()
 				End If
 				Dim Is1F As Boolean
 				Dim updown As Integer
@@ -426,7 +426,7 @@ Partial Public Module FromSTB14
 				' level KEI001.KKAI and has a matching prefix is re-based onto the nodes at grid Z
 				' index 1. Only the Z offsets are recomputed against those nodes. The X/Y offsets
 				' stay as computed above.
-				If ab.b.TerminationFlag.Kisokai_Flag = 1 Then
+				If ConvData.ConvSettings.Kisokai_Flag = 1 Then
 					If Is1F = True Then
 						If NodeJz(0) <= KEI001.KKAI Then
 
@@ -916,7 +916,7 @@ AfterIdxSlab:
 			If cnt > 0 Then
 				ret = sbi.WriteSLBTHAI(SBIM2SLBTHAI)
 				If ret <> 0 Then
-					ab.b.ErrorList.Add(sbi.GetErrorMsg(ret))
+					ConvCommon.ConvLog.ErrorList.Add(sbi.GetErrorMsg(ret))
 				End If
 			End If
 

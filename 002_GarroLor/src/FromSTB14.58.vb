@@ -55,12 +55,12 @@ Partial Public Module FromSTB14
 
                     xk(_Shape1, kind, KIndexTmp, strTmp, 0)
 
-                    ' An error message is recorded and ab.b.aat(0) is called, but processing goes
+                    ' An error message is recorded and ConvCommon.ConvLog.AddSecLog(0) is called, but processing goes
                     ' on, so MM and the offsets are still set for a failed shape.
                     If strTmp <> "" Then
                         returnvalues = -1
-                        ab.b.aar.SecErrorMes = strTmp
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                        ConvCommon.ConvLog.AddSecLog(0)
 
                     End If
 
@@ -90,8 +90,8 @@ Partial Public Module FromSTB14
 
                     If strTmp <> "" Then
                         returnvalues = -1
-                        ab.b.aar.SecErrorMes = strTmp
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                        ConvCommon.ConvLog.AddSecLog(0)
 
                     End If
 
@@ -112,8 +112,8 @@ Partial Public Module FromSTB14
 
                     If strTmp <> "" Then
                         returnvalues = -1
-                        ab.b.aar.SecErrorMes = strTmp
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                        ConvCommon.ConvLog.AddSecLog(0)
 
                     End If
 
@@ -140,12 +140,12 @@ Partial Public Module FromSTB14
                     ' -1 either way.
                     If strTmp <> "" Then
                         returnvalues = -1
-                        ab.b.aar.SecErrorMes = strTmp
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                        ConvCommon.ConvLog.AddSecLog(0)
                     ElseIf strTmp2 <> "" Then
                         returnvalues = -1
-                        ab.b.aar.SecErrorMes = strTmp2
-                        ab.b.aat(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp2
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
 
@@ -230,12 +230,12 @@ Partial Public Module FromSTB14
 
                             If strTmp <> "" Then
                                 returnvalues = -1
-                                ab.b.aar.SecErrorMes = strTmp
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                                ConvCommon.ConvLog.AddSecLog(0)
                             ElseIf strTmp2 <> "" Then
                                 returnvalues = -1
-                                ab.b.aar.SecErrorMes = strTmp2
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp2
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
 
                             ' Runs after both xk calls, so the T part's KEI comes from the H
@@ -292,12 +292,12 @@ Partial Public Module FromSTB14
 
                             If strTmp <> "" Then
                                 returnvalues = -1
-                                ab.b.aar.SecErrorMes = strTmp
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp
+                                ConvCommon.ConvLog.AddSecLog(0)
                             ElseIf strTmp2 <> "" Then
                                 returnvalues = -1
-                                ab.b.aar.SecErrorMes = strTmp2
-                                ab.b.aat(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = strTmp2
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
 
                             Select Case _Shape2.KEI

@@ -3,24 +3,6 @@ Imports SBIMtool
 
 Partial Public Module FromSTB14
 
-    Private GaugeMes() As String
-    Private GaugeCnt As Integer
-    Private MENUONOFF() As FileFormat.MENUONOFFxStructure
-
-#Region "変更履歴の追加"
-
-    ''' <summary>
-    ''' 変更履歴の追加_要素の追加
-    ''' </summary>
-    Private Sub AddMENUONOFF(ByVal No As Integer, Optional ByVal setcode As Integer = 1)
-        GaugeCnt = GaugeCnt + 1
-        ' Entries start at index 1 and slot 0 stays unset. GaugeCnt counts the entries, and
-        ' each call copies the whole array to grow it by one.
-        ReDim Preserve MENUONOFF(GaugeCnt)
-        MENUONOFF(GaugeCnt) = New FileFormat.MENUONOFFxStructure With {.MenuName = CStr(No), .Entered = setcode}
-    End Sub
-#End Region
-
 #Region "並び替え"
 
     ''' <summary>

@@ -14,6 +14,73 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
+    ' The model OnStb14Clicked reads (stb14), under the names the other files give it.
+    Private ReadOnly Property ws As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property stb As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property p14 As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property STB14Instance As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+
+    ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
+    Private wori As ConvData.NodeAxisInfo
+    Private ReadOnly Property wx As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private ReadOnly Property SSGdata As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private ReadOnly Property ufil As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    ''' <summary>
+    ''' Maps a node id to its index in NodeData and StbNodes; -1 marks an id without a node.
+    ''' </summary>
+    Private NodeIndexTable As Integer()
+    Private ReadOnly Property xb As Integer()
+        Get
+            Return NodeIndexTable
+        End Get
+    End Property
+
+    ' The gauge captions of the step running (GaugeTitle, set by OnStb14Clicked), under the names
+    ' the other files give them. wt(1) is the gauge caption, so wt needs at least two entries.
+    Private ReadOnly Property wt As String()
+        Get
+            Return GaugeTitle
+        End Get
+    End Property
+    Private ReadOnly Property GaugeMes As String()
+        Get
+            Return GaugeTitle
+        End Get
+    End Property
+    Private ReadOnly Property GaugeMsg As String()
+        Get
+            Return GaugeTitle
+        End Get
+    End Property
+
     ''' <summary>The messages of the import, handed to ConvData.ConvLog by the dialog.</summary>
     Friend g_strErrMsg As List(Of String)
     ''' <summary>True once every step of the import has run.</summary>
@@ -94,5 +161,23 @@ Partial Public Module FromSTB14
     ''' <summary>A wall added by the shear-wall conversion.</summary>
     Private Class NewKabe
     End Class
+
+    ' Moved here from FromSTB14.6 so that the steps of every file can record their table writes.
+    Private GaugeCnt As Integer
+
+#Region "変更履歴の追加"
+
+    ''' <summary>
+    ''' 変更履歴の追加_要素の追加
+    ''' </summary>
+    Private Sub AddMENUONOFF(ByVal No As Integer, Optional ByVal setcode As Integer = 1)
+        GaugeCnt = GaugeCnt + 1
+        ' Entries start at index 1, after OnStb14Clicked's default entry in slot 0, and are written
+        ' to MENUONOFF with it. GaugeCnt counts the entries, and each call copies the whole array
+        ' to grow it by one.
+        ReDim Preserve topFloor(GaugeCnt)
+        topFloor(GaugeCnt) = New FileFormat.MENUONOFFxStructure With {.MenuName = CStr(No), .Entered = setcode}
+    End Sub
+#End Region
 
 End Module

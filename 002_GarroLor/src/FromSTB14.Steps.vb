@@ -38,9 +38,6 @@ Partial Public Module FromSTB14
     Private Function ReadSystem01() As Integer
         Throw NotJoined("ReadSystem01", "no file holds it")
     End Function
-    Private Function CheckKisokai(ByVal kisokaiHeight As Integer) As Boolean
-        Throw NotJoined("CheckKisokai", "FromSTB14.28 xm(myKisokaiHeight) (inserts the foundation story)")
-    End Function
     Private Sub CheckColJoGs()
         Throw NotJoined("CheckColJoGs", "FromSTB14.12 RebuildCJTSTA (column joints, CJTSTA)")
     End Sub
@@ -70,9 +67,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodanBraceH2", "no file holds it")
-    End Sub
-    Private Sub ConvertProgress(ByVal no As Integer, ByVal setcode As Integer)
-        Throw NotJoined("ConvertProgress", "FromSTB14.6 AddMENUONOFF(No, setcode)")
     End Sub
     Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
         Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")

@@ -475,7 +475,7 @@ Partial Public Module FromSTB14
 
                 End If
 
-                Call ConvertProgress(1021, 1)
+                Call AddMENUONOFF(1021, 1)
 
                 ret = jdb.WriteMATETKZS(MateRebarZs, MateRebarZsBase)
 
@@ -486,7 +486,7 @@ Partial Public Module FromSTB14
 
                 End If
 
-                Call ConvertProgress(1022, 1)
+                Call AddMENUONOFF(1022, 1)
 
 
                 If g_HasKozai_asParts = True Then
@@ -498,7 +498,7 @@ Partial Public Module FromSTB14
                         g_strErrMsg.Add(jdb.GetErrorMsg(ret))
                         GoTo ENDSIGN
                     End If
-                    Call ConvertProgress(1024, 1)
+                    Call AddMENUONOFF(1024, 1)
 
                 End If
 
@@ -510,7 +510,7 @@ Partial Public Module FromSTB14
                         g_strErrMsg.Add(jdb.GetErrorMsg(ret))
                         GoTo ENDSIGN
                     End If
-                    Call ConvertProgress(1023, 1)
+                    Call AddMENUONOFF(1023, 1)
 
                 End If
 
@@ -850,7 +850,7 @@ ENDSIGN:
         End If
 
         'Gauge
-        Call ConvertProgress(1111, 1)
+        Call AddMENUONOFF(1111, 1)
 
         ReDim g_dblXSpan(JobData.Nspx)
 
@@ -914,7 +914,7 @@ ENDSIGN:
 
         End If
 
-        Call ConvertProgress(1112, 1)
+        Call AddMENUONOFF(1112, 1)
 
         STBcode = tbl.ReadBLDSTD(BLDSTD)
 
@@ -1092,7 +1092,7 @@ ENDSIGN:
 
         End If
 
-        Call ConvertProgress(1113, 1)
+        Call AddMENUONOFF(1113, 1)
 
 
         If BasicTool.DevelopmentFlag.ToriJikuHidden = True Then
@@ -1132,7 +1132,7 @@ ENDSIGN:
                     g_strErrMsg.Add(tbl.GetErrorMsg(STBcode))
                     GoTo ENDSIGN
                 End If
-                Call ConvertProgress(1114, 1)
+                Call AddMENUONOFF(1114, 1)
             End If
         End If
 

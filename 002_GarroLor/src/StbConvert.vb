@@ -57,6 +57,31 @@ Public Module StbConvert
         Public Shared AppMode0 As Boolean
         Public Shared AppMode1 As Boolean
         Public Shared AppMode9 As Boolean
+
+        ''' <summary>
+        ''' Where one placed member of the kind being converted stands: its index in the ST-Bridge
+        ''' member list (STBHaichiInd), its section id, and the mark, section row and floor it gets.
+        ''' </summary>
+        Public Class GirPosInfo
+            Public STBHaichiInd As Integer
+            Public STBSectionID As Integer
+            Public DefFugo As String = ""
+            Public DefSectionNo As Integer
+            Public DefST As Integer
+            Public GirKIND As String = ""
+            Public Rot As Double
+            Public Colmirror As Integer
+        End Class
+        ''' <summary>The placed members of the kind being converted, 1-based in the file's member order.</summary>
+        Public Shared gGirPos() As GirPosInfo
+
+        ''' <summary>Per ST-Bridge node (by its index in StbNodes): its X, Y and story grid numbers (0: on none) and kind.</summary>
+        Public Class NodeAxisInfo
+            Public Xpos() As Integer
+            Public Ypos() As Integer
+            Public Zpos() As Integer
+            Public Kind() As Integer
+        End Class
     End Class
 
 End Module
