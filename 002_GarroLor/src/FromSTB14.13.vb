@@ -139,7 +139,7 @@ Partial Public Module FromSTB14
                 MnX0 = wx.Xpos(Mn0)             'ソースの節点の格子座標を求める
                 MnY0 = wx.Ypos(Mn0)             'ソースの節点の格子座標を求める
                 MnZ0 = wx.Zpos(Mn0)             'ソースの節点の格子座標を求める
-                gakai0 = ab.b.zv(MnX0, MnY0, MnZ0)    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
+                gakai0 = JikuTool.INDNODE(MnX0, MnY0, MnZ0)    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
                 ' StbNodes is indexed by the value xb returned, not by the STB node id read above.
                 Dim mgCordX As Double = ws.StbModel.StbNodes(Mn0).x + gdx0    '柱の端部組修正
                 Dim mgCordY As Double = ws.StbModel.StbNodes(Mn0).y + gdy0    '柱の端部組修正
@@ -166,7 +166,7 @@ Partial Public Module FromSTB14
                 MnX1 = wx.Xpos(Mn1)           'ソースの節点の格子座標を求める
                 MnY1 = wx.Ypos(Mn1)           'ソースの節点の格子座標を求める
                 MnZ1 = wx.Zpos(Mn1)           'ソースの節点の格子座標を求める
-                gakai1 = ab.b.zv(MnX1, MnY1, MnZ1)   'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
+                gakai1 = JikuTool.INDNODE(MnX1, MnY1, MnZ1)   'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
                 Dim mgCordX1 As Double = ws.StbModel.StbNodes(Mn1).x + gdx1    '柱の端部組修正
                 Dim mgCordY1 As Double = ws.StbModel.StbNodes(Mn1).y + gdy1    '柱の端部組修正
                 Dim mgCordZ1 As Double = ws.StbModel.StbNodes(Mn1).z + gdz1    '柱の端部組修正
@@ -226,8 +226,8 @@ Partial Public Module FromSTB14
                 For v As Integer = 1 To sgt_Cnt
                     ' Node positions are recomputed per segment from the segment's z grids. The X
                     ' and Y grids stay those of the original end nodes.
-                    gakai0 = ab.b.zv(MnX0, MnY0, sgt_GaiZ(v))     'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
-                    gakai1 = ab.b.zv(MnX1, MnY1, sgt_FinZ(v))    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
+                    gakai0 = JikuTool.INDNODE(MnX0, MnY0, sgt_GaiZ(v))     'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
+                    gakai1 = JikuTool.INDNODE(MnX1, MnY1, sgt_FinZ(v))    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
                     ' The lower segment of a split takes no bottom Z offset.
                     If sgt_Cnt = 2 And v = 1 Then gdz0 = 0
                     'ここから建物データの作成

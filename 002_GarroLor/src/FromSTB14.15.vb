@@ -144,7 +144,7 @@ Partial Public Module FromSTB14
             iyg = wx.Ypos(colid)
             izg = wx.Zpos(colid)
             izg = 1
-            itdan = ab.b.zv(ixg, iyg, izg) '通し番号
+            itdan = JikuTool.INDNODE(ixg, iyg, izg) '通し番号
             Dim nx As Double = ws.StbModel.StbNodes(colid).x + ityou
             Dim ny As Double = ws.StbModel.StbNodes(colid).y + jtyou
             Dim nz As Double = ws.StbModel.StbNodes(colid).z + iZ
@@ -165,7 +165,7 @@ Partial Public Module FromSTB14
             jyg = wx.Ypos(jcolid)
             jzg = wx.Zpos(jcolid)
             jzg = 2
-            jtdan = ab.b.zv(jxg, jyg, jzg) '通し番号
+            jtdan = JikuTool.INDNODE(jxg, jyg, jzg) '通し番号
             Dim jnx As Double = ws.StbModel.StbNodes(jcolid).x + iX
             Dim jny As Double = ws.StbModel.StbNodes(jcolid).y + iY
             Dim jnz As Double = ws.StbModel.StbNodes(jcolid).z + jZ

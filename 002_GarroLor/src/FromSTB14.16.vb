@@ -218,7 +218,7 @@ Partial Public Module FromSTB14
                     bottomY = wx.Ypos(bottomNodeIndex)
                     bottomZ = wx.Zpos(bottomNodeIndex)
 
-                    bottomKeiNode = ab.b.zv(bottomX, bottomY, bottomZ)
+                    bottomKeiNode = JikuTool.INDNODE(bottomX, bottomY, bottomZ)
 
                     Dim bottomWX As Double = ws.StbModel.StbNodes(bottomNodeIndex).x + offsetBX
                     Dim bottomWY As Double = ws.StbModel.StbNodes(bottomNodeIndex).y + offsetBY
@@ -248,7 +248,7 @@ Partial Public Module FromSTB14
                         topY = wx.Ypos(topNodeIndex)
                         topZ = wx.Zpos(topNodeIndex)
 
-                        topKeiNode = ab.b.zv(topX, topY, topZ)
+                        topKeiNode = JikuTool.INDNODE(topX, topY, topZ)
 
                         Dim topWX As Double = ws.StbModel.StbNodes(topNodeIndex).x + offsetTX
                         Dim topWY As Double = ws.StbModel.StbNodes(topNodeIndex).y + offsetTY

@@ -900,7 +900,7 @@ Partial Public Module FromSTB14
 
             End If
 
-            Call rimanSet(1121, 1)
+            Call AddMENUONOFF(1121, 1)
 
         End If
 

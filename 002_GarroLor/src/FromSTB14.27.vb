@@ -487,7 +487,7 @@ DContinue:
                                     If GA(i).STY <= (ab.b.zw(CA(kk).BNodeID).Yn + (JobData.Nspx + 1)) And (ab.b.zw(CA(kk).BNodeID).Yn + (JobData.Nspx + 1)) <= GA(i).ENY Then
                                         If ab.b.zw(CA(kk).BNodeID).Xn = j Then
                                             If ab.b.aat(CA(kk).Fugo, CailNum, TiFugo) Then
-                                                VANID(j) = ab.b.zv(j, ab.b.zw(CA(kk).BNodeID).Yn, GA(i).Z)
+                                                VANID(j) = JikuTool.INDNODE(j, ab.b.zw(CA(kk).BNodeID).Yn, GA(i).Z)
                                                 GoTo DDContinue
                                             End If
                                         End If
@@ -497,7 +497,7 @@ DContinue:
                                     If GA(i).STY <= (ab.b.zw(CA(kk).TNodeID).Yn + (JobData.Nspx + 1)) And (ab.b.zw(CA(kk).TNodeID).Yn + (JobData.Nspx + 1)) <= GA(i).ENY Then
                                         If ab.b.zw(CA(kk).TNodeID).Xn = j Then
                                             If ab.b.aat(CA(kk).Fugo, CailNum, TiFugo) Then
-                                                VANID(j) = ab.b.zv(j, ab.b.zw(CA(kk).TNodeID).Yn, GA(i).Z)
+                                                VANID(j) = JikuTool.INDNODE(j, ab.b.zw(CA(kk).TNodeID).Yn, GA(i).Z)
                                                 GoTo DDContinue
                                             End If
                                         End If
@@ -519,15 +519,15 @@ DContinue:
                                                             PNodeID1 = GA(i).STX
                                                             pNX = GA(i).ENX
 
-                                                            dx1 = ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.aaa(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x
-                                                            dy1 = ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.aaa(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y
-                                                            dz1 = ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.aaa(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z
-                                                            dx2 = ab.b.aaa(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x
-                                                            dy2 = ab.b.aaa(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y
-                                                            dz2 = ab.b.aaa(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.aaa(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z
+                                                            dx1 = ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.node(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x
+                                                            dy1 = ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.node(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y
+                                                            dz1 = ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.node(PNodeID1, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z
+                                                            dx2 = ab.b.node(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).x
+                                                            dy2 = ab.b.node(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).y
+                                                            dz2 = ab.b.node(pNX, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.node(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z).z
                                                             GosaKakudo = 0.05
                                                             If ab.b.aat(dx1, dy1, dz1, dx2, dy2, dz2, GosaKakudo) = False Then
-                                                                VANID(j) = ab.b.zv(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z)
+                                                                VANID(j) = JikuTool.INDNODE(j, GA(i).STY - (JobData.Nspx + 1), GA(i).Z)
                                                             End If
                                                         End If
                                                     End If
@@ -671,7 +671,7 @@ DDContinue:
                                         ' Nspx + 1 before the comparison.
                                         If (ab.b.zw(CA(kk).BNodeID).Yn + (JobData.Nspx + 1)) = j Then
                                             If ab.b.aat(CA(kk).Fugo, CailNum, TiFugo) Then
-                                                VANID(j) = ab.b.zv(ab.b.zw(CA(kk).BNodeID).Xn, j - (JobData.Nspx + 1), GA(i).Z)
+                                                VANID(j) = JikuTool.INDNODE(ab.b.zw(CA(kk).BNodeID).Xn, j - (JobData.Nspx + 1), GA(i).Z)
                                                 GoTo DYContinue
                                             End If
                                         End If
@@ -681,7 +681,7 @@ DDContinue:
                                     If GA(i).STX <= ab.b.zw(CA(kk).TNodeID).Xn And ab.b.zw(CA(kk).TNodeID).Xn <= GA(i).ENX Then
                                         If (ab.b.zw(CA(kk).TNodeID).Yn + (JobData.Nspx + 1)) = j Then
                                             If ab.b.aat(CA(kk).Fugo, CailNum, TiFugo) Then
-                                                VANID(j) = ab.b.zv(ab.b.zw(CA(kk).TNodeID).Xn, j - (JobData.Nspx + 1), GA(i).Z)
+                                                VANID(j) = JikuTool.INDNODE(ab.b.zw(CA(kk).TNodeID).Xn, j - (JobData.Nspx + 1), GA(i).Z)
                                                 GoTo DYContinue
                                             End If
                                         End If
@@ -703,15 +703,15 @@ DDContinue:
                                                             '交わっている場合、その間の長さをはじめの長さに対し、比をとる。比が一致するなら直線上にあるということ
                                                             PNodeID1 = GA(i).STY
                                                             pNY = GA(i).ENY
-                                                            dx1 = ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).x - ab.b.aaa(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).x
-                                                            dy1 = ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).y - ab.b.aaa(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).y
-                                                            dz1 = ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).z - ab.b.aaa(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).z
-                                                            dx2 = ab.b.aaa(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).x
-                                                            dy2 = ab.b.aaa(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).y
-                                                            dz2 = ab.b.aaa(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.aaa(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).z
+                                                            dx1 = ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).x - ab.b.node(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).x
+                                                            dy1 = ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).y - ab.b.node(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).y
+                                                            dz1 = ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).z - ab.b.node(GA(i).STX, PNodeID1 - (JobData.Nspx + 1), GA(i).Z).z
+                                                            dx2 = ab.b.node(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).x - ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).x
+                                                            dy2 = ab.b.node(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).y - ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).y
+                                                            dz2 = ab.b.node(GA(i).STX, pNY - (JobData.Nspx + 1), GA(i).Z).z - ab.b.node(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z).z
                                                             GosaKakudo = 0.05
                                                             If ab.b.aat(dx1, dy1, dz1, dx2, dy2, dz2, GosaKakudo) = False Then
-                                                                VANID(j) = ab.b.zv(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z)
+                                                                VANID(j) = JikuTool.INDNODE(GA(i).STX, j - (JobData.Nspx + 1), GA(i).Z)
                                                             End If
                                                         End If
                                                     End If

@@ -50,7 +50,7 @@ Partial Public Module FromSTB14
                 End If
                 ' Footing level measured against the grid level at the node's grid position.
                 ' For example, NodeZ 0, level -1500 and grid z -200 give Dz = -1300.
-                Dim Dz As Double = NodeZ + topLevel - ab.b.aaa(io, jo, zIndex).z
+                Dim Dz As Double = NodeZ + topLevel - ab.b.node(io, jo, zIndex).z
 
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     If ko = 1 Then topLevel = Dz

@@ -108,7 +108,7 @@ Partial Public Module FromSTB14
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     startGZ = 1
                 End If
-                startKei = ab.b.zv(startGX, startGY, startGZ)
+                startKei = JikuTool.INDNODE(startGX, startGY, startGZ)
             End If
 
             endId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
@@ -126,7 +126,7 @@ Partial Public Module FromSTB14
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     endGZ = 1
                 End If
-                endKei = ab.b.zv(endGX, endGY, endGZ)
+                endKei = JikuTool.INDNODE(endGX, endGY, endGZ)
             End If
 
             kyi(footNo, startIdx, endIdx, offX1, offY1, offZ1, offX2, offY2, offZ2)
@@ -197,7 +197,7 @@ Partial Public Module FromSTB14
 
             ' The grid node uses the start node's level. Offsets are measured from it and rounded
             ' through the ab.b.aan format.
-            Dim n3 As Integer = ab.b.zv(gridX, gridY, startGZ)
+            Dim n3 As Integer = JikuTool.INDNODE(gridX, gridY, startGZ)
             offX1 = CDbl(Format(dPosX - JobData.KeiNode(n3).PosiX, ab.b.aan))
             offY1 = CDbl(Format(dPosY - JobData.KeiNode(n3).PosiY, ab.b.aan))
             offZ1 = CDbl(Format(dPosZ - JobData.KeiNode(n3).PosiZ, ab.b.aan))

@@ -492,7 +492,7 @@ Partial Public Module FromSTB14
 
                 ' zv turns the grid indices into a KeiNode index, which later supplies the grid
                 ' lines and level for the record.
-                jsZahyoSN = ab.b.zv(ixp1, iyp1, izp1)
+                jsZahyoSN = JikuTool.INDNODE(ixp1, iyp1, izp1)
                 Dim js_x1 As Double = ws.StbModel.StbNodes(jsNode).x + dxp1
                 Dim js_y1 As Double = ws.StbModel.StbNodes(jsNode).y + dyp1
                 Dim js_z1 As Double = ws.StbModel.StbNodes(jsNode).z + dzp1
@@ -520,7 +520,7 @@ Partial Public Module FromSTB14
                 iyp2 = wx.Ypos(jeNode)
                 izp2 = wx.Zpos(jeNode)
 
-                jsZahyoEN = ab.b.zv(ixp2, iyp2, izp2)
+                jsZahyoEN = JikuTool.INDNODE(ixp2, iyp2, izp2)
                 Dim je_x2 As Double = ws.StbModel.StbNodes(jeNode).x + dxp2
                 Dim je_y2 As Double = ws.StbModel.StbNodes(jeNode).y + dyp2
                 Dim je_z2 As Double = ws.StbModel.StbNodes(jeNode).z + dzp2

@@ -47,7 +47,7 @@ Partial Public Module FromSTB14
             IchiY(i) = SSGdata.Ypos(NodeNo(i))
             IchiZ(i) = SSGdata.Zpos(NodeNo(i))
 
-            SSxyz(i) = ab.b.zv(IchiX(i), IchiY(i), IchiZ(i))
+            SSxyz(i) = JikuTool.INDNODE(IchiX(i), IchiY(i), IchiZ(i))
             NotSS(i) = ws.StbModel.StbNodes(NodeNo(i)).x + inpL.offset_x(i)
             NotSS2(i) = ws.StbModel.StbNodes(NodeNo(i)).y + inpL.offset_y(i)
             NotSS3(i) = ws.StbModel.StbNodes(NodeNo(i)).z + inpL.offset_z(i)
@@ -143,7 +143,7 @@ Partial Public Module FromSTB14
                     End If
                     ' Inserted entries take the value from ab.b.zv, while original entries keep
                     ' their key from inpL.id.
-                    OpenMembarLoop(ab.b.zv(j, SSy, SSz), outcount, outL, inpL)
+                    OpenMembarLoop(JikuTool.INDNODE(j, SSy, SSz), outcount, outL, inpL)
                 Next
 
             ElseIf Dflag = 2 Then
@@ -171,7 +171,7 @@ Partial Public Module FromSTB14
                     Else
                         SSz = SSz + CInt(Fix((IchiZ(node3) - IchiZ(IDX)) * (j - IchiY(IDX)) / (IchiY(node3) - IchiY(IDX))))
                     End If
-                    OpenMembarLoop(ab.b.zv(SSx, j, SSz), outcount, outL, inpL)
+                    OpenMembarLoop(JikuTool.INDNODE(SSx, j, SSz), outcount, outL, inpL)
 
                 Next
 
@@ -201,7 +201,7 @@ Partial Public Module FromSTB14
                         SSx = SSx + CInt(Fix((IchiX(node3) - IchiX(IDX)) * (j - IchiZ(IDX)) / (IchiZ(node3) - IchiZ(IDX))))
                     End If
 
-                    OpenMembarLoop(ab.b.zv(SSx, SSy, j), outcount, outL, inpL)
+                    OpenMembarLoop(JikuTool.INDNODE(SSx, SSy, j), outcount, outL, inpL)
 
                 Next
 
@@ -260,12 +260,12 @@ Partial Public Module FromSTB14
             Dim cnt As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Count
             ReDim WxNo.Open(cnt)
             For j = 1 To cnt
-                Dim st_ichi_X As Double = JobData.KeiNode(ab.b.zv(IchiX(0), IchiY(0), IchiZ(0))).PosiX
-                Dim st_ichi_Y As Double = JobData.KeiNode(ab.b.zv(IchiX(0), IchiY(0), IchiZ(0))).PosiY
-                Dim st_ichi_Z As Double = JobData.KeiNode(ab.b.zv(IchiX(0), IchiY(0), IchiZ(0))).PosiZ
-                Dim ed_ichi_X As Double = JobData.KeiNode(ab.b.zv(IchiX(1), IchiY(1), IchiZ(1))).PosiX
-                Dim ed_ichi_Y As Double = JobData.KeiNode(ab.b.zv(IchiX(1), IchiY(1), IchiZ(1))).PosiY
-                Dim ed_ichi_Z As Double = JobData.KeiNode(ab.b.zv(IchiX(1), IchiY(1), IchiZ(1))).PosiZ
+                Dim st_ichi_X As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(0), IchiY(0), IchiZ(0))).PosiX
+                Dim st_ichi_Y As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(0), IchiY(0), IchiZ(0))).PosiY
+                Dim st_ichi_Z As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(0), IchiY(0), IchiZ(0))).PosiZ
+                Dim ed_ichi_X As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(1), IchiY(1), IchiZ(1))).PosiX
+                Dim ed_ichi_Y As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(1), IchiY(1), IchiZ(1))).PosiY
+                Dim ed_ichi_Z As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(1), IchiY(1), IchiZ(1))).PosiZ
 
                 '中心座標の取得
                 Call CalcWindowPosition(st_ichi_X, st_ichi_Y, st_ichi_Z, ed_ichi_X, ed_ichi_Y, ed_ichi_Z, LoopL, i, j, OpenKind, WXX, WYY)

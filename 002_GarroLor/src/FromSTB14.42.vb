@@ -112,7 +112,7 @@ Partial Public Module FromSTB14
                         ConvCommon.ConvLog.AddMemberLog()
                     Else
                         startGridX = wx.Xpos(startIndex) : startGridY = wx.Ypos(startIndex) : startGridZ = wx.Zpos(startIndex)
-                        startKei = ab.b.zv(startGridX, startGridY, startGridZ)
+                        startKei = JikuTool.INDNODE(startGridX, startGridY, startGridZ)
 
                         endIndex = xb(endNodeId)
                         If endIndex = -1 Then
@@ -122,7 +122,7 @@ Partial Public Module FromSTB14
                             ConvCommon.ConvLog.AddMemberLog()
                         Else
                             endGridX = wx.Xpos(endIndex) : endGridY = wx.Ypos(endIndex) : endGridZ = wx.Zpos(endIndex)
-                            endKei = ab.b.zv(endGridX, endGridY, endGridZ)
+                            endKei = JikuTool.INDNODE(endGridX, endGridY, endGridZ)
 
                             startOffsetX = 0 : startOffsetY = 0 : startOffsetZ = 0
                             endOffsetX = 0 : endOffsetY = 0 : endOffsetZ = 0

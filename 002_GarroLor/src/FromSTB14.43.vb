@@ -26,9 +26,9 @@ Partial Public Module FromSTB14
         oldX = ws.StbModel.StbNodes(nodeIdx).X
         oldY = ws.StbModel.StbNodes(nodeIdx).Y
         oldZ = ws.StbModel.StbNodes(nodeIdx).Z
-        newX = ab.b.aaa(gridX, gridY, gridZ).x
-        newY = ab.b.aaa(gridX, gridY, gridZ).y
-        newZ = ab.b.aaa(gridX, gridY, gridZ).z
+        newX = ab.b.node(gridX, gridY, gridZ).x
+        newY = ab.b.node(gridX, gridY, gridZ).y
+        newZ = ab.b.node(gridX, gridY, gridZ).z
         offsetX = members(memberNo - 1).offset_x(pointIdx)
         offsetY = members(memberNo - 1).offset_y(pointIdx)
         offsetZ = members(memberNo - 1).offset_z(pointIdx)
@@ -41,9 +41,9 @@ Partial Public Module FromSTB14
         members(memberNo - 1).offset_x(pointIdx) = offsetX
         members(memberNo - 1).offset_y(pointIdx) = offsetY
         members(memberNo - 1).offset_z(pointIdx) = offsetZ
-        ws.StbModel.StbNodes(nodeIdx).X = ab.b.aaa(gridX, gridY, gridZ).x
-        ws.StbModel.StbNodes(nodeIdx).Y = ab.b.aaa(gridX, gridY, gridZ).y
-        ws.StbModel.StbNodes(nodeIdx).Z = ab.b.aaa(gridX, gridY, gridZ).z
+        ws.StbModel.StbNodes(nodeIdx).X = ab.b.node(gridX, gridY, gridZ).x
+        ws.StbModel.StbNodes(nodeIdx).Y = ab.b.node(gridX, gridY, gridZ).y
+        ws.StbModel.StbNodes(nodeIdx).Z = ab.b.node(gridX, gridY, gridZ).z
     End Sub
     ''' <summary>
     ''' Reorders the polygon vertices of member memberNo (1-based) into one turn direction and

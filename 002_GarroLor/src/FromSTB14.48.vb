@@ -127,7 +127,7 @@ Partial Module FromSTB14
 				jsX = wx.Xpos(endIndexS)
 				jsY = wx.Ypos(endIndexS)
 				jsZ = wx.Zpos(endIndexS)
-				SpE = ab.b.zv(jsX, jsY, jsZ)
+				SpE = JikuTool.INDNODE(jsX, jsY, jsZ)
 				
 				endIndexE = xb(idY)
 				If endIndexE = -1 Then
@@ -141,7 +141,7 @@ Partial Module FromSTB14
 				jeX = wx.Xpos(endIndexE)
 				jeY = wx.Ypos(endIndexE)
 				jeZ = wx.Zpos(endIndexE)
-				EpE = ab.b.zv(jeX, jeY, jeZ)
+				EpE = JikuTool.INDNODE(jeX, jeY, jeZ)
 				
 				'  オフセット集計
 				Call xl(i, endIndexS, endIndexE, wSOffX, wSOffY, wSOffZ, wEOffX, wEOffY, wEOffZ)

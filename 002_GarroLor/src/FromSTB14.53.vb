@@ -248,7 +248,7 @@ Partial Public Module FromSTB14
 					NodeJx(i) = NodePos.Xpos(NodeXn(i))
 					NodeJy(i) = NodePos.Ypos(NodeXn(i))
 					NodeJz(i) = NodePos.Zpos(NodeXn(i))
-					NodeKi(i) = ab.b.KiNodeIndex(NodeJx(i), NodeJy(i), NodeJz(i))
+					NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 					NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 					NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
 					NodeWz(i) = StbData.StbModel.StbNodes(NodeXn(i)).z
@@ -332,7 +332,7 @@ Partial Public Module FromSTB14
 							NodeJx(i) = NodePos.Xpos(NodeXn(i))
 							NodeJy(i) = NodePos.Ypos(NodeXn(i))
 							NodeJz(i) = NodePos.Zpos(NodeXn(i))
-							NodeKi(i) = ab.b.KiNodeIndex(NodeJx(i), NodeJy(i), NodeJz(i))
+							NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 							NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 							NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
 							NodeWz(i) = StbData.StbModel.StbNodes(NodeXn(i)).z
@@ -452,7 +452,7 @@ Partial Public Module FromSTB14
 									' The grid Z index is fixed at 1, so the base node is looked
 									' up at that level whatever the corner's own Z index is.
 									NodeJz(iNo) = 1
-									NodeKi(iNo) = ab.b.KiNodeIndex(NodeJx(iNo), NodeJy(iNo), NodeJz(iNo))
+									NodeKi(iNo) = JikuTool.INDNODE(NodeJx(iNo), NodeJy(iNo), NodeJz(iNo))
 									NodeKz(iNo) = KeiNode(NodeKi(iNo)).PosiZ
 									Node2Rz(iNo) = nodeKz2(iNo) - NodeKz(iNo)
 								Next iNo

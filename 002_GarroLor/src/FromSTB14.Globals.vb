@@ -53,13 +53,16 @@ Partial Public Module FromSTB14
             Return wori
         End Get
     End Property
-    ''' <summary>
-    ''' Maps a node id to its index in NodeData and StbNodes; -1 marks an id without a node.
-    ''' </summary>
-    Private NodeIndexTable As Integer()
+    ' The node id to StbNodes index map that FromSTB14_Nodes fills (rimanNodeid), under the names the
+    ' other files read it by.
+    Private ReadOnly Property NodeIndexTable As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
     Private ReadOnly Property xb As Integer()
         Get
-            Return NodeIndexTable
+            Return rimanNodeid
         End Get
     End Property
 

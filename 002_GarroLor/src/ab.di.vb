@@ -476,6 +476,14 @@ Shared ReadOnly Property ЊΊ$ = B
 Shared ReadOnly Property ЊΌ$ = B
 Shared ReadOnly Property ЊΎ$ = B
 Shared ReadOnly Property ЊΏ$ = B
+Shared ReadOnly Property ant$ = B
+Shared ReadOnly Property apy$ = B
+Shared ReadOnly Property atk$ = B
+Shared ReadOnly Property avo$ = B
+Shared ReadOnly Property avq$ = B
+Shared ReadOnly Property axo$ = B
+Shared ReadOnly Property brace08$ = B
+Shared ReadOnly Property kyu$ = B
 Class ComErr
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property NoDATA$ = B
