@@ -3,11 +3,6 @@ Imports SCL
 Partial Public Module FromSTB14
 
     ''' <summary>
-    ''' Joint numbers whose index i lines up with JobData.CJTSTA(i). Slot 0 is unused.
-    ''' </summary>
-    Private xg() As Integer
-
-    ''' <summary>
     ''' Imports the steel column section at 1-based secIndex. memberKind 0 reads columns; any other
     ''' value reads posts. sections and products are 1-based, with slot 0 unused, and sectionCount
     ''' and productCount are updated in place.

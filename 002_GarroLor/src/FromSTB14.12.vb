@@ -8,7 +8,7 @@ Partial Public Module FromSTB14
     ''' is a blank entry, and real joints start at 1. When the file has no joint section, or none of
     ''' the three lists, this returns before the ReDim and the existing table is left unchanged.
     ''' </summary>
-    Private Sub RebuildCJTSTA()
+    Private Sub CheckColJoGs()
         ' And binds tighter than OrElse, so this reads: no StbJoints, or all three lists missing.
         ' OrElse short-circuits, so the And operands are evaluated only when StbJoints exists.
         If ws.StbModel.StbJoints Is Nothing OrElse

@@ -5,9 +5,6 @@ Imports GarroLor.FromSTB_common
 
 Partial Public Module FromSTB14
 
-    Dim xd As Integer
-
-
 #Region "基礎柱データコピー"
     Private Sub CopyFoundationColumns()
         Dim iNode As Integer

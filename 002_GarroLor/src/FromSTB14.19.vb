@@ -8,12 +8,6 @@ Imports SBIMT.XmlIO
 
 Partial Public Module FromSTB14
     ''' <summary>
-    ''' xh is matched against JointSTA, and its index also reads JobData.GJTSTA, so both must
-    ''' stay in the same order.
-    ''' </summary>
-    Private xh() As Integer
-
-    ''' <summary>
     ''' When False, every placed beam takes the first-pass result and the mirror pass is
     ''' skipped.
     ''' </summary>

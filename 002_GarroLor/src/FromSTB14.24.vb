@@ -1,7 +1,7 @@
 Imports SCLib4
 Imports SBIMtool
 Imports stbl = SBIMtool.FileFormat.ModelType.StbModelLibrary
-Imports ccl = SBIMtool.FileFormat
+Imports ccl = GarroLor.FileFormat
 Imports SBIMtool.ab.b
 Partial Public Module FromSTB14
 
@@ -190,8 +190,8 @@ Partial Public Module FromSTB14
                         ' back to the member's plan length.
                         If valueHaunchS = 0.0 And ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
                             nodeLabel = ""
-                            If xk(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
-                                If xk(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
+                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
+                                If GetNode(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
                                     ' Only X and Y are used, so a sloped member is measured in
                                     ' plan. Nodes at (0,0) and (3000,4000) give 5000. Both node
                                     ' lookups must succeed, or the length stays 0.
@@ -224,8 +224,8 @@ Partial Public Module FromSTB14
                         ' member are overwritten only when the lookups succeed.
                         If valueHaunchS = 0.0 And ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
                             nodeLabel = ""
-                            If xk(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
-                                If xk(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
+                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
+                                If GetNode(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
                                     valueHaunchS = Math.Sqrt(((xStart - xEnd) ^ 2) + ((yStart - yEnd) ^ 2))
                                 End If
                             End If

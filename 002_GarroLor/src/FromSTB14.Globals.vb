@@ -66,6 +66,19 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
+    ''' <summary>
+    ''' Joint numbers whose index i lines up with JobData.CJTSTA(i) (filled by CheckColJoGs). Slot 0
+    ''' is unused.
+    ''' </summary>
+    Private xg() As Integer
+    ''' <summary>
+    ''' xh is matched against JointSTA, and its index also reads JobData.GJTSTA, so both must
+    ''' stay in the same order.
+    ''' </summary>
+    Private xh() As Integer
+    ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
+    Private xd As Integer
+
     ' The gauge captions of the step running (GaugeTitle, set by OnStb14Clicked), under the names
     ' the other files give them. wt(1) is the gauge caption, so wt needs at least two entries.
     Private ReadOnly Property wt As String()
@@ -95,15 +108,15 @@ Partial Public Module FromSTB14
     Private g_EXT_APP As Boolean
 
     ' Tables read from the job and system files for the member conversions.
-    Private g_aryKozai() As KOZAIxStructure
-    Private g_aryHighQualityBar() As HIGHBARxStructure
+    Friend g_aryKozai() As KOZAIxStructure
+    Friend g_aryHighQualityBar() As HIGHBARxStructure
     Private g_aryColumnBase() As ColumnBasexStructure
     Private g_aryColumnBaseUser() As ColumnBasexStructure
     ''' <summary>Bar diameter to its 1-based position in BasicTool.RebarDiameterList.</summary>
     Private g_aryRebar() As Integer
     Private g_aryNewkabe() As NewKabe
-    Private g_HasKozai_asParts As Boolean
-    Private g_HasHighBar_asParts As Boolean
+    Friend g_HasKozai_asParts As Boolean
+    Friend g_HasHighBar_asParts As Boolean
     ' Spans between neighbouring X axes, Y axes and stories, 1-based (KEI002).
     Private g_dblXSpan() As Double
     Private g_dblYSpan() As Double

@@ -38,9 +38,6 @@ Partial Public Module FromSTB14
     Private Function ReadSystem01() As Integer
         Throw NotJoined("ReadSystem01", "no file holds it")
     End Function
-    Private Sub CheckColJoGs()
-        Throw NotJoined("CheckColJoGs", "FromSTB14.12 RebuildCJTSTA (column joints, CJTSTA)")
-    End Sub
     Private Sub CheckGirderJoints()
         Throw NotJoined("CheckGirderJoints", "FromSTB14.23 RebuildSteelBeamJoints (girder joints, GJTSTA)")
     End Sub
