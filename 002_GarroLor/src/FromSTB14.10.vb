@@ -109,7 +109,7 @@ Partial Public Module FromSTB14
             Dim shapeError As String = ""
             Dim shape As New FileFormat.CCCSTAxStructure.SCCSTAxSHAPE
             Dim materialNo As Integer = ab.b.aau(materialName)
-            xk(shape, shapeName, pattern, shapeError, 0)
+            鋼材形状取得(shape, shapeName, pattern, shapeError, 0)
             shape.MM = materialNo
             ' Shapes go into the X or Y slot depending on the section direction. Pattern aih
             ' always uses the X slot. A pattern other than these four leaves the pattern and shape

@@ -46,7 +46,7 @@ Partial Public Module FromSTB14
                         If isBeam = LShapeSection Then
                             Call xl(beam.LShape, sSteelShape, sOut, sErr)
                         Else
-                            Call xk(beam.LShape, sSteelShape, sOut, sErr)
+                            Call 断面情報を作成(beam.LShape, sSteelShape, sOut, sErr)
                         End If
 
                         ' A shape error is reported, but processing goes on and the strength key
@@ -64,7 +64,7 @@ Partial Public Module FromSTB14
                         If isBeam = LShapeSection Then
                             Call xl(beam.LShape, sSteelShape, sOut, sErr)
                         Else
-                            Call xk(beam.LShape, sSteelShape, sOut, sErr)
+                            Call 断面情報を作成(beam.LShape, sSteelShape, sOut, sErr)
                         End If
 
                         If sErr <> "" Then
@@ -77,7 +77,7 @@ Partial Public Module FromSTB14
                         If isBeam = LShapeSection Then
                             Call xl(beam.CShape, sSteelShape, sOut, sErr)
                         Else
-                            Call xk(beam.CShape, sSteelShape, sOut, sErr)
+                            Call 断面情報を作成(beam.CShape, sSteelShape, sOut, sErr)
                         End If
 
                         If sErr <> "" Then
@@ -90,7 +90,7 @@ Partial Public Module FromSTB14
                         If isBeam = LShapeSection Then
                             Call xl(beam.RShape, sSteelShape, sOut, sErr)
                         Else
-                            Call xk(beam.RShape, sSteelShape, sOut, sErr)
+                            Call 断面情報を作成(beam.RShape, sSteelShape, sOut, sErr)
                         End If
 
                         If sErr <> "" Then
@@ -126,7 +126,7 @@ Partial Public Module FromSTB14
                 If isBeam = LShapeSection Then
                     Call xl(beam.LShape, sShape, sOut, sErr)
                 Else
-                    Call xk(beam.LShape, sShape, sOut, sErr)
+                    Call 断面情報を作成(beam.LShape, sShape, sOut, sErr)
                 End If
 
                 If sErr <> "" Then
@@ -141,7 +141,7 @@ Partial Public Module FromSTB14
                 If isBeam = LShapeSection Then
                     Call xl(beam.RShape, sShape, sOut, sErr)
                 Else
-                    Call xk(beam.RShape, sShape, sOut, sErr)
+                    Call 断面情報を作成(beam.RShape, sShape, sOut, sErr)
                 End If
 
                 If sErr <> "" Then

@@ -294,7 +294,7 @@ Partial Public Module FromSTB14
                             Case True
                                 xl(sec.LShape, J, L, Mesm)
                             Case False
-                                xk(sec.LShape, J, L, Mesm)
+                                断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -309,7 +309,7 @@ Partial Public Module FromSTB14
                             Case True
                                 xl(sec.LShape, J, L, Mesm)
                             Case False
-                                xk(sec.LShape, J, L, Mesm)
+                                断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -322,7 +322,7 @@ Partial Public Module FromSTB14
                             Case True
                                 xl(sec.CShape, J, L, Mesm)
                             Case False
-                                xk(sec.CShape, J, L, Mesm)
+                                断面情報を作成(sec.CShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -335,7 +335,7 @@ Partial Public Module FromSTB14
                             Case True
                                 xl(sec.RShape, J, L, Mesm)
                             Case False
-                                xk(sec.RShape, J, L, Mesm)
+                                断面情報を作成(sec.RShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -374,7 +374,7 @@ Partial Public Module FromSTB14
                     Case True
                         xl(sec.LShape, I, JIS, Mesm)
                     Case False
-                        xk(sec.LShape, I, JIS, Mesm)
+                        断面情報を作成(sec.LShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awh & Mesm
@@ -391,7 +391,7 @@ Partial Public Module FromSTB14
                     Case True
                         xl(sec.RShape, I, JIS, Mesm)
                     Case False
-                        xk(sec.RShape, I, JIS, Mesm)
+                        断面情報を作成(sec.RShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awi & Mesm

@@ -64,7 +64,7 @@ Partial Public Module FromSTB14
                             shapeName = ws.StbModel.StbSections.StbSecBeams_S(i - 1).StbSecSteelBeam(j - 1).shape
                             ' Only a zero result lets BB and HH be used. shape is reused across
                             ' entries, so values left from a failed lookup are never read.
-                            If xk(shape, shapeName, shapeNote, "") = 0 Then
+                            If 断面情報を作成(shape, shapeName, shapeNote, "") = 0 Then
                                 If width < shape.BB Then width = shape.BB
                                 If depth < shape.HH Then depth = shape.HH
                             End If

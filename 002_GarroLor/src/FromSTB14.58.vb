@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
                 If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH Is Nothing Then
                     kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.shape
 
-                    xk(_Shape1, kind, KIndexTmp, strTmp, 0)
+                    鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
                     ' An error message is recorded and ConvCommon.ConvLog.AddSecLog(0) is called, but processing goes
                     ' on, so MM and the offsets are still set for a failed shape.
@@ -86,7 +86,7 @@ Partial Public Module FromSTB14
                 If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox Is Nothing Then
                     kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.shape
 
-                    xk(_Shape1, kind, KIndexTmp, strTmp, 0)
+                    鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
                     If strTmp <> "" Then
                         returnvalues = -1
@@ -108,7 +108,7 @@ Partial Public Module FromSTB14
                 If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe Is Nothing Then
                     kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.shape
 
-                    xk(_Shape1, kind, KIndexTmp, strTmp, 0)
+                    鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
                     If strTmp <> "" Then
                         returnvalues = -1
@@ -130,11 +130,11 @@ Partial Public Module FromSTB14
                 If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross Is Nothing Then
                     kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_X
 
-                    xk(_Shape1, kind, strtmp3, strTmp, 0)
+                    鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
                     kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_Y
 
-                    xk(_Shape2, kind2, strtmp4, strTmp2, 0)
+                    鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
                     ' If both halves fail, only the first message is reported. The return value is
                     ' -1 either way.
@@ -222,11 +222,11 @@ Partial Public Module FromSTB14
                         Case ab.di.ayo, ab.di.ays
                             kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
 
-                            xk(_Shape1, kind, strtmp3, strTmp, 0)
+                            鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
                             kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
 
-                            xk(_Shape2, kind2, strtmp4, strTmp2, 0)
+                            鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
                             If strTmp <> "" Then
                                 returnvalues = -1
@@ -284,11 +284,11 @@ Partial Public Module FromSTB14
                         Case ab.di.ayn, ab.di.ayt
                             kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
 
-                            xk(_Shape1, kind, strtmp3, strTmp, 0)
+                            鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
                             kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
 
-                            xk(_Shape2, kind2, strtmp4, strTmp2, 0)
+                            鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
                             If strTmp <> "" Then
                                 returnvalues = -1
