@@ -44,7 +44,7 @@ Partial Public Module FromSTB14
                         FlgHasCShapeMember = True
                         FlgHasRShapeMember = True
                         If isBeam = LShapeSection Then
-                            Call xl(beam.LShape, sSteelShape, sOut, sErr)
+                            Call 軸仮想の形状を定義(beam.LShape, sSteelShape, sOut, sErr)
                         Else
                             Call 断面情報を作成(beam.LShape, sSteelShape, sOut, sErr)
                         End If
@@ -62,7 +62,7 @@ Partial Public Module FromSTB14
                     ElseIf sSteelPos = ab.di.aqj() Then
                         FlgHasLShapeMember = True
                         If isBeam = LShapeSection Then
-                            Call xl(beam.LShape, sSteelShape, sOut, sErr)
+                            Call 軸仮想の形状を定義(beam.LShape, sSteelShape, sOut, sErr)
                         Else
                             Call 断面情報を作成(beam.LShape, sSteelShape, sOut, sErr)
                         End If
@@ -75,7 +75,7 @@ Partial Public Module FromSTB14
                     ElseIf sSteelPos = ab.di.aoi() Then
                         FlgHasCShapeMember = True
                         If isBeam = LShapeSection Then
-                            Call xl(beam.CShape, sSteelShape, sOut, sErr)
+                            Call 軸仮想の形状を定義(beam.CShape, sSteelShape, sOut, sErr)
                         Else
                             Call 断面情報を作成(beam.CShape, sSteelShape, sOut, sErr)
                         End If
@@ -88,7 +88,7 @@ Partial Public Module FromSTB14
                     ElseIf sSteelPos = ab.di.aqk() Then
                         FlgHasRShapeMember = True
                         If isBeam = LShapeSection Then
-                            Call xl(beam.RShape, sSteelShape, sOut, sErr)
+                            Call 軸仮想の形状を定義(beam.RShape, sSteelShape, sOut, sErr)
                         Else
                             Call 断面情報を作成(beam.RShape, sSteelShape, sOut, sErr)
                         End If
@@ -124,7 +124,7 @@ Partial Public Module FromSTB14
                 Dim sOut As String = ""
                 Dim sErr As String = ""
                 If isBeam = LShapeSection Then
-                    Call xl(beam.LShape, sShape, sOut, sErr)
+                    Call 軸仮想の形状を定義(beam.LShape, sShape, sOut, sErr)
                 Else
                     Call 断面情報を作成(beam.LShape, sShape, sOut, sErr)
                 End If
@@ -139,7 +139,7 @@ Partial Public Module FromSTB14
                 Dim sOut As String = ""
                 Dim sErr As String = ""
                 If isBeam = LShapeSection Then
-                    Call xl(beam.RShape, sShape, sOut, sErr)
+                    Call 軸仮想の形状を定義(beam.RShape, sShape, sOut, sErr)
                 Else
                     Call 断面情報を作成(beam.RShape, sShape, sOut, sErr)
                 End If
@@ -178,7 +178,7 @@ Partial Public Module FromSTB14
                         ' stays 0 and this member adds nothing.
                         If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If xk(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso xk(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -218,7 +218,7 @@ Partial Public Module FromSTB14
                         hunchLen = ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_start
                         If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If xk(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso xk(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -260,7 +260,7 @@ Partial Public Module FromSTB14
                         hunchLen = ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).haunch_end
                         If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If xk(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso xk(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -292,7 +292,7 @@ Partial Public Module FromSTB14
                         hunchLen = ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_end
                         If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If xk(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso xk(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If

@@ -292,7 +292,7 @@ Partial Public Module FromSTB14
                         hasRight = True
                         Select Case isBeam
                             Case True
-                                xl(sec.LShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.LShape, J, L, Mesm)
                             Case False
                                 断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
@@ -307,7 +307,7 @@ Partial Public Module FromSTB14
                         hasLeft = True
                         Select Case isBeam
                             Case True
-                                xl(sec.LShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.LShape, J, L, Mesm)
                             Case False
                                 断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
@@ -320,7 +320,7 @@ Partial Public Module FromSTB14
                         hasCenter = True
                         Select Case isBeam
                             Case True
-                                xl(sec.CShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.CShape, J, L, Mesm)
                             Case False
                                 断面情報を作成(sec.CShape, J, L, Mesm)
                         End Select
@@ -333,7 +333,7 @@ Partial Public Module FromSTB14
                         hasRight = True
                         Select Case isBeam
                             Case True
-                                xl(sec.RShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.RShape, J, L, Mesm)
                             Case False
                                 断面情報を作成(sec.RShape, J, L, Mesm)
                         End Select
@@ -372,7 +372,7 @@ Partial Public Module FromSTB14
                 Dim Mesm As String = ""
                 Select Case isBeam
                     Case True
-                        xl(sec.LShape, I, JIS, Mesm)
+                        軸仮想の形状を定義(sec.LShape, I, JIS, Mesm)
                     Case False
                         断面情報を作成(sec.LShape, I, JIS, Mesm)
                 End Select
@@ -389,7 +389,7 @@ Partial Public Module FromSTB14
                 Dim Mesm As String = ""
                 Select Case isBeam
                     Case True
-                        xl(sec.RShape, I, JIS, Mesm)
+                        軸仮想の形状を定義(sec.RShape, I, JIS, Mesm)
                     Case False
                         断面情報を作成(sec.RShape, I, JIS, Mesm)
                 End Select
@@ -591,7 +591,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Rebuilds the bolted joint table for steel H beams from the model's joint list.
     ''' </summary>
-    Private Sub RebuildSteelBeamJoints()
+    Private Sub CheckGirderJoints()
         ' With no joints in the model, the routine leaves JobData.GJTSTA and xh exactly as they
         ' were.
         If ws.StbModel.StbJoints Is Nothing Then Exit Sub

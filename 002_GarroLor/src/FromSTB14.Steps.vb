@@ -38,9 +38,6 @@ Partial Public Module FromSTB14
     Private Function ReadSystem01() As Integer
         Throw NotJoined("ReadSystem01", "no file holds it")
     End Function
-    Private Sub CheckGirderJoints()
-        Throw NotJoined("CheckGirderJoints", "FromSTB14.23 RebuildSteelBeamJoints (girder joints, GJTSTA)")
-    End Sub
     Private Sub GetKisoDefaultKui(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
         Throw NotJoined("GetKisoDefaultKui", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
     End Sub
