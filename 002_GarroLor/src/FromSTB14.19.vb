@@ -8,11 +8,6 @@ Imports SBIMT.XmlIO
 
 Partial Public Module FromSTB14
     ''' <summary>
-    ''' When False, every placed beam takes the first-pass result and the mirror pass is
-    ''' skipped.
-    ''' </summary>
-    Private xf As Boolean
-    ''' <summary>
     ''' Registers or reuses a section entry for the beam section at 1-based index d of
     ''' StbSecBeams_S and writes the result to ModelTool.Ba. a is 1-based with b entries in use;
     ''' b rises by one for each entry added, and c becomes ST.

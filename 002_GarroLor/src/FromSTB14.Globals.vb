@@ -76,6 +76,16 @@ Partial Public Module FromSTB14
     ''' stay in the same order.
     ''' </summary>
     Private xh() As Integer
+    ''' <summary>
+    ''' When False, every placed beam takes the first-pass result and the mirror pass is
+    ''' skipped. No file sets it.
+    ''' </summary>
+    Private xf As Boolean
+    Private ReadOnly Property isMirrorUse As Boolean
+        Get
+            Return xf
+        End Get
+    End Property
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
     Private xd As Integer
 

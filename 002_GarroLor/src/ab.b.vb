@@ -72,6 +72,14 @@ Namespace ab
             x = perFacePair - i
         End Sub
 
+        ''' <summary>The mark a section gets when the file gives it none (hidden text).</summary>
+        Shared ReadOnly Property DefaultMark$ = B
+        ''' <summary>A section's mark as the job keeps it: the file's mark, or the default mark when it is blank.</summary>
+        Friend Shared Function aat(ByVal mark As String) As String
+            If Trim(mark) = "" Then Return DefaultMark
+            Return mark
+        End Function
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class
