@@ -86,7 +86,7 @@ Partial Public Module FromSTB14
         Next i
         ReDim Preserve aran(aran1)
         ReDim Preserve dat(icol + ws.StbModel.StbMembers.StbFoundationColumns.Count)
-        ' sindex caches, per section index, the row in sdat. This way Set_Add_FckData is called
+        ' sindex caches, per section index, the row in sdat. This way AddCCCSTA_RC is called
         ' only once per section.
         ReDim sindex(ws.StbModel.StbSections.StbSecColumns_RC.Count)
         For i = 1 To ws.StbModel.StbSections.StbSecColumns_RC.Count
@@ -260,7 +260,7 @@ Partial Public Module FromSTB14
                 .M = JobData.BLDSTD.Kaburi.Hoop
             }
             If sindex(aran1) = -1 Then
-                jyu = Set_Add_FckData(aran1, st, sdat, 1)
+                jyu = AddCCCSTA_RC(aran1, st, sdat, 1)
                 sindex(aran1) = jyu
             End If
             p.Fugo = sdat(sindex(aran1)).Fugo

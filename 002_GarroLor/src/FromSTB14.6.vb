@@ -172,14 +172,14 @@ Partial Public Module FromSTB14
             For i = 1 To cntRC
                 prog = prog + 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeMes(2 + ColKind * 3))
-                ' The loop index i is 1-based for SetCCCSTA, so the list is read at i - 1.
+                ' The loop index i is 1-based for get_AxStiffenersST, so the list is read at i - 1.
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).id, .SecName = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).floor}
                 If ColKind = 0 Then
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
                 Else
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
                 End If
-                SetCCCSTA(CCCSTA, CCCSTAcnt, 1, i, ColKind)
+                get_AxStiffenersST(CCCSTA, CCCSTAcnt, 1, i, ColKind)
             Next
             '//SRC
             For i = 1 To cntSRC
@@ -194,9 +194,9 @@ Partial Public Module FromSTB14
                 ' Only columns with SRCBaseFlag set get the extra call with 1. Every SRC
                 ' section still gets the call with 0.
                 If ColKind = 0 AndAlso ConvCommon.ConvLog.SRCBaseFlag Then
-                    SetCCCSTA(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 3, i, ColKind, 1)
+                    VariableRenzokuJt(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 3, i, ColKind, 1)
                 End If
-                SetCCCSTA(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 3, i, ColKind, 0)
+                VariableRenzokuJt(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 3, i, ColKind, 0)
             Next
             '//S
             For i = 1 To cntS
@@ -208,7 +208,7 @@ Partial Public Module FromSTB14
                 Else
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
                 End If
-                SetCCCSTA_S(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 2, i, ColKind)
+                xl(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 2, i, ColKind)
             Next
             '//CFT
             For i = 1 To cntCFT
@@ -220,7 +220,7 @@ Partial Public Module FromSTB14
                 Else
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
                 End If
-                SetCCCSTA(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 2, i, ColKind)
+                SetSrd(CCCSTA, CCCSTAcnt, CBPSTA, CBPSTAcnt, 2, i, ColKind)
             Next
 
             ' This trims the spare slots left by growth in steps of ten. After it, UBound
@@ -300,7 +300,7 @@ Partial Public Module FromSTB14
             wk.Fugo = JobData.DefKeyFugo.FCC.BuzaiKey & num
         End If
         ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_RC(SecNo).id, .SecName = stb.StbModel.StbSections.StbSecColumns_RC(SecNo).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_RC(SecNo).floor, .SecBuzai = ""}
-        SetCCCSTA_RCDetail(wk, SecNo)
+        xk(wk, SecNo)
 
         cnt = 0
         found = False

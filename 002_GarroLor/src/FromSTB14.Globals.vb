@@ -174,6 +174,15 @@ Partial Public Module FromSTB14
         Column_Girder = 8
     End Enum
 
+    ''' <summary>
+    ''' The figure codes of a column section's StbSecFigure.StbSecFigureType: 1 a rectangle, 2 a
+    ''' circle (FromSTB14.15 reads 2 as a pipe column).
+    ''' </summary>
+    Private Enum STBSecFigureType
+        Rect = 1
+        Circle = 2
+    End Enum
+
     ''' <summary>Which column-base table is read: the common one or the user's own.</summary>
     Friend Enum Kouhou
         Common = 0

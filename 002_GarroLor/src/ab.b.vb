@@ -13,6 +13,8 @@ Namespace ab
         ' Switches the routines test and no file sets (False, as they start).
         Friend Shared zq As Boolean
         Friend Shared zr As Boolean
+        ''' <summary>Set once a concrete strength key has been read (FromSTB14.58); nothing reads it.</summary>
+        Friend Shared aai As Boolean
         ''' <summary>A grid point: its coordinates, and whether a node of the file has moved it.</summary>
         Friend Class cf
             Public x As Double
