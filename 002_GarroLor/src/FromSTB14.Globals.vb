@@ -35,6 +35,21 @@ Partial Public Module FromSTB14
             Return stb14
         End Get
     End Property
+    Private ReadOnly Property StbData As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property StbFile As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property StbModel As STBclass14.StbModelClass
+        Get
+            Return stb14.StbModel
+        End Get
+    End Property
 
     ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
     Private wori As ConvData.NodeAxisInfo

@@ -3,10 +3,10 @@ Option Explicit On
 
 Imports GarroLor.FileFormat
 
-' The steps OnStb14Clicked calls after the job header is written (ReadEotSystem01's WriteKEI001) that
-' no built file holds. Each names where its work stands: a routine of a FromSTB14 file still in
-' GarroLor.vbproj's LeftOut group (join it there and drop the line here), or no file at all. None is
-' reached here: the run stops at WriteKEI001, whose SQL is hidden (see the README).
+' The steps OnStb14Clicked calls that no built file holds. Each names where its work stands: a
+' routine of a FromSTB14 file still in GarroLor.vbproj's LeftOut group (join it there and drop it
+' here), or no file at all. None is reached: the import stops before them, at the hidden work-file
+' pattern (Mono) or at WriteKEI001's hidden SQL (see the README).
 Partial Public Module FromSTB14
 
     ''' <summary>A wall piece of the wall conversion (FromSTB14.39-.43, .54).</summary>
@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
     End Function
 
     ' Steps before WriteKEI001 whose work neither a file nor their callers show (no arguments, no
-    ' result, no table named): they do nothing here, and the README names them.
+    ' result, no table named): they do nothing, and the README names them.
     Private Sub SystemTable2JobData(ByVal tableFileName As String)
     End Sub
     Private Sub CalcMatrix()
