@@ -68,6 +68,13 @@ Partial Public Module FromSTB14
             Return wori
         End Get
     End Property
+    ''' <summary>The grid points (ab.b.node) under the name StbToKeiNode gives them.</summary>
+    Private ReadOnly Property KeiPoint As ab.b.cf(,,)
+        Get
+            Return ab.b.node
+        End Get
+    End Property
+
     ' The node id to StbNodes index map that FromSTB14_Nodes fills (rimanNodeid), under the names the
     ' other files read it by.
     Private ReadOnly Property NodeIndexTable As Integer()
