@@ -9,7 +9,7 @@ Partial Public Module FromSTB14
     ''' A parapet is skipped, leaving no gap, when it has an empty definition symbol, a section or
     ''' placement index of -1, or an end node that doesn't resolve.
     ''' </summary>
-    Private Sub xk(ByRef wallCount As Integer, ByRef wallData() As FileFormat.XWTHAIxStructure)
+    Private Sub TblConv_NKANA(ByRef wallCount As Integer, ByRef wallData() As FileFormat.XWTHAIxStructure)
         ' パラペット入力
         Dim startNodeId As Integer
         Dim endNodeId As Integer
@@ -401,8 +401,8 @@ Partial Public Module FromSTB14
 
                     If barName <> "" Then
                         Dim found As Integer
-                        found = ab.b.aat(barName, rebarIndex, rebarSub)
-                        ' aat's index is 0-based and is stored one higher. A later entry with the
+                        found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
+                        ' SeparateRebarName's index is 0-based and is stored one higher. A later entry with the
                         ' same bar name overwrites an earlier strength.
                         If found >= 1 Then
                             MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
@@ -419,7 +419,7 @@ Partial Public Module FromSTB14
 
                     If barName <> "" Then
                         Dim found As Integer
-                        found = ab.b.aat(barName, rebarIndex, rebarSub)
+                        found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                         If found >= 1 Then
                             MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                             For hid As Integer = startHid To endHid - 1
@@ -435,7 +435,7 @@ Partial Public Module FromSTB14
 
                     If barName <> "" Then
                         Dim found As Integer
-                        found = ab.b.aat(barName, rebarIndex, rebarSub)
+                        found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                         If found >= 1 Then
                             MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                             For hid As Integer = startHid To endHid - 1
@@ -474,7 +474,7 @@ Partial Public Module FromSTB14
 
                         If barName <> "" Then
                             Dim found As Integer
-                            found = ab.b.aat(barName, rebarIndex, rebarSub)
+                            found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                             If found >= 1 Then
                                 MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                                 For hid As Integer = startHid To endHid - 1
@@ -495,7 +495,7 @@ Partial Public Module FromSTB14
 
                         If barName <> "" Then
                             Dim found As Integer
-                            found = ab.b.aat(barName, rebarIndex, rebarSub)
+                            found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                             If found >= 1 Then
                                 MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                                 For hid As Integer = startHid To endHid - 1
@@ -515,7 +515,7 @@ Partial Public Module FromSTB14
 
                         If barName <> "" Then
                             Dim found As Integer
-                            found = ab.b.aat(barName, rebarIndex, rebarSub)
+                            found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                             If found >= 1 Then
                                 MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                                 For hid As Integer = startHid To endHid - 1
@@ -535,7 +535,7 @@ Partial Public Module FromSTB14
 
                         If barName <> "" Then
                             Dim found As Integer
-                            found = ab.b.aat(barName, rebarIndex, rebarSub)
+                            found = ab.b.SeparateRebarName(barName, rebarIndex, rebarSub)
                             If found >= 1 Then
                                 MateRebarZsBase(rebarIndex + 1).WWW.Main.BarMate = strength
                                 For hid As Integer = startHid To endHid - 1

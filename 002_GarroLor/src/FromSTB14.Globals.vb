@@ -145,7 +145,7 @@ Partial Public Module FromSTB14
     Private g_aryColumnBase() As ColumnBasexStructure
     Private g_aryColumnBaseUser() As ColumnBasexStructure
     ''' <summary>Bar diameter to its 1-based position in BasicTool.RebarDiameterList.</summary>
-    Private g_aryRebar() As Integer
+    Friend g_aryRebar() As Integer
     Private g_aryNewkabe() As NewKabe
     Friend g_HasKozai_asParts As Boolean
     Friend g_HasHighBar_asParts As Boolean

@@ -9,8 +9,15 @@ Imports GarroLor.FileFormat
 ' pattern (Mono) or at WriteKEI001's hidden SQL (see the README).
 Partial Public Module FromSTB14
 
-    ''' <summary>A wall piece of the wall conversion (FromSTB14.39-.43, .54).</summary>
+    ''' <summary>
+    ''' A wall outline of the wall conversion (FromSTB14.39-.43, .54): its corner node ids and each
+    ''' corner's offset, in the order of the file's node list.
+    ''' </summary>
     Friend Class bq
+        Public id() As Integer
+        Public offset_x() As Double
+        Public offset_y() As Double
+        Public offset_z() As Double
     End Class
 
     Private Function NotJoined(ByVal name As String, ByVal where As String) As Exception
@@ -52,9 +59,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
-    End Sub
-    Private Sub TblConv_NKANA(ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure)
-        Throw NotJoined("TblConv_NKANA", "FromSTB14.42 xk(wallCount, wallData) (parapets, same parameters)")
     End Sub
     Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodangBraceVee", "no file holds it")

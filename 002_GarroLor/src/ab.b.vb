@@ -82,6 +82,50 @@ Namespace ab
             Return mark
         End Function
 
+        ' Placements of parapets (aap) and slabs (TData), like ConvData.gGirPos; no file fills them.
+        Friend Shared aap() As StbConvert.ConvData.GirPosInfo
+        Friend Shared TData() As StbConvert.ConvData.GirPosInfo
+
+        ''' <summary>A wall opening already converted: its mark, place and size, and the ids it was given.</summary>
+        Friend Class ci
+            Public Fugo As String = ""
+            Public position_X As Double
+            Public position_Y As Double
+            Public length_X As Double
+            Public length_Y As Double
+            Public GID As Integer
+            Public GUID As String = ""
+        End Class
+        ''' <summary>The wall openings converted so far, from 1.</summary>
+        Friend Shared aaq() As ci
+
+        ''' <summary>What stands between the two sizes of a two-size bar name (hidden text).</summary>
+        Shared ReadOnly Property RebarPairSeparator$ = B
+        ''' <summary>
+        ''' Reads a bar name into the 0-based position of its size in the job's bar list (through
+        ''' FromSTB14.g_aryRebar): 1 and rz for one size, 2 and rz, rrz for two sizes, 0 when a size
+        ''' is not in the list. Like the other bar readers, the first character is dropped and the
+        ''' number after it is the diameter ("D13" gives 13).
+        ''' </summary>
+        Friend Shared Function SeparateRebarName(ByVal name As String, ByRef rz As Integer, ByRef rrz As Integer) As Integer
+            name = Trim(name)
+            If RebarPairSeparator <> "" AndAlso name.Contains(RebarPairSeparator) Then
+                Dim parts() As String = Split(name, RebarPairSeparator, 2)
+                If BarPosition(parts(0), rz) AndAlso BarPosition(parts(1), rrz) Then Return 2
+                Return 0
+            End If
+            If BarPosition(name, rz) Then Return 1
+            Return 0
+        End Function
+        Private Shared Function BarPosition(ByVal name As String, ByRef position As Integer) As Boolean
+            name = Trim(name)
+            If name.Length < 2 OrElse FromSTB14.g_aryRebar Is Nothing Then Return False
+            Dim dia As Integer = CInt(Val(name.Substring(1)))
+            If dia < 1 OrElse dia > UBound(FromSTB14.g_aryRebar) OrElse FromSTB14.g_aryRebar(dia) < 1 Then Return False
+            position = FromSTB14.g_aryRebar(dia) - 1
+            Return True
+        End Function
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class

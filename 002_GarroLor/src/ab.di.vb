@@ -484,6 +484,9 @@ Shared ReadOnly Property avq$ = B
 Shared ReadOnly Property axo$ = B
 Shared ReadOnly Property brace08$ = B
 Shared ReadOnly Property kyu$ = B
+Shared ReadOnly Property aqn$ = B
+Shared ReadOnly Property aqo$ = B
+Shared ReadOnly Property aqp$ = B
 Class ComErr
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property NoDATA$ = B
