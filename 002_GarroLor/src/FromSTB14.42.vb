@@ -579,7 +579,7 @@ Partial Public Module FromSTB14
     '※始点、終点からの開口位置を端部からの開口位置に変換し、
     '右側と仮定した場合の開口の端部座標を求める
     '右側としたとき、(始点時、終点時)で計算が異なる
-    Private Sub xk( _
+    Private Sub CalcWindowPosition( _
         ByVal startX As Double, _
         ByVal startY As Double, ByVal startZ As Double, ByVal endX As Double, _
         ByVal endY As Double, ByVal endZ As Double, _
