@@ -116,7 +116,7 @@ Partial Public Module FromSTB14
                                 If .StbSlabs(ii - 1).type_haunch = DEFINE_str_KS_haunch_none AndAlso aText = "" Then
                                     aText = "ハンチタイプの指定が無い部材が存在します。　床スラブとしてINPUTします。"
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = aText
-                                    ab.b.SEC_ERROR_Message(0)
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                                 LXYD(GCNT).GirKIND = HIKY_NONTYPE
                                 If HaunchFRG = 1 Then HaunchFRG = 2

@@ -138,6 +138,13 @@ Shared ReadOnly Property 角パイプ$ = B
 Shared ReadOnly Property 鋼材厚不適合$ = B
 Shared ReadOnly Property 開腐食代$ = B
 End Class
+' Slab haunch and face words and the slab kinds FromSTB14.52 gives: hidden texts, blank.
+Private ReadOnly Property DEFINE_STR_under$ = HiddenBlank
+Private ReadOnly Property DEFINE_STR_down$ = HiddenBlank
+Private ReadOnly Property DEFINE_str_KS_haunch_none$ = HiddenBlank
+Private ReadOnly Property DEFINE_str_KS_haunch_not_none$ = HiddenBlank
+Private ReadOnly Property HIKY_NONTYPE$ = HiddenBlank
+Private ReadOnly Property HIKY_HANTYPE$ = HiddenBlank
 Private NotInheritable Class Msg
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property BarCountDelimiter$ = B
