@@ -35,10 +35,11 @@ Public Class FrSTBForm
         End If
     End Sub
 
-    ''' <summary>Runs the import and sets ConvertResult and ConvLog from it.</summary>
+    ''' <summary>Runs the import and sets ConvertResult and ConvLog (the import's messages, then the steps' write errors) from it.</summary>
     Private Sub RunConversion()
         StbConvert.ConvData.ConvertResult = False
         StbConvert.ConvData.ConvLog = New List(Of String)
+        ConvCommon.ConvLog.ErrorList.Clear()
         Dim failure As String = Nothing
         Try
             FromSTB14.OnStb14Clicked(Me)
@@ -49,6 +50,8 @@ Public Class FrSTBForm
             Cursor = Cursors.Default
         End Try
         If FromSTB14.g_strErrMsg IsNot Nothing Then StbConvert.ConvData.ConvLog.AddRange(FromSTB14.g_strErrMsg)
+        ' The member steps collect their table-write errors here and carry on.
+        StbConvert.ConvData.ConvLog.AddRange(ConvCommon.ConvLog.ErrorList)
         If failure IsNot Nothing Then StbConvert.ConvData.ConvLog.Add(failure)
         StbConvert.ConvData.ConvertResult = FromSTB14.g_ImportComplete AndAlso failure Is Nothing
     End Sub
