@@ -269,7 +269,7 @@ Partial Public Module FromSTB14
             Dim bc As String = ""
             Dim fcv As Double = 0
             Dim fcRest As String = ""
-            stbConcrete_To_Fck(fcStr, bc, fcv, fcRest)
+            ConvertFcCode(bc, fcv, fcStr, bc, fcv)
             ' Every column writes its materials into slot 1. A later column overwrites values set
             ' by an earlier one for the same slot and bar group.
             fi = 1

@@ -114,7 +114,7 @@ Partial Public Module FromSTB14
         If malc <> 0 Then
             modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
         Else
-            Call mSubRecDataDel(1022, 1)
+            Call AddMENUONOFF(1022, 1)
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(ws.StbCommon.StbReinforcement_Strength_List.Count / prog * 100),
@@ -158,9 +158,9 @@ Partial Public Module FromSTB14
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
                    (wt(1)))
 
-        ' A parse error is only recorded. fcshu and fc are used as returned, and every member type
-        ' below gets the same model-wide value.
-        Call ParseConcreteStrength(ws.StbCommon.concrete_strength, fcshu, fc, errmsg)
+        ' ConvertFcCode records no parse error, so errmsg stays empty. fcshu and fc are used as
+        ' returned, and every member type below gets the same model-wide value.
+        Call ConvertFcCode(fcshu, fc, ws.StbCommon.concrete_strength, fcshu, fc)
         If errmsg <> "" Then
             'fc出力エラー
             modDefine.ErrMsgList.Add(errmsg)
@@ -360,7 +360,7 @@ Partial Public Module FromSTB14
         If malc <> 0 Then
             modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
         Else
-            Call mSubRecDataDel(1021, 1)
+            Call AddMENUONOFF(1021, 1)
         End If
 
         ' Sets the gauge to the end of this step even when Kisokai_Flag cut the story loop short.

@@ -129,6 +129,53 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
+    ''' <summary>
+    ''' The conversion's switches and lists under the names FromSTB14.4 gives them: the options
+    ''' (gDgKind), the steps' error list (ErrMsgList), the rebar grades the job accepts (hidden data).
+    ''' </summary>
+    Private NotInheritable Class modDefine
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property gDgKind As StbConvert.ConvOption
+            Get
+                Return StbConvert.ConvData.ConvSettings
+            End Get
+        End Property
+        Shared ReadOnly Property ErrMsgList As List(Of String)
+            Get
+                Return ConvCommon.ConvLog.ErrorList
+            End Get
+        End Property
+        ''' <summary>Set once a rebar grade of the file is taken; nothing reads it.</summary>
+        Friend Shared MAXflag As Boolean
+        Friend Shared ReadOnly rebar_strs1 As String() = {B}
+    End Class
+
+    ''' <summary>The defaults and table names the material steps use (hidden texts; the use flag is the one DefaultDataSet sets).</summary>
+    Private NotInheritable Class BaseSettingData
+        NotInheritable Class Calc
+            Inherits Global.Queries.HiddenTable
+            Shared ReadOnly Property RebarStrength$ = B
+            Shared ReadOnly Property ConcreteN$ = B
+            Shared ReadOnly Property ConcreteShu$ = B
+            Shared ReadOnly Property ConcreteShuS$ = B
+            Shared ReadOnly Property ConcreteShuG$ = B
+            Shared ReadOnly Property SteelSectionRolledH$ = B
+            Shared ReadOnly Property SteelSectionBuildHLib$ = B
+            Shared ReadOnly Property SteelStiffnessOption$ = B
+            Shared ReadOnly Property UseFlagDefault As String
+                Get
+                    Return Global.Queries.SqlQueryText.UseFlagOn
+                End Get
+            End Property
+        End Class
+    End Class
+
+    ''' <summary>The job's standard bar of one diameter (slot i of MateRebarStd): its diameter and grade.</summary>
+    Private Sub SetMateRebarStd(ByVal i As Integer, ByVal diameter As String, ByVal grade As String)
+        JobData.MateRebarStd(i).TKSTD.BarKei = diameter
+        JobData.MateRebarStd(i).TKSTD.BarMate = grade
+    End Sub
+
     ''' <summary>The messages of the import, handed to ConvData.ConvLog by the dialog.</summary>
     Friend g_strErrMsg As List(Of String)
     ''' <summary>True once every step of the import has run.</summary>

@@ -69,15 +69,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
         Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
     End Sub
-    Private Sub TblConv_Matezs()
-        Throw NotJoined("TblConv_Matezs", "no file holds it")
-    End Sub
-    Private Sub TblConv_Matetkzs()
-        Throw NotJoined("TblConv_Matetkzs", "no file holds it")
-    End Sub
-    Private Sub TblConv_Katazai()
-        Throw NotJoined("TblConv_Katazai", "no file holds it")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub

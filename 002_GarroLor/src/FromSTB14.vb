@@ -205,11 +205,11 @@ Partial Public Module FromSTB14
                 ReDim MateRebarZsBase(0)
                 ReDim MateRebarZs(0, 0)
 
-                TblConv_Matezs()
-                TblConv_Matetkzs()
+                ReadConcreteStrength()
+                ReadRebarStandard()
 
 
-                Call TblConv_Katazai()
+                Call ReadSteelSections()
 
                 Dim kanamono(Nspz + 1) As String
 
