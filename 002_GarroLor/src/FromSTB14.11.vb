@@ -25,8 +25,8 @@ Partial Public Module FromSTB14
         Dim DefTopFlangeHoso As Integer
         Dim ChkDef As Boolean = False
 
-        Dim TmpDefInd(0) As DefIndArrayStructure
-        TmpDefInd(0) = New DefIndArrayStructure
+        Dim TmpDefInd(0) As ConvData.GirPosInfo
+        TmpDefInd(0) = New ConvData.GirPosInfo
         Dim TmpCCCSTAxStruct As New FileFormat.CCCSTAxStructure
 
         ' ST is part of the match key below, so the same section read with a different startPos is
@@ -35,9 +35,9 @@ Partial Public Module FromSTB14
         Dim ColFlgFlag As Boolean = False
 
         If tp = 0 Then
-            get_AxStiffenerSec(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
+            xk(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
         Else
-            get_AxStiffenerSec(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
+            xk(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
         End If
         ' A jW2 of zero or less means no placed member refers to this section. It continues only
         ' for kind_column AXX or empty when tp is 0, or AXY otherwise, and then derives the floor
@@ -59,7 +59,7 @@ Partial Public Module FromSTB14
             If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor = "" Then
                 jW0 = 1
                 jW1 = JobData.Nspz
-                If ConvSetting.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     jW0 = jW0 + 1
                 End If
             Else
@@ -70,7 +70,7 @@ Partial Public Module FromSTB14
                     If Val(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor) = jS + 1 Or ws.StbModel.StbStories.StbStory(jS).name = ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor Then
                         jW0 = jS + 1
                         jW1 = jW0 + 1
-                        If ConvSetting.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             jW0 = jW0 + 1
                             jW1 = jW1 + 1
                         End If
@@ -88,7 +88,7 @@ Partial Public Module FromSTB14
         Dim SectionFloor As String = Trim(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor)
         get_AxFloorRangeColumnStb(SectionFloor, jW0, jW1, DefTopFlange, DefTopFlangeHoso)
         ' With Kisokai_Flag 1, a bottom floor of 2 is pulled down to 1.
-        If ConvSetting.Kisokai_Flag = 1 Then
+        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
             If DefTopFlange = 2 Then
                 DefTopFlange = 1
             End If
@@ -97,15 +97,15 @@ Partial Public Module FromSTB14
         TmpCCCSTAxStruct.Tkai = DefTopFlangeHoso
         TmpCCCSTAxStruct.Fugo = ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name
         TmpCCCSTAxStruct.Fugo = get_SectionName(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name, DefTopFlange)
-        get_StbSecColumn_RC_Section(TmpCCCSTAxStruct, secInd - 1)
+        xk(TmpCCCSTAxStruct, secInd - 1)
         ' The trimmed name is the base for duplicate suffixes and the matching key, so trim before
         ' keeping befFugo.
-        TmpCCCSTAxStruct.Fugo = get_FugoTrim(TmpCCCSTAxStruct.Fugo)
+        TmpCCCSTAxStruct.Fugo = ab.b.aat(TmpCCCSTAxStruct.Fugo)
         For i = 1 To jW2
             TmpDefInd(i).DefFugo = TmpCCCSTAxStruct.Fugo
         Next i
         Dim befFugo As String = TmpCCCSTAxStruct.Fugo
-        ErrCls.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
         Dim txtColFloor As String = CStr(DefTopFlange)
         ' The floor label reads "3" for one floor or "2～4" for a range. It is used only in the
@@ -187,7 +187,7 @@ Partial Public Module FromSTB14
                         ' counts as a same-floor duplicate. The suffix is built from befFugo, so
                         ' the first rename of "C1" gives "C1a" and the next "C1b", never "C1ab".
                         ' Later candidates are compared under the new name.
-                        ErrCls.SecErrorMes = "StbSecColumn(RC)" & txtColFloor & befFugo & "   同一階重複" & txtColFloor & befFugo & Chr(97 + RepetNum)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = "StbSecColumn(RC)" & txtColFloor & befFugo & "   同一階重複" & txtColFloor & befFugo & Chr(97 + RepetNum)
                         TmpCCCSTAxStruct.Fugo = befFugo & Chr(97 + RepetNum)
                         For i = 1 To jW2
                             TmpDefInd(i).DefFugo = TmpCCCSTAxStruct.Fugo
@@ -197,11 +197,11 @@ Partial Public Module FromSTB14
                 End If
             Next Kzi
 
-            ' When this floor found no identical entry but a duplicate was renamed, get_defFugo(0)
+            ' When this floor found no identical entry but a duplicate was renamed, ConvCommon.ConvLog.AddSecLog(0)
             ' reports it. The message is then cleared so the next floor starts without it.
-            If ChkDef = False And ErrCls.SecErrorMes <> "" Then
-                Call get_defFugo(0)
-                ErrCls.SecErrorMes = ""
+            If ChkDef = False And ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                Call ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
         Next Z
 
@@ -246,14 +246,14 @@ Partial Public Module FromSTB14
         End If
         For j = 1 To mcx
             For K = 1 To jW2
-                ' STBHaichiInd is a 0-based member index, while AxCls is indexed from 1, hence j -
+                ' STBHaichiInd is a 0-based member index, while ConvData.gGirPos is indexed from 1, hence j -
                 ' 1.
                 If j - 1 = TmpDefInd(K).STBHaichiInd Then
-                    AxCls(j).STBHaichiInd = TmpDefInd(K).STBHaichiInd
-                    AxCls(j).STBSectionID = TmpDefInd(K).STBSectionID
-                    AxCls(j).DefFugo = TmpDefInd(K).DefFugo
-                    AxCls(j).DefSectionNo = TmpDefInd(K).DefSectionNo
-                    AxCls(j).DefST = 1
+                    ConvData.gGirPos(j).STBHaichiInd = TmpDefInd(K).STBHaichiInd
+                    ConvData.gGirPos(j).STBSectionID = TmpDefInd(K).STBSectionID
+                    ConvData.gGirPos(j).DefFugo = TmpDefInd(K).DefFugo
+                    ConvData.gGirPos(j).DefSectionNo = TmpDefInd(K).DefSectionNo
+                    ConvData.gGirPos(j).DefST = 1
                 End If
             Next K
         Next j
