@@ -6,7 +6,7 @@ namespace App.Conversion
 {
     internal partial class StbExporter
     {
-        internal static string DefaultPrefix = kz.ReadTextAt4606Length12();
+        internal static string DefaultPrefix = StringTable.ReadTextAt4606Length12();
         internal static int ElementCounter = 1;
 
         static int nextMemberId = 1;
@@ -25,7 +25,7 @@ namespace App.Conversion
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class>(); }
             // The name joins the section name with all six dimensions, so two angles that differ
             // in any dimension get different names and both get registered.
-            g.name = $"{g.paramS.SectionName}{kz.Fragment4704Len2()}{g.paramS.WidthValue}{kz.ReadTextAt178Length2()}{g.paramS.DepthValue}{kz.ReadTextAt178Length2()}{g.paramS.FlangeValue}{kz.ReadTextAt178Length2()}{g.paramS.WebValue}{kz.ReadTextAt178Length2()}{g.paramS.LengthValue}{kz.ReadTextAt178Length2()}{g.paramS.SpareValue}";
+            g.name = $"{g.paramS.SectionName}{StringTable.Fragment4704Len2()}{g.paramS.WidthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.DepthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.FlangeValue}{StringTable.ReadTextAt178Length2()}{g.paramS.WebValue}{StringTable.ReadTextAt178Length2()}{g.paramS.LengthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.SpareValue}";
             // The name is the only dedup key: an angle whose name already exists is not added
             // again, and the existing entry's dimensions are left unchanged. The name is returned
             // either way, so callers can reference it.
@@ -58,7 +58,7 @@ namespace App.Conversion
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class>(); }
             // Only four dimensions go into the lipped channel name. Any other dimension is neither
             // named nor stored for this shape.
-            g.name = $"{kz.ReadTextAt4794Length6()}{f.SectionName}{kz.Fragment4704Len2()}{f.WidthValue}{kz.ReadTextAt178Length2()}{f.DepthValue}{kz.ReadTextAt178Length2()}{f.FlangeValue}{kz.ReadTextAt178Length2()}{f.WebValue}";
+            g.name = $"{StringTable.ReadTextAt4794Length6()}{f.SectionName}{StringTable.Fragment4704Len2()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}";
 
             // As with angles, a matching name is treated as the same section, and the first
             // registration wins.
@@ -75,7 +75,7 @@ namespace App.Conversion
                 };
                 // The side flag is set only when the section name equals this one fixed text. It
                 // is recorded only on the first registration of the name.
-                if (f.SectionName == kz.ReadTextAt4814Length4()) { b.side = true; }
+                if (f.SectionName == StringTable.ReadTextAt4814Length4()) { b.side = true; }
                 StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Add(b);
             }
             return g.name;
@@ -91,7 +91,7 @@ namespace App.Conversion
             if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar == null)
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class>(); }
             // A round bar is keyed by WidthValue alone, which is also stored as R.
-            g.name = $"{kz.ReadTextAt4742Length4()}{f.WidthValue}";
+            g.name = $"{StringTable.ReadTextAt4742Length4()}{f.WidthValue}";
 
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Any(g.MatchesRollBarName))
             {
@@ -115,7 +115,7 @@ namespace App.Conversion
             if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB == null)
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class>(); }
             // A flat bar is keyed by WidthValue and DepthValue, which are stored as B and t.
-            g.name = $"{kz.ReadTextAt4700Length6()}{f.WidthValue}{kz.ReadTextAt178Length2()}{f.DepthValue}";
+            g.name = $"{StringTable.ReadTextAt4700Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}";
 
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Any(g.MatchesFlatBarName))
             {
@@ -212,12 +212,12 @@ namespace App.Conversion
             // element, so they all share it. A non-empty id is left as is and nothing is written.
             if (f == "")
             {
-                f = NewGuidString(kz.з());
+                f = NewGuidString(StringTable.з());
                 foreach (var e in g)
                 {
                     // LookupParameter returns null when the element has no parameter of that name.
                     // What happens then depends on SetParameterValue.
-                    Autodesk.Revit.DB.Parameter p = e.LookupParameter(kz.Θ());
+                    Autodesk.Revit.DB.Parameter p = e.LookupParameter(StringTable.Θ());
                     RevitModelHelper.SetParameterValue(p, f, true, false, false);
                 }
             }
@@ -268,7 +268,7 @@ namespace App.Conversion
             }
             // When every candidate is taken, the event is logged and the last candidate tried is
             // returned. That name is already in the list, so it is a duplicate.
-            CommonHelpers.LogException(null, kz.ReadTextAt21466Length14());
+            CommonHelpers.LogException(null, StringTable.ReadTextAt21466Length14());
             return h;
         }
 
@@ -277,32 +277,32 @@ namespace App.Conversion
         /// names get generated.
         /// </summary>
         private static readonly string[] NameSuffixes = {
-            kz.ReadTextAt188Length2(),
-            kz.ReadTextAt186Length2(),
-            kz.ReadTextAt212Length2(),
-            kz.ReadTextAt1872Length2(),
-            kz.ReadTextAt184Length2(),
-            kz.ReadTextAt1260Length2(),
-            kz.ReadTextAt944Length2(),
-            kz.ReadTextAt208Length2(),
-            kz.ReadTextAt244Length2(),
-            kz.ReadTextAt1958Length2(),
-            kz.ReadTextAt214Length2(),
-            kz.ReadTextAt452Length2(),
-            kz.ReadTextAt456Length2(),
-            kz.ReadTextAt246Length2(),
-            kz.ReadTextAt168Length2(),
-            kz.ReadTextAt172Length2(),
-            kz.ReadTextAt20986Length2(),
-            kz.ReadTextAt166Length2(),
-            kz.ReadTextAt454Length2(),
-            kz.ReadTextAt672Length2(),
-            kz.ReadTextAt170Length2(),
-            kz.ReadTextAt810Length2(),
-            kz.ReadTextAt1054Length2(),
-            kz.ReadTextAt178Length2(),
-            kz.ReadTextAt1962Length2(),
-            kz.ReadTextAt964Length2()
+            StringTable.ReadTextAt188Length2(),
+            StringTable.ReadTextAt186Length2(),
+            StringTable.ReadTextAt212Length2(),
+            StringTable.ReadTextAt1872Length2(),
+            StringTable.ReadTextAt184Length2(),
+            StringTable.ReadTextAt1260Length2(),
+            StringTable.ReadTextAt944Length2(),
+            StringTable.ReadTextAt208Length2(),
+            StringTable.ReadTextAt244Length2(),
+            StringTable.ReadTextAt1958Length2(),
+            StringTable.ReadTextAt214Length2(),
+            StringTable.ReadTextAt452Length2(),
+            StringTable.ReadTextAt456Length2(),
+            StringTable.ReadTextAt246Length2(),
+            StringTable.ReadTextAt168Length2(),
+            StringTable.ReadTextAt172Length2(),
+            StringTable.ReadTextAt20986Length2(),
+            StringTable.ReadTextAt166Length2(),
+            StringTable.ReadTextAt454Length2(),
+            StringTable.ReadTextAt672Length2(),
+            StringTable.ReadTextAt170Length2(),
+            StringTable.ReadTextAt810Length2(),
+            StringTable.ReadTextAt1054Length2(),
+            StringTable.ReadTextAt178Length2(),
+            StringTable.ReadTextAt1962Length2(),
+            StringTable.ReadTextAt964Length2()
             };
 
         /// <summary>
@@ -355,7 +355,7 @@ namespace App.Conversion
         }
         internal static string GetBuzaiLabel(DalraVik.EnumBuzai enumKind)
         {
-            return IsSmallBeam(enumKind) ? kz.ReadTextAt4362Length8() : kz.ReadTextAt4540Length12();
+            return IsSmallBeam(enumKind) ? StringTable.ReadTextAt4362Length8() : StringTable.ReadTextAt4540Length12();
         }
 
         /// <summary>
@@ -363,10 +363,10 @@ namespace App.Conversion
         /// </summary>
         internal static (double x, double y, double z, double w) GetDefaultDimensions(List<FoundationBuilder.ParamEntry> paramDatas)
         {
-            return (StbExporter.GetDoubleParam(paramDatas, kz.Ξ(), 40.0),
-                StbExporter.GetDoubleParam(paramDatas, kz.Ο(), 40.0),
-                 StbExporter.GetDoubleParam(paramDatas, kz.Μ(), 40.0),
-                 StbExporter.GetDoubleParam(paramDatas, kz.Π(), 40.0));
+            return (StbExporter.GetDoubleParam(paramDatas, StringTable.Ξ(), 40.0),
+                StbExporter.GetDoubleParam(paramDatas, StringTable.Ο(), 40.0),
+                 StbExporter.GetDoubleParam(paramDatas, StringTable.Μ(), 40.0),
+                 StbExporter.GetDoubleParam(paramDatas, StringTable.Π(), 40.0));
         }
         internal class SectionInfo
         {
@@ -522,7 +522,7 @@ namespace App.Conversion
                 get
                 {
                     // Families[0] is read, so an empty family array throws.
-                    return $"{Serial}{kz.Ю()}{Families.Length}{kz.Ю()}{DalraVik.ExtEnum.ToText(Families[0])}{kz.Ю()}{TypeName}{kz.Ю()}{Key.SecondaryKey}{kz.Ю()}{Key.Fgo_Origin}{kz.Ю()}{Key.PrimaryKey}";
+                    return $"{Serial}{StringTable.Ю()}{Families.Length}{StringTable.Ю()}{DalraVik.ExtEnum.ToText(Families[0])}{StringTable.Ю()}{TypeName}{StringTable.Ю()}{Key.SecondaryKey}{StringTable.Ю()}{Key.Fgo_Origin}{StringTable.Ю()}{Key.PrimaryKey}";
                 }
             }
             /// <summary>
@@ -717,29 +717,29 @@ namespace App.Conversion
                 switch (g)
                 {
                     case 0:
-                        k = kz.Л();
+                        k = StringTable.Л();
                         break;
                     case 1:
-                        k = kz.К();
+                        k = StringTable.К();
                         break;
                     default:
-                        k = kz.Й();
+                        k = StringTable.Й();
                         break;
                 }
 
                 //主筋の鉄筋種類
-                this.MainBarNames = (ReadParamText(f, k + kz.М(), ""), ReadParamText(f, k + kz.Н(), ""));
-                this.BarSizes = (GetIntParam(f, k + kz.О(), 0), GetIntParam(f, k + kz.П(), 0));
-                this.SpacingPair = (GetIntParam(f, k + kz.Р(), 0), GetIntParam(f, k + kz.С(), 0));
-                this.LengthPair = (GetIntParam(f, k + kz.Т(), 0), GetIntParam(f, k + kz.У(), 0));
-                this.OffsetPair = (GetIntParam(f, k + kz.Ф(), 0), GetIntParam(f, k + kz.Ч(), 0));
-                this.ExtraPair = (GetIntParam(f, k + kz.Ц(), 0), GetIntParam(f, k + kz.Fragment3032Len18(), 0));
-                this.CountPair = (GetIntParam(f, k + kz.Ш(), 0), GetIntParam(f, k + kz.Щ(), 0));
+                this.MainBarNames = (ReadParamText(f, k + StringTable.М(), ""), ReadParamText(f, k + StringTable.Н(), ""));
+                this.BarSizes = (GetIntParam(f, k + StringTable.О(), 0), GetIntParam(f, k + StringTable.П(), 0));
+                this.SpacingPair = (GetIntParam(f, k + StringTable.Р(), 0), GetIntParam(f, k + StringTable.С(), 0));
+                this.LengthPair = (GetIntParam(f, k + StringTable.Т(), 0), GetIntParam(f, k + StringTable.У(), 0));
+                this.OffsetPair = (GetIntParam(f, k + StringTable.Ф(), 0), GetIntParam(f, k + StringTable.Ч(), 0));
+                this.ExtraPair = (GetIntParam(f, k + StringTable.Ц(), 0), GetIntParam(f, k + StringTable.Fragment3032Len18(), 0));
+                this.CountPair = (GetIntParam(f, k + StringTable.Ш(), 0), GetIntParam(f, k + StringTable.Щ(), 0));
                 //帯筋の鉄筋種類
-                this.Label = ReadParamText(f, k + kz.Ъ(), k + kz.Ы());
+                this.Label = ReadParamText(f, k + StringTable.Ъ(), k + StringTable.Ы());
                 //帯筋の本数
-                this.Layers = GetIntParam(f, k + kz.Ь(), 0);
-                this.Pitch = GetDoubleParam(f, k + kz.Э(), 0.0);
+                this.Layers = GetIntParam(f, k + StringTable.Ь(), 0);
+                this.Pitch = GetDoubleParam(f, k + StringTable.Э(), 0.0);
                 j.EnumRebarBui = DalraVik.EnumRebarBui.主筋;
                 // EnumRebarBui must be set before each Find, because the filter reads it when
                 // called. Main bar lookups use main bar placement, and the next lookup switches to
