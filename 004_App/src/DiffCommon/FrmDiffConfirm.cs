@@ -8,7 +8,6 @@ using App.Conversion;
 using App.Project;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.CellType;
-using FarPoint.Win.Spread.Model;
 using DalraVik;
 
 namespace DiffCommon

@@ -13,10 +13,8 @@ using Autodesk.Revit.UI.Events;
 
 using Microsoft.VisualBasic.CompilerServices;
 
-using GrapeCity.Spreadsheet.Data;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.CellType;
-using FarPoint.Win.Spread.Model;
 using Application = Autodesk.Revit.ApplicationServices.Application;
 using Document = Autodesk.Revit.DB.Document;
 using Line = Autodesk.Revit.DB.Line;
