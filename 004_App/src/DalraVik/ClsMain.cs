@@ -7,7 +7,6 @@ using System.IO;
 using System.Linq;
 using System.Text;
 using System.Windows.Forms;
-using static DalraVik.Enums;
 
 namespace DalraVik
 {

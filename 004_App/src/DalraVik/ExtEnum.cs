@@ -1,5 +1,4 @@
 using App.Conversion;
-using static DalraVik.Enums;
 
 namespace DalraVik
 {

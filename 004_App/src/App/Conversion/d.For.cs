@@ -1,6 +1,5 @@
 using System;
 using Autodesk.Revit.DB;
-using Autodesk.Revit.DB.Mechanical;
 using Autodesk.Revit.DB.Structure;
 using GarroLor;
 using GarroLor.FileFormat;
@@ -11,7 +10,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Numerics;
 using System.Runtime.Versioning;
-using Autodesk.Revit.DB.Electrical;
 using System.Linq;
 using System.IO.Compression;
 using App.Project;
