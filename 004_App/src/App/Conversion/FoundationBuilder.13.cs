@@ -332,8 +332,8 @@ namespace App.Conversion
                 SetMappedParameters(symbol, mapping, StringTable.Έ(), footing.Fugo, true, false, false);
                 // Both of these parameters take the first entry of the grid list, which must hold
                 // at least one item.
-                SetMappedParameters(symbol, mapping, StringTable.LookupText285(), FrameBuilder.Grid.bwx[0].Item1, true, false, false);
-                SetMappedParameters(symbol, mapping, StringTable.LookupText286(), FrameBuilder.Grid.bwx[0].Item1, true, false, false);
+                SetMappedParameters(symbol, mapping, StringTable.LookupText285(), FrameBuilder.Grid.ZLevels[0].Item1, true, false, false);
+                SetMappedParameters(symbol, mapping, StringTable.LookupText286(), FrameBuilder.Grid.ZLevels[0].Item1, true, false, false);
                 SetMappedParameters(symbol, mapping, StringTable.LookupText306(), footing.BB1, true, false, false);
                 SetMappedParameters(symbol, mapping, StringTable.LookupText307(), footing.BB2, true, false, false);
                 // The tapered box family takes two height values; every other family takes only

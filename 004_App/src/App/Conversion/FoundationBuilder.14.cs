@@ -63,8 +63,8 @@ namespace App.Conversion
                 SetMappedParameters(symbol, pileMapping, StringTable.Έ(), fugo, true);
                 // Both count/level parameters take the first entry of the grid's bwx list, so that
                 // list must not be empty.
-                SetMappedParameters(symbol, pileMapping, StringTable.LookupText285(), FrameBuilder.Grid.bwx[0].Item1, true);
-                SetMappedParameters(symbol, pileMapping, StringTable.LookupText286(), FrameBuilder.Grid.bwx[0].Item1, true);
+                SetMappedParameters(symbol, pileMapping, StringTable.LookupText285(), FrameBuilder.Grid.ZLevels[0].Item1, true);
+                SetMappedParameters(symbol, pileMapping, StringTable.LookupText286(), FrameBuilder.Grid.ZLevels[0].Item1, true);
                 // Everything inside this block depends on the pile record. The order here must
                 // match FillPileRecord and BuildPileParams so that the written values and the
                 // compared values line up.
@@ -164,8 +164,8 @@ namespace App.Conversion
             DiffCommon.EnumParamType paramType = DiffCommon.EnumParamType.no;
             // 符号,数量,階を追加する
             AddMappedEntry(parameterSet.Parameters, mapping, StringTable.Έ(), record.Title, paramType, kind);
-            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText285(), FrameBuilder.Grid.bwx[0].Item1, paramType, kind);
-            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText286(), FrameBuilder.Grid.bwx[0].Item1, paramType, kind);
+            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText285(), FrameBuilder.Grid.ZLevels[0].Item1, paramType, kind);
+            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText286(), FrameBuilder.Grid.ZLevels[0].Item1, paramType, kind);
             // 断面寸法 のみ
             paramType = DiffCommon.EnumParamType.断面寸法;
             AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText306(), request.SourceSta.BB1, paramType, kind);
@@ -305,8 +305,8 @@ namespace App.Conversion
             DiffCommon.EnumParamType paramType = DiffCommon.EnumParamType.no;
             // 符号,数量,階を追加する
             AddMappedEntry(parameterSet.Parameters, mapping, StringTable.Έ(), kuiSta?.KuiFugo.Trim() ?? record.Title, paramType, kind);
-            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText285(), FrameBuilder.Grid.bwx[0].Item1, paramType, kind);
-            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText286(), FrameBuilder.Grid.bwx[0].Item1, paramType, kind);
+            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText285(), FrameBuilder.Grid.ZLevels[0].Item1, paramType, kind);
+            AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText286(), FrameBuilder.Grid.ZLevels[0].Item1, paramType, kind);
             // 配筋情報 のみ
             paramType = DiffCommon.EnumParamType.配筋情報;
             // With no matching pile, the rebar entries are left out entirely rather than recorded

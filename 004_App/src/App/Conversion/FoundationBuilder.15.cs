@@ -58,7 +58,7 @@ namespace App.Conversion
             //①RC柱の成否
             if (AppState.Settings.ConvertColumns)
             {
-                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.柱).ToList();
+                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.MemberType == EnumBuzai.柱).ToList();
                 int total = members.Count;
                 // Each member group resets the progress bar maximum, so progress restarts for each
                 // group rather than running across all of them.
@@ -92,7 +92,7 @@ namespace App.Conversion
             //②RC間柱の成否
             if (AppState.Settings.ConvertStuds)
             {
-                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.間柱).ToList();
+                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.MemberType == EnumBuzai.間柱).ToList();
                 int total = members.Count;
                 progress.progressBar.Maximum = total;
                 foreach (var (x, T) in members.Select((x, t) => (x, t)))
@@ -127,7 +127,7 @@ namespace App.Conversion
             //③基礎RC柱の成否
             if (AppState.Settings.ConvertFoundationColumns)
             {
-                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.基礎柱).ToList();
+                List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.MemberType == EnumBuzai.基礎柱).ToList();
                 int total = members.Count;
                 progress.progressBar.Maximum = total;
                 foreach (var (x, T) in members.Select((x, t) => (x, t)))
@@ -181,8 +181,8 @@ namespace App.Conversion
             }
 
             //レベルとオフセット
-            Level baseLevel = FindLevel(FrameBuilder.Grid.LevelAxes[start.GridIndex.Item3 - 1].Item1);
-            Level topLevel = FindLevel(FrameBuilder.Grid.LevelAxes[end.GridIndex.Item3 - 1].Item1);
+            Level baseLevel = FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
+            Level topLevel = FindLevel(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
             // Offsets are in mm. For example, a base point at Z = 3050 on a level at 3000 gives a
             // base offset of +50. They are converted to feet only when passed to Revit.
             double baseOffset = start.BasePoint.Z - baseLevel.ProjectElevation.Tomm();
@@ -277,8 +277,8 @@ namespace App.Conversion
             }
 
             //レベルとオフセット
-            Level topLevel = FindLevel(FrameBuilder.Grid.LevelAxes[end.GridIndex.Item3 - 1].Item1);
-            Level baseLevel = FindLevel(FrameBuilder.Grid.LevelAxes[start.GridIndex.Item3 - 1].Item1);
+            Level topLevel = FindLevel(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
+            Level baseLevel = FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
             double baseOffset = start.BasePoint.Z - baseLevel.ProjectElevation.Tomm();
             double topOffset = end.BasePoint.Z - topLevel.ProjectElevation.Tomm();
 
@@ -388,8 +388,8 @@ namespace App.Conversion
 
             //02.XY座標---
             paramType = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(paramList, StringTable.XyPointsParamName(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToDiffPoint(start.BasePoint.ToXY()), GeometryFuncs.GeometryUtils.ToDiffPoint(end.BasePoint.ToXY()) }, paramType, kind, false, true, false);
-            AddEntry(paramList, StringTable.PointsParamName(), new List<DiffCommon.Vector3D>() { GeometryFuncs.GeometryUtils.ToDiffPoint(start.BasePoint), GeometryFuncs.GeometryUtils.ToDiffPoint(end.BasePoint) }, paramType, kind, true, false, false);
+            AddEntry(paramList, StringTable.XyPointsParamName(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToVector3D(start.BasePoint.ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(end.BasePoint.ToXY()) }, paramType, kind, false, true, false);
+            AddEntry(paramList, StringTable.PointsParamName(), new List<DiffCommon.Vector3D>() { GeometryFuncs.GeometryUtils.ToVector3D(start.BasePoint), GeometryFuncs.GeometryUtils.ToVector3D(end.BasePoint) }, paramType, kind, true, false, false);
             AddEntry(paramList, StringTable.AdjustedPointsParamName(), new List<XYZ>() { start.AdjustedPoint, end.AdjustedPoint }, paramType, kind, true, false, false);
             AddMappedEntry(paramList, mapping, StringTable.Fragment12862Len14(), $"{StringTable.LookupText281()}{start.GridIndex.Item1}{StringTable.SeparatorA()}{start.GridIndex.Item2}{StringTable.SeparatorB()}{start.GridIndex.Item3}", paramType, kind, false, true, false);
 
@@ -398,8 +398,8 @@ namespace App.Conversion
             // These indices come from MemberRegistry order, not Revit level order. The offsets
             // below are taken from each summary's Amount rather than from the Revit level
             // elevation used when placing the column.
-            int startLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.LevelAxes[start.GridIndex.Item3 - 1].Item1);
-            int endLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.LevelAxes[end.GridIndex.Item3 - 1].Item1);
+            int startLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
+            int endLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //03-1.レベルから建込
             AddEntry(paramList, StringTable.BaseLevelParamName(), MemberRegistry.Summaries[startLevelIndex].Key, paramType, kind, false, true, false);
@@ -471,15 +471,15 @@ namespace App.Conversion
 
             //02.XY座標---
             paramType = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(paramList, StringTable.XyPointsParamName(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToDiffPoint(start.BasePoint.ToXY()), GeometryFuncs.GeometryUtils.ToDiffPoint(end.BasePoint.ToXY()) }, paramType, kind, false, true, false);
-            AddEntry(paramList, StringTable.PointsParamName(), new List<DiffCommon.Vector3D>() { GeometryFuncs.GeometryUtils.ToDiffPoint(start.BasePoint), GeometryFuncs.GeometryUtils.ToDiffPoint(end.BasePoint) }, paramType, kind, true, false, false);
+            AddEntry(paramList, StringTable.XyPointsParamName(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToVector3D(start.BasePoint.ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(end.BasePoint.ToXY()) }, paramType, kind, false, true, false);
+            AddEntry(paramList, StringTable.PointsParamName(), new List<DiffCommon.Vector3D>() { GeometryFuncs.GeometryUtils.ToVector3D(start.BasePoint), GeometryFuncs.GeometryUtils.ToVector3D(end.BasePoint) }, paramType, kind, true, false, false);
             AddEntry(paramList, StringTable.AdjustedPointsParamName(), new List<XYZ>() { start.AdjustedPoint, end.AdjustedPoint }, paramType, kind, true, false, false);
             AddMappedEntry(paramList, mapping, StringTable.Fragment12862Len14(), $"{StringTable.LookupText281()}{start.GridIndex.Item1}{StringTable.SeparatorA()}{start.GridIndex.Item2}{StringTable.SeparatorB()}{start.GridIndex.Item3}", paramType, kind, false, true, false);
 
             //03.レベルの建方
             paramType = DiffCommon.EnumParamType.部材のレベル;
-            int startLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.LevelAxes[start.GridIndex.Item3 - 1].Item1);
-            int endLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.LevelAxes[end.GridIndex.Item3 - 1].Item1);
+            int startLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
+            int endLevelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //03-1.レベルから建込
             AddEntry(paramList, StringTable.BaseLevelParamName(), MemberRegistry.Summaries[startLevelIndex].Key, paramType, kind, false, true, false);

@@ -47,10 +47,10 @@ namespace App.Conversion
             j4 = DiffCommon.EnumParamType.部材のXY座標;
 
             // 座標
-            j1s.Add(new ParamEntry(StringTable.Ζ(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.eok(i[0].ToXY()), GeometryFuncs.GeometryUtils.eok(i[1].ToXY()) }, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.Ζ(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToVector3D(i[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(i[1].ToXY()) }, j4, j, false, false, true));
 
             // 座標(編集可能)
-            j1s.Add(new ParamEntry(StringTable.ү(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(i[0]), GeometryFuncs.GeometryUtils.eok(i[1]) }, j4, j, true, false, false));
+            j1s.Add(new ParamEntry(StringTable.ү(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(i[0]), GeometryFuncs.GeometryUtils.ToVector3D(i[1]) }, j4, j, true, false, false));
 
             // 座標見上
             j1s.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(g), j4, j, true, false, false));

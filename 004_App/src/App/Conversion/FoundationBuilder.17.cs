@@ -26,11 +26,11 @@ namespace App.Conversion {
             // The result is discarded and only the end level is used for placement. Keep the call
             // unless FindLevel is known to have no side effects, since it may create or register
             // the start level.
-            FindLevel(FrameBuilder.Grid.bwx[start.GridIndex.Item3 - 1].Item1);
+            FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
             // GridIndex.Item3 is 1-based, so a story index of 0 would read before the start of
             // bwx.
             var level = FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
             var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
@@ -54,8 +54,8 @@ namespace App.Conversion {
             // before CreateBracedFraming uses them.
             RevitModelHelper.Document.Regenerate();
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             //配置
             var instance = RevitModelHelper.CreateBracedFraming(symbol, Toft(startPoint), Toft(endPoint), Toft(start.AdjustedPoint), Toft(end.AdjustedPoint), level, isLate);
@@ -163,10 +163,10 @@ namespace App.Conversion {
                 // so a cantilever tip that lies off any grid is never indexed.
                 var noGrid = familyKind == EnumFamily.RC梁ハンチ付Plus || familyKind == EnumFamily.RC梁ハンチ付Minus || familyKind == EnumFamily.RC梁右跳出梁 || familyKind == EnumFamily.RC梁左跳出梁;
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, true, false, false);
             }
 
             if (AppState.Settings.A)
@@ -213,9 +213,9 @@ namespace App.Conversion {
                     buzaiFugo, ""));
                 return;
             }
-            FindLevel(FrameBuilder.Grid.bwx[start.GridIndex.Item3 - 1].Item1);
+            FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
             var level = FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
             var mapping = MappingTable.MappingsByFamily[(familyKind,isLate ? EnumMappingBuzai.StudWall後打ち: EnumMappingBuzai.StudWall早打ち)];
@@ -232,9 +232,9 @@ namespace App.Conversion {
 
             RevitModelHelper.Document.Regenerate();
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
 
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             // The end points are shifted for rotation and offset before the beam is created. The
             // returned kind is needed after creation to set the z-justification.
@@ -314,11 +314,11 @@ namespace App.Conversion {
                 var noGrid = familyKind == EnumFamily.S梁右跳出梁H || familyKind == EnumFamily.S梁右跳出梁BH || familyKind == EnumFamily.S梁左跳出梁H ||
                     familyKind == EnumFamily.S梁左跳出梁BH;
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, true, false, false);
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, true, false, false);
             }
 
             // Stud and top-connection parameters exist only under the Smz feature. Late members
@@ -385,7 +385,7 @@ namespace App.Conversion {
             // The XY entry uses the supplied points, not the instance's location; the actual
             // endpoints are added separately in the next entry.
             result.Add(new ParamEntry(StringTable.Ζ(),
-                new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(points[0].ToXY()), GeometryFuncs.GeometryUtils.eok(points[1].ToXY()) }, paramType, kind, false, false, true));
+                new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, paramType, kind, false, false, true));
             result.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(instance), paramType, kind, true, false, false));
 
             //共通
@@ -524,7 +524,7 @@ namespace App.Conversion {
             // The result is discarded, as in PlaceRcBeam; keep it in place so any side effects
             // stay the same on both paths.
             FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
             var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
@@ -535,8 +535,8 @@ namespace App.Conversion {
             // BuildBeamParams reads back from the instance.
             rotation = rotation * -1;
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             var paramType = DiffCommon.EnumParamType.部材の符号;
             // This uses the same type-name rule as placement: an orientation-free label plus the
@@ -548,7 +548,7 @@ namespace App.Conversion {
             AddEntry(result, StringTable.Έ(), axis.Fugo, paramType, kind, true, false, false);
 
             paramType = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(result, StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(startPoint.ToXY()), GeometryFuncs.GeometryUtils.eok(endPoint.ToXY()) }, paramType, kind, false, true, false);
+            AddEntry(result, StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(startPoint.ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(endPoint.ToXY()) }, paramType, kind, false, true, false);
 
             //共通
             AddMappedEntry(result, mapping, StringTable.Fragment12862Len14(), (isLate ? StringTable.В() : StringTable.Б()) + StringTable.LookupText279() +
@@ -560,10 +560,10 @@ namespace App.Conversion {
             {
                 var noGrid = familyKind == EnumFamily.RC梁ハンチ付Plus || familyKind == EnumFamily.RC梁ハンチ付Minus || familyKind == EnumFamily.RC梁右跳出梁 || familyKind == EnumFamily.RC梁左跳出梁;
 
-                AddMappedEntry(result, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
             }
 
             //ハンチ長
@@ -584,7 +584,7 @@ namespace App.Conversion {
             // The level index is resolved by the end story's name, which matches the level
             // PlaceRcBeam assigns.
             int levelIndex = FindLevelIndexByName(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
             AddEntry(result, StringTable.Fragment8606Len20(), levelIndex, paramType, kind, true, false, false);
             AddEntry(result, StringTable.д(), MemberRegistry.Summaries[levelIndex].aem, paramType, kind, true, false, false);
             AddEntry(result, StringTable.Fragment8474Len14(), startPoint.Z, paramType, kind, false, true, false);

@@ -53,10 +53,10 @@ namespace App.Conversion
         // Cantilever families get empty grid-name entries, so no grid lookup is made for them.
         bool isCantilever = family == DalraVik.EnumFamily.S梁右跳出梁H || family == DalraVik.EnumFamily.S梁右跳出梁BH || family == DalraVik.EnumFamily.S梁左跳出梁H || family == DalraVik.EnumFamily.S梁左跳出梁BH;
         // Grid indices are 1-based; index 0 or one past the grid count throws here.
-        string startX = (isCantilever ? "" : FrameBuilder.Grid.XGrids[start.GridIndex.Item1 - 1].Item1);
-        string endX = (isCantilever ? "" : FrameBuilder.Grid.XGrids[end.GridIndex.Item1 - 1].Item1);
-        string startY = (isCantilever ? "" : FrameBuilder.Grid.YGrids[start.GridIndex.Item2 - 1].Item1);
-        string endY = (isCantilever ? "" : FrameBuilder.Grid.YGrids[end.GridIndex.Item2 - 1].Item1);
+        string startX = (isCantilever ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1);
+        string endX = (isCantilever ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1);
+        string startY = (isCantilever ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1);
+        string endY = (isCantilever ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1);
         AddMappedEntry(entries, mapping, StringTable.Fragment10322Len12(), startX, coordinateType, kind, false, true, false);
         AddMappedEntry(entries, mapping, StringTable.Fragment10230Len12(), startY, coordinateType, kind, false, true, false);
         AddMappedEntry(entries, mapping, StringTable.Fragment10202Len12(), endX, coordinateType, kind, false, true, false);
@@ -72,7 +72,7 @@ namespace App.Conversion
       EnumParamType levelType = EnumParamType.部材のレベル;
       // The level comes from the end point's grid level, not the start's; a beam with ends on
       // different levels is filed under the end level.
-      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.Levels[end.GridIndex.Item3 - 1].Item1);
+      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
       AddEntry(entries, StringTable.Fragment8606Len20(), levelIndex, levelType, kind, true, false, false);
       AddEntry(entries, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Name, levelType, kind, true, false, false);
       AddEntry(entries, StringTable.Fragment8474Len14(), startPoint.Z, levelType, kind, false, true, false);
@@ -172,8 +172,8 @@ namespace App.Conversion
           MemberRegistry.ParamValue endZValue = list.Find(DelegateCache.Instance.IsKindCsi);
           // Args[0] holds the previously stored value and Value the new one. The old endpoints are
           // the old XY plus the old Z.
-          XYZ oldStart = ((List<Vector3D>)xyValue.Args[0])[0].ToRevitXyz() + XYZ.BasisZ * (double)startZValue.Args[0];
-          XYZ oldEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToRevitXyz() + XYZ.BasisZ * (double)endZValue.Args[0];
+          XYZ oldStart = ((List<Vector3D>)xyValue.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)startZValue.Args[0];
+          XYZ oldEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)endZValue.Args[0];
           List<XYZ> oldPoints = new List<XYZ> { oldStart, oldEnd };
           XYZ newStart;
           XYZ newEnd;
@@ -181,13 +181,13 @@ namespace App.Conversion
           // any other flag keeps the stored values.
           if (change.IsSizeChanged)
           {
-            newStart = ((List<Vector3D>)xyValue.Value)[0].ToRevitXyz();
-            newEnd = ((List<Vector3D>)xyValue.Value)[1].ToRevitXyz();
+            newStart = ((List<Vector3D>)xyValue.Value)[0].ToXYZ();
+            newEnd = ((List<Vector3D>)xyValue.Value)[1].ToXYZ();
           }
           else
           {
-            newStart = ((List<Vector3D>)xyValue.Args[0])[0].ToRevitXyz();
-            newEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToRevitXyz();
+            newStart = ((List<Vector3D>)xyValue.Args[0])[0].ToXYZ();
+            newEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToXYZ();
           }
           if (change.IsParamChanged)
           {
@@ -420,8 +420,8 @@ namespace App.Conversion
         return;
       }
       // The result is discarded; only the level of the second end is used for placement.
-      FindLevel(FrameBuilder.Grid.Levels[member.Ends[0].GridIndex.Item3 - 1].Item1);
-      Level level2 = FindLevel(FrameBuilder.Grid.Levels[member.Ends[1].GridIndex.Item3 - 1].Item1);
+      FindLevel(FrameBuilder.Grid.ZLevels[member.Ends[0].GridIndex.Item3 - 1].Item1);
+      Level level2 = FindLevel(FrameBuilder.Grid.ZLevels[member.Ends[1].GridIndex.Item3 - 1].Item1);
       DalraVik.EnumFamily enumFamily = VALDANIAExt.GetFamilyBrace(structure);
       Family family = RevitModelHelper.FindFamilyByName(MappingTable.MappingsByFamily[(enumFamily, EnumMappingBuzai.ブレース)].FamilyName);
       string typeName = BuildLabel(structure.Fugo, 0, true, EnumOCI.no);
@@ -449,7 +449,7 @@ namespace App.Conversion
       List<ParamEntry> list = new List<ParamEntry>();
       DalraVik.EnumFamily family = VALDANIAExt.GetFamilyBrace(brace);
       MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, EnumMappingBuzai.ブレース)];
-      FindLevel(FrameBuilder.Grid.Levels[end.GridIndex.Item3 - 1].Item1);
+      FindLevel(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
       EnumParamType enumParamType = EnumParamType.部材の符号;
       string text = BuildLabel(brace.Fugo, 0, true, EnumOCI.no);
@@ -467,7 +467,7 @@ namespace App.Conversion
       // compared nor mapped.
       list.Add(new ParamEntry(StringTable.TextEn(), zengenti ? StringTable.LookupText154() : StringTable.TextBe(), coordinateType, EnumKind.no, false, false, false));
       EnumParamType levelType = EnumParamType.部材のレベル;
-      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.Levels[Min(start.GridIndex.Item3, end.GridIndex.Item3) - 1].Item1);
+      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[Min(start.GridIndex.Item3, end.GridIndex.Item3) - 1].Item1);
       AddEntry(list, StringTable.Fragment8606Len20(), levelIndex, levelType, EnumKind.no, true, false, false);
       // The level-name entry is compared and written only when not in Azs mode.
       bool isCompared = !AppState.IsAzs;

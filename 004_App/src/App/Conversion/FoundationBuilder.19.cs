@@ -46,7 +46,7 @@ namespace App.Conversion
 
             data = DiffCommon.EnumParamType.部材のXY座標;
             // 座標
-            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryUtils.eok(points[0].ToXY()), GeometryUtils.eok(points[1].ToXY()) }, data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, data, EnumKind.no, false, false, true));
 
             // 中心線表示
             props.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(family), data, EnumKind.no, true, false, false));
@@ -107,8 +107,8 @@ namespace App.Conversion
 
                 // Args[0] holds the previous values and Value the current ones; these points
                 // combine the previous plan points with the previous start and end levels.
-                var ptSta = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].eot() + XYZ.BasisZ * (double)mLevelSta.Args[0];
-                var ptEnd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].eot() + XYZ.BasisZ * (double)mLevelEnd.Args[0];
+                var ptSta = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)mLevelSta.Args[0];
+                var ptEnd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)mLevelEnd.Args[0];
                 var pts = new List<XYZ> { ptSta, ptEnd };
 
                 XYZ ptSt;
@@ -117,13 +117,13 @@ namespace App.Conversion
                 // parameter change, so each part changes independently.
                 if (elm.IsSizeChanged)
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Value)[0].eot();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Value)[1].eot();
+                    ptSt = ((List<DiffCommon.Vector3D>)pt.Value)[0].ToXYZ();
+                    ptEd = ((List<DiffCommon.Vector3D>)pt.Value)[1].ToXYZ();
                 }
                 else
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].eot();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].eot();
+                    ptSt = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ();
+                    ptEd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ();
                 }
                 if (elm.IsParamChanged)
                 {
@@ -255,10 +255,10 @@ namespace App.Conversion
             FrmProgressBar frmP
             )
         {
-            // Walls are built only when the setting is on; members flagged bwz are skipped.
+            // Walls are built only when the setting is on.
             if (AppState.Settings.bkr)
             {
-                var target = FrameBuilder.Members.Where(a => !a.bwz).ToList();
+                var target = FrameBuilder.Members.Where(a => a.IsWall).ToList();
                 var steelsNum = target.Count;
 
                 frmP.progressBar.Maximum = steelsNum;
@@ -303,11 +303,11 @@ namespace App.Conversion
         {
             // Walls whose grid extent has no cell in range are not built.
             if (!AnyCellInRange(
-                pts.Min(p => p.bya.Item1)
-                , pts.Max(p => p.bya.Item1)
-                , pts.Min(p => p.bya.Item2)
-                , pts.Max(p => p.bya.Item2)
-                , pts.Min(p => p.bya.Item3)
+                pts.Min(p => p.GridIndex.Item1)
+                , pts.Max(p => p.GridIndex.Item1)
+                , pts.Min(p => p.GridIndex.Item2)
+                , pts.Max(p => p.GridIndex.Item2)
+                , pts.Min(p => p.GridIndex.Item3)
                 , false))
             {
                 return;
@@ -321,10 +321,10 @@ namespace App.Conversion
                 , out int startLevelID
                 )) { LogPlacementWarning(startLevelID, cmt, EnumBuzai.壁); return; }
             // Level indexes of zero are excluded and the rest are one-based, hence the minus one.
-            var minEle = pts.Where(a => a.bya.Item3 != 0).Min(p => p.bya.Item3);
-            var startLevel = FindLevel(FrameBuilder.Grid.bwx[minEle - 1].Item1);
-            var maxEle = pts.Where(a => a.bya.Item3 != 0).Max(p => p.bya.Item3);
-            var endLevel = FindLevel(FrameBuilder.Grid.bwx[maxEle - 1].Item1);
+            var minEle = pts.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
+            var startLevel = FindLevel(FrameBuilder.Grid.ZLevels[minEle - 1].Item1);
+            var maxEle = pts.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3);
+            var endLevel = FindLevel(FrameBuilder.Grid.ZLevels[maxEle - 1].Item1);
             // 壁の線分
             var crvs = new List<Curve>();
             for (int i = 0; i < pts.Count; i++)
@@ -440,13 +440,13 @@ namespace App.Conversion
         {
             var props = new List<ParamEntry>();
             // 選択するタイプ
-            var level = points.Where(a => a.bya.Item3 != 0).Min(p => p.bya.Item3);
-            var plb = FrameBuilder.Grid.bwx[level - 1];
+            var level = points.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
+            var plb = FrameBuilder.Grid.ZLevels[level - 1];
             var data = DiffCommon.EnumParamType.部材の符号;
             AddEntry(props, StringTable.Fragment4054Len8(), BuildLabel(raId, level, false, EnumOCI.no), data, EnumKind.no, false, true, false);
             // 座標
             data = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryUtils.eok(a.BasePoint)).ToList(), data, EnumKind.no, false, true, false);
+            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryFuncs.GeometryUtils.ToVector3D(a.BasePoint)).ToList(), data, EnumKind.no, false, true, false);
             // 開口部 複数用
             var ops = new List<DiffCommon.Vector3D[]>();
             foreach (var pt in openings)
@@ -458,14 +458,14 @@ namespace App.Conversion
                 {
                     // Same opening corners as in BuildWall, so recorded parameters match the built
                     // openings.
-                    var p1 = (GeometryUtils.eok(it.Points[1].ToXYZ()) + GeometryUtils.eok(it.Points[5].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
-                    var p2 = (GeometryUtils.eok(it.Points[3].ToXYZ()) + GeometryUtils.eok(it.Points[7].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
+                    var p1 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[1].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[5].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.bkt);
+                    var p2 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[3].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[7].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.bkt);
                     ops.Add(new DiffCommon.Vector3D[2] { p1, p2 });
                 }
             }
             props.Add(new ParamEntry(StringTable.ө(), null, data, EnumKind.no, false, false, false));
             AddEntry(props, StringTable.Ι(), ops, data, EnumKind.no, false, false, false);
-            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.bya.Item3 != 0).Max(p => p.bya.Item3), data, EnumKind.no, false, false, false);
+            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3), data, EnumKind.no, false, false, false);
             // 階
             data = DiffCommon.EnumParamType.部材のレベル;
             AddEntry(props, StringTable.г(), plb.Item1, data, EnumKind.no, false, true, false);

@@ -35,7 +35,7 @@ namespace App.Conversion
                 {
                     // Each opening is stored as two corners of its boundary rectangle. A failing
                     // opening is logged and skipped, so this list can be shorter than the id list.
-                    openingXYZs.Add(new[] { GeometryUtils.ToVector3D(opening.BoundaryRect[0].Tomm()), GeometryUtils.ToVector3D(opening.BoundaryRect[1].Tomm()) });
+                    openingXYZs.Add(new[] { GeometryFuncs.GeometryUtils.ToVector3D(opening.BoundaryRect[0].Tomm()), GeometryFuncs.GeometryUtils.ToVector3D(opening.BoundaryRect[1].Tomm()) });
                 }
                 catch (Exception ex)
                 {
@@ -85,8 +85,8 @@ namespace App.Conversion
                 // The opening ids come from Args[0] while the coordinates come from Value. These
                 // are the two sides of the stored change.
                 var kinds = (List<ElementId>)data.Find(p => p.Key == StringTable.OpeningIdsKey()).Args[0];
-                var newXYZs = ((List<DiffCommon.Vector3D>)xyz.Value).Select(p => p.ToXyz()).ToList();
-                var newXYZs1 = ((List<DiffCommon.Vector3D>)xyz.Args[0]).Select(p => p.ToXyz()).ToList();
+                var newXYZs = ((List<DiffCommon.Vector3D>)xyz.Value).Select(p => p.ToXYZ()).ToList();
+                var newXYZs1 = ((List<DiffCommon.Vector3D>)xyz.Args[0]).Select(p => p.ToXYZ()).ToList();
                 var nXYZ = (List<XYZ>)outline.Value;
                 var nXYZ1 = (List<XYZ>)outline.Args[0];
 
@@ -120,7 +120,7 @@ namespace App.Conversion
                     var level_index0 = (int)data.Find(p => p.Key == StringTable.LevelIndexKey()).Value;
                     // The level index is one-based, so index 1 reads Levels[0]. An index of 0
                     // would go out of range.
-                    var lastLevel = FindLevel(FrameBuilder.Grid.Levels[level_index0 - 1].Item1);
+                    var lastLevel = FindLevel(FrameBuilder.Grid.ZLevels[level_index0 - 1].Item1);
 
                     var lines = new List<Autodesk.Revit.DB.Curve>();
                     // This builds a closed loop, and the last point joins back to the first. Edges
@@ -202,7 +202,7 @@ namespace App.Conversion
 
                     try
                     {
-                        RevitModelHelper.Document.Create.NewOpening((Wall)wall, sp.ToXyz().Toft(), ep.ToXyz().Toft());
+                        RevitModelHelper.Document.Create.NewOpening((Wall)wall, sp.ToXYZ().Toft(), ep.ToXYZ().Toft());
                     }
                     catch (Exception ex)
                     {
@@ -277,7 +277,7 @@ namespace App.Conversion
 
             FindDiffIndex(Points.Min(p => p.BasePoint.Z));
             // A slab whose grid cell range fails this check is skipped without a warning.
-            if (!AnyCellInRange(Points.Min(p => p.Cell.Item1), Points.Max(p => p.Cell.Item1), Points.Min(p => p.Cell.Item2), Points.Max(p => p.Cell.Item2), Points.Min(p => p.Cell.Item3), true))
+            if (!AnyCellInRange(Points.Min(p => p.GridIndex.Item1), Points.Max(p => p.GridIndex.Item1), Points.Min(p => p.GridIndex.Item2), Points.Max(p => p.GridIndex.Item2), Points.Min(p => p.GridIndex.Item3), true))
             {
                 return;
             }
@@ -288,8 +288,8 @@ namespace App.Conversion
             }
             var TOTAL = Points.Count;
             //レベル
-            var min_index = Points.Min(p => p.Cell.Item3);
-            var Level = FindLevel(FrameBuilder.Grid.Levels[min_index - 1].Item1);
+            var min_index = Points.Min(p => p.GridIndex.Item3);
+            var Level = FindLevel(FrameBuilder.Grid.ZLevels[min_index - 1].Item1);
             var min_Z = Points.Min(p => p.BasePoint.Z);
 
             //傾きの有無
@@ -390,9 +390,9 @@ namespace App.Conversion
             // tilt flag.
             RevitModelHelper.TryGetPlaneFromOutline(SCodeZahyos.Select(a => a.BasePoint).ToList(), out var sss_XYZ, out var result);
 
-            var elementY = SCodeZahyos.Min(p => p.Cell.Item3);
+            var elementY = SCodeZahyos.Min(p => p.GridIndex.Item3);
             // Cell.Item3 is one-based, so the lowest cell index selects Levels[index - 1].
-            var tup = FrameBuilder.Grid.Levels[elementY - 1];
+            var tup = FrameBuilder.Grid.ZLevels[elementY - 1];
 
             var level_index = FindLevelIndexByName(tup.Item1);
 

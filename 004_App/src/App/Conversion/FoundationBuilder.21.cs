@@ -65,7 +65,7 @@ namespace App.Conversion
             iEnumParamType2 = DiffCommon.EnumParamType.部材のレベル;
             // GridIndex.Item3 is a 1-based storey number and Stories is 0-based, so storey 1 reads
             // Stories[0].
-            int iLevel = FindLevelIndexByName(FrameBuilder.Grid.Stories[sousuu.GridIndex.Item3 - 1].Item1);
+            int iLevel = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[sousuu.GridIndex.Item3 - 1].Item1);
             AddEntry(ret, StringTable.LevelParamName(), MemberRegistry.Summaries[iLevel].ExportLevel, iEnumParamType2, kind, false, true, false); //レベル
             // The offset is measured from the design level. The export level is only used for the
             // level name.
@@ -156,7 +156,7 @@ namespace App.Conversion
             MemberRegistry.ParamValue baceASection = ctrlList.Find(a => a.Key == StringTable.CoordinateParamName());
             // Value holds the current position. valA is changed to the destination if the footing
             // is moved, so the rotation axis goes through the final position.
-            var valA = ((Vector3D)baceASection.Value).ToRevitXyz();
+            var valA = ((Vector3D)baceASection.Value).ToXYZ();
 
             if (columnData.IsNameChanged)
             { // 断面
@@ -181,8 +181,8 @@ namespace App.Conversion
             bool bModFlg = false;
             if (columnData.IsSizeChanged)
             { // 位置
-                XYZ basePoint1 = ((Vector3D)baceASection.Value).ToRevitXyz();
-                XYZ toPoint1 = ((Vector3D)baceASection.Args[0]).ToRevitXyz();
+                XYZ basePoint1 = ((Vector3D)baceASection.Value).ToXYZ();
+                XYZ toPoint1 = ((Vector3D)baceASection.Args[0]).ToXYZ();
 
                 // If the move fails, the footing is deleted and placed again. bModFlg then makes
                 // every later step run as well.
@@ -275,7 +275,7 @@ namespace App.Conversion
                     if (tagData.Value != null)
                     {
                         baceASection = cts.Find(a => a.Key == StringTable.CoordinateParamName());
-                        var value = ((Vector3D)baceASection.Value).ToRevitXyz();
+                        var value = ((Vector3D)baceASection.Value).ToXYZ();
 
                         if (columnData.IsNameChanged)
                         { // 断面
@@ -288,8 +288,8 @@ namespace App.Conversion
                         bool bModFlg2 = false;
                         if (columnData.IsSizeChanged)
                         { // 位置
-                            XYZ basePoint = ((Vector3D)baceASection.Value).ToRevitXyz();
-                            XYZ toPoint = ((Vector3D)baceASection.Args[0]).ToRevitXyz();
+                            XYZ basePoint = ((Vector3D)baceASection.Value).ToXYZ();
+                            XYZ toPoint = ((Vector3D)baceASection.Args[0]).ToXYZ();
 
                             if (!MoveFamilyBy(ref kyes, basePoint, toPoint))
                             {
@@ -371,7 +371,7 @@ namespace App.Conversion
                     Family pileFamily = RevitModelHelper.FindFamilyByName(mtsouPile.FamilyName);
                     string typeName = (string)cts.Find(a => a.Key == StringTable.Fragment4054Len8()).Value;
                     FamilySymbol pileSymbol = RevitModelHelper.FindFamilySymbolByName(pileFamily, typeName);
-                    XYZ position = ((Vector3D)cts.Find(a => a.Key == StringTable.CoordinateParamName()).Value).ToRevitXyz();
+                    XYZ position = ((Vector3D)cts.Find(a => a.Key == StringTable.CoordinateParamName()).Value).ToXYZ();
                     double dOffsetLength = (double)cts.Find(a => a.Key == StringTable.OffsetParamName()).Value;
                     int levelIndexInt = (int)cts.Find(a => a.Key == StringTable.LevelIndexParamName()).Value;
                     Level cLevel = RevitModelHelper.Levels[levelIndexInt];

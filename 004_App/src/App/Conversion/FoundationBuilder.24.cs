@@ -262,7 +262,7 @@ namespace App.Conversion
 				{
 					// Shifts under 0.1 count as zero and the element is not moved, but the
 					// analytical outline is still refreshed below.
-					bool flag3 = !GeometryFuncs.GeometryUtils.lc(s, new XYZ(), 0.1);
+					bool flag3 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(s, new XYZ(), 0.1);
 					if (flag3)
 					{
 						bool flag4 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
@@ -311,7 +311,7 @@ namespace App.Conversion
 						bool flag9 = FoundationBuilder.ComputeOffset(k2, m2, out t);
 						if (flag9)
 						{
-							bool flag10 = !GeometryFuncs.GeometryUtils.lc(t, new XYZ(), 0.1);
+							bool flag10 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(t, new XYZ(), 0.1);
 							if (flag10)
 							{
 								try
@@ -568,7 +568,7 @@ namespace App.Conversion
 
 		internal static int FindDiffIndex(double z)
 		{
-			List<double> diffList = (from x in FrameBuilder.Grid.bwx
+			List<double> diffList = (from x in FrameBuilder.Grid.ZLevels
 									 select Math.Abs(x.Item2 - z)).ToList<double>();
 			// One-based index of the grid entry whose Item2 is closest to z; ties go to the first.
 			// Returns 0 when the grid list is empty, since FindIndex gives −1.

@@ -1028,12 +1028,12 @@ namespace App.Conversion
 			/// </summary>
 			internal XYZ ConvertDiffPointToXyz(DiffCommon.Vector3D @as)
 			{
-				return @as.ToRevitXyz();
+				return @as.ToXYZ();
 			}
 
 			internal XYZ ConvertDiffPointToXyzAlternate(DiffCommon.Vector3D @as)
 			{
-				return @as.ToRevitXyz();
+				return @as.ToXYZ();
 			}
 		}
 	}

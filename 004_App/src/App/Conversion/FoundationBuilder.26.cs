@@ -550,12 +550,12 @@ internal partial class FoundationBuilder
 
         internal XYZ ToDiffXyzFifth(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal XYZ ToRevitXyz(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal void DeleteElement(ElementId id)
@@ -707,12 +707,12 @@ internal partial class FoundationBuilder
 
         internal XYZ GetZ(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal XYZ GetZAlt(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal bool IsKindThetaSixth(MemberRegistry.ParamValue param)

@@ -352,7 +352,7 @@ namespace App.Conversion
                         // Points are read at indices 1 to 8, which is also 1-based. Each point is
                         // compared with the one four places later, so 1 with 5, 2 with 6, 3 with 7
                         // and 4 with 8, pairing the first four points with the last four.
-                        bool flag3 = GeometryFuncs.GeometryUtils.lc(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[4], toList[8], 1.0);
+                        bool flag3 = GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[4], toList[8], 1.0);
                         if (flag3)
                         {
                             return false;

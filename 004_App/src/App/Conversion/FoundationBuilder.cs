@@ -93,7 +93,7 @@ namespace App.Conversion
                 // Reuses the renamed existing levels in elevation order: job level i takes over
                 // the i-th lowest existing level, and new levels are made only once existing ones
                 // run out. Elements hosted on reused levels keep their host.
-                foreach (var level in FrameBuilder.Grid.Levels.Select((x, i) => (x, i)))
+                foreach (var level in FrameBuilder.Grid.ZLevels.Select((x, i) => (x, i)))
                 {
                     (string name, double elevation) = level.x;
                     int index = level.i;
@@ -116,7 +116,7 @@ namespace App.Conversion
                 }
 
                 //余分なレベルを削除
-                List<ElementId> lstDel = lstLevel.Where((x, i) => i >= FrameBuilder.Grid.Levels.Count()).Select(x => x.Id).ToList();
+                List<ElementId> lstDel = lstLevel.Where((x, i) => i >= FrameBuilder.Grid.ZLevels.Count()).Select(x => x.Id).ToList();
                 RevitModelHelper.Document.Delete(lstDel);
 
                 tran.Commit();
@@ -153,7 +153,7 @@ namespace App.Conversion
                 RevitModelHelper.Document.Delete(lstID);
 
                 bool flag2 = true;
-                foreach (var level in FrameBuilder.Grid.Levels)
+                foreach (var level in FrameBuilder.Grid.ZLevels)
                 {
                     if (flag2)
                     {
@@ -209,7 +209,7 @@ namespace App.Conversion
 
                     // The vertical extent covers the lowest to the highest job level with 2000 of
                     // margin at each end; Min and Max throw if there are no levels.
-                    grid.SetVerticalExtents((FrameBuilder.Grid.Levels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.Levels.Max(x => x.Item2) + 2000).Toft());
+                    grid.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.ZLevels.Max(x => x.Item2) + 2000).Toft());
                 }
 
                 foreach (var data in FrameBuilder.Grid.YAxes)
@@ -220,7 +220,7 @@ namespace App.Conversion
                     Grid grid = Grid.Create(RevitModelHelper.Document, Line.CreateBound(p1.Toft(), p2.Toft()));
                     grid.Name = data.Item1;
 
-                    grid.SetVerticalExtents((FrameBuilder.Grid.Levels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.Levels.Max(x => x.Item2) + 2000).Toft());
+                    grid.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.ZLevels.Max(x => x.Item2) + 2000).Toft());
                 }
 
                 tran.Commit();

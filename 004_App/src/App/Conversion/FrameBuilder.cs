@@ -377,7 +377,7 @@ namespace App.Conversion
                     XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
                     // When the node points coincide within the tolerance, the section centres are
                     // used as the adjusted points.
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = pSTxyz;
                         eXyzp = pEDxyz;
@@ -452,7 +452,7 @@ namespace App.Conversion
                     var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     // 格納
                     XYZ sXyzp = pSTxyz; XYZ eXyzp = pEDxyz;
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = sXyz;
                         eXyzp = eXyz;
@@ -523,7 +523,7 @@ namespace App.Conversion
                 var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                 // 格納
                 XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
-                if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                 {
                     sXyzp = pSTxyz;
                     eXyzp = pEDxyz;
@@ -613,7 +613,7 @@ namespace App.Conversion
                     JobLoader.GetPinPoints(poly3D, VALDANIAExt.GetStartPinFix(key), VALDANIAExt.GetEndPinFix(key), kind, out sta, out ed, false);
 
                     XYZ sXyzp = startXyz; XYZ eXyzp = endXyz;
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = sta;
                         eXyzp = ed;
@@ -768,7 +768,7 @@ namespace App.Conversion
                 XYZ sXyzp = startXyz; XYZ eXyzp = endXyz;
                 // The argument order is reversed here compared with the other members. The
                 // coincidence test is assumed symmetric.
-                if (GeometryFuncs.GeometryUtils.lc(eXyzp, sXyzp, 1))
+                if (GeometryFuncs.GeometryUtils.IsAlmostEqual(eXyzp, sXyzp, 1))
                 {
                     sXyzp = startPos;
                     eXyzp = endPos;
@@ -906,7 +906,7 @@ namespace App.Conversion
                 {
                     for (int b = a + 1; b < nodes.Count; b++)
                     {
-                        if (GeometryFuncs.GeometryUtils.lc(nodes[a].Pos, nodes[b].Pos, 1))
+                        if (GeometryFuncs.GeometryUtils.IsAlmostEqual(nodes[a].Pos, nodes[b].Pos, 1))
                         {
                             distinct = false;
                             break;
@@ -1040,7 +1040,7 @@ namespace App.Conversion
                     // If the two projected ends coincide, the result is dropped and the beam stays
                     // unresolved. It is then retried on the next pass and falls back to base
                     // points if it never succeeds.
-                    if (GeometryFuncs.GeometryUtils.lc(member.Ends[0].AdjustedPoint, member.Ends[1].AdjustedPoint, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[0].AdjustedPoint, member.Ends[1].AdjustedPoint, 1))
                     {
                         member.Ends[0].AdjustedPoint = null;
                         member.Ends[1].AdjustedPoint = null;
@@ -1082,7 +1082,7 @@ namespace App.Conversion
                 {
                     for (int j = i + 1; j < member.Ends.Count; j++)
                     {
-                        if (GeometryFuncs.GeometryUtils.lc(member.Ends[i].Point, member.Ends[j].Point, 1))
+                        if (GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[i].Point, member.Ends[j].Point, 1))
                         {
                             distinct = false;
                             break;
@@ -1092,16 +1092,16 @@ namespace App.Conversion
                 if (distinct)
                 {
                     if (!RevitModelHelper.TryGetPlaneFromOutline(member.Ends.Select(_ => _.Point).ToList(), out XYZ _, out int _))
-                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
                     else
-                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.Point));
+                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.Point));
                 }
                 else
-                    member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                    member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
             }
             foreach (var member in Members.Where(_ => _.MemberType == EnumBuzai.雑壁))
             {
-                member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
             }
             if (AppState.CurrentTransType == EnumTransType.差分変換 || AppState.IsAzs)
             {
@@ -1150,7 +1150,7 @@ namespace App.Conversion
                         // adjusted points of the beams.
                         GeometryUtils.IntersectSegments(beam1.Ends[0].AdjustedPoint, beam1.Ends[1].AdjustedPoint, beam2.Ends[0].AdjustedPoint, beam2.Ends[1].AdjustedPoint, out _, out _, out _, out double len, true, false);
                         member.Ends[l].AdjustedPoint = beam2.Ends[0].AdjustedPoint + len * (beam2.Ends[1].AdjustedPoint - beam2.Ends[0].AdjustedPoint).Normalize();
-                        if (l > 0 && GeometryFuncs.GeometryUtils.lc(member.Ends[l - 1].AdjustedPoint, member.Ends[l].AdjustedPoint, 1))
+                        if (l > 0 && GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[l - 1].AdjustedPoint, member.Ends[l].AdjustedPoint, 1))
                         {
                             foreach (var end in member.Ends)
                                 end.AdjustedPoint = end.BasePoint;

@@ -129,6 +129,9 @@ namespace App.Conversion
             return height;
         }
 
+        //2つの単位ベクトルが同じ向きか（差の長さが許容値以内）
+        internal static bool IsParallel(XYZ unit1, XYZ unit2, double tolerance) => (unit1 - unit2).GetLength() <= tolerance;
+
         //同一直線上の座標を除いた頂点リストを返す
         internal static List<XYZ> RemoveCollinearPoints(List<XYZ> points)
         {

@@ -443,14 +443,14 @@ namespace App.Conversion
       if (firstMembers.Any())
       {
         FrameBuilder.FrameMember member = firstMembers[0];
-        GeometryUtils.IntersectSegmentsWithPoints(member.Ends[0].byd, member.Ends[1].byd, start, end, out _, out _, out _, out _, out _, out XYZ inter, true);
+        GeometryUtils.IntersectSegmentsWithPoints(member.Ends[0].BasePoint, member.Ends[1].BasePoint, start, end, out _, out _, out _, out _, out _, out XYZ inter, true);
         return inter;
       }
       secondMembers = connected.Where(x => x.HaiFile == StringTable.Я() || x.HaiFile == StringTable.а()).ToList().Select(x => FrameBuilder.Members.Find(member => member.Guid == x.GUID)).Where(x => x != null).ToList().Where(x => x.Kind == enumKind).ToList();
       if (secondMembers.Any())
       {
         FrameBuilder.FrameMember member2 = secondMembers[0];
-        GeometryUtils.IntersectSegmentsWithPoints(member2.Ends[0].byd, member2.Ends[1].byd, start, end, out _, out _, out _, out _, out _, out XYZ inter2, true);
+        GeometryUtils.IntersectSegmentsWithPoints(member2.Ends[0].BasePoint, member2.Ends[1].BasePoint, start, end, out _, out _, out _, out _, out _, out XYZ inter2, true);
         return inter2;
       }
 

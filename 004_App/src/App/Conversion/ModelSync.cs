@@ -28,7 +28,7 @@ namespace App.Conversion
             ModelViewer.FloorNames = FrameBuilder.Grid.XAxes.Select(k => k.Item1).ToList();
             ModelViewer.FrameXNames = FrameBuilder.Grid.YAxes.Select(k => k.Item1).ToList();
             // Levels are listed highest elevation first.
-            ModelViewer.FrameYNames = FrameBuilder.Grid.Levels.OrderByDescending(k => k.Item2).Select(k => k.Item1).ToList();
+            ModelViewer.FrameYNames = FrameBuilder.Grid.ZLevels.OrderByDescending(k => k.Item2).Select(k => k.Item1).ToList();
 
             ModelViewer.Members = new List<ModelViewer.StructMember>();
 
@@ -57,7 +57,7 @@ namespace App.Conversion
 
                     var levName = clmSB.LevelName;
 
-                    var bn = new ModelViewer.StructMember(sLocations.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(), eBuzai1, clmSB.Guid, clmSB.Mark, levName, XANames, YANames);
+                    var bn = new ModelViewer.StructMember(sLocations.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(), eBuzai1, clmSB.Guid, clmSB.Mark, levName, XANames, YANames);
 
                     ModelViewer.Members.Add(bn);
                 }
@@ -435,7 +435,7 @@ namespace App.Conversion
 
                     grid1.Name = xx.Item1;
 
-                    grid1.SetVerticalExtents((FrameBuilder.Grid.Levels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.Levels.Max(k => k.Item2) + 2000.0).Toft());
+                    grid1.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
                 }
 
                 foreach (var xx in FrameBuilder.Grid.YAxes)
@@ -444,7 +444,7 @@ namespace App.Conversion
                     var xsTs = new XYZ(FrameBuilder.Grid.XAxes.Last().Item2 + 2000, xx.Item2, 0);
 
                     // Y grids are not renamed here, so they keep the names Revit assigns.
-                    Grid.Create(RevitModelHelper.Document, Line.CreateBound(xsBs.Toft(), xsTs.Toft())).SetVerticalExtents((FrameBuilder.Grid.Levels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.Levels.Max(k => k.Item2) + 2000.0).Toft());
+                    Grid.Create(RevitModelHelper.Document, Line.CreateBound(xsBs.Toft(), xsTs.Toft())).SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
                 }
 
                 tg.Commit();
@@ -675,8 +675,8 @@ namespace App.Conversion
                 return true;
             }
 
-            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item1 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.ZRange.Item1 - 1].Item2);
-            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item2 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.ZRange.Item2 - 1].Item2);
+            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item1 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.ZRange.Item1 - 1].Item2);
+            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item2 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.ZRange.Item2 - 1].Item2);
 
             foreach (var point in points)
             {
@@ -739,7 +739,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        basku[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        basku[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         inetB,
                         basku[0].Mark,
                         dato1,
@@ -792,7 +792,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        guit[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        guit[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         inetB,
                         guit[0].Mark,
                         doto,
@@ -836,7 +836,7 @@ namespace App.Conversion
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         inetB,
                         iik[0].Mark,
                         toLavbrDsbSintm,
@@ -878,9 +878,9 @@ namespace App.Conversion
             {
                 var basePoints = (List<XYZ>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
 
-                var offset = GeometryFuncs.GeometryUtils.ToVector(((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextUpsilon()).Values[0]).Select(k => k.ToRevitXYZ()).ToList().ToXY()[0] - basePoints[0]);
+                var offset = GeometryFuncs.GeometryUtils.ToVector3D(((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextUpsilon()).Values[0]).Select(k => k.ToXYZ()).ToList().ToXY()[0] - basePoints[0]);
 
-                if (offset.IsNearlyEqual(new Vector3D(0, 0, 0), 10))
+                if (offset.IsNear(new Vector3D(0, 0, 0), 10))
                 {
                     return;
                 }
@@ -893,14 +893,14 @@ namespace App.Conversion
 
                 var ends = new Vector3D[]
                 {
-                    GeometryFuncs.GeometryUtils.ToVector(points[0]).ToPlanar() + offset,
-                    GeometryFuncs.GeometryUtils.ToVector(points[1]).ToPlanar() + offset
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[0]).ToPlanar() + offset,
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[1]).ToPlanar() + offset
                 };
 
                 var tops = new Vector3D[]
                 {
-                    GeometryFuncs.GeometryUtils.ToVector(points[0]).ToPlanar() + heights[0].ZValue * new Vector3D(0, 0, 1) + offset,
-                    GeometryFuncs.GeometryUtils.ToVector(points[1]).ToPlanar() + heights[1].ZValue * new Vector3D(0, 0, 1) + offset
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[0]).ToPlanar() + heights[0].ZValue * new Vector3D(0, 0, 1) + offset,
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[1]).ToPlanar() + heights[1].ZValue * new Vector3D(0, 0, 1) + offset
                 };
 
                 endParam.Entries = new List<(string, object)> { (StringTable.TextZeta(), ends) };
@@ -913,14 +913,14 @@ namespace App.Conversion
             // are put in the same direction. Offsets within 1 count as none.
             var baseLine = (List<XYZ>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
 
-            var targetLine = ((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextZeta()).Values[0]).Select(k => k.ToRevitXYZ()).ToList();
+            var targetLine = ((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextZeta()).Values[0]).Select(k => k.ToXYZ()).ToList();
 
             AlignEndpoints(baseLine, ref targetLine);
 
             var startOffset = targetLine[0] - baseLine[0];
             var endOffset = targetLine[1] - baseLine[1];
 
-            if (GeometryFuncs.GeometryUtils.IsNearlyEqual(startOffset, new XYZ(), 1) && GeometryFuncs.GeometryUtils.IsNearlyEqual(endOffset, new XYZ(), 1))
+            if (GeometryFuncs.GeometryUtils.IsAlmostEqual(startOffset, new XYZ(), 1) && GeometryFuncs.GeometryUtils.IsAlmostEqual(endOffset, new XYZ(), 1))
             {
                 return;
             }
@@ -936,7 +936,7 @@ namespace App.Conversion
             var movedStart = configLine[0] + startOffset;
             var movedEnd = configLine[1] + endOffset;
 
-            var moved = new List<XYZ> { movedStart, movedEnd }.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList();
+            var moved = new List<XYZ> { movedStart, movedEnd }.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList();
 
             endsParam.Entries = new List<(string, object)> { (StringTable.TextZeta(), moved) };
         }
@@ -985,7 +985,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        baska.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        baska.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
                         baska.Mark,
                         dato1,
@@ -1042,7 +1042,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        wkGui1.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        wkGui1.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
                         wkGui1.Mark,
                         doto,
@@ -1081,7 +1081,7 @@ namespace App.Conversion
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        iik.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
                         iik.Mark,
                         toLavbrDsbSintm,
@@ -1120,7 +1120,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                             new ModelViewer.StructMember(
-                            iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                            iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                             kiso,
                             iik[0].Mark,
                             toLavbrDsbSintm,
@@ -1172,7 +1172,7 @@ namespace App.Conversion
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        wkGui1[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        wkGui1[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
                         wkGui1[0].Mark,
                         doto,
@@ -1212,7 +1212,7 @@ namespace App.Conversion
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector(k)).ToList(),
+                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
                         iik[0].Mark,
                         toLavbrDsbSintm,

@@ -157,13 +157,13 @@ namespace App.Conversion
                 // Beam groups 0 to 3 use only RC or SRC members and take the first record of each
                 // group. Floors in group 4 use bcq as it is, with no kind or role filter.
                 List<RebarModelHelper.MemberRecord> famwArr =
-                    0 <= e && e <= 1 ? ModelSync.CurrentGroups.bcm.Where(f =>
+                    0 <= e && e <= 1 ? ModelSync.CurrentGroups.BeamGroups.Where(f =>
                           enumBuzaiList.Contains(f[0].Kind) &&
                           (f[0].Role == EnumKind.RC || f[0].Role == EnumKind.SRC)).Select(f => f[0]).ToList() :
-                    2 <= e && e <= 3 ? ModelSync.CurrentGroups.bcn.Where(f =>
+                    2 <= e && e <= 3 ? ModelSync.CurrentGroups.SubBeamGroups.Where(f =>
                           enumBuzaiList.Contains(f[0].Kind) &&
                           (f[0].Role == EnumKind.RC || f[0].Role == EnumKind.SRC)).Select(f => f[0]).ToList() :
-                    e == 4 ? ModelSync.CurrentGroups.bcq :
+                    e == 4 ? ModelSync.CurrentGroups.SlabFrames :
                     new List<RebarModelHelper.MemberRecord>();
 
                 foreach (RebarModelHelper.MemberRecord famw in famwArr)

@@ -303,11 +303,11 @@ namespace App.Conversion
 
                     // The family-sequence search runs over every member set before each section is
                     // processed.
-                    ModelSync.CurrentGroups.MemberSets.Where(entry.MatchesFamilySequence).ToList();
+                    ModelSync.CurrentGroups.ColumnGroups.Where(entry.MatchesFamilySequence).ToList();
                     // Find returns null when no member set matches this section; the group[0]
                     // reads below would then throw and the catch would stop every remaining
                     // section.
-                    RevitModelHelper.MemberRecord[] group = ModelSync.CurrentGroups.MemberSets.Find(entry.MatchesFamilySequenceB);
+                    RevitModelHelper.MemberRecord[] group = ModelSync.CurrentGroups.ColumnGroups.Find(entry.MatchesFamilySequenceB);
 
                     // One family lets ExtEnum.IsRc decide the kind, two families always mean SRC,
                     // and any other count is Other, which no branch below writes.
@@ -345,7 +345,7 @@ namespace App.Conversion
                         // default value; otherwise the four cover fields keep their defaults.
                         if (mamed == default)
                         {
-                            this.ReadRcSectionSizes(mqp.Params, mqp.Family, out ow.depth_cover_start_X, out ow.depth_cover_end_X, out ow.depth_cover_start_Y, out ow.depth_cover_end_Y);
+                            this.ReadRcSectionSizes(mqp.Parameters, mqp.Family, out ow.depth_cover_start_X, out ow.depth_cover_end_X, out ow.depth_cover_start_Y, out ow.depth_cover_end_Y);
                         }
 
                         ow.StbSecFigure = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass();

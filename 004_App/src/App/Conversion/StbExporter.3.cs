@@ -161,7 +161,7 @@ namespace App.Conversion
             var progressText = StringTable.ReadTextAt13266Length6();
             // Only groups for which sb() is at least two are exported; with none, the method
             // returns true without touching the column list.
-            List<RevitModelHelper.MemberRecord[]> groups = ModelSync.CurrentGroups.bcl.Where((members) => members.sb() >= 2).ToList();
+            List<RevitModelHelper.MemberRecord[]> groups = ModelSync.CurrentGroups.ColumnGroups.Where((members) => members.sb() >= 2).ToList();
             if (!groups.Any())
             {
                 return succeeded;
@@ -184,12 +184,12 @@ namespace App.Conversion
                     paramSet.insParamList = new List<FoundationBuilder.ParamEntry>();
                     members.ToList().ForEach(paramSet.AddParams);
                     List<FoundationBuilder.ParamEntry> list = paramSet.insParamList;
-                    string guid = (string)members[0].box.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.cdl()).Values[0];
+                    string guid = (string)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.cdl()).Values[0];
                     // May rewrite guid so all elements of the group share one value before it is
                     // written to the column.
                     AssignSharedGuid(ref guid, members.Select((member) => DelegateCache.Instance.GetElement(member)).ToList());
                     List<XYZ> basePoints =
-                        (List<XYZ>)members[0].box.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.bou()).Values[0];
+                        (List<XYZ>)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.bou()).Values[0];
                     // Stored base points are used only when exactly two exist; otherwise the
                     // member's own end points serve, so both offsets come out zero.
                     XYZ bottomPoint = ((basePoints.Count == 2) ? basePoints[0] : members[0].Points[0]);

@@ -39,8 +39,8 @@ namespace App.Conversion
             List<SectionInfo> se = AllSections.Where(DelegateCache.Instance.IsGirderOrBeam).ToList();
 
             // モデリング対象フレームファミリデータのリストを取得
-            List<RevitModelHelper.MemberRecord[]> ve = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.GirderFrames);
-            ve.AddRange(ModelSync.CurrentGroups.BeamFrames);
+            List<RevitModelHelper.MemberRecord[]> ve = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.BeamGroups);
+            ve.AddRange(ModelSync.CurrentGroups.SubBeamGroups);
 
             // Each list is created only when at least one section of that kind exists, so the Add
             // calls below rely on the same EnumKind test having already run on the full section

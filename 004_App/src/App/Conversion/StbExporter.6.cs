@@ -21,7 +21,7 @@ namespace App.Conversion
 			var noKoujiBusyouStr = StringTable.ReadTextAt7804Length6();
 
 			// 壁部材の対象部材がない場合は制御を戻す
-			if (!ModelSync.CurrentGroups.Walls.Any())
+			if (!ModelSync.CurrentGroups.WallFrames.Any())
 			{
 				// With no walls, the wall and opening-section lists are left untouched and the
 				// result is success.
@@ -48,10 +48,10 @@ namespace App.Conversion
 				StbData.StbModel.StbSections.StbSecOpens_RC.Add(openRcSection);
 
 				// プログレスバーの初期化
-				var maximum = ModelSync.CurrentGroups.Walls.Count;
+				var maximum = ModelSync.CurrentGroups.WallFrames.Count;
 				f.progressBar.Maximum = maximum;
 
-				foreach (var (wallInfo, index) in ModelSync.CurrentGroups.Walls.Select((value, index) => (value, index)))
+				foreach (var (wallInfo, index) in ModelSync.CurrentGroups.WallFrames.Select((value, index) => (value, index)))
 				{
 					// Progress is 1-based so the last wall shows maximum/maximum.
 					f.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(noKoujiBusyouStr, index + 1, maximum), "", "");

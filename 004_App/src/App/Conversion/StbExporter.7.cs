@@ -219,16 +219,16 @@ namespace App.Conversion
             // With no slabs the method returns true and leaves StbSlabs untouched, so an earlier
             // list survives. Any slab present replaces the list with a new empty one before
             // filling.
-            if (!ModelSync.CurrentGroups.Slabs.Any()) return result;
+            if (!ModelSync.CurrentGroups.SlabFrames.Any()) return result;
             StbData.StbModel.StbMembers.StbSlabs = new List<STBclass14.StbModelClass.StbMembersClass.StbSlab>();
             try
             {
-                int count = ModelSync.CurrentGroups.Slabs.Count;
+                int count = ModelSync.CurrentGroups.SlabFrames.Count;
                 progress.progressBar.Maximum = count;
 
                 // Select pairs each slab with its zero-based position k. Progress shows k + 1, so
                 // with 5 slabs it reports 1 through 5, matching the Maximum set above.
-                foreach (var (slab, k) in ModelSync.CurrentGroups.Slabs.Select((x, y) => (x, y)))
+                foreach (var (slab, k) in ModelSync.CurrentGroups.SlabFrames.Select((x, y) => (x, y)))
                 {
                     progress.AdvanceProgress(k + 1, FoundationBuilder.FormatCountText(title, k + 1, count), "", "");
 

@@ -805,7 +805,7 @@ namespace App.Conversion {
 
             internal Autodesk.Revit.DB.XYZ ToRevitXyz(DiffCommon.Vector3D f)
             {
-                return f.eot();
+                return f.ToXYZ();
             }
 
             internal bool HasParamI(FoundationBuilder.ParamEntry f)
@@ -845,7 +845,7 @@ namespace App.Conversion {
 
             internal Autodesk.Revit.DB.XYZ ToRevitXyzAlt(DiffCommon.Vector3D f)
             {
-                return f.eot();
+                return f.ToXYZ();
             }
         }
 
@@ -1054,7 +1054,7 @@ namespace App.Conversion {
             /// </summary>
             internal void AddParams(RevitModelHelper.MemberRecord f)
             {
-                this.insParamList.AddRange(f.box);
+                this.insParamList.AddRange(f.Parameters);
             }
         }
 
@@ -1115,7 +1115,7 @@ namespace App.Conversion {
 
             internal void AddParams(RevitModelHelper.MemberRecord f)
             {
-                this.insParamList.AddRange(f.box);
+                this.insParamList.AddRange(f.Parameters);
             }
 
             /// <summary>
@@ -1145,7 +1145,7 @@ namespace App.Conversion {
 
             internal void AddParams(RevitModelHelper.MemberRecord f)
             {
-                this.insParamList.AddRange(f.box);
+                this.insParamList.AddRange(f.Parameters);
             }
         }
 

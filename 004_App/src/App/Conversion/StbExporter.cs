@@ -70,7 +70,7 @@ internal partial class StbExporter
 	{
 		ElementCounter = 1;
 		AllSections = new List<SectionInfo>();
-		foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.bcl)
+		foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.ColumnGroups)
 		{
 			ColumnGroupDraft column = new ColumnGroupDraft();
 			column.uniqueInfo = new SectionInfo.FamilyKey(JoinNames(members.Select(DelegateCache.Instance.GetOrigin).ToArray()), members[0].Note);
@@ -90,7 +90,7 @@ internal partial class StbExporter
 		// The beam flag on SectionInfo is set only for pass 1.
 		while (option.Value < 2)
 		{
-			foreach (RevitModelHelper.MemberRecord[] members in (option.Value == 0) ? ModelSync.CurrentGroups.bcm : ModelSync.CurrentGroups.bcn)
+			foreach (RevitModelHelper.MemberRecord[] members in (option.Value == 0) ? ModelSync.CurrentGroups.BeamGroups : ModelSync.CurrentGroups.SubBeamGroups)
 			{
 				FamilyTypeMatcherB matcher = new FamilyTypeMatcherB();
 				matcher.option = option;
@@ -114,7 +114,7 @@ internal partial class StbExporter
 			}
 			option.Value++;
 		}
-		foreach (RevitModelHelper.MemberRecord brace in ModelSync.CurrentGroups.bco)
+		foreach (RevitModelHelper.MemberRecord brace in ModelSync.CurrentGroups.BraceFrames)
 		{
 			BraceGroupDraft draft = new BraceGroupDraft();
 			draft.uniqueInfo = new SectionInfo.FamilyKey(brace.ExportValue, brace.Note);
@@ -129,7 +129,7 @@ internal partial class StbExporter
 			}
 			brace.SectionIndex = section.Serial;
 		}
-		foreach (RevitModelHelper.MemberRecord wall in ModelSync.CurrentGroups.bcp)
+		foreach (RevitModelHelper.MemberRecord wall in ModelSync.CurrentGroups.WallFrames)
 		{
 			FamilyTypeMatcherD matcher = new FamilyTypeMatcherD();
 			matcher.uniqueInfo = new SectionInfo.FamilyKey(wall.ExportValue, wall.Note);
@@ -143,7 +143,7 @@ internal partial class StbExporter
 			}
 			wall.SectionIndex = section.Serial;
 		}
-		foreach (RevitModelHelper.MemberRecord slab in ModelSync.CurrentGroups.bcq)
+		foreach (RevitModelHelper.MemberRecord slab in ModelSync.CurrentGroups.SlabFrames)
 		{
 			FamilyTypeMatcherE matcher = new FamilyTypeMatcherE();
 			matcher.uniqueInfo = new SectionInfo.FamilyKey(slab.ExportValue, "");
@@ -221,7 +221,7 @@ internal partial class StbExporter
 			context.Axes.Insert(0, default(MakeToriJiku.amFloorStructure));
 			List<MakeToriJiku.amColumnStructure> columns = new List<MakeToriJiku.amColumnStructure>();
 			columns.Add(default(MakeToriJiku.amColumnStructure));
-			foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.bcl.Where(DelegateCache.Instance.IsNotStud))
+			foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.ColumnGroups.Where(DelegateCache.Instance.IsNotStud))
 			{
 				XYZ bottom = members[0].Nodes[0];
 				XYZ top = members[0].Nodes[1];
@@ -238,7 +238,7 @@ internal partial class StbExporter
 			makeToriJiku.SetFloor(context.Axes.ToArray());
 			List<MakeToriJiku.amGirderStructure> girders = new List<MakeToriJiku.amGirderStructure>();
 			girders.Add(default(MakeToriJiku.amGirderStructure));
-			foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.bcm.Where(DelegateCache.Instance.IsBeamLike))
+			foreach (RevitModelHelper.MemberRecord[] members in ModelSync.CurrentGroups.BeamGroups.Where(DelegateCache.Instance.IsBeamLike))
 			{
 				BeamNameFilter filter = new BeamNameFilter();
 				filter.Beams = members;

@@ -278,7 +278,7 @@ namespace App.Conversion
                 return true;
             }
 
-            var items = FrameBuilder.Members.Where(r => r.bf).ToList();
+            var items = FrameBuilder.Members.Where(r => r.IsFoundation).ToList();
             int count = items.Count;
             progress.progressBar.Maximum = count;
             foreach (var (member, i) in items.Select((member, i) => (member, i)))
@@ -293,16 +293,16 @@ namespace App.Conversion
         {
             // Members whose cell position fails IsCellTupleAllowed are skipped. bya supplies the
             // X, Y and Z grid indices used for the level lookup and the join key.
-            if (!IsCellTupleAllowed(member.Ends[0].bya, false)) { return; }
+            if (!IsCellTupleAllowed(member.Ends[0].GridIndex, false)) { return; }
 
-            var pos20 = member.Ends[0].bya.Item1;
-            var pos21 = member.Ends[0].bya.Item2;
-            var pos22 = member.Ends[0].bya.Item3;
+            var pos20 = member.Ends[0].GridIndex.Item1;
+            var pos21 = member.Ends[0].GridIndex.Item2;
+            var pos22 = member.Ends[0].GridIndex.Item3;
             var fffsta = JobData.FFFSTA[member.TypeIndex];
             CreatePileInstances(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, out var rvtItems_kui);
             // Piles are placed before the footing. If the footing is not created, the piles
             // already placed stay ungrouped.
-            if (!CreateFootingInstance(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, member.MainPolygon, member.Ends[0].byd, out var rvtItem)) { return; }
+            if (!CreateFootingInstance(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, member.MainPolygon, member.Ends[0].BasePoint, out var rvtItem)) { return; }
 
             //同一位置の部材があれば基礎と結合
             var keyBasePlate = $"{pos20}{StringTable.Fragment4704Len2()}{pos21}{StringTable.Fragment4704Len2()}{pos22}";
@@ -353,8 +353,8 @@ namespace App.Conversion
 
             // pos22 is 1-based, so the grid level table bwx is indexed with pos22 - 1. Item1 gives
             // the level and Item2 the height subtracted to get the offset.
-            var level = FindLevel(FrameBuilder.Grid.bwx[pos22 - 1].Item1);
-            var s = point.Z - FrameBuilder.Grid.bwx[pos22 - 1].Item2;
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
+            var s = point.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2;
             // The document is regenerated before each placement so that lookups and levels reflect
             // earlier edits in the same transaction.
             RevitModelHelper.Document.Regenerate();
@@ -425,7 +425,7 @@ namespace App.Conversion
                 return true;
             }
 
-            var level = FindLevel(FrameBuilder.Grid.bwx[pos22 - 1].Item1);
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
             var f = RevitModelHelper.FindFamilyByName(tL.FamilyName);
             string name = BuildLabel(mark, -1, true, EnumOCI.no);
             var ft = RevitModelHelper.FindFamilySymbolByName(f, name);
@@ -437,7 +437,7 @@ namespace App.Conversion
                 var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.bkt;
                 // The offset is taken from the level height and also lowered by the pile depth
                 // KUIDep.
-                var s = p.Z - FrameBuilder.Grid.bwx[pos22 - 1].Item2 - fffsta.KUIDep;
+                var s = p.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2 - fffsta.KUIDep;
                 RevitModelHelper.Document.Regenerate();
                 var g = RevitModelHelper.CreateFoundationInstance(ft, p.Toft(), level, s);
                 RevitModelHelper.SetParameterValue(g.LookupParameter(StringTable.Θ()), guid, true, false, false);
@@ -487,8 +487,8 @@ namespace App.Conversion
             res.Add(new ParamEntry(StringTable.Fragment4054Len8(), pc.Name, etype, pt, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.eok(xyz.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.eok(xyz), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(xyz.ToXY()), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(xyz), etype, pt, false, false, false));
 
             AddGroupWithMode(res, col, pc, StringTable.В(), etype, pt, false, true);
             AddGroupWithMode(res, col, pc, StringTable.Ө(), etype, pt, false, true);
@@ -532,8 +532,8 @@ namespace App.Conversion
             res.Add(new ParamEntry(StringTable.Fragment4054Len8(), g.Name, etype, pt, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.eok(h.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.eok(h), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(h.ToXY()), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(h), etype, pt, false, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(g.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());

@@ -383,8 +383,8 @@ namespace App.Project
                     {
                         // Revit XYZ points are converted to Vector3D so the same point matcher and
                         // tolerance apply.
-                        var t1 = (Value as List<XYZ>).Select(p => GeometryUtils.ToVector3D(p)).ToArray();
-                        var t2 = (Args[0] as List<XYZ>).Select(p => GeometryUtils.ToVector3D(p)).ToArray();
+                        var t1 = (Value as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
+                        var t2 = (Args[0] as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
                         return LevelComparer.PointsMatch(t1, t2, num);
                     }
                     else if (this.Value.GetType() == typeof(double) && this.Args.GetType() == typeof(List<double>))

@@ -223,9 +223,9 @@ namespace App.Project
         /// <param name="sou">入力座標データ</param>
         /// <param name="tmat">座標変換行列(回転＋移動)</param>
         internal static Vector3D TransformPoint(Vector3D sou, double[,] tmat) => new Vector3D(
-                        sou.nz * tmat[1, 1] + sou.oa * tmat[1, 2] + sou.ob * tmat[1, 3] + tmat[1, 4],
-                        sou.nz * tmat[2, 1] + sou.oa * tmat[2, 2] + sou.ob * tmat[2, 3] + tmat[2, 4],
-                        sou.nz * tmat[3, 1] + sou.oa * tmat[3, 2] + sou.ob * tmat[3, 3] + tmat[3, 4]);
+                        sou.x * tmat[1, 1] + sou.y * tmat[1, 2] + sou.z * tmat[1, 3] + tmat[1, 4],
+                        sou.x * tmat[2, 1] + sou.y * tmat[2, 2] + sou.z * tmat[2, 3] + tmat[2, 4],
+                        sou.x * tmat[3, 1] + sou.y * tmat[3, 2] + sou.z * tmat[3, 3] + tmat[3, 4]);
 
         /// <summary>
         /// XYZ座標変換(回転＋移動 + 描画)
@@ -238,9 +238,9 @@ namespace App.Project
             //割付点座標
             var v = TransformPoint(sou, tmat);
 
-            // Depth (v.ob) is dropped. The drawing is an orthographic projection onto the view
+            // Depth (v.z) is dropped. The drawing is an orthographic projection onto the view
             // plane.
-            return new Vector3D(ToModelX(v.nz, bas), ToModelY(v.oa, bas), 0.0d);
+            return new Vector3D(ToModelX(v.x, bas), ToModelY(v.y, bas), 0.0d);
         }
 
         /// <summary>
@@ -258,7 +258,7 @@ namespace App.Project
         /// <summary>
         /// ニュートン座標系からスクリーン座標系に変換
         /// </summary>
-        internal static Vector3D ToModelPoint(Vector3D sou, ViewBounds bas) => new Vector3D(ToModelX(sou.nz, bas), ToModelY(sou.oa, bas), 0.0d);
+        internal static Vector3D ToModelPoint(Vector3D sou, ViewBounds bas) => new Vector3D(ToModelX(sou.x, bas), ToModelY(sou.y, bas), 0.0d);
 
         /// <summary>
         /// スクリーン座標系からニュートン座標系のｘ成分に変換
@@ -300,7 +300,7 @@ namespace App.Project
                     u1 = points[n + 1] - points[n];
                     v1 = klickXYZ - points[n + 1];
                 }
-                var esp = u1.nz * v1.oa - u1.oa * v1.nz;
+                var esp = u1.x * v1.y - u1.y * v1.x;
                 int ct1;
                 // A point lying exactly on an edge's line adds 0. The sum then falls short of l,
                 // so points on the boundary count as outside.
@@ -336,12 +336,12 @@ namespace App.Project
             // set the centre.
             var targets = members.Where(p => IsMemberSelected(p, selFrmXYZ, name2)).ToList();
 
-            var bas = new Vector3D(targets.Max(p => p.Points.Max(q => q.nz)),
-                                   targets.Max(p => p.Points.Max(q => q.oa)),
-                                   targets.Max(p => p.Points.Max(q => q.ob)));
-            var line = new Vector3D(targets.Min(p => p.Points.Min(q => q.nz)),
-                                    targets.Min(p => p.Points.Min(q => q.oa)),
-                                    targets.Min(p => p.Points.Min(q => q.ob)));
+            var bas = new Vector3D(targets.Max(p => p.Points.Max(q => q.x)),
+                                   targets.Max(p => p.Points.Max(q => q.y)),
+                                   targets.Max(p => p.Points.Max(q => q.z)));
+            var line = new Vector3D(targets.Min(p => p.Points.Min(q => q.x)),
+                                    targets.Min(p => p.Points.Min(q => q.y)),
+                                    targets.Min(p => p.Points.Min(q => q.z)));
 
             // The result is the centre of the axis-aligned bounding box of the selected members,
             // not their centroid.
@@ -406,8 +406,8 @@ namespace App.Project
 
             // The bounds are taken in view coordinates, after rotation, so they match what appears
             // on screen. A member list with no points makes Max throw.
-            max = new Vector3D(v.Max(p => p.nz), v.Max(p => p.oa), 0);/*z座標は無視*/
-            min = new Vector3D(v.Min(p => p.nz), v.Min(p => p.oa), 0);/*z座標は無視*/
+            max = new Vector3D(v.Max(p => p.x), v.Max(p => p.y), 0);/*z座標は無視*/
+            min = new Vector3D(v.Min(p => p.x), v.Min(p => p.y), 0);/*z座標は無視*/
 
             // A fixed margin of 5000 model units is added on every side before fitting the view.
             max = max + new Vector3D(5000, 5000, 5000);
@@ -477,7 +477,7 @@ namespace App.Project
             // 57.7.
             if (Math.Abs(elevation) <= 45)
             {
-                eye.ob = Math.Sqrt(eye.nz * eye.nz + eye.oa * eye.oa) * Math.Tan(phi * Math.Atan(1) / 45);
+                eye.z = Math.Sqrt(eye.x * eye.x + eye.y * eye.y) * Math.Tan(phi * Math.Atan(1) / 45);
                 up = new Vector3D(0, 0, 1000);
             }
             else if (Math.Abs(elevation) > 45 && Math.Abs(elevation) <= 90)
@@ -486,49 +486,49 @@ namespace App.Project
                 // would break down, so the horizontal direction becomes "up" instead.
                 if (phi > 0)
                 {
-                    eye.ob = 100;
-                    up = new Vector3D(-eye.nz, -eye.oa, 0);
+                    eye.z = 100;
+                    up = new Vector3D(-eye.x, -eye.y, 0);
                 }
                 else
                 {
-                    eye.ob = -100;
-                    up = new Vector3D(eye.nz, eye.oa, 0);
+                    eye.z = -100;
+                    up = new Vector3D(eye.x, eye.y, 0);
                 }
                 // The horizontal offset is 100*tan(90-|phi|). For a top view (phi=90) it is 0, so
                 // the eye is straight above the centre. OffsetPoint then places the eye opposite
                 // the chosen up direction.
-                var length = eye.ob * Math.Tan((90 - Math.Abs(phi)) * Math.Atan(1) / 45);
+                var length = eye.z * Math.Tan((90 - Math.Abs(phi)) * Math.Atan(1) / 45);
                 double x = 0;
                 double y = 0;
-                OffsetPoint(0, 0, 0, 0, up.nz, up.oa, -length, ref x, ref y);
-                eye = new Vector3D(x, y, eye.ob);
+                OffsetPoint(0, 0, 0, 0, up.x, up.y, -length, ref x, ref y);
+                eye = new Vector3D(x, y, eye.z);
             }
             else if (Math.Abs(elevation) > 90)
             {
                 if (phi > 0)
                 {
-                    eye.ob = 100;
-                    up = new Vector3D(-eye.nz, -eye.oa, 0);
+                    eye.z = 100;
+                    up = new Vector3D(-eye.x, -eye.y, 0);
                 }
                 else
                 {
-                    eye.ob = -100;
-                    up = new Vector3D(eye.nz, eye.oa, 0);
+                    eye.z = -100;
+                    up = new Vector3D(eye.x, eye.y, 0);
                 }
-                var length = eye.ob * Math.Tan((90 - Math.Abs(phi)) * Math.Atan(1) / 45);
+                var length = eye.z * Math.Tan((90 - Math.Abs(phi)) * Math.Atan(1) / 45);
                 double x = 0;
                 double y = 0;
                 // Past 90 degrees the offset sign is reversed, so the view continues over the top
                 // and the image turns upside down.
-                OffsetPoint(0, 0, 0, 0, up.nz, up.oa, length, ref x, ref y);
-                eye = new Vector3D(x, y, eye.ob);
+                OffsetPoint(0, 0, 0, 0, up.x, up.y, length, ref x, ref y);
+                eye = new Vector3D(x, y, eye.z);
             }
 
             // 横方向ベクトルと上方向ベクトルを直交化
-            var side = up.oc(eye);
-            up = eye.oc(side);
+            var side = up.Cross(eye);
+            up = eye.Cross(side);
 
-            qmat = BuildViewMatrix(side.nz, side.oa, side.ob, up.nz, up.oa, up.ob, center.nz, center.oa, center.ob);
+            qmat = BuildViewMatrix(side.x, side.y, side.z, up.x, up.y, up.z, center.x, center.y, center.z);
             invMat = InvertTransform(qmat);
         }
 
@@ -543,11 +543,11 @@ namespace App.Project
                 return;
             }
 
-            centerX = (min.nz + max.nz) / 2;
-            centerY = (min.oa + max.oa) / 2;
+            centerX = (min.x + max.x) / 2;
+            centerY = (min.y + max.y) / 2;
 
-            var sizeX = max.nz - min.nz;
-            var sizeY = max.oa - min.oa;
+            var sizeX = max.x - min.x;
+            var sizeY = max.y - min.y;
 
             // 余白
             sizeX *= 1.2;
@@ -656,7 +656,7 @@ namespace App.Project
         // 同じ点をクリックしたかを判断
         private static bool IsNearPoint(Vector3D target, Vector3D point, out double distance)
         {
-            distance = (target - point).eoq();
+            distance = (target - point).Length();
             // The tolerance is 3 pixels, in screen space, so it does not change with zoom.
             return distance < 3;
         }
@@ -669,7 +669,7 @@ namespace App.Project
             double ratio;
             // The final false argument is passed as it stands. The 8 below is in pixels even
             // though the existing comment speaks of millimetres.
-            if (Vector3D.oc(point, start, end, out distance, out foot, out ratio, false))
+            if (Vector3D.ProjectPointOnLine(point, start, end, out distance, out foot, out ratio, false))
             {
                 // This is the same value as PickTolerance, which this method does not read.
                 if (distance < 8)
@@ -683,7 +683,7 @@ namespace App.Project
         // 面上をクリックしたかを判断
         private static bool IsInsidePolygon(Vector3D[] points, Vector3D point)
         {
-            return IsPointInPolygon(points, point.nz, point.oa);
+            return IsPointInPolygon(points, point.x, point.y);
         }
 
         #region 描画範囲
@@ -732,9 +732,9 @@ namespace App.Project
             var origin = TransformPoint(new Vector3D(bas.MinX + 40 * bas.Scale, bas.MinY + 40 * bas.Scale, 0), invMat);
 
             // ニュートン座標系でのｘ, ｙ, ｚ成分
-            baseX = origin.nz;
-            baseY = origin.oa;
-            baseZ = origin.ob;
+            baseX = origin.x;
+            baseY = origin.y;
+            baseZ = origin.z;
 
             // スクリーン座標系でのｘ, ｙの配列
             var polygon = new Point[4];
@@ -746,12 +746,12 @@ namespace App.Project
             // ニュートン座標系で回転した座標
             var rotated1 = TransformPoint(tip, qmat);
             //スクリーン座標系に変換
-            screenX1 = ToModelX(rotated1.nz, bas);
-            screenY1 = ToModelY(rotated1.oa, bas);
+            screenX1 = ToModelX(rotated1.x, bas);
+            screenY1 = ToModelY(rotated1.y, bas);
             var rotated2 = TransformPoint(tail, qmat);
             //スクリーン座標系に変換
-            screenX2 = ToModelX(rotated2.nz, bas);
-            screenY2 = ToModelY(rotated2.oa, bas);
+            screenX2 = ToModelX(rotated2.x, bas);
+            screenY2 = ToModelY(rotated2.y, bas);
             // 格納
             polygon[0].X = (int)screenX1;
             polygon[0].Y = (int)screenY1;
@@ -771,14 +771,14 @@ namespace App.Project
             // ニュートン座標系で回転した座標
             var rotated3 = TransformPoint(new Vector3D(cornerX, cornerY, cornerZ), qmat);
             //スクリーン座標系に変換
-            screenX1 = ToModelX(rotated3.nz, bas);
-            screenY1 = ToModelY(rotated3.oa, bas);
+            screenX1 = ToModelX(rotated3.x, bas);
+            screenY1 = ToModelY(rotated3.y, bas);
 
             // ニュートン座標系で回転した座標
             var rotated4 = TransformPoint(new Vector3D(otherX, otherY, otherZ), qmat);
             //スクリーン座標系に変換
-            screenX2 = ToModelX(rotated4.nz, bas);
-            screenY2 = ToModelY(rotated4.oa, bas);
+            screenX2 = ToModelX(rotated4.x, bas);
+            screenY2 = ToModelY(rotated4.y, bas);
             // 格納
             polygon[2].X = (int)screenX1;
             polygon[2].Y = (int)screenY1;
@@ -805,22 +805,22 @@ namespace App.Project
 
             // An axis that faces the viewer projects to almost a point, so it is skipped to avoid
             // drawing stray heads and labels.
-            if ((screenTail - screenTip).eoq() > 0.01)
+            if ((screenTail - screenTip).Length() > 0.01)
             {
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), screenTail.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), screenTail.ToPoint());
                 //文字を描く
-                g.DrawString(StringTable.п(), font, brush, screenTip.eos());
+                g.DrawString(StringTable.п(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
                 head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
                 head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, +bas.Scale * arrowHead, 0), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
 
 
@@ -832,22 +832,22 @@ namespace App.Project
             //ニュートン座標系で回転した座標
             screenTip = TransformToScreen(tip, qmat, bas);
             screenTail = TransformToScreen(tail, qmat, bas);
-            if ((screenTail - screenTip).eoq() > 0.01)
+            if ((screenTail - screenTip).Length() > 0.01)
             {
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), screenTail.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), screenTail.ToPoint());
                 //文字を描く
-                g.DrawString(StringTable.о(), font, brush, screenTip.eos());
+                g.DrawString(StringTable.о(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
                 head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
                 head = TransformToScreen(tip + new Vector3D(+bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
 
             // 格子を描画(Ｚ)
@@ -860,22 +860,22 @@ namespace App.Project
             //ニュートン座標系で回転した座標
             screenTip = TransformToScreen(tip, qmat, bas);
             screenTail = TransformToScreen(tail, qmat, bas);
-            if ((screenTail - screenTip).eoq() > 0.01)
+            if ((screenTail - screenTip).Length() > 0.01)
             {
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), screenTail.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), screenTail.ToPoint());
                 //文字を描く
-                g.DrawString(StringTable.л(), font, brush, screenTip.eos());
+                g.DrawString(StringTable.л(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
                 head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, 0, -bas.Scale * arrowHead), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
                 head = TransformToScreen(tip + new Vector3D(bas.Scale * arrowHead, 0, -bas.Scale * arrowHead), qmat, bas);
                 //線を描く
-                g.DrawLine(pen, screenTip.eos(), head.eos());
+                g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
         }
         #endregion
@@ -1416,7 +1416,7 @@ namespace App.Project
             }
 
             // ****** 線を描画 ******
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.eos()).ToList();
+            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToList();
             // Only the first two points are drawn, so a linear member must have at least two.
             g.DrawLine(k, l[0], l[1]);
         }
@@ -1434,7 +1434,7 @@ namespace App.Project
             var k = new SolidBrush(Color.FromArgb(51, member.Color));
 
             // 四角形の座標を求める
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.eos()).ToArray();
+            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToArray();
 
             // 影付き
             g.FillPolygon(k, l);
@@ -1468,7 +1468,7 @@ namespace App.Project
             var k = new SolidBrush(member.IsHighlighted ? Color.Red : member.Color);
 
             // 四角形の座標を求める
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.eos()).First();
+            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).First();
 
             // The dot is 8 px wide, or 16 px when highlighted, centred on the first point.
             int m = member.IsHighlighted ? 16 : 8;
@@ -1963,7 +1963,7 @@ namespace App.Project
                 {
                     // od is compared against 0.1 model units per point, in order. The same points
                     // in a different order do not match.
-                    if (Points[i].od(other.Points[i]) >= 0.1)
+                    if (Points[i].DistanceTo(other.Points[i]) >= 0.1)
                     {
                         return false;
                     }
