@@ -102,7 +102,11 @@ namespace DalraVik
         /// <summary>
         /// 梓_差分更新
         /// </summary>
-        梓_差分更新
+        梓_差分更新,
+        /// <summary>
+        /// IFC変換
+        /// </summary>
+        IFC変換
     }
     /// <summary>
     /// ログファイルリスト
@@ -115,7 +119,8 @@ namespace DalraVik
         差分インポート_部材変換後,
         差分インポート_部材変換後_梓,
         差分エクスポート_部材変換後,
-        差分エクスポート_梓
+        差分エクスポート_梓,
+        None
     }
     /// <summary>
     /// ログメッセージの種類
@@ -125,6 +130,6 @@ namespace DalraVik
         /// <summary>
         /// no is first with value 0, so an unset log type reads as no.
         /// </summary>
-        no, 変換時間, 開発, エラー, 警告
+        no, 変換時間, 開発, エラー, 警告, 情報
     }
 }

@@ -8,6 +8,7 @@ namespace DalraVik
         /// <summary>
         /// This is the only member, so its value is 0, the same as default(EnumID).
         /// </summary>
-        E001_Len
+        E001_Len,
+        None
     }
 }

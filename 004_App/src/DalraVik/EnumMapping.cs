@@ -22,7 +22,9 @@ namespace DalraVik
         ﾌﾞﾚｰｽRollL, ﾌﾞﾚｰｽRoll2L, ﾌﾞﾚｰｽM, ﾌﾞﾚｰｽ2M, ﾌﾞﾚｰｽB, ﾌﾞﾚｰｽBH, ﾌﾞﾚｰｽLipC, ﾌﾞﾚｰｽLip2C, ﾌﾞﾚｰｽH, ﾌﾞﾚｰｽP, ﾌﾞﾚｰｽR, ﾌﾞﾚｰｽRollT, ﾌﾞﾚｰｽFB,
         基礎３１, 基礎３２, 基礎３３, 基礎４１Ｘ, 基礎４１Ｙ, 六角基礎Ｘ, 六角基礎Ｙ, 三角基礎, BOX基礎, BOX基礎テーパ付,
         杭,
-        壁, 床
+        壁, 床,
+        BC型X_2, BC型X_2L, BC型X_CFTL, BC型Y_2, BC型Y_2L, BC型Y_CFTL,
+        S梁1断面SpaceTruss
     }
     /// <summary>
     /// マッピング部材

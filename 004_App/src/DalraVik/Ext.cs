@@ -29,6 +29,7 @@ namespace DalraVik
         /// The cast to float can lose precision on large coordinates.
         /// </summary>
         public static System.Drawing.PointF ToPoint(this XYZ point) => new((float)point.X, (float)point.Y);
+        public static string ToStr(this object value) => value?.ToString() ?? "";
         public static string ToText(this XYZ point) => $"({point.X:F4},{point.Y:F4},{point.Z:F4})";
     }
 }

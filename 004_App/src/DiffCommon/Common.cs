@@ -24,7 +24,8 @@ namespace DiffCommon
         /// <summary>
         /// no
         /// </summary>
-        no
+        no,
+        instance, type, 柱の取込み, 間柱の取込み
     }
     /// <summary>
     /// 断面Excel項目
@@ -165,7 +166,8 @@ namespace DiffCommon
         /// <summary>
         /// no
         /// </summary>
-        no
+        no,
+        Common, byInstance, byType
     }
     /// <summary>
     /// vIfcValueの変数の型

@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Linq;
 
 namespace DiffCommon
 {
@@ -10,5 +11,10 @@ namespace DiffCommon
     {
         public static string ConcatWith<T>(this IEnumerable<T> source, string separator) 
             => string.Join(separator, source);
+
+        /// <summary>
+        /// The job arrays are 1-based: drops the unused element 0.
+        /// </summary>
+        public static IEnumerable<T> Remove0<T>(this IEnumerable<T> source) => source.Skip(1);
     }
 }

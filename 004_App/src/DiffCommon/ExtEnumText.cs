@@ -1,5 +1,6 @@
 using System.Drawing;
 using App.Project;
+using DalraVik;
 
 namespace DiffCommon
 {
@@ -139,5 +140,69 @@ namespace DiffCommon
                     return Color.Black;
             }
         }
+        public static bool IsClm(this EnumBuzai buzai) => buzai == EnumBuzai.柱 || buzai == EnumBuzai.間柱 || buzai == EnumBuzai.基礎柱;
+
+        /// <summary>大梁（片持・基礎を含む）</summary>
+        public static bool IsGir(this EnumBuzai buzai) => buzai == EnumBuzai.大梁 || buzai == EnumBuzai.片持大梁 || buzai == EnumBuzai.基礎大梁 || buzai == EnumBuzai.片持基礎大梁;
+
+        /// <summary>小梁（片持・基礎を含む）</summary>
+        public static bool IsBeam(this EnumBuzai buzai) => buzai == EnumBuzai.小梁 || buzai == EnumBuzai.片持小梁 || buzai == EnumBuzai.基礎小梁 || buzai == EnumBuzai.片持基礎小梁;
+
+        public static bool IsWall(this EnumBuzai buzai) => buzai == EnumBuzai.壁 || buzai == EnumBuzai.雑壁;
+
+        public static EnumBuzaiType ToEnumBuzaiType(this EnumBuzai buzai)
+        {
+            if (buzai.IsClm()) return EnumBuzaiType.柱;
+            if (buzai.IsGir()) return EnumBuzaiType.梁;
+            if (buzai.IsBeam()) return EnumBuzaiType.小梁;
+            if (buzai.IsWall()) return EnumBuzaiType.壁;
+            switch (buzai)
+            {
+                case EnumBuzai.ブレース: return EnumBuzaiType.ブレース;
+                case EnumBuzai.床: return EnumBuzaiType.スラブ;
+                default: return EnumBuzaiType.基礎;
+            }
+        }
+
+        /// <summary>
+        /// 部材名。asType なら部材種別（柱・梁・小梁…）の名前
+        /// </summary>
+        public static string ToText(this EnumBuzai buzai, bool asType = false) => asType ? buzai.ToEnumBuzaiType().ToText() : buzai.ToString();
+
+        /// <summary>
+        /// 種類別をパラメータ種別へ（同じ名前の値、ほかは no）
+        /// </summary>
+        public static EnumParamKind ToDiffEnum(this EnumKind kind)
+        {
+            switch (kind)
+            {
+                case EnumKind.RC: return EnumParamKind.RC;
+                case EnumKind.S: return EnumParamKind.S;
+                case EnumKind.基礎: return EnumParamKind.基礎;
+                case EnumKind.杭: return EnumParamKind.杭;
+                default: return EnumParamKind.no;
+            }
+        }
+
+        /// <summary>
+        /// ST-Bridge の kind_structure（S, RC, SRC）。ほかは空
+        /// </summary>
+        public static string ToText(this EnumKind kind)
+        {
+            switch (kind)
+            {
+                case EnumKind.S:
+                case EnumKind.RC:
+                case EnumKind.SRC:
+                    return kind.ToString();
+                default:
+                    return "";
+            }
+        }
+
+        /// <summary>
+        /// ハンチの内外区分の名前。no は空
+        /// </summary>
+        public static string ToText(this EnumOCI oci) => oci == EnumOCI.no ? "" : oci.ToString();
     }
 }

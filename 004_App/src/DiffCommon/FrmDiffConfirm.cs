@@ -144,7 +144,7 @@ namespace DiffCommon
                     int fi;
                     if (r == null)
                     {
-                        fi = (int)EnumState.New;
+                        fi = (int)EnumState.追加;
                     }
                     else
                     {
@@ -172,11 +172,11 @@ namespace DiffCommon
             ModelViewer.PopulateMemberTree(ConfirmTree, ModelViewer.Members.Concat(ModelViewer.DiffMembers).ToList(), ModelViewer.FrameYNames);
             // Both previews reset the same shared view state, so the second call, which is sized
             // by the right preview, determines the final values.
-            ModelViewer.ResetViewState(ModelViewer.DrawEnum.全体, ref ModelViewer.Context.View.Scale, out ModelViewer.Context.View.Step, out ModelViewer.Context.View.Flipped, out ModelViewer.Context.View.CenterX, out ModelViewer.Context.View.CenterY, LeftPreview);
-            ModelViewer.ResetViewState(ModelViewer.DrawEnum.全体, ref ModelViewer.Context.View.Scale, out ModelViewer.Context.View.Step, out ModelViewer.Context.View.Flipped, out ModelViewer.Context.View.CenterX, out ModelViewer.Context.View.CenterY, RightPreview);
+            ModelViewer.ResetViewState(ModelViewer.DrawEnum.全体, ref ModelViewer.Context.View.Angle, out ModelViewer.Context.View.Elevation, out ModelViewer.Context.View.NeedsRedraw, out ModelViewer.Context.View.CenterX, out ModelViewer.Context.View.CenterY, LeftPreview);
+            ModelViewer.ResetViewState(ModelViewer.DrawEnum.全体, ref ModelViewer.Context.View.Angle, out ModelViewer.Context.View.Elevation, out ModelViewer.Context.View.NeedsRedraw, out ModelViewer.Context.View.CenterX, out ModelViewer.Context.View.CenterY, RightPreview);
 
             //ズーム率の補正
-            ModelViewer.Context.Bounds.Zoom = ModelViewer.Context.Bounds.Zoom + ModelViewer.Context.Bounds.Zoom / 100d;
+            ModelViewer.Context.Bounds.Scale = ModelViewer.Context.Bounds.Scale + ModelViewer.Context.Bounds.Scale / 100d;
 
             //これ呼ばないと 右と左の表示が一致しない
             LeftPreview.Refresh();

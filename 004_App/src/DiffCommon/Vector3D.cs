@@ -20,10 +20,16 @@ namespace DiffCommon
             this.z = z;
         }
 
+        public Vector3D(XYZ point) : this(point.X, point.Y, point.Z)
+        {
+        }
+
         public static Vector3D operator +(Vector3D a, Vector3D b) => new Vector3D(a.x + b.x, a.y + b.y, a.z + b.z);
         public static Vector3D operator -(Vector3D a, Vector3D b) => new Vector3D(a.x - b.x, a.y - b.y, a.z - b.z);
         public static Vector3D operator *(double k, Vector3D a) => new Vector3D(k * a.x, k * a.y, k * a.z);
         public static Vector3D operator *(Vector3D a, double k) => k * a;
+        public static Vector3D operator /(Vector3D a, double k) => new Vector3D(a.x / k, a.y / k, a.z / k);
+        public static Vector3D operator -(Vector3D a) => new Vector3D(-a.x, -a.y, -a.z);
 
         public double Length() => Math.Sqrt(x * x + y * y + z * z);
         public double DistanceTo(Vector3D other) => (this - other).Length();

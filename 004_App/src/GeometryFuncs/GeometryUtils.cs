@@ -9,7 +9,7 @@ namespace GeometryFuncs
     /// </summary>
     internal static class GeometryUtils
     {
-        internal static Vector3D ToVector3D(XYZ point) => new Vector3D(point.X, point.Y, point.Z);
+        internal static Vector3D ToVector3D(XYZ point) => new Vector3D(point);
 
         /// <summary>2点の距離が許容値以内なら同じ点</summary>
         internal static bool IsAlmostEqual(XYZ point1, XYZ point2, double tolerance) => point1.DistanceTo(point2) <= tolerance;

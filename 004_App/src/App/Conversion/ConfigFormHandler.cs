@@ -107,7 +107,7 @@ internal class ConfigFormHandler
             ShowTitle = f.chkShowTitle.Checked,
             Title = f.txtTitle.Text
         };
-        if (AppState.CurrentTransType == EnumTransType.新規)
+        if (AppState.CurrentTransType == EnumTransType.初期変換)
         {
             if (IsExtendedMode)
             {
@@ -273,11 +273,11 @@ internal class ConfigFormHandler
         f.Enabled = true;
         SetLevelInputsEnabled(f, true);
 
-        var list = DalraVik.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Xname).Select((name, index) => $"{StringTable.XAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
-        var list2 = DalraVik.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Yname).Select((name, index) => $"{StringTable.YAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
+        var list = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Xname).Select((name, index) => $"{StringTable.XAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
+        var list2 = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Yname).Select((name, index) => $"{StringTable.YAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
         // Levels are listed top level first. The start combo selects the last item, the lowest
         // level, and the end combo selects the first, so the default range covers every level.
-        var list3 = DalraVik.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Zname).Select((name, index) => $"{StringTable.LevelPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").Reverse().ToList();
+        var list3 = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Zname).Select((name, index) => $"{StringTable.LevelPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").Reverse().ToList();
         f.chkUseRange.Checked = true;
         f.grpJobSelect.Enabled = false;
         FillComboBox(f.cmbXStart, list.ToArray(), true);
@@ -312,7 +312,7 @@ internal class ConfigFormHandler
         // In extended new-conversion mode the detail ranges default to the full axis and level
         // span. The detailed option ends up unchecked after this block, while the output option
         // stays checked.
-        if (AppState.CurrentTransType == EnumTransType.新規
+        if (AppState.CurrentTransType == EnumTransType.初期変換
             && IsExtendedMode)
         {
             f.chkDetailed.Checked = true;
@@ -360,7 +360,7 @@ internal class ConfigFormHandler
             SyncCheckedToEnabled(f.chkIncludeFlags);
 
             f.chkIncludeNames.Enabled = false;
-            RevitModelHelper.GetGrids(out var list5, out var list6);
+            RevitModelHelper.GetSortedGrids(out var list5, out var list6);
             bool flag = false;
             if (list5.Count == FrameBuilder.Grid.XAxes.Count)
             {

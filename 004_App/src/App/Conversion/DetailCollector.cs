@@ -34,7 +34,7 @@ namespace App.Conversion
             if (!AppState.Settings.A) return res;
 
             Autodesk.Revit.DB.Transaction transactionAnalysis
-                = new Autodesk.Revit.DB.Transaction(RebarModelHelper.Document, StringTable.LookupText111());
+                = new Autodesk.Revit.DB.Transaction(RevitModelHelper.Document, StringTable.LookupText111());
             // The transaction is started before the window is shown. Every path must then commit
             // or roll back: commit at the end of try, roll back in catch.
             transactionAnalysis.Start();

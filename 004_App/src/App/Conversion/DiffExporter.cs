@@ -198,7 +198,7 @@ namespace App.Conversion
 
             // Sections whose origin axis differs from their own axis were regenerated onto another
             // grid line. The converter does not receive axis data, so the warning is built here.
-            foreach (var section in StbExporter.AllSections.Where(f => f.Key.Fgo_Origin != f.Key.coj))
+            foreach (var section in StbExporter.AllSections.Where(f => f.Key.Fgo_Origin != f.Key.PrimaryKey))
             {
                 // Only beams, braces and floors are reported; other member kinds are regenerated
                 // without a warning.
@@ -216,7 +216,7 @@ namespace App.Conversion
             foreach (var group in RebarCollector.FloorGroups.Where(f => f.HasMultiple == true))
             {
                 //※梓に芯の情報を渡していないので、こちらで作成
-                string message = group.Key.cng + "通りの" + group.Key.cnf.ToText(false) + "を移動させました_スパンの間隔は" + group.Dominant + "(mm)です";
+                string message = group.Key.Name + "通りの" + group.Key.Buzai.ToText(false) + "を移動させました_スパンの間隔は" + group.Dominant + "(mm)です";
 
                 LogBuilder.AddEntry(DalraVik.EnumLogType.警告, message, "", "");
             }

@@ -28,7 +28,7 @@ namespace App.Conversion
 
             // The kind selects the column mapping: RC, S, or SRC for every other kind.
             DalraVik.EnumMappingBuzai j2 =
-                j == DalraVik.EnumKind.RC ? DalraVik.EnumMappingBuzai.柱RC : j == DalraVik.EnumKind.S ? DalraVik.EnumMappingBuzai.柱S : DalraVik.EnumMappingBuzai.柱SRC;
+                j == DalraVik.EnumKind.RC ? DalraVik.EnumMappingBuzai.RC柱 : j == DalraVik.EnumKind.S ? DalraVik.EnumMappingBuzai.S柱 : DalraVik.EnumMappingBuzai.SRC柱;
 
             // The lookup throws when the family has no mapping for this column kind.
             MappingTable.MappingEntry j3 = MappingTable.MappingsByFamily[(h, j2)];
@@ -65,8 +65,8 @@ namespace App.Conversion
 
             int j6 = FindLevelIndexById(g.get_Parameter(ColumnTopLevelParam).AsElementId());
 
-            j1s.Add(new ParamEntry(StringTable.е(), MemberRegistry.Summaries[j5].aep, j4, j, false, false, true));
-            j1s.Add(new ParamEntry(StringTable.LookupText280(), MemberRegistry.Summaries[j6].aep, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.е(), MemberRegistry.Summaries[j5].Key, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.LookupText280(), MemberRegistry.Summaries[j6].Key, j4, j, false, false, true));
             j1s.Add(new ParamEntry(StringTable.Fragment11468Len20(), j5, j4, j, true, false, false));
             j1s.Add(new ParamEntry(StringTable.Fragment11318Len20(), j6, j4, j, true, false, false));
             j1s.Add(new ParamEntry(StringTable.Fragment11688Len20(), RevitModelHelper.GetParameterNumber(g, ColumnBaseOffsetParam, false), j4, j, false, false, true));
@@ -210,11 +210,11 @@ namespace App.Conversion
 
                     MemberRegistry.ParamValue k1 = j5.Find(DelegateCache.Instance.IsCtmKind);
 
-                    MemberRegistry.ParamValue k2 = j5.Find(DelegateCache.Instance.IsEtaKind);
+                    MemberRegistry.ParamValue etaValue = j5.Find(DelegateCache.Instance.IsEtaKind);
 
-                    List<Autodesk.Revit.DB.XYZ> k3s = (List<Autodesk.Revit.DB.XYZ>)k2.Value;
+                    List<Autodesk.Revit.DB.XYZ> k3s = (List<Autodesk.Revit.DB.XYZ>)etaValue.Value;
 
-                    List<Autodesk.Revit.DB.XYZ> k4s = (List<Autodesk.Revit.DB.XYZ>)k2.Args[0];
+                    List<Autodesk.Revit.DB.XYZ> k4s = (List<Autodesk.Revit.DB.XYZ>)etaValue.Args[0];
 
                     List<Autodesk.Revit.DB.XYZ> k5s = ((List<DiffCommon.Vector3D>)j8.Value).Select(DelegateCache.Instance.ConvertDiffPointToXyz).ToList();
 
@@ -390,9 +390,9 @@ namespace App.Conversion
 
                 // The family entry is looked up after a possible type change so the mapping
                 // follows the instance's current family.
-                DalraVik.EnumFamily k2 = FindFamilyByMapping(j2.Symbol.FamilyName, j1 == true ? DalraVik.EnumMappingBuzai.柱RC : DalraVik.EnumMappingBuzai.柱S);
+                DalraVik.EnumFamily k2 = FindFamilyByMapping(j2.Symbol.FamilyName, j1 == true ? DalraVik.EnumMappingBuzai.RC柱 : DalraVik.EnumMappingBuzai.S柱);
 
-                MappingTable.MappingEntry k3 = MappingTable.MappingsByFamily[(k2, j1 == true ? DalraVik.EnumMappingBuzai.柱RC : DalraVik.EnumMappingBuzai.柱S)];
+                MappingTable.MappingEntry k3 = MappingTable.MappingsByFamily[(k2, j1 == true ? DalraVik.EnumMappingBuzai.RC柱 : DalraVik.EnumMappingBuzai.S柱)];
 
                 // 判定、または移動
                 if (j7 == true || g.IsSizeChanged == true || AppState.Settings.bkz.aeh == true)
@@ -499,7 +499,7 @@ namespace App.Conversion
                         // 自動採番された部材、それ以外
                         j0.Instance = j2;
                         // Otherwise the stored record decides: an added record writes both marks,
-                        // a linked record writes the section mark, and the act flag writes the
+                        // a linked record writes the section mark, and a fixed record writes the
                         // steel mark. With no record, neither mark is written.
                         MemberRegistry.MemberRecord j13 = MemberRegistry.Records.Find(j0.MatchesTypeName);
 
@@ -516,7 +516,7 @@ namespace App.Conversion
                                 {
                                     j11 = true;
                                 }
-                                if (j13.act == true)
+                                if (j13.IsFixed == true)
                                 {
                                     j12 = true;
                                 }

@@ -33,7 +33,7 @@ namespace App.Conversion {
                 FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind, EnumMappingBuzai.壁)];
 
             //ファミリ取得.
             var familyElement = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
@@ -218,7 +218,7 @@ namespace App.Conversion {
                 FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind,isLate ? EnumMappingBuzai.StudWall後打ち: EnumMappingBuzai.StudWall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind,EnumMappingBuzai.壁)];
 
             //ファミリ.
             var familyElement = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
@@ -409,7 +409,7 @@ namespace App.Conversion {
             // The level index comes from the base-level element. The import side resolves it by
             // name, so both must point to the same Summaries slot.
             var levelIndex = FindLevelIndexById(instance.get_Parameter(BuiltInParameter.FAMILY_BASE_LEVEL_PARAM).AsElementId());
-            result.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelIndex].aep, paramType, kind, true, false, false));
+            result.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelIndex].Key, paramType, kind, true, false, false));
             result.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelIndex, paramType, kind, true, false, false));
 
             result.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, paramType, kind, false, false, true));
@@ -527,7 +527,7 @@ namespace App.Conversion {
                 FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind, EnumMappingBuzai.壁)];
 
             var kind = EnumKind.RC;
 
@@ -586,7 +586,7 @@ namespace App.Conversion {
             int levelIndex = FindLevelIndexByName(
                 FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
             AddEntry(result, StringTable.Fragment8606Len20(), levelIndex, paramType, kind, true, false, false);
-            AddEntry(result, StringTable.д(), MemberRegistry.Summaries[levelIndex].aem, paramType, kind, true, false, false);
+            AddEntry(result, StringTable.д(), MemberRegistry.Summaries[levelIndex].Key, paramType, kind, true, false, false);
             AddEntry(result, StringTable.Fragment8474Len14(), startPoint.Z, paramType, kind, false, true, false);
             AddEntry(result, StringTable.Fragment8360Len14(), endPoint.Z, paramType, kind, false, true, false);
 

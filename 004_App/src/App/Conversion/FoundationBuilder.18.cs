@@ -21,7 +21,7 @@ namespace App.Conversion
     internal static List<ParamEntry> CollectBeamParameters(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, string guid, double startShift, double endShift, double length, int startJoint, int endJoint, (int 継手1区分, double 継手1偏心量, int 継手2区分, double 継手2偏心量) joints, GGGSTAxStructure beam, DalraVik.EnumFamily family, EnumOCI oci, bool isSmallBeam, bool isSecondary, double rotation, double offset)
     {
       List<ParamEntry> entries = new List<ParamEntry>();
-      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, isSmallBeam ? EnumMappingBuzai.小梁 : EnumMappingBuzai.大梁)];
+      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappintBuzai(isSmallBeam))];
 
       const EnumKind kind = EnumKind.S;
 
@@ -74,7 +74,7 @@ namespace App.Conversion
       // different levels is filed under the end level.
       int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
       AddEntry(entries, StringTable.Fragment8606Len20(), levelIndex, levelType, kind, true, false, false);
-      AddEntry(entries, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Name, levelType, kind, true, false, false);
+      AddEntry(entries, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Key, levelType, kind, true, false, false);
       AddEntry(entries, StringTable.Fragment8474Len14(), startPoint.Z, levelType, kind, false, true, false);
       AddEntry(entries, StringTable.Fragment8360Len14(), endPoint.Z, levelType, kind, false, true, false);
       EnumParamType rotationType = EnumParamType.部材の回転;
@@ -156,7 +156,7 @@ namespace App.Conversion
           continue;
         }
 
-        EnumMappingBuzai enumMappingBuzai = isZan ? (isInstance ? EnumMappingBuzai.小梁インスタンス : EnumMappingBuzai.小梁) : (isInstance ? EnumMappingBuzai.大梁インスタンス : EnumMappingBuzai.大梁);
+        EnumMappingBuzai enumMappingBuzai = isZan ? EnumMappingBuzai.S小梁 : EnumMappingBuzai.S梁;
 
         MemberRegistry.ParamValue familyValue = list.Find(DelegateCache.Instance.IsKindKaAlt);
         MemberRegistry.ParamValue typeValue = list.Find(DelegateCache.Instance.IsKindCsgAlt);
@@ -220,8 +220,8 @@ namespace App.Conversion
             RevitModelHelper.DeleteWithAnalytical(state.Instance);
             state.Instance = RevitModelHelper.CreateBracedFraming(symbol, newPoints[0].Toft(), newPoints[1].Toft(), newAdjusted[0].Toft(), newAdjusted[1].Toft(), level, isZan);
             ApplyZJustification(enumSBeamRotate, state.Instance);
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), isTransactionOpened: true, isError: false, isSkip: false);
-            RevitModelHelper.SetParameterValue(state.Instance.LookupParameter(StringTable.TextTheta()), list.Find(DelegateCache.Instance.IsKindThetaAlt).ValueOutput, isTransactionOpened: true, isError: false, isSkip: false);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), convertLength: true, darkMaterial: false, copyMaterial: false);
+            RevitModelHelper.SetParameterValue(state.Instance.LookupParameter(StringTable.TextTheta()), list.Find(DelegateCache.Instance.IsKindThetaAlt).ValueOutput, convertLength: true, darkMaterial: false, copyMaterial: false);
             recreated = true;
           }
           else
@@ -230,12 +230,12 @@ namespace App.Conversion
             {
               // The reference level is reset only when the move succeeded; a recreated instance
               // already gets the level at creation.
-              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, isTransactionOpened: true, isError: false, isSkip: false);
+              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, convertLength: true, darkMaterial: false, copyMaterial: false);
             }
             if (change.IsAdded)
             {
               ApplyZJustification(enumSBeamRotate, state.Instance);
-              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), isTransactionOpened: true, isError: false, isSkip: false);
+              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), convertLength: true, darkMaterial: false, copyMaterial: false);
             }
           }
         }
@@ -286,7 +286,7 @@ namespace App.Conversion
           // mapped parameter writes.
           if (recreated || change.IsRebarChanged)
           {
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindShaAlt)?.ValueOutput, isTransactionOpened: true, isError: true, isSkip: false);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindShaAlt)?.ValueOutput, convertLength: true, darkMaterial: true, copyMaterial: false);
           }
           if (recreated || change.IsRebarChanged)
           {
@@ -353,7 +353,7 @@ namespace App.Conversion
               {
                 writeMaterial = true;
               }
-              if (record.IsOffsetChanged)
+              if (record.IsFixed)
               {
                 writeExtensions = true;
               }
@@ -371,7 +371,7 @@ namespace App.Conversion
           {
             // The material is written on the type only. isSkip is true here, unlike the
             // instance-pass material write.
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindLambdaAlt)?.ValueOutput, isTransactionOpened: true, isError: false, isSkip: true);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindLambdaAlt)?.ValueOutput, convertLength: true, darkMaterial: false, copyMaterial: true);
           }
         }
       }
@@ -432,12 +432,12 @@ namespace App.Conversion
       // rotation otherwise.
       if (section.Angle != 0.0)
       {
-        RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), (0.0 - section.Angle.ToRad()), isTransactionOpened: true, isError: false, isSkip: false);
+        RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), (0.0 - section.Angle.ToRad()), convertLength: true, darkMaterial: false, copyMaterial: false);
       }
 
-      RevitModelHelper.SetParameterValue(familyInstance.LookupParameter(StringTable.TextTheta()), section.GUID, isTransactionOpened: true, isError: false, isSkip: false);
+      RevitModelHelper.SetParameterValue(familyInstance.LookupParameter(StringTable.TextTheta()), section.GUID, convertLength: true, darkMaterial: false, copyMaterial: false);
       string mateSteel = JobData.GetMateSteel(structure.Shape.MM);
-      RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), mateSteel, isTransactionOpened: true, isError: false, isSkip: true);
+      RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), mateSteel, convertLength: true, darkMaterial: false, copyMaterial: true);
     }
 
     /// <summary>
@@ -471,7 +471,7 @@ namespace App.Conversion
       AddEntry(list, StringTable.Fragment8606Len20(), levelIndex, levelType, EnumKind.no, true, false, false);
       // The level-name entry is compared and written only when not in Azs mode.
       bool isCompared = !AppState.IsAzs;
-      AddEntry(list, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Name, levelType, EnumKind.no, isCompared, isCompared, false);
+      AddEntry(list, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Key, levelType, EnumKind.no, isCompared, isCompared, false);
       AddEntry(list, StringTable.Fragment8474Len14(), start.BasePoint.Z, levelType, EnumKind.no, false, true, false);
       AddEntry(list, StringTable.Fragment8360Len14(), end.BasePoint.Z, levelType, EnumKind.no, false, true, false);
 

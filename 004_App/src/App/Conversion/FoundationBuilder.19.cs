@@ -61,7 +61,7 @@ namespace App.Conversion
             // FindLevelIndexById gives an index into MemberRegistry.Summaries that is also stored
             // so the update can look up RevitModelHelper.Levels.
             int levelID = FindLevelIndexById(family.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM).AsElementId());
-            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].aep, data, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
+            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].Key, data, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
             props.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelID, data, EnumKind.no, true, false, false));
             // 入力始端レベル
             props.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, data, EnumKind.no, false, false, true));
@@ -89,8 +89,8 @@ namespace App.Conversion
             if (!elm.Elements.Any()) return;
             wk.FamilyInstance = (FamilyInstance)elm.Elements[0];
             var mntul = elm.Params;
-            var name = mntul.Find(m => m.aed == StringTable.ҝ());
-            var symbol = mntul.Find(m => m.aed == StringTable.Fragment4054Len8());
+            var name = mntul.Find(m => m.Name == StringTable.ҝ());
+            var symbol = mntul.Find(m => m.Name == StringTable.Fragment4054Len8());
 
             bool isMove = false;
 
@@ -101,9 +101,9 @@ namespace App.Conversion
             #region 始終端を移動
             if (elm.IsSizeChanged || elm.IsParamChanged)
             {
-                var pt = mntul.Find(m => m.aed == StringTable.Ζ());
-                var mLevelSta = mntul.Find(m => m.aed == StringTable.Fragment8474Len14());
-                var mLevelEnd = mntul.Find(m => m.aed == StringTable.Fragment8360Len14());
+                var pt = mntul.Find(m => m.Name == StringTable.Ζ());
+                var mLevelSta = mntul.Find(m => m.Name == StringTable.Fragment8474Len14());
+                var mLevelEnd = mntul.Find(m => m.Name == StringTable.Fragment8360Len14());
 
                 // Args[0] holds the previous values and Value the current ones; these points
                 // combine the previous plan points with the previous start and end levels.
@@ -136,15 +136,15 @@ namespace App.Conversion
                     ptEd = ptEd + XYZ.BasisZ * (double)mLevelEnd.Args[0];
                 }
                 var ptsOld = new List<XYZ> { ptSt, ptEd };
-                var ptLevel = mntul.Find(m => m.aed == StringTable.Η());
+                var ptLevel = mntul.Find(m => m.Name == StringTable.Η());
                 var ptOldME = (List<XYZ>)ptLevel.Value;
                 var ptOld = (List<XYZ>)ptLevel.Args[0];
-                var iLevel = mntul.Find(m => m.aed == StringTable.Fragment8606Len20());
+                var iLevel = mntul.Find(m => m.Name == StringTable.Fragment8606Len20());
                 // The level index follows the same rule as the levels: new only when parameters
                 // changed.
                 var iLevelValue = elm.IsParamChanged ? (int)iLevel.Value : (int)iLevel.Args[0];
                 var level = RevitModelHelper.Levels[iLevelValue];
-                var l = mntul.Find(m => m.aed == StringTable.ң());
+                var l = mntul.Find(m => m.Name == StringTable.ң());
                 var mValue = (string)l.Value;
                 var mValueOld = (string)l.Args[0];
                 // The structural flag follows the new usage value only on a size change.
@@ -175,7 +175,7 @@ namespace App.Conversion
                             , level
                             , isSt);
                     // コメント
-                    var cmts = mntul.Find(m => m.aed == StringTable.Θ());
+                    var cmts = mntul.Find(m => m.Name == StringTable.Θ());
                     RevitModelHelper.SetParameterValue(wk.FamilyInstance.LookupParameter(StringTable.Θ()), cmts.ValueOutput, true, false, false);
 
                     isMove = true;
@@ -193,7 +193,7 @@ namespace App.Conversion
             // a moved instance keeps its bend angle.
             if (isMove || elm.IsAdded)
             {
-                var aa = mntul.Find(m => m.aed == StringTable.Ҝ());
+                var aa = mntul.Find(m => m.Name == StringTable.Ҝ());
                 double ang;
                 if (isMove)
                 {
@@ -241,7 +241,7 @@ namespace App.Conversion
             }
             if (updated)
             {
-                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter((BuiltInParameter)(-1005500)), mntul.Find(m => m.aed == StringTable.Λ())?.ValueOutput, true, false, true);
+                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter((BuiltInParameter)(-1005500)), mntul.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
             }
             #endregion
         }

@@ -60,8 +60,8 @@ namespace App.Conversion
                 }
                 if (AppState.Settings.bkr)
                 {
-                    ExportRebarRows(GarroLor.JobData.WWWSTA.Remove0().ToList(), EnumBuzai.壁);
-                    ExportRebarRows(GarroLor.JobData.OWWSTA.Remove0().ToList(), EnumBuzai.雑壁);
+                    CollectWallRecords(GarroLor.JobData.WWWSTA.Remove0().ToList(), EnumBuzai.壁);
+                    CollectWallRecords(GarroLor.JobData.OWWSTA.Remove0().ToList(), EnumBuzai.雑壁);
                 }
                 if (AppState.Settings.@a)
                 {

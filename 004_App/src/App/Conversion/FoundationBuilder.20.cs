@@ -50,7 +50,7 @@ namespace App.Conversion
             type = DiffCommon.EnumParamType.部材のレベル;
             // The level index is taken from the wall's base constraint.
             var level_index = FindLevelIndexById(wall.get_Parameter(BuiltInParameter.WALL_BASE_CONSTRAINT).AsElementId());
-            AddEntry(ls, StringTable.LevelNameKey(), MemberRegistry.Summaries[level_index].Name, type, EnumKind.no, false, true, false);
+            AddEntry(ls, StringTable.LevelNameKey(), MemberRegistry.Summaries[level_index].Key, type, EnumKind.no, false, true, false);
             AddEntry(ls, StringTable.LevelIndexKey(), level_index, type, EnumKind.no, true, false, false);
 
             type = DiffCommon.EnumParamType.部材その他;
@@ -71,7 +71,7 @@ namespace App.Conversion
             //壁タイプ
             if (work.IsNameChanged)
             {
-                var wall_type = RevitModelHelper.FindWallTypeByName((string)data.Find(p => p.Key == StringTable.Fragment4054Len8()).Value);
+                var wall_type = RevitModelHelper.FindWallTypeByName((string)data.Find(p => p.Name == StringTable.Fragment4054Len8()).Value);
                 wall.ChangeTypeId(wall_type.Id);
             }
             // Regenerate so the type change is applied before any geometry is moved or read.
@@ -79,12 +79,12 @@ namespace App.Conversion
             //位置
             if (work.IsSizeChanged)
             {
-                var xyz = data.Find(p => p.Key == StringTable.XyCoordinatesKey());
-                var outline = data.Find(p => p.Key == StringTable.OutlinePointsKey());
-                var koukai = (List<DiffCommon.Vector3D[]>)data.Find(p => p.Key == StringTable.OpeningCoordinatesKey()).Value;
+                var xyz = data.Find(p => p.Name == StringTable.XyCoordinatesKey());
+                var outline = data.Find(p => p.Name == StringTable.OutlinePointsKey());
+                var koukai = (List<DiffCommon.Vector3D[]>)data.Find(p => p.Name == StringTable.OpeningCoordinatesKey()).Value;
                 // The opening ids come from Args[0] while the coordinates come from Value. These
                 // are the two sides of the stored change.
-                var kinds = (List<ElementId>)data.Find(p => p.Key == StringTable.OpeningIdsKey()).Args[0];
+                var kinds = (List<ElementId>)data.Find(p => p.Name == StringTable.OpeningIdsKey()).Args[0];
                 var newXYZs = ((List<DiffCommon.Vector3D>)xyz.Value).Select(p => p.ToXYZ()).ToList();
                 var newXYZs1 = ((List<DiffCommon.Vector3D>)xyz.Args[0]).Select(p => p.ToXYZ()).ToList();
                 var nXYZ = (List<XYZ>)outline.Value;
@@ -111,13 +111,13 @@ namespace App.Conversion
                     // already been deleted.
                     if (!RevitModelHelper.TryGetPlaneFromOutline(newXYZs1.ToList(), out _, out var result_i))
                     {
-                        LogPlacementWarning(result_i, (string)data.Find(p => p.Key == StringTable.IfcTypeKey()).Value, EnumBuzai.壁);
+                        LogPlacementWarning(result_i, (string)data.Find(p => p.Name == StringTable.IfcTypeKey()).Value, EnumBuzai.壁);
                         return;
                     }
 
                     var oldLevel = RevitModelHelper.Document.GetElement(id_level) as Autodesk.Revit.DB.Level;
 
-                    var level_index0 = (int)data.Find(p => p.Key == StringTable.LevelIndexKey()).Value;
+                    var level_index0 = (int)data.Find(p => p.Name == StringTable.LevelIndexKey()).Value;
                     // The level index is one-based, so index 1 reads Levels[0]. An index of 0
                     // would go out of range.
                     var lastLevel = FindLevel(FrameBuilder.Grid.ZLevels[level_index0 - 1].Item1);
@@ -188,7 +188,7 @@ namespace App.Conversion
                     }
 
                     //符号
-                    RevitModelHelper.SetParameterValue(wall.LookupParameter(StringTable.IfcTypeKey()), data.Find(p => p.Key == StringTable.IfcTypeKey()).ValueOutput, true, false, false);
+                    RevitModelHelper.SetParameterValue(wall.LookupParameter(StringTable.IfcTypeKey()), data.Find(p => p.Name == StringTable.IfcTypeKey()).ValueOutput, true, false, false);
                 }
                 // Regenerate so the moved or new wall geometry exists before openings are cut into
                 // it.
@@ -215,7 +215,7 @@ namespace App.Conversion
             // and not the registry summaries.
             if (work.IsParamChanged)
             {
-                var level = data.Find(p => p.Key == StringTable.LevelIndexKey());
+                var level = data.Find(p => p.Name == StringTable.LevelIndexKey());
                 var levelIndex = (int)level.Value;
 
                 var elementId = RevitModelHelper.Levels[levelIndex].Id;

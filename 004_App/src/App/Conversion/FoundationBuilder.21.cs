@@ -66,10 +66,10 @@ namespace App.Conversion
             // GridIndex.Item3 is a 1-based storey number and Stories is 0-based, so storey 1 reads
             // Stories[0].
             int iLevel = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[sousuu.GridIndex.Item3 - 1].Item1);
-            AddEntry(ret, StringTable.LevelParamName(), MemberRegistry.Summaries[iLevel].ExportLevel, iEnumParamType2, kind, false, true, false); //レベル
+            AddEntry(ret, StringTable.LevelParamName(), MemberRegistry.Summaries[iLevel].Key, iEnumParamType2, kind, false, true, false); //レベル
             // The offset is measured from the design level. The export level is only used for the
             // level name.
-            AddEntry(ret, StringTable.OffsetParamName(), sousuu.BasePoint.Z - MemberRegistry.Summaries[iLevel].DesignLevel, iEnumParamType2, kind, false, true, false); //オフセット
+            AddEntry(ret, StringTable.OffsetParamName(), sousuu.BasePoint.Z - MemberRegistry.Summaries[iLevel].Amount, iEnumParamType2, kind, false, true, false); //オフセット
             AddEntry(ret, StringTable.LevelIndexParamName(), iLevel, iEnumParamType2, kind, false, false, false); //自由(整数
                                                                     //
             AddEntry(ret, StringTable.RotationParamName(), VALDANIAExt.GetFoundationAngle(polygon, ffffsta).ToAng(), DiffCommon.EnumParamType.部材の回転, kind, false, true, false); // 計算で求めた回転角
@@ -113,10 +113,10 @@ namespace App.Conversion
                 AddEntry(ret, StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(xyz.ToXY()), iEnumParamType3, kind, false, true, false); //座標(mm
                 AddEntry(ret, StringTable.CoordinateParamName(), GeometryFuncs.GeometryUtils.ToVector3D(xyz), iEnumParamType3, kind, false, false, false); //TXT(High Accuracy
                 //                                                
-                AddEntry(ret, StringTable.LevelParamName(), MemberRegistry.Summaries[iLevel].ExportLevel, iEnumParamType4, kind, false, true, false); //レベル
+                AddEntry(ret, StringTable.LevelParamName(), MemberRegistry.Summaries[iLevel].Key, iEnumParamType4, kind, false, true, false); //レベル
                 // The pile offset is also lowered by KUIDep. For example, a pile point at 1000 on
                 // a level at 0 with KUIDep 300 gives an offset of 700.
-                AddEntry(ret, StringTable.OffsetParamName(), xyz.Z - MemberRegistry.Summaries[iLevel].DesignLevel - ffffsta.KUIDep, iEnumParamType4, kind, false, true, false); //オフセット
+                AddEntry(ret, StringTable.OffsetParamName(), xyz.Z - MemberRegistry.Summaries[iLevel].Amount - ffffsta.KUIDep, iEnumParamType4, kind, false, true, false); //オフセット
                 AddEntry(ret, StringTable.LevelIndexParamName(), iLevel, iEnumParamType4, kind, false, false, false); //自由(整数
                 //
                 iEnumParamType1 = DiffCommon.EnumParamType.部材のコンクリート強度;
@@ -147,21 +147,21 @@ namespace App.Conversion
 
             FamilyInstance kisoIns = (FamilyInstance)columnData.Elements[0]; // 杭基礎
 
-            List<MemberRegistry.ParamValue> ctrlList = columnData.Params.Where(a => a.Kind == EnumKind.基礎).ToList();
+            List<MemberRegistry.ParamValue> ctrlList = columnData.Params.Where(a => a.Kind == DiffCommon.EnumParamKind.基礎).ToList();
 
             EnumFamily efamilyPile = FindFamilyByMapping(((ElementType)kisoIns.Symbol).FamilyName, EnumMappingBuzai.基礎杭);
             MappingTable.MappingEntry mtsouPile = MappingTable.MappingsByFamily[(efamilyPile, EnumMappingBuzai.基礎杭)];
 
             //
-            MemberRegistry.ParamValue baceASection = ctrlList.Find(a => a.Key == StringTable.CoordinateParamName());
+            MemberRegistry.ParamValue baceASection = ctrlList.Find(a => a.Name == StringTable.CoordinateParamName());
             // Value holds the current position. valA is changed to the destination if the footing
             // is moved, so the rotation axis goes through the final position.
             var valA = ((Vector3D)baceASection.Value).ToXYZ();
 
             if (columnData.IsNameChanged)
             { // 断面
-                MemberRegistry.ParamValue baceA = ctrlList.Find(a => a.Key == StringTable.FamilyParamName());
-                MemberRegistry.ParamValue baceB = ctrlList.Find(a => a.Key == StringTable.Fragment4054Len8());
+                MemberRegistry.ParamValue baceA = ctrlList.Find(a => a.Name == StringTable.FamilyParamName());
+                MemberRegistry.ParamValue baceB = ctrlList.Find(a => a.Name == StringTable.Fragment4054Len8());
 
                 string type1 = (string)baceA.Value;
                 string type2 = (string)baceB.Value;
@@ -195,34 +195,34 @@ namespace App.Conversion
 
                     // The re-placement uses Args[0], the previous level and offset; the current
                     // Value ones are applied by the length step below.
-                    int levelIndexInt = (int)ctrlList.Find(a => a.Key == StringTable.LevelIndexParamName()).Args[0];
+                    int levelIndexInt = (int)ctrlList.Find(a => a.Name == StringTable.LevelIndexParamName()).Args[0];
                     Level cLevel = RevitModelHelper.Levels[levelIndexInt];
 
-                    double dOffsetLength = (double)ctrlList.Find(a => a.Key == StringTable.OffsetParamName()).Args[0];
+                    double dOffsetLength = (double)ctrlList.Find(a => a.Name == StringTable.OffsetParamName()).Args[0];
                     // Uses valA, which is still the original position at this point, not toPoint1.
                     kisoIns = RevitModelHelper.CreateFoundationInstance(fsBase, valA.Toft(), cLevel, dOffsetLength);
                 }
-                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingSizeXParamName(), ctrlList.Find(a => a.Key == StringTable.FootingSizeXParamName())?.ValueOutput);
-                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingSizeYParamName(), ctrlList.Find(a => a.Key == StringTable.FootingSizeYParamName())?.ValueOutput);
-                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingOffsetXParamName(), ctrlList.Find(a => a.Key == StringTable.FootingOffsetXParamName())?.ValueOutput);
-                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingOffsetYParamName(), ctrlList.Find(a => a.Key == StringTable.FootingOffsetYParamName())?.ValueOutput);
+                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingSizeXParamName(), ctrlList.Find(a => a.Name == StringTable.FootingSizeXParamName())?.ValueOutput);
+                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingSizeYParamName(), ctrlList.Find(a => a.Name == StringTable.FootingSizeYParamName())?.ValueOutput);
+                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingOffsetXParamName(), ctrlList.Find(a => a.Name == StringTable.FootingOffsetXParamName())?.ValueOutput);
+                SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingOffsetYParamName(), ctrlList.Find(a => a.Name == StringTable.FootingOffsetYParamName())?.ValueOutput);
 
-                RevitModelHelper.SetParameterValue(kisoIns.LookupParameter(StringTable.UserIdParamName()), ctrlList.Find(a => a.Key == StringTable.UserIdParamName()).ValueOutput, true, false, false);
+                RevitModelHelper.SetParameterValue(kisoIns.LookupParameter(StringTable.UserIdParamName()), ctrlList.Find(a => a.Name == StringTable.UserIdParamName()).ValueOutput, true, false, false);
                 valA = toPoint1;
             }
 
             if (bModFlg || columnData.IsParamChanged)
             { // 長さ
-                int levelIndexInt = (int)ctrlList.Find(a => a.Key == StringTable.LevelIndexParamName()).Value;
+                int levelIndexInt = (int)ctrlList.Find(a => a.Name == StringTable.LevelIndexParamName()).Value;
                 Level cLevel = RevitModelHelper.Levels[levelIndexInt];
 
-                double dOffsetLength = (double)ctrlList.Find(a => a.Key == StringTable.OffsetParamName()).Value;
+                double dOffsetLength = (double)ctrlList.Find(a => a.Name == StringTable.OffsetParamName()).Value;
                 RevitModelHelper.SetParameterValue(kisoIns.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM), cLevel.Id, true, false, false);
                 RevitModelHelper.SetParameterValue(kisoIns.get_Parameter(BuiltInParameter.INSTANCE_FREE_HOST_OFFSET_PARAM), dOffsetLength, true, false, false);
             }
             if (bModFlg || columnData.IsAdded)
             { // 水平角度
-                MemberRegistry.ParamValue angleData = ctrlList.Find(a => a.Key == StringTable.RotationParamName());
+                MemberRegistry.ParamValue angleData = ctrlList.Find(a => a.Name == StringTable.RotationParamName());
                 double diffAngle;
                 if (bModFlg)
                 {
@@ -243,14 +243,14 @@ namespace App.Conversion
             }
             if (bModFlg || columnData.IsRebarChanged)
             {
-                RevitModelHelper.SetParameterValue(kisoIns.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), ctrlList.Find(a => a.Key == StringTable.ConcreteStrengthParamName())?.ValueOutput, true, true, false);
+                RevitModelHelper.SetParameterValue(kisoIns.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), ctrlList.Find(a => a.Name == StringTable.ConcreteStrengthParamName())?.ValueOutput, true, true, false);
             }
 
             // From here the pile-family mapping is used, not the footing's.
             mtsouPile = MappingTable.MappingsByFamily[(EnumFamily.杭, EnumMappingBuzai.基礎杭)];
 
             List<List<MemberRegistry.ParamValue>> listList = new List<List<MemberRegistry.ParamValue>>();
-            var SxList = columnData.Params.Where(a => a.Kind == EnumKind.杭).ToList();
+            var SxList = columnData.Params.Where(a => a.Kind == DiffCommon.EnumParamKind.杭).ToList();
             var dataList = SxList.Select((a, index) => (data: a, index)).Where(a => a.data.Key == StringTable.Fragment4054Len8()).ToList();
             for (int i = 0; i < dataList.Count; i++)
             {
@@ -274,12 +274,12 @@ namespace App.Conversion
                     FamilyInstance kyes = (FamilyInstance)columnData.Elements[i + 1];
                     if (tagData.Value != null)
                     {
-                        baceASection = cts.Find(a => a.Key == StringTable.CoordinateParamName());
+                        baceASection = cts.Find(a => a.Name == StringTable.CoordinateParamName());
                         var value = ((Vector3D)baceASection.Value).ToXYZ();
 
                         if (columnData.IsNameChanged)
                         { // 断面
-                            string wa0W = (string)cts.Find(a => a.Key == StringTable.Fragment4054Len8()).Value;
+                            string wa0W = (string)cts.Find(a => a.Name == StringTable.Fragment4054Len8()).Value;
                             FamilySymbol newSymbol = RevitModelHelper.FindFamilySymbolByName(RevitModelHelper.FindFamilyByName(mtsouPile.FamilyName), wa0W);
                             kyes.ChangeTypeId(newSymbol.Id);
                         }
@@ -298,27 +298,27 @@ namespace App.Conversion
 
                                 RevitModelHelper.Document.Delete(kyes.Id);
 
-                                int levelIndexInt = (int)cts.Find(a => a.Key == StringTable.LevelIndexParamName()).Args[0];
+                                int levelIndexInt = (int)cts.Find(a => a.Name == StringTable.LevelIndexParamName()).Args[0];
                                 Level cLevel = RevitModelHelper.Levels[levelIndexInt];
 
-                                double dOffsetLength = (double)cts.Find(a => a.Key == StringTable.OffsetParamName()).Args[0];
+                                double dOffsetLength = (double)cts.Find(a => a.Name == StringTable.OffsetParamName()).Args[0];
                                 kyes = RevitModelHelper.CreateFoundationInstance(fsBase, value.Toft(), cLevel, dOffsetLength);
-                                RevitModelHelper.SetParameterValue(kyes.LookupParameter(StringTable.UserIdParamName()), cts.Find(a => a.Key == StringTable.UserIdParamName()).ValueOutput, true, false, false);
+                                RevitModelHelper.SetParameterValue(kyes.LookupParameter(StringTable.UserIdParamName()), cts.Find(a => a.Name == StringTable.UserIdParamName()).ValueOutput, true, false, false);
                             }
                         }
 
                         if (bModFlg2 || columnData.IsParamChanged)
                         { // 長さ
-                            int levelIndexInt = (int)cts.Find(a => a.Key == StringTable.LevelIndexParamName()).Value;
+                            int levelIndexInt = (int)cts.Find(a => a.Name == StringTable.LevelIndexParamName()).Value;
                             Level cLevel = RevitModelHelper.Levels[levelIndexInt];
-                            double dOffsetLength = (double)cts.Find(a => a.Key == StringTable.OffsetParamName()).Value;
+                            double dOffsetLength = (double)cts.Find(a => a.Name == StringTable.OffsetParamName()).Value;
                             RevitModelHelper.SetParameterValue(kyes.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM), cLevel.Id, true, false, false);
                             RevitModelHelper.SetParameterValue(kyes.get_Parameter(BuiltInParameter.INSTANCE_FREE_HOST_OFFSET_PARAM), dOffsetLength, true, false, false);
                         }
 
                         if (bModFlg2 || columnData.IsRebarChanged)
                         {
-                            RevitModelHelper.SetParameterValue(kyes.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), cts.Find(a => a.Key == StringTable.ConcreteStrengthParamName())?.ValueOutput, true, true, false);
+                            RevitModelHelper.SetParameterValue(kyes.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), cts.Find(a => a.Name == StringTable.ConcreteStrengthParamName())?.ValueOutput, true, true, false);
                         }
                         bool bRota = false;
                         if (bModFlg2)
@@ -341,7 +341,7 @@ namespace App.Conversion
                                 {
                                     bRota = true;
                                 }
-                                else if (matData.IsModified)
+                                else if (matData.IsFlagged)
                                 {
                                     bRota = true;
                                 }
@@ -349,12 +349,12 @@ namespace App.Conversion
                         }
                         if (bRota)
                         {
-                            var data4 = cts.Find(a => a.Key == StringTable.PileDiameterParamName());
+                            var data4 = cts.Find(a => a.Name == StringTable.PileDiameterParamName());
                             if (data4 != null)
                             {
                                 SetMappedParameters(kyes, mtsouPile, StringTable.PileDiameterParamName(), data4.ValueOutput);
                             }
-                            var data5 = cts.Find(a => a.Key == StringTable.PileLengthParamName());
+                            var data5 = cts.Find(a => a.Name == StringTable.PileLengthParamName());
                             if (data5 != null)
                             {
                                 SetMappedParameters(kyes, mtsouPile, StringTable.PileLengthParamName(), data5.ValueOutput);
@@ -369,32 +369,32 @@ namespace App.Conversion
                 else
                 {
                     Family pileFamily = RevitModelHelper.FindFamilyByName(mtsouPile.FamilyName);
-                    string typeName = (string)cts.Find(a => a.Key == StringTable.Fragment4054Len8()).Value;
+                    string typeName = (string)cts.Find(a => a.Name == StringTable.Fragment4054Len8()).Value;
                     FamilySymbol pileSymbol = RevitModelHelper.FindFamilySymbolByName(pileFamily, typeName);
-                    XYZ position = ((Vector3D)cts.Find(a => a.Key == StringTable.CoordinateParamName()).Value).ToXYZ();
-                    double dOffsetLength = (double)cts.Find(a => a.Key == StringTable.OffsetParamName()).Value;
-                    int levelIndexInt = (int)cts.Find(a => a.Key == StringTable.LevelIndexParamName()).Value;
+                    XYZ position = ((Vector3D)cts.Find(a => a.Name == StringTable.CoordinateParamName()).Value).ToXYZ();
+                    double dOffsetLength = (double)cts.Find(a => a.Name == StringTable.OffsetParamName()).Value;
+                    int levelIndexInt = (int)cts.Find(a => a.Name == StringTable.LevelIndexParamName()).Value;
                     Level cLevel = RevitModelHelper.Levels[levelIndexInt];
                     // Regenerates before creating the new pile so that it is placed against the
                     // current state of the model.
                     RevitModelHelper.Document.Regenerate();
                     FamilyInstance newPile = RevitModelHelper.CreateFoundationInstance(pileSymbol, position.Toft(), cLevel, dOffsetLength);
-                    var diameterData = cts.Find(a => a.Key == StringTable.PileDiameterParamName());
+                    var diameterData = cts.Find(a => a.Name == StringTable.PileDiameterParamName());
                     if (diameterData != null)
                     {
                         SetMappedParameters(newPile, mtsouPile, StringTable.PileDiameterParamName(), (double)diameterData.Value);
                     }
-                    var lengthData = cts.Find(a => a.Key == StringTable.PileLengthParamName());
+                    var lengthData = cts.Find(a => a.Name == StringTable.PileLengthParamName());
                     if (lengthData != null)
                     {
                         SetMappedParameters(newPile, mtsouPile, StringTable.PileLengthParamName(), (double)lengthData.Value);
                     }
-                    var materialData = cts.Find(a => a.Key == StringTable.ConcreteStrengthParamName());
+                    var materialData = cts.Find(a => a.Name == StringTable.ConcreteStrengthParamName());
                     if (materialData != null)
                     {
                         RevitModelHelper.SetParameterValue(newPile.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), (string)materialData.Value, true, true, false);
                     }
-                    RevitModelHelper.SetParameterValue(newPile.LookupParameter(StringTable.UserIdParamName()), (string)cts.Find(a => a.Key == StringTable.UserIdParamName()).Value, true, false, false);
+                    RevitModelHelper.SetParameterValue(newPile.LookupParameter(StringTable.UserIdParamName()), (string)cts.Find(a => a.Name == StringTable.UserIdParamName()).Value, true, false, false);
                 }
             }
 

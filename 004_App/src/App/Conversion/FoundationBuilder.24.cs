@@ -637,7 +637,7 @@ namespace App.Conversion
 			bool flag = sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2);
 			if (flag)
 			{
-				bool flag2 = en == EnumKind.Start;
+				bool flag2 = en == EnumKind.S;
 				if (flag2)
 				{
 					eo = -nx264;
@@ -651,7 +651,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.Start;
+				bool flag3 = en == EnumKind.S;
 				if (flag3)
 				{
 					eo = nx264;
@@ -672,7 +672,7 @@ namespace App.Conversion
 			bool flag = Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y);
 			if (flag)
 			{
-				bool flag2 = en == EnumKind.Start;
+				bool flag2 = en == EnumKind.S;
 				if (flag2)
 				{
 					eo = -nx264;
@@ -686,7 +686,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.Start;
+				bool flag3 = en == EnumKind.S;
 				if (flag3)
 				{
 					eo = nx264;
@@ -713,7 +713,7 @@ namespace App.Conversion
 				if (flag2)
 				{
 					string a = s;
-					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
+					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
 					bool flag3 = a == item;
 					if (flag3)
 					{

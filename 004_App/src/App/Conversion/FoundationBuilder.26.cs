@@ -1139,7 +1139,7 @@ internal partial class FoundationBuilder
         /// </summary>
         internal void LogWwwAtu(WWWSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             // The handler is sized for 11 literal characters and 2 formatted holes. Those are only
             // capacity hints, so longer table fragments still format correctly.
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
@@ -1164,7 +1164,7 @@ internal partial class FoundationBuilder
 
         internal void LogWwwAtuAlt(WWWSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
             defaultInterpolatedStringHandler.AppendLiteral(StringTable.FragmentShaCap());
             defaultInterpolatedStringHandler.AppendFormatted(sta.ATU);
@@ -1189,7 +1189,7 @@ internal partial class FoundationBuilder
         /// </summary>
         internal void LogSssAtu(SSSSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
             defaultInterpolatedStringHandler.AppendLiteral(StringTable.FragmentUStrokeCap());
             defaultInterpolatedStringHandler.AppendFormatted(sta.ATU);

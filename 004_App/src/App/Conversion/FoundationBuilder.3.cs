@@ -182,7 +182,7 @@ namespace App.Conversion
             FoundationBuilder.AddMappedEntry(k.Parameters, l, StringTable.LookupText286(), n ? "" : GarroLor.JobData.JikuName.Zname[i], q, p, true, true, false);
             // j is set true above and never changes, so this entry is always 1.
             FoundationBuilder.AddMappedEntry(k.Parameters, l, StringTable.ReadText12806Len10(), j ? 1 : 0, q, p, true, true, false);
-            FoundationBuilder.AddEntry(k.Parameters, StringTable.қ(), DalraVik.ExtEnumText.ToText(h, false), q, p, true, true, false);
+            FoundationBuilder.AddEntry(k.Parameters, StringTable.қ(), DiffCommon.ExtEnumText.ToText(h, false), q, p, true, true, false);
 
             q = DiffCommon.EnumParamType.断面寸法;
             

@@ -6,7 +6,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using static GarroLor.JobData;
-using static DalraVik.ExtEnumText;
+using static DiffCommon.ExtEnumText;
 using static DalraVik.VALDANIAExt;
 using Element = Autodesk.Revit.DB.Element;
 
@@ -374,7 +374,7 @@ namespace App.Conversion
             var getText = BuildLabel(text, kaCurrent, isCom, enumoci);
             // The indexer throws KeyNotFoundException if the table has no entry for this family
             // and mapping kind pair.
-            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, isAriS ? EnumMappingBuzai.配筋BUZAI稼動小 : EnumMappingBuzai.配筋BUZAI)];
+            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
             bool flag2 = familySymbol == null;
@@ -554,7 +554,7 @@ namespace App.Conversion
         {
             var text = stb.Fugo.Trim();
             var getText = BuildLabel(text, kaCurrent, isCom, enumoci);
-            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, isAriS ? EnumMappingBuzai.鉄骨stand小 : EnumMappingBuzai.鉄骨stand)];
+            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
             bool flag2 = familySymbol == null;
@@ -631,7 +631,7 @@ namespace App.Conversion
                         // The three radius parameters are forced to 0 only when the placed type
                         // really belongs to this BH family's mapped family. This overrides the
                         // GetRR values written above.
-                        bool flag3 = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, isAriS ? EnumMappingBuzai.鉄骨stand小 : EnumMappingBuzai.鉄骨stand)].FamilyName == familySymbol.FamilyName;
+                        bool flag3 = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, enumFamily3.GetMappintBuzai(isAriS))].FamilyName == familySymbol.FamilyName;
                         if (flag3)
                         {
                             SetMappedParameters(familySymbol, mappingS, StringTable.Е(), 0, true, false, false);

@@ -14,8 +14,6 @@ internal partial class FoundationBuilder
 {
     
 
-	internal static List<RebarRecord> Records;
-
 	/// <summary>
 	/// Rearranges a left/right pair by orientation. ICO swaps the two, ICI copies left over right,
 	/// OCO copies right over left, and any other value leaves both unchanged. Clones are assigned,
@@ -245,29 +243,29 @@ internal partial class FoundationBuilder
 	{
 		RebarRecord.ParameterSet paramSet = new RebarRecord.ParameterSet(family);
 		// The lookup key combines the family and a mapping category: the haunched SRC family uses
-		// the SRC category, foundation-type members use the foundation-girder category, and
-		// everything else uses the beam category. A missing key throws.
-		MappingTable.MappingEntry entry = MappingTable.MappingsByFamily[(paramSet.Family, (paramSet.Family == EnumFamily.ハンチ付きSRC梁) ? EnumMappingBuzai.SRC梁 : (isBeam ? EnumMappingBuzai.基礎大梁 : EnumMappingBuzai.梁))];
+		// the SRC category, the others the family's girder or (isBeam) small-beam category. A
+		// missing key throws.
+		MappingTable.MappingEntry entry = MappingTable.MappingsByFamily[(paramSet.Family, (paramSet.Family == EnumFamily.ハンチ付きSRC梁) ? EnumMappingBuzai.SRC梁 : paramSet.Family.GetMappintBuzai(isBeam))];
 		FamilySymbol symbol = RevitModelHelper.GetFirstFamilySymbol(RevitModelHelper.FindFamilyByName(entry.GetFamilyName(buzai)));
 		DiffCommon.EnumParamType selectParamType = DiffCommon.EnumParamType.no;
 		EnumKind pKind = EnumKind.RC;
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetSymbolText(), girder.Fugo.Trim(), selectParamType, pKind, getCheck: true, checkGetUpdateState: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetSymbolText(), girder.Fugo.Trim(), selectParamType, pKind, isAlwaysSet: true, IsDelr: true);
 		// Members not tied to a floor write an empty level name. Otherwise level indexes Zname
 		// directly and must be a valid index.
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText285(), ignoreLevel ? "" : GarroLor.JobData.JikuName.Zname[level], selectParamType, pKind, getCheck: true, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText286(), ignoreLevel ? "" : GarroLor.JobData.JikuName.Zname[level], selectParamType, pKind, getCheck: true, checkGetUpdateState: true);
-		AddEntry(paramSet.Parameters, StringTable.GetBuzaiText(), buzai.ToText(), selectParamType, pKind, getCheck: true, checkGetUpdateState: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText285(), ignoreLevel ? "" : GarroLor.JobData.JikuName.Zname[level], selectParamType, pKind, isAlwaysSet: true, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText286(), ignoreLevel ? "" : GarroLor.JobData.JikuName.Zname[level], selectParamType, pKind, isAlwaysSet: true, IsDelr: true);
+		AddEntry(paramSet.Parameters, StringTable.GetBuzaiText(), buzai.ToText(), selectParamType, pKind, isNotDefCheck: true, IsDelr: true);
 		selectParamType = DiffCommon.EnumParamType.断面寸法;
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetDepthText(), girder.CDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetWidthText(), girder.CBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetDepthText(), girder.CDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.GetWidthText(), girder.CBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		// For the drop-haunch family the raw left and right sizes are written and are not swapped
 		// by orientation.
 		if (family == EnumFamily.RC梁ドロップハンチ付)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), girder.LDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), girder.LBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), girder.RDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), girder.RBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), girder.LDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), girder.LBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), girder.RDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), girder.RBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		else if (family == EnumFamily.RC梁ハンチ付 || family == EnumFamily.ハンチ付きSRC梁)
 		{
@@ -279,20 +277,20 @@ internal partial class FoundationBuilder
 			// Depth and width use the same rule, so each side keeps its own pair.
 			SwapByOrientation(oci, ref lDD, ref rDD);
 			SwapByOrientation(oci, ref lBB, ref rBB);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), lDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), lBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), rDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), rBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), lDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), lBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), rDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), rBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		else if (family == EnumFamily.RC梁ハンチ付Plus || family == EnumFamily.RC梁左跳出梁)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), girder.LDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), girder.LBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt5126Length4(), girder.LDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt20768Length4(), girder.LBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		else if (family == EnumFamily.RC梁ハンチ付Minus || family == EnumFamily.RC梁右跳出梁)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), girder.RDD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), girder.RBB, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4992Length4(), girder.RDD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), girder.RBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		selectParamType = DiffCommon.EnumParamType.配筋情報;
 		int num = JobLoader.GetBeamCode(buzai);
@@ -309,19 +307,19 @@ internal partial class FoundationBuilder
 		// After the exchange, lTEK and lSTP hold whichever end the orientation maps to the left.
 		ExchangeByOci(oci, ref lTEK, ref rTEK);
 		ExchangeByOci(oci, ref lSTP, ref rSTP);
-		AddPairedParameters(paramSet.Parameters, entry, symbol, lTEK.HKEI, selectParamType, StringTable.LookupText120(), pKind, getCheck: false, "");
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText362(), lTEK.u1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText363(), lTEK.u1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText364(), lTEK.u2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText365(), lTEK.u2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText366(), lTEK.u3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText367(), lTEK.u3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText368(), lTEK.d1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText369(), lTEK.d1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText370(), lTEK.d2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText371(), lTEK.d2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText372(), lTEK.d3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText373(), lTEK.d3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, lTEK.HKEI, selectParamType, StringTable.LookupText120(), pKind, isAlwaysSet: false, "");
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText362(), lTEK.u1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText363(), lTEK.u1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText364(), lTEK.u2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText365(), lTEK.u2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText366(), lTEK.u3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText367(), lTEK.u3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText368(), lTEK.d1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText369(), lTEK.d1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText370(), lTEK.d2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText371(), lTEK.d2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText372(), lTEK.d3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText373(), lTEK.d3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		// kai 0 is used for main-bar specs and kai 1 for stirrup specs in the GetRebarSpec calls.
 		// variant stays 0 throughout.
 		kai = 0;
@@ -329,16 +327,16 @@ internal partial class FoundationBuilder
 		// written.
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText119(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.FKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText121(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.HKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText119(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText121(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
-		AddPairedParameters(paramSet.Parameters, entry, symbol, lSTP.KEI, selectParamType, StringTable.LookupText374(), pKind, getCheck: false, StringTable.LookupText375());
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText376(), lSTP.NUM, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText377(), lSTP.PIT, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, lSTP.KEI, selectParamType, StringTable.LookupText374(), pKind, isAlwaysSet: false, StringTable.LookupText375());
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText376(), lSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText377(), lSTP.PIT, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		kai = 1;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText131(), JobLoader.GetRebarSpec(level, num, kai, variant, lSTP.KEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText131(), JobLoader.GetRebarSpec(level, num, kai, variant, lSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		// Only the full-span families get center bars. Other families skip this block.
 		switch (family)
@@ -347,33 +345,33 @@ internal partial class FoundationBuilder
 		case EnumFamily.RC梁ドロップハンチ付:
 		case EnumFamily.RC梁ハンチ付:
 		case EnumFamily.ハンチ付きSRC梁:
-			AddPairedParameters(paramSet.Parameters, entry, symbol, cTEK.FKEI, selectParamType, StringTable.LookupText122(), pKind, getCheck: false, "");
-			AddPairedParameters(paramSet.Parameters, entry, symbol, cTEK.HKEI, selectParamType, StringTable.LookupText124(), pKind, getCheck: false, "");
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText378(), cTEK.u1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText379(), cTEK.u1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText380(), cTEK.u2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText381(), cTEK.u2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText382(), cTEK.u3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText383(), cTEK.u3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText384(), cTEK.d1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText385(), cTEK.d1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText386(), cTEK.d2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText387(), cTEK.d2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText388(), cTEK.d3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText389(), cTEK.d3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddPairedParameters(paramSet.Parameters, entry, symbol, cTEK.FKEI, selectParamType, StringTable.LookupText122(), pKind, isAlwaysSet: false, "");
+			AddPairedParameters(paramSet.Parameters, entry, symbol, cTEK.HKEI, selectParamType, StringTable.LookupText124(), pKind, isAlwaysSet: false, "");
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText378(), cTEK.u1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText379(), cTEK.u1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText380(), cTEK.u2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText381(), cTEK.u2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText382(), cTEK.u3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText383(), cTEK.u3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText384(), cTEK.d1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText385(), cTEK.d1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText386(), cTEK.d2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText387(), cTEK.d2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText388(), cTEK.d3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText389(), cTEK.d3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			kai = 0;
 			if (!AppState.IsAzs)
 			{
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText123(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.FKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText125(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.HKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText123(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText125(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			}
-			AddPairedParameters(paramSet.Parameters, entry, symbol, cSTP.KEI, selectParamType, StringTable.LookupText132(), pKind, getCheck: false, StringTable.LookupText390());
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText391(), cSTP.NUM, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText392(), cSTP.PIT, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddPairedParameters(paramSet.Parameters, entry, symbol, cSTP.KEI, selectParamType, StringTable.LookupText132(), pKind, isAlwaysSet: false, StringTable.LookupText390());
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText391(), cSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText392(), cSTP.PIT, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			kai = 1;
 			if (!AppState.IsAzs)
 			{
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText133(), JobLoader.GetRebarSpec(level, num, kai, variant, cSTP.KEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText133(), JobLoader.GetRebarSpec(level, num, kai, variant, cSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			}
 			break;
 		}
@@ -393,39 +391,39 @@ internal partial class FoundationBuilder
 			EnumFamily.RC梁ハンチ付 => rSTP, 
 			_ => cSTP, 
 		};
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.FKEI, selectParamType, StringTable.LookupText126(), pKind, getCheck: false, "");
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.HKEI, selectParamType, StringTable.LookupText128(), pKind, getCheck: false, "");
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText393(), rGGSTAxMAINTEK.u1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText394(), rGGSTAxMAINTEK.u1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText395(), rGGSTAxMAINTEK.u2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText8234Len24(), rGGSTAxMAINTEK.u2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText16122Len24(), rGGSTAxMAINTEK.u3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21518Len24(), rGGSTAxMAINTEK.u3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21418Len24(), rGGSTAxMAINTEK.d1futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21178Len24(), rGGSTAxMAINTEK.d1hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20988Len24(), rGGSTAxMAINTEK.d2futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20940Len24(), rGGSTAxMAINTEK.d2hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20712Len24(), rGGSTAxMAINTEK.d3futo, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20522Len24(), rGGSTAxMAINTEK.d3hoso, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.FKEI, selectParamType, StringTable.LookupText126(), pKind, isAlwaysSet: false, "");
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.HKEI, selectParamType, StringTable.LookupText128(), pKind, isAlwaysSet: false, "");
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText393(), rGGSTAxMAINTEK.u1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText394(), rGGSTAxMAINTEK.u1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText395(), rGGSTAxMAINTEK.u2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText8234Len24(), rGGSTAxMAINTEK.u2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText16122Len24(), rGGSTAxMAINTEK.u3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21518Len24(), rGGSTAxMAINTEK.u3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21418Len24(), rGGSTAxMAINTEK.d1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21178Len24(), rGGSTAxMAINTEK.d1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20988Len24(), rGGSTAxMAINTEK.d2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20940Len24(), rGGSTAxMAINTEK.d2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20712Len24(), rGGSTAxMAINTEK.d3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20522Len24(), rGGSTAxMAINTEK.d3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		kai = 0;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText127(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.FKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText129(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.HKEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText127(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText129(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxSTP.KEI, selectParamType, StringTable.ReadText20102Len16(), pKind, getCheck: false, StringTable.ReadText19982Len18());
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText19922Len18(), rGGSTAxSTP.NUM, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText2134Len20(), rGGSTAxSTP.PIT, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxSTP.KEI, selectParamType, StringTable.ReadText20102Len16(), pKind, isAlwaysSet: false, StringTable.ReadText19982Len18());
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText19922Len18(), rGGSTAxSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText2134Len20(), rGGSTAxSTP.PIT, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		kai = 1;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText135(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxSTP.KEI), selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText135(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
-		AddPairedParameters(paramSet.Parameters, entry, symbol, girder.HARK, selectParamType, StringTable.ReadText19644Len6(), pKind, getCheck: false, "");
+		AddPairedParameters(paramSet.Parameters, entry, symbol, girder.HARK, selectParamType, StringTable.ReadText19644Len6(), pKind, isAlwaysSet: false, "");
 		// This entry receives twice HARD. For example, HARD 100 writes 200 here, while the next
 		// entry writes 100.
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt19622Length8(), girder.HARD * 2, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText11460Len8(), girder.HARD, selectParamType, pKind, getCheck: false, checkGetUpdateState: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt19622Length8(), girder.HARD * 2, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText11460Len8(), girder.HARD, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		return paramSet;
 	}
 

@@ -477,7 +477,7 @@ namespace App.Conversion
 
                 // The progress position is 1-based, so the last wall sets the bar to exactly
                 // Maximum. The text shows the member kind, the wall's mark and "n of count".
-                gao.AdvanceProgress(index + 1, BuildProgressText(DalraVik.ExtEnumText.ToText(enumBuzai, true) + StringTable.LookupText332()
+                gao.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(enumBuzai, true) + StringTable.LookupText332()
                     , kai.Fugo, index + 1, cnt), "", "");
 
                 // The wall is created after the progress update, so the displayed mark always

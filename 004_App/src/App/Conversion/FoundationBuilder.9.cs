@@ -55,7 +55,7 @@ namespace App.Conversion
                 SetMappedParameters(hojagot, m, StringTable.ReadTextAt17132Length18(), g.HTyp, true, false, false);
                 // The member name parameter is taken from h directly, not from the mapping table
                 // m.
-                RevitModelHelper.SetParameterValue(hojagot.LookupParameter(StringTable.LookupBuzaiNameText()), DalraVik.ExtEnumText.ToText(h, true), true, false, false);
+                RevitModelHelper.SetParameterValue(hojagot.LookupParameter(StringTable.LookupBuzaiNameText()), DiffCommon.ExtEnumText.ToText(h, true), true, false, false);
 
                 if (h == DalraVik.EnumBuzai.壁)
                 {

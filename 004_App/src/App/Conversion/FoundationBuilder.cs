@@ -58,7 +58,7 @@ namespace App.Conversion
 
             var end = DateTime.Now;
             TimeSpan span = end.Subtract(start);
-            LogBuilder.AddEntry(EnumLogType.正常処理, StringTable.LookupText147() + span.Hours + StringTable.LookupText148() + span.Minutes + StringTable.LookupText149() + span.Seconds + StringTable.LookupText150(), "", "");
+            LogBuilder.AddEntry(EnumLogType.変換時間, StringTable.LookupText147() + span.Hours + StringTable.LookupText148() + span.Minutes + StringTable.LookupText149() + span.Seconds + StringTable.LookupText150(), "", "");
 
             using FrmLog frm = new FrmLog(EnumLog.初期変換_部材変換後, DalraVik.EnumTransType.初期変換);
             frm.ShowDialog();

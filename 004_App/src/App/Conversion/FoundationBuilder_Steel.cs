@@ -26,7 +26,7 @@ namespace App.Conversion
             // lookup indexes the dictionary directly, so a missing (family, buzai) pair throws
             // instead of falling back.
             MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(result.Family, result.Family == EnumFamily.ハンチ付きSRC梁
-                ? EnumMappingBuzai.SRC梁ハンチ付き : isBuiltUp ? EnumMappingBuzai.梁ビルトアップ : EnumMappingBuzai.梁下地)];
+                ? EnumMappingBuzai.SRC梁 : result.Family.GetMappintBuzai())];
             // The symbol is taken from the family whose name the mapping gives for this buzai. It
             // is used only for the family name comparison in the no-fillet check.
             FamilySymbol symbol = RevitModelHelper.GetFirstFamilySymbol(RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai)));
@@ -41,7 +41,7 @@ namespace App.Conversion
                 paramType, kind, true, true, false);
             AddMappedEntry(result.Parameters, mapping, StringTable.LookupText286(), omitAxisName ? "" : GarroLor.JobData.JikuName.Zname[axisIndex],
                 paramType, kind, true, true, false);
-            AddEntry(result.Parameters, StringTable.LookupBuzaiKey(), DalraVik.ExtEnumText.ToText(buzai, false), paramType, kind, true, true, false);
+            AddEntry(result.Parameters, StringTable.LookupBuzaiKey(), DiffCommon.ExtEnumText.ToText(buzai, false), paramType, kind, true, true, false);
             paramType = DiffCommon.EnumParamType.断面寸法;
 
             // The shapes are cloned so that the orientation swap and later reads never change the
@@ -69,7 +69,7 @@ namespace App.Conversion
                 // If the loaded symbol belongs to the family mapped for this BH variant and build
                 // mode, the fillet radius fields below are written as 0.0 instead of the shape's
                 // radius.
-                if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(mappedFamily, isBuiltUp ? EnumMappingBuzai.梁ビルトアップ : EnumMappingBuzai.梁下地)].FamilyName == symbol.FamilyName)
+                if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(mappedFamily, mappedFamily.GetMappintBuzai())].FamilyName == symbol.FamilyName)
                 {
                     noFillet = true;
                 }
@@ -315,7 +315,7 @@ namespace App.Conversion
                          .Select<BRACSTAxStructure, (BRACSTAxStructure, int)>((item, position) => (item, position)))
             {
                 // Progress is shown one-based: the first brace appears as 1 of num.
-                progress.AdvanceProgress(index + 1, BuildProgressText(DalraVik.ExtEnumText.ToText(EnumBuzai.ブレース, false) + StringTable.LookupText332(), brace.Fugo, index + 1, num), "", "");
+                progress.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(EnumBuzai.ブレース, false) + StringTable.LookupText332(), brace.Fugo, index + 1, num), "", "");
                 ReadBraceFlags(brace, out var isL, out var is2G);
 
                 string fugo = brace.Fugo.Trim();

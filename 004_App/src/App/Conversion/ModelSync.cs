@@ -415,7 +415,7 @@ namespace App.Conversion
             tg.Start();
             try
             {
-                RevitModelHelper.GetGrids(out List<Grid> gridsX, out List<Grid> gridsY);
+                RevitModelHelper.GetSortedGrids(out List<Grid> gridsX, out List<Grid> gridsY);
 
                 // All existing grids are deleted before new ones are created, so grid names cannot
                 // collide.
@@ -899,8 +899,8 @@ namespace App.Conversion
 
                 var tops = new Vector3D[]
                 {
-                    GeometryFuncs.GeometryUtils.ToVector3D(points[0]).ToPlanar() + heights[0].ZValue * new Vector3D(0, 0, 1) + offset,
-                    GeometryFuncs.GeometryUtils.ToVector3D(points[1]).ToPlanar() + heights[1].ZValue * new Vector3D(0, 0, 1) + offset
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[0]).ToPlanar() + heights[0].z * new Vector3D(0, 0, 1) + offset,
+                    GeometryFuncs.GeometryUtils.ToVector3D(points[1]).ToPlanar() + heights[1].z * new Vector3D(0, 0, 1) + offset
                 };
 
                 endParam.Entries = new List<(string, object)> { (StringTable.TextZeta(), ends) };
@@ -1491,7 +1491,7 @@ namespace App.Conversion
 
             var soubok = false;
 
-            var ols3 = soubok ? EnumMappingBuzai.大梁 : EnumMappingBuzai.小梁;
+            var ols3 = soubok ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
 
             MappingTable.MappingEntry sbSiro = null;
 
@@ -1762,9 +1762,9 @@ namespace App.Conversion
 
                 TimeSpan dt_procend = dt.Subtract(s1);
 
-                LogBuilder.AddEntry(EnumLogType.操作, $"{StringTable.LookupText147()}{dt_procend.Hours}{StringTable.LookupText148()}{dt_procend.Minutes}{StringTable.LookupText149()}{dt_procend.Seconds}{StringTable.LookupText150()}", "", "");
+                LogBuilder.AddEntry(EnumLogType.変換時間, $"{StringTable.LookupText147()}{dt_procend.Hours}{StringTable.LookupText148()}{dt_procend.Minutes}{StringTable.LookupText149()}{dt_procend.Seconds}{StringTable.LookupText150()}", "", "");
 
-                using (FrmLog frmLog = new FrmLog(AppState.CurrentTransType == EnumTransType.差分変換 ? EnumLog.出力結果 : EnumLog.梓, AppState.CurrentTransType))
+                using (FrmLog frmLog = new FrmLog(AppState.CurrentTransType == EnumTransType.差分変換 ? EnumLog.差分インポート_部材変換後 : EnumLog.差分インポート_部材変換後_梓, AppState.CurrentTransType))
                 {
                     frmLog.ShowDialog();
                 }
@@ -1884,7 +1884,7 @@ namespace App.Conversion
                                     switch (i)
                                     {
                                         case 0:
-                                            eq = moApMotLibrary.IsTypeChanged;
+                                            eq = moApMotLibrary.IsFlagged;
                                             break;
                                         case 1:
                                             eq = moApMotLibrary.IsFixed;
@@ -1908,11 +1908,11 @@ namespace App.Conversion
 
                             if (moApMotLibrary.BuzaiType == EnumBuzaiType.壁)
                             {
-                                FoundationBuilder.SetWallLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsTypeChanged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
+                                FoundationBuilder.SetWallLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsFlagged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
                             }
                             else if (moApMotLibrary.BuzaiType == EnumBuzaiType.スラブ)
                             {
-                                FoundationBuilder.SetSlabLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsTypeChanged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
+                                FoundationBuilder.SetSlabLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsFlagged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
                             }
                         }
                         catch (Exception ex)

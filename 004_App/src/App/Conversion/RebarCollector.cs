@@ -92,10 +92,10 @@ namespace App.Conversion
                                     f.Key.Buzai == enumBuzQd &&
                                     f.Key.RebarKind == rebarBui &&
                                     f.Key.Label == strrebarName &&
-                                    f.Key.Location == sec.Key.cok);
+                                    f.Key.Location == sec.Key.PrimaryKey);
                                 if (findEr == null)
                                 {
-                                    RebarGroups.Add(new RebarGroup(strrebarCnt, enumBuzQd, rebarBui, sec.Key.cok, strrebarName));
+                                    RebarGroups.Add(new RebarGroup(strrebarCnt, enumBuzQd, rebarBui, sec.Key.PrimaryKey, strrebarName));
                                 }
                                 else
                                     findEr.AddValue(strrebarCnt);
@@ -156,7 +156,7 @@ namespace App.Conversion
 
                 // Beam groups 0 to 3 use only RC or SRC members and take the first record of each
                 // group. Floors in group 4 use bcq as it is, with no kind or role filter.
-                List<RebarModelHelper.MemberRecord> famwArr =
+                List<RevitModelHelper.MemberRecord> famwArr =
                     0 <= e && e <= 1 ? ModelSync.CurrentGroups.BeamGroups.Where(f =>
                           enumBuzaiList.Contains(f[0].Kind) &&
                           (f[0].Role == EnumKind.RC || f[0].Role == EnumKind.SRC)).Select(f => f[0]).ToList() :
@@ -164,9 +164,9 @@ namespace App.Conversion
                           enumBuzaiList.Contains(f[0].Kind) &&
                           (f[0].Role == EnumKind.RC || f[0].Role == EnumKind.SRC)).Select(f => f[0]).ToList() :
                     e == 4 ? ModelSync.CurrentGroups.SlabFrames :
-                    new List<RebarModelHelper.MemberRecord>();
+                    new List<RevitModelHelper.MemberRecord>();
 
-                foreach (RebarModelHelper.MemberRecord famw in famwArr)
+                foreach (RevitModelHelper.MemberRecord famw in famwArr)
                 {
                     string effStrength = "";
 
@@ -178,18 +178,18 @@ namespace App.Conversion
                         case int f when (0 <= f && f <= 3):
                            var fi = (FamilyInstance)famw.Element;
                             //family直接
-                            effStrength = RebarModelHelper.GetParameterText(fi, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                            effStrength = RevitModelHelper.GetParameterText(fi, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             if (effStrength == "")
                             { //type
-                                effStrength = RebarModelHelper.GetParameterText(fi.Symbol, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                                effStrength = RevitModelHelper.GetParameterText(fi.Symbol, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             }
                             break;
                         case 4:
                             var fr = (Floor)famw.Element;
-                            effStrength = RebarModelHelper.GetParameterText(fr, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                            effStrength = RevitModelHelper.GetParameterText(fr, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             if (effStrength == "")
                             { //type
-                                effStrength = RebarModelHelper.GetParameterText(fr.FloorType, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                                effStrength = RevitModelHelper.GetParameterText(fr.FloorType, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             }
                             break;
                         default:
@@ -205,12 +205,12 @@ namespace App.Conversion
                         //最も0に近い最下部の床を基準にする
                         double minZ = famw.Points.Min(f => f.Z);
                         //GL情報を取っていないので、すべてのLevelから取る
-                        List<double> levelElevDList = RebarModelHelper.Levels.Select(lv => Math.Abs(Ext.Tomm(lv.Elevation) - minZ)).ToList();
+                        List<double> levelElevDList = RevitModelHelper.Levels.Select(lv => Math.Abs(Ext.Tomm(lv.Elevation) - minZ)).ToList();
                         double distMin = levelElevDList.Min();
                         // When two levels are equally close, the first one in Levels order is
                         // chosen.
                         int minIdx = levelElevDList.FindIndex(f => f == distMin);
-                        levelName = RebarModelHelper.Levels[minIdx].Name;//正しいのはこれ
+                        levelName = RevitModelHelper.Levels[minIdx].Name;//正しいのはこれ
                     }
                     // Groups are keyed on the first kind in each list, so cantilever and regular
                     // members share one group per level.

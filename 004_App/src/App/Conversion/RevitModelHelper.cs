@@ -1648,8 +1648,8 @@ namespace App.Conversion
                 List<XYZ> panelOutline = GetPanelOutlinePoints(floor.Id);
                 if (AppState.IsTalsator)
                 {
-                    outline = FoundationBuilder.SimplifyOutline(outline);
-                    panelOutline = FoundationBuilder.SimplifyOutline(panelOutline);
+                    outline = FoundationBuilder.DistinctNodeIds(outline);
+                    panelOutline = FoundationBuilder.DistinctNodeIds(panelOutline);
                 }
                 // The analytical panel contour is preferred for node indices. The sketch outline
                 // is used only when the floor has no associated panel.

@@ -115,7 +115,7 @@ namespace App.Conversion
             var ret = true;
             try
             {
-                RevitModelHelper.GetGrids(out List<Grid> verticalGrids, out List<Grid> horizontalGrids);
+                RevitModelHelper.GetSortedGrids(out List<Grid> verticalGrids, out List<Grid> horizontalGrids);
 
                 // This counter is shared by the X and Y loops, so generated names keep counting
                 // across both directions. With two unnamed X axes and one unnamed Y axis, the
@@ -313,7 +313,7 @@ namespace App.Conversion
                     // and any other count is Other, which no branch below writes.
                     EnumKind kind = entry.sec.Families.Length == 1
                         ? ExtEnum.IsRc(entry.sec.Families[0])
-                        : entry.sec.Families.Length == 2 ? EnumKind.SRC : EnumKind.Other;
+                        : entry.sec.Families.Length == 2 ? EnumKind.SRC : EnumKind.no;
 
                     if (kind == EnumKind.RC)
                     {

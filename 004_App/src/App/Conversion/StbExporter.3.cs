@@ -15,14 +15,14 @@ namespace App.Conversion
         {
             if (family == EnumFamily.RC角柱)
             {
-                size1 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.Ԏ())?.ExportValue ?? 40.0);
-                size2 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.Ҍ())?.ExportValue ?? 40.0);
-                size3 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.Ԑ())?.ExportValue ?? 40.0);
-                size4 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.Җ())?.ExportValue ?? 40.0);
+                size1 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.Ԏ())?.ExportValue ?? 40.0);
+                size2 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.Ҍ())?.ExportValue ?? 40.0);
+                size3 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.Ԑ())?.ExportValue ?? 40.0);
+                size4 = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.Җ())?.ExportValue ?? 40.0);
             }
             else
             {
-                var size = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.Ԓ())?.ExportValue ?? 40.0);
+                var size = (double)(paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.Ԓ())?.ExportValue ?? 40.0);
                 size1 = size;
                 size2 = size;
                 size3 = size;
@@ -126,7 +126,7 @@ namespace App.Conversion
             lookup.keiKigoText = kigoName;
             if (lookup.keiKigoText == "")
             {
-                object value = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == lookup.keiValueText)?.ExportValue ?? "";
+                object value = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == lookup.keiValueText)?.ExportValue ?? "";
                 if (value.GetType() == typeof(int) || value.GetType() == typeof(double))
                 {
                     return StringTable.Ө() + value.ToStr();
@@ -135,8 +135,8 @@ namespace App.Conversion
                 return value.ToStr();
             }
 
-            var kigoItem = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == lookup.keiKigoText);
-            var itemValue = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == lookup.keiValueText);
+            var kigoItem = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == lookup.keiKigoText);
+            var itemValue = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == lookup.keiValueText);
             var str = itemValue?.ExportValue?.ToStr() ?? "";
             // Text values skip the symbol prefix. This line reads ExportValue without a null
             // check, so the value parameter is expected to exist.
@@ -184,12 +184,12 @@ namespace App.Conversion
                     paramSet.insParamList = new List<FoundationBuilder.ParamEntry>();
                     members.ToList().ForEach(paramSet.AddParams);
                     List<FoundationBuilder.ParamEntry> list = paramSet.insParamList;
-                    string guid = (string)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.cdl()).Values[0];
+                    string guid = (string)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.cdl()).Values[0];
                     // May rewrite guid so all elements of the group share one value before it is
                     // written to the column.
                     AssignSharedGuid(ref guid, members.Select((member) => DelegateCache.Instance.GetElement(member)).ToList());
                     List<XYZ> basePoints =
-                        (List<XYZ>)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.ParameterName == StringTable.bou()).Values[0];
+                        (List<XYZ>)members[0].Parameters.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == StringTable.bou()).Values[0];
                     // Stored base points are used only when exactly two exist; otherwise the
                     // member's own end points serve, so both offsets come out zero.
                     XYZ bottomPoint = ((basePoints.Count == 2) ? basePoints[0] : members[0].Points[0]);

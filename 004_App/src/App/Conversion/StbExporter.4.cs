@@ -100,7 +100,7 @@ namespace App.Conversion
                         // ==============================
                         ConcreteBuzaiFilter filter = new ConcreteBuzaiFilter() { SectionRef = checker };
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.RC大梁 : EnumMappingBuzai.RC小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.RC梁 : EnumMappingBuzai.RC小梁;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         var covers = GetDefaultDimensions(frames[0].Parameters);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
@@ -260,7 +260,7 @@ namespace App.Conversion
                         // S梁
                         // ==============================
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.S大梁 : EnumMappingBuzai.S小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
                         BeamS steel = new BeamS()
@@ -393,7 +393,7 @@ namespace App.Conversion
                             // its name is not written back to the family types either.
                             continue;
                         }
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.SRC大梁 : EnumMappingBuzai.SRC小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.SRC梁 : EnumMappingBuzai.SRC小梁;
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         // RC部分と鉄骨部分のパラメータに分ける

@@ -45,16 +45,16 @@ namespace App.Conversion
                     f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
 
                     //GUIDの取得
-                    string guid = (string)brace.Parameters.Find(a => a.NameEnum == EnumInsFieldName.XMLID).Values[0];
+                    string guid = (string)brace.Parameters.Find(a => a.OriginalName == StringTable.cdl()).Values[0];
                     // The guid is passed by ref, so AssignSharedGuid may replace the value read
                     // from the XMLID parameter before it is written into the record.
                     AssignSharedGuid(ref guid, new List<Element> { brace.Element });
 
                     //対応する断面情報を取得
-                    SectionInfo sec = AllSections.Find(o => o.Serial == brace.Parameters.Find(l => l.NameEnum == EnumInsFieldName.STB構造部材断面ID).Id);
+                    SectionInfo sec = AllSections.Find(o => o.Serial == brace.SectionIndex);
 
                     //始終点情報
-                    List<XYZ> bmoPsArrow = (List<XYZ>)brace.Parameters.Find(m => m.NameEnum == EnumInsFieldName.return2座標).Values[0];
+                    List<XYZ> bmoPsArrow = (List<XYZ>)brace.Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
                     // The stored pair is the reference line only when it holds exactly two points.
                     // Otherwise the element's own end points are used, which makes both offsets
                     // zero.
@@ -148,13 +148,13 @@ namespace App.Conversion
                     kb_bols.ToList().ForEach(a => insParamList.AddRange(a.Parameters));
 
                     //GUIDの取得
-                    string guid = (string)kb_bols[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.XMLID).Values[0];
+                    string guid = (string)kb_bols[0].Parameters.Find(m => m.OriginalName == StringTable.cdl()).Values[0];
                     // All elements in a girder group share one guid, and it is taken from the
                     // first record.
                     AssignSharedGuid(ref guid, kb_bols.Select(m => m.Element).ToList());
 
                     //始終点情報
-                    List<XYZ> bmoPsArrow = (List<XYZ>)kb_bols[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.return2座標).Values[0];
+                    List<XYZ> bmoPsArrow = (List<XYZ>)kb_bols[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
                     XYZ bs = bmoPsArrow.Count == 2 ? bmoPsArrow[0] : kb_bols[0].Points[0];
                     XYZ be = bmoPsArrow.Count == 2 ? bmoPsArrow[1] : kb_bols[0].Points[1];
                     int ns = kb_bols[0].Indices[0];
@@ -163,7 +163,7 @@ namespace App.Conversion
                     XYZ oe = kb_bols[0].Points[1] - be;
 
                     //対応する断面情報を取得
-                    SectionInfo sec = AllSections.Find(o => o.Serial == kb_bols[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.STB構造部材断面ID).Id);
+                    SectionInfo sec = AllSections.Find(o => o.Serial == kb_bols[0].SectionIndex);
 
                     //ドロップハンチの判定
                     var dropList = new List<EnumFamily> { EnumFamily.RC梁ドロップハンチ付, EnumFamily.S梁3断面Hドロップハンチ, EnumFamily.S梁3断面BHドロップハンチ };
@@ -322,7 +322,7 @@ namespace App.Conversion
                     f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
 
                     //GUIDの取得
-                    string guid = (string)beam[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.XMLID).Values[0];
+                    string guid = (string)beam[0].Parameters.Find(m => m.OriginalName == StringTable.cdl()).Values[0];
                     // The guid may be replaced by the shared value for all elements of the beam.
                     AssignSharedGuid(ref guid, beam.Select(m => m.Element).ToList());
 
@@ -331,7 +331,7 @@ namespace App.Conversion
                     // As with girders, parameters from all records of the beam are merged before
                     // the haunch and condition lookups.
                     beam.ToList().ForEach(a => insParamList.AddRange(a.Parameters));
-                    List<XYZ> bmoPsArrow = (List<XYZ>)beam[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.return2座標).Values[0];
+                    List<XYZ> bmoPsArrow = (List<XYZ>)beam[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
                     XYZ bs = bmoPsArrow.Count == 2 ? bmoPsArrow[0] : beam[0].Points[0];
                     XYZ be = bmoPsArrow.Count == 2 ? bmoPsArrow[1] : beam[0].Points[1];
                     int ns = beam[0].Indices[0];
@@ -340,7 +340,7 @@ namespace App.Conversion
                     XYZ oe = beam[0].Points[1] - be;
 
                     //対応する断面情報を取得
-                    SectionInfo sec = AllSections.Find(o => o.Serial == beam[0].Parameters.Find(m => m.NameEnum == EnumInsFieldName.STB構造部材断面ID).Id);
+                    SectionInfo sec = AllSections.Find(o => o.Serial == beam[0].SectionIndex);
 
                     //ハンチ寸法の取得
                     double kp_haunch11 = Math.Max(GetDoubleParam(insParamList.Where(a => a.Kind == EnumKind.RC).ToList(), StringTable.Fragment10502Len8(), 0), GetDoubleParam(insParamList.Where(a => a.Kind == EnumKind.S).ToList(), StringTable.Fragment10502Len8(), 0));
@@ -436,7 +436,7 @@ namespace App.Conversion
                     SectionInfo sec34 = item1.val;
 
                     //SEC情報取得
-                    RevitModelHelper.MemberRecord data_0 = ModelSync.CurrentGroups.BraceFrames.Find(m => m.Params.Find(l => l.NameEnum == EnumInsFieldName.STB構造部材断面ID).Id == item1.val.Serial);
+                    RevitModelHelper.MemberRecord data_0 = ModelSync.CurrentGroups.BraceFrames.Find(m => m.SectionIndex == item1.val.Serial);
                     FamilyInstance g_asy = (FamilyInstance)data_0.Element;
 
                     //族情報の取得
@@ -449,7 +449,7 @@ namespace App.Conversion
                     string strength_kind = "";
                     // A strength is taken from the element only when the parameter exists and is
                     // non-empty; otherwise it stays "".
-                    FoundationBuilder.ParamEntry tmpExParam = data_0.Parameters.Find(m => m.NameEnum == EnumExParamName.材料強度);
+                    FoundationBuilder.ParamEntry tmpExParam = data_0.Parameters.Find(m => m.OriginalName == StringTable.ReadTextAt17362Length24());
                     if (tmpExParam != null)
                     {
                         if (tmpExParam.ExportValueStr != "")
@@ -663,7 +663,7 @@ namespace App.Conversion
                     f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
 
                     //壁厚さ
-                    FoundationBuilder.ParamEntry tmpExParam = FoundationBuilder.GetElementParts(((Wall)ModelSync.CurrentGroups.WallFrames.Find(m => m.Params.Find(l => l.NameEnum == EnumInsFieldName.STB構造部材断面ID).Id == sec.Serial).Element).WallType, EnumMappingBuzai.壁, EnumFamily.壁).Find(a => a.NameEnum == EnumExParamName.壁厚み);
+                    FoundationBuilder.ParamEntry tmpExParam = FoundationBuilder.GetElementParts(((Wall)ModelSync.CurrentGroups.WallFrames.Find(m => m.SectionIndex == sec.Serial).Element).WallType, EnumMappingBuzai.壁, EnumFamily.壁).Find(a => a.OriginalName == StringTable.ThicknessText());
                     // A missing thickness parameter gives a depth of 0 instead of an error.
                     double depth = tmpExParam?.ExportValueDbl ?? 0;
 

@@ -59,19 +59,19 @@ namespace App.Conversion
 					//------------------------------
 					// 壁情報を取得
 					//------------------------------
-					var guid = (string)wallInfo.Param.Find(p => p.AttributeId == StbCommon)!.Values[0];
+					var guid = (string)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.IfcTypeKey())!.Values[0];
 					// The guid is passed by ref, so the value written into the wall is whatever
 					// AssignSharedGuid leaves there.
 					AssignSharedGuid(ref guid, [wallInfo.Element]);
 
-					var points = (List<XYZ>)wallInfo.Param.Find(p => p.AttributeId == PointsOfZTop)!.Values[0];
+					var points = (List<XYZ>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OutlinePointsKey())!.Values[0];
 
-					var walPoints = wallInfo.Param.Find(p => p.AttributeId == FloorPoints)!.Values[0];
+					var walPoints = wallInfo.Parameters.Find(p => p.OriginalName == StringTable.XyCoordinatesKey())!.Values[0];
 					var asixPoints = ((List<DiffCommon.Vector3D>)walPoints)
 						.Select(e => e.St_XZYtoS_XYZ()).ToList();
 
 					// 断面情報取得
-					var floorSegment = AllSections.Find(p => p.Element == wallInfo.Element);
+					var floorSegment = AllSections.Find(p => p.Serial == wallInfo.SectionIndex);
 					// isPress is true only for sections of the 雑壁 kind.
 					var isPress = floorSegment.EnumBuzai == EnumBuzai.雑壁;
 
@@ -126,7 +126,7 @@ namespace App.Conversion
 						stbWall.StbWallOffset_List.Add(stbWallOffsetList);
 					}
 
-					var floorOpenings = (List<DiffCommon.Vector3D[]>)wallInfo.Param.Find(p => p.AttributeId == OpenPoints)!.Values[0];
+					var floorOpenings = (List<DiffCommon.Vector3D[]>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OpeningCoordinatesKey())!.Values[0];
 
 					var refPlanePoints = RevitModelHelper.GetWallOutline((Wall)wallInfo.Element, false);
 					var refPlinVec = (refPlanePoints[1] - refPlanePoints[0]).Normalize();
@@ -208,7 +208,7 @@ namespace App.Conversion
 			var ret = true;
 			var noKoujiBusyouStr = StringTable.ReadTextAt12224Length10();
 			
-			var outputSections = AllSections.Where(p => p.FloorType == EnumFloorType.スラブ).ToList();
+			var outputSections = AllSections.Where(p => p.EnumBuzai == EnumBuzai.床).ToList();
 			// Only in this branch is the slab list reset, the progress bar driven and exceptions
 			// caught. In the other branch, an exception leaves this method.
 			if (AppState.IsAzs)

@@ -233,17 +233,17 @@ namespace App.Conversion
                     progress.AdvanceProgress(k + 1, FoundationBuilder.FormatCountText(title, k + 1, count), "", "");
 
                     //床GUID
-                    string guid = (string)slab.ParamList.Find(x => x.Key == ParamKeys.GuidKey()).Values[0];
+                    string guid = (string)slab.Parameters.Find(x => x.OriginalName == ParamKeys.GuidKey()).Values[0];
 
                     // guid is passed by ref so the shared value chosen here replaces the one read
                     // from the parameter list before it is stored on the member.
                     AssignSharedGuid(ref guid, new List<Element>() { slab.Element });
 
                     //床外形
-                    List<XYZ> outline = (List<XYZ>)slab.ParamList.Find(y => y.Key == ParamKeys.OutlineKey()).Values[0];
+                    List<XYZ> outline = (List<XYZ>)slab.Parameters.Find(y => y.OriginalName == ParamKeys.OutlineKey()).Values[0];
 
                     //床開口情報
-                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.ParamList.Find(z => z.Key == ParamKeys.OpeningKey()).Values[0]).Select(a => (XYZ)a).ToList();
+                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.Parameters.Find(z => z.OriginalName == ParamKeys.OpeningKey()).Values[0]).Select(a => a.ToXYZ()).ToList();
 
                     // Find returns null when no section has this slab's name, and the next line
                     // would then throw. The catch below stops the remaining slabs too, since the

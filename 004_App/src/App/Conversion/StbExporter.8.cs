@@ -744,9 +744,9 @@ namespace App.Conversion
                 // EnumRebarBui must be set before each Find, because the filter reads it when
                 // called. Main bar lookups use main bar placement, and the next lookup switches to
                 // shear reinforcement. A missing group gives an empty string.
-                this.ShearBarNames = (RebarCollector.RebarGroups.Find(j.MatchesRebar)?.bip ?? "", RebarCollector.RebarGroups.Find(j.MatchesPrimary)?.bip ?? "");
+                this.ShearBarNames = (RebarCollector.RebarGroups.Find(j.MatchesRebar)?.Dominant ?? "", RebarCollector.RebarGroups.Find(j.MatchesPrimary)?.Dominant ?? "");
                 j.EnumRebarBui = DalraVik.EnumRebarBui.せん断補強筋;
-                this.ShearBarName = RebarCollector.RebarGroups.Find(j.MatchesSecondary)?.bip ?? "";
+                this.ShearBarName = RebarCollector.RebarGroups.Find(j.MatchesSecondary)?.Dominant ?? "";
             }
 
             internal sealed partial class RebarFilter
@@ -760,7 +760,7 @@ namespace App.Conversion
                 {
                     // This matches against the first main bar name, so MainBarNames must already
                     // be filled in when the filter runs.
-                    return f.bit.cnm(Owner.MainBarNames.Item1, EnumRebarBui, fName, enumBuzai);
+                    return f.Key.MatchesRebar(Owner.MainBarNames.Item1, EnumRebarBui, fName, enumBuzai);
                 }
             }
         }

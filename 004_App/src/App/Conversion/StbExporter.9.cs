@@ -11,12 +11,12 @@ namespace App.Conversion {
             internal sealed partial class RebarFilter {
                 internal bool MatchesPrimary(RebarCollector.RebarGroup f)
                 {
-                    return f.bit.cnm(this.Owner.MainBarNames.Item1, this.EnumRebarBui, this.fName, this.enumBuzai);
+                    return f.Key.MatchesRebar(this.Owner.MainBarNames.Item1, this.EnumRebarBui, this.fName, this.enumBuzai);
                 }
 
                 internal bool MatchesSecondary(RebarCollector.RebarGroup f)
                 {
-                    return f.bit.cnm(this.Owner.Label, this.EnumRebarBui, this.fName, this.enumBuzai);
+                    return f.Key.MatchesRebar(this.Owner.Label, this.EnumRebarBui, this.fName, this.enumBuzai);
                 }
             }
         }
@@ -920,7 +920,7 @@ namespace App.Conversion {
 
             internal bool MatchesFloorLevel(RebarCollector.MemberGroup f)
             {
-                return f.Key.cnh(DalraVik.EnumBuzai.床, this.flName);
+                return f.Key.Matches(DalraVik.EnumBuzai.床, this.flName);
             }
         }
 
@@ -976,13 +976,13 @@ namespace App.Conversion {
                     secSteelFamily == EnumFamily.B型Y_CFT)
                 {
                     // Maps each built-up section family to its column family for the steel-column
-                    // mapping lookup; any other family maps to EnumFamily.NULL, though the guard
+                    // mapping lookup; any other family maps to EnumFamily.no, though the guard
                     // above lets only the six listed families reach this line.
-                    EnumFamily SteelFamily_SC = (((secSteelFamily == EnumFamily.BH型X_2) ? EnumFamily.BC型X_2 : ((secSteelFamily == EnumFamily.B型X_2) ? (EnumFamily.BC型X_2L) : ((secSteelFamily == EnumFamily.B型X_CFT) ? (EnumFamily.BC型X_CFTL) : ((secSteelFamily == EnumFamily.BH型Y_2) ? (EnumFamily.BC型Y_2) : ((secSteelFamily == EnumFamily.B型Y_2) ? (EnumFamily.BC型Y_2L) : ((secSteelFamily != EnumFamily.B型Y_CFT) ? EnumFamily.NULL : EnumFamily.BC型Y_CFTL)))))));
+                    EnumFamily SteelFamily_SC = (((secSteelFamily == EnumFamily.BH型X_2) ? EnumFamily.BC型X_2 : ((secSteelFamily == EnumFamily.B型X_2) ? (EnumFamily.BC型X_2L) : ((secSteelFamily == EnumFamily.B型X_CFT) ? (EnumFamily.BC型X_CFTL) : ((secSteelFamily == EnumFamily.BH型Y_2) ? (EnumFamily.BC型Y_2) : ((secSteelFamily == EnumFamily.B型Y_2) ? (EnumFamily.BC型Y_2L) : ((secSteelFamily != EnumFamily.B型Y_CFT) ? EnumFamily.no : EnumFamily.BC型Y_CFTL)))))));
 
                     // The indexer throws KeyNotFoundException if the (family, S柱) pair is absent
                     // from MappingsByFamily, so every family produced above needs an entry.
-                    var serchPara = MappingTable.MappingsByFamily[new System.ValueTuple<global::DalraVik.EnumFamily, global::DalraVik.EnumMappingBuzai>(SteelFamily_SC, global::DalraVik.EnumMappingBuzai.S柱)].blv;
+                    var serchPara = MappingTable.MappingsByFamily[new System.ValueTuple<global::DalraVik.EnumFamily, global::DalraVik.EnumMappingBuzai>(SteelFamily_SC, global::DalraVik.EnumMappingBuzai.S柱)].FamilyName;
 
                     // Fallback parameters are tried in a fixed order and the first non-zero value
                     // wins, so reordering these reads changes which value is exported when several
@@ -1091,7 +1091,7 @@ namespace App.Conversion {
 
             internal bool MatchesConcreteBuzai(RebarCollector.MemberGroup f)
             {
-                return f.Key.cnh(this.concBuzaiEnum, this.SectionRef.sec.Key.SecondaryKey);
+                return f.Key.Matches(this.concBuzaiEnum, this.SectionRef.sec.Key.SecondaryKey);
             }
         }
 

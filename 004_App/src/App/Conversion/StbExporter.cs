@@ -105,7 +105,7 @@ internal partial class StbExporter
 					context.secParamList = new List<FoundationBuilder.ParamEntry>();
 					members.ToList().ForEach(context.CollectParams);
 					FamilyInstance first = (FamilyInstance)members[0].Element;
-					EnumBuzai buzai = RevitModelHelper.GetBuzaiType(first.Symbol, (context.mapping.option.Value == 0) ? EnumBuzaiSB.柱 : EnumBuzaiSB.梁, first.Symbol.FamilyName);
+					EnumBuzai buzai = RevitModelHelper.GetBuzaiType(first.Symbol, (context.mapping.option.Value == 0) ? EnumBuzaiSB.柱 : EnumBuzaiSB.小梁, first.Symbol.FamilyName);
 					List<Element> elements = members.Select(DelegateCache.Instance.GetSymbol).ToList();
 					section = new SectionInfo(context.mapping.uniqueInfo, context.mapping.families, context.mapping.typeName, buzai, context.mapping.option.Value == 1, context.secParamList, elements);
 					AllSections.Add(section);
@@ -366,7 +366,7 @@ internal partial class StbExporter
 			// Axis arrays are sized spanCountX + 2 and spanCountY + 2 so that positions 1..span+1
 			// are valid; position 0 is never filled, and every loop below starts at 1.
 			axesY = new AxisLine[spanCountY + 2];
-			RevitModelHelper.vo(out var gridsX, out var gridsY);
+			RevitModelHelper.GetSortedGrids(out var gridsX, out var gridsY);
 			List<(Grid, bool)> grids = gridsX.Select(DelegateCache.Instance.PairWithTrue).ToList();
 			grids.AddRange(gridsY.Select(DelegateCache.Instance.PairWithFalse).ToList());
 			bool[] used = new bool[grids.Count];

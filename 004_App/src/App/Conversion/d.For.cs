@@ -59,20 +59,20 @@ namespace App.Conversion
             AddGroupValues(res, MappingTable.MappingsByFamily[(EnumFamily.床, EnumMappingBuzai.床)], f.FloorType, StringTable.Ή(), etype, EnumKind.no, false, false);
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.Ζ(), rvtPoints.Select(r => r.To()).ToList(), etype, EnumKind.no, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ζ(), rvtPoints.Select(GeometryFuncs.GeometryUtils.ToVector3D).ToList(), etype, EnumKind.no, false, false, true));
             res.Add(new ParamEntry(StringTable.Η(), rvtPointsHeight, etype, EnumKind.no, true, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(f.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId());
             if (!AppState.IsAzs)
             {
-                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, EnumKind.no, false, false, true));
+                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, EnumKind.no, false, false, true));
                 res.Add(new ParamEntry(StringTable.Һ(), pos, etype, EnumKind.no, true, false, false));
             }
             else
             {
                 //AZS450では"軸組符号"を書き出さない
-                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, EnumKind.no, false, false, false));
+                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, EnumKind.no, false, false, false));
                 res.Add(new ParamEntry(StringTable.Һ(), pos, etype, EnumKind.no, false, false, false));
             }
 
@@ -96,7 +96,7 @@ namespace App.Conversion
             {
                 // The type is looked up by the new name taken from the parameter list. The
                 // null-forgiving operator assumes a floor type with that name exists.
-                var ft_new = RevitModelHelper.FindFloorTypeByName((string)sItems.Find(s => s.MItem == StringTable.Fragment4054Len8()).Value)!;
+                var ft_new = RevitModelHelper.FindFloorTypeByName((string)sItems.Find(s => s.Name == StringTable.Fragment4054Len8()).Value)!;
                 rvtItem.ChangeTypeId(ft_new.Id);
             }
             // The document is regenerated after the type change so the following geometry reads
@@ -104,8 +104,8 @@ namespace App.Conversion
             RevitModelHelper.Document.Regenerate();
             if (m.IsSizeChanged)
             {
-                var sTrans = sItems.Find(s => s.MItem == StringTable.Ζ());
-                var sMove = sItems.Find(s => s.MItem == StringTable.Η());
+                var sTrans = sItems.Find(s => s.Name == StringTable.Ζ());
+                var sMove = sItems.Find(s => s.Name == StringTable.Η());
                 var xyzs_new = ((List<DiffCommon.Vector3D>)sTrans.Value).Select(s => s.ToXYZ()).ToList();
                 var xyzs = ((List<DiffCommon.Vector3D>)sTrans.Args[0]).Select(s => s.ToXYZ()).ToList();
                 var b = (List<XYZ>)sMove.Value;
@@ -128,7 +128,7 @@ namespace App.Conversion
                     // is logged and nothing is rebuilt for this member.
                     if (!RevitModelHelper.TryGetPlaneFromOutline(xyzs_new.ToList(), out var normalVec, out var errorIndex))
                     {
-                        string pkey = (string)sItems.Find(s => s.MItem == StringTable.Θ()).Value;
+                        string pkey = (string)sItems.Find(s => s.Name == StringTable.Θ()).Value;
                         LogPlacementWarning(errorIndex, pkey, EnumBuzai.床);
                         return;
                     }
@@ -247,7 +247,7 @@ namespace App.Conversion
                     RevitModelHelper.SetParameterValue(rvtItem.get_Parameter(BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM), dm, false, false, false);
 
                     //コメント
-                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), sItems.Find(s => s.MItem == StringTable.Θ()).ValueOutput, true, false, false);
+                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), sItems.Find(s => s.Name == StringTable.Θ()).ValueOutput, true, false, false);
                 }
             }
 
@@ -255,7 +255,7 @@ namespace App.Conversion
             // point. That may be the floor just recreated above.
             if (m.IsParamChanged)
             {
-                var sLevel = sItems.Find(s => s.MItem == StringTable.Һ());
+                var sLevel = sItems.Find(s => s.Name == StringTable.Һ());
                 // This block runs only when IsParamChanged is true, so the ternary always takes
                 // Value; Args[0] is never read here.
                 var pos = (int)(m.IsParamChanged ? sLevel.Value : sLevel.Args[0]);
@@ -497,7 +497,7 @@ namespace App.Conversion
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(pc.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
             res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
             res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(pc, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
 
@@ -537,7 +537,7 @@ namespace App.Conversion
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(g.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
             res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
             res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(g, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
 
