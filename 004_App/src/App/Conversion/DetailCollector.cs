@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using GarroLor.FileFormat;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {

@@ -4,6 +4,7 @@ using GarroLor.FileFormat;
 using DalraVik;
 using System.Collections.Generic;
 using System.Linq;
+using DiffCommon;
 
 namespace App.Conversion
 {

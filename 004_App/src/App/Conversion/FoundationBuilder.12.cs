@@ -7,6 +7,7 @@ using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI;
 using Microsoft.VisualBasic.CompilerServices;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {

@@ -2,6 +2,8 @@ using Autodesk.Revit.DB;
 using GarroLor;
 using GarroLor.FileFormat;
 using DalraVik;
+using DiffCommon;
+using System.Collections.Generic;
 
 namespace App.Conversion
 {

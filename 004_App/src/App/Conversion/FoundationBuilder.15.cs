@@ -8,6 +8,7 @@ using GarroLor.FileFormat;
 using GarroLor;
 using App.Project;
 using static App.Conversion.LogBuilder;
+using DiffCommon;
 
 namespace App.Conversion
 {

@@ -17,7 +17,7 @@ namespace App.Conversion {
             // framing, so the member is logged as an error and skipped before any element is
             // created. The tolerance is converted with Tomm so it compares in the same unit as
             // BasePoint.
-            if (start.BasePoint.DistanceTo(end.BasePoint) < Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
+            if (start.BasePoint.DistanceTo(end.BasePoint) < Ext.Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
             {
                 LogBuilder.entries.Add(new LogBuilder.LogEntry(EnumLogType.エラー, StringTable.LookupText278(),
                     buzaiFugo, ""));
@@ -58,7 +58,7 @@ namespace App.Conversion {
             var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             //配置
-            var instance = RevitModelHelper.CreateBracedFraming(symbol, Toft(startPoint), Toft(endPoint), Toft(start.AdjustedPoint), Toft(end.AdjustedPoint), level, isLate);
+            var instance = RevitModelHelper.CreateBracedFraming(symbol, Ext.Toft(startPoint), Ext.Toft(endPoint), Ext.Toft(start.AdjustedPoint), Ext.Toft(end.AdjustedPoint), level, isLate);
 
             //回転.
             if (rotation != 0)
@@ -66,7 +66,7 @@ namespace App.Conversion {
                 // Rotation is only written when it is non-zero, so unrotated beams keep the
                 // family's default bend angle. The value is converted from degrees to radians for
                 // the API.
-                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), ToRad(rotation), true, false, false);
+                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), Ext.ToRad(rotation), true, false, false);
             }
 
             //配置情報を登録.
@@ -207,7 +207,7 @@ namespace App.Conversion {
         internal static void PlaceSteelBeam(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, EnumBuzai buzai, string buzaiFugo, double haunchStart, double haunchEnd,
             double length, int startOpening, int endOpening,(int,double,int,double) joints, GGGSTAxStructure axis,  EnumFamily familyKind, EnumOCI oci, bool isLate, bool labelFlag, double rotation, double offset)
         {
-            if (start.BasePoint.DistanceTo(end.BasePoint) < Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
+            if (start.BasePoint.DistanceTo(end.BasePoint) < Ext.Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
             {
                 LogBuilder.entries.Add(new LogBuilder.LogEntry(EnumLogType.エラー, StringTable.LookupText278(),
                     buzaiFugo, ""));
@@ -242,7 +242,7 @@ namespace App.Conversion {
 
             //配置
             var instance = RevitModelHelper.CreateBracedFraming(symbol, 
-                Toft(startPoint), Toft(endPoint), Toft(start.AdjustedPoint), Toft(end.AdjustedPoint), level, isLate);
+                Ext.Toft(startPoint), Ext.Toft(endPoint), Ext.Toft(start.AdjustedPoint), Ext.Toft(end.AdjustedPoint), level, isLate);
 
             //角度補正.
             if (rotation != 0)
@@ -250,7 +250,7 @@ namespace App.Conversion {
                 // Justification is set before the bend angle so the rotated section pivots about
                 // the intended reference.
                 ApplyZJustification(rotateKind, instance);
-                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), ToRad(rotation), true, false, false);
+                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), Ext.ToRad(rotation), true, false, false);
             }
 
             //配置情報を登録.

@@ -9,6 +9,7 @@ using System.Data;
 using System.Linq;
 using static GarroLor.FileFormat.CCCSTAxStructure;
 using static DalraVik.VALDANIAExt;
+using DiffCommon;
 
 namespace App.Conversion
 {

@@ -251,7 +251,7 @@ namespace App.Conversion
 
             List<List<MemberRegistry.ParamValue>> listList = new List<List<MemberRegistry.ParamValue>>();
             var SxList = columnData.Params.Where(a => a.Kind == DiffCommon.EnumParamKind.杭).ToList();
-            var dataList = SxList.Select((a, index) => (data: a, index)).Where(a => a.data.Key == StringTable.Fragment4054Len8()).ToList();
+            var dataList = SxList.Select((a, index) => (data: a, index)).Where(a => a.data.Name == StringTable.Fragment4054Len8()).ToList();
             for (int i = 0; i < dataList.Count; i++)
             {
                 int start = dataList[i].index;

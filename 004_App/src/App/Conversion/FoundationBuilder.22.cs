@@ -4,6 +4,7 @@ namespace App.Conversion
     using System.Linq;
     using System.Windows.Forms;
     using DalraVik;
+using DiffCommon;
 
 
     internal partial class FoundationBuilder

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Autodesk.Revit.DB;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {

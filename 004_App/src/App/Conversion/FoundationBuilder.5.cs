@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System;
 using Autodesk.Revit.DB;
+using DiffCommon;
 namespace App.Conversion;
 
 

@@ -9,6 +9,7 @@ using static GarroLor.JobData;
 using static DiffCommon.ExtEnumText;
 using static DalraVik.VALDANIAExt;
 using Element = Autodesk.Revit.DB.Element;
+using DiffCommon;
 
 namespace App.Conversion
 {

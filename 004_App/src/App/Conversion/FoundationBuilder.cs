@@ -6,6 +6,7 @@ using Autodesk.Revit.DB.Structure;
 using GarroLor;
 using GarroLor.FileFormat;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {

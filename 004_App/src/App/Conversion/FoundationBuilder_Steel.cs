@@ -6,6 +6,7 @@ using GarroLor;
 using DalraVik;
 using BRACSTAxStructure = GarroLor.FileFormat.BRACSTAxStructure;
 using GGGSTAxStructure = GarroLor.FileFormat.GGGSTAxStructure;
+using DiffCommon;
 
 namespace App.Conversion
 {

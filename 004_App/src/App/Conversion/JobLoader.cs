@@ -10,6 +10,7 @@ using System.Linq;
 using System.Runtime.Versioning;
 using System.Security.Cryptography;
 using System.Windows.Forms;
+using DiffCommon;
 
 
 namespace App.Conversion

@@ -4,6 +4,7 @@ using System.Reflection;
 using System.Text;
 using App.Project;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion;
 

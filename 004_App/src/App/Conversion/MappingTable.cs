@@ -12,6 +12,7 @@ using System.Windows.Forms;
 using CsvLog = App.Conversion.LogBuilder;
 using Fn = App.Conversion.CommonHelpers;
 using Mes = App.Conversion.StringTable;
+using DiffCommon;
 
 //----------
 namespace App.Conversion

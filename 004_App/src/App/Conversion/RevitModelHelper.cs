@@ -10,6 +10,7 @@ using System.Linq;
 using Enumerable = System.Linq.Enumerable;
 using Exception = System.Exception;
 using XYZ = Autodesk.Revit.DB.XYZ;
+using DiffCommon;
 
 namespace App.Conversion
 {

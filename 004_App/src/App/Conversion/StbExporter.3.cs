@@ -159,9 +159,9 @@ namespace App.Conversion
         {
             bool succeeded = true;
             var progressText = StringTable.ReadTextAt13266Length6();
-            // Only groups for which sb() is at least two are exported; with none, the method
-            // returns true without touching the column list.
-            List<RevitModelHelper.MemberRecord[]> groups = ModelSync.CurrentGroups.ColumnGroups.Where((members) => members.sb() >= 2).ToList();
+            // Only groups whose first member has both end points are exported; with none, the
+            // method returns true without touching the column list.
+            List<RevitModelHelper.MemberRecord[]> groups = ModelSync.CurrentGroups.ColumnGroups.Where((members) => members[0].Points.Count >= 2).ToList();
             if (!groups.Any())
             {
                 return succeeded;

@@ -3,6 +3,7 @@ using System.Linq;
 using System.Collections.Generic;
 using Autodesk.Revit.DB;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {
