@@ -29,9 +29,9 @@ namespace App.Conversion
         internal static bool CollectDetails()
         {
             bool res = true;
-            // When setting A is off, no transaction or progress window is opened, and the call
+            // When the detailed setting is off, no transaction or progress window is opened, and the call
             // reports success.
-            if (!AppState.Settings.A) return res;
+            if (!AppState.Settings.IsDetailed) return res;
 
             Autodesk.Revit.DB.Transaction transactionAnalysis
                 = new Autodesk.Revit.DB.Transaction(RebarModelHelper.Document, StringTable.LookupText111());

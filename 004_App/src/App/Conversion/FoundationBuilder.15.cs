@@ -56,7 +56,7 @@ namespace App.Conversion
             // method always returns true; individual failures appear only as log entries.
             createdElements = new Dictionary<string, Element>();
             //①RC柱の成否
-            if (AppState.Settings.ConvertColumns)
+            if (AppState.Settings.IncludeColumn)
             {
                 List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.柱).ToList();
                 int total = members.Count;
@@ -90,7 +90,7 @@ namespace App.Conversion
             }
 
             //②RC間柱の成否
-            if (AppState.Settings.ConvertStuds)
+            if (AppState.Settings.IncludeMidColumn)
             {
                 List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.間柱).ToList();
                 int total = members.Count;
@@ -125,7 +125,7 @@ namespace App.Conversion
             }
 
             //③基礎RC柱の成否
-            if (AppState.Settings.ConvertFoundationColumns)
+            if (AppState.Settings.IncludeFootingColumn)
             {
                 List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.Buzai == EnumBuzai.基礎柱).ToList();
                 int total = members.Count;
@@ -237,7 +237,7 @@ namespace App.Conversion
             created = instance;
 
             //詳細用の範囲を記録
-            if (AppState.Settings.CollectDetails && !isPlan)
+            if (AppState.Settings.IsDetailed && !isPlan)
             {
                 DetailCollector.DetailBox box = new DetailCollector.DetailBox()
                 {

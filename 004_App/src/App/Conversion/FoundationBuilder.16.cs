@@ -262,7 +262,7 @@ namespace App.Conversion
 
                             // The setting chooses whether the rebuilt column is hosted on the
                             // edited base level or the previous one.
-                            int m1 = AppState.Settings.bkz.aei ? (int)j9.Value : (int)j9.Args[0];
+                            int m1 = AppState.Settings.Changes.IncludeFlags ? (int)j9.Value : (int)j9.Args[0];
 
                             Autodesk.Revit.DB.Level m2 = RevitModelHelper.Levels[m1];
 
@@ -395,7 +395,7 @@ namespace App.Conversion
                 MappingTable.MappingEntry k3 = MappingTable.MappingsByFamily[(k2, j1 == true ? DalraVik.EnumMappingBuzai.柱RC : DalraVik.EnumMappingBuzai.柱S)];
 
                 // 判定、または移動
-                if (j7 == true || g.IsSizeChanged == true || AppState.Settings.bkz.aeh == true)
+                if (j7 == true || g.IsSizeChanged == true || AppState.Settings.Changes.IncludeNames == true)
                 {
                     // 座標が変更されているか、他の画面で座標が変更になった場合
 
@@ -559,7 +559,7 @@ namespace App.Conversion
         private static bool ExportBeamStructures(DalraVik.FrmProgressBar g)
         {
             // 取込む場合
-            if (AppState.Settings.bkp == true)
+            if (AppState.Settings.IncludeGirder == true)
             {
                 var h1s = FrameBuilder.Members.Where(DelegateCache.Instance.SelectGir).ToList();
                 int h2 = h1s.Count;
@@ -628,7 +628,7 @@ namespace App.Conversion
             }
 
             // 取込む場合
-            if (AppState.Settings.bkq == true)
+            if (AppState.Settings.IncludeSmallBeam == true)
             {
                 // 小梁取込み対象の明細
                 var s1s = FrameBuilder.Members.Where(DelegateCache.Instance.SelectBeam).ToList();

@@ -169,7 +169,7 @@ namespace App.Conversion {
                 SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, true, false, false);
             }
 
-            if (AppState.Settings.A)
+            if (AppState.Settings.IsDetailed)
             {
                 // EndZ deliberately repeats the start story as StartZ does; don't change it to end
                 // without checking how DetailCollector consumes the boxes.

@@ -269,7 +269,7 @@ namespace App.Conversion
         }
         // When grid options are enabled, the grid labels are rewritten even without any geometry
         // change.
-        if (recreated || change.IsSizeChanged || AppState.Settings.GridOptions.Enabled)
+        if (recreated || change.IsSizeChanged || AppState.Settings.Changes.IncludeNames)
         {
           SetMappedParameters(state.Instance, mapping, StringTable.Fragment12862Len14(), list.Find(DelegateCache.Instance.IsKindCtaAlt)?.ValueOutput, true, false, false);
           if (!isZan)
@@ -383,7 +383,7 @@ namespace App.Conversion
     /// </summary>
     internal static bool PlaceBracesWithProgress(FrmProgressBar frm)
     {
-      if (AppState.Settings.PlaceBraces)
+      if (AppState.Settings.IncludeBrace)
       {
         List<FrameBuilder.FrameMember> list = FrameBuilder.Members.Where(new Func<FrameBuilder.FrameMember, bool>(DelegateCache.Instance.SelectBra)).ToList();
         int count = list.Count;

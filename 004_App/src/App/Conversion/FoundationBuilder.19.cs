@@ -256,7 +256,7 @@ namespace App.Conversion
             )
         {
             // Walls are built only when the setting is on; members flagged bwz are skipped.
-            if (AppState.Settings.bkr)
+            if (AppState.Settings.IncludeWall)
             {
                 var target = FrameBuilder.Members.Where(a => !a.bwz).ToList();
                 var steelsNum = target.Count;
@@ -413,8 +413,8 @@ namespace App.Conversion
                 {
                     // Each opening corner is the midpoint of two solid vertices shifted by the
                     // global offset; e.g. points 1 and 5 at Z 0 and 200 give Z 100.
-                    var p1 = ((it.Points[1].ToXYZ() + it.Points[5].ToXYZ()) / 2) + AppState.Settings.bkt;
-                    var p2 = ((it.Points[3].ToXYZ() + it.Points[7].ToXYZ()) / 2) + AppState.Settings.bkt;
+                    var p1 = ((it.Points[1].ToXYZ() + it.Points[5].ToXYZ()) / 2) + AppState.Settings.Offset;
+                    var p2 = ((it.Points[3].ToXYZ() + it.Points[7].ToXYZ()) / 2) + AppState.Settings.Offset;
 
                     try
                     {
@@ -458,8 +458,8 @@ namespace App.Conversion
                 {
                     // Same opening corners as in BuildWall, so recorded parameters match the built
                     // openings.
-                    var p1 = (GeometryUtils.eok(it.Points[1].ToXYZ()) + GeometryUtils.eok(it.Points[5].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
-                    var p2 = (GeometryUtils.eok(it.Points[3].ToXYZ()) + GeometryUtils.eok(it.Points[7].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
+                    var p1 = (GeometryUtils.eok(it.Points[1].ToXYZ()) + GeometryUtils.eok(it.Points[5].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.Offset);
+                    var p2 = (GeometryUtils.eok(it.Points[3].ToXYZ()) + GeometryUtils.eok(it.Points[7].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.Offset);
                     ops.Add(new DiffCommon.Vector3D[2] { p1, p2 });
                 }
             }

@@ -27,47 +27,47 @@ namespace App.Conversion
             Records = new List<RebarRecord>();
             try
             {
-                if (AppState.Settings.bkn)
+                if (AppState.Settings.IncludeColumn)
                 {
                     // Remove0 is applied to each member list before it is processed.
                     GarroLor.JobData.CCCSTA.Remove0().ToList().ForEach(i => AddColumnEntries(i, EnumBuzai.柱));
                 }
-                if (AppState.Settings.bkm)
+                if (AppState.Settings.IncludeFootingColumn)
                 {
                     GarroLor.JobData.FCCSTA.Remove0().ToList().ForEach(i => AddColumnEntries(i, EnumBuzai.基礎柱));
                 }
-                if (AppState.Settings.bko)
+                if (AppState.Settings.IncludeMidColumn)
                 {
                     GarroLor.JobData.PPPSTA.Remove0().ToList().ForEach(i => AddColumnEntries(i, EnumBuzai.間柱));
                 }
-                if (AppState.Settings.bkp)
+                if (AppState.Settings.IncludeGirder)
                 {
                     GarroLor.JobData.GGGSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.大梁));
                     GarroLor.JobData.CGGSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.片持大梁));
                     GarroLor.JobData.FGGSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.基礎大梁));
                     GarroLor.JobData.CFGSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.片持基礎大梁));
                 }
-                if (AppState.Settings.bkq)
+                if (AppState.Settings.IncludeSmallBeam)
                 {
                     GarroLor.JobData.BBBSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.小梁));
                     GarroLor.JobData.CBBSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.片持小梁));
                     GarroLor.JobData.FBBSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.基礎小梁));
                     GarroLor.JobData.CFBSTA.Remove0().ToList().ForEach(i => BuildEntries(i, EnumBuzai.片持基礎小梁));
                 }
-                if (AppState.Settings.bks)
+                if (AppState.Settings.IncludeBrace)
                 {
                     CollectBraceEntries();
                 }
-                if (AppState.Settings.bkr)
+                if (AppState.Settings.IncludeWall)
                 {
                     ExportRebarRows(GarroLor.JobData.WWWSTA.Remove0().ToList(), EnumBuzai.壁);
                     ExportRebarRows(GarroLor.JobData.OWWSTA.Remove0().ToList(), EnumBuzai.雑壁);
                 }
-                if (AppState.Settings.@a)
+                if (AppState.Settings.IncludeSlab)
                 {
                     BuildRebarRecords();
                 }
-                if (AppState.Settings.bkl)
+                if (AppState.Settings.IncludeFootingBase)
                 {
                     CollectFoundationRecords();
                 }
@@ -94,27 +94,27 @@ namespace App.Conversion
 
             try
             {
-                if (AppState.Settings.bkn)
+                if (AppState.Settings.IncludeColumn)
                 {
                     GarroLor.JobData.CCCSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.柱, ref ret));
                 }
-                if (AppState.Settings.bkm)
+                if (AppState.Settings.IncludeFootingColumn)
                 {
                     GarroLor.JobData.FCCSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.基礎柱, ref ret));
                 }
-                if (AppState.Settings.bko)
+                if (AppState.Settings.IncludeMidColumn)
                 {
                     GarroLor.JobData.PPPSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.間柱, ref ret));
                 }
 
-                if (AppState.Settings.bkp)
+                if (AppState.Settings.IncludeGirder)
                 {
                     GarroLor.JobData.GGGSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.大梁, ref ret));
                     GarroLor.JobData.CGGSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.片持大梁, ref ret));
                     GarroLor.JobData.FGGSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.基礎大梁, ref ret));
                     GarroLor.JobData.CFGSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.片持基礎大梁, ref ret));
                 }
-                if (AppState.Settings.bkq)
+                if (AppState.Settings.IncludeSmallBeam)
                 {
                     GarroLor.JobData.BBBSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.小梁, ref ret));
                     GarroLor.JobData.CBBSTA.Remove0().ToList().ForEach(i => CollectFamilies(i, EnumBuzai.片持小梁, ref ret));
@@ -127,12 +127,12 @@ namespace App.Conversion
                 // repeat an earlier entry. Pile families are added after this point.
                 ret = ret.Distinct().ToList();
 
-                if (AppState.Settings.bks)
+                if (AppState.Settings.IncludeBrace)
                 {
                     ret = ret.Concat((GarroLor.JobData.BRACSTA.Remove0().ToList()).Select(i => i.GetFamilyRC()).Distinct().ToList()).ToList();
                 }
 
-                if (AppState.Settings.bkl)
+                if (AppState.Settings.IncludeFootingBase)
                 {
                     AddPileFamily(ref ret);
                 }

@@ -250,7 +250,7 @@ namespace App.Conversion
         {
             // Slabs are created only when the setting is on. The progress bar advances before each
             // slab, and an exception from one slab is swallowed so the rest are still tried.
-            if (AppState.Settings.CreateSlabs)
+            if (AppState.Settings.IncludeSlab)
             {
                 var ssss = FrameBuilder.Members.Where(p => p.IsSlab).ToList();
                 var TOTAL = ssss.Count;

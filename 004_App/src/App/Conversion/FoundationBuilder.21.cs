@@ -109,7 +109,7 @@ namespace App.Conversion
                 AddEntry(ret, StringTable.Fragment4054Len8(), BuildLabel(tag, -1, true, EnumOCI.no), iEnumParamType1, kind, false, true, false); //Type
                 // Point 2 of each solid is used as the pile's placement point, shifted by the
                 // project origin.
-                XYZ xyz = bs.Solids[i].Points[2].ToXYZ() + AppState.Settings.Origin;
+                XYZ xyz = bs.Solids[i].Points[2].ToXYZ() + AppState.Settings.Offset;
                 AddEntry(ret, StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(xyz.ToXY()), iEnumParamType3, kind, false, true, false); //座標(mm
                 AddEntry(ret, StringTable.CoordinateParamName(), GeometryFuncs.GeometryUtils.ToVector3D(xyz), iEnumParamType3, kind, false, false, false); //TXT(High Accuracy
                 //                                                
@@ -453,7 +453,7 @@ namespace App.Conversion
         internal static bool IsCellAllowed(int LevelVol, bool allFSbl = false)
         {
             // Checks only the lower corner of the selected X and Y range at the given level.
-            return IsCellInBounds(AppState.Settings.XRange.Item1, AppState.Settings.YRange.Item1, LevelVol, allFSbl);
+            return IsCellInBounds(AppState.Settings.HeightRange.Item1, AppState.Settings.SpanRange.Item1, LevelVol, allFSbl);
         }
         internal static bool IsCellTupleAllowed((int, int, int) item, bool allFSbl = false)
         {
@@ -471,17 +471,17 @@ namespace App.Conversion
 
             if (!allFSbl)
             {
-                if (AppState.Settings.XRange.Item1 <= xValue && xValue <= AppState.Settings.XRange.Item2
-                 && AppState.Settings.YRange.Item1 <= yValue && yValue <= AppState.Settings.YRange.Item2
-                 && AppState.Settings.LevelRange.Item1 <= LevelVol && LevelVol <= AppState.Settings.LevelRange.Item2)
+                if (AppState.Settings.HeightRange.Item1 <= xValue && xValue <= AppState.Settings.HeightRange.Item2
+                 && AppState.Settings.SpanRange.Item1 <= yValue && yValue <= AppState.Settings.SpanRange.Item2
+                 && AppState.Settings.DepthRange.Item1 <= LevelVol && LevelVol <= AppState.Settings.DepthRange.Item2)
                     return true;
             }
             else
             {
-                if (AppState.Settings.XRange.Item1 <= xValue && xValue <= AppState.Settings.XRange.Item2
-                 && AppState.Settings.YRange.Item1 <= yValue && yValue <= AppState.Settings.YRange.Item2)
+                if (AppState.Settings.HeightRange.Item1 <= xValue && xValue <= AppState.Settings.HeightRange.Item2
+                 && AppState.Settings.SpanRange.Item1 <= yValue && yValue <= AppState.Settings.SpanRange.Item2)
                 {
-                    if (AppState.Settings.IncludeSameLevel && AppState.Settings.LevelRange.Item1 <= LevelVol && LevelVol <= AppState.Settings.LevelRange.Item2) //指定の構造階
+                    if (AppState.Settings.IncludeSameLevel && AppState.Settings.DepthRange.Item1 <= LevelVol && LevelVol <= AppState.Settings.DepthRange.Item2) //指定の構造階
                         return true;
 
                     else
@@ -489,7 +489,7 @@ namespace App.Conversion
                         // A member is also accepted when the storey below it is in range. LevelVol
                         // >= 1 stops this from reaching below 0; for example, LevelVol 3 passes
                         // when the level range covers 2.
-                        if (LevelVol >= 1 && AppState.Settings.LevelRange.Item1 <= LevelVol - 1 && LevelVol - 1 <= AppState.Settings.LevelRange.Item2) // 下端の構造階
+                        if (LevelVol >= 1 && AppState.Settings.DepthRange.Item1 <= LevelVol - 1 && LevelVol - 1 <= AppState.Settings.DepthRange.Item2) // 下端の構造階
                             return true;
                     }
                 }

@@ -90,13 +90,13 @@ namespace App.Conversion
             // block this conversion.
             LogBuilder.entries = new List<LogBuilder.LogEntry>();
 
-            if (AppState.Settings.bkr)
+            if (AppState.Settings.IncludeWall)
             {
                 GarroLor.JobData.WWWSTA.Remove0().Where(a => a.配置図表示).ToList().ForEach(a => LogBuilder.bkl(a));
                 GarroLor.JobData.OWWSTA.Remove0().Where(a => a.配置図表示).ToList().ForEach(a => LogBuilder.bkm(a));
             }
 
-            if (AppState.Settings.a == true)
+            if (AppState.Settings.IncludeSlab == true)
             {
                 // This check runs only when the setting is exactly true.
                 GarroLor.JobData.SSSSTA.Remove0().Where(a => a.狼図表示).ToList().ForEach(a => LogBuilder.bks(a));

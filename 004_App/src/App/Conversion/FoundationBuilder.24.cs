@@ -106,11 +106,11 @@ namespace App.Conversion
 								case 0:
 									// Format "yyyy/mm/dd" uses mm, which is minutes in .NET, not
 									// month.
-									text = Path.GetFileName(AppState.Settings.bkf) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
+									text = Path.GetFileName(AppState.Settings.Name) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
 									parameter.Set(text);
 									break;
 								case 1:
-									parameter.Set(AppState.Settings.bkt.X.ToString() + "_" + AppState.Settings.bkt.Y.ToString());
+									parameter.Set(AppState.Settings.Offset.X.ToString() + "_" + AppState.Settings.Offset.Y.ToString());
 									break;
 								case 2:
 									parameter.Set((AppState.Settings.h ? "DB" : "XML") + "_" + AppState.Settings.bky);

@@ -261,16 +261,16 @@ namespace App.Conversion
                     ResolveCoverType();
 
                     //柱
-                    if (AppState.Settings.ConvertColumns)
+                    if (AppState.Settings.IncludeColumn)
                         ConvertStructureList(frm, JobData.CCCSTA.Remove0().ToList(), EnumBuzai.柱);
                     //基礎柱
-                    if (AppState.Settings.ConvertFoundationColumns)
+                    if (AppState.Settings.IncludeFootingColumn)
                         ConvertStructureList(frm, JobData.FCCSTA.Remove0().ToList(), EnumBuzai.基礎柱);
                     //間柱
-                    if (AppState.Settings.ConvertStuds)
+                    if (AppState.Settings.IncludeMidColumn)
                         ConvertStructureList(frm, JobData.PPPSTA.Remove0().ToList(), EnumBuzai.間柱);
                     //梁
-                    if (AppState.Settings.ConvertGirders)
+                    if (AppState.Settings.IncludeGirder)
                     {
                         ConvertStructureList(frm, JobData.GGGSTA.Remove0().ToList(), EnumBuzai.大梁);
                         ConvertStructureList(frm, JobData.CGGSTA.Remove0().ToList(), EnumBuzai.片持大梁);
@@ -278,27 +278,27 @@ namespace App.Conversion
                         ConvertStructureList(frm, JobData.CFGSTA.Remove0().ToList(), EnumBuzai.片持基礎大梁);
                     }
                     //小梁
-                    if (AppState.Settings.ConvertBeams)
+                    if (AppState.Settings.IncludeSmallBeam)
                     {
                         ConvertStructureList(frm, JobData.BBBSTA.Remove0().ToList(), EnumBuzai.小梁);
                         ConvertStructureList(frm, JobData.CBBSTA.Remove0().ToList(), EnumBuzai.片持小梁);
                         ConvertStructureList(frm, JobData.FBBSTA.Remove0().ToList(), EnumBuzai.基礎小梁);
                         ConvertStructureList(frm, JobData.CFBSTA.Remove0().ToList(), EnumBuzai.片持基礎小梁);
                     }
-                    //スラブ
-                    if (AppState.Settings.ConvertSlabs)
+                    //ブレース
+                    if (AppState.Settings.IncludeBrace)
                         WriteAllBraceParams(frm);
                     //壁
-                    if (AppState.Settings.ConvertWalls)
+                    if (AppState.Settings.IncludeWall)
                     {
                         ConvertStructureList(frm, JobData.WWWSTA.Remove0().ToList(), EnumBuzai.壁);
                         ConvertStructureList(frm, JobData.OWWSTA.Remove0().ToList(), EnumBuzai.雑壁);
                     }
-                    //附属部材
-                    if (AppState.Settings.ConvertAttachments)
+                    //スラブ
+                    if (AppState.Settings.IncludeSlab)
                         ImportFloors(frm);
-                    //開口
-                    if (AppState.Settings.ConvertOpenings)
+                    //基礎
+                    if (AppState.Settings.IncludeFootingBase)
                     {
                         ImportFootings(frm);
                         PlaceFoundationFamilies(frm);

@@ -141,10 +141,10 @@ namespace App.Conversion
             internal void ShiftByOrigin()
             {
                 // Shifts every point by the same origin offset that BuildGrid used for the axes.
-                Point += AppState.Settings.bkt;
-                BasePoint += AppState.Settings.bkt;
+                Point += AppState.Settings.Offset;
+                BasePoint += AppState.Settings.Offset;
                 if (AdjustedPoint != null)
-                    AdjustedPoint += AppState.Settings.bkt;
+                    AdjustedPoint += AppState.Settings.Offset;
             }
         }
         #endregion
@@ -159,7 +159,7 @@ namespace App.Conversion
             var ok = true;
             try
             {
-                BuildGrid(AppState.Settings.bkt);
+                BuildGrid(AppState.Settings.Offset);
                 CollectMembers();
             }
             catch (Exception e)

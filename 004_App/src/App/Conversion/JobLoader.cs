@@ -90,8 +90,8 @@ namespace App.Conversion
       GarroLor.Poly3D.MakePolygon(null, jobFile, fRead: true, null, ref polyNodes, bSetAddMove: false);
       new GarroLor.DB(jobFile, "").WritePolygon3DArray(GarroLor.JobData.PolygonArray);
 
-      // Detail geometry is built only when the caller asks for it and the A setting is on.
-      if (makeDetail && AppState.Settings.A)
+      // Detail geometry is built only when the caller asks for it and the detailed setting is on.
+      if (makeDetail && AppState.Settings.IsDetailed)
       {
         GarroLor.Detail3D.MakeDetail3D("", true, 0);
         new GarroLor.DB(jobFile, "").WriteDetail3DArray(0, GarroLor.JobData.DetailArray);

@@ -47,7 +47,7 @@ namespace App.Conversion
                         int option = AppState.CurrentTransType == DalraVik.EnumTransType.差分変換 ? 1 : 2;
                         System.Windows.Forms.MessageBox.Show(
                             "このモデルは「"
-                            + GeometryFuncs.OptionSet.OptionList[option - 1].Name
+                            + ApplicationLicensing.AppConfig.OptionItems[option - 1].Item2
                             + "」ユーザー用のライセンスがありません。" + System.Environment.NewLine
                             + "対象外の処理を行う場合は、購入手続きを願います。",
                             DalraVik.ClsMain.SystemName,
@@ -95,7 +95,7 @@ namespace App.Conversion
                     int option = AppState.CurrentTransType == DalraVik.EnumTransType.差分変換 ? 1 : 2;
                     System.Windows.Forms.MessageBox.Show(
                         "このモデルは「"
-                        + GeometryFuncs.OptionSet.OptionList[option - 1].Name
+                        + ApplicationLicensing.AppConfig.OptionItems[option - 1].Item2
                         + "」ユーザー用のライセンスがありません。" + System.Environment.NewLine
                         + "対象外の処理を行う場合は、購入手続きを願います。",
                         DalraVik.ClsMain.SystemName,
@@ -146,14 +146,14 @@ namespace App.Conversion
         internal static void ResetFeatureFlags()
         {
             // The array length follows the number of EnumOption values, not a fixed three.
-            FeatureFlags = System.Linq.Enumerable.Repeat(false, System.Enum.GetValues(typeof(GeometryFuncs.OptionSet.EnumOption)).Length).ToArray();
+            FeatureFlags = System.Linq.Enumerable.Repeat(false, System.Enum.GetValues(typeof(ApplicationLicensing.AppConfig.EnumOption)).Length).ToArray();
         }
 
         internal static string BuildProcessArguments(out int input, string str1)
         {
             // The challenge is kept below 32767 so it fits the 16 bits returned in the exit code.
             input = System.Security.Cryptography.RandomNumberGenerator.GetInt32(1, 32767);
-            string data = GeometryFuncs.OptionSet.EncodeChallenge(input);
+            string data = ApplicationLicensing.AppConfig.EncryptHexCode(input);
             return $"{data},{System.Reflection.Assembly.GetExecutingAssembly().GetName().Version},{str1}";
         }
     }

@@ -375,12 +375,12 @@ namespace App.Conversion
         /// </summary>
         internal static bool HasPendingChanges()
         {
-            if (AppState.Settings.ItemOptions.SyncLevels)
+            if (AppState.Settings.Changes.IncludeFlags)
             {
                 return true;
             }
 
-            if (AppState.Settings.ItemOptions.SyncGrids)
+            if (AppState.Settings.Changes.IncludeNames)
             {
                 return true;
             }
@@ -404,7 +404,7 @@ namespace App.Conversion
 
         private static bool RecreateGrids()
         {
-            if (!AppState.Settings.ItemOptions.SyncGrids)
+            if (!AppState.Settings.Changes.IncludeNames)
             {
                 return true;
             }
@@ -463,7 +463,7 @@ namespace App.Conversion
 
         private static bool UpdateLevels()
         {
-            if (!AppState.Settings.ItemOptions.SyncLevels)
+            if (!AppState.Settings.Changes.IncludeFlags)
             {
                 return true;
             }
@@ -675,8 +675,8 @@ namespace App.Conversion
                 return true;
             }
 
-            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item1 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.ZRange.Item1 - 1].Item2);
-            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YRange.Item2 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.ZRange.Item2 - 1].Item2);
+            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.HeightRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.SpanRange.Item1 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.DepthRange.Item1 - 1].Item2);
+            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.HeightRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.SpanRange.Item2 - 1].Item2, FrameBuilder.Grid.Levels[AppState.Settings.DepthRange.Item2 - 1].Item2);
 
             foreach (var point in points)
             {
@@ -729,7 +729,7 @@ namespace App.Conversion
 
             // When comparison is off, existing elements are only shown in the viewer and no change
             // is recorded.
-            var avoidTwinKobetu = AppState.Settings.IsCompareTarget(buzai) && AppState.Settings.ItemOptions.CompareMembers;
+            var avoidTwinKobetu = AppState.Settings.IsCompareTarget(buzai) && AppState.Settings.Changes.IncludeDetails;
 
             if (!avoidTwinKobetu)
             {
@@ -866,7 +866,7 @@ namespace App.Conversion
         /// </summary>
         private static void ApplyOffset(ref List<FoundationBuilder.ParamEntry> configParams, List<FoundationBuilder.ParamEntry> sguiBaskParams, EnumBuzaiType sentype5, int index)
         {
-            if (!AppState.Settings.ItemOptions.ApplyOffsets)
+            if (!AppState.Settings.Changes.IncludeSmz)
             {
                 return;
             }
@@ -975,9 +975,9 @@ namespace App.Conversion
                 : kiso == EnumBuzaiType.壁 ? CurrentGroups.WallFrames.Select(k => k).ToList()
                 : new List<RevitModelHelper.MemberRecord>();
 
-            var avoidTwinKobetu = kiso == EnumBuzaiType.スラブ ? AppState.Settings.CompareSlabs : kiso == EnumBuzaiType.ブレース ? AppState.Settings.CompareBraces : kiso == EnumBuzaiType.壁 ? AppState.Settings.CompareWalls : false;
+            var avoidTwinKobetu = kiso == EnumBuzaiType.スラブ ? AppState.Settings.IncludeSlab : kiso == EnumBuzaiType.ブレース ? AppState.Settings.IncludeBrace : kiso == EnumBuzaiType.壁 ? AppState.Settings.IncludeWall : false;
 
-            if (!(avoidTwinKobetu && AppState.Settings.ItemOptions.CompareMembers))
+            if (!(avoidTwinKobetu && AppState.Settings.Changes.IncludeDetails))
             {
                 foreach (var baska in basks)
                 {
@@ -1112,7 +1112,7 @@ namespace App.Conversion
 
             List<RevitModelHelper.MemberRecord[]> basks = CurrentGroups.FoundationGroups.Select(k => k).ToList();
 
-            if (!(AppState.Settings.CompareFoundations && AppState.Settings.ItemOptions.CompareMembers))
+            if (!(AppState.Settings.IncludeFootingBase && AppState.Settings.Changes.IncludeDetails))
             {
                 foreach (var iik in basks)
                 {

@@ -271,9 +271,9 @@ namespace App.Conversion
 
         private static bool CreatePileGroupsWithProgress(FrmProgressBar progress, Dictionary<string, Element> basePlates)
         {
-            // When the bkl setting is off, no footings or piles are created, and the method still
+            // When the footing setting is off, no footings or piles are created, and the method still
             // reports success.
-            if (!AppState.Settings.bkl)
+            if (!AppState.Settings.IncludeFootingBase)
             {
                 return true;
             }
@@ -338,7 +338,7 @@ namespace App.Conversion
         private static bool CreateFootingInstance(string mark, int pos20, int pos21, int pos22, string guid, FFFSTAxStructure fffsta, Polygon3DArrayxStructure polygon, XYZ point, out FamilyInstance footing)
         {
             footing = null;
-            if (!AppState.Settings.bkl)
+            if (!AppState.Settings.IncludeFootingBase)
             {
                 return true;
             }
@@ -396,7 +396,7 @@ namespace App.Conversion
             }
 
             //エレメント登録
-            if (AppState.Settings.A)
+            if (AppState.Settings.IsDetailed)
             {
                 var kuiF = new DetailCollector.DetailBox();
                 kuiF.StartX = pos20;
@@ -431,10 +431,10 @@ namespace App.Conversion
             var ft = RevitModelHelper.FindFamilySymbolByName(f, name);
 
             // The loop starts at 1, so solid 0 is not treated as a pile. Each pile sits at point 2
-            // of its solid shifted by bkt.
+            // of its solid shifted by the offset.
             for (int i = 1; i < cl.Solids.Count(); i++)
             {
-                var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.bkt;
+                var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.Offset;
                 // The offset is taken from the level height and also lowered by the pile depth
                 // KUIDep.
                 var s = p.Z - FrameBuilder.Grid.bwx[pos22 - 1].Item2 - fffsta.KUIDep;
@@ -452,7 +452,7 @@ namespace App.Conversion
                 piles.Add(g);
 
                 //エレメント登録
-                if (AppState.Settings.A)
+                if (AppState.Settings.IsDetailed)
                 {
                     var kuiN = new DetailCollector.DetailBox();
                     kuiN.StartX = pos20;
