@@ -980,7 +980,7 @@ namespace App.Project
                 var u = MemberRegistry.Records.FindIndex(p => p.CodeSuffix == clicked.Name22 && p.CodePrefix == clicked.FloorName2);
                 if (u != -1)
                 {
-                    LevelComparer.lv(u, form.BottomSheet, form.TopSheet);
+                    LevelComparer.ShowTopRow(u, form.BottomSheet, form.TopSheet);
                     form.TopSpread.ActiveSheet.SetActiveCell(u, 0);
                     form.TopSpread.SetViewportTopRow(0, u);
                 }
@@ -991,7 +991,7 @@ namespace App.Project
                 // Rows hidden by a filter are not selected.
                 if (u > -1 && form.MiddleSheet.Rows[u].Visible)
                 {
-                    LevelComparer.lw(u, form.BottomSheet, form.MiddleSheet);
+                    LevelComparer.ShowMiddleRow(u, form.BottomSheet, form.MiddleSheet);
                     form.MiddleSheet.SetActiveCell(u, 0);
                     form.MiddleSpread.SetViewportTopRow(0, u);
                 }
