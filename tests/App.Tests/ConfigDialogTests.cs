@@ -1,3 +1,4 @@
+using System.Linq;
 using App.Conversion;
 using DalraVik;
 using Xunit;
@@ -11,9 +12,11 @@ namespace App.Tests
         private static FrmConfInitial DialogWithRanges()
         {
             var f = new FrmConfInitial();
-            foreach (var combo in new[] { f.cmbXStart, f.cmbXEnd, f.cmbYStart, f.cmbYEnd, f.cmbLevelStart, f.cmbLevelEnd })
+            // Labels as ConfigFormHandler.PopulateFromJob writes them.
+            object[] Labels(string prefix) => Enumerable.Range(1, 4).Select(n => (object)$"{prefix}{n}{StringTable.AxisIndexSeparator()}A{n}{StringTable.AxisLabelSuffix()}").ToArray();
+            foreach (var (combo, prefix) in new[] { (f.cmbXStart, StringTable.XAxisPrefix()), (f.cmbXEnd, StringTable.XAxisPrefix()), (f.cmbYStart, StringTable.YAxisPrefix()), (f.cmbYEnd, StringTable.YAxisPrefix()), (f.cmbLevelStart, StringTable.LevelPrefix()), (f.cmbLevelEnd, StringTable.LevelPrefix()) })
             {
-                combo.Items.AddRange(new object[] { "L1", "L2", "L3", "L4" });
+                combo.Items.AddRange(Labels(prefix));
                 combo.SelectedIndex = 0;
             }
             return f;
@@ -48,8 +51,8 @@ namespace App.Tests
             Assert.Equal((1500.0, -300.0, 0.0), (s.Offset.X, s.Offset.Y, s.Offset.Z));
             Assert.Equal((true, false, false, false, false, false, true, false, true),
                 (s.IncludeColumn, s.IncludeMidColumn, s.IncludeFootingColumn, s.IncludeGirder, s.IncludeSmallBeam, s.IncludeWall, s.IncludeBrace, s.IncludeSlab, s.IncludeFootingBase));
-            // The conversion's placement test reads the same ranges (the level range's numbers
-            // come from the combo texts, read through hidden separators: not tested here).
+            // The conversion's placement test reads the same ranges (the level numbers are
+            // read back from the labels through a hidden separator, so the level range is taken as read).
             Assert.True(FoundationBuilder.IsCellTupleAllowed((3, 4, s.DepthRange.Item1)));
             Assert.False(FoundationBuilder.IsCellTupleAllowed((4, 4, s.DepthRange.Item1)));
             Assert.False(FoundationBuilder.IsCellTupleAllowed((3, 1, s.DepthRange.Item1)));
