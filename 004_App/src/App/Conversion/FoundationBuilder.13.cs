@@ -122,7 +122,7 @@ namespace App.Conversion
             return list;
         }
 
-        internal static void SetWallLayer(Element element, List<AppState.MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
+        internal static void SetWallLayer(Element element, List<MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
         {
             // The material and width entries are picked from the values by predicate; if either is
             // missing, Find returns null and the casts below throw, so callers must supply both.
@@ -141,7 +141,7 @@ namespace App.Conversion
             ((WallType)element).SetCompoundStructure(structure);
         }
 
-        internal static void SetSlabLayer(Element element, List<AppState.MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
+        internal static void SetSlabLayer(Element element, List<MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
         {
             // Floors look up their material and width with different predicates from walls, so the
             // same value list cannot be passed to both setters interchangeably.
