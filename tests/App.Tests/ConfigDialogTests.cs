@@ -30,6 +30,7 @@ namespace App.Tests
             using (var f = DialogWithRanges())
             {
                 f.txtJobFile.Text = "/jobs/a.job";
+                f.chkUseRange.Checked = true;
                 // Ranges are kept low to high whichever end was picked first.
                 f.cmbXStart.SelectedIndex = 2;
                 f.cmbXEnd.SelectedIndex = 0;
@@ -56,6 +57,10 @@ namespace App.Tests
             Assert.True(FoundationBuilder.IsCellTupleAllowed((3, 4, s.DepthRange.Item1)));
             Assert.False(FoundationBuilder.IsCellTupleAllowed((4, 4, s.DepthRange.Item1)));
             Assert.False(FoundationBuilder.IsCellTupleAllowed((3, 1, s.DepthRange.Item1)));
+
+            // With the range box off every member passes.
+            s.IsEnabled = false;
+            Assert.True(FoundationBuilder.IsCellTupleAllowed((4, 1, s.DepthRange.Item1)));
         }
 
         [Fact]

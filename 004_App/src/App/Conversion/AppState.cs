@@ -20,6 +20,7 @@ namespace App.Conversion
         {
             // The job file path.
             internal string Name = "";
+            // The range box: off (as in the exporter's runs) lets every member through.
             internal bool IsEnabled;
             internal bool IncludeFoundation;
             // 1-based (low, high) axis numbers: X axes, Y axes and levels.
@@ -57,8 +58,6 @@ namespace App.Conversion
             internal bool CheckFixture;
             internal double Tolerance;
             internal App.Project.MemberRegistry.ReportBuilder Changes = new App.Project.MemberRegistry.ReportBuilder();
-            internal bool SelectAll;
-            internal bool AllRange;
             internal bool IncludeSameLevel;
             internal bool h;
             internal string bky = "";

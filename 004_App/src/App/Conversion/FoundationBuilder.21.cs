@@ -465,8 +465,8 @@ namespace App.Conversion
         /// </summary>
         private static bool IsCellInBounds(int xValue, int yValue, int LevelVol, bool allFSbl = false)
         {
-            // SelectAll lets everything through, whatever the ranges say.
-            if (AppState.Settings.SelectAll)
+            // With the range unused (the dialog's range box off) everything passes.
+            if (!AppState.Settings.IsEnabled)
                 return true;
 
             if (!allFSbl)

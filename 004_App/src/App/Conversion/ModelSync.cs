@@ -670,7 +670,7 @@ namespace App.Conversion
         /// </summary>
         internal static bool IsInsideRange(List<XYZ> points)
         {
-            if (AppState.Settings.AllRange)
+            if (!AppState.Settings.IsEnabled)
             {
                 return true;
             }
