@@ -33,6 +33,8 @@ Public Module JobData
     Public MateRebarZs(,) As FileFormat.MATETKSTDxStructure
     Public MateRebarStd() As FileFormat.MATETKSTDxStructure
     Public MateRebarZsBase() As FileFormat.MATETKSTDxStructure
+    '鋼材 (the steel grades of the job, each with the code MM its sections carry)
+    Public Kozai() As FileFormat.KOZAIxStructure
 #End Region
 
 #Region "断面"
@@ -110,6 +112,7 @@ Public Module JobData
         ReDim MateRebarZs(0, 0)
         MateRebarStd = {New FileFormat.MATETKSTDxStructure}
         MateRebarZsBase = {New FileFormat.MATETKSTDxStructure}
+        Kozai = {New FileFormat.KOZAIxStructure}
         CCCSTA = {New FileFormat.CCCSTAxStructure}
         PPPSTA = {New FileFormat.CCCSTAxStructure}
         FCCSTA = {New FileFormat.CCCSTAxStructure}
@@ -175,6 +178,7 @@ Public Module JobData
             jdb.ReadMATEZS(MateFcZs, MateFcZsBase)
             jdb.ReadMATESTD(MateFcStd)
             jdb.ReadMateTk(MateRebarStd)
+            jdb.ReadKOZAI(Kozai)
 
             jdb.ReadCCCSTA(CCCSTA)
             jdb.ReadPPPSTA(PPPSTA)
@@ -291,6 +295,19 @@ Public Module JobData
         End Select
         If bar Is Nothing Then Return ""
         Return bar.BarMate
+    End Function
+
+    ''' <summary>
+    ''' The steel grade whose code a section's shape holds in MM: the name of the job's steel
+    ''' material (KOZAI, as the conversion numbers the ST-Bridge strength names) with that code;
+    ''' "" when the job has no grade of that code.
+    ''' </summary>
+    Public Function GetMateSteel(ByVal MM As Integer) As String
+        If Kozai Is Nothing Then Return ""
+        For i As Integer = 1 To UBound(Kozai)
+            If Kozai(i) IsNot Nothing AndAlso Kozai(i).MM = MM Then Return Trim(Kozai(i).Kozai)
+        Next
+        Return ""
     End Function
 
     ''' <summary>

@@ -2,8 +2,8 @@ using App.Conversion;
 
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.CoordTool;
-using GarroLor.FileFormat;
+using static GarroLor.CoordTool;
+using static GarroLor.FileFormat;
 using System;
 using System.Linq;
 

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 
 namespace App.Conversion
@@ -55,12 +55,12 @@ namespace App.Conversion
                         // result of Find is discarded, and coordinates are compared exactly as
                         // integers.
                         DetailBoxes.Find(box =>
-                            box.StartX == clmDetail.STX &&
-                            box.StartY == clmDetail.STY &&
-                            box.StartZ == clmDetail.STZ &&
-                            box.EndX == clmDetail.ENX &&
-                            box.EndY == clmDetail.ENY &&
-                            box.EndZ == clmDetail.ENZ);
+                            box.StartX == clmDetail.StartX &&
+                            box.StartY == clmDetail.StartY &&
+                            box.StartZ == clmDetail.StartZ &&
+                            box.EndX == clmDetail.EndX &&
+                            box.EndY == clmDetail.EndY &&
+                            box.EndZ == clmDetail.EndZ);
                     }
 
                     // The commit sits inside try, so a failure while committing reaches the

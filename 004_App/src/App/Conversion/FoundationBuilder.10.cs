@@ -1,6 +1,6 @@
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System.Collections.Generic;
 using System.Linq;
@@ -22,10 +22,9 @@ namespace App.Conversion
             foreach ((var 床断面, int iIdx) in slabSections.Select((value, i) => (value, i)))
             {
                 g.AdvanceProgress(iIdx + 1, BuildProgressText(ExtEnumText.ToText(EnumBuzai.床, false) + StringTable.LookupText332(), 床断面.Fugo, iIdx + 1, structCount), "", "");
-                // A slab configuration belongs to this section when the mark resolved from its
-                // HSMY and HSK values equals the section's Fugo exactly, so marks must match
-                // without trimming here.
-                var 床configs = ((IEnumerable<SLBTHAIxStructure>)JobData.SLABhai).Remove0().Where(床config => 床断面.Fugo == JobData.GetFromHColumnSetteiTuutosin(床config.HSMY, 床config.HSK)).ToList();
+                // A slab configuration belongs to this section when its mark equals the
+                // section's Fugo exactly, so marks must match without trimming here.
+                var 床configs = ((IEnumerable<SLBTHAIxStructure>)JobData.SLABhai).Remove0().Where(床config => 床断面.Fugo == 床config.Fugo).ToList();
                 List<int> Idangrans = new List<int>();
                 foreach (var 床config in 床configs)
                 {
@@ -63,7 +62,7 @@ namespace App.Conversion
                         // than duplicates.
                         if (床Type == null) 床Type = RevitModelHelper.DuplicateDefaultFloorType(familyName);
                         SetMappedParameters(床Type, material, StringTable.FugoName(), fugo, true, false, false);
-                        SetMappedParameters(床Type, material, StringTable.LookupText183(), 床断面.JYU, true, false, false);
+                        SetMappedParameters(床Type, material, StringTable.LookupText183(), 床断面.Length3, true, false, false);
                         SetMappedParameters(床Type, material, StringTable.ReadTextAt17132Length18(), 床断面.HTyp, true, false, false);
                         SetMappedParameters(床Type, material, StringTable.ReadTextAt4034Length12(), 床断面.HN1ATU, true, false, false);
                         SetMappedParameters(床Type, material, StringTable.ReadTextAt3946Length16(), 床断面.HN1LNG, true, false, false);

@@ -4,7 +4,7 @@ using System.Linq;
 using Autodesk.Revit.DB;
 using DiffCommon;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 
 namespace App.Conversion
@@ -161,7 +161,7 @@ namespace App.Conversion
 
                                 // JYU and OIB are written only in this layout. Records with flag 1
                                 // do not carry parameters 183 and 184 at all.
-                                AddMappedEntry(paramSet.Parameters, mapping, StringTable.LookupText183(), wall.JYU, paramType, EnumKind.no, false, true, false);
+                                AddMappedEntry(paramSet.Parameters, mapping, StringTable.LookupText183(), wall.Length4, paramType, EnumKind.no, false, true, false);
                                 AddMappedEntry(paramSet.Parameters, mapping, StringTable.LookupText184(), wall.OIB, paramType, EnumKind.no, false, true, false);
 
                                 AddPairedParameters(paramSet.Parameters, mapping, wallType, wall.TOTEK.KEI1, paramType, StringTable.LookupText187(), kind, false, "");

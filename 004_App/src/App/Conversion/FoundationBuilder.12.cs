@@ -183,7 +183,7 @@ namespace App.Conversion
               t = DiffCommon.EnumParamType.断面寸法;
               // Each AddMappedEntry call tags its value with the current value of t. Setting t
               // before a group of calls decides which category those entries are filed under.
-              AddMappedEntry(s.Parameters, g, StringTable.LookupText183(), j.JYU, t, DalraVik.EnumKind.no, false, true, false);
+              AddMappedEntry(s.Parameters, g, StringTable.LookupText183(), j.Length3, t, DalraVik.EnumKind.no, false, true, false);
               AddMappedEntry(s.Parameters, g, StringTable.ReadTextAt4034Length12(), j.HN1ATU, t, DalraVik.EnumKind.no, false, true, false);
               AddMappedEntry(s.Parameters, g, StringTable.ReadTextAt3946Length16(), j.HN1LNG, t, DalraVik.EnumKind.no, false, true, false);
               t = DiffCommon.EnumParamType.配筋情報;

@@ -2,7 +2,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using DiffCommon;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System.Collections.Generic;
 using System.Linq;

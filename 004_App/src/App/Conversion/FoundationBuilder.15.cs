@@ -4,7 +4,7 @@ using System.Linq;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using DalraVik;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using GarroLor;
 using App.Project;
 using static App.Conversion.LogBuilder;

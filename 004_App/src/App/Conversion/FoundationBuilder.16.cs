@@ -1,5 +1,5 @@
 using App.Project;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 using System.Collections.Generic;

@@ -3,7 +3,7 @@ using DiffCommon;
 using DalraVik;
 using App.Project;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using System.Collections.Generic;
 using XYZ = Autodesk.Revit.DB.XYZ;
 using static DalraVik.Ext;

@@ -5,7 +5,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using DiffCommon;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using static System.Math;
 

@@ -267,11 +267,11 @@ namespace App.Conversion
 
                     frmP.AdvanceProgress(index + 1, FormatCountText(StringTable.ReadTextAt7804Length6(), index + 1, steelsNum), "", "");
 
-                    // Opening names come from the wall table for wall members and from the other
+                    // Opening GUIDs come from the wall table for wall members and from the other
                     // table otherwise, both indexed by the section index.
                     var points = steel.MemberType == EnumBuzai.壁
-                        ? GarroLor.JobData.WWhai[steel.SectionIndex].Open.Remove0().Select(a => a.Name).ToList()
-                        : GarroLor.JobData.XWhai[steel.SectionIndex].Open.Remove0().Select(a => a.Name).ToList();
+                        ? GarroLor.JobData.WWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList()
+                        : GarroLor.JobData.XWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList();
                     try
                     {
                         BuildWall(

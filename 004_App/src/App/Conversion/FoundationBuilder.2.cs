@@ -1,7 +1,7 @@
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.UI;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 using System.Collections.Generic;
@@ -129,7 +129,7 @@ namespace App.Conversion
 
                 if (AppState.Settings.bks)
                 {
-                    ret = ret.Concat((GarroLor.JobData.BRACSTA.Remove0().ToList()).Select(i => i.GetFamilyRC()).Distinct().ToList()).ToList();
+                    ret = ret.Concat((GarroLor.JobData.BRACSTA.Remove0().ToList()).Select(i => i.GetFamilyBrace()).Distinct().ToList()).ToList();
                 }
 
                 if (AppState.Settings.bkl)

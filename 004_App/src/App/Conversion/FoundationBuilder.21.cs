@@ -5,7 +5,7 @@ using System.Collections.Generic;
 using System.Linq;
 using App.Project;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 
 namespace App.Conversion

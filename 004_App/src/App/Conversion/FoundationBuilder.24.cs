@@ -5,7 +5,7 @@ using System.Linq;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using DiffCommon;
-using GarroLor.JobData;
+using static GarroLor.JobData;
 using DalraVik;
 
 namespace App.Conversion

@@ -8,7 +8,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 
 using DalraVik;
 

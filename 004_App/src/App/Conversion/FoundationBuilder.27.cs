@@ -1,6 +1,6 @@
 using System.Runtime.InteropServices;
 using Autodesk.Revit.DB;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using App.Project;
 using DiffCommon;
 

@@ -351,7 +351,7 @@ internal partial class FoundationBuilder
         var ret = new List<(EnumFamily, EnumFamily, EnumOCI)>();
         if (kind.IsGir())
         {
-            var dicl = GarroLor.JobData.GGhai.Where(a => a.Fugo == item.Fugo && a.Kai == Bai);
+            var dicl = GarroLor.JobData.GGhai.Where(a => a.Fugo == item.Fugo && a.Z == Bai);
             if (kind == EnumBuzai.大梁 || kind == EnumBuzai.片持大梁)
             {
                 // For main and cantilever girders, records whose MainSpan is "00" are excluded.

@@ -1,6 +1,6 @@
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 using System.Collections.Generic;
@@ -212,7 +212,7 @@ namespace App.Conversion
                                                                     // 1 and OsaeS does not match; this is an equality of
                                                                     // the two conditions. A null haiS always gives the
                                                                     // plain RollC family.
-                                                                    bool flag24 = haiS != null && ((haiS.Ho == 1L && haiS.OsaeS == StringTable.Е()) || (haiS.Ho != 1L && haiS.OsaeS != StringTable.Е()));
+                                                                    bool flag24 = haiS != null && ((haiS.Ho == 1L && haiS.StartPressing == StringTable.Е()) || (haiS.Ho != 1L && haiS.StartPressing != StringTable.Е()));
                                                                     if (flag24)
                                                                     {
                                                                         result = EnumFamily.S梁RollCL;
@@ -334,10 +334,10 @@ namespace App.Conversion
         private static bool HasUnobstructedSolids(string haiGuid)
         {
             bool result = true;
-            // Matching is by suffix on the trimmed LGuid, so the first record whose id ends with
+            // Matching is by suffix on the trimmed GUID, so the first record whose id ends with
             // haiGuid wins. Find returns null when nothing matches, and that null is handled on
             // the next line.
-            var plgR = GarroLor.JobData.PolygonArray.Remove0().ToList().Find((Polygon3DArrayxStructure r) => r.LGuid.Trim().EndsWith(haiGuid));
+            var plgR = GarroLor.JobData.PolygonArray.Remove0().ToList().Find((Polygon3DArrayxStructure r) => r.GUID.Trim().EndsWith(haiGuid));
             var flag = plgR == null || plgR.SolidNum != 2;
             if (!flag)
             {
@@ -348,7 +348,7 @@ namespace App.Conversion
                     bool flag2 = rpolygon3DSolid.PointNum == 8;
                     if (flag2)
                     {
-                        List<XYZ> toList = (from o in rpolygon3DSolid.Points select o.Xyz()).ToList();
+                        List<XYZ> toList = (from o in rpolygon3DSolid.Points select o.ToXYZ()).ToList();
                         // Points are read at indices 1 to 8, which is also 1-based. Each point is
                         // compared with the one four places later, so 1 with 5, 2 with 6, 3 with 7
                         // and 4 with 8, pairing the first four points with the last four.

@@ -154,7 +154,7 @@ namespace App.Conversion
                         // Only this path writes the count g.JYU and the value g.OIB, and the flag
                         // parameter 186 is set to 0 here. The LGS path and the joist path set that
                         // flag to 1 and leave these two parameters untouched.
-                        SetMappedParameters(hojagot, m, StringTable.LookupText183(), g.JYU, false, false, false);
+                        SetMappedParameters(hojagot, m, StringTable.LookupText183(), g.Length4, false, false, false);
                         SetMappedParameters(hojagot, m, StringTable.LookupText184(), g.OIB, true, false, false);
                         SetMappedTextParameters(hojagot, m, g.TOTEK.KEI1, StringTable.LookupText187(), "");
                         SetMappedTextParameters(hojagot, m, g.TOTEK.KEI2, StringTable.LookupText188(), "");

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using DiffCommon;
 
@@ -371,8 +371,8 @@ namespace App.Conversion
                     XYZ pSTxyz, pEDxyz;
                     VALDANIAExt.GetColumnCenters(poly3D, sta, j == 0, out pSTxyz, out pEDxyz, item.Joint.Flag == 1);
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     // 格納
                     XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
                     // When the node points coincide within the tolerance, the section centres are
@@ -448,8 +448,8 @@ namespace App.Conversion
                     XYZ pSTxyz, pEDxyz;
                     VALDANIAExt.GetColumnCenters(poly3D, sta, j == 0, out pSTxyz, out pEDxyz, false);
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     // 格納
                     XYZ sXyzp = pSTxyz; XYZ eXyzp = pEDxyz;
                     if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
@@ -519,8 +519,8 @@ namespace App.Conversion
                 XYZ pSTxyz, pEDxyz;
                 VALDANIAExt.GetColumnCenters(poly3D, sta, true, out pSTxyz, out pEDxyz, false);
 
-                var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                 // 格納
                 XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
                 if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
@@ -606,8 +606,8 @@ namespace App.Conversion
 
                     var kind = j == 0 ? EnumKind.RC : EnumKind.S;
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                     XYZ sta, ed;
                     JobLoader.GetPinPoints(poly3D, VALDANIAExt.GetStartPinFix(key), VALDANIAExt.GetEndPinFix(key), kind, out sta, out ed, false);
@@ -705,8 +705,8 @@ namespace App.Conversion
 
                     var kind = j == 0 ? EnumKind.RC : EnumKind.S;
                     JobLoader.GetPinPoints(poly3D, VALDANIAExt.GetKobuStartPinFix(item), VALDANIAExt.GetKobuEndPinFix(item), kind, out XYZ startPos, out XYZ endPos, false);
-                    List<Polygon3DArrayxStructure> startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    List<Polygon3DArrayxStructure> endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    List<Polygon3DArrayxStructure> startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    List<Polygon3DArrayxStructure> endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                     // Small beams are created with no adjusted points, so the beam pass resolves
                     // them.
@@ -762,8 +762,8 @@ namespace App.Conversion
                 if (poly3D == null) continue;
 
                 VALDANIAExt.GetBraceCenters(poly3D, sta, out XYZ startPos, out XYZ endPos);
-                var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                 XYZ sXyzp = startXyz; XYZ eXyzp = endXyz;
                 // The argument order is reversed here compared with the other members. The
@@ -834,7 +834,7 @@ namespace App.Conversion
                     if (idZ == -1)
                         idZ = 1;
                     var pos = VALDANIAExt.Pos(node);
-                    var cos = poly3D.Connect.Remove0().Where(_ => _.BUI == n + 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var cos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == n + 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     nodes.Add((idX, idY, idZ, pos, cos));
                 }
                 if (failed || points.Count != nodes.Count) continue;
@@ -895,7 +895,7 @@ namespace App.Conversion
                     if (idZ == -1)
                         idZ = 1;
                     var pos = VALDANIAExt.Pos(node);
-                    var cos = poly3D.Connect.Remove0().Where(_ => _.BUI == n).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var cos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == n).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     nodes.Add((idX, idY, idZ, pos, cos));
                 }
                 if (failed) continue;

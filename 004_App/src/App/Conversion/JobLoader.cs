@@ -435,7 +435,7 @@ namespace App.Conversion
       XYZ result = ((bui == 1) ? start : end);
 
       // 接続部材との交点から端点の座標を算出する
-      System.Collections.Generic.List<GarroLor.FileFormat.Polygon3DArrayxStructure> connected = polygon.Connect.Remove0().Where(x => x.BUI == bui).Select(x => GarroLor.JobData.PolygonArray[x.ConnectHaiRec]).ToList();
+      System.Collections.Generic.List<GarroLor.FileFormat.Polygon3DArrayxStructure> connected = polygon.Connect.Remove0().Where(x => x.PartIndex == bui).Select(x => GarroLor.JobData.PolygonArray[x.ConnectHaiRec]).ToList();
       // Connected members of the first file pair are tried before the second pair, and within a
       // group only the first match is used; the end moves to where the two segments intersect.
       System.Collections.Generic.List<FrameBuilder.FrameMember> firstMembers = connected.Where(x => x.HaiFile == StringTable.б() || x.HaiFile == StringTable.в()).ToList().Select(x => FrameBuilder.Members.Find(member => member.Guid == x.GUID)).Where(x => x != null).ToList().Where(x => x.Kind == enumKind).ToList();
