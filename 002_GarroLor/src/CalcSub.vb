@@ -380,6 +380,27 @@ Public Class CalcSub
         Return ret
     End Function
 
+    ''' <summary>
+    ''' The polygons of the job other than FromIndex whose extent holds a corner of Polygon's first
+    ''' solid, each as a connection to its index with PartIndex the corner's number (1 to n).
+    ''' </summary>
+    Public Shared Function GetCornerConnects(ByVal FromIndex As Integer, ByVal Polygon As FileFormat.Polygon3DArrayxStructure) As FileFormat.Polygon3DArrayxStructure.Polygon3DConnect()
+        Dim ret() As FileFormat.Polygon3DArrayxStructure.Polygon3DConnect = {New FileFormat.Polygon3DArrayxStructure.Polygon3DConnect}
+        Dim corners As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = Polygon.Solids(1)
+        For j As Integer = 1 To UBound(JobData.PolygonArray)
+            Dim other As FileFormat.Polygon3DArrayxStructure = JobData.PolygonArray(j)
+            If j = FromIndex OrElse other Is Polygon OrElse other.SolidNum < 1 Then Continue For
+            Dim bmn As Point3D = Nothing, bmx As Point3D = Nothing
+            Extent(other, bmn, bmx)
+            For k As Integer = 1 To corners.PointNum
+                If Not Inside(corners.Points(k).x, corners.Points(k).y, corners.Points(k).z, bmn, bmx) Then Continue For
+                ReDim Preserve ret(UBound(ret) + 1)
+                ret(UBound(ret)) = New FileFormat.Polygon3DArrayxStructure.Polygon3DConnect(k, j)
+            Next
+        Next
+        Return ret
+    End Function
+
     Private Shared Function Inside(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal mn As Point3D, ByVal mx As Point3D) As Boolean
         Return x >= mn.x - qp AndAlso x <= mx.x + qp AndAlso y >= mn.y - qp AndAlso y <= mx.y + qp AndAlso z >= mn.z - qp AndAlso z <= mx.z + qp
     End Function

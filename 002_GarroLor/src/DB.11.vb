@@ -464,9 +464,9 @@ Partial Public Class DB
                     ' cases.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.MainX.BarKei
+                        .FGG.MainX.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.MainX.BarMate
+                        .FGG.MainX.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
@@ -484,115 +484,6 @@ Partial Public Class DB
                     ' of Main apart.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.MainY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.MainY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    ' HokyoX keeps ami in iix, the same key Hokyo uses in the undirected cases,
-                    ' and adds Њ for the X direction.
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.HokyoX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.HokyoX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    ' HokyoY differs from HokyoX only in Ρª (Ћ) and its source member.
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.HokyoY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.HokyoY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    ' The Other groups take akz in both directions, as in cases 1 to 7.
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.OtherX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.OtherX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .GGG.OtherY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .GGG.OtherY.BarMate
-                    ' This is the sixth and last execution of case 8, so the OtherY result is what
-                    ' the function returns for Kubun 8.
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-                ' Case 9 repeats the six-execution X/Y layout of case 8, reading FGG.
-                Case 9
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .FGG.MainX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .FGG.MainX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
                         .FGG.MainY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
                         .FGG.MainY.BarMate
@@ -607,6 +498,8 @@ Partial Public Class DB
                         _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
                     End If
                     _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    ' HokyoX keeps ami in iix, the same key Hokyo uses in the undirected cases,
+                    ' and adds Њ for the X direction.
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
@@ -625,6 +518,7 @@ Partial Public Class DB
                     End If
                     _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    ' HokyoY differs from HokyoX only in Ρª (Ћ) and its source member.
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
                         .FGG.HokyoY.BarKei
@@ -641,6 +535,7 @@ Partial Public Class DB
                         _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
                     End If
                     _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    ' The Other groups take akz in both directions, as in cases 1 to 7.
                     _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
                     _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
                     _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
@@ -664,13 +559,223 @@ Partial Public Class DB
                         .FGG.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
                         .FGG.OtherY.BarMate
+                    ' This is the sixth and last execution of case 8, so the OtherY result is what
+                    ' the function returns for Kubun 8.
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 10 repeats the layout of case 8, reading CGG.
+                ' Case 9 repeats the six-execution X/Y layout of case 8, reading CFG.
+                Case 9
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.MainX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.MainX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.MainY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.MainY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.HokyoX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.HokyoX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.HokyoY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.HokyoY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.OtherX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.OtherX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CFG.OtherY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CFG.OtherY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+                ' Case 10 repeats the layout of case 8, reading GGG.
                 Case 10
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.MainX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.MainX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.MainY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.MainY.BarMate
+
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.HokyoX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.HokyoX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.HokyoY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.HokyoY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.OtherX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.OtherX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .GGG.OtherY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .GGG.OtherY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+                ' Case 11 repeats the layout of case 8, reading CGG.
+                Case 11
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
                         _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
@@ -774,217 +879,9 @@ Partial Public Class DB
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 11 repeats the layout of case 8, reading CFG.
-                Case 11
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.MainX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.MainX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
 
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.MainY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.MainY.BarMate
-
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.HokyoX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.HokyoX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.HokyoY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.HokyoY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.OtherX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.OtherX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CFG.OtherY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CFG.OtherY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                ' Case 12 repeats the layout of case 8, reading BBB.
+                ' Case 12 repeats the layout of case 8, reading FBB.
                 Case 12
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.MainX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.MainX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.MainY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.MainY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.HokyoX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.HokyoX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.HokyoY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.HokyoY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.OtherX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.OtherX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .BBB.OtherY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .BBB.OtherY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-                ' Case 13 repeats the layout of case 8, reading FBB.
-                Case 13
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
                         _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
@@ -1086,112 +983,8 @@ Partial Public Class DB
                     If result > 0 Then
                         result = 0
                     End If
-                ' Case 14 repeats the layout of case 8, reading CBB.
-                Case 14
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.MainX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.MainX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.MainY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.MainY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.HokyoX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.HokyoX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.HokyoY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.HokyoY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.OtherX.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.OtherX.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-
-                    _command.Parameters.Clear()
-                    If cnt <> -100 Then
-                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
-                    End If
-                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
-                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
-                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
-                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
-                        .CBB.OtherY.BarKei
-                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
-                        .CBB.OtherY.BarMate
-                    _command.CommandText = sqlText
-                    result = _command.ExecuteNonQuery()
-                    If result > 0 Then
-                        result = 0
-                    End If
-                ' Case 15 is the last X/Y case and repeats the layout of case 8, reading
-                ' CFB.
-                Case 15
+                ' Case 13 repeats the layout of case 8, reading CFB.
+                Case 13
                     _command.Parameters.Clear()
                     If cnt <> -100 Then
                         _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
@@ -1288,6 +1081,213 @@ Partial Public Class DB
                         .CFB.OtherY.BarKei
                     _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
                         .CFB.OtherY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+                ' Case 14 repeats the layout of case 8, reading BBB.
+                Case 14
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.MainX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.MainX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.MainY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.MainY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.HokyoX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.HokyoX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.HokyoY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.HokyoY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.OtherX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.OtherX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .BBB.OtherY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .BBB.OtherY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+                ' Case 15 is the last X/Y case and repeats the layout of case 8, reading
+                ' CBB.
+                Case 15
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.MainX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.MainX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.aky()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.MainY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.MainY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.HokyoX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.HokyoX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.ami()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.HokyoY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.HokyoY.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Њ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.OtherX.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.OtherX.BarMate
+                    _command.CommandText = sqlText
+                    result = _command.ExecuteNonQuery()
+                    If result > 0 Then
+                        result = 0
+                    End If
+
+                    _command.Parameters.Clear()
+                    If cnt <> -100 Then
+                        _command.Parameters.Add(SqlQueryText.ψг(), DbType.Int16).Value = cnt
+                    End If
+                    _command.Parameters.Add(SqlQueryText.ΠΎ(), DbType.Int16).Value = Kubun
+                    _command.Parameters.Add(SqlQueryText.iix(), DbType.String).Value = SqlQueryText.akz()
+                    _command.Parameters.Add(SqlQueryText.Ρª(), DbType.String).Value = SqlQueryText.Ћ()
+                    _command.Parameters.Add(SqlQueryText.iiy(), DbType.String).Value = 
+                        .CBB.OtherY.BarKei
+                    _command.Parameters.Add(SqlQueryText.hqe(), DbType.String).Value = 
+                        .CBB.OtherY.BarMate
                     _command.CommandText = sqlText
                     result = _command.ExecuteNonQuery()
                     If result > 0 Then

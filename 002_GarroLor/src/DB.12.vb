@@ -111,32 +111,6 @@ Partial Public Class DB
                     ' For types 8 to 15 the axis also splits each role: Њ() selects the X slot,
                     ' and anything else, including an empty axis, selects the Y slot.
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.GGG.MainX.BarKei = barKei
-                        data.GGG.MainX.BarMate = barMate
-                    Else
-                        data.GGG.MainY.BarKei = barKei
-                        data.GGG.MainY.BarMate = barMate
-                    End If
-                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.GGG.HokyoX.BarKei = barKei
-                        data.GGG.HokyoX.BarMate = barMate
-                    Else
-                        data.GGG.HokyoY.BarKei = barKei
-                        data.GGG.HokyoY.BarMate = barMate
-                    End If
-                Else
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.GGG.OtherX.BarKei = barKei
-                        data.GGG.OtherX.BarMate = barMate
-                    Else
-                        data.GGG.OtherY.BarKei = barKei
-                        data.GGG.OtherY.BarMate = barMate
-                    End If
-                End If
-            Case 9
-                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
                         data.FGG.MainX.BarKei = barKei
                         data.FGG.MainX.BarMate = barMate
                     Else
@@ -160,33 +134,7 @@ Partial Public Class DB
                         data.FGG.OtherY.BarMate = barMate
                     End If
                 End If
-            Case 10
-                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CGG.MainX.BarKei = barKei
-                        data.CGG.MainX.BarMate = barMate
-                    Else
-                        data.CGG.MainY.BarKei = barKei
-                        data.CGG.MainY.BarMate = barMate
-                    End If
-                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CGG.HokyoX.BarKei = barKei
-                        data.CGG.HokyoX.BarMate = barMate
-                    Else
-                        data.CGG.HokyoY.BarKei = barKei
-                        data.CGG.HokyoY.BarMate = barMate
-                    End If
-                Else
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CGG.OtherX.BarKei = barKei
-                        data.CGG.OtherX.BarMate = barMate
-                    Else
-                        data.CGG.OtherY.BarKei = barKei
-                        data.CGG.OtherY.BarMate = barMate
-                    End If
-                End If
-            Case 11
+            Case 9
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
                         data.CFG.MainX.BarKei = barKei
@@ -212,33 +160,59 @@ Partial Public Class DB
                         data.CFG.OtherY.BarMate = barMate
                     End If
                 End If
-            Case 12
+            Case 10
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.BBB.MainX.BarKei = barKei
-                        data.BBB.MainX.BarMate = barMate
+                        data.GGG.MainX.BarKei = barKei
+                        data.GGG.MainX.BarMate = barMate
                     Else
-                        data.BBB.MainY.BarKei = barKei
-                        data.BBB.MainY.BarMate = barMate
+                        data.GGG.MainY.BarKei = barKei
+                        data.GGG.MainY.BarMate = barMate
                     End If
                 ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.BBB.HokyoX.BarKei = barKei
-                        data.BBB.HokyoX.BarMate = barMate
+                        data.GGG.HokyoX.BarKei = barKei
+                        data.GGG.HokyoX.BarMate = barMate
                     Else
-                        data.BBB.HokyoY.BarKei = barKei
-                        data.BBB.HokyoY.BarMate = barMate
+                        data.GGG.HokyoY.BarKei = barKei
+                        data.GGG.HokyoY.BarMate = barMate
                     End If
                 Else
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.BBB.OtherX.BarKei = barKei
-                        data.BBB.OtherX.BarMate = barMate
+                        data.GGG.OtherX.BarKei = barKei
+                        data.GGG.OtherX.BarMate = barMate
                     Else
-                        data.BBB.OtherY.BarKei = barKei
-                        data.BBB.OtherY.BarMate = barMate
+                        data.GGG.OtherY.BarKei = barKei
+                        data.GGG.OtherY.BarMate = barMate
                     End If
                 End If
-            Case 13
+            Case 11
+                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CGG.MainX.BarKei = barKei
+                        data.CGG.MainX.BarMate = barMate
+                    Else
+                        data.CGG.MainY.BarKei = barKei
+                        data.CGG.MainY.BarMate = barMate
+                    End If
+                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CGG.HokyoX.BarKei = barKei
+                        data.CGG.HokyoX.BarMate = barMate
+                    Else
+                        data.CGG.HokyoY.BarKei = barKei
+                        data.CGG.HokyoY.BarMate = barMate
+                    End If
+                Else
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CGG.OtherX.BarKei = barKei
+                        data.CGG.OtherX.BarMate = barMate
+                    Else
+                        data.CGG.OtherY.BarKei = barKei
+                        data.CGG.OtherY.BarMate = barMate
+                    End If
+                End If
+            Case 12
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
                         data.FBB.MainX.BarKei = barKei
@@ -264,33 +238,7 @@ Partial Public Class DB
                         data.FBB.OtherY.BarMate = barMate
                     End If
                 End If
-            Case 14
-                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CBB.MainX.BarKei = barKei
-                        data.CBB.MainX.BarMate = barMate
-                    Else
-                        data.CBB.MainY.BarKei = barKei
-                        data.CBB.MainY.BarMate = barMate
-                    End If
-                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CBB.HokyoX.BarKei = barKei
-                        data.CBB.HokyoX.BarMate = barMate
-                    Else
-                        data.CBB.HokyoY.BarKei = barKei
-                        data.CBB.HokyoY.BarMate = barMate
-                    End If
-                Else
-                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
-                        data.CBB.OtherX.BarKei = barKei
-                        data.CBB.OtherX.BarMate = barMate
-                    Else
-                        data.CBB.OtherY.BarKei = barKei
-                        data.CBB.OtherY.BarMate = barMate
-                    End If
-                End If
-            Case 15
+            Case 13
                 If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
                     If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
                         data.CFB.MainX.BarKei = barKei
@@ -314,6 +262,58 @@ Partial Public Class DB
                     Else
                         data.CFB.OtherY.BarKei = barKei
                         data.CFB.OtherY.BarMate = barMate
+                    End If
+                End If
+            Case 14
+                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.BBB.MainX.BarKei = barKei
+                        data.BBB.MainX.BarMate = barMate
+                    Else
+                        data.BBB.MainY.BarKei = barKei
+                        data.BBB.MainY.BarMate = barMate
+                    End If
+                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.BBB.HokyoX.BarKei = barKei
+                        data.BBB.HokyoX.BarMate = barMate
+                    Else
+                        data.BBB.HokyoY.BarKei = barKei
+                        data.BBB.HokyoY.BarMate = barMate
+                    End If
+                Else
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.BBB.OtherX.BarKei = barKei
+                        data.BBB.OtherX.BarMate = barMate
+                    Else
+                        data.BBB.OtherY.BarKei = barKei
+                        data.BBB.OtherY.BarMate = barMate
+                    End If
+                End If
+            Case 15
+                If String.Compare(role, Queries.SqlQueryText.aky()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CBB.MainX.BarKei = barKei
+                        data.CBB.MainX.BarMate = barMate
+                    Else
+                        data.CBB.MainY.BarKei = barKei
+                        data.CBB.MainY.BarMate = barMate
+                    End If
+                ElseIf String.Compare(role, Queries.SqlQueryText.ami()) = 0 Then
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CBB.HokyoX.BarKei = barKei
+                        data.CBB.HokyoX.BarMate = barMate
+                    Else
+                        data.CBB.HokyoY.BarKei = barKei
+                        data.CBB.HokyoY.BarMate = barMate
+                    End If
+                Else
+                    If String.Compare(axis, Queries.SqlQueryText.Њ()) = 0 Then
+                        data.CBB.OtherX.BarKei = barKei
+                        data.CBB.OtherX.BarMate = barMate
+                    Else
+                        data.CBB.OtherY.BarKei = barKei
+                        data.CBB.OtherY.BarMate = barMate
                     End If
                 End If
             ' Types 16 and 17 have no catch-all. Other needs the akz() role, and a role matching
@@ -454,35 +454,35 @@ Partial Public Class DB
                             ectr = Me.ExecuteCommandSet(wcom, 7, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).GGG Is Nothing Then
+                        If Not wdata(j, i).FGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 8, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).FGG Is Nothing Then
+                        If Not wdata(j, i).CFG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 9, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).CGG Is Nothing Then
+                        If Not wdata(j, i).GGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 10, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).CFG Is Nothing Then
+                        If Not wdata(j, i).CGG Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 11, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).BBB Is Nothing Then
+                        If Not wdata(j, i).FBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 12, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).FBB Is Nothing Then
+                        If Not wdata(j, i).CFB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 13, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).CBB Is Nothing Then
+                        If Not wdata(j, i).BBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 14, wdata(j, i), j)
                         End If
 
-                        If Not wdata(j, i).CFB Is Nothing Then
+                        If Not wdata(j, i).CBB Is Nothing Then
                             ectr = Me.ExecuteCommandSet(wcom, 15, wdata(j, i), j)
                         End If
 
@@ -540,32 +540,32 @@ Partial Public Class DB
                         ectr = Me.ExecuteCommandSet(wcom, 7, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).GGG Is Nothing Then
+                    If Not Basedata(i).FGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 8, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).FGG Is Nothing Then
+                    If Not Basedata(i).CFG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 9, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).CGG Is Nothing Then
+                    If Not Basedata(i).GGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 10, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).CFG Is Nothing Then
+                    If Not Basedata(i).CGG Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 11, Basedata(i), j)
                     End If
 
-                    If Not Basedata(i).BBB Is Nothing Then
+                    If Not Basedata(i).FBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 12, Basedata(i), j)
                     End If
-                    If Not Basedata(i).FBB Is Nothing Then
+                    If Not Basedata(i).CFB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 13, Basedata(i), j)
                     End If
-                    If Not Basedata(i).CBB Is Nothing Then
+                    If Not Basedata(i).BBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 14, Basedata(i), j)
                     End If
-                    If Not Basedata(i).CFB Is Nothing Then
+                    If Not Basedata(i).CBB Is Nothing Then
                         ectr = Me.ExecuteCommandSet(wcom, 15, Basedata(i), j)
                     End If
                     If Not Basedata(i).WWW Is Nothing Then

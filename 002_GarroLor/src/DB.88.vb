@@ -595,14 +595,14 @@ Partial Public Class DB
             Case 5 : MateFc.CFT.FcShu = sFcShu : MateFc.CFT.Fc = sFc
             Case 6 : MateFc.FCC.FcShu = sFcShu : MateFc.FCC.Fc = sFc
             Case 7 : MateFc.PPP.FcShu = sFcShu : MateFc.PPP.Fc = sFc
-            Case 8 : MateFc.GGG.FcShu = sFcShu : MateFc.GGG.Fc = sFc
-            Case 9 : MateFc.FGG.FcShu = sFcShu : MateFc.FGG.Fc = sFc
-            Case 10 : MateFc.CGG.FcShu = sFcShu : MateFc.CGG.Fc = sFc
-            Case 11 : MateFc.CFG.FcShu = sFcShu : MateFc.CFG.Fc = sFc
-            Case 12 : MateFc.BBB.FcShu = sFcShu : MateFc.BBB.Fc = sFc
-            Case 13 : MateFc.FBB.FcShu = sFcShu : MateFc.FBB.Fc = sFc
-            Case 14 : MateFc.CBB.FcShu = sFcShu : MateFc.CBB.Fc = sFc
-            Case 15 : MateFc.CFB.FcShu = sFcShu : MateFc.CFB.Fc = sFc
+            Case 8 : MateFc.FGG.FcShu = sFcShu : MateFc.FGG.Fc = sFc
+            Case 9 : MateFc.CFG.FcShu = sFcShu : MateFc.CFG.Fc = sFc
+            Case 10 : MateFc.GGG.FcShu = sFcShu : MateFc.GGG.Fc = sFc
+            Case 11 : MateFc.CGG.FcShu = sFcShu : MateFc.CGG.Fc = sFc
+            Case 12 : MateFc.FBB.FcShu = sFcShu : MateFc.FBB.Fc = sFc
+            Case 13 : MateFc.CFB.FcShu = sFcShu : MateFc.CFB.Fc = sFc
+            Case 14 : MateFc.BBB.FcShu = sFcShu : MateFc.BBB.Fc = sFc
+            Case 15 : MateFc.CBB.FcShu = sFcShu : MateFc.CBB.Fc = sFc
             Case 16 : MateFc.WWW.FcShu = sFcShu : MateFc.WWW.Fc = sFc
             Case 17 : MateFc.BWW.FcShu = sFcShu : MateFc.BWW.Fc = sFc
             Case 18 : MateFc.SSS.FcShu = sFcShu : MateFc.SSS.Fc = sFc
@@ -641,14 +641,14 @@ Partial Public Class DB
             If TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
             If TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
             If TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
-            If TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
-            If TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
-            If TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
-            If TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
-            If TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
-            If TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
-            If TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
-            If TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
+            If TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
+            If TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
+            If TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
+            If TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
+            If TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
+            If TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
+            If TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
+            If TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
             If TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
             If TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
             If TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)

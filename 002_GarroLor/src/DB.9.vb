@@ -56,29 +56,29 @@ Partial Public Class DB
             If wdata.PPP IsNot Nothing Then
                 DbCtrlErrCode = InsertMatestdRow(wSQL, 7, wdata.PPP.FcShu, wdata.PPP.Fc)
             End If
-            If wdata.GGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.GGG.FcShu, wdata.GGG.Fc)
-            End If
             If wdata.FGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.FGG.FcShu, wdata.FGG.Fc)
-            End If
-            If wdata.CGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.CGG.FcShu, wdata.CGG.Fc)
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.FGG.FcShu, wdata.FGG.Fc)
             End If
             If wdata.CFG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.CFG.FcShu, wdata.CFG.Fc)
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.CFG.FcShu, wdata.CFG.Fc)
             End If
-            If wdata.BBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.BBB.FcShu, wdata.BBB.Fc)
+            If wdata.GGG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.GGG.FcShu, wdata.GGG.Fc)
+            End If
+            If wdata.CGG IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.CGG.FcShu, wdata.CGG.Fc)
             End If
             If wdata.FBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.FBB.FcShu, wdata.FBB.Fc)
-            End If
-            If wdata.CBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.CBB.FcShu, wdata.CBB.Fc)
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.FBB.FcShu, wdata.FBB.Fc)
             End If
             If wdata.CFB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.CFB.FcShu, wdata.CFB.Fc)
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.CFB.FcShu, wdata.CFB.Fc)
+            End If
+            If wdata.BBB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.BBB.FcShu, wdata.BBB.Fc)
+            End If
+            If wdata.CBB IsNot Nothing Then
+                DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.CBB.FcShu, wdata.CBB.Fc)
             End If
             If wdata.WWW IsNot Nothing Then
                 DbCtrlErrCode = InsertMatestdRow(wSQL, 16, wdata.WWW.FcShu, wdata.WWW.Fc)
@@ -298,29 +298,29 @@ Partial Public Class DB
                 rtn.PPP.FcShu = wFact
                 rtn.PPP.Fc = wFcy
             Case 8
-                rtn.GGG.FcShu = wFact
-                rtn.GGG.Fc = wFcy
-            Case 9
                 rtn.FGG.FcShu = wFact
                 rtn.FGG.Fc = wFcy
-            Case 10
-                rtn.CGG.FcShu = wFact
-                rtn.CGG.Fc = wFcy
-            Case 11
+            Case 9
                 rtn.CFG.FcShu = wFact
                 rtn.CFG.Fc = wFcy
+            Case 10
+                rtn.GGG.FcShu = wFact
+                rtn.GGG.Fc = wFcy
+            Case 11
+                rtn.CGG.FcShu = wFact
+                rtn.CGG.Fc = wFcy
             Case 12
-                rtn.BBB.FcShu = wFact
-                rtn.BBB.Fc = wFcy
-            Case 13
                 rtn.FBB.FcShu = wFact
                 rtn.FBB.Fc = wFcy
-            Case 14
-                rtn.CBB.FcShu = wFact
-                rtn.CBB.Fc = wFcy
-            Case 15
+            Case 13
                 rtn.CFB.FcShu = wFact
                 rtn.CFB.Fc = wFcy
+            Case 14
+                rtn.BBB.FcShu = wFact
+                rtn.BBB.Fc = wFcy
+            Case 15
+                rtn.CBB.FcShu = wFact
+                rtn.CBB.Fc = wFcy
             Case 16
                 rtn.WWW.FcShu = wFact
                 rtn.WWW.Fc = wFcy
@@ -400,29 +400,29 @@ Partial Public Class DB
                     If wdata(ll).PPP IsNot Nothing Then
                         DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, wdata(ll).PPP.FcShu, wdata(ll).PPP.Fc)
                     End If
-                    If wdata(ll).GGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).GGG.FcShu, wdata(ll).GGG.Fc)
-                    End If
                     If wdata(ll).FGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).FGG.FcShu, wdata(ll).FGG.Fc)
-                    End If
-                    If wdata(ll).CGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).CGG.FcShu, wdata(ll).CGG.Fc)
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).FGG.FcShu, wdata(ll).FGG.Fc)
                     End If
                     If wdata(ll).CFG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).CFG.FcShu, wdata(ll).CFG.Fc)
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).CFG.FcShu, wdata(ll).CFG.Fc)
                     End If
-                    If wdata(ll).BBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).BBB.FcShu, wdata(ll).BBB.Fc)
+                    If wdata(ll).GGG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).GGG.FcShu, wdata(ll).GGG.Fc)
+                    End If
+                    If wdata(ll).CGG IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).CGG.FcShu, wdata(ll).CGG.Fc)
                     End If
                     If wdata(ll).FBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).FBB.FcShu, wdata(ll).FBB.Fc)
-                    End If
-                    If wdata(ll).CBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).CBB.FcShu, wdata(ll).CBB.Fc)
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).FBB.FcShu, wdata(ll).FBB.Fc)
                     End If
                     If wdata(ll).CFB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).CFB.FcShu, wdata(ll).CFB.Fc)
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).CFB.FcShu, wdata(ll).CFB.Fc)
+                    End If
+                    If wdata(ll).BBB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).BBB.FcShu, wdata(ll).BBB.Fc)
+                    End If
+                    If wdata(ll).CBB IsNot Nothing Then
+                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).CBB.FcShu, wdata(ll).CBB.Fc)
                     End If
                     If wdata(ll).WWW IsNot Nothing Then
                         DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, wdata(ll).WWW.FcShu, wdata(ll).WWW.Fc)
@@ -468,29 +468,29 @@ Partial Public Class DB
                 If Basedata.PPP IsNot Nothing Then
                     DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, Basedata.PPP.FcShu, Basedata.PPP.Fc)
                 End If
-                If Basedata.GGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.GGG.FcShu, Basedata.GGG.Fc)
-                End If
                 If Basedata.FGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.FGG.FcShu, Basedata.FGG.Fc)
-                End If
-                If Basedata.CGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.CGG.FcShu, Basedata.CGG.Fc)
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.FGG.FcShu, Basedata.FGG.Fc)
                 End If
                 If Basedata.CFG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.CFG.FcShu, Basedata.CFG.Fc)
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.CFG.FcShu, Basedata.CFG.Fc)
                 End If
-                If Basedata.BBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.BBB.FcShu, Basedata.BBB.Fc)
+                If Basedata.GGG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.GGG.FcShu, Basedata.GGG.Fc)
+                End If
+                If Basedata.CGG IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.CGG.FcShu, Basedata.CGG.Fc)
                 End If
                 If Basedata.FBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.FBB.FcShu, Basedata.FBB.Fc)
-                End If
-                If Basedata.CBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.CBB.FcShu, Basedata.CBB.Fc)
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.FBB.FcShu, Basedata.FBB.Fc)
                 End If
                 If Basedata.CFB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.CFB.FcShu, Basedata.CFB.Fc)
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.CFB.FcShu, Basedata.CFB.Fc)
+                End If
+                If Basedata.BBB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.BBB.FcShu, Basedata.BBB.Fc)
+                End If
+                If Basedata.CBB IsNot Nothing Then
+                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.CBB.FcShu, Basedata.CBB.Fc)
                 End If
                 If Basedata.WWW IsNot Nothing Then
                     DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, Basedata.WWW.FcShu, Basedata.WWW.Fc)
@@ -792,28 +792,28 @@ Partial Public Class DB
                 If wdata(ll).PPP IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 7, wdata(ll), -100)
                 End If
-                If wdata(ll).GGG IsNot Nothing Then
+                If wdata(ll).FGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 8, wdata(ll), -100)
                 End If
-                If wdata(ll).FGG IsNot Nothing Then
+                If wdata(ll).CFG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 9, wdata(ll), -100)
                 End If
-                If wdata(ll).CGG IsNot Nothing Then
+                If wdata(ll).GGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 10, wdata(ll), -100)
                 End If
-                If wdata(ll).CFG IsNot Nothing Then
+                If wdata(ll).CGG IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 11, wdata(ll), -100)
                 End If
-                If wdata(ll).BBB IsNot Nothing Then
+                If wdata(ll).FBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 12, wdata(ll), -100)
                 End If
-                If wdata(ll).FBB IsNot Nothing Then
+                If wdata(ll).CFB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 13, wdata(ll), -100)
                 End If
-                If wdata(ll).CBB IsNot Nothing Then
+                If wdata(ll).BBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 14, wdata(ll), -100)
                 End If
-                If wdata(ll).CFB IsNot Nothing Then
+                If wdata(ll).CBB IsNot Nothing Then
                     DbCtrlErrCode = ExecuteCommandSet(wSQL, 15, wdata(ll), -100)
                 End If
                 If wdata(ll).WWW IsNot Nothing Then

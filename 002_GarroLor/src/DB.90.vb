@@ -333,8 +333,8 @@ Partial Public Class DB
                 ' The range is RangeX() here and RangeY() in the next row. Exchanging them would
                 ' store the X bar settings under the Y key and the Y settings under the X key.
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -347,85 +347,6 @@ Partial Public Class DB
                 ' Same group as the row above, now with RangeY(), read from MainY. Only the range
                 ' separates these two rows.
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                ' The Hokyo pair follows the Main pair, again X first, read from HokyoX and then
-                ' HokyoY.
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                ' The Other pair closes the class, read from OtherX and then OtherY. Its result is
-                ' the one this method returns for bid 8.
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-
-            ' Six-row layout as for class 8, read from FGG.
-            Case 9
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.MainX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
                 _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.MainY.BarKei
                 _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.FGG.MainY.BarMate
                 _command.CommandText = sql
@@ -436,6 +357,8 @@ Partial Public Class DB
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                ' The Hokyo pair follows the Main pair, again X first, read from HokyoX and then
+                ' HokyoY.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
                 _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.HokyoX.BarKei
@@ -460,6 +383,8 @@ Partial Public Class DB
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                ' The Other pair closes the class, read from OtherX and then OtherY. Its result is
+                ' the one this method returns for bid 8.
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
                 _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.FGG.OtherX.BarKei
@@ -482,83 +407,8 @@ Partial Public Class DB
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from CGG.
-            Case 10
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-
             ' Six-row layout as for class 8, read from CFG.
-            Case 11
+            Case 9
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
@@ -632,15 +482,15 @@ Partial Public Class DB
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from BBB.
-            Case 12
+            ' Six-row layout as for class 8, read from GGG.
+            Case 10
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -651,8 +501,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.MainY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -663,8 +513,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -675,8 +525,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.HokyoY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -687,8 +537,8 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherX.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherX.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -699,8 +549,83 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
                 _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherY.BarMate
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.GGG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.GGG.OtherY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+
+            ' Six-row layout as for class 8, read from CGG.
+            Case 11
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.MainY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.HokyoY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CGG.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CGG.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then
@@ -708,7 +633,7 @@ Partial Public Class DB
                 End If
 
             ' Six-row layout as for class 8, read from FBB.
-            Case 13
+            Case 12
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
@@ -782,83 +707,8 @@ Partial Public Class DB
                     rc = 0
                 End If
 
-            ' Six-row layout as for class 8, read from CBB.
-            Case 14
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherX.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherX.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-                _command.Parameters.Clear()
-                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
-                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
-                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
-                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
-                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherY.BarKei
-                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherY.BarMate
-                _command.CommandText = sql
-                rc = _command.ExecuteNonQuery()
-                If rc > 0 Then
-                    rc = 0
-                End If
-
             ' Six-row layout as for class 8, read from CFB.
-            Case 15
+            Case 13
                 _command.Parameters.Clear()
                 _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
                 _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
@@ -926,6 +776,156 @@ Partial Public Class DB
                 _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
                 _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CFB.OtherY.BarKei
                 _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CFB.OtherY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+
+            ' Six-row layout as for class 8, read from BBB.
+            Case 14
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.MainY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.HokyoY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.BBB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.BBB.OtherY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+
+            ' Six-row layout as for class 8, read from CBB.
+            Case 15
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.MainGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.MainY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.MainY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.HokyoGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.HokyoY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.HokyoY.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeX()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherX.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherX.BarMate
+                _command.CommandText = sql
+                rc = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                End If
+                _command.Parameters.Clear()
+                _command.Parameters.Add(Queries.SqlQueryText.MidParam(), DbType.Int16).Value = mid
+                _command.Parameters.Add(Queries.SqlQueryText.BidParam(), DbType.Int16).Value = bid
+                _command.Parameters.Add(Queries.SqlQueryText.GroupParam(), DbType.String).Value = Queries.SqlQueryText.OtherGroup()
+                _command.Parameters.Add(Queries.SqlQueryText.RangeParam(), DbType.String).Value = Queries.SqlQueryText.RangeY()
+                _command.Parameters.Add(Queries.SqlQueryText.BarKeiParam(), DbType.String).Value = bar.CBB.OtherY.BarKei
+                _command.Parameters.Add(Queries.SqlQueryText.BarMateParam(), DbType.String).Value = bar.CBB.OtherY.BarMate
                 _command.CommandText = sql
                 rc = _command.ExecuteNonQuery()
                 If rc > 0 Then

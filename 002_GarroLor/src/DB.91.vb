@@ -69,28 +69,28 @@ Partial Public Class DB
                 If Not (structures(i).PPP Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 7, structures(i))
                 End If
-                If Not (structures(i).GGG Is Nothing) Then
+                If Not (structures(i).FGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 8, structures(i))
                 End If
-                If Not (structures(i).FGG Is Nothing) Then
+                If Not (structures(i).CFG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 9, structures(i))
                 End If
-                If Not (structures(i).CGG Is Nothing) Then
+                If Not (structures(i).GGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 10, structures(i))
                 End If
-                If Not (structures(i).CFG Is Nothing) Then
+                If Not (structures(i).CGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 11, structures(i))
                 End If
-                If Not (structures(i).BBB Is Nothing) Then
+                If Not (structures(i).FBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 12, structures(i))
                 End If
-                If Not (structures(i).FBB Is Nothing) Then
+                If Not (structures(i).CFB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 13, structures(i))
                 End If
-                If Not (structures(i).CBB Is Nothing) Then
+                If Not (structures(i).BBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 14, structures(i))
                 End If
-                If Not (structures(i).CFB Is Nothing) Then
+                If Not (structures(i).CBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 15, structures(i))
                 End If
                 If Not (structures(i).WWW Is Nothing) Then
@@ -178,28 +178,28 @@ Partial Public Class DB
                 If Not (structures(i).PPP Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 7, structures(i))
                 End If
-                If Not (structures(i).GGG Is Nothing) Then
+                If Not (structures(i).FGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 8, structures(i))
                 End If
-                If Not (structures(i).FGG Is Nothing) Then
+                If Not (structures(i).CFG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 9, structures(i))
                 End If
-                If Not (structures(i).CGG Is Nothing) Then
+                If Not (structures(i).GGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 10, structures(i))
                 End If
-                If Not (structures(i).CFG Is Nothing) Then
+                If Not (structures(i).CGG Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 11, structures(i))
                 End If
-                If Not (structures(i).BBB Is Nothing) Then
+                If Not (structures(i).FBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 12, structures(i))
                 End If
-                If Not (structures(i).FBB Is Nothing) Then
+                If Not (structures(i).CFB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 13, structures(i))
                 End If
-                If Not (structures(i).CBB Is Nothing) Then
+                If Not (structures(i).BBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 14, structures(i))
                 End If
-                If Not (structures(i).CFB Is Nothing) Then
+                If Not (structures(i).CBB Is Nothing) Then
                     result = ExecuteBarUpdate(sql, keyNo, 15, structures(i))
                 End If
                 If Not (structures(i).WWW Is Nothing) Then
@@ -278,54 +278,54 @@ Partial Public Class DB
             defaults(i).PPP.Other.BarKei = TableNames(i - 1)
             ' Classes 08 to 15 carry X and Y pairs for each role, while the other detail classes
             ' carry a single Hokyo, Main and Other.
-            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
-            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).FGG.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).FGG.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).FGG.MainX.BarKei = TableNames(i - 1)
             defaults(i).FGG.MainY.BarKei = TableNames(i - 1)
             defaults(i).FGG.OtherX.BarKei = TableNames(i - 1)
             defaults(i).FGG.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).CFG.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).CFG.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).CFG.MainX.BarKei = TableNames(i - 1)
             defaults(i).CFG.MainY.BarKei = TableNames(i - 1)
             defaults(i).CFG.OtherX.BarKei = TableNames(i - 1)
             defaults(i).CFG.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).FBB.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).FBB.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).FBB.MainX.BarKei = TableNames(i - 1)
             defaults(i).FBB.MainY.BarKei = TableNames(i - 1)
             defaults(i).FBB.OtherX.BarKei = TableNames(i - 1)
             defaults(i).FBB.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
             defaults(i).CFB.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).CFB.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).CFB.MainX.BarKei = TableNames(i - 1)
             defaults(i).CFB.MainY.BarKei = TableNames(i - 1)
             defaults(i).CFB.OtherX.BarKei = TableNames(i - 1)
             defaults(i).CFB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
             defaults(i).WWW.Hokyo.BarKei = TableNames(i - 1)
             defaults(i).WWW.Main.BarKei = TableNames(i - 1)
             defaults(i).WWW.Other.BarKei = TableNames(i - 1)
@@ -481,54 +481,54 @@ Partial Public Class DB
             defaults(i).PPP.Hokyo.BarKei = TableNames(i - 1)
             defaults(i).PPP.Main.BarKei = TableNames(i - 1)
             defaults(i).PPP.Other.BarKei = TableNames(i - 1)
-            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
-            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).FGG.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).FGG.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).FGG.MainX.BarKei = TableNames(i - 1)
             defaults(i).FGG.MainY.BarKei = TableNames(i - 1)
             defaults(i).FGG.OtherX.BarKei = TableNames(i - 1)
             defaults(i).FGG.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
-            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).CFG.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).CFG.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).CFG.MainX.BarKei = TableNames(i - 1)
             defaults(i).CFG.MainY.BarKei = TableNames(i - 1)
             defaults(i).CFG.OtherX.BarKei = TableNames(i - 1)
             defaults(i).CFG.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
-            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).GGG.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CGG.OtherY.BarKei = TableNames(i - 1)
             defaults(i).FBB.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).FBB.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).FBB.MainX.BarKei = TableNames(i - 1)
             defaults(i).FBB.MainY.BarKei = TableNames(i - 1)
             defaults(i).FBB.OtherX.BarKei = TableNames(i - 1)
             defaults(i).FBB.OtherY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
-            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
-            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
             defaults(i).CFB.HokyoX.BarKei = TableNames(i - 1)
             defaults(i).CFB.HokyoY.BarKei = TableNames(i - 1)
             defaults(i).CFB.MainX.BarKei = TableNames(i - 1)
             defaults(i).CFB.MainY.BarKei = TableNames(i - 1)
             defaults(i).CFB.OtherX.BarKei = TableNames(i - 1)
             defaults(i).CFB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).BBB.OtherY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.HokyoY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.MainY.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherX.BarKei = TableNames(i - 1)
+            defaults(i).CBB.OtherY.BarKei = TableNames(i - 1)
             defaults(i).WWW.Hokyo.BarKei = TableNames(i - 1)
             defaults(i).WWW.Main.BarKei = TableNames(i - 1)
             defaults(i).WWW.Other.BarKei = TableNames(i - 1)

@@ -164,14 +164,14 @@ Partial Public Class FileFormat
         Public CFT As MATESTDxFC '柱
         Public FCC As MATESTDxFC '柱フーチング
         Public PPP As MATESTDxFC 'pc
-        Public GGG As MATESTDxFC '大梁
         Public FGG As MATESTDxFC '大梁
-        Public CGG As MATESTDxFC '大梁
         Public CFG As MATESTDxFC '大梁
-        Public BBB As MATESTDxFC '小梁
+        Public GGG As MATESTDxFC '大梁
+        Public CGG As MATESTDxFC '大梁
         Public FBB As MATESTDxFC '小梁
-        Public CBB As MATESTDxFC '小梁
         Public CFB As MATESTDxFC '小梁
+        Public BBB As MATESTDxFC '小梁
+        Public CBB As MATESTDxFC '小梁
         Public WWW As MATESTDxFC 'WALLCON
         Public BWW As MATESTDxFC '腰壁（まぐさコン）
         Public SSS As MATESTDxFC '合成デック
@@ -282,14 +282,14 @@ Partial Public Class FileFormat
         Public CFT As MATETKSTDxBUI1 '柱
         Public FCC As MATETKSTDxBUI1 '柱フーチング
         Public PPP As MATETKSTDxBUI1 'pc
-        Public GGG As MATETKSTDxBUI2 '大梁
         Public FGG As MATETKSTDxBUI2 '大梁
-        Public CGG As MATETKSTDxBUI2 '大梁
         Public CFG As MATETKSTDxBUI2 '大梁
-        Public BBB As MATETKSTDxBUI2 '小梁
+        Public GGG As MATETKSTDxBUI2 '大梁
+        Public CGG As MATETKSTDxBUI2 '大梁
         Public FBB As MATETKSTDxBUI2 '小梁
-        Public CBB As MATETKSTDxBUI2 '小梁
         Public CFB As MATETKSTDxBUI2 '小梁
+        Public BBB As MATETKSTDxBUI2 '小梁
+        Public CBB As MATETKSTDxBUI2 '小梁
         Public WWW As MATETKSTDxBUI1 'WALLCON
         Public BWW As MATETKSTDxBUI1 '腰壁（まぐさコン）
         Public SSS As MATETKSTDxKEIMATE '合成デック

@@ -240,14 +240,16 @@ Public Module JobData
     ''' <summary>
     ''' The concrete of member kind Code on floor Kai (MateFcZs; the base table when the floor has
     ''' none): its type name, or its strength when it has no name; "" for an unknown kind. Codes
-    ''' are the material slots 1 to 19 in the order of MATESTDxStructure, 20 the slab opening.
+    ''' are the material slots 1 to 19 in the order of MATESTDxStructure, 20 the slab opening:
+    ''' 8 to 11 the foundation, cantilever foundation, upper and cantilever girders, 12 to 15 the
+    ''' same kinds of beam, as the job file and the add-in number them.
     ''' </summary>
     Public Function GetMateFC(ByVal Kai As Integer, ByVal Code As Integer) As String
         Dim m As FileFormat.MATESTDxStructure = MateFcZsBase
         If MateFcZs IsNot Nothing AndAlso Kai >= 0 AndAlso Kai <= UBound(MateFcZs) AndAlso MateFcZs(Kai) IsNot Nothing Then m = MateFcZs(Kai)
         If m Is Nothing Then Return ""
-        Dim slots() As FileFormat.MATESTDxStructure.MATESTDxFC = {Nothing, m.FFF, m.KUI, m.NNN, m.CCC, m.CFT, m.FCC, m.PPP, m.GGG, m.FGG, m.CGG, m.CFG,
-                                                                    m.BBB, m.FBB, m.CBB, m.CFB, m.WWW, m.BWW, m.SSS, m.SSF, m.VOID}
+        Dim slots() As FileFormat.MATESTDxStructure.MATESTDxFC = {Nothing, m.FFF, m.KUI, m.NNN, m.CCC, m.CFT, m.FCC, m.PPP, m.FGG, m.CFG, m.GGG, m.CGG,
+                                                                    m.FBB, m.CFB, m.BBB, m.CBB, m.WWW, m.BWW, m.SSS, m.SSF, m.VOID}
         If Code < 1 OrElse Code > UBound(slots) OrElse slots(Code) Is Nothing Then Return ""
         Dim g As FileFormat.MATESTDxStructure.MATESTDxFC = slots(Code)
         If Trim(g.FcShu) <> "" Then Return Trim(g.FcShu)
@@ -268,7 +270,7 @@ Public Module JobData
         If t Is Nothing AndAlso MateRebarStd IsNot Nothing AndAlso dia <= UBound(MateRebarStd) Then t = MateRebarStd(dia)
         If t Is Nothing Then Return ""
         Dim singles() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI1 = {Nothing, t.FFF, t.KUI, t.NNN, t.CCC, t.CFT, t.FCC, t.PPP}
-        Dim paired() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI2 = {t.GGG, t.FGG, t.CGG, t.CFG, t.BBB, t.FBB, t.CBB, t.CFB}
+        Dim paired() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI2 = {t.FGG, t.CFG, t.GGG, t.CGG, t.FBB, t.CFB, t.BBB, t.CBB}
         Dim bar As FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE = Nothing
         Select Case Frame
             Case 1 To 7

@@ -186,9 +186,10 @@ Public Class Poly3D
 
     ''' <summary>
     ''' Builds the polygons of every member of the job into JobData.PolygonArray: columns,
-    ''' column footings, piles, girders, beams, then walls and cross walls, which are cut against the
-    ''' members built before them. Each column, girder and beam then gets the members it meets as
-    ''' Connect. Owner not Nothing shows the progress. fRead reads JobFile first (empty: the
+    ''' column footings, piles, girders, beams, braces, foundations, then walls and cross walls, which
+    ''' are cut against the members built before them, and slabs. Each column, girder, beam, brace
+    ''' and foundation then gets the members it meets as Connect, each slab the members at each of
+    ''' its corners. Owner not Nothing shows the progress. fRead reads JobFile first (empty: the
     ''' current job). PolyNodes receives every node of the job with its grid numbers. False when
     ''' the job cannot be read. Every caller passes Target Nothing and bSetAddMove False; neither
     ''' changes what is built.
@@ -204,12 +205,20 @@ Public Class Poly3D
         Append(Global.Queries.BoltNutBuilder.BuildPpPolygons())
         Append(BuildGgPolygons())
         Append(BuildKobPolygons())
+        Append(BuildBraPolygons())
+        Append(BuildFffPolygons())
         Append(Global.Queries.PolygonBuilder.BuildWwhPolygons())
         Append(Global.Queries.PolygonBuilder.BuildXwhPolygons())
+        Append(BuildSlabPolygons())
 
         For i As Integer = 1 To UBound(JobData.PolygonArray)
             Dim p As FileFormat.Polygon3DArrayxStructure = JobData.PolygonArray(i)
-            If p.LineID = 2302 OrElse p.LineID = 2402 OrElse p.LineID = 2502 Then p.Connect = CalcSub.GetPolygonConnects(i, p, 0)
+            Select Case p.LineID
+                Case 2302, 2402, 2502, 3302, 2002
+                    p.Connect = CalcSub.GetPolygonConnects(i, p, 0)
+                Case 2702
+                    p.Connect = CalcSub.GetCornerConnects(i, p)
+            End Select
         Next
 
         ReDim PolyNodes(UBound(JobData.KeiNode))
@@ -268,6 +277,121 @@ Public Class Poly3D
             poly.LineID = 2502 : poly.MarkID = 2501 : poly.HaiFile = Global.Queries.ColumnNames.ano()
             poly.HaiRec = hai.GID : poly.StaFile = staFile : poly.StaRec = staRec : poly.FgoName = fugo : poly.GUID = hai.GUID
             ret.Add(poly)
+        Next
+        Return ret.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Brace polygons (LineID 3302) from the start node to the end node, each end moved by its
+    ''' offset. A round bar or pipe (R, P) is one solid in axis form: its ends at points 1 and 2 and
+    ''' half its diameter P1 in PointFlag. Any other shape is a box P2 wide and P1 deep about the
+    ''' member line, turned by the brace's Angle.
+    ''' </summary>
+    Private Shared Function BuildBraPolygons() As FileFormat.Polygon3DArrayxStructure()
+        Dim ret As New List(Of FileFormat.Polygon3DArrayxStructure) From {New FileFormat.Polygon3DArrayxStructure}
+        For i As Integer = 1 To UBound(JobData.BRAThai)
+            Dim hai As FileFormat.BRATHAIxStructure = JobData.BRAThai(i)
+            Dim fugo As String = SCLib4.NoSpc(hai.Fugo)
+            If fugo = "" Then Continue For
+            Dim staRec As Integer = SetDataClass.SetBRACstaData(fugo)
+            If staRec = 0 Then Continue For
+            Dim shape As FileFormat.BRACSTAxStructure.BRACSTAxSHAPE = JobData.BRACSTA(staRec).Shape
+            Dim sNode As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(hai.SNodeID)
+            Dim eNode As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(hai.ENodeID)
+            Dim sx, sy, sz, ex, ey, ez As Integer
+            If Not CalcSub.GetPolyNodeXYZ(sNode, sx, sy, sz) OrElse Not CalcSub.GetPolyNodeXYZ(eNode, ex, ey, ez) Then Continue For
+            Dim s As New Point3D(sNode.PosiX + hai.Offset.SX, sNode.PosiY + hai.Offset.SY, sNode.PosiZ + hai.Offset.SZ)
+            Dim e As New Point3D(eNode.PosiX + hai.Offset.EX, eNode.PosiY + hai.Offset.EY, eNode.PosiZ + hai.Offset.EZ)
+            If PointPointDist3D(s, e) < 0.000001 Then Continue For
+            Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
+            If shape.KEI = "R" OrElse shape.KEI = "P" Then
+                Dim axis As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(4) With {.PointNum = -1, .PointFlag = shape.P1 / 2}
+                axis.Points(1) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint(s.x, s.y, s.z)
+                axis.Points(2) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint(e.x, e.y, e.z)
+                axis.Points(3) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint(0, 0, 1)
+                axis.Points(4) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint(0, 0, 1)
+                solids = {solids(0), axis}
+            Else
+                Dim w As Double = shape.P2 / 2, d As Double = shape.P1 / 2
+                Dim p() As Point3D = Nothing
+                CalcSub.CoordBox3D(s, e, {-w, w, w, -w}, {-d, -d, d, d}, p)
+                CalcSub.qr(hai.Angle, s, e, p)
+                CalcSub.CoordToCollisionData(p, solids, 0)
+            End If
+            ret.Add(New FileFormat.Polygon3DArrayxStructure With {
+                .LineID = 3302, .MarkID = 3301, .HaiRec = hai.GID, .StaRec = staRec, .FgoName = fugo, .GUID = hai.GUID,
+                .Buzai1 = shape.P1, .Buzai2 = shape.P2,
+                .FloorStart = Math.Min(sz, ez), .FloorEnd = Math.Max(sz, ez),
+                .SinSx = s.x, .SinSy = s.y, .SinSz = s.z, .SinEx = e.x, .SinEy = e.y, .SinEz = e.z,
+                .SolidNum = UBound(solids), .Solids = solids})
+        Next
+        Return ret.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Foundation polygons (LineID 2002): a box BB1 wide in X and BB2 in Y about the node moved by
+    ''' the offset, from the bottom level (node height plus Offset.Z) up its depth FH1, turned by
+    ''' the foundation's Angle. Corners 1 to 4 are the bottom face, 5 to 8 the top.
+    ''' </summary>
+    Private Shared Function BuildFffPolygons() As FileFormat.Polygon3DArrayxStructure()
+        Dim ret As New List(Of FileFormat.Polygon3DArrayxStructure) From {New FileFormat.Polygon3DArrayxStructure}
+        For i As Integer = 1 To UBound(JobData.FFhai)
+            Dim hai As FileFormat.FFFHAIxStructure = JobData.FFhai(i)
+            Dim fugo As String = SCLib4.NoSpc(hai.Fugo)
+            If fugo = "" Then Continue For
+            Dim staRec As Integer = SetDataClass.SetFFFstaData(fugo)
+            If staRec = 0 Then Continue For
+            Dim sta As FileFormat.FFFSTAxStructure = JobData.FFFSTA(staRec)
+            Dim node As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(hai.NodeID)
+            Dim x, y, z As Integer
+            If Not CalcSub.GetPolyNodeXYZ(node, x, y, z) OrElse sta.FH1 <= 0 Then Continue For
+            Dim b As New Point3D(node.PosiX + hai.Offset.X, node.PosiY + hai.Offset.Y, node.PosiZ + hai.Offset.Z)
+            Dim t As New Point3D(b.x, b.y, b.z + sta.FH1)
+            Dim w As Double = sta.BB1 / 2, d As Double = sta.BB2 / 2
+            Dim p() As Point3D = Nothing
+            CalcSub.CoordBox3D(b, t, {-w, w, w, -w}, {-d, -d, d, d}, p)
+            CalcSub.qr(hai.Angle, b, t, p)
+            Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
+            CalcSub.CoordToCollisionData(p, solids, 0)
+            ret.Add(New FileFormat.Polygon3DArrayxStructure With {
+                .LineID = 2002, .MarkID = 2001, .HaiRec = hai.GID, .StaRec = staRec, .FgoName = fugo, .GUID = hai.GUID,
+                .Buzai1 = sta.BB1, .Buzai2 = sta.BB2, .FloorStart = z, .FloorEnd = z,
+                .SinSx = b.x, .SinSy = b.y, .SinSz = b.z, .SinEx = t.x, .SinEy = t.y, .SinEz = t.z,
+                .SolidNum = 1, .Solids = solids})
+        Next
+        Return ret.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Slab polygons (LineID 2702): one solid whose points 1 to n are the slab's corners in order,
+    ''' each its node moved by its offset; as thick (Buzai1) as its section's ATU. Nothing for a
+    ''' slab with a missing node or fewer than three corners.
+    ''' </summary>
+    Private Shared Function BuildSlabPolygons() As FileFormat.Polygon3DArrayxStructure()
+        Dim ret As New List(Of FileFormat.Polygon3DArrayxStructure) From {New FileFormat.Polygon3DArrayxStructure}
+        For i As Integer = 1 To UBound(JobData.SLABhai)
+            Dim hai As FileFormat.SLBTHAIxStructure = JobData.SLABhai(i)
+            Dim fugo As String = SCLib4.NoSpc(hai.Fugo)
+            If fugo = "" OrElse hai.Point Is Nothing OrElse UBound(hai.Point) < 3 Then Continue For
+            Dim staRec As Integer = SetDataClass.SetSLABstaData(fugo)
+            If staRec = 0 Then Continue For
+            Dim n As Integer = UBound(hai.Point)
+            Dim sol As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(n)
+            Dim z1 As Integer = Integer.MaxValue, z2 As Integer = 0
+            Dim ok As Boolean = True
+            For k As Integer = 1 To n
+                Dim node As FileFormat.KEINODExStructure = CalcSub.GetPolyNode(hai.Point(k).NodeID)
+                Dim x, y, z As Integer
+                If Not CalcSub.GetPolyNodeXYZ(node, x, y, z) Then ok = False : Exit For
+                z1 = Math.Min(z1, z) : z2 = Math.Max(z2, z)
+                Dim o As FileFormat.SLBTHAIxStructure.SLBPOINTxStructure.OffsetxStructure = hai.Point(k).Offset
+                sol.Points(k) = New FileFormat.Polygon3DArrayxStructure.Polygon3DPoint(node.PosiX + o.X, node.PosiY + o.Y, node.PosiZ + o.Z)
+            Next
+            If Not ok Then Continue For
+            ret.Add(New FileFormat.Polygon3DArrayxStructure With {
+                .LineID = 2702, .MarkID = 2701, .HaiRec = hai.GID, .StaRec = staRec, .FgoName = fugo, .GUID = hai.GUID,
+                .Buzai1 = JobData.SSSSTA(staRec).ATU, .FloorStart = z1, .FloorEnd = z2,
+                .SolidNum = 1, .Solids = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, sol}})
         Next
         Return ret.ToArray()
     End Function

@@ -125,4 +125,103 @@ Public Class JobDataPolyTests
         Assert.DoesNotContain(Built(), Function(p) p IsNot Nothing AndAlso p.LineID = 2402)
     End Sub
 
+    ''' <summary>
+    ''' Foundation F1 (2000 x 1500, 800 deep) under node 1 with its bottom 800 below the node: a
+    ''' box whose lower face centres on the node, touching the column foot.
+    ''' </summary>
+    <Fact>
+    Public Sub FoundationBecomesABoxFromItsBottomLevelJoinedToTheColumnOnIt()
+        SetUpJob()
+        JobData.FFhai = {New FileFormat.FFFHAIxStructure,
+            New FileFormat.FFFHAIxStructure With {.GID = 31, .NodeID = 1, .Fugo = "F1", .GUID = "fnd",
+                .Offset = New FileFormat.FFFHAIxStructure.OffsetxStructure With {.Z = -800}}}
+        JobData.FFFSTA = {New FileFormat.FFFSTAxStructure, New FileFormat.FFFSTAxStructure With {.Fugo = "F1", .BB1 = 2000, .BB2 = 1500, .FH1 = 800}}
+        Dim polys() As FileFormat.Polygon3DArrayxStructure = Built()
+        Dim fnd As FileFormat.Polygon3DArrayxStructure = polys.First(Function(p) p IsNot Nothing AndAlso p.LineID = 2002)
+        Assert.Equal("fnd", fnd.GUID) : Assert.Equal(31, fnd.HaiRec) : Assert.Equal(1, fnd.StaRec)
+        Assert.Equal(1, fnd.SolidNum)
+        AssertPoint(-1000, -750, -800, fnd.Solids(1).Points(1))
+        AssertPoint(1000, 750, -800, fnd.Solids(1).Points(3))
+        AssertPoint(1000, 750, 0, fnd.Solids(1).Points(7))
+        Dim colIndex As Integer = Array.FindIndex(polys, Function(p) p IsNot Nothing AndAlso p.LineID = 2302)
+        Assert.Contains(fnd.Connect.Skip(1), Function(c) c.ConnectHaiRec = colIndex)
+
+        ' Turned by a quarter: X and Y sizes change places.
+        JobData.FFhai(1).Angle = 90
+        AssertPoint(750, -1000, -800, Built().First(Function(p) p IsNot Nothing AndAlso p.LineID = 2002).Solids(1).Points(1))
+    End Sub
+
+    ''' <summary>
+    ''' Brace V1 from node 1 (column foot) to node 3 (girder end): an H section is a box about the
+    ''' member line joined at its start to the column; a round bar is one solid in axis form.
+    ''' </summary>
+    <Fact>
+    Public Sub BraceIsABoxAlongItsLineOrAnAxisForRoundBars()
+        SetUpJob()
+        JobData.BRAThai = {New FileFormat.BRATHAIxStructure,
+            New FileFormat.BRATHAIxStructure With {.GID = 41, .SNodeID = 1, .ENodeID = 3, .Fugo = "V1", .GUID = "bra"}}
+        JobData.BRACSTA = {New FileFormat.BRACSTAxStructure,
+            New FileFormat.BRACSTAxStructure With {.Fugo = "V1", .Shape = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {.KEI = "H", .P1 = 200, .P2 = 100}}}
+        Dim polys() As FileFormat.Polygon3DArrayxStructure = Built()
+        Dim bra As FileFormat.Polygon3DArrayxStructure = polys.First(Function(p) p IsNot Nothing AndAlso p.LineID = 3302)
+        Assert.Equal("bra", bra.GUID) : Assert.Equal(1, bra.FloorStart) : Assert.Equal(2, bra.FloorEnd)
+        Assert.Equal(6000.0, bra.SinEx, Tol) : Assert.Equal(3000.0, bra.SinEz, Tol)
+        Assert.Equal(8, bra.Solids(1).PointNum)
+        ' The four start corners centre on node 1, the four end corners on node 3.
+        Dim s = bra.Solids(1).Points.Skip(1).Take(4), e = bra.Solids(1).Points.Skip(5).Take(4)
+        Assert.Equal(0.0, s.Average(Function(q) q.X), Tol) : Assert.Equal(0.0, s.Average(Function(q) q.Z), Tol)
+        Assert.Equal(6000.0, e.Average(Function(q) q.X), Tol) : Assert.Equal(3000.0, e.Average(Function(q) q.Z), Tol)
+        Dim colIndex As Integer = Array.FindIndex(polys, Function(p) p IsNot Nothing AndAlso p.LineID = 2302)
+        Assert.Contains(bra.Connect.Skip(1), Function(c) c.PartIndex = 1 AndAlso c.ConnectHaiRec = colIndex)
+
+        JobData.BRACSTA(1).Shape.KEI = "R"
+        JobData.BRACSTA(1).Shape.P1 = 22
+        Dim bar = Built().First(Function(p) p IsNot Nothing AndAlso p.LineID = 3302)
+        Assert.Equal(-1, bar.Solids(1).PointNum)
+        Assert.Equal(11.0, bar.Solids(1).PointFlag, Tol)
+        AssertPoint(0, 0, 0, bar.Solids(1).Points(1))
+        AssertPoint(6000, 0, 3000, bar.Solids(1).Points(2))
+    End Sub
+
+    ''' <summary>
+    ''' Slab S1 on 2FL over nodes 2, 3, 5, 6 (X1-X2, Y1-Y2): one solid with its corners in order,
+    ''' each corner joined to the members standing at it.
+    ''' </summary>
+    <Fact>
+    Public Sub SlabIsItsCornersInOrderEachJoinedToTheMembersThere()
+        SetUpJob()
+        JobData.VerticalPlane = JobData.VerticalPlane.Concat({New FileFormat.VerticalPlanexStructure With {.VID = 4, .Syu = 2, .Tno = 2, .Tname = "Y2"}}).ToArray()
+        JobData.KeiNode = JobData.KeiNode.Concat({
+            New FileFormat.KEINODExStructure With {.ID = 5, .VID1 = 2, .VID2 = 4, .HID = 2, .PosiX = 6000, .PosiY = 5000, .PosiZ = 3000},
+            New FileFormat.KEINODExStructure With {.ID = 6, .VID1 = 1, .VID2 = 4, .HID = 2, .PosiX = 0, .PosiY = 5000, .PosiZ = 3000}}).ToArray()
+        Dim slab As New FileFormat.SLBTHAIxStructure With {.GID = 51, .Fugo = "S1", .GUID = "slb"}
+        slab.Point = {New FileFormat.SLBTHAIxStructure.SLBPOINTxStructure,
+            New FileFormat.SLBTHAIxStructure.SLBPOINTxStructure With {.NodeID = 2},
+            New FileFormat.SLBTHAIxStructure.SLBPOINTxStructure With {.NodeID = 3},
+            New FileFormat.SLBTHAIxStructure.SLBPOINTxStructure With {.NodeID = 5},
+            New FileFormat.SLBTHAIxStructure.SLBPOINTxStructure With {.NodeID = 6}}
+        slab.Point(4).Offset.Z = -50
+        JobData.SLABhai = {New FileFormat.SLBTHAIxStructure, slab}
+        JobData.SSSSTA = {New FileFormat.SSSSTAxStructure, New FileFormat.SSSSTAxStructure With {.Fugo = "S1", .ATU = 150}}
+        Dim polys() As FileFormat.Polygon3DArrayxStructure = Built()
+        Dim slb As FileFormat.Polygon3DArrayxStructure = polys.First(Function(p) p IsNot Nothing AndAlso p.LineID = 2702)
+        Assert.Equal("slb", slb.GUID) : Assert.Equal(150.0, slb.Buzai1, Tol) : Assert.Equal(2, slb.FloorStart)
+        Dim corners = slb.Solids(slb.SolidNum).Points
+        Assert.Equal(4, UBound(corners))
+        AssertPoint(0, 0, 3000, corners(1))
+        AssertPoint(6000, 0, 3000, corners(2))
+        AssertPoint(0, 5000, 2950, corners(4))
+        ' Corner 1 stands on the column head and the girder's start, corner 2 on the girder's end;
+        ' corners 3 and 4 meet nothing.
+        Dim colIndex As Integer = Array.FindIndex(polys, Function(p) p IsNot Nothing AndAlso p.LineID = 2302)
+        Dim girIndex As Integer = Array.FindIndex(polys, Function(p) p IsNot Nothing AndAlso p.LineID = 2402)
+        Assert.Contains(slb.Connect.Skip(1), Function(c) c.PartIndex = 1 AndAlso c.ConnectHaiRec = colIndex)
+        Assert.Contains(slb.Connect.Skip(1), Function(c) c.PartIndex = 2 AndAlso c.ConnectHaiRec = girIndex)
+        Assert.DoesNotContain(slb.Connect.Skip(1), Function(c) c.PartIndex > 2)
+
+        ' A corner on a missing node leaves the slab out.
+        slab.Point(3).NodeID = 99
+        Assert.DoesNotContain(Built(), Function(p) p IsNot Nothing AndAlso p.LineID = 2702)
+    End Sub
+
 End Class
