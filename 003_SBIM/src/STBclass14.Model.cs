@@ -1450,6 +1450,7 @@ public partial class STBclass14
 					public string name = "";
 					public double position_X;
 					public double position_Y;
+					public double rotate;
 				}
 			}
 

@@ -166,7 +166,7 @@ namespace App.Conversion
 						// through the wall start, computed with the refD plane above.
 						var openPosXThickness = Math.Abs((refPlinVec.X * posX.X + refPlinVec.Y * posX.Y + refPlinVec.Z * posX.Z + refD));
 
-						var stbOpen = new StbOpen()
+						var stbOpen = new StbModelClass.StbMembersClass.StbWall.StbOpen()
 						{
 							id = nextMemberId,
 							position_X = openPosXThickness,
