@@ -33,6 +33,8 @@ Public Module JobData
     Public MateRebarZs(,) As FileFormat.MATETKSTDxStructure
     Public MateRebarStd() As FileFormat.MATETKSTDxStructure
     Public MateRebarZsBase() As FileFormat.MATETKSTDxStructure
+    '鋼材 (the steel grades of the job, each with the code MM its sections carry)
+    Public Kozai() As FileFormat.KOZAIxStructure
 #End Region
 
 #Region "断面"
@@ -110,6 +112,7 @@ Public Module JobData
         ReDim MateRebarZs(0, 0)
         MateRebarStd = {New FileFormat.MATETKSTDxStructure}
         MateRebarZsBase = {New FileFormat.MATETKSTDxStructure}
+        Kozai = {New FileFormat.KOZAIxStructure}
         CCCSTA = {New FileFormat.CCCSTAxStructure}
         PPPSTA = {New FileFormat.CCCSTAxStructure}
         FCCSTA = {New FileFormat.CCCSTAxStructure}
@@ -175,6 +178,7 @@ Public Module JobData
             jdb.ReadMATEZS(MateFcZs, MateFcZsBase)
             jdb.ReadMATESTD(MateFcStd)
             jdb.ReadMateTk(MateRebarStd)
+            jdb.ReadKOZAI(Kozai)
 
             jdb.ReadCCCSTA(CCCSTA)
             jdb.ReadPPPSTA(PPPSTA)
@@ -236,14 +240,16 @@ Public Module JobData
     ''' <summary>
     ''' The concrete of member kind Code on floor Kai (MateFcZs; the base table when the floor has
     ''' none): its type name, or its strength when it has no name; "" for an unknown kind. Codes
-    ''' are the material slots 1 to 19 in the order of MATESTDxStructure, 20 the slab opening.
+    ''' are the material slots 1 to 19 in the order of MATESTDxStructure, 20 the slab opening:
+    ''' 8 to 11 the foundation, cantilever foundation, upper and cantilever girders, 12 to 15 the
+    ''' same kinds of beam, as the job file and the add-in number them.
     ''' </summary>
     Public Function GetMateFC(ByVal Kai As Integer, ByVal Code As Integer) As String
         Dim m As FileFormat.MATESTDxStructure = MateFcZsBase
         If MateFcZs IsNot Nothing AndAlso Kai >= 0 AndAlso Kai <= UBound(MateFcZs) AndAlso MateFcZs(Kai) IsNot Nothing Then m = MateFcZs(Kai)
         If m Is Nothing Then Return ""
-        Dim slots() As FileFormat.MATESTDxStructure.MATESTDxFC = {Nothing, m.FFF, m.KUI, m.NNN, m.CCC, m.CFT, m.FCC, m.PPP, m.GGG, m.FGG, m.CGG, m.CFG,
-                                                                    m.BBB, m.FBB, m.CBB, m.CFB, m.WWW, m.BWW, m.SSS, m.SSF, m.VOID}
+        Dim slots() As FileFormat.MATESTDxStructure.MATESTDxFC = {Nothing, m.FFF, m.KUI, m.NNN, m.CCC, m.CFT, m.FCC, m.PPP, m.FGG, m.CFG, m.GGG, m.CGG,
+                                                                    m.FBB, m.CFB, m.BBB, m.CBB, m.WWW, m.BWW, m.SSS, m.SSF, m.VOID}
         If Code < 1 OrElse Code > UBound(slots) OrElse slots(Code) Is Nothing Then Return ""
         Dim g As FileFormat.MATESTDxStructure.MATESTDxFC = slots(Code)
         If Trim(g.FcShu) <> "" Then Return Trim(g.FcShu)
@@ -264,7 +270,7 @@ Public Module JobData
         If t Is Nothing AndAlso MateRebarStd IsNot Nothing AndAlso dia <= UBound(MateRebarStd) Then t = MateRebarStd(dia)
         If t Is Nothing Then Return ""
         Dim singles() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI1 = {Nothing, t.FFF, t.KUI, t.NNN, t.CCC, t.CFT, t.FCC, t.PPP}
-        Dim paired() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI2 = {t.GGG, t.FGG, t.CGG, t.CFG, t.BBB, t.FBB, t.CBB, t.CFB}
+        Dim paired() As FileFormat.MATETKSTDxStructure.MATETKSTDxBUI2 = {t.FGG, t.CFG, t.GGG, t.CGG, t.FBB, t.CFB, t.BBB, t.CBB}
         Dim bar As FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE = Nothing
         Select Case Frame
             Case 1 To 7
@@ -291,6 +297,19 @@ Public Module JobData
         End Select
         If bar Is Nothing Then Return ""
         Return bar.BarMate
+    End Function
+
+    ''' <summary>
+    ''' The steel grade whose code a section's shape holds in MM: the name of the job's steel
+    ''' material (KOZAI, as the conversion numbers the ST-Bridge strength names) with that code;
+    ''' "" when the job has no grade of that code.
+    ''' </summary>
+    Public Function GetMateSteel(ByVal MM As Integer) As String
+        If Kozai Is Nothing Then Return ""
+        For i As Integer = 1 To UBound(Kozai)
+            If Kozai(i) IsNot Nothing AndAlso Kozai(i).MM = MM Then Return Trim(Kozai(i).Kozai)
+        Next
+        Return ""
     End Function
 
     ''' <summary>
