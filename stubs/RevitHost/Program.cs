@@ -3,9 +3,10 @@
 // command named on the command line by full class name (as Revit runs a command an .addin manifest
 // names) on one stand-in document, prints what each returned and what the document then holds,
 // and shuts the application down (OnShutdown).
-// Usage: RevitHost [ADD-IN.dll] [Namespace.CommandClass ...]
+// Usage: RevitHost [ADD-IN.dll] [--answer] [--file PATH ...] [Namespace.CommandClass ...]
 // Without a .dll argument the add-in is the assembly next to RevitHost.exe that holds an external
-// application.
+// application. With --answer (or any --file) nobody needs to be at the screen: each window the
+// add-in opens is printed and answered (Dialogs.cs), a file dialog with the next --file given.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -20,6 +21,13 @@ internal static class Program
     private static int Main(string[] args)
     {
         List<string> commands = args.ToList();
+        var files = new List<string>();
+        for (int i = commands.IndexOf("--file"); i >= 0 && i + 1 < commands.Count; i = commands.IndexOf("--file"))
+        {
+            files.Add(commands[i + 1]);
+            commands.RemoveRange(i, 2);
+        }
+        if (commands.Remove("--answer") | files.Count > 0) Dialogs.Answer(files, Console.Out);
         string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
         commands.Remove(addinPath);
         Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
@@ -33,8 +41,19 @@ internal static class Program
 
         var application = (IExternalApplication)Activator.CreateInstance(applicationType);
         var controlled = new UIControlledApplication();
-        Console.WriteLine($"{applicationType.FullName}.OnStartup: {application.OnStartup(controlled)}");
-        PrintRibbon(controlled);
+        // Revit reports an application whose start throws and keeps what it added to the ribbon;
+        // it shuts down only an application that started.
+        bool started = false;
+        try
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnStartup: {application.OnStartup(controlled)}");
+            started = true;
+        }
+        catch (Exception e)
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnStartup: failed: {e}");
+        }
+        PrintRibbon(controlled, addin);
 
         var document = new Document(new Autodesk.Revit.ApplicationServices.Application());
         var commandData = new ExternalCommandData(new UIApplication(new UIDocument(document)));
@@ -62,7 +81,16 @@ internal static class Program
             foreach (Element element in elements) Console.WriteLine($"    {element}");
         }
 
-        Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
+        if (!started) return 1;
+        try
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
+        }
+        catch (Exception e)
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnShutdown: failed: {e}");
+            return 1;
+        }
         return 0;
     }
 
@@ -95,16 +123,16 @@ internal static class Program
         }
     }
 
-    private static void PrintRibbon(UIControlledApplication controlled)
+    private static void PrintRibbon(UIControlledApplication controlled, Assembly addin)
     {
         foreach (RibbonPanel panel in controlled.GetRibbonPanels())
         {
             Console.WriteLine($"Ribbon panel \"{panel.Name}\"");
-            PrintItems(panel.GetItems(), "  ");
+            PrintItems(panel.GetItems(), "  ", addin);
         }
     }
 
-    private static void PrintItems(IEnumerable<RibbonItem> items, string indent)
+    private static void PrintItems(IEnumerable<RibbonItem> items, string indent, Assembly addin)
     {
         foreach (RibbonItem item in items)
         {
@@ -115,10 +143,12 @@ internal static class Program
                     break;
                 case PulldownButton pulldown:
                     Console.WriteLine($"{indent}Pulldown \"{pulldown.Name}\" \"{pulldown.ItemText}\" tooltip \"{pulldown.ToolTip}\"{Image(pulldown)}");
-                    PrintItems(pulldown.GetItems(), indent + "  ");
+                    PrintItems(pulldown.GetItems(), indent + "  ", addin);
                     break;
                 case PushButton button:
-                    Console.WriteLine($"{indent}Button \"{button.Name}\" \"{button.ItemText}\" -> {button.ClassName} in {Path.GetFileName(button.AssemblyName)}, tooltip \"{button.ToolTip}\"{Image(button)}");
+                    // Revit runs a button's command by its class name in its assembly: say when there is none.
+                    bool found = Path.GetFullPath(button.AssemblyName ?? "") == addin.Location && addin.GetType(button.ClassName ?? "") != null;
+                    Console.WriteLine($"{indent}Button \"{button.Name}\" \"{button.ItemText}\" -> {button.ClassName} in {Path.GetFileName(button.AssemblyName)}{(found ? "" : " (no such class there)")}, tooltip \"{button.ToolTip}\"{Image(button)}");
                     break;
             }
         }
