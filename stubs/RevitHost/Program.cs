@@ -28,6 +28,10 @@ internal static class Program
             commands.RemoveRange(i, 2);
         }
         if (commands.Remove("--answer") | files.Count > 0) Dialogs.Answer(files, Console.Out);
+        // What the add-in traces (the exceptions its commands log and swallow) is shown, as
+        // Revit's debug output would.
+        System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.TextWriterTraceListener(Console.Out) { IndentSize = 2 });
+        System.Diagnostics.Trace.AutoFlush = true;
         string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
         commands.Remove(addinPath);
         Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
