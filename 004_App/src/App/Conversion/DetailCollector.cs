@@ -1,8 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {
@@ -29,12 +30,12 @@ namespace App.Conversion
         internal static bool CollectDetails()
         {
             bool res = true;
-            // When setting A is off, no transaction or progress window is opened, and the call
+            // When the detailed setting is off, no transaction or progress window is opened, and the call
             // reports success.
-            if (!AppState.Settings.A) return res;
+            if (!AppState.Settings.IsDetailed) return res;
 
             Autodesk.Revit.DB.Transaction transactionAnalysis
-                = new Autodesk.Revit.DB.Transaction(RebarModelHelper.Document, StringTable.LookupText111());
+                = new Autodesk.Revit.DB.Transaction(RevitModelHelper.Document, StringTable.LookupText111());
             // The transaction is started before the window is shown. Every path must then commit
             // or roll back: commit at the end of try, roll back in catch.
             transactionAnalysis.Start();
@@ -55,12 +56,12 @@ namespace App.Conversion
                         // result of Find is discarded, and coordinates are compared exactly as
                         // integers.
                         DetailBoxes.Find(box =>
-                            box.StartX == clmDetail.STX &&
-                            box.StartY == clmDetail.STY &&
-                            box.StartZ == clmDetail.STZ &&
-                            box.EndX == clmDetail.ENX &&
-                            box.EndY == clmDetail.ENY &&
-                            box.EndZ == clmDetail.ENZ);
+                            box.StartX == clmDetail.StartX &&
+                            box.StartY == clmDetail.StartY &&
+                            box.StartZ == clmDetail.StartZ &&
+                            box.EndX == clmDetail.EndX &&
+                            box.EndY == clmDetail.EndY &&
+                            box.EndZ == clmDetail.EndZ);
                     }
 
                     // The commit sits inside try, so a failure while committing reaches the

@@ -2,7 +2,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using DiffCommon;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System.Collections.Generic;
 using System.Linq;
@@ -122,7 +122,7 @@ namespace App.Conversion
             return list;
         }
 
-        internal static void SetWallLayer(Element element, List<AppState.MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
+        internal static void SetWallLayer(Element element, List<MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
         {
             // The material and width entries are picked from the values by predicate; if either is
             // missing, Find returns null and the casts below throw, so callers must supply both.
@@ -141,7 +141,7 @@ namespace App.Conversion
             ((WallType)element).SetCompoundStructure(structure);
         }
 
-        internal static void SetSlabLayer(Element element, List<AppState.MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
+        internal static void SetSlabLayer(Element element, List<MemberRegistry.ParamValue> values, bool useWidthValue, bool useMaterialValue)
         {
             // Floors look up their material and width with different predicates from walls, so the
             // same value list cannot be passed to both setters interchangeably.
@@ -332,8 +332,8 @@ namespace App.Conversion
                 SetMappedParameters(symbol, mapping, StringTable.Έ(), footing.Fugo, true, false, false);
                 // Both of these parameters take the first entry of the grid list, which must hold
                 // at least one item.
-                SetMappedParameters(symbol, mapping, StringTable.LookupText285(), FrameBuilder.Grid.bwx[0].Item1, true, false, false);
-                SetMappedParameters(symbol, mapping, StringTable.LookupText286(), FrameBuilder.Grid.bwx[0].Item1, true, false, false);
+                SetMappedParameters(symbol, mapping, StringTable.LookupText285(), FrameBuilder.Grid.ZLevels[0].Item1, true, false, false);
+                SetMappedParameters(symbol, mapping, StringTable.LookupText286(), FrameBuilder.Grid.ZLevels[0].Item1, true, false, false);
                 SetMappedParameters(symbol, mapping, StringTable.LookupText306(), footing.BB1, true, false, false);
                 SetMappedParameters(symbol, mapping, StringTable.LookupText307(), footing.BB2, true, false, false);
                 // The tapered box family takes two height values; every other family takes only

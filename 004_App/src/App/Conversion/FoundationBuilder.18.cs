@@ -5,7 +5,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using DiffCommon;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using static System.Math;
 
@@ -21,7 +21,7 @@ namespace App.Conversion
     internal static List<ParamEntry> CollectBeamParameters(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, string guid, double startShift, double endShift, double length, int startJoint, int endJoint, (int 継手1区分, double 継手1偏心量, int 継手2区分, double 継手2偏心量) joints, GGGSTAxStructure beam, DalraVik.EnumFamily family, EnumOCI oci, bool isSmallBeam, bool isSecondary, double rotation, double offset)
     {
       List<ParamEntry> entries = new List<ParamEntry>();
-      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, isSmallBeam ? EnumMappingBuzai.小梁 : EnumMappingBuzai.大梁)];
+      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappintBuzai(isSmallBeam))];
 
       const EnumKind kind = EnumKind.S;
 
@@ -53,10 +53,10 @@ namespace App.Conversion
         // Cantilever families get empty grid-name entries, so no grid lookup is made for them.
         bool isCantilever = family == DalraVik.EnumFamily.S梁右跳出梁H || family == DalraVik.EnumFamily.S梁右跳出梁BH || family == DalraVik.EnumFamily.S梁左跳出梁H || family == DalraVik.EnumFamily.S梁左跳出梁BH;
         // Grid indices are 1-based; index 0 or one past the grid count throws here.
-        string startX = (isCantilever ? "" : FrameBuilder.Grid.XGrids[start.GridIndex.Item1 - 1].Item1);
-        string endX = (isCantilever ? "" : FrameBuilder.Grid.XGrids[end.GridIndex.Item1 - 1].Item1);
-        string startY = (isCantilever ? "" : FrameBuilder.Grid.YGrids[start.GridIndex.Item2 - 1].Item1);
-        string endY = (isCantilever ? "" : FrameBuilder.Grid.YGrids[end.GridIndex.Item2 - 1].Item1);
+        string startX = (isCantilever ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1);
+        string endX = (isCantilever ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1);
+        string startY = (isCantilever ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1);
+        string endY = (isCantilever ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1);
         AddMappedEntry(entries, mapping, StringTable.Fragment10322Len12(), startX, coordinateType, kind, false, true, false);
         AddMappedEntry(entries, mapping, StringTable.Fragment10230Len12(), startY, coordinateType, kind, false, true, false);
         AddMappedEntry(entries, mapping, StringTable.Fragment10202Len12(), endX, coordinateType, kind, false, true, false);
@@ -72,9 +72,9 @@ namespace App.Conversion
       EnumParamType levelType = EnumParamType.部材のレベル;
       // The level comes from the end point's grid level, not the start's; a beam with ends on
       // different levels is filed under the end level.
-      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.Levels[end.GridIndex.Item3 - 1].Item1);
+      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
       AddEntry(entries, StringTable.Fragment8606Len20(), levelIndex, levelType, kind, true, false, false);
-      AddEntry(entries, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Name, levelType, kind, true, false, false);
+      AddEntry(entries, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Key, levelType, kind, true, false, false);
       AddEntry(entries, StringTable.Fragment8474Len14(), startPoint.Z, levelType, kind, false, true, false);
       AddEntry(entries, StringTable.Fragment8360Len14(), endPoint.Z, levelType, kind, false, true, false);
       EnumParamType rotationType = EnumParamType.部材の回転;
@@ -156,7 +156,7 @@ namespace App.Conversion
           continue;
         }
 
-        EnumMappingBuzai enumMappingBuzai = isZan ? (isInstance ? EnumMappingBuzai.小梁インスタンス : EnumMappingBuzai.小梁) : (isInstance ? EnumMappingBuzai.大梁インスタンス : EnumMappingBuzai.大梁);
+        EnumMappingBuzai enumMappingBuzai = isZan ? EnumMappingBuzai.S小梁 : EnumMappingBuzai.S梁;
 
         MemberRegistry.ParamValue familyValue = list.Find(DelegateCache.Instance.IsKindKaAlt);
         MemberRegistry.ParamValue typeValue = list.Find(DelegateCache.Instance.IsKindCsgAlt);
@@ -172,8 +172,8 @@ namespace App.Conversion
           MemberRegistry.ParamValue endZValue = list.Find(DelegateCache.Instance.IsKindCsi);
           // Args[0] holds the previously stored value and Value the new one. The old endpoints are
           // the old XY plus the old Z.
-          XYZ oldStart = ((List<Vector3D>)xyValue.Args[0])[0].ToRevitXyz() + XYZ.BasisZ * (double)startZValue.Args[0];
-          XYZ oldEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToRevitXyz() + XYZ.BasisZ * (double)endZValue.Args[0];
+          XYZ oldStart = ((List<Vector3D>)xyValue.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)startZValue.Args[0];
+          XYZ oldEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)endZValue.Args[0];
           List<XYZ> oldPoints = new List<XYZ> { oldStart, oldEnd };
           XYZ newStart;
           XYZ newEnd;
@@ -181,13 +181,13 @@ namespace App.Conversion
           // any other flag keeps the stored values.
           if (change.IsSizeChanged)
           {
-            newStart = ((List<Vector3D>)xyValue.Value)[0].ToRevitXyz();
-            newEnd = ((List<Vector3D>)xyValue.Value)[1].ToRevitXyz();
+            newStart = ((List<Vector3D>)xyValue.Value)[0].ToXYZ();
+            newEnd = ((List<Vector3D>)xyValue.Value)[1].ToXYZ();
           }
           else
           {
-            newStart = ((List<Vector3D>)xyValue.Args[0])[0].ToRevitXyz();
-            newEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToRevitXyz();
+            newStart = ((List<Vector3D>)xyValue.Args[0])[0].ToXYZ();
+            newEnd = ((List<Vector3D>)xyValue.Args[0])[1].ToXYZ();
           }
           if (change.IsParamChanged)
           {
@@ -220,8 +220,8 @@ namespace App.Conversion
             RevitModelHelper.DeleteWithAnalytical(state.Instance);
             state.Instance = RevitModelHelper.CreateBracedFraming(symbol, newPoints[0].Toft(), newPoints[1].Toft(), newAdjusted[0].Toft(), newAdjusted[1].Toft(), level, isZan);
             ApplyZJustification(enumSBeamRotate, state.Instance);
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), isTransactionOpened: true, isError: false, isSkip: false);
-            RevitModelHelper.SetParameterValue(state.Instance.LookupParameter(StringTable.TextTheta()), list.Find(DelegateCache.Instance.IsKindThetaAlt).ValueOutput, isTransactionOpened: true, isError: false, isSkip: false);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), convertLength: true, darkMaterial: false, copyMaterial: false);
+            RevitModelHelper.SetParameterValue(state.Instance.LookupParameter(StringTable.TextTheta()), list.Find(DelegateCache.Instance.IsKindThetaAlt).ValueOutput, convertLength: true, darkMaterial: false, copyMaterial: false);
             recreated = true;
           }
           else
@@ -230,12 +230,12 @@ namespace App.Conversion
             {
               // The reference level is reset only when the move succeeded; a recreated instance
               // already gets the level at creation.
-              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, isTransactionOpened: true, isError: false, isSkip: false);
+              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, convertLength: true, darkMaterial: false, copyMaterial: false);
             }
             if (change.IsAdded)
             {
               ApplyZJustification(enumSBeamRotate, state.Instance);
-              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), isTransactionOpened: true, isError: false, isSkip: false);
+              RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), convertLength: true, darkMaterial: false, copyMaterial: false);
             }
           }
         }
@@ -269,7 +269,7 @@ namespace App.Conversion
         }
         // When grid options are enabled, the grid labels are rewritten even without any geometry
         // change.
-        if (recreated || change.IsSizeChanged || AppState.Settings.GridOptions.Enabled)
+        if (recreated || change.IsSizeChanged || AppState.Settings.Changes.IncludeNames)
         {
           SetMappedParameters(state.Instance, mapping, StringTable.Fragment12862Len14(), list.Find(DelegateCache.Instance.IsKindCtaAlt)?.ValueOutput, true, false, false);
           if (!isZan)
@@ -286,7 +286,7 @@ namespace App.Conversion
           // mapped parameter writes.
           if (recreated || change.IsRebarChanged)
           {
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindShaAlt)?.ValueOutput, isTransactionOpened: true, isError: true, isSkip: false);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindShaAlt)?.ValueOutput, convertLength: true, darkMaterial: true, copyMaterial: false);
           }
           if (recreated || change.IsRebarChanged)
           {
@@ -353,7 +353,7 @@ namespace App.Conversion
               {
                 writeMaterial = true;
               }
-              if (record.IsOffsetChanged)
+              if (record.IsFixed)
               {
                 writeExtensions = true;
               }
@@ -371,7 +371,7 @@ namespace App.Conversion
           {
             // The material is written on the type only. isSkip is true here, unlike the
             // instance-pass material write.
-            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindLambdaAlt)?.ValueOutput, isTransactionOpened: true, isError: false, isSkip: true);
+            RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), list.Find(DelegateCache.Instance.IsKindLambdaAlt)?.ValueOutput, convertLength: true, darkMaterial: false, copyMaterial: true);
           }
         }
       }
@@ -383,7 +383,7 @@ namespace App.Conversion
     /// </summary>
     internal static bool PlaceBracesWithProgress(FrmProgressBar frm)
     {
-      if (AppState.Settings.PlaceBraces)
+      if (AppState.Settings.IncludeBrace)
       {
         List<FrameBuilder.FrameMember> list = FrameBuilder.Members.Where(new Func<FrameBuilder.FrameMember, bool>(DelegateCache.Instance.SelectBra)).ToList();
         int count = list.Count;
@@ -420,8 +420,8 @@ namespace App.Conversion
         return;
       }
       // The result is discarded; only the level of the second end is used for placement.
-      FindLevel(FrameBuilder.Grid.Levels[member.Ends[0].GridIndex.Item3 - 1].Item1);
-      Level level2 = FindLevel(FrameBuilder.Grid.Levels[member.Ends[1].GridIndex.Item3 - 1].Item1);
+      FindLevel(FrameBuilder.Grid.ZLevels[member.Ends[0].GridIndex.Item3 - 1].Item1);
+      Level level2 = FindLevel(FrameBuilder.Grid.ZLevels[member.Ends[1].GridIndex.Item3 - 1].Item1);
       DalraVik.EnumFamily enumFamily = VALDANIAExt.GetFamilyBrace(structure);
       Family family = RevitModelHelper.FindFamilyByName(MappingTable.MappingsByFamily[(enumFamily, EnumMappingBuzai.ブレース)].FamilyName);
       string typeName = BuildLabel(structure.Fugo, 0, true, EnumOCI.no);
@@ -432,12 +432,12 @@ namespace App.Conversion
       // rotation otherwise.
       if (section.Angle != 0.0)
       {
-        RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), (0.0 - section.Angle.ToRad()), isTransactionOpened: true, isError: false, isSkip: false);
+        RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), (0.0 - section.Angle.ToRad()), convertLength: true, darkMaterial: false, copyMaterial: false);
       }
 
-      RevitModelHelper.SetParameterValue(familyInstance.LookupParameter(StringTable.TextTheta()), section.GUID, isTransactionOpened: true, isError: false, isSkip: false);
+      RevitModelHelper.SetParameterValue(familyInstance.LookupParameter(StringTable.TextTheta()), section.GUID, convertLength: true, darkMaterial: false, copyMaterial: false);
       string mateSteel = JobData.GetMateSteel(structure.Shape.MM);
-      RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), mateSteel, isTransactionOpened: true, isError: false, isSkip: true);
+      RevitModelHelper.SetParameterValue(familyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), mateSteel, convertLength: true, darkMaterial: false, copyMaterial: true);
     }
 
     /// <summary>
@@ -449,7 +449,7 @@ namespace App.Conversion
       List<ParamEntry> list = new List<ParamEntry>();
       DalraVik.EnumFamily family = VALDANIAExt.GetFamilyBrace(brace);
       MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, EnumMappingBuzai.ブレース)];
-      FindLevel(FrameBuilder.Grid.Levels[end.GridIndex.Item3 - 1].Item1);
+      FindLevel(FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
       EnumParamType enumParamType = EnumParamType.部材の符号;
       string text = BuildLabel(brace.Fugo, 0, true, EnumOCI.no);
@@ -467,11 +467,11 @@ namespace App.Conversion
       // compared nor mapped.
       list.Add(new ParamEntry(StringTable.TextEn(), zengenti ? StringTable.LookupText154() : StringTable.TextBe(), coordinateType, EnumKind.no, false, false, false));
       EnumParamType levelType = EnumParamType.部材のレベル;
-      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.Levels[Min(start.GridIndex.Item3, end.GridIndex.Item3) - 1].Item1);
+      int levelIndex = FindLevelIndexByName(FrameBuilder.Grid.ZLevels[Min(start.GridIndex.Item3, end.GridIndex.Item3) - 1].Item1);
       AddEntry(list, StringTable.Fragment8606Len20(), levelIndex, levelType, EnumKind.no, true, false, false);
       // The level-name entry is compared and written only when not in Azs mode.
       bool isCompared = !AppState.IsAzs;
-      AddEntry(list, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Name, levelType, EnumKind.no, isCompared, isCompared, false);
+      AddEntry(list, StringTable.TextDe(), MemberRegistry.Summaries[levelIndex].Key, levelType, EnumKind.no, isCompared, isCompared, false);
       AddEntry(list, StringTable.Fragment8474Len14(), start.BasePoint.Z, levelType, EnumKind.no, false, true, false);
       AddEntry(list, StringTable.Fragment8360Len14(), end.BasePoint.Z, levelType, EnumKind.no, false, true, false);
 

@@ -5,7 +5,7 @@ using System.Linq;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using DiffCommon;
-using GarroLor.JobData;
+using static GarroLor.JobData;
 using DalraVik;
 
 namespace App.Conversion
@@ -106,11 +106,11 @@ namespace App.Conversion
 								case 0:
 									// Format "yyyy/mm/dd" uses mm, which is minutes in .NET, not
 									// month.
-									text = Path.GetFileName(AppState.Settings.bkf) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
+									text = Path.GetFileName(AppState.Settings.Name) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
 									parameter.Set(text);
 									break;
 								case 1:
-									parameter.Set(AppState.Settings.bkt.X.ToString() + "_" + AppState.Settings.bkt.Y.ToString());
+									parameter.Set(AppState.Settings.Offset.X.ToString() + "_" + AppState.Settings.Offset.Y.ToString());
 									break;
 								case 2:
 									parameter.Set((AppState.Settings.h ? "DB" : "XML") + "_" + AppState.Settings.bky);
@@ -262,7 +262,7 @@ namespace App.Conversion
 				{
 					// Shifts under 0.1 count as zero and the element is not moved, but the
 					// analytical outline is still refreshed below.
-					bool flag3 = !GeometryFuncs.GeometryUtils.lc(s, new XYZ(), 0.1);
+					bool flag3 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(s, new XYZ(), 0.1);
 					if (flag3)
 					{
 						bool flag4 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
@@ -311,7 +311,7 @@ namespace App.Conversion
 						bool flag9 = FoundationBuilder.ComputeOffset(k2, m2, out t);
 						if (flag9)
 						{
-							bool flag10 = !GeometryFuncs.GeometryUtils.lc(t, new XYZ(), 0.1);
+							bool flag10 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(t, new XYZ(), 0.1);
 							if (flag10)
 							{
 								try
@@ -568,7 +568,7 @@ namespace App.Conversion
 
 		internal static int FindDiffIndex(double z)
 		{
-			List<double> diffList = (from x in FrameBuilder.Grid.bwx
+			List<double> diffList = (from x in FrameBuilder.Grid.ZLevels
 									 select Math.Abs(x.Item2 - z)).ToList<double>();
 			// One-based index of the grid entry whose Item2 is closest to z; ties go to the first.
 			// Returns 0 when the grid list is empty, since FindIndex gives −1.
@@ -637,7 +637,7 @@ namespace App.Conversion
 			bool flag = sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2);
 			if (flag)
 			{
-				bool flag2 = en == EnumKind.Start;
+				bool flag2 = en == EnumKind.S;
 				if (flag2)
 				{
 					eo = -nx264;
@@ -651,7 +651,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.Start;
+				bool flag3 = en == EnumKind.S;
 				if (flag3)
 				{
 					eo = nx264;
@@ -672,7 +672,7 @@ namespace App.Conversion
 			bool flag = Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y);
 			if (flag)
 			{
-				bool flag2 = en == EnumKind.Start;
+				bool flag2 = en == EnumKind.S;
 				if (flag2)
 				{
 					eo = -nx264;
@@ -686,7 +686,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.Start;
+				bool flag3 = en == EnumKind.S;
 				if (flag3)
 				{
 					eo = nx264;
@@ -713,7 +713,7 @@ namespace App.Conversion
 				if (flag2)
 				{
 					string a = s;
-					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
+					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
 					bool flag3 = a == item;
 					if (flag3)
 					{

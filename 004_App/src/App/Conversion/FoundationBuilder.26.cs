@@ -8,7 +8,7 @@ using App.Project;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 
 using DalraVik;
 
@@ -550,12 +550,12 @@ internal partial class FoundationBuilder
 
         internal XYZ ToDiffXyzFifth(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal XYZ ToRevitXyz(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal void DeleteElement(ElementId id)
@@ -707,12 +707,12 @@ internal partial class FoundationBuilder
 
         internal XYZ GetZ(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal XYZ GetZAlt(DiffCommon.Vector3D point)
         {
-            return point.ToXyz();
+            return point.ToXYZ();
         }
 
         internal bool IsKindThetaSixth(MemberRegistry.ParamValue param)
@@ -1139,7 +1139,7 @@ internal partial class FoundationBuilder
         /// </summary>
         internal void LogWwwAtu(WWWSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             // The handler is sized for 11 literal characters and 2 formatted holes. Those are only
             // capacity hints, so longer table fragments still format correctly.
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
@@ -1164,7 +1164,7 @@ internal partial class FoundationBuilder
 
         internal void LogWwwAtuAlt(WWWSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
             defaultInterpolatedStringHandler.AppendLiteral(StringTable.FragmentShaCap());
             defaultInterpolatedStringHandler.AppendFormatted(sta.ATU);
@@ -1189,7 +1189,7 @@ internal partial class FoundationBuilder
         /// </summary>
         internal void LogSssAtu(SSSSTAxStructure sta)
         {
-            EnumLogType logType = EnumLogType.Warning;
+            EnumLogType logType = EnumLogType.警告;
             var defaultInterpolatedStringHandler = new DefaultInterpolatedStringHandler(11, 2);
             defaultInterpolatedStringHandler.AppendLiteral(StringTable.FragmentUStrokeCap());
             defaultInterpolatedStringHandler.AppendFormatted(sta.ATU);

@@ -4,8 +4,9 @@ using System.Linq;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
+using DiffCommon;
 
 namespace App.Conversion
 {
@@ -58,7 +59,7 @@ namespace App.Conversion
 
             var end = DateTime.Now;
             TimeSpan span = end.Subtract(start);
-            LogBuilder.AddEntry(EnumLogType.正常処理, StringTable.LookupText147() + span.Hours + StringTable.LookupText148() + span.Minutes + StringTable.LookupText149() + span.Seconds + StringTable.LookupText150(), "", "");
+            LogBuilder.AddEntry(EnumLogType.変換時間, StringTable.LookupText147() + span.Hours + StringTable.LookupText148() + span.Minutes + StringTable.LookupText149() + span.Seconds + StringTable.LookupText150(), "", "");
 
             using FrmLog frm = new FrmLog(EnumLog.初期変換_部材変換後, DalraVik.EnumTransType.初期変換);
             frm.ShowDialog();
@@ -93,7 +94,7 @@ namespace App.Conversion
                 // Reuses the renamed existing levels in elevation order: job level i takes over
                 // the i-th lowest existing level, and new levels are made only once existing ones
                 // run out. Elements hosted on reused levels keep their host.
-                foreach (var level in FrameBuilder.Grid.Levels.Select((x, i) => (x, i)))
+                foreach (var level in FrameBuilder.Grid.ZLevels.Select((x, i) => (x, i)))
                 {
                     (string name, double elevation) = level.x;
                     int index = level.i;
@@ -116,7 +117,7 @@ namespace App.Conversion
                 }
 
                 //余分なレベルを削除
-                List<ElementId> lstDel = lstLevel.Where((x, i) => i >= FrameBuilder.Grid.Levels.Count()).Select(x => x.Id).ToList();
+                List<ElementId> lstDel = lstLevel.Where((x, i) => i >= FrameBuilder.Grid.ZLevels.Count()).Select(x => x.Id).ToList();
                 RevitModelHelper.Document.Delete(lstDel);
 
                 tran.Commit();
@@ -153,7 +154,7 @@ namespace App.Conversion
                 RevitModelHelper.Document.Delete(lstID);
 
                 bool flag2 = true;
-                foreach (var level in FrameBuilder.Grid.Levels)
+                foreach (var level in FrameBuilder.Grid.ZLevels)
                 {
                     if (flag2)
                     {
@@ -209,7 +210,7 @@ namespace App.Conversion
 
                     // The vertical extent covers the lowest to the highest job level with 2000 of
                     // margin at each end; Min and Max throw if there are no levels.
-                    grid.SetVerticalExtents((FrameBuilder.Grid.Levels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.Levels.Max(x => x.Item2) + 2000).Toft());
+                    grid.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.ZLevels.Max(x => x.Item2) + 2000).Toft());
                 }
 
                 foreach (var data in FrameBuilder.Grid.YAxes)
@@ -220,7 +221,7 @@ namespace App.Conversion
                     Grid grid = Grid.Create(RevitModelHelper.Document, Line.CreateBound(p1.Toft(), p2.Toft()));
                     grid.Name = data.Item1;
 
-                    grid.SetVerticalExtents((FrameBuilder.Grid.Levels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.Levels.Max(x => x.Item2) + 2000).Toft());
+                    grid.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(x => x.Item2) - 2000).Toft(), (FrameBuilder.Grid.ZLevels.Max(x => x.Item2) + 2000).Toft());
                 }
 
                 tran.Commit();
@@ -261,16 +262,16 @@ namespace App.Conversion
                     ResolveCoverType();
 
                     //柱
-                    if (AppState.Settings.ConvertColumns)
+                    if (AppState.Settings.IncludeColumn)
                         ConvertStructureList(frm, JobData.CCCSTA.Remove0().ToList(), EnumBuzai.柱);
                     //基礎柱
-                    if (AppState.Settings.ConvertFoundationColumns)
+                    if (AppState.Settings.IncludeFootingColumn)
                         ConvertStructureList(frm, JobData.FCCSTA.Remove0().ToList(), EnumBuzai.基礎柱);
                     //間柱
-                    if (AppState.Settings.ConvertStuds)
+                    if (AppState.Settings.IncludeMidColumn)
                         ConvertStructureList(frm, JobData.PPPSTA.Remove0().ToList(), EnumBuzai.間柱);
                     //梁
-                    if (AppState.Settings.ConvertGirders)
+                    if (AppState.Settings.IncludeGirder)
                     {
                         ConvertStructureList(frm, JobData.GGGSTA.Remove0().ToList(), EnumBuzai.大梁);
                         ConvertStructureList(frm, JobData.CGGSTA.Remove0().ToList(), EnumBuzai.片持大梁);
@@ -278,27 +279,27 @@ namespace App.Conversion
                         ConvertStructureList(frm, JobData.CFGSTA.Remove0().ToList(), EnumBuzai.片持基礎大梁);
                     }
                     //小梁
-                    if (AppState.Settings.ConvertBeams)
+                    if (AppState.Settings.IncludeSmallBeam)
                     {
                         ConvertStructureList(frm, JobData.BBBSTA.Remove0().ToList(), EnumBuzai.小梁);
                         ConvertStructureList(frm, JobData.CBBSTA.Remove0().ToList(), EnumBuzai.片持小梁);
                         ConvertStructureList(frm, JobData.FBBSTA.Remove0().ToList(), EnumBuzai.基礎小梁);
                         ConvertStructureList(frm, JobData.CFBSTA.Remove0().ToList(), EnumBuzai.片持基礎小梁);
                     }
-                    //スラブ
-                    if (AppState.Settings.ConvertSlabs)
+                    //ブレース
+                    if (AppState.Settings.IncludeBrace)
                         WriteAllBraceParams(frm);
                     //壁
-                    if (AppState.Settings.ConvertWalls)
+                    if (AppState.Settings.IncludeWall)
                     {
                         ConvertStructureList(frm, JobData.WWWSTA.Remove0().ToList(), EnumBuzai.壁);
                         ConvertStructureList(frm, JobData.OWWSTA.Remove0().ToList(), EnumBuzai.雑壁);
                     }
-                    //附属部材
-                    if (AppState.Settings.ConvertAttachments)
+                    //スラブ
+                    if (AppState.Settings.IncludeSlab)
                         ImportFloors(frm);
-                    //開口
-                    if (AppState.Settings.ConvertOpenings)
+                    //基礎
+                    if (AppState.Settings.IncludeFootingBase)
                     {
                         ImportFootings(frm);
                         PlaceFoundationFamilies(frm);

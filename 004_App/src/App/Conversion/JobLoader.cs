@@ -10,6 +10,7 @@ using System.Linq;
 using System.Runtime.Versioning;
 using System.Security.Cryptography;
 using System.Windows.Forms;
+using DiffCommon;
 
 
 namespace App.Conversion
@@ -90,8 +91,8 @@ namespace App.Conversion
       GarroLor.Poly3D.MakePolygon(null, jobFile, fRead: true, null, ref polyNodes, bSetAddMove: false);
       new GarroLor.DB(jobFile, "").WritePolygon3DArray(GarroLor.JobData.PolygonArray);
 
-      // Detail geometry is built only when the caller asks for it and the A setting is on.
-      if (makeDetail && AppState.Settings.A)
+      // Detail geometry is built only when the caller asks for it and the detailed setting is on.
+      if (makeDetail && AppState.Settings.IsDetailed)
       {
         GarroLor.Detail3D.MakeDetail3D("", true, 0);
         new GarroLor.DB(jobFile, "").WriteDetail3DArray(0, GarroLor.JobData.DetailArray);
@@ -435,7 +436,7 @@ namespace App.Conversion
       XYZ result = ((bui == 1) ? start : end);
 
       // 接続部材との交点から端点の座標を算出する
-      System.Collections.Generic.List<GarroLor.FileFormat.Polygon3DArrayxStructure> connected = polygon.Connect.Remove0().Where(x => x.BUI == bui).Select(x => GarroLor.JobData.PolygonArray[x.ConnectHaiRec]).ToList();
+      System.Collections.Generic.List<GarroLor.FileFormat.Polygon3DArrayxStructure> connected = polygon.Connect.Remove0().Where(x => x.PartIndex == bui).Select(x => GarroLor.JobData.PolygonArray[x.ConnectHaiRec]).ToList();
       // Connected members of the first file pair are tried before the second pair, and within a
       // group only the first match is used; the end moves to where the two segments intersect.
       System.Collections.Generic.List<FrameBuilder.FrameMember> firstMembers = connected.Where(x => x.HaiFile == StringTable.б() || x.HaiFile == StringTable.в()).ToList().Select(x => FrameBuilder.Members.Find(member => member.Guid == x.GUID)).Where(x => x != null).ToList().Where(x => x.Kind == enumKind).ToList();
@@ -443,14 +444,14 @@ namespace App.Conversion
       if (firstMembers.Any())
       {
         FrameBuilder.FrameMember member = firstMembers[0];
-        GeometryUtils.IntersectSegmentsWithPoints(member.Ends[0].byd, member.Ends[1].byd, start, end, out _, out _, out _, out _, out _, out XYZ inter, true);
+        GeometryUtils.IntersectSegmentsWithPoints(member.Ends[0].BasePoint, member.Ends[1].BasePoint, start, end, out _, out _, out _, out _, out _, out XYZ inter, true);
         return inter;
       }
       secondMembers = connected.Where(x => x.HaiFile == StringTable.Я() || x.HaiFile == StringTable.а()).ToList().Select(x => FrameBuilder.Members.Find(member => member.Guid == x.GUID)).Where(x => x != null).ToList().Where(x => x.Kind == enumKind).ToList();
       if (secondMembers.Any())
       {
         FrameBuilder.FrameMember member2 = secondMembers[0];
-        GeometryUtils.IntersectSegmentsWithPoints(member2.Ends[0].byd, member2.Ends[1].byd, start, end, out _, out _, out _, out _, out _, out XYZ inter2, true);
+        GeometryUtils.IntersectSegmentsWithPoints(member2.Ends[0].BasePoint, member2.Ends[1].BasePoint, start, end, out _, out _, out _, out _, out _, out XYZ inter2, true);
         return inter2;
       }
 

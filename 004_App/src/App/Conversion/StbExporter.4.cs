@@ -38,8 +38,8 @@ namespace App.Conversion
             List<SectionInfo> se = AllSections.Where(DelegateCache.Instance.IsGirderOrBeam).ToList();
 
             // モデリング対象フレームファミリデータのリストを取得
-            List<RevitModelHelper.MemberRecord[]> ve = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.GirderFrames);
-            ve.AddRange(ModelSync.CurrentGroups.BeamFrames);
+            List<RevitModelHelper.MemberRecord[]> ve = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.BeamGroups);
+            ve.AddRange(ModelSync.CurrentGroups.SubBeamGroups);
 
             // Each list is created only when at least one section of that kind exists, so the Add
             // calls below rely on the same EnumKind test having already run on the full section
@@ -99,7 +99,7 @@ namespace App.Conversion
                         // ==============================
                         ConcreteBuzaiFilter filter = new ConcreteBuzaiFilter() { SectionRef = checker };
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.RC大梁 : EnumMappingBuzai.RC小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.RC梁 : EnumMappingBuzai.RC小梁;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         var covers = GetDefaultDimensions(frames[0].Parameters);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
@@ -259,7 +259,7 @@ namespace App.Conversion
                         // S梁
                         // ==============================
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.S大梁 : EnumMappingBuzai.S小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
                         BeamS steel = new BeamS()
@@ -392,7 +392,7 @@ namespace App.Conversion
                             // its name is not written back to the family types either.
                             continue;
                         }
-                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.SRC大梁 : EnumMappingBuzai.SRC小梁;
+                        EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.SRC梁 : EnumMappingBuzai.SRC小梁;
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
                         List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         // RC部分と鉄骨部分のパラメータに分ける

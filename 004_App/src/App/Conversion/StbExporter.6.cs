@@ -21,7 +21,7 @@ namespace App.Conversion
 			var noKoujiBusyouStr = StringTable.ReadTextAt7804Length6();
 
 			// 壁部材の対象部材がない場合は制御を戻す
-			if (!ModelSync.CurrentGroups.Walls.Any())
+			if (!ModelSync.CurrentGroups.WallFrames.Any())
 			{
 				// With no walls, the wall and opening-section lists are left untouched and the
 				// result is success.
@@ -48,10 +48,10 @@ namespace App.Conversion
 				StbData.StbModel.StbSections.StbSecOpens_RC.Add(openRcSection);
 
 				// プログレスバーの初期化
-				var maximum = ModelSync.CurrentGroups.Walls.Count;
+				var maximum = ModelSync.CurrentGroups.WallFrames.Count;
 				f.progressBar.Maximum = maximum;
 
-				foreach (var (wallInfo, index) in ModelSync.CurrentGroups.Walls.Select((value, index) => (value, index)))
+				foreach (var (wallInfo, index) in ModelSync.CurrentGroups.WallFrames.Select((value, index) => (value, index)))
 				{
 					// Progress is 1-based so the last wall shows maximum/maximum.
 					f.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(noKoujiBusyouStr, index + 1, maximum), "", "");
@@ -59,19 +59,19 @@ namespace App.Conversion
 					//------------------------------
 					// 壁情報を取得
 					//------------------------------
-					var guid = (string)wallInfo.Param.Find(p => p.AttributeId == StbCommon)!.Values[0];
+					var guid = (string)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.IfcTypeKey())!.Values[0];
 					// The guid is passed by ref, so the value written into the wall is whatever
 					// AssignSharedGuid leaves there.
 					AssignSharedGuid(ref guid, [wallInfo.Element]);
 
-					var points = (List<XYZ>)wallInfo.Param.Find(p => p.AttributeId == PointsOfZTop)!.Values[0];
+					var points = (List<XYZ>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OutlinePointsKey())!.Values[0];
 
-					var walPoints = wallInfo.Param.Find(p => p.AttributeId == FloorPoints)!.Values[0];
+					var walPoints = wallInfo.Parameters.Find(p => p.OriginalName == StringTable.XyCoordinatesKey())!.Values[0];
 					var asixPoints = ((List<DiffCommon.Vector3D>)walPoints)
 						.Select(e => e.St_XZYtoS_XYZ()).ToList();
 
 					// 断面情報取得
-					var floorSegment = AllSections.Find(p => p.Element == wallInfo.Element);
+					var floorSegment = AllSections.Find(p => p.Serial == wallInfo.SectionIndex);
 					// isPress is true only for sections of the 雑壁 kind.
 					var isPress = floorSegment.EnumBuzai == EnumBuzai.雑壁;
 
@@ -126,7 +126,7 @@ namespace App.Conversion
 						stbWall.StbWallOffset_List.Add(stbWallOffsetList);
 					}
 
-					var floorOpenings = (List<DiffCommon.Vector3D[]>)wallInfo.Param.Find(p => p.AttributeId == OpenPoints)!.Values[0];
+					var floorOpenings = (List<DiffCommon.Vector3D[]>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OpeningCoordinatesKey())!.Values[0];
 
 					var refPlanePoints = RevitModelHelper.GetWallOutline((Wall)wallInfo.Element, false);
 					var refPlinVec = (refPlanePoints[1] - refPlanePoints[0]).Normalize();
@@ -166,7 +166,7 @@ namespace App.Conversion
 						// through the wall start, computed with the refD plane above.
 						var openPosXThickness = Math.Abs((refPlinVec.X * posX.X + refPlinVec.Y * posX.Y + refPlinVec.Z * posX.Z + refD));
 
-						var stbOpen = new StbOpen()
+						var stbOpen = new StbModelClass.StbMembersClass.StbWall.StbOpen()
 						{
 							id = nextMemberId,
 							position_X = openPosXThickness,
@@ -208,7 +208,7 @@ namespace App.Conversion
 			var ret = true;
 			var noKoujiBusyouStr = StringTable.ReadTextAt12224Length10();
 			
-			var outputSections = AllSections.Where(p => p.FloorType == EnumFloorType.スラブ).ToList();
+			var outputSections = AllSections.Where(p => p.EnumBuzai == EnumBuzai.床).ToList();
 			// Only in this branch is the slab list reset, the progress bar driven and exceptions
 			// caught. In the other branch, an exception leaves this method.
 			if (AppState.IsAzs)

@@ -2,7 +2,7 @@ using System;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System.Collections;
 using System.IO;
@@ -57,20 +57,20 @@ namespace App.Conversion
             AddGroupValues(res, MappingTable.MappingsByFamily[(EnumFamily.床, EnumMappingBuzai.床)], f.FloorType, StringTable.Ή(), etype, EnumKind.no, false, false);
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.Ζ(), rvtPoints.Select(r => r.To()).ToList(), etype, EnumKind.no, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ζ(), rvtPoints.Select(GeometryFuncs.GeometryUtils.ToVector3D).ToList(), etype, EnumKind.no, false, false, true));
             res.Add(new ParamEntry(StringTable.Η(), rvtPointsHeight, etype, EnumKind.no, true, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(f.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId());
             if (!AppState.IsAzs)
             {
-                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, EnumKind.no, false, false, true));
+                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, EnumKind.no, false, false, true));
                 res.Add(new ParamEntry(StringTable.Һ(), pos, etype, EnumKind.no, true, false, false));
             }
             else
             {
                 //AZS450では"軸組符号"を書き出さない
-                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, EnumKind.no, false, false, false));
+                res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, EnumKind.no, false, false, false));
                 res.Add(new ParamEntry(StringTable.Һ(), pos, etype, EnumKind.no, false, false, false));
             }
 
@@ -94,7 +94,7 @@ namespace App.Conversion
             {
                 // The type is looked up by the new name taken from the parameter list. The
                 // null-forgiving operator assumes a floor type with that name exists.
-                var ft_new = RevitModelHelper.FindFloorTypeByName((string)sItems.Find(s => s.MItem == StringTable.Fragment4054Len8()).Value)!;
+                var ft_new = RevitModelHelper.FindFloorTypeByName((string)sItems.Find(s => s.Name == StringTable.Fragment4054Len8()).Value)!;
                 rvtItem.ChangeTypeId(ft_new.Id);
             }
             // The document is regenerated after the type change so the following geometry reads
@@ -102,8 +102,8 @@ namespace App.Conversion
             RevitModelHelper.Document.Regenerate();
             if (m.IsSizeChanged)
             {
-                var sTrans = sItems.Find(s => s.MItem == StringTable.Ζ());
-                var sMove = sItems.Find(s => s.MItem == StringTable.Η());
+                var sTrans = sItems.Find(s => s.Name == StringTable.Ζ());
+                var sMove = sItems.Find(s => s.Name == StringTable.Η());
                 var xyzs_new = ((List<DiffCommon.Vector3D>)sTrans.Value).Select(s => s.ToXYZ()).ToList();
                 var xyzs = ((List<DiffCommon.Vector3D>)sTrans.Args[0]).Select(s => s.ToXYZ()).ToList();
                 var b = (List<XYZ>)sMove.Value;
@@ -126,7 +126,7 @@ namespace App.Conversion
                     // is logged and nothing is rebuilt for this member.
                     if (!RevitModelHelper.TryGetPlaneFromOutline(xyzs_new.ToList(), out var normalVec, out var errorIndex))
                     {
-                        string pkey = (string)sItems.Find(s => s.MItem == StringTable.Θ()).Value;
+                        string pkey = (string)sItems.Find(s => s.Name == StringTable.Θ()).Value;
                         LogPlacementWarning(errorIndex, pkey, EnumBuzai.床);
                         return;
                     }
@@ -245,7 +245,7 @@ namespace App.Conversion
                     RevitModelHelper.SetParameterValue(rvtItem.get_Parameter(BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM), dm, false, false, false);
 
                     //コメント
-                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), sItems.Find(s => s.MItem == StringTable.Θ()).ValueOutput, true, false, false);
+                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), sItems.Find(s => s.Name == StringTable.Θ()).ValueOutput, true, false, false);
                 }
             }
 
@@ -253,7 +253,7 @@ namespace App.Conversion
             // point. That may be the floor just recreated above.
             if (m.IsParamChanged)
             {
-                var sLevel = sItems.Find(s => s.MItem == StringTable.Һ());
+                var sLevel = sItems.Find(s => s.Name == StringTable.Һ());
                 // This block runs only when IsParamChanged is true, so the ternary always takes
                 // Value; Args[0] is never read here.
                 var pos = (int)(m.IsParamChanged ? sLevel.Value : sLevel.Args[0]);
@@ -269,14 +269,14 @@ namespace App.Conversion
 
         private static bool CreatePileGroupsWithProgress(FrmProgressBar progress, Dictionary<string, Element> basePlates)
         {
-            // When the bkl setting is off, no footings or piles are created, and the method still
+            // When the footing setting is off, no footings or piles are created, and the method still
             // reports success.
-            if (!AppState.Settings.bkl)
+            if (!AppState.Settings.IncludeFootingBase)
             {
                 return true;
             }
 
-            var items = FrameBuilder.Members.Where(r => r.bf).ToList();
+            var items = FrameBuilder.Members.Where(r => r.IsFoundation).ToList();
             int count = items.Count;
             progress.progressBar.Maximum = count;
             foreach (var (member, i) in items.Select((member, i) => (member, i)))
@@ -291,16 +291,16 @@ namespace App.Conversion
         {
             // Members whose cell position fails IsCellTupleAllowed are skipped. bya supplies the
             // X, Y and Z grid indices used for the level lookup and the join key.
-            if (!IsCellTupleAllowed(member.Ends[0].bya, false)) { return; }
+            if (!IsCellTupleAllowed(member.Ends[0].GridIndex, false)) { return; }
 
-            var pos20 = member.Ends[0].bya.Item1;
-            var pos21 = member.Ends[0].bya.Item2;
-            var pos22 = member.Ends[0].bya.Item3;
+            var pos20 = member.Ends[0].GridIndex.Item1;
+            var pos21 = member.Ends[0].GridIndex.Item2;
+            var pos22 = member.Ends[0].GridIndex.Item3;
             var fffsta = JobData.FFFSTA[member.TypeIndex];
             CreatePileInstances(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, out var rvtItems_kui);
             // Piles are placed before the footing. If the footing is not created, the piles
             // already placed stay ungrouped.
-            if (!CreateFootingInstance(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, member.MainPolygon, member.Ends[0].byd, out var rvtItem)) { return; }
+            if (!CreateFootingInstance(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, member.MainPolygon, member.Ends[0].BasePoint, out var rvtItem)) { return; }
 
             //同一位置の部材があれば基礎と結合
             var keyBasePlate = $"{pos20}{StringTable.Fragment4704Len2()}{pos21}{StringTable.Fragment4704Len2()}{pos22}";
@@ -336,7 +336,7 @@ namespace App.Conversion
         private static bool CreateFootingInstance(string mark, int pos20, int pos21, int pos22, string guid, FFFSTAxStructure fffsta, Polygon3DArrayxStructure polygon, XYZ point, out FamilyInstance footing)
         {
             footing = null;
-            if (!AppState.Settings.bkl)
+            if (!AppState.Settings.IncludeFootingBase)
             {
                 return true;
             }
@@ -351,8 +351,8 @@ namespace App.Conversion
 
             // pos22 is 1-based, so the grid level table bwx is indexed with pos22 - 1. Item1 gives
             // the level and Item2 the height subtracted to get the offset.
-            var level = FindLevel(FrameBuilder.Grid.bwx[pos22 - 1].Item1);
-            var s = point.Z - FrameBuilder.Grid.bwx[pos22 - 1].Item2;
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
+            var s = point.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2;
             // The document is regenerated before each placement so that lookups and levels reflect
             // earlier edits in the same transaction.
             RevitModelHelper.Document.Regenerate();
@@ -394,7 +394,7 @@ namespace App.Conversion
             }
 
             //エレメント登録
-            if (AppState.Settings.A)
+            if (AppState.Settings.IsDetailed)
             {
                 var kuiF = new DetailCollector.DetailBox();
                 kuiF.StartX = pos20;
@@ -423,19 +423,19 @@ namespace App.Conversion
                 return true;
             }
 
-            var level = FindLevel(FrameBuilder.Grid.bwx[pos22 - 1].Item1);
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
             var f = RevitModelHelper.FindFamilyByName(tL.FamilyName);
             string name = BuildLabel(mark, -1, true, EnumOCI.no);
             var ft = RevitModelHelper.FindFamilySymbolByName(f, name);
 
             // The loop starts at 1, so solid 0 is not treated as a pile. Each pile sits at point 2
-            // of its solid shifted by bkt.
+            // of its solid shifted by the offset.
             for (int i = 1; i < cl.Solids.Count(); i++)
             {
-                var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.bkt;
+                var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.Offset;
                 // The offset is taken from the level height and also lowered by the pile depth
                 // KUIDep.
-                var s = p.Z - FrameBuilder.Grid.bwx[pos22 - 1].Item2 - fffsta.KUIDep;
+                var s = p.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2 - fffsta.KUIDep;
                 RevitModelHelper.Document.Regenerate();
                 var g = RevitModelHelper.CreateFoundationInstance(ft, p.Toft(), level, s);
                 RevitModelHelper.SetParameterValue(g.LookupParameter(StringTable.Θ()), guid, true, false, false);
@@ -450,7 +450,7 @@ namespace App.Conversion
                 piles.Add(g);
 
                 //エレメント登録
-                if (AppState.Settings.A)
+                if (AppState.Settings.IsDetailed)
                 {
                     var kuiN = new DetailCollector.DetailBox();
                     kuiN.StartX = pos20;
@@ -485,8 +485,8 @@ namespace App.Conversion
             res.Add(new ParamEntry(StringTable.Fragment4054Len8(), pc.Name, etype, pt, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.eok(xyz.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.eok(xyz), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(xyz.ToXY()), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(xyz), etype, pt, false, false, false));
 
             AddGroupWithMode(res, col, pc, StringTable.В(), etype, pt, false, true);
             AddGroupWithMode(res, col, pc, StringTable.Ө(), etype, pt, false, true);
@@ -495,7 +495,7 @@ namespace App.Conversion
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(pc.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
             res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
             res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(pc, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
 
@@ -530,12 +530,12 @@ namespace App.Conversion
             res.Add(new ParamEntry(StringTable.Fragment4054Len8(), g.Name, etype, pt, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.eok(h.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.eok(h), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(h.ToXY()), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(h), etype, pt, false, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
             var pos = FindLevelIndexById(g.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].aep, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
             res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
             res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(g, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
 
