@@ -4007,5 +4007,11 @@ namespace App.Conversion {
 		internal static string з() {
 			return textEncoding.GetString(encodedBytes, 0, 0);
 		}
+		internal static string bou() {
+			return textEncoding.GetString(encodedBytes, 0, 0);
+		}
+		internal static string cdl() {
+			return textEncoding.GetString(encodedBytes, 0, 0);
+		}
 	}
 }
