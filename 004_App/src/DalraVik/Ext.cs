@@ -18,6 +18,7 @@ namespace DalraVik
         /// Drops Z to project the point onto the XY plane at elevation zero.
         /// </summary>
         public static XYZ ToXY(this XYZ point) => new(point.X, point.Y, 0);
+        public static System.Collections.Generic.List<XYZ> ToXY(this System.Collections.Generic.List<XYZ> points) => points.ConvertAll(ToXY);
 
         /// <summary>
         /// Degrees to radians; 180 becomes Math.PI.

@@ -170,6 +170,18 @@ namespace DiffCommon
         public static string ToText(this EnumBuzai buzai, bool asType = false) => asType ? buzai.ToEnumBuzaiType().ToText() : buzai.ToString();
 
         /// <summary>
+        /// ToText() の逆：部材名から部材へ。該当しない名前は 柱（GetBuzaiType の既定と同じ）
+        /// </summary>
+        public static EnumBuzai ToEnumBuzai(this string text)
+        {
+            foreach (EnumBuzai buzai in System.Enum.GetValues(typeof(EnumBuzai)))
+            {
+                if (buzai.ToText() == text) return buzai;
+            }
+            return EnumBuzai.柱;
+        }
+
+        /// <summary>
         /// 種類別をパラメータ種別へ（同じ名前の値、ほかは no）
         /// </summary>
         public static EnumParamKind ToDiffEnum(this EnumKind kind)

@@ -206,7 +206,7 @@ namespace App.Conversion
                 if (section.EnumBuzai.IsBeam() || section.EnumBuzai == DalraVik.EnumBuzai.ブレース || section.EnumBuzai == DalraVik.EnumBuzai.床)
                 {
                     //※梓に芯の情報を渡していないので、こちらで作成
-                    string message = section.Key.Fgo_Origin + "通りに" + "接線部材を生成しました_もとの芯は" + section.Key.coj + "通りです";
+                    string message = section.Key.Fgo_Origin + "通りに" + "接線部材を生成しました_もとの芯は" + section.Key.PrimaryKey + "通りです";
 
                     LogBuilder.AddEntry(DalraVik.EnumLogType.警告, message, "", "");
                 }

@@ -4,6 +4,7 @@ using static GarroLor.FileFormat;
 using DalraVik;
 using DiffCommon;
 using System.Collections.Generic;
+using System.Linq;
 
 namespace App.Conversion
 {
@@ -45,7 +46,7 @@ namespace App.Conversion
                 // The type name comes from the trimmed foundation Fugo, not the pile's own Fugo.
                 // Foundations with the same Fugo therefore share one pile type, and the later one
                 // overwrites the earlier one's values.
-                var typeName = BuildLabel(fugo, -1, InverseFugo: true);
+                var typeName = BuildLabel(fugo, -1, isOmit: true);
                 var symbol = RevitModelHelper.FindFamilySymbolByName(family, typeName);
                 // If no type has this name, the family's first type is duplicated under the new
                 // name, so the family must contain at least one type.
@@ -79,15 +80,15 @@ namespace App.Conversion
                     {
                         SetMappedParameters(symbol, pileMapping, StringTable.Έ(), kuiSta.KuiFugo, true);
                         // 仮筋数
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText287(), kuiSta.GetN(isTopBar: true, 1), false);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText288(), kuiSta.GetN(isTopBar: true, 2), false);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText289(), kuiSta.GetN(isTopBar: false, 1), false);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText290(), kuiSta.GetN(isTopBar: false, 2), false);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText287(), kuiSta.GetN(topFlg: true, 1), false);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText288(), kuiSta.GetN(topFlg: true, 2), false);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText289(), kuiSta.GetN(topFlg: false, 1), false);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText290(), kuiSta.GetN(topFlg: false, 2), false);
                         // 仮筋径
-                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(isTopBar: true, 1), StringTable.LookupText291());
-                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(isTopBar: true, 2), StringTable.LookupText292());
-                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(isTopBar: false, 1), StringTable.LookupText293());
-                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(isTopBar: false, 2), StringTable.LookupText294());
+                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(topFlg: true, 1), StringTable.LookupText291());
+                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(topFlg: true, 2), StringTable.LookupText292());
+                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(topFlg: false, 1), StringTable.LookupText293());
+                        SetMappedTextParameters(symbol, pileMapping, kuiSta.GetD(topFlg: false, 2), StringTable.LookupText294());
                         // 仮筋PIT
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText295(), kuiSta.THOOP.PIT, false);
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText296(), kuiSta.BHOOP.PIT, false);
@@ -95,10 +96,10 @@ namespace App.Conversion
                         SetMappedTextParameters(symbol, pileMapping, kuiSta.THOOP.KEI, StringTable.LookupText297());
                         SetMappedTextParameters(symbol, pileMapping, kuiSta.BHOOP.KEI, StringTable.LookupText298());
                         // 仮筋始端定着長さ
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText299(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: true, 1)), true);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText300(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: true, 2)), true);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText301(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: false, 1)), true);
-                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText302(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: false, 2)), true);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText299(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: true, 1)), true);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText300(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: true, 2)), true);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText301(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: false, 1)), true);
+                        SetMappedParameters(symbol, pileMapping, StringTable.LookupText302(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: false, 2)), true);
                         // 仮筋本数
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText303(), JobLoader.GetRebarSpec(0, 2, 1, 0, kuiSta.THOOP.KEI), true);
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText304(), JobLoader.GetRebarSpec(0, 2, 1, 0, kuiSta.BHOOP.KEI), true);
@@ -126,7 +127,7 @@ namespace App.Conversion
             {
                 var foundation = item.sta;
                 var fugo = foundation.Fugo.Trim();
-                var label = BuildLabel(fugo, -1, InverseFugo: true);
+                var label = BuildLabel(fugo, -1, isOmit: true);
                 // Each record holds the foundation parameter set first and the pile parameter set
                 // second. The pile set is left out when no pile family is configured.
                 var record = new RebarRecord(fugo, label, EnumBuzai.基礎);
@@ -315,22 +316,22 @@ namespace App.Conversion
             // as empty, and only the depth follows.
             if (kuiSta is not null)
             {
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText287(), kuiSta.GetN(isTopBar: true, 1), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText288(), kuiSta.GetN(isTopBar: true, 2), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText289(), kuiSta.GetN(isTopBar: false, 1), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText290(), kuiSta.GetN(isTopBar: false, 2), paramType, kind);
-                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(isTopBar: true, 1), paramType, StringTable.LookupText291(), kind);
-                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(isTopBar: true, 2), paramType, StringTable.LookupText292(), kind);
-                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(isTopBar: false, 1), paramType, StringTable.LookupText293(), kind);
-                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(isTopBar: false, 2), paramType, StringTable.LookupText294(), kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText287(), kuiSta.GetN(topFlg: true, 1), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText288(), kuiSta.GetN(topFlg: true, 2), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText289(), kuiSta.GetN(topFlg: false, 1), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText290(), kuiSta.GetN(topFlg: false, 2), paramType, kind);
+                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(topFlg: true, 1), paramType, StringTable.LookupText291(), kind);
+                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(topFlg: true, 2), paramType, StringTable.LookupText292(), kind);
+                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(topFlg: false, 1), paramType, StringTable.LookupText293(), kind);
+                AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.GetD(topFlg: false, 2), paramType, StringTable.LookupText294(), kind);
                 AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText295(), kuiSta.THOOP.PIT, paramType, kind);
                 AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText296(), kuiSta.BHOOP.PIT, paramType, kind);
                 AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.THOOP.KEI, paramType, StringTable.LookupText297(), kind);
                 AddPairedParameters(parameterSet.Parameters, mapping, symbol, kuiSta.BHOOP.KEI, paramType, StringTable.LookupText298(), kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText299(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: true, 1)), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText300(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: true, 2)), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText301(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: false, 1)), paramType, kind);
-                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText302(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(isTopBar: false, 2)), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText299(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: true, 1)), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText300(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: true, 2)), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText301(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: false, 1)), paramType, kind);
+                AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText302(), JobLoader.GetRebarSpec(0, 2, 0, 0, kuiSta.GetD(topFlg: false, 2)), paramType, kind);
                 AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText303(), JobLoader.GetRebarSpec(0, 2, 1, 0, kuiSta.THOOP.KEI), paramType, kind);
                 AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText304(), JobLoader.GetRebarSpec(0, 2, 1, 0, kuiSta.BHOOP.KEI), paramType, kind);
 

@@ -357,15 +357,15 @@ namespace App.Conversion
                         {
                             ow.StbSecFigure.StbSecRect = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecRectClass();
 
-                            ow.StbSecFigure.StbSecRect.DX = this.GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDX, 0);
-                            ow.StbSecFigure.StbSecRect.DY = this.GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDY, 0);
+                            ow.StbSecFigure.StbSecRect.DX = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDX, 0);
+                            ow.StbSecFigure.StbSecRect.DY = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDY, 0);
                         }
                         else
                         {
                             ow.StbSecFigure.StbSecCircle = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecCircleClass();
                             // For a circular RC column the ColumnR value is written as the
                             // diameter D.
-                            ow.StbSecFigure.StbSecCircle.D = this.GetDoubleParam(args1, FoundationBuilder.Cn.ColumnR, 0);
+                            ow.StbSecFigure.StbSecCircle.D = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnR, 0);
                         }
 
                         StbData.StbModel.StbSections.StbSecColumns_RC.Add(ow);
@@ -395,11 +395,11 @@ namespace App.Conversion
                         {
                             case EnumFamily.HR型Y_2:
                             case EnumFamily.BH型Y_2:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8086Length8(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8078Length8(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7998Length10(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7988Length10(), 0);
-                                stuscs.param.LengthValue = this.GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8086Length8(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8078Length8(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7998Length10(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7988Length10(), 0);
+                                stuscs.param.LengthValue = GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
                                 stuscs.param.SectionCode = "";
                                 // The fallback runs after all parameters are read and before the
                                 // shape is built, and it takes the context by ref so it can
@@ -415,11 +415,11 @@ namespace App.Conversion
 
                             case EnumFamily.HR型X_2:
                             case EnumFamily.BH型X_2:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
-                                stuscs.param.LengthValue = this.GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
+                                stuscs.param.LengthValue = GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
                                 stuscs.param.SectionCode = "";
                                 // The X families read a different set of parameter names from the
                                 // Y families but build the shape by the same rule.
@@ -432,10 +432,10 @@ namespace App.Conversion
                             case EnumFamily.BR型Y_2:
                             case EnumFamily.B型Y_CFT:
                             case EnumFamily.B型Y_2:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9188Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9012Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8918Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8830Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9188Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9012Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8918Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8830Length14(), 0);
                                 stuscs.param.SectionCode = "";
                                 entry.ApplyParamFallback(ref stuscs);
 
@@ -447,10 +447,10 @@ namespace App.Conversion
                             case EnumFamily.BR型X_2:
                             case EnumFamily.B型X_CFT:
                             case EnumFamily.B型X_2:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9866Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9778Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9748Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9654Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9866Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9778Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9748Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9654Length14(), 0);
                                 stuscs.param.SectionCode = "";
                                 entry.ApplyParamFallback(ref stuscs);
 
@@ -460,40 +460,40 @@ namespace App.Conversion
                             // The T families skip the fallback step, so any parameter read as 0
                             // goes straight into the shape.
                             case EnumFamily.T型YR:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12774Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12736Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12660Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12586Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12774Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12736Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12660Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12586Length14(), 0);
                                 stuscs.param.SectionCode = "";
 
                                 shape = AddRollTSection(stuscs.param);
                                 break;
 
                             case EnumFamily.T型YL:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12166Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12072Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12018Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11946Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12166Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12072Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12018Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11946Length14(), 0);
                                 stuscs.param.SectionCode = "";
 
                                 shape = AddRollTSection(stuscs.param);
                                 break;
 
                             case EnumFamily.T型XU:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11488Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11448Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11366Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11260Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11488Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11448Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11366Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11260Length14(), 0);
                                 stuscs.param.SectionCode = "";
 
                                 shape = AddRollTSection(stuscs.param);
                                 break;
 
                             case EnumFamily.T型XD:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10594Length12(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10568Length12(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10424Length14(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10370Length14(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10594Length12(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10568Length12(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10424Length14(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10370Length14(), 0);
                                 stuscs.param.SectionCode = "";
 
                                 shape = AddRollTSection(stuscs.param);
@@ -506,8 +506,8 @@ namespace App.Conversion
                                 // set.
                                 stuscs.param = new SectionDims()
                                 {
-                                    WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0),
-                                    FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0),
+                                    WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0),
+                                    FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0),
                                     SectionCode = ""
                                 };
 
@@ -515,10 +515,10 @@ namespace App.Conversion
                                 break;
 
                             case EnumFamily.C型:
-                                stuscs.param.WidthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
-                                stuscs.param.DepthValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
-                                stuscs.param.FlangeValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
-                                stuscs.param.WebValue = this.GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
+                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
+                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
+                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
+                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
                                 stuscs.param.SectionCode = "";
 
                                 // The C case never sets LengthValue here, so the choice between
@@ -587,15 +587,15 @@ namespace App.Conversion
                                 er.StbSecFigure.StbSecRect =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecRectClass();
 
-                                er.StbSecFigure.StbSecRect.DX = this.GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDX, 0);
-                                er.StbSecFigure.StbSecRect.DY = this.GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDY, 0);
+                                er.StbSecFigure.StbSecRect.DX = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDX, 0);
+                                er.StbSecFigure.StbSecRect.DY = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDY, 0);
                             }
                             else
                             {
                                 er.StbSecFigure.StbSecCircle =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecCircleClass();
 
-                                er.StbSecFigure.StbSecCircle.D = this.GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnR, 0);
+                                er.StbSecFigure.StbSecCircle.D = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnR, 0);
                             }
 
                             er.StbSecBar_Arrangement =
@@ -625,11 +625,11 @@ namespace App.Conversion
 
                                     var ixsRX = new SectionDims
                                     {
-                                        WidthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
-                                        DepthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
-                                        FlangeValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
-                                        WebValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
-                                        LengthValue = this.GetDoubleParam(steelArgs, FoundationBuilder.Cn.ColumnHR_Rot, 0),
+                                        WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
+                                        DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
+                                        FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
+                                        WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
+                                        LengthValue = GetDoubleParam(steelArgs, FoundationBuilder.Cn.ColumnHR_Rot, 0),
                                         SectionCode = "",
                                     };
 
@@ -649,19 +649,19 @@ namespace App.Conversion
                                     // written as built-up H sections whatever their rotation.
                                     var ixsRX_C = new SectionDims
                                     {
-                                        WidthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
-                                        DepthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
-                                        FlangeValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
-                                        WebValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
+                                        WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
+                                        DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
+                                        FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
+                                        WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
                                         SectionCode = "",
                                     };
 
                                     var ixsRY_C = new SectionDims
                                     {
-                                        WidthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8086Length8(), 0),
-                                        DepthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8078Length8(), 0),
-                                        FlangeValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt7998Length10(), 0),
-                                        WebValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt7988Length10(), 0),
+                                        WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8086Length8(), 0),
+                                        DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8078Length8(), 0),
+                                        FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt7998Length10(), 0),
+                                        WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt7988Length10(), 0),
                                         SectionCode = "",
                                     };
 
@@ -677,10 +677,10 @@ namespace App.Conversion
                                 case EnumFamily.SRC円柱T型:
                                     var ixsRX_T = new SectionDims
                                     {
-                                        WidthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
-                                        DepthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
-                                        FlangeValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
-                                        WebValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
+                                        WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
+                                        DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
+                                        FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
+                                        WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
                                         SectionCode = "",
                                     };
 
@@ -688,10 +688,10 @@ namespace App.Conversion
                                     // the T型XD steel family, and the H part is always built-up.
                                     var ixsRY_T = new SectionDims
                                     {
-                                        WidthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt10594Length12(), 0),
-                                        DepthValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt10568Length12(), 0),
-                                        FlangeValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt10424Length14(), 0),
-                                        WebValue = this.GetDoubleParam(steelArgs, StringTable.ReadTextAt10370Length14(), 0),
+                                        WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10594Length12(), 0),
+                                        DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10568Length12(), 0),
+                                        FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10424Length14(), 0),
+                                        WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10370Length14(), 0),
                                         SectionCode = "",
                                     };
 

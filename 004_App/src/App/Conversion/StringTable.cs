@@ -3617,6 +3617,12 @@ namespace App.Conversion {
 		internal static string Θ() {
 			return textEncoding.GetString(encodedBytes, 0, 0);
 		}
+		internal static string cdl() {
+			return textEncoding.GetString(encodedBytes, 0, 0);
+		}
+		internal static string bou() {
+			return textEncoding.GetString(encodedBytes, 0, 0);
+		}
 		internal static string Ι() {
 			return textEncoding.GetString(encodedBytes, 0, 0);
 		}
