@@ -235,6 +235,8 @@ Partial Public Class FileFormat
 
     <Serializable()> _
         Public Class FFFSTAxStructure   'ＲＣ架構用
+        ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 属性名 As String = ""
         Public Fugo As String
         Public Type As Integer
 
@@ -450,6 +452,8 @@ Partial Public Class FileFormat
 
     <Serializable()> _
         Public Class CCCSTAxStructure      'ＲＣ梁及び柱断面
+        ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 属性名 As String = ""
         Public Bkai As Integer
         Public Tkai As Integer
         Public Fugo As String
@@ -972,6 +976,8 @@ Partial Public Class FileFormat
 
     <Serializable()> _
 Partial Public Class GGGSTAxStructure
+        ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 属性名 As String = ""
         Public Bkai As Integer
         Public Tkai As Integer
         Public Fugo As String

@@ -244,6 +244,8 @@ Partial Public Class FileFormat
     ''' </summary>
     <Serializable()> _
     Public Class BRACSTAxStructure
+        ''' <summary>The brace's floor name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 階名 As String = ""
         Public Fugo As String
         Public Shape As BRACSTAxSHAPE
         Public ActiveFlag As Integer
@@ -287,6 +289,10 @@ Partial Public Class FileFormat
     End Class
     <Serializable()> _
     Public Class WWWSTAxStructure
+        ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 属性名 As String = ""
+        ''' <summary>Whether the wall is reported before an import (ConfirmConversion). The job file holds no column for it: False unless set.</summary>
+        Public 配置図表示 As Boolean
         Public Fugo As String
         Public KIND As String
         Public OIB As String
@@ -387,6 +393,10 @@ Partial Public Class FileFormat
 
     <Serializable()> _
     Public Class SSSSTAxStructure
+        ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
+        Public 属性名 As String = ""
+        ''' <summary>Whether the slab is reported before an import (ConfirmConversion). The job file holds no column for it: False unless set.</summary>
+        Public 狼図表示 As Boolean
         Public Fugo As String
         Public SYU As String			'鋼材種類
         Public ATU As Double

@@ -463,6 +463,8 @@ Partial Public Class FileFormat
         Public Z As Integer = 0
         Public Ho As Integer = 0
         Public Fugo As String = ""
+        ''' <summary>The span mark by which the add-in leaves out a girder's "00" placements when it picks families. The job file holds no column for it: "" unless set.</summary>
+        Public MainSpan As String = ""
         Public Attribute As New ATTxStructure
         <Serializable()>
         Class ATTxStructure
