@@ -4,6 +4,7 @@ using static GarroLor.FileFormat;
 using DalraVik;
 using System.Collections.Generic;
 using System.Linq;
+using DiffCommon;
 
 namespace App.Conversion
 {

@@ -1,5 +1,4 @@
 using Autodesk.Revit.DB;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.UI;
 using static GarroLor.FileFormat;
 using DalraVik;
@@ -9,6 +8,7 @@ using System.Data;
 using System.Linq;
 using static GarroLor.FileFormat.CCCSTAxStructure;
 using static DalraVik.VALDANIAExt;
+using DiffCommon;
 
 namespace App.Conversion
 {
