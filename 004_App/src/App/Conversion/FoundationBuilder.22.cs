@@ -93,14 +93,14 @@ using DiffCommon;
 
             if (AppState.Settings.IncludeWall)
             {
-                GarroLor.JobData.WWWSTA.Remove0().Where(a => a.配置図表示).ToList().ForEach(a => LogBuilder.bkl(a));
-                GarroLor.JobData.OWWSTA.Remove0().Where(a => a.配置図表示).ToList().ForEach(a => LogBuilder.bkm(a));
+                GarroLor.JobData.WWWSTA.Remove0().Where(DelegateCache.Instance.IsAtuUnset).ToList().ForEach(DelegateCache.Instance.LogWwwAtu);
+                GarroLor.JobData.OWWSTA.Remove0().Where(DelegateCache.Instance.IsAtuUnsetAlt).ToList().ForEach(DelegateCache.Instance.LogWwwAtuAlt);
             }
 
             if (AppState.Settings.IncludeSlab == true)
             {
                 // This check runs only when the setting is exactly true.
-                GarroLor.JobData.SSSSTA.Remove0().Where(a => a.狼図表示).ToList().ForEach(a => LogBuilder.bks(a));
+                GarroLor.JobData.SSSSTA.Remove0().Where(DelegateCache.Instance.IsAtuUnsetSss).ToList().ForEach(DelegateCache.Instance.LogSssAtu);
             }
 
             if (LogBuilder.entries.Any())
