@@ -1,0 +1,156 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Security.Cryptography;
+using System.Text;
+using System.Windows.Forms;
+using App.Conversion;
+using App.Project;
+using Autodesk.Revit.DB;
+using Autodesk.Revit.UI;
+using DalraVik;
+using Xunit;
+
+namespace App.Tests
+{
+    // The add-in's jobs from their start, as stubs/RevitHost joins them: RevitLNK's start builds the
+    // ribbon, and each command runs from its Execute on one stand-in document.
+    public class JobStartTests : IDisposable
+    {
+        private readonly string oldDirectory = Environment.CurrentDirectory;
+
+        public JobStartTests()
+        {
+            TestHost.UseFreshAppData();
+            // LicenseManager names SJapp.exe by the add-in's folder cut at the last '\': on Linux
+            // that is the working folder.
+            Environment.CurrentDirectory = Path.GetDirectoryName(typeof(RevitLNK).Assembly.Location);
+            LicenseManager.LastCheckDate = null;
+            LicenseManager.ResetFeatureFlags();
+        }
+
+        public void Dispose() => Environment.CurrentDirectory = oldDirectory;
+
+        private static (Document, ExternalCommandData) NewDocument()
+        {
+            var document = new Document(new Autodesk.Revit.ApplicationServices.Application());
+            return (document, new ExternalCommandData(new UIApplication(new UIDocument(document))));
+        }
+
+        private static object Field(object target, string name) =>
+            target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target)
+            ?? target.GetType().BaseType?.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target);
+
+        // Runs the action as a user at the screen: a file dialog is given the file to pick (as Mono
+        // draws it), any other modal window is closed. Gives back each window's text (a message
+        // box's message).
+        private static List<string> WindowsWhile(Action action, string pick = null)
+        {
+            var texts = new List<string>();
+            using (var timer = new Timer { Interval = 200 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                    {
+                        if (pick != null && Field(form, "owner") is FileDialog dialog)
+                        {
+                            ((ComboBox)Field(dialog, "fileNameComboBox")).Text = pick;
+                            ((Button)Field(dialog, "openSaveButton")).PerformClick();
+                            pick = null;
+                            continue;
+                        }
+                        texts.Add(Field(form, "msgbox_text") as string ?? form.Text);
+                        form.Close();
+                    }
+                };
+                timer.Start();
+                action();
+            }
+            return texts;
+        }
+
+        [Fact]
+        public void StartupBuildsThePulldownWithTheSixCommands()
+        {
+            var controlled = new UIControlledApplication();
+            // The start goes on to the data folder, whose name is hidden (blank here): it may stop
+            // there, after the ribbon is built.
+            Record.Exception(() => new RevitLNK().OnStartup(controlled));
+
+            RibbonPanel panel = Assert.Single(controlled.GetRibbonPanels());
+            Assert.Equal(ModelViewer.ElevationLabel, panel.Name);
+            var pulldown = Assert.IsType<PulldownButton>(Assert.Single(panel.GetItems()));
+            List<PushButton> buttons = pulldown.GetItems().OfType<PushButton>().ToList();
+            // Each names its command class behind a hidden namespace prefix (blank here).
+            Assert.Collection(buttons,
+                new[] { "InitialConversionCommand", "DiffConversionCommand", "ShowMessageCommand", "OpenManualCommand", "AboutCommand", "ToggleLogCommand" }
+                    .Select(name => (Action<PushButton>)(b => Assert.EndsWith(name, b.ClassName))).ToArray());
+            Assert.All(buttons, b => Assert.Equal(typeof(RevitLNK).Assembly.Location, b.AssemblyName));
+            // A separator follows each button but the fourth and the sixth.
+            Assert.Equal(4, pulldown.GetItems().Count(i => i == null));
+        }
+
+        [Theory]
+        [InlineData(typeof(InitialConversionCommand))]
+        [InlineData(typeof(DiffConversionCommand))]
+        [InlineData(typeof(SecondaryCheckCommand))]
+        public void LicensedCommandIsRefusedAndLeavesTheDocumentUnchanged(Type command)
+        {
+            var (document, commandData) = NewDocument();
+            int before = new FilteredElementCollector(document).Count();
+            string message = "";
+            Result result = Result.Failed;
+            List<string> windows = WindowsWhile(() => result = ((IExternalCommand)Activator.CreateInstance(command)).Execute(commandData, ref message, new ElementSet()));
+
+            Assert.Equal(Result.Succeeded, result);
+            // Refused silently: no import dialog, no export save dialog, no message.
+            Assert.Empty(windows);
+            Assert.Null(LicenseManager.LastCheckDate);
+            Assert.Equal(before, new FilteredElementCollector(document).Count());
+        }
+
+        [Fact]
+        public void MissingManualShowsThePathItLookedFor()
+        {
+            var (_, commandData) = NewDocument();
+            string message = "";
+            List<string> windows = WindowsWhile(() => new OpenManualCommand().Execute(commandData, ref message, new ElementSet()));
+
+            string addinFolder = Path.GetDirectoryName(typeof(RevitLNK).Assembly.Location);
+            Assert.Contains(Directory.GetParent(addinFolder) + "\\Man\\" + ModelViewer.ResetLabel, Assert.Single(windows));
+        }
+
+        private const string HiddenFilter =
+            "The mapping import's file dialog takes a hidden filter (StringTable.ReadTextAt22774Length40, blank here), " +
+            "which OpenFileDialog refuses (MappingTable.ImportMappingFile); its extension, code page and first line are hidden too.";
+
+        // AES-256-CBC, PKCS7, Base64: the mapping file's format, with the key and IV the code reads.
+        private static string Encrypt(string text)
+        {
+            using (var aes = new AesManaged { KeySize = 256, BlockSize = 128, Mode = CipherMode.CBC, Padding = PaddingMode.PKCS7 })
+            {
+                aes.IV = Encoding.UTF8.GetBytes(StringTable.ReadTextAt3140Length32());
+                aes.Key = Encoding.UTF8.GetBytes(StringTable.ReadTextAt2860Length64());
+                byte[] plain = Encoding.UTF8.GetBytes(text);
+                return Convert.ToBase64String(aes.CreateEncryptor().TransformFinalBlock(plain, 0, plain.Length));
+            }
+        }
+
+        [Theory(Skip = HiddenFilter)]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void MappingImportTakesAPlainAndAnEncryptedTable(bool encrypted)
+        {
+            string table = ModelViewer.TopLabel + Environment.NewLine + "row";
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + (encrypted ? ".smz" : StringTable.ReadTextAt1692Length8()));
+            File.WriteAllText(file, encrypted ? Encrypt(table) : table, Encoding.GetEncoding(StringTable.Fragment3542Len18()));
+            var (_, commandData) = NewDocument();
+            string message = "";
+            Assert.Empty(WindowsWhile(() => new AuxiliaryCommand().Execute(commandData, ref message, new ElementSet()), file));
+            Assert.True(File.Exists(MappingTable.Folder_MappingTable + StringTable.й() + Path.GetFileName(file)));
+        }
+    }
+}
