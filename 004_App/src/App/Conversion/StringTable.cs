@@ -4013,11 +4013,5 @@ namespace App.Conversion {
 		internal static string з() {
 			return textEncoding.GetString(encodedBytes, 0, 0);
 		}
-		internal static string bou() {
-			return textEncoding.GetString(encodedBytes, 0, 0);
-		}
-		internal static string cdl() {
-			return textEncoding.GetString(encodedBytes, 0, 0);
-		}
 	}
 }
