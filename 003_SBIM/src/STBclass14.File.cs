@@ -291,7 +291,7 @@ public partial class STBclass14
     private string xmlReadAttributeString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string GetAttribute_STR(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string GetAttribute(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private string GetAttributeValue(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
+    private bool GetAttributeValue(XmlNode node, string attribute) => getNodeAttributeBoolean(node, attribute);
     private int 属性文字取得(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int XmlAttInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int xmlReadAttributeInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);

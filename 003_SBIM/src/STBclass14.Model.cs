@@ -920,7 +920,7 @@ public partial class STBclass14
 					public string name = "";
 					public double t;
 					public string type = "";
-					public string side = "";
+					public bool side;
 				}
 
 				public class StbSecRoll_T_Class : StbSecRoll_HTFields { }
@@ -1590,7 +1590,7 @@ public partial class STBclass14
 		public string name = "";
 		public double r1;
 		public double r2;
-		public string side = "";
+		public bool side;
 		public double t1;
 		public double t2;
 		public string type = "";
