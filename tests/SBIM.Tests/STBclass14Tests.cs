@@ -75,7 +75,18 @@ public class STBclass14Tests : IDisposable
             {
                 new Sections.StbSecSteel_Class.StbSecRoll_H_Class { name = "H-400x200x8x13", type = "H", A = 400, B = 200, t1 = 8, t2 = 13, r = 16 },
             },
+            // Back to back (side), as the exporter registers a double lipped channel.
+            StbSecRoll_LipC = new List<Sections.StbSecSteel_Class.StbSecRoll_LipC_Class>
+            {
+                new Sections.StbSecSteel_Class.StbSecRoll_LipC_Class { name = "2C-100x50x20x2.3", type = "2C", H = 100, A = 50, C = 20, t = 2.3, side = true },
+            },
         };
+        var wall = new STBclass14.StbModelClass.StbMembersClass.StbWall { id = 102, name = "W1", id_section = 202, kind_structure = "RC", StbNodeid_List = new List<STBclass14.StbNodeid> { new STBclass14.StbNodeid { id = 1 }, new STBclass14.StbNodeid { id = 2 }, new STBclass14.StbNodeid { id = 3 } } };
+        wall.StbOpens = new List<STBclass14.StbModelClass.StbMembersClass.StbWall.StbOpen>
+        {
+            new STBclass14.StbModelClass.StbMembersClass.StbWall.StbOpen { id = 103, id_section = 203, position_X = 500, position_Y = 300, length_X = 900, length_Y = 1200, rotate = 90 },
+        };
+        m.StbMembers.StbWalls = new List<STBclass14.StbModelClass.StbMembersClass.StbWall> { wall };
         return stb;
     }
 
@@ -117,6 +128,9 @@ public class STBclass14Tests : IDisposable
         // Steel shapes are written as StbSecRoll-H and read back by the steel reader.
         var h = Assert.Single(m.StbSections.StbSecSteel.StbSecRoll_H);
         Assert.Equal(new[] { 400.0, 200.0, 13.0 }, new[] { h.A, h.B, h.t2 });
+        Assert.True(Assert.Single(m.StbSections.StbSecSteel.StbSecRoll_LipC).side);
+        var open = Assert.Single(Assert.Single(m.StbMembers.StbWalls).StbOpens);
+        Assert.Equal(new[] { 500.0, 1200.0, 90.0 }, new[] { open.position_X, open.length_Y, open.rotate });
         // The section readers find every attribute and child the writers put out.
         Assert.Empty(stb.unknownList);
     }
