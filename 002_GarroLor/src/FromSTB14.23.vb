@@ -292,9 +292,9 @@ Partial Public Module FromSTB14
                         hasRight = True
                         Select Case isBeam
                             Case True
-                                xl(sec.LShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.LShape, J, L, Mesm)
                             Case False
-                                xk(sec.LShape, J, L, Mesm)
+                                断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -307,9 +307,9 @@ Partial Public Module FromSTB14
                         hasLeft = True
                         Select Case isBeam
                             Case True
-                                xl(sec.LShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.LShape, J, L, Mesm)
                             Case False
-                                xk(sec.LShape, J, L, Mesm)
+                                断面情報を作成(sec.LShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -320,9 +320,9 @@ Partial Public Module FromSTB14
                         hasCenter = True
                         Select Case isBeam
                             Case True
-                                xl(sec.CShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.CShape, J, L, Mesm)
                             Case False
-                                xk(sec.CShape, J, L, Mesm)
+                                断面情報を作成(sec.CShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -333,9 +333,9 @@ Partial Public Module FromSTB14
                         hasRight = True
                         Select Case isBeam
                             Case True
-                                xl(sec.RShape, J, L, Mesm)
+                                軸仮想の形状を定義(sec.RShape, J, L, Mesm)
                             Case False
-                                xk(sec.RShape, J, L, Mesm)
+                                断面情報を作成(sec.RShape, J, L, Mesm)
                         End Select
                         If Mesm <> "" Then
                             ConvCommon.ConvLog.SecLog.SecErrorMes = Mesm
@@ -372,9 +372,9 @@ Partial Public Module FromSTB14
                 Dim Mesm As String = ""
                 Select Case isBeam
                     Case True
-                        xl(sec.LShape, I, JIS, Mesm)
+                        軸仮想の形状を定義(sec.LShape, I, JIS, Mesm)
                     Case False
-                        xk(sec.LShape, I, JIS, Mesm)
+                        断面情報を作成(sec.LShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awh & Mesm
@@ -389,9 +389,9 @@ Partial Public Module FromSTB14
                 Dim Mesm As String = ""
                 Select Case isBeam
                     Case True
-                        xl(sec.RShape, I, JIS, Mesm)
+                        軸仮想の形状を定義(sec.RShape, I, JIS, Mesm)
                     Case False
-                        xk(sec.RShape, I, JIS, Mesm)
+                        断面情報を作成(sec.RShape, I, JIS, Mesm)
                 End Select
                 If Mesm <> "" Then
                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awi & Mesm
@@ -591,7 +591,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Rebuilds the bolted joint table for steel H beams from the model's joint list.
     ''' </summary>
-    Private Sub RebuildSteelBeamJoints()
+    Private Sub CheckGirderJoints()
         ' With no joints in the model, the routine leaves JobData.GJTSTA and xh exactly as they
         ' were.
         If ws.StbModel.StbJoints Is Nothing Then Exit Sub
