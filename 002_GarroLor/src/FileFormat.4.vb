@@ -291,8 +291,6 @@ Partial Public Class FileFormat
     Public Class WWWSTAxStructure
         ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
         Public 属性名 As String = ""
-        ''' <summary>Whether the wall is reported before an import (ConfirmConversion). The job file holds no column for it: False unless set.</summary>
-        Public 配置図表示 As Boolean
         Public Fugo As String
         Public KIND As String
         Public OIB As String
@@ -395,8 +393,6 @@ Partial Public Class FileFormat
     Public Class SSSSTAxStructure
         ''' <summary>The section's attribute name, which the add-in lists with the job's names before an import (CheckJobNames). The job file holds no column for it: "" unless set.</summary>
         Public 属性名 As String = ""
-        ''' <summary>Whether the slab is reported before an import (ConfirmConversion). The job file holds no column for it: False unless set.</summary>
-        Public 狼図表示 As Boolean
         Public Fugo As String
         Public SYU As String			'鋼材種類
         Public ATU As Double
