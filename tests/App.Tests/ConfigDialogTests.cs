@@ -12,11 +12,13 @@ namespace App.Tests
         private static FrmConfInitial DialogWithRanges()
         {
             var f = new FrmConfInitial();
-            // Labels as ConfigFormHandler.PopulateFromJob writes them.
-            object[] Labels(string prefix) => Enumerable.Range(1, 4).Select(n => (object)$"{prefix}{n}{StringTable.AxisIndexSeparator()}A{n}{StringTable.AxisLabelSuffix()}").ToArray();
-            foreach (var (combo, prefix) in new[] { (f.cmbXStart, StringTable.XAxisPrefix()), (f.cmbXEnd, StringTable.XAxisPrefix()), (f.cmbYStart, StringTable.YAxisPrefix()), (f.cmbYEnd, StringTable.YAxisPrefix()), (f.cmbLevelStart, StringTable.LevelPrefix()), (f.cmbLevelEnd, StringTable.LevelPrefix()) })
+            // Each label is read back as ParseComboIndex reads it: a one-character prefix, the
+            // number, then its separator. (PopulateFromJob joins its labels with other readers, all
+            // hidden: blank here, such a label has no separator and the parse throws.)
+            object[] labels = Enumerable.Range(1, 4).Select(n => (object)$"L{n}{StringTable.ReadTextAt592Length2()}A{n}").ToArray();
+            foreach (var combo in new[] { f.cmbXStart, f.cmbXEnd, f.cmbYStart, f.cmbYEnd, f.cmbLevelStart, f.cmbLevelEnd })
             {
-                combo.Items.AddRange(Labels(prefix));
+                combo.Items.AddRange(labels);
                 combo.SelectedIndex = 0;
             }
             return f;
@@ -36,6 +38,8 @@ namespace App.Tests
                 f.cmbXEnd.SelectedIndex = 0;
                 f.cmbYStart.SelectedIndex = 1;
                 f.cmbYEnd.SelectedIndex = 3;
+                f.cmbLevelStart.SelectedIndex = 2;
+                f.cmbLevelEnd.SelectedIndex = 1;
                 f.chkColumn.Checked = true;
                 f.chkBrace.Checked = true;
                 f.chkFootingBase.Checked = true;
@@ -52,15 +56,16 @@ namespace App.Tests
             Assert.Equal((1500.0, -300.0, 0.0), (s.Offset.X, s.Offset.Y, s.Offset.Z));
             Assert.Equal((true, false, false, false, false, false, true, false, true),
                 (s.IncludeColumn, s.IncludeMidColumn, s.IncludeFootingColumn, s.IncludeGirder, s.IncludeSmallBeam, s.IncludeWall, s.IncludeBrace, s.IncludeSlab, s.IncludeFootingBase));
-            // The conversion's placement test reads the same ranges (the level numbers are
-            // read back from the labels through a hidden separator, so the level range is taken as read).
-            Assert.True(FoundationBuilder.IsCellTupleAllowed((3, 4, s.DepthRange.Item1)));
-            Assert.False(FoundationBuilder.IsCellTupleAllowed((4, 4, s.DepthRange.Item1)));
-            Assert.False(FoundationBuilder.IsCellTupleAllowed((3, 1, s.DepthRange.Item1)));
+            Assert.Equal((2, 3), s.DepthRange);
+            // The conversion's placement test reads the same ranges.
+            Assert.True(FoundationBuilder.IsCellTupleAllowed((3, 4, 2)));
+            Assert.False(FoundationBuilder.IsCellTupleAllowed((4, 4, 2)));
+            Assert.False(FoundationBuilder.IsCellTupleAllowed((3, 1, 2)));
+            Assert.False(FoundationBuilder.IsCellTupleAllowed((3, 4, 4)));
 
             // With the range box off every member passes.
             s.IsEnabled = false;
-            Assert.True(FoundationBuilder.IsCellTupleAllowed((4, 1, s.DepthRange.Item1)));
+            Assert.True(FoundationBuilder.IsCellTupleAllowed((4, 1, 4)));
         }
 
         [Fact]

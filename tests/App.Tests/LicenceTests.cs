@@ -1,8 +1,6 @@
 using System;
 using System.IO;
 using App.Conversion;
-using Autodesk.Revit.DB;
-using Autodesk.Revit.UI;
 using DalraVik;
 using Xunit;
 
@@ -10,10 +8,12 @@ namespace App.Tests
 {
     // The licence check as the add-in makes it: SJapp.exe beside the add-in, run with the
     // challenge. The licence stays in force: the client stand-in refuses and no dongle is present.
+    // (JobStartTests runs the licensed commands to their refusal.)
     public class LicenceTests : IDisposable
     {
         private readonly string registry;
         private readonly string oldDirectory = Environment.CurrentDirectory;
+        private readonly string oldRegistry = Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH");
 
         public LicenceTests()
         {
@@ -35,6 +35,7 @@ namespace App.Tests
         public void Dispose()
         {
             Environment.CurrentDirectory = oldDirectory;
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", oldRegistry);
             Directory.Delete(registry, true);
         }
 
@@ -45,21 +46,6 @@ namespace App.Tests
             Assert.False(LicenseManager.CheckLicense());
             Assert.Null(LicenseManager.LastCheckDate);
             Assert.False(LicenseManager.HasSmzFeature);
-        }
-
-        [Fact]
-        public void InitialConversionStopsAtTheRefusal()
-        {
-            var document = new Document(new Autodesk.Revit.ApplicationServices.Application());
-            var commandData = new ExternalCommandData(new UIApplication(new UIDocument(document)));
-            string message = "";
-            Result result = Result.Failed;
-            // A check that let the run on would open the import dialog: none may open.
-            int dialogs = TestHost.CloseDialogsWhile(() => result = new InitialConversionCommand().Execute(commandData, ref message, new ElementSet()));
-            Assert.Equal(Result.Succeeded, result);
-            Assert.Equal(0, dialogs);
-            Assert.Equal(EnumTransType.初期変換, AppState.CurrentTransType);
-            Assert.Null(LicenseManager.LastCheckDate);
         }
     }
 }

@@ -9,7 +9,8 @@ namespace App.Tests
     public class MappingTableTests
     {
         private const string HiddenCodePage =
-            "The mapping file's code page name and its row keys are hidden strings (blank here): ReadCSV stops at Encoding.GetEncoding(\"\").";
+            "The mapping table's path (MappingTable.Folder_MappingTable, Fnam_MappingTable), code page name and row keys are hidden strings: "
+            + "blank here, the path holds NUL characters and ReadCSV would stop at Encoding.GetEncoding(\"\").";
 
         private static void WriteTable(params string[] rows)
         {
