@@ -81,7 +81,19 @@ namespace App.Project
         internal static ToolStripControlHost CreateModeHost(string text, bool isChecked, string toolTip)
         {
             var radio = new RadioButton { Text = text, Checked = isChecked, AutoSize = true, BackColor = System.Drawing.Color.Transparent };
-            return new ToolStripControlHost(radio) { ToolTipText = toolTip };
+            var host = new ToolStripControlHost(radio) { ToolTipText = toolTip };
+            // The mode buttons sit in one menu: checking one unchecks the others.
+            radio.CheckedChanged += (s, e) =>
+            {
+                if (radio.Checked && host.Owner != null)
+                {
+                    foreach (var other in host.Owner.Items.OfType<ToolStripControlHost>().Select(h => h.Control).OfType<RadioButton>().Where(r => r != radio))
+                    {
+                        other.Checked = false;
+                    }
+                }
+            };
+            return host;
         }
 
         /// <summary>
