@@ -20,6 +20,8 @@ internal static class Program
     [STAThread]
     private static int Main(string[] args)
     {
+        // Blank placeholder texts are NUL characters: printed as \0.
+        Console.SetOut(new NulWriter(Console.Out));
         List<string> commands = args.ToList();
         var files = new List<string>();
         for (int i = commands.IndexOf("--file"); i >= 0 && i + 1 < commands.Count; i = commands.IndexOf("--file"))
@@ -34,6 +36,15 @@ internal static class Program
         System.Diagnostics.Trace.AutoFlush = true;
         string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
         commands.Remove(addinPath);
+        // As Revit (on .NET 8) does for an add-in, what the add-in's assemblies ask for is taken
+        // from the add-in's folder by name, whatever version was asked for: resources name their
+        // reader's assembly (System.Resources.Extensions) at an older version than the one beside them.
+        if (addinPath != null)
+            AppDomain.CurrentDomain.AssemblyResolve += (sender, e) =>
+            {
+                string file = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(addinPath)), new AssemblyName(e.Name).Name + ".dll");
+                return File.Exists(file) ? Assembly.LoadFrom(file) : null;
+            };
         Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
         Type applicationType = addin == null ? null : LoadableTypes(addin).FirstOrDefault(t => typeof(IExternalApplication).IsAssignableFrom(t) && !t.IsAbstract);
         if (applicationType == null)
@@ -160,4 +171,17 @@ internal static class Program
 
     private static string Image(RibbonButton button) =>
         button.LargeImage is System.Windows.Media.Imaging.BitmapImage image && image.UriSource != null ? $", image {image.UriSource.LocalPath}" : "";
+}
+
+internal class NulWriter : TextWriter
+{
+    private readonly TextWriter inner;
+    internal NulWriter(TextWriter inner) { this.inner = inner; }
+    public override System.Text.Encoding Encoding => inner.Encoding;
+    public override void Write(char value)
+    {
+        if (value == '\0') inner.Write("\\0");
+        else inner.Write(value);
+    }
+    public override void Flush() => inner.Flush();
 }
