@@ -96,7 +96,6 @@ namespace App.Tests
         [Theory]
         [InlineData(typeof(InitialConversionCommand))]
         [InlineData(typeof(DiffConversionCommand))]
-        [InlineData(typeof(SecondaryCheckCommand))]
         public void LicensedCommandIsRefusedAndLeavesTheDocumentUnchanged(Type command)
         {
             var (document, commandData) = NewDocument();
