@@ -56,8 +56,7 @@ internal static class Program
 
         var application = (IExternalApplication)Activator.CreateInstance(applicationType);
         var controlled = new UIControlledApplication();
-        // Revit reports an application whose start throws and keeps what it added to the ribbon;
-        // it shuts down only an application that started.
+        // Revit reports an application whose start throws and keeps what it added to the ribbon.
         bool started = false;
         try
         {
@@ -96,7 +95,6 @@ internal static class Program
             foreach (Element element in elements) Console.WriteLine($"    {element}");
         }
 
-        if (!started) return 1;
         try
         {
             Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
@@ -106,7 +104,7 @@ internal static class Program
             Console.WriteLine($"{applicationType.FullName}.OnShutdown: failed: {e}");
             return 1;
         }
-        return 0;
+        return started ? 0 : 1;
     }
 
     private static Assembly FindAddin()
