@@ -96,6 +96,7 @@ namespace App.Tests
         [Theory]
         [InlineData(typeof(InitialConversionCommand))]
         [InlineData(typeof(DiffConversionCommand))]
+        [InlineData(typeof(SecondaryCheckCommand))]
         public void LicensedCommandIsRefusedAndLeavesTheDocumentUnchanged(Type command)
         {
             var (document, commandData) = NewDocument();
