@@ -36,6 +36,7 @@ internal static class Program
         System.Diagnostics.Trace.AutoFlush = true;
         string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
         commands.Remove(addinPath);
+        if (addinPath != null) addinPath = Path.GetFullPath(addinPath);
         // As Revit (on .NET 8) does for an add-in, what the add-in's assemblies ask for is taken
         // from the add-in's folder by name, whatever version was asked for: resources name their
         // reader's assembly (System.Resources.Extensions) at an older version than the one beside them.
@@ -53,6 +54,9 @@ internal static class Program
             return 2;
         }
         Console.WriteLine($"Add-in: {addin.Location}");
+        // The add-in finds SJapp.exe by cutting its own path at the last '\': on Linux that gives
+        // no folder at all, so the host runs in the add-in's folder.
+        Environment.CurrentDirectory = Path.GetDirectoryName(addin.Location);
 
         var application = (IExternalApplication)Activator.CreateInstance(applicationType);
         var controlled = new UIControlledApplication();
