@@ -234,9 +234,9 @@ namespace App.Conversion
             Grid.ZLevels.Add((JobData.JikuName.Zname[1], origin.Z));  // [0]はダミー
             for (var ix = 2; ix < JobData.JikuName.Zname.Length; ix++)  // RAXISは「１」から始まるのでX.KijunTuuとX.Xnameが同列
                 Grid.ZLevels.Add((JobData.JikuName.Zname[ix], Grid.ZLevels.Last().Item2 + JobData.KEI002.Zspan[ix - 1]));
-            // KKAI indexes ZLevels before any zero level is inserted, so this must run before the
-            // Insert below.
-            var GL = Grid.ZLevels[JobData.KEI001.KKAI].Item2 + JobData.KEI001.GL;  // KeiAxisの座標は建物レベルを「０」としている（-GLで調整）
+            // KKAI is the building level's number, from 1: it indexes ZLevels before any zero level
+            // is inserted, so this must run before the Insert below.
+            var GL = Grid.ZLevels[JobData.KEI001.KKAI - 1].Item2 + JobData.KEI001.GL;  // KeiAxisの座標は建物レベルを「０」としている（-GLで調整）
             for (int i = 0; i < Grid.ZLevels.Count; i++)
                 Grid.ZLevels[i] = (Grid.ZLevels[i].Item1, Grid.ZLevels[i].Item2 - GL);
 
