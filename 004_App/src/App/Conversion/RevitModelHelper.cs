@@ -41,7 +41,7 @@ namespace App.Conversion
             List<ViewFamilyType> viewFamilyTypes = new FilteredElementCollector(Document)
                 .OfClass(typeof(ViewFamilyType))
                 .OfType<ViewFamilyType>()
-                .Where(item => item.ViewFamily == ViewFamily.Legend).ToList();
+                .Where(item => item.ViewFamily == ViewFamily.FloorPlan).ToList();
             return viewFamilyTypes;
         }
         internal static List<Grid> GetGrids()
