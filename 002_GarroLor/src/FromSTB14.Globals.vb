@@ -35,6 +35,21 @@ Partial Public Module FromSTB14
             Return stb14
         End Get
     End Property
+    Private ReadOnly Property StbData As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property StbFile As STBclass14
+        Get
+            Return stb14
+        End Get
+    End Property
+    Private ReadOnly Property StbModel As STBclass14.StbModelClass
+        Get
+            Return stb14.StbModel
+        End Get
+    End Property
 
     ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
     Private wori As ConvData.NodeAxisInfo
@@ -53,6 +68,13 @@ Partial Public Module FromSTB14
             Return wori
         End Get
     End Property
+    ''' <summary>The grid points (ab.b.node) under the name StbToKeiNode gives them.</summary>
+    Private ReadOnly Property KeiPoint As ab.b.cf(,,)
+        Get
+            Return ab.b.node
+        End Get
+    End Property
+
     ' The node id to StbNodes index map that FromSTB14_Nodes fills (rimanNodeid), under the names the
     ' other files read it by.
     Private ReadOnly Property NodeIndexTable As Integer()
@@ -76,6 +98,16 @@ Partial Public Module FromSTB14
     ''' stay in the same order.
     ''' </summary>
     Private xh() As Integer
+    ''' <summary>
+    ''' When False, every placed beam takes the first-pass result and the mirror pass is
+    ''' skipped. No file sets it.
+    ''' </summary>
+    Private xf As Boolean
+    Private ReadOnly Property isMirrorUse As Boolean
+        Get
+            Return xf
+        End Get
+    End Property
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
     Private xd As Integer
 
@@ -113,7 +145,7 @@ Partial Public Module FromSTB14
     Private g_aryColumnBase() As ColumnBasexStructure
     Private g_aryColumnBaseUser() As ColumnBasexStructure
     ''' <summary>Bar diameter to its 1-based position in BasicTool.RebarDiameterList.</summary>
-    Private g_aryRebar() As Integer
+    Friend g_aryRebar() As Integer
     Private g_aryNewkabe() As NewKabe
     Friend g_HasKozai_asParts As Boolean
     Friend g_HasHighBar_asParts As Boolean
@@ -162,6 +194,15 @@ Partial Public Module FromSTB14
     End Enum
     Private Enum eJoints_STA
         Column_Girder = 8
+    End Enum
+
+    ''' <summary>
+    ''' The figure codes of a column section's StbSecFigure.StbSecFigureType: 1 a rectangle, 2 a
+    ''' circle (FromSTB14.15 reads 2 as a pipe column).
+    ''' </summary>
+    Private Enum STBSecFigureType
+        Rect = 1
+        Circle = 2
     End Enum
 
     ''' <summary>Which column-base table is read: the common one or the user's own.</summary>

@@ -3,14 +3,21 @@ Option Explicit On
 
 Imports GarroLor.FileFormat
 
-' The steps OnStb14Clicked calls after the job header is written (ReadEotSystem01's WriteKEI001) that
-' no built file holds. Each names where its work stands: a routine of a FromSTB14 file still in
-' GarroLor.vbproj's LeftOut group (join it there and drop the line here), or no file at all. None is
-' reached here: the run stops at WriteKEI001, whose SQL is hidden (see the README).
+' The steps OnStb14Clicked calls that no built file holds. Each names where its work stands: a
+' routine of a FromSTB14 file still in GarroLor.vbproj's LeftOut group (join it there and drop it
+' here), or no file at all. None is reached: the import stops before them, at the hidden work-file
+' pattern (Mono) or at WriteKEI001's hidden SQL (see the README).
 Partial Public Module FromSTB14
 
-    ''' <summary>A wall piece of the wall conversion (FromSTB14.39-.43, .54).</summary>
+    ''' <summary>
+    ''' A wall outline of the wall conversion (FromSTB14.39-.43, .54): its corner node ids and each
+    ''' corner's offset, in the order of the file's node list.
+    ''' </summary>
     Friend Class bq
+        Public id() As Integer
+        Public offset_x() As Double
+        Public offset_y() As Double
+        Public offset_z() As Double
     End Class
 
     Private Function NotJoined(ByVal name As String, ByVal where As String) As Exception
@@ -18,7 +25,7 @@ Partial Public Module FromSTB14
     End Function
 
     ' Steps before WriteKEI001 whose work neither a file nor their callers show (no arguments, no
-    ' result, no table named): they do nothing here, and the README names them.
+    ' result, no table named): they do nothing, and the README names them.
     Private Sub SystemTable2JobData(ByVal tableFileName As String)
     End Sub
     Private Sub CalcMatrix()
@@ -52,9 +59,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
-    End Sub
-    Private Sub TblConv_NKANA(ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure)
-        Throw NotJoined("TblConv_NKANA", "FromSTB14.42 xk(wallCount, wallData) (parapets, same parameters)")
     End Sub
     Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodangBraceVee", "no file holds it")
