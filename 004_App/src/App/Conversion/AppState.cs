@@ -59,8 +59,6 @@ namespace App.Conversion
             internal double Tolerance;
             internal App.Project.MemberRegistry.ReportBuilder Changes = new App.Project.MemberRegistry.ReportBuilder();
             internal bool IncludeSameLevel;
-            internal bool h;
-            internal string bky = "";
 
             internal bool IsCompareTarget(EnumBuzai buzai)
             {

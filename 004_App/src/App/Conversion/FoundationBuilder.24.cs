@@ -104,16 +104,14 @@ namespace App.Conversion
 							switch (num2)
 							{
 								case 0:
-									// Format "yyyy/mm/dd" uses mm, which is minutes in .NET, not
-									// month.
-									text = Path.GetFileName(AppState.Settings.Name) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/mm/dd_HH:mm");
+									text = Path.GetFileName(AppState.Settings.Name) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/MM/dd_HH:mm");
 									parameter.Set(text);
 									break;
 								case 1:
-									parameter.Set(AppState.Settings.Offset.X.ToString() + "_" + AppState.Settings.Offset.Y.ToString());
+									parameter.Set(AppState.Settings.Offset.X.ToString() + "," + AppState.Settings.Offset.Y.ToString());
 									break;
 								case 2:
-									parameter.Set((AppState.Settings.h ? "DB" : "XML") + "_" + AppState.Settings.bky);
+									parameter.Set((AppState.Settings.ShowTitle ? "DB" : "XML") + "," + AppState.Settings.Title);
 									break;
 								case 3:
 									parameter.Set(CommonHelpers.AssemblyVersion);
@@ -533,11 +531,11 @@ namespace App.Conversion
 				{
 					text2 = string.Format("F{0}", ashiba);
 				}
-				bool h = AppState.Settings.h;
+				bool h = AppState.Settings.ShowTitle;
 				if (h)
 				{
-					// In DB mode the bky text is stripped from the floor label.
-					text2 = text2.Replace(AppState.Settings.bky, "");
+					// In DB mode the title text is stripped from the floor label.
+					text2 = text2.Replace(AppState.Settings.Title, "");
 				}
 				text += text2;
 			}
