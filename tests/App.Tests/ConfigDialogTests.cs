@@ -92,5 +92,31 @@ namespace App.Tests
             Assert.False(s.IsCompareTarget(EnumBuzai.柱));
             Assert.Equal((true, false, true, false), (s.Changes.IncludeNames, s.Changes.IncludeFlags, s.Changes.IncludeDetails, s.Changes.IncludeSmz));
         }
+
+        [Fact]
+        public void SelectAllTouchesOnlyTheOfferedMembersAndOkWantsOne()
+        {
+            AppState.CurrentTransType = EnumTransType.初期変換;
+            AppState.Settings = new AppState.MemberSettings { Name = "before" };
+            using (var f = DialogWithRanges())
+            {
+                // The job offers columns and girders only.
+                foreach (var box in new[] { f.chkMidColumn, f.chkFootingColumn, f.chkSmallBeam, f.chkWall, f.chkBrace, f.chkSlab, f.chkFootingBase })
+                {
+                    box.Enabled = false;
+                }
+                ConfigFormHandler.SetAllCheckBoxes(f, true);
+                Assert.True(f.chkColumn.Checked && f.chkGirder.Checked);
+                Assert.False(f.chkWall.Checked);
+                Assert.True(f.grpGirderChecks.Enabled);
+                Assert.False(f.grpBeamChecks.Enabled);
+
+                // OK with nothing chosen: a message, and the dialog stays open unread.
+                ConfigFormHandler.SetAllCheckBoxes(f, false);
+                Assert.Equal(1, TestHost.CloseDialogsWhile(() => ConfigFormHandler.ConfirmAndClose(f)));
+                Assert.NotEqual(System.Windows.Forms.DialogResult.OK, f.DialogResult);
+                Assert.Equal("before", AppState.Settings.Name);
+            }
+        }
     }
 }
