@@ -57,7 +57,8 @@ namespace App.Conversion
             internal bool CheckJoint;
             internal bool CheckFixture;
             internal double Tolerance;
-            internal App.Project.MemberRegistry.ReportBuilder Changes = new App.Project.MemberRegistry.ReportBuilder();
+            // The difference options (set by the dialog or the exporter for difference runs only).
+            internal App.Project.MemberRegistry.ReportBuilder Changes;
             internal bool IncludeSameLevel;
             internal bool h;
             internal string bky = "";
