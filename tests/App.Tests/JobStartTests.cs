@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using System.Security.Cryptography;
-using System.Text;
 using System.Windows.Forms;
 using App.Conversion;
 using App.Project;
@@ -43,10 +41,9 @@ namespace App.Tests
             target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target)
             ?? target.GetType().BaseType?.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target);
 
-        // Runs the action as a user at the screen: a file dialog is given the file to pick (as Mono
-        // draws it), any other modal window is closed. Gives back each window's text (a message
-        // box's message).
-        private static List<string> WindowsWhile(Action action, string pick = null)
+        // Runs the action as a user at the screen: each modal window is closed. Gives back each
+        // window's text (a message box's message).
+        private static List<string> WindowsWhile(Action action)
         {
             var texts = new List<string>();
             using (var timer = new Timer { Interval = 200 })
@@ -55,13 +52,6 @@ namespace App.Tests
                 {
                     foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
                     {
-                        if (pick != null && Field(form, "owner") is FileDialog dialog)
-                        {
-                            ((ComboBox)Field(dialog, "fileNameComboBox")).Text = pick;
-                            ((Button)Field(dialog, "openSaveButton")).PerformClick();
-                            pick = null;
-                            continue;
-                        }
                         texts.Add(Field(form, "msgbox_text") as string ?? form.Text);
                         form.Close();
                     }
@@ -121,36 +111,6 @@ namespace App.Tests
 
             string addinFolder = Path.GetDirectoryName(typeof(RevitLNK).Assembly.Location);
             Assert.Contains(Directory.GetParent(addinFolder) + "\\Man\\" + ModelViewer.ResetLabel, Assert.Single(windows));
-        }
-
-        private const string HiddenFilter =
-            "The mapping import's file dialog takes a hidden filter (StringTable.ReadTextAt22774Length40, blank here), " +
-            "which OpenFileDialog refuses (MappingTable.ImportMappingFile); its extension, code page and first line are hidden too.";
-
-        // AES-256-CBC, PKCS7, Base64: the mapping file's format, with the key and IV the code reads.
-        private static string Encrypt(string text)
-        {
-            using (var aes = new AesManaged { KeySize = 256, BlockSize = 128, Mode = CipherMode.CBC, Padding = PaddingMode.PKCS7 })
-            {
-                aes.IV = Encoding.UTF8.GetBytes(StringTable.ReadTextAt3140Length32());
-                aes.Key = Encoding.UTF8.GetBytes(StringTable.ReadTextAt2860Length64());
-                byte[] plain = Encoding.UTF8.GetBytes(text);
-                return Convert.ToBase64String(aes.CreateEncryptor().TransformFinalBlock(plain, 0, plain.Length));
-            }
-        }
-
-        [Theory(Skip = HiddenFilter)]
-        [InlineData(false)]
-        [InlineData(true)]
-        public void MappingImportTakesAPlainAndAnEncryptedTable(bool encrypted)
-        {
-            string table = ModelViewer.TopLabel + Environment.NewLine + "row";
-            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + (encrypted ? ".smz" : StringTable.ReadTextAt1692Length8()));
-            File.WriteAllText(file, encrypted ? Encrypt(table) : table, Encoding.GetEncoding(StringTable.Fragment3542Len18()));
-            var (_, commandData) = NewDocument();
-            string message = "";
-            Assert.Empty(WindowsWhile(() => new AuxiliaryCommand().Execute(commandData, ref message, new ElementSet()), file));
-            Assert.True(File.Exists(MappingTable.Folder_MappingTable + StringTable.й() + Path.GetFileName(file)));
         }
     }
 }

@@ -11,7 +11,8 @@ namespace App.Conversion
     internal static class AppState
     {
         internal static EnumTransType CurrentTransType;
-        internal static bool IsAzs;
+        // The two 梓 transfer types (the export to the outside review program and its update).
+        internal static bool IsAzs => CurrentTransType == EnumTransType.梓_２次部材検討 || CurrentTransType == EnumTransType.梓_差分更新;
         internal static bool IsTalsator;
         internal static MemberSettings Settings = new MemberSettings();
         internal static FileOptions Options = new FileOptions();
