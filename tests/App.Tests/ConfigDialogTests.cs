@@ -113,7 +113,7 @@ namespace App.Tests
 
                 // OK with nothing chosen: a message, and the dialog stays open unread.
                 ConfigFormHandler.SetAllCheckBoxes(f, false);
-                Assert.Equal(1, TestHost.CloseDialogsWhile(() => ConfigFormHandler.ConfirmAndClose(f)));
+                Assert.Single(TestHost.CloseDialogsWhile(() => ConfigFormHandler.ConfirmAndClose(f)));
                 Assert.NotEqual(System.Windows.Forms.DialogResult.OK, f.DialogResult);
                 Assert.Equal("before", AppState.Settings.Name);
             }

@@ -71,7 +71,7 @@ namespace App.Tests
 
             bool ran = false;
             // Any window here is an error message: none may open.
-            Assert.Equal(0, TestHost.CloseDialogsWhile(() =>
+            Assert.Empty(TestHost.CloseDialogsWhile(() =>
             {
                 ran = FrameBuilder.TryImportModel();
                 DetailCollector.ResetBoxes();

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using App.Conversion;
 using App.Project;
@@ -37,31 +36,6 @@ namespace App.Tests
             return (document, new ExternalCommandData(new UIApplication(new UIDocument(document))));
         }
 
-        private static object Field(object target, string name) =>
-            target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target)
-            ?? target.GetType().BaseType?.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(target);
-
-        // Runs the action as a user at the screen: each modal window is closed. Gives back each
-        // window's text (a message box's message).
-        private static List<string> WindowsWhile(Action action)
-        {
-            var texts = new List<string>();
-            using (var timer = new Timer { Interval = 200 })
-            {
-                timer.Tick += (s, e) =>
-                {
-                    foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
-                    {
-                        texts.Add(Field(form, "msgbox_text") as string ?? form.Text);
-                        form.Close();
-                    }
-                };
-                timer.Start();
-                action();
-            }
-            return texts;
-        }
-
         [Fact]
         public void StartupBuildsThePulldownWithTheSixCommands()
         {
@@ -93,7 +67,7 @@ namespace App.Tests
             int before = new FilteredElementCollector(document).Count();
             string message = "";
             Result result = Result.Failed;
-            List<string> windows = WindowsWhile(() => result = ((IExternalCommand)Activator.CreateInstance(command)).Execute(commandData, ref message, new ElementSet()));
+            List<string> windows = TestHost.CloseDialogsWhile(() => result = ((IExternalCommand)Activator.CreateInstance(command)).Execute(commandData, ref message, new ElementSet()));
 
             Assert.Equal(Result.Succeeded, result);
             // Refused silently: no import dialog, no export save dialog, no message.
@@ -107,7 +81,7 @@ namespace App.Tests
         {
             var (_, commandData) = NewDocument();
             string message = "";
-            List<string> windows = WindowsWhile(() => new OpenManualCommand().Execute(commandData, ref message, new ElementSet()));
+            List<string> windows = TestHost.CloseDialogsWhile(() => new OpenManualCommand().Execute(commandData, ref message, new ElementSet()));
 
             string addinFolder = Path.GetDirectoryName(typeof(RevitLNK).Assembly.Location);
             Assert.Contains(Directory.GetParent(addinFolder) + "\\Man\\" + ModelViewer.ResetLabel, Assert.Single(windows));

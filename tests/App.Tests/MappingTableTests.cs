@@ -15,9 +15,8 @@ namespace App.Tests
             LicenseManager.ResetFeatureFlags();
             AppState.Settings = new AppState.MemberSettings();
             bool built = true;
-            int logs = TestHost.CloseDialogsWhile(() => built = MappingTable.BuildMappings(EnumTransType.初期変換));
+            Assert.Single(TestHost.CloseDialogsWhile(() => built = MappingTable.BuildMappings(EnumTransType.初期変換)));
             Assert.False(built);
-            Assert.Equal(1, logs);
             Assert.Single(LogBuilder.entries);
         }
     }

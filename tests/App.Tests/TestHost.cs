@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -23,26 +25,27 @@ namespace App.Tests
         }
 
         /// <summary>
-        /// Runs the action and closes each modal window it opens (a log or a dialog), so a test
-        /// ends where the code would wait for the user. Returns how many windows were closed.
+        /// Runs the action and closes each modal window it opens (a log, a dialog or a message
+        /// box), so a test ends where the code would wait for the user. Gives back each window's
+        /// text (a message box's message, as Mono's message box holds it).
         /// </summary>
-        internal static int CloseDialogsWhile(Action action)
+        internal static List<string> CloseDialogsWhile(Action action)
         {
-            int closed = 0;
+            var texts = new List<string>();
             using (var timer = new Timer { Interval = 200 })
             {
                 timer.Tick += (s, e) =>
                 {
                     foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
                     {
-                        closed++;
+                        texts.Add(form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(form) as string ?? form.Text);
                         form.Close();
                     }
                 };
                 timer.Start();
                 action();
             }
-            return closed;
+            return texts;
         }
     }
 }
