@@ -3,9 +3,10 @@
 // command named on the command line by full class name (as Revit runs a command an .addin manifest
 // names) on one stand-in document, prints what each returned and what the document then holds,
 // and shuts the application down (OnShutdown).
-// Usage: RevitHost [ADD-IN.dll] [Namespace.CommandClass ...]
+// Usage: RevitHost [ADD-IN.dll] [--answer] [--file PATH ...] [Namespace.CommandClass ...]
 // Without a .dll argument the add-in is the assembly next to RevitHost.exe that holds an external
-// application.
+// application. With --answer (or any --file) nobody needs to be at the screen: each window the
+// add-in opens is printed and answered (Dialogs.cs), a file dialog with the next --file given.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -19,9 +20,32 @@ internal static class Program
     [STAThread]
     private static int Main(string[] args)
     {
+        // Blank placeholder texts are NUL characters: printed as \0.
+        Console.SetOut(new NulWriter(Console.Out));
         List<string> commands = args.ToList();
+        var files = new List<string>();
+        for (int i = commands.IndexOf("--file"); i >= 0 && i + 1 < commands.Count; i = commands.IndexOf("--file"))
+        {
+            files.Add(commands[i + 1]);
+            commands.RemoveRange(i, 2);
+        }
+        if (commands.Remove("--answer") | files.Count > 0) Dialogs.Answer(files, Console.Out);
+        // What the add-in traces (the exceptions its commands log and swallow) is shown, as
+        // Revit's debug output would.
+        System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.TextWriterTraceListener(Console.Out) { IndentSize = 2 });
+        System.Diagnostics.Trace.AutoFlush = true;
         string addinPath = commands.FirstOrDefault(a => a.EndsWith(".dll", StringComparison.OrdinalIgnoreCase));
         commands.Remove(addinPath);
+        if (addinPath != null) addinPath = Path.GetFullPath(addinPath);
+        // As Revit (on .NET 8) does for an add-in, what the add-in's assemblies ask for is taken
+        // from the add-in's folder by name, whatever version was asked for: resources name their
+        // reader's assembly (System.Resources.Extensions) at an older version than the one beside them.
+        if (addinPath != null)
+            AppDomain.CurrentDomain.AssemblyResolve += (sender, e) =>
+            {
+                string file = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(addinPath)), new AssemblyName(e.Name).Name + ".dll");
+                return File.Exists(file) ? Assembly.LoadFrom(file) : null;
+            };
         Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
         Type applicationType = addin == null ? null : LoadableTypes(addin).FirstOrDefault(t => typeof(IExternalApplication).IsAssignableFrom(t) && !t.IsAbstract);
         if (applicationType == null)
@@ -30,11 +54,24 @@ internal static class Program
             return 2;
         }
         Console.WriteLine($"Add-in: {addin.Location}");
+        // The add-in finds SJapp.exe by cutting its own path at the last '\': on Linux that gives
+        // no folder at all, so the host runs in the add-in's folder.
+        Environment.CurrentDirectory = Path.GetDirectoryName(addin.Location);
 
         var application = (IExternalApplication)Activator.CreateInstance(applicationType);
         var controlled = new UIControlledApplication();
-        Console.WriteLine($"{applicationType.FullName}.OnStartup: {application.OnStartup(controlled)}");
-        PrintRibbon(controlled);
+        // Revit reports an application whose start throws and keeps what it added to the ribbon.
+        bool started = false;
+        try
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnStartup: {application.OnStartup(controlled)}");
+            started = true;
+        }
+        catch (Exception e)
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnStartup: failed: {e}");
+        }
+        PrintRibbon(controlled, addin);
 
         var document = new Document(new Autodesk.Revit.ApplicationServices.Application());
         var commandData = new ExternalCommandData(new UIApplication(new UIDocument(document)));
@@ -62,8 +99,16 @@ internal static class Program
             foreach (Element element in elements) Console.WriteLine($"    {element}");
         }
 
-        Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
-        return 0;
+        try
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnShutdown: {application.OnShutdown(controlled)}");
+        }
+        catch (Exception e)
+        {
+            Console.WriteLine($"{applicationType.FullName}.OnShutdown: failed: {e}");
+            return 1;
+        }
+        return started ? 0 : 1;
     }
 
     private static Assembly FindAddin()
@@ -95,16 +140,16 @@ internal static class Program
         }
     }
 
-    private static void PrintRibbon(UIControlledApplication controlled)
+    private static void PrintRibbon(UIControlledApplication controlled, Assembly addin)
     {
         foreach (RibbonPanel panel in controlled.GetRibbonPanels())
         {
             Console.WriteLine($"Ribbon panel \"{panel.Name}\"");
-            PrintItems(panel.GetItems(), "  ");
+            PrintItems(panel.GetItems(), "  ", addin);
         }
     }
 
-    private static void PrintItems(IEnumerable<RibbonItem> items, string indent)
+    private static void PrintItems(IEnumerable<RibbonItem> items, string indent, Assembly addin)
     {
         foreach (RibbonItem item in items)
         {
@@ -115,10 +160,12 @@ internal static class Program
                     break;
                 case PulldownButton pulldown:
                     Console.WriteLine($"{indent}Pulldown \"{pulldown.Name}\" \"{pulldown.ItemText}\" tooltip \"{pulldown.ToolTip}\"{Image(pulldown)}");
-                    PrintItems(pulldown.GetItems(), indent + "  ");
+                    PrintItems(pulldown.GetItems(), indent + "  ", addin);
                     break;
                 case PushButton button:
-                    Console.WriteLine($"{indent}Button \"{button.Name}\" \"{button.ItemText}\" -> {button.ClassName} in {Path.GetFileName(button.AssemblyName)}, tooltip \"{button.ToolTip}\"{Image(button)}");
+                    // Revit runs a button's command by its class name in its assembly: say when there is none.
+                    bool found = Path.GetFullPath(button.AssemblyName ?? "") == addin.Location && addin.GetType(button.ClassName ?? "") != null;
+                    Console.WriteLine($"{indent}Button \"{button.Name}\" \"{button.ItemText}\" -> {button.ClassName} in {Path.GetFileName(button.AssemblyName)}{(found ? "" : " (no such class there)")}, tooltip \"{button.ToolTip}\"{Image(button)}");
                     break;
             }
         }
@@ -126,4 +173,17 @@ internal static class Program
 
     private static string Image(RibbonButton button) =>
         button.LargeImage is System.Windows.Media.Imaging.BitmapImage image && image.UriSource != null ? $", image {image.UriSource.LocalPath}" : "";
+}
+
+internal class NulWriter : TextWriter
+{
+    private readonly TextWriter inner;
+    internal NulWriter(TextWriter inner) { this.inner = inner; }
+    public override System.Text.Encoding Encoding => inner.Encoding;
+    public override void Write(char value)
+    {
+        if (value == '\0') inner.Write("\\0");
+        else inner.Write(value);
+    }
+    public override void Flush() => inner.Flush();
 }

@@ -18,6 +18,7 @@ namespace DalraVik
         /// Drops Z to project the point onto the XY plane at elevation zero.
         /// </summary>
         public static XYZ ToXY(this XYZ point) => new(point.X, point.Y, 0);
+        public static System.Collections.Generic.List<XYZ> ToXY(this System.Collections.Generic.List<XYZ> points) => points.ConvertAll(ToXY);
 
         /// <summary>
         /// Degrees to radians; 180 becomes Math.PI.
@@ -29,6 +30,7 @@ namespace DalraVik
         /// The cast to float can lose precision on large coordinates.
         /// </summary>
         public static System.Drawing.PointF ToPoint(this XYZ point) => new((float)point.X, (float)point.Y);
+        public static string ToStr(this object value) => value?.ToString() ?? "";
         public static string ToText(this XYZ point) => $"({point.X:F4},{point.Y:F4},{point.Z:F4})";
     }
 }

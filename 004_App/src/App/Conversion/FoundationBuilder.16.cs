@@ -1,5 +1,5 @@
 using App.Project;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 using System.Collections.Generic;
@@ -28,7 +28,7 @@ namespace App.Conversion
 
             // The kind selects the column mapping: RC, S, or SRC for every other kind.
             DalraVik.EnumMappingBuzai j2 =
-                j == DalraVik.EnumKind.RC ? DalraVik.EnumMappingBuzai.柱RC : j == DalraVik.EnumKind.S ? DalraVik.EnumMappingBuzai.柱S : DalraVik.EnumMappingBuzai.柱SRC;
+                j == DalraVik.EnumKind.RC ? DalraVik.EnumMappingBuzai.RC柱 : j == DalraVik.EnumKind.S ? DalraVik.EnumMappingBuzai.S柱 : DalraVik.EnumMappingBuzai.SRC柱;
 
             // The lookup throws when the family has no mapping for this column kind.
             MappingTable.MappingEntry j3 = MappingTable.MappingsByFamily[(h, j2)];
@@ -47,10 +47,10 @@ namespace App.Conversion
             j4 = DiffCommon.EnumParamType.部材のXY座標;
 
             // 座標
-            j1s.Add(new ParamEntry(StringTable.Ζ(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.eok(i[0].ToXY()), GeometryFuncs.GeometryUtils.eok(i[1].ToXY()) }, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.Ζ(), new DiffCommon.Vector3D[] { GeometryFuncs.GeometryUtils.ToVector3D(i[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(i[1].ToXY()) }, j4, j, false, false, true));
 
             // 座標(編集可能)
-            j1s.Add(new ParamEntry(StringTable.ү(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(i[0]), GeometryFuncs.GeometryUtils.eok(i[1]) }, j4, j, true, false, false));
+            j1s.Add(new ParamEntry(StringTable.ү(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(i[0]), GeometryFuncs.GeometryUtils.ToVector3D(i[1]) }, j4, j, true, false, false));
 
             // 座標見上
             j1s.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(g), j4, j, true, false, false));
@@ -65,8 +65,8 @@ namespace App.Conversion
 
             int j6 = FindLevelIndexById(g.get_Parameter(ColumnTopLevelParam).AsElementId());
 
-            j1s.Add(new ParamEntry(StringTable.е(), MemberRegistry.Summaries[j5].aep, j4, j, false, false, true));
-            j1s.Add(new ParamEntry(StringTable.LookupText280(), MemberRegistry.Summaries[j6].aep, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.е(), MemberRegistry.Summaries[j5].Key, j4, j, false, false, true));
+            j1s.Add(new ParamEntry(StringTable.LookupText280(), MemberRegistry.Summaries[j6].Key, j4, j, false, false, true));
             j1s.Add(new ParamEntry(StringTable.Fragment11468Len20(), j5, j4, j, true, false, false));
             j1s.Add(new ParamEntry(StringTable.Fragment11318Len20(), j6, j4, j, true, false, false));
             j1s.Add(new ParamEntry(StringTable.Fragment11688Len20(), RevitModelHelper.GetParameterNumber(g, ColumnBaseOffsetParam, false), j4, j, false, false, true));
@@ -210,11 +210,11 @@ namespace App.Conversion
 
                     MemberRegistry.ParamValue k1 = j5.Find(DelegateCache.Instance.IsCtmKind);
 
-                    MemberRegistry.ParamValue k2 = j5.Find(DelegateCache.Instance.IsEtaKind);
+                    MemberRegistry.ParamValue etaValue = j5.Find(DelegateCache.Instance.IsEtaKind);
 
-                    List<Autodesk.Revit.DB.XYZ> k3s = (List<Autodesk.Revit.DB.XYZ>)k2.Value;
+                    List<Autodesk.Revit.DB.XYZ> k3s = (List<Autodesk.Revit.DB.XYZ>)etaValue.Value;
 
-                    List<Autodesk.Revit.DB.XYZ> k4s = (List<Autodesk.Revit.DB.XYZ>)k2.Args[0];
+                    List<Autodesk.Revit.DB.XYZ> k4s = (List<Autodesk.Revit.DB.XYZ>)etaValue.Args[0];
 
                     List<Autodesk.Revit.DB.XYZ> k5s = ((List<DiffCommon.Vector3D>)j8.Value).Select(DelegateCache.Instance.ConvertDiffPointToXyz).ToList();
 
@@ -262,7 +262,7 @@ namespace App.Conversion
 
                             // The setting chooses whether the rebuilt column is hosted on the
                             // edited base level or the previous one.
-                            int m1 = AppState.Settings.bkz.aei ? (int)j9.Value : (int)j9.Args[0];
+                            int m1 = AppState.Settings.Changes.IncludeFlags ? (int)j9.Value : (int)j9.Args[0];
 
                             Autodesk.Revit.DB.Level m2 = RevitModelHelper.Levels[m1];
 
@@ -390,12 +390,12 @@ namespace App.Conversion
 
                 // The family entry is looked up after a possible type change so the mapping
                 // follows the instance's current family.
-                DalraVik.EnumFamily k2 = FindFamilyByMapping(j2.Symbol.FamilyName, j1 == true ? DalraVik.EnumMappingBuzai.柱RC : DalraVik.EnumMappingBuzai.柱S);
+                DalraVik.EnumFamily k2 = FindFamilyByMapping(j2.Symbol.FamilyName, j1 == true ? DalraVik.EnumMappingBuzai.RC柱 : DalraVik.EnumMappingBuzai.S柱);
 
-                MappingTable.MappingEntry k3 = MappingTable.MappingsByFamily[(k2, j1 == true ? DalraVik.EnumMappingBuzai.柱RC : DalraVik.EnumMappingBuzai.柱S)];
+                MappingTable.MappingEntry k3 = MappingTable.MappingsByFamily[(k2, j1 == true ? DalraVik.EnumMappingBuzai.RC柱 : DalraVik.EnumMappingBuzai.S柱)];
 
                 // 判定、または移動
-                if (j7 == true || g.IsSizeChanged == true || AppState.Settings.bkz.aeh == true)
+                if (j7 == true || g.IsSizeChanged == true || AppState.Settings.Changes.IncludeNames == true)
                 {
                     // 座標が変更されているか、他の画面で座標が変更になった場合
 
@@ -499,7 +499,7 @@ namespace App.Conversion
                         // 自動採番された部材、それ以外
                         j0.Instance = j2;
                         // Otherwise the stored record decides: an added record writes both marks,
-                        // a linked record writes the section mark, and the act flag writes the
+                        // a linked record writes the section mark, and a fixed record writes the
                         // steel mark. With no record, neither mark is written.
                         MemberRegistry.MemberRecord j13 = MemberRegistry.Records.Find(j0.MatchesTypeName);
 
@@ -516,7 +516,7 @@ namespace App.Conversion
                                 {
                                     j11 = true;
                                 }
-                                if (j13.act == true)
+                                if (j13.IsFixed == true)
                                 {
                                     j12 = true;
                                 }
@@ -559,7 +559,7 @@ namespace App.Conversion
         private static bool ExportBeamStructures(DalraVik.FrmProgressBar g)
         {
             // 取込む場合
-            if (AppState.Settings.bkp == true)
+            if (AppState.Settings.IncludeGirder == true)
             {
                 var h1s = FrameBuilder.Members.Where(DelegateCache.Instance.SelectGir).ToList();
                 int h2 = h1s.Count;
@@ -628,7 +628,7 @@ namespace App.Conversion
             }
 
             // 取込む場合
-            if (AppState.Settings.bkq == true)
+            if (AppState.Settings.IncludeSmallBeam == true)
             {
                 // 小梁取込み対象の明細
                 var s1s = FrameBuilder.Members.Where(DelegateCache.Instance.SelectBeam).ToList();

@@ -3,7 +3,7 @@ using DiffCommon;
 using DalraVik;
 using App.Project;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using System.Collections.Generic;
 using XYZ = Autodesk.Revit.DB.XYZ;
 using static DalraVik.Ext;
@@ -17,7 +17,7 @@ namespace App.Conversion {
             // framing, so the member is logged as an error and skipped before any element is
             // created. The tolerance is converted with Tomm so it compares in the same unit as
             // BasePoint.
-            if (start.BasePoint.DistanceTo(end.BasePoint) < Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
+            if (start.BasePoint.DistanceTo(end.BasePoint) < Ext.Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
             {
                 LogBuilder.entries.Add(new LogBuilder.LogEntry(EnumLogType.エラー, StringTable.LookupText278(),
                     buzaiFugo, ""));
@@ -26,14 +26,14 @@ namespace App.Conversion {
             // The result is discarded and only the end level is used for placement. Keep the call
             // unless FindLevel is known to have no side effects, since it may create or register
             // the start level.
-            FindLevel(FrameBuilder.Grid.bwx[start.GridIndex.Item3 - 1].Item1);
+            FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
             // GridIndex.Item3 is 1-based, so a story index of 0 would read before the start of
             // bwx.
             var level = FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind, EnumMappingBuzai.壁)];
 
             //ファミリ取得.
             var familyElement = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
@@ -54,11 +54,11 @@ namespace App.Conversion {
             // before CreateBracedFraming uses them.
             RevitModelHelper.Document.Regenerate();
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             //配置
-            var instance = RevitModelHelper.CreateBracedFraming(symbol, Toft(startPoint), Toft(endPoint), Toft(start.AdjustedPoint), Toft(end.AdjustedPoint), level, isLate);
+            var instance = RevitModelHelper.CreateBracedFraming(symbol, Ext.Toft(startPoint), Ext.Toft(endPoint), Ext.Toft(start.AdjustedPoint), Ext.Toft(end.AdjustedPoint), level, isLate);
 
             //回転.
             if (rotation != 0)
@@ -66,7 +66,7 @@ namespace App.Conversion {
                 // Rotation is only written when it is non-zero, so unrotated beams keep the
                 // family's default bend angle. The value is converted from degrees to radians for
                 // the API.
-                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), ToRad(rotation), true, false, false);
+                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), Ext.ToRad(rotation), true, false, false);
             }
 
             //配置情報を登録.
@@ -163,13 +163,13 @@ namespace App.Conversion {
                 // so a cantilever tip that lies off any grid is never indexed.
                 var noGrid = familyKind == EnumFamily.RC梁ハンチ付Plus || familyKind == EnumFamily.RC梁ハンチ付Minus || familyKind == EnumFamily.RC梁右跳出梁 || familyKind == EnumFamily.RC梁左跳出梁;
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, true, false, false);
             }
 
-            if (AppState.Settings.A)
+            if (AppState.Settings.IsDetailed)
             {
                 // EndZ deliberately repeats the start story as StartZ does; don't change it to end
                 // without checking how DetailCollector consumes the boxes.
@@ -207,18 +207,18 @@ namespace App.Conversion {
         internal static void PlaceSteelBeam(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, EnumBuzai buzai, string buzaiFugo, double haunchStart, double haunchEnd,
             double length, int startOpening, int endOpening,(int,double,int,double) joints, GGGSTAxStructure axis,  EnumFamily familyKind, EnumOCI oci, bool isLate, bool labelFlag, double rotation, double offset)
         {
-            if (start.BasePoint.DistanceTo(end.BasePoint) < Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
+            if (start.BasePoint.DistanceTo(end.BasePoint) < Ext.Tomm(RevitModelHelper.Document.Application.ShortCurveTolerance))
             {
                 LogBuilder.entries.Add(new LogBuilder.LogEntry(EnumLogType.エラー, StringTable.LookupText278(),
                     buzaiFugo, ""));
                 return;
             }
-            FindLevel(FrameBuilder.Grid.bwx[start.GridIndex.Item3 - 1].Item1);
+            FindLevel(FrameBuilder.Grid.ZLevels[start.GridIndex.Item3 - 1].Item1);
             var level = FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind,isLate ? EnumMappingBuzai.StudWall後打ち: EnumMappingBuzai.StudWall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind,EnumMappingBuzai.壁)];
 
             //ファミリ.
             var familyElement = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
@@ -232,9 +232,9 @@ namespace App.Conversion {
 
             RevitModelHelper.Document.Regenerate();
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
 
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             // The end points are shifted for rotation and offset before the beam is created. The
             // returned kind is needed after creation to set the z-justification.
@@ -242,7 +242,7 @@ namespace App.Conversion {
 
             //配置
             var instance = RevitModelHelper.CreateBracedFraming(symbol, 
-                Toft(startPoint), Toft(endPoint), Toft(start.AdjustedPoint), Toft(end.AdjustedPoint), level, isLate);
+                Ext.Toft(startPoint), Ext.Toft(endPoint), Ext.Toft(start.AdjustedPoint), Ext.Toft(end.AdjustedPoint), level, isLate);
 
             //角度補正.
             if (rotation != 0)
@@ -250,7 +250,7 @@ namespace App.Conversion {
                 // Justification is set before the bend angle so the rotated section pivots about
                 // the intended reference.
                 ApplyZJustification(rotateKind, instance);
-                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), ToRad(rotation), true, false, false);
+                RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), Ext.ToRad(rotation), true, false, false);
             }
 
             //配置情報を登録.
@@ -314,11 +314,11 @@ namespace App.Conversion {
                 var noGrid = familyKind == EnumFamily.S梁右跳出梁H || familyKind == EnumFamily.S梁右跳出梁BH || familyKind == EnumFamily.S梁左跳出梁H ||
                     familyKind == EnumFamily.S梁左跳出梁BH;
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, true, false, false);
 
-                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, true, false, false);
-                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, true, false, false);
+                SetMappedParameters(instance, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, true, false, false);
             }
 
             // Stud and top-connection parameters exist only under the Smz feature. Late members
@@ -385,7 +385,7 @@ namespace App.Conversion {
             // The XY entry uses the supplied points, not the instance's location; the actual
             // endpoints are added separately in the next entry.
             result.Add(new ParamEntry(StringTable.Ζ(),
-                new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(points[0].ToXY()), GeometryFuncs.GeometryUtils.eok(points[1].ToXY()) }, paramType, kind, false, false, true));
+                new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, paramType, kind, false, false, true));
             result.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(instance), paramType, kind, true, false, false));
 
             //共通
@@ -409,7 +409,7 @@ namespace App.Conversion {
             // The level index comes from the base-level element. The import side resolves it by
             // name, so both must point to the same Summaries slot.
             var levelIndex = FindLevelIndexById(instance.get_Parameter(BuiltInParameter.FAMILY_BASE_LEVEL_PARAM).AsElementId());
-            result.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelIndex].aep, paramType, kind, true, false, false));
+            result.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelIndex].Key, paramType, kind, true, false, false));
             result.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelIndex, paramType, kind, true, false, false));
 
             result.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, paramType, kind, false, false, true));
@@ -524,10 +524,10 @@ namespace App.Conversion {
             // The result is discarded, as in PlaceRcBeam; keep it in place so any side effects
             // stay the same on both paths.
             FindLevel(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
 
             //部材タイプ取得.
-            var mapping = MappingTable.MappingsByFamily[(familyKind, isLate ? EnumMappingBuzai.Wall後打ち : EnumMappingBuzai.Wall早打ち)];
+            var mapping = MappingTable.MappingsByFamily[(familyKind, EnumMappingBuzai.壁)];
 
             var kind = EnumKind.RC;
 
@@ -535,8 +535,8 @@ namespace App.Conversion {
             // BuildBeamParams reads back from the instance.
             rotation = rotation * -1;
 
-            var startPoint = GeometryFuncs.GeometryUtils.ld(start.BasePoint);
-            var endPoint = GeometryFuncs.GeometryUtils.ld(end.BasePoint);
+            var startPoint = GeometryFuncs.GeometryUtils.CopyPoint(start.BasePoint);
+            var endPoint = GeometryFuncs.GeometryUtils.CopyPoint(end.BasePoint);
 
             var paramType = DiffCommon.EnumParamType.部材の符号;
             // This uses the same type-name rule as placement: an orientation-free label plus the
@@ -548,7 +548,7 @@ namespace App.Conversion {
             AddEntry(result, StringTable.Έ(), axis.Fugo, paramType, kind, true, false, false);
 
             paramType = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(result, StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.eok(startPoint.ToXY()), GeometryFuncs.GeometryUtils.eok(endPoint.ToXY()) }, paramType, kind, false, true, false);
+            AddEntry(result, StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(startPoint.ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(endPoint.ToXY()) }, paramType, kind, false, true, false);
 
             //共通
             AddMappedEntry(result, mapping, StringTable.Fragment12862Len14(), (isLate ? StringTable.В() : StringTable.Б()) + StringTable.LookupText279() +
@@ -560,10 +560,10 @@ namespace App.Conversion {
             {
                 var noGrid = familyKind == EnumFamily.RC梁ハンチ付Plus || familyKind == EnumFamily.RC梁ハンチ付Minus || familyKind == EnumFamily.RC梁右跳出梁 || familyKind == EnumFamily.RC梁左跳出梁;
 
-                AddMappedEntry(result, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[start.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.bww[start.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.bwv[end.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
-                AddMappedEntry(result, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.bww[end.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10322Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[start.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10230Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[start.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment10202Len12(), noGrid ? "" : FrameBuilder.Grid.XAxes[end.GridIndex.Item1 - 1].Item1, paramType, kind, false, true, false);
+                AddMappedEntry(result, mapping, StringTable.Fragment9984Len12(), noGrid ? "" : FrameBuilder.Grid.YAxes[end.GridIndex.Item2 - 1].Item1, paramType, kind, false, true, false);
             }
 
             //ハンチ長
@@ -584,9 +584,9 @@ namespace App.Conversion {
             // The level index is resolved by the end story's name, which matches the level
             // PlaceRcBeam assigns.
             int levelIndex = FindLevelIndexByName(
-                FrameBuilder.Grid.bwx[end.GridIndex.Item3 - 1].Item1);
+                FrameBuilder.Grid.ZLevels[end.GridIndex.Item3 - 1].Item1);
             AddEntry(result, StringTable.Fragment8606Len20(), levelIndex, paramType, kind, true, false, false);
-            AddEntry(result, StringTable.д(), MemberRegistry.Summaries[levelIndex].aem, paramType, kind, true, false, false);
+            AddEntry(result, StringTable.д(), MemberRegistry.Summaries[levelIndex].Key, paramType, kind, true, false, false);
             AddEntry(result, StringTable.Fragment8474Len14(), startPoint.Z, paramType, kind, false, true, false);
             AddEntry(result, StringTable.Fragment8360Len14(), endPoint.Z, paramType, kind, false, true, false);
 

@@ -46,7 +46,7 @@ namespace App.Conversion
 
             data = DiffCommon.EnumParamType.部材のXY座標;
             // 座標
-            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryUtils.eok(points[0].ToXY()), GeometryUtils.eok(points[1].ToXY()) }, data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, data, EnumKind.no, false, false, true));
 
             // 中心線表示
             props.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(family), data, EnumKind.no, true, false, false));
@@ -61,7 +61,7 @@ namespace App.Conversion
             // FindLevelIndexById gives an index into MemberRegistry.Summaries that is also stored
             // so the update can look up RevitModelHelper.Levels.
             int levelID = FindLevelIndexById(family.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM).AsElementId());
-            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].aep, data, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
+            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].Key, data, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
             props.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelID, data, EnumKind.no, true, false, false));
             // 入力始端レベル
             props.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, data, EnumKind.no, false, false, true));
@@ -89,8 +89,8 @@ namespace App.Conversion
             if (!elm.Elements.Any()) return;
             wk.FamilyInstance = (FamilyInstance)elm.Elements[0];
             var mntul = elm.Params;
-            var name = mntul.Find(m => m.aed == StringTable.ҝ());
-            var symbol = mntul.Find(m => m.aed == StringTable.Fragment4054Len8());
+            var name = mntul.Find(m => m.Name == StringTable.ҝ());
+            var symbol = mntul.Find(m => m.Name == StringTable.Fragment4054Len8());
 
             bool isMove = false;
 
@@ -101,14 +101,14 @@ namespace App.Conversion
             #region 始終端を移動
             if (elm.IsSizeChanged || elm.IsParamChanged)
             {
-                var pt = mntul.Find(m => m.aed == StringTable.Ζ());
-                var mLevelSta = mntul.Find(m => m.aed == StringTable.Fragment8474Len14());
-                var mLevelEnd = mntul.Find(m => m.aed == StringTable.Fragment8360Len14());
+                var pt = mntul.Find(m => m.Name == StringTable.Ζ());
+                var mLevelSta = mntul.Find(m => m.Name == StringTable.Fragment8474Len14());
+                var mLevelEnd = mntul.Find(m => m.Name == StringTable.Fragment8360Len14());
 
                 // Args[0] holds the previous values and Value the current ones; these points
                 // combine the previous plan points with the previous start and end levels.
-                var ptSta = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].eot() + XYZ.BasisZ * (double)mLevelSta.Args[0];
-                var ptEnd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].eot() + XYZ.BasisZ * (double)mLevelEnd.Args[0];
+                var ptSta = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)mLevelSta.Args[0];
+                var ptEnd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)mLevelEnd.Args[0];
                 var pts = new List<XYZ> { ptSta, ptEnd };
 
                 XYZ ptSt;
@@ -117,13 +117,13 @@ namespace App.Conversion
                 // parameter change, so each part changes independently.
                 if (elm.IsSizeChanged)
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Value)[0].eot();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Value)[1].eot();
+                    ptSt = ((List<DiffCommon.Vector3D>)pt.Value)[0].ToXYZ();
+                    ptEd = ((List<DiffCommon.Vector3D>)pt.Value)[1].ToXYZ();
                 }
                 else
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].eot();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].eot();
+                    ptSt = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ();
+                    ptEd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ();
                 }
                 if (elm.IsParamChanged)
                 {
@@ -136,15 +136,15 @@ namespace App.Conversion
                     ptEd = ptEd + XYZ.BasisZ * (double)mLevelEnd.Args[0];
                 }
                 var ptsOld = new List<XYZ> { ptSt, ptEd };
-                var ptLevel = mntul.Find(m => m.aed == StringTable.Η());
+                var ptLevel = mntul.Find(m => m.Name == StringTable.Η());
                 var ptOldME = (List<XYZ>)ptLevel.Value;
                 var ptOld = (List<XYZ>)ptLevel.Args[0];
-                var iLevel = mntul.Find(m => m.aed == StringTable.Fragment8606Len20());
+                var iLevel = mntul.Find(m => m.Name == StringTable.Fragment8606Len20());
                 // The level index follows the same rule as the levels: new only when parameters
                 // changed.
                 var iLevelValue = elm.IsParamChanged ? (int)iLevel.Value : (int)iLevel.Args[0];
                 var level = RevitModelHelper.Levels[iLevelValue];
-                var l = mntul.Find(m => m.aed == StringTable.ң());
+                var l = mntul.Find(m => m.Name == StringTable.ң());
                 var mValue = (string)l.Value;
                 var mValueOld = (string)l.Args[0];
                 // The structural flag follows the new usage value only on a size change.
@@ -175,7 +175,7 @@ namespace App.Conversion
                             , level
                             , isSt);
                     // コメント
-                    var cmts = mntul.Find(m => m.aed == StringTable.Θ());
+                    var cmts = mntul.Find(m => m.Name == StringTable.Θ());
                     RevitModelHelper.SetParameterValue(wk.FamilyInstance.LookupParameter(StringTable.Θ()), cmts.ValueOutput, true, false, false);
 
                     isMove = true;
@@ -193,7 +193,7 @@ namespace App.Conversion
             // a moved instance keeps its bend angle.
             if (isMove || elm.IsAdded)
             {
-                var aa = mntul.Find(m => m.aed == StringTable.Ҝ());
+                var aa = mntul.Find(m => m.Name == StringTable.Ҝ());
                 double ang;
                 if (isMove)
                 {
@@ -241,7 +241,7 @@ namespace App.Conversion
             }
             if (updated)
             {
-                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter((BuiltInParameter)(-1005500)), mntul.Find(m => m.aed == StringTable.Λ())?.ValueOutput, true, false, true);
+                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter((BuiltInParameter)(-1005500)), mntul.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
             }
             #endregion
         }
@@ -255,10 +255,10 @@ namespace App.Conversion
             FrmProgressBar frmP
             )
         {
-            // Walls are built only when the setting is on; members flagged bwz are skipped.
-            if (AppState.Settings.bkr)
+            // Walls are built only when the setting is on.
+            if (AppState.Settings.IncludeWall)
             {
-                var target = FrameBuilder.Members.Where(a => !a.bwz).ToList();
+                var target = FrameBuilder.Members.Where(a => a.IsWall).ToList();
                 var steelsNum = target.Count;
 
                 frmP.progressBar.Maximum = steelsNum;
@@ -267,11 +267,11 @@ namespace App.Conversion
 
                     frmP.AdvanceProgress(index + 1, FormatCountText(StringTable.ReadTextAt7804Length6(), index + 1, steelsNum), "", "");
 
-                    // Opening names come from the wall table for wall members and from the other
+                    // Opening GUIDs come from the wall table for wall members and from the other
                     // table otherwise, both indexed by the section index.
                     var points = steel.MemberType == EnumBuzai.壁
-                        ? GarroLor.JobData.WWhai[steel.SectionIndex].Open.Remove0().Select(a => a.Name).ToList()
-                        : GarroLor.JobData.XWhai[steel.SectionIndex].Open.Remove0().Select(a => a.Name).ToList();
+                        ? GarroLor.JobData.WWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList()
+                        : GarroLor.JobData.XWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList();
                     try
                     {
                         BuildWall(
@@ -303,11 +303,11 @@ namespace App.Conversion
         {
             // Walls whose grid extent has no cell in range are not built.
             if (!AnyCellInRange(
-                pts.Min(p => p.bya.Item1)
-                , pts.Max(p => p.bya.Item1)
-                , pts.Min(p => p.bya.Item2)
-                , pts.Max(p => p.bya.Item2)
-                , pts.Min(p => p.bya.Item3)
+                pts.Min(p => p.GridIndex.Item1)
+                , pts.Max(p => p.GridIndex.Item1)
+                , pts.Min(p => p.GridIndex.Item2)
+                , pts.Max(p => p.GridIndex.Item2)
+                , pts.Min(p => p.GridIndex.Item3)
                 , false))
             {
                 return;
@@ -321,10 +321,10 @@ namespace App.Conversion
                 , out int startLevelID
                 )) { LogPlacementWarning(startLevelID, cmt, EnumBuzai.壁); return; }
             // Level indexes of zero are excluded and the rest are one-based, hence the minus one.
-            var minEle = pts.Where(a => a.bya.Item3 != 0).Min(p => p.bya.Item3);
-            var startLevel = FindLevel(FrameBuilder.Grid.bwx[minEle - 1].Item1);
-            var maxEle = pts.Where(a => a.bya.Item3 != 0).Max(p => p.bya.Item3);
-            var endLevel = FindLevel(FrameBuilder.Grid.bwx[maxEle - 1].Item1);
+            var minEle = pts.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
+            var startLevel = FindLevel(FrameBuilder.Grid.ZLevels[minEle - 1].Item1);
+            var maxEle = pts.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3);
+            var endLevel = FindLevel(FrameBuilder.Grid.ZLevels[maxEle - 1].Item1);
             // 壁の線分
             var crvs = new List<Curve>();
             for (int i = 0; i < pts.Count; i++)
@@ -413,8 +413,8 @@ namespace App.Conversion
                 {
                     // Each opening corner is the midpoint of two solid vertices shifted by the
                     // global offset; e.g. points 1 and 5 at Z 0 and 200 give Z 100.
-                    var p1 = ((it.Points[1].ToXYZ() + it.Points[5].ToXYZ()) / 2) + AppState.Settings.bkt;
-                    var p2 = ((it.Points[3].ToXYZ() + it.Points[7].ToXYZ()) / 2) + AppState.Settings.bkt;
+                    var p1 = ((it.Points[1].ToXYZ() + it.Points[5].ToXYZ()) / 2) + AppState.Settings.Offset;
+                    var p2 = ((it.Points[3].ToXYZ() + it.Points[7].ToXYZ()) / 2) + AppState.Settings.Offset;
 
                     try
                     {
@@ -440,13 +440,13 @@ namespace App.Conversion
         {
             var props = new List<ParamEntry>();
             // 選択するタイプ
-            var level = points.Where(a => a.bya.Item3 != 0).Min(p => p.bya.Item3);
-            var plb = FrameBuilder.Grid.bwx[level - 1];
+            var level = points.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
+            var plb = FrameBuilder.Grid.ZLevels[level - 1];
             var data = DiffCommon.EnumParamType.部材の符号;
             AddEntry(props, StringTable.Fragment4054Len8(), BuildLabel(raId, level, false, EnumOCI.no), data, EnumKind.no, false, true, false);
             // 座標
             data = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryUtils.eok(a.BasePoint)).ToList(), data, EnumKind.no, false, true, false);
+            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryFuncs.GeometryUtils.ToVector3D(a.BasePoint)).ToList(), data, EnumKind.no, false, true, false);
             // 開口部 複数用
             var ops = new List<DiffCommon.Vector3D[]>();
             foreach (var pt in openings)
@@ -458,14 +458,14 @@ namespace App.Conversion
                 {
                     // Same opening corners as in BuildWall, so recorded parameters match the built
                     // openings.
-                    var p1 = (GeometryUtils.eok(it.Points[1].ToXYZ()) + GeometryUtils.eok(it.Points[5].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
-                    var p2 = (GeometryUtils.eok(it.Points[3].ToXYZ()) + GeometryUtils.eok(it.Points[7].ToXYZ())) / 2 + GeometryUtils.eok(AppState.Settings.bkt);
+                    var p1 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[1].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[5].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
+                    var p2 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[3].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[7].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
                     ops.Add(new DiffCommon.Vector3D[2] { p1, p2 });
                 }
             }
             props.Add(new ParamEntry(StringTable.ө(), null, data, EnumKind.no, false, false, false));
             AddEntry(props, StringTable.Ι(), ops, data, EnumKind.no, false, false, false);
-            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.bya.Item3 != 0).Max(p => p.bya.Item3), data, EnumKind.no, false, false, false);
+            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3), data, EnumKind.no, false, false, false);
             // 階
             data = DiffCommon.EnumParamType.部材のレベル;
             AddEntry(props, StringTable.г(), plb.Item1, data, EnumKind.no, false, true, false);

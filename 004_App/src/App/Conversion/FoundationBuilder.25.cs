@@ -1,7 +1,7 @@
 using App.Project;
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 
@@ -1028,12 +1028,12 @@ namespace App.Conversion
 			/// </summary>
 			internal XYZ ConvertDiffPointToXyz(DiffCommon.Vector3D @as)
 			{
-				return @as.ToRevitXyz();
+				return @as.ToXYZ();
 			}
 
 			internal XYZ ConvertDiffPointToXyzAlternate(DiffCommon.Vector3D @as)
 			{
-				return @as.ToRevitXyz();
+				return @as.ToXYZ();
 			}
 		}
 	}

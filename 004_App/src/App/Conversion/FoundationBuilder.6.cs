@@ -1,14 +1,15 @@
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using static GarroLor.JobData;
-using static DalraVik.ExtEnumText;
+using static DiffCommon.ExtEnumText;
 using static DalraVik.VALDANIAExt;
 using Element = Autodesk.Revit.DB.Element;
+using DiffCommon;
 
 namespace App.Conversion
 {
@@ -212,7 +213,7 @@ namespace App.Conversion
                                                                     // 1 and OsaeS does not match; this is an equality of
                                                                     // the two conditions. A null haiS always gives the
                                                                     // plain RollC family.
-                                                                    bool flag24 = haiS != null && ((haiS.Ho == 1L && haiS.OsaeS == StringTable.Е()) || (haiS.Ho != 1L && haiS.OsaeS != StringTable.Е()));
+                                                                    bool flag24 = haiS != null && ((haiS.Ho == 1L && haiS.StartPressing == StringTable.Е()) || (haiS.Ho != 1L && haiS.StartPressing != StringTable.Е()));
                                                                     if (flag24)
                                                                     {
                                                                         result = EnumFamily.S梁RollCL;
@@ -334,10 +335,10 @@ namespace App.Conversion
         private static bool HasUnobstructedSolids(string haiGuid)
         {
             bool result = true;
-            // Matching is by suffix on the trimmed LGuid, so the first record whose id ends with
+            // Matching is by suffix on the trimmed GUID, so the first record whose id ends with
             // haiGuid wins. Find returns null when nothing matches, and that null is handled on
             // the next line.
-            var plgR = GarroLor.JobData.PolygonArray.Remove0().ToList().Find((Polygon3DArrayxStructure r) => r.LGuid.Trim().EndsWith(haiGuid));
+            var plgR = GarroLor.JobData.PolygonArray.Remove0().ToList().Find((Polygon3DArrayxStructure r) => r.GUID.Trim().EndsWith(haiGuid));
             var flag = plgR == null || plgR.SolidNum != 2;
             if (!flag)
             {
@@ -348,11 +349,11 @@ namespace App.Conversion
                     bool flag2 = rpolygon3DSolid.PointNum == 8;
                     if (flag2)
                     {
-                        List<XYZ> toList = (from o in rpolygon3DSolid.Points select o.Xyz()).ToList();
+                        List<XYZ> toList = (from o in rpolygon3DSolid.Points select o.ToXYZ()).ToList();
                         // Points are read at indices 1 to 8, which is also 1-based. Each point is
                         // compared with the one four places later, so 1 with 5, 2 with 6, 3 with 7
                         // and 4 with 8, pairing the first four points with the last four.
-                        bool flag3 = GeometryFuncs.GeometryUtils.lc(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.lc(toList[4], toList[8], 1.0);
+                        bool flag3 = GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[4], toList[8], 1.0);
                         if (flag3)
                         {
                             return false;
@@ -374,7 +375,7 @@ namespace App.Conversion
             var getText = BuildLabel(text, kaCurrent, isCom, enumoci);
             // The indexer throws KeyNotFoundException if the table has no entry for this family
             // and mapping kind pair.
-            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, isAriS ? EnumMappingBuzai.配筋BUZAI稼動小 : EnumMappingBuzai.配筋BUZAI)];
+            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
             bool flag2 = familySymbol == null;
@@ -554,7 +555,7 @@ namespace App.Conversion
         {
             var text = stb.Fugo.Trim();
             var getText = BuildLabel(text, kaCurrent, isCom, enumoci);
-            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, isAriS ? EnumMappingBuzai.鉄骨stand小 : EnumMappingBuzai.鉄骨stand)];
+            var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
             bool flag2 = familySymbol == null;
@@ -631,7 +632,7 @@ namespace App.Conversion
                         // The three radius parameters are forced to 0 only when the placed type
                         // really belongs to this BH family's mapped family. This overrides the
                         // GetRR values written above.
-                        bool flag3 = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, isAriS ? EnumMappingBuzai.鉄骨stand小 : EnumMappingBuzai.鉄骨stand)].FamilyName == familySymbol.FamilyName;
+                        bool flag3 = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, enumFamily3.GetMappintBuzai(isAriS))].FamilyName == familySymbol.FamilyName;
                         if (flag3)
                         {
                             SetMappedParameters(familySymbol, mappingS, StringTable.Е(), 0, true, false, false);

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Autodesk.Revit.DB;
 using GarroLor;
-using GarroLor.FileFormat;
+using static GarroLor.FileFormat;
 using DalraVik;
 using DiffCommon;
 
@@ -141,10 +141,10 @@ namespace App.Conversion
             internal void ShiftByOrigin()
             {
                 // Shifts every point by the same origin offset that BuildGrid used for the axes.
-                Point += AppState.Settings.bkt;
-                BasePoint += AppState.Settings.bkt;
+                Point += AppState.Settings.Offset;
+                BasePoint += AppState.Settings.Offset;
                 if (AdjustedPoint != null)
-                    AdjustedPoint += AppState.Settings.bkt;
+                    AdjustedPoint += AppState.Settings.Offset;
             }
         }
         #endregion
@@ -159,7 +159,7 @@ namespace App.Conversion
             var ok = true;
             try
             {
-                BuildGrid(AppState.Settings.bkt);
+                BuildGrid(AppState.Settings.Offset);
                 CollectMembers();
             }
             catch (Exception e)
@@ -234,9 +234,9 @@ namespace App.Conversion
             Grid.ZLevels.Add((JobData.JikuName.Zname[1], origin.Z));  // [0]はダミー
             for (var ix = 2; ix < JobData.JikuName.Zname.Length; ix++)  // RAXISは「１」から始まるのでX.KijunTuuとX.Xnameが同列
                 Grid.ZLevels.Add((JobData.JikuName.Zname[ix], Grid.ZLevels.Last().Item2 + JobData.KEI002.Zspan[ix - 1]));
-            // KKAI indexes ZLevels before any zero level is inserted, so this must run before the
-            // Insert below.
-            var GL = Grid.ZLevels[JobData.KEI001.KKAI].Item2 + JobData.KEI001.GL;  // KeiAxisの座標は建物レベルを「０」としている（-GLで調整）
+            // KKAI is the building level's number, from 1: it indexes ZLevels before any zero level
+            // is inserted, so this must run before the Insert below.
+            var GL = Grid.ZLevels[JobData.KEI001.KKAI - 1].Item2 + JobData.KEI001.GL;  // KeiAxisの座標は建物レベルを「０」としている（-GLで調整）
             for (int i = 0; i < Grid.ZLevels.Count; i++)
                 Grid.ZLevels[i] = (Grid.ZLevels[i].Item1, Grid.ZLevels[i].Item2 - GL);
 
@@ -371,13 +371,13 @@ namespace App.Conversion
                     XYZ pSTxyz, pEDxyz;
                     VALDANIAExt.GetColumnCenters(poly3D, sta, j == 0, out pSTxyz, out pEDxyz, item.Joint.Flag == 1);
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     // 格納
                     XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
                     // When the node points coincide within the tolerance, the section centres are
                     // used as the adjusted points.
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = pSTxyz;
                         eXyzp = pEDxyz;
@@ -448,11 +448,11 @@ namespace App.Conversion
                     XYZ pSTxyz, pEDxyz;
                     VALDANIAExt.GetColumnCenters(poly3D, sta, j == 0, out pSTxyz, out pEDxyz, false);
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     // 格納
                     XYZ sXyzp = pSTxyz; XYZ eXyzp = pEDxyz;
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = sXyz;
                         eXyzp = eXyz;
@@ -519,11 +519,11 @@ namespace App.Conversion
                 XYZ pSTxyz, pEDxyz;
                 VALDANIAExt.GetColumnCenters(poly3D, sta, true, out pSTxyz, out pEDxyz, false);
 
-                var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                 // 格納
                 XYZ sXyzp = sXyz; XYZ eXyzp = eXyz;
-                if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                 {
                     sXyzp = pSTxyz;
                     eXyzp = pEDxyz;
@@ -606,14 +606,14 @@ namespace App.Conversion
 
                     var kind = j == 0 ? EnumKind.RC : EnumKind.S;
 
-                    var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                     XYZ sta, ed;
                     JobLoader.GetPinPoints(poly3D, VALDANIAExt.GetStartPinFix(key), VALDANIAExt.GetEndPinFix(key), kind, out sta, out ed, false);
 
                     XYZ sXyzp = startXyz; XYZ eXyzp = endXyz;
-                    if (GeometryFuncs.GeometryUtils.lc(sXyzp, eXyzp, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(sXyzp, eXyzp, 1))
                     {
                         sXyzp = sta;
                         eXyzp = ed;
@@ -705,8 +705,8 @@ namespace App.Conversion
 
                     var kind = j == 0 ? EnumKind.RC : EnumKind.S;
                     JobLoader.GetPinPoints(poly3D, VALDANIAExt.GetKobuStartPinFix(item), VALDANIAExt.GetKobuEndPinFix(item), kind, out XYZ startPos, out XYZ endPos, false);
-                    List<Polygon3DArrayxStructure> startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                    List<Polygon3DArrayxStructure> endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    List<Polygon3DArrayxStructure> startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    List<Polygon3DArrayxStructure> endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).ToList().Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                     // Small beams are created with no adjusted points, so the beam pass resolves
                     // them.
@@ -762,13 +762,13 @@ namespace App.Conversion
                 if (poly3D == null) continue;
 
                 VALDANIAExt.GetBraceCenters(poly3D, sta, out XYZ startPos, out XYZ endPos);
-                var startCos = poly3D.Connect.Remove0().Where(_ => _.BUI == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
-                var endCos = poly3D.Connect.Remove0().Where(_ => _.BUI != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var startCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                var endCos = poly3D.Connect.Remove0().Where(_ => _.PartIndex != 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
 
                 XYZ sXyzp = startXyz; XYZ eXyzp = endXyz;
                 // The argument order is reversed here compared with the other members. The
                 // coincidence test is assumed symmetric.
-                if (GeometryFuncs.GeometryUtils.lc(eXyzp, sXyzp, 1))
+                if (GeometryFuncs.GeometryUtils.IsAlmostEqual(eXyzp, sXyzp, 1))
                 {
                     sXyzp = startPos;
                     eXyzp = endPos;
@@ -834,7 +834,7 @@ namespace App.Conversion
                     if (idZ == -1)
                         idZ = 1;
                     var pos = VALDANIAExt.Pos(node);
-                    var cos = poly3D.Connect.Remove0().Where(_ => _.BUI == n + 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var cos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == n + 1).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     nodes.Add((idX, idY, idZ, pos, cos));
                 }
                 if (failed || points.Count != nodes.Count) continue;
@@ -895,7 +895,7 @@ namespace App.Conversion
                     if (idZ == -1)
                         idZ = 1;
                     var pos = VALDANIAExt.Pos(node);
-                    var cos = poly3D.Connect.Remove0().Where(_ => _.BUI == n).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
+                    var cos = poly3D.Connect.Remove0().Where(_ => _.PartIndex == n).Select(_ => JobData.PolygonArray[_.ConnectHaiRec]).ToList();
                     nodes.Add((idX, idY, idZ, pos, cos));
                 }
                 if (failed) continue;
@@ -906,7 +906,7 @@ namespace App.Conversion
                 {
                     for (int b = a + 1; b < nodes.Count; b++)
                     {
-                        if (GeometryFuncs.GeometryUtils.lc(nodes[a].Pos, nodes[b].Pos, 1))
+                        if (GeometryFuncs.GeometryUtils.IsAlmostEqual(nodes[a].Pos, nodes[b].Pos, 1))
                         {
                             distinct = false;
                             break;
@@ -1040,7 +1040,7 @@ namespace App.Conversion
                     // If the two projected ends coincide, the result is dropped and the beam stays
                     // unresolved. It is then retried on the next pass and falls back to base
                     // points if it never succeeds.
-                    if (GeometryFuncs.GeometryUtils.lc(member.Ends[0].AdjustedPoint, member.Ends[1].AdjustedPoint, 1))
+                    if (GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[0].AdjustedPoint, member.Ends[1].AdjustedPoint, 1))
                     {
                         member.Ends[0].AdjustedPoint = null;
                         member.Ends[1].AdjustedPoint = null;
@@ -1082,7 +1082,7 @@ namespace App.Conversion
                 {
                     for (int j = i + 1; j < member.Ends.Count; j++)
                     {
-                        if (GeometryFuncs.GeometryUtils.lc(member.Ends[i].Point, member.Ends[j].Point, 1))
+                        if (GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[i].Point, member.Ends[j].Point, 1))
                         {
                             distinct = false;
                             break;
@@ -1092,16 +1092,16 @@ namespace App.Conversion
                 if (distinct)
                 {
                     if (!RevitModelHelper.TryGetPlaneFromOutline(member.Ends.Select(_ => _.Point).ToList(), out XYZ _, out int _))
-                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
                     else
-                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.Point));
+                        member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.Point));
                 }
                 else
-                    member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                    member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
             }
             foreach (var member in Members.Where(_ => _.MemberType == EnumBuzai.雑壁))
             {
-                member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.ld(_.BasePoint));
+                member.Ends.ForEach(_ => _.AdjustedPoint = GeometryFuncs.GeometryUtils.CopyPoint(_.BasePoint));
             }
             if (AppState.CurrentTransType == EnumTransType.差分変換 || AppState.IsAzs)
             {
@@ -1150,7 +1150,7 @@ namespace App.Conversion
                         // adjusted points of the beams.
                         GeometryUtils.IntersectSegments(beam1.Ends[0].AdjustedPoint, beam1.Ends[1].AdjustedPoint, beam2.Ends[0].AdjustedPoint, beam2.Ends[1].AdjustedPoint, out _, out _, out _, out double len, true, false);
                         member.Ends[l].AdjustedPoint = beam2.Ends[0].AdjustedPoint + len * (beam2.Ends[1].AdjustedPoint - beam2.Ends[0].AdjustedPoint).Normalize();
-                        if (l > 0 && GeometryFuncs.GeometryUtils.lc(member.Ends[l - 1].AdjustedPoint, member.Ends[l].AdjustedPoint, 1))
+                        if (l > 0 && GeometryFuncs.GeometryUtils.IsAlmostEqual(member.Ends[l - 1].AdjustedPoint, member.Ends[l].AdjustedPoint, 1))
                         {
                             foreach (var end in member.Ends)
                                 end.AdjustedPoint = end.BasePoint;

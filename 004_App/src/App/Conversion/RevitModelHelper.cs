@@ -10,6 +10,7 @@ using System.Linq;
 using Enumerable = System.Linq.Enumerable;
 using Exception = System.Exception;
 using XYZ = Autodesk.Revit.DB.XYZ;
+using DiffCommon;
 
 namespace App.Conversion
 {
@@ -40,7 +41,7 @@ namespace App.Conversion
             List<ViewFamilyType> viewFamilyTypes = new FilteredElementCollector(Document)
                 .OfClass(typeof(ViewFamilyType))
                 .OfType<ViewFamilyType>()
-                .Where(item => item.ViewFamily == ViewFamily.Legend).ToList();
+                .Where(item => item.ViewFamily == ViewFamily.FloorPlan).ToList();
             return viewFamilyTypes;
         }
         internal static List<Grid> GetGrids()
@@ -1648,8 +1649,8 @@ namespace App.Conversion
                 List<XYZ> panelOutline = GetPanelOutlinePoints(floor.Id);
                 if (AppState.IsTalsator)
                 {
-                    outline = FoundationBuilder.SimplifyOutline(outline);
-                    panelOutline = FoundationBuilder.SimplifyOutline(panelOutline);
+                    outline = FoundationBuilder.DistinctNodeIds(outline);
+                    panelOutline = FoundationBuilder.DistinctNodeIds(panelOutline);
                 }
                 // The analytical panel contour is preferred for node indices. The sketch outline
                 // is used only when the floor has no associated panel.

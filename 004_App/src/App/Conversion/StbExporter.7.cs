@@ -219,31 +219,31 @@ namespace App.Conversion
             // With no slabs the method returns true and leaves StbSlabs untouched, so an earlier
             // list survives. Any slab present replaces the list with a new empty one before
             // filling.
-            if (!ModelSync.CurrentGroups.Slabs.Any()) return result;
+            if (!ModelSync.CurrentGroups.SlabFrames.Any()) return result;
             StbData.StbModel.StbMembers.StbSlabs = new List<STBclass14.StbModelClass.StbMembersClass.StbSlab>();
             try
             {
-                int count = ModelSync.CurrentGroups.Slabs.Count;
+                int count = ModelSync.CurrentGroups.SlabFrames.Count;
                 progress.progressBar.Maximum = count;
 
                 // Select pairs each slab with its zero-based position k. Progress shows k + 1, so
                 // with 5 slabs it reports 1 through 5, matching the Maximum set above.
-                foreach (var (slab, k) in ModelSync.CurrentGroups.Slabs.Select((x, y) => (x, y)))
+                foreach (var (slab, k) in ModelSync.CurrentGroups.SlabFrames.Select((x, y) => (x, y)))
                 {
                     progress.AdvanceProgress(k + 1, FoundationBuilder.FormatCountText(title, k + 1, count), "", "");
 
                     //床GUID
-                    string guid = (string)slab.ParamList.Find(x => x.Key == ParamKeys.GuidKey()).Values[0];
+                    string guid = (string)slab.Parameters.Find(x => x.OriginalName == ParamKeys.GuidKey()).Values[0];
 
                     // guid is passed by ref so the shared value chosen here replaces the one read
                     // from the parameter list before it is stored on the member.
                     AssignSharedGuid(ref guid, new List<Element>() { slab.Element });
 
                     //床外形
-                    List<XYZ> outline = (List<XYZ>)slab.ParamList.Find(y => y.Key == ParamKeys.OutlineKey()).Values[0];
+                    List<XYZ> outline = (List<XYZ>)slab.Parameters.Find(y => y.OriginalName == ParamKeys.OutlineKey()).Values[0];
 
                     //床開口情報
-                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.ParamList.Find(z => z.Key == ParamKeys.OpeningKey()).Values[0]).Select(a => (XYZ)a).ToList();
+                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.Parameters.Find(z => z.OriginalName == ParamKeys.OpeningKey()).Values[0]).Select(a => a.ToXYZ()).ToList();
 
                     // Find returns null when no section has this slab's name, and the next line
                     // would then throw. The catch below stops the remaining slabs too, since the

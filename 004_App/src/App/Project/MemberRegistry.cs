@@ -2,21 +2,17 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Text;
-using System.Text.Json;
 using System.Windows.Forms;
 
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI;
-using Autodesk.Revit.UI.Events;
 
 using Microsoft.VisualBasic.CompilerServices;
 
-using GrapeCity.Spreadsheet.Data;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.CellType;
-using FarPoint.Win.Spread.Model;
 using Application = Autodesk.Revit.ApplicationServices.Application;
 using Document = Autodesk.Revit.DB.Document;
 using Line = Autodesk.Revit.DB.Line;
@@ -383,8 +379,8 @@ namespace App.Project
                     {
                         // Revit XYZ points are converted to Vector3D so the same point matcher and
                         // tolerance apply.
-                        var t1 = (Value as List<XYZ>).Select(p => GeometryUtils.ToVector3D(p)).ToArray();
-                        var t2 = (Args[0] as List<XYZ>).Select(p => GeometryUtils.ToVector3D(p)).ToArray();
+                        var t1 = (Value as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
+                        var t2 = (Args[0] as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
                         return LevelComparer.PointsMatch(t1, t2, num);
                     }
                     else if (this.Value.GetType() == typeof(double) && this.Args.GetType() == typeof(List<double>))
