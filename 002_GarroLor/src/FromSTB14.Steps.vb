@@ -5,8 +5,8 @@ Imports GarroLor.FileFormat
 
 ' The steps OnStb14Clicked calls that no built file holds. Each names where its work stands: a
 ' routine of a FromSTB14 file still in GarroLor.vbproj's LeftOut group (join it there and drop it
-' here), or no file at all. None is reached: the import stops before them, at the hidden work-file
-' pattern (Mono) or at WriteKEI001's hidden SQL (see the README).
+' here), or no file at all. Each throws: the dialog ends the import with its message. On Mono none is
+' reached: the import stops before them, at the hidden work-file pattern (see the README).
 Partial Public Module FromSTB14
 
     ''' <summary>
@@ -24,13 +24,16 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no arguments, no
-    ' result, no table named): they do nothing, and the README names them.
+    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no argument, no
+    ' result, no table named).
     Private Sub SystemTable2JobData(ByVal tableFileName As String)
+        Throw NotJoined("SystemTable2JobData", "no file holds it")
     End Sub
     Private Sub CalcMatrix()
+        Throw NotJoined("CalcMatrix", "no file holds it")
     End Sub
     Private Sub GetTableConvertControl()
+        Throw NotJoined("GetTableConvertControl", "no file holds it")
     End Sub
 
     Private Sub SetJikuConvert()
