@@ -445,7 +445,7 @@ CheckOthers:
                         If wx.Zpos(startIdx) = wx.Zpos(otherStartIdx) Then
                             Dim crossKind As Integer = CoordTool.CalcCross(startX, startY, endX, endY, memStartX, memStartY, memEndX, memEndY, crossX, crossY)
                             If crossKind > -1 Then
-                                If ab.b.aat(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
+                                If FromStBridgeAutoConvert.PointOnSegmentCheck(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
                                     Dim dist As Double = CoordTool.PointPointDist(startX, startY, crossX, crossY)
                                     ' A girder counts if the plan crossing passes the aat check
                                     ' and lies within 100 of the beam end. Failing that, it counts
@@ -474,7 +474,7 @@ CheckOthers:
                         If wx.Zpos(endIdx) = wx.Zpos(otherEndIdx) Then
                             Dim crossKind As Integer = CoordTool.CalcCross(startX, startY, endX, endY, memStartX, memStartY, memEndX, memEndY, crossX, crossY)
                             If crossKind > -1 Then
-                                If ab.b.aat(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
+                                If FromStBridgeAutoConvert.PointOnSegmentCheck(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
                                     Dim dist As Double = CoordTool.PointPointDist(endX, endY, crossX, crossY)
                                     If dist <= 100.0 Then
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
