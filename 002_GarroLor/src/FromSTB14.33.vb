@@ -265,7 +265,7 @@ Partial Public Module FromSTB14
             Dim Fc As String = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).strength_concrete
             Dim ZZFc As String = ""
             Dim ZZZFc As Double = 0
-            ZumenRomajiToJIS(Fc, ZZFc, ZZZFc, "")
+            ConvertFcCode(ZZFc, ZZZFc, Fc, "", 0)
             ' The zero-based material row comes from the Z key and is clamped at 0. For example,
             ' HID 3 uses row 2.
             Dim i_Kno As Integer = hh.Z - 1

@@ -497,7 +497,7 @@ Partial Public Module FromSTB14
 						SBIM_rs = StbData.StbModel.StbSections.StbSecSlabs_RC(idx2).strength_concrete
 						SBIM_rrs = ""
 						SBIM_fc = 0
-						SeparateConcreteStrength(SBIM_rs, SBIM_rrs, SBIM_fc, "")
+						ConvertFcCode(SBIM_rrs, SBIM_fc, SBIM_rs, "", 0)
 						' The material level is the first corner's grid Z index. If that is 0, it
 						' is the first positive Z index among the other corners, and if none is
 						' positive it is 1. For example, NodeJz {0,0,3} gives 3. MateRebarZs rows

@@ -367,7 +367,7 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    GetKisoDefaultKui(cnt, rec)
+                    ReadStbFootings(cnt, rec)
                     Call GetKisoKanagu(cnt, rec)
 
                     ' Pile records are written only when the collecting calls produced at least
