@@ -388,9 +388,9 @@ Partial Public Module FromSTB14
                 am(jj).Fugo = Mid(st1, lb(jj) + 1)
 
                 ' Every member whose DefSectionNo is jj takes the shortened label.
-                For ll = 1 To UBound(xg.X.Members)
-                    If xg.X.Members(ll).DefSectionNo = jj Then
-                        xg.X.Members(ll).DefFugo = am(jj).Fugo
+                For ll = 1 To UBound(ConvData.gGirPos)
+                    If ConvData.gGirPos(ll).DefSectionNo = jj Then
+                        ConvData.gGirPos(ll).DefFugo = am(jj).Fugo
                     End If
                 Next
 
@@ -459,9 +459,9 @@ Partial Public Module FromSTB14
                 st1 = am(jj).Fugo
                 am(jj).Fugo = Mid(st1, lb(jj) + 1)
 
-                For ll = 1 To UBound(xg.X.Members)
-                    If xg.X.Members(ll).DefSectionNo = jj Then
-                        xg.X.Members(ll).DefFugo = am(jj).Fugo
+                For ll = 1 To UBound(ConvData.gGirPos)
+                    If ConvData.gGirPos(ll).DefSectionNo = jj Then
+                        ConvData.gGirPos(ll).DefFugo = am(jj).Fugo
                     End If
                 Next
             End If

@@ -55,4 +55,44 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
+    ''' <summary>The words FromSTB14.54 matches story, axis and application names against (hidden texts, blank).</summary>
+    Private NotInheritable Class Now_App
+        NotInheritable Class 言語
+            Inherits Global.Queries.HiddenTable
+            Shared Function 壁開口未処理() As String
+                Return B
+            End Function
+            Shared Function 床_CG() As String
+                Return B
+            End Function
+            Shared Function 床_CG_EN() As String
+                Return B
+            End Function
+            Shared Function 裏() As String
+                Return B
+            End Function
+            Shared Function 裏_EN() As String
+                Return B
+            End Function
+            NotInheritable Class 施工
+                Inherits Global.Queries.HiddenTable
+                Shared Function X() As String
+                    Return B
+                End Function
+                Shared Function Y() As String
+                    Return B
+                End Function
+                Shared Function 高さ() As String
+                    Return B
+                End Function
+                Shared Function 表示する() As String
+                    Return B
+                End Function
+                Shared Function 表示する_EN() As String
+                    Return B
+                End Function
+            End Class
+        End Class
+    End Class
+
 End Module
