@@ -79,17 +79,17 @@ Partial Public Module FromSTB14
         sw_koyou = True
         '柱脚階情報設定
         Call Trim(stb.StbModel.StbSections.StbSecBeams_S(i - 1).floor)
-        Call SetSTBID2KaibangouOyobi(ConvStr.StrGirderFloorName(), FantleBKaibyTime, FantleTKaibyTime, Sec_BKai, Sec_TKai)
+        Call hantei(ConvStr.StrGirderFloorName(), FantleBKaibyTime, FantleTKaibyTime, Sec_BKai, Sec_TKai)
         GGGSTOp.Bkai = Sec_BKai
         GGGSTOp.Tkai = Sec_TKai
         GGGSTOp.Fugo = stb.StbModel.StbSections.StbSecBeams_S(i - 1).name
-        GGGSTOp.Fugo = Getd_daihyou(stb.StbModel.StbSections.StbSecBeams_S(i - 1).name, Sec_BKai)
+        GGGSTOp.Fugo = chizu4(stb.StbModel.StbSections.StbSecBeams_S(i - 1).name, Sec_BKai)
 
         ' Only the rotation of the first steel entry is used.
         GGGSTOp.SRot = stb.StbModel.StbSections.StbSecBeams_S(i - 1).StbSecSteelBeam(0).rotation
 
         '節点通芯データ
-        Call STB_GetSTB_idNodeToCoods(GGGSTOp, sw_y4, sw_y5, i, gfStbPos, Section_cnt, True)
+        Call xk(GGGSTOp, sw_y4, sw_y5, i, gfStbPos, Section_cnt, True)
 
         GGGSTOp.KIND = ConvStr.StrKindCommon()
 

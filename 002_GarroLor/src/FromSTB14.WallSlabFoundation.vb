@@ -95,4 +95,86 @@ Partial Public Module FromSTB14
         End Class
     End Class
 
+    ''' <summary>
+    ''' The words of the steel girder sections (FromSTB14.47): the ST-Bridge 1.4 kind_beam of the
+    ''' girders it converts, and the program's own kinds, marks and messages (hidden texts, blank).
+    ''' </summary>
+    Private NotInheritable Class ConvStr
+        Inherits Global.Queries.HiddenTable
+        ''' <summary>StbSecBeam_S kind_beam of a girder (ST-Bridge 1.4: GIRDER or BEAM).</summary>
+        Shared Function StrKindBeamTarget() As String
+            Return "GIRDER"
+        End Function
+        ''' <summary>The job's use flag of a table row in force.</summary>
+        Shared Function StrUseFlagOn() As String
+            Return Global.Queries.SqlQueryText.UseFlagOn
+        End Function
+        Shared Function StrCantiMsgDiff() As String
+            Return B
+        End Function
+        Shared Function StrCantiMsgHead() As String
+            Return B
+        End Function
+        Shared Function StrCantiMsgSame() As String
+            Return B
+        End Function
+        Shared Function StrFugoHeadFrom() As String
+            Return B
+        End Function
+        Shared Function StrFugoHeadPrefix() As String
+            Return B
+        End Function
+        Shared Function StrFugoHeadTo() As String
+            Return B
+        End Function
+        Shared Function StrGirderFloorName() As String
+            Return B
+        End Function
+        Shared Function StrKindCanti() As String
+            Return B
+        End Function
+        Shared Function StrKindCommon() As String
+            Return B
+        End Function
+        Shared Function StrKindFGirder1() As String
+            Return B
+        End Function
+        Shared Function StrKindFGirder2() As String
+            Return B
+        End Function
+        Shared Function StrKindGirder1() As String
+            Return B
+        End Function
+        Shared Function StrKindGirder2() As String
+            Return B
+        End Function
+        Shared Function StrKindKiso() As String
+            Return B
+        End Function
+        Shared Function StrKindKisoCanti() As String
+            Return B
+        End Function
+        Shared Function StrMirrorSuffix() As String
+            Return B
+        End Function
+        Shared Function StrRenameMsg1() As String
+            Return B
+        End Function
+        Shared Function StrRenameMsg2() As String
+            Return B
+        End Function
+        Shared Function StrTypeDiff() As String
+            Return B
+        End Function
+        Shared Function StrTypeSame() As String
+            Return B
+        End Function
+        Shared Function StrUpdownBeam() As String
+            Return B
+        End Function
+        Shared Function StrUpdownFoundation() As String
+            Return B
+        End Function
+    End Class
+
 End Module
