@@ -46,7 +46,7 @@ Partial Public Module FromSTB14
                 Dim DfLength As Double
                 Dim CrossProduct As Double
 
-                Call StartEnd_Offset_Length_Hei_Search(x0, y0, z0, x1, y1, z1, buzAll, i, j, pn,
+                Call CalcWindowPosition(x0, y0, z0, x1, y1, z1, buzAll, i, j, pn,
                                                        CrossProduct, DfLength)
 
                 If (ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name <> "") Then
@@ -414,11 +414,11 @@ Partial Public Module FromSTB14
             ' calls below read corners 0 to 3, so such a wall must have at least four nodes.
             If (offsetflag = False) Then
                 If (ws.StbModel.StbMembers.StbWalls(i - 1).offset <> 0) Then
-                    Call XWalloffsetIdxy(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(0), WT_Y(0), WT_Z(0),
+                    Call xk(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(0), WT_Y(0), WT_Z(0),
                                                        WT_X(1), WT_Y(1), WT_Z(1), WT_OffSet_x(0), WT_OffSet_y(0),
                                                        WT_OffSet_x(1), WT_OffSet_y(1))
 
-                    Call XWalloffsetIdxy(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(3), WT_Y(3), WT_Z(3),
+                    Call xk(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(3), WT_Y(3), WT_Z(3),
                                                        WT_X(2), WT_Y(2), WT_Z(2), WT_OffSet_x(3), WT_OffSet_y(3),
                                                        WT_OffSet_x(2), WT_OffSet_y(2))
 
@@ -558,7 +558,7 @@ jj:
             Next
 
             ' Needs the section index map and the floor range worked out above.
-            Call MakeWallSection(i, StbSec_RC_SEC_WALL_TO_List_id, WTdf.BHID, WTdf.THID)
+            Call xl(i, StbSec_RC_SEC_WALL_TO_List_id, WTdf.BHID, WTdf.THID)
 
             ''2016_0407 294 start
             n_xwtho = n_xwtho + 1

@@ -177,4 +177,100 @@ Partial Public Module FromSTB14
         End Function
     End Class
 
+    ''' <summary>
+    ''' The wall and parapet section step's state (FromSTB14.37) under its older names: the section
+    ''' being converted and its log (ConvLog.SecLog, AddSecLog), the error list (ConvLog.ErrorList),
+    ''' the options (ConvData.ConvSettings), and the placements it gives each wall (aW_Haichi, read
+    ''' back by the wall step as dbx.WallBuzai) and each parapet (ab.b.aap).
+    ''' </summary>
+    Private NotInheritable Class SCsimai
+        NotInheritable Class Sims
+            ''' <summary>The section record type of the log: ConvLog.SecLogStructure.</summary>
+            Class ClsErrMes
+                Inherits ConvCommon.ConvLog.SecLogStructure
+            End Class
+            Shared Property Err_Mes As ConvCommon.ConvLog.SecLogStructure
+                Get
+                    Return ConvCommon.ConvLog.SecLog
+                End Get
+                Set(value As ConvCommon.ConvLog.SecLogStructure)
+                    ConvCommon.ConvLog.SecLog = value
+                End Set
+            End Property
+            Shared ReadOnly Property Err_List As List(Of String)
+                Get
+                    Return ConvCommon.ConvLog.ErrorList
+                End Get
+            End Property
+            Shared ReadOnly Property ConvSetting As StbConvert.ConvOption
+                Get
+                    Return StbConvert.ConvData.ConvSettings
+                End Get
+            End Property
+            ''' <summary>Each wall of the file (1-based, in StbWalls order): its section, mark and section row.</summary>
+            Friend Shared aW_Haichi() As ConvData.GirPosInfo
+            ''' <summary>Each parapet of the file (1-based): ab.b.aap, which the parapet step reads.</summary>
+            Shared Property aP_Haichi As ConvData.GirPosInfo()
+                Get
+                    Return ab.b.aap
+                End Get
+                Set(value As ConvData.GirPosInfo())
+                    ab.b.aap = value
+                End Set
+            End Property
+        End Class
+    End Class
+
+    ''' <summary>Records the section being converted (SecLog) with its message: ConvLog.AddSecLog.</summary>
+    Private Sub SimaiErrorMessage(ByVal kind As Integer)
+        ConvCommon.ConvLog.AddSecLog(kind)
+    End Sub
+
+    ''' <summary>The wall step's state (FromSTB14.41) under its older names.</summary>
+    Private NotInheritable Class dbx
+        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
+        Shared Function DxWTbl1(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
+            Return JikuTool.INDNODE(x, y, z)
+        End Function
+        ''' <summary>The wall openings converted so far: ab.b.aaq.</summary>
+        Shared Property Door As ab.b.ci()
+            Get
+                Return ab.b.aaq
+            End Get
+            Set(value As ab.b.ci())
+                ab.b.aaq = value
+            End Set
+        End Property
+        Class DoorData
+            Inherits ab.b.ci
+        End Class
+        ''' <summary>The options of this import (ConvData.ConvSettings).</summary>
+        Shared ReadOnly Property dbox1 As StbConvert.ConvOption
+            Get
+                Return StbConvert.ConvData.ConvSettings
+            End Get
+        End Property
+        ''' <summary>The wall being read: ConvLog.MemberRec.</summary>
+        Shared Property WallDatas As ConvCommon.ConvLog.MemberLogStructure
+            Get
+                Return ConvCommon.ConvLog.MemberRec
+            End Get
+            Set(value As ConvCommon.ConvLog.MemberLogStructure)
+                ConvCommon.ConvLog.MemberRec = value
+            End Set
+        End Property
+        Class WallDataStruct
+            Inherits ConvCommon.ConvLog.MemberLogStructure
+        End Class
+        Shared Sub WallDatasList()
+            ConvCommon.ConvLog.AddMemberLog()
+        End Sub
+        ''' <summary>The placements the wall section step gave each wall (SCsimai.Sims.aW_Haichi).</summary>
+        Shared ReadOnly Property WallBuzai As ConvData.GirPosInfo()
+            Get
+                Return SCsimai.Sims.aW_Haichi
+            End Get
+        End Property
+    End Class
+
 End Module

@@ -411,7 +411,7 @@ Partial Public Module FromSTB14
                     Dim nc As Integer = 0
                     TblConv_Kabe(ng, nc)
 
-                    AddKabeRec(ng, cntx, recx, nc)
+                    MakeWall1(ng, cntx, recx, nc)
 
                     Call TblConv_NKANA(cntx, recx)
 
