@@ -160,7 +160,7 @@ Partial Public Module FromSTB14
             GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), wt(14))
             ' sectionCS is rebuilt for each wall so that every error message below names this
             ' wall.
-            comm.sectionCS = New ckeckSection With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
+            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
 
             ' A wall that has a section but no assigned symbol is reported as an error. A wall
             ' whose section is already -1 falls to the next branch and is dropped without a
@@ -292,7 +292,7 @@ Partial Public Module FromSTB14
                     ' A node within 0.00001 of its grid point is marked base-kind in the model
                     ' itself. That change is visible to the shear test below and to every
                     ' later wall sharing the node.
-                    If PointPointDist3D(nodeX(iii), nodeY(iii), nodeZ(iii), baseX(iii), baseY(iii), baseZ(iii)) < 0.00001 Then
+                    If CoordTool.PointPointDist3D(nodeX(iii), nodeY(iii), nodeZ(iii), baseX(iii), baseY(iii), baseZ(iii)) < 0.00001 Then
                         ws.StbModel.StbNodes(nodeInds(iii)).kind = sty.Stb_NODE_KIND_KBASE
                     End If
                     ' For walls not yet of shear layout, hole nodes get grid X and Y set to 0.
@@ -329,7 +329,7 @@ Partial Public Module FromSTB14
                 ' flatness is checked in the writing loop.
                 If thisWall(nn - 1).id.Count > 4 Then
                     Dim aa, bb, cc, dd As Double
-                    CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), aa, bb, cc, dd)
+                    CoordTool.CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), aa, bb, cc, dd)
                     For i = 3 To thisWall(nn - 1).id.Count - 1
                         If Not (Math.Abs(PlanePointDist(aa, bb, cc, dd, wallX(i), wallY(i), wallZ(i))) < 0.01) Then
                             judge1 = True : Exit For
@@ -365,7 +365,7 @@ Partial Public Module FromSTB14
                         Dim ii5 = baseX(ip2)
                         Dim ii6 = baseY(ip2)
                         If posZ(i) = posZ(ip1) And posZ(i) = posZ(ip2) And posZ(i) = posZ(baseIdx) Then
-                            Dim lineDist As Double = LinePointDist(ii1, ii2, ii3, ii4, ii5, ii6)
+                            Dim lineDist As Double = CoordTool.LinePointDist(ii1, ii2, ii3, ii4, ii5, ii6)
                             If Not (Math.Abs(lineDist) < 1.0) Then
                                 If ws.StbModel.StbMembers.StbGirders IsNot Nothing Then
                                     For j = 0 To ws.StbModel.StbMembers.StbGirders.Count - 1
@@ -678,7 +678,7 @@ Partial Public Module FromSTB14
                             nb = nb + 1
                             ws.StbModel.StbMembers.StbWalls.Add(thisDa1)
                             ReDim Preserve comm.WfugoData(nb)
-                            comm.WfugoData(nb) = New FugoData With {
+                            comm.WfugoData(nb) = New ConvData.GirPosInfo With {
                                 .DefFugo = comm.WfugoData(nn).DefFugo,
                                 .DefSectionNo = comm.WfugoData(nn).DefSectionNo,
                                 .DefST = comm.WfugoData(nn).DefST,
@@ -719,7 +719,7 @@ no_fx:
         For liy = 1 To nb
             njcnt = njcnt + 1
             GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), wt(14))
-            comm.sectionCS = New ckeckSection With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
+            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
 
             ' Only walls that still have a symbol, a section and a placement index, and are of
             ' shear layout, are written.
@@ -800,13 +800,13 @@ no_fx:
                     ' only and leaves Z at 0.
                     If ws.StbModel.StbMembers.StbWalls(liy - 1).offset <> 0.0 Then
                         If thisWall(liy - 1).id.Count <> 4 Then
-                            CalcMartinNewell(nodeX(0), nodeY(0), nodeZ(0), nodeX(1), nodeY(1), nodeZ(1), nodeX(2), nodeY(2), nodeZ(2), pa, pb, pc, pd)
+                            CoordTool.CalcMartinNewell(nodeX(0), nodeY(0), nodeZ(0), nodeX(1), nodeY(1), nodeZ(1), nodeX(2), nodeY(2), nodeZ(2), pa, pb, pc, pd)
                             Dim moveLen As Double = ws.StbModel.StbMembers.StbWalls(liy - 1).offset
                             For k = 0 To thisWall(liy - 1).id.Count - 1
                                 Dim mvX As Double = 0.0
                                 Dim mvY As Double = 0.0
                                 Dim mvZ As Double = 0.0
-                                CalcMove3D(nodeX(k), nodeY(k), nodeZ(k), 0.0, 0.0, 0.0, pa / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), pb / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), pc / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), moveLen, mvX, mvY, mvZ)
+                                CoordTool.CalcMove3D(nodeX(k), nodeY(k), nodeZ(k), 0.0, 0.0, 0.0, pa / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), pb / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), pc / Math.Sqrt(pa ^ 2 + pb ^ 2 + pc ^ 2), moveLen, mvX, mvY, mvZ)
                                 offX(k) = mvX - nodeX(k)
                                 offY(k) = mvY - nodeY(k)
                                 offZ(k) = mvZ - nodeZ(k)
@@ -866,7 +866,7 @@ no_fx:
                 Next k
 
                 '平面でない壁はエラー
-                CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), pa, pb, pc, pd)
+                CoordTool.CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), pa, pb, pc, pd)
                 For k = 3 To thisWall(liy - 1).id.Count - 1
                     If Not (Math.Abs(PlanePointDist(pa, pb, pc, pd, wallX(k), wallY(k), wallZ(k))) < 0.01) Then
                         comm.sectionCS.stbErrorMes = sty.Stb_message_wallplane
@@ -1030,7 +1030,7 @@ no_fx:
                 If posX(0) = posX(1) And posY(0) > posY(1) Then
                     direction = -1
                 End If
-                Call xk(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), GIDcount)
+                Call StandardWHAI(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), GIDcount)
             End If
 next_wall:
         Next liy

@@ -273,4 +273,133 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
+    ' The wall step's (FromSTB14.39) names for the node maps the node step fills: GetInd is the node
+    ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
+    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (xd).
+    Private ReadOnly Property GetInd As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
+    Private ReadOnly Property xc As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private Function zv(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
+        Return JikuTool.INDNODE(x, y, z)
+    End Function
+    Private Property GIDcount As Integer
+        Get
+            Return xd
+        End Get
+        Set(value As Integer)
+            xd = value
+        End Set
+    End Property
+
+    ''' <summary>The whole-table reads of the job's placement and section tables (each reader's own default query).</summary>
+    Private NotInheritable Class FileType
+        Friend Const GGGHAI As String = "SELECT * FROM GGGHAI"
+        Friend Const CCCHAI As String = "SELECT * FROM CCCHAI"
+        Friend Const GGGSTA As String = "SELECT * FROM GGGSTA"
+        Friend Const CCCSTA As String = "SELECT * FROM CCCSTA"
+    End Class
+
+    ''' <summary>The wall step's words: node kinds and wall layouts it marks, member kind, messages, captions (hidden texts, blank).</summary>
+    Private NotInheritable Class sty
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property Stb_NODE_KIND_KBASE$ = B
+        Shared ReadOnly Property Stb_NODE_KIND_hole$ = B
+        Shared ReadOnly Property Stb_VECTOR_SHEAR$ = B
+        Shared ReadOnly Property Stb_GIRDER_KIND_WALL$ = B
+        Shared ReadOnly Property HIphunkigo$ = B
+        Shared ReadOnly Property Stb_message_wallplane$ = B
+        Shared ReadOnly Property Stb_message_kigouerror$ = B
+        Shared ReadOnly Property Gauge_WriteWall$ = B
+        Shared ReadOnly Property DeveloperUse_SCTOOL$ = B
+    End Class
+
+    ''' <summary>The member being checked (sectionCS: ConvLog.MemberRec) and its log, and the wall placements (aW_Haichi).</summary>
+    Private NotInheritable Class comm
+        Shared Property sectionCS As ConvCommon.ConvLog.MemberLogStructure
+            Get
+                Return ConvCommon.ConvLog.MemberRec
+            End Get
+            Set(value As ConvCommon.ConvLog.MemberLogStructure)
+                ConvCommon.ConvLog.MemberRec = value
+            End Set
+        End Property
+        Shared Sub CheckSection()
+            ConvCommon.ConvLog.AddMemberLog()
+        End Sub
+        Shared ReadOnly Property ErrorMsgList As List(Of String)
+            Get
+                Return ConvCommon.ConvLog.ErrorList
+            End Get
+        End Property
+        Shared Property WfugoData As ConvData.GirPosInfo()
+            Get
+                Return SCsimai.Sims.aW_Haichi
+            End Get
+            Set(value As ConvData.GirPosInfo())
+                SCsimai.Sims.aW_Haichi = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Whether the wall edge from corner k to corner k2 (grid numbers px, py, pz) stands on a
+        ''' member of the job: mode 1 a girder placed between the same two grid points on the
+        ''' edge's story, mode 2 a column at the edge's grid point spanning its stories. 1 when one
+        ''' does (edge(k) then names it), 0 when none.
+        ''' </summary>
+        Shared Function GetWallEdgeFlag(ByVal mode As Integer, ByVal k As Integer, ByVal k2 As Integer,
+                                        ByVal wx() As Double, ByVal wy() As Double, ByVal wz() As Double,
+                                        ByVal columns() As FileFormat.CCCHAIxStructure, ByVal girders() As FileFormat.GGGHAIxStructure,
+                                        ByVal columnSections() As FileFormat.CCCSTAxStructure,
+                                        ByVal girderSections() As FileFormat.GGGSTAxStructure, ByVal beamSections() As FileFormat.GGGSTAxStructure,
+                                        ByVal edge() As WallEdgeInfo,
+                                        ByVal px() As Integer, ByVal py() As Integer, ByVal pz() As Integer) As Integer
+            If mode = 1 Then
+                If pz(k) <> pz(k2) OrElse girders Is Nothing Then Return 0
+                For i As Integer = 1 To UBound(girders)
+                    Dim g As FileFormat.GGGHAIxStructure = girders(i)
+                    If g Is Nothing OrElse g.Z <> pz(k) Then Continue For
+                    If (g.STX = px(k) AndAlso g.STY = py(k) AndAlso g.ENX = px(k2) AndAlso g.ENY = py(k2)) OrElse
+                       (g.STX = px(k2) AndAlso g.STY = py(k2) AndAlso g.ENX = px(k) AndAlso g.ENY = py(k)) Then
+                        edge(k).Kind = 1 : edge(k).Fugo = g.Fugo
+                        Return 1
+                    End If
+                Next
+            ElseIf mode = 2 Then
+                If px(k) <> px(k2) OrElse py(k) <> py(k2) OrElse columns Is Nothing Then Return 0
+                Dim bottom As Integer = Math.Min(pz(k), pz(k2))
+                Dim top As Integer = Math.Max(pz(k), pz(k2))
+                For i As Integer = 1 To UBound(columns)
+                    Dim c As FileFormat.CCCHAIxStructure = columns(i)
+                    If c Is Nothing OrElse c.X <> px(k) OrElse c.Y <> py(k) Then Continue For
+                    If c.Bkai <= bottom AndAlso top <= c.Tkai Then
+                        edge(k).Kind = 2 : edge(k).Fugo = c.Fugo
+                        Return 1
+                    End If
+                Next
+            End If
+            Return 0
+        End Function
+    End Class
+
+    ''' <summary>The member a wall edge stands on (GetWallEdgeFlag): 1 a girder, 2 a column, 0 none, and its mark.</summary>
+    Private Class WallEdgeInfo
+        Public Kind As Integer
+        Public Fugo As String = ""
+    End Class
+
+    ''' <summary>Distance of (x, y, z) from the plane a x + b y + c z + d = 0 (signed, along its normal).</summary>
+    Private Function PlanePointDist(ByVal a As Double, ByVal b As Double, ByVal c As Double, ByVal d As Double,
+                                    ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double
+        Dim n As Double = Math.Sqrt(a * a + b * b + c * c)
+        If n = 0 Then Return 0
+        Return (a * x + b * y + c * z + d) / n
+    End Function
+
 End Module

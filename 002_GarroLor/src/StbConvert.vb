@@ -69,6 +69,8 @@ Public Module StbConvert
             Public DefSectionNo As Integer
             Public DefST As Integer
             Public GirKIND As String = ""
+            ''' <summary>The opening number a wall placement carries (the wall step).</summary>
+            Public STBKaikoNo As Integer
             Public Rot As Double
             Public Colmirror As Integer
         End Class
