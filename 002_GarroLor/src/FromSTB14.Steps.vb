@@ -54,6 +54,9 @@ Partial Public Module FromSTB14
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
+    Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
+        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
+    End Sub
     Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodangBraceVee", "no file holds it")
     End Sub
