@@ -116,7 +116,7 @@ Partial Public Module FromSTB14
 			' Records are sized for every slab. Skipped slabs take no slot, and the array is
 			' trimmed to cnt after the loop.
 			ReDim SBIM2SLBTHAI(slabCount)
-			Dim SBIM2SLBTHAI2(slabCount) As SlabNodeSet
+			Dim SBIM2SLBTHAI2(slabCount) As bq
 			For IdxSlab = 1 To slabCount
 				GCnt = GCnt + 1
 				' Progress is the share of slabs visited so far; for 3 of 8 slabs CInt(37.5) gives
@@ -155,7 +155,7 @@ Partial Public Module FromSTB14
 				' logged only after the geometry checks pass, and the slab is still saved.
 				Dim ErrorMessageLocalTemp As String
 				ErrorMessageLocalTemp = ""
-				SBIM2SLBTHAI2(IdxSlab - 1) = New SlabNodeSet
+				SBIM2SLBTHAI2(IdxSlab - 1) = New bq
 				ReDim SBIM2SLBTHAI2(IdxSlab - 1).id(StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).StbNodeid_List.Count - 1)
 				For i = 1 To StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).StbNodeid_List.Count
 					SBIM2SLBTHAI2(IdxSlab - 1).id(i - 1) = StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).StbNodeid_List(i - 1).id
@@ -207,7 +207,7 @@ Partial Public Module FromSTB14
 						GoTo AfterIdxSlab
 					End If
 				Next
-				InpPoint(IdxSlab, SBIM2SLBTHAI2)
+				vbYM(IdxSlab, SBIM2SLBTHAI2)
 				' A slab with fewer than two corners is marked absent and skipped.
 				If SBIM2SLBTHAI2(IdxSlab - 1).id.Count() < 2 Then
 					ab.b.TData(IdxSlab).STBHaichiInd = -1
@@ -284,9 +284,9 @@ Partial Public Module FromSTB14
 				' The plane coefficients a, b, c, d come from the first four corners when there
 				' are at least four, and otherwise from the first three.
 				If SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1 >= 3 Then
-					Call CalcMartinNewell4(nodeKx2(0), nodeKy2(0), nodeKz2(0), nodeKx2(1), nodeKy2(1), nodeKz2(1), nodeKx2(2), nodeKy2(2), nodeKz2(2), nodeKx2(3), nodeKy2(3), nodeKz2(3), a, b, c, d)
+					Call CoordTool.CalcMartinNewell4(nodeKx2(0), nodeKy2(0), nodeKz2(0), nodeKx2(1), nodeKy2(1), nodeKz2(1), nodeKx2(2), nodeKy2(2), nodeKz2(2), nodeKx2(3), nodeKy2(3), nodeKz2(3), a, b, c, d)
 				Else
-					Call CalcMartinNewell(nodeKx2(0), nodeKy2(0), nodeKz2(0), nodeKx2(1), nodeKy2(1), nodeKz2(1), nodeKx2(2), nodeKy2(2), nodeKz2(2), a, b, c, d)
+					Call CoordTool.CalcMartinNewell(nodeKx2(0), nodeKy2(0), nodeKz2(0), nodeKx2(1), nodeKy2(1), nodeKz2(1), nodeKx2(2), nodeKy2(2), nodeKz2(2), a, b, c, d)
 				End If
 
 				Dim IsHeimen As Boolean

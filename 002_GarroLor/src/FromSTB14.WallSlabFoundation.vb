@@ -402,4 +402,32 @@ Partial Public Module FromSTB14
         Return (a * x + b * y + c * z + d) / n
     End Function
 
+
+    ' The slab step's (FromSTB14.53) names for the same state: the gauge captions (GaugeTitle), the
+    ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
+    ' running GID (xd).
+    Private ReadOnly Property WriteTitle As String()
+        Get
+            Return GaugeTitle
+        End Get
+    End Property
+    Private ReadOnly Property NodeIndex As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
+    Private ReadOnly Property NodePos As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private Property sbiCount As Integer
+        Get
+            Return xd
+        End Get
+        Set(value As Integer)
+            xd = value
+        End Set
+    End Property
+
 End Module

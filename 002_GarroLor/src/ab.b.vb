@@ -126,6 +126,20 @@ Namespace ab
             Return True
         End Function
 
+        ''' <summary>
+        ''' Turns a counter-clockwise outline clockwise: the corners (x, y) in reverse order, the
+        ''' first corner kept first, and order() (each corner's original position) moved with them.
+        ''' </summary>
+        Friend Shared Sub CCWToCW(ByRef x() As Double, ByRef y() As Double, ByRef order() As Integer)
+            Dim n As Integer = UBound(x)
+            For i As Integer = 1 To n \ 2
+                Dim j As Integer = n + 1 - i
+                Dim tx As Double = x(i) : x(i) = x(j) : x(j) = tx
+                Dim ty As Double = y(i) : y(i) = y(j) : y(j) = ty
+                Dim t As Integer = order(i) : order(i) = order(j) : order(j) = t
+            Next
+        End Sub
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class

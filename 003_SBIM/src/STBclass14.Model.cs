@@ -821,13 +821,20 @@ public partial class STBclass14
 				public bool isEarthen;
 				public bool isFoundation;
 				public string name = "";
+				public string strength_concrete = "";
 
 				public class StbSecBar_ArrangementClass
 				{
 					public StbSec1Way_Slab_1_Class[] StbSec1Way_Slab_1;
+					public StbSec1Way_Slab_2_Class[] StbSec1Way_Slab_2;
+					public StbSec2Way_Slab_Class[] StbSec2Way_Slab;
 					public StbSecStandard_Slab_Class[] StbSecStandard_Slab;
 
 					public class StbSec1Way_Slab_1_Class : StbSecBarPitchFields { }
+
+					public class StbSec1Way_Slab_2_Class : StbSecBarPitchFields { }
+
+					public class StbSec2Way_Slab_Class : StbSecBarPitchFields { }
 
 					public class StbSecStandard_Slab_Class : StbSecBarPitchFields { }
 				}
@@ -1394,7 +1401,10 @@ public partial class STBclass14
 				public int id_section;
 				public bool isFoundation;
 				public string type_haunch = "";
-				public double updown;
+				public string updown = "";
+				public double level;
+				public double thickness_ex_bottom;
+				public double thickness_ex_upper;
 				public List<StbSlabOffset> StbSlabOffset_List;
 				public int id;
 				public string guid = "";
