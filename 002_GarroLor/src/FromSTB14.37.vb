@@ -35,8 +35,8 @@ Partial Public Module FromSTB14
         ' The gauge starts at 0 because z_SEC is still 0.
         Call BasicTool.GaugeProgress.GaugePercent(z_SEC, GaugeMsg(13))
 
-        Dim Buf_HaichiData(0) As ClsYrAxTable
-        Buf_HaichiData(0) = New ClsYrAxTable
+        Dim Buf_HaichiData(0) As ConvData.GirPosInfo
+        Buf_HaichiData(0) = New ConvData.GirPosInfo
 
         If ws.StbModel.StbSections.StbSecWalls_RC IsNot Nothing Then
             ' Member counts are taken only when the matching section list exists. With no sections
@@ -60,12 +60,12 @@ Partial Public Module FromSTB14
         ' members of skipped or unmatched sections keep a blank entry.
         ReDim SCsimai.Sims.aW_Haichi(z_TigmTOZA_W)
         For i = 1 To z_TigmTOZA_W
-            SCsimai.Sims.aW_Haichi(i) = New ClsYrAxTable
+            SCsimai.Sims.aW_Haichi(i) = New ConvData.GirPosInfo
         Next
 
         ReDim SCsimai.Sims.aP_Haichi(z_Member)
         For i = 1 To z_Member
-            SCsimai.Sims.aP_Haichi(i) = New ClsYrAxTable
+            SCsimai.Sims.aP_Haichi(i) = New ConvData.GirPosInfo
         Next
         ret = 0
         ' j = -1 stands for no matching WallS row and is passed as such to BANG_CHK_AX_ADD.
@@ -105,7 +105,7 @@ Partial Public Module FromSTB14
         ' leaves at the first name it rejects, so i stays at or below z_tyu_W.
         For i = 1 To z_tyu_W  ''šXŒŸ¸
             Dim findname As String = ws.StbModel.StbSections.StbSecWalls_RC(i - 1).name
-            IsReWriteID = FromSTB14.TryParseSecNo(findname, True)
+            IsReWriteID = FromSTB14.userStoryname2(findname, True)
             If Not IsReWriteID Then Exit For
 
         Next
@@ -139,7 +139,7 @@ Partial Public Module FromSTB14
             ' After this call the code reads z_Haichi_W as the number of placements for this
             ' section and Buf_HaichiData(1) to Buf_HaichiData(z_Haichi_W) as those placements.
             ' isKai selects the numbered-row layout used below.
-            FromSTB14.FindSecId(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData, isKai)
+            FromSTB14.xk(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData, isKai)
 
             Dim dep As Double = 0
             Dim Tcl As String = ""
@@ -218,7 +218,7 @@ Partial Public Module FromSTB14
                                         ' index, t1d. Any other result leaves the KEI fields as
                                         ' they were, but the pitch is still taken. The indexes
                                         ' must lie within buzailist.
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -238,7 +238,7 @@ Partial Public Module FromSTB14
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
                                     ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -268,7 +268,7 @@ Partial Public Module FromSTB14
                                 cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
                                 For kk = 1 To cou
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -288,7 +288,7 @@ Partial Public Module FromSTB14
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
                                     ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -322,7 +322,7 @@ Partial Public Module FromSTB14
                                 cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
                                 For kk = 1 To cou
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -342,7 +342,7 @@ Partial Public Module FromSTB14
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
                                     ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -378,7 +378,7 @@ Partial Public Module FromSTB14
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1) IsNot Nothing Then
                                         Dim kD As String = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D
                                         Dim kp As Double = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
-                                        Dim kha As Integer = IsDiaInfo(kD, t1d, t2d)
+                                        Dim kha As Integer = ab.b.SeparateRebarName(kD, t1d, t2d)
                                         Dim kps As String = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos
                                         ' For Inside_And_Outside, pos picks the field group.
                                         ' ksInsideUpAV goes to the T OTEK rows, ksOutsideDownAV to
@@ -666,7 +666,7 @@ Partial Public Module FromSTB14
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1) IsNot Nothing Then
                                         If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 1
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -679,7 +679,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 1
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -701,7 +701,7 @@ Partial Public Module FromSTB14
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1) IsNot Nothing Then
                                         If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 2
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -714,7 +714,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 2
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -746,7 +746,7 @@ Partial Public Module FromSTB14
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1) IsNot Nothing Then
                                         If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 3
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -759,7 +759,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 3
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -793,7 +793,7 @@ Partial Public Module FromSTB14
                                         ' left side.
                                         If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideDownAV Then
                                             sw(1) = 4
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TITEK.KEI1 = buzailist(t1d)
                                                     .TITEK.KEI2 = buzailist(t2d)
@@ -806,7 +806,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideUpAV Then
                                             sw(1) = 4
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -819,7 +819,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideUpAV Then
                                             sw(2) = 4
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YITEK.KEI1 = buzailist(t1d)
                                                     .YITEK.KEI2 = buzailist(t2d)
@@ -832,7 +832,7 @@ Partial Public Module FromSTB14
 
                                         ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideDownAV Then
                                             sw(2) = 4
-                                            Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -1018,7 +1018,7 @@ KKK:
                 ' The rewrite call is made only when all names passed the check above. It runs
                 ' after NameChangeAddAlphabet, so it sees the adjusted name.
                 If IsReWriteID Then
-                    Call FromSTB14.TryParseSecNo(.Fugo, False)
+                    Call FromSTB14.userStoryname2(.Fugo, False)
                 End If
                 'šXBASIC‚Ì–¼ÌˆÙ‚Ì‚W‚X‚Pˆø“Š‚Í‚Ü‚Æ‚ß‚é‚Æ‚«‚ÌƒAƒ‹ƒtƒ@ƒx[ƒg•t‰Á‚ÍA”e”‚ÌƒJƒEƒ“ƒg
                 For k = 1 To z_Haichi_W
@@ -1227,7 +1227,7 @@ KK10:
                     ' STBHaichiInd is zero-based while aW_Haichi is one-based. Example: the member
                     ' at STBHaichiInd 0 lands in aW_Haichi(1).
                     If k - 1 = Buf_HaichiData(h).STBHaichiInd Then
-                        SCsimai.Sims.aW_Haichi(k) = New ClsYrAxTable
+                        SCsimai.Sims.aW_Haichi(k) = New ConvData.GirPosInfo
                         With SCsimai.Sims.aW_Haichi(k)
                             .STBHaichiInd = Buf_HaichiData(h).STBHaichiInd
                             .STBSectionID = Buf_HaichiData(h).STBSectionID
@@ -1244,7 +1244,7 @@ KK10:
         IsReWriteID = False
         For W_z = 1 To z_tyu_P   ''šXŒŸ¸
             Dim findname As String = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
-            IsReWriteID = FromSTB14.TryParseSecNo(findname, True)
+            IsReWriteID = FromSTB14.userStoryname2(findname, True)
             If Not IsReWriteID Then Exit For
 
         Next
@@ -1268,7 +1268,7 @@ KK10:
 
             ' Parapet placements never take the isKai path, so no numbered-row layout is read for
             ' them.
-            FromSTB14.FindSecIdParapet(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData)
+            FromSTB14.xl(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData)
 
             Dim dep As Double = 0
             Dim Tcl As String = ""
@@ -1316,7 +1316,7 @@ KK10:
                             cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
                             For kk = 1 To cou
                                 If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1327,7 +1327,7 @@ KK10:
                                     End Select
                                     .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
                                 ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1347,7 +1347,7 @@ KK10:
                             cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
                             For kk = 1 To cou
                                 If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1359,7 +1359,7 @@ KK10:
                                     .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
                                 ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1388,7 +1388,7 @@ KK10:
                             cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
                             For kk = 1 To cou
                                 If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1400,7 +1400,7 @@ KK10:
                                     .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
                                 ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then
-                                    Select Case IsDiaInfo(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1439,7 +1439,7 @@ KK10:
                 'šXBASIC‚Ì–¼Ì‚Ì‚w‚P‚P‚``‚Ì‚`‚ðƒAƒ‹ƒtƒ@ƒx[ƒg‚É‚·‚é
                 .Fugo = NameChangeAddAlphabet(.Fugo)
                 If IsReWriteID Then
-                    Call FromSTB14.TryParseSecNo(.Fugo, False)
+                    Call FromSTB14.userStoryname2(.Fugo, False)
                 End If
                 'šXBASIC‚Ì–¼ÌˆÙ‚Ì‚W‚X‚Pˆø“Š‚Í‚Ü‚Æ‚ß‚é‚Æ‚«‚ÌƒAƒ‹ƒtƒ@ƒx[ƒg•t‰Á‚ÍA”e”‚ÌƒJƒEƒ“ƒg
                 For k = 1 To z_Haichi_W
@@ -1545,7 +1545,7 @@ KK20:
             For k = 1 To z_Member
                 For h As Integer = 1 To z_Haichi_W
                     If k - 1 = Buf_HaichiData(h).STBHaichiInd Then
-                        SCsimai.Sims.aP_Haichi(k) = New ClsYrAxTable
+                        SCsimai.Sims.aP_Haichi(k) = New ConvData.GirPosInfo
                         With SCsimai.Sims.aP_Haichi(k)
                             .STBHaichiInd = Buf_HaichiData(h).STBHaichiInd
                             .STBSectionID = Buf_HaichiData(h).STBSectionID
@@ -1587,9 +1587,9 @@ KK20:
 
         ' Titles are updated only when at least one entry was added.
         If ad > 0 Then
-            If wSYU Then Call FromSTB14.ch_title_add(1361, 1)
-            If wt16 Then Call FromSTB14.ch_title_add(1362, 1)
-            Call FromSTB14.ch_title_add(1360, 1)
+            If wSYU Then Call AddMENUONOFF(1361, 1)
+            If wt16 Then Call AddMENUONOFF(1362, 1)
+            Call AddMENUONOFF(1360, 1)
         End If
 
     End Sub

@@ -93,9 +93,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_Matezs_Shear_Wall()
         Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
     End Sub
-    Private Sub TblConv_XWWXXX7()
-        Throw NotJoined("TblConv_XWWXXX7", "no file holds it")
-    End Sub
     Private Sub TblConv_Matezs_Wall()
         Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")
     End Sub

@@ -430,4 +430,144 @@ Partial Public Module FromSTB14
         End Set
     End Property
 
+
+    ' The wall and parapet section step (FromSTB14.37). The positions of a bar arrangement's entries
+    ' are the ST-Bridge 1.4 pos/pos2 values of StbSecWall_RC's StbSecBar_Arrangement (the values
+    ' STBclass14 files them by); each name's value is the one whose bars land in the fields its
+    ' branch fills (T: vertical, Y: horizontal; O: outside, I: inside; rows 1-3: top, middle, bottom).
+    ''' <summary>pos of StbSecSingle, StbSecZigzag, StbSecDouble_Net, StbSecOpen_Wall, StbSecCross_Sectional_Area: the vertical bars.</summary>
+    Private Const ksUpAV As String = "VERTICAL"
+    ''' <summary>The same elements' horizontal bars.</summary>
+    Private Const ksLeftAV As String = "HORIZONTAL"
+    ''' <summary>pos of StbSecOpen_Wall: the diagonal bars at an opening.</summary>
+    Private Const ksTisincenterlineAV As String = "DIAGONAL"
+    ' pos of StbSecInside_And_Outside.
+    Private Const ksInsideUpAV As String = "VERTICAL_OUTSIDE"
+    Private Const ksInsideDownAV As String = "VERTICAL_INSIDE"
+    Private Const ksOutsideDownAV As String = "HORIZONTAL_OUTSIDE"
+    Private Const ksOutsideUpAV As String = "HORIZONTAL_INSIDE"
+    ' pos2 of StbSecInside_And_Outside: the whole height, or its top, middle or bottom part.
+    Private Const ksTopAV As String = "ALL"
+    Private Const ksOtherKeyAV As String = "TOP_START"
+    Private Const ksNaibuAV As String = "MIDDLE"
+    Private Const ksDownAV As String = "BOTTOM_END"
+
+    ''' <summary>
+    ''' The wall section step's words: the job's arrangement kinds, wall kinds and uses, and the
+    ''' messages and captions (hidden texts, blank).
+    ''' </summary>
+    Private ReadOnly Property ksTandanAV$ = HiddenBlank
+    Private ReadOnly Property ksZigZagAV$ = HiddenBlank
+    Private ReadOnly Property ksDoubleAxis$ = HiddenBlank
+    Private ReadOnly Property ksInOutAV$ = HiddenBlank
+    Private ReadOnly Property ksEtcAV$ = HiddenBlank
+    Private ReadOnly Property ksTandanName$ = HiddenBlank
+    Private ReadOnly Property ksZigZagName$ = HiddenBlank
+    Private ReadOnly Property ksUpDownAV$ = HiddenBlank
+    Private ReadOnly Property ksInsideOutSideAV$ = HiddenBlank
+    Private ReadOnly Property ksGENERAL$ = HiddenBlank
+    Private ReadOnly Property ksOther$ = HiddenBlank
+    Private ReadOnly Property ksIRREGULAR$ = HiddenBlank
+    Private ReadOnly Property ksTaisinBUZAILIST$ = HiddenBlank
+    Private ReadOnly Property ksBarberYU$ = HiddenBlank
+    Private ReadOnly Property ksKABE$ = HiddenBlank
+    Private ReadOnly Property ksHANKANKABE$ = HiddenBlank
+    Private ReadOnly Property ksATUZERO$ = HiddenBlank
+    Private ReadOnly Property ksCrossArea$ = HiddenBlank
+    Private ReadOnly Property ksKAIMENSEKI$ = HiddenBlank
+    Private ReadOnly Property ksDOT5$ = HiddenBlank
+    Private ReadOnly Property ksMMTO5$ = HiddenBlank
+    Private ReadOnly Property ksHUHEIWA$ = HiddenBlank
+    Private ReadOnly Property ksJYOUKENNO$ = HiddenBlank
+    Private ReadOnly Property ksKISOKU10$ = HiddenBlank
+    Private ReadOnly Property ksHEN$ = HiddenBlank
+    Private ReadOnly Property ksDOUMEI$ = HiddenBlank
+    Private ReadOnly Property ksJOUKEN_WILL$ = HiddenBlank
+    Private ReadOnly Property ksDepthNoneConvert$ = HiddenBlank
+    Private ReadOnly Property ksNoConvertEnd$ = HiddenBlank
+    Private ReadOnly Property ksZUMEN$ = HiddenBlank
+    ''' <summary>The use flag of the wall bar table row in force.</summary>
+    Private ReadOnly Property ksSImai As String
+        Get
+            Return Global.Queries.SqlQueryText.UseFlagOn
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A wall mark whose number ends in one capital letter (W11A) takes that letter in lower case
+    ''' (W11a), the form the step gives the marks it tells apart by a letter.
+    ''' </summary>
+    Private Function NameChangeAddAlphabet(ByVal name As String) As String
+        If name Is Nothing OrElse name.Length < 2 Then Return name
+        Dim last As Char = name(name.Length - 1)
+        If last >= "A"c AndAlso last <= "Z"c AndAlso Char.IsDigit(name(name.Length - 2)) Then
+            Return name.Substring(0, name.Length - 1) & Char.ToLowerInvariant(last)
+        End If
+        Return name
+    End Function
+
+    ''' <summary>
+    ''' Completes a wall section from the job's wall bar table (row j of WallS, j &lt; 1: none): the
+    ''' table's entry for the wall's thickness (the thinnest at least as thick, else the thickest)
+    ''' gives the opening bars the section lacks, and, when the section's own layout is incomplete
+    ''' (complete False), also its arrangement kind and the main bars it lacks.
+    ''' </summary>
+    Private Sub BANG_CHK_AX_ADD(ByVal j As Integer, ByVal WallS() As FileFormat.TblWallHaikinCtrlxStructure,
+                                ByVal WallC As FileFormat.WWWSTAxStructure, ByVal complete As Boolean)
+        If j < 1 OrElse WallS Is Nothing OrElse j > UBound(WallS) OrElse WallS(j) Is Nothing Then Exit Sub
+        Dim rows() As FileFormat.TblWallHaikinxStructure = WallS(j).TblWallHaikin
+        If rows Is Nothing OrElse UBound(rows) < 1 Then Exit Sub
+        Dim row As FileFormat.TblWallHaikinxStructure = Nothing
+        Dim thickest As FileFormat.TblWallHaikinxStructure = Nothing
+        For i As Integer = 1 To UBound(rows)
+            If rows(i) Is Nothing Then Continue For
+            If thickest Is Nothing OrElse rows(i).ATU > thickest.ATU Then thickest = rows(i)
+            If rows(i).ATU >= WallC.ATU AndAlso (row Is Nothing OrElse rows(i).ATU < row.ATU) Then row = rows(i)
+        Next
+        If row Is Nothing Then row = thickest
+        If row Is Nothing Then Exit Sub
+        If Not complete Then
+            If WallC.HTyp = "" Then WallC.HTyp = row.HTyp
+            FillBars(WallC.TOTEK, row.TOTEK)
+            FillBars(WallC.YOTEK, row.YOTEK)
+            FillBars(WallC.TITEK, row.TITEK)
+            FillBars(WallC.YITEK, row.YITEK)
+        End If
+        FillOpening(WallC.OpenTTEK, row.OpenTTEK)
+        FillOpening(WallC.OpenYTEK, row.OpenYTEK)
+        FillOpening(WallC.OpenNTEK, row.OpenNTEK)
+    End Sub
+    Private Sub FillBars(ByRef bars As FileFormat.WWWSTAxStructure.WWWSTAxTEKIN, ByVal table As FileFormat.TblWallHaikinxStructure.WWWSTAxTEKIN)
+        If table Is Nothing Then Exit Sub
+        If bars Is Nothing Then bars = New FileFormat.WWWSTAxStructure.WWWSTAxTEKIN
+        If bars.KEI1 = "" OrElse bars.PIT <= 0 Then
+            bars.KEI1 = table.KEI1 : bars.KEI2 = table.KEI2 : bars.PIT = table.PIT
+        End If
+    End Sub
+    Private Sub FillOpening(ByRef bars As FileFormat.WWWSTAxStructure.WWWSTAxOPENTEK, ByVal table As FileFormat.TblWallHaikinxStructure.WWWSTAxOPENTEK)
+        If table Is Nothing Then Exit Sub
+        If bars Is Nothing Then bars = New FileFormat.WWWSTAxStructure.WWWSTAxOPENTEK
+        If bars.KEI = "" OrElse bars.NUM = 0 Then
+            bars.KEI = table.KEI : bars.NUM = table.NUM
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The wall section table as written (1 to its end): an entry with no mark takes the default
+    ''' mark (ab.b.aat), and so do the wall and parapet placements that point at it.
+    ''' </summary>
+    Private Sub CheckWWWSTA(ByVal table() As FileFormat.WWWSTAxStructure)
+        If table Is Nothing Then Exit Sub
+        For i As Integer = 1 To UBound(table)
+            If table(i) Is Nothing OrElse Trim(table(i).Fugo) <> "" Then Continue For
+            table(i).Fugo = ab.b.aat(table(i).Fugo)
+            For Each placements As ConvData.GirPosInfo() In {SCsimai.Sims.aW_Haichi, SCsimai.Sims.aP_Haichi}
+                If placements Is Nothing Then Continue For
+                For Each p As ConvData.GirPosInfo In placements
+                    If p IsNot Nothing AndAlso p.DefSectionNo = i AndAlso p.DefFugo = "" Then p.DefFugo = table(i).Fugo
+                Next
+            Next
+        Next
+    End Sub
+
 End Module

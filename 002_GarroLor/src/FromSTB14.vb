@@ -399,7 +399,7 @@ Partial Public Module FromSTB14
 
                 If g_ImportParam.cnvFromSTB(eMatePrior.Shear_Wall) <> 0 Then
 
-                    Call TblConv_XWWXXX7()
+                    Call Make_WWWSTA_Wall()
 
                     Dim ng(0) As FromSTB14.bq
                     Dim cntx As Integer = 0
