@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Partial Public Module FromSTB14
-	Private NodeData As UserDefined.NodeCoord
 
 	'''=========================================================================
 	'''<summary>STBから部材断面情報得る(梁)</summary>
@@ -195,17 +194,17 @@ Partial Public Module FromSTB14
 		'### STBエラー記録 ##############################################################################
 
 		If STBMainBarNameL <> "" Then
-			UserDefined.SecError.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrLeft() & STBMainBarNameL
+			ConvCommon.ConvLog.SecLog.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrLeft() & STBMainBarNameL
 		ElseIf STBMainBarNameC <> "" Then
-			UserDefined.SecError.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrCenter() & STBMainBarNameC
+			ConvCommon.ConvLog.SecLog.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrCenter() & STBMainBarNameC
 		ElseIf STBMainBarNameR <> "" Then
-			UserDefined.SecError.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrRight() & STBMainBarNameR
+			ConvCommon.ConvLog.SecLog.SecErrorMes = Msg.SecErrFloor() & buzai.Bkai & Msg.SecErrSymbol() & buzai.Fugo & Msg.SecErrRight() & STBMainBarNameR
 		End If
 
-		If UserDefined.SecError.SecErrorMes <> "" Then
-			UserDefined.WriteSecError(0)
+		If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+			ConvCommon.ConvLog.AddSecLog(0)
 			' Reset after writing so the next member does not log the same text again.
-			UserDefined.SecError.SecErrorMes = ""
+			ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 		End If
 
 		'##################################################################################################
@@ -401,13 +400,13 @@ Partial Public Module FromSTB14
 	'''=========================================================================
 	'''<summary>対象となる部材情報を取得する</summary>
 	'''=========================================================================
-	Private Sub GetSTBTaisyou(SecID As Integer, ByRef F As Integer, ByRef L As Integer, ByRef Num As Integer, ByRef Duar() As UserDefined.MemberRef, ContainsJT2 As Boolean, Optional ByRef JT2ID As Integer = 0)
+	Private Sub GetSTBTaisyou(SecID As Integer, ByRef F As Integer, ByRef L As Integer, ByRef Num As Integer, ByRef Duar() As ConvData.GirPosInfo, ContainsJT2 As Boolean, Optional ByRef JT2ID As Integer = 0)
 		' Collects girders whose section id equals SecID into Duar from index 1; Duar(0) is a
 		' blank entry and Num equals the last index. F ends as the lowest and L as the highest
 		' node Z among them.
 		JT2ID = 0
 		ReDim Duar(0)
-		Duar(0) = New UserDefined.MemberRef
+		Duar(0) = New ConvData.GirPosInfo
 		Num = 0
 		F = 0
 		L = 0
@@ -429,7 +428,7 @@ Partial Public Module FromSTB14
 					Num = Num + 1
 					ReDim Preserve Duar(Num)
 
-					Duar(Num) = New UserDefined.MemberRef
+					Duar(Num) = New ConvData.GirPosInfo
 					Duar(Num).STBHaichiInd = N - 1
 					Duar(Num).STBSectionID = GirderSecID
 
@@ -442,10 +441,10 @@ Partial Public Module FromSTB14
 					' A node id mapped to -1 keeps ZS from the previous matching girder, since ZS
 					' and ZE are declared outside the loop.
 					If IND1 <> -1 Then
-						ZS = NodeData.Zpos(IND1)
+						ZS = wx.Zpos(IND1)
 					End If
 					If IND2 <> -1 Then
-						ZE = NodeData.Zpos(IND2)
+						ZE = wx.Zpos(IND2)
 					End If
 
 					' Zero is the unset marker, so a start node really at Z = 0 does not fix F and
