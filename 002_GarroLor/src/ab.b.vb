@@ -126,6 +126,46 @@ Namespace ab
             Return True
         End Function
 
+        ''' <summary>The grid numbers of a job node: its X axis, its Y axis (from 1, as ab.b.node takes it) and its story.</summary>
+        Friend Class NodeGrid
+            Public Xn As Integer
+            Public Yn As Integer
+            Public Zn As Integer
+        End Class
+        ''' <summary>The grid numbers of job node id (JobData.KeiNode): VID1, VID2 less the X axes (Nspx + 1), HID.</summary>
+        Friend Shared Function zw(ByVal id As Integer) As NodeGrid
+            Dim n As FileFormat.KEINODExStructure = JobData.KeiNode(id)
+            Return New NodeGrid With {.Xn = n.VID1, .Yn = n.VID2 - (JobData.Nspx + 1), .Zn = n.HID}
+        End Function
+
+        ''' <summary>
+        ''' True when the direction (dx2, dy2, dz2) turns away from (dx1, dy1, dz1) by more than
+        ''' tolerance degrees (a zero-length direction has none and counts as turned): two girder
+        ''' pieces that do not turn lie on one line.
+        ''' </summary>
+        Friend Shared Function aat(ByVal dx1 As Double, ByVal dy1 As Double, ByVal dz1 As Double, ByVal dx2 As Double, ByVal dy2 As Double, ByVal dz2 As Double, ByVal tolerance As Double) As Boolean
+            Dim l1 As Double = Math.Sqrt(dx1 * dx1 + dy1 * dy1 + dz1 * dz1)
+            Dim l2 As Double = Math.Sqrt(dx2 * dx2 + dy2 * dy2 + dz2 * dz2)
+            If l1 = 0 OrElse l2 = 0 Then Return True
+            Dim c As Double = Math.Max(-1.0, Math.Min(1.0, (dx1 * dx2 + dy1 * dy2 + dz1 * dz2) / (l1 * l2)))
+            Return Math.Acos(c) * 180 / Math.PI > tolerance
+        End Function
+
+        ''' <summary>
+        ''' Whether a column of this mark splits the girders it stands on: a column with a mark that
+        ''' is not one of the first count marks of excluded (from 1).
+        ''' </summary>
+        Friend Shared Function aat(ByVal mark As String, ByVal count As Integer, ByVal excluded() As String) As Boolean
+            mark = Trim(mark)
+            If mark = "" Then Return False
+            If excluded IsNot Nothing Then
+                For i As Integer = 1 To Math.Min(count, UBound(excluded))
+                    If Trim(excluded(i)) = mark Then Return False
+                Next
+            End If
+            Return True
+        End Function
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class
