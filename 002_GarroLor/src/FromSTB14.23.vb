@@ -628,7 +628,7 @@ Partial Public Module FromSTB14
                         .nf = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.nf
                         .pitch = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.pitch
                         ' The zigzag flag is stored as 1 or 0, not as a Boolean.
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.chidori = True, 1, 0)
+                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.chidori <> 0, 1, 0)
                         ' The source aki value is stored as e1.
                         .e1 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.aki
                         .g1 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.g1

@@ -1,0 +1,113 @@
+Imports System.IO
+Imports System.Reflection
+Imports GarroLor
+Imports Xunit
+
+''' <summary>
+''' The joint steps of the ST-Bridge 1.4 conversion (CheckGirderJoints, CheckColJoGs) and the girder
+''' rules of FromSTB14, run as OnStb14Clicked runs them: on the model it read (stb14), filling
+''' JobData's joint tables and the menu flags it writes with the job.
+''' </summary>
+<Collection("JobData")>
+Public Class GirderJointTests
+
+    Private Shared ReadOnly Conv As Type = GetType(FromSTB14)
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static
+
+    Private Shared Function Field(name As String) As FieldInfo
+        Return Conv.GetField(name, Hidden)
+    End Function
+
+    ''' <summary>Reads the file into stb14 and starts the job's steel table with SS400 as material 3.</summary>
+    Private Shared Sub Load(file As String)
+        Dim model As New STBclass14
+        Assert.Equal("", If(model.ReadFile(Path.Combine(AppContext.BaseDirectory, "Data", file), Nothing), ""))
+        Field("stb14").SetValue(Nothing, model)
+        Field("g_aryKozai").SetValue(Nothing, New FileFormat.KOZAIxStructure() {New FileFormat.KOZAIxStructure, New FileFormat.KOZAIxStructure With {.MM = 3, .Kozai = "SS400"}})
+        Field("GaugeCnt").SetValue(Nothing, 0)
+        Field("topFloor").SetValue(Nothing, Nothing)
+    End Sub
+
+    Private Shared Sub RunStep(name As String)
+        Conv.GetMethod(name, Hidden, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>The menu entries the step added for the job's MENUONOFF, in order.</summary>
+    Private Shared Function MenuFlags() As String()
+        Dim entries = CType(Field("topFloor").GetValue(Nothing), FileFormat.MENUONOFFxStructure())
+        If entries Is Nothing Then Return New String() {}
+        Return entries.Skip(1).Select(Function(e) e.MenuName & "=" & e.Entered).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub GirderJointsAreCopiedInFileOrderWithTheirIdsAlongside()
+        Load("Joints14.stb")
+        RunStep("CheckGirderJoints")
+
+        Dim joints = JobData.GJTSTA
+        Assert.Equal(2, UBound(joints))
+        Assert.Equal({0, 71, 72}, CType(Field("xh").GetValue(Nothing), Integer()))
+        Dim first = joints(1)
+        Assert.Equal("GJ1", first.Fugo)
+        Assert.Equal("M20", first.BoltKEI)
+        Assert.Equal("F10T", first.BoltMate)
+        Assert.Equal(10.0, first.ShapeClearance)
+        ' The plate grade the job's steel table lacks is added after its highest material, once.
+        Assert.Equal(4, first.PlateMM)
+        Assert.Equal(4, joints(2).PlateMM)
+        Dim steel = CType(Field("g_aryKozai").GetValue(Nothing), FileFormat.KOZAIxStructure())
+        Assert.Equal(2, UBound(steel))
+        Assert.Equal("SN490B", steel(2).Kozai)
+        ' Flange and web: aki is the edge distance e1; a staggered flange (chidori 1) is 1, else 0.
+        Assert.Equal({2, 4, 1}, {first.Flange.nf, first.Flange.mf, first.Flange.isZigzag})
+        Assert.Equal({60.0, 90.0, 40.0, 60.0, 65.0}, {first.Flange.g1, first.Flange.g2, first.Flange.e1, first.Flange.pitch, first.Flange.KubiL})
+        Assert.Equal({12.0, 200.0, 410.0, 12.0, 80.0, 410.0}, {first.Flange.OutsideThickness, first.Flange.OutsideWidth, first.Flange.OutsideLength, first.Flange.InsideThickness, first.Flange.InsideWidth, first.Flange.InsideLength})
+        Assert.Equal({2.0, 5.0, 60.0, 60.0, 40.0}, {first.Web.mw, first.Web.nw, first.Web.pC, first.Web.pL, first.Web.e1})
+        Assert.Equal({9.0, 320.0, 170.0, 55.0}, {first.Web.PlateThickness, first.Web.PlateWidth, first.Web.PlateLength, first.Web.KubiL})
+        Assert.Equal(0, joints(2).Flange.isZigzag)
+        Assert.Equal("S10T", joints(2).BoltMate)
+        Assert.Equal({"1396=1", "1395=1"}, MenuFlags())
+    End Sub
+
+    <Fact>
+    Public Sub ColumnJointsAreTheHListThenTheTListThenTheCrossList()
+        Load("Joints14.stb")
+        RunStep("CheckColJoGs")
+
+        Dim joints = JobData.CJTSTA
+        Assert.Equal({0, 81, 82, 83}, CType(Field("xg").GetValue(Nothing), Integer()))
+        Assert.Equal({"CJH", "CJT", "CJX"}, joints.Skip(1).Select(Function(j) j.Fugo).ToArray())
+        ' H: one flange and web group, no offsets.
+        Assert.Equal({2, 2, 1}, {joints(1).XFlange.nf, joints(1).XFlange.mf, joints(1).XFlange.isZigzag})
+        Assert.Equal({1.0, 3.0, 35.0, 9.0}, {joints(1).XWebH3.mw, joints(1).XWebH3.nw, joints(1).XWebH3.e1, joints(1).XWebH3.PlateThickness})
+        ' The H joint's grade is met first, so it takes the next material; the T joint's the one after.
+        Assert.Equal({4, 4}, {joints(1).PlateMM, joints(3).PlateMM})
+        Assert.Equal(5, joints(2).PlateMM)
+        ' T: the H part in X (long and short web), the T part in Y, its offset in X.
+        Assert.Equal(15.0, joints(2).ShapeHX)
+        Assert.Equal({2, 4, 1}, {joints(2).XFlange.nf, joints(2).XFlange.mf, joints(2).XFlange.isZigzag})
+        Assert.Equal({2.0, 3.0, 1.0, 2.0}, {joints(2).XWebH3.mw, joints(2).XWebH3.nw, joints(2).XWebH4.mw, joints(2).XWebH4.nw})
+        Assert.Equal({3, 5, 0}, {joints(2).YFlange.nf, joints(2).YFlange.mf, joints(2).YFlange.isZigzag})
+        Assert.Equal({4.0, 6.0}, {joints(2).YWebH3.mw, joints(2).YWebH3.nw})
+        ' CROSS: both directions, both offsets.
+        Assert.Equal({25.0, 35.0, 8.0}, {joints(3).ShapeHX, joints(3).ShapeHY, joints(3).ShapeClearance})
+        Assert.Equal({2, 3, 0, 4, 5, 1}, {joints(3).XFlange.nf, joints(3).XFlange.mf, joints(3).XFlange.isZigzag, joints(3).YFlange.nf, joints(3).YFlange.mf, joints(3).YFlange.isZigzag})
+        Assert.Equal({2.0, 3.0, 6.0, 7.0}, {joints(3).XWebH3.mw, joints(3).XWebH4.mw, joints(3).YWebH3.mw, joints(3).YWebH4.mw})
+        Assert.Equal({"1392=1", "1391=1"}, MenuFlags())
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithoutJointsLeavesTheJobsJointTablesAsTheyWere()
+        Load("TwoStoryFrame14.stb")
+        Dim girderJoints = {New FileFormat.GJTSTAxStructure, New FileFormat.GJTSTAxStructure With {.Fugo = "kept"}}
+        Dim columnJoints = {New FileFormat.CJTSTAxStructure, New FileFormat.CJTSTAxStructure With {.Fugo = "kept"}}
+        JobData.GJTSTA = girderJoints
+        JobData.CJTSTA = columnJoints
+        RunStep("CheckGirderJoints")
+        RunStep("CheckColJoGs")
+        Assert.Same(girderJoints, JobData.GJTSTA)
+        Assert.Same(columnJoints, JobData.CJTSTA)
+        Assert.Empty(MenuFlags())
+    End Sub
+
+End Class
