@@ -9,9 +9,9 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Converts the RC, deck and precast slab sections of StbModel into SSSSTA rows. It merges rows
     ''' that match in name and every field and adds a letter suffix when names clash. It records
-    ''' each member slab's row and name in SectionAllocate, then writes the table to JobFile.
-    ''' Messages go to MsgErrBox or MsgErrPrint, and the method exits early on a table read or write
-    ''' error.
+    ''' each member slab's row and name in ab.b.TData, then writes the table to JobFile.
+    ''' Messages go to the section log (ConvLog.AddSecLog) or the error list (ConvLog.ErrorList),
+    ''' and the method exits early on a table read or write error.
     ''' </summary>
     Private Sub GETSSSSTA()
 
@@ -35,12 +35,12 @@ Partial Public Module FromSTB14
         Dim IL2 As Integer
 
         ' The gauge starts at 0 because slabCount is still 0 here.
-        BasicTool.GaugeProgress.GaugePercent(slabCount, StbStr(19))
+        BasicTool.GaugeProgress.GaugePercent(slabCount, GaugeTitle(19))
 
         Dim HaishiKN_RC As Integer = 0
-        Dim HAS_RC() As SECTIONALLO
+        Dim HAS_RC() As ConvData.GirPosInfo
         ReDim HAS_RC(0)
-        HAS_RC(0) = New SECTIONALLO
+        HAS_RC(0) = New ConvData.GirPosInfo
 
         ' Each count stays 0 when its collection is Nothing, so a missing kind simply runs no
         ' iterations.
@@ -59,13 +59,13 @@ Partial Public Module FromSTB14
         If StbModel.StbMembers.StbSlabs IsNot Nothing Then
             MEMB_slabCnt = StbModel.StbMembers.StbSlabs.Count
         End If
-        ' SectionAllocate has one slot per member slab, from 1 to MEMB_slabCnt. Slot 0 is never
+        ' ab.b.TData has one slot per member slab, from 1 to MEMB_slabCnt. Slot 0 is never
         ' filled.
-        ReDim SectionAllocate(MEMB_slabCnt)
-        ' Every slot first gets an empty SECTIONALLO, so members that no section claims still have
+        ReDim ab.b.TData(MEMB_slabCnt)
+        ' Every slot first gets an empty ConvData.GirPosInfo, so members that no section claims still have
         ' an entry.
         For NALLOCATE = 1 To MEMB_slabCnt
-            SectionAllocate(NALLOCATE) = New SECTIONALLO
+            ab.b.TData(NALLOCATE) = New ConvData.GirPosInfo
         Next
 
         ' TotProg divides only inside the section loops, and those run only when it is at least 1.
@@ -93,7 +93,7 @@ Partial Public Module FromSTB14
             ' written anything to the job file.
             sftanKN = dbTanTable.ReadTblSlabHaikinAll(taCds)
             If sftanKN <> 0 Then
-                MsgErrBox.Add(dbTanTable.GetErrorMsg(sftanKN))
+                ConvCommon.ConvLog.ErrorList.Add(dbTanTable.GetErrorMsg(sftanKN))
                 Exit Sub
             End If
 
@@ -130,9 +130,9 @@ Partial Public Module FromSTB14
                 slabCount += 1
                 ' slabCount runs on across RC, deck and precast, so the gauge reaches 100 only
                 ' after the last precast section.
-                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), StbStr(19))
+                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), GaugeTitle(19))
 
-                cs = New CSInf With {.SecID = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).id,
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).id,
                                      .SecName = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).name,
                                      .SecBuzai = LeClassFromSTB14.KouzouKigou_RC}
 
@@ -151,7 +151,7 @@ Partial Public Module FromSTB14
                 ' This call is what sets HaishiKN_RC, HAS_RC and the flags reset above for this
                 ' section. Everything later in the iteration reads them, including the member
                 ' placements used at allocation.
-                sectionSubFromStb14(StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).id, lnPreline, lnTarget, HaishiKN_RC, HAS_RC, lnStairs, lsec_haishi, lsec_haichi_hosei)
+                LXYCNTSET(StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).id, lnPreline, lnTarget, HaishiKN_RC, HAS_RC, lnStairs, lsec_haishi, lsec_haichi_hosei)
 
                 If lsec_haishi = True Then
                     Dim taishouMoji As String = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).name
@@ -238,7 +238,7 @@ Partial Public Module FromSTB14
                 ' a zero thickness also counts when the option is on. Its members still reach
                 ' allocation, carrying STBSectionID -1. The zero-thickness message is reached only
                 ' when the section is not skipped, and processing goes on after the message.
-                If ConvertOption.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvertOption.NonConvert_Satu Then
+                If ConvData.ConvSettings.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvData.ConvSettings.NonConvert_Satu Then
                     Dim l As Integer
                     For l = 1 To HaishiKN_RC
                         HAS_RC(l).STBSectionID = -1
@@ -246,8 +246,8 @@ Partial Public Module FromSTB14
                     GoTo nextSlab_RC
                 Else
                     If SSSSTAx.ATU = 0 Then
-                        cs.SecErrorMes = LeClassFromSTB14.ErrorMes_SatuZero_Name
-                        MsgErrPrint(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_SatuZero_Name
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
                 End If
 
@@ -287,7 +287,7 @@ Partial Public Module FromSTB14
                                 ' directly as DiaList indexes. Any other return leaves both names
                                 ' empty while the pitch is still stored, and that later keeps the
                                 ' layer from qualifying as Kana.
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -365,7 +365,7 @@ Partial Public Module FromSTB14
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -443,7 +443,7 @@ Partial Public Module FromSTB14
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -518,7 +518,7 @@ Partial Public Module FromSTB14
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -684,7 +684,7 @@ Partial Public Module FromSTB14
                 ' characters produced by the earlier ones: NewFugoName, then the ZHaichiKubun_Kana
                 ' prefix, then the haishi and stairs renames, then registration, then the stair
                 ' prefixes.
-                SSSSTAx.Fugo = NewFugoName(SSSSTAx.Fugo)
+                SSSSTAx.Fugo = ab.b.aat(SSSSTAx.Fugo)
 
                 Dim beginSym As String = Microsoft.VisualBasic.Left(SSSSTAx.Fugo, 1)
                 ' This is a plain string comparison on the first character. A name starting
@@ -760,7 +760,7 @@ Partial Public Module FromSTB14
 
                 ' Clearing the message here means the print after the scan reports only a rename
                 ' of this section.
-                cs.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
                 Dim IICH As Integer
                 Dim IICHSTA As Integer
@@ -833,14 +833,14 @@ Partial Public Module FromSTB14
                                 If IICHEND = 2 Then
                                     If HAS_RC(slabCount2).GirKIND = CStr(IICH) Then
                                         If i_taper_flg = 2 Then
-                                            cs.SecErrorMes = LeClassFromSTB14.ErrorMes_DosoEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
+                                            ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_DosoEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
                                         Else
-                                            cs.SecErrorMes = LeClassFromSTB14.ErrorMes_KaidanEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
+                                            ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_KaidanEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
                                         End If
                                         HAS_RC(slabCount2).DefFugo = SSSSTAx.Fugo
                                     End If
                                 Else
-                                    cs.SecErrorMes = LeClassFromSTB14.ErrorMes_KaidanKatuShouriEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_KaidanKatuShouriEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + NALG2)
                                     HAS_RC(slabCount2).DefFugo = SSSSTAx.Fugo
                                 End If
                             Next
@@ -849,10 +849,10 @@ Partial Public Module FromSTB14
                         End If
                     Next
 
-                    ' cs.SecErrorMes is assigned, not appended, so when several renames happen
+                    ' ConvCommon.ConvLog.SecLog.SecErrorMes is assigned, not appended, so when several renames happen
                     ' only the last one is printed.
-                    If cs.SecErrorMes <> "" Then
-                        MsgErrPrint(0)
+                    If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
 
                     ' The table grows in steps of eleven slots: the first row turns UBound 0 into
@@ -900,14 +900,14 @@ Partial Public Module FromSTB14
                 Next
 
 nextSlab_RC:
-                ' Each placement is stored in the SectionAllocate slot whose zero-based member
+                ' Each placement is stored in the ab.b.TData slot whose zero-based member
                 ' index equals STBHaichiInd, so slot NSlab holds member NSlab - 1. A placement
                 ' outside 0 to Count - 1 is dropped. A member reached again by a later section is
                 ' overwritten by that later entry.
                 For slabCount2 = 1 To HaishiKN_RC
                     For NSlab As Integer = 1 To StbModel.StbMembers.StbSlabs.Count
                         If NSlab - 1 = HAS_RC(slabCount2).STBHaichiInd Then
-                            SectionAllocate(NSlab) = New SECTIONALLO With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
+                            ab.b.TData(NSlab) = New ConvData.GirPosInfo With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
                                 .STBSectionID = HAS_RC(slabCount2).STBSectionID,
                                 .DefFugo = HAS_RC(slabCount2).DefFugo,
                                 .DefSectionNo = HAS_RC(slabCount2).DefSectionNo,
@@ -921,7 +921,7 @@ nextSlab_RC:
             'DECK
             HaishiKN_RC = 0
             ReDim HAS_RC(0)
-            HAS_RC(0) = New SECTIONALLO
+            HAS_RC(0) = New ConvData.GirPosInfo
 
             ' The deck pass, and later the precast pass, compares only against rows added after
             ' this mark. So a deck section may keep the same name as an RC row, and a precast
@@ -944,15 +944,15 @@ nextSlab_RC:
             For ISLAB = 1 To DECK_slabCnt
 
                 slabCount += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), StbStr(19))
+                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), GaugeTitle(19))
 
-                cs = New CSInf With {.SecID = StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).id,
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).id,
                                      .SecName = StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).name,
                                      .SecBuzai = LeClassFromSTB14.KouzouKigou_Deck}
 
                 ' The deck placements come from Load_StbSECT_HAISHI_SECT_DATA. The deck pass never
                 ' sets the haishi or stairs flags, so none of the stair renames apply here.
-                Load_StbSECT_HAISHI_SECT_DATA(2, StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).id, HaishiKN_RC, HAS_RC)
+                LXYSET(2, StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).id, HaishiKN_RC, HAS_RC)
 
                 SSSSTAx = New FileFormat.SSSSTAxStructure With {.Fugo = StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).name,
                                                                 .SYU = LeClassFromSTB14.ZShiyouFlag_D}
@@ -968,7 +968,7 @@ nextSlab_RC:
 
                 SSSSTAx.ATU = StbModel.StbSections.StbSecSlabs_Deck(ISLAB - 1).depth_concrete
 
-                If ConvertOption.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvertOption.NonConvert_Satu Then
+                If ConvData.ConvSettings.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvData.ConvSettings.NonConvert_Satu Then
                     Dim l As Integer
                     For l = 1 To HaishiKN_RC
                         HAS_RC(l).STBSectionID = -1
@@ -977,8 +977,8 @@ nextSlab_RC:
                 Else
                     If SSSSTAx.ATU = 0 Then
                         ' Deck and precast both report a zero thickness with this same message.
-                        cs.SecErrorMes = LeClassFromSTB14.ErrorMes_Deck_Khanon_Zero
-                        MsgErrPrint(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_Deck_Khanon_Zero
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
                 End If
                 Dim main_kn As Integer = 0
@@ -1003,7 +1003,7 @@ nextSlab_RC:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1078,7 +1078,7 @@ nextSlab_RC:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1155,7 +1155,7 @@ nextSlab_RC:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1295,7 +1295,7 @@ nextSlab_RC:
                     SSSSTAx.HOKO = LeClassFromSTB14.ZHaichiHoukouKatakou
                 End If
 
-                SSSSTAx.Fugo = NewFugoName(SSSSTAx.Fugo)
+                SSSSTAx.Fugo = ab.b.aat(SSSSTAx.Fugo)
 
                 Dim beginSym As String = Microsoft.VisualBasic.Left(SSSSTAx.Fugo, 1)
                 If beginSym >= LeClassFromSTB14.ZSekkeiFugo_1 AndAlso beginSym <= LeClassFromSTB14.ZSyouryakuTukinamiFugo_F Then
@@ -1315,7 +1315,7 @@ nextSlab_RC:
                 Dim LNSAME As Boolean = False
                 Dim SSSSTAxMOTO As String = SSSSTAx.Fugo
 
-                cs.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
                 ' Only deck rows are searched here. A match jumps to allocation, and a clash
                 ' renames and keeps scanning with the new name.
@@ -1350,7 +1350,7 @@ nextSlab_RC:
 
                         ' The message is overwritten on each clash, so only the last rename is
                         ' printed.
-                        cs.SecErrorMes = LeClassFromSTB14.ErrorMes_KanaEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + ISEC)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_KanaEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + ISEC)
                         SSSSTAx.Fugo = SSSSTAxMOTO + Chr(97 + ISEC)
 
                         For slabCount2 = 1 To HaishiKN_RC
@@ -1362,8 +1362,8 @@ nextSlab_RC:
                     End If
                 Next
 
-                If cs.SecErrorMes <> "" Then
-                    MsgErrPrint(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
 
                 SSSSTAKN = SSSSTAKN + 1
@@ -1402,7 +1402,7 @@ nextSlab_DECK:
                         If NSlab - 1 = HAS_RC(slabCount2).STBHaichiInd Then
                             ' Deck placements are stored with DefST fixed at 2. Precast uses 3,
                             ' and RC keeps the DefST found in HAS_RC.
-                            SectionAllocate(NSlab) = New SECTIONALLO With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
+                            ab.b.TData(NSlab) = New ConvData.GirPosInfo With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
                                 .STBSectionID = HAS_RC(slabCount2).STBSectionID,
                                 .DefFugo = HAS_RC(slabCount2).DefFugo,
                                 .DefSectionNo = HAS_RC(slabCount2).DefSectionNo,
@@ -1417,7 +1417,7 @@ nextSlab_DECK:
             HaishiKN_RC = 0
             ReDim HAS_RC(0)
             ' Resets the placements before the precast pass, just as before the deck pass.
-            HAS_RC(0) = New SECTIONALLO
+            HAS_RC(0) = New ConvData.GirPosInfo
 
             ' Moves the mark so precast sections are compared only with precast rows.
             SSSSTAKN_M1 = SSSSTAKN
@@ -1439,19 +1439,19 @@ nextSlab_DECK:
             For ISLAB = 1 To PRECAST_slabCnt
 
                 slabCount += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), StbStr(19))
+                BasicTool.GaugeProgress.GaugePercent(CInt(slabCount / TotProg * 100), GaugeTitle(19))
 
-                cs = New CSInf With {.SecID = StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).id,
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).id,
                                      .SecName = StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).name,
                                      .SecBuzai = LeClassFromSTB14.KouzouKigou_Precast}
-                Load_StbSECT_HAISHI_SECT_DATA(2, StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).id, HaishiKN_RC, HAS_RC)
+                LXYSET(2, StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).id, HaishiKN_RC, HAS_RC)
 
                 ' Precast always uses ZShiyouFlag_RF, and its thickness is depth_concrete.
                 SSSSTAx = New FileFormat.SSSSTAxStructure With {.Fugo = StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).name,
                                                             .SYU = LeClassFromSTB14.ZShiyouFlag_RF,
                                                             .ATU = StbModel.StbSections.StbSecSlabs_Precast(ISLAB - 1).depth_concrete}
 
-                If ConvertOption.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvertOption.NonConvert_Satu Then
+                If ConvData.ConvSettings.NonConvert_Satu_Flag = 1 And SSSSTAx.ATU <= ConvData.ConvSettings.NonConvert_Satu Then
                     Dim l As Integer
                     For l = 1 To HaishiKN_RC
                         HAS_RC(l).STBSectionID = -1
@@ -1459,8 +1459,8 @@ nextSlab_DECK:
                     GoTo nextSlab_PRECAST
                 Else
                     If SSSSTAx.ATU = 0 Then
-                        cs.SecErrorMes = LeClassFromSTB14.ErrorMes_Deck_Khanon_Zero
-                        MsgErrPrint(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_Deck_Khanon_Zero
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
                 End If
                 Dim main_kn As Integer = 0
@@ -1485,7 +1485,7 @@ nextSlab_DECK:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1560,7 +1560,7 @@ nextSlab_DECK:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1635,7 +1635,7 @@ nextSlab_DECK:
 
                                 grade_name = ""
                                 grade_name2 = ""
-                                Dim koraKn As Integer = SecJointFuke(rebarDiaJis, main_kn, sub_kn)
+                                Dim koraKn As Integer = ab.b.SeparateRebarName(rebarDiaJis, main_kn, sub_kn)
 
                                 Select Case koraKn
                                     Case 2
@@ -1775,7 +1775,7 @@ nextSlab_DECK:
                     SSSSTAx.HOKO = LeClassFromSTB14.ZHaichiHoukouKatakou
                 End If
 
-                SSSSTAx.Fugo = NewFugoName(SSSSTAx.Fugo)
+                SSSSTAx.Fugo = ab.b.aat(SSSSTAx.Fugo)
 
                 Dim beginSym As String = Microsoft.VisualBasic.Left(SSSSTAx.Fugo, 1)
                 If beginSym >= LeClassFromSTB14.ZSekkeiFugo_1 AndAlso beginSym <= LeClassFromSTB14.ZSyouryakuTukinamiFugo_F Then
@@ -1791,7 +1791,7 @@ nextSlab_DECK:
                 Dim LNSAME As Boolean = False
                 Dim SSSSTAxMOTO As String = SSSSTAx.Fugo
 
-                cs.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
                 ' Only precast rows are searched, with the same merge and rename rules as the deck
                 ' pass.
@@ -1826,7 +1826,7 @@ nextSlab_DECK:
                             GoTo nextSlab_PRECAST
                         End If
 
-                        cs.SecErrorMes = LeClassFromSTB14.ErrorMes_KanaEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + ISEC)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = LeClassFromSTB14.ErrorMes_KanaEri_Name + SSSSTAxMOTO + LeClassFromSTB14.ErrorMes_Kirikae_Name + SSSSTAxMOTO + Chr(97 + ISEC)
                         SSSSTAx.Fugo = SSSSTAxMOTO + Chr(97 + ISEC)
 
                         For slabCount2 = 1 To HaishiKN_RC
@@ -1837,8 +1837,8 @@ nextSlab_DECK:
                     End If
                 Next
 
-                If cs.SecErrorMes <> "" Then
-                    MsgErrPrint(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
 
                 SSSSTAKN = SSSSTAKN + 1
@@ -1875,7 +1875,7 @@ nextSlab_PRECAST:
                 For slabCount2 = 1 To HaishiKN_RC
                     For NSlab As Integer = 1 To StbModel.StbMembers.StbSlabs.Count
                         If NSlab - 1 = HAS_RC(slabCount2).STBHaichiInd Then
-                            SectionAllocate(NSlab) = New SECTIONALLO With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
+                            ab.b.TData(NSlab) = New ConvData.GirPosInfo With {.STBHaichiInd = HAS_RC(slabCount2).STBHaichiInd,
                                   .STBSectionID = HAS_RC(slabCount2).STBSectionID,
                                   .DefFugo = HAS_RC(slabCount2).DefFugo,
                                   .DefSectionNo = HAS_RC(slabCount2).DefSectionNo,
@@ -1892,7 +1892,7 @@ nextSlab_PRECAST:
             ' The consistency check runs on the trimmed table before it is written.
             CheckSectionFuzokuDataConsistency(SSSSTA)
 
-            BasicTool.GaugeProgress.GaugePercent(100, StbStr(13))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(13))
             BasicTool.GaugeProgress.GaugePercent(100, LeClassFromSTB14.SiyouIkkatuHeniFormName)
 
             'ファイルの書き込み
@@ -1901,14 +1901,14 @@ nextSlab_PRECAST:
             ' A nonzero return is an error code. Exiting here skips the changed flags below.
             sftanKN = dbKnkFile.WriteSSSSTA(SSSSTA)
             If sftanKN <> 0 Then
-                MsgErrBox.Add(dbKnkFile.GetErrorMsg(sftanKN))
+                ConvCommon.ConvLog.ErrorList.Add(dbKnkFile.GetErrorMsg(sftanKN))
                 Exit Sub
             End If
 
             ' The changed flags are set only when at least one row was produced.
             If SSSSTAKN > 0 Then
-                SetChangedFlag(1371, 1)
-                SetChangedFlag(1370, 1)
+                AddMENUONOFF(1371, 1)
+                AddMENUONOFF(1370, 1)
             End If
         End If
     End Sub

@@ -825,9 +825,15 @@ public partial class STBclass14
 				public class StbSecBar_ArrangementClass
 				{
 					public StbSec1Way_Slab_1_Class[] StbSec1Way_Slab_1;
+					public StbSec1Way_Slab_2_Class[] StbSec1Way_Slab_2;
+					public StbSec2Way_Slab_Class[] StbSec2Way_Slab;
 					public StbSecStandard_Slab_Class[] StbSecStandard_Slab;
 
 					public class StbSec1Way_Slab_1_Class : StbSecBarPitchFields { }
+
+					public class StbSec1Way_Slab_2_Class : StbSecBarPitchFields { }
+
+					public class StbSec2Way_Slab_Class : StbSecBarPitchFields { }
 
 					public class StbSecStandard_Slab_Class : StbSecBarPitchFields { }
 				}
