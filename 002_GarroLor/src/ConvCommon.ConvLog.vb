@@ -55,6 +55,52 @@ Partial Public Class ConvCommon
             SecLogList.Add(New SecLogStructure With {.SecID = SecLog.SecID, .SecName = SecLog.SecName, .SecFloor = SecLog.SecFloor, .SecBuzai = SecLog.SecBuzai, .SecErrorMes = SecLog.SecErrorMes})
         End Sub
 
+        ''' <summary>
+        ''' Records each section of a converted table (rows 1 to UBound): its mark and floors, as the
+        ''' section list of the log.
+        ''' </summary>
+        Public Shared Sub AddSecLog(rows() As FileFormat.CCCSTAxStructure)
+            If rows Is Nothing Then Return
+            For i As Integer = 1 To UBound(rows)
+                AddTableRow(rows(i).Fugo, rows(i).Bkai, rows(i).Tkai)
+            Next
+        End Sub
+        Public Shared Sub AddSecLog(rows() As FileFormat.GGGSTAxStructure)
+            If rows Is Nothing Then Return
+            For i As Integer = 1 To UBound(rows)
+                AddTableRow(rows(i).Fugo, rows(i).Bkai, rows(i).Tkai)
+            Next
+        End Sub
+        Private Shared Sub AddTableRow(mark As String, bottomFloor As Integer, topFloor As Integer)
+            SecLogList.Add(New SecLogStructure With {.SecName = mark, .SecFloor = FloorLabel(bottomFloor, topFloor), .SecBuzai = SecLog.SecBuzai})
+        End Sub
+        ''' <summary>"2" for one floor; "2", the separator and "5" for floors 2 to 5, as the section conversion labels floors.</summary>
+        Private Shared Function FloorLabel(bottomFloor As Integer, topFloor As Integer) As String
+            If topFloor <= bottomFloor Then Return CStr(bottomFloor)
+            Return bottomFloor & ab.di.ϊ() & topFloor
+        End Function
+
+        ''' <summary>The message of two sections with one mark on one floor (hidden text).</summary>
+        Public Shared ReadOnly Property MsgSameFugo$ = Global.Queries.HiddenTable.B
+        ''' <summary>
+        ''' Reports each pair of rows (1 to UBound) that give one mark to overlapping floors: the job
+        ''' finds a member's section by mark and floor, so only the first of them would be found.
+        ''' Returns how many were reported.
+        ''' </summary>
+        Public Shared Function CheckSecLog(rows() As FileFormat.CCCSTAxStructure) As Integer
+            Dim found As Integer = 0
+            If rows Is Nothing Then Return 0
+            For i As Integer = 1 To UBound(rows) - 1
+                For j As Integer = i + 1 To UBound(rows)
+                    If Trim(rows(i).Fugo) = Trim(rows(j).Fugo) AndAlso rows(i).Bkai <= rows(j).Tkai AndAlso rows(j).Bkai <= rows(i).Tkai Then
+                        SecLogList.Add(New SecLogStructure With {.SecName = rows(j).Fugo, .SecFloor = FloorLabel(Math.Max(rows(i).Bkai, rows(j).Bkai), Math.Min(rows(i).Tkai, rows(j).Tkai)), .SecBuzai = SecLog.SecBuzai, .SecErrorMes = MsgSameFugo & rows(j).Fugo})
+                        found += 1
+                    End If
+                Next
+            Next
+            Return found
+        End Function
+
         ''' <summary>Records the member being read (MemberRec) with its message.</summary>
         Public Shared Sub AddMemberLog()
             MemberLogList.Add(MemberRec)

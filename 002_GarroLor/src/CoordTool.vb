@@ -246,6 +246,27 @@ Public Class CoordTool
         Return LineLineDegree(l1.sx, l1.sy, l1.ex, l1.ey, l2.sx, l2.sy, l2.ex, l2.ey)
     End Function
 
+    ''' <summary>
+    ''' The turn of a polygon (points 1 to UBound of the three arrays) seen from a viewpoint: 1 when
+    ''' its points run counter-clockwise, -1 clockwise, 0 when the polygon has no area or the
+    ''' viewpoint lies in its plane. The polygon's normal is Newell's sum over its edges.
+    ''' </summary>
+    Public Shared Function CalcPointTurnDirection3D(px() As Double, py() As Double, pz() As Double, viewX As Double, viewY As Double, viewZ As Double) As Integer
+        Dim n As Integer = UBound(px)
+        If n < 3 Then Return 0
+        Dim nx, ny, nz, cx, cy, cz As Double
+        For i As Integer = 1 To n
+            Dim j As Integer = If(i = n, 1, i + 1)
+            nx += (py(i) - py(j)) * (pz(i) + pz(j))
+            ny += (pz(i) - pz(j)) * (px(i) + px(j))
+            nz += (px(i) - px(j)) * (py(i) + py(j))
+            cx += px(i) / n : cy += py(i) / n : cz += pz(i) / n
+        Next
+        Dim d As Double = nx * (viewX - cx) + ny * (viewY - cy) + nz * (viewZ - cz)
+        If Math.Abs(d) < 0.000001 Then Return 0
+        Return If(d > 0, 1, -1)
+    End Function
+
     ''' <summary>Angle between two vectors, 0 to 180 degrees; 0 when either is shorter than tolerance.</summary>
     Public Shared Function VectorVectorDegree3D(x1 As Double, y1 As Double, z1 As Double, x2 As Double, y2 As Double, z2 As Double, tolerance As Double) As Double
         Dim l1 As Double = Math.Sqrt(x1 * x1 + y1 * y1 + z1 * z1)

@@ -76,11 +76,11 @@ Partial Public Module FromSTB14
 
         ' Converts the story range into the bottom and top floor numbers used for every comparison
         ' below.
-        xk(ab.di.anr, bottomStory, topStory, bottomFloor, topFloor)
+        hantei(ab.di.anr, bottomStory, topStory, bottomFloor, topFloor)
         section.Bkai = bottomFloor
         section.Tkai = topFloor
         section.Fugo = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name
-        section.Fugo = xk(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name, bottomFloor)
+        section.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name, bottomFloor)
 
         Dim isXDirection As Boolean = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).direction
         ' partKind 1 fills the bottom end, 2 the top end, and 3 both ends. Parts at position aoi

@@ -44,12 +44,12 @@ Partial Public Module FromSTB14
         ' range from the section's own floor.
         If jW2 <= 0 Then
             If tp = 0 Then
-                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = AXX Or ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = "" Then
+                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axx Or ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = "" Then
                 Else
                     Exit Sub
                 End If
             Else
-                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = AXY Then
+                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axy Then
                 Else
                     Exit Sub
                 End If
@@ -86,7 +86,7 @@ Partial Public Module FromSTB14
         End If
 
         Dim SectionFloor As String = Trim(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor)
-        get_AxFloorRangeColumnStb(SectionFloor, jW0, jW1, DefTopFlange, DefTopFlangeHoso)
+        hantei(ab.di.anr, jW0, jW1, DefTopFlange, DefTopFlangeHoso)
         ' With Kisokai_Flag 1, a bottom floor of 2 is pulled down to 1.
         If ConvData.ConvSettings.Kisokai_Flag = 1 Then
             If DefTopFlange = 2 Then
@@ -96,7 +96,7 @@ Partial Public Module FromSTB14
         TmpCCCSTAxStruct.Bkai = DefTopFlange
         TmpCCCSTAxStruct.Tkai = DefTopFlangeHoso
         TmpCCCSTAxStruct.Fugo = ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name
-        TmpCCCSTAxStruct.Fugo = get_SectionName(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name, DefTopFlange)
+        TmpCCCSTAxStruct.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name, DefTopFlange)
         xk(TmpCCCSTAxStruct, secInd - 1)
         ' The trimmed name is the base for duplicate suffixes and the matching key, so trim before
         ' keeping befFugo.

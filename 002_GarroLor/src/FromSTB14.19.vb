@@ -70,7 +70,7 @@ Partial Public Module FromSTB14
 
 
         ssss.Fugo = ws.StbModel.StbSections.StbSecBeams_S(d - 1).name
-        ssss.Fugo = xk(ws.StbModel.StbSections.StbSecBeams_S(d - 1).name, Bkai)
+        ssss.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_S(d - 1).name, Bkai)
 
 
         Dim isMirror As Boolean = False

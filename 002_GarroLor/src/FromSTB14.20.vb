@@ -59,11 +59,11 @@ Partial Module FromSTB14
 		End If
 		Trim(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor)
 		Dim Bkai As Integer, Tkai As Integer
-		Call xk(ab.di.ans, SYKAISTRT, SYKAIEND, Bkai, Tkai)                                          '梁の開始層と終了層を探す
+		Call hantei(ab.di.ans, SYKAISTRT, SYKAIEND, Bkai, Tkai)                                          '梁の開始層と終了層を探す
 		GG.Bkai = Bkai
 		GG.Tkai = Tkai
 		GG.Fugo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name
-		GG.Fugo = xk(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name, Bkai)								'階段の時は階を付加 0n10/02-04追加
+		GG.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name, Bkai)								'階段の時は階を付加 0n10/02-04追加
 		Dim MirrorFG As Boolean = False
 		If xf Then
 			' One mirrored girder is enough to need the mirrored variant, so the scan stops at the
@@ -314,7 +314,7 @@ Partial Module FromSTB14
 			End If
 			If ab.b.zq Then
 				If Lzz > 0 Then
-					Call xk(Lzz, GG, ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement)
+					Call GetSTBBeamData(Lzz, GG, ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement)
 				End If
 			End If
 
@@ -559,7 +559,7 @@ Partial Module FromSTB14
 				End If
 		End Select
 		'追加
-		If GG.HARD = 0 Then Call xk(GG)
+		If GG.HARD = 0 Then Call SetFlgG(GG)
 		'Fugo変更
 		GG.Fugo = ab.b.aat(GG.Fugo)
 		' Every girder of this section gets the mark first. Renames below may replace it, for

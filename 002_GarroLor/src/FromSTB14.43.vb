@@ -99,7 +99,7 @@ Partial Public Module FromSTB14
         viewZ = 0
         ' The viewpoint (1000, 1000, 0) is fixed. On -1, seq is reversed, e.g. four vertices give
         ' 3, 2, 1, 0.
-        If SBIM.Section.CoordTool.CalcPointTurnDirection3D(ptX, ptY, ptZ, viewX, viewY, viewZ) = -1 Then
+        If CoordTool.CalcPointTurnDirection3D(ptX, ptY, ptZ, viewX, viewY, viewZ) = -1 Then
             For i = 0 To pointCount - 1
                 seq(i) = pointCount - 1 - i
             Next
@@ -228,7 +228,7 @@ Partial Public Module FromSTB14
             ' When the two edges meeting at the middle vertex differ in angle by at most 2, that
             ' vertex is dropped. pos is not advanced, so the next vertex is then tested against
             ' the same start vertex.
-            If Math.Abs(SBIM.Section.CoordTool.VectorVectorDegree3D(v1X, v1Y, v1Z, v2X, v2Y, v2Z, 0.0001)) <= 2 Then
+            If Math.Abs(CoordTool.VectorVectorDegree3D(v1X, v1Y, v1Z, v2X, v2Y, v2Z, 0.0001)) <= 2 Then
                 For j = pos + 2 To pointCount
                     ids(j - 1) = ids(j)
                     offX(j - 1) = offX(j)
@@ -321,7 +321,7 @@ Partial Public Module FromSTB14
                     .SecName = ws.StbModel.StbSections.StbSecBeams_S(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_S(i - 1).floor,
                     .SecBuzai = ab.di.aqo()}
-                xr(records, recordCount, 2, i)
+                xl(records, recordCount, 2, i)
             Next
             For i = 1 To srcCount
                 progress += 1
@@ -331,12 +331,12 @@ Partial Public Module FromSTB14
                     .SecName = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor,
                     .SecBuzai = ab.di.aqp()}
-                xq(records, recordCount, 3, i)
+                SetGirderDT(records, recordCount, 3, i)
             Next
             ' records is 1-based with an empty slot 0. It is cut to recordCount before sorting.
             ReDim Preserve records(recordCount)
-            xk(records, 2)
-            ab.b.aau(records)
+            SortCCCSTA(records, 2)
+            ConvCommon.ConvLog.AddSecLog(records)
             cnt1 = 0
             cnt3 = 0
             cnt4 = 0

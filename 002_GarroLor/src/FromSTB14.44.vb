@@ -110,12 +110,12 @@ Partial Public Module FromSTB14
 
         ' bottomFloor and topFloor come from this call and become Bkai and Tkai. The name
         ' conversion below takes bottomFloor, so this call must come first.
-        xk(ab.di.ans, startFloor, endFloor, bottomFloor, topFloor)
+        hantei(ab.di.ans, startFloor, endFloor, bottomFloor, topFloor)
 
         sec.Bkai = bottomFloor
         sec.Tkai = topFloor
         sec.Fugo = StbModel.StbSections.StbSecBeams_RC(beamNo - 1).name
-        sec.Fugo = xk(StbModel.StbSections.StbSecBeams_RC(beamNo - 1).name, bottomFloor)
+        sec.Fugo = chizu4(StbModel.StbSections.StbSecBeams_RC(beamNo - 1).name, bottomFloor)
 
         Dim hasMirror As Boolean = False
         ' Mirrored placements matter only when xf is set. One mirrored link is enough to build a
@@ -630,7 +630,7 @@ Partial Public Module FromSTB14
         '斜め腹筋がないないのを確認
         If sec.HARD = 0 Then
             ' Runs only when HARD is still zero after all layouts were read.
-            xk(sec)
+            SetFlgG(sec)
         End If
 
         '最初の符号の名前を保存しておく

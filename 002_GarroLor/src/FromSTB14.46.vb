@@ -31,7 +31,7 @@ Partial Public Module FromSTB14
         Dim isRectSection As Boolean
 
         '適合断面をSTB Sectionから選ぶ
-        FindSTBSectionGirder(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).id, st_st, st_ed, lenDTLR, DT_LR, isAddCheckFugo, isCheckingFugo)
+        GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).id, st_st, st_ed, lenDTLR, DT_LR, isAddCheckFugo, isCheckingFugo)
 
         ' No placed beam uses this section. Only a section of kind ab.di.aqf is still registered,
         ' with a floor range worked out here. It is linked to no beam, because the loops over
@@ -88,18 +88,18 @@ Partial Public Module FromSTB14
 
         ' BK and TP are derived from st_st and st_ed, so the floor range has to be settled before
         ' this call.
-        FugoFloorBKTP3(ab.di.ans, st_st, st_ed, BK, TP)
+        hantei(ab.di.ans, st_st, st_ed, BK, TP)
         dt.Bkai = BK
         dt.Tkai = TP
         dt.Fugo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name
-        dt.Fugo = FugoWithFloor(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name, BK)
+        dt.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name, BK)
         Dim cold As Double
         Dim cole As Double
 
         ' TypeRC, TypeS, the B and D sizes, LLLRC/RLLRC, LLLS/RLLS and the shapes are not assigned
         ' elsewhere before they are compared. They come from this call or keep their initial
         ' values. Fields set later in this method replace anything this call wrote to them.
-        SecGirSekisaArray(dt, isSEW, isRectSection, Indx, DT_LR, lenDTLR, True)
+        xl(dt, isSEW, isRectSection, Indx, DT_LR, lenDTLR, True)
 
         '芯々レベル
         cold = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).level

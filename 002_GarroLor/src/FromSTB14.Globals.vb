@@ -189,8 +189,8 @@ Partial Public Module FromSTB14
     ' Tables read from the job and system files for the member conversions.
     Friend g_aryKozai() As KOZAIxStructure
     Friend g_aryHighQualityBar() As HIGHBARxStructure
-    Private g_aryColumnBase() As ColumnBasexStructure
-    Private g_aryColumnBaseUser() As ColumnBasexStructure
+    Friend g_aryColumnBase() As ColumnBasexStructure
+    Friend g_aryColumnBaseUser() As ColumnBasexStructure
     ''' <summary>Bar diameter to its 1-based position in BasicTool.RebarDiameterList.</summary>
     Friend g_aryRebar() As Integer
     Private g_aryNewkabe() As NewKabe
