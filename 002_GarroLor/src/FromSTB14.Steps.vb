@@ -48,9 +48,6 @@ Partial Public Module FromSTB14
     Private Function ReadSystem01() As Integer
         Throw NotJoined("ReadSystem01", "no file holds it")
     End Function
-    Private Sub GetKisoKanagu(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
-        Throw NotJoined("GetKisoKanagu", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
-    End Sub
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub

@@ -368,7 +368,7 @@ Partial Public Module FromSTB14
                     End If
 
                     ReadStbFootings(cnt, rec)
-                    Call GetKisoKanagu(cnt, rec)
+                    Call xl(cnt, rec)
 
                     ' Pile records are written only when the collecting calls produced at least
                     ' one.
