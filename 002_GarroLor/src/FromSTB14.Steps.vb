@@ -24,30 +24,6 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no argument, no
-    ' result, no table named).
-    Private Sub SystemTable2JobData(ByVal tableFileName As String)
-        Throw NotJoined("SystemTable2JobData", "no file holds it")
-    End Sub
-    Private Sub CalcMatrix()
-        Throw NotJoined("CalcMatrix", "no file holds it")
-    End Sub
-    Private Sub GetTableConvertControl()
-        Throw NotJoined("GetTableConvertControl", "no file holds it")
-    End Sub
-
-    Private Sub SetJikuConvert()
-        Throw NotJoined("SetJikuConvert", "no file holds it")
-    End Sub
-    Private Sub InitConvertData()
-        Throw NotJoined("InitConvertData", "no file holds it")
-    End Sub
-    Private Sub JobData2SystemTable()
-        Throw NotJoined("JobData2SystemTable", "no file holds it")
-    End Sub
-    Private Function ReadSystem01() As Integer
-        Throw NotJoined("ReadSystem01", "no file holds it")
-    End Function
     Private Sub GetKisoKanagu(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
         Throw NotJoined("GetKisoKanagu", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
     End Sub

@@ -136,7 +136,7 @@ Partial Public Module FromSTB14
             End If
 
             ' OrElse means CheckKisokai is consulted only when Kisokai_Flag is 1.
-            If g_ImportParam.Kisokai_Flag <> 1 OrElse CheckKisokai(ReadSystem01()) Then
+            If g_ImportParam.Kisokai_Flag <> 1 OrElse CheckKisokai(xo()) Then
                 Call ReadEtTblcolumnbase()
                 Call InitConvertData()
                 Call SetJikuConvert()
