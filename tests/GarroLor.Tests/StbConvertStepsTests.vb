@@ -1,0 +1,94 @@
+Imports System.IO
+Imports System.Reflection
+Imports GarroLor
+Imports Xunit
+
+''' <summary>
+''' The steps of the ST-Bridge 1.4 import that follow the point where a run on Mono stops (the hidden
+''' work-file pattern), called in OnStb14Clicked's order on the test file: what they compute before
+''' the job-file writes that need the hidden SQL.
+''' </summary>
+<Collection("JobData")>
+Public Class StbConvertStepsTests
+    Implements IDisposable
+
+    Private ReadOnly work As String = Path.Combine(Path.GetTempPath(), "garrolor-steps-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private Shared ReadOnly Frame As String = Path.Combine(AppContext.BaseDirectory, "Data", "TwoStoryFrame14.stb")
+
+    ''' <summary>As OnStb14Clicked has it when it lists MyWork: the options, the file read, JobData emptied, the job named.</summary>
+    Public Sub New()
+        Directory.CreateDirectory(work)
+        BasicTool.MyWork = work
+        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = Frame, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
+        Dim model As New STBclass14
+        Assert.Equal("", model.ReadFile(Frame))
+        Field("stb14").SetValue(Nothing, model)
+        FromSTB14.g_strErrMsg = New List(Of String)
+        ConvCommon.ConvLog.ErrorList.Clear()
+        JobData.JobDataInitialize()
+        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
+        Run("SetGaugeTitleArray")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(work, True)
+    End Sub
+
+    Private Shared Function Field(name As String) As FieldInfo
+        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static)
+    End Function
+
+    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
+        Return GetType(FromSTB14).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
+    End Function
+
+    <Fact>
+    Public Sub TheJobHeaderAndGridAreComputedBeforeTheHiddenSqlStopsTheHeaderWrite()
+        Run("SystemTable2JobData", "")
+        Assert.False(CBool(Run("ReadEotSystem01")))
+
+        ' Two X and two Y axes, three GENERAL stories from 0: one span each way, two floors above ground.
+        Assert.Equal("TwoStoryFrame", JobData.KEI001.Title)
+        Assert.Equal({1, 1, 0, 2, 0, 1}, {JobData.KEI001.Xspan, JobData.KEI001.Yspan, JobData.KEI001.Zkai1, JobData.KEI001.Zkai2, JobData.KEI001.Zkai3, JobData.KEI001.KKAI})
+        Assert.Equal(0.0, JobData.KEI001.GL)
+        Assert.Equal({1, 1, 2}, {JobData.Nspx, JobData.Nspy, JobData.Nspz})
+        ' The grid of the axes and stories, the outer lines JikuAki beyond.
+        Assert.Equal({3, 3, 4}, {ab.b.node.GetUpperBound(0), ab.b.node.GetUpperBound(1), ab.b.node.GetUpperBound(2)})
+        Dim top As ab.b.cf = ab.b.node(2, 2, 3)
+        Assert.Equal({6000.0, 5000.0, 7000.0}, {top.x, top.y, top.z})
+        Assert.Equal({-2000.0, 7000.0, 3500.0}, {ab.b.node(0, 3, 2).x, ab.b.node(0, 3, 2).y, ab.b.node(0, 3, 2).z})
+        ' The system table's settings and the job header are SQL the code hides: each failure is
+        ' reported and the import goes no further.
+        Assert.Equal(2, FromSTB14.g_strErrMsg.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SetJikuConvertPutsEachNodeOfTheFileOnItsAxesAndStory()
+        Run("ReadEotSystem01")
+        Run("ReadEtTblcolumnbase")
+        ' The axis names are computed before their write stops on the hidden SQL.
+        Assert.Equal({"X1", "X2", "Y1", "Y2", "1FL", "2FL", "RFL"},
+                     {JobData.JikuName.Xname(1), JobData.JikuName.Xname(2), JobData.JikuName.Yname(1), JobData.JikuName.Yname(2),
+                      JobData.JikuName.Zname(1), JobData.JikuName.Zname(2), JobData.JikuName.Zname(3)})
+        ' The spans the header step computes after its write.
+        JobData.KEI002 = New FileFormat.KEI002xStructure With {.Xspan = {0, 6000.0}, .Yspan = {0, 5000.0}, .Zspan = {0, 3500.0, 3500.0}}
+
+        Run("InitConvertData")
+        Run("SetJikuConvert")
+
+        ' Nodes 1-4 on the first story, 5-8 on the second, 9-12 on the roof, X then Y in each.
+        Dim grid As StbConvert.ConvData.NodeAxisInfo = CType(Field("wori").GetValue(Nothing), StbConvert.ConvData.NodeAxisInfo)
+        Assert.Equal({1, 2, 1, 2, 1, 2, 1, 2, 1, 2, 1, 2}, grid.Xpos)
+        Assert.Equal({1, 1, 2, 2, 1, 1, 2, 2, 1, 1, 2, 2}, grid.Ypos)
+        Assert.Equal({1, 1, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3}, grid.Zpos)
+        Dim index As Integer() = CType(Field("rimanNodeid").GetValue(Nothing), Integer())
+        Assert.Equal(11, index(12))
+        Assert.Equal(4, index(5))
+        ' Every node stands on its grid point: nothing moved, no node correction to write, and the
+        ' job's nodes are left for JikuTool.CalcJikuAll to rebuild.
+        Assert.Equal({6000.0, 5000.0, 7000.0}, {ab.b.node(2, 2, 3).x, ab.b.node(2, 2, 3).y, ab.b.node(2, 2, 3).z})
+        Assert.Empty(ConvCommon.ConvLog.ErrorList)
+        Assert.Null(JobData.KeiNode)
+    End Sub
+
+End Class
