@@ -33,12 +33,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
     End Sub
-    Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodangBraceVee", "no file holds it")
-    End Sub
-    Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodanBraceH2", "no file holds it")
-    End Sub
     Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
         Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
     End Sub

@@ -91,4 +91,25 @@ Public Class StbConvertStepsTests
         Assert.Null(JobData.KeiNode)
     End Sub
 
+    <Fact>
+    Public Sub BraceGroupingJoinsVBracesAtOneEndKindAndCrossingFloorBraces()
+        Dim pts As Double(,) = {{0, 0, 0}, {0, 0, 0}, {6000, 0, 0}, {3000, 0, 3500}, {3000, 0, 7000}, {0, 0, 3500}, {6000, 5000, 3500}, {6000, 0, 3500}, {0, 5000, 3500}}
+        JobData.KeiNode = New FileFormat.KEINODExStructure(8) {}
+        For n As Integer = 0 To 8
+            JobData.KeiNode(n) = New FileFormat.KEINODExStructure With {.PosiX = pts(n, 0), .PosiY = pts(n, 1), .PosiZ = pts(n, 2)}
+        Next
+        Dim brace = Function(s As Integer, e As Integer, sx As Integer, ex As Integer, sKai As Integer, eKai As Integer) _
+            New FileFormat.BRATHAIxStructure With {.SNodeID = s, .ENodeID = e, .STX = sx, .ENX = ex, .STY = 10, .ENY = 10, .Skai = sKai, .Ekai = eKai}
+        ' 2 and 3 meet at their upper ends (a V upside down); 1 starts where they end (a bent line, no V).
+        ' 4 and 5 cross on the second floor; 6 only touches 4 at its end.
+        JobData.BRAThai = {New FileFormat.BRATHAIxStructure, brace(3, 4, 2, 2, 2, 3), brace(1, 3, 1, 2, 1, 2), brace(2, 3, 3, 2, 1, 2),
+                           brace(5, 6, 1, 3, 2, 2), brace(7, 8, 3, 1, 2, 2), brace(5, 7, 1, 3, 2, 2)}
+        Dim messages As New List(Of String)
+        Run("RyodangBraceVee", Nothing, "", messages)
+        Run("RyodanBraceH2", Nothing, "", messages)
+        Assert.Equal({0, 0, 1, 1, 2, 2, 0}, JobData.BRAThai.Select(Function(b) b.GroupID).ToArray())
+        ' Each grouping writes the braces back to the job: the hidden SQL refuses it, and that is reported.
+        Assert.Equal(2, messages.Count)
+    End Sub
+
 End Class
