@@ -24,41 +24,11 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no argument, no
-    ' result, no table named).
-    Private Sub SystemTable2JobData(ByVal tableFileName As String)
-        Throw NotJoined("SystemTable2JobData", "no file holds it")
-    End Sub
-    Private Sub CalcMatrix()
-        Throw NotJoined("CalcMatrix", "no file holds it")
-    End Sub
-    Private Sub GetTableConvertControl()
-        Throw NotJoined("GetTableConvertControl", "no file holds it")
-    End Sub
-
-    Private Sub SetJikuConvert()
-        Throw NotJoined("SetJikuConvert", "no file holds it")
-    End Sub
-    Private Sub InitConvertData()
-        Throw NotJoined("InitConvertData", "no file holds it")
-    End Sub
-    Private Sub JobData2SystemTable()
-        Throw NotJoined("JobData2SystemTable", "no file holds it")
-    End Sub
-    Private Function ReadSystem01() As Integer
-        Throw NotJoined("ReadSystem01", "no file holds it")
-    End Function
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
-    End Sub
-    Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodangBraceVee", "no file holds it")
-    End Sub
-    Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodanBraceH2", "no file holds it")
     End Sub
     Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
         Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
