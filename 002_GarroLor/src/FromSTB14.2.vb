@@ -865,10 +865,17 @@ Partial Public Module FromSTB14
             B(p) = A(p).Clone
         Next p
 
-        ' Maps node id to its index in StbNodes. The array grows to the largest id, so ids must be
-        ' non-negative. An id not in the model reads 0, the same as the first node, and for a
-        ' duplicate id the later node wins.
-        ReDim rimanNodeid(stb.StbModel.StbNodes.Count)
+        ' Maps node id to its index in StbNodes, up to the largest id, so ids must be non-negative.
+        ' An id not in the model reads -1, as the member steps test it, and for a duplicate id the
+        ' later node wins.
+        Dim maxNodeId As Integer = stb.StbModel.StbNodes.Count
+        For Each nd As STBclass14.StbModelClass.StbNode In stb.StbModel.StbNodes
+            maxNodeId = Math.Max(maxNodeId, nd.id)
+        Next
+        ReDim rimanNodeid(maxNodeId)
+        For i = 0 To maxNodeId
+            rimanNodeid(i) = -1
+        Next
 
 
         For i = 0 To stb.StbModel.StbNodes.Count - 1 Step 1

@@ -89,4 +89,75 @@ Public Class WallConversionTests
         Assert.Single(ConvCommon.ConvLog.ErrorList)
     End Sub
 
+    ''' <summary>
+    ''' The wall outlines TblConv_Kabe hands the placement step: each wall's node ids in the file's
+    ''' order, no corner offsets (FromSTB14.39 builds them so for a file with no offset list).
+    ''' </summary>
+    Private Shared Function Outlines(model As STBclass14) As FromSTB14.bq()
+        Dim walls = model.StbModel.StbMembers.StbWalls
+        Dim ng(walls.Count - 1) As FromSTB14.bq
+        For i As Integer = 0 To walls.Count - 1
+            Dim n As Integer = walls(i).StbNodeid_List.Count
+            ng(i) = New FromSTB14.bq With {.id = walls(i).StbNodeid_List.Select(Function(x) x.id).ToArray(),
+                .offset_x = New Double(n - 1) {}, .offset_y = New Double(n - 1) {}, .offset_z = New Double(n - 1) {}}
+        Next
+        Return ng
+    End Function
+
+    ''' <summary>
+    ''' The job's grid nodes, X then Y then story (node 1 at X1 Y1 1FL ... 12 at X2 Y2 RFL), at the
+    ''' axes' and stories' places, and JikuTool's grid-to-node map for them.
+    ''' </summary>
+    Private Shared Sub GridNodes()
+        Dim index(3, 3, 4) As Integer
+        JobData.KeiNode = New FileFormat.KEINODExStructure(12) {}
+        JobData.KeiNode(0) = New FileFormat.KEINODExStructure
+        For z As Integer = 1 To 3
+            For y As Integer = 1 To 2
+                For x As Integer = 1 To 2
+                    Dim n As Integer = (z - 1) * 4 + (y - 1) * 2 + x
+                    index(x, y, z) = n
+                    JobData.KeiNode(n) = New FileFormat.KEINODExStructure With {.PosiX = (x - 1) * 6000.0, .PosiY = (y - 1) * 5000.0, .PosiZ = (z - 1) * 3500.0, .VID1 = x, .VID2 = y, .HID = z}
+                Next
+            Next
+        Next
+        GetType(JikuTool).GetField("NodeIndex", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, index)
+    End Sub
+
+    <Fact>
+    Public Sub WallRecordsStandOnTheGridNodesOfTheirCornersAndSkipWallsWithNoSectionOrAMissingNode()
+        Run("Make_WWWSTA_Wall")
+        GridNodes()
+        Dim model As STBclass14 = CType(Field("stb14").GetValue(Nothing), STBclass14)
+        ConvCommon.ConvLog.MemberLogList.Clear()
+        Field("xd").SetValue(Nothing, 100)
+
+        Dim count As Integer = 0
+        Dim rec(0) As FileFormat.XWTHAIxStructure
+        Dim args As Object() = {Outlines(model), count, rec, model.StbModel.StbMembers.StbWalls.Count}
+        Run("MakeWall1", args)
+        count = CInt(args(1))
+        rec = CType(args(2), FileFormat.XWTHAIxStructure())
+
+        ' Walls 61, 62, 63 and 66; the thin wall 64 has no section, wall 65 names node 15 that the file lacks.
+        Assert.Equal(4, count)
+        Assert.Equal({"W18", "W18", "W18a", "W18"}, {rec(1).WFugo, rec(2).WFugo, rec(3).WFugo, rec(4).WFugo})
+        ' Corners on the grid nodes of nodes 1, 2, 6, 5 (X1-X2 on Y1, 1FL to 2FL), nothing off the grid.
+        Assert.Equal(4, rec(1).Corner)
+        Assert.Equal({1, 2, 6, 5}, Enumerable.Range(1, 4).Select(Function(n) rec(1).Point(n).NodeID).ToArray())
+        Assert.All(Enumerable.Range(1, 4), Sub(n) Assert.Equal({0.0, 0.0, 0.0}, {rec(1).Point(n).Offset.X, rec(1).Point(n).Offset.Y, rec(1).Point(n).Offset.Z}))
+        Assert.Equal({1, 2, 2, 3}, {rec(1).BHID, rec(1).THID, rec(3).BHID, rec(3).THID})
+        ' Every edge is framed, but wall 62 stands free at its top (sb_kind_bui 1): the edge from its third corner.
+        Assert.Equal({1, 1, 1, 1}, Enumerable.Range(1, 4).Select(Function(n) rec(1).Point(n).AutoFlag).ToArray())
+        Assert.Equal({1, 1, 0, 1}, Enumerable.Range(1, 4).Select(Function(n) rec(2).Point(n).AutoFlag).ToArray())
+        Assert.Equal(1, rec(2).Bui)
+        ' GIDs run on from the placements before; the file's guid is kept.
+        Assert.Equal({101, 102, 103, 104}, {rec(1).GID, rec(2).GID, rec(3).GID, rec(4).GID})
+        Assert.Equal("0123456789abcdef0123456789abcd61", rec(1).GUID)
+        ' The wall with the missing node is logged and its placement dropped.
+        Dim p As StbConvert.ConvData.GirPosInfo() = WallPlacements()
+        Assert.Equal({-1, -1}, {p(5).STBHaichiInd, p(5).STBSectionID})
+        Assert.Contains(ConvCommon.ConvLog.MemberLogList, Function(m) m.stbId = 65 AndAlso m.stbErrorMes.Contains("15"))
+    End Sub
+
 End Class
