@@ -39,7 +39,6 @@ Partial Public Class ConvCommon
             Public SecErrorMes As String = ""
         End Class
 
-        Public Shared MemberLog() As MemberLogStructure
         ''' <summary>The member being read; AddMemberLog records it.</summary>
         Public Shared MemberRec As New MemberLogStructure
         Public Shared MemberLogList As New List(Of MemberLogStructure)
@@ -80,8 +79,6 @@ Partial Public Class ConvCommon
             Return bottomFloor & ab.di.ϊ() & topFloor
         End Function
 
-        ''' <summary>The message of two sections with one mark on one floor (hidden text).</summary>
-        Public Shared ReadOnly Property MsgSameFugo$ = Global.Queries.HiddenTable.B
         ''' <summary>
         ''' Reports each pair of rows (1 to UBound) that give one mark to overlapping floors: the job
         ''' finds a member's section by mark and floor, so only the first of them would be found.
@@ -93,7 +90,7 @@ Partial Public Class ConvCommon
             For i As Integer = 1 To UBound(rows) - 1
                 For j As Integer = i + 1 To UBound(rows)
                     If Trim(rows(i).Fugo) = Trim(rows(j).Fugo) AndAlso rows(i).Bkai <= rows(j).Tkai AndAlso rows(j).Bkai <= rows(i).Tkai Then
-                        SecLogList.Add(New SecLogStructure With {.SecName = rows(j).Fugo, .SecFloor = FloorLabel(Math.Max(rows(i).Bkai, rows(j).Bkai), Math.Min(rows(i).Tkai, rows(j).Tkai)), .SecBuzai = SecLog.SecBuzai, .SecErrorMes = MsgSameFugo & rows(j).Fugo})
+                        SecLogList.Add(New SecLogStructure With {.SecName = rows(j).Fugo, .SecFloor = FloorLabel(Math.Max(rows(i).Bkai, rows(j).Bkai), Math.Min(rows(i).Tkai, rows(j).Tkai)), .SecBuzai = SecLog.SecBuzai, .SecErrorMes = ab.di.apn & rows(j).Fugo})
                         found += 1
                     End If
                 Next

@@ -141,27 +141,28 @@ Partial Public Module FromSTB14
         Dim jobDb As DB
         Dim writeRet As Integer
 
-        ' The log holds one slot per member in 1..Count, plus slot 0. An absent member list
+        ' The member table (ConvData.gGirPos, which the section and placement steps fill and read)
+        ' holds one slot per member in 1..Count, plus slot 0. An absent member list
         ' leaves just slot 0.
         If ColKind = 0 Then
             If stb.StbModel.StbMembers.StbColumns Is Nothing Then
-                ReDim ConvCommon.ConvLog.MemberLog(0)
-                ConvCommon.ConvLog.MemberLog(0) = New ConvCommon.ConvLog.MemberLogStructure
+                ReDim ConvData.gGirPos(0)
+                ConvData.gGirPos(0) = New ConvData.GirPosInfo
             Else
-                ReDim ConvCommon.ConvLog.MemberLog(stb.StbModel.StbMembers.StbColumns.Count)
-                ConvCommon.ConvLog.MemberLog(0) = New ConvCommon.ConvLog.MemberLogStructure
+                ReDim ConvData.gGirPos(stb.StbModel.StbMembers.StbColumns.Count)
+                ConvData.gGirPos(0) = New ConvData.GirPosInfo
                 For j As Integer = 1 To stb.StbModel.StbMembers.StbColumns.Count
-                    ConvCommon.ConvLog.MemberLog(j) = New ConvCommon.ConvLog.MemberLogStructure
+                    ConvData.gGirPos(j) = New ConvData.GirPosInfo
                 Next
             End If
         ElseIf stb.StbModel.StbMembers.StbPosts Is Nothing Then
-            ReDim ConvCommon.ConvLog.MemberLog(0)
-            ConvCommon.ConvLog.MemberLog(0) = New ConvCommon.ConvLog.MemberLogStructure
+            ReDim ConvData.gGirPos(0)
+            ConvData.gGirPos(0) = New ConvData.GirPosInfo
         Else
-            ReDim ConvCommon.ConvLog.MemberLog(stb.StbModel.StbMembers.StbPosts.Count)
-            ConvCommon.ConvLog.MemberLog(0) = New ConvCommon.ConvLog.MemberLogStructure
+            ReDim ConvData.gGirPos(stb.StbModel.StbMembers.StbPosts.Count)
+            ConvData.gGirPos(0) = New ConvData.GirPosInfo
             For j As Integer = 1 To stb.StbModel.StbMembers.StbPosts.Count
-                ConvCommon.ConvLog.MemberLog(j) = New ConvCommon.ConvLog.MemberLogStructure
+                ConvData.gGirPos(j) = New ConvData.GirPosInfo
             Next
         End If
 

@@ -14,8 +14,8 @@ Partial Public Module FromSTB14
         Dim stbkai As Integer, stbtkai As Integer, kai As Integer 'SubF_DefSection用
         Dim mem As Integer
         Dim ZikanGentyo As Integer = 0
-        Dim defsec(0) As DEFSECTION
-        defsec(0) = New DEFSECTION
+        Dim defsec(0) As ConvData.GirPosInfo
+        defsec(0) = New ConvData.GirPosInfo
         Dim cstax As FileFormat.CCCSTAxStructure
         cstax = New FileFormat.CCCSTAxStructure With {.ST = Stbt}
 
@@ -25,26 +25,26 @@ Partial Public Module FromSTB14
 
         If k0 = 0 Then '柱
             Dim StbCsj As Integer = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id
-            SubF_DefSection(StbCsj, stbkai, stbtkai, mem, defsec, False, ZikanGentyo, KabujanJc)
+            xk(StbCsj, stbkai, stbtkai, mem, defsec, False, ZikanGentyo, KabujanJc)
             ' With KabujanJc = 1, a column with no default member returns here. Nothing is written
             ' and CBPSTAX is not trimmed.
             If KabujanJc = 1 And mem = 0 Then Exit Sub
         Else '間柱
-            SubF_DefSection(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id, stbkai, stbtkai, mem, defsec)
+            xk(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id, stbkai, stbtkai, mem, defsec)
         End If
 
 
         'デフォルト柱符号がないのに定義情報がある場合はスルー
         If mem <= 0 Then    'デフォルト柱符号がない場合
             If k0 = 0 Then
-                If Not (StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = SteelDesign.BasicTool.Kind_Column.Kolumn_Steel Or StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = "") Then GoTo BypassCS14
+                If Not (StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = ab.di.axx Or StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = "") Then GoTo BypassCS14
                 If ColSumiJointCheck Then
                     For kc As Integer = 0 To StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC.Count - 1
-                        If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(kc).build_up_shape = SteelDesign.BasicTool.BuildupShape.Sumi Then GoTo BypassCS14
+                        If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(kc).build_up_shape = ab.di.σ Then GoTo BypassCS14
                     Next
                 End If
             Else
-                If Not StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = SteelDesign.BasicTool.Kind_Column.Beam_Steel Then GoTo BypassCS14
+                If Not StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_column = ab.di.axy Then GoTo BypassCS14
             End If
 
             ' This block runs only when mem is not positive. Otherwise the story range is whatever
@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
             If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).floor = "" Then
                 stbkai = 1
                 stbtkai = Nspz
-                If JobSetting.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     stbkai = stbkai + 1
                 End If
             Else
@@ -65,7 +65,7 @@ Partial Public Module FromSTB14
                     If Val(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).floor) = i + 1 Or (StbFile.StbModel.StbStories.StbStory(i).name = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).floor) Then
                         stbkai = i + 1
                         stbtkai = stbkai + 1
-                        If JobSetting.Kisokai_Flag = 1 Then '基礎階を考慮
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then '基礎階を考慮
                             stbkai = stbkai + 1
                             stbtkai = stbtkai + 1
                         End If
@@ -76,8 +76,8 @@ Partial Public Module FromSTB14
         End If
         kd = Trim(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).floor)
 
-        Call SubF_Kaisos(AnSign, stbkai, stbtkai, Bkai, Tkai)
-        If JobSetting.Kisokai_Flag = 1 Then '基礎階を考慮しないとき,地下階であれば,値が2の時1にする
+        Call hantei(ab.di.anr, stbkai, stbtkai, Bkai, Tkai)
+        If ConvData.ConvSettings.Kisokai_Flag = 1 Then '基礎階を考慮しないとき,地下階であれば,値が2の時1にする
             ' Only a bottom of 2 is folded to 1. Other bottom stories and Tkai are kept.
             If Bkai = 2 Then Bkai = 1
         End If
@@ -85,7 +85,7 @@ Partial Public Module FromSTB14
         cstax.Tkai = Tkai
 
         cstax.Fugo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).name
-        cstax.Fugo = okurikana(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).name, Bkai)
+        cstax.Fugo = chizu4(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).name, Bkai)
         ' The added mark makes the code differ from codes without it, so the reuse search below
         ' never matches an entry without the mark.
         If KabujanJc = 1 Then
@@ -96,11 +96,11 @@ Partial Public Module FromSTB14
         ' Figure type 2 is the circle. DX is 0 and DY holds the diameter D. Every other type is
         ' read as a rectangle.
         If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecFigure.StbSecFigureType = 2 Then
-            cstax.KEIJYO = Keijyo_Maru
+            cstax.KEIJYO = ab.di.Ы()
             cstax.DX = 0#
             cstax.DY = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecFigure.StbSecCircle.D
         Else
-            cstax.KEIJYO = Keijyo_Kaku
+            cstax.KEIJYO = ab.di.Щ()
             cstax.DX = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecFigure.StbSecRect.DX
             cstax.DY = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecFigure.StbSecRect.DY
         End If
@@ -123,7 +123,7 @@ Partial Public Module FromSTB14
             Dim BKEI As String = cstax.BHOOP.KEI
             Dim BKACH As String = ""
             If BKEI <> "" Then
-                BKACH = SubMC_ArxD(ND, BKEI)
+                BKACH = ab.b.aau(ND, BKEI)
             End If
             If BKACH <> "" Then
                 cstax.BHOOP.KEI = BKACH & BKEI
@@ -140,7 +140,7 @@ Partial Public Module FromSTB14
         ' Type 4 reads circle entries (0) and (1).
         Select Case StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecBar_ArrangementType
             Case 2
-                cstax.TypeRC = SteelDesign.BasicTool.CTypeRC_Rec
+                cstax.TypeRC = ab.di.σ
                 cstax.BKIN.x1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_1st
                 cstax.BKIN.x2futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_2nd
                 cstax.BKIN.y1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_Y_1st
@@ -154,11 +154,11 @@ Partial Public Module FromSTB14
                 ' the main count is set to 2. For example, x2futo 0 and x2hoso 0 give x2futo 2,
                 ' while x2hoso 1 leaves both as they are.
                 Select Case StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_reinforcement_corner
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerX
+                    Case ab.di.axu()
                         If cstax.BKIN.x2futo + cstax.BKIN.x2hoso = 0 Then cstax.BKIN.x2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerY
+                    Case ab.di.axv()
                         If cstax.BKIN.y2futo + cstax.BKIN.y2hoso = 0 Then cstax.BKIN.y2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerCross
+                    Case ab.di.axw()
                         If cstax.BKIN.x2futo + cstax.BKIN.x2hoso = 0 Then cstax.BKIN.x2futo = 2
                         If cstax.BKIN.y2futo + cstax.BKIN.y2hoso = 0 Then cstax.BKIN.y2futo = 2
                 End Select
@@ -166,7 +166,7 @@ Partial Public Module FromSTB14
                 cstax.BHOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_X
                 cstax.BHOOP.YNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_Y
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).isSpiral_band Then
-                    cstax.BHOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.BHOOP.TYPS = ab.di.Β()
                 Else
                     cstax.BHOOP.TYPS = ""
                 End If
@@ -182,11 +182,11 @@ Partial Public Module FromSTB14
                 cstax.TKIN.y2hoso = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_Y_2nd
 
                 Select Case StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_reinforcement_corner
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerX
+                    Case ab.di.axu()
                         If cstax.TKIN.x2futo + cstax.TKIN.x2hoso = 0 Then cstax.TKIN.x2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerY
+                    Case ab.di.axv()
                         If cstax.TKIN.y2futo + cstax.TKIN.y2hoso = 0 Then cstax.TKIN.y2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerCross
+                    Case ab.di.axw()
                         If cstax.TKIN.x2futo + cstax.TKIN.x2hoso = 0 Then cstax.TKIN.x2futo = 2
                         If cstax.TKIN.y2futo + cstax.TKIN.y2hoso = 0 Then cstax.TKIN.y2futo = 2
                 End Select
@@ -194,18 +194,18 @@ Partial Public Module FromSTB14
                 cstax.THOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_X
                 cstax.THOOP.YNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_Y
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).isSpiral_band Then
-                    cstax.THOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.THOOP.TYPS = ab.di.Β()
                 Else
                     cstax.THOOP.TYPS = ""
                 End If
                 cstax.THABA.PIT = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).pitch_bar_spacing
             Case 3
-                cstax.TypeRC = SteelDesign.BasicTool.CTypeRC_mar
+                cstax.TypeRC = ab.di.apj
                 cstax.BKIN.x1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_main
                 cstax.BHOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_band
                 cstax.BHOOP.PIT = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Same.pitch_band
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Same.isSpiral_band Then
-                    cstax.BHOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.BHOOP.TYPS = ab.di.Β()
                 Else
                     cstax.BHOOP.TYPS = ""
                 End If
@@ -215,12 +215,12 @@ Partial Public Module FromSTB14
                 cstax.THOOP = cstax.BHOOP
                 cstax.THABA = cstax.BHABA
             Case 4
-                cstax.TypeRC = SteelDesign.BasicTool.CTypeRC_Rec
+                cstax.TypeRC = ab.di.σ
                 cstax.BKIN.x1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_main
                 cstax.BHOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_band
                 cstax.BHOOP.PIT = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).pitch_band
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).isSpiral_band Then
-                    cstax.BHOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.BHOOP.TYPS = ab.di.Β()
                 Else
                     cstax.BHOOP.TYPS = ""
                 End If
@@ -230,13 +230,13 @@ Partial Public Module FromSTB14
                 cstax.THOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_band
                 cstax.THOOP.PIT = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_band
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).isSpiral_band Then
-                    cstax.THOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.THOOP.TYPS = ab.di.Β()
                 Else
                     cstax.THOOP.TYPS = ""
                 End If
                 cstax.THABA.PIT = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_bar_spacing
             Case Else
-                cstax.TypeRC = SteelDesign.BasicTool.CTypeRC_mar
+                cstax.TypeRC = ab.di.apj
                 cstax.BKIN.x1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_1st
                 cstax.BKIN.x2futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_2nd
                 cstax.BKIN.y1futo = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_Y_1st
@@ -247,11 +247,11 @@ Partial Public Module FromSTB14
                 cstax.BKIN.y2hoso = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_Y_2nd
 
                 Select Case StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).kind_reinforcement_corner
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerX
+                    Case ab.di.axu()
                         If cstax.BKIN.x2futo + cstax.BKIN.x2hoso = 0 Then cstax.BKIN.x2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerY
+                    Case ab.di.axv()
                         If cstax.BKIN.y2futo + cstax.BKIN.y2hoso = 0 Then cstax.BKIN.y2futo = 2
-                    Case SteelDesign.BasicTool.Kind_Reinforcement_Corner.StbKindCornerCross
+                    Case ab.di.axw()
                         If cstax.BKIN.x2futo + cstax.BKIN.x2hoso = 0 Then cstax.BKIN.x2futo = 2
                         If cstax.BKIN.y2futo + cstax.BKIN.y2hoso = 0 Then cstax.BKIN.y2futo = 2
                 End Select
@@ -259,7 +259,7 @@ Partial Public Module FromSTB14
                 cstax.BHOOP.XNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_X
                 cstax.BHOOP.YNUM = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_Y
                 If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBar_Arrangement.StbSecRect_Column_Same.isSpiral_band Then
-                    cstax.BHOOP.TYPS = SteelDesign.BasicTool.CTYPS_supairaru
+                    cstax.BHOOP.TYPS = ab.di.Β()
                 Else
                     cstax.BHOOP.TYPS = ""
                 End If
@@ -274,7 +274,7 @@ Partial Public Module FromSTB14
         ' This check runs before the steel loop assigns BPat and TPat, so here they still hold
         ' their values from construction. Moving it below the loop would make differing steel
         ' patterns block the collapse to CTypeRC_mar.
-        If cstax.TypeRC <> SteelDesign.BasicTool.CTypeRC_mar Then
+        If cstax.TypeRC <> ab.di.apj Then
             hanbetu = False
             ' When bottom and top bars, bands and spacings are all equal, the section is stored as
             ' CTypeRC_mar. That way an equal pair compares like a single definition in the reuse
@@ -291,7 +291,7 @@ Partial Public Module FromSTB14
                 hanbetu = True
             End If
             If hanbetu = True Then
-                cstax.TypeRC = SteelDesign.BasicTool.CTypeRC_mar
+                cstax.TypeRC = ab.di.apj
             End If
         End If
         ' pos Both fills only the bottom (B) fields (Stc1 = 1) and pos Bottom fills only the top
@@ -301,14 +301,14 @@ Partial Public Module FromSTB14
             If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i) Is Nothing Then Continue For
             Dim Stc1 As Integer = 0
             Select Case StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).pos
-                Case StbSecSteelColumn_pos_strBoth
-                    cstax.TypeS = SteelDesign.BasicTool.NRsteel_TypeS_sihyou : Stc1 = 1
-                Case StbSecSteelColumn_pos_strBottom
-                    cstax.TypeS = SteelDesign.BasicTool.NRsteel_TypeS_sihyou : Stc1 = 2
-                Case StbSecSteelColumn_pos_strTop
+                Case ab.di.asy
+                    cstax.TypeS = ab.di.σ : Stc1 = 1
+                Case ab.di.aoc
+                    cstax.TypeS = ab.di.σ : Stc1 = 2
+                Case ab.di.aoi
                     Continue For
                 Case Else
-                    cstax.TypeS = SteelDesign.BasicTool.NRsteel_TypeS_tandoku : Stc1 = 3
+                    cstax.TypeS = ab.di.apj : Stc1 = 3
             End Select
 
             'タイプを分けて鉄骨梁の角形鋼管、H形鋼、Ⅰ形鋼かを判断して出力
@@ -319,16 +319,16 @@ Partial Public Module FromSTB14
             Dim Kabayoko As Double, Kabatatekoutb As Double, KabaSokoko As Double, KabaSokomuki As Double
             ' TypeS was already set above, so an entry rejected here still leaves its TypeS in
             ' cstax.
-            If SubF_GetSteelShape(Stbi, i, Stcdantaikei, BXShape1, BYShape1, Kabayoko, Kabatatekoutb, KabaSokoko, KabaSokomuki, KabujanJc) = -1 Then
+            If GetSRCSteelShape(Stbi, i, Stcdantaikei, BXShape1, BYShape1, Kabayoko, Kabatatekoutb, KabaSokoko, KabaSokomuki, KabujanJc) = -1 Then
                 Continue For ''強軸か弱軸かの情報が足りない場合
             End If
             Select Case Stcdantaikei
-                Case SteelDesign.BasicTool.BuildupShape.HKei
+                Case ab.di.Θ
                     If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeH Is Nothing Then Continue For
                     ' When direction_type equals HKei, the shape goes into the X slot with X cover
                     ' values. Otherwise the same BXShape1 goes into the Y slot with the Y cover
                     ' values.
-                    If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeH.direction_type = SteelDesign.BasicTool.BuildupShape.HKei Then 'コラムシエイプ
+                    If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeH.direction_type = ab.di.Θ Then 'コラムシエイプ
                         Select Case Stc1
                             Case 1
                                 cstax.BPat = SteelDesign.BasicTool.CPat_H
@@ -365,7 +365,7 @@ Partial Public Module FromSTB14
                                 cstax.TKbr = New FileFormat.CCCSTAxStructure.SCCSTAxKABURI With {.FY = KabaSokomuki, .WY = KabaSokoko}
                         End Select
                     End If
-                Case SteelDesign.BasicTool.BuildupShape.Box
+                Case ab.di.ayp
                     If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeBox Is Nothing Then Continue For
                     Select Case Stc1
                         Case 1
@@ -397,7 +397,7 @@ Partial Public Module FromSTB14
                             cstax.BCFT = SteelDesign.BasicTool.CCFT_Box
                             cstax.TCFT = SteelDesign.BasicTool.CCFT_Box
                     End Select
-                Case SteelDesign.BasicTool.BuildupShape.Pipe
+                Case ab.di.ayq
                     If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapePipe Is Nothing Then Continue For
                     Select Case Stc1
                         Case 1
@@ -429,7 +429,7 @@ Partial Public Module FromSTB14
                             cstax.BCFT = SteelDesign.BasicTool.CCFT_Box
                             cstax.TCFT = SteelDesign.BasicTool.CCFT_Box
                     End Select
-                Case SteelDesign.BasicTool.BuildupShape.Kuro
+                Case ab.di.ayr
                     If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeCross Is Nothing Then Continue For
                     Select Case Stc1
                         Case 1
@@ -450,7 +450,7 @@ Partial Public Module FromSTB14
                     ' TOSI is set for every cross entry whatever its pos, and nothing here clears
                     ' it again.
                     cstax.TOSI = SteelDesign.BasicTool.DoroOnlySquare
-                Case SteelDesign.BasicTool.BuildupShape.Sumi
+                Case ab.di.σ
                     If StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecSteelColumn_SRC(i).StbSecColumn_SRC_ShapeT Is Nothing Then Continue For
                     Select Case Stc1
                         Case 1
@@ -478,7 +478,7 @@ Partial Public Module FromSTB14
 
         ' TypeS is compared with, and set to, the CTypeRC_mar constant. It collapses only when
         ' pattern and every X/Y shape field are equal for bottom and top.
-        If cstax.TypeS <> SteelDesign.BasicTool.CTypeRC_mar Then
+        If cstax.TypeS <> ab.di.apj Then
             hanbetu = False
             If cstax.BPat = cstax.TPat AndAlso cstax.BXShape.KEI = cstax.TXShape.KEI AndAlso
                cstax.BXShape.HH = cstax.TXShape.HH AndAlso cstax.BXShape.BB = cstax.TXShape.BB AndAlso
@@ -488,12 +488,12 @@ Partial Public Module FromSTB14
                cstax.BYShape.BB = cstax.TYShape.BB AndAlso cstax.BYShape.TF = cstax.TYShape.TF AndAlso
                cstax.BYShape.TW = cstax.TYShape.TW AndAlso cstax.BYShape.RR = cstax.TYShape.RR AndAlso
                cstax.BYShape.MM = cstax.TYShape.MM Then hanbetu = True
-            If hanbetu = True Then cstax.TypeS = SteelDesign.BasicTool.CTypeRC_mar
+            If hanbetu = True Then cstax.TypeS = ab.di.apj
         End If
 
         ' The returned name is the base code for the reuse search, the rename suffixes and the
         ' base product records.
-        cstax.Fugo = SubF_CS14PN(cstax.Fugo)
+        cstax.Fugo = ab.b.aat(cstax.Fugo)
 
         ' defsec entries 1..mem take the code now and again after each rename, so they always
         ' carry the final name.
@@ -503,7 +503,7 @@ Partial Public Module FromSTB14
 
         Dim kihonfugo As String
         kihonfugo = cstax.Fugo
-        SecError.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         ' ff is used only in the rename message. For example, Bkai 2 and Tkai 5 give "2～5", and
         ' equal stories give "2".
         ff = CStr(Bkai)
@@ -586,10 +586,10 @@ Partial Public Module FromSTB14
                             defsec(j).DefSectionNo = i
                         Next
                         ' The jump skips the message clearing below, so a rename message built
-                        ' earlier in this story keeps its text in SecError.SecErrorMes.
+                        ' earlier in this story keeps its text in ConvCommon.ConvLog.SecLog.SecErrorMes.
                         GoTo KaiNext
                     End If
-                    SecError.SecErrorMes = SubF_CS14PB() & ff & kihonfugo & SubF_CS14ko() & ff & kihonfugo & Chr(97 + c0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn & ff & kihonfugo & ab.di.apl & ff & kihonfugo & Chr(97 + c0)
                     ' The suffix is Chr(97 + c0), so c0 from 0 to 25 gives a to z. A 27th
                     ' differing entry gives Chr(123), which is not a letter. c0 restarts at 0 for
                     ' each story, but cstax.Fugo keeps the last rename, so the next story compares
@@ -603,10 +603,10 @@ Partial Public Module FromSTB14
             Next
             ' The rename message is passed on once per story and then cleared, so the next story
             ' starts without it.
-            If SecError.SecErrorMes <> "" Then
+            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
                 '柱梁用戻す
-                Call SubF_CS14PN(0)
-                SecError.SecErrorMes = ""
+                Call ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
 KaiNext:
         Next
@@ -625,12 +625,12 @@ KaiNext:
             .BHABA = cstax.BHABA, .TypeS = cstax.TypeS, .TPat = cstax.TPat, .TXShape = cstax.TXShape, .TYShape = cstax.TYShape,
             .TKbr = cstax.TKbr, .TCFT = cstax.TCFT, .BPat = cstax.BPat, .BXShape = cstax.BXShape, .BYShape = cstax.BYShape,
             .BKbr = cstax.BKbr, .BCFT = cstax.BCFT, .TOSI = cstax.TOSI}
-            ' JT14Z and CJTSTA are read with the same index from 1, and the first JT14Z value
+            ' xg and CJTSTA are read with the same index from 1, and the first xg value
             ' equal to ZikanGentyo supplies the joint code.
-            If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(JT14Z) > 0 Then
+            If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(xg) > 0 Then
                 '自動生成の柱梁継手符号がある場合追加
-                For i As Integer = 1 To UBound(JT14Z)
-                    If ZikanGentyo = JT14Z(i) Then
+                For i As Integer = 1 To UBound(xg)
+                    If ZikanGentyo = xg(i) Then
                         CCCSTAX(BANC).JCFugo = CJTSTA(i).Fugo
                         Exit For
                     End If
@@ -657,12 +657,12 @@ KaiNext:
                 ' with i - 1.
                 If i - 1 = defsec(j).STBHaichiInd Then
                     '見つけた場合、その時の柱梁枠をキーに、杭にその番号をセット
-                    DefinedSectionInd = MasterKEY(i).STBHaichiInd
-                    MasterKEY(i).STBHaichiInd = defsec(j).STBHaichiInd
-                    MasterKEY(i).STBSectionID = defsec(j).STBSectionID
-                    MasterKEY(i).DefFugo = defsec(j).DefFugo
-                    MasterKEY(i).DefSectionNo = defsec(j).DefSectionNo
-                    MasterKEY(i).DefST = 3
+                    DefinedSectionInd = ConvData.gGirPos(i).STBHaichiInd
+                    ConvData.gGirPos(i).STBHaichiInd = defsec(j).STBHaichiInd
+                    ConvData.gGirPos(i).STBSectionID = defsec(j).STBSectionID
+                    ConvData.gGirPos(i).DefFugo = defsec(j).DefFugo
+                    ConvData.gGirPos(i).DefSectionNo = defsec(j).DefSectionNo
+                    ConvData.gGirPos(i).DefST = 3
                 End If
             Next
         Next
@@ -677,7 +677,7 @@ KaiNext:
                 Dim strset, strset2 As String, gpflag As Boolean
                 strset = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBaseProduct.product_company
                 strset2 = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBaseProduct.product_code
-                SubF_CbpStaSyumoku(strset, strset2)
+                ab.b.aat(strset, strset2)
                 ' The values returned by SubF_CbpStaSyumoku are written back into the model, so
                 ' later reads of this section see the converted company and code.
                 StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).StbSecBaseProduct.product_company = strset
@@ -702,10 +702,10 @@ KaiNext:
                     '画面から選択したPATを使う
                     CBPSTAX(BANB) = New FileFormat.CBPSTAxStructure With {.Kai = kai, .Fugo = bcbp.Fugo, .Pat = cstax.BPat, .ModelName = bcbp.ModelName, .ProductName = bcbp.ProductName}
                     ' A non-positive result only reports a message; the record stays in CBPSTAX.
-                    If SubF_CBPSTAXKabuchek(CBPSTAX(BANB).ProductName, CBPSTAX(BANB).ModelName, cstax.BPat) <= 0 Then
-                        SecError.SecErrorMes = SubF_CS14c1() & cstax.BPat & SubF_CS14c2() & CBPSTAX(BANB).ProductName & SubF_CS14c3() & CBPSTAX(BANB).ModelName & SubF_CS14c4()
-                        Call SubF_CS14PN(0)
-                        SecError.SecErrorMes = ""
+                    If ab.b.aat(CBPSTAX(BANB).ProductName, CBPSTAX(BANB).ModelName, cstax.BPat) <= 0 Then
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.aya & cstax.BPat & ab.di.ayb & CBPSTAX(BANB).ProductName & ab.di.ayc & CBPSTAX(BANB).ModelName & ab.di.ayd
+                        Call ConvCommon.ConvLog.AddSecLog(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                     End If
                 End If
             Next

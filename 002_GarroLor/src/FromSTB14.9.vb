@@ -32,8 +32,8 @@ Partial Public Module FromSTB14
         Dim CalcTkai As Boolean = False
         Dim TmpCFTST As FileFormat.CCCSTAxStructure
         Dim update_Flg As Boolean = False
-        Dim Dst(0) As MemberDefData
-        Dst(0) = New MemberDefData()
+        Dim Dst(0) As ConvData.GirPosInfo
+        Dst(0) = New ConvData.GirPosInfo()
 
         '一時記憶用領域
         Dim TmpSec As New FileFormat.CCCSTAxStructure With {
@@ -50,10 +50,10 @@ Partial Public Module FromSTB14
         '-----------------------------------------
         If pos = 0 Then
             ' 柱
-            GetHaichiInfo(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
+            xk(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
         Else
             ' 間柱
-            GetHaichiInfo(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
+            xk(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
         End If
 
         ' With no placements found, a main column is kept only when its kind is the corner kind or
@@ -61,12 +61,12 @@ Partial Public Module FromSTB14
         ' without any entry.
         If Dstcnt <= 0 Then
             If pos = 0 Then
-                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> GetSTBCornerName() And _
+                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> ab.di.axx And _
                     ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> "") = True Then
                     Exit Sub
                 End If
             Else
-                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column = GetSTBYMenName()) = False Then
+                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column = ab.di.axy) = False Then
                     Exit Sub
                 End If
             End If
@@ -76,7 +76,7 @@ Partial Public Module FromSTB14
             If ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor = "" Then
                 BSTno = 1
                 TSTno = JobData.Nspz
-                If JobSet.Kisokai_Flag = 1 Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     BSTno += 1
                 End If
 
@@ -89,7 +89,7 @@ Partial Public Module FromSTB14
                         ws.StbModel.StbStories.StbStory(k).name = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor) = True Then
                         BSTno = k + 1
                         TSTno = BSTno + 1
-                        If JobSet.Kisokai_Flag = 1 Then ' 基礎工周り検討
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then ' 基礎工周り検討
                             BSTno += 1
                             TSTno += 1
                         End If
@@ -100,10 +100,10 @@ Partial Public Module FromSTB14
         End If
 
         Dim makeF As String = Trim(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor)
-        Call GetKaiRange(GetSCRGName(), BSTno, TSTno, BKai, TKai)
+        Call hantei(ab.di.anr, BSTno, TSTno, BKai, TKai)
 
         ' When Kisokai_Flag is 1, a range starting at storey 2 is widened down to storey 1.
-        If JobSet.Kisokai_Flag = 1 Then
+        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
             If BKai = 2 Then
                 BKai = 1
             End If
@@ -119,7 +119,7 @@ Partial Public Module FromSTB14
         TmpSec.Bkai = BKai
         TmpSec.Tkai = TKai
         TmpSec.Fugo = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).name   ' 符号
-        TmpSec.Fugo = GetCharConvFugo(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).name, BKai)
+        TmpSec.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).name, BKai)
 
 
         ' 2005/04/01 追加　Start-------------------------------------------------- 
@@ -142,20 +142,20 @@ Partial Public Module FromSTB14
                 ' Bottom fills only the B slots, top fills only the T slots, and any other
                 ' position fills both. Parts marked none are skipped. With several parts, the last
                 ' one sets TypeS.
-                If gsthataru = GetSTBPosBottom() Then
-                    TmpSec.TypeS = STBCOLUMN_CFT_TypeS()
+                If gsthataru = ab.di.asy Then
+                    TmpSec.TypeS = ab.di.σ
                     SCIZE = 1
 
-                ElseIf gsthataru = GetSTBPosTop() Then
-                    TmpSec.TypeS = STBCOLUMN_CFT_TypeS()
+                ElseIf gsthataru = ab.di.aoc Then
+                    TmpSec.TypeS = ab.di.σ
                     SCIZE = 2
 
-                ElseIf gsthataru = GetSTBPosNone() Then
+                ElseIf gsthataru = ab.di.aoi Then
                     Continue For
 
                 Else
                     ' その他
-                    TmpSec.TypeS = STBCOLUMN_CFT_TypeSS()
+                    TmpSec.TypeS = ab.di.apj
                     SCIZE = 3
                 End If
 
@@ -164,10 +164,10 @@ Partial Public Module FromSTB14
                 Dim Kaz As String = ""
                 '各鋼材の形状と寸法を取得
                 Dim sh1x As New FileFormat.CCCSTAxStructure.SCCSTAxSHAPE
-                Call GetSteelShape(sh1x, steel_SS, shape_name, Kaz, 1)
+                Call 鋼材形状取得(sh1x, steel_SS, shape_name, Kaz, 1)
 
                 ' 鋼材 強度 設定
-                sh1x.MM = GetSteelStrength(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).strength_main)
+                sh1x.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).strength_main)
 
                 ' For a CFT shape, the direction flag puts the shape in the X slot when True and
                 ' the Y slot otherwise. An SS shape always goes in the X slot. Any other shape
@@ -233,8 +233,8 @@ Partial Public Module FromSTB14
                 '-----------------------------------------------------------------
                 If Kaz <> "" Then
 
-                    SecErr.SecErrorMes = Kaz
-                    PutSecError(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = Kaz
+                    ConvCommon.ConvLog.AddSecLog(0)
                 End If
             End If
         Next
@@ -242,7 +242,7 @@ Partial Public Module FromSTB14
 
         ' If the bottom and top patterns and every X and Y shape field match, the column is stored
         ' as a single full-height shape (TypeSS) instead of separate bottom and top parts.
-        If TmpSec.TypeS <> STBCOLUMN_CFT_TypeSS() Then
+        If TmpSec.TypeS <> ab.di.apj Then
 
             update_Flg = False
             If TmpSec.BPat = TmpSec.TPat AndAlso _
@@ -265,12 +265,12 @@ Partial Public Module FromSTB14
                 update_Flg = True
             End If
             If update_Flg Then
-                TmpSec.TypeS = STBCOLUMN_CFT_TypeSS()
+                TmpSec.TypeS = ab.di.apj
             End If
         End If
         ' SrdFugo keeps the converted base code, and letter suffixes are appended to it.
         ' Placements first get this base code and may be renamed below.
-        TmpSec.Fugo = ConvFugo(TmpSec.Fugo)
+        TmpSec.Fugo = ab.b.aat(TmpSec.Fugo)
         For CDcnt As Integer = 1 To Dstcnt
             Dst(CDcnt).DefFugo = TmpSec.Fugo
 
@@ -279,14 +279,14 @@ Partial Public Module FromSTB14
         '-----------------------------------------------------------------
         ' エラーメッセージ処理 Start---------------------------------------
         '-----------------------------------------------------------------
-        SecErr.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
         ' A single storey is shown as BKai alone. A range shows as, for example, 2 &
-        ' StoreyNameBase() & 5.
-        SecErr.SecFloor = BKai
+        ' ab.di.ϊ() & 5.
+        ConvCommon.ConvLog.SecLog.SecFloor = BKai
 
         If TKai <> BKai Then
-            SecErr.SecFloor = BKai & StoreyNameBase() & TKai
+            ConvCommon.ConvLog.SecLog.SecFloor = BKai & ab.di.ϊ() & TKai
         End If
 
         ' End---------------------------------------------------------------
@@ -372,7 +372,7 @@ Partial Public Module FromSTB14
                         If j = BKai Then
 
                             ' エラーメッセージ処理 Start-------------------------------------
-                            SecErr.SecErrorMes = MsgSameFugo1() + SrdFugo + MsgSameFugo2() + SrdFugo + Chr(Asc("a") + iSub)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn + SrdFugo + ab.di.apl + SrdFugo + Chr(Asc("a") + iSub)
                             ' End-----------------------------------------------------------
                         End If
 
@@ -394,9 +394,9 @@ Partial Public Module FromSTB14
             Next
 
             ' エラーメッセージ処理 Start-------------------------------------
-            If SecErr.SecErrorMes <> "" Then
-                PutSecError(0)
-                SecErr.SecErrorMes = ""
+            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
             ' End-----------------------------------------------------------
 
@@ -461,12 +461,12 @@ NextKai:
                 ' MemberDefs is 1-based and STBHaichiInd is 0-based, so entry k matches placement
                 ' index k - 1.
                 If k - 1 = Dst(CDcnt).STBHaichiInd Then
-                    Dim prevInd As Integer = MemberDefs(k).STBHaichiInd
-                    MemberDefs(k).STBHaichiInd = Dst(CDcnt).STBHaichiInd
-                    MemberDefs(k).STBSectionID = Dst(CDcnt).STBSectionID
-                    MemberDefs(k).DefFugo = Dst(CDcnt).DefFugo
-                    MemberDefs(k).DefSectionNo = Dst(CDcnt).DefSectionNo
-                    MemberDefs(k).DefST = 4
+                    Dim prevInd As Integer = ConvData.gGirPos(k).STBHaichiInd
+                    ConvData.gGirPos(k).STBHaichiInd = Dst(CDcnt).STBHaichiInd
+                    ConvData.gGirPos(k).STBSectionID = Dst(CDcnt).STBSectionID
+                    ConvData.gGirPos(k).DefFugo = Dst(CDcnt).DefFugo
+                    ConvData.gGirPos(k).DefSectionNo = Dst(CDcnt).DefSectionNo
+                    ConvData.gGirPos(k).DefST = 4
                 End If
             Next
         Next
@@ -490,7 +490,7 @@ NextKai:
                 Dim model As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct.product_code
 
                 ' メーカー、形名から処理フェーズを決定する
-                ConvBasePlateName(prod_com, model)
+                ab.b.aat(prod_com, model)
                 TmpCBP.ProductName = prod_com
                 TmpCBP.ModelName = model
 
@@ -521,12 +521,12 @@ NextKai:
 
                     ' 鋼材データを設定する
 
-                    If CheckBasePlate(CBP(CBPCnt).ProductName, CBP(CBPCnt).ModelName, TmpSec.BPat) <= 0 Then
+                    If ab.b.aat(CBP(CBPCnt).ProductName, CBP(CBPCnt).ModelName, TmpSec.BPat) <= 0 Then
 
                         ' エラーメッセージ処理 Start-------------------------------------
-                        SecErr.SecErrorMes = MsgBasePlate1() + TmpSec.BPat + MsgBasePlate2() + CBP(CBPCnt).ProductName + MsgBasePlate3() + CBP(CBPCnt).ModelName + MsgBasePlate4()
-                        PutSecError(0)
-                        SecErr.SecErrorMes = ""
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.aya + TmpSec.BPat + ab.di.ayb + CBP(CBPCnt).ProductName + ab.di.ayc + CBP(CBPCnt).ModelName + ab.di.ayd
+                        ConvCommon.ConvLog.AddSecLog(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
 
                         ' End-----------------------------------------------------------
                     End If

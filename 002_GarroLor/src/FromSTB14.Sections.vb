@@ -16,6 +16,33 @@ Partial Public Module FromSTB14
         sec.HARD = CInt(Int((depth - 300) / 300))
     End Sub
 
+    ' The shape patterns of a CFT column's steel (the filled tube, the steel alone) and the mark of
+    ' its fill concrete that FromSTB14.9 writes: the program's own texts, each the blank placeholder.
+    Private ReadOnly Property CFTS_CFT$ = HiddenBlank
+    Private ReadOnly Property CFTS_SS$ = HiddenBlank
+    Private ReadOnly Property CFTS_Concrete$ = HiddenBlank
+
+    ''' <summary>
+    ''' Whether an SRC column section that no column uses is passed over when its steel is a T
+    ''' (corner) steel (FromSTB14.8): a switch the conversion tests and no file sets (False).
+    ''' </summary>
+    Private ColSumiJointCheck As Boolean
+
+    ''' <summary>
+    ''' The columns (kind 0) or posts (kind 1) of the file: their sections into the job's section
+    ''' table (ConvertColumnSection, which also fills ConvData.gGirPos with each member's mark and
+    ''' section), then their placements and the concrete of each floor they stand on (MateFcZs) from
+    ''' that table: StbColumnPlacement for columns, ReadPostPlacements for posts.
+    ''' </summary>
+    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
+        ConvertColumnSection(kind)
+        If kind = 0 Then
+            StbColumnPlacement()
+        Else
+            ReadPostPlacements()
+        End If
+    End Sub
+
     ''' <summary>
     ''' Orders the rows 1 to UBound of a section table (row 0 stays): key 1 by bottom floor and then
     ''' mark, key 2 by mark and then bottom floor. Rows that tie keep their order.
@@ -55,4 +82,31 @@ Partial Public Class FileFormat
         NONE = 0
         BOX = -1
     End Enum
+End Class
+
+''' <summary>
+''' The steel marks the SRC column section conversion (FromSTB14.8) writes into a column section
+''' (the patterns of an H, box, pipe, cross and T steel, the mark of a filled tube, the mark of a
+''' cross steel's square core) and the encasing and build-up values it compares with the file's
+''' (whose ST-Bridge value the names leave open): the program's own texts, each the blank placeholder.
+''' </summary>
+Friend NotInheritable Class SteelDesign
+    Friend NotInheritable Class BasicTool
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property CPat_H$ = B
+        Shared ReadOnly Property CPat_BOX$ = B
+        Shared ReadOnly Property CPat_Pipe$ = B
+        Shared ReadOnly Property CPat_KuroCross$ = B
+        Shared ReadOnly Property CPat_Sumi$ = B
+        Shared ReadOnly Property CCFT_Box$ = B
+        Shared ReadOnly Property DoroOnlySquare$ = B
+        Friend NotInheritable Class SteelEncaseType
+            Inherits Global.Queries.HiddenTable
+            Shared ReadOnly Property STBSteelNone$ = B
+        End Class
+        Friend NotInheritable Class BuildupShape
+            Inherits Global.Queries.HiddenTable
+            Shared ReadOnly Property TNashi$ = B
+        End Class
+    End Class
 End Class

@@ -66,9 +66,6 @@ Partial Public Module FromSTB14
     Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodanBraceH2", "no file holds it")
     End Sub
-    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
-        Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub

@@ -450,6 +450,7 @@ public partial class STBclass14
 						public int count_main_Y_2nd;
 						public int count_main_total;
 						public double pitch_band;
+						public bool isSpiral_band;
 						public double pitch_bar_spacing;
 					}
 
@@ -461,6 +462,7 @@ public partial class STBclass14
 						public int count_bar_spacing_Y;
 						public int count_main;
 						public double pitch_band;
+						public bool isSpiral_band;
 						public double pitch_bar_spacing;
 						public string pos = "";
 					}
@@ -473,6 +475,7 @@ public partial class STBclass14
 						public int count_bar_spacing_Y;
 						public int count_main;
 						public double pitch_band;
+						public bool isSpiral_band;
 						public double pitch_bar_spacing;
 					}
 
@@ -493,6 +496,7 @@ public partial class STBclass14
 						public int count_main_Y_2nd;
 						public int count_main_total;
 						public double pitch_band;
+						public bool isSpiral_band;
 						public double pitch_bar_spacing;
 						public string pos = "";
 					}
