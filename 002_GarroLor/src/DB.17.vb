@@ -443,6 +443,16 @@ Partial Public Class DB
     End Function
 
     ''' <summary>
+    ''' Saves foundation column section records to FCCSTA (ReadFCCSTA's table), as WriteCCCSTA saves
+    ''' CCCSTA. Returns the result of SaveStructures, where 0 means success.
+    ''' </summary>
+    Public Function WriteFCCSTA(ByVal wdata() As FileFormat.CCCSTAxStructure, Optional ByVal HistoryFlag As Boolean = False) As Integer
+        If HistoryFlag Then Call SaveWithHistory(TableName.FCCSTA, wdata)
+        WriteFCCSTA = SaveStructures(TableName.FCCSTA, wdata)
+        If WriteFCCSTA = 0 Then Call Me.UpdateJobInfo()
+    End Function
+
+    ''' <summary>
     ''' Saves column section records to CCCSTA. Returns the result of SaveStructures, where 0
     ''' means success.
     ''' </summary>

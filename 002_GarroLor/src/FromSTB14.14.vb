@@ -18,13 +18,21 @@ Partial Public Module FromSTB14
     ''' 軸情報クラス
     ''' </summary>
     ''' <remarks></remarks>
-    Dim p14axiss As b.AxisInfoClass
+    Private ReadOnly Property p14axiss As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
 
     ''' <summary>
     ''' 節点IDソート用配列
     ''' </summary>
     ''' <remarks></remarks>
-    Dim p14nodeid() As Integer
+    Private ReadOnly Property p14nodeid As Integer()
+        Get
+            Return xb
+        End Get
+    End Property
 
     ''' <summary>
     ''' 節点カウンタ（階）
@@ -35,7 +43,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Imports foundation columns into FCCHAI records and their RC sections into FCCSTA records. It
     ''' returns early when the file has no foundation columns or no RC column sections. Columns with
-    ''' errors are reported through b.SubError and skipped.
+    ''' errors are reported through ConvCommon.ConvLog.AddMemberLog and skipped.
     ''' </summary>
     Private Sub p14CNVcc1()
         Dim i, j, k As Integer
@@ -157,16 +165,16 @@ Partial Public Module FromSTB14
             ' tTotal is at least 1, so there is no division by zero.
             GaugeProgress.GaugePercent(CInt(tCount / tTotal * 100), p14Fw(4))
 
-            b.BufEDITCODE = New b.CcKARIxStructure With {.stbBuzai = di.BuzaiCODE_F, .stbId = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id, .stbName = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).name, .stbIdsec = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section, .stbidnum = 1}
-            b.BufEDITCODE.stbIdNo(1) = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.axo, .stbId = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id, .stbName = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).name, .stbIdsec = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section, .stbidnum = 1}
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
 
             ' A section id above the largest known id is rejected here. An id inside the range
             ' with no section yields -1 and is rejected later, once the coordinates are in the
             ' error buffer.
             If p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section > UBound(CCsort, 1) Then
                 sIndsec = -1
-                b.BufEDITCODE.stbErrorMes = di.StbAttention17
-                b.SubError()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention17
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
                 sIndsec = CCsort(p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section)
@@ -188,26 +196,26 @@ Partial Public Module FromSTB14
             NodeId2 = p14nodeid(NodeId1)
             If NodeId2 = -1 Then
                 'オフセット節点対応
-                b.BufEDITCODE.stbErrorMes = di.StbAttention13 & NodeId1 & di.StbAttention14
-                b.SubError()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention13 & NodeId1 & di.StbAttention14
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
             JiriX1 = p14axiss.Xpos(NodeId2)
             JiriY1 = p14axiss.Ypos(NodeId2)
             JiriZ1 = p14axiss.Zpos(NodeId2)
-            IndNode = b.HtNODExyz(JiriX1, JiriY1, JiriZ1)
+            IndNode = JikuTool.INDNODE(JiriX1, JiriY1, JiriZ1)
 
             Ix1 = p14.StbModel.StbNodes(NodeId2).x + tKisoX
             Iy1 = p14.StbModel.StbNodes(NodeId2).y + tKisoY
             Iz1 = p14.StbModel.StbNodes(NodeId2).z + tKisoZp
 
             ' The offsets are measured from the job grid node at the axis intersection and rounded
-            ' with b.HenF. For example, node x 5000 plus offset 100, against a grid node at 5000,
+            ' with ab.b.aan. For example, node x 5000 plus offset 100, against a grid node at 5000,
             ' gives 100.
-            tKisoX = CDbl(Format(Ix1 - JobData.KeiNode(IndNode).PosiX, b.HenF))
-            tKisoY = CDbl(Format(Iy1 - JobData.KeiNode(IndNode).PosiY, b.HenF))
-            tKisoZp = CDbl(Format(Iz1 - JobData.KeiNode(IndNode).PosiZ, b.HenF))
+            tKisoX = CDbl(Format(Ix1 - JobData.KeiNode(IndNode).PosiX, ab.b.aan))
+            tKisoY = CDbl(Format(Iy1 - JobData.KeiNode(IndNode).PosiY, ab.b.aan))
+            tKisoZp = CDbl(Format(Iz1 - JobData.KeiNode(IndNode).PosiZ, ab.b.aan))
 
             ' This looks up the same node id again, so IndBuzai is the same grid node as IndNode.
             ' The bottom end differs only by tKisoZb.
@@ -215,34 +223,34 @@ Partial Public Module FromSTB14
             JiriX2 = p14axiss.Xpos(NodeId2)
             JiriY2 = p14axiss.Ypos(NodeId2)
             JiriZ2 = p14axiss.Zpos(NodeId2)
-            IndBuzai = b.HtNODExyz(JiriX2, JiriY2, JiriZ2)
+            IndBuzai = JikuTool.INDNODE(JiriX2, JiriY2, JiriZ2)
 
             Ix2 = p14.StbModel.StbNodes(NodeId2).x + Ex
             Iy2 = p14.StbModel.StbNodes(NodeId2).y + Ey
             Iz2 = p14.StbModel.StbNodes(NodeId2).z + tKisoZb
 
-            Ex = CDbl(Format(Ix2 - JobData.KeiNode(IndBuzai).PosiX, b.HenF))
-            Ey = CDbl(Format(Iy2 - JobData.KeiNode(IndBuzai).PosiY, b.HenF))
-            tKisoZb = CDbl(Format(Iz2 - JobData.KeiNode(IndBuzai).PosiZ, b.HenF))
+            Ex = CDbl(Format(Ix2 - JobData.KeiNode(IndBuzai).PosiX, ab.b.aan))
+            Ey = CDbl(Format(Iy2 - JobData.KeiNode(IndBuzai).PosiY, ab.b.aan))
+            tKisoZb = CDbl(Format(Iz2 - JobData.KeiNode(IndBuzai).PosiZ, ab.b.aan))
 
-            b.BufEDITCODE.Wx(0) = Ix1
-            b.BufEDITCODE.Wy(0) = Iy1
-            b.BufEDITCODE.Wz(0) = Iz1
-            b.BufEDITCODE.Jx(0) = JiriX1
-            b.BufEDITCODE.Jy(0) = JiriY1
-            b.BufEDITCODE.Jz(0) = JiriZ1
+            ConvCommon.ConvLog.MemberRec.Wx(0) = Ix1
+            ConvCommon.ConvLog.MemberRec.Wy(0) = Iy1
+            ConvCommon.ConvLog.MemberRec.Wz(0) = Iz1
+            ConvCommon.ConvLog.MemberRec.Jx(0) = JiriX1
+            ConvCommon.ConvLog.MemberRec.Jy(0) = JiriY1
+            ConvCommon.ConvLog.MemberRec.Jz(0) = JiriZ1
 
             If sIndsec = -1 Then
-                b.BufEDITCODE.stbErrorMes = di.StbAttention17
-                b.SubError()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention17
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
             ' A column no longer than 1.0 in either direction is rejected.
             If Math.Abs(p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).length) <= 1.0# Then
                 'error
-                b.BufEDITCODE.stbErrorMes = di.StbAttention18
-                b.SubError()
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention18
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
@@ -264,7 +272,7 @@ Partial Public Module FromSTB14
             Cc.Offset.Z = tKisoZp
 
             ' When Kisokai_Flag is 0 the second level is 0, otherwise it holds the bottom offset.
-            If b.KijyunF.Kisokai_Flag = 0 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 0 Then
                 Cc.Level.KKAI = JobData.KeiNode(IndNode).HID
                 Cc.Level.KLVL = tKisoZp
                 Cc.Level.KLVL2 = 0.0#
@@ -296,7 +304,7 @@ Partial Public Module FromSTB14
             ' CccI caches the FCCSTA record index for each section, so a section shared by several
             ' columns is built only once.
             If CccI(sIndsec) = -1 Then
-                tZSCC = CccQfunc(sIndsec, CcCount, CccXX, 0)
+                tZSCC = AddCCCSTA_RC(sIndsec, CcCount, CccXX, 0)
                 CccI(sIndsec) = tZSCC
             End If
             ' The symbol is taken from the section record, which replaces the section name set
@@ -307,7 +315,7 @@ Partial Public Module FromSTB14
             rstrengthconcrete = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_concrete
 
             tstrengthconcrete = "": tX = 0.0#
-            zaijiryofunc2(rstrengthconcrete, tstrengthconcrete, tX, "")
+            ConvertFcCode(tstrengthconcrete, tX, rstrengthconcrete, "", 0.0#)
             ' Material grades are kept per floor at KKAI-1, clamped to 0. A later column on the
             ' same floor overwrites the grades of an earlier one.
             iM = Cc.Level.KKAI - 1
@@ -328,7 +336,7 @@ Partial Public Module FromSTB14
                 ' The first character of the bar code is dropped and the rest is read as a number,
                 ' for example "D25" gives 25. Val returns 0 for a non-numeric rest. Only a
                 ' material number above 0 is stored.
-                Fnum = b.SteelMaterialNo(CInt(Val(zaijiryocode.Substring(1))))
+                Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
                     JobData.MateRebarZs(iM, Fnum).FCC.Main.BarMate = Kstrength
                 End If
@@ -337,7 +345,7 @@ Partial Public Module FromSTB14
             zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_2nd_main
             Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_2nd_main
             If zaijiryocode <> "" Then
-                Fnum = b.SteelMaterialNo(CInt(Val(zaijiryocode.Substring(1))))
+                Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
                     JobData.MateRebarZs(iM, Fnum).FCC.Main.BarMate = Kstrength
                 End If
@@ -348,7 +356,7 @@ Partial Public Module FromSTB14
             If zaijiryocode <> "" Then
                 ' Band bars are recorded only when the code starts with di.Toku3.
                 If Mid(zaijiryocode, 1, 1) = di.Toku3 Then
-                    Fnum = b.SteelMaterialNo(CInt(Val(zaijiryocode.Substring(1))))
+                    Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                     If Fnum > 0 Then
                         JobData.MateRebarZs(iM, Fnum).FCC.Hokyo.BarMate = Kstrength
                         JobData.MateRebarZs(iM, Fnum).FCC.Other.BarMate = Kstrength
@@ -359,7 +367,7 @@ Partial Public Module FromSTB14
             zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_bar_spacing
             Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_bar_spacing
             If zaijiryocode <> "" Then
-                Fnum = b.SteelMaterialNo(CInt(Val(zaijiryocode.Substring(1))))
+                Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
                     JobData.MateRebarZs(iM, Fnum).FCC.Hokyo.BarMate = Kstrength
                     JobData.MateRebarZs(iM, Fnum).FCC.Other.BarMate = Kstrength
@@ -369,7 +377,7 @@ Partial Public Module FromSTB14
             zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_axial
             Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_axial
             If zaijiryocode <> "" Then
-                Fnum = b.SteelMaterialNo(CInt(Val(zaijiryocode.Substring(1))))
+                Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
                     ' Axial bars write the same Main slot as the main bars. For a shared diameter
                     ' the last entry set here wins.
@@ -451,17 +459,17 @@ Partial Public Module FromSTB14
         ' still runs after a failed column write.
         ReturnCode = DP2.WriteFCCHAI(FccXX)
         If ReturnCode <> 0 Then
-            b.ALLerror.Add(DP2.GetErrorMsg(ReturnCode))
+            ConvCommon.ConvLog.ErrorList.Add(DP2.GetErrorMsg(ReturnCode))
         End If
 
         ReturnCode = DP2.WriteFCCSTA(CccXX, False)
         If ReturnCode <> 0 Then
-            b.ALLerror.Add(DP2.GetErrorMsg(ReturnCode))
+            ConvCommon.ConvLog.ErrorList.Add(DP2.GetErrorMsg(ReturnCode))
         End If
 
 
-        zaijiryofunc0(1321, 1)
-        zaijiryofunc0(1320, 1)
+        AddMENUONOFF(1321, 1)
+        AddMENUONOFF(1320, 1)
     End Sub
 
 End Module
