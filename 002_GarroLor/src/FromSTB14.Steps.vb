@@ -54,11 +54,8 @@ Partial Public Module FromSTB14
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
-    Private Sub AddKabeRec(ByVal walls() As bq, ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure, ByVal wallCount As Integer)
-        Throw NotJoined("AddKabeRec", "FromSTB14.41 MakeWall1 (same parameters)")
-    End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
-        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
+        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
     End Sub
     Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
         Throw NotJoined("RyodangBraceVee", "no file holds it")
@@ -95,9 +92,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_Matezs_Shear_Wall()
         Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
-    End Sub
-    Private Sub TblConv_XWWXXX7()
-        Throw NotJoined("TblConv_XWWXXX7", "no file holds it")
     End Sub
     Private Sub TblConv_Matezs_Wall()
         Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")

@@ -177,4 +177,397 @@ Partial Public Module FromSTB14
         End Function
     End Class
 
+    ''' <summary>
+    ''' The wall and parapet section step's state (FromSTB14.37) under its older names: the section
+    ''' being converted and its log (ConvLog.SecLog, AddSecLog), the error list (ConvLog.ErrorList),
+    ''' the options (ConvData.ConvSettings), and the placements it gives each wall (aW_Haichi, read
+    ''' back by the wall step as dbx.WallBuzai) and each parapet (ab.b.aap).
+    ''' </summary>
+    Private NotInheritable Class SCsimai
+        NotInheritable Class Sims
+            ''' <summary>The section record type of the log: ConvLog.SecLogStructure.</summary>
+            Class ClsErrMes
+                Inherits ConvCommon.ConvLog.SecLogStructure
+            End Class
+            Shared Property Err_Mes As ConvCommon.ConvLog.SecLogStructure
+                Get
+                    Return ConvCommon.ConvLog.SecLog
+                End Get
+                Set(value As ConvCommon.ConvLog.SecLogStructure)
+                    ConvCommon.ConvLog.SecLog = value
+                End Set
+            End Property
+            Shared ReadOnly Property Err_List As List(Of String)
+                Get
+                    Return ConvCommon.ConvLog.ErrorList
+                End Get
+            End Property
+            Shared ReadOnly Property ConvSetting As StbConvert.ConvOption
+                Get
+                    Return StbConvert.ConvData.ConvSettings
+                End Get
+            End Property
+            ''' <summary>Each wall of the file (1-based, in StbWalls order): its section, mark and section row.</summary>
+            Friend Shared aW_Haichi() As ConvData.GirPosInfo
+            ''' <summary>Each parapet of the file (1-based): ab.b.aap, which the parapet step reads.</summary>
+            Shared Property aP_Haichi As ConvData.GirPosInfo()
+                Get
+                    Return ab.b.aap
+                End Get
+                Set(value As ConvData.GirPosInfo())
+                    ab.b.aap = value
+                End Set
+            End Property
+        End Class
+    End Class
+
+    ''' <summary>Records the section being converted (SecLog) with its message: ConvLog.AddSecLog.</summary>
+    Private Sub SimaiErrorMessage(ByVal kind As Integer)
+        ConvCommon.ConvLog.AddSecLog(kind)
+    End Sub
+
+    ''' <summary>The wall step's state (FromSTB14.41) under its older names.</summary>
+    Private NotInheritable Class dbx
+        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
+        Shared Function DxWTbl1(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
+            Return JikuTool.INDNODE(x, y, z)
+        End Function
+        ''' <summary>The wall openings converted so far: ab.b.aaq.</summary>
+        Shared Property Door As ab.b.ci()
+            Get
+                Return ab.b.aaq
+            End Get
+            Set(value As ab.b.ci())
+                ab.b.aaq = value
+            End Set
+        End Property
+        Class DoorData
+            Inherits ab.b.ci
+        End Class
+        ''' <summary>The options of this import (ConvData.ConvSettings).</summary>
+        Shared ReadOnly Property dbox1 As StbConvert.ConvOption
+            Get
+                Return StbConvert.ConvData.ConvSettings
+            End Get
+        End Property
+        ''' <summary>The wall being read: ConvLog.MemberRec.</summary>
+        Shared Property WallDatas As ConvCommon.ConvLog.MemberLogStructure
+            Get
+                Return ConvCommon.ConvLog.MemberRec
+            End Get
+            Set(value As ConvCommon.ConvLog.MemberLogStructure)
+                ConvCommon.ConvLog.MemberRec = value
+            End Set
+        End Property
+        Class WallDataStruct
+            Inherits ConvCommon.ConvLog.MemberLogStructure
+        End Class
+        Shared Sub WallDatasList()
+            ConvCommon.ConvLog.AddMemberLog()
+        End Sub
+        ''' <summary>The placements the wall section step gave each wall (SCsimai.Sims.aW_Haichi).</summary>
+        Shared ReadOnly Property WallBuzai As ConvData.GirPosInfo()
+            Get
+                Return SCsimai.Sims.aW_Haichi
+            End Get
+        End Property
+    End Class
+
+    ' The wall step's (FromSTB14.39) names for the node maps the node step fills: GetInd is the node
+    ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
+    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (xd).
+    Private ReadOnly Property GetInd As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
+    Private ReadOnly Property xc As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private Function zv(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
+        Return JikuTool.INDNODE(x, y, z)
+    End Function
+    Private Property GIDcount As Integer
+        Get
+            Return xd
+        End Get
+        Set(value As Integer)
+            xd = value
+        End Set
+    End Property
+
+    ''' <summary>The whole-table reads of the job's placement and section tables (each reader's own default query).</summary>
+    Private NotInheritable Class FileType
+        Friend Const GGGHAI As String = "SELECT * FROM GGGHAI"
+        Friend Const CCCHAI As String = "SELECT * FROM CCCHAI"
+        Friend Const GGGSTA As String = "SELECT * FROM GGGSTA"
+        Friend Const CCCSTA As String = "SELECT * FROM CCCSTA"
+    End Class
+
+    ''' <summary>The wall step's words: node kinds and wall layouts it marks, member kind, messages, captions (hidden texts, blank).</summary>
+    Private NotInheritable Class sty
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property Stb_NODE_KIND_KBASE$ = B
+        Shared ReadOnly Property Stb_NODE_KIND_hole$ = B
+        Shared ReadOnly Property Stb_VECTOR_SHEAR$ = B
+        Shared ReadOnly Property Stb_GIRDER_KIND_WALL$ = B
+        Shared ReadOnly Property HIphunkigo$ = B
+        Shared ReadOnly Property Stb_message_wallplane$ = B
+        Shared ReadOnly Property Stb_message_kigouerror$ = B
+        Shared ReadOnly Property Gauge_WriteWall$ = B
+        Shared ReadOnly Property DeveloperUse_SCTOOL$ = B
+    End Class
+
+    ''' <summary>The member being checked (sectionCS: ConvLog.MemberRec) and its log, and the wall placements (aW_Haichi).</summary>
+    Private NotInheritable Class comm
+        Shared Property sectionCS As ConvCommon.ConvLog.MemberLogStructure
+            Get
+                Return ConvCommon.ConvLog.MemberRec
+            End Get
+            Set(value As ConvCommon.ConvLog.MemberLogStructure)
+                ConvCommon.ConvLog.MemberRec = value
+            End Set
+        End Property
+        Shared Sub CheckSection()
+            ConvCommon.ConvLog.AddMemberLog()
+        End Sub
+        Shared ReadOnly Property ErrorMsgList As List(Of String)
+            Get
+                Return ConvCommon.ConvLog.ErrorList
+            End Get
+        End Property
+        Shared Property WfugoData As ConvData.GirPosInfo()
+            Get
+                Return SCsimai.Sims.aW_Haichi
+            End Get
+            Set(value As ConvData.GirPosInfo())
+                SCsimai.Sims.aW_Haichi = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Whether the wall edge from corner k to corner k2 (grid numbers px, py, pz) stands on a
+        ''' member of the job: mode 1 a girder placed between the same two grid points on the
+        ''' edge's story, mode 2 a column at the edge's grid point spanning its stories. 1 when one
+        ''' does (edge(k) then names it), 0 when none.
+        ''' </summary>
+        Shared Function GetWallEdgeFlag(ByVal mode As Integer, ByVal k As Integer, ByVal k2 As Integer,
+                                        ByVal wx() As Double, ByVal wy() As Double, ByVal wz() As Double,
+                                        ByVal columns() As FileFormat.CCCHAIxStructure, ByVal girders() As FileFormat.GGGHAIxStructure,
+                                        ByVal columnSections() As FileFormat.CCCSTAxStructure,
+                                        ByVal girderSections() As FileFormat.GGGSTAxStructure, ByVal beamSections() As FileFormat.GGGSTAxStructure,
+                                        ByVal edge() As WallEdgeInfo,
+                                        ByVal px() As Integer, ByVal py() As Integer, ByVal pz() As Integer) As Integer
+            If mode = 1 Then
+                If pz(k) <> pz(k2) OrElse girders Is Nothing Then Return 0
+                For i As Integer = 1 To UBound(girders)
+                    Dim g As FileFormat.GGGHAIxStructure = girders(i)
+                    If g Is Nothing OrElse g.Z <> pz(k) Then Continue For
+                    If (g.STX = px(k) AndAlso g.STY = py(k) AndAlso g.ENX = px(k2) AndAlso g.ENY = py(k2)) OrElse
+                       (g.STX = px(k2) AndAlso g.STY = py(k2) AndAlso g.ENX = px(k) AndAlso g.ENY = py(k)) Then
+                        edge(k).Kind = 1 : edge(k).Fugo = g.Fugo
+                        Return 1
+                    End If
+                Next
+            ElseIf mode = 2 Then
+                If px(k) <> px(k2) OrElse py(k) <> py(k2) OrElse columns Is Nothing Then Return 0
+                Dim bottom As Integer = Math.Min(pz(k), pz(k2))
+                Dim top As Integer = Math.Max(pz(k), pz(k2))
+                For i As Integer = 1 To UBound(columns)
+                    Dim c As FileFormat.CCCHAIxStructure = columns(i)
+                    If c Is Nothing OrElse c.X <> px(k) OrElse c.Y <> py(k) Then Continue For
+                    If c.Bkai <= bottom AndAlso top <= c.Tkai Then
+                        edge(k).Kind = 2 : edge(k).Fugo = c.Fugo
+                        Return 1
+                    End If
+                Next
+            End If
+            Return 0
+        End Function
+    End Class
+
+    ''' <summary>The member a wall edge stands on (GetWallEdgeFlag): 1 a girder, 2 a column, 0 none, and its mark.</summary>
+    Private Class WallEdgeInfo
+        Public Kind As Integer
+        Public Fugo As String = ""
+    End Class
+
+    ''' <summary>Distance of (x, y, z) from the plane a x + b y + c z + d = 0 (signed, along its normal).</summary>
+    Private Function PlanePointDist(ByVal a As Double, ByVal b As Double, ByVal c As Double, ByVal d As Double,
+                                    ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double
+        Dim n As Double = Math.Sqrt(a * a + b * b + c * c)
+        If n = 0 Then Return 0
+        Return (a * x + b * y + c * z + d) / n
+    End Function
+
+
+    ' The slab step's (FromSTB14.53) names for the same state: the gauge captions (GaugeTitle), the
+    ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
+    ' running GID (xd).
+    Private ReadOnly Property WriteTitle As String()
+        Get
+            Return GaugeTitle
+        End Get
+    End Property
+    Private ReadOnly Property NodeIndex As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
+    Private ReadOnly Property NodePos As ConvData.NodeAxisInfo
+        Get
+            Return wori
+        End Get
+    End Property
+    Private Property sbiCount As Integer
+        Get
+            Return xd
+        End Get
+        Set(value As Integer)
+            xd = value
+        End Set
+    End Property
+
+
+    ' The wall and parapet section step (FromSTB14.37). The positions of a bar arrangement's entries
+    ' are the ST-Bridge 1.4 pos/pos2 values of StbSecWall_RC's StbSecBar_Arrangement (the values
+    ' STBclass14 files them by); each name's value is the one whose bars land in the fields its
+    ' branch fills (T: vertical, Y: horizontal; O: outside, I: inside; rows 1-3: top, middle, bottom).
+    ''' <summary>pos of StbSecSingle, StbSecZigzag, StbSecDouble_Net, StbSecOpen_Wall, StbSecCross_Sectional_Area: the vertical bars.</summary>
+    Private Const ksUpAV As String = "VERTICAL"
+    ''' <summary>The same elements' horizontal bars.</summary>
+    Private Const ksLeftAV As String = "HORIZONTAL"
+    ''' <summary>pos of StbSecOpen_Wall: the diagonal bars at an opening.</summary>
+    Private Const ksTisincenterlineAV As String = "DIAGONAL"
+    ' pos of StbSecInside_And_Outside.
+    Private Const ksInsideUpAV As String = "VERTICAL_OUTSIDE"
+    Private Const ksInsideDownAV As String = "VERTICAL_INSIDE"
+    Private Const ksOutsideDownAV As String = "HORIZONTAL_OUTSIDE"
+    Private Const ksOutsideUpAV As String = "HORIZONTAL_INSIDE"
+    ' pos2 of StbSecInside_And_Outside: the whole height, or its top, middle or bottom part.
+    Private Const ksTopAV As String = "ALL"
+    Private Const ksOtherKeyAV As String = "TOP_START"
+    Private Const ksNaibuAV As String = "MIDDLE"
+    Private Const ksDownAV As String = "BOTTOM_END"
+
+    ''' <summary>
+    ''' The wall section step's words: the job's arrangement kinds, wall kinds and uses, and the
+    ''' messages and captions (hidden texts, blank).
+    ''' </summary>
+    Private ReadOnly Property ksTandanAV$ = HiddenBlank
+    Private ReadOnly Property ksZigZagAV$ = HiddenBlank
+    Private ReadOnly Property ksDoubleAxis$ = HiddenBlank
+    Private ReadOnly Property ksInOutAV$ = HiddenBlank
+    Private ReadOnly Property ksEtcAV$ = HiddenBlank
+    Private ReadOnly Property ksTandanName$ = HiddenBlank
+    Private ReadOnly Property ksZigZagName$ = HiddenBlank
+    Private ReadOnly Property ksUpDownAV$ = HiddenBlank
+    Private ReadOnly Property ksInsideOutSideAV$ = HiddenBlank
+    Private ReadOnly Property ksGENERAL$ = HiddenBlank
+    Private ReadOnly Property ksOther$ = HiddenBlank
+    Private ReadOnly Property ksIRREGULAR$ = HiddenBlank
+    Private ReadOnly Property ksTaisinBUZAILIST$ = HiddenBlank
+    Private ReadOnly Property ksBarberYU$ = HiddenBlank
+    Private ReadOnly Property ksKABE$ = HiddenBlank
+    Private ReadOnly Property ksHANKANKABE$ = HiddenBlank
+    Private ReadOnly Property ksATUZERO$ = HiddenBlank
+    Private ReadOnly Property ksCrossArea$ = HiddenBlank
+    Private ReadOnly Property ksKAIMENSEKI$ = HiddenBlank
+    Private ReadOnly Property ksDOT5$ = HiddenBlank
+    Private ReadOnly Property ksMMTO5$ = HiddenBlank
+    Private ReadOnly Property ksHUHEIWA$ = HiddenBlank
+    Private ReadOnly Property ksJYOUKENNO$ = HiddenBlank
+    Private ReadOnly Property ksKISOKU10$ = HiddenBlank
+    Private ReadOnly Property ksHEN$ = HiddenBlank
+    Private ReadOnly Property ksDOUMEI$ = HiddenBlank
+    Private ReadOnly Property ksJOUKEN_WILL$ = HiddenBlank
+    Private ReadOnly Property ksDepthNoneConvert$ = HiddenBlank
+    Private ReadOnly Property ksNoConvertEnd$ = HiddenBlank
+    Private ReadOnly Property ksZUMEN$ = HiddenBlank
+    ''' <summary>The use flag of the wall bar table row in force.</summary>
+    Private ReadOnly Property ksSImai As String
+        Get
+            Return Global.Queries.SqlQueryText.UseFlagOn
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A wall mark whose number ends in one capital letter (W11A) takes that letter in lower case
+    ''' (W11a), the form the step gives the marks it tells apart by a letter.
+    ''' </summary>
+    Private Function NameChangeAddAlphabet(ByVal name As String) As String
+        If name Is Nothing OrElse name.Length < 2 Then Return name
+        Dim last As Char = name(name.Length - 1)
+        If last >= "A"c AndAlso last <= "Z"c AndAlso Char.IsDigit(name(name.Length - 2)) Then
+            Return name.Substring(0, name.Length - 1) & Char.ToLowerInvariant(last)
+        End If
+        Return name
+    End Function
+
+    ''' <summary>
+    ''' Completes a wall section from the job's wall bar table (row j of WallS, j &lt; 1: none): the
+    ''' table's entry for the wall's thickness (the thinnest at least as thick, else the thickest)
+    ''' gives the opening bars the section lacks, and, when the section's own layout is incomplete
+    ''' (complete False), also its arrangement kind and the main bars it lacks.
+    ''' </summary>
+    Private Sub BANG_CHK_AX_ADD(ByVal j As Integer, ByVal WallS() As FileFormat.TblWallHaikinCtrlxStructure,
+                                ByVal WallC As FileFormat.WWWSTAxStructure, ByVal complete As Boolean)
+        If j < 1 OrElse WallS Is Nothing OrElse j > UBound(WallS) OrElse WallS(j) Is Nothing Then Exit Sub
+        Dim rows() As FileFormat.TblWallHaikinxStructure = WallS(j).TblWallHaikin
+        If rows Is Nothing OrElse UBound(rows) < 1 Then Exit Sub
+        Dim row As FileFormat.TblWallHaikinxStructure = Nothing
+        Dim thickest As FileFormat.TblWallHaikinxStructure = Nothing
+        For i As Integer = 1 To UBound(rows)
+            If rows(i) Is Nothing Then Continue For
+            If thickest Is Nothing OrElse rows(i).ATU > thickest.ATU Then thickest = rows(i)
+            If rows(i).ATU >= WallC.ATU AndAlso (row Is Nothing OrElse rows(i).ATU < row.ATU) Then row = rows(i)
+        Next
+        If row Is Nothing Then row = thickest
+        If row Is Nothing Then Exit Sub
+        If Not complete Then
+            If WallC.HTyp = "" Then WallC.HTyp = row.HTyp
+            FillBars(WallC.TOTEK, row.TOTEK)
+            FillBars(WallC.YOTEK, row.YOTEK)
+            FillBars(WallC.TITEK, row.TITEK)
+            FillBars(WallC.YITEK, row.YITEK)
+        End If
+        FillOpening(WallC.OpenTTEK, row.OpenTTEK)
+        FillOpening(WallC.OpenYTEK, row.OpenYTEK)
+        FillOpening(WallC.OpenNTEK, row.OpenNTEK)
+    End Sub
+    Private Sub FillBars(ByRef bars As FileFormat.WWWSTAxStructure.WWWSTAxTEKIN, ByVal table As FileFormat.TblWallHaikinxStructure.WWWSTAxTEKIN)
+        If table Is Nothing Then Exit Sub
+        If bars Is Nothing Then bars = New FileFormat.WWWSTAxStructure.WWWSTAxTEKIN
+        If bars.KEI1 = "" OrElse bars.PIT <= 0 Then
+            bars.KEI1 = table.KEI1 : bars.KEI2 = table.KEI2 : bars.PIT = table.PIT
+        End If
+    End Sub
+    Private Sub FillOpening(ByRef bars As FileFormat.WWWSTAxStructure.WWWSTAxOPENTEK, ByVal table As FileFormat.TblWallHaikinxStructure.WWWSTAxOPENTEK)
+        If table Is Nothing Then Exit Sub
+        If bars Is Nothing Then bars = New FileFormat.WWWSTAxStructure.WWWSTAxOPENTEK
+        If bars.KEI = "" OrElse bars.NUM = 0 Then
+            bars.KEI = table.KEI : bars.NUM = table.NUM
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The wall section table as written (1 to its end): an entry with no mark takes the default
+    ''' mark (ab.b.aat), and so do the wall and parapet placements that point at it.
+    ''' </summary>
+    Private Sub CheckWWWSTA(ByVal table() As FileFormat.WWWSTAxStructure)
+        If table Is Nothing Then Exit Sub
+        For i As Integer = 1 To UBound(table)
+            If table(i) Is Nothing OrElse Trim(table(i).Fugo) <> "" Then Continue For
+            table(i).Fugo = ab.b.aat(table(i).Fugo)
+            For Each placements As ConvData.GirPosInfo() In {SCsimai.Sims.aW_Haichi, SCsimai.Sims.aP_Haichi}
+                If placements Is Nothing Then Continue For
+                For Each p As ConvData.GirPosInfo In placements
+                    If p IsNot Nothing AndAlso p.DefSectionNo = i AndAlso p.DefFugo = "" Then p.DefFugo = table(i).Fugo
+                Next
+            Next
+        Next
+    End Sub
+
 End Module

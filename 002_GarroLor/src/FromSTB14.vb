@@ -399,7 +399,7 @@ Partial Public Module FromSTB14
 
                 If g_ImportParam.cnvFromSTB(eMatePrior.Shear_Wall) <> 0 Then
 
-                    Call TblConv_XWWXXX7()
+                    Call Make_WWWSTA_Wall()
 
                     Dim ng(0) As FromSTB14.bq
                     Dim cntx As Integer = 0
@@ -411,7 +411,7 @@ Partial Public Module FromSTB14
                     Dim nc As Integer = 0
                     TblConv_Kabe(ng, nc)
 
-                    AddKabeRec(ng, cntx, recx, nc)
+                    MakeWall1(ng, cntx, recx, nc)
 
                     Call TblConv_NKANA(cntx, recx)
 

@@ -821,6 +821,7 @@ public partial class STBclass14
 				public bool isEarthen;
 				public bool isFoundation;
 				public string name = "";
+				public string strength_concrete = "";
 
 				public class StbSecBar_ArrangementClass
 				{
@@ -1400,7 +1401,10 @@ public partial class STBclass14
 				public int id_section;
 				public bool isFoundation;
 				public string type_haunch = "";
-				public double updown;
+				public string updown = "";
+				public double level;
+				public double thickness_ex_bottom;
+				public double thickness_ex_upper;
 				public List<StbSlabOffset> StbSlabOffset_List;
 				public int id;
 				public string guid = "";
