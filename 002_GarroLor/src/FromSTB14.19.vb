@@ -21,9 +21,9 @@ Partial Public Module FromSTB14
         Dim cvf As Boolean = False
         Dim JointSTA As Integer = 0
         ' After the xk call, the loops below read BArray(1) to BArray(Dn) and never slot 0.
-        Dim BArray(0) As BData
+        Dim BArray(0) As ConvData.GirPosInfo
         For i As Integer = 0 To 0
-            BArray(i) = New BData
+            BArray(i) = New ConvData.GirPosInfo
 
         Next
 
@@ -37,7 +37,7 @@ Partial Public Module FromSTB14
         ' empty get a floor range. Any other kind leaves here without adding an entry or
         ' writing ModelTool.Ba.
         If Dn <= 0 Then
-            If ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = kbKszk() Or ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
+            If ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = ab.di.awp Or ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
                 If ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor = "" Then
                     ' An empty floor spans the whole building, floor 1 to Nspz + 1.
                     Bk = 1
@@ -63,7 +63,7 @@ Partial Public Module FromSTB14
         Dim FloorS As String = Trim(ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor)
 
         'エラーはないよ
-        Call xk(ans(), Bk, Tk, Bkai, Tkai)
+        Call hantei(ab.di.ans, Bk, Tk, Bkai, Tkai)
 
         ssss.Bkai = Bkai
         ssss.Tkai = Tkai
@@ -101,20 +101,20 @@ Partial Public Module FromSTB14
                 ssss.TypeS = "ｶﾀﾓﾁ"
             ElseIf Side = 2 Then
                 ssss.TypeS = "ｶﾀﾓﾁ"
-                Call SwapValue(ssss.LShape.KEI, ssss.RShape.KEI)
-                Call SwapValue(ssss.LShape.HH, ssss.RShape.HH)
-                Call SwapValue(ssss.LShape.BB, ssss.RShape.BB)
-                Call SwapValue(ssss.LShape.TW, ssss.RShape.TW)
-                Call SwapValue(ssss.LShape.TF, ssss.RShape.TF)
-                Call SwapValue(ssss.LShape.RR, ssss.RShape.RR)
-                Call SwapValue(ssss.LShape.MM, ssss.RShape.MM)
+                Call CoordTool.SwapValue(ssss.LShape.KEI, ssss.RShape.KEI)
+                Call CoordTool.SwapValue(ssss.LShape.HH, ssss.RShape.HH)
+                Call CoordTool.SwapValue(ssss.LShape.BB, ssss.RShape.BB)
+                Call CoordTool.SwapValue(ssss.LShape.TW, ssss.RShape.TW)
+                Call CoordTool.SwapValue(ssss.LShape.TF, ssss.RShape.TF)
+                Call CoordTool.SwapValue(ssss.LShape.RR, ssss.RShape.RR)
+                Call CoordTool.SwapValue(ssss.LShape.MM, ssss.RShape.MM)
 
-                Call SwapValue(ssss.LLLS, ssss.RLLS)
+                Call CoordTool.SwapValue(ssss.LLLS, ssss.RLLS)
             End If
 
         End If
 
-        ssss.KIND = kGH()
+        ssss.KIND = ab.di.ο
         ' Since jj is 0 here, KIND becomes 片持梁主軸筋 for every cantilever section.
         If jj = 0 And flgCanti = True Then
             ssss.KIND = "片持梁主軸筋"
@@ -145,11 +145,11 @@ Partial Public Module FromSTB14
                     ' Both branches force the same data; TypeRC only picks which message the
                     ' dialog shows.
                     If ssss.TypeRC = "上端筋定着" Then
-                        ModelTool.SecErrorMes = CF + "。断面の定着位置がカットである"
-                        Call SecDataInDlg(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = CF + "。断面の定着位置がカットである"
+                        Call ConvCommon.ConvLog.AddSecLog(0)
                     Else
-                        ModelTool.SecErrorMes = CF + "。断面の定着位置が実間である"
-                        Call SecDataInDlg(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = CF + "。断面の定着位置が実間である"
+                        Call ConvCommon.ConvLog.AddSecLog(0)
                     End If
                 End If
 
@@ -160,7 +160,7 @@ Partial Public Module FromSTB14
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         '以下は、片持ちでなく、両側固定のもの（単純梁は、片方のみ１階が自動補完されるが・・）
-        ssss.Fugo = SecDataInDlg(ssss.Fugo)
+        ssss.Fugo = ab.b.aat(ssss.Fugo)
         ' Every placed beam gets the dialog name before matching, and renames below overwrite
         ' it.
         For i As Integer = 1 To Dn
@@ -173,11 +173,11 @@ Partial Public Module FromSTB14
         Cn = ssss.Fugo
         ' Cleared so that a message left from earlier steps is not shown in the first floor's
         ' dialog.
-        ModelTool.SecErrorMes = "" '（このエラーメッセージは無視して他の階に・・等）
+        ConvCommon.ConvLog.SecLog.SecErrorMes = "" '（このエラーメッセージは無視して他の階に・・等）
         FN11 = CStr(Bkai)
-        ' FN11 labels the floor range in messages: Bkai 3 and Tkai 5 give "3", SepaRet, "5"; a
+        ' FN11 labels the floor range in messages: Bkai 3 and Tkai 5 give "3", ab.di.ϊ, "5"; a
         ' single floor gives "3".
-        If Tkai <> Bkai Then FN11 = CStr(Bkai) + SepaRet + CStr(Tkai)
+        If Tkai <> Bkai Then FN11 = CStr(Bkai) + ab.di.ϊ + CStr(Tkai)
 
 
         cvf = False
@@ -233,7 +233,7 @@ Partial Public Module FromSTB14
                     Else
                         '同じでないものが見つかった(部材符号を分ける．)
 
-                        ModelTool.SecErrorMes = msgDaburi() + FN11 + Cn + "の断面２" + FN11 + Cn + Chr(97 + id) '実間の符号
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn() + FN11 + Cn + "の断面２" + FN11 + Cn + Chr(97 + id) '実間の符号
                         ' When an entry with the same name differs on this floor, the section
                         ' is renamed with a letter suffix. The count restarts at 'a' on each
                         ' floor: with Cn "G1", the first clash gives "G1a" and the second
@@ -257,11 +257,11 @@ Partial Public Module FromSTB14
             Next
 
             'エラースルー（前の階の符号もでてしまう）()
-            If ModelTool.SecErrorMes <> "" Then
+            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
                 ' The clash message is shown once per floor and then cleared, so the next
                 ' floor starts without it.
-                Call SecDataInDlg(0)
-                ModelTool.SecErrorMes = ""
+                Call ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
 
 Lp1:
@@ -330,16 +330,16 @@ Lp1:
 
             ' Mirrored beams use the name plus "A" with ends swapped and go through the same
             ' per-floor matching. Only beams with isMirror set take the result.
-            Call SwapValue(ssss.LShape.KEI, ssss.RShape.KEI)
-            Call SwapValue(ssss.LShape.HH, ssss.RShape.HH)
-            Call SwapValue(ssss.LShape.BB, ssss.RShape.BB)
-            Call SwapValue(ssss.LShape.TW, ssss.RShape.TW)
-            Call SwapValue(ssss.LShape.TF, ssss.RShape.TF)
-            Call SwapValue(ssss.LShape.RR, ssss.RShape.RR)
-            Call SwapValue(ssss.LShape.MM, ssss.RShape.MM)
+            Call CoordTool.SwapValue(ssss.LShape.KEI, ssss.RShape.KEI)
+            Call CoordTool.SwapValue(ssss.LShape.HH, ssss.RShape.HH)
+            Call CoordTool.SwapValue(ssss.LShape.BB, ssss.RShape.BB)
+            Call CoordTool.SwapValue(ssss.LShape.TW, ssss.RShape.TW)
+            Call CoordTool.SwapValue(ssss.LShape.TF, ssss.RShape.TF)
+            Call CoordTool.SwapValue(ssss.LShape.RR, ssss.RShape.RR)
+            Call CoordTool.SwapValue(ssss.LShape.MM, ssss.RShape.MM)
 
 
-            Call SwapValue(ssss.LLLS, ssss.RLLS)
+            Call CoordTool.SwapValue(ssss.LLLS, ssss.RLLS)
 
             cvf = False
             For i As Integer = Bkai To Tkai
@@ -373,7 +373,7 @@ Lp1:
 
                             '同じでないものが見つかった(部材符号を分ける．)
 
-                            ModelTool.SecErrorMes = msgDaburi() + FN11 + Cn + "の断面２" + FN11 + Cn + Chr(97 + id) '実間の符号
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn() + FN11 + Cn + "の断面２" + FN11 + Cn + Chr(97 + id) '実間の符号
                             ssss.Fugo = Cn + Chr(97 + id)
 
                             For u As Integer = 1 To Dn
@@ -388,9 +388,9 @@ Lp1:
 
                 'エラースルー（前の階の符号もでてしまう）
 
-                If ModelTool.SecErrorMes <> "" Then
-                    Call SecDataInDlg(0)
-                    ModelTool.SecErrorMes = ""
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    Call ConvCommon.ConvLog.AddSecLog(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                 End If
 Lp2:
             Next
@@ -443,12 +443,12 @@ Lp2:
                     ' STBHaichiInd is a 0-based index into StbGirders while Ba is 1-based, so
                     ' Ba(i) pairs with StbGirders(i - 1).
                     If i - 1 = BArray(u).STBHaichiInd Then
-                        ModelTool.Ba(i).STBHaichiInd = BArray(u).STBHaichiInd
-                        ModelTool.Ba(i).STBSectionID = BArray(u).STBSectionID
-                        ModelTool.Ba(i).DefFugo = BArray(u).DefFugo
-                        ModelTool.Ba(i).DefSectionNo = BArray(u).DefSectionNo
-                        ModelTool.Ba(i).DefST = 2 '梁
-                        ModelTool.Ba(i).GirKIND = BArray(u).GirKIND
+                        ConvData.gGirPos(i).STBHaichiInd = BArray(u).STBHaichiInd
+                        ConvData.gGirPos(i).STBSectionID = BArray(u).STBSectionID
+                        ConvData.gGirPos(i).DefFugo = BArray(u).DefFugo
+                        ConvData.gGirPos(i).DefSectionNo = BArray(u).DefSectionNo
+                        ConvData.gGirPos(i).DefST = 2 '梁
+                        ConvData.gGirPos(i).GirKIND = BArray(u).GirKIND
 
                     End If
                 Next
