@@ -33,9 +33,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
     End Sub
-    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
-        Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub

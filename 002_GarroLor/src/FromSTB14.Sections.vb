@@ -1,0 +1,112 @@
+Option Strict Off
+Option Explicit On
+
+' What the column and beam section conversion (FromSTB14.6, .10, .11, .13, .20, .43, .44, .46) calls
+' and no file holds: the order of the section tables.
+Partial Public Module FromSTB14
+
+    ''' <summary>
+    ''' The web bars of a girder section whose file gives no count (count_web 0 or 1): a girder 600 mm
+    ''' deep or more gets a bar on each face every 300 mm of depth past the first 300 (600 one, 900
+    ''' two ...); a shallower one none. The depth is the deepest of the start, centre and end.
+    ''' </summary>
+    Private Sub SetFlgG(ByRef sec As FileFormat.GGGSTAxStructure)
+        Dim depth As Double = Math.Max(sec.CDD, Math.Max(sec.LDD, sec.RDD))
+        If depth < 600 Then Return
+        sec.HARD = CInt(Int((depth - 300) / 300))
+    End Sub
+
+    ' The shape patterns of a CFT column's steel (the filled tube, the steel alone) and the mark of
+    ' its fill concrete that FromSTB14.9 writes: the program's own texts, each the blank placeholder.
+    Private ReadOnly Property CFTS_CFT$ = HiddenBlank
+    Private ReadOnly Property CFTS_SS$ = HiddenBlank
+    Private ReadOnly Property CFTS_Concrete$ = HiddenBlank
+
+    ''' <summary>
+    ''' Whether an SRC column section that no column uses is passed over when its steel is a T
+    ''' (corner) steel (FromSTB14.8): a switch the conversion tests and no file sets (False).
+    ''' </summary>
+    Private ColSumiJointCheck As Boolean
+
+    ''' <summary>
+    ''' The columns (kind 0) or posts (kind 1) of the file: their sections into the job's section
+    ''' table (ConvertColumnSection, which also fills ConvData.gGirPos with each member's mark and
+    ''' section), then their placements and the concrete of each floor they stand on (MateFcZs) from
+    ''' that table: StbColumnPlacement for columns, ReadPostPlacements for posts.
+    ''' </summary>
+    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
+        ConvertColumnSection(kind)
+        If kind = 0 Then
+            StbColumnPlacement()
+        Else
+            ReadPostPlacements()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Orders the rows 1 to UBound of a section table (row 0 stays): key 1 by bottom floor and then
+    ''' mark, key 2 by mark and then bottom floor. Rows that tie keep their order.
+    ''' </summary>
+    Private Sub SortCCCSTA(ByRef rows() As FileFormat.CCCSTAxStructure, ByVal key As Integer)
+        SortSectionRows(rows, key, Function(r) r.Fugo, Function(r) r.Bkai)
+    End Sub
+    Private Sub SortCCCSTA(ByRef rows() As FileFormat.GGGSTAxStructure, ByVal key As Integer)
+        SortSectionRows(rows, key, Function(r) r.Fugo, Function(r) r.Bkai)
+    End Sub
+    Private Sub SortSectionRows(Of T)(ByRef rows() As T, ByVal key As Integer, ByVal mark As Func(Of T, String), ByVal floor As Func(Of T, Integer))
+        If rows Is Nothing OrElse UBound(rows) < 2 Then Return
+        Dim body As List(Of T) = rows.Skip(1).ToList()
+        Dim ordered As IEnumerable(Of T)
+        If key = 1 Then
+            ordered = body.OrderBy(floor).ThenBy(mark, StringComparer.Ordinal)
+        Else
+            ordered = body.OrderBy(mark, StringComparer.Ordinal).ThenBy(floor)
+        End If
+        Dim i As Integer = 1
+        For Each r As T In ordered.ToList()
+            rows(i) = r
+            i += 1
+        Next
+    End Sub
+
+End Module
+
+Partial Public Class FileFormat
+    ''' <summary>
+    ''' The figure of an RC column section as STBclass14 codes it (StbSecFigure.StbSecFigureType).
+    ''' ST-Bridge 1.4 gives an RC column a StbSecRect or a StbSecCircle figure and STBclass14 codes
+    ''' neither, so a column read from a file keeps NONE; BOX names the hollow figure the placement
+    ''' conversion (FromSTB14.13) treats apart, which no 1.4 column has.
+    ''' </summary>
+    Public Enum StbAisleSecFigureType
+        NONE = 0
+        BOX = -1
+    End Enum
+End Class
+
+''' <summary>
+''' The steel marks the SRC column section conversion (FromSTB14.8) writes into a column section
+''' (the patterns of an H, box, pipe, cross and T steel, the mark of a filled tube, the mark of a
+''' cross steel's square core) and the encasing and build-up values it compares with the file's
+''' (whose ST-Bridge value the names leave open): the program's own texts, each the blank placeholder.
+''' </summary>
+Friend NotInheritable Class SteelDesign
+    Friend NotInheritable Class BasicTool
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property CPat_H$ = B
+        Shared ReadOnly Property CPat_BOX$ = B
+        Shared ReadOnly Property CPat_Pipe$ = B
+        Shared ReadOnly Property CPat_KuroCross$ = B
+        Shared ReadOnly Property CPat_Sumi$ = B
+        Shared ReadOnly Property CCFT_Box$ = B
+        Shared ReadOnly Property DoroOnlySquare$ = B
+        Friend NotInheritable Class SteelEncaseType
+            Inherits Global.Queries.HiddenTable
+            Shared ReadOnly Property STBSteelNone$ = B
+        End Class
+        Friend NotInheritable Class BuildupShape
+            Inherits Global.Queries.HiddenTable
+            Shared ReadOnly Property TNashi$ = B
+        End Class
+    End Class
+End Class
