@@ -31,7 +31,7 @@ Partial Public Module FromSTB14
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
-        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
+        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
     End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
@@ -59,9 +59,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_Matezs_Shear_Wall()
         Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
-    End Sub
-    Private Sub TblConv_XWWXXX7()
-        Throw NotJoined("TblConv_XWWXXX7", "no file holds it")
     End Sub
     Private Sub TblConv_Matezs_Wall()
         Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")
