@@ -24,47 +24,11 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    ' Steps before WriteKEI001 whose work neither a file nor their callers show (no argument, no
-    ' result, no table named).
-    Private Sub SystemTable2JobData(ByVal tableFileName As String)
-        Throw NotJoined("SystemTable2JobData", "no file holds it")
-    End Sub
-    Private Sub CalcMatrix()
-        Throw NotJoined("CalcMatrix", "no file holds it")
-    End Sub
-    Private Sub GetTableConvertControl()
-        Throw NotJoined("GetTableConvertControl", "no file holds it")
-    End Sub
-
-    Private Sub SetJikuConvert()
-        Throw NotJoined("SetJikuConvert", "no file holds it")
-    End Sub
-    Private Sub InitConvertData()
-        Throw NotJoined("InitConvertData", "no file holds it")
-    End Sub
-    Private Sub JobData2SystemTable()
-        Throw NotJoined("JobData2SystemTable", "no file holds it")
-    End Sub
-    Private Function ReadSystem01() As Integer
-        Throw NotJoined("ReadSystem01", "no file holds it")
-    End Function
-    Private Sub GetKisoKanagu(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
-        Throw NotJoined("GetKisoKanagu", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
-    End Sub
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
-    Private Sub AddKabeRec(ByVal walls() As bq, ByRef cnt As Integer, ByRef rec() As XWTHAIxStructure, ByVal wallCount As Integer)
-        Throw NotJoined("AddKabeRec", "FromSTB14.41 MakeWall1 (same parameters)")
-    End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
-        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters)")
-    End Sub
-    Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodangBraceVee", "no file holds it")
-    End Sub
-    Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodanBraceH2", "no file holds it")
+        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
     End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
@@ -92,9 +56,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_Matezs_Shear_Wall()
         Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
-    End Sub
-    Private Sub TblConv_XWWXXX7()
-        Throw NotJoined("TblConv_XWWXXX7", "no file holds it")
     End Sub
     Private Sub TblConv_Matezs_Wall()
         Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")

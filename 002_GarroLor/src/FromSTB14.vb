@@ -136,7 +136,7 @@ Partial Public Module FromSTB14
             End If
 
             ' OrElse means CheckKisokai is consulted only when Kisokai_Flag is 1.
-            If g_ImportParam.Kisokai_Flag <> 1 OrElse CheckKisokai(ReadSystem01()) Then
+            If g_ImportParam.Kisokai_Flag <> 1 OrElse CheckKisokai(xo()) Then
                 Call ReadEtTblcolumnbase()
                 Call InitConvertData()
                 Call SetJikuConvert()
@@ -368,7 +368,7 @@ Partial Public Module FromSTB14
                     End If
 
                     ReadStbFootings(cnt, rec)
-                    Call GetKisoKanagu(cnt, rec)
+                    Call xl(cnt, rec)
 
                     ' Pile records are written only when the collecting calls produced at least
                     ' one.
@@ -399,7 +399,7 @@ Partial Public Module FromSTB14
 
                 If g_ImportParam.cnvFromSTB(eMatePrior.Shear_Wall) <> 0 Then
 
-                    Call TblConv_XWWXXX7()
+                    Call Make_WWWSTA_Wall()
 
                     Dim ng(0) As FromSTB14.bq
                     Dim cntx As Integer = 0
@@ -411,7 +411,7 @@ Partial Public Module FromSTB14
                     Dim nc As Integer = 0
                     TblConv_Kabe(ng, nc)
 
-                    AddKabeRec(ng, cntx, recx, nc)
+                    MakeWall1(ng, cntx, recx, nc)
 
                     Call TblConv_NKANA(cntx, recx)
 
