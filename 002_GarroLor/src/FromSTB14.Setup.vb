@@ -16,9 +16,10 @@ Partial Public Module FromSTB14
     Private Sub SystemTable2JobData(ByVal tableFileName As String)
         If tableFileName = "" Then tableFileName = TableFile
         Dim settings As New BLDSTDxStructure
-        Dim ret As Integer = New DB(tableFileName, "").ReadTblBldStd(settings)
+        Dim tbl As New DB(tableFileName, "")
+        Dim ret As Integer = tbl.ReadTblBldStd(settings)
         If ret <> DB_ERR_OK Then
-            g_strErrMsg.Add(New DB(tableFileName, "").GetErrorMsg(ret))
+            g_strErrMsg.Add(tbl.GetErrorMsg(ret))
             Exit Sub
         End If
         JobData.BLDSTD = settings
