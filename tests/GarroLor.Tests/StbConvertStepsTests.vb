@@ -89,6 +89,15 @@ Public Class StbConvertStepsTests
         Assert.Equal({6000.0, 5000.0, 7000.0}, {ab.b.node(2, 2, 3).x, ab.b.node(2, 2, 3).y, ab.b.node(2, 2, 3).z})
         Assert.Empty(ConvCommon.ConvLog.ErrorList)
         Assert.Null(JobData.KeiNode)
+
+        ' Next OnStb14Clicked has JikuTool rebuild the job's axes and nodes: the planes of the axes
+        ' and levels come first; the nodes need the spans read back from the job with hidden SQL,
+        ' and the step stops there.
+        Assert.ThrowsAny(Of Exception)(Sub() JikuTool.CalcJikuAll(True, BasicTool.JobFile, False))
+        Assert.Equal({"1:1", "1:2", "2:1", "2:2", "1:-1", "1:-2", "2:-1", "2:-2"},
+                     JobData.VerticalPlane.Skip(1).Select(Function(v) v.Syu & ":" & v.Tno).ToArray())
+        Assert.All(JobData.VerticalPlane.Skip(1), Sub(v) Assert.Equal(3, v.Kai2))
+        Assert.Equal({1, 2, 3, -1, -2}, JobData.HorizontalPlane.Skip(1).Select(Function(h) h.Zno).ToArray())
     End Sub
 
     <Fact>
