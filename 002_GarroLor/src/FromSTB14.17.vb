@@ -32,13 +32,13 @@ Partial Public Module FromSTB14
         Dim CCCHAI(0) As FileFormat.CCCHAIxStructure
         err = newDB.ReadCCCHAI(CCCHAI, "")
         If err <> 0 Then
-            WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+            ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
         End If
 
         Dim GGGHAI(0) As FileFormat.GGGHAIxStructure
         err = newDB.ReadGGGHAI(GGGHAI, "")
         If err <> 0 Then
-            WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+            ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
         End If
 
         Dim GGGSTA_IJ_TOP(0) As FileFormat.GGGSTAxStructure
@@ -57,7 +57,7 @@ Partial Public Module FromSTB14
         For i = 1 To UBound(CCCHAI)
             cur_g_node = JobData.KeiNode(CCCHAI(i).BNodeID).HID
             snumber = JobData.KeiNode(CCCHAI(i).BNodeID).VID1
-            ' enumber is VID2 offset by Nspx + 1 so it can index WorkData.nod. For example, Nspx =
+            ' enumber is VID2 offset by Nspx + 1 so it can be passed to JikuTool.INDNODE. For example, Nspx =
             ' 5 and VID2 = 8 give 2.
             enumber = JobData.KeiNode(CCCHAI(i).BNodeID).VID2 - (JobData.Nspx + 1)
             j_gj = Trim(CCCHAI(i).Fugo)
@@ -86,8 +86,8 @@ Partial Public Module FromSTB14
                                 If (j_rebar <> "" And j_rebar <> "-") Then
                                     ' A bar joins this floor when either of its ends is the node
                                     ' at this column position and floor.
-                                    If GGGHAI(h).SNodeID = WorkData.nod(snumber, enumber, jt) Or
-                                       GGGHAI(h).ENodeID = WorkData.nod(snumber, enumber, jt) Then
+                                    If GGGHAI(h).SNodeID = JikuTool.INDNODE(snumber, enumber, jt) Or
+                                       GGGHAI(h).ENodeID = JikuTool.INDNODE(snumber, enumber, jt) Then
                                         ' Kinds 1 and 3 are the tables SetBeams fills from COMMON
                                         ' and OTHER girders. A match needs the same symbol and a
                                         ' floor range that covers jt.
@@ -158,8 +158,8 @@ NEXT_GGG:
                                 CCCHAI(UBound(CCCHAI)).GID = MaxGID
                                 CCCHAI(UBound(CCCHAI)).GUID = GUID1
 
-                                CCCHAI(i).TNodeID = WorkData.nod(snumber, enumber, jt)
-                                CCCHAI(UBound(CCCHAI)).BNodeID = WorkData.nod(snumber, enumber, jt)
+                                CCCHAI(i).TNodeID = JikuTool.INDNODE(snumber, enumber, jt)
+                                CCCHAI(UBound(CCCHAI)).BNodeID = JikuTool.INDNODE(snumber, enumber, jt)
                                 CCCHAI(i).Tkai = jt
                                 CCCHAI(UBound(CCCHAI)).Bkai = jt
                                 ' The split end now sits on the floor node, so the offset
@@ -177,7 +177,7 @@ NEXT_GGG:
         If FLG_Cont = 1 Then
             err = newDB.WriteCCCHAI(CCCHAI, False)
             If err <> 0 Then
-                WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+                ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
             End If
         End If
     End Sub
@@ -213,15 +213,15 @@ NEXT_GGG:
             nS = STB.StbModel.StbSections.StbSecBeams_S.Count
         End If
 
-        ' GnbMati is sized to the girder count and filled before the early exit below, so it is
+        ' ConvData.gGirPos is sized to the girder count and filled before the early exit below, so it is
         ' reset on every run even when no beam sections exist.
         If STB.StbModel.StbMembers.StbGirders Is Nothing Then
-            ReDim WorkData.GnbMati(0)
+            ReDim ConvData.gGirPos(0)
         Else
-            ReDim WorkData.GnbMati(STB.StbModel.StbMembers.StbGirders.Count)
-            WorkData.GnbMati(0) = New WorkData.MarkClass
+            ReDim ConvData.gGirPos(STB.StbModel.StbMembers.StbGirders.Count)
+            ConvData.gGirPos(0) = New ConvData.GirPosInfo
             For j As Integer = 1 To STB.StbModel.StbMembers.StbGirders.Count
-                WorkData.GnbMati(j) = New WorkData.MarkClass
+                ConvData.gGirPos(j) = New ConvData.GirPosInfo
             Next
         End If
 
@@ -235,7 +235,7 @@ NEXT_GGG:
             BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
 
             ' The section collections are zero-based while i counts from 1, hence Item(i - 1).
-            WorkData.SecData = New WorkData.FuzokuSectionClass With {
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                 .SecID = STB.StbModel.StbSections.StbSecBeams_RC.Item(i - 1).id,
                 .SecName = STB.StbModel.StbSections.StbSecBeams_RC.Item(i - 1).name,
                 .SecFloor = STB.StbModel.StbSections.StbSecBeams_RC.Item(i - 1).floor,
@@ -244,41 +244,40 @@ NEXT_GGG:
 
             ' The third argument is 1 for RC, 2 for S and 3 for SRC. Sections are handled in that
             ' order, which differs from the order used to total nMAX.
-            Call SetBeamRC(STBGirder, nGirder, 1, i)
+            Call xm(STBGirder, nGirder, 1, i)
 
         Next
 
         For i = 1 To nS
             no = no + 1
             BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
-            WorkData.SecData = New WorkData.FuzokuSectionClass With {
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                 .SecID = STB.StbModel.StbSections.StbSecBeams_S.Item(i - 1).id,
                 .SecName = STB.StbModel.StbSections.StbSecBeams_S.Item(i - 1).name,
                 .SecFloor = STB.StbModel.StbSections.StbSecBeams_S.Item(i - 1).floor,
                 .SecBuzai = ""
             }
-            Call SetBeamS(STBGirder, nGirder, 2, i)
+            Call xl(STBGirder, nGirder, 2, i)
         Next
 
         For i = 1 To nSRC
             no = no + 1
             BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
-            WorkData.SecData = New WorkData.FuzokuSectionClass With {
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                 .SecID = STB.StbModel.StbSections.StbSecBeams_SRC.Item(i - 1).id,
                 .SecName = STB.StbModel.StbSections.StbSecBeams_SRC.Item(i - 1).name,
                 .SecFloor = STB.StbModel.StbSections.StbSecBeams_SRC.Item(i - 1).floor,
                 .SecBuzai = ""
             }
-            Call SetBeamSRC(STBGirder, nGirder, 3, i)
+            Call ReadBeamData14SRC(STBGirder, nGirder, 3, i)
         Next i
 
-        ' nGirder is the count the SetBeam routines filled, and the array is trimmed to it. Slot 0
+        ' nGirder is the count the section routines filled, and the array is trimmed to it. Slot 0
         ' stays a placeholder as in every array here.
         ReDim Preserve STBGirder(nGirder)
-        Call CheckBeams(STBGirder, 2)
+        Call SortCCCSTA(STBGirder, 2)
 
-        WorkData.SetSUMI_Beam(STBGirder)
-        WorkData.SetSUMI_Beam2(STBGirder)
+        ConvCommon.ConvLog.AddSecLog(STBGirder)
 
         Dim cnt_ccc As Integer = 0
         Dim cnt_ggg As Integer = 0
@@ -330,12 +329,12 @@ NEXT_GGG:
             ReDim Preserve CCCHAI(cnt_ccc)
             err = newDB.WriteGGGSTA(1, CCCHAI, False)
             If err <> 0 Then
-                WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+                ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
                 ' A failed write stops here, so later tables are not written and the 1330 flag
                 ' stays unset.
                 Exit Sub
             Else
-                Call SetTableFlag(1333, 1)
+                Call AddMENUONOFF(1333, 1)
             End If
         End If
 
@@ -343,10 +342,10 @@ NEXT_GGG:
             ReDim Preserve GGGSTA(cnt_ggg)
             err = newDB.WriteGGGSTA(2, GGGSTA, False)
             If err <> 0 Then
-                WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+                ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
                 Exit Sub
             Else
-                Call SetTableFlag(1334, 1)
+                Call AddMENUONOFF(1334, 1)
             End If
         End If
 
@@ -354,10 +353,10 @@ NEXT_GGG:
             ReDim Preserve OOOSTA(cnt_ooo)
             err = newDB.WriteGGGSTA(3, OOOSTA, False)
             If err <> 0 Then
-                WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+                ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
                 Exit Sub
             Else
-                Call SetTableFlag(1331, 1)
+                Call AddMENUONOFF(1331, 1)
             End If
         End If
 
@@ -365,17 +364,17 @@ NEXT_GGG:
             ReDim Preserve JJJSTA(cnt_jjj)
             err = newDB.WriteGGGSTA(4, JJJSTA, False)
             If err <> 0 Then
-                WorkData.ErrData.Add(newDB.GetErrorMsg(err))
+                ConvCommon.ConvLog.ErrorList.Add(newDB.GetErrorMsg(err))
                 Exit Sub
             Else
-                Call SetTableFlag(1332, 1)
+                Call AddMENUONOFF(1332, 1)
             End If
         End If
 
         ' The 1330 flag is set only when every write attempted above succeeded and at least one
         ' table had records.
         If cnt_ccc > 0 Or cnt_ggg > 0 Or cnt_ooo > 0 Or cnt_jjj > 0 Then
-            Call SetTableFlag(1330, 1)
+            Call AddMENUONOFF(1330, 1)
         End If
 
     End Sub

@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
     ''' beam record with left, centre and right data. The record is merged into GAXArray (entries
     ''' 1..BKaiSou) or appended to it, which raises BKaiSou. j is stored as ST and is one of the
     ''' merge keys. Placed girders that use the section are linked to the resulting record number
-    ''' and name, both in GirderSecposArray and in AppCommon.StbData.StbGirderSecpos. When bXAFloflg
+    ''' and name, both in GirderSecposArray and in AppCommon.StbData.StbGirderSecpos. When xf
     ''' is set and mirrored girders exist, a second record with left and right exchanged is handled
     ''' the same way.
     ''' </summary>
@@ -31,14 +31,14 @@ Partial Public Module FromSTB14
         Dim FUGOMar As String
 
         '一般事項の読み込み
-        Dim GirderSecposArray(0) As AppCommon.StbData.GirderSecpos
+        Dim GirderSecposArray(0) As ConvData.GirPosInfo
         ' Only entry 0 exists here. The loops below read entries 1..Anchor_Girder_V, so those
-        ' entries have to exist once DefAnchVAL returns, or the indexing throws.
-        GirderSecposArray(0) = New AppCommon.StbData.GirderSecpos
+        ' entries have to exist once GetSTBTaisyou returns, or the indexing throws.
+        GirderSecposArray(0) = New ConvData.GirPosInfo
         ' ST is one of the merge keys, so records read with different j are never merged.
         GAXstr = New FileFormat.GGGSTAxStructure With {.ST = j}
         '梁配置スパンを求める
-        Call DefAnchVAL(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id, AnchorKaisou, EndKaisou, Anchor_Girder_V, GirderSecposArray, ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti, JointKey)
+        Call GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id, AnchorKaisou, EndKaisou, Anchor_Girder_V, GirderSecposArray, ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti, JointKey)
 
         Dim Boolmirror As Boolean
         Dim IsF As Boolean
@@ -47,7 +47,7 @@ Partial Public Module FromSTB14
         ' continue; any other kind returns without adding a record. The storey range then comes
         ' from the floor attribute: an empty floor means storeys 1 to JobData.Nspz + 1, otherwise
         ' the first storey whose number or name matches is used. If nothing matches, the range
-        ' stays as DefAnchVAL left it.
+        ' stays as GetSTBTaisyou left it.
         If Anchor_Girder_V <= 0 Then
             If (ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak() Or ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = "") = False Then Exit Sub
             If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor = "" Then
@@ -67,22 +67,22 @@ Partial Public Module FromSTB14
         End If
         '同じ梁符号があるか検索-1
         Trim(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor)
-        ' DefBx turns the storey range into AnchorApndx and EndApndx. These become the record's
+        ' hantei turns the storey range into AnchorApndx and EndApndx. These become the record's
         ' Bkai and Tkai and drive the storey loops of both merge passes.
-        Call DefBx(AppCommon.FixedStr.BaseKaisou(), AnchorKaisou, EndKaisou, AnchorApndx, EndApndx)
+        Call hantei(AppCommon.FixedStr.BaseKaisou(), AnchorKaisou, EndKaisou, AnchorApndx, EndApndx)
         With GAXstr
             .Bkai = AnchorApndx : .Tkai = EndApndx
         End With
         GAXstr.Fugo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name
-        ' The stored name is the section name as adjusted by DefineFugoOfApndx for the first
+        ' The stored name is the section name as adjusted by chizu4 for the first
         ' storey of the range. The foundation prefix test and the merge step both use this
         ' adjusted name.
-        GAXstr.Fugo = DefineFugoOfApndx(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name, AnchorApndx)
+        GAXstr.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name, AnchorApndx)
 
         Boolmirror = False
-        ' Boolmirror is raised only with bXAFloflg and only when at least one linked girder is
+        ' Boolmirror is raised only with xf and only when at least one linked girder is
         ' mirrored. It is the sole trigger for the mirrored record built after the merge.
-        If bXAFloflg Then
+        If xf Then
             For MirrorInd = 1 To Anchor_Girder_V
                 ' STBHaichiInd is a 0-based index into StbGirders.
                 If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(MirrorInd).STBHaichiInd).isMirror Then
@@ -102,11 +102,11 @@ Partial Public Module FromSTB14
         End If
 
         '梁配筋補強チェック
-        Call ReadArrangeData14(GAXstr, ArrangeFlag1, ArrangeFlag2, i, GirderSecposArray, Anchor_Girder_V, False)
+        Call xl(GAXstr, ArrangeFlag1, ArrangeFlag2, i, GirderSecposArray, Anchor_Girder_V, False)
 
         ' CompGirderType drives the later handling. Any positive value turns a forced type into
         ' block-forced, and a value of 2 also exchanges the left and right end data.
-        Call DefCompGirderType(CompGirderType, GirderSecposArray, Anchor_Girder_V)
+        Call xk(CompGirderType, GirderSecposArray, Anchor_Girder_V)
 
         'レベルチェック
         Dim level#
@@ -741,10 +741,10 @@ Partial Public Module FromSTB14
 
         End Select
 
-        ' DefWebBars supplies web bars only when no count was set, which includes a count_web of 0
+        ' SetFlgG supplies web bars only when no count was set, which includes a count_web of 0
         ' or 1.
         If GAXstr.HARD = 0 Then
-            Call DefWebBars(GAXstr)
+            Call SetFlgG(GAXstr)
         End If
 
         ' ConvertFugo is applied before any name is written to the girders or compared with stored
@@ -903,12 +903,12 @@ Partial Public Module FromSTB14
                         End If
                     End If
                     If Boolnowsame = True Then
-                        ' Without bXAFloflg, every girder of this section is linked to the matched
+                        ' Without xf, every girder of this section is linked to the matched
                         ' record. With it, mirrored girders are left for the mirrored pass, which
                         ' links them to the swapped record. GirKIND is set for all girders either
                         ' way.
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  Record is found.
-                            If bXAFloflg = False Then
+                            If xf = False Then
                                 GirderSecposArray(ijijij).DefSectionNo = Itemp1
                             Else
                                 If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -928,10 +928,10 @@ Partial Public Module FromSTB14
                     ' FUGOTempName keeps the name without a suffix, so successive mismatches give
                     ' G1a, G1b rather than G1ab.
                     GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
-                    ' The girders take the new name. With bXAFloflg set, mirrored girders keep
+                    ' The girders take the new name. With xf set, mirrored girders keep
                     ' their current name here.
                     For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
-                        If bXAFloflg = False Then
+                        If xf = False Then
                             GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                         Else
                             If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -986,7 +986,7 @@ esame1:
             ' The new record uses the same linking rule as a match. DefFugo was already set,
             ' either from the converted name or from the last rename.
             For ijijij = 1 To Anchor_Girder_V      'is case of new input.  Record is added.
-                If bXAFloflg = False Then
+                If xf = False Then
                     GirderSecposArray(ijijij).DefSectionNo = BKaiSou
                     GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
                 ElseIf ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -1000,7 +1000,7 @@ esame1:
         ' the end of the name, and every left-end value is exchanged with its right-end
         ' counterpart. GAXstr still holds any letter suffix from the first pass, so a section
         ' renamed G1a gets the text appended after G1a.
-        If bXAFloflg = True And Boolmirror = True Then
+        If xf = True And Boolmirror = True Then
             GAXstr.Fugo = GAXstr.Fugo & AppCommon.FixedStr.PrefixOfWestern()
             ' FUGOTempName moves to the mirrored name, so letter suffixes in this pass follow that
             ' name.
@@ -1166,7 +1166,7 @@ esame1:
                         ' Letters follow the mirrored name and restart at "a" for each storey.
                         GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
-                            If bXAFloflg = False Then
+                            If xf = False Then
                                 GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                             Else
                                 If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -1220,12 +1220,12 @@ esame1_2:
         End If
 
         ' The joint name lookup runs only when the development flag is set, JointKey is positive
-        ' and XHtemp has entries past index 0. XHtemp and JobData.GJTSTA are read with the same
+        ' and xh has entries past index 0. xh and JobData.GJTSTA are read with the same
         ' index, so the two must stay aligned. The name is written to the entry at index BKaiSou,
         ' the most recently appended record.
-        If BasicTool.DevelopmentFlag.ColGirJointSTA AndAlso JointKey > 0 AndAlso UBound(XHtemp) > 0 Then '梁柱接合
-            For XhInd = 1 To UBound(XHtemp)
-                If JointKey = XHtemp(XhInd) Then
+        If BasicTool.DevelopmentFlag.ColGirJointSTA AndAlso JointKey > 0 AndAlso UBound(xh) > 0 Then '梁柱接合
+            For XhInd = 1 To UBound(xh)
+                If JointKey = xh(XhInd) Then
                     GAXArray(BKaiSou).JGFugo = JobData.GJTSTA(XhInd).Fugo
                     Exit For
                 End If

@@ -9,7 +9,7 @@ Imports SBIMT.XmlIO
 Partial Public Module FromSTB14
     ''' <summary>
     ''' Registers or reuses a section entry for the beam section at 1-based index d of
-    ''' StbSecBeams_S and writes the result to ModelTool.Ba. a is 1-based with b entries in use;
+    ''' StbSecBeams_S and writes the result to ConvData.gGirPos. a is 1-based with b entries in use;
     ''' b rises by one for each entry added, and c becomes ST.
     ''' </summary>
     Private Sub xl(ByRef a() As FileFormat.GGGSTAxStructure, ByRef b As Integer, ByVal c As Integer, ByVal d As Integer)
@@ -20,7 +20,7 @@ Partial Public Module FromSTB14
 
         Dim cvf As Boolean = False
         Dim JointSTA As Integer = 0
-        ' After the xk call, the loops below read BArray(1) to BArray(Dn) and never slot 0.
+        ' After GetSTBTaisyou, the loops below read BArray(1) to BArray(Dn) and never slot 0.
         Dim BArray(0) As ConvData.GirPosInfo
         For i As Integer = 0 To 0
             BArray(i) = New ConvData.GirPosInfo
@@ -31,13 +31,13 @@ Partial Public Module FromSTB14
 
         '一端の場合()
 
-        Call xk(ws.StbModel.StbSections.StbSecBeams_S(d - 1).id, Bk, Tk, Dn, BArray, ws.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti, JointSTA)
+        Call GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_S(d - 1).id, Bk, Tk, Dn, BArray, ws.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti, JointSTA)
 
-        ' When xk reports no placed beams, only sections whose kind_beam equals kbKszk() or is
+        ' When GetSTBTaisyou reports no placed girders, only sections whose kind_beam equals the beam kind (BEAM) or is
         ' empty get a floor range. Any other kind leaves here without adding an entry or
-        ' writing ModelTool.Ba.
+        ' writing ConvData.gGirPos.
         If Dn <= 0 Then
-            If ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = ab.di.awp Or ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
+            If ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak Or ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
                 If ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor = "" Then
                     ' An empty floor spans the whole building, floor 1 to Nspz + 1.
                     Bk = 1

@@ -22,7 +22,7 @@ Partial Module FromSTB14
 		Dim bSecID As Integer = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).id
 		Dim CantiFG As Boolean = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isCanti
 		Dim SYKAISTRT As Integer, SYKAIEND As Integer, IBARU As Integer
-		Call xk(bSecID, SYKAISTRT, SYKAIEND, IBARU, InfBeams, CantiFG, 0)                      '断面の開始層と終了層を探す
+		Call GetSTBTaisyou(bSecID, SYKAISTRT, SYKAIEND, IBARU, InfBeams, CantiFG, 0)                      '断面の開始層と終了層を探す
 		' IBARU <= 0 means no placed girder was found for this section. The story range is then
 		' taken from the section's own floor text, but only when kind_beam equals ab.di.awp or is
 		' empty. Any other kind ends the method.

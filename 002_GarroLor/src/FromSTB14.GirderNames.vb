@@ -6,4 +6,72 @@ Option Explicit On
 Partial Public Module FromSTB14
     ''' <summary>The head of the S girder messages (FromSTB14.19): hidden text.</summary>
     Private ReadOnly Property msgERR$ = HiddenBlank
+    ''' <summary>
+    ''' The girder section conversion's settings, log and words under the names FromSTB14.18 (the SRC
+    ''' girders) gives them, the names of another version of what .20 (the RC girders) reads: the
+    ''' options, the full-data switch ab.b.zq, the section log, the girders' placements
+    ''' (ConvData.gGirPos), and the kinds, types, bar positions and messages .20 takes from ab.di at
+    ''' the same places (hidden texts). Only the kind_beam value of a beam is the file's own.
+    ''' </summary>
+    Private NotInheritable Class AppCommon
+        NotInheritable Class StbData
+            Shared ReadOnly Property ImportOption As StbConvert.ConvOption
+                Get
+                    Return ConvData.ConvSettings
+                End Get
+            End Property
+            Shared ReadOnly Property ReadFullData As Boolean
+                Get
+                    Return ab.b.zq
+                End Get
+            End Property
+            Shared ReadOnly Property ErrorInfo As ConvCommon.ConvLog.SecLogStructure
+                Get
+                    Return ConvCommon.ConvLog.SecLog
+                End Get
+            End Property
+            Shared Sub AddExpLine(ByVal kind As Integer)
+                ConvCommon.ConvLog.AddSecLog(kind)
+            End Sub
+            Shared ReadOnly Property StbGirderSecpos As ConvData.GirPosInfo()
+                Get
+                    Return ConvData.gGirPos
+                End Get
+            End Property
+            ''' <summary>The mark of a bar of this strength before its diameter (ab.b.aau).</summary>
+            Shared Function EditStrenth(ByVal strength As String, ByVal diameter As String) As String
+                Return ab.b.aau(strength, diameter)
+            End Function
+            ''' <summary>A section's mark as the job keeps it (ab.b.aat).</summary>
+            Shared Function ConvertFugo(ByVal mark As String) As String
+                Return ab.b.aat(mark)
+            End Function
+        End Class
+        NotInheritable Class FixedStr
+            ''' <summary>StbSecBeam kind_beam of a beam that is no girder (ST-Bridge 1.4: GIRDER or BEAM).</summary>
+            Shared ReadOnly Property StbParamKindBeamWeak As String = "BEAM"
+            Shared ReadOnly Property BaseKaisou As String = ab.di.ans
+            Shared ReadOnly Property FndBeamMark As String = ab.di.aij
+            Shared ReadOnly Property FndBeamStr As String = ab.di.ail
+            Shared ReadOnly Property FndBeamOnlyStr As String = ab.di.avh
+            Shared ReadOnly Property CantiBeamStr As String = ab.di.avg
+            Shared ReadOnly Property GirderKindStr As String = ab.di.ο
+            Shared ReadOnly Property LeftSideStr As String = ab.di.aqj
+            Shared ReadOnly Property CenterBarStr As String = ab.di.aoi
+            Shared ReadOnly Property RightSideStr As String = ab.di.aqk
+            Shared ReadOnly Property SpiralTypeStr As String = ab.di.Β
+            Shared ReadOnly Property ForcedTypeStr As String = ab.di.τ
+            Shared ReadOnly Property BlockForcedTypeStr As String = ab.di.ahz
+            Shared ReadOnly Property SubstituteTypeStr As String = ab.di.ρ
+            Shared ReadOnly Property Substitute2TypeStr As String = ab.di.apj
+            Shared ReadOnly Property CantiBeamMes As String = ab.di.aip
+            Shared ReadOnly Property FndCantiBeamMes As String = ab.di.aim
+            Shared ReadOnly Property UniformSectionMes As String = ab.di.aqh
+            Shared ReadOnly Property VariableSectionMes As String = ab.di.aqi
+            Shared ReadOnly Property DefKaisouMes As String = ab.di.apn
+            Shared ReadOnly Property SeparatorOfBeamAndColumnFugo As String = ab.di.apl
+            Shared ReadOnly Property KaisouSeparator As String = ab.di.ϊ
+            Shared ReadOnly Property PrefixOfWestern As String = ab.di.bck
+        End Class
+    End Class
 End Module

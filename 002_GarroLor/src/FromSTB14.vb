@@ -338,7 +338,7 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    Call TblConv_Matezs_Girder_NEW()
+                    Call SetBeams()
                     Call TblConv_Katazai_Girder()
 
                 End If
