@@ -27,9 +27,6 @@ Partial Public Module FromSTB14
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
-    Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
-        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub

@@ -409,7 +409,7 @@ Partial Public Module FromSTB14
                     ReDim g_aryNewkabe(0)
                     g_aryNewkabe(0) = New NewKabe
                     Dim nc As Integer = 0
-                    TblConv_Kabe(ng, nc)
+                    xk(ng, nc)
 
                     MakeWall1(ng, cntx, recx, nc)
 

@@ -59,7 +59,9 @@ Public Class WallConversionTests
 
     Private Shared Function Run(name As String, ParamArray args As Object()) As Object
         Dim m As MethodInfo = GetType(FromSTB14).GetMethods(BindingFlags.NonPublic Or BindingFlags.Static).
-            First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
+            First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length AndAlso
+                x.GetParameters().Zip(args, Function(p, a) a Is Nothing OrElse
+                    If(p.ParameterType.IsByRef, p.ParameterType.GetElementType(), p.ParameterType).IsInstanceOfType(a)).All(Function(ok) ok))
         Return m.Invoke(Nothing, args)
     End Function
 
