@@ -101,8 +101,8 @@ Partial Public Module FromSTB14
         Next
 
         Dim IsReWriteID As Boolean = False
-        ' IsReWriteID ends True only when TryParseSecNo accepts every wall section name. The loop
-        ' leaves at the first name it rejects, so i stays at or below z_tyu_W.
+        ' IsReWriteID ends True only when every wall section name starts with a story name
+        ' (userStoryname2). The loop leaves at the first name without one, so i stays at or below z_tyu_W.
         For i = 1 To z_tyu_W  ''šXŒŸ¸
             Dim findname As String = ws.StbModel.StbSections.StbSecWalls_RC(i - 1).name
             IsReWriteID = FromSTB14.userStoryname2(findname, True)
@@ -213,7 +213,7 @@ Partial Public Module FromSTB14
                                     ' side and copies it to rows 2 and 3. The ksLeftAV entry does
                                     ' the same for the Y side.
                                     If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
-                                        ' IsDiaInfo returning 2 means two diameter indexes, t1d
+                                        ' SeparateRebarName returning 2 means two diameter indexes, t1d
                                         ' and t2d, both into buzailist. Returning 1 means one
                                         ' index, t1d. Any other result leaves the KEI fields as
                                         ' they were, but the pitch is still taken. The indexes
