@@ -5,7 +5,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The shear-wall steps of the ST-Bridge 1.4 import on a file with RC walls (Data/Walls14.stb: the
-''' two-story frame with six walls and four wall sections), in OnStb14Clicked's order: the wall
+''' two-story frame with seven walls and five wall sections), in OnStb14Clicked's order: the wall
 ''' section step (TblConv_XWWXXX7, FromSTB14.37) and the wall placement step (AddKabeRec,
 ''' FromSTB14.41), checked on what they compute before the job-file writes that need the hidden SQL.
 ''' </summary>
@@ -77,13 +77,15 @@ Public Class WallConversionTests
         Run("Make_WWWSTA_Wall")
 
         Dim p As StbConvert.ConvData.GirPosInfo() = WallPlacements()
-        Assert.Equal(6, UBound(p))
+        Assert.Equal(7, UBound(p))
         ' Walls 61, 62, 65 and 66 have W18 sections with the same vertical D13@200 and horizontal
         ' D10@250 double bars: one table row. Wall 63's W18 has other bars (D16, D13): a second row,
         ' renamed with a letter.
         Assert.Equal({"W18", "W18", "W18a", "W18", "W18"}, {p(1).DefFugo, p(2).DefFugo, p(3).DefFugo, p(5).DefFugo, p(6).DefFugo})
         Assert.Equal({1, 1, 2, 1, 1}, {p(1).DefSectionNo, p(2).DefSectionNo, p(3).DefSectionNo, p(5).DefSectionNo, p(6).DefSectionNo})
         Assert.Equal({0, 1, 2, 4, 5}, {p(1).STBHaichiInd, p(2).STBHaichiInd, p(3).STBHaichiInd, p(5).STBHaichiInd, p(6).STBHaichiInd})
+        ' A mark whose number ends in a capital takes it in lower case, as the step's own letters.
+        Assert.Equal({"W20a", 3}, {p(7).DefFugo, p(7).DefSectionNo})
         ' Wall 64's 120 thick W12 is at or below the 150 the options leave out: no section.
         Assert.Equal(-1, p(4).STBSectionID)
         Assert.Equal("", p(4).DefFugo)
@@ -141,9 +143,9 @@ Public Class WallConversionTests
         count = CInt(args(1))
         rec = CType(args(2), FileFormat.XWTHAIxStructure())
 
-        ' Walls 61, 62, 63 and 66; the thin wall 64 has no section, wall 65 names node 15 that the file lacks.
-        Assert.Equal(4, count)
-        Assert.Equal({"W18", "W18", "W18a", "W18"}, {rec(1).WFugo, rec(2).WFugo, rec(3).WFugo, rec(4).WFugo})
+        ' Walls 61, 62, 63, 66 and 67; the thin wall 64 has no section, wall 65 names node 15 that the file lacks.
+        Assert.Equal(5, count)
+        Assert.Equal({"W18", "W18", "W18a", "W18", "W20a"}, {rec(1).WFugo, rec(2).WFugo, rec(3).WFugo, rec(4).WFugo, rec(5).WFugo})
         ' Corners on the grid nodes of nodes 1, 2, 6, 5 (X1-X2 on Y1, 1FL to 2FL), nothing off the grid.
         Assert.Equal(4, rec(1).Corner)
         Assert.Equal({1, 2, 6, 5}, Enumerable.Range(1, 4).Select(Function(n) rec(1).Point(n).NodeID).ToArray())
@@ -154,7 +156,7 @@ Public Class WallConversionTests
         Assert.Equal({1, 1, 0, 1}, Enumerable.Range(1, 4).Select(Function(n) rec(2).Point(n).AutoFlag).ToArray())
         Assert.Equal(1, rec(2).Bui)
         ' GIDs run on from the placements before; the file's guid is kept.
-        Assert.Equal({101, 102, 103, 104}, {rec(1).GID, rec(2).GID, rec(3).GID, rec(4).GID})
+        Assert.Equal({101, 102, 103, 104, 105}, {rec(1).GID, rec(2).GID, rec(3).GID, rec(4).GID, rec(5).GID})
         Assert.Equal("0123456789abcdef0123456789abcd61", rec(1).GUID)
         ' The wall with the missing node is logged and its placement dropped.
         Dim p As StbConvert.ConvData.GirPosInfo() = WallPlacements()
