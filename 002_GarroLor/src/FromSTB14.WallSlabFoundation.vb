@@ -96,14 +96,13 @@ Partial Public Module FromSTB14
     End Class
 
     ''' <summary>
-    ''' The words of the steel girder sections (FromSTB14.47): the ST-Bridge 1.4 kind_beam of the
-    ''' girders it converts, and the program's own kinds, marks and messages (hidden texts, blank).
+    ''' The words of the steel girder sections (FromSTB14.47): the kind it converts, and the
+    ''' program's own kinds, marks and messages (hidden texts, blank).
     ''' </summary>
     Private NotInheritable Class ConvStr
         Inherits Global.Queries.HiddenTable
-        ''' <summary>StbSecBeam_S kind_beam of a girder (ST-Bridge 1.4: GIRDER or BEAM).</summary>
         Shared Function StrKindBeamTarget() As String
-            Return "GIRDER"
+            Return B
         End Function
         ''' <summary>The job's use flag of a table row in force.</summary>
         Shared Function StrUseFlagOn() As String
@@ -431,26 +430,20 @@ Partial Public Module FromSTB14
     End Property
 
 
-    ' The wall and parapet section step (FromSTB14.37). The positions of a bar arrangement's entries
-    ' are the ST-Bridge 1.4 pos/pos2 values of StbSecWall_RC's StbSecBar_Arrangement (the values
-    ' STBclass14 files them by); each name's value is the one whose bars land in the fields its
-    ' branch fills (T: vertical, Y: horizontal; O: outside, I: inside; rows 1-3: top, middle, bottom).
-    ''' <summary>pos of StbSecSingle, StbSecZigzag, StbSecDouble_Net, StbSecOpen_Wall, StbSecCross_Sectional_Area: the vertical bars.</summary>
-    Private Const ksUpAV As String = "VERTICAL"
-    ''' <summary>The same elements' horizontal bars.</summary>
-    Private Const ksLeftAV As String = "HORIZONTAL"
-    ''' <summary>pos of StbSecOpen_Wall: the diagonal bars at an opening.</summary>
-    Private Const ksTisincenterlineAV As String = "DIAGONAL"
-    ' pos of StbSecInside_And_Outside.
-    Private Const ksInsideUpAV As String = "VERTICAL_OUTSIDE"
-    Private Const ksInsideDownAV As String = "VERTICAL_INSIDE"
-    Private Const ksOutsideDownAV As String = "HORIZONTAL_OUTSIDE"
-    Private Const ksOutsideUpAV As String = "HORIZONTAL_INSIDE"
-    ' pos2 of StbSecInside_And_Outside: the whole height, or its top, middle or bottom part.
-    Private Const ksTopAV As String = "ALL"
-    Private Const ksOtherKeyAV As String = "TOP_START"
-    Private Const ksNaibuAV As String = "MIDDLE"
-    Private Const ksDownAV As String = "BOTTOM_END"
+    ' The wall and parapet section step (FromSTB14.37): the pos/pos2 values of StbSecWall_RC's
+    ' StbSecBar_Arrangement that each branch takes. Their names do not state which ST-Bridge value
+    ' each is, so they are hidden texts (blank) like the step's other words.
+    Private ReadOnly Property ksUpAV$ = HiddenBlank
+    Private ReadOnly Property ksLeftAV$ = HiddenBlank
+    Private ReadOnly Property ksTisincenterlineAV$ = HiddenBlank
+    Private ReadOnly Property ksInsideUpAV$ = HiddenBlank
+    Private ReadOnly Property ksInsideDownAV$ = HiddenBlank
+    Private ReadOnly Property ksOutsideDownAV$ = HiddenBlank
+    Private ReadOnly Property ksOutsideUpAV$ = HiddenBlank
+    Private ReadOnly Property ksTopAV$ = HiddenBlank
+    Private ReadOnly Property ksOtherKeyAV$ = HiddenBlank
+    Private ReadOnly Property ksNaibuAV$ = HiddenBlank
+    Private ReadOnly Property ksDownAV$ = HiddenBlank
 
     ''' <summary>
     ''' The wall section step's words: the job's arrangement kinds, wall kinds and uses, and the

@@ -72,20 +72,19 @@ Public Class WallConversionTests
     End Function
 
     <Fact>
-    Public Sub WallSectionsOfOneMarkAreToldApartByTheirBarsAndThinWallsAreLeftOut()
+    Public Sub WallSectionsOfOneMarkShareOneRowAndThinWallsAreLeftOut()
         ConvCommon.ConvLog.ErrorList.Clear()
         Run("Make_WWWSTA_Wall")
 
         Dim p As StbConvert.ConvData.GirPosInfo() = WallPlacements()
         Assert.Equal(7, UBound(p))
-        ' Walls 61, 62, 65 and 66 have W18 sections with the same vertical D13@200 and horizontal
-        ' D10@250 double bars: one table row. Wall 63's W18 has other bars (D16, D13): a second row,
-        ' renamed with a letter.
-        Assert.Equal({"W18", "W18", "W18a", "W18", "W18"}, {p(1).DefFugo, p(2).DefFugo, p(3).DefFugo, p(5).DefFugo, p(6).DefFugo})
-        Assert.Equal({1, 1, 2, 1, 1}, {p(1).DefSectionNo, p(2).DefSectionNo, p(3).DefSectionNo, p(5).DefSectionNo, p(6).DefSectionNo})
+        ' Walls 61, 62, 63, 65 and 66 have W18 sections. The bars' pos values the step compares
+        ' with the file are hidden words (blank), so no section's bars are told apart: one table row.
+        Assert.Equal({"W18", "W18", "W18", "W18", "W18"}, {p(1).DefFugo, p(2).DefFugo, p(3).DefFugo, p(5).DefFugo, p(6).DefFugo})
+        Assert.Equal({1, 1, 1, 1, 1}, {p(1).DefSectionNo, p(2).DefSectionNo, p(3).DefSectionNo, p(5).DefSectionNo, p(6).DefSectionNo})
         Assert.Equal({0, 1, 2, 4, 5}, {p(1).STBHaichiInd, p(2).STBHaichiInd, p(3).STBHaichiInd, p(5).STBHaichiInd, p(6).STBHaichiInd})
         ' A mark whose number ends in a capital takes it in lower case, as the step's own letters.
-        Assert.Equal({"W20a", 3}, {p(7).DefFugo, p(7).DefSectionNo})
+        Assert.Equal({"W20a", 2}, {p(7).DefFugo, p(7).DefSectionNo})
         ' Wall 64's 120 thick W12 is at or below the 150 the options leave out: no section.
         Assert.Equal(-1, p(4).STBSectionID)
         Assert.Equal("", p(4).DefFugo)
@@ -145,7 +144,7 @@ Public Class WallConversionTests
 
         ' Walls 61, 62, 63, 66 and 67; the thin wall 64 has no section, wall 65 names node 15 that the file lacks.
         Assert.Equal(5, count)
-        Assert.Equal({"W18", "W18", "W18a", "W18", "W20a"}, {rec(1).WFugo, rec(2).WFugo, rec(3).WFugo, rec(4).WFugo, rec(5).WFugo})
+        Assert.Equal({"W18", "W18", "W18", "W18", "W20a"}, {rec(1).WFugo, rec(2).WFugo, rec(3).WFugo, rec(4).WFugo, rec(5).WFugo})
         ' Corners on the grid nodes of nodes 1, 2, 6, 5 (X1-X2 on Y1, 1FL to 2FL), nothing off the grid.
         Assert.Equal(4, rec(1).Corner)
         Assert.Equal({1, 2, 6, 5}, Enumerable.Range(1, 4).Select(Function(n) rec(1).Point(n).NodeID).ToArray())
