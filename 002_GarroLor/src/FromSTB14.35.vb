@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
 
     ''' <summary>
     ''' Builds the brace section table from the model's steel brace sections and links each placed
-    ''' brace to its row in STBcgData. Sections sharing a mark but differing in shape get renamed.
+    ''' brace to its row in ConvData.gGirPos. Sections sharing a mark but differing in shape get renamed.
     ''' Nothing happens past the array setup when the model has no brace sections.
     ''' </summary>
     Private Sub mistb2bracstax()
@@ -19,7 +19,7 @@ Partial Public Module FromSTB14
         Dim GaugeMaxValue As Integer = 0
         Dim w_STBEdaKakudantaiSU As Integer
         Dim w_STBEdaKakudantaiCount As Integer = 0
-        Dim w_STBcgArray(0) As STBcg
+        Dim w_STBcgArray(0) As ConvData.GirPosInfo
         Dim w_STBIchiMax As Integer
         Dim w_STBSameIti As Integer
 
@@ -31,18 +31,18 @@ Partial Public Module FromSTB14
         Dim newDefSectionNo As Boolean
         Dim w_db As DB
         Dim w_ret As Integer
-        w_STBcgArray(0) = New STBcg
+        w_STBcgArray(0) = New ConvData.GirPosInfo
         Dim ii_ST As Integer = 0
         Dim w_ST(0) As FileFormat.BRACSTAxStructure
         Dim w_TableSet As FileFormat.BRACSTAxStructure
         If (ws.StbModel.StbMembers.StbBraces Is Nothing) Then
-            STBcgData = New STBcg(0) {}
+            ConvData.gGirPos = New ConvData.GirPosInfo(0) {}
         Else
             ' ReDim gives Count + 1 slots. Placed braces use 1 to Count and slot 0 stays unused,
             ' so it is the only slot when no braces exist.
-            ReDim STBcgData(ws.StbModel.StbMembers.StbBraces.Count)
+            ReDim ConvData.gGirPos(ws.StbModel.StbMembers.StbBraces.Count)
             For i = 1 To ws.StbModel.StbMembers.StbBraces.Count
-                STBcgData(i) = New STBcg
+                ConvData.gGirPos(i) = New ConvData.GirPosInfo
             Next
 
         End If
@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
             w_JanleTableEnd = False
             'データテーブルの末端を調べる
             For i = 1 To ws.StbModel.StbSections.StbSecBraces_S.Count
-                If STBSecKakuCheck(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name, True) = False Then
+                If databaseKaishaku(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name, True) = False Then
                     Exit For
                 End If
             Next
@@ -68,13 +68,13 @@ Partial Public Module FromSTB14
                 pGaugeCnt += 1
                 ' For example, section 3 of 12 shows 25 percent.
                 GaugeProgress.GaugePercent(CInt(pGaugeCnt / GaugeMaxValue * 100), wt(11))
-                STBSectionSteelColumn = New STBSecSteelColumn()
-                STBSectionSteelColumn.SecID = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id 'id
-                STBSectionSteelColumn.SecName = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'name
-                STBSectionSteelColumn.SecBuzai = BuzaiKindText.STBBuzaiKind_Brace_Steel
+                ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure()
+                ConvCommon.ConvLog.SecLog.SecID = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id 'id
+                ConvCommon.ConvLog.SecLog.SecName = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'name
+                ConvCommon.ConvLog.SecLog.SecBuzai = BuzaiKindText.STBBuzaiKind_Brace_Steel
                 ' Fills w_STBcgArray from index 1 with the placed braces that use this section id.
                 ' Index 0 is never read.
-                Call STBSecKakuSearch(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id, w_STBEdaKakudantaiCount, w_STBcgArray)
+                Call sbGetStb(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id, w_STBEdaKakudantaiCount, w_STBcgArray)
                 w_STBEdaKakudantaiSU = w_STBEdaKakudantaiCount
                 ' A section with no steel-brace data gets no table row, but still goes through the
                 ' brace linking below.
@@ -112,7 +112,7 @@ Partial Public Module FromSTB14
                                             ' Any non-empty wood value replaces the main strength
                                             ' with STBWoodStrengthMain.
                                             If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
-                                                buff2(k) = STBWoodStrengthMain
+                                                buff2(k) = ab.di.bda
                                             End If
                                         Next
                                         Exit For
@@ -121,21 +121,21 @@ Partial Public Module FromSTB14
                                         buff2(0) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
                                         buff3(0) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
                                         If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
-                                            buff2(0) = STBWoodStrengthMain
+                                            buff2(0) = ab.di.bda
                                         End If
                                     Case BuzaiPositionType.BUZAI_EXK 'EXK位置
                                         buff(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
                                         buff2(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
                                         buff3(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
                                         If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
-                                            buff2(1) = STBWoodStrengthMain
+                                            buff2(1) = ab.di.bda
                                         End If
                                     Case BuzaiPositionType.BUZAI_EXKK 'EXKK位置
                                         buff(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
                                         buff2(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
                                         buff3(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
                                         If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
-                                            buff2(2) = STBWoodStrengthMain
+                                            buff2(2) = ab.di.bda
                                         End If
                                     Case Else
                                 End Select
@@ -199,7 +199,7 @@ Partial Public Module FromSTB14
                                 ' For these V-brace kinds the EXK slot is overwritten with the
                                 ' flat-bar kind text before the shape is built.
                                 buff(ii_j) = BuzaiKindText.STBBuzaiKind_Brace_Flat
-                                SteelShape(w_TableSet.Shape, buff(ii_j), w_sybtake1)
+                                sbSecFind(w_TableSet.Shape, buff(ii_j), w_sybtake1)
                                 w_sybtake1 = ws.StbModel.StbSections.StbSecBraces_S(i - 1).kind2_brace
                                 If (w_sybtake1 = BraceKindType.KIND_VBrace4) Then
                                     w_sybtake1 = BuzaiErrMsg.BraceHanasiCOFF
@@ -210,13 +210,13 @@ Partial Public Module FromSTB14
 
                                 w_sybtake1 &= BuzaiErrMsg.BraceShapeErr
                                 If (w_sybtake1 <> "") Then
-                                    STBSectionSteelColumn.SecErrorMes = w_sybtake1
-                                    STBSecintErrDisp(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = w_sybtake1
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             Case BraceKindType.KIND_VBrace12
                                 '0813変更・・山形を単材へ
                                 ii_j = 1
-                                SteelShape(w_TableSet.Shape, buff(ii_j), w_sybtake1)
+                                sbSecFind(w_TableSet.Shape, buff(ii_j), w_sybtake1)
                                 Dim w_buff As String
                                 ' A shape text starting with "EX" in the EXK slot raises
                                 ' BraceNondanpairamenai for this brace kind.
@@ -225,36 +225,36 @@ Partial Public Module FromSTB14
                                     w_sybtake1 = BuzaiErrMsg.BraceNondanpairamenai
                                 End If
                                 If (w_sybtake1 <> "") Then
-                                    STBSectionSteelColumn.SecErrorMes = w_sybtake1
-                                    STBSecintErrDisp(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = w_sybtake1
+                                    ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             ' ii_j is still 0 here, so the flat-bar test looks at the EX slot.
                             ' Otherwise the shape is taken from the EXK slot (1).
                             Case Else
                                 If (buff(ii_j) = BuzaiKindText.STBBuzaiKind_Brace_Flat) Then ' = "FB_SET"
-                                    SteelShape(w_TableSet.Shape, buff(ii_j), w_sybtake1)
+                                    sbSecFind(w_TableSet.Shape, buff(ii_j), w_sybtake1)
                                     If (w_sybtake1 <> "") Then
-                                        STBSectionSteelColumn.SecErrorMes = w_sybtake1
-                                        STBSecintErrDisp(0)
+                                        ConvCommon.ConvLog.SecLog.SecErrorMes = w_sybtake1
+                                        ConvCommon.ConvLog.AddSecLog(0)
                                     End If
                                 Else
                                     ' A varying shape is reported but not rejected. The section is
                                     ' still built from one slot.
                                     If (kakusz = 1) Then
                                         If (kakuss2 = 1) Then
-                                            STBSectionSteelColumn.SecErrorMes = BuzaiErrMsg.BraceEXERR
+                                            ConvCommon.ConvLog.SecLog.SecErrorMes = BuzaiErrMsg.BraceEXERR
                                         Else
 
-                                            STBSectionSteelColumn.SecErrorMes = BuzaiErrMsg.BraceNon
+                                            ConvCommon.ConvLog.SecLog.SecErrorMes = BuzaiErrMsg.BraceNon
                                         End If
-                                        STBSecintErrDisp(0)
+                                        ConvCommon.ConvLog.AddSecLog(0)
                                     End If
                                     'nya1-33
                                     ii_j = 1
-                                    SteelShape(w_TableSet.Shape, buff(ii_j), w_sybtake1)
+                                    sbSecFind(w_TableSet.Shape, buff(ii_j), w_sybtake1)
                                     If (w_sybtake1 <> "") Then
-                                        STBSectionSteelColumn.SecErrorMes = w_sybtake1
-                                        STBSecintErrDisp(0)
+                                        ConvCommon.ConvLog.SecLog.SecErrorMes = w_sybtake1
+                                        ConvCommon.ConvLog.AddSecLog(0)
                                     End If
                                 End If
 
@@ -263,15 +263,15 @@ Partial Public Module FromSTB14
 
                         ' The material comes from the main strength of the EX slot (or the A
                         ' entry), never from EXK or EXKK.
-                        w_TableSet.Shape.MM = STBSteelShapeCheck(DefBuff1)
+                        w_TableSet.Shape.MM = ab.b.aau(DefBuff1)
 
 
-                        w_TableSet.Fugo = STBDefine.STBFuguErrChange(w_TableSet.Fugo)
+                        w_TableSet.Fugo = ab.b.aat(w_TableSet.Fugo)
 
                         ' The name is only registered here when every section name passed the
                         ' first check.
                         If (w_JanleTableEnd = True) Then
-                            STBSecKakuCheck(w_TableSet.Fugo, False) '末端のフラグ立てない 
+                            databaseKaishaku(w_TableSet.Fugo, False) '末端のフラグ立てない 
                         End If
                     End If
 
@@ -288,7 +288,7 @@ Partial Public Module FromSTB14
                     DefFugoMsg = w_TableSet.Fugo
                     ' Cleared so that only a rename message from the loop below is shown for this
                     ' section.
-                    STBSectionSteelColumn.SecErrorMes = ""
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                     ' Only sections stored earlier in this run are compared. A match needs the
                     ' same mark and equal KEI, P1 to P5 and MM.
                     For j = 1 To ii_ST
@@ -321,7 +321,7 @@ Partial Public Module FromSTB14
                                 ' from Chr(97 + n), so the second "V1" becomes "V1a" and a third
                                 ' becomes "V1b". The scan goes on with the new mark, so a stored
                                 ' "V1a" with another shape pushes this one on to "V1b".
-                                STBSectionSteelColumn.SecErrorMes = STBSECERR(4) & DefFugoMsg & CommonKakko & DefFugoMsg & Chr(97 + w_STBSameIti)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn & DefFugoMsg & ab.di.apl & DefFugoMsg & Chr(97 + w_STBSameIti)
                                 w_TableSet.Fugo = DefFugoMsg & Chr(97 + w_STBSameIti)
                                 For w_STBIchiMax = 1 To w_STBEdaKakudantaiCount
                                     w_STBcgArray(w_STBIchiMax).DefFugo = w_TableSet.Fugo
@@ -331,8 +331,8 @@ Partial Public Module FromSTB14
                         End If
                     Next
                     If (newDefSectionNo = False) Then
-                        If (STBSectionSteelColumn.SecErrorMes <> "") Then
-                            STBSecintErrDisp(0)
+                        If (ConvCommon.ConvLog.SecLog.SecErrorMes <> "") Then
+                            ConvCommon.ConvLog.AddSecLog(0)
                         End If
                         ' w_ST is 1-based, so ii_ST is both the entry count and the section number
                         ' stored in DefSectionNo.
@@ -361,15 +361,15 @@ Partial Public Module FromSTB14
                 If (ws.StbModel.StbMembers.StbBraces IsNot Nothing) Then
                     For w_STBIchiMax = 1 To ws.StbModel.StbMembers.StbBraces.Count
                         For w_STBSameIti = 1 To w_STBEdaKakudantaiCount
-                            ' STBHaichiInd is 0-based while STBcgData is 1-based, hence the minus
+                            ' STBHaichiInd is 0-based while ConvData.gGirPos is 1-based, hence the minus
                             ' one. DefST = 1 marks the brace as linked.
                             If (w_STBIchiMax - 1 = w_STBcgArray(w_STBSameIti).STBHaichiInd) Then
-                                STBcgData(w_STBIchiMax) = New STBcg
-                                STBcgData(w_STBIchiMax).STBHaichiInd = w_STBcgArray(w_STBSameIti).STBHaichiInd 'ジブンノINDEX
-                                STBcgData(w_STBIchiMax).STBSectionID = w_STBcgArray(w_STBSameIti).STBSectionID  '断面ID
-                                STBcgData(w_STBIchiMax).DefFugo = w_STBcgArray(w_STBSameIti).DefFugo
-                                STBcgData(w_STBIchiMax).DefSectionNo = w_STBcgArray(w_STBSameIti).DefSectionNo
-                                STBcgData(w_STBIchiMax).DefST = 1
+                                ConvData.gGirPos(w_STBIchiMax) = New ConvData.GirPosInfo
+                                ConvData.gGirPos(w_STBIchiMax).STBHaichiInd = w_STBcgArray(w_STBSameIti).STBHaichiInd 'ジブンノINDEX
+                                ConvData.gGirPos(w_STBIchiMax).STBSectionID = w_STBcgArray(w_STBSameIti).STBSectionID  '断面ID
+                                ConvData.gGirPos(w_STBIchiMax).DefFugo = w_STBcgArray(w_STBSameIti).DefFugo
+                                ConvData.gGirPos(w_STBIchiMax).DefSectionNo = w_STBcgArray(w_STBSameIti).DefSectionNo
+                                ConvData.gGirPos(w_STBIchiMax).DefST = 1
                             End If
                         Next
                     Next
@@ -382,20 +382,20 @@ Partial Public Module FromSTB14
             'Kaku compleat
             Append(w_ST)
             GaugeProgress.GaugePercent(100, wt(11))
-            GaugeProgress.GaugePercent(100, Gui.GuiName)
+            GaugeProgress.GaugePercent(100, "")
             w_db = New DB(JobFile, "")
             w_ret = 0
             w_ret = w_db.WriteBRACSTA(w_ST)
             ' Any non-zero result is kept as a message and ends the import before JanlpSet.
             If (w_ret = 0) Then
             Else
-                STBErrMsgList.Add(w_db.GetErrorMsg(w_ret))
+                ConvCommon.ConvLog.ErrorList.Add(w_db.GetErrorMsg(w_ret))
                 Exit Sub
             End If
             ' JanlpSet runs only when at least one section was written.
             If ii_ST > 0 Then
-                Call JanlpSet(1351, 1)
-                Call JanlpSet(1350, 1)
+                Call AddMENUONOFF(1351, 1)
+                Call AddMENUONOFF(1350, 1)
             End If
 
         End If

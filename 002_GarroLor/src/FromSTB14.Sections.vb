@@ -43,6 +43,52 @@ Partial Public Module FromSTB14
         End If
     End Sub
 
+    ''' <summary>Adds the brace sections just converted (rows 1 to UBound) to the job's brace section table in memory (JobData.BRACSTA).</summary>
+    Private Sub Append(ByVal sections() As FileFormat.BRACSTAxStructure)
+        If sections Is Nothing OrElse UBound(sections) < 1 Then Return
+        Dim n As Integer = If(JobData.BRACSTA Is Nothing, 0, UBound(JobData.BRACSTA))
+        ReDim Preserve JobData.BRACSTA(n + UBound(sections))
+        If JobData.BRACSTA(0) Is Nothing Then JobData.BRACSTA(0) = New FileFormat.BRACSTAxStructure
+        For i As Integer = 1 To UBound(sections)
+            JobData.BRACSTA(n + i) = sections(i)
+        Next
+    End Sub
+
+    ' The brace section conversion's (FromSTB14.35) words: the member kind of its log and the flat
+    ' bar it puts in a V brace, the positions of a brace's steel and the brace kinds it compares
+    ' with the file's (the names leave their ST-Bridge values open), and its messages: each the
+    ' blank placeholder.
+    Private NotInheritable Class BuzaiKindText
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property STBBuzaiKind_Brace_Steel$ = B
+        Shared ReadOnly Property STBBuzaiKind_Brace_Flat$ = B
+    End Class
+    Private NotInheritable Class BuzaiPositionType
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property BUZAI_A$ = B
+        Shared ReadOnly Property BUZAI_EX$ = B
+        Shared ReadOnly Property BUZAI_EXK$ = B
+        Shared ReadOnly Property BUZAI_EXKK$ = B
+    End Class
+    Private NotInheritable Class BraceKindType
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property KIND_VBrace$ = B
+        Shared ReadOnly Property KIND_VBrace4$ = B
+        Shared ReadOnly Property KIND_VBrace12$ = B
+        Shared ReadOnly Property KIND_VBrace13$ = B
+        Shared ReadOnly Property KIND_VBrace15$ = B
+        Shared ReadOnly Property KIND_VBrace16$ = B
+    End Class
+    Private NotInheritable Class BuzaiErrMsg
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property BraceHanasiCOFF$ = B
+        Shared ReadOnly Property BraceHanasiino$ = B
+        Shared ReadOnly Property BraceShapeErr$ = B
+        Shared ReadOnly Property BraceNondanpairamenai$ = B
+        Shared ReadOnly Property BraceEXERR$ = B
+        Shared ReadOnly Property BraceNon$ = B
+    End Class
+
     ''' <summary>
     ''' Orders the rows 1 to UBound of a section table (row 0 stays): key 1 by bottom floor and then
     ''' mark, key 2 by mark and then bottom floor. Rows that tie keep their order.

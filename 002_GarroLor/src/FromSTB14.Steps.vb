@@ -63,12 +63,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_Katazai_Wall()
         Throw NotJoined("TblConv_Katazai_Wall", "no file holds it")
     End Sub
-    Private Sub TblConv_Matezs_Brace()
-        Throw NotJoined("TblConv_Matezs_Brace", "no file holds it")
-    End Sub
-    Private Sub TblConv_Katazai_Brace()
-        Throw NotJoined("TblConv_Katazai_Brace", "no file holds it")
-    End Sub
     Private Sub TblConv_RankANASUJI_NEW()
         Throw NotJoined("TblConv_RankANASUJI_NEW", "no file holds it")
     End Sub

@@ -444,8 +444,8 @@ Partial Public Module FromSTB14
 
                 If g_ImportParam.cnvFromSTB(eMatePrior.BRACE) <> 0 Then
 
-                    Call TblConv_Matezs_Brace()
-                    Call TblConv_Katazai_Brace()
+                    Call mistb2bracstax()
+                    Call BraceList()
 
                 End If
 
