@@ -191,7 +191,7 @@ public partial class STBclass14
 					public double rotation;
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -303,7 +303,7 @@ public partial class STBclass14
 					public string shape = "";
 					public string strength_main = "";
 					public string strength_web = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -375,7 +375,7 @@ public partial class STBclass14
 			{
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumnClass[] StbSecSteelColumn;
-				public string direction = "";
+				public bool direction;
 				public string floor = "";
 				public int id;
 				public string kind_column = "";
@@ -386,7 +386,7 @@ public partial class STBclass14
 					public string pos = "";
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 
 				public class StbSecBaseProductClass
@@ -1001,7 +1001,7 @@ public partial class STBclass14
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumn_CFTClass[] StbSecSteelColumn_CFT;
 				public string base_type = "";
-				public double direction;
+				public bool direction;
 				public double enbedded_length;
 				public string floor = "";
 				public string guid = "";
