@@ -7,9 +7,9 @@ Partial Public Module FromSTB14
 		Dim Work As Integer
 		Dim Liner As Integer
 		' vb.net 等速式のため変更
-		Dim db As SBIMtool.DB
+		Dim db As DB
 
-		db = New SBIMtool.DB(BasicTool.JobFile, "")
+		db = New DB(BasicTool.JobFile, "")
 
 		Work = 0
 		Liner = 0
@@ -37,14 +37,14 @@ Partial Public Module FromSTB14
 		' 節点を高さ方向に移動
 		For i As Integer = 0 To stb.StbModel.StbNodes.Count - 1
 			' 高さ入力
-			stb.StbModel.StbNodes(i).z = stb.StbModel.StbNodes(i).z + add_hight
+			stb.StbModel.StbNodes(i).z = stb.StbModel.StbNodes(i).z + elev
 		Next
 
-		wkPos = New NodePosition
+		wori = New ConvData.NodeAxisInfo
 		' Xpos, Ypos and Zpos hold 1-based axis and story numbers, and 0 means not yet placed. Pos
 		' 0 and Nsp+2 are the edge lines outside the grid.
-		ReDim wkPos.Xpos(stb.StbModel.StbNodes.Count - 1), wkPos.Ypos(stb.StbModel.StbNodes.Count - 1), wkPos.Zpos(stb.StbModel.StbNodes.Count - 1), wkPos.Kind(stb.StbModel.StbNodes.Count - 1)
-		wky = New Integer(stb.StbModel.StbNodes.Count - 1) {}
+		ReDim wori.Xpos(stb.StbModel.StbNodes.Count - 1), wori.Ypos(stb.StbModel.StbNodes.Count - 1), wori.Zpos(stb.StbModel.StbNodes.Count - 1), wori.Kind(stb.StbModel.StbNodes.Count - 1)
+		nodenum = New Integer(stb.StbModel.StbNodes.Count - 1) {}
 
 		' Xゾーン
 		For ix = 0 To stb.StbModel.StbAxes.StbX_Axis.Count - 1
@@ -59,11 +59,11 @@ Partial Public Module FromSTB14
 						' Only nodes of kind Ichiji_Soukatsu_Taisyou take an X or Y axis number
 						' from the axis lists. Other nodes keep 0 here and are placed later by
 						' distance.
-						If stb.StbModel.StbNodes(i).kind <> CharacterSet.Ichiji_Soukatsu_Taisyou Then
+						If stb.StbModel.StbNodes(i).kind <> BasicTool.Kara Then
 							Exit For
 						End If
-						wkPos.Xpos(i) = ix + 1
-						wkPos.Kind(i) = 1
+						wori.Xpos(i) = ix + 1
+						wori.Kind(i) = 1
 						Exit For
 					End If
 				Next
@@ -79,11 +79,11 @@ Partial Public Module FromSTB14
 
 				For i = 0 To stb.StbModel.StbNodes.Count - 1
 					If wkid = stb.StbModel.StbNodes(i).id Then
-						If stb.StbModel.StbNodes(i).kind <> CharacterSet.Ichiji_Soukatsu_Taisyou Then
+						If stb.StbModel.StbNodes(i).kind <> BasicTool.Kara Then
 							Exit For
 						End If
-						wkPos.Ypos(i) = ix + 1
-						wkPos.Kind(i) = 1
+						wori.Ypos(i) = ix + 1
+						wori.Kind(i) = 1
 						Exit For
 					End If
 				Next
@@ -99,12 +99,12 @@ Partial Public Module FromSTB14
 
 				For i = 0 To stb.StbModel.StbNodes.Count - 1
 					If wkid = stb.StbModel.StbNodes(i).id Then
-						If stb.StbModel.StbNodes(i).kind = CharacterSet.Ichiji_Soukatsu_Taisyou Then
-							wkPos.Zpos(i) = iz + 1
-							wkPos.Kind(i) = 1
-						ElseIf Lcase_Enable_flag Or stb.StbCommon.app_name = CharacterSet.strRC Then
-							wkPos.Zpos(i) = iz + 1
-							wkPos.Kind(i) = 1
+						If stb.StbModel.StbNodes(i).kind = BasicTool.Kara Then
+							wori.Zpos(i) = iz + 1
+							wori.Kind(i) = 1
+						ElseIf ab.b.zq Or stb.StbCommon.app_name = BasicTool.Titleee Then
+							wori.Zpos(i) = iz + 1
+							wori.Kind(i) = 1
 						End If
 						Exit For
 					End If
@@ -128,18 +128,18 @@ Partial Public Module FromSTB14
 				BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 
 				Dim lx, ly, lz As Integer
-				lx = wkPos.Xpos(i)
-				ly = wkPos.Ypos(i)
-				lz = wkPos.Zpos(i)
+				lx = wori.Xpos(i)
+				ly = wori.Ypos(i)
+				lz = wori.Zpos(i)
 
-				wky(i) = stb.StbModel.StbNodes(i).id
-				If lx > 0 And lz = wk_z And stb.StbModel.StbNodes(i).kind = CharacterSet.Ichiji_Soukatsu_Taisyou Then
+				nodenum(i) = stb.StbModel.StbNodes(i).id
+				If lx > 0 And lz = wk_z And stb.StbModel.StbNodes(i).kind = BasicTool.Kara Then
 					If lx < wk_x Then
 						wk_x = lx
 						x_add = stb.StbModel.StbNodes(i).x
 					End If
 				End If
-				If ly > 0 And lz = wk_z And stb.StbModel.StbNodes(i).kind = CharacterSet.Ichiji_Soukatsu_Taisyou Then
+				If ly > 0 And lz = wk_z And stb.StbModel.StbNodes(i).kind = BasicTool.Kara Then
 					If ly < wk_y Then
 						wk_y = ly
 						y_add = stb.StbModel.StbNodes(i).y
@@ -201,7 +201,7 @@ Partial Public Module FromSTB14
 						Kai401(kai401no).Ey = iy
 						Kai401(kai401no).Kai1 = 0
 						Kai401(kai401no).Kai2 = JobData.Nspz + 2
-						Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+						Kai401(kai401no).Flag = BasicTool.YellowLine
 						Kai401(kai401no).X = 0.0
 						Kai401(kai401no).Y = y_add
 						Kai401(kai401no).Z = 0.0
@@ -221,7 +221,7 @@ Partial Public Module FromSTB14
 					Kai401(kai401no).Ey = JobData.Nspy + 2
 					Kai401(kai401no).Kai1 = 0
 					Kai401(kai401no).Kai2 = JobData.Nspz + 2
-					Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+					Kai401(kai401no).Flag = BasicTool.YellowLine
 					Kai401(kai401no).X = x_add
 					Kai401(kai401no).Y = y_add
 					Kai401(kai401no).Z = 0.0
@@ -233,14 +233,14 @@ Partial Public Module FromSTB14
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim ix, iy, lz As Integer
-			ix = wkPos.Xpos(iz)
-			iy = wkPos.Ypos(iz)
-			lz = wkPos.Zpos(iz)
-			wky(iz) = stb.StbModel.StbNodes(iz).id
+			ix = wori.Xpos(iz)
+			iy = wori.Ypos(iz)
+			lz = wori.Zpos(iz)
+			nodenum(iz) = stb.StbModel.StbNodes(iz).id
 			' Only target-kind nodes with all three indices set are compared with their grid point
 			' here. All others wait for the later passes.
 			If ix > 0 And iy > 0 And lz > 0 Then
-				If stb.StbModel.StbNodes(iz).kind = CharacterSet.Ichiji_Soukatsu_Taisyou Then
+				If stb.StbModel.StbNodes(iz).kind = BasicTool.Kara Then
 					Dim Stb_X As Double
 					Dim Stb_Y As Double
 					Dim Stb_Z As Double
@@ -275,7 +275,7 @@ Partial Public Module FromSTB14
 							Kai401(kai401no).Ey = iy
 							Kai401(kai401no).Kai1 = lz
 							Kai401(kai401no).Kai2 = lz
-							Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+							Kai401(kai401no).Flag = BasicTool.YellowLine
 							' Offsets are node minus grid point. They must be taken before the
 							' grid point is overwritten with the node coordinates further down.
 							Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
@@ -289,7 +289,7 @@ Partial Public Module FromSTB14
 							If wx_add > 0.00001 Or wy_add > 0.00001 Then
 								' The lowest story is lz = 2 when Kisokai_Flag is 1, else lz = 1.
 								' Its plan offset is repeated one level below with Z offset 0.
-								If (ZoneInfo.Kisokai_Flag = 1 And lz = 2) Or (ZoneInfo.Kisokai_Flag = 0 And lz = 1) Then
+								If (ConvData.ConvSettings.Kisokai_Flag = 1 And lz = 2) Or (ConvData.ConvSettings.Kisokai_Flag = 0 And lz = 1) Then
 									kai401no = kai401no + 1
 									If UBound(Kai401) < kai401no Then
 										ReDim Preserve Kai401(kai401no + 10)
@@ -302,7 +302,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = lz - 1
 									Kai401(kai401no).Kai2 = lz - 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 									Kai401(kai401no).Z = 0.0
@@ -320,7 +320,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = JobData.Nspz + 2
 									Kai401(kai401no).Kai2 = JobData.Nspz + 2
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 									Kai401(kai401no).Z = Stb_Z - KeiPoint(ix, iy, lz).z
@@ -344,7 +344,7 @@ Partial Public Module FromSTB14
 										Kai401(kai401no).Ey = 0
 										Kai401(kai401no).Kai1 = lz
 										Kai401(kai401no).Kai2 = lz
-										Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+										Kai401(kai401no).Flag = BasicTool.YellowLine
 										Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 										Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 										Kai401(kai401no).Z = Stb_Z - KeiPoint(ix, iy, lz).z
@@ -362,7 +362,7 @@ Partial Public Module FromSTB14
 										Kai401(kai401no).Ey = JobData.Nspy + 2
 										Kai401(kai401no).Kai1 = lz
 										Kai401(kai401no).Kai2 = lz
-										Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+										Kai401(kai401no).Flag = BasicTool.YellowLine
 										Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 										Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 										Kai401(kai401no).Z = Stb_Z - KeiPoint(ix, iy, lz).z
@@ -385,7 +385,7 @@ Partial Public Module FromSTB14
 										Kai401(kai401no).Ey = iy
 										Kai401(kai401no).Kai1 = lz
 										Kai401(kai401no).Kai2 = lz
-										Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+										Kai401(kai401no).Flag = BasicTool.YellowLine
 										Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 										Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 										Kai401(kai401no).Z = Stb_Z - KeiPoint(ix, iy, lz).z
@@ -403,7 +403,7 @@ Partial Public Module FromSTB14
 										Kai401(kai401no).Ey = iy
 										Kai401(kai401no).Kai1 = lz
 										Kai401(kai401no).Kai2 = lz
-										Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+										Kai401(kai401no).Flag = BasicTool.YellowLine
 										Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, lz).x
 										Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, lz).y
 										Kai401(kai401no).Z = Stb_Z - KeiPoint(ix, iy, lz).z
@@ -417,7 +417,7 @@ Partial Public Module FromSTB14
 							' plan offsets against its own point. That includes level 0 when
 							' lz_flag is 1, and the edge lines when the X or Y move was repeated.
 							' Z is always 0 there.
-							If ZoneInfo.Kisokai_Flag = 1 And lz = 2 Then
+							If ConvData.ConvSettings.Kisokai_Flag = 1 And lz = 2 Then
 								If lz_flag = 0 Then
 									kai401no = kai401no + 1
 									If UBound(Kai401) < kai401no Then
@@ -431,7 +431,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = 1
 									Kai401(kai401no).Kai2 = 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -449,7 +449,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = 0
 									Kai401(kai401no).Kai2 = 0
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -467,7 +467,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = 0
 									Kai401(kai401no).Kai1 = 1
 									Kai401(kai401no).Kai2 = 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -484,7 +484,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = JobData.Nspy + 2
 									Kai401(kai401no).Kai1 = 1
 									Kai401(kai401no).Kai2 = 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -502,7 +502,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = 1
 									Kai401(kai401no).Kai2 = 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -519,7 +519,7 @@ Partial Public Module FromSTB14
 									Kai401(kai401no).Ey = iy
 									Kai401(kai401no).Kai1 = 1
 									Kai401(kai401no).Kai2 = 1
-									Kai401(kai401no).Flag = CharacterSet.Kei401_Flag
+									Kai401(kai401no).Flag = BasicTool.YellowLine
 									Kai401(kai401no).X = Stb_X - KeiPoint(ix, iy, 1).x
 									Kai401(kai401no).Y = Stb_Y - KeiPoint(ix, iy, 1).y
 									Kai401(kai401no).Z = 0.0
@@ -568,7 +568,7 @@ Partial Public Module FromSTB14
 								KeiPoint(ix, JobData.Nspy + 2, lz).RewritingFlag = True
 							End If
 
-							If ZoneInfo.Kisokai_Flag = 1 And lz = 2 Then
+							If ConvData.ConvSettings.Kisokai_Flag = 1 And lz = 2 Then
 								' Level 1 follows the plan position of level 2 but keeps its own
 								' height.
 								KeiPoint(ix, iy, 1).x = KeiPoint(ix, iy, 2).x
@@ -646,10 +646,10 @@ Partial Public Module FromSTB14
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wkPos.Xpos(i2)
-			ly = wkPos.Ypos(i2)
-			lz = wkPos.Zpos(i2)
-			wky(i2) = stb.StbModel.StbNodes(i2).id
+			lx = wori.Xpos(i2)
+			ly = wori.Ypos(i2)
+			lz = wori.Zpos(i2)
+			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 			If lx > 0 And ly > 0 And lz > 0 Then
 			Else
 
@@ -794,9 +794,9 @@ come1:
 				Else
 
 				End If
-				wkPos.Xpos(i2) = lx
-				wkPos.Ypos(i2) = ly
-				wkPos.Zpos(i2) = lz
+				wori.Xpos(i2) = lx
+				wori.Ypos(i2) = ly
+				wori.Zpos(i2) = lz
 			End If
 		Next
 		' Kein
@@ -806,10 +806,10 @@ come1:
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wkPos.Xpos(i2)
-			ly = wkPos.Ypos(i2)
-			lz = wkPos.Zpos(i2)
-			wky(i2) = stb.StbModel.StbNodes(i2).id
+			lx = wori.Xpos(i2)
+			ly = wori.Ypos(i2)
+			lz = wori.Zpos(i2)
+			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 
 			If lx > 0 And ly > 0 And lz > 0 Then
 
@@ -831,11 +831,11 @@ come1:
 						wky = work_y - KeiPoint(ix, ly, lz).y
 						wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 						If wk < wkdist Then
-							wkPos.Xpos(i2) = ix
+							wori.Xpos(i2) = ix
 							wkdist = wk
 						End If
 						If wk <= 100.0 Then
-							wkPos.Xpos(i2) = ix
+							wori.Xpos(i2) = ix
 							Exit For
 						End If
 					Next
@@ -856,11 +856,11 @@ come1:
 						wky = work_y - KeiPoint(lx, iy, lz).y
 						wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 						If wk < wkdist Then
-							wkPos.Ypos(i2) = iy
+							wori.Ypos(i2) = iy
 							wkdist = wk
 						End If
 						If wk <= 100.0 Then
-							wkPos.Ypos(i2) = iy
+							wori.Ypos(i2) = iy
 							Exit For
 						End If
 					Next
@@ -882,13 +882,13 @@ come1:
 							wky = work_y - KeiPoint(ix, iy, lz).y
 							wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 							If wk < wkdist Then
-								wkPos.Xpos(i2) = ix
-								wkPos.Ypos(i2) = iy
+								wori.Xpos(i2) = ix
+								wori.Ypos(i2) = iy
 								wkdist = wk
 							End If
 							If wk <= 100.0 Then
-								wkPos.Xpos(i2) = ix
-								wkPos.Ypos(i2) = iy
+								wori.Xpos(i2) = ix
+								wori.Ypos(i2) = iy
 								GoTo Pass1
 							End If
 						Next
@@ -905,10 +905,10 @@ Pass1:
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wkPos.Xpos(i2)
-			ly = wkPos.Ypos(i2)
-			lz = wkPos.Zpos(i2)
-			wky(i2) = stb.StbModel.StbNodes(i2).id
+			lx = wori.Xpos(i2)
+			ly = wori.Ypos(i2)
+			lz = wori.Zpos(i2)
+			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 			If lx > 0 And ly > 0 And lz > 0 Then
 			Else
 				Dim work_x, work_y, work_z As Double
@@ -928,7 +928,7 @@ Pass1:
 					If work_x > KeiPoint(JobData.Nspx + 1, ly, lz).x Then
 						lx = JobData.Nspx + 1
 					End If
-					wkPos.Xpos(i2) = lx
+					wori.Xpos(i2) = lx
 				ElseIf (ly = 0 Or ly = JobData.Nspy + 1 + 1) And (lx > 0 And lx < JobData.Nspx + 1 + 1) Then
 					If work_y < KeiPoint(lx, 1, lz).y Then
 						ly = 1
@@ -936,7 +936,7 @@ Pass1:
 					If work_y > KeiPoint(lx, JobData.Nspy + 1, lz).y Then
 						ly = JobData.Nspy + 1
 					End If
-					wkPos.Ypos(i2) = ly
+					wori.Ypos(i2) = ly
 
 				Else
 
@@ -951,8 +951,8 @@ Pass1:
 							wky = work_y - KeiPoint(ix, iy, lz).y
 							wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 							If wk < wkdist Then
-								wkPos.Xpos(i2) = ix
-								wkPos.Ypos(i2) = iy
+								wori.Xpos(i2) = ix
+								wori.Ypos(i2) = iy
 								wkdist = wk
 							End If
 						Next
@@ -961,14 +961,14 @@ Pass1:
 			End If
 		Next
 		'*******************
-		wkin_KIZN = New Integer(stb.StbModel.StbNodes.Count) {}
-		' wkin_KIZN maps node id to node index and grows to the largest id. Ids must be
+		rimanNodeid = New Integer(stb.StbModel.StbNodes.Count) {}
+		' rimanNodeid maps node id to node index and grows to the largest id. Ids must be
 		' non-negative. Ids not in the model stay 0, which is also the index of the first node.
 		For i = 0 To stb.StbModel.StbNodes.Count - 1
-			If UBound(wkin_KIZN) < stb.StbModel.StbNodes(i).id Then
-				ReDim Preserve wkin_KIZN(stb.StbModel.StbNodes(i).id)
+			If UBound(rimanNodeid) < stb.StbModel.StbNodes(i).id Then
+				ReDim Preserve rimanNodeid(stb.StbModel.StbNodes(i).id)
 			End If
-			wkin_KIZN(stb.StbModel.StbNodes(i).id) = i
+			rimanNodeid(stb.StbModel.StbNodes(i).id) = i
 		Next
 
 		If kai401no > 0 Then
@@ -989,15 +989,15 @@ Pass1:
 		If kai401no > 0 Then
 			' Write failures go to ErrorList and the run goes on. The second write and the
 			' following call still run.
-			rtn = db.WriteKEI401(Kai401)
-			If rtn <> 0 Then
-				ErrorList.Add(db.GetErrorMsg(rtn))
+			result = db.WriteKEI401(Kai401)
+			If result <> 0 Then
+				ConvCommon.ConvLog.ErrorList.Add(db.GetErrorMsg(result))
 			End If
-			rtn = db.WriteKEI402(Kai402)
-			If rtn <> 0 Then
-				ErrorList.Add(db.GetErrorMsg(rtn))
+			result = db.WriteKEI402(Kai402)
+			If result <> 0 Then
+				ConvCommon.ConvLog.ErrorList.Add(db.GetErrorMsg(result))
 			End If
-			p4201tobusicode_with_new_Kijun2(1121, 1)
+			AddMENUONOFF(1121, 1)
 		End If
 
 		' KeiNode and KeiTori are cleared once the records are saved.
