@@ -38,7 +38,7 @@ Partial Public Module FromSTB14
         ' nothing is written.
         cccCount = JobDB.ReadCCCHAI(tbri)                  '個別距離割増・低減
         If cccCount <> 0 Then
-            stbList.Add(JobDB.GetErrorMsg(cccCount))
+            ConvCommon.ConvLog.ErrorList.Add(JobDB.GetErrorMsg(cccCount))
             Exit Sub
         End If
 
@@ -48,7 +48,7 @@ Partial Public Module FromSTB14
         ' A failed section read likewise stops before the girder loop.
         cccCount = JobDB.ReadCCCSTA(tbsta)                  '個別距離割増・低減,断面
         If cccCount <> 0 Then
-            stbList.Add(JobDB.GetErrorMsg(cccCount))
+            ConvCommon.ConvLog.ErrorList.Add(JobDB.GetErrorMsg(cccCount))
             Exit Sub
         End If
 
@@ -168,22 +168,22 @@ Partial Public Module FromSTB14
             ' For example, girder 3 of 8 gives 37.5, which CInt rounds to 38. The division only
             ' runs inside the loop, so GirderAll is at least 1.
             GaugeProgress.GaugePercent(CInt(GirderInd / GirderAll * 100), TextMsg(8))
-            ' A fresh JdgC per girder keeps error text and positions from a previous girder out of
+            ' A fresh ConvCommon.ConvLog.MemberRec per girder keeps error text and positions from a previous girder out of
             ' this one's report.
-            JdgC = New JudgeC
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
 
-            JdgC.stbBuzai = SBCmatch14.ConstBeam
-            JdgC.stbId = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id
-            JdgC.stbName = StbData.StbModel.StbMembers.StbGirders(gnum - 1).name
+            ConvCommon.ConvLog.MemberRec.stbBuzai = SBCmatch14.ConstBeam
+            ConvCommon.ConvLog.MemberRec.stbId = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id
+            ConvCommon.ConvLog.MemberRec.stbName = StbData.StbModel.StbMembers.StbGirders(gnum - 1).name
 
             'ファイル断面ID取得
-            JdgC.stbIdsec = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id_section
+            ConvCommon.ConvLog.MemberRec.stbIdsec = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id_section
 
             'ファイル節点ID取得
-            JdgC.stbidnum = 2
+            ConvCommon.ConvLog.MemberRec.stbidnum = 2
 
-            JdgC.stbIdNo(1) = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_start
-            JdgC.stbIdNo(2) = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_end
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_start
+            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_end
 
             sNodeID = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_start
             eNodeID = StbData.StbModel.StbMembers.StbGirders(gnum - 1).idNode_end
@@ -192,33 +192,33 @@ Partial Public Module FromSTB14
             Dim sheikyuE As Boolean = False
 
             'ファイルのスタート･エンド節点ID取得
-            sIDNO = StbNodeIndex(sNodeID)
-            ' An unresolved node marks this girder as unplaced in JdgG. It is then skipped, so it
+            sIDNO = NodeIndexTable(sNodeID)
+            ' An unresolved node marks this girder as unplaced in ConvData.gGirPos. It is then skipped, so it
             ' gets no record.
             If sIDNO = -1 Then
-                JdgG(gnum).STBHaichiInd = -1
-                JdgG(gnum).STBSectionID = -1
-                JdgC.stbErrorMes = TextMsg(44) + CStr(sNodeID) + TextMsg(12)
-                SetStbError()
+                ConvData.gGirPos(gnum).STBHaichiInd = -1
+                ConvData.gGirPos(gnum).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = TextMsg(44) + CStr(sNodeID) + TextMsg(12)
+                ConvCommon.ConvLog.AddMemberLog()
                 GoTo NextBeam
             End If
-            Jx1 = StbPos.Xpos(sIDNO)
-            Jy1 = StbPos.Ypos(sIDNO)
-            Js = StbPos.Zpos(sIDNO)
+            Jx1 = wx.Xpos(sIDNO)
+            Jy1 = wx.Ypos(sIDNO)
+            Js = wx.Zpos(sIDNO)
 
-            eIDNO = StbNodeIndex(eNodeID)
+            eIDNO = NodeIndexTable(eNodeID)
             If eIDNO = -1 Then
-                JdgG(gnum).STBHaichiInd = -1
-                JdgG(gnum).STBSectionID = -1
-                JdgC.stbErrorMes = TextMsg(45) + CStr(eNodeID) + TextMsg(12)
-                SetStbError()
+                ConvData.gGirPos(gnum).STBHaichiInd = -1
+                ConvData.gGirPos(gnum).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = TextMsg(45) + CStr(eNodeID) + TextMsg(12)
+                ConvCommon.ConvLog.AddMemberLog()
                 GoTo NextBeam
             End If
-            Jx2 = StbPos.Xpos(eIDNO)
-            Jy2 = StbPos.Ypos(eIDNO)
-            Je = StbPos.Zpos(eIDNO)
+            Jx2 = wx.Xpos(eIDNO)
+            Jy2 = wx.Ypos(eIDNO)
+            Je = wx.Zpos(eIDNO)
 
-            If JdgG(gnum).GirKIND = SBCmatch14.ConstGirderH Or JdgG(gnum).GirKIND = SBCmatch14.ConstGirderS Then    '//小梁追加 
+            If ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderH Or ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderS Then    '//小梁追加 
                 ' A zero level index on a CNode end takes the other end's level, so both ends look
                 ' up grid nodes on the same level.
                 If StbData.StbModel.StbNodes(sIDNO).kind = SBCmatch14.StbCNode Then
@@ -231,12 +231,12 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            kid = StbKeiIndex(Jx1, Jy1, Js)
-            kid2 = StbKeiIndex(Jx2, Jy2, Je)
+            kid = JikuTool.INDNODE(Jx1, Jy1, Js)
+            kid2 = JikuTool.INDNODE(Jx2, Jy2, Je)
 
             ' The offsets filled here move both ends off their STB nodes. pointBN and pointEN are
             ' the actual end points.
-            Call GetGirderOffset(gnum, sIDNO, eIDNO, LSx, LSy, LSz, LEx, LEy, LEz)
+            Call xk(gnum, sIDNO, eIDNO, LSx, LSy, LSz, LEx, LEy, LEz)
 
             pointBN.x = StbData.StbModel.StbNodes(sIDNO).x + LSx
             pointBN.y = StbData.StbModel.StbNodes(sIDNO).y + LSy
@@ -250,39 +250,39 @@ Partial Public Module FromSTB14
             Dim szPos As Double = StbData.StbModel.StbNodes(sIDNO).z + LSz
             ' Re-express the start offset relative to grid node kid rather than the STB node. For
             ' example, an end point at x = 6050 with the grid node at x = 6000 gives LSx = 50.
-            ' Format rounds to DouFormat, and Option Strict Off turns the string back into a
+            ' Format rounds to ab.b.aan, and Option Strict Off turns the string back into a
             ' Double.
-            LSx = Format(sxPos - JobData.KeiNode(kid).PosiX, DouFormat)
-            LSy = Format(syPos - JobData.KeiNode(kid).PosiY, DouFormat)
-            LSz = Format(szPos - JobData.KeiNode(kid).PosiZ, DouFormat)
+            LSx = Format(sxPos - JobData.KeiNode(kid).PosiX, ab.b.aan)
+            LSy = Format(syPos - JobData.KeiNode(kid).PosiY, ab.b.aan)
+            LSz = Format(szPos - JobData.KeiNode(kid).PosiZ, ab.b.aan)
 
             Dim exPos As Double = StbData.StbModel.StbNodes(eIDNO).x + LEx
             Dim eyPos As Double = StbData.StbModel.StbNodes(eIDNO).y + LEy
             Dim ezPos As Double = StbData.StbModel.StbNodes(eIDNO).z + LEz
-            LEx = Format(exPos - JobData.KeiNode(kid2).PosiX, DouFormat)
-            LEy = Format(eyPos - JobData.KeiNode(kid2).PosiY, DouFormat)
-            LEz = Format(ezPos - JobData.KeiNode(kid2).PosiZ, DouFormat)
+            LEx = Format(exPos - JobData.KeiNode(kid2).PosiX, ab.b.aan)
+            LEy = Format(eyPos - JobData.KeiNode(kid2).PosiY, ab.b.aan)
+            LEz = Format(ezPos - JobData.KeiNode(kid2).PosiZ, ab.b.aan)
 
             '梁・小梁情報出力用配列設定
-            JdgC.Wx(0) = sxPos
-            JdgC.Wy(0) = syPos
-            JdgC.Wz(0) = szPos
-            JdgC.Wx(1) = exPos
-            JdgC.Wy(1) = eyPos
-            JdgC.Wz(1) = ezPos
+            ConvCommon.ConvLog.MemberRec.Wx(0) = sxPos
+            ConvCommon.ConvLog.MemberRec.Wy(0) = syPos
+            ConvCommon.ConvLog.MemberRec.Wz(0) = szPos
+            ConvCommon.ConvLog.MemberRec.Wx(1) = exPos
+            ConvCommon.ConvLog.MemberRec.Wy(1) = eyPos
+            ConvCommon.ConvLog.MemberRec.Wz(1) = ezPos
 
-            JdgC.Jx(0) = Jx1
-            JdgC.Jy(0) = Jy1
-            JdgC.Jz(0) = Js
-            JdgC.Jx(1) = Jx2
-            JdgC.Jy(1) = Jy2
-            JdgC.Jz(1) = Je
+            ConvCommon.ConvLog.MemberRec.Jx(0) = Jx1
+            ConvCommon.ConvLog.MemberRec.Jy(0) = Jy1
+            ConvCommon.ConvLog.MemberRec.Jz(0) = Js
+            ConvCommon.ConvLog.MemberRec.Jx(1) = Jx2
+            ConvCommon.ConvLog.MemberRec.Jy(1) = Jy2
+            ConvCommon.ConvLog.MemberRec.Jz(1) = Je
 
-            ' A girder with no symbol is reported and skipped. JdgC already holds its positions at
+            ' A girder with no symbol is reported and skipped. ConvCommon.ConvLog.MemberRec already holds its positions at
             ' this point.
-            If JdgG(gnum).DefFugo = "" Then
-                JdgC.stbErrorMes = TextMsg(107)
-                SetStbError()
+            If ConvData.gGirPos(gnum).DefFugo = "" Then
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = TextMsg(107)
+                ConvCommon.ConvLog.AddMemberLog()
                 GoTo NextBeam
             End If
 
@@ -317,11 +317,11 @@ Partial Public Module FromSTB14
                 If yuki1 > 45 Then Haperp = 1
             End If
 
-            Dim ggh As Integer = JdgG(gnum).DefST
+            Dim ggh As Integer = ConvData.gGirPos(gnum).DefST
             '梁モデルの始点側が対象側かどうかのフラグ設定
             Dim MirrorFlag As Boolean = False
-            ' Mirroring applies only while JCflag is False.
-            If JCflag = False And StbData.StbModel.StbMembers.StbGirders(gnum - 1).isMirror Then MirrorFlag = True
+            ' Mirroring applies only while xf is False.
+            If xf = False And StbData.StbModel.StbMembers.StbGirders(gnum - 1).isMirror Then MirrorFlag = True
 
             Dim scid As String
             ' A girder of kind H or S with a CNode end is oriented so the CNode end is the
@@ -334,19 +334,19 @@ Partial Public Module FromSTB14
                     akabane = New GGGHAIxStructure With {.SNodeID = kid2, .ENodeID = kid,
                         .STX = JobData.KeiNode(kid2).VID1, .STY = JobData.KeiNode(kid2).VID2,
                         .ENX = JobData.KeiNode(kid).VID1, .ENY = JobData.KeiNode(kid).VID2,
-                        .Z = JobData.KeiNode(kid2).HID, .Ho = Haperp, .Fugo = JdgG(gnum).DefFugo,
+                        .Z = JobData.KeiNode(kid2).HID, .Ho = Haperp, .Fugo = ConvData.gGirPos(gnum).DefFugo,
                         .OffsetRC = New GGGHAIxStructure.OFFSETxStructure With {.SX = LEx, .SY = LEy, .SZ = LEz, .EX = LSx, .EY = LSy, .EZ = LSz}}
 
                     ' Swap the end points too, so pointB/pointE stay in the same order as
                     ' SNodeID/ENodeID after the swap.
-                    Call SwapValue(pointBN.x, pointEN.x)
-                    Call SwapValue(pointBN.y, pointEN.y)
-                    Call SwapValue(pointBN.z, pointEN.z)
+                    Call CoordTool.SwapValue(pointBN.x, pointEN.x)
+                    Call CoordTool.SwapValue(pointBN.y, pointEN.y)
+                    Call CoordTool.SwapValue(pointBN.z, pointEN.z)
                 Else
                     akabane = New GGGHAIxStructure With {.SNodeID = kid, .ENodeID = kid2,
                         .STX = JobData.KeiNode(kid).VID1, .STY = JobData.KeiNode(kid).VID2,
                         .ENX = JobData.KeiNode(kid2).VID1, .ENY = JobData.KeiNode(kid2).VID2,
-                        .Z = JobData.KeiNode(kid).HID, .Ho = Haperp, .Fugo = JdgG(gnum).DefFugo,
+                        .Z = JobData.KeiNode(kid).HID, .Ho = Haperp, .Fugo = ConvData.gGirPos(gnum).DefFugo,
                         .OffsetRC = New GGGHAIxStructure.OFFSETxStructure With {.SX = LSx, .SY = LSy, .SZ = LSz, .EX = LEx, .EY = LEy, .EZ = LEz}}
                 End If
             Else
@@ -354,17 +354,17 @@ Partial Public Module FromSTB14
                     akabane = New GGGHAIxStructure With {.SNodeID = kid2, .ENodeID = kid,
                         .STX = JobData.KeiNode(kid2).VID1, .STY = JobData.KeiNode(kid2).VID2,
                         .ENX = JobData.KeiNode(kid).VID1, .ENY = JobData.KeiNode(kid).VID2,
-                        .Z = JobData.KeiNode(kid2).HID, .Ho = Haperp, .Fugo = JdgG(gnum).DefFugo,
+                        .Z = JobData.KeiNode(kid2).HID, .Ho = Haperp, .Fugo = ConvData.gGirPos(gnum).DefFugo,
                         .OffsetRC = New GGGHAIxStructure.OFFSETxStructure With {.SX = LEx, .SY = LEy, .SZ = LEz, .EX = LSx, .EY = LSy, .EZ = LSz}}
 
-                    Call SwapValue(pointBN.x, pointEN.x)
-                    Call SwapValue(pointBN.y, pointEN.y)
-                    Call SwapValue(pointBN.z, pointEN.z)
+                    Call CoordTool.SwapValue(pointBN.x, pointEN.x)
+                    Call CoordTool.SwapValue(pointBN.y, pointEN.y)
+                    Call CoordTool.SwapValue(pointBN.z, pointEN.z)
                 Else
                     akabane = New GGGHAIxStructure With {.SNodeID = kid, .ENodeID = kid2,
                         .STX = JobData.KeiNode(kid).VID1, .STY = JobData.KeiNode(kid).VID2,
                         .ENX = JobData.KeiNode(kid2).VID1, .ENY = JobData.KeiNode(kid2).VID2,
-                        .Z = JobData.KeiNode(kid).HID, .Ho = Haperp, .Fugo = JdgG(gnum).DefFugo,
+                        .Z = JobData.KeiNode(kid).HID, .Ho = Haperp, .Fugo = ConvData.gGirPos(gnum).DefFugo,
                         .OffsetRC = New GGGHAIxStructure.OFFSETxStructure With {.SX = LSx, .SY = LSy, .SZ = LSz, .EX = LEx, .EY = LEy, .EZ = LEz}}
                 End If
 
@@ -405,13 +405,13 @@ Partial Public Module FromSTB14
             End If
 
             ' DefST 1 and 3 store the length as the RC length, and 2 and 4 as the S length.
-            If JdgG(gnum).GirKIND = SBCmatch14.ConstGirderH Or JdgG(gnum).GirKIND = SBCmatch14.ConstGirderS Then
+            If ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderH Or ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderS Then
                 '梁の場合(単位・個別距離用)
-                If JdgG(gnum).DefST = 1 Or JdgG(gnum).DefST = 3 Then
+                If ConvData.gGirPos(gnum).DefST = 1 Or ConvData.gGirPos(gnum).DefST = 3 Then
                     akabane.DeLengRC = pathLength
                 End If
 
-                If JdgG(gnum).DefST = 2 Or JdgG(gnum).DefST = 4 Then
+                If ConvData.gGirPos(gnum).DefST = 2 Or ConvData.gGirPos(gnum).DefST = 4 Then
                     akabane.DeLengS = pathLength
                 End If
 
@@ -431,7 +431,7 @@ Partial Public Module FromSTB14
                 akabane.Sigu.E = 1
             End If
 
-            Select Case JdgG(gnum).DefST
+            Select Case ConvData.gGirPos(gnum).DefST
                 Case 1, 3
                     akabane.Fks = New GGGHAIxStructure.FUKASIxStructure() With {
                         .LW = StbData.StbModel.StbMembers.StbGirders(gnum - 1).thickness_ex_left,
@@ -442,7 +442,7 @@ Partial Public Module FromSTB14
                     Dim kr As Double = 0
                     Dim kd As Double = 0
                     Dim ku As Double = 0
-                    If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                    If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                         If Haperp = 0 Then
                             kl = JobData.BLDSTD.Kaburi.FGStpX.L
                             kr = JobData.BLDSTD.Kaburi.FGStpX.R
@@ -470,9 +470,9 @@ Partial Public Module FromSTB14
                     ' Defaults come from the building standard by girder kind and Haperp. When
                     ' Kaburi_Flag is 0, each positive cover on the section replaces its default
                     ' face by face.
-                    If JCc.Kaburi_Flag = 0 Then
+                    If ConvData.ConvSettings.Kaburi_Flag = 0 Then
                         nc = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id_section
-                        Select Case JdgG(gnum).DefST
+                        Select Case ConvData.gGirPos(gnum).DefST
                             Case 1
                                 sc = Girderindex1(nc)
                                 If StbData.StbModel.StbSections.StbSecBeams_RC(sc).depth_cover_left > 0 Then
@@ -517,7 +517,7 @@ Partial Public Module FromSTB14
             Dim ct As Integer
             '梁の場合（柱梁オフセットに柱の応力点を考慮する場合）
             If BasicTool.DevelopmentFlag.GirderJointOsaeColumnCore = SFlag Then
-                Select Case JdgG(gnum).DefST
+                Select Case ConvData.gGirPos(gnum).DefST
                     Case 2, 3
                         If StbData.StbModel.StbMembers.StbGirders(gnum - 1).joint_start > 0 Then
                             '始端仕口
@@ -532,7 +532,7 @@ Partial Public Module FromSTB14
                 End Select
             Else
                 '梁の場合
-                Select Case JdgG(gnum).DefST
+                Select Case ConvData.gGirPos(gnum).DefST
                     Case 2, 3
 
                         If StbData.StbModel.StbMembers.StbGirders(gnum - 1).joint_start > 0 Then
@@ -551,7 +551,7 @@ Partial Public Module FromSTB14
                                 ' whose BNodeID matches wins; a TNodeID match is used only when no
                                 ' BNodeID matches. X is taken when Haperp is 0, Y when it is 1.
                                 ' Slot 0 of tbri is never searched.
-                                If JCc.jointRecal = 1 Or TRIDATEStb Then
+                                If ConvData.ConvSettings.jointRecal = 1 Or TRIDATEStb Then
                                     OFFXr = akabane.OffsetRC.SX
                                     OFFYr = akabane.OffsetRC.SY
                                     For ct = 1 To UBound(tbri)
@@ -599,7 +599,7 @@ ds1:
 
                                 Dim OFFXr As Double
                                 Dim OFFYr As Double
-                                If JCc.jointRecal = 1 Or TRIDATEStb Then
+                                If ConvData.ConvSettings.jointRecal = 1 Or TRIDATEStb Then
                                     OFFXr = akabane.OffsetRC.EX
                                     OFFYr = akabane.OffsetRC.EY
 
@@ -644,7 +644,7 @@ ds2:
 
             nc = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id_section
 
-            Select Case JdgG(gnum).DefST
+            Select Case ConvData.gGirPos(gnum).DefST
                 Case 1
                     sc = Girderindex1(nc)
 
@@ -675,7 +675,7 @@ ds2:
 
                                 scid = StbData.StbModel.StbSections.StbSecBeams_S(sc).StbSecSteelBeam(i).pos
                                 Dim HJshape As String = StbData.StbModel.StbSections.StbSecBeams_S(sc).StbSecSteelBeam(i).shape
-                                Call ReadSteelH(HJ, HJshape, HJgata, "")
+                                Call 断面情報を作成(HJ, HJshape, HJgata, "")
 
                                 Select Case scid
                                     Case SBCmatch14.ConstUpperSide
@@ -749,15 +749,15 @@ ds2:
             ' lower of the two end Z offsets, less the middle width slot. For example, SZ -100, EZ
             ' -150 and secw(1) 500 give 650, which is flagged when Kisokai_Height is 650 or less.
             ' Once Kisokai_NGmsg is set, later girders skip the check.
-            If JCc.Kisokai_Flag = 1 And akabane.Z = 2 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 And akabane.Z = 2 Then
                 '基礎梁の最大深さを求める
-                If JCc.Kisokai_NGmsg = False Then
+                If ConvData.ConvSettings.Kisokai_NGmsg = False Then
                     bnd = akabane.OffsetRC.SZ
                     If bnd > akabane.OffsetRC.EZ Then
                         bnd = akabane.OffsetRC.EZ
                     End If
-                    If JCc.Kisokai_Height <= Math.Abs(bnd - secw(1)) Then
-                        JCc.Kisokai_NGmsg = True
+                    If ConvData.ConvSettings.Kisokai_Height <= Math.Abs(bnd - secw(1)) Then
+                        ConvData.ConvSettings.Kisokai_NGmsg = True
                     End If
                 End If
             End If
@@ -802,7 +802,7 @@ ds2:
                 End If
 
             ElseIf StbData.StbModel.StbMembers.StbGirders(gnum - 1).type_haunch_H = SBCmatch14.ConstHighLeft Or StbData.StbModel.StbMembers.StbGirders(gnum - 1).type_haunch_H = SBCmatch14.ConstHighRight Then
-                Select Case JdgG(gnum).DefST
+                Select Case ConvData.gGirPos(gnum).DefST
                     Case 1, 3
                         scid = StbData.StbModel.StbMembers.StbGirders(gnum - 1).type_haunch_H
                         Select Case scid
@@ -819,7 +819,7 @@ ds2:
                                 akabane.SUIHEIRC.E = (secw(2) - secw(1)) / 2
                         End Select
                 End Select
-                Select Case JdgG(gnum).DefST
+                Select Case ConvData.gGirPos(gnum).DefST
                     Case 2, 3
                         scid = StbData.StbModel.StbMembers.StbGirders(gnum - 1).type_haunch_H
                         Select Case scid
@@ -834,7 +834,7 @@ ds2:
 
             End If
 
-            Select Case JdgG(gnum).DefST
+            Select Case ConvData.gGirPos(gnum).DefST
                 Case 1, 3
 
                     ' With PlateNutUse 0, every anchorage length is 0 and only St.KEI is set.
@@ -862,7 +862,7 @@ ds2:
 
                         nc = StbData.StbModel.StbMembers.StbGirders(gnum - 1).id_section
 
-                        If JdgG(gnum).DefST = 1 Then
+                        If ConvData.gGirPos(gnum).DefST = 1 Then
                             sc = Girderindex1(nc)
                             Mdname = StbData.StbModel.StbSections.StbSecBeams_RC(sc).D_reinforcement_main
                         Else
@@ -874,13 +874,13 @@ ds2:
 
                         ' Each anchorage row is sized from the main bar name. The end side then
                         ' copies every start value.
-                        akabane.Teichaku.St.D1 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.D(1), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
-                        akabane.Teichaku.St.D2 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.D(2), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
-                        akabane.Teichaku.St.D3 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.D(3), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.D1 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.D(1), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.D2 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.D(2), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.D3 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.D(3), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
 
-                        akabane.Teichaku.St.U1 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.U(1), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
-                        akabane.Teichaku.St.U2 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.U(2), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
-                        akabane.Teichaku.St.U3 = GetTeichakuLing(JobData.BLDSTD.Rebar.GirderTeichaku.U(3), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.U1 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.U(1), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.U2 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.U(2), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
+                        akabane.Teichaku.St.U3 = ab.b.aat(JobData.BLDSTD.Rebar.GirderTeichaku.U(3), Mdname, JobData.BLDSTD.Rebar.GirderTeichaku.MinKei)
 
                         akabane.Teichaku.En.KEI = akabane.Teichaku.St.KEI
 
@@ -933,20 +933,19 @@ ds2:
             Dim igh As Integer
             Dim ssbuzai As Integer
             Dim mateGou As String
-            Select Case JdgG(gnum).DefST
+            Select Case ConvData.gGirPos(gnum).DefST
                 Case 1
                     sc = Girderindex1(nc)
                     Dim mateSyurui As String = ""
                     Dim mateFc As Double = 0
                     mateGou = ""
-                    Call ReadMateFc(StbData.StbModel.StbSections.StbSecBeams_RC(sc).strength_concrete,
-                                    mateSyurui, mateFc, mateGou)
+                    Call ConvertFcCode(mateSyurui, mateFc, StbData.StbModel.StbSections.StbSecBeams_RC(sc).strength_concrete, "", 0)
                     igh = akabane.Z
 
                     ' An empty strength_concrete leaves the level table untouched.
                     If StbData.StbModel.StbSections.StbSecBeams_RC(sc).strength_concrete <> "" Then
 
-                        If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                        If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
 
                             ' Concrete strength is kept per level at igh - 1, so the last girder
                             ' read on a level sets it. With Kisokai_Flag on, level 2 values are
@@ -955,7 +954,7 @@ ds2:
                             JobData.MateFcZs(igh - 1).FGG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).FGG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).FGG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).FGG.Fc = mateFc
@@ -965,7 +964,7 @@ ds2:
                             JobData.MateFcZs(igh - 1).CFG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).CFG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).CFG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).CFG.Fc = mateFc
@@ -977,7 +976,7 @@ ds2:
                             JobData.MateFcZs(igh - 1).GGG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).GGG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).GGG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).GGG.Fc = mateFc
@@ -987,7 +986,7 @@ ds2:
                             JobData.MateFcZs(igh - 1).CGG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).CGG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).CGG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).CGG.Fc = mateFc
@@ -1005,17 +1004,17 @@ ds2:
                     If sbuzai <> "" Then
 
                         ' The first character is dropped and Val reads the leading digits, so D25
-                        ' becomes 25. A one-character name gives 0. RebarNum must give a slot
+                        ' becomes 25. A one-character name gives 0. g_aryRebar must give a slot
                         ' above 0 or nothing is written. The empty check guards Substring against
                         ' an empty name.
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
 
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.MainX.BarMate = gid
                                 Else
@@ -1043,13 +1042,13 @@ ds2:
                     If sbuzai <> "" Then
 
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
 
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.MainX.BarMate = gid
                                 Else
@@ -1073,13 +1072,13 @@ ds2:
                     If Mid(sbuzai, 1, 1) = SBCmatch.ConstBarName1 Then
 
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
 
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.HokyoX.BarMate = gid
                                 Else
@@ -1103,13 +1102,13 @@ ds2:
                     If Mid(sbuzai, 1, 1) = SBCmatch.ConstBarName1 Then
 
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
 
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.OtherX.BarMate = gid
                                 Else
@@ -1134,12 +1133,12 @@ ds2:
 
                     If Mid(sbuzai, 1, 1) = SBCmatch.ConstBarName1 Then
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.OtherX.BarMate = gid
                                 Else
@@ -1160,17 +1159,16 @@ ds2:
                     Dim mateSyurui As String = ""
                     Dim mateFc As Double = 0
                     mateGou = ""
-                    Call ReadMateFc(StbData.StbModel.StbSections.StbSecBeams_SRC(sc).strength_concrete,
-                                    mateSyurui, mateFc, mateGou)
+                    Call ConvertFcCode(mateSyurui, mateFc, StbData.StbModel.StbSections.StbSecBeams_SRC(sc).strength_concrete, "", 0)
                     igh = akabane.Z
                     If StbData.StbModel.StbSections.StbSecBeams_SRC(sc).strength_concrete <> "" Then
 
-                        If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                        If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
 
                             JobData.MateFcZs(igh - 1).FGG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).FGG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).FGG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).FGG.Fc = mateFc
@@ -1182,7 +1180,7 @@ ds2:
                             JobData.MateFcZs(igh - 1).GGG.FcShu = mateSyurui
                             JobData.MateFcZs(igh - 1).GGG.Fc = mateFc
 
-                            If JCc.Kisokai_Flag = 1 Then
+                            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                                 If igh = 2 Then
                                     JobData.MateFcZs(0).GGG.FcShu = mateSyurui
                                     JobData.MateFcZs(0).GGG.Fc = mateFc
@@ -1200,12 +1198,12 @@ ds2:
                     If sbuzai <> "" Then
 
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.MainX.BarMate = gid
                                 Else
@@ -1227,13 +1225,13 @@ ds2:
                     gid = StbData.StbModel.StbSections.StbSecBeams_SRC(sc).strength_reinforcement_2nd_main
                     If sbuzai <> "" Then
                         ssbuzai = Val(sbuzai.Substring(1))
-                        si = RebarNum(ssbuzai)
+                        si = g_aryRebar(ssbuzai)
 
                         If si > 0 Then
 
                             igh = akabane.Z
 
-                            If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                            If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                 If Haperp = 0 Then
                                     JobData.MateRebarZs(igh - 1, si).FGG.MainX.BarMate = gid
                                 Else
@@ -1258,12 +1256,12 @@ ds2:
                     If sbuzai <> "" Then
                         If Mid(sbuzai, 1, 1) = SBCmatch.ConstBarName1 Then
                             ssbuzai = Val(sbuzai.Substring(1))
-                            si = RebarNum(ssbuzai)
+                            si = g_aryRebar(ssbuzai)
 
                             If si > 0 Then
                                 igh = akabane.Z
 
-                                If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                                If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                     If Haperp = 0 Then
                                         JobData.MateRebarZs(igh - 1, si).FGG.HokyoX.BarMate = gid
                                     Else
@@ -1290,12 +1288,12 @@ ds2:
 
                             ssbuzai = Val(sbuzai.Substring(1))
 
-                            si = RebarNum(ssbuzai)
+                            si = g_aryRebar(ssbuzai)
 
                             If si > 0 Then
                                 igh = akabane.Z
 
-                                If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                                If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                     If Haperp = 0 Then
                                         JobData.MateRebarZs(igh - 1, si).FGG.OtherX.BarMate = gid
                                     Else
@@ -1321,13 +1319,13 @@ ds2:
 
                             ssbuzai = Val(sbuzai.Substring(1))
 
-                            si = RebarNum(ssbuzai)
+                            si = g_aryRebar(ssbuzai)
 
                             If si > 0 Then
 
                                 igh = akabane.Z
 
-                                If JdgG(gnum).GirKIND = SBCmatch.ConstGirderF Or JdgG(gnum).GirKIND = SBCmatch.ConstGirderH Then
+                                If ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderF Or ConvData.gGirPos(gnum).GirKIND = SBCmatch.ConstGirderH Then
                                     If Haperp = 0 Then
                                         JobData.MateRebarZs(igh - 1, si).FGG.OtherX.BarMate = gid
                                     Else
@@ -1356,17 +1354,17 @@ ds2:
             ' file GUID is used when it is non-empty. A girder with neither gets no GID or GUID
             ' here. Any girder given a GID clears bunseki.
             If NewGuidFlag1 Or NewGuidFlag2 Then
-                gGA = gGA + 1
+                xd = xd + 1
                 Dim GIRguid As String = System.Guid.NewGuid().ToString()
-                gga_uchi(firstFlag).GID = gGA
-                GIRguid = GIRguid.Replace(OnigiriStrTable.StrMyID, "")
+                gga_uchi(firstFlag).GID = xd
+                GIRguid = GIRguid.Replace(ab.di.ϊ(), "")
 
                 gga_uchi(firstFlag).GUID = GIRguid
                 bunseki = False
             Else
                 If StbData.StbModel.StbMembers.StbGirders(gnum - 1).guid <> "" Then
-                    gGA = gGA + 1
-                    gga_uchi(firstFlag).GID = gGA
+                    xd = xd + 1
+                    gga_uchi(firstFlag).GID = xd
                     gga_uchi(firstFlag).GUID = StbData.StbModel.StbMembers.StbGirders(gnum - 1).guid
                     bunseki = False
                 End If
@@ -1395,7 +1393,7 @@ NextBeam:
             Dim dummy() As String
             ReDim dummy(0)
             Call XV_Bunseki(E, dummy)
-            Call RenzokuGirder(gga_uchi, firstFlag, JdgG, Girderindex, pointB, pointE, tbri, E, dummy)
+            Call xk(gga_uchi, firstFlag, ConvData.gGirPos, Girderindex, pointB, pointE, tbri, E, dummy)
 
         End If
 
@@ -1404,7 +1402,7 @@ NextBeam:
         ' stop the routine.
         cccCount = JobDB.WriteGGGHAI(gga_uchi, False)                  '大梁形状
         If cccCount <> 0 Then
-            stbList.Add(JobDB.GetErrorMsg(cccCount))
+            ConvCommon.ConvLog.ErrorList.Add(JobDB.GetErrorMsg(cccCount))
         End If
 
     End Sub

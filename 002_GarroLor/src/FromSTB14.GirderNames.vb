@@ -74,4 +74,91 @@ Partial Public Module FromSTB14
             Shared ReadOnly Property PrefixOfWestern As String = ab.di.bck
         End Class
     End Class
+    ' The girder placement step (FromSTB14.25, TransferGGGHAI14).
+    ''' <summary>The gauge captions and member messages of the girder placement, by number: hidden texts.</summary>
+    Private Function TextMsg(ByVal n As Integer) As String
+        Return HiddenBlank
+    End Function
+    ''' <summary>Set when the file's application writes the girders' horizontal shifts (cl/cc/cr, sl/sc/sr); then they are read.</summary>
+    Private TRIDATEStb As Boolean
+    ''' <summary>Switches for new GUIDs of the placed girders instead of the file's; no file sets them (False, as they start).</summary>
+    Private NewGuidFlag1 As Boolean
+    Private NewGuidFlag2 As Boolean
+    ''' <summary>
+    ''' The words the girder placement compares: the girder kinds are the kinds the section steps
+    ''' give (.20's ab.di: foundation girder, foundation cantilever, cantilever), the steel shape
+    ''' positions those .22 reads, a cantilever tip node the kind .21 reads (Msg.NodeKindKey); the
+    ''' rest are the program's own (hidden texts, blank).
+    ''' </summary>
+    Private NotInheritable Class SBCmatch14
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property ConstGirderH As String = ab.di.ail
+        Shared ReadOnly Property ConstGirderS As String = ab.di.avg
+        Shared ReadOnly Property ConstUpperSide As String = ab.di.arp
+        Shared ReadOnly Property ConstStartSide As String = ab.di.aqj
+        Shared ReadOnly Property ConstCenterUpper As String = ab.di.aoi
+        Shared ReadOnly Property ConstLowerSide As String = ab.di.aqk
+        Shared ReadOnly Property ConstSteelLeft As String = ab.di.avr
+        Shared ReadOnly Property ConstSteelRight As String = ab.di.avs
+        Shared ReadOnly Property StbCNode As String = Msg.NodeKindKey
+        Shared ReadOnly Property ConstBeam$ = B
+        Shared ReadOnly Property ConstItiIn$ = B
+        Shared ReadOnly Property ConstItiOut$ = B
+        Shared ReadOnly Property ConstMatawa$ = B
+        Shared ReadOnly Property ConstNull$ = B
+        Shared ReadOnly Property ConstHighLeft$ = B
+        Shared ReadOnly Property ConstHighRight$ = B
+    End Class
+    Private NotInheritable Class SBCmatch
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property ConstGirderF As String = ab.di.avh
+        Shared ReadOnly Property ConstGirderH As String = ab.di.ail
+        Shared ReadOnly Property ConstMsg2$ = B
+        Shared ReadOnly Property ConstBarName1$ = B
+        Shared ReadOnly Property Constin$ = B
+        Shared ReadOnly Property ConstOut$ = B
+    End Class
+    ''' <summary>
+    ''' The marks of the members that stand on girders without dividing them, for .27's merge and
+    ''' split (RenzokuGirder): the sections of the file's posts (StbPosts), which sit on a girder
+    ''' where a column passes through it. count is the last index; marks(0) stays blank.
+    ''' </summary>
+    Private Sub XV_Bunseki(ByRef count As Integer, ByRef marks() As String)
+        count = 0
+        ReDim marks(0)
+        marks(0) = ""
+        If StbModel.StbMembers.StbPosts Is Nothing Then Return
+        For Each post In StbModel.StbMembers.StbPosts
+            Dim name As String = ColumnSectionName(post.id_section)
+            If name = "" OrElse Array.IndexOf(marks, name, 1) > 0 Then Continue For
+            count += 1
+            ReDim Preserve marks(count)
+            marks(count) = name
+        Next
+    End Sub
+    ''' <summary>The name of the column section (RC, S, SRC or CFT) with this id; "" when none has it.</summary>
+    Private Function ColumnSectionName(ByVal id As Integer) As String
+        Dim s = StbModel.StbSections
+        If s.StbSecColumns_RC IsNot Nothing Then
+            For Each c In s.StbSecColumns_RC
+                If c.id = id Then Return c.name
+            Next
+        End If
+        If s.StbSecColumns_S IsNot Nothing Then
+            For Each c In s.StbSecColumns_S
+                If c.id = id Then Return c.name
+            Next
+        End If
+        If s.StbSecColumns_SRC IsNot Nothing Then
+            For Each c In s.StbSecColumns_SRC
+                If c.id = id Then Return c.name
+            Next
+        End If
+        If s.StbSecColumns_CFT IsNot Nothing Then
+            For Each c In s.StbSecColumns_CFT
+                If c.id = id Then Return c.name
+            Next
+        End If
+        Return ""
+    End Function
 End Module

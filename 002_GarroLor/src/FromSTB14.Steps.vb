@@ -51,9 +51,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_MATETKZS_Column_NEW()
         Throw NotJoined("TblConv_MATETKZS_Column_NEW", "no file holds it")
     End Sub
-    Private Sub TblConv_Katazai_Girder()
-        Throw NotJoined("TblConv_Katazai_Girder", "no file holds it")
-    End Sub
     Private Sub TblConv_KisoKuiConc()
         Throw NotJoined("TblConv_KisoKuiConc", "no file holds it")
     End Sub

@@ -339,7 +339,7 @@ Partial Public Module FromSTB14
                     End If
 
                     Call SetBeams()
-                    Call TblConv_Katazai_Girder()
+                    Call TransferGGGHAI14()
 
                 End If
 

@@ -37,6 +37,8 @@ Public Module StbConvert
         Public KuiKisoInputType As Integer
         Public GroupingBraceH As Integer
         Public GroupingBraceV As Integer
+        ''' <summary>1: a girder's joint lengths are corrected by the column offset at its ends (no caller sets it).</summary>
+        Public jointRecal As Integer
         ''' <summary>Which member kinds are converted, by eMatePrior/eJoints_STA index (0: off).</summary>
         Public cnvFromSTB() As Integer
     End Class

@@ -1384,7 +1384,9 @@ public partial class STBclass14
 				public string guid = "";
 				public bool isFoundation;
 				public double joint_end;
+				public double joint_end_from_axis;
 				public double joint_start;
+				public double joint_start_from_axis;
 				public string kind_structure = "";
 				public string name = "";
 				public double rotate;
@@ -1393,6 +1395,19 @@ public partial class STBclass14
 				public double thickness_ex_right;
 				public double thickness_ex_top;
 				public string type_haunch_H = "";
+				// The horizontal shift of the concrete (c) and steel (s) at the start, centre and end (l, c, r): kind and Y.
+				public int cl_Type;
+				public double cl_Y;
+				public int cc_Type;
+				public double cc_Y;
+				public int cr_Type;
+				public double cr_Y;
+				public int sl_Type;
+				public double sl_Y;
+				public int sc_Type;
+				public double sc_Y;
+				public int sr_Type;
+				public double sr_Y;
 			}
 
 			public class StbSlab
