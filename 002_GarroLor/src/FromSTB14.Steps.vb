@@ -24,23 +24,11 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    Private Sub GetKisoKanagu(ByRef cnt As Integer, ByRef rec() As FFFHAIxStructure)
-        Throw NotJoined("GetKisoKanagu", "FromSTB14.33 ReadStbFootings / FromSTB14.34 xl (footing records)")
-    End Sub
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
     Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
         Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
-    End Sub
-    Private Sub RyodangBraceVee(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodangBraceVee", "no file holds it")
-    End Sub
-    Private Sub RyodanBraceH2(ByVal f As Form, ByVal file As String, ByVal messages As List(Of String))
-        Throw NotJoined("RyodanBraceH2", "no file holds it")
-    End Sub
-    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
-        Throw NotJoined("TblConv_Matezs_Column_NEW", "FromSTB14.6 ConvertColumnSection(ColKind) (0 columns, 1 posts)?")
     End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
