@@ -70,6 +70,13 @@ Partial Public Class ConvCommon
                 AddTableRow(rows(i).Fugo, rows(i).Bkai, rows(i).Tkai)
             Next
         End Sub
+        ''' <summary>The foundation sections of a converted table (rows 1 to UBound): their marks, which carry no floors.</summary>
+        Public Shared Sub AddSecLog(rows() As FileFormat.FFFSTAxStructure)
+            If rows Is Nothing Then Return
+            For i As Integer = 1 To UBound(rows)
+                SecLogList.Add(New SecLogStructure With {.SecName = rows(i).Fugo, .SecBuzai = SecLog.SecBuzai})
+            Next
+        End Sub
         Private Shared Sub AddTableRow(mark As String, bottomFloor As Integer, topFloor As Integer)
             SecLogList.Add(New SecLogStructure With {.SecName = mark, .SecFloor = FloorLabel(bottomFloor, topFloor), .SecBuzai = SecLog.SecBuzai})
         End Sub

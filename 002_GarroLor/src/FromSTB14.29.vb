@@ -51,7 +51,7 @@ Partial Public Module FromSTB14
 
         '基礎梁
         For IndexStrip = 1 To ws.StbModel.StbSections.StbSecFoundations_RC.Count
-            If Not xk(ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, True) Then
+            If Not databaseKaishaku(ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, True) Then
                 Exit For
             End If
         Next
@@ -634,7 +634,7 @@ Partial Public Module FromSTB14
                 '基礎梁の記号が""と指定された場合はデフォルト記号を使用する。
                 staxInfo.Fugo = ab.b.aat(staxInfo.Fugo)
                 If bDifferenceEnables = True Then
-                    xk(staxInfo.Fugo, False)
+                    databaseKaishaku(staxInfo.Fugo, False)
                 End If
 
                 For Hakajus As Integer = 1 To StTekkinCount
@@ -883,7 +883,7 @@ NextSection:
         ' Trims the spare slots. With no stored records, one element remains at index 0.
         ReDim Preserve staxStruct(staxCnt)
 
-        ab.b.aat(staxStruct)
+        ConvCommon.ConvLog.AddSecLog(staxStruct)
 
         BasicTool.GaugeProgress.GaugePercent(100, wt(9))
         BasicTool.GaugeProgress.GaugePercent(100, DefAddProgressBarCaption & p_Val2MOJI)

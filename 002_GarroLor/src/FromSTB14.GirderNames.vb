@@ -161,4 +161,34 @@ Partial Public Module FromSTB14
         End If
         Return ""
     End Function
+    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions and
+    ' default-section suffix of the program (hidden texts, blank).
+    Private ReadOnly Property DefFsTitle$ = HiddenBlank
+    Private ReadOnly Property DefFsTitleY$ = HiddenBlank
+    Private ReadOnly Property DefAddProgressBarCaption$ = HiddenBlank
+    Private ReadOnly Property p_Val2MOJI$ = HiddenBlank
+    Private ReadOnly Property p_ValsbArrengeNothing$ = HiddenBlank
+    Private ReadOnly Property p_ValsbArrengeSameBar$ = HiddenBlank
+    Private ReadOnly Property p_ValsbArrengeOctagon$ = HiddenBlank
+    Private ReadOnly Property p_ValsbArrengeFoundation$ = HiddenBlank
+    Private ReadOnly Property p_Val_ValsbArrange_Angle$ = HiddenBlank
+    Private ReadOnly Property p_SIR2$ = HiddenBlank
+    Private ReadOnly Property p_SIR4$ = HiddenBlank
+    Private ReadOnly Property p_DiffSection1$ = HiddenBlank
+    Private ReadOnly Property p_DiffSection2$ = HiddenBlank
+    Private ReadOnly Property p_DiffSection3$ = HiddenBlank
+    Private ReadOnly Property p_Cp20$ = HiddenBlank
+    Private ReadOnly Property p_Cp22$ = HiddenBlank
+    Private ReadOnly Property p_DefaultDanmen$ = HiddenBlank
+    Private ReadOnly Property p_DangaZY$ = HiddenBlank
+    Private ReadOnly Property p_DangaDY$ = HiddenBlank
+    Private ReadOnly Property p_DangaZX$ = HiddenBlank
+    Private ReadOnly Property p_DangaDX$ = HiddenBlank
+    Private ReadOnly Property p_DangaNone$ = HiddenBlank
+    Private ReadOnly Property p_DangaZY_2$ = HiddenBlank
+    Private ReadOnly Property p_DangaDY_2$ = HiddenBlank
+    Private ReadOnly Property p_DangaZX_2$ = HiddenBlank
+    Private ReadOnly Property p_DangaDX_2$ = HiddenBlank
+    Private ReadOnly Property p_DangaZX_3$ = HiddenBlank
+    Private ReadOnly Property p_DangaDX_3$ = HiddenBlank
 End Module

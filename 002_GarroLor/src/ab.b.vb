@@ -180,6 +180,15 @@ Namespace ab
             Next
         End Sub
 
+        ''' <summary>
+        ''' The bars at pitch along length (mm): one at the start and one every pitch after it
+        ''' (length 1000 at 200 gives 6); 0 when the pitch or the length is not positive.
+        ''' </summary>
+        Friend Shared Function aat(ByVal length As Double, ByVal pitch As Double) As Integer
+            If pitch <= 0 OrElse length <= 0 Then Return 0
+            Return CInt(Int(length / pitch)) + 1
+        End Function
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class
