@@ -27,9 +27,6 @@ Partial Public Module FromSTB14
     Private Sub ModifyFoundKui()
         Throw NotJoined("ModifyFoundKui", "no file holds it")
     End Sub
-    Private Sub TblConv_Kabe(ByRef walls() As bq, ByRef wallCount As Integer)
-        Throw NotJoined("TblConv_Kabe", "FromSTB14.39 xk(thisWall, nb) (same parameters; .39 waits on .43 xl(memberNo, members))")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub
@@ -38,12 +35,6 @@ Partial Public Module FromSTB14
     End Sub
     Private Sub TblConv_MATETKZS_Column_NEW()
         Throw NotJoined("TblConv_MATETKZS_Column_NEW", "no file holds it")
-    End Sub
-    Private Sub TblConv_Matezs_Girder_NEW()
-        Throw NotJoined("TblConv_Matezs_Girder_NEW", "no file holds it")
-    End Sub
-    Private Sub TblConv_Katazai_Girder()
-        Throw NotJoined("TblConv_Katazai_Girder", "no file holds it")
     End Sub
     Private Sub TblConv_KisoKuiConc()
         Throw NotJoined("TblConv_KisoKuiConc", "no file holds it")
