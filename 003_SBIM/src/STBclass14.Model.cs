@@ -191,7 +191,7 @@ public partial class STBclass14
 					public double rotation;
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -303,7 +303,7 @@ public partial class STBclass14
 					public string shape = "";
 					public string strength_main = "";
 					public string strength_web = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -375,7 +375,7 @@ public partial class STBclass14
 			{
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumnClass[] StbSecSteelColumn;
-				public string direction = "";
+				public bool direction;
 				public string floor = "";
 				public int id;
 				public string kind_column = "";
@@ -386,7 +386,7 @@ public partial class STBclass14
 					public string pos = "";
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 
 				public class StbSecBaseProductClass
@@ -1001,7 +1001,7 @@ public partial class STBclass14
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumn_CFTClass[] StbSecSteelColumn_CFT;
 				public string base_type = "";
-				public double direction;
+				public bool direction;
 				public double enbedded_length;
 				public string floor = "";
 				public string guid = "";
@@ -1388,7 +1388,9 @@ public partial class STBclass14
 				public string guid = "";
 				public bool isFoundation;
 				public double joint_end;
+				public double joint_end_from_axis;
 				public double joint_start;
+				public double joint_start_from_axis;
 				public string kind_structure = "";
 				public string name = "";
 				public double rotate;
@@ -1397,6 +1399,19 @@ public partial class STBclass14
 				public double thickness_ex_right;
 				public double thickness_ex_top;
 				public string type_haunch_H = "";
+				// The horizontal shift of the concrete (c) and steel (s) at the start, centre and end (l, c, r): kind and Y.
+				public int cl_Type;
+				public double cl_Y;
+				public int cc_Type;
+				public double cc_Y;
+				public int cr_Type;
+				public double cr_Y;
+				public int sl_Type;
+				public double sl_Y;
+				public int sc_Type;
+				public double sc_Y;
+				public int sr_Type;
+				public double sr_Y;
 			}
 
 			public class StbSlab
