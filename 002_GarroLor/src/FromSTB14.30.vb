@@ -12,11 +12,11 @@ Partial Public Module FromSTB14
         Dim A As Integer = 0
         Dim SecCount As Integer = 0
 
-        BasicTool.GaugeProgress.GaugePercent(A, window_gauge_progress(9))
+        BasicTool.GaugeProgress.GaugePercent(A, wt(9))
 
         Dim MemberCount As Integer = 0
-        Dim StbHaichiID(0) As ClsHaichi
-        StbHaichiID(0) = New ClsHaichi
+        Dim StbHaichiID(0) As ConvData.GirPosInfo
+        StbHaichiID(0) = New ConvData.GirPosInfo
         Dim AxCount As Integer = 0
         Dim KouzaiKei(0) As FFFSTAxStructure
         Dim dash As FFFSTAxStructure
@@ -38,15 +38,15 @@ Partial Public Module FromSTB14
         ' Nothing is done when there are no footings and no strip footings.
         If (NumBase + NumStrip) <> 0 Then
 
-            ' Without RC foundation sections nothing is read or written, and StbHaichi keeps
+            ' Without RC foundation sections nothing is read or written, and ConvData.gGirPos keeps
             ' its previous contents.
             If StbData.StbModel.StbSections.StbSecFoundations_RC IsNot Nothing Then
 
-                ' StbHaichi holds footings in slots 1 to NumBase and strip footings after
+                ' ConvData.gGirPos holds footings in slots 1 to NumBase and strip footings after
                 ' them. Slot 0 is unused.
-                ReDim StbHaichi(NumBase + NumStrip)
+                ReDim ConvData.gGirPos(NumBase + NumStrip)
                 For i As Integer = 1 To NumBase + NumStrip
-                    StbHaichi(i) = New ClsHaichi
+                    ConvData.gGirPos(i) = New ConvData.GirPosInfo
                 Next
 
                 Dim Hensyu As Boolean = False
@@ -56,11 +56,11 @@ Partial Public Module FromSTB14
                 Dim cfu As String
                 For N1 = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC.Count
                     cfu = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).name
-                    If CheckFugo(cfu, True) = False Then
+                    If databaseKaishaku(cfu, True) = False Then
                         Exit For
                     End If
                 Next
-                ' This relies on how a VB For loop ends. If every name passes CheckFugo, N1
+                ' This relies on how a VB For loop ends. If every name passes databaseKaishaku, N1
                 ' finishes one past Count. An Exit For leaves N1 at the failing index. So ssec
                 ' is True only when no name failed. With zero sections the loop body is
                 ' skipped and N1 is 1, which is greater than 0, so ssec is also True.
@@ -73,12 +73,12 @@ Partial Public Module FromSTB14
                     dash = New FFFSTAxStructure
                     A += 1
                     ' Progress runs over the sections. For example, section 3 of 4 shows 75.
-                    BasicTool.GaugeProgress.GaugePercent(CInt(A / SecCount * 100), window_gauge_progress(9))
+                    BasicTool.GaugeProgress.GaugePercent(CInt(A / SecCount * 100), wt(9))
 
-                    Rebar = New RebarInf With {
+                    ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                         .SecID = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).id,
                         .SecName = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).name,
-                        .SecBuzai = GetSectionKind()
+                        .SecBuzai = "RC"
                     }
 
                     Dim type_x As Integer = -1
@@ -150,7 +150,7 @@ Partial Public Module FromSTB14
                     ' This is the default designation. It is replaced for piles at the start
                     ' of the pile branch and reset for continuous footings at the start of the
                     ' continuous branch.
-                    Dim sFugo_Base As String = GetFound()
+                    Dim sFugo_Base As String = DefFsTitle
                     Dim SameFugo As Boolean = False
                     Dim StbID As Integer = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).id
                     Dim NumRyou As Integer = 1
@@ -296,10 +296,10 @@ Partial Public Module FromSTB14
 
                                 ' StbHaichiID is 1-based; slot 0 is a placeholder.
                                 ' STBHaichiInd keeps the zero-based footing index so it can be
-                                ' mapped back to StbHaichi later.
+                                ' mapped back to ConvData.gGirPos later.
                                 MemberCount += 1
                                 ReDim Preserve StbHaichiID(MemberCount)
-                                StbHaichiID(MemberCount) = New ClsHaichi With {
+                                StbHaichiID(MemberCount) = New ConvData.GirPosInfo With {
                                     .STBHaichiInd = N2 - 1,
                                     .STBSectionID = StbID,
                                     .DefST = 0,
@@ -405,11 +405,11 @@ Partial Public Module FromSTB14
                     End If
 
                     If SS7PileCnt > 0 Then
-                        sFugo_Base = GetFound()
+                        sFugo_Base = DefFsTitle
                         ' The DXY designation depends on which plan dimension is larger. Equal
-                        ' sizes keep GetFound.
+                        ' sizes keep DefFsTitle.
                         If DimY > DimX Then
-                            sFugo_Base = GetB()
+                            sFugo_Base = DefFsTitleY
                         End If
 
                         ' Type 2 marks a pile foundation. CX, CY, STE and GRI are fixed
@@ -492,13 +492,13 @@ Partial Public Module FromSTB14
                         ' 0.1 above a multiple rounds down to it.
                         Dim_5 = Int((DimX + 4.9) / 5) * 5
                         Dim_6 = Int((DimY + 4.9) / 5) * 5
-                        sFugo_Base = GetFound()
+                        sFugo_Base = DefFsTitle
 
                         ' A continuous section with no placements is still registered, with an
                         ' error message, width Dim_5 and length 0.
                         If MemberCount = 0 Then
-                            Rebar.SecErrorMes = GetMsg9()
-                            Haribon(0)
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeFoundation
+                            ConvCommon.ConvLog.AddSecLog(0)
                             dash = New FFFSTAxStructure With {
                             .Fugo = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).name,
                             .Type = 1,
@@ -522,14 +522,14 @@ Partial Public Module FromSTB14
                             Dim nodeJ As Integer = StbData.StbModel.StbMembers.StbStrip_Footings(De).idNode_end
                             Dim nodeI As Integer = StbData.StbModel.StbMembers.StbStrip_Footings(De).idNode_start
 
-                            Dim nJ As Integer = NodeNoSaki(nodeJ)
-                            Dim nI As Integer = NodeNoSaki(nodeI)
-                            ' NodeNoSaki returns -1 for an unknown node. That placement is
+                            Dim nJ As Integer = NodeIndexTable(nodeJ)
+                            Dim nI As Integer = NodeIndexTable(nodeI)
+                            ' NodeIndexTable returns -1 for an unknown node. That placement is
                             ' skipped and its length stays 0.
                             If nI <> -1 AndAlso
                                 nJ <> -1 Then
                                 ' ストリップ底盤の中心線を求める
-                                Call kscalc(De + 1, nI, nJ, XX1, XX2, XX3, XX4, YY1, YY2)
+                                Call kyi(De + 1, nI, nJ, XX1, XX2, XX3, XX4, YY1, YY2)
 
                                 Dim posX1 As Double = StbData.StbModel.StbNodes(nI).x + XX1
                                 Dim PosY1 As Double = StbData.StbModel.StbNodes(nI).y + XX2
@@ -588,19 +588,19 @@ Partial Public Module FromSTB14
                                 For N9 As Integer = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect.Count
                                     If StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1) Is Nothing Then Continue For
                                     Select Case StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).pos
-                                        Case GetDimXY_item2()
+                                        Case p_DangaZY
                                             dash.UKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).D
                                             dash.UKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).count
-                                        Case GetDimXY_item2_under()
+                                        Case p_DangaDY
                                             dash.DKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).D
                                             dash.DKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).count
-                                        Case GetDimXY_item1()
+                                        Case p_DangaZX
                                             dash.UKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).D
                                             dash.UKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).count
-                                        Case GetDimXY_item1_under()
+                                        Case p_DangaDX
                                             dash.DKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).D
                                             dash.DKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecRect(N9 - 1).count
-                                        Case GetDimNone()
+                                        Case p_DangaNone
                                     End Select
                                 Next
                             Case 2
@@ -608,19 +608,19 @@ Partial Public Module FromSTB14
                                 For N9 As Integer = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle.Count
                                     If StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1) Is Nothing Then Continue For
                                     Select Case StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).pos
-                                        Case GetDimXAxis()
+                                        Case p_DangaZY_2
                                             dash.UKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).D
                                             dash.UKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).count
-                                        Case GetDimXAxis_under()
+                                        Case p_DangaDY_2
                                             dash.DKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).D
                                             dash.DKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).count
-                                        Case GetDimXAxis_1()
+                                        Case p_DangaZX_2
                                             dash.UKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).D
                                             dash.UKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).count
-                                        Case GetDimXAxis_1_under()
+                                        Case p_DangaDX_2
                                             dash.DKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).D
                                             dash.DKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecTriangle(N9 - 1).count
-                                        Case GetDimNone()
+                                        Case p_DangaNone
                                     End Select
                                 Next
                             Case 3
@@ -628,19 +628,19 @@ Partial Public Module FromSTB14
                                 For N9 As Integer = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay.Count
                                     If StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1) Is Nothing Then Continue For
                                     Select Case StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).pos
-                                        Case GetDimXAxis()
+                                        Case p_DangaZY_2
                                             dash.UKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).D
                                             dash.UKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).count
-                                        Case GetDimXAxis_under()
+                                        Case p_DangaDY_2
                                             dash.DKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).D
                                             dash.DKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).count
-                                        Case GetDimXAxis_2()
+                                        Case p_DangaZX_3
                                             dash.UKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).D
                                             dash.UKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).count
-                                        Case GetDimXAxis_2_under()
+                                        Case p_DangaDX_3
                                             dash.DKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).D
                                             dash.DKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecThreeWay(N9 - 1).count
-                                        Case GetDimNone()
+                                        Case p_DangaNone
                                     End Select
                                 Next
                             Case 4
@@ -649,14 +649,14 @@ Partial Public Module FromSTB14
                                 For N9 As Integer = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous.Count
                                     If StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1) Is Nothing Then Continue For
                                     Select Case StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).pos
-                                        Case GetDimXAxis()
+                                        Case p_DangaZY_2
                                             pitch = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).pitch
                                             ' The number of bars at this pitch is worked out per
                                             ' placement from its own length. Element 1 fills
                                             ' YNUM now, and each placement's own count is
                                             ' applied in the registration loop.
                                             For i As Integer = 1 To MemberCount
-                                                iYUM(i) = AngoPichNum(dLength_Rylm(i), pitch)
+                                                iYUM(i) = ab.b.aat(dLength_Rylm(i), pitch)
                                             Next i
                                             dash.UKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).D
                                             ' The count is taken only when the pitch is
@@ -666,23 +666,23 @@ Partial Public Module FromSTB14
                                             If pitch > 0.0 And dash.UKIN.YKEI <> "" And MemberCount > 0 Then
                                                 dash.UKIN.YNUM = iYUM(1)
                                             End If
-                                        Case GetDimXAxis_under()
+                                        Case p_DangaDY_2
                                             pitch = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).pitch
                                             For i As Integer = 1 To MemberCount
-                                                iYDM(i) = AngoPichNum(dLength_Rylm(i), pitch)
+                                                iYDM(i) = ab.b.aat(dLength_Rylm(i), pitch)
                                             Next i
                                             dash.DKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).D
                                             If pitch > 0.0 And dash.DKIN.YKEI <> "" And MemberCount > 0 Then
                                                 dash.DKIN.YNUM = iYDM(1)
                                             End If
-                                        Case GetDimXAxis_1()
+                                        Case p_DangaZX_2
                                             dash.UKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).D
                                             If dash.UKIN.TKEI <> "" Then dash.UKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).count
 
-                                        Case GetDimXAxis_1_under()
+                                        Case p_DangaDX_2
                                             dash.DKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).D
                                             If dash.DKIN.TKEI <> "" Then dash.DKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecContinuous(N9 - 1).count
-                                        Case GetDimNone()
+                                        Case p_DangaNone
                                     End Select
                                 Next
                             Case 5
@@ -690,19 +690,19 @@ Partial Public Module FromSTB14
                                 For N9 As Integer = 1 To StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType.Count
                                     If StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1) Is Nothing Then Continue For
                                     Select Case StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).pos
-                                        Case GetDimXY_item2()
+                                        Case p_DangaZY
                                             dash.UKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).D
                                             dash.UKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).count
-                                        Case GetDimXY_item2_under()
+                                        Case p_DangaDY
                                             dash.DKIN.YKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).D
                                             dash.DKIN.YNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).count
-                                        Case GetDimXY_item1()
+                                        Case p_DangaZX
                                             dash.UKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).D
                                             dash.UKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).count
-                                        Case GetDimXY_item1_under()
+                                        Case p_DangaDX
                                             dash.DKIN.TKEI = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).D
                                             dash.DKIN.TNUM = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).StbSecBar_Arrangement.StbSecSirType(N9 - 1).count
-                                        Case GetDimNone()
+                                        Case p_DangaNone
                                     End Select
                                 Next
                         End Select
@@ -719,27 +719,27 @@ Partial Public Module FromSTB14
                         ' With the global hakama flag set, the top bar counts copy the bottom
                         ' counts and both top diameters use Hakama_KEI. This overrides
                         ' whatever the arrangement gave for UKIN.
-                        If hakama_size.Hakama_Flag = 1 Then
+                        If ConvData.ConvSettings.Hakama_Flag = 1 Then
                             dash.UKIN.TNUM = dash.DKIN.TNUM
                             dash.UKIN.YNUM = dash.DKIN.YNUM
-                            dash.UKIN.TKEI = hakama_size.Hakama_KEI
-                            dash.UKIN.YKEI = hakama_size.Hakama_KEI
+                            dash.UKIN.TKEI = ConvData.ConvSettings.Hakama_KEI
+                            dash.UKIN.YKEI = ConvData.ConvSettings.Hakama_KEI
                         End If
 
                         ' The level kind and start level are derived from all placements of
                         ' this section.
-                        Call z1GetSYURUI(MemberCount, StbHaichiID, Kei, StartLevel)
+                        Call xk(MemberCount, StbHaichiID, Kei, StartLevel)
 
                         ' The level kind is stored as text.
                         dash.KSOU = CStr(Kei)
                         dash.KLVL = StartLevel
 
                         ' The converted name is what is compared, suffixed and stored. When
-                        ' every source name passed CheckFugo, the final name is also
-                        ' registered through CheckFugo with False.
-                        dash.Fugo = ConvAorU(dash.Fugo)
+                        ' every source name passed databaseKaishaku, the final name is also
+                        ' registered through databaseKaishaku with False.
+                        dash.Fugo = ab.b.aat(dash.Fugo)
                         If ssec Then
-                            CheckFugo(dash.Fugo, False)
+                            databaseKaishaku(dash.Fugo, False)
                         End If
 
                         ' 配置IDに反映する
@@ -753,7 +753,7 @@ Partial Public Module FromSTB14
                         RecErrCount = 0
                         IsSame = False
                         sFugo = dash.Fugo
-                        Rebar.SecErrorMes = ""
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                         ' RebarRyou is 1-based. A non-continuous section gives exactly one
                         ' record under one name.
                         ReDim RebarRyou(1)
@@ -858,7 +858,7 @@ Partial Public Module FromSTB14
                                     ' give a, b, c in turn. RecErrCount is reset to 0 once per
                                     ' section, before the placement loop, so placements of one
                                     ' continuous section keep counting on.
-                                    Rebar.SecErrorMes = GetMsgSameFugo1() & sFugo & GetMsgSameFugo2() & sFugo & Chr(97 + RecErrCount)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = p_Cp22 & sFugo & p_Cp20 & sFugo & Chr(97 + RecErrCount)
                                     dash.Fugo = sFugo & Chr(97 + RecErrCount)
                                     If type_x = 5 Then
                                         StbHaichiID(RyouCnt).DefFugo = dash.Fugo
@@ -871,14 +871,14 @@ Partial Public Module FromSTB14
                                 End If
                             Next
 
-                            ' Any clash message left in Rebar.SecErrorMes is reported here,
+                            ' Any clash message left in ConvCommon.ConvLog.SecLog.SecErrorMes is reported here,
                             ' once per placement record.
-                            If Rebar.SecErrorMes <> "" Then
-                                Haribon(0)
+                            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
                             If sErrorMes <> "" Then
-                                Rebar.SecErrorMes = sErrorMes
-                                Haribon(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = sErrorMes
+                                ConvCommon.ConvLog.AddSecLog(0)
                             End If
 
                             If NumSugi = 0 AndAlso (dash.KEI > 0.0 And dash.Type >= 10) Then
@@ -985,7 +985,7 @@ dddd:
                         For N9 As Integer = 1 To NumStrip
                             For N2 As Integer = 1 To MemberCount
                                 If N9 - 1 = StbHaichiID(N2).STBHaichiInd Then
-                                    StbHaichi(NumBase + N9) = New ClsHaichi With {
+                                    ConvData.gGirPos(NumBase + N9) = New ConvData.GirPosInfo With {
                                     .STBHaichiInd = StbHaichiID(N2).STBHaichiInd,
                                     .STBSectionID = StbHaichiID(N2).STBSectionID,
                                     .DefFugo = StbHaichiID(N2).DefFugo,
@@ -998,14 +998,14 @@ dddd:
                             Next N2
                         Next N9
                     Else
-                        ' This copies placement data into StbHaichi at the 1-based slot
+                        ' This copies placement data into ConvData.gGirPos at the 1-based slot
                         ' matching the zero-based footing index. For example, STBHaichiInd 0
                         ' goes to slot 1. Footings not placed under this section keep the
                         ' objects from earlier passes.
                         For N9 As Integer = 1 To NumBase
                             For N2 As Integer = 1 To MemberCount
                                 If N9 - 1 = StbHaichiID(N2).STBHaichiInd Then
-                                    StbHaichi(N9) = New ClsHaichi With {
+                                    ConvData.gGirPos(N9) = New ConvData.GirPosInfo With {
                                     .STBHaichiInd = StbHaichiID(N2).STBHaichiInd,
                                     .STBSectionID = StbHaichiID(N2).STBSectionID,
                                     .DefFugo = StbHaichiID(N2).DefFugo,
@@ -1025,10 +1025,10 @@ dddd:
                 ' 0 remains the unused placeholder.
                 ReDim Preserve KouzaiKei(AxCount)
 
-                Haribon(KouzaiKei)
+                ConvCommon.ConvLog.AddSecLog(KouzaiKei)
 
-                BasicTool.GaugeProgress.GaugePercent(100, window_gauge_progress(9))
-                BasicTool.GaugeProgress.GaugePercent(100, GetMsg7())
+                BasicTool.GaugeProgress.GaugePercent(100, wt(9))
+                BasicTool.GaugeProgress.GaugePercent(100, (DefAddProgressBarCaption & p_Val2MOJI))
 
                 Dim dbAccess As DB = New DB(BasicTool.JobFile, "")
                 Dim n1002 As Integer = 0
@@ -1037,14 +1037,14 @@ dddd:
                 ' are not set.
                 n1002 = dbAccess.WriteFFFSTA(KouzaiKei, False)
                 If n1002 <> 0 Then
-                    errmsg.Add(dbAccess.GetErrorMsg(n1002))
+                    ConvCommon.ConvLog.ErrorList.Add(dbAccess.GetErrorMsg(n1002))
                     Exit Sub
                 End If
 
                 ' The step flags are set only when at least one section record was built.
                 If AxCount > 0 Then
-                    SetStepFlag(1311, 1)
-                    SetStepFlag(1310, 1)
+                    AddMENUONOFF(1311, 1)
+                    AddMENUONOFF(1310, 1)
                 End If
             End If
         End If

@@ -39,9 +39,6 @@ Partial Public Module FromSTB14
     Private Sub TblConv_KisoKuiConc()
         Throw NotJoined("TblConv_KisoKuiConc", "no file holds it")
     End Sub
-    Private Sub TblConv_FFFstaSS7()
-        Throw NotJoined("TblConv_FFFstaSS7", "no file holds it")
-    End Sub
     Private Sub TblConv_FFFstaWW7()
         Throw NotJoined("TblConv_FFFstaWW7", "no file holds it")
     End Sub

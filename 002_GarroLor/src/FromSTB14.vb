@@ -358,12 +358,12 @@ Partial Public Module FromSTB14
                             Call TblConv_KisoKuiConc()
 
                         Else
-                            Call TblConv_FFFstaSS7()
+                            Call ReadFoundations()
 
                         End If
 
                     Else
-                        Call TblConv_FFFstaSS7()
+                        Call ReadFoundations()
 
                     End If
 

@@ -75,6 +75,8 @@ Public Module StbConvert
             Public STBKaikoNo As Integer
             Public Rot As Double
             Public Colmirror As Integer
+            ''' <summary>A footing's direction in the file (StbFooting direction, 0 to 7).</summary>
+            Public Direction As Integer
         End Class
         ''' <summary>The placed members of the kind being converted, 1-based in the file's member order.</summary>
         Public Shared gGirPos() As GirPosInfo

@@ -1536,6 +1536,8 @@ public partial class STBclass14
 				public int idNode;
 				public int id_section;
 				public double length_all;
+				public double length_foot;
+				public double length_head;
 				public double level_top;
 				public double offset_X;
 				public double offset_Y;
