@@ -7,37 +7,33 @@ Imports GarroLor.FileFormat
 Partial Public Module FromSTB14
 
     ''' <summary>
-    ''' The slab-section conversion's names. The bar positions (ZRebarDist_*) are the pos values of
-    ''' ST-Bridge 1.4's slab bar arrangements, each named by the slot it fills (STBclass14 reads the
-    ''' same values for precast slabs); the two of StbSec1Way_Slab_2 whose 1.4 spelling the names do
-    ''' not give, the deck product kinds, and the program's own marks, kinds and messages are hidden
-    ''' texts: the blank placeholder.
+    ''' The slab-section conversion's names. The bar positions (ZRebarDist_*) are compared with the
+    ''' pos of the file's slab bar arrangements, but their names do not state which ST-Bridge value
+    ''' each is; like the deck product kinds and the program's own marks, kinds and messages they
+    ''' are hidden texts: the blank placeholder.
     ''' </summary>
     Private NotInheritable Class LeClassFromSTB14
         Inherits Global.Queries.HiddenTable
-        ' StbSecStandard_Slab: short and long direction, top and bottom, column strip, middle strip end and centre.
-        Shared ReadOnly Property ZRebarDist_MaxUp$ = "SHORT_TOP_COLUMN"
-        Shared ReadOnly Property ZRebarDist_MidUp$ = "SHORT_TOP_MID_END"
-        Shared ReadOnly Property ZRebarDist_CtrUp$ = "SHORT_TOP_MID_CENTER"
-        Shared ReadOnly Property ZRebarDist_MaxDn$ = "SHORT_BOTTOM_COLUMN"
-        Shared ReadOnly Property ZRebarDist_MidDn$ = "SHORT_BOTTOM_MID_END"
-        Shared ReadOnly Property ZRebarDist_CtrDn$ = "SHORT_BOTTOM_MID_CENTER"
-        Shared ReadOnly Property ZRebarDist_SideUp$ = "LONG_TOP_COLUMN"
-        Shared ReadOnly Property ZRebarDist_MidSideUp$ = "LONG_TOP_MID_END"
-        Shared ReadOnly Property ZRebarDist_CtrSideUp$ = "LONG_TOP_MID_CENTER"
-        Shared ReadOnly Property ZRebarDist_SideDn$ = "LONG_BOTTOM_COLUMN"
-        Shared ReadOnly Property ZRebarDist_MidSideDn$ = "LONG_BOTTOM_MID_END"
-        Shared ReadOnly Property ZRebarDist_CtrSideDn$ = "LONG_BOTTOM_MID_CENTER"
-        ' StbSec2Way_Slab.
-        Shared ReadOnly Property ZRebarDist_ReberDekiagari$ = "SHORT_TOP"
-        Shared ReadOnly Property ZRebarDist_Up$ = "SHORT_BOTTOM"
-        Shared ReadOnly Property ZRebarDist_KatakoUp$ = "LONG_TOP"
-        Shared ReadOnly Property ZRebarDist_KatakoDn$ = "LONG_BOTTOM"
-        ' StbSec1Way_Slab(_1), whose transverse bars StbSec1Way_Slab_2 shares.
-        Shared ReadOnly Property ZRebarDist_UpDekiagari$ = "MAIN_TOP"
-        Shared ReadOnly Property ZRebarDist_Down$ = "MAIN_BOTTOM"
-        Shared ReadOnly Property ZRebarDist_UpperServant$ = "TRANSVERS_TOP"
-        Shared ReadOnly Property ZRebarDist_LowerServant$ = "TRANSVERS_BOTTOM"
+        Shared ReadOnly Property ZRebarDist_MaxUp$ = B
+        Shared ReadOnly Property ZRebarDist_MidUp$ = B
+        Shared ReadOnly Property ZRebarDist_CtrUp$ = B
+        Shared ReadOnly Property ZRebarDist_MaxDn$ = B
+        Shared ReadOnly Property ZRebarDist_MidDn$ = B
+        Shared ReadOnly Property ZRebarDist_CtrDn$ = B
+        Shared ReadOnly Property ZRebarDist_SideUp$ = B
+        Shared ReadOnly Property ZRebarDist_MidSideUp$ = B
+        Shared ReadOnly Property ZRebarDist_CtrSideUp$ = B
+        Shared ReadOnly Property ZRebarDist_SideDn$ = B
+        Shared ReadOnly Property ZRebarDist_MidSideDn$ = B
+        Shared ReadOnly Property ZRebarDist_CtrSideDn$ = B
+        Shared ReadOnly Property ZRebarDist_ReberDekiagari$ = B
+        Shared ReadOnly Property ZRebarDist_Up$ = B
+        Shared ReadOnly Property ZRebarDist_KatakoUp$ = B
+        Shared ReadOnly Property ZRebarDist_KatakoDn$ = B
+        Shared ReadOnly Property ZRebarDist_UpDekiagari$ = B
+        Shared ReadOnly Property ZRebarDist_Down$ = B
+        Shared ReadOnly Property ZRebarDist_UpperServant$ = B
+        Shared ReadOnly Property ZRebarDist_LowerServant$ = B
         Shared ReadOnly Property ZRebarDist_CantiDekiagari$ = B
         Shared ReadOnly Property ZRebarDist_UpperAwayFromSupport1$ = B
         Shared ReadOnly Property ZDeckShashinCheck$ = B
