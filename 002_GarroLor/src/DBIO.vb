@@ -85,7 +85,7 @@ Partial Public Class DB
         If AutoAccess Then Open()
         ' The assignment replaces the array, so its bound comes from DefaultDataSet, not from the
         ' 57 above. The same holds for the ReDim before each fallback.
-        cprmr = DefaultDataSet.cprmrHighBar() 'データセットで標準データをコピーする。
+        cprmr = DefaultDataSet.ib() 'データセットで標準データをコピーする。
         J = GetRecordNumber(Queries.SqlQueryText.TblHighBar, "")
         ' No counted rows is not an error, and the defaults are returned with 0.
         If J < 1 Then
@@ -276,7 +276,7 @@ Partial Public Class DB
         Dim writeflag As Boolean = False
         If DBname = "" Or DBname.Contains(Queries.SqlQueryText.sufBackup) = False Then DBname = BasicTool.TableFile
         If AutoAccess Then Open()
-        cprmr = DefaultDataSet.cprmrKozai() 'データセットで標準データをコピーする。
+        cprmr = DefaultDataSet.jxr() 'データセットで標準データをコピーする。
         J = GetRecordNumber(Queries.SqlQueryText.TblKozai, "")
         If J < 1 Then
             If AutoAccess Then Close()

@@ -109,15 +109,16 @@ Partial Public Module FromSTB14
 
     ''' <summary>
     ''' The steel grades (KOZAI) and high-strength bars (HIGHBAR) the member steps number and look
-    ''' up: a new job holds none, so they start from the system table's, and are then written with
-    ''' the job (g_HasKozai_asParts, g_HasHighBar_asParts).
+    ''' up: a new job holds none, so they start from the system table's (DB.ReadTblKozai and
+    ''' ReadTblHighBar, the program's defaults where the table has none), and are then written with
+    ''' the job (g_HasKozai_asParts, g_HasHighBar_asParts). A failed read is reported.
     ''' </summary>
     Private Sub JobData2SystemTable()
         Dim tbl As New DB(TableFile, "")
         Dim ret As Integer
         If UBound(g_aryKozai) < 1 Then
             Dim grades() As KOZAIxStructure = {New KOZAIxStructure}
-            ret = tbl.ReadKOZAI(grades)
+            ret = tbl.ReadTblKozai(grades)
             If ret <> DB_ERR_OK Then
                 g_strErrMsg.Add(tbl.GetErrorMsg(ret))
             ElseIf UBound(grades) > 0 Then
@@ -127,7 +128,7 @@ Partial Public Module FromSTB14
         End If
         If UBound(g_aryHighQualityBar) < 1 Then
             Dim bars() As HIGHBARxStructure = {New HIGHBARxStructure}
-            ret = tbl.ReadHIGHBAR(bars)
+            ret = tbl.ReadTblHighBar(bars)
             If ret <> DB_ERR_OK Then
                 g_strErrMsg.Add(tbl.GetErrorMsg(ret))
             ElseIf UBound(bars) > 0 Then
