@@ -396,4 +396,13 @@ Partial Public Class DB
         Return lResult
     End Function
 
+    ''' <summary>
+    ''' The column-base table of one kind: the common one (TblColumnBase, ReadTblColumnBase) or the
+    ''' user's own list beside it (ReadColumnBase), read from this DB's file.
+    ''' </summary>
+    Friend Function ReadTblColumnBase(ByRef rdata() As FileFormat.ColumnBasexStructure, ByVal kind As FromSTB14.Kouhou) As Integer
+        If kind = FromSTB14.Kouhou.User Then Return ReadColumnBase(rdata)
+        Return ReadTblColumnBase(rdata)
+    End Function
+
 End Class

@@ -56,10 +56,3 @@ Partial Public Module FromSTB14
     End Sub
 
 End Module
-
-Partial Public Class DB
-    ''' <summary>The column-base table of one kind (the common or the user's): which table each kind reads no file shows.</summary>
-    Friend Function ReadTblColumnBase(ByRef rdata() As FileFormat.ColumnBasexStructure, ByVal kind As FromSTB14.Kouhou) As Integer
-        Throw New NotImplementedException("ReadTblColumnBase(" & kind.ToString() & "): no file holds it")
-    End Function
-End Class
