@@ -1,8 +1,9 @@
 Option Strict Off
 Option Explicit On
 
-' What the column and beam section conversion (FromSTB14.6, .10, .11, .13, .20, .43, .44, .46) calls
-' and no file holds: the order of the section tables.
+' What the column, beam and brace section conversion (FromSTB14.6, .8-.11, .13, .20, .35, .43, .44,
+' .46) calls and no file holds: a girder's default web bars, the column step, the order of the
+' section tables, the brace table in memory, and the texts of these steps.
 Partial Public Module FromSTB14
 
     ''' <summary>
