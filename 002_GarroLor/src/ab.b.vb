@@ -139,15 +139,15 @@ Namespace ab
         End Function
 
         ''' <summary>
-        ''' True when the direction (dx2, dy2, dz2) turns away from (dx1, dy1, dz1) by more than
-        ''' tolerance degrees (a zero-length direction has none and counts as turned): two girder
-        ''' pieces that do not turn lie on one line.
+        ''' True when the line along (dx2, dy2, dz2) slopes away from the line along (dx1, dy1, dz1)
+        ''' by more than tolerance degrees, whichever way each runs (a zero-length direction has no
+        ''' line and counts as sloping away): two girder pieces that do not slope away lie on one line.
         ''' </summary>
         Friend Shared Function aat(ByVal dx1 As Double, ByVal dy1 As Double, ByVal dz1 As Double, ByVal dx2 As Double, ByVal dy2 As Double, ByVal dz2 As Double, ByVal tolerance As Double) As Boolean
             Dim l1 As Double = Math.Sqrt(dx1 * dx1 + dy1 * dy1 + dz1 * dz1)
             Dim l2 As Double = Math.Sqrt(dx2 * dx2 + dy2 * dy2 + dz2 * dz2)
             If l1 = 0 OrElse l2 = 0 Then Return True
-            Dim c As Double = Math.Max(-1.0, Math.Min(1.0, (dx1 * dx2 + dy1 * dy2 + dz1 * dz2) / (l1 * l2)))
+            Dim c As Double = Math.Min(1.0, Math.Abs(dx1 * dx2 + dy1 * dy2 + dz1 * dz2) / (l1 * l2))
             Return Math.Acos(c) * 180 / Math.PI > tolerance
         End Function
 

@@ -191,7 +191,7 @@ public partial class STBclass14
 					public double rotation;
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -303,7 +303,7 @@ public partial class STBclass14
 					public string shape = "";
 					public string strength_main = "";
 					public string strength_web = "";
-					public double wood;
+					public string wood = "";
 				}
 			}
 
@@ -386,7 +386,7 @@ public partial class STBclass14
 					public string pos = "";
 					public string shape = "";
 					public string strength_main = "";
-					public double wood;
+					public string wood = "";
 				}
 
 				public class StbSecBaseProductClass

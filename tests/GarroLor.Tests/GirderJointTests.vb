@@ -111,3 +111,65 @@ Public Class GirderJointTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The girder steps of the ST-Bridge 1.4 import on the test frame, after the set-up steps
+''' OnStb14Clicked runs before them (the grid, the file's nodes on it): what they compute before the
+''' job-file writes that need the hidden SQL.
+''' </summary>
+<Collection("JobData")>
+Public Class GirderStepTests
+    Implements IDisposable
+
+    Private ReadOnly work As String = Path.Combine(Path.GetTempPath(), "garrolor-girders-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private Shared ReadOnly Frame As String = Path.Combine(AppContext.BaseDirectory, "Data", "TwoStoryFrame14.stb")
+
+    Public Sub New()
+        Directory.CreateDirectory(work)
+        BasicTool.MyWork = work
+        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = Frame, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
+        Dim model As New STBclass14
+        Assert.Equal("", model.ReadFile(Frame))
+        Field("stb14").SetValue(Nothing, model)
+        FromSTB14.g_strErrMsg = New List(Of String)
+        ConvCommon.ConvLog.ErrorList.Clear()
+        ConvCommon.ConvLog.SecLogList.Clear()
+        JobData.JobDataInitialize()
+        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
+        Run("SetGaugeTitleArray")
+        Run("ReadEotSystem01")
+        Run("ReadEtTblcolumnbase")
+        JobData.KEI002 = New FileFormat.KEI002xStructure With {.Xspan = {0, 6000.0}, .Yspan = {0, 5000.0}, .Zspan = {0, 3500.0, 3500.0}}
+        Run("InitConvertData")
+        Run("SetJikuConvert")
+        Run("SetGaugeTitleConvert")
+        ' The job's steel table as the material steps leave it (empty).
+        FromSTB14.g_aryKozai = {New FileFormat.KOZAIxStructure}
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(work, True)
+    End Sub
+
+    Private Shared Function Field(name As String) As FieldInfo
+        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static)
+    End Function
+
+    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
+        Return GetType(FromSTB14).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(Nothing, args)
+    End Function
+
+    <Fact>
+    Public Sub TheSectionStepGivesEachGirderTheRowOfItsSection()
+        ' As OnStb14Clicked's girder step (TblConv_Matezs_Girder_NEW): RC sections, then S, then SRC.
+        Run("SetBeams")
+        ' Girders 51 and 52 (RC section 201, floor 2) take row 1, G1, as RC; 53 and 54 (S section 202
+        ' on the roof) row 2, SG1, as S. Slot 0 stays blank.
+        Dim placed = StbConvert.ConvData.gGirPos
+        Assert.Equal({"0:201:G1:1:1", "1:201:G1:1:1", "2:202:SG1:2:2", "3:202:SG1:2:2"},
+                     placed.Skip(1).Select(Function(g) g.STBHaichiInd & ":" & g.STBSectionID & ":" & g.DefFugo & ":" & g.DefSectionNo & ":" & g.DefST).ToArray())
+        ' The section list of the log: each row once, with the floors its girders stand on.
+        Assert.Equal({"G1/2", "SG1/3"}, ConvCommon.ConvLog.SecLogList.Select(Function(r) r.SecName & "/" & r.SecFloor).ToArray())
+    End Sub
+
+End Class
