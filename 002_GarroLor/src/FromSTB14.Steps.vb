@@ -24,20 +24,11 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    Private Sub ModifyFoundKui()
-        Throw NotJoined("ModifyFoundKui", "no file holds it")
-    End Sub
     Private Sub TblConv_ColumnPrtMark()
         Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
     End Sub
-    Private Sub TblConv_Katazai_Column_Syuku()
-        Throw NotJoined("TblConv_Katazai_Column_Syuku", "no file holds it")
-    End Sub
     Private Sub TblConv_MATETKZS_Column_NEW()
         Throw NotJoined("TblConv_MATETKZS_Column_NEW", "no file holds it")
-    End Sub
-    Private Sub TblConv_KisoKuiConc()
-        Throw NotJoined("TblConv_KisoKuiConc", "no file holds it")
     End Sub
     Private Sub TblConv_FFFstaWW7()
         Throw NotJoined("TblConv_FFFstaWW7", "no file holds it")

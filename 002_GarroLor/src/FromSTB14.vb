@@ -306,7 +306,7 @@ Partial Public Module FromSTB14
 
                     Call TblConv_Matezs_Column_NEW(0)
                     Call TblConv_ColumnPrtMark()
-                    Call TblConv_Katazai_Column_Syuku()
+                    Call CopyFoundationColumns()
                     Call TblConv_Matezs_Column_NEW(1)
 
                     Call TblConv_MATETKZS_Column_NEW()
@@ -355,7 +355,7 @@ Partial Public Module FromSTB14
                     If output = EotHndl Then
 
                         If g_ImportParam.KuiKisoInputType = 0 Then
-                            Call TblConv_KisoKuiConc()
+                            Call pFoundationsSectionsRC()
 
                         Else
                             Call ReadFoundations()
@@ -386,7 +386,7 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    Call ModifyFoundKui()
+                    Call BuildPileSchedule()
 
                 End If
 

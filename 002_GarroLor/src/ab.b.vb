@@ -189,6 +189,17 @@ Namespace ab
             Return CInt(Int(length / pitch)) + 1
         End Function
 
+        ''' <summary>
+        ''' Records a pile row of the pile schedule (FromSTB14.31) in the section list of the log, as
+        ''' the other section steps record their rows: its footing mark, and where a column's row
+        ''' shows its floors, the pile's two diameters (one when they are equal, a straight pile).
+        ''' </summary>
+        Friend Shared Sub aat(ByVal dia1 As Double, ByVal dia2 As Double, ByVal row As FileFormat.KUISTAxStructure)
+            Dim size As String = CStr(dia1)
+            If dia2 <> dia1 Then size &= ab.di.ϊ() & CStr(dia2)
+            ConvCommon.ConvLog.SecLogList.Add(New ConvCommon.ConvLog.SecLogStructure With {.SecName = row.Fugo, .SecFloor = size, .SecBuzai = ConvCommon.ConvLog.SecLog.SecBuzai})
+        End Sub
+
         ''' <summary>The number format of offsets written to the placement tables (hidden text).</summary>
         Shared ReadOnly Property aan$ = B
     End Class
