@@ -229,7 +229,11 @@ Partial Public Module FromSTB14
     ''' <summary>ST-Bridge 1.4 story kind of a basement floor (StbStory kind).</summary>
     Private Const STBKIND_CHIKA As String = "BASEMENT"
 
-    ''' <summary>The slots of ConvOption.cnvFromSTB: which member kinds are converted.</summary>
+    ''' <summary>
+    ''' The slots of ConvOption.cnvFromSTB: which member kinds are converted. The steps each slot
+    ''' runs name the kind where the slot's name does not: Wall_Foundation the beams (StbBeams),
+    ''' Shear_Wall the walls, Wall the slabs.
+    ''' </summary>
     Private Enum eMatePrior
         Column = 1
         Girder = 2

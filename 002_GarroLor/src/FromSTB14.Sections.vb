@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ' What the column, beam and brace section conversion (FromSTB14.6, .8-.11, .13, .20, .35, .43, .44,
-' .46) calls and no file holds: a girder's default web bars, the column step, the order of the
+' .46) calls and no file holds: a girder's default web bars, the order of the
 ' section tables, the brace table in memory, and the texts of these steps.
 Partial Public Module FromSTB14
 
@@ -28,21 +28,6 @@ Partial Public Module FromSTB14
     ''' (corner) steel (FromSTB14.8): a switch the conversion tests and no file sets (False).
     ''' </summary>
     Private ColSumiJointCheck As Boolean
-
-    ''' <summary>
-    ''' The columns (kind 0) or posts (kind 1) of the file: their sections into the job's section
-    ''' table (ConvertColumnSection, which also fills ConvData.gGirPos with each member's mark and
-    ''' section), then their placements and the concrete of each floor they stand on (MateFcZs) from
-    ''' that table: StbColumnPlacement for columns, ReadPostPlacements for posts.
-    ''' </summary>
-    Private Sub TblConv_Matezs_Column_NEW(ByVal kind As Integer)
-        ConvertColumnSection(kind)
-        If kind = 0 Then
-            StbColumnPlacement()
-        Else
-            ReadPostPlacements()
-        End If
-    End Sub
 
     ''' <summary>Adds the brace sections just converted (rows 1 to UBound) to the job's brace section table in memory (JobData.BRACSTA).</summary>
     Private Sub Append(ByVal sections() As FileFormat.BRACSTAxStructure)

@@ -3,10 +3,11 @@ Option Explicit On
 
 Imports GarroLor.FileFormat
 
-' The steps OnStb14Clicked calls that no built file holds. Each names where its work stands: a
-' routine of a FromSTB14 file still in GarroLor.vbproj's LeftOut group (join it there and drop it
-' here), or no file at all. Each throws: the dialog ends the import with its message. On Mono none is
-' reached: the import stops before them, at the hidden work-file pattern (see the README).
+' The one step OnStb14Clicked calls that no file holds, and the wall outline the wall steps share.
+' TblConv_RankANASUJI_NEW (joint rank information, after the member steps, only when columns are
+' not one-piece members) throws: no FromSTB14 file holds a routine that adds joint ranks, no job
+' table the steps fill has a rank but BLDSTD's bar-joint rank (a setting the system table gives),
+' and Convert (the add-in's call) passes ColumnIpponBuzai_Flag 1, so the step is not reached there.
 Partial Public Module FromSTB14
 
     ''' <summary>
@@ -24,26 +25,8 @@ Partial Public Module FromSTB14
         Return New NotImplementedException(name & ": " & where)
     End Function
 
-    Private Sub TblConv_ColumnPrtMark()
-        Throw NotJoined("TblConv_ColumnPrtMark", "no file holds it")
-    End Sub
-    Private Sub TblConv_MATETKZS_Column_NEW()
-        Throw NotJoined("TblConv_MATETKZS_Column_NEW", "no file holds it")
-    End Sub
-    Private Sub TblConv_FFFstaWW7()
-        Throw NotJoined("TblConv_FFFstaWW7", "no file holds it")
-    End Sub
-    Private Sub TblConv_Matezs_Shear_Wall()
-        Throw NotJoined("TblConv_Matezs_Shear_Wall", "no file holds it")
-    End Sub
-    Private Sub TblConv_Matezs_Wall()
-        Throw NotJoined("TblConv_Matezs_Wall", "no file holds it")
-    End Sub
-    Private Sub TblConv_Katazai_Wall()
-        Throw NotJoined("TblConv_Katazai_Wall", "no file holds it")
-    End Sub
     Private Sub TblConv_RankANASUJI_NEW()
-        Throw NotJoined("TblConv_RankANASUJI_NEW", "no file holds it")
+        Throw NotJoined("TblConv_RankANASUJI_NEW", "no file holds the joint ranks it adds")
     End Sub
 
 End Module

@@ -304,12 +304,12 @@ Partial Public Module FromSTB14
                     End If
 
 
-                    Call TblConv_Matezs_Column_NEW(0)
-                    Call TblConv_ColumnPrtMark()
+                    Call ConvertColumnSection(0)
+                    Call StbColumnPlacement()
                     Call CopyFoundationColumns()
-                    Call TblConv_Matezs_Column_NEW(1)
+                    Call ConvertColumnSection(1)
 
-                    Call TblConv_MATETKZS_Column_NEW()
+                    Call ReadPostPlacements()
 
                 End If
 
@@ -392,8 +392,8 @@ Partial Public Module FromSTB14
 
                 If g_ImportParam.cnvFromSTB(eMatePrior.Wall_Foundation) <> 0 Then
 
-                    Call TblConv_FFFstaWW7()
-                    Call TblConv_Matezs_Shear_Wall()
+                    Call ImportBeamSections()
+                    Call StbBeamElements()
 
                 End If
 
@@ -434,8 +434,8 @@ Partial Public Module FromSTB14
                 '--- 壁柱 ---
                 If g_ImportParam.cnvFromSTB(eMatePrior.Wall) <> 0 Then
 
-                    Call TblConv_Matezs_Wall()
-                    Call TblConv_Katazai_Wall()
+                    Call GETSSSSTA()
+                    Call ExportSlabs()
 
                 End If
 
