@@ -321,7 +321,7 @@ Partial Public Module FromSTB14
                     .SecName = ws.StbModel.StbSections.StbSecBeams_S(i - 1).name,
                     .SecFloor = ws.StbModel.StbSections.StbSecBeams_S(i - 1).floor,
                     .SecBuzai = ab.di.aqo()}
-                xl(records, recordCount, 2, i)
+                SetSTBGirFugoOyobi(records, recordCount, 2, i)
             Next
             For i = 1 To srcCount
                 progress += 1

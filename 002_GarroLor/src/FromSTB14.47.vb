@@ -7,7 +7,13 @@ Partial Public Module FromSTB14
 #Region "フィールド"
     Private xAllFloor() As FileFormat.TblConvComnCtrlxStructure
     'STB節点ID ==> 通芯IDの変換テーブル
-    Private tuusinID() As Integer
+    ' The node map of the file (rimanNodeid: a node id to its StbNodes index, -1 for none), under
+    ' this file's name.
+    Private ReadOnly Property tuusinID As Integer()
+        Get
+            Return rimanNodeid
+        End Get
+    End Property
     Private sw_miraw_yoso As Boolean
 #End Region
 

@@ -1306,7 +1306,7 @@ public partial class STBclass14
 				public double thickness_ex_left;
 				public double thickness_ex_right;
 				public double thickness_ex_top;
-				public double updown;
+				public string updown = "";
 			}
 
 			public class StbBrace
