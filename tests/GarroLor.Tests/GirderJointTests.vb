@@ -122,14 +122,15 @@ Public Class GirderStepTests
     Implements IDisposable
 
     Private ReadOnly work As String = Path.Combine(Path.GetTempPath(), "garrolor-girders-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
-    Private Shared ReadOnly Frame As String = Path.Combine(AppContext.BaseDirectory, "Data", "TwoStoryFrame14.stb")
 
-    Public Sub New()
+    ''' <summary>OnStb14Clicked's steps before the member steps, on the file (in Data).</summary>
+    Private Sub SetUp(file As String)
+        Dim stb As String = Path.Combine(AppContext.BaseDirectory, "Data", file)
         Directory.CreateDirectory(work)
         BasicTool.MyWork = work
-        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = Frame, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
+        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = stb, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
         Dim model As New STBclass14
-        Assert.Equal("", model.ReadFile(Frame))
+        Assert.Equal("", model.ReadFile(stb))
         Field("stb14").SetValue(Nothing, model)
         FromSTB14.g_strErrMsg = New List(Of String)
         ConvCommon.ConvLog.ErrorList.Clear()
@@ -148,7 +149,7 @@ Public Class GirderStepTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(work, True)
+        If Directory.Exists(work) Then Directory.Delete(work, True)
     End Sub
 
     Private Shared Function Field(name As String) As FieldInfo
@@ -161,6 +162,7 @@ Public Class GirderStepTests
 
     <Fact>
     Public Sub TheSectionStepGivesEachGirderTheRowOfItsSection()
+        SetUp("TwoStoryFrame14.stb")
         ' As OnStb14Clicked's girder step (TblConv_Matezs_Girder_NEW): RC sections, then S, then SRC.
         Run("SetBeams")
         ' Girders 51 and 52 (RC section 201, floor 2) take row 1, G1, as RC; 53 and 54 (S section 202
@@ -170,6 +172,21 @@ Public Class GirderStepTests
                      placed.Skip(1).Select(Function(g) g.STBHaichiInd & ":" & g.STBSectionID & ":" & g.DefFugo & ":" & g.DefSectionNo & ":" & g.DefST).ToArray())
         ' The section list of the log: each row once, with the floors its girders stand on.
         Assert.Equal({"G1/2", "SG1/3"}, ConvCommon.ConvLog.SecLogList.Select(Function(r) r.SecName & "/" & r.SecFloor).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ASecondSectionOfTheSameMarkOnTheFloorIsLetteredAndSrcGirdersTakeTheirOwnRow()
+        ' Girder 52 stands on RC section 203, also G1 on floor 2 but 500 wide; girder 54 on SRC section 204.
+        SetUp("Girders14.stb")
+        Run("SetBeams")
+        Dim placed = StbConvert.ConvData.gGirPos
+        Assert.Equal({"0:201:G1:1:1", "1:203:G1a:2:1", "2:202:SG1:3:2", "3:204:SRG1:4:3"},
+                     placed.Skip(1).Select(Function(g) g.STBHaichiInd & ":" & g.STBSectionID & ":" & g.DefFugo & ":" & g.DefSectionNo & ":" & g.DefST).ToArray())
+        ' The renaming is told once, for section 203 (its message words hidden), then the rows listed.
+        Dim log = ConvCommon.ConvLog.SecLogList
+        Assert.Equal({"G1/2", "G1/2", "G1a/2", "SG1/3", "SRG1/3"}, log.Select(Function(r) r.SecName & "/" & r.SecFloor).ToArray())
+        Assert.EndsWith("G1" & "G1a", log(0).SecErrorMes)
+        Assert.Equal("203", log(0).SecID)
     End Sub
 
 End Class
