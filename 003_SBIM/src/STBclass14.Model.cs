@@ -375,7 +375,7 @@ public partial class STBclass14
 			{
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumnClass[] StbSecSteelColumn;
-				public string direction = "";
+				public bool direction;
 				public string floor = "";
 				public int id;
 				public string kind_column = "";
@@ -1001,7 +1001,7 @@ public partial class STBclass14
 				public StbSecBaseProductClass StbSecBaseProduct;
 				public StbSecSteelColumn_CFTClass[] StbSecSteelColumn_CFT;
 				public string base_type = "";
-				public double direction;
+				public bool direction;
 				public double enbedded_length;
 				public string floor = "";
 				public string guid = "";
