@@ -1485,7 +1485,7 @@ public partial class STBclass14
 
 			public class StbFooting
 			{
-				public string direction = "";
+				public int direction;
 				public string guid = "";
 				public int id;
 				public int idNode;

@@ -189,4 +189,18 @@ Public Class GirderStepTests
         Assert.Equal("203", log(0).SecID)
     End Sub
 
+    <Fact>
+    Public Sub TheFoundationSectionStepGivesEachFootingItsRowAndLettersASecondSectionOfOneMark()
+        ' Footings 61 and 62 on section 301 (F1, 2000 x 2400), 63 on section 302, also F1 but 2500
+        ' square and with no direction given. As OnStb14Clicked's foundation step (TblConv_FFFstaSS7).
+        SetUp("Footings14.stb")
+        Run("ReadFoundations")
+        Assert.Equal({"0:301:F1:1", "1:301:F1:1", "2:302:F1a:2"},
+                     StbConvert.ConvData.gGirPos.Skip(1).Select(Function(g) g.STBHaichiInd & ":" & g.STBSectionID & ":" & g.DefFugo & ":" & g.DefSectionNo).ToArray())
+        Dim log = ConvCommon.ConvLog.SecLogList
+        Assert.Equal({"F1", "F1", "F1a"}, log.Select(Function(r) r.SecName).ToArray())
+        Assert.Equal("302", log(0).SecID)
+        Assert.EndsWith("F1" & "F1a", log(0).SecErrorMes)
+    End Sub
+
 End Class
