@@ -161,8 +161,8 @@ Partial Public Module FromSTB14
         End If
         Return ""
     End Function
-    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions (but those
-    ' below) and default-section suffix of the program (hidden texts, blank).
+    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions and
+    ' default-section suffix of the program (hidden texts, blank).
     Private ReadOnly Property DefFsTitle$ = HiddenBlank
     Private ReadOnly Property DefFsTitleY$ = HiddenBlank
     Private ReadOnly Property DefAddProgressBarCaption$ = HiddenBlank
@@ -180,14 +180,12 @@ Partial Public Module FromSTB14
     Private ReadOnly Property p_Cp20$ = HiddenBlank
     Private ReadOnly Property p_Cp22$ = HiddenBlank
     Private ReadOnly Property p_DefaultDanmen$ = HiddenBlank
-    ' The bar positions (pos) of a rectangular footing's bars, as ST-Bridge 1.4 gives them and
-    ' STBclass14 reads them (X_TOP, X_BOTTOM, Y_TOP, Y_BOTTOM): .30 names them GetDimXY_item1 (X) and
-    ' GetDimXY_item2 (Y), top and "_under", where .29 compares p_DangaZX/DX/ZY/DY. The positions of
-    ' the other figures (.30's GetDimXAxis, _1, _2) do not name theirs plainly: blank.
-    Private ReadOnly Property p_DangaZY$ = "Y_TOP"
-    Private ReadOnly Property p_DangaDY$ = "Y_BOTTOM"
-    Private ReadOnly Property p_DangaZX$ = "X_TOP"
-    Private ReadOnly Property p_DangaDX$ = "X_BOTTOM"
+    ' The bar positions (pos) .29 compares with a footing's bars (.30 names them GetDimXY_item1/2,
+    ' GetDimXAxis, _1, _2 and "_under"): no name states which ST-Bridge pos value it is, blank.
+    Private ReadOnly Property p_DangaZY$ = HiddenBlank
+    Private ReadOnly Property p_DangaDY$ = HiddenBlank
+    Private ReadOnly Property p_DangaZX$ = HiddenBlank
+    Private ReadOnly Property p_DangaDX$ = HiddenBlank
     Private ReadOnly Property p_DangaNone$ = HiddenBlank
     Private ReadOnly Property p_DangaZY_2$ = HiddenBlank
     Private ReadOnly Property p_DangaDY_2$ = HiddenBlank
