@@ -432,8 +432,8 @@ Partial Public Module FromSTB14
                             Dim strength_concrete As String = ""       'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""                  '復元力特性
-                            xk(stbDt_strength_concrete_A, strength_concrete, gm_Fc, fukuin)          'STBコンクリートを設計用に変換
-                            ' xk runs even for an empty grade, but its results are used only when
+                            ConvertFcCode(strength_concrete, gm_Fc, stbDt_strength_concrete_A, "", 0)          'STBコンクリートを設計用に変換
+                            ' The grade is converted even when empty, but its results are used only when
                             ' the STB grade is non-empty.
                             If stbDt_strength_concrete_A <> "" Then
                                 ' The concrete grade is written for every floor from Bkai to Tkai
@@ -527,7 +527,7 @@ Partial Public Module FromSTB14
                             Dim strength_concrete As String = ""  'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""             '復元力特性
-                            xk(stbDt_strength_concrete_A, strength_concrete, gm_Fc, fukuin)          'STBコンクリートを設計用に変換
+                            ConvertFcCode(strength_concrete, gm_Fc, stbDt_strength_concrete_A, "", 0)          'STBコンクリートを設計用に変換
                             If stbDt_strength_concrete_A <> "" Then
                                 For FloorsKai As Integer = c2.Bkai To c2.Tkai - 1
                                     JobData.MateFcZs(FloorsKai).CCC.FcShu = strength_concrete
@@ -597,7 +597,7 @@ Partial Public Module FromSTB14
                             Dim strength_concrete As String = ""       'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""                  '復元力特性
-                            xk(stbDt_strength_concrete_A, strength_concrete, gm_Fc, fukuin)          'STBコンクリートを設計用に変換
+                            ConvertFcCode(strength_concrete, gm_Fc, stbDt_strength_concrete_A, "", 0)          'STBコンクリートを設計用に変換
                             If stbDt_strength_concrete_A <> "" Then
                                 For FloorsKai As Integer = c2.Bkai To c2.Tkai - 1
                                     ' CFT grades go to the CFT slot, leaving each floor's CCC slot
