@@ -180,6 +180,8 @@ Partial Public Module FromSTB14
     Private ReadOnly Property p_Cp20$ = HiddenBlank
     Private ReadOnly Property p_Cp22$ = HiddenBlank
     Private ReadOnly Property p_DefaultDanmen$ = HiddenBlank
+    ' The bar positions (pos) .29 compares with a footing's bars (.30 names them GetDimXY_item1/2,
+    ' GetDimXAxis, _1, _2 and "_under"): no name states which ST-Bridge pos value it is, blank.
     Private ReadOnly Property p_DangaZY$ = HiddenBlank
     Private ReadOnly Property p_DangaDY$ = HiddenBlank
     Private ReadOnly Property p_DangaZX$ = HiddenBlank
