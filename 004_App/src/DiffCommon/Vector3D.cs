@@ -33,7 +33,6 @@ namespace DiffCommon
 
         public double Length() => Math.Sqrt(x * x + y * y + z * z);
         public double DistanceTo(Vector3D other) => (this - other).Length();
-        public double Dot(Vector3D other) => x * other.x + y * other.y + z * other.z;
         public Vector3D Cross(Vector3D other) => new Vector3D(y * other.z - z * other.y, z * other.x - x * other.z, x * other.y - y * other.x);
 
         /// <summary>距離が許容値以内なら同じ点</summary>
