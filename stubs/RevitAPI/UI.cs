@@ -55,7 +55,7 @@ namespace Autodesk.Revit.UI
 {
     using Autodesk.Revit.UI.Selection;
 
-    public enum Result { Failed = -1, Succeeded = 0, Cancelled = 1 }
+    public enum Result { Succeeded }
 
     public interface IExternalApplication
     {

@@ -66,7 +66,7 @@ namespace App.Tests
             var (document, commandData) = NewDocument();
             int before = new FilteredElementCollector(document).Count();
             string message = "";
-            Result result = Result.Failed;
+            Result? result = null;
             List<string> windows = TestHost.CloseDialogsWhile(() => result = ((IExternalCommand)Activator.CreateInstance(command)).Execute(commandData, ref message, new ElementSet()));
 
             Assert.Equal(Result.Succeeded, result);
