@@ -1,7 +1,7 @@
 // Stand-in for the FarPoint Spread grid control for WinForms (FarPoint.Win.Spread.FpSpread): the
 // commercial grid is not available here. A plain control that holds the sheets it is given, draws
 // the active sheet's headers and cells from its top row on, and answers a mouse click on a cell:
-// CellClick, then LeaveCell when the active cell moves (a handler may cancel the move), then, on an
+// CellClick, then LeaveCell when the active cell moves, then, on an
 // unlocked check box cell (or any check box cell of an unprotected sheet), toggles its value and
 // raises ButtonClicked. The skin, scroll bar and tab strip settings are kept; no scroll bar or tab
 // strip is drawn, the mouse wheel moves the top row.
@@ -21,24 +21,20 @@ namespace FarPoint.Win.Spread
 
     public class SpreadSkin
     {
-        public SpreadSkin(string name) { Name = name; }
-        public string Name { get; }
     }
 
     public class SheetSkin
     {
-        public SheetSkin(string name) { Name = name; }
-        public string Name { get; }
     }
 
     public static class DefaultSpreadSkins
     {
-        public static SpreadSkin Classic { get; } = new SpreadSkin("Classic");
+        public static SpreadSkin Classic { get; } = new SpreadSkin();
     }
 
     public static class DefaultSkins
     {
-        public static SheetSkin Default { get; } = new SheetSkin("Default");
+        public static SheetSkin Default { get; } = new SheetSkin();
     }
 
     // Draws the frame around the active cell.
@@ -72,35 +68,19 @@ namespace FarPoint.Win.Spread
 
     public class LeaveCellEventArgs : EventArgs
     {
-        public LeaveCellEventArgs(int row, int column, int newRow, int newColumn) { Row = row; Column = column; NewRow = newRow; NewColumn = newColumn; }
-        public int Row { get; }
-        public int Column { get; }
+        public LeaveCellEventArgs(int newRow) { NewRow = newRow; }
         public int NewRow { get; }
-        public int NewColumn { get; }
-        public bool Cancel { get; set; }
     }
 
     public class CellClickEventArgs : EventArgs
     {
-        public CellClickEventArgs(int row, int column, int x, int y, MouseButtons button, bool columnHeader, bool rowHeader)
-        {
-            Row = row; Column = column; X = x; Y = y; Button = button; ColumnHeader = columnHeader; RowHeader = rowHeader;
-        }
-
+        public CellClickEventArgs(int row, bool columnHeader) { Row = row; ColumnHeader = columnHeader; }
         public int Row { get; }
-        public int Column { get; }
-        public int X { get; }
-        public int Y { get; }
-        public MouseButtons Button { get; }
         public bool ColumnHeader { get; }
-        public bool RowHeader { get; }
     }
 
     public class EditorNotifyEventArgs : EventArgs
     {
-        public EditorNotifyEventArgs(int row, int column) { Row = row; Column = column; }
-        public int Row { get; }
-        public int Column { get; }
     }
 
     public delegate void LeaveCellEventHandler(object sender, LeaveCellEventArgs e);
@@ -308,14 +288,12 @@ namespace FarPoint.Win.Spread
             int c = rowHeader ? 0 : col < 0 ? -1 : cols[col].Index;
             if (r < 0 || c < 0) { return; }
 
-            CellClick?.Invoke(this, new CellClickEventArgs(r, c, e.X, e.Y, e.Button, columnHeader, rowHeader));
+            CellClick?.Invoke(this, new CellClickEventArgs(r, columnHeader));
             if (columnHeader || rowHeader || e.Button != MouseButtons.Left) { return; }
 
             if (r != sheet.ActiveRowIndex || c != sheet.ActiveColumnIndex)
             {
-                var leave = new LeaveCellEventArgs(sheet.ActiveRowIndex, sheet.ActiveColumnIndex, r, c);
-                LeaveCell?.Invoke(this, leave);
-                if (leave.Cancel) { return; }
+                LeaveCell?.Invoke(this, new LeaveCellEventArgs(r));
                 sheet.SetActiveCell(r, c);
             }
 
@@ -323,7 +301,7 @@ namespace FarPoint.Win.Spread
             if (cell.EffectiveCellType is CheckBoxCellType && !(sheet.Protect && cell.Locked))
             {
                 cell.Value = !(cell.Value is true);
-                ButtonClicked?.Invoke(this, new EditorNotifyEventArgs(r, c));
+                ButtonClicked?.Invoke(this, new EditorNotifyEventArgs());
             }
         }
 
