@@ -78,7 +78,7 @@ Partial Public Module FromSTB14
                     ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                         .SecID = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).id,
                         .SecName = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).name,
-                        .SecBuzai = "RC"
+                        .SecBuzai = GetSectionKind()
                     }
 
                     Dim type_x As Integer = -1

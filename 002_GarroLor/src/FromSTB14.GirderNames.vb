@@ -161,8 +161,8 @@ Partial Public Module FromSTB14
         End If
         Return ""
     End Function
-    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions and
-    ' default-section suffix of the program (hidden texts, blank).
+    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions,
+    ' default-section suffix and member kind of the log of the program (hidden texts, blank).
     Private ReadOnly Property DefFsTitle$ = HiddenBlank
     Private ReadOnly Property DefFsTitleY$ = HiddenBlank
     Private ReadOnly Property DefAddProgressBarCaption$ = HiddenBlank
@@ -180,6 +180,7 @@ Partial Public Module FromSTB14
     Private ReadOnly Property p_Cp20$ = HiddenBlank
     Private ReadOnly Property p_Cp22$ = HiddenBlank
     Private ReadOnly Property p_DefaultDanmen$ = HiddenBlank
+    Private ReadOnly Property GetSectionKind$ = HiddenBlank
     ' The bar positions (pos) .29 compares with a footing's bars (.30 names them GetDimXY_item1/2,
     ' GetDimXAxis, _1, _2 and "_under"): no name states which ST-Bridge pos value it is, blank.
     Private ReadOnly Property p_DangaZY$ = HiddenBlank
