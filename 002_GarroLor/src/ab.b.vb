@@ -22,7 +22,7 @@ Namespace ab
             Public z As Double
             Public RewritingFlag As Boolean
         End Class
-        ''' <summary>The grid points by X axis, Y axis and story number (read by FromSTB14_Nodes; no file fills it).</summary>
+        ''' <summary>The grid points by X axis, Y axis and story number (built by CalcMatrix, read and moved by FromSTB14_Nodes).</summary>
         Friend Shared node(,,) As cf
 
         ''' <summary>
@@ -82,7 +82,8 @@ Namespace ab
             Return mark
         End Function
 
-        ' Placements of parapets (aap) and slabs (TData), like ConvData.gGirPos; no file fills them.
+        ' Placements of parapets (aap, filled by FromSTB14.37 as SCsimai.Sims.aP_Haichi) and slabs
+        ' (TData, filled by FromSTB14.51's GETSSSSTA), like ConvData.gGirPos.
         Friend Shared aap() As StbConvert.ConvData.GirPosInfo
         Friend Shared TData() As StbConvert.ConvData.GirPosInfo
 
