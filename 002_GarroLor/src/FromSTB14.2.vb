@@ -887,7 +887,7 @@ Partial Public Module FromSTB14
 
         Next
 
-        ' Nothing is written and rimanSet is not called when no grid point moved. A failing write
+        ' Nothing is written and AddMENUONOFF is not called when no grid point moved. A failing write
         ' adds its message to ConvCommon.ConvLog.ErrorList, and the next step still runs.
         If M144count > 0 Then
 

@@ -624,8 +624,8 @@ NextNexti:
                         sw_koyou = True
                     End If
 
-                    ' tuusinID is indexed directly by node ID and holds -1 for a node with no grid
-                    ' line. In that case the previous beam's floor value is kept, or 0 for the
+                    ' tuusinID is indexed directly by node ID and holds -1 for an id the file has no
+                    ' node of. In that case the previous beam's floor value is kept, or 0 for the
                     ' first beam.
                     Dim Smin As Integer = tuusinID(idNode_start)
                     Dim Emin As Integer = tuusinID(idNode_end)

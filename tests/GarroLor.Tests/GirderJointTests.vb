@@ -163,7 +163,7 @@ Public Class GirderStepTests
     <Fact>
     Public Sub TheSectionStepGivesEachGirderTheRowOfItsSection()
         SetUp("TwoStoryFrame14.stb")
-        ' As OnStb14Clicked's girder step (TblConv_Matezs_Girder_NEW): RC sections, then S, then SRC.
+        ' As OnStb14Clicked's girder step (SetBeams): RC sections, then S, then SRC.
         Run("SetBeams")
         ' Girders 51 and 52 (RC section 201, floor 2) take row 1, G1, as RC; 53 and 54 (S section 202
         ' on the roof) row 2, SG1, as S. Slot 0 stays blank.
@@ -192,7 +192,7 @@ Public Class GirderStepTests
     <Fact>
     Public Sub TheFoundationSectionStepGivesEachFootingItsRowAndLettersASecondSectionOfOneMark()
         ' Footings 61 and 62 on section 301 (F1, 2000 x 2400), 63 on section 302, also F1 but 2500
-        ' square and with no direction given. As OnStb14Clicked's foundation step (TblConv_FFFstaSS7).
+        ' square and with no direction given. As OnStb14Clicked's foundation step (ReadFoundations).
         SetUp("Footings14.stb")
         Run("ReadFoundations")
         Assert.Equal({"0:301:F1:1", "1:301:F1:1", "2:302:F1a:2"},
