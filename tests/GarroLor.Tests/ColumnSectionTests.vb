@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports GarroLor
 Imports Xunit
 
@@ -24,14 +23,6 @@ Public Class ColumnSectionTests
         Directory.Delete(work, True)
     End Sub
 
-    Private Shared Function Field(name As String) As FieldInfo
-        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static)
-    End Function
-
-    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
-        Return GetType(FromSTB14).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
-    End Function
-
     ''' <summary>
     ''' As OnStb14Clicked has it before the column step: the options, the file read (the test file,
     ''' or it with each pair of texts replaced), JobData emptied, the job named, the nodes put on the
@@ -49,22 +40,8 @@ Public Class ColumnSectionTests
             file = work & "Variant14.stb"
             System.IO.File.WriteAllText(file, text)
         End If
-        BasicTool.MyWork = work
-        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = file, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
-        Dim model As New STBclass14
-        Assert.Equal("", model.ReadFile(file))
-        Field("stb14").SetValue(Nothing, model)
-        FromSTB14.g_strErrMsg = New List(Of String)
-        ConvCommon.ConvLog.ErrorList.Clear()
-        ConvCommon.ConvLog.SecLogList.Clear()
-        JobData.JobDataInitialize()
-        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
-        Run("SetGaugeTitleArray")
-        Run("ReadEotSystem01")
-        Run("ReadEtTblcolumnbase")
-        JobData.KEI002 = New FileFormat.KEI002xStructure With {.Xspan = {0, 6000.0}, .Yspan = {0, 5000.0}, .Zspan = {0, 3500.0, 3500.0}}
-        Run("InitConvertData")
-        Run("SetJikuConvert")
+        OpenImport(file, work)
+        RunToMemberSteps()
         Field("g_aryKozai").SetValue(Nothing, New FileFormat.KOZAIxStructure() {New FileFormat.KOZAIxStructure, New FileFormat.KOZAIxStructure With {.MM = 3, .Kozai = "SS400"}})
     End Sub
 

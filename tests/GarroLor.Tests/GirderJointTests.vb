@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports GarroLor
 Imports Xunit
 
@@ -11,13 +10,6 @@ Imports Xunit
 <Collection("JobData")>
 Public Class GirderJointTests
 
-    Private Shared ReadOnly Conv As Type = GetType(FromSTB14)
-    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static
-
-    Private Shared Function Field(name As String) As FieldInfo
-        Return Conv.GetField(name, Hidden)
-    End Function
-
     ''' <summary>Reads the file into stb14 and starts the job's steel table with SS400 as material 3.</summary>
     Private Shared Sub Load(file As String)
         Dim model As New STBclass14
@@ -26,10 +18,6 @@ Public Class GirderJointTests
         Field("g_aryKozai").SetValue(Nothing, New FileFormat.KOZAIxStructure() {New FileFormat.KOZAIxStructure, New FileFormat.KOZAIxStructure With {.MM = 3, .Kozai = "SS400"}})
         Field("GaugeCnt").SetValue(Nothing, 0)
         Field("topFloor").SetValue(Nothing, Nothing)
-    End Sub
-
-    Private Shared Sub RunStep(name As String)
-        Conv.GetMethod(name, Hidden, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing, Nothing)
     End Sub
 
     ''' <summary>The menu entries the step added for the job's MENUONOFF, in order.</summary>
@@ -42,7 +30,7 @@ Public Class GirderJointTests
     <Fact>
     Public Sub GirderJointsAreCopiedInFileOrderWithTheirIdsAlongside()
         Load("Joints14.stb")
-        RunStep("CheckGirderJoints")
+        Run("CheckGirderJoints")
 
         Dim joints = JobData.GJTSTA
         Assert.Equal(2, UBound(joints))
@@ -72,7 +60,7 @@ Public Class GirderJointTests
     <Fact>
     Public Sub ColumnJointsAreTheHListThenTheTListThenTheCrossList()
         Load("Joints14.stb")
-        RunStep("CheckColJoGs")
+        Run("CheckColJoGs")
 
         Dim joints = JobData.CJTSTA
         Assert.Equal({0, 81, 82, 83}, CType(Field("xg").GetValue(Nothing), Integer()))
@@ -103,8 +91,8 @@ Public Class GirderJointTests
         Dim columnJoints = {New FileFormat.CJTSTAxStructure, New FileFormat.CJTSTAxStructure With {.Fugo = "kept"}}
         JobData.GJTSTA = girderJoints
         JobData.CJTSTA = columnJoints
-        RunStep("CheckGirderJoints")
-        RunStep("CheckColJoGs")
+        Run("CheckGirderJoints")
+        Run("CheckColJoGs")
         Assert.Same(girderJoints, JobData.GJTSTA)
         Assert.Same(columnJoints, JobData.CJTSTA)
         Assert.Empty(MenuFlags())
@@ -125,25 +113,9 @@ Public Class GirderStepTests
 
     ''' <summary>OnStb14Clicked's steps before the member steps, on the file (in Data).</summary>
     Private Sub SetUp(file As String)
-        Dim stb As String = Path.Combine(AppContext.BaseDirectory, "Data", file)
         Directory.CreateDirectory(work)
-        BasicTool.MyWork = work
-        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = stb, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
-        Dim model As New STBclass14
-        Assert.Equal("", model.ReadFile(stb))
-        Field("stb14").SetValue(Nothing, model)
-        FromSTB14.g_strErrMsg = New List(Of String)
-        ConvCommon.ConvLog.ErrorList.Clear()
-        ConvCommon.ConvLog.SecLogList.Clear()
-        JobData.JobDataInitialize()
-        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
-        Run("SetGaugeTitleArray")
-        Run("ReadEotSystem01")
-        Run("ReadEtTblcolumnbase")
-        JobData.KEI002 = New FileFormat.KEI002xStructure With {.Xspan = {0, 6000.0}, .Yspan = {0, 5000.0}, .Zspan = {0, 3500.0, 3500.0}}
-        Run("InitConvertData")
-        Run("SetJikuConvert")
-        Run("SetGaugeTitleConvert")
+        OpenImport(Path.Combine(AppContext.BaseDirectory, "Data", file), work)
+        RunToMemberSteps()
         ' The job's steel table as the material steps leave it (empty).
         FromSTB14.g_aryKozai = {New FileFormat.KOZAIxStructure}
     End Sub
@@ -151,14 +123,6 @@ Public Class GirderStepTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(work) Then Directory.Delete(work, True)
     End Sub
-
-    Private Shared Function Field(name As String) As FieldInfo
-        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static)
-    End Function
-
-    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
-        Return GetType(FromSTB14).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(Nothing, args)
-    End Function
 
     <Fact>
     Public Sub TheSectionStepGivesEachGirderTheRowOfItsSection()

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports GarroLor
 Imports Xunit
 
@@ -18,29 +17,12 @@ Public Class StbConvertStepsTests
     ''' <summary>As OnStb14Clicked has it when it lists MyWork: the options, the file read, JobData emptied, the job named.</summary>
     Public Sub New()
         Directory.CreateDirectory(work)
-        BasicTool.MyWork = work
-        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = Frame, .JobName = "Job1", .JobPath = work, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
-        Dim model As New STBclass14
-        Assert.Equal("", model.ReadFile(Frame))
-        Field("stb14").SetValue(Nothing, model)
-        FromSTB14.g_strErrMsg = New List(Of String)
-        ConvCommon.ConvLog.ErrorList.Clear()
-        JobData.JobDataInitialize()
-        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
-        Run("SetGaugeTitleArray")
+        OpenImport(Frame, work)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(work, True)
     End Sub
-
-    Private Shared Function Field(name As String) As FieldInfo
-        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static)
-    End Function
-
-    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
-        Return GetType(FromSTB14).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
-    End Function
 
     <Fact>
     Public Sub TheJobHeaderAndGridAreComputedBeforeTheHiddenSqlStopsTheHeaderWrite()

@@ -19,26 +19,9 @@ Public Class WallConversionTests
     ''' <summary>The import up to the wall steps, as OnStb14Clicked runs it (thin walls of 150 or less left out).</summary>
     Public Sub New()
         Directory.CreateDirectory(work)
-        BasicTool.MyWork = work
-        StbConvert.ConvData.ConvSettings = New StbConvert.ConvOption With {.InputFile = Walls, .JobName = "Job1", .JobPath = work,
-            .NonConvert_Watu_Flag = 1, .NonConvert_Watu = 150, .cnvFromSTB = {0, 1, 1, 1, 1, 1, 1, 1, 1}}
-        Dim model As New STBclass14
-        Assert.Equal("", model.ReadFile(Walls))
-        Field("stb14").SetValue(Nothing, model)
-        FromSTB14.g_strErrMsg = New List(Of String)
-        ConvCommon.ConvLog.ErrorList.Clear()
-        ConvCommon.ConvLog.MemberLogList.Clear()
-        ConvCommon.ConvLog.SecLogList.Clear()
-        JobData.JobDataInitialize()
-        BasicTool.JobFile = work & "Job1" & BasicTool.JobExtension
-        Run("SetGaugeTitleArray")
+        OpenImport(Walls, work, New StbConvert.ConvOption With {.NonConvert_Watu_Flag = 1, .NonConvert_Watu = 150})
         Run("SystemTable2JobData", "")
-        Run("ReadEotSystem01")
-        Run("ReadEtTblcolumnbase")
-        JobData.KEI002 = New FileFormat.KEI002xStructure With {.Xspan = {0, 6000.0}, .Yspan = {0, 5000.0}, .Zspan = {0, 3500.0, 3500.0}}
-        Run("InitConvertData")
-        Run("SetJikuConvert")
-        Run("SetGaugeTitleConvert")
+        RunToMemberSteps()
         Dim rebars() As String = BasicTool.RebarDiameterList(False).ToArray()
         FromSTB14.g_aryRebar = New Integer(100) {}
         For n As Integer = 1 To rebars.Length
@@ -52,18 +35,6 @@ Public Class WallConversionTests
         GetType(JikuTool).GetField("NodeIndex", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
         Directory.Delete(work, True)
     End Sub
-
-    Private Shared Function Field(name As String) As FieldInfo
-        Return GetType(FromSTB14).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static)
-    End Function
-
-    Private Shared Function Run(name As String, ParamArray args As Object()) As Object
-        Dim m As MethodInfo = GetType(FromSTB14).GetMethods(BindingFlags.NonPublic Or BindingFlags.Static).
-            First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length AndAlso
-                x.GetParameters().Zip(args, Function(p, a) a Is Nothing OrElse
-                    If(p.ParameterType.IsByRef, p.ParameterType.GetElementType(), p.ParameterType).IsInstanceOfType(a)).All(Function(ok) ok))
-        Return m.Invoke(Nothing, args)
-    End Function
 
     ''' <summary>The placements the wall section step gives the walls (SCsimai.Sims.aW_Haichi, read back as dbx.WallBuzai).</summary>
     Private Shared Function WallPlacements() As StbConvert.ConvData.GirPosInfo()
