@@ -7,8 +7,8 @@ Partial Public Class Poly3D
     ''' The plan of a pile cap (FromSTB14.30's pile foundations): pileCount piles in rows, as many
     ''' columns as the square root of the count rounded up and as many rows as they need, px and py
     ''' apart, each outer pile ex and ey from the cap's edge. Yum(0) and Ydm(0) are the cap's X and
-    ''' Y size, turned a quarter for an odd direction code; p02(0 to 3) its corners about its
-    ''' centre, and centre that centre (0, 0). With no piles nothing is set.
+    ''' Y size, turned a quarter for an odd direction code (all the caller reads; p02, p12 and
+    ''' centre are left as they are). With no piles nothing is set.
     ''' </summary>
     Public Shared Sub CalSS7KisoShape(ByVal pileCount As Integer, ByVal posType As Integer, ByVal cutCorner As Integer,
                                       ByVal direction As Integer, ByVal pileDiameter As Double,
@@ -26,11 +26,6 @@ Partial Public Class Poly3D
         End If
         Yum(0) = sizeX
         Ydm(0) = sizeY
-        p02(0) = New CoordTool.Point2D(-sizeX / 2, -sizeY / 2)
-        p02(1) = New CoordTool.Point2D(sizeX / 2, -sizeY / 2)
-        p02(2) = New CoordTool.Point2D(sizeX / 2, sizeY / 2)
-        p02(3) = New CoordTool.Point2D(-sizeX / 2, sizeY / 2)
-        centre = New CoordTool.Point2D(0, 0)
     End Sub
 
 End Class
