@@ -297,12 +297,13 @@ Partial Public Module FromSTB14
         End Set
     End Property
 
-    ''' <summary>The whole-table reads of the job's placement and section tables (each reader's own default query).</summary>
+    ''' <summary>The queries the wall step (FromSTB14.39) reads the job's placement and section tables with (hidden SQL, blank).</summary>
     Private NotInheritable Class FileType
-        Friend Const GGGHAI As String = "SELECT * FROM GGGHAI"
-        Friend Const CCCHAI As String = "SELECT * FROM CCCHAI"
-        Friend Const GGGSTA As String = "SELECT * FROM GGGSTA"
-        Friend Const CCCSTA As String = "SELECT * FROM CCCSTA"
+        Inherits Global.Queries.HiddenTable
+        Shared ReadOnly Property GGGHAI$ = B
+        Shared ReadOnly Property CCCHAI$ = B
+        Shared ReadOnly Property GGGSTA$ = B
+        Shared ReadOnly Property CCCSTA$ = B
     End Class
 
     ''' <summary>The wall step's words: node kinds and wall layouts it marks, member kind, messages, captions (hidden texts, blank).</summary>
