@@ -21,12 +21,8 @@ Partial Public Module FromSTB14
         Public offset_z() As Double
     End Class
 
-    Private Function NotJoined(ByVal name As String, ByVal where As String) As Exception
-        Return New NotImplementedException(name & ": " & where)
-    End Function
-
     Private Sub TblConv_RankANASUJI_NEW()
-        Throw NotJoined("TblConv_RankANASUJI_NEW", "no file holds the joint ranks it adds")
+        Throw New NotImplementedException("TblConv_RankANASUJI_NEW: no file holds the joint ranks it adds")
     End Sub
 
 End Module
