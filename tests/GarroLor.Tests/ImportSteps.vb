@@ -39,8 +39,9 @@ Friend Module ImportSteps
     End Sub
 
     ''' <summary>
-    ''' Then OnStb14Clicked's steps up to the member steps: the job header, the column bases, the
-    ''' spans the header step computes after its write, the grid and the gauge captions.
+    ''' Then OnStb14Clicked's steps up to the member steps: the job header (ReadEotSystem01), the axis
+    ''' names (ReadEtTblcolumnbase), the spans the header step computes after its write, the grid
+    ''' and the gauge captions.
     ''' </summary>
     Sub RunToMemberSteps()
         Run("ReadEotSystem01")
