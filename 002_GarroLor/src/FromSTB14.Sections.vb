@@ -106,9 +106,8 @@ End Module
 Partial Public Class FileFormat
     ''' <summary>
     ''' The figure of an RC column section as STBclass14 codes it (StbSecFigure.StbSecFigureType).
-    ''' ST-Bridge 1.4 gives an RC column a StbSecRect or a StbSecCircle figure and STBclass14 codes
-    ''' neither, so a column read from a file keeps NONE; BOX names the hollow figure the placement
-    ''' conversion (FromSTB14.13) treats apart, which no 1.4 column has.
+    ''' ST-Bridge 1.4 gives an RC column a StbSecRect (1) or a StbSecCircle (2) figure; BOX names the
+    ''' hollow figure the placement conversion (FromSTB14.13) treats apart, which no 1.4 column has.
     ''' </summary>
     Public Enum StbAisleSecFigureType
         NONE = 0

@@ -46,6 +46,15 @@ public partial class STBclass14
     private void ReadStbSections(XmlDocument doc)
     {
         ReadKinds(doc, StbModel.StbSections, ownSections);
+        // 柱の形状コードは読んだ形状の子要素で決まる（基礎の読込処理と同じく 1 矩形、2 円形）
+        foreach (var c in StbModel.StbSections.StbSecColumns_RC ?? new List<StbModelClass.StbSectionsClass.StbSecColumn_RC>())
+        {
+            if (c.StbSecFigure != null) { c.StbSecFigure.StbSecFigureType = c.StbSecFigure.StbSecRect != null ? 1 : c.StbSecFigure.StbSecCircle != null ? 2 : 0; }
+        }
+        foreach (var c in StbModel.StbSections.StbSecColumns_SRC ?? new List<StbModelClass.StbSectionsClass.StbSecColumn_SRC>())
+        {
+            if (c.StbSecFigure != null) { c.StbSecFigure.StbSecFigureType = c.StbSecFigure.StbSecRect != null ? 1 : c.StbSecFigure.StbSecCircle != null ? 2 : 0; }
+        }
     }
 
     private void ReadStbJoints(XmlDocument doc)

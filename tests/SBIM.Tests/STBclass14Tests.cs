@@ -118,6 +118,8 @@ public class STBclass14Tests : IDisposable
         Assert.Equal(new[] { 2, 3, 201 }, new[] { gir.idNode_start, gir.idNode_end, gir.id_section });
         var sc = Assert.Single(m.StbSections.StbSecColumns_RC);
         Assert.Equal(new[] { 600.0, 650.0 }, new[] { sc.StbSecFigure.StbSecRect.DX, sc.StbSecFigure.StbSecRect.DY });
+        // The reader codes the figure it read: 1 a rectangle (2 a circle), as the conversion tests it.
+        Assert.Equal(1, sc.StbSecFigure.StbSecFigureType);
         Assert.Equal("D22", sc.D_reinforcement_main);
         // The girder section goes out through the RC beam writer and back through the reader.
         var sb = Assert.Single(m.StbSections.StbSecBeams_RC);
