@@ -106,6 +106,14 @@ Partial Public Class SetDataClass
                                       ByRef XName As String, ByRef YName As String, ByRef ZName As String) As Boolean
         Return CalcSub.GetPolyNodeXYZ(CalcSub.GetPolyNode(NodeID), X, Y, Z, XName, YName, ZName)
     End Function
+
+    ''' <summary>The level (HorizontalPlane, Syu 1 as JikuTool.INZPLANE) whose Zno is Z, the Z GetNodeXYZ gives; a new one (Zname "") when there is none.</summary>
+    Public Shared Function GetHorizontalPlane(ByVal Z As Integer) As FileFormat.HorizontalPlanexStructure
+        For i As Integer = 1 To UBound(JobData.HorizontalPlane)
+            If JobData.HorizontalPlane(i).Zno = Z AndAlso JobData.HorizontalPlane(i).Syu = 1 Then Return JobData.HorizontalPlane(i)
+        Next
+        Return New FileFormat.HorizontalPlanexStructure
+    End Function
 #End Region
 
 #Region "断面"
