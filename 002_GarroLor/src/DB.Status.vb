@@ -8,6 +8,11 @@ Partial Public Class DB
     Private Const ERR_OK As Integer = SQLITE_OK
     ''' <summary>The value a Double field gets when its column holds nothing.</summary>
     Public Const NO_DATA_DOUBLE As Double = Double.NaN
+    ' A reader's result: success, or "no record" (10000, as the other readers return it).
+    Private Enum enumErr
+        ERR_NORMAL = SQLITE_OK
+        ERR_NODATA = 10000
+    End Enum
 
     ' The shared system database: the table file.
     Friend Const SharedDBName As String = TableFileName

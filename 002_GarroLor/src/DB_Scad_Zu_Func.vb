@@ -52,7 +52,7 @@ Partial Public Class DB
         ' Every used slot is created up front, so a column that is NULL or has no Case below keeps
         ' the structure's default value.
         For i As Integer = 1 To count
-            items(i) = New FileFormat.ScadZuDimxStructure
+            items(i) = New FileFormat.ScadZuDimxStructure(0, 0)
         Next
 
         Try
