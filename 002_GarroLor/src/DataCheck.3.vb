@@ -311,7 +311,7 @@ Partial Public Class DataCheck
                 Before = True
             End If
 
-            If FCCSTA(i).TypeRC <> MSG_04_21 And FCCSTA(i).TypeRC <> SCEnum.hclinecol Then
+            If FCCSTA(i).TypeRC <> ab.di.apj And FCCSTA(i).TypeRC <> ab.di.σ Then
                 ResMessage.AddError(MSG_00_01 & i & MSG_00_31)
                 Before = True
             End If
@@ -330,7 +330,7 @@ Partial Public Class DataCheck
             For count As Integer = 1 To 2
                 Dim RoughText As String = ""
 
-                If FCCSTA(i).TypeRC = MSG_04_21 Then
+                If FCCSTA(i).TypeRC = ab.di.apj Then
                     If count = 2 Then
                         Exit For
                     End If

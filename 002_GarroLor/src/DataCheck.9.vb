@@ -69,7 +69,7 @@ Partial Public Class DataCheck
                 Select Case FBBSTA(n).TypeRC
                     ' These three types are accepted. Any other type is an error, but the position
                     ' loop still runs with an empty MsgName and checks all three positions.
-                    Case ab.TypeRC.RCNormalRebar, ab.TypeRC.RCShealthRebar, ab.TypeRC.SRCShealthRebar
+                    Case ab.di.apj, ab.di.ρ, ab.di.τ
                     Case Else
                         ResMessage.AddError(ab.Err.Number9_1.Replace("$L$", CStr(n)) + ab.Err.Number9_11)
                         ErrF = True
@@ -80,15 +80,15 @@ Partial Public Class DataCheck
                 For k As Integer = 1 To 3
 
                     Dim MsgName As String = ""
-                    If FBBSTA(n).TypeRC = ab.TypeRC.RCNormalRebar Then
+                    If FBBSTA(n).TypeRC = ab.di.apj Then
                         MsgName = ab.Err.PartName1
                         If k >= 2 Then Exit For
-                    ElseIf FBBSTA(n).TypeRC = ab.TypeRC.RCShealthRebar Then
+                    ElseIf FBBSTA(n).TypeRC = ab.di.ρ Then
 
                         If k = 1 Then MsgName = ab.Err.PartName2
                         If k = 2 Then MsgName = ab.Err.PartName3
                         If k = 3 Then Exit For
-                    ElseIf FBBSTA(n).TypeRC = ab.TypeRC.SRCShealthRebar Then
+                    ElseIf FBBSTA(n).TypeRC = ab.di.τ Then
 
                         If k = 1 Then MsgName = ab.Err.PartName5
                         If k = 2 Then MsgName = ab.Err.PartName3
@@ -120,7 +120,7 @@ Partial Public Class DataCheck
 
                     If k = 1 Then
                         '左-長さエラー
-                        If Not FBBSTA(n).TypeRC = ab.TypeRC.RCNormalRebar Then
+                        If Not FBBSTA(n).TypeRC = ab.di.apj Then
                             If Not FBBSTA(n).LBB = FBBSTA(n).CBB OrElse Not FBBSTA(n).LDD = FBBSTA(n).CDD Then
                                 If (FBBSTA(n).LLLRC = 0R) Then
                                     ResMessage.AddWarning(ab.Err.Number9_1.Replace("$L$", CStr(n)) + ab.Err.Number9_13.Replace("$YCR$", MsgName) + ab.Err.Number9_15)

@@ -266,4 +266,32 @@ Private Shared ReadOnly Property msgJ0649$ = HiddenBlank
 Private Shared ReadOnly Property msgJ0650$ = HiddenBlank
 Private Shared ReadOnly Property msgJ0664$ = HiddenBlank
 Private Shared ReadOnly Property msgNone$ = HiddenBlank
+Private Shared ReadOnly Property MSG_00_60$ = HiddenBlank
+Private Shared ReadOnly Property MSG_00_61$ = HiddenBlank
+Private Shared ReadOnly Property KindName_GirderNormal$ = HiddenBlank
+Private Shared ReadOnly Property KindName_GirderBrace$ = HiddenBlank
+Private Shared ReadOnly Property GirderFugoName$ = HiddenBlank
+Private Shared ReadOnly Property GirderBraceFugoName$ = HiddenBlank
+Private Shared ReadOnly Property KindName_H$ = HiddenBlank
+Private Shared ReadOnly Property KindName_BOX$ = HiddenBlank
+Private Shared ReadOnly Property KindName_P$ = HiddenBlank
+Private Shared ReadOnly Property KindName_T$ = HiddenBlank
+Private Shared ReadOnly Property KindName_L$ = HiddenBlank
+Private Shared ReadOnly Property KindName_RECTANGLE$ = HiddenBlank
+Private Shared ReadOnly Property KindName_RoundPipeColumn$ = HiddenBlank
+Private Shared ReadOnly Property KindName_RoundPipeColumnCFT$ = HiddenBlank
+Private Shared ReadOnly Property KindName_SquarePipeColumn$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeName_T$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeName_RECTANGLE$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeName_BOX$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeName_H$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeName_P$ = HiddenBlank
+Private Shared ReadOnly Property KouzaiTypeNameBCR_Square$ = HiddenBlank
+Private NotInheritable Class GG
+Inherits Global.Queries.HiddenTable
+Shared ReadOnly Property SetGGGFileMode$ = B
+End Class
+Private Shared ReadOnly Property StrKil$ = HiddenBlank
+Private Shared ReadOnly Property StrALL$ = HiddenBlank
+Private Shared ReadOnly Property StrKst$ = HiddenBlank
 End Class
