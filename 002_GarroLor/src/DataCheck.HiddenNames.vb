@@ -266,4 +266,16 @@ Private Shared ReadOnly Property msgJ0649$ = HiddenBlank
 Private Shared ReadOnly Property msgJ0650$ = HiddenBlank
 Private Shared ReadOnly Property msgJ0664$ = HiddenBlank
 Private Shared ReadOnly Property msgNone$ = HiddenBlank
+' CheckBPLSta's base-plate patterns are the bolt builder's where the anchor values each pattern and column type
+' needs are the ones it reads (MX amn, MX2 alx, mxKai alk); which of amy, vw and akw, aoj, aok are M, M2 and LX,
+' LY, LX2 no file shows. The column types are its Type codes (1, 2, 3: Queries.BoltNutBuilder .12, .14, .15).
+Private Shared ReadOnly Property MX$ = AxisConstants.amn()
+Private Shared ReadOnly Property MX2$ = AxisConstants.alx()
+Private Shared ReadOnly Property mxKai$ = AxisConstants.alk()
+Private Shared ReadOnly Property M$ = HiddenBlank
+Private Shared ReadOnly Property M2$ = HiddenBlank
+Private Shared ReadOnly Property LX$ = HiddenBlank
+Private Shared ReadOnly Property LY$ = HiddenBlank
+Private Shared ReadOnly Property LX2$ = HiddenBlank
+Private Const ColRect$ = "1", ColFT$ = "2", ColPL$ = "3"
 End Class
