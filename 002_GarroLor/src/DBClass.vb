@@ -1,5 +1,11 @@
 Imports System.Data.SQLite
 
+''' <summary>The column-base list ReadColumnBase reads: this DB's own (the job's) or the reference list.</summary>
+Public Enum ColumnBaseDiv
+    MasterData
+    RefData
+End Enum
+
 Partial Public Class DB
 
 
@@ -7,7 +13,9 @@ Partial Public Class DB
     ''' <summary>
     ''' Read data from Table of column base list
     ''' </summary>
-    Public Function ReadColumnBase(ByRef rdata() As FileFormat.ColumnBasexStructure) As Integer
+    Public Function ReadColumnBase(ByRef rdata() As FileFormat.ColumnBasexStructure, Optional ByVal div As ColumnBaseDiv = ColumnBaseDiv.MasterData) As Integer
+        ' RefData reads the reference list of the table file, as the other readers' SystemFlag does.
+        If div = ColumnBaseDiv.RefData Then Return ReadTblColumnBase(rdata)
 
         Dim Result As Integer = 0
 
