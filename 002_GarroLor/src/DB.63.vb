@@ -4,67 +4,6 @@ Partial Public Class DB
 
 #Region "KOBOLTST・SiguHoop・SCCSIGP データベース関数"
     '-------------------------------------------------------------------------------
-    '　機能：データベース　テーブル内容削除関数
-    '　戻値：True：成功、False：失敗
-    '-------------------------------------------------------------------------------
-    Private Function ClearKobolTable() As Boolean
-        Dim txt As String
-        Dim rn As Boolean
-        rn = True
-        txt = SqlQueryText.ήі
-        txt += SqlQueryText.ΊΘ
-        txt += SqlQueryText.ΈΥ
-        txt += SqlQueryText.ήї
-        txt += SqlQueryText.ήј
-        txt += SqlQueryText.ήљ
-        txt += SqlQueryText.ήњ
-        txt += SqlQueryText.ήћ
-        txt += SqlQueryText.ήќ
-        txt += SqlQueryText.ήў
-        txt += SqlQueryText.ήџ
-        txt += SqlQueryText.ήҐ
-        txt += SqlQueryText.ήґ
-        txt += SqlQueryText.ήҒ
-        txt += SqlQueryText.ήғ
-        txt += SqlQueryText.ήҖ
-        txt += SqlQueryText.ήҗ
-        txt += SqlQueryText.ήҚ
-        txt += SqlQueryText.ήқ
-        txt += SqlQueryText.ήҜ
-        txt += SqlQueryText.ήҝ
-        txt += SqlQueryText.ήҢ
-        txt += SqlQueryText.ήң
-        txt += SqlQueryText.ήҮ
-        txt += SqlQueryText.ήү
-        txt += SqlQueryText.ήҰ
-        txt += SqlQueryText.ήұ
-        txt += SqlQueryText.ήҲ
-        txt += SqlQueryText.ήҳ
-        txt += SqlQueryText.ήҏ
-        txt += SqlQueryText.ήҹ
-        txt += SqlQueryText.ήҺ
-        txt += SqlQueryText.ήһ
-        txt += SqlQueryText.ήӘ
-        txt += SqlQueryText.ήә
-        txt += SqlQueryText.ήӨ
-        txt += SqlQueryText.ήө
-        txt += SqlQueryText.ivd
-        txt += SqlQueryText.ive
-
-        Try
-            _command.CommandText = txt
-            If _command.ExecuteNonQuery < 0 Then
-                DeleteFrom(SqlQueryText.Γ)
-            End If
-        Catch ex As Exception
-            rn = False
-        End Try
-
-        Return rn
-
-    End Function
-
-    '-------------------------------------------------------------------------------
     '　機能：KOBOLTSTデータベース書き込み関数
     '　引数：KOBOLTSTdata    [I] KOBOLTSTデータ
     '　戻値：0:正常終了, 0以外:エラー

@@ -7,6 +7,139 @@ Imports GarroLor.Queries
 Partial Public Class DB
 
     ''' <summary>
+    ''' Fills records(1..n) with the rebar rows of table tblId and returns 0 or an error code. Uses
+    ''' _command as it is and does not open or close the connection.
+    ''' </summary>
+    Private Function LoadRebarRecords(ByVal tblId As Integer, ByRef records() As FileFormat.RebarL1L2xStructure) As Integer
+
+        Dim query As String
+        Dim condition As String
+
+        Dim errorCode As Integer = 0
+        ' With no matching rows the function returns 0, and records holds only the unused slot 0.
+        ReDim records(0)
+
+        condition = Queries.SqlQueryText.RebarWhereTblId() & tblId
+
+        Dim i As Integer
+
+        ' The count and the select share the same condition, so the array size matches the rows
+        ' read.
+        Dim row As Integer = GetRecordNumber(Queries.SqlQueryText.RebarTableName(), condition)
+        If row < 1 Then
+            LoadRebarRecords = 0
+            Exit Function
+        End If
+
+        ' Slots are 1-based. For 3 counted rows the array is 0..3 and slot 0 stays unused. A
+        ' select that returns more rows than were counted raises an index error, which ends in the
+        ' general catch.
+        ReDim records(row)
+        Dim reader As SQLiteDataReader
+
+        For i = 1 To row
+            records(i) = New FileFormat.RebarL1L2xStructure
+        Next i
+
+        query = Queries.SqlQueryText.RebarSelectQuery() & condition
+
+        Try
+            _command.CommandText = query
+            'DB接続  
+            reader = _command.ExecuteReader()
+
+            ' row is the next slot to fill, so after the loop it is one past the last record.
+            ' Three records leave row at 4; row < 2 means nothing was read.
+            row = 1
+            Do
+                reader.Read() 'デ－タ取得
+                ' The loop ends only through HasRows checked after each Read, not through the
+                ' value Read returns.
+                If reader.HasRows() = False Then Exit Do
+
+                For i = 0 To reader.FieldCount - 1
+                    ' NULL columns are skipped, so the field keeps what the new structure held.
+                    ' Columns not listed below are ignored.
+                    If reader.IsDBNull(i) = False Then
+                        Select Case reader.GetName(i)
+                            Case Queries.SqlQueryText.ColConcreteStrength1() 'records(row).ConcreteStrength1
+                                records(row).ConcreteStrength1 = CDbl(reader.Item(Queries.SqlQueryText.ColConcreteStrength1()))
+                            Case Queries.SqlQueryText.ColConcreteStrength2() 'records(row).ConcreteStrength2
+                                records(row).ConcreteStrength2 = CDbl(reader.Item(Queries.SqlQueryText.ColConcreteStrength2()))
+                            Case Queries.SqlQueryText.ColBarMate1() 'records(row).BarMate(1)
+                                records(row).BarMate(1) = CStr(reader.Item(Queries.SqlQueryText.ColBarMate1()))
+                            Case Queries.SqlQueryText.ColBarMate2() 'records(row).BarMate(2)
+                                records(row).BarMate(2) = CStr(reader.Item(Queries.SqlQueryText.ColBarMate2()))
+                            Case Queries.SqlQueryText.ColBarMate3() 'records(row).BarMate(3)
+                                records(row).BarMate(3) = CStr(reader.Item(Queries.SqlQueryText.ColBarMate3()))
+                            Case Queries.SqlQueryText.ColBarMate4() 'records(row).BarMate(4)
+                                records(row).BarMate(4) = CStr(reader.Item(Queries.SqlQueryText.ColBarMate4()))
+                            Case Queries.SqlQueryText.ColBarMate5() 'records(row).BarMate(5)
+                                records(row).BarMate(5) = CStr(reader.Item(Queries.SqlQueryText.ColBarMate5()))
+                            Case Queries.SqlQueryText.ColLevel0L1() 'records(row).LevelSpecs(0).L1
+                                ' CInt rounds half to even, so a stored 12.5 becomes 12 and 13.5
+                                ' becomes 14. The Sm and Vm fields and the strengths keep
+                                ' fractions through CDbl.
+                                records(row).LevelSpecs(0).L1 = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L1()))
+                            Case Queries.SqlQueryText.ColLevel0L2() 'records(row).LevelSpecs(0).L2
+                                records(row).LevelSpecs(0).L2 = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L2()))
+
+                            Case Queries.SqlQueryText.ColLevel0L3B() 'records(row).LevelSpecs(0).L3B
+                                records(row).LevelSpecs(0).L3B = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L3B()))
+                            Case Queries.SqlQueryText.ColLevel0L3Sd() 'records(row).LevelSpecs(0).L3Sd
+                                records(row).LevelSpecs(0).L3Sd = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L3Sd()))
+                            Case Queries.SqlQueryText.ColLevel0L3Sm() 'records(row).LevelSpecs(0).L3Sm
+                                records(row).LevelSpecs(0).L3Sm = CDbl(reader.Item(Queries.SqlQueryText.ColLevel0L3Sm()))
+
+                            Case Queries.SqlQueryText.ColLevel0L2V() 'records(row).LevelSpecs(0).L2V
+                                records(row).LevelSpecs(0).L2V = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L2V()))
+                            Case Queries.SqlQueryText.ColLevel0L3Vd() 'records(row).LevelSpecs(0).L3Vd
+                                records(row).LevelSpecs(0).L3Vd = CInt(reader.Item(Queries.SqlQueryText.ColLevel0L3Vd()))
+                            Case Queries.SqlQueryText.ColLevel0L3Vm() 'records(row).LevelSpecs(0).L3Vm
+                                records(row).LevelSpecs(0).L3Vm = CDbl(reader.Item(Queries.SqlQueryText.ColLevel0L3Vm()))
+
+                            Case Queries.SqlQueryText.ColLevel1L1() 'records(row).LevelSpecs(1).L1
+                                records(row).LevelSpecs(1).L1 = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L1()))
+                            Case Queries.SqlQueryText.ColLevel1L2() 'records(row).LevelSpecs(1).L2
+                                records(row).LevelSpecs(1).L2 = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L2()))
+
+                            Case Queries.SqlQueryText.ColLevel1L3B() 'records(row).LevelSpecs(1).L3B
+                                records(row).LevelSpecs(1).L3B = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L3B()))
+                            Case Queries.SqlQueryText.ColLevel1L3Sd() 'records(row).LevelSpecs(1).L3Sd
+                                records(row).LevelSpecs(1).L3Sd = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L3Sd()))
+                            Case Queries.SqlQueryText.ColLevel1L3Sm() 'records(row).LevelSpecs(1).L3Sm
+                                records(row).LevelSpecs(1).L3Sm = CDbl(reader.Item(Queries.SqlQueryText.ColLevel1L3Sm()))
+
+                            Case Queries.SqlQueryText.ColLevel1L2V() 'records(row).LevelSpecs(1).L2V
+                                records(row).LevelSpecs(1).L2V = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L2V()))
+                            Case Queries.SqlQueryText.ColLevel1L3Vd() 'records(row).LevelSpecs(1).L3Vd
+                                records(row).LevelSpecs(1).L3Vd = CInt(reader.Item(Queries.SqlQueryText.ColLevel1L3Vd()))
+                            Case Queries.SqlQueryText.ColLevel1L3Vm() 'records(row).LevelSpecs(1).L3Vm
+                                records(row).LevelSpecs(1).L3Vm = CDbl(reader.Item(Queries.SqlQueryText.ColLevel1L3Vm()))
+                        End Select
+                    End If
+                Next i
+
+                row = row + 1    '◆18'08'09
+            Loop
+
+            ' Reaching here with row still 1 means the count found rows but the select returned
+            ' none.
+            If row < 2 Then errorCode = Interop.errno_err10000
+            reader.Close()
+        Catch sqlEx As SQLiteException
+            ' SQLite errors return their own code and leave _lastErrorMessage unchanged. Only the
+            ' general catch records a message.
+            errorCode = sqlEx.ErrorCode
+        Catch ex As Exception
+            _lastErrorMessage = ex.Message
+            errorCode = Interop.errno_err10000
+        End Try
+
+        LoadRebarRecords = errorCode
+    End Function
+
+    ''' <summary>
     ''' Writes every control entry from index 1 upward together with its detail rows. Returns 0 on
     ''' success, 10000 for general failures, or the SQLite error code.
     ''' </summary>

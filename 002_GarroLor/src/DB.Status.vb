@@ -13,6 +13,11 @@ Partial Public Class DB
         ERR_NORMAL = SQLITE_OK
         ERR_NODATA = 10000
     End Enum
+    ' The same two results under the names the rebar and plate readers (DB.92, DB.94) use.
+    Private NotInheritable Class Interop
+        Public Const errno_succeed As Integer = enumErr.ERR_NORMAL
+        Public Const errno_err10000 As Integer = enumErr.ERR_NODATA
+    End Class
 
     ' The shared system database: the table file.
     Friend Const SharedDBName As String = TableFileName
