@@ -188,6 +188,7 @@ using System.Xml;
                                             product_company = GetAttributeString(n[j], "product_company"),
                                             product_code = GetAttributeString(n[j], "product_code"),
                                             length_pile = GetAttributeNum(n[j], "length_pile"),
+                                            kind = GetAttributeString(n[j], "kind"),
                                             D = GetAttributeNum(n[j], "D"),
                                             t = GetAttributeNum(n[j], "t"),
                                             strength_concrete = GetAttributeString(n[j], "strength_concrete"),
@@ -458,8 +459,8 @@ using System.Xml;
                                         { findFlag = false; }
                                         if (string.Compare(HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "length_pile", true) == 0)
                                         { findFlag = false; }
-                                        // kind is accepted for PHC without a warning, but the PHC
-                                        // reader above does not store it.
+                                        // kind is accepted for PHC without a warning, and the PHC
+                                        // reader above stores it.
                                         if (string.Compare(HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "kind", true) == 0)
                                         { findFlag = false; }
                                         if (string.Compare(HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "D", true) == 0)
