@@ -69,7 +69,7 @@ public partial class STBclass20
                         bl4 = false;
                         // The variant is decided from the first child only. Every child in the
                         // loop below is then read as that same variant, whatever its own name.
-                        switch (stbNodes[0].Name)
+                        switch (stbNodes.Count > 0 ? stbNodes[0].Name : "")
                         {
                             case "StbSecSteelBrace_S_Same":
                                 bl2 = true;
@@ -87,7 +87,7 @@ public partial class STBclass20
                         // This pass only sets flags and never clears one set above.
                         if (!ReadUpLow)
                         {
-                            switch (stbNodes[0].Name.ToUpper())
+                            switch (stbNodes.Count > 0 ? stbNodes[0].Name.ToUpper() : "")
                             {
                                 case "STBSECSTEELBRACE_S_SAME":
                                     bl2 = true;
