@@ -458,7 +458,7 @@ public partial class STBclass20
                                 this.bc(aq + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name + "]");
                             }
                             //属性のチェック
-                            for (int a = 0; a < x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes.Count; a++)
+                            for (int a = 0; x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes != null && a < x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes.Count; a++)
                             {
                                 flg = true;
                                 // This allowed set must match the two attributes read at line 58.
