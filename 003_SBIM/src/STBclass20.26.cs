@@ -124,8 +124,7 @@ public partial class STBclass20
                     XmlElement xE = xD.CreateElement("StbSecBaseConventional_S");
                     // A mortar height of 0 is treated as absent for the conventional base.
                     if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.height_mortar != 0)
-                        xE.SetAttribute("height_mortar", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.height_mortar.ToString());
-                    xE_sec_columns_s.AppendChild(xE);
+                        xE1.SetAttribute("height_mortar", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.height_mortar.ToString());
 
                     // Each of the plate, anchor bolt and rib parts is optional. When one is null,
                     // its element is simply not written.
@@ -140,18 +139,18 @@ public partial class STBclass20
                             xE.SetAttribute("C1_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X.ToString());
                         if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y != 0)
                             xE.SetAttribute("C1_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X != 0)
-                            xE.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y != 0)
-                            xE.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X != 0)
-                            xE.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y != 0)
-                            xE.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X != 0)
-                            xE.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_X.ToString());
-                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y != 0)
-                            xE.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C1_Y.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C2_X != 0)
+                            xE.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C2_X.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C2_Y != 0)
+                            xE.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C2_Y.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C3_X != 0)
+                            xE.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C3_X.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C3_Y != 0)
+                            xE.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C3_Y.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C4_X != 0)
+                            xE.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C4_X.ToString());
+                        if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C4_Y != 0)
+                            xE.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.C4_Y.ToString());
                         // t, strength and D_bolthole are always written, whatever their values.
                         xE.SetAttribute("t", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.t.ToString());
                         xE.SetAttribute("strength", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_Plate.strength);
@@ -187,7 +186,7 @@ public partial class STBclass20
 
                     if (StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_RibPlate != null)
                     {
-                        xE = xD.CreateElement("StbSecSteelColumn_S_RibPlate");
+                        xE = xD.CreateElement("StbSecBaseConventional_S_RibPlate");
                         xE.SetAttribute("A1", StbModel.StbSections.StbSecColumns_S[i].StbSecBaseConventional_S.StbSecBaseConventional_S_RibPlate.A1.ToString());
                         // A1, B1, t, strength, the counts and the lengths are always written. A2
                         // and B2 appear only when nonzero.
