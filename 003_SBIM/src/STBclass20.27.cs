@@ -685,11 +685,11 @@ public partial class STBclass20
                         }
                         else if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes != null)
                         {
-                            // Each entry of this array is written with the same
-                            // StbSecSteelColumn_SRC_NotSame element name and its own pos value.
+                            // Each entry of this array is written as its own
+                            // StbSecSteelColumn_SRC_ThreeTypes element with its own pos value.
                             for (int LL = 0; LL < StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes.Length; LL++)
                             {
-                                XmlElement newElement21 = doc.CreateElement("StbSecSteelColumn_SRC_NotSame");
+                                XmlElement newElement21 = doc.CreateElement("StbSecSteelColumn_SRC_ThreeTypes");
                                 newElement21.SetAttribute("pos", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].pos);
                                 // As in the per-position layout, every shape that is set on an
                                 // entry is appended, in the order H, box, pipe, cross, T.
@@ -713,10 +713,10 @@ public partial class STBclass20
                                 }
                                 if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox != null)
                                 {
-                                    XmlElement newElement23 = doc.CreateElement("StbSecColumn_SRC_NotSameShapeBox");
+                                    XmlElement newElement23 = doc.CreateElement("StbSecColumn_SRC_ThreeTypesShapeBox");
                                     newElement23.SetAttribute("shape", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.shape);
                                     newElement23.SetAttribute("encase_type", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.encase_type);
-                                    newElement23.SetAttribute("strength_main", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.strength);
+                                    newElement23.SetAttribute("strength", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.strength);
                                     if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.offset_X != 0 ||
                                         StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeBox.offset_Y != 0)
                                     {
@@ -727,11 +727,11 @@ public partial class STBclass20
                                 }
                                 if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe != null)
                                 {
-                                    XmlElement newElement24 = doc.CreateElement("StbSecColumn_SRC_NotSameShapePipe");
+                                    XmlElement newElement24 = doc.CreateElement("StbSecColumn_SRC_ThreeTypesShapePipe");
                                     newElement24.SetAttribute("shape",
                                                               StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe.shape);
                                     newElement24.SetAttribute("encase_type", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe.encase_type);
-                                    newElement24.SetAttribute("strength_main",
+                                    newElement24.SetAttribute("strength",
                                                               StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe.strength);
                                     if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe.offset_X != 0 ||
                                         StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapePipe.offset_Y != 0)
@@ -743,7 +743,7 @@ public partial class STBclass20
                                 }
                                 if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeCross != null)
                                 {
-                                    XmlElement newElement25 = doc.CreateElement("StbSecColumn_SRC_NotSameShapeCross");
+                                    XmlElement newElement25 = doc.CreateElement("StbSecColumn_SRC_ThreeTypesShapeCross");
                                     newElement25.SetAttribute("shape_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeCross.shape_X);
                                     newElement25.SetAttribute("shape_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeCross.shape_Y);
                                     newElement25.SetAttribute("strength_main_X",
@@ -772,7 +772,7 @@ public partial class STBclass20
                                 }
                                 if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeT != null)
                                 {
-                                    XmlElement newElement26 = doc.CreateElement("StbSecColumn_SRC_NotSameShapeT");
+                                    XmlElement newElement26 = doc.CreateElement("StbSecColumn_SRC_ThreeTypesShapeT");
                                     newElement26.SetAttribute("direction_type", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeT.direction_type);
                                     newElement26.SetAttribute("shape_H", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeT.shape_H);
                                     newElement26.SetAttribute("shape_T", StbModel.StbSections.StbSecColumns_SRC[t].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[LL].StbSecColumn_SRC_ThreeTypesShapeT.shape_T);
@@ -819,7 +819,7 @@ public partial class STBclass20
                         newChild.AppendChild(newElement27);
                     }
                     // The conventional base element is appended to the section before its plate,
-                    // bolt and rib attributes are set, so attributes set on it afterwards still
+                    // bolt and rib elements are added, so children added to it afterwards still
                     // end up in the document.
                     if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC != null)
                     {
@@ -833,87 +833,93 @@ public partial class STBclass20
                         // is written only when present.
                         if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate != null)
                         {
-                            newChild.SetAttribute("B_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X.ToString());
-                            newChild.SetAttribute("B_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y.ToString());
+                            XmlElement newElement29 = doc.CreateElement("StbSecBaseConventional_SRC_Plate");
+                            newElement29.SetAttribute("B_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X.ToString());
+                            newElement29.SetAttribute("B_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y.ToString());
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X != 0)
                             {
-                                newElement28.SetAttribute("C1_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X.ToString());
+                                newElement29.SetAttribute("C1_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X.ToString());
                             }
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y != 0)
                             {
-                                newElement28.SetAttribute("C1_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y.ToString());
+                                newElement29.SetAttribute("C1_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X != 0)
                             {
-                                newElement28.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X.ToString());
+                                newElement29.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y != 0)
                             {
-                                newElement28.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y.ToString());
+                                newElement29.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X != 0)
                             {
-                                newElement28.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X.ToString());
+                                newElement29.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y != 0)
                             {
-                                newElement28.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y.ToString());
+                                newElement29.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X != 0)
                             {
-                                newElement28.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X.ToString());
+                                newElement29.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X.ToString());
                             }
-                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y != 0)
+                            if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y != 0)
                             {
-                                newElement28.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y.ToString());
+                                newElement29.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y.ToString());
                             }
-                            newChild.SetAttribute("t", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t.ToString());
-                            newChild.SetAttribute("strength", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength);
-                            newChild.SetAttribute("D_bolthole", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole.ToString());
+                            newElement29.SetAttribute("t", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t.ToString());
+                            newElement29.SetAttribute("strength", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength);
+                            newElement29.SetAttribute("D_bolthole", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole.ToString());
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X != 0)
                             {
-                                newElement28.SetAttribute("offset_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X.ToString());
+                                newElement29.SetAttribute("offset_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X.ToString());
                             }
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y != 0)
                             {
-                                newElement28.SetAttribute("offset_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y.ToString());
+                                newElement29.SetAttribute("offset_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y.ToString());
                             }
+                            newElement28.AppendChild(newElement29);
                         }
                         if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt != null)
                         {
-                            newChild.SetAttribute("kind_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt.ToString());
-                            newChild.SetAttribute("name_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt.ToString());
-                            newChild.SetAttribute("length_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt.ToString());
-                            newChild.SetAttribute("strength_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt.ToString());
-                            newChild.SetAttribute("arrangement_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt.ToString());
-                            newChild.SetAttribute("D1_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X.ToString());
-                            newChild.SetAttribute("D2_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X.ToString());
-                            newChild.SetAttribute("D1_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y.ToString());
-                            newChild.SetAttribute("D2_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y.ToString());
-                            newChild.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X.ToString());
-                            newChild.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y.ToString());
+                            XmlElement newElement30 = doc.CreateElement("StbSecBaseConventional_SRC_AnchorBolt");
+                            newElement30.SetAttribute("kind_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt.ToString());
+                            newElement30.SetAttribute("name_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt.ToString());
+                            newElement30.SetAttribute("length_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt.ToString());
+                            newElement30.SetAttribute("strength_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt.ToString());
+                            newElement30.SetAttribute("arrangement_bolt", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt.ToString());
+                            newElement30.SetAttribute("D1_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X.ToString());
+                            newElement30.SetAttribute("D2_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X.ToString());
+                            newElement30.SetAttribute("D1_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y.ToString());
+                            newElement30.SetAttribute("D2_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y.ToString());
+                            newElement30.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X.ToString());
+                            newElement30.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y.ToString());
+                            newElement28.AppendChild(newElement30);
                         }
                         if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate != null)
                         {
-                            newChild.SetAttribute("A1", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1.ToString());
+                            XmlElement newElement31 = doc.CreateElement("StbSecBaseConventional_SRC_RibPlate");
+                            newElement31.SetAttribute("A1", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1.ToString());
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2 != 0)
                             {
-                                newElement28.SetAttribute("A2", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2.ToString());
+                                newElement31.SetAttribute("A2", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2.ToString());
                             }
-                            newChild.SetAttribute("B1",
+                            newElement31.SetAttribute("B1",
                                                   StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B1.ToString());
                             if (StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2 != 0)
                             {
-                                newElement28.SetAttribute("B2", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2.ToString());
+                                newElement31.SetAttribute("B2", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2.ToString());
                             }
-                            newChild.SetAttribute("t",
+                            newElement31.SetAttribute("t",
                                                   StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.t.ToString());
-                            newChild.SetAttribute("strength",
+                            newElement31.SetAttribute("strength",
                                                   StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.strength);
-                            newChild.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X.ToString());
-                            newChild.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y.ToString());
-                            newChild.SetAttribute("length_e_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X.ToString());
-                            newChild.SetAttribute("length_e_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y.ToString());
+                            newElement31.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X.ToString());
+                            newElement31.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y.ToString());
+                            newElement31.SetAttribute("length_e_X", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X.ToString());
+                            newElement31.SetAttribute("length_e_Y", StbModel.StbSections.StbSecColumns_SRC[t].StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y.ToString());
+                            newElement28.AppendChild(newElement31);
                         }
                     }
                     // The section element is attached to the root only after all its children are
