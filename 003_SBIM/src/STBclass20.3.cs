@@ -566,14 +566,12 @@ public partial class STBclass20
                                 break;
                         }
                     }
-                    // The line flag is checked first, so a group holding both line and arc
-                    // children is treated as a line group. It then reads every child as a line
-                    // axis.
+                    // A group holding both line and arc children gets both lists.
                     if (st_StbDrawingLineAxes == true)
                     {
                         sAxes.StbDrawingLineAxes = new List<STBclass20.StbModelClass.StbAxesClass.StbDrawingAxesClass.StbDrawingLineAxisClass>();
                     }
-                    else if (st_StbDrawingArcAxes == true)
+                    if (st_StbDrawingArcAxes == true)
                     {
                         sAxes.StbDrawingArcAxes = new List<STBclass20.StbModelClass.StbAxesClass.StbDrawingAxesClass.StbDrawingArcAxisClass>();
                     }
@@ -582,10 +580,10 @@ public partial class STBclass20
                 {
                     XmlNodeList stChildNode = st_XmlNodeList_StbDrawingAxes[i].ChildNodes;
 
-                    // Every child of the group goes through the same branch, chosen from the flags
-                    // set above. Children of another kind are read with the attributes of the
-                    // chosen kind.
-                    if (st_StbDrawingLineAxes == true)
+                    // Arc children are read as arc axes; other children take the branch chosen
+                    // from the flags set above.
+                    bool st_IsArcChild = stChildNode[j].Name == "StbDrawingArcAxis" || (ReadUpLow == false && stChildNode[j].Name.ToUpper() == "STBDRAWINGARCAXIS");
+                    if (st_StbDrawingLineAxes == true && st_IsArcChild == false)
                     {
                         STBclass20.StbModelClass.StbAxesClass.StbDrawingAxesClass.StbDrawingLineAxisClass sLineAxis = new STBclass20.StbModelClass.StbAxesClass.StbDrawingAxesClass.StbDrawingLineAxisClass()
                         {
