@@ -183,7 +183,7 @@ public partial class STBclass20
 					}
 					if (StbModel.StbSections.StbSecParapets_RC[i].StbSecFigureParapet_RC.StbSecParapet_RC_TypeI != null && StbModel.StbSections.StbSecParapets_RC[i].StbSecFigureParapet_RC.StbSecParapet_RC_TypeI != null)
 					{
-						XmlElement child_StbSecParapet_RC_TypeL = doc.CreateElement("StbSecParapet_RC_TypeL");
+						XmlElement child_StbSecParapet_RC_TypeL = doc.CreateElement("StbSecParapet_RC_TypeI");
 						// Only t_T and depth_H are taken from this variant.
 						child_StbSecParapet_RC_TypeL.SetAttribute("t_T", StbModel.StbSections.StbSecParapets_RC[i].StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.t_T.ToString());
 						child_StbSecParapet_RC_TypeL.SetAttribute("depth_H", StbModel.StbSections.StbSecParapets_RC[i].StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H.ToString());
