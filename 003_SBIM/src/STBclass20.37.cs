@@ -1165,9 +1165,9 @@ public partial class STBclass20
 		Control[] ctrl = ar.Controls.Find("Gauge", false);
 		if (ctrl.Length == 0) { return; }
 		PictureBox pictureBox1 = (PictureBox)ctrl[0];
-		// A fresh bitmap sized to the client area is created on every call and assigned to Image.
-		// The graphics object is disposed at the end, but earlier images are not.
-		pictureBox1.Image = new System.Drawing.Bitmap(pictureBox1.ClientRectangle.Width, pictureBox1.ClientRectangle.Height);
+		// A bitmap sized to the client area is created on the first call and assigned to Image.
+		// The graphics object is disposed at the end.
+		if (pictureBox1.Image == null) { pictureBox1.Image = new System.Drawing.Bitmap(pictureBox1.ClientRectangle.Width, pictureBox1.ClientRectangle.Height); }
 		System.Drawing.Brush brushb = System.Drawing.Brushes.White;
 		System.Drawing.Brush brush = System.Drawing.Brushes.DeepSkyBlue;  // メインカラー
 		System.Drawing.Brush brushs = System.Drawing.Brushes.DarkOliveGreen;
