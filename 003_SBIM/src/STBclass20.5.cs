@@ -225,11 +225,13 @@ public partial class STBclass20
                             height_mortar = CTI(stbnode, "height_mortar")
                         };
                         
+                        for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes.Count; i3++)
+                        {
                         bool StbSecBaseConventional_S_Plate = false;
                         bool StbSecBaseConventional_S_AnchorBolt = false;
                         bool StbSecBaseConventional_S_RibPlate = false;
 
-                        switch (stblist[i].ChildNodes[i2].Name)
+                        switch (stblist[i].ChildNodes[i2].ChildNodes[i3].Name)
                         {
                             case "StbSecBaseConventional_S_Plate": StbSecBaseConventional_S_Plate = true; break;
                             case "StbSecBaseConventional_S_AnchorBolt": StbSecBaseConventional_S_AnchorBolt = true; break;
@@ -237,7 +239,7 @@ public partial class STBclass20
                         }
                         if (ReadUpLow == false)
                         {
-                             switch (stblist[i].ChildNodes[i2].Name.ToUpper())
+                             switch (stblist[i].ChildNodes[i2].ChildNodes[i3].Name.ToUpper())
                              {
                             case "STBSECBASECONVENTIONAL_S_PLATE": StbSecBaseConventional_S_Plate = true; break;
                             case "STBSECBASECONVENTIONAL_S_ANCHORBOLT": StbSecBaseConventional_S_AnchorBolt = true; break;
@@ -251,55 +253,56 @@ public partial class STBclass20
                         {
                             StbSecColumn_S.StbSecBaseConventional_S.StbSecBaseConventional_S_Plate = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass.StbSecBaseConventional_S_PlateClass()
                             {
-                            B_X = this.GetDouble(stbnodelist[i2], "B_X")
-                            ,B_Y = this.GetDouble(stbnodelist[i2], "B_Y")
-                            ,C1_X = this.GetDouble(stbnodelist[i2], "C1_X")
-                            ,C1_Y = this.GetDouble(stbnodelist[i2], "C1_Y")
-                            ,C2_X = this.GetDouble(stbnodelist[i2], "C2_X")
-                            ,C2_Y = this.GetDouble(stbnodelist[i2], "C2_Y")
-                            ,C3_X = this.GetDouble(stbnodelist[i2], "C3_X")
-                            ,C3_Y = this.GetDouble(stbnodelist[i2], "C3_Y")
-                            ,C4_X = this.GetDouble(stbnodelist[i2], "C4_X")
-                            ,C4_Y = this.GetDouble(stbnodelist[i2], "C4_Y")
-                            ,t = this.GetDouble(stbnodelist[i2], "t")
-                            ,strength = CTS(stbnodelist[i2], "strength")
-                            ,D_bolthole = this.GetDouble(stbnodelist[i2], "D_bolthole")
-                            ,offset_X = this.GetDouble(stbnodelist[i2], "offset_X")
-                            ,offset_Y = this.GetDouble(stbnodelist[i2], "offset_Y")
+                            B_X = this.GetDouble(stbnodelist[i3], "B_X")
+                            ,B_Y = this.GetDouble(stbnodelist[i3], "B_Y")
+                            ,C1_X = this.GetDouble(stbnodelist[i3], "C1_X")
+                            ,C1_Y = this.GetDouble(stbnodelist[i3], "C1_Y")
+                            ,C2_X = this.GetDouble(stbnodelist[i3], "C2_X")
+                            ,C2_Y = this.GetDouble(stbnodelist[i3], "C2_Y")
+                            ,C3_X = this.GetDouble(stbnodelist[i3], "C3_X")
+                            ,C3_Y = this.GetDouble(stbnodelist[i3], "C3_Y")
+                            ,C4_X = this.GetDouble(stbnodelist[i3], "C4_X")
+                            ,C4_Y = this.GetDouble(stbnodelist[i3], "C4_Y")
+                            ,t = this.GetDouble(stbnodelist[i3], "t")
+                            ,strength = CTS(stbnodelist[i3], "strength")
+                            ,D_bolthole = this.GetDouble(stbnodelist[i3], "D_bolthole")
+                            ,offset_X = this.GetDouble(stbnodelist[i3], "offset_X")
+                            ,offset_Y = this.GetDouble(stbnodelist[i3], "offset_Y")
                             };
                         }
                         else if (StbSecBaseConventional_S_AnchorBolt == true)
                         {
                             StbSecColumn_S.StbSecBaseConventional_S.StbSecBaseConventional_S_AnchorBolt = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass.StbSecBaseConventional_S_AnchorBoltClass()
                             {
-                            N_X = CTI(stbnodelist[i2], "N_X")
-                            ,N_Y = CTI(stbnodelist[i2], "N_Y")
-                            ,D1_X = this.GetDouble(stbnodelist[i2], "D1_X")
-                            ,D1_Y = this.GetDouble(stbnodelist[i2], "D1_Y")
-                            ,D2_X = this.GetDouble(stbnodelist[i2], "D2_X")
-                            ,D2_Y = this.GetDouble(stbnodelist[i2], "D2_Y")
-                            ,length_bolt = this.GetDouble(stbnodelist[i2], "length_bolt")
-                            ,kind_bolt = CTS(stbnodelist[i2], "kind_bolt")
-                            ,name_bolt = CTS(stbnodelist[i2], "name_bolt")
-                            ,strength_bolt = CTS(stbnodelist[i2], "strength_bolt")
-                            ,arrangement_bolt = CTS(stbnodelist[i2], "arrangement_bolt")
+                            N_X = CTI(stbnodelist[i3], "N_X")
+                            ,N_Y = CTI(stbnodelist[i3], "N_Y")
+                            ,D1_X = this.GetDouble(stbnodelist[i3], "D1_X")
+                            ,D1_Y = this.GetDouble(stbnodelist[i3], "D1_Y")
+                            ,D2_X = this.GetDouble(stbnodelist[i3], "D2_X")
+                            ,D2_Y = this.GetDouble(stbnodelist[i3], "D2_Y")
+                            ,length_bolt = this.GetDouble(stbnodelist[i3], "length_bolt")
+                            ,kind_bolt = CTS(stbnodelist[i3], "kind_bolt")
+                            ,name_bolt = CTS(stbnodelist[i3], "name_bolt")
+                            ,strength_bolt = CTS(stbnodelist[i3], "strength_bolt")
+                            ,arrangement_bolt = CTS(stbnodelist[i3], "arrangement_bolt")
                             };
                         }
                         else if (StbSecBaseConventional_S_RibPlate == true)
                         {
                             StbSecColumn_S.StbSecBaseConventional_S.StbSecBaseConventional_S_RibPlate = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass.StbSecBaseConventional_S_RibPlateClass()
                             {
-                            A1 = CTI(stbnodelist[i2], "A1")
-                            ,A2 = CTI(stbnodelist[i2], "A2")
-                            ,B1 = this.GetDouble(stbnodelist[i2], "B1")
-                            ,B2 = this.GetDouble(stbnodelist[i2], "B2")
-                            ,t = this.GetDouble(stbnodelist[i2], "t")
-                            ,strength = CTS(stbnodelist[i2], "strength")
-                            ,N_X = CTI(stbnodelist[i2], "N_X")
-                            ,N_Y = CTI(stbnodelist[i2], "N_Y")
-                            ,length_e_X = this.GetDouble(stbnodelist[i2], "length_e_X")
-                            ,length_e_Y = this.GetDouble(stbnodelist[i2], "length_e_Y")
+                            A1 = CTI(stbnodelist[i3], "A1")
+                            ,A2 = CTI(stbnodelist[i3], "A2")
+                            ,B1 = this.GetDouble(stbnodelist[i3], "B1")
+                            ,B2 = this.GetDouble(stbnodelist[i3], "B2")
+                            ,t = this.GetDouble(stbnodelist[i3], "t")
+                            ,strength = CTS(stbnodelist[i3], "strength")
+                            ,N_X = CTI(stbnodelist[i3], "N_X")
+                            ,N_Y = CTI(stbnodelist[i3], "N_Y")
+                            ,length_e_X = this.GetDouble(stbnodelist[i3], "length_e_X")
+                            ,length_e_Y = this.GetDouble(stbnodelist[i3], "length_e_Y")
                             };
+                        }
                         }
                     }
                 }
@@ -351,7 +354,7 @@ public partial class STBclass20
                     
                     
                     // The figure element's own attributes are checked first. Its child layouts are
-                    // checked inside the same attribute loop.
+                    // checked after them.
                     if (string.Compare(stblist[i].ChildNodes[i2].Name, "StbSecSteelFigureColumn_S", true) == 0)
                     {
                         for (i3 = 0; i3 < stblist[i].ChildNodes[i2].Attributes.Count; i3++)
@@ -365,6 +368,7 @@ public partial class STBclass20
                             {
                                 Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
                             }
+                        }
                             for (i4 = 0; i4 < stblist[i].ChildNodes[i2].ChildNodes.Count; i4++)
                             {
                                 blcheck = true;
@@ -379,6 +383,9 @@ public partial class STBclass20
                                 
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecSteelColumn_S_Same", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "shape", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "strength_main", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "strength_web", true) == 0) { blcheck = false; }
@@ -387,9 +394,13 @@ public partial class STBclass20
                                     {
                                         Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
+                                    }
                                 }
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecSteelColumn_S_NotSame", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "pos", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "shape", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "strength_main", true) == 0) { blcheck = false; }
@@ -399,9 +410,13 @@ public partial class STBclass20
                                     {
                                         Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
+                                    }
                                 }
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecSteelColumn_S_ThreeTypes", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "pos", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "shape", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "strength_main", true) == 0) { blcheck = false; }
@@ -450,6 +465,7 @@ public partial class STBclass20
                             {
                                 Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
                             }
+                        }
                             for (i4 = 0; i4 < stblist[i].ChildNodes[i2].ChildNodes.Count; i4++)
                             {
                                 blcheck = true;
@@ -464,6 +480,9 @@ public partial class STBclass20
                                 
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecBaseConventional_S_Plate", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "B_X", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "B_Y", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "C1_X", true) == 0) { blcheck = false; }
@@ -484,9 +503,13 @@ public partial class STBclass20
                                     {
                                         Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
+                                    }
                                 }
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecBaseConventional_S_AnchorBolt", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "kind_bolt", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "name_bolt", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "length_bolt", true) == 0) { blcheck = false; }
@@ -503,9 +526,13 @@ public partial class STBclass20
                                     {
                                         Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
+                                    }
                                 }
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecBaseConventional_S_RibPlate", true) == 0)
                                 {
+                                    for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes.Count; i3++)
+                                    {
+                                    blcheck = true;
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "A1", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "A2", true) == 0) { blcheck = false; }
                                     if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name, "B1", true) == 0) { blcheck = false; }
