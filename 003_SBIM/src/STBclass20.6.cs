@@ -828,81 +828,85 @@ public partial class STBclass20
                         crntNode.StbSecBaseConventional_SRC = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass();
                         crntNode.StbSecBaseConventional_SRC.height_mortar = bo(Node, "height_mortar");
 
-                        bool flg_5_1 = false;
-                        bool flg_5_2 = false;
-                        bool flg_5_3 = false;
-                        switch (secCol_SRC_Nodes[iNode].ChildNodes[z].Name)
+                        Nodes1 = Node.ChildNodes;
+                        for (int iNodes = 0; iNodes < Nodes1.Count; iNodes++)
                         {
-                            case "StbSecBaseConventional_SRC_Plate":
-                                flg_5_1 = true; break;
-                            case "StbSecBaseConventional_SRC_AnchorBolt":
-                                flg_5_2 = true; break;
-                            case "StbSecBaseConventional_SRC_RibPlate":
-                                flg_5_3 = true; break;
-                            default: break;
-                        }
-                        if (!ReadUpLow)
-                        {
-                            switch (secCol_SRC_Nodes[iNode].ChildNodes[z].Name.ToUpper())
+                            bool flg_5_1 = false;
+                            bool flg_5_2 = false;
+                            bool flg_5_3 = false;
+                            switch (Nodes1[iNodes].Name)
                             {
-                                case "STBSECBASECONVENTIONAL_SRC_PLATE":
+                                case "StbSecBaseConventional_SRC_Plate":
                                     flg_5_1 = true; break;
-                                case "STBSECBASECONVENTIONAL_SRC_ANCHORBOLT":
+                                case "StbSecBaseConventional_SRC_AnchorBolt":
                                     flg_5_2 = true; break;
-                                case "STBSECBASECONVENTIONAL_SRC_RIBPLATE":
+                                case "StbSecBaseConventional_SRC_RibPlate":
                                     flg_5_3 = true; break;
                                 default: break;
                             }
-                        }
-                        if (flg_5_1)
-                        {
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_PlateClass();
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "B_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "B_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C1_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C1_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C2_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C2_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C3_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C3_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C4_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "C4_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "t");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "strength");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "D_bolthole");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "offset_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "offset_Y");
-                        }
+                            if (!ReadUpLow)
+                            {
+                                switch (Nodes1[iNodes].Name.ToUpper())
+                                {
+                                    case "STBSECBASECONVENTIONAL_SRC_PLATE":
+                                        flg_5_1 = true; break;
+                                    case "STBSECBASECONVENTIONAL_SRC_ANCHORBOLT":
+                                        flg_5_2 = true; break;
+                                    case "STBSECBASECONVENTIONAL_SRC_RIBPLATE":
+                                        flg_5_3 = true; break;
+                                    default: break;
+                                }
+                            }
+                            if (flg_5_1)
+                            {
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_PlateClass();
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X = bb(Nodes1[iNodes], "B_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y = bb(Nodes1[iNodes], "B_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X = bb(Nodes1[iNodes], "C1_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y = bb(Nodes1[iNodes], "C1_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X = bb(Nodes1[iNodes], "C2_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y = bb(Nodes1[iNodes], "C2_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X = bb(Nodes1[iNodes], "C3_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y = bb(Nodes1[iNodes], "C3_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X = bb(Nodes1[iNodes], "C4_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y = bb(Nodes1[iNodes], "C4_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t = bb(Nodes1[iNodes], "t");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength = bp(Nodes1[iNodes], "strength");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole = bb(Nodes1[iNodes], "D_bolthole");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X = bb(Nodes1[iNodes], "offset_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y = bb(Nodes1[iNodes], "offset_Y");
+                            }
 
-                        if (flg_5_2)
-                        {
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_AnchorBoltClass();
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "N_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "N_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "D1_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "D1_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "D2_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "D2_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "length_bolt");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "kind_bolt");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "name_bolt");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "strength_bolt");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "arrangement_bolt");
-                        }
+                            if (flg_5_2)
+                            {
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_AnchorBoltClass();
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X = bo(Nodes1[iNodes], "N_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y = bo(Nodes1[iNodes], "N_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X = bb(Nodes1[iNodes], "D1_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y = bb(Nodes1[iNodes], "D1_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X = bb(Nodes1[iNodes], "D2_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y = bb(Nodes1[iNodes], "D2_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt = bb(Nodes1[iNodes], "length_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt = bp(Nodes1[iNodes], "kind_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt = bp(Nodes1[iNodes], "name_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt = bp(Nodes1[iNodes], "strength_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt = bp(Nodes1[iNodes], "arrangement_bolt");
+                            }
 
-                        if (flg_5_3)
-                        {
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_RibPlateClass();
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1 = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "A1");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2 = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "A2");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B1 = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "B1");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2 = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "B2");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.t = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "t");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.strength = bp(secCol_SRC_Nodes[iNode].ChildNodes[z], "strength");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "N_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y = bo(secCol_SRC_Nodes[iNode].ChildNodes[z], "N_Y");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "length_e_X");
-                            crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y = bb(secCol_SRC_Nodes[iNode].ChildNodes[z], "length_e_Y");
+                            if (flg_5_3)
+                            {
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_RibPlateClass();
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1 = bo(Nodes1[iNodes], "A1");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2 = bo(Nodes1[iNodes], "A2");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B1 = bb(Nodes1[iNodes], "B1");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2 = bb(Nodes1[iNodes], "B2");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.t = bb(Nodes1[iNodes], "t");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.strength = bp(Nodes1[iNodes], "strength");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X = bo(Nodes1[iNodes], "N_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y = bo(Nodes1[iNodes], "N_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X = bb(Nodes1[iNodes], "length_e_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y = bb(Nodes1[iNodes], "length_e_Y");
+                            }
                         }
                         #endregion
                     }
