@@ -146,16 +146,17 @@ public partial class STBclass20
                     if (isFigure)
                     {
                         children = beamNodes[i].ChildNodes[k].ChildNodes;
-                        // These flags are set once per figure element and are not reset inside the
-                        // n loop. Once a shape kind has been seen, later children also take the
-                        // branch for the first kind seen in the order straight, taper, haunch. The
-                        // check after the loop relies on isHaunch staying true when any haunch
-                        // child appeared.
+                        // These flags are reset for every child, so each child takes only the
+                        // branch for its own kind. The check after the loop tests whether the
+                        // haunch array was created.
                         var isStraight = false;
                         var isTaper = false;
                         var isHaunch = false;
                         for (var n = 0; n < children.Count; n++)
                         {
+                            isStraight = false;
+                            isTaper = false;
+                            isHaunch = false;
                             switch (children[n].Name)
                             {
                                 case "StbSecBeam_RC_Straight":
@@ -306,7 +307,7 @@ public partial class STBclass20
                         // slots are filled. For example, a file giving only CENTER 400x700 ends up
                         // with START and END both set to 400x700. Without a CENTER entry nothing
                         // is filled, and empty slots stay null.
-                        if (isHaunch && beam.StbSecFigureBeam_RC.StbSecBeam_RC_Haunch[1] != null)
+                        if (beam.StbSecFigureBeam_RC.StbSecBeam_RC_Haunch != null && beam.StbSecFigureBeam_RC.StbSecBeam_RC_Haunch[1] != null)
                         {
                             if (beam.StbSecFigureBeam_RC.StbSecBeam_RC_Haunch[0] == null)
                             {
