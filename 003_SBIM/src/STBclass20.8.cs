@@ -89,7 +89,7 @@ public partial class STBclass20
                         // of the five slots is set. A figure element therefore fills exactly one
                         // layout: straight, taper, joint, haunch or five-part.
                         bool[] flgType = new bool[5] { false, false, false, false, false };
-                        switch (buf_xmlnodelist_w[j].Name)
+                        switch (buf_xmlnodelist_w.Count > 0 ? buf_xmlnodelist_w[0].Name : "")
                         {
                             case "StbSecSteelBeam_S_Straight": { flgType[0] = true; break; }
                             case "StbSecSteelBeam_S_Taper": { flgType[1] = true; break; }
@@ -104,7 +104,7 @@ public partial class STBclass20
                         // same rule.
                         if (!ReadUpLow)
                         {
-                            switch (buf_xmlnodelist_w[j].Name.ToUpper())
+                            switch ((buf_xmlnodelist_w.Count > 0 ? buf_xmlnodelist_w[0].Name : "").ToUpper())
                             {
                                 case "STBSECSTEELBEAM_S_STRAIGHT": { flgType[0] = true; break; }
                                 case "STBSECSTEELBEAM_S_TAPER": { flgType[1] = true; break; }
