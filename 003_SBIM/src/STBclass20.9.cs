@@ -167,20 +167,20 @@ public partial class STBclass20
                         // ChildNodes contains every node type, including comments and whitespace
                         // text. Nodes like these match no case below and write nothing.
                         grandChildList = list[i].ChildNodes[j].ChildNodes;
-                        // These flags are declared outside the grandchild loop, so once a shape
-                        // kind has been seen it stays true for the remaining grandchildren of this
-                        // figure, and also for the fill-in step after the loop.
+                        // These flags are declared outside the grandchild loop but are cleared for
+                        // each grandchild, so a node of another kind, such as a comment, writes
+                        // nothing.
                         bool isStraight = false;
                         bool isTaper = false;
                         bool isHaunch = false;
 
                         for (int k = 0; k < grandChildList.Count; k++)
                         {
+                            isStraight = false; isTaper = false; isHaunch = false;
                             switch (grandChildList[k].Name)
                             {
                                 // The branches are tested in the order Straight, then Taper, then
-                                // Haunch. Once an earlier flag has been set, it wins for every
-                                // later grandchild.
+                                // Haunch. Each grandchild is routed by its own name only.
                                 case "StbSecBeam_SRC_Straight": isStraight = true; break;
                                 case "StbSecBeam_SRC_Taper": isTaper = true; break;
                                 case "StbSecBeam_SRC_Haunch": isHaunch = true; break;
@@ -265,7 +265,7 @@ public partial class STBclass20
                         // slot receives a copy of CENTER's width and depth, with pos set
                         // explicitly. For example, a file that gives only CENTER 400x800 ends up
                         // with all three slots at 400x800.
-                        if (isHaunch)
+                        if (stb_sec_beam_SRC.StbSecFigureBeam_SRC.StbSecBeam_SRC_Haunch != null)
                         {
                             // When CENTER is absent, nothing is filled and the START or END slots
                             // may stay null. Code that consumes this array must allow for null
@@ -515,9 +515,9 @@ public partial class STBclass20
                             joint_id_start = GetAttributeInt(childNode, "joint_id_start"),
                             joint_id_end = GetAttributeInt(childNode, "joint_id_end"),
                         };
-                        // The grandchild flags below live for the whole steel figure, as they do
-                        // in the concrete figure block. Once a kind is set it stays set, and the
-                        // steel fill-in steps after the loop rely on them.
+                        // The grandchild flags below are declared for the whole steel figure, as
+                        // in the concrete figure block, and are cleared for each grandchild. The
+                        // steel fill-in steps after the loop check the slot arrays instead.
                         grandChildList = list[i].ChildNodes[j].ChildNodes;
 
                         bool isStraight = false;
@@ -528,6 +528,7 @@ public partial class STBclass20
 
                         for (int k = 0; k < grandChildList.Count; k++)
                         {
+                            isStraight = false; isTaper = false; isJoint = false; isHaunch = false; isFiveTypes = false;
                             switch (grandChildList[k].Name)
                             {
                                 case "StbSecSteelBeam_SRC_Straight": isStraight = true; break;
@@ -548,8 +549,8 @@ public partial class STBclass20
                                 }
                             }
 
-                            // The branch order is Straight, Taper, Joint, Haunch, FiveTypes. An
-                            // earlier flag that is already set takes every later grandchild.
+                            // The branch order is Straight, Taper, Joint, Haunch, FiveTypes. The
+                            // flags are cleared for each grandchild, so only its own kind is taken.
                             if (isStraight)
                             {
                                 stb_sec_beam_SRC.StbSecSteelFigureBeam_SRC.StbSecSteelBeam_SRC_Straight = new StbSecSteelFigureBeam_SRCClass.StbSecSteelBeam_SRC_StraightClass
@@ -679,7 +680,7 @@ public partial class STBclass20
                         // Fill-in for joints: when CENTER exists, each missing START or END slot
                         // copies its shape and strengths, with an empty pos_name. Nothing is
                         // filled when CENTER is absent.
-                        if (isJoint)
+                        if (stb_sec_beam_SRC.StbSecSteelFigureBeam_SRC.StbSecSteelBeam_SRC_Joint != null)
                         {
                             if (stb_sec_beam_SRC.StbSecSteelFigureBeam_SRC.StbSecSteelBeam_SRC_Joint[1] != null)
                             {
@@ -705,7 +706,7 @@ public partial class STBclass20
                             }
                         }
                         // The same CENTER-to-ends fill-in is applied to the steel haunch slots.
-                        if (isHaunch)
+                        if (stb_sec_beam_SRC.StbSecSteelFigureBeam_SRC.StbSecSteelBeam_SRC_Haunch != null)
                         {
                             if (stb_sec_beam_SRC.StbSecSteelFigureBeam_SRC.StbSecSteelBeam_SRC_Haunch[1] != null)
                             {
