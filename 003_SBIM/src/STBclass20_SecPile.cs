@@ -384,7 +384,7 @@ public partial class STBclass20
                     // the fixed order Straight, Rotational, Taper, whatever their id_order values.
                     if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight != null)
                     {
-                        XL5 = xDoc.CreateElement("StbSecFigurePile_S_Straight");
+                        XL5 = xDoc.CreateElement("StbSecPile_S_Straight");
                         // id_order is written as stored, and nothing here sorts the segments or
                         // checks them for duplicates.
                         XL5.SetAttribute("id_order", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.id_order.ToString());
