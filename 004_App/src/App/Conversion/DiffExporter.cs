@@ -17,9 +17,9 @@ namespace App.Conversion
         //梓変換exeパス
         internal static string SbExePath
         {
-            // Built on the common Start Menu programs folder, so the install check and the launch
-            // both depend on the converter being installed for all users.
-            get { return Environment.GetFolderPath(Environment.SpecialFolder.CommonPrograms) + "\\梓\\SBIM-変換\\SBIM-変換.exe"; }
+            // Built on the program files folder, so the install check and the launch
+            // both depend on the converter being installed in its default location.
+            get { return Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) + "\\梓\\SBIM-変換\\SBIM-変換.exe"; }
         }
 
         //RevitSB変換処理
