@@ -134,7 +134,7 @@ namespace App.Conversion
       ElementId j = ((WallType)g).GetCompoundStructure().GetMaterialId(0);
       // The material is resolved in the document held by RevitModelHelper, not in g's own
       // document, so both must refer to the same model.
-      string k = RevitModelHelper.Document.GetElement(j).Name;
+      string k = RevitModelHelper.Document.GetElement(j)?.Name ?? "";
       AddEntry(l, StringTable.Fragment19228Len16(), k, i, DalraVik.EnumKind.no, false, true, false);
       return l;
     }
