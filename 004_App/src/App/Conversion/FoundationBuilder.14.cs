@@ -61,8 +61,8 @@ namespace App.Conversion
                     symbol.Activate();
                 }
                 // The label parameter is first set to the foundation Fugo. When a matching pile
-                // exists, it is overwritten below with the pile's own KuiFugo, which is not
-                // trimmed here. The record path trims it.
+                // exists, it is overwritten below with the pile's own KuiFugo, trimmed the same
+                // way as in the record path.
                 SetMappedParameters(symbol, pileMapping, StringTable.Έ(), fugo, true);
                 // Both count/level parameters take the first entry of the grid's bwx list, so that
                 // list must not be empty.
@@ -78,7 +78,7 @@ namespace App.Conversion
                     // type.
                     try
                     {
-                        SetMappedParameters(symbol, pileMapping, StringTable.Έ(), kuiSta.KuiFugo, true);
+                        SetMappedParameters(symbol, pileMapping, StringTable.Έ(), kuiSta.KuiFugo.Trim(), true);
                         // 仮筋数
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText287(), kuiSta.GetN(topFlg: true, 1), false);
                         SetMappedParameters(symbol, pileMapping, StringTable.LookupText288(), kuiSta.GetN(topFlg: true, 2), false);
