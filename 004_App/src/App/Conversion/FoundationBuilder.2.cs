@@ -185,7 +185,7 @@ namespace App.Conversion
             for (int x = structure.Bkai; x <= structure.Tkai; x++)
             {
                 // For the foundation column the loop index is forced to 1 on every pass. The loop
-                // therefore ends after one pass only when Tkai is 1 or less, so one record is made
+                // is left after that one pass, so one record is made
                 // for it whatever floor range it carries.
                 if (isFoundation) x = 1;
                 if (isFoundation || IsCellAllowed(x, false))
@@ -200,6 +200,7 @@ namespace App.Conversion
                     if (structure.ST == 2 || structure.ST == 3) record.Families.Add(BuildColumnEntry(structure, buzai, x));
                     Records.Add(record);
                 }
+                if (isFoundation) break;
             }
         }
 
@@ -225,6 +226,7 @@ namespace App.Conversion
                         bool isSteel = true; ret.Add(structure.GetFamily(isSteel));
                     }
                 }
+                if (isFoundation) break;
             }
         }
 
