@@ -154,8 +154,8 @@ namespace App.Conversion
 
             //
             MemberRegistry.ParamValue baceASection = ctrlList.Find(a => a.Name == StringTable.CoordinateParamName());
-            // Value holds the current position. valA is changed to the destination if the footing
-            // is moved, so the rotation axis goes through the final position.
+            // Value holds the new position and Args[0] the one in the model now; MoveFamilyBy moves
+            // from Args[0] to Value, so the rotation axis goes through the final position.
             var valA = ((Vector3D)baceASection.Value).ToXYZ();
 
             if (columnData.IsNameChanged)
@@ -199,7 +199,7 @@ namespace App.Conversion
                     Level cLevel = RevitModelHelper.Levels[levelIndexInt];
 
                     double dOffsetLength = (double)ctrlList.Find(a => a.Name == StringTable.OffsetParamName()).Args[0];
-                    // Uses valA, which is still the original position at this point, not toPoint1.
+                    // Uses valA (Value), the position the move was meant to reach.
                     kisoIns = RevitModelHelper.CreateFoundationInstance(fsBase, valA.Toft(), cLevel, dOffsetLength);
                 }
                 SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingSizeXParamName(), ctrlList.Find(a => a.Name == StringTable.FootingSizeXParamName())?.ValueOutput);
@@ -208,7 +208,6 @@ namespace App.Conversion
                 SetMappedParameters(kisoIns, mtsouPile, StringTable.FootingOffsetYParamName(), ctrlList.Find(a => a.Name == StringTable.FootingOffsetYParamName())?.ValueOutput);
 
                 RevitModelHelper.SetParameterValue(kisoIns.LookupParameter(StringTable.UserIdParamName()), ctrlList.Find(a => a.Name == StringTable.UserIdParamName()).ValueOutput, true, false, false);
-                valA = toPoint1;
             }
 
             if (bModFlg || columnData.IsParamChanged)
