@@ -134,7 +134,7 @@ namespace App.Conversion
 			AddGroupValues(entries, mapping, element, StringTable.ReadText5678Len20(), paramType, EnumKind.no, false, true);
 			paramType = DiffCommon.EnumParamType.鉄骨強度;
 			// The steel grade entry is added only when the element has a value for this parameter.
-			if (element.get_Parameter(SteelGradeParameter).HasValue)
+			if (element.get_Parameter(SteelGradeParameter)?.HasValue == true)
 			{
 				// The entry is skipped only when the licensed feature is on and the family's text
 				// contains the marker string. In every other case it is added.
