@@ -31,7 +31,7 @@ internal partial class FoundationBuilder
             {
                 // For the foundation-column kind the floor index is forced to 1 on every pass, and
                 // since the loop bound stays item.Tkai, this branch sets i back to 1 each time and
-                // the loop only ends through the return after it.
+                // the loop ends through the break at the end of its body.
                 i = 1;
                 KisoJuudanFlg = true;
             }
@@ -281,6 +281,10 @@ internal partial class FoundationBuilder
                 RevitModelHelper.SetParameterValue(fam.get_Parameter((BuiltInParameter)(-1005500)), cs2MATE, true, false, true);
             }
 
+            if (KisoJuudanFlg)
+            {
+                break;
+            }
         }
         return true;
     }
