@@ -277,10 +277,10 @@ namespace App.Conversion
             {
                 //①　最初の辺と最後の辺から直交する単位ベクトルを求める
                 XYZ axisX = (points[1] - points[0]).Normalize();
-                // This assumes the first edge and the closing edge are not parallel. If they are,
-                // the cross product is zero and the projection breaks down.
+                // The normal is the sum of the cross products of all edges taken about the first
+                // vertex, so it does not depend on the first and closing edges alone.
                 XYZ axisY = (points.Last() - points[0]).Normalize();
-                XYZ axisZ = axisX.CrossProduct(axisY).Normalize();
+                XYZ axisZ = points.Select((f, i) => (f - points[0]).CrossProduct(points[(i + 1) % points.Count] - points[0])).Aggregate(XYZ.Zero, (s, v) => s + v).Normalize();
                 // axisY is recomputed so that the three axes are orthonormal, which keeps
                 // distances, and so the area, unchanged by the rotation.
                 axisY = axisZ.CrossProduct(axisX);
