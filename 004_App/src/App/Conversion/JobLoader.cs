@@ -273,7 +273,7 @@ namespace App.Conversion
         CollectConnections(sta, hai.GID, 0, startNode, startPoint, out connectIds, out connectSides, out connectStarts, out connectEnds);
         // Index 0 is skipped, so the first collected connection is never tested here; only
         // connections from index 1 onward can turn the start into an inner (I) joint.
-        for (int k = 1; k < connectStarts.Count; k++)
+        for (int k = 1; !startFixed && k < connectStarts.Count; k++)
         {
           double angle = GetLineAngle(startPoint, endPoint, connectStarts[k], connectEnds[k]);
           // The accepted angle bands are within 45 degrees of parallel in either direction, i.e.
@@ -288,7 +288,7 @@ namespace App.Conversion
         // The out arguments are passed as sides, then ids, the reverse of the call above; only the
         // start and end point lists are read afterwards, so this order does not change the result.
         CollectConnections(sta, hai.GID, 1, endNode, endPoint, out connectSides, out connectIds, out connectStarts, out connectEnds);
-        for (int k = 1; k < connectStarts.Count; k++)
+        for (int k = 1; !endFixed && k < connectStarts.Count; k++)
         {
           double angle2 = GetLineAngle(startPoint, endPoint, connectStarts[k], connectEnds[k]);
           if (-180.0 <= angle2 && angle2 <= -135.0 || -45.0 <= angle2 && angle2 <= 0.0 || 0.0 <= angle2 && angle2 <= 45.0 || 135.0 <= angle2 && angle2 <= 180.0)
