@@ -1416,9 +1416,11 @@ namespace App.Conversion
             Document document = uiDocument.Document;
             Reference picked = uiDocument.Selection.PickObject(ObjectType.Element, StringTable.ReadTextAt21292Length26());
             FamilyInstance pickedInstance = document.GetElement(picked) as FamilyInstance;
+            if (pickedInstance == null) return;
             AnalyticalToPhysicalAssociationManager manager = AnalyticalToPhysicalAssociationManager.
                 GetAnalyticalToPhysicalAssociationManager(document);
             Element analytical = document.GetElement(manager.GetAssociatedElementId(pickedInstance.Id));
+            if (analytical == null) return;
             FilteredElementCollector collector = new FilteredElementCollector(document);
             collector.OfClass(typeof(Hub));
             List<Element> hubs = collector.ToElements().ToList();
