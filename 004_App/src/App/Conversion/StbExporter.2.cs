@@ -440,7 +440,6 @@ namespace App.Conversion
                                 entry.ApplyParamFallback(ref stuscs);
 
                                 shape = AddBoxSection(stuscs.param);
-                                shape = AddBoxSection(stuscs.param);
                                 break;
 
                             case EnumFamily.BR型X_CFT:
