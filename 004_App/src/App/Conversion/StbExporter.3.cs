@@ -138,9 +138,9 @@ namespace App.Conversion
             var kigoItem = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == lookup.keiKigoText);
             var itemValue = paramList.Find((FoundationBuilder.ParamEntry entry) => entry.OriginalName == lookup.keiValueText);
             var str = itemValue?.ExportValue?.ToStr() ?? "";
-            // Text values skip the symbol prefix. This line reads ExportValue without a null
-            // check, so the value parameter is expected to exist.
-            if (itemValue.ExportValue.GetType() == typeof(string))
+            // Text values skip the symbol prefix. A missing value parameter or value gives
+            // empty text.
+            if (itemValue?.ExportValue == null || itemValue.ExportValue.GetType() == typeof(string))
             {
                 return str;
             }
