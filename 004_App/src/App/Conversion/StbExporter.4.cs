@@ -191,11 +191,12 @@ namespace App.Conversion
                         // sections that take the skip are never added to the output.
                         rc.StbSecBar_Arrangement.StbSecBar_ArrangementType = 2;
                         EnumFamily family = sec.Families[0];
-                        // The condition reduces to "neither haunch family": plain RC beams and
-                        // taper/cantilever families skip the bar layout and are never added to
-                        // StbSecBeams_RC, and the continue also skips writing the section name
-                        // back to the family types below.
-                        if (family == EnumFamily.RC梁 || (family != EnumFamily.RC梁ハンチ付 && family != EnumFamily.RC梁ドロップハンチ付))
+                        // Families without a figure case above skip the bar layout and are never
+                        // added to StbSecBeams_RC, and the continue also skips writing the section
+                        // name back to the family types below.
+                        if (family != EnumFamily.RC梁 && family != EnumFamily.RC梁ハンチ付 && family != EnumFamily.RC梁ドロップハンチ付
+                            && family != EnumFamily.RC梁ハンチ付Plus && family != EnumFamily.RC梁左跳出梁
+                            && family != EnumFamily.RC梁ハンチ付Minus && family != EnumFamily.RC梁右跳出梁)
                         {
                             continue;
                         }
@@ -420,16 +421,15 @@ namespace App.Conversion
                         src.StbSecFigure = new BeamSrc.StbSecFigureClass();
                         try
                         {
-                            // SRC is always written as a haunch; the end depth and width reuse the
-                            // center keys, so the end always equals the center.
+                            // SRC is always written as a haunch with start, center and end values.
                             src.StbSecFigure.StbSecHaunch = new BeamSrc.StbSecFigureClass.StbSecHaunchClass()
                             {
                                 depth_center = GetDoubleParam(rcPrms, StringTable.ReadCenterDepthKey(), 0d),
                                 width_center = GetDoubleParam(rcPrms, StringTable.ReadCenterWidthKey(), 0d),
                                 depth_start = GetDoubleParam(rcPrms, StringTable.ReadTextAt5126Length4(), 0d),
                                 width_start = GetDoubleParam(rcPrms, StringTable.ReadTextAt20768Length4(), 0d),
-                                depth_end = GetDoubleParam(rcPrms, StringTable.ReadCenterDepthKey(), 0d),
-                                width_end = GetDoubleParam(rcPrms, StringTable.ReadCenterWidthKey(), 0d),
+                                depth_end = GetDoubleParam(rcPrms, StringTable.ReadTextAt4992Length4(), 0d),
+                                width_end = GetDoubleParam(rcPrms, StringTable.ReadTextAt4976Length4(), 0d),
                             };
                         }
                         catch (Exception ex)
