@@ -170,7 +170,7 @@ namespace App.Conversion
 						{
 							id = nextMemberId,
 							position_X = openPosXThickness,
-							position_Y = firstOpenPoint.Z - refPlanePoints[0].Z,
+							position_Y = Math.Min(firstOpenPoint.Z, secondOpenPoint.Z) - refPlanePoints[0].Z,
 							length_X = firstOpenPoint.DistanceTo(secondOpenRefPoint2),
 							length_Y = Math.Abs(openingPoints[1].y - openingPoints[0].y),
 							name = "",
