@@ -481,6 +481,10 @@ internal partial class StbExporter
 		// used, so several axes can pick the same grid line here.
 		for (int a = 1; a < axes.Length; a++)
 		{
+			if (axes[a].Index != 0)
+			{
+				continue;
+			}
 			double nearest = double.MaxValue;
 			for (int g = 0; g < grids.Count; g++)
 			{
