@@ -116,13 +116,12 @@ namespace App.Conversion
                     // element and its analytical panel are removed neither can be read from it.
                     var e_ft = ((Floor)rvtItem).FloorType;
                     var id_lvl = rvtItem.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId();
-                    RevitModelHelper.DeleteWithAnalyticalPanel(rvtItem);
                     List<Curve> list = new List<Curve>();
 
                     #region 傾斜フロアの場合
 
                     // The new outline must lie on one plane. If it does not, the old floor is
-                    // already deleted, so a warning naming the failing point and the comment key
+                    // kept, so a warning naming the failing point and the comment key
                     // is logged and nothing is rebuilt for this member.
                     if (!RevitModelHelper.TryGetPlaneFromOutline(xyzs_new.ToList(), out var normalVec, out var errorIndex))
                     {
@@ -132,6 +131,8 @@ namespace App.Conversion
                     }
 
                     #endregion
+
+                    RevitModelHelper.DeleteWithAnalyticalPanel(rvtItem);
 
                     #region レベル/参照レベルの取得
                     var l = RevitModelHelper.Document.GetElement(id_lvl) as Level;
@@ -219,7 +220,7 @@ namespace App.Conversion
                     #endregion
                     else
                     {
-                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, e_ft.Id, l.Id);
+                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, e_ft.Id, l.Id, true, null, 0);
                     }
 
 
