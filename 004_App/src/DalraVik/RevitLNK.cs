@@ -92,11 +92,11 @@ public class RevitLNK : IExternalApplication
 			PushButton val3 = null;
 			if (!flag)
 			{
-				val3 = obj.AddPushButton(new PushButtonData(item2, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3));
+				val3 = obj.AddPushButton(new PushButtonData(item3, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3));
 			}
 			else
 			{
-				val3 = val.AddItem(new PushButtonData(item2, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3)) as PushButton;
+				val3 = val.AddItem(new PushButtonData(item3, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3)) as PushButton;
 			}
 			// The separator is always added to the pulldown, after the button.
 			if (item7)
