@@ -412,9 +412,8 @@ namespace DalraVik
 
             string pat = isTopFlg ? kbr.TPat : kbr.BPat;
             var xShape = isTopFlg ? kbr.TXShape : kbr.BXShape;
-            // With isTopFlg the Y shape comes from the B side; otherwise the X shape is reused in
-            // place of a Y shape.
-            var yShape = isTopFlg ? kbr.BYShape : kbr.BXShape;
+            // The Y shape comes from the same end as the X shape.
+            var yShape = isTopFlg ? kbr.TYShape : kbr.BYShape;
             var kbrInfo = isTopFlg ? kbr.TKbr : kbr.BKbr;
             if (pat == StringTable.ReadTextAt654Length2())
             {
