@@ -137,7 +137,7 @@ public partial class STBclass20
                         // Only the first child of the figure element decides whether the layout is
                         // Same, NotSame or ThreeTypes. All children in the loop below are then
                         // read as that one layout.
-                        switch (stblist[i].ChildNodes[i2].ChildNodes[0].Name)
+                        switch (stblist[i].ChildNodes[i2].ChildNodes.Count > 0 ? stblist[i].ChildNodes[i2].ChildNodes[0].Name : "")
                         {
                             case "StbSecSteelColumn_S_Same": StbSecSteelColumn_S_Same = true; break;
                             case "StbSecSteelColumn_S_NotSame": StbSecSteelColumn_S_NotSame = true; break;
@@ -145,7 +145,7 @@ public partial class STBclass20
                         }
                         if (ReadUpLow == false)
                         {
-                             switch (stblist[i].ChildNodes[i2].ChildNodes[0].Name.ToUpper())
+                             switch (stblist[i].ChildNodes[i2].ChildNodes.Count > 0 ? stblist[i].ChildNodes[i2].ChildNodes[0].Name.ToUpper() : "")
                              {
                                 case "STBSECSTEELCOLUMN_S_SAME": StbSecSteelColumn_S_Same = true; break;
                                 case "STBSECSTEELCOLUMN_S_NOTSAME": StbSecSteelColumn_S_NotSame = true; break;
