@@ -335,14 +335,11 @@ public partial class STBclass20
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "base_type", true) == 0) st = false;
 
 							if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
+						}
 
 							// 子要素の解析
 							for (int l = 0; l < xl[i].ChildNodes[j].ChildNodes.Count; l++)
 							{
-								// The grandchild check runs inside the attribute loop, so its
-								// warnings repeat once for each attribute on the figure child. If
-								// the figure child has no attributes, the check does not run at
-								// all.
 								st = true;
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_Same", true) == 0) st = false;
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_NotSame", true) == 0) st = false;
@@ -352,28 +349,39 @@ public partial class STBclass20
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_Same", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_NotSame", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "pos", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_ThreeTypes", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "pos", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 							}
-						}
 					}
 
 					// StbSecBaseProduct_CFT解析
@@ -399,10 +407,11 @@ public partial class STBclass20
 						for (int k = 0; k < xl[i].ChildNodes[j].Attributes.Count; k++)
 						{
 							// Only height_mortar is expected on the conventional base itself. Its
-							// parts are checked in the nested loop below.
+							// parts are checked in the loop after this one.
 							st = true;
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "height_mortar", true) == 0) st = false;
 							if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
+						}
 
 							// 子要素の解析
 							for (int l = 0; l < xl[i].ChildNodes[j].ChildNodes.Count; l++)
@@ -415,6 +424,9 @@ public partial class STBclass20
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_Plate", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "B_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "B_Y", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "C1_X", true) == 0) st = false;
@@ -431,10 +443,14 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "offset_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "offset_Y", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_AnchorBolt", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "kind_bolt", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "name_bolt", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "length_bolt", true) == 0) st = false;
@@ -447,10 +463,14 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "N_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "N_Y", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_RibPlate", true) == 0)
 								{
+									for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes[l].Attributes.Count; k++)
+									{
+									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "A1", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "A2", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "B1", true) == 0) st = false;
@@ -462,9 +482,9 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "length_e_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "length_e_Y", true) == 0) st = false;
 									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									}
 								}
 							}
-						}
 					}
 				}
 			}
