@@ -106,4 +106,75 @@ public class STBclass20Tests : IDisposable
         Assert.Equal("", stb.ReadFile(Save("in.stb", Sample.Replace(@"<StbNode id=""1""", @"<StbNode bogus=""x"" id=""1"""))));
         Assert.Contains(stb.unknownList, s => s.Contains("[bogus]"));
     }
+
+    // The ST-Bridge 2.0.1 file around the given StbModel children.
+    static string Model(string inner) => Sample.Substring(0, Sample.IndexOf("<StbModel>") + "<StbModel>".Length) + inner + "</StbModel></ST_BRIDGE>";
+
+    [Fact]
+    public void ReadFile_ReadsThePartsOfAConventionalColumnBase()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Model(@"<StbSections>
+  <StbSecColumn_S id=""1"" name=""C1"">
+    <StbSecSteelFigureColumn_S base_type=""CONVENTIONAL"" joint_id_top=""0"" joint_id_bottom=""0""><StbSecSteelColumn_S_Same shape=""H-1"" strength_main=""SN490B""/></StbSecSteelFigureColumn_S>
+    <StbSecBaseConventional_S height_mortar=""50"">
+      <StbSecBaseConventional_S_Plate B_X=""600"" B_Y=""650"" t=""40"" strength=""SN490C"" D_bolthole=""36""/>
+      <StbSecBaseConventional_S_AnchorBolt kind_bolt=""ABR"" name_bolt=""M30"" length_bolt=""900"" strength_bolt=""ABR490"" arrangement_bolt=""STANDARD"" N_X=""3"" N_Y=""2""/>
+      <StbSecBaseConventional_S_RibPlate A1=""1"" B1=""150"" t=""16"" strength=""SN400B""/>
+    </StbSecBaseConventional_S>
+  </StbSecColumn_S>
+  <StbSecColumn_SRC id=""2"" name=""SC1"" strength_concrete=""Fc30"">
+    <StbSecBaseConventional_SRC height_mortar=""50"">
+      <StbSecBaseConventional_SRC_Plate B_X=""700"" B_Y=""750"" t=""45"" strength=""SN490C"" D_bolthole=""36""/>
+      <StbSecBaseConventional_SRC_AnchorBolt kind_bolt=""ABR"" name_bolt=""M30"" length_bolt=""900"" strength_bolt=""ABR490"" arrangement_bolt=""STANDARD"" N_X=""4"" N_Y=""3""/>
+      <StbSecBaseConventional_SRC_RibPlate A1=""2"" B1=""160"" t=""19"" strength=""SN400B""/>
+    </StbSecBaseConventional_SRC>
+  </StbSecColumn_SRC>
+</StbSections>"))));
+        var s = Assert.Single(stb.StbModel.StbSections.StbSecColumns_S).StbSecBaseConventional_S;
+        Assert.Equal(650.0, s.StbSecBaseConventional_S_Plate.B_Y);
+        Assert.Equal(2, s.StbSecBaseConventional_S_AnchorBolt.N_Y);
+        Assert.Equal(150.0, s.StbSecBaseConventional_S_RibPlate.B1);
+        var src = Assert.Single(stb.StbModel.StbSections.StbSecColumns_SRC).StbSecBaseConventional_SRC;
+        Assert.Equal(750.0, src.StbSecBaseConventional_SRC_Plate.B_Y);
+        Assert.Equal(3, src.StbSecBaseConventional_SRC_AnchorBolt.N_Y);
+        Assert.Equal(160.0, src.StbSecBaseConventional_SRC_RibPlate.B1);
+    }
+
+    [Fact]
+    public void ReadFile_KeepsTheArcAxesOfADrawingAxesGroupThatAlsoHasLines()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Model(@"<StbAxes><StbDrawingAxes>
+  <StbDrawingLineAxis group_name=""D"" name=""L1"" start_X=""0"" start_Y=""0"" end_X=""5000"" end_Y=""0""/>
+  <StbDrawingArcAxis group_name=""D"" name=""A1"" X=""0"" Y=""0"" radius=""8000"" start_angle=""0"" end_angle=""90""/>
+</StbDrawingAxes></StbAxes>"))));
+        var g = Assert.Single(stb.StbModel.StbAxes.StbDrawingAxes);
+        Assert.Equal("L1", Assert.Single(g.StbDrawingLineAxes).name);
+        Assert.Equal(8000.0, Assert.Single(g.StbDrawingArcAxes).radius);
+    }
+
+    [Fact]
+    public void ReadFile_ReadsAFileWithComments()
+    {
+        var stb = new STBclass20();
+        string text = Model(@"<StbSections>
+  <StbSecBeam_RC id=""1"" name=""G1"" strength_concrete=""Fc24""><StbSecFigureBeam_RC><StbSecBeam_RC_Straight width=""400"" depth=""700""/><!-- RC --></StbSecFigureBeam_RC></StbSecBeam_RC>
+  <StbSecBeam_SRC id=""2"" name=""SG1"" strength_concrete=""Fc24""><StbSecFigureBeam_SRC><StbSecBeam_SRC_Straight width=""500"" depth=""900""/><!-- SRC --></StbSecFigureBeam_SRC></StbSecBeam_SRC>
+</StbSections>").Replace("<StbReinforcementStrengthList>", "<StbReinforcementStrengthList><!-- strengths -->");
+        Assert.Equal("", stb.ReadFile(Save("in.stb", text)));
+        Assert.Equal("SD295A", Assert.Single(stb.StbCommon.StbReinforcementStrengthList.StbReinforcementStrength).strength);
+        Assert.Equal(700.0, Assert.Single(stb.StbModel.StbSections.StbSecBeams_RC).StbSecFigureBeam_RC.StbSecBeam_RC_Straight.depth);
+        Assert.Equal(900.0, Assert.Single(stb.StbModel.StbSections.StbSecBeams_SRC).StbSecFigureBeam_SRC.StbSecBeam_SRC_Straight.depth);
+    }
+
+    [Fact]
+    public void ReadFile_KeepsTheKindOfAPhcPile()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Model(@"<StbSections><StbSecPileProduct id=""1"" name=""P1""><StbSecFigurePileProduct>
+  <StbSecPileProduct_PHC id_order=""1"" length_pile=""10000"" kind=""A"" D=""600"" t=""90""/>
+</StbSecFigurePileProduct></StbSecPileProduct></StbSections>"))));
+        Assert.Equal("A", Assert.Single(stb.StbModel.StbSections.StbSecPilesProduct).StbSecFigurePileProduct.StbSecPileProduct_PHC.kind);
+    }
 }
