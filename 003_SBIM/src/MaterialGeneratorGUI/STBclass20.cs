@@ -76,7 +76,7 @@ using System.Windows.Forms;
                                 // written in array order.
                                 for (int j = 0; j < StbModel.StbSections.StbSecColumns_CFT[i].StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes.Length; j++)
                                 {
-                                    XmlElement element3 = xmldoc.CreateElement("StbSecSteelColumn_CFT_NotThreeTypes");
+                                    XmlElement element3 = xmldoc.CreateElement("StbSecSteelColumn_CFT_ThreeTypes");
                                     element3.SetAttribute("pos", StbModel.StbSections.StbSecColumns_CFT[i].StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[j].pos);
                                     element3.SetAttribute("shape", StbModel.StbSections.StbSecColumns_CFT[i].StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[j].shape);
                                     element3.SetAttribute("strength", StbModel.StbSections.StbSecColumns_CFT[i].StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[j].strength);
@@ -113,50 +113,56 @@ using System.Windows.Forms;
 
                             if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate != null)
                             {
-                                element1.SetAttribute("B_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.B_X.ToString());
-                                element1.SetAttribute("B_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.B_Y.ToString());
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X != 0) { element2.SetAttribute("C1_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y != 0) { element2.SetAttribute("C1_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X != 0) { element2.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y != 0) { element2.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X != 0) { element2.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y != 0) { element2.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X != 0) { element2.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y != 0) { element2.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y.ToString()); }
-                                element1.SetAttribute("t", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.t.ToString());
-                                element1.SetAttribute("strength", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.strength);
-                                element1.SetAttribute("D_bolthole", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.D_bolthole.ToString());
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_X != 0) { element2.SetAttribute("offset_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_X.ToString()); }
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_Y != 0) { element2.SetAttribute("offset_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_Y.ToString()); }
+                                XmlElement element3 = xmldoc.CreateElement("StbSecBaseConventional_CFT_Plate");
+                                element3.SetAttribute("B_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.B_X.ToString());
+                                element3.SetAttribute("B_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.B_Y.ToString());
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X != 0) { element3.SetAttribute("C1_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_X.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y != 0) { element3.SetAttribute("C1_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C1_Y.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C2_X != 0) { element3.SetAttribute("C2_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C2_X.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C2_Y != 0) { element3.SetAttribute("C2_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C2_Y.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C3_X != 0) { element3.SetAttribute("C3_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C3_X.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C3_Y != 0) { element3.SetAttribute("C3_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C3_Y.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C4_X != 0) { element3.SetAttribute("C4_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C4_X.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C4_Y != 0) { element3.SetAttribute("C4_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.C4_Y.ToString()); }
+                                element3.SetAttribute("t", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.t.ToString());
+                                element3.SetAttribute("strength", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.strength);
+                                element3.SetAttribute("D_bolthole", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.D_bolthole.ToString());
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_X != 0) { element3.SetAttribute("offset_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_X.ToString()); }
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_Y != 0) { element3.SetAttribute("offset_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate.offset_Y.ToString()); }
+                                element2.AppendChild(element3);
                             }
 
                             if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt != null)
                             {
-                                element1.SetAttribute("kind_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.kind_bolt.ToString());
-                                element1.SetAttribute("name_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.name_bolt.ToString());
-                                element1.SetAttribute("length_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.length_bolt.ToString());
-                                element1.SetAttribute("strength_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.strength_bolt.ToString());
-                                element1.SetAttribute("arrangement_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.arrangement_bolt.ToString());
-                                element1.SetAttribute("D1_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D1_X.ToString());
-                                element1.SetAttribute("D2_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D2_X.ToString());
-                                element1.SetAttribute("D1_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D1_Y.ToString());
-                                element1.SetAttribute("D2_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D2_Y.ToString());
-                                element1.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.N_X.ToString());
-                                element1.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.N_Y.ToString());
+                                XmlElement element3 = xmldoc.CreateElement("StbSecBaseConventional_CFT_AnchorBolt");
+                                element3.SetAttribute("kind_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.kind_bolt.ToString());
+                                element3.SetAttribute("name_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.name_bolt.ToString());
+                                element3.SetAttribute("length_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.length_bolt.ToString());
+                                element3.SetAttribute("strength_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.strength_bolt.ToString());
+                                element3.SetAttribute("arrangement_bolt", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.arrangement_bolt.ToString());
+                                element3.SetAttribute("D1_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D1_X.ToString());
+                                element3.SetAttribute("D2_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D2_X.ToString());
+                                element3.SetAttribute("D1_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D1_Y.ToString());
+                                element3.SetAttribute("D2_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.D2_Y.ToString());
+                                element3.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.N_X.ToString());
+                                element3.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt.N_Y.ToString());
+                                element2.AppendChild(element3);
                             }
 
                             if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate != null)
                             {
-                                element1.SetAttribute("A1", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A1.ToString());
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A2 != 0.0) { element2.SetAttribute("A2", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A2.ToString()); }
-                                element1.SetAttribute("B1", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B1.ToString());
-                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B2 != 0.0) { element2.SetAttribute("B2", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B2.ToString()); }
-                                element1.SetAttribute("t", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.t.ToString());
-                                element1.SetAttribute("strength", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.strength);
-                                element1.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.N_X.ToString());
-                                element1.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.N_Y.ToString());
-                                element1.SetAttribute("length_e_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.length_e_X.ToString());
-                                element1.SetAttribute("length_e_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.length_e_Y.ToString());
+                                XmlElement element3 = xmldoc.CreateElement("StbSecBaseConventional_CFT_RibPlate");
+                                element3.SetAttribute("A1", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A1.ToString());
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A2 != 0.0) { element3.SetAttribute("A2", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.A2.ToString()); }
+                                element3.SetAttribute("B1", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B1.ToString());
+                                if (StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B2 != 0.0) { element3.SetAttribute("B2", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.B2.ToString()); }
+                                element3.SetAttribute("t", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.t.ToString());
+                                element3.SetAttribute("strength", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.strength);
+                                element3.SetAttribute("N_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.N_X.ToString());
+                                element3.SetAttribute("N_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.N_Y.ToString());
+                                element3.SetAttribute("length_e_X", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.length_e_X.ToString());
+                                element3.SetAttribute("length_e_Y", StbModel.StbSections.StbSecColumns_CFT[i].StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate.length_e_Y.ToString());
+                                element2.AppendChild(element3);
                             }
                             element1.AppendChild(element2);
                         }
