@@ -91,6 +91,81 @@ public class STBclass20Tests : IDisposable
         AssertSample(back);
     }
 
+    // Conventional bases of S, SRC and CFT columns with corners C1..C4 all different, and the
+    // section shapes whose element names the writer must spell as the reader knows them.
+    const string Parts = @"
+      <StbSecColumn_S id=""500"" name=""SC"">
+        <StbSecBaseConventional_S height_mortar=""30"">
+          <StbSecBaseConventional_S_Plate B_X=""700"" B_Y=""710"" C1_X=""51"" C1_Y=""52"" C2_X=""61"" C2_Y=""62"" C3_X=""71"" C3_Y=""72"" C4_X=""81"" C4_Y=""82"" t=""40"" strength=""SN490B"" D_bolthole=""30""/>
+          <StbSecBaseConventional_S_RibPlate A1=""2"" B1=""100"" t=""12"" strength=""SN400B"" N_X=""2"" N_Y=""2"" length_e_X=""10"" length_e_Y=""10""/>
+        </StbSecBaseConventional_S>
+      </StbSecColumn_S>
+      <StbSecColumn_SRC id=""600"" name=""SRC"" strength_concrete=""Fc24"">
+        <StbSecSteelFigureColumn_SRC base_type=""CONVENTIONAL"" joint_id_top=""0"" joint_id_bottom=""0"" length_embedded=""0"">
+          <StbSecSteelColumn_SRC_ThreeTypes pos=""BOTTOM""><StbSecColumn_SRC_ThreeTypesShapeBox shape=""B1"" encase_type=""ENCASEMENT"" strength=""SN490B""/></StbSecSteelColumn_SRC_ThreeTypes>
+          <StbSecSteelColumn_SRC_ThreeTypes pos=""CENTER""><StbSecColumn_SRC_ThreeTypesShapePipe shape=""P2"" encase_type=""ENCASEMENT"" strength=""STK490""/></StbSecSteelColumn_SRC_ThreeTypes>
+          <StbSecSteelColumn_SRC_ThreeTypes pos=""TOP""><StbSecColumn_SRC_ThreeTypesShapeBox shape=""B3"" encase_type=""ENCASEMENT"" strength=""SN490C""/></StbSecSteelColumn_SRC_ThreeTypes>
+        </StbSecSteelFigureColumn_SRC>
+        <StbSecBaseConventional_SRC height_mortar=""30"">
+          <StbSecBaseConventional_SRC_Plate B_X=""700"" B_Y=""710"" C1_X=""51"" C1_Y=""52"" C2_X=""61"" C2_Y=""62"" C3_X=""71"" C3_Y=""72"" C4_X=""81"" C4_Y=""82"" t=""40"" strength=""SN490B"" D_bolthole=""30""/>
+          <StbSecBaseConventional_SRC_AnchorBolt kind_bolt=""ABR"" name_bolt=""M24"" length_bolt=""800"" strength_bolt=""ABR490"" arrangement_bolt=""STANDARD"" D1_X=""100"" D2_X=""0"" D1_Y=""100"" D2_Y=""0"" N_X=""3"" N_Y=""4""/>
+          <StbSecBaseConventional_SRC_RibPlate A1=""2"" B1=""100"" t=""12"" strength=""SN400B"" N_X=""2"" N_Y=""2"" length_e_X=""10"" length_e_Y=""10""/>
+        </StbSecBaseConventional_SRC>
+      </StbSecColumn_SRC>
+      <StbSecColumn_CFT id=""700"" name=""CFT"" strength_concrete=""Fc36"">
+        <StbSecSteelFigureColumn_CFT base_type=""CONVENTIONAL"">
+          <StbSecSteelColumn_CFT_ThreeTypes pos=""BOTTOM"" shape=""P1"" strength=""STK490""/>
+          <StbSecSteelColumn_CFT_ThreeTypes pos=""CENTER"" shape=""P2"" strength=""STK490""/>
+          <StbSecSteelColumn_CFT_ThreeTypes pos=""TOP"" shape=""P3"" strength=""STK490""/>
+        </StbSecSteelFigureColumn_CFT>
+        <StbSecBaseConventional_CFT height_mortar=""30"">
+          <StbSecBaseConventional_CFT_Plate B_X=""700"" B_Y=""710"" C1_X=""51"" C1_Y=""52"" C2_X=""61"" C2_Y=""62"" C3_X=""71"" C3_Y=""72"" C4_X=""81"" C4_Y=""82"" t=""40"" strength=""SN490B"" D_bolthole=""30""/>
+          <StbSecBaseConventional_CFT_AnchorBolt kind_bolt=""ABR"" name_bolt=""M24"" length_bolt=""800"" strength_bolt=""ABR490"" arrangement_bolt=""STANDARD"" D1_X=""100"" D2_X=""0"" D1_Y=""100"" D2_Y=""0"" N_X=""3"" N_Y=""4""/>
+          <StbSecBaseConventional_CFT_RibPlate A1=""2"" B1=""100"" t=""12"" strength=""SN400B"" N_X=""2"" N_Y=""2"" length_e_X=""10"" length_e_Y=""10""/>
+        </StbSecBaseConventional_CFT>
+      </StbSecColumn_CFT>
+      <StbSecParapet_RC id=""800"" name=""PA"" strength_concrete=""Fc24"">
+        <StbSecFigureParapet_RC><StbSecParapet_RC_TypeI t_T=""150"" depth_H=""600""/></StbSecFigureParapet_RC>
+      </StbSecParapet_RC>
+      <StbSecPile_S id=""900"" name=""SP"">
+        <StbSecFigurePile_S><StbSecPile_S_Straight id_order=""1"" length_pile=""9000"" D=""600"" t=""12"" strength=""SKK490""/></StbSecFigurePile_S>
+      </StbSecPile_S>
+      <StbSecSteel>";
+
+    [Fact]
+    public void WriteFile_ThenReadFile_KeepsBasePlatesAndSectionShapes()
+    {
+        var stb = new STBclass20();
+        Assert.Equal("", stb.ReadFile(Save("in.stb", Sample.Replace("<StbSecSteel>", Parts))));
+        // The reader always adds an empty uniform layout, which the writer would take first.
+        stb.StbModel.StbSections.StbSecColumns_SRC[0].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same = null;
+        string outFile = Path.Combine(dir, "out.stb");
+        Assert.Equal("", stb.WriteFile(outFile));
+
+        var back = new STBclass20();
+        Assert.Equal("", back.ReadFile(outFile));
+        var m = back.StbModel.StbSections;
+        var s = Assert.Single(m.StbSecColumns_S).StbSecBaseConventional_S;
+        Assert.Equal(30.0, s.height_mortar);
+        Assert.Equal(new[] { 61.0, 72.0, 82.0 }, new[] { s.StbSecBaseConventional_S_Plate.C2_X, s.StbSecBaseConventional_S_Plate.C3_Y, s.StbSecBaseConventional_S_Plate.C4_Y });
+        Assert.Equal("SN400B", s.StbSecBaseConventional_S_RibPlate.strength);
+        var three = Assert.Single(m.StbSecColumns_SRC).StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes;
+        Assert.Equal("SN490C", three[2].StbSecColumn_SRC_ThreeTypesShapeBox.strength);
+        Assert.Equal("STK490", three[1].StbSecColumn_SRC_ThreeTypesShapePipe.strength);
+        var src = m.StbSecColumns_SRC[0].StbSecBaseConventional_SRC;
+        Assert.Equal(new[] { 710.0, 61.0, 72.0, 82.0, 40.0 }, new[] { src.StbSecBaseConventional_SRC_Plate.B_Y, src.StbSecBaseConventional_SRC_Plate.C2_X, src.StbSecBaseConventional_SRC_Plate.C3_Y, src.StbSecBaseConventional_SRC_Plate.C4_Y, src.StbSecBaseConventional_SRC_Plate.t });
+        Assert.Equal(4, src.StbSecBaseConventional_SRC_AnchorBolt.N_Y);
+        Assert.Equal("SN400B", src.StbSecBaseConventional_SRC_RibPlate.strength);
+        var cft = m.StbSecColumns_CFT.Find(c => c.id == 700);
+        Assert.Equal("P3", cft.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[2].shape);
+        var cb = cft.StbSecBaseConventional_CFT;
+        Assert.Equal(new[] { 710.0, 61.0, 72.0, 82.0, 40.0 }, new[] { cb.StbSecBaseConventional_CFT_Plate.B_Y, cb.StbSecBaseConventional_CFT_Plate.C2_X, cb.StbSecBaseConventional_CFT_Plate.C3_Y, cb.StbSecBaseConventional_CFT_Plate.C4_Y, cb.StbSecBaseConventional_CFT_Plate.t });
+        Assert.Equal(4, cb.StbSecBaseConventional_CFT_AnchorBolt.N_Y);
+        Assert.Equal("SN400B", cb.StbSecBaseConventional_CFT_RibPlate.strength);
+        Assert.Equal(600.0, Assert.Single(m.StbSecParapets_RC).StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H);
+        Assert.Equal(9000.0, Assert.Single(m.StbSecPiles_S).StbSecFigurePile_S.StbSecPile_S_Straight.length_pile);
+    }
+
     [Fact]
     public void ReadFile_ReportsAFileThatIsNotStBridgeOrIsMissing()
     {
