@@ -113,10 +113,9 @@ namespace App.Conversion
             // only works on floor types. The width of layer 0 is reported in millimetres.
             AddEntry(list, StringTable.Κ(), ((FloorType)element).GetCompoundStructure().GetLayerWidth(0).Tomm(), ss, EnumKind.no, false, true, false);
             var ds = EnumParamType.配筋情報;
-            // Layer 0's material id must resolve to an element in the current document, or reading
-            // its Name fails.
+            // A layer 0 with no material (an invalid id) gives an empty material name.
             var materialId = ((FloorType)element).GetCompoundStructure().GetMaterialId(0);
-            var materialName = RevitModelHelper.Document.GetElement(materialId).Name;
+            var materialName = RevitModelHelper.Document.GetElement(materialId)?.Name ?? "";
             AddEntry(list, StringTable.Fragment19228Len16(), materialName, ds, EnumKind.no, false, true, false);
 
             return list;
