@@ -337,6 +337,10 @@ namespace App.Conversion
 						}
 					}
 				}
+				if (flag)
+				{
+					break;
+				}
 			}
 			return true;
 		}
