@@ -252,7 +252,7 @@ namespace App.Conversion
             paramType = DiffCommon.EnumParamType.鉄骨強度;
             // The material entry is added only when the element's structural material parameter
             // has a value. Elements without one simply have no material entry.
-            if (element.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM).HasValue)
+            if (element.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM)?.HasValue == true)
             {
                 if (!LicenseManager.HasSmzFeature && !AppState.IsAzs || !(family.ToText().Contains(StringTable.LookupText357()) || family.ToText().Contains(StringTable.LookupText358())))
                 {
