@@ -104,16 +104,16 @@ namespace App.Conversion
                     var wallType = ((Wall)wall).WallType;
                     //階
                     var id_level = wall.get_Parameter(BuiltInParameter.WALL_BASE_CONSTRAINT).AsElementId();
-                    RevitModelHelper.DeleteWithAnalyticalPanel(wall);
 
                     // The outline must form a plane. If it does not, a warning is logged and the
-                    // method returns before any opening is re-created, and the old wall has
-                    // already been deleted.
+                    // method returns before any opening is re-created, and the old wall is kept.
                     if (!RevitModelHelper.TryGetPlaneFromOutline(newXYZs1.ToList(), out _, out var result_i))
                     {
                         LogPlacementWarning(result_i, (string)data.Find(p => p.Name == StringTable.IfcTypeKey()).Value, EnumBuzai.壁);
                         return;
                     }
+
+                    RevitModelHelper.DeleteWithAnalyticalPanel(wall);
 
                     var oldLevel = RevitModelHelper.Document.GetElement(id_level) as Autodesk.Revit.DB.Level;
 
@@ -354,7 +354,7 @@ namespace App.Conversion
             }
             else
             {
-                newFloor = Autodesk.Revit.DB.Floor.Create(RevitModelHelper.Document, curveLoops, dai.Id, Level.Id);
+                newFloor = Autodesk.Revit.DB.Floor.Create(RevitModelHelper.Document, curveLoops, dai.Id, Level.Id, true, null, 0);
             }
 
             var analiticalPanel = AnalyticalPanel.Create(RevitModelHelper.Document, analiticalMode);
