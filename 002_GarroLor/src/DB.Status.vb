@@ -13,7 +13,7 @@ Partial Public Class DB
         ERR_NORMAL = SQLITE_OK
         ERR_NODATA = 10000
     End Enum
-    ' The same two results under the names the rebar and plate readers (DB.92, DB.94) use.
+    ' The same two results under the names the rebar and plate readers (DB.RebarL1L2, DB.TkPlate) use.
     Private NotInheritable Class Interop
         Public Const errno_succeed As Integer = enumErr.ERR_NORMAL
         Public Const errno_err10000 As Integer = enumErr.ERR_NODATA
