@@ -1,16 +1,17 @@
 Option Strict Off
 Option Explicit On
 
-' Names of the girder and foundation conversions (FromSTB14.17-.19, .25, .29, .30) that no file
+' Names of the girder and foundation conversions (FromSTB14.GirderSections, .SRCGirderSections,
+' .SteelGirderSections, .GirderPlacements, .RCFoundationSections, .SS7FoundationSections) that no file
 ' holds: the program's own hidden texts, each the blank placeholder (as FromSTB14.HiddenNames.vb).
 Partial Public Module FromSTB14
-    ''' <summary>The head of the S girder messages (FromSTB14.19): hidden text.</summary>
+    ''' <summary>The head of the S girder messages (FromSTB14.SteelGirderSections): hidden text.</summary>
     Private ReadOnly Property msgERR$ = HiddenBlank
     ''' <summary>
-    ''' The girder section conversion's settings, log and words under the names FromSTB14.18 (the SRC
-    ''' girders) gives them, the names of another version of what .20 (the RC girders) reads: the
+    ''' The girder section conversion's settings, log and words under the names FromSTB14.SRCGirderSections (the SRC
+    ''' girders) gives them, the names of another version of what .RCGirderSections (the RC girders) reads: the
     ''' options, the full-data switch ab.b.zq, the section log, the girders' placements
-    ''' (ConvData.gGirPos), and the kinds, types, bar positions and messages .20 takes from ab.di at
+    ''' (ConvData.gGirPos), and the kinds, types, bar positions and messages .RCGirderSections takes from ab.di at
     ''' the same places (hidden texts). Only the kind_beam value of a beam is the file's own.
     ''' </summary>
     Private NotInheritable Class AppCommon
@@ -74,7 +75,7 @@ Partial Public Module FromSTB14
             Shared ReadOnly Property PrefixOfWestern As String = ab.di.bck
         End Class
     End Class
-    ' The girder placement step (FromSTB14.25, TransferGGGHAI14).
+    ' The girder placement step (FromSTB14.GirderPlacements, TransferGGGHAI14).
     ''' <summary>The gauge captions and member messages of the girder placement, by number: hidden texts.</summary>
     Private Function TextMsg(ByVal n As Integer) As String
         Return HiddenBlank
@@ -86,8 +87,8 @@ Partial Public Module FromSTB14
     Private NewGuidFlag2 As Boolean
     ''' <summary>
     ''' The words the girder placement compares: the girder kinds are the kinds the section steps
-    ''' give (.20's ab.di: foundation girder, foundation cantilever, cantilever), the steel shape
-    ''' positions those .22 reads, a cantilever tip node the kind .21 reads (Msg.NodeKindKey); the
+    ''' give (.RCGirderSections's ab.di: foundation girder, foundation cantilever, cantilever), the steel shape
+    ''' positions those .SteelSectionShapes reads, a cantilever tip node the kind .BeamData reads (Msg.NodeKindKey); the
     ''' rest are the program's own (hidden texts, blank).
     ''' </summary>
     Private NotInheritable Class SBCmatch14
@@ -119,7 +120,7 @@ Partial Public Module FromSTB14
         Shared ReadOnly Property ConstOut$ = B
     End Class
     ''' <summary>
-    ''' The marks of the members that stand on girders without dividing them, for .27's merge and
+    ''' The marks of the members that stand on girders without dividing them, for .GirderMerge's merge and
     ''' split (RenzokuGirder): the sections of the file's posts (StbPosts), which sit on a girder
     ''' where a column passes through it. count is the last index; marks(0) stays blank.
     ''' </summary>
@@ -161,7 +162,7 @@ Partial Public Module FromSTB14
         End If
         Return ""
     End Function
-    ' The RC foundation sections (FromSTB14.29, .30): the titles, messages, bar positions,
+    ' The RC foundation sections (FromSTB14.RCFoundationSections, .SS7FoundationSections): the titles, messages, bar positions,
     ' default-section suffix and member kind of the log of the program (hidden texts, blank).
     Private ReadOnly Property DefFsTitle$ = HiddenBlank
     Private ReadOnly Property DefFsTitleY$ = HiddenBlank
@@ -181,7 +182,7 @@ Partial Public Module FromSTB14
     Private ReadOnly Property p_Cp22$ = HiddenBlank
     Private ReadOnly Property p_DefaultDanmen$ = HiddenBlank
     Private ReadOnly Property GetSectionKind$ = HiddenBlank
-    ' The bar positions (pos) .29 compares with a footing's bars (.30 names them GetDimXY_item1/2,
+    ' The bar positions (pos) .RCFoundationSections compares with a footing's bars (.SS7FoundationSections names them GetDimXY_item1/2,
     ' GetDimXAxis, _1, _2 and "_under"): no name states which ST-Bridge pos value it is, blank.
     Private ReadOnly Property p_DangaZY$ = HiddenBlank
     Private ReadOnly Property p_DangaDY$ = HiddenBlank

@@ -130,7 +130,7 @@ Partial Public Module FromSTB14
     End Property
 
     ''' <summary>
-    ''' The conversion's switches and lists under the names FromSTB14.4 gives them: the options
+    ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the options
     ''' (gDgKind), the steps' error list (ErrMsgList), the rebar grades the job accepts (hidden data).
     ''' </summary>
     Private NotInheritable Class modDefine
@@ -249,7 +249,7 @@ Partial Public Module FromSTB14
 
     ''' <summary>
     ''' The figure codes of a column section's StbSecFigure.StbSecFigureType: 1 a rectangle, 2 a
-    ''' circle (FromSTB14.15 reads 2 as a pipe column).
+    ''' circle (FromSTB14.FoundationColumnsAsColumns reads 2 as a pipe column).
     ''' </summary>
     Private Enum STBSecFigureType
         Rect = 1
@@ -270,7 +270,7 @@ Partial Public Module FromSTB14
     Private Class NewKabe
     End Class
 
-    ' Moved here from FromSTB14.6 so that the steps of every file can record their table writes.
+    ' Moved here from FromSTB14.ColumnSections so that the steps of every file can record their table writes.
     Private GaugeCnt As Integer
 
 #Region "変更履歴の追加"

@@ -46,7 +46,7 @@ Private NotInheritable Class CsCnst
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property MENUONOFF_JOB_CREATE$ = B
 End Class
-' Shape kinds, shape-name parts and messages of the three steel-shape readers (FromSTB14.55-.57):
+' Shape kinds, shape-name parts and messages of the three steel-shape readers (FromSTB14.SectionInfo, .AxisShape, .SteelShape):
 ' the program's own texts, each the blank placeholder.
 Private ReadOnly Property gEleTypeBuildH$ = HiddenBlank
 Private ReadOnly Property gEleTypeStee$ = HiddenBlank
@@ -138,7 +138,7 @@ Shared ReadOnly Property 角パイプ$ = B
 Shared ReadOnly Property 鋼材厚不適合$ = B
 Shared ReadOnly Property 開腐食代$ = B
 End Class
-' Slab haunch and face words and the slab kinds FromSTB14.52 gives: hidden texts, blank.
+' Slab haunch and face words and the slab kinds FromSTB14.SlabMembers gives: hidden texts, blank.
 Private ReadOnly Property DEFINE_STR_under$ = HiddenBlank
 Private ReadOnly Property DEFINE_STR_down$ = HiddenBlank
 Private ReadOnly Property DEFINE_str_KS_haunch_none$ = HiddenBlank

@@ -1,9 +1,10 @@
 Option Strict Off
 Option Explicit On
 
-' What the column, beam and brace section conversion (FromSTB14.6, .8-.11, .13, .20, .35, .43, .44,
-' .46) calls and no file holds: a girder's default web bars, the order of the
-' section tables, the brace table in memory, and the texts of these steps.
+' What the column, beam and brace section conversion (FromSTB14.ColumnSections, .SRCColumnSections,
+' .CFTColumnSections, .SteelColumnSections, .RCColumnSections, .ColumnPlacements, .RCGirderSections,
+' .BraceSections, .BeamSections, .RCBeamSections, .SRCBeamSections) calls and no file holds: a girder's
+' default web bars, the order of the section tables, the brace table in memory, and the texts of these steps.
 Partial Public Module FromSTB14
 
     ''' <summary>
@@ -18,14 +19,14 @@ Partial Public Module FromSTB14
     End Sub
 
     ' The shape patterns of a CFT column's steel (the filled tube, the steel alone) and the mark of
-    ' its fill concrete that FromSTB14.9 writes: the program's own texts, each the blank placeholder.
+    ' its fill concrete that FromSTB14.CFTColumnSections writes: the program's own texts, each the blank placeholder.
     Private ReadOnly Property CFTS_CFT$ = HiddenBlank
     Private ReadOnly Property CFTS_SS$ = HiddenBlank
     Private ReadOnly Property CFTS_Concrete$ = HiddenBlank
 
     ''' <summary>
     ''' Whether an SRC column section that no column uses is passed over when its steel is a T
-    ''' (corner) steel (FromSTB14.8): a switch the conversion tests and no file sets (False).
+    ''' (corner) steel (FromSTB14.SRCColumnSections): a switch the conversion tests and no file sets (False).
     ''' </summary>
     Private ColSumiJointCheck As Boolean
 
@@ -40,7 +41,7 @@ Partial Public Module FromSTB14
         Next
     End Sub
 
-    ' The brace section conversion's (FromSTB14.35) words: the member kind of its log and the flat
+    ' The brace section conversion's (FromSTB14.BraceSections) words: the member kind of its log and the flat
     ' bar it puts in a V brace, the positions of a brace's steel and the brace kinds it compares
     ' with the file's (the names leave their ST-Bridge values open), and its messages: each the
     ' blank placeholder.
@@ -107,7 +108,7 @@ Partial Public Class FileFormat
     ''' <summary>
     ''' The figure of an RC column section as STBclass14 codes it (StbSecFigure.StbSecFigureType).
     ''' ST-Bridge 1.4 gives an RC column a StbSecRect (1) or a StbSecCircle (2) figure; BOX names the
-    ''' hollow figure the placement conversion (FromSTB14.13) treats apart, which no 1.4 column has.
+    ''' hollow figure the placement conversion (FromSTB14.ColumnPlacements) treats apart, which no 1.4 column has.
     ''' </summary>
     Public Enum StbAisleSecFigureType
         NONE = 0
@@ -116,7 +117,7 @@ Partial Public Class FileFormat
 End Class
 
 ''' <summary>
-''' The steel marks the SRC column section conversion (FromSTB14.8) writes into a column section
+''' The steel marks the SRC column section conversion (FromSTB14.SRCColumnSections) writes into a column section
 ''' (the patterns of an H, box, pipe, cross and T steel, the mark of a filled tube, the mark of a
 ''' cross steel's square core) and the encasing and build-up values it compares with the file's
 ''' (whose ST-Bridge value the names leave open): the program's own texts, each the blank placeholder.

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports GarroLor.FileFormat
 
-' What the slab-section conversion (FromSTB14.51, GETSSSSTA) calls and no file holds.
+' What the slab-section conversion (FromSTB14.SlabSections, GETSSSSTA) calls and no file holds.
 Partial Public Module FromSTB14
 
     ''' <summary>

@@ -11,7 +11,7 @@ Imports GarroLor.FileFormat
 Partial Public Module FromSTB14
 
     ''' <summary>
-    ''' A wall outline of the wall conversion (FromSTB14.39-.43, .54): its corner node ids and each
+    ''' A wall outline of the wall conversion (FromSTB14.WallOutlines, .WallBracesOpenings, .WallPlacements, .Parapets, .BeamSections, .FloorRangeMarks): its corner node ids and each
     ''' corner's offset, in the order of the file's node list.
     ''' </summary>
     Friend Class bq

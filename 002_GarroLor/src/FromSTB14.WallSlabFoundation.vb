@@ -1,12 +1,13 @@
 Option Strict Off
 Option Explicit On
 
-' The holders the wall, slab and foundation conversions (FromSTB14.33, .37, .39, .41, .47, .53, .54)
+' The holders the wall, slab and foundation conversions (FromSTB14.Footings, .WallSections, .WallOutlines,
+' .WallPlacements, .SteelBeamSections, .SlabPlacements, .FloorRangeMarks)
 ' name that no file holds under those names: each member is this version's own thing under the name
 ' those files give it (ConvData, ConvLog, JikuTool, the steps' globals), or a hidden text (blank).
 Partial Public Module FromSTB14
 
-    ''' <summary>The conversion state FromSTB14.33 reads, under its older names.</summary>
+    ''' <summary>The conversion state FromSTB14.Footings reads, under its older names.</summary>
     Private NotInheritable Class GlobalModule
         ''' <summary>The placed members of the kind being converted (the footings): ConvData.gGirPos.</summary>
         Shared ReadOnly Property Fig_DefST As ConvData.GirPosInfo()
@@ -55,7 +56,7 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
-    ''' <summary>The words FromSTB14.54 matches story, axis and application names against (hidden texts, blank).</summary>
+    ''' <summary>The words FromSTB14.FloorRangeMarks matches story, axis and application names against (hidden texts, blank).</summary>
     Private NotInheritable Class Now_App
         NotInheritable Class 言語
             Inherits Global.Queries.HiddenTable
@@ -96,7 +97,7 @@ Partial Public Module FromSTB14
     End Class
 
     ''' <summary>
-    ''' The words of the steel girder sections (FromSTB14.47): the kind it converts, and the
+    ''' The words of the steel girder sections (FromSTB14.SteelBeamSections): the kind it converts, and the
     ''' program's own kinds, marks and messages (hidden texts, blank).
     ''' </summary>
     Private NotInheritable Class ConvStr
@@ -177,7 +178,7 @@ Partial Public Module FromSTB14
     End Class
 
     ''' <summary>
-    ''' The wall and parapet section step's state (FromSTB14.37) under its older names: the section
+    ''' The wall and parapet section step's state (FromSTB14.WallSections) under its older names: the section
     ''' being converted and its log (ConvLog.SecLog, AddSecLog), the error list (ConvLog.ErrorList),
     ''' the options (ConvData.ConvSettings), and the placements it gives each wall (aW_Haichi, read
     ''' back by the wall step as dbx.WallBuzai) and each parapet (ab.b.aap).
@@ -225,7 +226,7 @@ Partial Public Module FromSTB14
         ConvCommon.ConvLog.AddSecLog(kind)
     End Sub
 
-    ''' <summary>The wall step's state (FromSTB14.41) under its older names.</summary>
+    ''' <summary>The wall step's state (FromSTB14.WallPlacements) under its older names.</summary>
     Private NotInheritable Class dbx
         ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
         Shared Function DxWTbl1(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
@@ -272,7 +273,7 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
-    ' The wall step's (FromSTB14.39) names for the node maps the node step fills: GetInd is the node
+    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: GetInd is the node
     ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
     ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (xd).
     Private ReadOnly Property GetInd As Integer()
@@ -297,7 +298,7 @@ Partial Public Module FromSTB14
         End Set
     End Property
 
-    ''' <summary>The queries the wall step (FromSTB14.39) reads the job's placement and section tables with (hidden SQL, blank).</summary>
+    ''' <summary>The queries the wall step (FromSTB14.WallOutlines) reads the job's placement and section tables with (hidden SQL, blank).</summary>
     Private NotInheritable Class FileType
         Inherits Global.Queries.HiddenTable
         Shared ReadOnly Property GGGHAI$ = B
@@ -403,7 +404,7 @@ Partial Public Module FromSTB14
     End Function
 
 
-    ' The slab step's (FromSTB14.53) names for the same state: the gauge captions (GaugeTitle), the
+    ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle), the
     ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
     ' running GID (xd).
     Private ReadOnly Property WriteTitle As String()
@@ -431,7 +432,7 @@ Partial Public Module FromSTB14
     End Property
 
 
-    ' The wall and parapet section step (FromSTB14.37): the pos/pos2 values of StbSecWall_RC's
+    ' The wall and parapet section step (FromSTB14.WallSections): the pos/pos2 values of StbSecWall_RC's
     ' StbSecBar_Arrangement that each branch takes. Their names do not state which ST-Bridge value
     ' each is, so they are hidden texts (blank) like the step's other words.
     Private ReadOnly Property ksUpAV$ = HiddenBlank

@@ -4,7 +4,7 @@ Option Explicit On
 Partial Public Class Poly3D
 
     ''' <summary>
-    ''' The plan of a pile cap (FromSTB14.30's pile foundations): pileCount piles in rows, as many
+    ''' The plan of a pile cap (FromSTB14.SS7FoundationSections's pile foundations): pileCount piles in rows, as many
     ''' columns as the square root of the count rounded up and as many rows as they need, px and py
     ''' apart, each outer pile ex and ey from the cap's edge. Yum(0) and Ydm(0) are the cap's X and
     ''' Y size, turned a quarter for an odd direction code (all the caller reads; p02, p12 and

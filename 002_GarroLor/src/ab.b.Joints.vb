@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Namespace ab
-    ' The two joint-point forms of aat the beam conversion (FromSTB14.48/.49) calls.
+    ' The two joint-point forms of aat the beam conversion (FromSTB14.BeamPlacements/.BeamJointPoints) calls.
     Partial Friend Class b
 
         ''' <summary>

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Namespace ab
-    ' The forms of aat the column section and column placement conversion (FromSTB14.10, .13, .34) call.
+    ' The forms of aat the column section and column placement conversion (FromSTB14.SteelColumnSections, .ColumnPlacements, .StripFootings) call.
     Partial Friend Class b
 
         ''' <summary>

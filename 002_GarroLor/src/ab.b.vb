@@ -13,7 +13,7 @@ Namespace ab
         ' Switches the routines test and no file sets (False, as they start).
         Friend Shared zq As Boolean
         Friend Shared zr As Boolean
-        ''' <summary>Set once a concrete strength key has been read (FromSTB14.58); nothing reads it.</summary>
+        ''' <summary>Set once a concrete strength key has been read (FromSTB14.SRCSteelShape); nothing reads it.</summary>
         Friend Shared aai As Boolean
         ''' <summary>A grid point: its coordinates, and whether a node of the file has moved it.</summary>
         Friend Class cf
@@ -82,8 +82,8 @@ Namespace ab
             Return mark
         End Function
 
-        ' Placements of parapets (aap, filled by FromSTB14.37 as SCsimai.Sims.aP_Haichi) and slabs
-        ' (TData, filled by FromSTB14.51's GETSSSSTA), like ConvData.gGirPos.
+        ' Placements of parapets (aap, filled by FromSTB14.WallSections as SCsimai.Sims.aP_Haichi) and slabs
+        ' (TData, filled by FromSTB14.SlabSections's GETSSSSTA), like ConvData.gGirPos.
         Friend Shared aap() As StbConvert.ConvData.GirPosInfo
         Friend Shared TData() As StbConvert.ConvData.GirPosInfo
 
@@ -191,7 +191,7 @@ Namespace ab
         End Function
 
         ''' <summary>
-        ''' Records a pile row of the pile schedule (FromSTB14.31) in the section list of the log, as
+        ''' Records a pile row of the pile schedule (FromSTB14.PileSchedule) in the section list of the log, as
         ''' the other section steps record their rows: its footing mark, and where a column's row
         ''' shows its floors, the pile's two diameters (one when they are equal, a straight pile).
         ''' </summary>

@@ -3,8 +3,8 @@ Imports GarroLor
 Imports Xunit
 
 ''' <summary>
-''' The column section step of the ST-Bridge 1.4 import (FromSTB14.6's ConvertColumnSection, with
-''' .11's RC and .10's S sections), run after the grid steps as OnStb14Clicked runs it: the member
+''' The column section step of the ST-Bridge 1.4 import (FromSTB14.ColumnSections's ConvertColumnSection, with
+''' FromSTB14.RCColumnSections's RC and FromSTB14.SteelColumnSections's S sections), run after the grid steps as OnStb14Clicked runs it: the member
 ''' table, the section rows and the steel materials it computes before the job-file write that
 ''' needs the hidden SQL.
 ''' </summary>

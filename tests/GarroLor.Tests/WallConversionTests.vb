@@ -6,8 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' The shear-wall steps of the ST-Bridge 1.4 import on a file with RC walls (Data/Walls14.stb: the
 ''' two-story frame with seven walls and five wall sections), in OnStb14Clicked's order: the wall
-''' section step (Make_WWWSTA_Wall, FromSTB14.37) and the wall placement step (MakeWall1,
-''' FromSTB14.41), checked on what they compute before the job-file writes that need the hidden SQL.
+''' section step (Make_WWWSTA_Wall, FromSTB14.WallSections) and the wall placement step (MakeWall1,
+''' FromSTB14.WallPlacements), checked on what they compute before the job-file writes that need the hidden SQL.
 ''' </summary>
 <Collection("JobData")>
 Public Class WallConversionTests
@@ -64,8 +64,8 @@ Public Class WallConversionTests
     End Sub
 
     ''' <summary>
-    ''' The wall outlines FromSTB14.39's xk hands the placement step: each wall's node ids in the file's
-    ''' order, no corner offsets (FromSTB14.39 builds them so for a file with no offset list).
+    ''' The wall outlines FromSTB14.WallOutlines's xk hands the placement step: each wall's node ids in the file's
+    ''' order, no corner offsets (FromSTB14.WallOutlines builds them so for a file with no offset list).
     ''' </summary>
     Private Shared Function Outlines(model As STBclass14) As FromSTB14.bq()
         Dim walls = model.StbModel.StbMembers.StbWalls
