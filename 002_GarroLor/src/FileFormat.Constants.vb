@@ -1,5 +1,5 @@
 ' Constants FileFormat reads and no file declares: the tag-definition attribute numbers listed in
-' ScadTagDefxStructure (FileFormat.22.vb), the default drawing font and slab mark; then the record kinds
+' ScadTagDefxStructure (FileFormat.ScadTags.vb), the default drawing font and slab mark; then the record kinds
 ' (StructureType) and the FFS and ShapeCatalog records that DB, FromSTB14 and BoltNutBuilder use.
 Friend Module FileFormatConstants
     Friend Const gcFontGothic As String = "MS Gothic"
