@@ -296,7 +296,7 @@ Private Shared ReadOnly Property StrALL$ = HiddenBlank
 Private Shared ReadOnly Property StrKst$ = HiddenBlank
 ' CheckBPLSta's base-plate patterns are the bolt builder's where the anchor values each pattern and column type
 ' needs are the ones it reads (MX amn, MX2 alx, mxKai alk); which of amy, vw and akw, aoj, aok are M, M2 and LX,
-' LY, LX2 no file shows. The column types are its Type codes (1, 2, 3: Queries.BoltNutBuilder .12, .14, .15).
+' LY, LX2 no file shows. The column types are its Type codes (1, 2, 3: Queries/BoltNutBuilder .Solids, .PatternPoints, .EdgePoints).
 Private Shared ReadOnly Property MX$ = AxisConstants.amn()
 Private Shared ReadOnly Property MX2$ = AxisConstants.alx()
 Private Shared ReadOnly Property mxKai$ = AxisConstants.alk()
