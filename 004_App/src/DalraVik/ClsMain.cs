@@ -180,7 +180,7 @@ namespace DalraVik
             /// </summary>
             /// <param name="f"></param>
             /// <returns></returns>
-            public ClsFormStyle GetFormStype(Form f)
+            public ClsFormStyle GetFormStyle(Form f)
             {
                 // Lookup is by Form.Name, so forms that share a name share one entry; this returns
                 // null when none is stored.

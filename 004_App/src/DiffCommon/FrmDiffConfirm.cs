@@ -195,7 +195,7 @@ namespace DiffCommon
             Text += ConfigFormHandler.BuildVersionText();
 
             //画面サイズ前回値復元
-            var f = ClsMain.Conf.Current.GetFormStype(this);
+            var f = ClsMain.Conf.Current.GetFormStyle(this);
 
             // Saved bounds are used only when they pass the desktop-area check; otherwise, with
             // nothing saved, the window opens maximized.
