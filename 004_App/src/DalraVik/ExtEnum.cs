@@ -306,7 +306,7 @@ namespace DalraVik
                 case EnumFamily.BOX基礎:
                 case EnumFamily.BOX基礎テーパ付:
                 case EnumFamily.杭:
-                    // Footings and piles share one category here, though IsRc separates 杭 from the
+                    // Footings and piles share one category here, though GetKind separates 杭 from the
                     // other footings.
                     return EnumMappingBuzai.基礎杭;
                 //その他
@@ -327,7 +327,7 @@ namespace DalraVik
         /// </summary>
         /// <param name="family"></param>
         /// <returns></returns>
-        public static EnumKind IsRc(this EnumFamily family)
+        public static EnumKind GetKind(this EnumFamily family)
         {
             // The result is the structural material kind, not a yes or no answer. RC, SRC and S
             // each have their own value, and footings and piles are split further.

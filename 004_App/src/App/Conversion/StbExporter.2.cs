@@ -309,10 +309,10 @@ namespace App.Conversion
                     // section.
                     RevitModelHelper.MemberRecord[] group = ModelSync.CurrentGroups.ColumnGroups.Find(entry.MatchesFamilySequenceB);
 
-                    // One family lets ExtEnum.IsRc decide the kind, two families always mean SRC,
+                    // One family lets ExtEnum.GetKind decide the kind, two families always mean SRC,
                     // and any other count is Other, which no branch below writes.
                     EnumKind kind = entry.sec.Families.Length == 1
-                        ? ExtEnum.IsRc(entry.sec.Families[0])
+                        ? ExtEnum.GetKind(entry.sec.Families[0])
                         : entry.sec.Families.Length == 2 ? EnumKind.SRC : EnumKind.no;
 
                     if (kind == EnumKind.RC)

@@ -526,7 +526,7 @@ namespace App.Conversion
                 }
             }
             /// <summary>
-            /// One family takes its kind from ExtEnum.IsRc. Two families are SRC. Any other count,
+            /// One family takes its kind from ExtEnum.GetKind. Two families are SRC. Any other count,
             /// including zero, is RC.
             /// </summary>
             internal DalraVik.EnumKind EnumKind
@@ -536,7 +536,7 @@ namespace App.Conversion
                     switch (Families.Count())
                     {
                         case 1:
-                            return DalraVik.ExtEnum.IsRc(Families[0]);
+                            return DalraVik.ExtEnum.GetKind(Families[0]);
                         case 2:
                             return DalraVik.EnumKind.SRC;
                         default:
