@@ -290,14 +290,14 @@ namespace DiffCommon
 
         private void pictureBox_MouseClick_Left(object sender, MouseEventArgs e)
         {
-            var without = LevelComparer.IsWithoutCell(this);
-            ModelViewer.OnMouseDownSelect(sender, e, LeftPreview, RightPreview, ModelViewer.Context.View, ModelViewer.Context.Bounds, ModelViewer.Members, ModelViewer.DiffMembers, true, without, this);
+            var recordsMode = LevelComparer.IsRecordsMode(this);
+            ModelViewer.OnMouseDownSelect(sender, e, LeftPreview, RightPreview, ModelViewer.Context.View, ModelViewer.Context.Bounds, ModelViewer.Members, ModelViewer.DiffMembers, true, recordsMode, this);
         }
 
         private void pictureBox_MouseClick_Right(object sender, MouseEventArgs e)
         {
-            var without = LevelComparer.IsWithoutCell(this);
-            ModelViewer.OnMouseDownSelect(sender, e, LeftPreview, RightPreview, ModelViewer.Context.View, ModelViewer.Context.Bounds, ModelViewer.Members, ModelViewer.DiffMembers, false, without, this);
+            var recordsMode = LevelComparer.IsRecordsMode(this);
+            ModelViewer.OnMouseDownSelect(sender, e, LeftPreview, RightPreview, ModelViewer.Context.View, ModelViewer.Context.Bounds, ModelViewer.Members, ModelViewer.DiffMembers, false, recordsMode, this);
         }
 
         private void pictureBox_MouseWheel_Left(object sender, MouseEventArgs e)

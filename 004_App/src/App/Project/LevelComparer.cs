@@ -99,11 +99,11 @@ namespace App.Project
         /// <summary>
         /// True while the records list (the first mode) is shown.
         /// </summary>
-        internal static bool IsWithoutCell(FrmDiffConfirm form) => ((RadioButton)form.ModeHostPrimary.Control).Checked;
+        internal static bool IsRecordsMode(FrmDiffConfirm form) => ((RadioButton)form.ModeHostPrimary.Control).Checked;
 
         internal static void ApplyMode(FrmDiffConfirm form)
         {
-            bool records = IsWithoutCell(form);
+            bool records = IsRecordsMode(form);
             form.TopSpread.Visible = records;
             form.MiddleSpread.Visible = !records;
             ClearSheet(form.BottomSheet);
