@@ -75,45 +75,36 @@ public class RevitLNK : IExternalApplication
 		obj.ToolTip = rbnName;
 		if (File.Exists(text2))
 		{
-			BitmapImage val2 = new BitmapImage(new Uri(text2));
-			obj.LargeImage = val2;
+			obj.LargeImage = new BitmapImage(new Uri(text2));
 		}
 		// flag never changes, so every button goes into the pulldown and none goes straight onto
 		// the panel.
 		bool flag = false;
 		foreach (var item in list)
 		{
-			string item2 = item.pbName;
-			string item3 = item.ClassName;
-			string item4 = item.infoText;
-			string item5 = item.tooltip;
-			string item6 = item.icon;
-			bool item7 = item.isSeparated;
 			PushButton val3 = null;
 			if (!flag)
 			{
-				val3 = obj.AddPushButton(new PushButtonData(item3, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3));
+				val3 = obj.AddPushButton(new PushButtonData(item.ClassName, item.pbName, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.ClassName));
 			}
 			else
 			{
-				val3 = val.AddItem(new PushButtonData(item3, item2, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item3)) as PushButton;
+				val3 = val.AddItem(new PushButtonData(item.ClassName, item.pbName, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.ClassName)) as PushButton;
 			}
 			// The separator is always added to the pulldown, after the button.
-			if (item7)
+			if (item.isSeparated)
 			{
 				obj.AddSeparator();
 			}
-			val3.ToolTip = item4;
-			val3.LongDescription = item5;
-			if (item6 != "")
+			val3.ToolTip = item.infoText;
+			val3.LongDescription = item.tooltip;
+			if (item.icon != "")
 			{
 				// Any non-empty icon entry loads the shared image text2, not the path given in the
 				// tuple.
-				string text3 = text2;
-				if (File.Exists(text3))
+				if (File.Exists(text2))
 				{
-					BitmapImage val4 = new BitmapImage(new Uri(text3));
-					val3.LargeImage = val4;
+					val3.LargeImage = new BitmapImage(new Uri(text2));
 				}
 			}
 			else
