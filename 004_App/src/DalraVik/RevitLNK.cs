@@ -42,69 +42,69 @@ public class RevitLNK : IExternalApplication
 	{
 		string rbnName = ModelViewer.ElevationLabel;
 		string location = GetType().Assembly.Location;
-		string text = Path.GetDirectoryName(location) + Path.DirectorySeparatorChar;
-		string text2 = text + ModelViewer.RotateLabel;
+		string folder = Path.GetDirectoryName(location) + Path.DirectorySeparatorChar;
+		string iconPath = folder + ModelViewer.RotateLabel;
 		LicenseManager.ResetFeatureFlags();
 		// The icon is taken from a form that is created only to read it and is disposed right
 		// away.
-		using (FrmConfInitial FrmConfInitial = new FrmConfInitial())
+		using (FrmConfInitial form = new FrmConfInitial())
 		{
-			ClsMain.AppIcon = FrmConfInitial.Icon;
+			ClsMain.AppIcon = form.Icon;
 		}
 		// If a panel with this name already exists it is reused, with a separator added before the
 		// new items.
-		RibbonPanel val = application.GetRibbonPanels().Find(a => a.Name == rbnName)!;
-		if (val == null)
+		RibbonPanel panel = application.GetRibbonPanels().Find(a => a.Name == rbnName)!;
+		if (panel == null)
 		{
-			val = application.CreateRibbonPanel(rbnName);
+			panel = application.CreateRibbonPanel(rbnName);
 		}
 		else
 		{
-			val.AddSeparator();
+			panel.AddSeparator();
 		}
 		// Each tuple gives the button text, the command class name used to build the full class
 		// name, the tooltip, the long description, the icon path, and whether a separator follows.
-		List<(string pbName, string ClassName, string infoText, string tooltip, string icon, bool isSeparated)> list = new List<(string, string, string, string, string, bool)>();
-		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "InitialConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", text2, true));
-		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "DiffConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", text2, true));
+		List<(string buttonText, string className, string tooltip, string longDescription, string icon, bool separatorAfter)> list = new List<(string, string, string, string, string, bool)>();
+		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "InitialConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", iconPath, true));
+		list.Add((ModelViewer.PlanLabel + "ｲﾝﾎﾟｰﾄ", "DiffConversionCommand", ModelViewer.PlanLabel + " スーパー構造 インポート", "", iconPath, true));
 		list.Add(("ﾊﾞｰｼﾞｮﾝ", "ShowMessageCommand", "バージョン表記", "", "", true));
 		list.Add(("ｲｸｽﾎﾟｰﾄ", "OpenManualCommand", "使い方マニュアル (PDF)", "", "", false));
 		list.Add(("ﾄﾞｸﾞﾅ", "AboutCommand", "プラグインについて", "", "", true));
 		list.Add(("report", "ToggleLogCommand", "とりあえず", "", "", false));
-		PulldownButton obj = val.AddItem(new PulldownButtonData(rbnName, rbnName)) as PulldownButton;
-		obj.ToolTip = rbnName;
-		if (File.Exists(text2))
+		PulldownButton pulldown = panel.AddItem(new PulldownButtonData(rbnName, rbnName)) as PulldownButton;
+		pulldown.ToolTip = rbnName;
+		if (File.Exists(iconPath))
 		{
-			obj.LargeImage = new BitmapImage(new Uri(text2));
+			pulldown.LargeImage = new BitmapImage(new Uri(iconPath));
 		}
-		// flag never changes, so every button goes into the pulldown and none goes straight onto
+		// addToPanel never changes, so every button goes into the pulldown and none goes straight onto
 		// the panel.
-		bool flag = false;
+		bool addToPanel = false;
 		foreach (var item in list)
 		{
-			PushButton val3 = null;
-			if (!flag)
+			PushButton button = null;
+			if (!addToPanel)
 			{
-				val3 = obj.AddPushButton(new PushButtonData(item.ClassName, item.pbName, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.ClassName));
+				button = pulldown.AddPushButton(new PushButtonData(item.className, item.buttonText, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.className));
 			}
 			else
 			{
-				val3 = val.AddItem(new PushButtonData(item.ClassName, item.pbName, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.ClassName)) as PushButton;
+				button = panel.AddItem(new PushButtonData(item.className, item.buttonText, location, ModelViewer.SideLabel + StringTable.Fragment448Len2() + item.className)) as PushButton;
 			}
 			// The separator is always added to the pulldown, after the button.
-			if (item.isSeparated)
+			if (item.separatorAfter)
 			{
-				obj.AddSeparator();
+				pulldown.AddSeparator();
 			}
-			val3.ToolTip = item.infoText;
-			val3.LongDescription = item.tooltip;
+			button.ToolTip = item.tooltip;
+			button.LongDescription = item.longDescription;
 			if (item.icon != "")
 			{
-				// Any non-empty icon entry loads the shared image text2, not the path given in the
+				// Any non-empty icon entry loads the shared image iconPath, not the path given in the
 				// tuple.
-				if (File.Exists(text2))
+				if (File.Exists(iconPath))
 				{
-					val3.LargeImage = new BitmapImage(new Uri(text2));
+					button.LargeImage = new BitmapImage(new Uri(iconPath));
 				}
 			}
 			else
@@ -115,7 +115,7 @@ public class RevitLNK : IExternalApplication
 					DecodePixelHeight = 8,
 					DecodePixelWidth = 32
 				};
-				val3.LargeImage = largeImage;
+				button.LargeImage = largeImage;
 			}
 		}
 		// The data folder and configuration are prepared only after the ribbon is built.
