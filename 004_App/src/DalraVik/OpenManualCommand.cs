@@ -21,19 +21,19 @@ public class OpenManualCommand : IExternalCommand
 	{
 		try
 		{
-			string text = $"{Directory.GetParent(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location))}\\Man\\{ModelViewer.ResetLabel}";
+			string manualPath = $"{Directory.GetParent(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location))}\\Man\\{ModelViewer.ResetLabel}";
 
-			if (File.Exists(text))
+			if (File.Exists(manualPath))
 			{
 				// The file is opened through Explorer, so its default associated viewer handles
 				// the PDF.
-				Process.Start("Explorer.exe", text);
+				Process.Start("Explorer.exe", manualPath);
 			}
 			else
 			{
 				// A missing file shows the expected path so the user can see where it was looked
 				// for.
-				MessageBox.Show("【サンプル商会様ヘルプファイル】\r\n" + text, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				MessageBox.Show("【サンプル商会様ヘルプファイル】\r\n" + manualPath, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			}
 		}
 		catch (Exception ex)
