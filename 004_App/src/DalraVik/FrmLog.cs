@@ -22,14 +22,14 @@ public partial class FrmLog : Form
 
 	private void FrmLog_Load(object sender, EventArgs e)
 	{
-		RichTextBox1.Text = LogBuilder.BuildLogText(log, enumTransType);
+		logTextBox.Text = LogBuilder.BuildLogText(log, enumTransType);
 	}
 
 	/// <summary>
 	/// The text is saved as Shift_JIS; any failure from the dialog or the write is logged, not
 	/// rethrown.
 	/// </summary>
-	private void Button1_Click(object sender, EventArgs e)
+	private void saveButton_Click(object sender, EventArgs e)
 	{
 		string fileName = "";
 		try
@@ -37,7 +37,7 @@ public partial class FrmLog : Form
 			if (CommonHelpers.ShowSaveFileDialog(this, ref fileName, "ログファイル", ".txt", "ログ"))
 			{
 				// Shift_JIS needs the code-pages encoding provider to be registered under .NET 8.
-				File.WriteAllText(fileName, RichTextBox1.Text, Encoding.GetEncoding("shift_jis"));
+				File.WriteAllText(fileName, logTextBox.Text, Encoding.GetEncoding("shift_jis"));
 			}
 		}
 		catch (Exception ex)
@@ -46,7 +46,7 @@ public partial class FrmLog : Form
 		}
 	}
 
-	private void Button2_Click(object sender, EventArgs e)
+	private void closeButton_Click(object sender, EventArgs e)
 	{
 		Close();
 	}
