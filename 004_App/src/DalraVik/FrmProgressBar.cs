@@ -14,7 +14,7 @@ public partial class FrmProgressBar : Form
 	/// maxValue of zero or less switches the bar to marquee style, since there is no known total to
 	/// count against.
 	/// </summary>
-	public FrmProgressBar(string caption, string msg, int maxValue, string msg2 = "", string msg3 = "")
+	public FrmProgressBar(string caption, string message, int maxValue, string detail = "", string status = "")
 	{
 		InitializeComponent();
 		Text = caption;
@@ -29,13 +29,13 @@ public partial class FrmProgressBar : Form
 			progressBar.Style = ProgressBarStyle.Marquee;
 			progressBar.MarqueeAnimationSpeed = 10;
 		}
-		labelMessage.Text = msg;
-		labelDetail.Text = msg2;
-		labelStatus.Text = msg3;
+		labelMessage.Text = message;
+		labelDetail.Text = detail;
+		labelStatus.Text = status;
 		base.Owner = base.MdiParent;
 	}
 
-	internal void AdvanceProgress(int stepValue, string msg, string msg2 = "", string msg3 = "")
+	internal void AdvanceProgress(int stepValue, string message, string detail = "", string status = "")
 	{
 		// Setting the value one past the target and then back makes the bar draw the new position
 		// at once instead of animating toward it.
@@ -60,18 +60,18 @@ public partial class FrmProgressBar : Form
 		{
 			progressBar.Value = stepValue;
 		}
-		labelMessage.Text = msg;
-		labelDetail.Text = msg2;
-		labelStatus.Text = msg3;
+		labelMessage.Text = message;
+		labelDetail.Text = detail;
+		labelStatus.Text = status;
 		Refresh();
 	}
 
 	/// <summary>
 	/// DoEvents lets the form repaint while the caller keeps the UI thread busy with long work.
 	/// </summary>
-	internal void SetStatus(string msg2)
+	internal void SetStatus(string status)
 	{
-		labelStatus.Text = msg2;
+		labelStatus.Text = status;
 		Refresh();
 		Application.DoEvents();
 	}
