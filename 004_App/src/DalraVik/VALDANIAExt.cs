@@ -224,7 +224,7 @@ namespace DalraVik
             {
                 // The T-pattern family depends only on the side chosen by GetTypeAndOffset; the
                 // offset it returns is not used here.
-                sta.GetTypeAndOffset(out var kakuT, out var X, isTopFlg);
+                sta.GetTypeAndOffset(out var kakuT, out _, isTopFlg);
                 if (kakuT == EnumT.T3)
                     return EnumFamily.T型XU;
                 else if (kakuT == EnumT.T2)
@@ -759,10 +759,8 @@ namespace DalraVik
         /// <remarks>ポリゴンが立っているかはチェックしていません</remarks>
         internal static void GetSinPoints(this Polygon3DArrayxStructure poly, out XYZ out_S, out XYZ out_E)
         {
-            var start = poly.GetSinStart();
-            var end = poly.GetSinEnd();
-            out_S = start;
-            out_E = end;
+            out_S = poly.GetSinStart();
+            out_E = poly.GetSinEnd();
 
         }
         #endregion
@@ -886,7 +884,7 @@ namespace DalraVik
         /// <remarks>※基礎他梁や柱とタイクロスしてると角度が向かないので注意</remarks>
         internal static double GetFoundationAngle(this Polygon3DArrayxStructure poly, FFFSTAxStructure sta)
         {
-            var aa = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList(); ;
+            var aa = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList();
             switch (sta.GetFamily())
             {
                 case EnumFamily.三角基礎:
