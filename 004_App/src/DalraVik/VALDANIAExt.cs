@@ -401,20 +401,20 @@ namespace DalraVik
         /// <summary>
         /// H型鋼柱同士の部材判定を行います
         /// </summary>
-        /// <param name="kbr">柱材構造情報</param>
+        /// <param name="sta">柱材構造情報</param>
         /// <param name="kakuT">交差側</param>
         /// <param name="outX">交差位置Ｘ</param>
         /// <param name="isTopFlg">始端側か</param>
-        internal static void GetTypeAndOffset(this CCCSTAxStructure kbr, out EnumT kakuT, out double outX, bool isTopFlg = true)
+        internal static void GetTypeAndOffset(this CCCSTAxStructure sta, out EnumT kakuT, out double outX, bool isTopFlg = true)
         {
             kakuT = EnumT.no;
             outX = 0;
 
-            string pat = isTopFlg ? kbr.TPat : kbr.BPat;
-            var xShape = isTopFlg ? kbr.TXShape : kbr.BXShape;
+            string pat = isTopFlg ? sta.TPat : sta.BPat;
+            var xShape = isTopFlg ? sta.TXShape : sta.BXShape;
             // The Y shape comes from the same end as the X shape.
-            var yShape = isTopFlg ? kbr.TYShape : kbr.BYShape;
-            var kbrInfo = isTopFlg ? kbr.TKbr : kbr.BKbr;
+            var yShape = isTopFlg ? sta.TYShape : sta.BYShape;
+            var kbrInfo = isTopFlg ? sta.TKbr : sta.BKbr;
             if (pat == StringTable.ReadTextAt654Length2())
             {
                 //部材が交差してる条件
@@ -591,10 +591,10 @@ namespace DalraVik
                 // Where((x, y) => ...) filters by element index, so y is the position in Points,
                 // not a coordinate; four corners at Z=0 with X of 0,2,2,0 average to X=1, the face
                 // centre.
-                var aa = poly.Solids[1].Points.ToList().Where((x, y) => y >= 1 && y <= 4).ToList().Select(x => x.ToXYZ()).ToList(); //下端座標
-                out_S = new XYZ(aa.Average(x => x.X), aa.Average(x => x.Y), aa.Average(x => x.Z));
-                var aa2 = poly.Solids[1].Points.ToList().Where((x, y) => y >= 5 && y <= 8).ToList().Select(x => x.ToXYZ()).ToList(); //上端座標
-                out_E = new XYZ(aa2.Average(x => x.X), aa2.Average(x => x.Y), aa2.Average(x => x.Z));
+                var bottomPoints = poly.Solids[1].Points.ToList().Where((x, y) => y >= 1 && y <= 4).ToList().Select(x => x.ToXYZ()).ToList(); //下端座標
+                out_S = new XYZ(bottomPoints.Average(x => x.X), bottomPoints.Average(x => x.Y), bottomPoints.Average(x => x.Z));
+                var topPoints = poly.Solids[1].Points.ToList().Where((x, y) => y >= 5 && y <= 8).ToList().Select(x => x.ToXYZ()).ToList(); //上端座標
+                out_E = new XYZ(topPoints.Average(x => x.X), topPoints.Average(x => x.Y), topPoints.Average(x => x.Z));
             }
 
             //下端→上端になるようにする
@@ -828,48 +828,48 @@ namespace DalraVik
         /// <param name="sta">基礎構造</param>
         internal static XYZ GetFoundationCenter(this Polygon3DArrayxStructure poly, FFFSTAxStructure sta)
         {
-            // Points keep their original indices, so aa[1] is vertex 1 and aa[0] is never used
+            // Points keep their original indices, so points[1] is vertex 1 and points[0] is never used
             // below.
-            var aa = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList();
+            var points = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList();
             double dist;
             XYZ crossPt;
             switch (sta.GetFamily())
             {
                 case EnumFamily.三角基礎:
                     {
-                        return aa[3];
+                        return points[3];
                     }
                 case EnumFamily.基礎３１:
                 case EnumFamily.基礎３３:
                     {
-                        return (aa[1] + aa[3] + aa[4] + aa[6]) * 0.25;
+                        return (points[1] + points[3] + points[4] + points[6]) * 0.25;
                     }
                 case EnumFamily.基礎３２:
                     {
                         // Only the distance along the first segment is kept; the crossing point is
-                        // rebuilt as that distance along the unit direction from aa[2] to aa[3].
-                        GeometryUtils.IntersectSegments(aa[2], aa[3], aa[4], aa[5], out var _, out var _, out dist, out var _, true, false);
-                        crossPt = aa[2] + dist * (aa[3] - aa[2]).Normalize();
+                        // rebuilt as that distance along the unit direction from points[2] to points[3].
+                        GeometryUtils.IntersectSegments(points[2], points[3], points[4], points[5], out var _, out var _, out dist, out var _, true, false);
+                        crossPt = points[2] + dist * (points[3] - points[2]).Normalize();
                         // The centre is the plain average of four corners, e.g. corners (0,0),
                         // (4,0), (4,2) and (0,2) give (2,1).
-                        return (aa[1] + aa[2] + aa[5] + crossPt) * 0.25;
+                        return (points[1] + points[2] + points[5] + crossPt) * 0.25;
                     }
                 case EnumFamily.基礎４１Ｘ:
                     {
-                        return (aa[1] + aa[3] + aa[4] + aa[6]) * 0.25;
+                        return (points[1] + points[3] + points[4] + points[6]) * 0.25;
                     }
                 case EnumFamily.基礎４１Ｙ:
                     {
-                        return (aa[1] + aa[2] + aa[4] + aa[5]) * 0.25;
+                        return (points[1] + points[2] + points[4] + points[5]) * 0.25;
                     }
                 case EnumFamily.六角基礎Ｘ:
                 case EnumFamily.六角基礎Ｙ:
                     {
-                        return (aa[2] + aa[3] + aa[5] + aa[6]) * 0.25;
+                        return (points[2] + points[3] + points[5] + points[6]) * 0.25;
                     }
                 default:
                     {
-                        return (aa[1] + aa[2] + aa[3] + aa[4]) * 0.25;
+                        return (points[1] + points[2] + points[3] + points[4]) * 0.25;
                     }
             }
         }
@@ -884,47 +884,47 @@ namespace DalraVik
         /// <remarks>※基礎他梁や柱とタイクロスしてると角度が向かないので注意</remarks>
         internal static double GetFoundationAngle(this Polygon3DArrayxStructure poly, FFFSTAxStructure sta)
         {
-            var aa = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList();
+            var points = poly.Solids[1].Points.Select(x => x.ToXYZ()).ToList();
             switch (sta.GetFamily())
             {
                 case EnumFamily.三角基礎:
                     {
                         // Angles are measured from world X about world Z, so they follow the
                         // vertex order; swapping the two points turns the result by half a turn.
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[2] - aa[3], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[2] - points[3], XYZ.BasisZ);
                     }
                 case EnumFamily.基礎３１:
                 case EnumFamily.基礎３３:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[6] - aa[1], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[6] - points[1], XYZ.BasisZ);
                     }
                 case EnumFamily.基礎３２:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[5] - aa[1], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[5] - points[1], XYZ.BasisZ);
                     }
                 case EnumFamily.基礎４１Ｘ:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[6] - aa[1], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[6] - points[1], XYZ.BasisZ);
                     }
                 case EnumFamily.基礎４１Ｙ:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[6] - aa[1], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[6] - points[1], XYZ.BasisZ);
                     }
                 case EnumFamily.六角基礎Ｘ:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[3] - aa[2], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[3] - points[2], XYZ.BasisZ);
 
                     }
                 case EnumFamily.六角基礎Ｙ:
                     {
                         // The Y hexagon uses the same edge as the X one, turned back a quarter
                         // turn.
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[3] - aa[2], XYZ.BasisZ) - GeometryUtils.DegreesToRadians(90);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[3] - points[2], XYZ.BasisZ) - GeometryUtils.DegreesToRadians(90);
 
                     }
                 default:
                     {
-                        return XYZ.BasisX.AngleOnPlaneTo(aa[2] - aa[1], XYZ.BasisZ);
+                        return XYZ.BasisX.AngleOnPlaneTo(points[2] - points[1], XYZ.BasisZ);
                     }
             }
         }
@@ -933,7 +933,7 @@ namespace DalraVik
         #region 点(旧側)変換
         public static XYZ ToXYZ(this Point3D p) { return new XYZ(p.x, p.y, p.z); }
         public static Point3D ToPoint3D(this XYZ p) { return new Point3D(p.X, p.Y, p.Z); }
-        public static XYZ Pos(this KEINODExStructure kEINOD) { return new XYZ(kEINOD.PosiX, kEINOD.PosiY, kEINOD.PosiZ); }
+        public static XYZ Pos(this KEINODExStructure node) { return new XYZ(node.PosiX, node.PosiY, node.PosiZ); }
         public static XYZ PosB(this CCCHAIxStructure.OFFSETxStructure offset) { return new XYZ(offset.BX, offset.BY, offset.BZ); }
         public static XYZ PosT(this CCCHAIxStructure.OFFSETxStructure offset) { return new XYZ(offset.TX, offset.TY, offset.TZ); }
         public static XYZ PosB(this PPTHAIxStructure.OFFSETxStructure offset) { return new XYZ(offset.BX, offset.BY, offset.BZ); }
