@@ -658,7 +658,7 @@ namespace App.Project
         {
             distance = (target - point).Length();
             // The tolerance is 3 pixels, in screen space, so it does not change with zoom.
-            return distance < 3;
+            return distance < ClosestDistanceLimit;
         }
 
         // 同じ線をクリックしたかを判断
@@ -667,12 +667,11 @@ namespace App.Project
             //条件１：線分ABとCの距離が８ミリより小さい
             Vector3D foot;
             double ratio;
-            // The final false argument is passed as it stands. The 8 below is in pixels even
+            // The final false argument is passed as it stands. PickTolerance is in pixels even
             // though the existing comment speaks of millimetres.
             if (Vector3D.ProjectPointOnLine(point, start, end, out distance, out foot, out ratio, false))
             {
-                // This is the same value as PickTolerance, which this method does not read.
-                if (distance < 8)
+                if (distance < PickTolerance)
                 {
                     return true;
                 }
@@ -2048,9 +2047,6 @@ namespace App.Project
 
         internal static ViewContext Context;
 
-        /// <summary>
-        /// The shown pick helpers use the literal values 3 and 8 instead of these constants.
-        /// </summary>
         internal const double ClosestDistanceLimit = 3;
 
         internal const double PickTolerance = 8;
