@@ -177,23 +177,16 @@ namespace App.Project
         internal static double[,] BuildViewMatrix(double qx, double qy, double qz, double rx, double ry, double rz, double cx, double cy, double cz)
         {
             // 回転行列を作成 (座標変換行列)
-            var ax = Convert.ToDouble(qx);
-            var ay = Convert.ToDouble(qy);
-            var az = Convert.ToDouble(qz);
-            var bx = Convert.ToDouble(rx);
-            var by = Convert.ToDouble(ry);
-            var bz = Convert.ToDouble(rz);
-
             var t = new double[5, 5];
 
             // Row 3 (depth) is q x r, row 2 is row3 x q, and row 1 is row2 x row3. This gives a
             // right-handed orthogonal frame whose first row points along q.
-            t[3, 1] = (ay * bz) - (az * by);//Ｚ
-            t[3, 2] = (az * bx) - (ax * bz);
-            t[3, 3] = (ax * by) - (ay * bx);
-            t[2, 1] = (t[3, 2] * az) - (t[3, 3] * ay);//Ｙ
-            t[2, 2] = (t[3, 3] * ax) - (t[3, 1] * az);
-            t[2, 3] = (t[3, 1] * ay) - (t[3, 2] * ax);
+            t[3, 1] = (qy * rz) - (qz * ry);//Ｚ
+            t[3, 2] = (qz * rx) - (qx * rz);
+            t[3, 3] = (qx * ry) - (qy * rx);
+            t[2, 1] = (t[3, 2] * qz) - (t[3, 3] * qy);//Ｙ
+            t[2, 2] = (t[3, 3] * qx) - (t[3, 1] * qz);
+            t[2, 3] = (t[3, 1] * qy) - (t[3, 2] * qx);
             t[1, 1] = (t[2, 2] * t[3, 3]) - (t[2, 3] * t[3, 2]);//Ｘ
             t[1, 2] = (t[2, 3] * t[3, 1]) - (t[2, 1] * t[3, 3]);
             t[1, 3] = (t[2, 1] * t[3, 2]) - (t[2, 2] * t[3, 1]);
@@ -759,13 +752,12 @@ namespace App.Project
 
             // ***** Ｙ基準点 *****
 
-            var cornerXValue = baseX + bas.Scale * arrowLength;
+            cornerX = baseX + bas.Scale * arrowLength;
             cornerY = baseY + bas.Scale * arrowLength;
             cornerZ = baseZ;
             otherX = baseX;
             otherY = baseY + bas.Scale * arrowLength;
             otherZ = baseZ;
-            cornerX = cornerXValue;
 
             // ニュートン座標系で回転した座標
             var rotated3 = TransformPoint(new Vector3D(cornerX, cornerY, cornerZ), qmat);
@@ -1636,38 +1628,31 @@ namespace App.Project
             // ******* 図形の描画表示 *******
             if (members.Any(p => IsTarget(p, EnumBuzaiType.柱)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.柱)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.柱)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.梁)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.梁)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.梁)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.小梁)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.小梁)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.小梁)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.ブレース)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.ブレース)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.ブレース)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.壁)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.壁)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.壁)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.スラブ)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.スラブ)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.スラブ)) { Checked = true });
             }
             if (members.Any(p => IsTarget(p, EnumBuzaiType.基礎)))
             {
-                var hyo1 = new TreeNode(ExtEnumText.ToText(EnumBuzaiType.基礎)) { Checked = true };
-                node.Nodes.Add(hyo1);
+                node.Nodes.Add(new TreeNode(ExtEnumText.ToText(EnumBuzaiType.基礎)) { Checked = true });
             }
         }
 
