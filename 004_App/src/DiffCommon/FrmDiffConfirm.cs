@@ -134,26 +134,18 @@ namespace DiffCommon
             //部材の状態を設定
             foreach (var diff in ModelViewer.Members)
             {
-                void Sub()
+                // A member with no registry record whose suffix and prefix both match is
+                // treated as new; otherwise it takes the recorded state. Find returns the
+                // first match, so duplicate records resolve to the earliest one.
+                var r = MemberRegistry.Records.Find(conf => conf.CodeSuffix == diff.Name22 && conf.CodePrefix == diff.FloorName2);
+                if (r == null)
                 {
-                    // A member with no registry record whose suffix and prefix both match is
-                    // treated as new; otherwise it takes the recorded state. Find returns the
-                    // first match, so duplicate records resolve to the earliest one.
-                    var r = MemberRegistry.Records.Find(conf => conf.CodeSuffix == diff.Name22 && conf.CodePrefix == diff.FloorName2);
-                    int fi;
-                    if (r == null)
-                    {
-                        fi = (int)EnumState.追加;
-                    }
-                    else
-                    {
-                        fi = (int)r.State;
-                    }
-
-                    diff.State = (EnumState)fi;
+                    diff.State = EnumState.追加;
                 }
-
-                Sub();
+                else
+                {
+                    diff.State = r.State;
+                }
             }
 
             //差異のある行を選択
@@ -436,9 +428,7 @@ namespace DiffCommon
 
                     case 1:
                         {
-                            string str = e.Node.Parent.Text;
-                            string s = e.Node.Text;
-                            ModelViewer.ApplyCheckStateTrimmed(str, s, e.Node.Checked, ModelViewer.Members, ModelViewer.DiffMembers);
+                            ModelViewer.ApplyCheckStateTrimmed(e.Node.Parent.Text, e.Node.Text, e.Node.Checked, ModelViewer.Members, ModelViewer.DiffMembers);
                             break;
                         }
                 }
