@@ -274,10 +274,10 @@ namespace App.Project
             // The click is inside when the cross products of every edge with the click point have
             // one sign. This works only for convex outlines given in a consistent winding order,
             // either clockwise or counter-clockwise.
-            var h = false;
-            var nonSelectFlg = 0;
+            var inside = false;
+            var signSum = 0;
             var l = points.Length; // 構成点数
-            var klickXYZ = new Vector3D(x, y, 0); // クリック点
+            var clickPoint = new Vector3D(x, y, 0); // クリック点
             for (var n = 0; n < l; n++)
             {
                 var u1 = new Vector3D(0, 0, 0);
@@ -286,34 +286,34 @@ namespace App.Project
                 if (n == (l - 1))
                 {
                     u1 = points[0] - points[n];
-                    v1 = klickXYZ - points[0];
+                    v1 = clickPoint - points[0];
                 }
                 else
                 {
                     u1 = points[n + 1] - points[n];
-                    v1 = klickXYZ - points[n + 1];
+                    v1 = clickPoint - points[n + 1];
                 }
-                var esp = u1.x * v1.y - u1.y * v1.x;
-                int ct1;
+                var cross = u1.x * v1.y - u1.y * v1.x;
+                int sign;
                 // A point lying exactly on an edge's line adds 0. The sum then falls short of l,
                 // so points on the boundary count as outside.
-                if (esp == 0)
+                if (cross == 0)
                 {
-                    ct1 = 0;
+                    sign = 0;
                 }
                 else
                 {
-                    ct1 = Math.Sign(esp) > 0 ? 1 : -1;
+                    sign = Math.Sign(cross) > 0 ? 1 : -1;
                 }
-                nonSelectFlg += ct1;
+                signSum += sign;
             }
 
             //外積の積がすべて正または負なら，選択物は内部にある
-            if (System.Math.Abs(nonSelectFlg) == l)
+            if (System.Math.Abs(signSum) == l)
             {
-                h = true;
+                inside = true;
             }
-            return h;
+            return inside;
         }
         #endregion
 
@@ -329,16 +329,16 @@ namespace App.Project
             // set the centre.
             var targets = members.Where(p => IsMemberSelected(p, selFrmXYZ, name2)).ToList();
 
-            var bas = new Vector3D(targets.Max(p => p.Points.Max(q => q.x)),
+            var max = new Vector3D(targets.Max(p => p.Points.Max(q => q.x)),
                                    targets.Max(p => p.Points.Max(q => q.y)),
                                    targets.Max(p => p.Points.Max(q => q.z)));
-            var line = new Vector3D(targets.Min(p => p.Points.Min(q => q.x)),
+            var min = new Vector3D(targets.Min(p => p.Points.Min(q => q.x)),
                                     targets.Min(p => p.Points.Min(q => q.y)),
                                     targets.Min(p => p.Points.Min(q => q.z)));
 
             // The result is the centre of the axis-aligned bounding box of the selected members,
             // not their centroid.
-            return (bas + line) / 2;
+            return (max + min) / 2;
         }
 
         // ******* 編集画面の指摘表示画面を操作した際に使用 *******
@@ -590,9 +590,9 @@ namespace App.Project
             clicked = null;
 
             // ******* 端部点がクリックしたかを判断 *******
-            var dat = members.Where(p => p.IsFoundation && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var foundations = members.Where(p => p.IsFoundation && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
             var dist = double.MaxValue;
-            foreach (var n in dat)
+            foreach (var n in foundations)
             {
                 // Only the first point of a foundation is tested, the same point DrawPointMember
                 // draws.
@@ -611,9 +611,9 @@ namespace App.Project
             }
 
             // ******* 線状物がクリックしたかを判断 *******
-            var dat2 = members.Where(p => p.IsLinear && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var linearMembers = members.Where(p => p.IsLinear && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
             dist = double.MaxValue;
-            foreach (var n in dat2)
+            foreach (var n in linearMembers)
             {
                 var points = n.GetTransformedPoints(qmat, bas);
                 if (IsNearLine(points[0], points[1], point, out var kyori))
@@ -631,9 +631,9 @@ namespace App.Project
             }
 
             // ******* 面状物がクリックしたかを判断 *******
-            var dat3 = members.Where(p => p.IsPlanar && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var planarMembers = members.Where(p => p.IsPlanar && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
 
-            foreach (var n in dat3)
+            foreach (var n in planarMembers)
             {
                 // The first containing surface in list order is returned, not the nearest one.
                 if (IsInsidePolygon(n.GetTransformedPoints(qmat, bas).ToArray(), point))
@@ -878,36 +878,36 @@ namespace App.Project
         /// </summary>
         internal static void DrawLabel(Graphics g, DrawEnum selFrmXYZ, string name2, EnumDrawType drawType)
         {
-            var v = "";
+            var label = "";
             switch (selFrmXYZ)
             {
                 // ******* ３Ｄ *******
                 case DrawEnum.全体:
                     {
-                        v = StringTable.ReadText11892Len4();
+                        label = StringTable.ReadText11892Len4();
                         break;
                     }
                 case DrawEnum.FrameX:
                     {
-                        v = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
+                        label = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
                         break;
                     }
                 case DrawEnum.FrameY:
                     {
-                        v = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
+                        label = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
                         break;
                     }
                 case DrawEnum.Floor:
                     {
-                        v = StringTable.ReadText932Len8() + name2 + StringTable.ReadText13154Len8();
+                        label = StringTable.ReadText932Len8() + name2 + StringTable.ReadText13154Len8();
                         break;
                     }
             }
 
             // ******* 描画種別を付加 *******
-            v = v + StringTable.ReadText4984Len4();
-            v = v + ExtEnumText.ToText(drawType);
-            g.DrawString(v, LabelFont, LabelBrush, new Point(30, 20));
+            label = label + StringTable.ReadText4984Len4();
+            label = label + ExtEnumText.ToText(drawType);
+            g.DrawString(label, LabelFont, LabelBrush, new Point(30, 20));
         }
         #endregion
 
@@ -954,37 +954,37 @@ namespace App.Project
             // 左クリックのみ、かつ、Ｃｔｒｌキーが押されていない場合
             if (e.Button != MouseButtons.Left || Control.ModifierKeys == Keys.Control) { return; }
 
-            var t = new Vector3D(e.X, e.Y, 0);
+            var clickPoint = new Vector3D(e.X, e.Y, 0);
             // クリックした動作制御点を探す
-            var q = clickSirFlg ? sirMembers : otherMembers;
+            var members = clickSirFlg ? sirMembers : otherMembers;
             // ViewMatrix must have been set by a previous paint in RenderModelTo; before the first
             // paint it is null.
-            if (!FindNearestMember(t, q, out var clicked, view.Scope, view.SelectedName, view.ViewMatrix, bas)) { return; }
+            if (!FindNearestMember(clickPoint, members, out var clicked, view.Scope, view.SelectedName, view.ViewMatrix, bas)) { return; }
             // The member's position is found by geometry within 0.1 units and not by reference,
             // and the first match wins.
-            var clickPtIndex = q.FindIndex(p => p.IsSameGeometry(clicked));
+            var clickPtIndex = members.FindIndex(p => p.IsSameGeometry(clicked));
 
             // 一覧の該当行を強調表示に変更
             if (isRecordList)
             {
                 // Record-list rows are matched by name and floor, not by index.
-                var u = MemberRegistry.Records.FindIndex(p => p.CodeSuffix == clicked.Name22 && p.CodePrefix == clicked.FloorName2);
-                if (u != -1)
+                var row = MemberRegistry.Records.FindIndex(p => p.CodeSuffix == clicked.Name22 && p.CodePrefix == clicked.FloorName2);
+                if (row != -1)
                 {
-                    LevelComparer.ShowTopRow(u, form.BottomSheet, form.TopSheet);
-                    form.TopSpread.ActiveSheet.SetActiveCell(u, 0);
-                    form.TopSpread.SetViewportTopRow(0, u);
+                    LevelComparer.ShowTopRow(row, form.BottomSheet, form.TopSheet);
+                    form.TopSpread.ActiveSheet.SetActiveCell(row, 0);
+                    form.TopSpread.SetViewportTopRow(0, row);
                 }
             }
             else
             {
-                var u = MemberRegistry.Changes.FindIndex(p => p.IsIndexOf(clickPtIndex, clickSirFlg));
+                var row = MemberRegistry.Changes.FindIndex(p => p.IsIndexOf(clickPtIndex, clickSirFlg));
                 // Rows hidden by a filter are not selected.
-                if (u > -1 && form.MiddleSheet.Rows[u].Visible)
+                if (row > -1 && form.MiddleSheet.Rows[row].Visible)
                 {
-                    LevelComparer.ShowMiddleRow(u, form.BottomSheet, form.MiddleSheet);
-                    form.MiddleSheet.SetActiveCell(u, 0);
-                    form.MiddleSpread.SetViewportTopRow(0, u);
+                    LevelComparer.ShowMiddleRow(row, form.BottomSheet, form.MiddleSheet);
+                    form.MiddleSheet.SetActiveCell(row, 0);
+                    form.MiddleSpread.SetViewportTopRow(0, row);
                 }
             }
 
@@ -1008,7 +1008,7 @@ namespace App.Project
             double y1 = mouse.CursorY - y;
 
             // 図形の大きさを変更
-            var c_num1 = bas.Scale;
+            var oldScale = bas.Scale;
             // Scrolling down (negative Delta) enlarges Scale, which zooms out, and scrolling up
             // shrinks it by 10%. Repeated zoom-in never reaches zero.
             if (e.Delta < 0)
@@ -1025,27 +1025,27 @@ namespace App.Project
             view.ViewHeight = bas.Scale * picture.ClientSize.Height;
 
             // 拡大縮小区間を求める
-            var k = (bas.MinX + bas.MaxX) / 2;
-            var l = (bas.MinY + bas.MaxY) / 2;
+            var midX = (bas.MinX + bas.MaxX) / 2;
+            var midY = (bas.MinY + bas.MaxY) / 2;
 
-            bas.MinX = k - view.ViewWidth / 2;
-            bas.MaxX = k + view.ViewWidth / 2;
-            bas.MinY = l - view.ViewHeight / 2;
-            bas.MaxY = l + view.ViewHeight / 2;
+            bas.MinX = midX - view.ViewWidth / 2;
+            bas.MaxX = midX + view.ViewWidth / 2;
+            bas.MinY = midY - view.ViewHeight / 2;
+            bas.MaxY = midY + view.ViewHeight / 2;
 
             if (e.Delta >= 0)
             {
-                bas.MinX = bas.MinX + x1 * c_num1 / 10;
-                bas.MinY = bas.MinY - y1 * c_num1 / 10;
-                bas.MaxX = bas.MaxX + x1 * c_num1 / 10;
-                bas.MaxY = bas.MaxY - y1 * c_num1 / 10;
+                bas.MinX = bas.MinX + x1 * oldScale / 10;
+                bas.MinY = bas.MinY - y1 * oldScale / 10;
+                bas.MaxX = bas.MaxX + x1 * oldScale / 10;
+                bas.MaxY = bas.MaxY - y1 * oldScale / 10;
             }
             else if (e.Delta < 0)
             {
-                bas.MinX = bas.MinX - x1 * c_num1 / 10;
-                bas.MinY = bas.MinY + y1 * c_num1 / 10;
-                bas.MaxX = bas.MaxX - x1 * c_num1 / 10;
-                bas.MaxY = bas.MaxY + y1 * c_num1 / 10;
+                bas.MinX = bas.MinX - x1 * oldScale / 10;
+                bas.MinY = bas.MinY + y1 * oldScale / 10;
+                bas.MaxX = bas.MaxX - x1 * oldScale / 10;
+                bas.MaxY = bas.MaxY + y1 * oldScale / 10;
             }
 
             // カメラ位置を変える
@@ -1088,9 +1088,9 @@ namespace App.Project
         /// </summary>
         internal static void OnMouseMovePan(object sender, MouseEventArgs e, ViewState view, MouseState mouse, PictureBox picture, ref ViewBounds bas)
         {
-            double k;
-            double l;
-            double m;
+            double moveX;
+            double moveY;
+            double dragX;
             mouse.CursorX = e.X;
             mouse.CursorY = e.Y;
 
@@ -1103,19 +1103,19 @@ namespace App.Project
                 {
                     // x is negated and y is not, because screen y is flipped against model y. Both
                     // directions make the model follow the cursor.
-                    m = -(e.X - mouse.DragStartX);
-                    var o = e.Y - mouse.DragStartY;
+                    dragX = -(e.X - mouse.DragStartX);
+                    var dragY = e.Y - mouse.DragStartY;
 
                     //マウスのドラッグ量だけ、視点を移動させる。
                     //スクリーン座標系での移動
-                    k = m * bas.Scale;
-                    l = o * bas.Scale;
+                    moveX = dragX * bas.Scale;
+                    moveY = dragY * bas.Scale;
 
                     //ニュートン座標系での移動
-                    bas.MinX = bas.MinX + k;// '左上端の座標さえニュートン座標系になおしておけば座標変換行列を弄る必要がない。
-                    bas.MinY = bas.MinY + l;
-                    bas.MaxX = bas.MaxX + k;
-                    bas.MaxY = bas.MaxY + l;
+                    bas.MinX = bas.MinX + moveX;// '左上端の座標さえニュートン座標系になおしておけば座標変換行列を弄る必要がない。
+                    bas.MinY = bas.MinY + moveY;
+                    bas.MaxX = bas.MaxX + moveX;
+                    bas.MaxY = bas.MaxY + moveY;
 
                     // カメラ位置を変える
                     view.CenterX = (bas.MinX + bas.MaxX) / 2;
@@ -1199,7 +1199,7 @@ namespace App.Project
         {
             // With no Graphics passed in, it draws to the Graphics cached by RenderModel. The
             // caller must have set CachedGraphics first.
-            var r = g == null;
+            var useCachedGraphics = g == null;
 
             if (width == 0)
             {
@@ -1209,7 +1209,7 @@ namespace App.Project
             {
                 height = picture.ClientSize.Height;
             }
-            if (r)
+            if (useCachedGraphics)
             {
                 g = view.CachedGraphics;
             }
@@ -1225,11 +1225,11 @@ namespace App.Project
             view.ViewMatrix = qmat;
             //ニュートン座標系・ビュー寸法で表示
             // 表示対象物の座標の大きさが分かるように探す
-            Vector3D o, p;
-            GetTransformedBounds(members, out o, out p, qmat);
+            Vector3D min, max;
+            GetTransformedBounds(members, out min, out max, qmat);
 
             // 最大・最小座標　⇒　描画原点・最大点と変換
-            AdjustViewBounds(p, o, ref view.CenterX, ref view.CenterY, ref view.ViewWidth, ref view.ViewHeight, width, height, view.NeedsRedraw, ref bas);
+            AdjustViewBounds(max, min, ref view.CenterX, ref view.CenterY, ref view.ViewWidth, ref view.ViewHeight, width, height, view.NeedsRedraw, ref bas);
 
             // 格子を描く
             DrawAxisArrows(g, bas, qmat, invMat, width);
@@ -1246,7 +1246,7 @@ namespace App.Project
             // スクリーン座標系でのペンとフォント
             g.DrawRectangle(FramePen, new Rectangle(0, 0, width - 1, height - 1));
 
-            if (r)
+            if (useCachedGraphics)
             {
                 view.CachedGraphics = g;
             }
@@ -1391,7 +1391,7 @@ namespace App.Project
                 return;
             }
             // ペンとフォント
-            var k = new Pen(member.IsHighlighted ? Color.Red : member.Color, 2)
+            var pen = new Pen(member.IsHighlighted ? Color.Red : member.Color, 2)
             {
                 DashStyle = DashStyle.Solid,
                 Width = 1
@@ -1399,17 +1399,17 @@ namespace App.Project
             // 太さ
             if (member.State != EnumState.no)
             {
-                k.Width += 1;
+                pen.Width += 1;
             }
             if (member.IsHighlighted)
             {
-                k.Width += 2;
+                pen.Width += 2;
             }
 
             // ****** 線を描画 ******
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToList();
+            var points = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToList();
             // Only the first two points are drawn, so a linear member must have at least two.
-            g.DrawLine(k, l[0], l[1]);
+            g.DrawLine(pen, points[0], points[1]);
         }
 
         /// <summary>
@@ -1422,27 +1422,27 @@ namespace App.Project
                 return;
             }
             // ブレッシュ
-            var k = new SolidBrush(Color.FromArgb(51, member.Color));
+            var brush = new SolidBrush(Color.FromArgb(51, member.Color));
 
             // 四角形の座標を求める
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToArray();
+            var points = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToArray();
 
             // 影付き
-            g.FillPolygon(k, l);
+            g.FillPolygon(brush, points);
 
 
             // 格子を描画
-            var m = 0.75;
+            var shade = 0.75;
             // Outline colour is 75% of the fill colour's RGB with the same alpha. For orange
             // (255,128,0) it is (191,96,0).
-            var n = Color.FromArgb(k.Color.A, (int)(k.Color.R * m), (int)(k.Color.G * m), (int)(k.Color.B * m));
-            var o = member.IsHighlighted ? new Pen(Color.Red, 10) : new Pen(n, 1);
-            for (var p = 0; p < l.Count(); p++)
+            var outlineColor = Color.FromArgb(brush.Color.A, (int)(brush.Color.R * shade), (int)(brush.Color.G * shade), (int)(brush.Color.B * shade));
+            var pen = member.IsHighlighted ? new Pen(Color.Red, 10) : new Pen(outlineColor, 1);
+            for (var i = 0; i < points.Count(); i++)
             {
-                var q = l[p];
-                var r = p == l.Count() - 1 ? l[0] : l[p + 1];
+                var start = points[i];
+                var end = i == points.Count() - 1 ? points[0] : points[i + 1];
 
-                g.DrawLine(o, q, r);
+                g.DrawLine(pen, start, end);
             }
         }
 
@@ -1456,15 +1456,15 @@ namespace App.Project
                 return;
             }
             // ブレッシュ
-            var k = new SolidBrush(member.IsHighlighted ? Color.Red : member.Color);
+            var brush = new SolidBrush(member.IsHighlighted ? Color.Red : member.Color);
 
             // 四角形の座標を求める
-            var l = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).First();
+            var point = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).First();
 
             // The dot is 8 px wide, or 16 px when highlighted, centred on the first point.
-            int m = member.IsHighlighted ? 16 : 8;
+            int size = member.IsHighlighted ? 16 : 8;
 
-            g.FillEllipse(k, (int)(l.X - (m / 2)), (int)(l.Y - (m / 2)), m, m);
+            g.FillEllipse(brush, (int)(point.X - (size / 2)), (int)(point.Y - (size / 2)), size, size);
         }
         #endregion
 
@@ -1476,9 +1476,9 @@ namespace App.Project
         {
             tv.Nodes.Clear();
 
-            var u = new TreeNode(StringTable.ReadText17490Len10());
-            tv.Nodes.Add(u);
-            SetNodeFont(tv, u);
+            var wholeNode = new TreeNode(StringTable.ReadText17490Len10());
+            tv.Nodes.Add(wholeNode);
+            SetNodeFont(tv, wholeNode);
 
             // 階
             var nodeSou = new TreeNode(StringTable.ReadTextAt932Length2());
@@ -1553,16 +1553,16 @@ namespace App.Project
             else
             {
                 // ******* 階・軸ごとの場合 *******
-                var n = e.Node.Parent.Text;
-                if (n == StringTable.ReadTextAt932Length2())
+                var parentText = e.Node.Parent.Text;
+                if (parentText == StringTable.ReadTextAt932Length2())
                 {
                     view.Scope = DrawEnum.Floor;
                 }
-                else if (n == StringTable.ReadText2454Len10())
+                else if (parentText == StringTable.ReadText2454Len10())
                 {
                     view.Scope = DrawEnum.FrameX;
                 }
-                else if (n == StringTable.ReadText1134Len10())
+                else if (parentText == StringTable.ReadText1134Len10())
                 {
                     view.Scope = DrawEnum.FrameY;
                 }
@@ -1592,23 +1592,23 @@ namespace App.Project
             tv.Nodes.Clear();
 
             // 全体を描画
-            var h = new TreeNode(StringTable.ReadText18088Len8()) { Checked = true };
+            var allNode = new TreeNode(StringTable.ReadText18088Len8()) { Checked = true };
 
             // 図形の形状を描画
-            AddBuzaiNodes(h, members, "");
-            tv.Nodes.Add(h);
+            AddBuzaiNodes(allNode, members, "");
+            tv.Nodes.Add(allNode);
 
             // 階ごと
             foreach (var floorName in floorNames)
             {
                 // The floor name is wrapped in fixed text. ApplyCheckStateTrimmed removes that
                 // wrapping to get the name back.
-                var ux = new TreeNode(StringTable.ReadText18030Len20() + floorName + StringTable.ReadText17876Len20()) { Checked = true };
+                var floorNode = new TreeNode(StringTable.ReadText18030Len20() + floorName + StringTable.ReadText17876Len20()) { Checked = true };
 
                 // 図形の形状を描画
-                AddBuzaiNodes(ux, members, floorName);
+                AddBuzaiNodes(floorNode, members, floorName);
 
-                tv.Nodes.Add(ux);
+                tv.Nodes.Add(floorNode);
             }
 
             // ******** reset ********
