@@ -137,23 +137,23 @@ namespace DiffCommon
                 // A member with no registry record whose suffix and prefix both match is
                 // treated as new; otherwise it takes the recorded state. Find returns the
                 // first match, so duplicate records resolve to the earliest one.
-                var r = MemberRegistry.Records.Find(conf => conf.CodeSuffix == diff.Name22 && conf.CodePrefix == diff.FloorName2);
-                if (r == null)
+                var record = MemberRegistry.Records.Find(rec => rec.CodeSuffix == diff.Name22 && rec.CodePrefix == diff.FloorName2);
+                if (record == null)
                 {
                     diff.State = EnumState.追加;
                 }
                 else
                 {
-                    diff.State = r.State;
+                    diff.State = record.State;
                 }
             }
 
             //差異のある行を選択
-            int ind = MemberRegistry.Changes.FindIndex(s => !s.AllParamsEqual());
+            int row = MemberRegistry.Changes.FindIndex(s => !s.AllParamsEqual());
 
-            if (ind != -1)
+            if (row != -1)
             {
-                MiddleSheet.ActiveRowIndex = ind;
+                MiddleSheet.ActiveRowIndex = row;
             }
 
             TopSheet.OperationMode = OperationMode.RowMode;
@@ -203,8 +203,8 @@ namespace DiffCommon
                 // If the restored window lies wholly to the left of the leftmost screen edge, it
                 // is moved to the origin. For example, with screens starting at X = -1920, a
                 // window at Left -2500 and Width 400 ends at -2100, which is off every screen.
-                var kl = Screen.AllScreens.Min(s => s.Bounds.X);
-                if (this.Left + this.Width <= kl)
+                var leftmostX = Screen.AllScreens.Min(s => s.Bounds.X);
+                if (this.Left + this.Width <= leftmostX)
                 {
                     this.Left = 0;
                     this.Top = 0;
@@ -240,7 +240,7 @@ namespace DiffCommon
             }
         }
 
-        static void SplitterSub(SheetView sv, string name, ref ClsMain.ClsDataConf.ClsFormStyle f)
+        static void SplitterSub(SheetView sheet, string name, ref ClsMain.ClsDataConf.ClsFormStyle f)
         {
             var setting = f.FormParamList.Find(s => s.Name == name)?.Value ?? "";
 
@@ -250,13 +250,13 @@ namespace DiffCommon
             // count and every entry parses as an integer; a sheet that gains or loses columns
             // therefore falls back to the designer widths instead of shifting widths onto the
             // wrong columns.
-            if (ls.Length == sv.ColumnCount)
+            if (ls.Length == sheet.ColumnCount)
             {
                 if ((from s in ls where !int.TryParse(s, out _) select s).Count() == 0)
                 {
-                    for (int i = 0; i < sv.ColumnCount; i++)
+                    for (int i = 0; i < sheet.ColumnCount; i++)
                     {
-                        sv.Columns[i].Width = int.Parse(ls[i]);
+                        sheet.Columns[i].Width = int.Parse(ls[i]);
                     }
                 }
             }
@@ -478,11 +478,11 @@ namespace DiffCommon
 
         private void MiddleSpread_ButtonClicked(object sender, EditorNotifyEventArgs e)
         {
-            int ind = MiddleSheet.ActiveColumnIndex;
+            int column = MiddleSheet.ActiveColumnIndex;
 
             // Only the check box columns 4 to 12 of the middle sheet act as buttons; other columns
             // are ignored. A locked cell is ignored as well, so read-only rows cannot be toggled.
-            if (4 <= ind && ind <= 12)
+            if (4 <= column && column <= 12)
             {
                 //ボタンロック確認
                 if (MiddleSheet.ActiveCell.Locked is false)
@@ -494,11 +494,11 @@ namespace DiffCommon
 
         private void TopSpread_ButtonClicked(object sender, EditorNotifyEventArgs e)
         {
-            int ind = TopSheet.ActiveColumnIndex;
+            int column = TopSheet.ActiveColumnIndex;
 
             // In the top sheet, only columns 4 to 6 are handled as buttons, under the same lock
             // rule as the middle sheet.
-            if (4 <= ind && ind <= 6)
+            if (4 <= column && column <= 6)
             {
                 //ボタンロック確認
                 if (TopSheet.ActiveCell.Locked is false)
@@ -560,16 +560,16 @@ namespace DiffCommon
         /// Widths are truncated to int, so a width of 88.6 is saved as 88; the load side parses
         /// these back with int.Parse and compares the count against ColumnCount.
         /// </summary>
-        internal static string JoinColumnWidths(SheetView sv)
+        internal static string JoinColumnWidths(SheetView sheet)
         {
-            var lss = new List<int>();
+            var widths = new List<int>();
 
-            foreach (Column c in sv.Columns)
+            foreach (Column c in sheet.Columns)
             {
-                lss.Add((int)c.Width);
+                widths.Add((int)c.Width);
             }
 
-            return lss.ConcatWith(StringTable.Fragment3892Len2());
+            return widths.ConcatWith(StringTable.Fragment3892Len2());
         }
 
         private void InitializeComponent()
