@@ -325,8 +325,7 @@ namespace App.Project
                         double num3 = (double)this.Args[0];
                         // The difference must be strictly less than 0.1, so 1.0 against 1.2 is
                         // unequal.
-                        double num4 = Math.Abs(num2 - num3);
-                        return num4 < 0.1;
+                        return Math.Abs(num2 - num3) < 0.1;
                     }
                     else if (this.Value.GetType() == typeof(List<DiffCommon.Vector3D>) && this.Args.Length == 1 && this.Args[0].GetType() == typeof(List<DiffCommon.Vector3D>))
                     {
