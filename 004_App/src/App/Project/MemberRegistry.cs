@@ -245,14 +245,14 @@ namespace App.Project
                 this.Args = args;
                 if (value != null && value.GetType() == typeof(double))
                 {
-                    double num = (double)value;
+                    double number = (double)value;
                     // Doubles are rounded to 10 decimal places so that floating-point noise
                     // doesn't make equal values differ. For example, 0.30000000000000004 is stored
                     // as 0.3. Other value types are stored as given.
-                    double num2 = Math.Round(num, 10);
-                    if (num != num2)
+                    double rounded = Math.Round(number, 10);
+                    if (number != rounded)
                     {
-                        value = num2;
+                        value = rounded;
                     }
                 }
                 this.Value = value;
@@ -266,9 +266,9 @@ namespace App.Project
                 {
                     if (this.Args is not null && Args.Length == 1 && this.Args[0] is not null && this.Value is not null && this.Args[0].GetType() == typeof(string) && this.Value.GetType() == typeof(string))
                     {
-                        string s1 = (string)this.Args[0];
-                        string s2 = (string)this.Value;
-                        if (s1.ToUpper().Contains(s2.ToUpper())) { this.Value = s1; }
+                        string argText = (string)this.Args[0];
+                        string valueText = (string)this.Value;
+                        if (argText.ToUpper().Contains(valueText.ToUpper())) { this.Value = argText; }
                     }
                 }
                 else if (name == StringTable.Fragment4054Len8() &&
@@ -277,9 +277,9 @@ namespace App.Project
                     // For this parameter, the arg's spelling is adopted only when the two strings
                     // match exactly, ignoring case. This makes a case-only difference compare as
                     // equal.
-                    string s1 = (string)this.Args[0];
-                    string s2 = (string)this.Value;
-                    if (s1.ToUpper() == s2.ToUpper()) { this.Value = s1; }
+                    string argText = (string)this.Args[0];
+                    string valueText = (string)this.Value;
+                    if (argText.ToUpper() == valueText.ToUpper()) { this.Value = argText; }
                 }
             }
 
@@ -290,7 +290,7 @@ namespace App.Project
                     // This tolerance is used only by the list and outline comparisons below. It is
                     // the setting plus 0.01; for example, a setting of 0.5 gives 0.51. Single
                     // points, numbers and segments use a fixed 0.1 instead.
-                    double num = AppState.Settings.Tolerance + 0.01;
+                    double tolerance = AppState.Settings.Tolerance + 0.01;
                     // A missing value or a missing arg array always counts as different, even when
                     // both sides are null.
                     if (this.Value == null)
@@ -321,11 +321,11 @@ namespace App.Project
                     }
                     else if (this.Value.GetType() == typeof(double) && this.Args.Length == 1 && this.Args[0].GetType() == typeof(double))
                     {
-                        double num2 = (double)this.Value;
-                        double num3 = (double)this.Args[0];
+                        double valueNumber = (double)this.Value;
+                        double argNumber = (double)this.Args[0];
                         // The difference must be strictly less than 0.1, so 1.0 against 1.2 is
                         // unequal.
-                        return Math.Abs(num2 - num3) < 0.1;
+                        return Math.Abs(valueNumber - argNumber) < 0.1;
                     }
                     else if (this.Value.GetType() == typeof(List<DiffCommon.Vector3D>) && this.Args.Length == 1 && this.Args[0].GetType() == typeof(List<DiffCommon.Vector3D>))
                     {
@@ -336,13 +336,13 @@ namespace App.Project
                         // choice depends only on this value's length, not on the arg's.
                         if (array.Length >= 3)
                         {
-                            return LevelComparer.PolygonsMatch(array.ToList(), array2.ToList(), num);
+                            return LevelComparer.PolygonsMatch(array.ToList(), array2.ToList(), tolerance);
                         }
                         else if (array.Length == 2)
                         {
-                            return LevelComparer.PointsMatch(array.ToList(), array2.ToList(), num);
+                            return LevelComparer.PointsMatch(array.ToList(), array2.ToList(), tolerance);
                         }
-                        return LevelComparer.PointsMatch(array, array2, num);
+                        return LevelComparer.PointsMatch(array, array2, tolerance);
                     }
                     else if (this.Value.GetType() == typeof(DiffCommon.Vector3D[]) && this.Args.Length == 1 && this.Args[0].GetType() == typeof(DiffCommon.Vector3D[]))
                     {
@@ -370,7 +370,7 @@ namespace App.Project
                         {
                             DiffCommon.Vector3D[] t3 = new[] { t1[i][0], t1[i][1] };
                             DiffCommon.Vector3D[] t4 = new[] { t2[i][0], t2[i][1] };
-                            if (!LevelComparer.PointsMatch(t3, t4, num)) { return false; }
+                            if (!LevelComparer.PointsMatch(t3, t4, tolerance)) { return false; }
                         }
                         return true;
                     }
@@ -380,7 +380,7 @@ namespace App.Project
                         // tolerance apply.
                         var t1 = (Value as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
                         var t2 = (Args[0] as List<XYZ>).Select(p => GeometryFuncs.GeometryUtils.ToVector3D(p)).ToArray();
-                        return LevelComparer.PointsMatch(t1, t2, num);
+                        return LevelComparer.PointsMatch(t1, t2, tolerance);
                     }
                     else if (this.Value.GetType() == typeof(double) && this.Args.GetType() == typeof(List<double>))
                     {
