@@ -11,13 +11,13 @@ namespace DalraVik
         /// <summary>
         /// EnumFamily　⇒ テキスト文字変換
         /// </summary>
-        /// <param name="clmS"></param>
+        /// <param name="family"></param>
         /// <returns></returns>
-        public static string ToText(this EnumFamily clmS)
+        public static string ToText(this EnumFamily family)
         {
             // Each family maps to its own text from the string table. For example, RC角柱 returns
             // ReadTextAt16648Length24 and 床 returns LookupText078.
-            switch (clmS)
+            switch (family)
             {
 
                 #region CLM
@@ -147,13 +147,13 @@ namespace DalraVik
         /// <summary>
         /// EnumFamily　⇒ 断面形状変換変換
         /// </summary>
-        /// <param name="clmS"></param>
+        /// <param name="family"></param>
         /// <returns></returns>
-        public static EnumShapeClmS GetShape(this EnumFamily clmS)
+        public static EnumShapeClmS GetShape(this EnumFamily family)
         {
             // This classifies only the S column families. For example, HR型X_2 and BH型Y_2 give H,
             // and BR型Y_CFT through B型X_2 give B.
-            switch (clmS)
+            switch (family)
             {
                 //HR_CFT
                 case EnumFamily.HR型Y_2:
