@@ -230,9 +230,9 @@ namespace DiffCommon
                     }
                 }
 
-                SplitterSub(TopSheet, SectionSpreadName, ref f);
-                SplitterSub(MiddleSheet, LayoutSpreadName, ref f);
-                SplitterSub(BottomSheet, ParamSpreadName, ref f);
+                RestoreColumnWidths(TopSheet, SectionSpreadName, ref f);
+                RestoreColumnWidths(MiddleSheet, LayoutSpreadName, ref f);
+                RestoreColumnWidths(BottomSheet, ParamSpreadName, ref f);
             }
             else //std
             {
@@ -240,7 +240,7 @@ namespace DiffCommon
             }
         }
 
-        static void SplitterSub(SheetView sheet, string name, ref ClsMain.ClsDataConf.ClsFormStyle f)
+        static void RestoreColumnWidths(SheetView sheet, string name, ref ClsMain.ClsDataConf.ClsFormStyle f)
         {
             var setting = f.FormParamList.Find(s => s.Name == name)?.Value ?? "";
 
