@@ -6,7 +6,7 @@ namespace DalraVik
     enum EnumID
     {
         /// <summary>
-        /// This is the only member, so its value is 0, the same as default(EnumID).
+        /// The first member, so its value is 0, the same as default(EnumID); None is 1.
         /// </summary>
         E001_Len,
         None
