@@ -1,135 +1,101 @@
 namespace DalraVik
 {
     /// <summary>
-    /// 種類別
+    /// CM_ファミリ情報マスターに書き出すファミリ
     /// </summary>
-    public enum EnumKind
+    public enum EnumFamily
     {
         /// <summary>
-        /// 柱・梁・小梁・壁・床・基礎は同じsで取り合い扱い
+        /// no is 0, so default(EnumFamily) is no. Numbering does not restart per line, so adding a
+        /// family shifts every later value.
         /// </summary>
-        S, RC, SRC, 
-        /// <summary>
-        /// 基礎
-        /// 基礎は[IfcFooting]で出力されるのでここで定義
-        /// </summary>
-        基礎,
-        /// <summary>
-        /// 杭
-        /// 杭は[IfcPile]で出力されるのでここで定義
-        /// </summary>
+        no,
+        RC円柱, RC角柱, 
+        HR型Y_2, BH型Y_2, HR型X_2, BH型X_2,
+        BR型Y_CFT, BR型Y_2, B型Y_CFT, B型Y_2, BR型X_CFT, BR型X_2, B型X_CFT, B型X_2, 
+        T型YR, T型YL, T型XU, T型XD,
+        P型_CFT, P型_2, C型,
+        SRC角柱H形鋼, SRC角柱H形鋼_クロス, SRC角柱T型, SRC円柱H形鋼, SRC円柱H形鋼_クロス, SRC円柱T型,//ACマッピング用
+        RC梁, RC梁ハンチ付, RC梁ドロップハンチ付, RC梁ハンチ付Minus, RC梁ハンチ付Plus, RC梁右跳出梁, RC梁左跳出梁,
+        S梁H, S梁BH, S梁B, S梁P, S梁RollC, S梁RollCL, S梁Roll2C, S梁3断面H, S梁3断面BH, S梁3断面Hドロップハンチ, S梁3断面BHドロップハンチ, S梁3断面RollC, S梁右跳出梁H, S梁右跳出梁BH, S梁左跳出梁H, S梁左跳出梁BH, S梁LipC, S梁Lip2C, S梁RollL, S梁Roll2L, S梁RollT,
+        ハンチ付きSRC梁,
+        ﾌﾞﾚｰｽRollL, ﾌﾞﾚｰｽRoll2L, ﾌﾞﾚｰｽM, ﾌﾞﾚｰｽ2M, ﾌﾞﾚｰｽB, ﾌﾞﾚｰｽBH, ﾌﾞﾚｰｽLipC, ﾌﾞﾚｰｽLip2C, ﾌﾞﾚｰｽH, ﾌﾞﾚｰｽP, ﾌﾞﾚｰｽR, ﾌﾞﾚｰｽRollT, ﾌﾞﾚｰｽFB,
+        基礎３１, 基礎３２, 基礎３３, 基礎４１Ｘ, 基礎４１Ｙ, 六角基礎Ｘ, 六角基礎Ｙ, 三角基礎, BOX基礎, BOX基礎テーパ付,
         杭,
+        壁, 床,
+        BC型X_2, BC型X_2L, BC型X_CFTL, BC型Y_2, BC型Y_2L, BC型Y_CFTL,
+        S梁1断面SpaceTruss
+    }
+    /// <summary>
+    /// マッピング部材
+    /// </summary>
+    public enum EnumMappingBuzai
+    {
         /// <summary>
-        /// no
+        /// RC柱。特色IDマスター参照
+        /// </summary>
+        RC柱,
+        /// <summary>
+        /// S柱。
+        /// </summary>
+        S柱,
+        /// <summary>
+        /// SRC柱。
+        /// </summary>
+        SRC柱,
+        /// <summary>
+        /// RC梁。特色IDマスター参照
+        /// </summary>
+        RC梁,
+        /// <summary>
+        /// S梁
+        /// </summary>
+        S梁,
+        /// <summary>
+        /// SRC梁
+        /// </summary>
+        SRC梁,
+        /// <summary>
+        /// RC小梁
+        /// </summary>
+        RC小梁,
+        /// <summary>
+        /// S小梁
+        /// </summary>
+        S小梁,
+        /// <summary>
+        /// SRC小梁
+        /// </summary>
+        SRC小梁,
+        /// <summary>
+        /// ブレース
+        /// </summary>
+        ブレース,
+        /// <summary>
+        /// 基礎杭
+        /// </summary>
+        基礎杭,
+        /// <summary>
+        /// 壁
+        /// </summary>
+        壁,
+        /// <summary>
+        /// 床
+        /// </summary>
+        床,
+        /// <summary>
+        /// no is last with value 13, unlike EnumFamily where no is 0.
         /// </summary>
         no
     }
     /// <summary>
-    /// 構造種別
+    /// SB断面項目
     /// </summary>
-    public enum Enum_S_RC_SRC
+    public enum EnumBuzaiSB
     {
         /// <summary>
-        /// S, RC and SRC have values 0 to 2, the same as in EnumKind, but no is 3 here and 5 in
-        /// EnumKind.
+        /// Otherwise is last with value 7; default(EnumBuzaiSB) is 柱.
         /// </summary>
-        S, RC, SRC, no
-    }
-    /// <summary>
-    /// T接合位置
-    /// </summary>
-    public enum EnumT
-    {
-        /// <summary>
-        /// T1（左右）
-        /// </summary>
-        T1,
-        /// <summary>
-        /// T2（左上/右下）
-        /// </summary>
-        T2,
-        /// <summary>
-        /// T3（上下）
-        /// </summary>
-        T3,
-        /// <summary>
-        /// T4（左下/右上）
-        /// </summary>
-        T4, 
-        /// <summary>
-        /// no
-        /// </summary>
-        no
-    }
-    /// <summary>
-    /// 柱脚ピン・フィックス
-    /// </summary>
-    public enum EnumPinFix
-    {
-        /// <summary>
-        /// Explicit values start at 1, so default(EnumPinFix) is 0, which matches neither member.
-        /// </summary>
-        Pin = 1, Fix = 2
-    }
-    /// <summary>
-    /// 柱脚タイプ名
-    /// </summary>
-    public enum EnumShapeClmS
-    {
-        H, B, T, P, C
-    }
-    /// <summary>
-    /// 変換タイプ
-    /// </summary>
-    public enum EnumTransType
-    {
-        /// <summary>
-        /// 初期変換
-        /// </summary>
-        初期変換,
-        /// <summary>
-        /// 差分変換
-        /// </summary>
-        差分変換,
-        /// <summary>
-        /// 差分エクスポート
-        /// </summary>
-        差分エクスポート,
-        /// <summary>
-        /// 梓_２次部材検討
-        /// </summary>
-        梓_２次部材検討,
-        /// <summary>
-        /// 梓_差分更新
-        /// </summary>
-        梓_差分更新,
-        /// <summary>
-        /// IFC変換
-        /// </summary>
-        IFC変換
-    }
-    /// <summary>
-    /// ログファイルリスト
-    /// </summary>
-    public enum EnumLog
-    {
-        初期変換_変換前確認_Mapping,
-        初期変換_変換前確認_断面,
-        初期変換_部材変換後, 
-        差分インポート_部材変換後,
-        差分インポート_部材変換後_梓,
-        差分エクスポート_部材変換後,
-        差分エクスポート_梓,
-        None
-    }
-    /// <summary>
-    /// ログメッセージの種類
-    /// </summary>
-    enum EnumLogType
-    {
-        /// <summary>
-        /// no is first with value 0, so an unset log type reads as no.
-        /// </summary>
-        no, 変換時間, 開発, エラー, 警告, 情報
+        柱,大梁,小梁,ブレース,壁,床,基礎杭,Otherwise
     }
 }

@@ -11,13 +11,13 @@ namespace DalraVik
         /// <summary>
         /// EnumFamily　⇒ テキスト文字変換
         /// </summary>
-        /// <param name="clmS"></param>
+        /// <param name="family"></param>
         /// <returns></returns>
-        public static string ToText(this EnumFamily clmS)
+        public static string ToText(this EnumFamily family)
         {
             // Each family maps to its own text from the string table. For example, RC角柱 returns
             // ReadTextAt16648Length24 and 床 returns LookupText078.
-            switch (clmS)
+            switch (family)
             {
 
                 #region CLM
@@ -147,13 +147,13 @@ namespace DalraVik
         /// <summary>
         /// EnumFamily　⇒ 断面形状変換変換
         /// </summary>
-        /// <param name="clmS"></param>
+        /// <param name="family"></param>
         /// <returns></returns>
-        public static EnumShapeClmS GetShape(this EnumFamily clmS)
+        public static EnumShapeClmS GetShape(this EnumFamily family)
         {
             // This classifies only the S column families. For example, HR型X_2 and BH型Y_2 give H,
             // and BR型Y_CFT through B型X_2 give B.
-            switch (clmS)
+            switch (family)
             {
                 //HR_CFT
                 case EnumFamily.HR型Y_2:
@@ -306,7 +306,7 @@ namespace DalraVik
                 case EnumFamily.BOX基礎:
                 case EnumFamily.BOX基礎テーパ付:
                 case EnumFamily.杭:
-                    // Footings and piles share one category here, though IsRc separates 杭 from the
+                    // Footings and piles share one category here, though GetKind separates 杭 from the
                     // other footings.
                     return EnumMappingBuzai.基礎杭;
                 //その他
@@ -327,7 +327,7 @@ namespace DalraVik
         /// </summary>
         /// <param name="family"></param>
         /// <returns></returns>
-        public static EnumKind IsRc(this EnumFamily family)
+        public static EnumKind GetKind(this EnumFamily family)
         {
             // The result is the structural material kind, not a yes or no answer. RC, SRC and S
             // each have their own value, and footings and piles are split further.
