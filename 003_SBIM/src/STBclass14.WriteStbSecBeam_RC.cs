@@ -4,7 +4,7 @@ using System.Xml;
 public partial class STBclass14
 {
     // Members
-    void StbSecBeam_RC(XmlDocument doc, XmlElement element)
+    void WriteStbSecBeam_RC(XmlDocument doc, XmlElement element)
     {
         // The label is kept in a member so the start, per-item and final progress reports all show
         // the same text.

@@ -2,7 +2,7 @@ using System.Xml;
 
     public partial class STBclass14
     {
-        private void STBClasswrite( XmlDocument stb_xml, XmlElement root_node)
+        private void WriteStbSecColumn_SRC( XmlDocument stb_xml, XmlElement root_node)
         {
             string kind_name;
             /// <summary>

@@ -167,8 +167,8 @@ public partial class STBclass14
             switch (f.Name)
             {
                 case "StbSecColumns_CFT": WriteStbSecColumnCft(doc, parent); break;
-                case "StbSecColumns_SRC": STBClasswrite(doc, parent); break;
-                case "StbSecBeams_RC": StbSecBeam_RC(doc, parent); break;
+                case "StbSecColumns_SRC": WriteStbSecColumn_SRC(doc, parent); break;
+                case "StbSecBeams_RC": WriteStbSecBeam_RC(doc, parent); break;
                 case "StbSecBeams_SRC": WriteSecBeamsSrc(doc, parent); break;
                 case "StbSecSteel":
                     s = "鉄骨断面(StbSecSteel)";

@@ -5,7 +5,7 @@ public partial class STBclass20
 {
     //=====================================================================================
     //"StbCommon"(共通情報)入力
-    private void bb(XmlDocument m)
+    private void ReadStbCommon(XmlDocument m)
     {
         // This label prefixes every progress and warning message below, so it must be set before
         // the first message is sent.

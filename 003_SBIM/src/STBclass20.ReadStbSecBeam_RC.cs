@@ -13,7 +13,7 @@ public partial class STBclass20
     /// alter loading. When ReadUpLow is false, element names and pos values are also matched
     /// case-insensitively; when it is true, only the exact spelling is read.
     /// </summary>
-    private void f(XmlDocument doc)
+    private void ReadStbSecBeam_RC(XmlDocument doc)
     {
         // aq is the display label for this section type. Every progress message and warning below
         // is built from it, so it must be set before the first report.

@@ -17,7 +17,7 @@ public partial class STBclass20
         /// does not know. Reading and warning are kept apart, so an unknown attribute or child
         /// never stops a column from being read.
         /// </summary>
-        private void d(System.Xml.XmlDocument xmlDoc)
+        private void ReadStbSecColumn_RC(System.Xml.XmlDocument xmlDoc)
         {
             // 柱(RC) ------------------------------
 

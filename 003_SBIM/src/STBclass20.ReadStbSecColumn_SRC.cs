@@ -9,7 +9,7 @@ public partial class STBclass20
     //******************************************************************
     //SRC断面柱要素等の読み込みの親メソッド
     //******************************************************************
-    private void e(XmlDocument xmlDoc)
+    private void ReadStbSecColumn_SRC(XmlDocument xmlDoc)
     {
         // aq is the section label reused by every progress report and warning below, so the
         // messages name this element type.

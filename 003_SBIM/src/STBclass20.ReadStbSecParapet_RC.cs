@@ -5,7 +5,7 @@ public partial class STBclass20
 	#region パラペット断面の読込
 	/// <summary>パラペット断面の読込</summary>
 	/// <param name="doc">XMLドキュメント</param>
-	private void K(System.Xml.XmlDocument doc)
+	private void ReadStbSecParapet_RC(System.Xml.XmlDocument doc)
 	{
 		// The label is reused as the prefix of every warning below, so it names the element both
 		// in Japanese and by its tag.

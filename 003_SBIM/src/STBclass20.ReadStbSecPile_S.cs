@@ -11,7 +11,7 @@ public partial class STBclass20
     /// Reading never stops because of an unknown name. When no StbSecPile_S element exists, nothing
     /// is reported past the initial 0%, and the list is left untouched.
     /// </summary>
-    private void P(XmlDocument doc)
+    private void ReadStbSecPile_S(XmlDocument doc)
     {
 
         // 杭断面リスト

@@ -9,7 +9,7 @@ public partial class STBclass20
     /// calling this twice on the same document adds each wall twice. Every status message starts
     /// with the label held in aq, so aq has to be set before the first progress call.
     /// </summary>
-    private void I(XmlDocument document)
+    private void ReadStbSecWall_RC(XmlDocument document)
     {
         // This label is the prefix of every progress and warning message in this method.
         aq = "RC壁断面(StbSecWall_RC)";

@@ -7,7 +7,7 @@ public partial class STBclass20
 	/// checks each one again and warns about attribute and child names it does not know. Warnings
 	/// never stop the load.
 	/// </summary>
-	private void E(System.Xml.XmlDocument m)
+	private void ReadStbSecColumn_CFT(System.Xml.XmlDocument m)
 	{
 		// aq is kept in the shared field because every warning raised below starts with it.
 		aq = "CFT柱断面(StbSecColumn_CFT)";

@@ -584,11 +584,11 @@ public partial class STBclass20
                 XmlElement StbSections = XmlStb.CreateElement("StbSections");
 
                 // ★コンクリート杭形状(StbSecPileRC)
-                k(XmlStb, StbSections);
+                WriteStbSecPile_RC(XmlStb, StbSections);
                 // ★鋼管杭形状(StbSecPileSteel)
-                q(XmlStb, StbSections);
+                WriteStbSecPile_S(XmlStb, StbSections);
                 // ★既製杭形状(StbSecPileSteel)
-                Q(XmlStb, StbSections);
+                WriteStbSecPileProduct(XmlStb, StbSections);
 
 
                 // ★基礎形状(StbSecFootingStep)
@@ -598,27 +598,27 @@ public partial class STBclass20
                 writeStbSlabDeckElementList(XmlStb, StbSections);
                 STBWritePlaneSlabPrecast(XmlStb, StbSections);
                 // ★コンクリート柱および間柱形状
-                E(XmlStb, StbSections);
+                WriteStbSecColumn_SRC(XmlStb, StbSections);
                 Write_StbSecColumn_RC(XmlStb, StbSections);
                 // ★鉄骨柱および間柱形状
-                AgWirteStbSecColumn_S(XmlStb, StbSections);
+                WriteStbSecColumn_S(XmlStb, StbSections);
                 StbSecColumnCFT_write(XmlStb, StbSections);
                 // ★柱・鉄骨材料
-                L(XmlStb, StbSections);
+                WriteStbSecSteel(XmlStb, StbSections);
 
                 // ★コンクリート梁形状（小梁）
-                F(XmlStb, StbSections);
+                WriteStbSecBeam_RC(XmlStb, StbSections);
                 // ★S梁形状
-                Xw_StbSecBeamSteelSets_S(XmlStb, StbSections);
-                G(XmlStb, StbSections);
+                WriteStbSecBeam_S(XmlStb, StbSections);
+                WriteStbSecBeam_SRC(XmlStb, StbSections);
                 // ★ブレース材料
                 writeStbBraceElementList(XmlStb, StbSections);
                 // ★壁形状
                 STBWritePlaneWall_RC(XmlStb, StbSections);
 
                 // ★開口タグ
-                K(XmlStb, StbSections);
-                l(XmlStb, StbSections);
+                WriteStbSecOpen_RC(XmlStb, StbSections);
+                WriteStbSecParapet_RC(XmlStb, StbSections);
 
                 // Sections are appended after members, so they follow StbMembers inside StbModel.
                 StbModel.AppendChild(StbSections);
@@ -630,8 +630,8 @@ public partial class STBclass20
                 XmlElement StbJoints = XmlStb.CreateElement("StbJoints");
 
                 // ★Ｓ柱継手(StbJointColumnSize)
-                N(XmlStb, StbJoints);
-                n(XmlStb, StbJoints);
+                WriteStbJointColumnsShapeH(XmlStb, StbJoints);
+                WriteStbJointBeamsShapeH(XmlStb, StbJoints);
 
                 // ★Ｓ柱継手・＋形(StbJointColumnShapeCross)
                 WriteStbJointColumnsShapeCross(XmlStb, StbJoints);

@@ -11,7 +11,7 @@ public partial class STBclass20
 	/// <summary>
 	/// StbModelの書き込み：開口の配筋を対象に書き込み
 	/// </summary>
-	private void K(XmlDocument doc, XmlElement stbXml)
+	private void WriteStbSecOpen_RC(XmlDocument doc, XmlElement stbXml)
 	{
 		text = "RC開口断面(StbSecOpen_RC)";
 		// Progress starts at 0 for this section kind. If the list is null or empty, only this 0 is
@@ -126,7 +126,7 @@ public partial class STBclass20
 	/// <summary>
 	/// StbModelの書き込み：パラペットを対象に書き込み
 	/// </summary>
-	private void l(XmlDocument doc, XmlElement stbXml)
+	private void WriteStbSecParapet_RC(XmlDocument doc, XmlElement stbXml)
 	{
 		text = "RCパラペット断面(StbSecParapet_RC)";
 		// The progress pattern matches the opening sections: 0 first, one value per item, and 100

@@ -2,7 +2,7 @@ using System.Xml;
 
 partial class STBclass20
 {
-    void L(XmlDocument doc, XmlElement parent)
+    void WriteStbSecSteel(XmlDocument doc, XmlElement parent)
     {
         // aq holds the label for the current step and is reused in every progress message bb sends
         // below, so set it before the first call.
@@ -290,7 +290,7 @@ partial class STBclass20
     /// wrapper element. Each optional part (common, flange, web) becomes a child only when it is
     /// non-null.
     /// </summary>
-    void n(XmlDocument doc, XmlElement parent)
+    void WriteStbJointBeamsShapeH(XmlDocument doc, XmlElement parent)
     {
         aq = "Ｓ梁継手・Ｈ形(StbJointBeamShapeH)";
         // When the list is null or empty, only this 0 is reported and nothing is written.
@@ -394,7 +394,7 @@ partial class STBclass20
     /// Column counterpart of the beam joint writer. It emits StbJointColumnShapeH elements with the
     /// same child structure and the same empty-string and host-name rules.
     /// </summary>
-    void N(XmlDocument doc, XmlElement parent)
+    void WriteStbJointColumnsShapeH(XmlDocument doc, XmlElement parent)
     {
         aq = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
         bb(aq + " 書き込み", 0);

@@ -13,7 +13,7 @@ public partial class STBclass20
     /// </summary>
     /// <param name="doc">書き込み先のXML文書</param>
     /// <param name="parent">断面要素を追加する親要素</param>
-    private void F(XmlDocument doc, XmlElement parent)
+    private void WriteStbSecBeam_RC(XmlDocument doc, XmlElement parent)
     {
         aq = "RC梁断面(StbSecBeam_RC)";
         bb(aq + " 書き込み", 0);

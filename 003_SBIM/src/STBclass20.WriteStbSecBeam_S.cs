@@ -11,7 +11,7 @@ public partial class STBclass20
     /// optional figure and its shape children. It reports progress through status_writing from 0 to
     /// 100.
     /// </summary>
-    private void Xw_StbSecBeamSteelSets_S(XmlDocument doc, XmlElement stb)
+    private void WriteStbSecBeam_S(XmlDocument doc, XmlElement stb)
     {
         // The label is kept in a shared field so that every status message from this writer names
         // the same element group.

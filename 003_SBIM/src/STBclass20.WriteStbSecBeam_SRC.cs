@@ -9,7 +9,7 @@ public partial class STBclass20
     /// StbModel.StbSections.StbSecBeams_SRC, in list order, and reports progress through bb while
     /// doing so. Nothing is appended when the list is null or empty.
     /// </summary>
-    private void G(XmlDocument doc, XmlElement parent)
+    private void WriteStbSecBeam_SRC(XmlDocument doc, XmlElement parent)
     {
 
         //SRC梁断面

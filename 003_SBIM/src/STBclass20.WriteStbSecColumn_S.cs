@@ -8,7 +8,7 @@ public partial class STBclass20
     /// Appends one StbSecColumn_S element per steel column section in StbModel to XE_St_Sections,
     /// in list order. Each element's child elements are built in full before it is attached.
     /// </summary>
-    private void AgWirteStbSecColumn_S(XmlDocument xD, XmlElement XE_St_Sections)
+    private void WriteStbSecColumn_S(XmlDocument xD, XmlElement XE_St_Sections)
     {
         aq = "S柱断面(StbSecColumn_S)";
 

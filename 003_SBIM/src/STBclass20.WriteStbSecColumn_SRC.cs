@@ -14,7 +14,7 @@ public partial class STBclass20
     /// </summary>
     /// <param name="doc">XMLドキュメント</param>
     /// <param name="root">ルート要素</param>
-    private void E(XmlDocument doc, XmlElement root)
+    private void WriteStbSecColumn_SRC(XmlDocument doc, XmlElement root)
     {
         // The same label is reused for every value passed on in this method, both before the loop,
         // inside it and after it.

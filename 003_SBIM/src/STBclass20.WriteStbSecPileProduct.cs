@@ -10,7 +10,7 @@ public partial class STBclass20
     /// in aq and a percentage from 0 to 100. When the list is null or empty, nothing is appended
     /// and only the 0 report is sent.
     /// </summary>
-    private void Q(XmlDocument doc, XmlElement parent)
+    private void WriteStbSecPileProduct(XmlDocument doc, XmlElement parent)
     {
         // aq is kept in a field, so every bb call in this method shows the same section label with
         // the write suffix.

@@ -188,7 +188,7 @@ public partial class STBclass20
             version = readVer;
 
 
-            bb(doc);
+            ReadStbCommon(doc);
             StbModel_StbAxes_StbStories(doc);
 
 
@@ -216,24 +216,24 @@ public partial class STBclass20
             StbModel.StbSections = new StbModelClass.StbSectionsClass();
 
             S柱断面(doc);
-            d(doc);
-            e(doc);
-            E(doc);
+            ReadStbSecColumn_RC(doc);
+            ReadStbSecColumn_SRC(doc);
+            ReadStbSecColumn_CFT(doc);
             StbSec_StbSecPost_S(doc);
             ReadStbSecBeam_S(doc);
-            f(doc);
+            ReadStbSecBeam_RC(doc);
             ReadStRcBeam(doc);
             Read_StbSecSlab_RC(doc);
             SlabDeck(doc);
             ReadSlabPrecast(doc);
-            I(doc);
+            ReadStbSecWall_RC(doc);
             StbSec_StbSecStripFooting_RC(doc);
             readStbSecFoundation_RC(doc);
             StbSecBrace_Read(doc);
             ReadStbSecPile_RC(doc);
-            P(doc);
+            ReadStbSecPile_S(doc);
             ReadXml_SecPileProduct(doc);
-            K(doc);
+            ReadStbSecParapet_RC(doc);
             func_LoadSec01_RC_OPEN(doc);
             ReadSecSteel(doc);
 

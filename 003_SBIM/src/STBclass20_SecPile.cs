@@ -10,7 +10,7 @@ public partial class STBclass20
     /// list order. Shape data goes first, then reinforcement. Progress is reported through bb as it
     /// goes.
     /// </summary>
-    private void k(XmlDocument xDoc, XmlElement XL3)//杭断面（RC杭）要素書き込み
+    private void WriteStbSecPile_RC(XmlDocument xDoc, XmlElement XL3)//杭断面（RC杭）要素書き込み
     {
         // aq is shared state. It holds the label for whichever section kind is being written, and
         // later writers overwrite it.
@@ -351,7 +351,7 @@ public partial class STBclass20
     /// Writes one StbSecPile_S element for each steel pile section. Each section's joined segments
     /// are gathered under a single StbSecFigurePile_S.
     /// </summary>
-    private void q(XmlDocument xDoc, XmlElement XL3)//杭断面（S杭）要素書き込み
+    private void WriteStbSecPile_S(XmlDocument xDoc, XmlElement XL3)//杭断面（S杭）要素書き込み
     {
         aq = "S杭断面(StbSecPile_S)";
         bb(aq + " 書き込み", 0);
