@@ -26,8 +26,8 @@ public partial class STBclass14
     public List<string> unknownList;
 
     // 現在実行中の要素名（エラー発生時に伝えるため）
-    string s = "";
-    string processState { get => s; set => s = value; }
+    string elmName = "";
+    string processState { get => elmName; set => elmName = value; }
 
     // プログレスバーを表示するフォーム
     Form pb;
@@ -67,14 +67,14 @@ public partial class STBclass14
             pGaugeStart(form);
             XmlDocument doc = new XmlDocument();
             doc.XmlResolver = null;
-            s = "";
+            elmName = "";
             doc.Load(stbFile);
             if (doc.DocumentElement.Name.ToUpper() != "ST_BRIDGE")
             {
                 return "指定されたファイルは ST-Bridge のファイルではありません。" + "\r\n\r\n" + stbFile;
             }
             unknownList = new List<string>();
-            s = "ST_BRIDGEタグ(バージョン)";
+            elmName = "ST_BRIDGEタグ(バージョン)";
             string readVer = getNodeAttributeString(doc.DocumentElement, "version");
             if (version != readVer)
             {
@@ -104,9 +104,9 @@ public partial class STBclass14
         catch (Exception e)
         {
             string str = "エラーコード： " + e.HResult.ToString("0") + "\r\n" + e.Message;
-            if (s != "")
+            if (elmName != "")
             {
-                str = str + "\r\n\r\n" + s + "タグの読み込みでエラーが発生しました。";
+                str = str + "\r\n\r\n" + elmName + "タグの読み込みでエラーが発生しました。";
             }
             return str;
         }
@@ -135,14 +135,14 @@ public partial class STBclass14
                 File.Delete(stbFile);
             }
             XmlDocument doc = new XmlDocument();
-            s = "";
+            elmName = "";
             doc.AppendChild(doc.CreateXmlDeclaration("1.0", encoding, null));
-            s = "ST_BRIDGEタグ(バージョン)";
+            elmName = "ST_BRIDGEタグ(バージョン)";
             XmlElement root = doc.CreateElement("ST_BRIDGE");
             root.SetAttribute("version", version);
             doc.AppendChild(root);
 
-            s = "共通(StbCommon)";
+            elmName = "共通(StbCommon)";
             root.AppendChild(WriteObject(doc, "StbCommon", StbCommon));
 
             XmlElement model = doc.CreateElement("StbModel");
@@ -278,7 +278,6 @@ public partial class STBclass14
     private void StbXmlReadStatus(string msg, int count) => pGauge(msg, count);
     private void countAddStructure(string msg, int count) => pGauge(msg, count);
     private void UpdateProgress(string msg, int count) => pGauge(msg, count);
-    private void ag(string msg, int count) => pGauge(msg, count);
     private void BarProgressText(string msg, int count) => pGauge(msg, count);
     private void wrap_progressBarAOE2(string msg, int count) => pGauge(msg, count);
     private XmlNodeList 配列取得(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);

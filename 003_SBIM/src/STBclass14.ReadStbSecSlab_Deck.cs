@@ -13,12 +13,12 @@ public partial class STBclass14
     {
         // Label prefixed to every progress and error message below, so each message names this
         // section type.
-        s = "デッキプレートスラブ断面(StbSecSlab_Deck)";
+        elmName = "デッキプレートスラブ断面(StbSecSlab_Deck)";
 
         // Progress starts at 0 before any node is counted. It is reported even when no
         // StbSecSlab_Deck node exists, although the closing 100 is reported only when at least one
         // does.
-        進捗報告(s + " 読み込み", 0);
+        進捗報告(elmName + " 読み込み", 0);
 
         // Holds every StbSecSlab_Deck node in the document. With none, everything below is skipped
         // and the model's list stays as it was, possibly null.
@@ -38,7 +38,7 @@ public partial class STBclass14
                 // Percentage of sections read so far, counting the current one. For example, with
                 // 4 sections, i = 0 gives (1 / 4) * 100 = 25 and the last gives 100. The double
                 // division avoids integer division, which would give 0 until the end.
-                進捗報告(s + " 読み込み", (int)(((double)(i + 1) / (double)currentNode.Count) * 100));
+                進捗報告(elmName + " 読み込み", (int)(((double)(i + 1) / (double)currentNode.Count) * 100));
 
                 StbModelClass.StbSectionsClass.StbSecSlab_Deck newStbSecSlab_Deck = new StbModelClass.StbSectionsClass.StbSecSlab_Deck();
                 // The id is read with the plain accessor while the other strings use the strをnullに
@@ -434,7 +434,7 @@ public partial class STBclass14
 
                     if (read)
                     {
-                        エラー報告(s + "に認識できない属性があります。[" + currentNode[i].Attributes[ii].Name + "]");
+                        エラー報告(elmName + "に認識できない属性があります。[" + currentNode[i].Attributes[ii].Name + "]");
                     }
                 }
                 // Child names are checked case-insensitively here. In the reading loops they
@@ -455,7 +455,7 @@ public partial class STBclass14
                     }
                     if (read)
                     {
-                        エラー報告(s + "に認識できない子要素があります。[" + currentNode[i].ChildNodes[ii].Name + "]");
+                        エラー報告(elmName + "に認識できない子要素があります。[" + currentNode[i].ChildNodes[ii].Name + "]");
                     }
                     // Grandchildren are checked only under StbSecBar_Arrangement. A
                     // StbSecDeck_Product is checked for attributes only.
@@ -478,7 +478,7 @@ public partial class STBclass14
                             }
                             if (read)
                             {
-                                エラー報告(s + "に認識できない子要素があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Name + "]");
+                                エラー報告(elmName + "に認識できない子要素があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Name + "]");
                             }
                             // All three bar element kinds accept the same four attributes: pos,
                             // strength, D and pitch.
@@ -506,7 +506,7 @@ public partial class STBclass14
 
                                     if (read)
                                     {
-                                        エラー報告(s + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
+                                        エラー報告(elmName + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
                                     }
                                 }
                             }
@@ -534,7 +534,7 @@ public partial class STBclass14
 
                                     if (read)
                                     {
-                                        エラー報告(s + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
+                                        エラー報告(elmName + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
                                     }
                                 }
                             }
@@ -562,7 +562,7 @@ public partial class STBclass14
 
                                     if (read)
                                     {
-                                        エラー報告(s + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
+                                        エラー報告(elmName + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].ChildNodes[iii].Attributes[iiii].Name + "]");
                                     }
                                 }
                             }
@@ -588,7 +588,7 @@ public partial class STBclass14
                             }
                             if (read)
                             {
-                                エラー報告(s + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].Attributes[iii].Name + "]");
+                                エラー報告(elmName + "に認識できない属性があります。[" + currentNode[i].ChildNodes[ii].Attributes[iii].Name + "]");
                             }
                         }
                     }
@@ -596,7 +596,7 @@ public partial class STBclass14
             }
             // Final 100 is reported after validation, so the error reports come before the bar
             // completes.
-            進捗報告(s + " 読み込み", 100);
+            進捗報告(elmName + " 読み込み", 100);
         }
     }
 }

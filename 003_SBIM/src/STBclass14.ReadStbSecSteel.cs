@@ -10,13 +10,13 @@ public partial class STBclass14
 	/// Loads every steel section element under each StbSecSteel node into
 	/// StbModel.StbSections.StbSecSteel, and reports child elements and attributes it does not
 	/// recognise. There are three passes over the same children: the first creates the lists, the
-	/// second fills them, and the third only writes warnings. The shared field s holds the label
+	/// second fills them, and the third only writes warnings. The shared field elmName holds the label
 	/// used in every progress and warning message, so it is set before anything else.
 	/// </summary>
 	private void ReadStbSections_StbSecSteel(XmlDocument Xdoc)
 	{
-		s = "鉄骨断面(StbSecSteel)";
-		UpdateProgress(s + " 読み込み", 0);
+		elmName = "鉄骨断面(StbSecSteel)";
+		UpdateProgress(elmName + " 読み込み", 0);
 		XmlNodeList lists = GetChildNodes(Xdoc, "StbSecSteel");
 		int kazu = 0;
 		int count = 0;
@@ -51,7 +51,7 @@ public partial class STBclass14
 				// This division never runs with kazu at zero, because the loop body only executes
 				// when a child exists. The int cast truncates rather than rounds; for example, 1
 				// of 6 gives 16, not 17.
-				UpdateProgress(s + " 読み込み", (int)(((double)count / (double)kazu) * 100));
+				UpdateProgress(elmName + " 読み込み", (int)(((double)count / (double)kazu) * 100));
 				bool kindRSH = false;
 				bool kindBSH = false;
 				bool kindRSB = false;
@@ -229,7 +229,7 @@ public partial class STBclass14
 			for (int j = 0; j < lists[i].ChildNodes.Count; j++)
 			{
 				count = count + 1;
-				UpdateProgress(s + " 読み込み", (int)(((double)count / (double)kazu) * 100));
+				UpdateProgress(elmName + " 読み込み", (int)(((double)count / (double)kazu) * 100));
 				// Each matched element creates one new section object and appends it in document
 				// order. Two elements with the same name are both kept, because no duplicate check
 				// is made.
@@ -501,7 +501,7 @@ public partial class STBclass14
 				}
 				if (checkKind == true)
 				{
-					WriteMessage(s + "に認識できない子要素があります。[" + lists[i].ChildNodes[j].Name + "]");
+					WriteMessage(elmName + "に認識できない子要素があります。[" + lists[i].ChildNodes[j].Name + "]");
 				}
 				// Only attribute names are checked against the names each shape reads; attribute
 				// values and missing attributes are not reported. The list of accepted names for
@@ -543,7 +543,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -574,7 +574,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -609,7 +609,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -640,7 +640,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -663,7 +663,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -702,7 +702,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -749,7 +749,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -796,7 +796,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -835,7 +835,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -858,7 +858,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -877,7 +877,7 @@ public partial class STBclass14
 						}
 						if (checkKind == true)
 						{
-							WriteMessage(s + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
+							WriteMessage(elmName + "に認識できない属性があります。[" + lists[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 				}
@@ -887,7 +887,7 @@ public partial class STBclass14
 		// short. When no StbSecSteel node exists, the bar stays at the 0 set on entry.
 		if (lists.Count > 0)
 		{
-			UpdateProgress(s + " 読み込み", 100);
+			UpdateProgress(elmName + " 読み込み", 100);
 		}
 	}
 

@@ -10,12 +10,12 @@ public partial class STBclass14
     /// <param name="xmldoc">XmlDocument</param>
     void StbXmlReadStbSecWall_RC(XmlDocument xmldoc)
     {
-        // s is the label shared by the status line and every warning, so the warnings name the
+        // elmName is the label shared by the status line and every warning, so the warnings name the
         // section type they came from.
-        s = "RC壁断面(StbSecWall_RC)";
+        elmName = "RC壁断面(StbSecWall_RC)";
         // Progress starts at 0 here and ends at 100 after the whole read, including the attribute
         // check.
-        StbXmlReadStatus(s + " 読み込み", 0);
+        StbXmlReadStatus(elmName + " 読み込み", 0);
         XmlNodeList xmlnList;
         // The reader only enters the body when at least one element is found; with none, it leaves
         // the list and the status unchanged.
@@ -33,7 +33,7 @@ public partial class STBclass14
             {
                 // The division is done in double so the percentage does not truncate to 0 before
                 // the last element. For example, element 3 of 4 gives (3 / 4.0) * 100 = 75.
-                StbXmlReadStatus(s + " 読み込み", (int)(((double)(i + 1) / (double)xmlnList.Count) * 100));
+                StbXmlReadStatus(elmName + " 読み込み", (int)(((double)(i + 1) / (double)xmlnList.Count) * 100));
                 StbModelClass.StbSectionsClass.StbSecWall_RC stPart = new StbModelClass.StbSectionsClass.StbSecWall_RC();
                 // The attribute helpers read each value independently. A missing attribute does
                 // not stop the rest of the element from being read.
@@ -500,7 +500,7 @@ public partial class STBclass14
                     if (String.Compare(xmlnList[i].Attributes[j].Name, "wall_attributes", true) == 0) { bRead = false; }
                     if (bRead)
                     {
-                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].Attributes[j].Name + "]");
+                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].Attributes[j].Name + "]");
                     }
                 }
                 // Any child element other than StbSecBar_Arrangement is reported once per
@@ -512,7 +512,7 @@ public partial class STBclass14
                     if (String.Compare(xmlnList[i].ChildNodes[j].Name, "StbSecBar_Arrangement", true) == 0) { bRead = false; }
                     if (bRead)
                     {
-                        AddMessage(s + "に認識できない子要素があります。[" + xmlnList[i].ChildNodes[j].Name + "]");
+                        AddMessage(elmName + "に認識できない子要素があります。[" + xmlnList[i].ChildNodes[j].Name + "]");
                     }
 
                     // Only arrangement children are checked one level deeper, for unknown pattern
@@ -533,7 +533,7 @@ public partial class STBclass14
                             if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Name, "StbSecCross_Sectional_Area", true) == 0) { bRead = false; }
                             if (bRead)
                             {
-                                AddMessage(s + "に認識できない子要素があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Name + "]");
+                                AddMessage(elmName + "に認識できない子要素があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Name + "]");
                             }
 
                             // Each pattern's list of allowed attributes matches the attributes
@@ -549,7 +549,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "pitch", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -564,7 +564,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "pitch", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -579,7 +579,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "pitch", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -597,7 +597,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "pitch", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -613,7 +613,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "count", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -630,7 +630,7 @@ public partial class STBclass14
                                     if (String.Compare(xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name, "length", true) == 0) { bRead = false; }
                                     if (bRead)
                                     {
-                                        AddMessage(s + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
+                                        AddMessage(elmName + "に認識できない属性があります。[" + xmlnList[i].ChildNodes[j].ChildNodes[jj].Attributes[jjj].Name + "]");
                                     }
                                 }
                             }
@@ -640,7 +640,7 @@ public partial class STBclass14
             }
             // The status is set to 100 only when sections were found. With no sections the
             // progress line stays at 0.
-            StbXmlReadStatus(s + " 読み込み", 100);
+            StbXmlReadStatus(elmName + " 読み込み", 100);
         }
     }
 }

@@ -8,10 +8,10 @@ public partial class STBclass14
     {
         // The label is kept in a member so the start, per-item and final progress reports all show
         // the same text.
-        s = "RC梁断面(StbSecBeam_RC)";
+        elmName = "RC梁断面(StbSecBeam_RC)";
         // The 0% report comes before the emptiness check. When the list is null or empty, this is
         // the only progress report made.
-        BarProgressText(s + " 書き込み", 0);
+        BarProgressText(elmName + " 書き込み", 0);
         if (StbModel.StbSections.StbSecBeams_RC != null && StbModel.StbSections.StbSecBeams_RC.Count > 0)
         {
             for (int i = 0; i < StbModel.StbSections.StbSecBeams_RC.Count; i++)
@@ -20,7 +20,7 @@ public partial class STBclass14
                 // round early results down to 0. i + 1 makes the last item report 100. With 4
                 // sections this gives 25, 50, 75, 100. With 3 sections the cast truncates, giving
                 // 33, 66, 100.
-                BarProgressText(s + " 書き込み", (int)(((double)i + 1) / (double)StbModel.StbSections.StbSecBeams_RC.Count * 100.0));
+                BarProgressText(elmName + " 書き込み", (int)(((double)i + 1) / (double)StbModel.StbSections.StbSecBeams_RC.Count * 100.0));
                 // Each section becomes one StbSecBeam_RC element. It is filled completely before
                 // being attached to the parent at the end of the iteration.
                 XmlElement xEl0 = doc.CreateElement("StbSecBeam_RC");
@@ -398,7 +398,7 @@ public partial class STBclass14
                 element.AppendChild(xEl0);
             }
             // The final 100% report is only reached when the list had at least one entry.
-            BarProgressText(s + " 書き込み", 100);
+            BarProgressText(elmName + " 書き込み", 100);
         }
     }
 }

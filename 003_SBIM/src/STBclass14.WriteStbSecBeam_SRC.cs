@@ -6,13 +6,13 @@ public partial class STBclass14 {
 	/// list appends nothing and sends only the 0% status.
 	/// </summary>
 	private void WriteSecBeamsSrc(XmlDocument doc, XmlElement parent) {
-		s = "SRC梁断面(StbSecBeam_SRC)";
-		this.ag(s + " 書き込み", 0);
+		elmName = "SRC梁断面(StbSecBeam_SRC)";
+		this.pGauge(elmName + " 書き込み", 0);
 		if (StbModel.StbSections.StbSecBeams_SRC != null && StbModel.StbSections.StbSecBeams_SRC.Count > 0) {
 			for (int i = 0; i < StbModel.StbSections.StbSecBeams_SRC.Count; i++) {
 				// Percentage uses floating division before truncating, so with 3 sections it
 				// reports 33, 66 and 100; integer division would report 0 until the last one.
-				this.ag(s + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecBeams_SRC.Count * 100));
+				this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecBeams_SRC.Count * 100));
 				var beam = StbModel.StbSections.StbSecBeams_SRC[i];
 				XmlElement secElem = doc.CreateElement("StbSecBeam_SRC");
 				secElem.SetAttribute("id", beam.id.ToString());
@@ -308,7 +308,7 @@ public partial class STBclass14 {
 			}
 			// Sent only when the list held at least one section; the loop has already reported 100
 			// for the last one.
-			this.ag(s + " 書き込み", 100);
+			this.pGauge(elmName + " 書き込み", 100);
 		}
 	}
 }

@@ -2,19 +2,19 @@ public partial class STBclass14
 {
     /// <summary>
     /// Appends one StbSecColumn_CFT element per CFT column section to parent, reporting progress
-    /// through ag from 0 to 100; nothing is appended when the list is null or empty.
+    /// through pGauge from 0 to 100; nothing is appended when the list is null or empty.
     /// </summary>
     private void WriteStbSecColumnCft(System.Xml.XmlDocument document, System.Xml.XmlElement parent)
     {
-        s = "CFT柱断面(StbSecColumn_CFT)";
-        this.ag(s + " 書き込み", 0);
+        elmName = "CFT柱断面(StbSecColumn_CFT)";
+        this.pGauge(elmName + " 書き込み", 0);
         if (StbModel.StbSections.StbSecColumns_CFT != null && StbModel.StbSections.StbSecColumns_CFT.Count > 0)
         {
             for (int i = 0; i < StbModel.StbSections.StbSecColumns_CFT.Count; i++)
             {
                 // Progress is the share of sections started, e.g. the 3rd of 4 gives
                 // (int)(3/4*100) = 75; floating division avoids integer truncation to 0.
-                this.ag(s + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecColumns_CFT.Count * 100d));
+                this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecColumns_CFT.Count * 100d));
                 System.Xml.XmlElement element = document.CreateElement("StbSecColumn_CFT");
                 element.SetAttribute("id", StbModel.StbSections.StbSecColumns_CFT[i].id.ToString());
                 // Optional text attributes are written only when non-empty, so an empty string
@@ -77,7 +77,7 @@ public partial class STBclass14
             }
             // The 100% report is made only when at least one section exists; an empty list leaves
             // progress at 0.
-            this.ag(s + " 書き込み", 100);
+            this.pGauge(elmName + " 書き込み", 100);
         }
     }
 }

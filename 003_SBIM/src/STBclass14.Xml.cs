@@ -16,7 +16,7 @@ public partial class STBclass14
 
     private void ReadStbCommon(XmlDocument doc)
     {
-        s = "共通(StbCommon)";
+        elmName = "共通(StbCommon)";
         XmlNodeList nodes = getElementsByTagName(doc, "StbCommon");
         StbCommon = nodes.Count > 0 ? (StbCommonClass)ReadObject(nodes[0], typeof(StbCommonClass)) : new StbCommonClass();
         // 強度リストはコンストラクタと同じく空でも置く
@@ -81,13 +81,13 @@ public partial class STBclass14
 
     private IList ReadList(XmlDocument doc, string label, string tagName, Type item)
     {
-        s = label;
-        pGauge(s + " 読み込み", 0);
+        elmName = label;
+        pGauge(elmName + " 読み込み", 0);
         IList list = (IList)Activator.CreateInstance(typeof(List<>).MakeGenericType(item));
         XmlNodeList nodes = getElementsByTagName(doc, tagName);
         for (int i = 0; i < nodes.Count; i++)
         {
-            pGauge(s + " 読み込み", (int)((double)(i + 1) / nodes.Count * 100));
+            pGauge(elmName + " 読み込み", (int)((double)(i + 1) / nodes.Count * 100));
             list.Add(ReadObject(nodes[i], item));
         }
         return list;
@@ -171,7 +171,7 @@ public partial class STBclass14
                 case "StbSecBeams_RC": WriteStbSecBeam_RC(doc, parent); break;
                 case "StbSecBeams_SRC": WriteSecBeamsSrc(doc, parent); break;
                 case "StbSecSteel":
-                    s = "鉄骨断面(StbSecSteel)";
+                    elmName = "鉄骨断面(StbSecSteel)";
                     if (sections.StbSecSteel != null) { parent.AppendChild(WriteObject(doc, "StbSecSteel", sections.StbSecSteel)); }
                     break;
                 default:
@@ -193,12 +193,12 @@ public partial class STBclass14
 
     private void WriteItems(XmlDocument doc, XmlElement parent, string label, string itemName, IList list)
     {
-        s = label;
-        pGauge(s + " 書き込み", 0);
+        elmName = label;
+        pGauge(elmName + " 書き込み", 0);
         if (list == null) { return; }
         for (int i = 0; i < list.Count; i++)
         {
-            pGauge(s + " 書き込み", (int)((double)(i + 1) / list.Count * 100));
+            pGauge(elmName + " 書き込み", (int)((double)(i + 1) / list.Count * 100));
             // 位置ごとの配列は空きの項目を持つことがある
             if (list[i] != null) { parent.AppendChild(WriteObject(doc, itemName, list[i])); }
         }
@@ -224,8 +224,8 @@ public partial class STBclass14
             else if (item != null)
             {
                 string itemName = ElementName(item);
-                if (itemName == f.Name) { WriteItems(doc, elm, s, itemName, (IList)value); }
-                else { WriteList(doc, elm, s, f.Name, (IList)value); }
+                if (itemName == f.Name) { WriteItems(doc, elm, elmName, itemName, (IList)value); }
+                else { WriteList(doc, elm, elmName, f.Name, (IList)value); }
             }
             else
             {

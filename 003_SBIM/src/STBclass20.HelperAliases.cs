@@ -8,7 +8,6 @@ using System.Xml;
 public partial class STBclass20
 {
     // 処理中の要素名（エラー時に elmName として伝える）
-    private string aq { get => elmName; set => elmName = value; }
     private string StbStr { get => elmName; set => elmName = value; }
     private string desTag { get => elmName; set => elmName = value; }
     private string elementname { get => elmName; set => elmName = value; }
@@ -20,12 +19,10 @@ public partial class STBclass20
     private string strTagName { get => elmName; set => elmName = value; }
     private string title { get => elmName; set => elmName = value; }
     // 進捗ゲージ（ReadFile / WriteFile が設定するフォーム）
-    private Form ar { get => pb; set => pb = value; }
     private string at;
     private int au, av, ax, ay, az, ba;
     private bool aw;
     // 進捗表示
-    private void bb(string msg, int count) => pGauge(msg, count);
     private void bar(string msg, int count) => pGauge(msg, count);
     private void SetProgress(string msg, int count) => pGauge(msg, count);
     private void _ShowProgress(string msg, int count) => pGauge(msg, count);
@@ -56,20 +53,15 @@ public partial class STBclass20
     private void print_progress(string msg, int count) => pGauge(msg, count);
     private void mSetProsessbarValue(string msg, int count) => pGauge(msg, count);
     // 要素リスト
-    private XmlNodeList bb(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList mGetXmlNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList stbNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList GetChildNodes(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
-    private XmlNodeList STAXML(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList GetNodes(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList SelectStbNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
-    private XmlNodeList IncrementProgressBar(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList getNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     // 属性の取得
-    private string bp(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string mGetAttributeSTR(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string att(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private string CTS(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string funcGetStr(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string GetAttributeString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string ValueString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
@@ -82,13 +74,10 @@ public partial class STBclass20
     private string func_CS_XmlAttribute_string0(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string DevelopmentGetAttributeText(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string getAtt_str(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private string SATAXS(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string GetString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string StbNodeAttributeToString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private int bo(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int mGetAttributeINT(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int attId(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
-    private int CTI(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int funcGetInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int GetAttributeInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int ValueInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
@@ -98,11 +87,8 @@ public partial class STBclass20
     private int AttrInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int func_CS_XmlAttribute_int(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int getAtt_int(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
-    private int SATAXX(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int GetInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
-    private int StbNodeAttributeToIdString(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int GetAttributeID(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
-    private double bb(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double mGetAttributeDBL(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double attd(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double GetDouble(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
@@ -116,20 +102,15 @@ public partial class STBclass20
     private double func_CS_XmlAttribute_double(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double DevelopmentGetAttributeDouble(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double getAtt_double(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
-    private double STAXML(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double SelectStbNodeDoubleAttribute(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double GetAttributeNum(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
-    private bool bb(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool GetBool(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool funcGetBool(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool GetAttributeBool(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool GetValue_Boolean(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool getAtt_bool(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
-    private bool STAXML(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     private bool SelectStbNodeBoolAttribute(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
-    private List<int> StbNodeValueToString(XmlNode node, char separator) => getIntList(node, separator);
     // 認識できない属性・要素の報告
-    private void bc(string str) => add_Unknown(str);
     private void mKaijikuyomikomierror(string str) => add_Unknown(str);
     private void msg(string str) => add_Unknown(str);
     private void Warning(string str) => add_Unknown(str);
@@ -146,7 +127,6 @@ public partial class STBclass20
     private void DevelopmentMessageOut(string str) => add_Unknown(str);
     private void AttributeNGmsg(string str) => add_Unknown(str);
     private void AddWarning(string str) => add_Unknown(str);
-    private void STAZWL(string str) => add_Unknown(str);
     private void msgToEvt(string str) => add_Unknown(str);
     // 読み込みの振り分け
     private void StbModel_StbAxes_StbStories(XmlDocument doc) { mJikugumiyomikomi(doc); mKaijikuyomikomi(doc); }
@@ -162,12 +142,12 @@ public partial class STBclass20
     /// </summary>
     private void readUnsupported(XmlDocument doc, string label, string tagName)
     {
-        aq = label;
-        pGauge(aq + " 読み込み", 0);
+        elmName = label;
+        pGauge(elmName + " 読み込み", 0);
         if (getElementsByTagName(doc, tagName).Count > 0)
         {
-            add_Unknown(aq + "は読み込めません。認識できない要素があります。[" + tagName + "]");
+            add_Unknown(elmName + "は読み込めません。認識できない要素があります。[" + tagName + "]");
         }
-        pGauge(aq + " 読み込み", 100);
+        pGauge(elmName + " 読み込み", 100);
     }
 }

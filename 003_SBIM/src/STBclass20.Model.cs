@@ -977,8 +977,8 @@ public partial class STBclass20
 
 	private void WriteStbExtensions(XmlDocument doc, XmlElement root)					// STB(拡張情報) Extended information for external programs
 	{
-		aq = "拡張情報(StbExtensions)";
-		pGauge(aq + " 書き込み", 0);
+		elmName = "拡張情報(StbExtensions)";
+		pGauge(elmName + " 書き込み", 0);
 		// Writes nothing, not even an empty element, when there is no extension list. The gauge is
 		// left at 0 in that case.
 		if (StbExtensions != null && StbExtensions.StbExtension != null)
@@ -1027,7 +1027,7 @@ public partial class STBclass20
 								// ext_cnt is at least 1 here, so total_ext_cnt is non-zero and no
 								// division by zero occurs. Example: the 3rd of 12 properties gives
 								// 25%.
-								pGauge(aq + " 書き込み", (int)((double)ext_cnt / total_ext_cnt * 100.0));
+								pGauge(elmName + " 書き込み", (int)((double)ext_cnt / total_ext_cnt * 100.0));
 								XmlElement xe_extension_property = doc.CreateElement("StbExtProperty");
 								xe_extension_property.SetAttribute("key", StbExtensions.StbExtension[ex_i].StbExtObject[ex_a].StbExtProperty[ep_i].key);				// キー
 								xe_extension_property.SetAttribute("type", StbExtensions.StbExtension[ex_i].StbExtObject[ex_a].StbExtProperty[ep_i].type);			// 値の属性
@@ -1054,7 +1054,7 @@ public partial class STBclass20
 				root.AppendChild(xe_extensions);
 			}
 			// Forces the gauge to 100 even when no property was written.
-			pGauge(aq + " 書き込み", 100);
+			pGauge(elmName + " 書き込み", 100);
 		}
 	}
 
@@ -1087,28 +1087,28 @@ public partial class STBclass20
 	}
 
 	/// <summary>
-	/// Adds a centred, initially hidden 300x38 picture box named "Gauge" to form ar, unless one
+	/// Adds a centred, initially hidden 300x38 picture box named "Gauge" to form pb, unless one
 	/// already exists. GaugePositionSet(true, ...) replaces the position and size with its stored
 	/// values.
 	/// </summary>
 	private void pGaugeStart()
 	{
-		if (ar == null) { return; }
+		if (pb == null) { return; }
 		int width = 300;
 		int height = 38;
 		int left = 0;
 		int top = 0;
-		ar.SuspendLayout();
-		Control[] ctrl = ar.Controls.Find("Gauge", false);
+		pb.SuspendLayout();
+		Control[] ctrl = pb.Controls.Find("Gauge", false);
 		// This return happens after SuspendLayout without a matching ResumeLayout.
 		if (ctrl.Length != 0) { return; }
 		// On a form narrower than 300 px the gauge is shrunk to 10 px less than the client width.
-		if (width > ar.ClientSize.Width)
+		if (width > pb.ClientSize.Width)
 		{
-			width = ar.ClientSize.Width - 10;
+			width = pb.ClientSize.Width - 10;
 		}
-		left = (ar.ClientSize.Width - width) / 2;
-		top = (ar.ClientSize.Height - height) / 2;
+		left = (pb.ClientSize.Width - width) / 2;
+		top = (pb.ClientSize.Height - height) / 2;
 		if (aw)
 		{
 			left = ax;
@@ -1124,14 +1124,14 @@ public partial class STBclass20
 			Height = height,
 			Visible = false
 		};
-		ar.Controls.Add(pictureBox1);
+		pb.Controls.Add(pictureBox1);
 		pictureBox1.Visible = false;
 		pictureBox1.BringToFront();
 		pictureBox1.Left = left;
 		pictureBox1.Top = top;
 		pictureBox1.BorderStyle = BorderStyle.Fixed3D;
 		pictureBox1.BackColor = System.Drawing.Color.White;
-		ar.ResumeLayout(true);
+		pb.ResumeLayout(true);
 		// The box is shown only after layout resumes, so it appears once at its final position.
 		// DoEvents lets it paint before work starts.
 		pictureBox1.Visible = true;
@@ -1143,26 +1143,26 @@ public partial class STBclass20
 		av = 0;
 	}
 	/// <summary>
-	/// Removes the "Gauge" box if present. Unlike pGaugeStart, this method does not check ar for
+	/// Removes the "Gauge" box if present. Unlike pGaugeStart, this method does not check pb for
 	/// null.
 	/// </summary>
 	private void pGaugeEnd()
 	{
-		ar.SuspendLayout();
-		Control[] ctrl = ar.Controls.Find("Gauge", false);
+		pb.SuspendLayout();
+		Control[] ctrl = pb.Controls.Find("Gauge", false);
 		if (ctrl.Length == 0) { return; }
-		ar.Controls.Remove(ctrl[0]);
-		ar.ResumeLayout(false);
+		pb.Controls.Remove(ctrl[0]);
+		pb.ResumeLayout(false);
 	}
 	/// <summary>
-	/// Draws the progress gauge into the "Gauge" picture box on form ar; does nothing when ar is
+	/// Draws the progress gauge into the "Gauge" picture box on form pb; does nothing when pb is
 	/// null or pGaugeStart has not added the box. count is clamped to 0..100 for the text, but the
 	/// filled bar width uses the raw count, so a caller must pass values in range.
 	/// </summary>
 	private void pGauge(string msg, int count)
 	{
-		if (ar == null) { return; }
-		Control[] ctrl = ar.Controls.Find("Gauge", false);
+		if (pb == null) { return; }
+		Control[] ctrl = pb.Controls.Find("Gauge", false);
 		if (ctrl.Length == 0) { return; }
 		PictureBox pictureBox1 = (PictureBox)ctrl[0];
 		// A bitmap sized to the client area is created on the first call and assigned to Image.

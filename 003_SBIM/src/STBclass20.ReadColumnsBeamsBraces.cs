@@ -10,13 +10,13 @@ public partial class STBclass20
     //XMLフォーマットから読み込み　柱
     private void ReadColumns(XmlDocument doc)
     {
-        // aq is a shared field, not a local. Each Read method overwrites it with its own label,
+        // elmName is a shared field, not a local. Each Read method overwrites it with its own label,
         // and the progress text and every warning below read it, so it must be set before the
         // first ShowProgress call.
-        aq = "柱(StbColumns)";
+        elmName = "柱(StbColumns)";
 
         // 進捗表示
-        this.ShowProgress(aq + " 読み込み", 0);
+        this.ShowProgress(elmName + " 読み込み", 0);
 
         // Each StbColumn element found becomes one StbColumn member, in document order.
         XmlNodeList nodes = this.GetNodes(doc, "StbColumn");
@@ -36,7 +36,7 @@ public partial class STBclass20
             for (int i = 0; i < nodes.Count; i++)
             {
                 // 進捗表示
-                this.ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
+                this.ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
 
                 // Each value is read through GetInt, GetString or GetDouble by attribute name. The
                 // names here must stay in step with the known-name list in the second pass, or an
@@ -116,24 +116,24 @@ public partial class STBclass20
                     if (string.Compare(nodes[i].Attributes[j].Name, "kind_joint_top", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_bottom", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_top", true) == 0) { isUnknown = false; }
-                    // The warning carries the member label from aq plus the attribute name as
+                    // The warning carries the member label from elmName plus the attribute name as
                     // written in the file.
-                    if (isUnknown) this.AddWarning(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+                    if (isUnknown) this.AddWarning(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
                 }
 
             }
             // 進捗表示 
-            this.ShowProgress(aq + " 読み込み", 100);
+            this.ShowProgress(elmName + " 読み込み", 100);
         }
     }
 
     //XMLフォーマットから読み込み　間柱
     private void ReadPosts(XmlDocument doc)
     {
-        // This replaces the column label in aq, so any later warning names posts.
-        aq = "間柱(StbPosts)";
+        // This replaces the column label in elmName, so any later warning names posts.
+        elmName = "間柱(StbPosts)";
         // 進捗表示
-        this.ShowProgress(aq + " 読み込み", 0);
+        this.ShowProgress(elmName + " 読み込み", 0);
 
         // Posts use the same attribute set as columns: bottom/top nodes, offsets and joints.
         XmlNodeList nodes = this.GetNodes(doc, "StbPost");
@@ -151,7 +151,7 @@ public partial class STBclass20
             for (int i = 0; i < nodes.Count; i++)
             {
                 // 進捗表示
-                this.ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
+                this.ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
 
                 // These attribute names must match the known-name list at 164 to 189. Adding a
                 // field here without adding it there makes it warn.
@@ -223,12 +223,12 @@ public partial class STBclass20
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_bottom", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_top", true) == 0) { isUnknown = false; }
                     // This gives one warning per unknown attribute on each post.
-                    if (isUnknown) this.AddWarning(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+                    if (isUnknown) this.AddWarning(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
                 }
             }
 
             // 進捗表示
-            this.ShowProgress(aq + " 読み込み", 100);
+            this.ShowProgress(elmName + " 読み込み", 100);
         }
     }
 
@@ -236,9 +236,9 @@ public partial class STBclass20
     private void ReadGirders(XmlDocument doc)
     {
         // The label is reset for girders. Progress and warnings from here on use it.
-        aq = "大梁(StbGirders)";
+        elmName = "大梁(StbGirders)";
         // 進捗表示
-        this.ShowProgress(aq + " 読み込み", 0);
+        this.ShowProgress(elmName + " 読み込み", 0);
 
         // Girders use start and end nodes instead of bottom and top, and add haunch, section_io
         // and isFoundation attributes.
@@ -256,7 +256,7 @@ public partial class STBclass20
             for (int i = 0; i < nodes.Count; i++)
             {
                 // 進捗表示
-                this.ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
+                this.ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
 
                 // isFoundation is the only value here read with an explicit default, which is
                 // false.
@@ -348,11 +348,11 @@ public partial class STBclass20
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_start", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_end", true) == 0) { isUnknown = false; }
                     // This gives one warning per unknown girder attribute per element.
-                    if (isUnknown) this.AddWarning(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+                    if (isUnknown) this.AddWarning(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
                 }
             }
             // 進捗表示
-            this.ShowProgress(aq + " 読み込み", 100);
+            this.ShowProgress(elmName + " 読み込み", 100);
         }
     }
 
@@ -360,9 +360,9 @@ public partial class STBclass20
     private void ReadBeams(XmlDocument doc)
     {
         // The label is reset for beams.
-        aq = "小梁(StbBeams)";
+        elmName = "小梁(StbBeams)";
         // 進捗表示
-        this.ShowProgress(aq + " 読み込み", 0);
+        this.ShowProgress(elmName + " 読み込み", 0);
 
         // Beams are read with exactly the same fields as girders, including isFoundation.
         XmlNodeList nodes = this.GetNodes(doc, "StbBeam");
@@ -378,7 +378,7 @@ public partial class STBclass20
             for (int i = 0; i < nodes.Count; i++)
             {
                 // 進捗表示
-                this.ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
+                this.ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
 
                 // This field set matches the girder reader one for one. A change to one usually
                 // needs the same change in the other.
@@ -472,11 +472,11 @@ public partial class STBclass20
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_start", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_end", true) == 0) { isUnknown = false; }
                     // This gives one warning per unknown beam attribute per element.
-                    if (isUnknown) this.AddWarning(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+                    if (isUnknown) this.AddWarning(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
                 }
             }
             // 進捗表示
-            this.ShowProgress(aq + " 読み込み", 100);
+            this.ShowProgress(elmName + " 読み込み", 100);
         }
     }
 
@@ -484,9 +484,9 @@ public partial class STBclass20
     private void ReadBraces(XmlDocument doc)
     {
         // The label is reset for braces.
-        aq = "ブレース(StbBraces)";
+        elmName = "ブレース(StbBraces)";
         // 進捗表示
-        this.ShowProgress(aq + " 読み込み", 0);
+        this.ShowProgress(elmName + " 読み込み", 0);
 
         // Braces have start and end nodes and offsets but no thickness or haunch values. They add
         // feature_brace.
@@ -503,7 +503,7 @@ public partial class STBclass20
             for (int i = 0; i < nodes.Count; i++)
             {
                 // 進捗表示
-                this.ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
+                this.ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100));
 
                 // The names read here must match the known-name list at 473 to 495.
                 STBclass20.StbModelClass.StbMembersClass.StbBrace member = new STBclass20.StbModelClass.StbMembersClass.StbBrace()
@@ -568,11 +568,11 @@ public partial class STBclass20
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_start", true) == 0) { isUnknown = false; }
                     if (string.Compare(nodes[i].Attributes[j].Name, "joint_id_end", true) == 0) { isUnknown = false; }
                     // This gives one warning per unknown brace attribute per element.
-                    if (isUnknown) this.AddWarning(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+                    if (isUnknown) this.AddWarning(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
                 }
             }
             // 進捗表示
-            this.ShowProgress(aq + " 読み込み", 100);
+            this.ShowProgress(elmName + " 読み込み", 100);
         }
     }
 }

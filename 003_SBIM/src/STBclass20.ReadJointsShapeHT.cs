@@ -13,10 +13,10 @@
         /// </summary>
         void ReadStbJointBeamsShapeH(XmlDocument m)
         {
-            // The label is kept in the shared aq field so that every progress message for this
+            // The label is kept in the shared elmName field so that every progress message for this
             // section carries the same prefix.
-            aq = "Ｓ梁継手・Ｈ形(StbJointBeamShapeH)";
-            this.SetProgressBarOperation(aq + " 読み込み", 0);
+            elmName = "Ｓ梁継手・Ｈ形(StbJointBeamShapeH)";
+            this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each node found here becomes one StbJointBeamShapeH entry in the model, in document
             // order.
             XmlNodeList cs = this.GetChildNodes(m, "StbJointBeamShapeH");
@@ -36,7 +36,7 @@
                 {
                     // Progress reaches 100 on the last node. With 3 nodes it goes 33, 66, 100,
                     // because the int cast truncates 33.3 and 66.6.
-                    this.SetProgressBarOperation(aq + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
+                    this.SetProgressBarOperation(elmName + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
 
                     // The id, joint_name and joint_mark attributes come from the joint node
                     // itself, and the detail parts come from its child elements below.
@@ -233,8 +233,8 @@
         {
             // This follows the same two-pass pattern as the beam reader, but it writes to the
             // column list and the column part classes.
-            aq = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
-            this.SetProgressBarOperation(aq + " 読み込み", 0);
+            elmName = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
+            this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeH node becomes one entry, in document order.
             XmlNodeList cs = this.GetChildNodes(m, "StbJointColumnShapeH");
 
@@ -250,7 +250,7 @@
                 for (int i = 0; i < cs.Count; i++)
                 {
                     // The percentage is (i+1)/Count*100 truncated, so the last node gives 100.
-                    this.SetProgressBarOperation(aq + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
+                    this.SetProgressBarOperation(elmName + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
 
                     StbModelClass.StbJointsClass.StbJointColumnShapeHClass StbJointColumnsShapeH = new StbModelClass.StbJointsClass.StbJointColumnShapeHClass
                     {
@@ -433,8 +433,8 @@
         {
             // For T sections the joint has six possible parts, but it uses the same two-pass
             // pattern as the H readers.
-            aq = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
-            this.SetProgressBarOperation(aq + " 読み込み", 0);
+            elmName = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
+            this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeT node becomes one entry, in document order.
             XmlNodeList cs = this.GetChildNodes(m, "StbJointColumnShapeT");
 
@@ -450,7 +450,7 @@
                 for (int i = 0; i < cs.Count; i++)
                 {
                     // Progress is truncated to an int, and the last node gives 100.
-                    this.SetProgressBarOperation(aq + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
+                    this.SetProgressBarOperation(elmName + " 読み込み", (int)(((double)(i + 1) / cs.Count) * 100.0));
 
                     StbModelClass.StbJointsClass.StbJointColumnShapeTClass StbJointColumnsShapeT = new StbModelClass.StbJointsClass.StbJointColumnShapeTClass
                     {

@@ -12,8 +12,8 @@ public partial class STBclass20
     /// <param name="すXmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
     private void mSetsutenyomikomi(XmlDocument すXmlDocument)
     {
-        aq = "節点(StbNodes)";
-        mSetProsessbarValue(aq + " 読み込み", 0);
+        elmName = "節点(StbNodes)";
+        mSetProsessbarValue(elmName + " 読み込み", 0);
         XmlNodeList st_XmlNodeList_StbNodes;
         st_XmlNodeList_StbNodes = mGetXmlNodeList(すXmlDocument, "StbNode");
         // The node list is created before the count check. After this method the model always
@@ -29,7 +29,7 @@ public partial class STBclass20
             {
                 // Progress is the share of nodes read so far, scaled to 0–100 and truncated. For
                 // example, node 3 of 4 gives (3/4)*100 = 75.
-                mSetProsessbarValue(aq + " 読み込み", (int)((i + 1) / (double)st_XmlNodeList_StbNodes.Count * 100));
+                mSetProsessbarValue(elmName + " 読み込み", (int)((i + 1) / (double)st_XmlNodeList_StbNodes.Count * 100));
                 STBclass20.StbModelClass.StbNodesClass.StbNodeClass sNode = new STBclass20.StbModelClass.StbNodesClass.StbNodeClass();
                 {
                     sNode.id = mGetAttributeINT(st_XmlNodeList_StbNodes[i], "id");
@@ -84,12 +84,12 @@ public partial class STBclass20
                     // several messages.
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "に認識できない属性があります。[" + st_XmlNodeList_StbNodes[i].Attributes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "に認識できない属性があります。[" + st_XmlNodeList_StbNodes[i].Attributes[j].Name + "]");
                     }
                 }
                 ;
             }
-            mSetProsessbarValue(aq + " 読み込み", 100);
+            mSetProsessbarValue(elmName + " 読み込み", 100);
         }
     }
 
@@ -99,8 +99,8 @@ public partial class STBclass20
     /// <param name="すXmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
     private void mJikugumiyomikomi(XmlDocument すXmlDocument)
     {
-        aq = "軸(StbAxes)";
-        mSetProsessbarValue(aq + " 読み込み", 0);
+        elmName = "軸(StbAxes)";
+        mSetProsessbarValue(elmName + " 読み込み", 0);
         XmlNodeList st_XmlNodeList_StbParallelAxes;
         XmlNodeList st_XmlNodeList_StbArcAxes;
         XmlNodeList st_XmlNodeList_StbRadialAxes;
@@ -136,7 +136,7 @@ public partial class STBclass20
                 countscnt++;
                 // For example, with 2 parallel, 1 arc and 1 radial group, counta is 4. The second
                 // parallel group then shows 2/4*100 = 50.
-                mSetProsessbarValue(aq + " 読み込み", (int)(countscnt / (double)counta * 100));
+                mSetProsessbarValue(elmName + " 読み込み", (int)(countscnt / (double)counta * 100));
                 sAxisIndex = new STBclass20.StbModelClass.StbAxesClass.StbParallelAxesClass()
                 {
                     group_name = mGetAttributeSTR(st_XmlNodeList_StbParallelAxes[i], "group_name"),
@@ -224,7 +224,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbParallelAxes[i].Attributes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbParallelAxes[i].Attributes[j].Name + "]");
                     }
                 }
                 // Child elements are checked for their name and also for their attributes, against
@@ -238,7 +238,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbParallelAxes[i].ChildNodes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbParallelAxes[i].ChildNodes[j].Name + "]");
                     }
                     // Attributes are checked even on a child whose name was already reported as
                     // unknown.
@@ -263,7 +263,7 @@ public partial class STBclass20
                         }
                         if (st_dataerror == true)
                         {
-                            mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbParallelAxes[i].ChildNodes[j].Attributes[k].Name + "]");
+                            mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbParallelAxes[i].ChildNodes[j].Attributes[k].Name + "]");
                         }
                     }
                 }
@@ -280,7 +280,7 @@ public partial class STBclass20
                 XmlNodeList st_StbParallelAxis = null;
                 STBclass20.StbModelClass.StbAxesClass.StbArcAxesClass.StbArcAxisClass sAxes = new STBclass20.StbModelClass.StbAxesClass.StbArcAxesClass.StbArcAxisClass();
                 countscnt++;
-                mSetProsessbarValue(aq + " 読み込み", (int)(countscnt / (double)counta * 100));
+                mSetProsessbarValue(elmName + " 読み込み", (int)(countscnt / (double)counta * 100));
                 STBclass20.StbModelClass.StbAxesClass.StbArcAxesClass sAxisArc = new STBclass20.StbModelClass.StbAxesClass.StbArcAxesClass()
                 {
                     group_name = mGetAttributeSTR(st_XmlNodeList_StbArcAxes[i], "group_name"),
@@ -360,7 +360,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbArcAxes[i].Attributes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbArcAxes[i].Attributes[j].Name + "]");
                     }
                 }
                 for (int j = 0; j < st_XmlNodeList_StbArcAxes[i].ChildNodes.Count; j++)
@@ -372,7 +372,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbArcAxes[i].ChildNodes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbArcAxes[i].ChildNodes[j].Name + "]");
                     }
                     for (int k = 0; k < st_XmlNodeList_StbArcAxes[i].ChildNodes[j].Attributes.Count; k++)
                     {
@@ -395,7 +395,7 @@ public partial class STBclass20
                         }
                         if (st_dataerror == true)
                         {
-                            mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbArcAxes[i].ChildNodes[j].Attributes[k].Name + "]");
+                            mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbArcAxes[i].ChildNodes[j].Attributes[k].Name + "]");
                         }
                     }
                 }
@@ -412,7 +412,7 @@ public partial class STBclass20
                 XmlNodeList st_StbParallelAxis = null;
                 STBclass20.StbModelClass.StbAxesClass.StbRadialAxesClass.StbRadialAxisClass sAxes = new STBclass20.StbModelClass.StbAxesClass.StbRadialAxesClass.StbRadialAxisClass();
                 countscnt++;
-                mSetProsessbarValue(aq + " 読み込み", (int)(countscnt / (double)counta * 100));
+                mSetProsessbarValue(elmName + " 読み込み", (int)(countscnt / (double)counta * 100));
                 STBclass20.StbModelClass.StbAxesClass.StbRadialAxesClass sAxisRadial = new STBclass20.StbModelClass.StbAxesClass.StbRadialAxesClass()
                 {
                     group_name = mGetAttributeSTR(st_XmlNodeList_StbRadialAxes[i], "group_name"),
@@ -481,7 +481,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbRadialAxes[i].Attributes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbRadialAxes[i].Attributes[j].Name + "]");
                     }
                 }
                 for (int j = 0; j < st_XmlNodeList_StbRadialAxes[i].ChildNodes.Count; j++)
@@ -493,7 +493,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbRadialAxes[i].ChildNodes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない子要素があります。[" + st_XmlNodeList_StbRadialAxes[i].ChildNodes[j].Name + "]");
                     }
                     for (int k = 0; k < st_XmlNodeList_StbRadialAxes[i].ChildNodes[j].Attributes.Count; k++)
                     {
@@ -516,7 +516,7 @@ public partial class STBclass20
                         }
                         if (st_dataerror == true)
                         {
-                            mKaijikuyomikomierror(aq + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbRadialAxes[i].ChildNodes[j].Attributes[k].Name + "]");
+                            mKaijikuyomikomierror(elmName + "の<StbParallelAxis>に認識できない属性があります。[" + st_XmlNodeList_StbRadialAxes[i].ChildNodes[j].Attributes[k].Name + "]");
                         }
                     }
                 }
@@ -746,8 +746,8 @@ public partial class STBclass20
     /// </summary>
     private void mKaijikuyomikomi(XmlDocument すXmlDocument)
     {
-        aq = "階(StbStories)";
-        mSetProsessbarValue(aq + " 読み込み", 0);
+        elmName = "階(StbStories)";
+        mSetProsessbarValue(elmName + " 読み込み", 0);
         XmlNodeList st_XmlNodeList_StbStories;
         st_XmlNodeList_StbStories = mGetXmlNodeList(すXmlDocument, "StbStory");
         if (st_XmlNodeList_StbStories.Count > 0)
@@ -760,7 +760,7 @@ public partial class STBclass20
             }
             for (int i = 0; i < st_XmlNodeList_StbStories.Count; i++)
             {
-                mSetProsessbarValue(aq + " 読み込み", (int)((i + 1) / (double)st_XmlNodeList_StbStories.Count * 100));
+                mSetProsessbarValue(elmName + " 読み込み", (int)((i + 1) / (double)st_XmlNodeList_StbStories.Count * 100));
                 STBclass20.StbModelClass.StbStoriesClass.StbStoryClass sStory = new STBclass20.StbModelClass.StbStoriesClass.StbStoryClass();
                 {
                     sStory.id = mGetAttributeINT(st_XmlNodeList_StbStories[i], "id");
@@ -832,7 +832,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "に認識できない属性があります。[" + st_XmlNodeList_StbStories[i].Attributes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "に認識できない属性があります。[" + st_XmlNodeList_StbStories[i].Attributes[j].Name + "]");
                     }
                 }
                 for (int j = 0; j < st_XmlNodeList_StbStories[i].ChildNodes.Count; j++)
@@ -844,7 +844,7 @@ public partial class STBclass20
                     }
                     if (st_dataerror == true)
                     {
-                        mKaijikuyomikomierror(aq + "に認識できない子要素があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].Name + "]");
+                        mKaijikuyomikomierror(elmName + "に認識できない子要素があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].Name + "]");
                     }
                     // Node id entries are checked for the name StbNodeId and for the single
                     // attribute id.
@@ -857,7 +857,7 @@ public partial class STBclass20
                         }
                         if (st_dataerror == true)
                         {
-                            mKaijikuyomikomierror(aq + "に認識できない子要素があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].ChildNodes[k].Name + "]");
+                            mKaijikuyomikomierror(elmName + "に認識できない子要素があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].ChildNodes[k].Name + "]");
                         }
                         for (int l = 0; l < st_XmlNodeList_StbStories[i].ChildNodes[j].ChildNodes[k].Attributes.Count; l++)
                         {
@@ -868,7 +868,7 @@ public partial class STBclass20
                             }
                             if (st_dataerror == true)
                             {
-                                mKaijikuyomikomierror(aq + "に認識できない属性があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+                                mKaijikuyomikomierror(elmName + "に認識できない属性があります。[" + st_XmlNodeList_StbStories[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
                             }
                         }
                     }
@@ -876,7 +876,7 @@ public partial class STBclass20
             }
             // The bar is set to 100 after validation, which also covers truncation leaving it just
             // short.
-            mSetProsessbarValue(aq + " 読み込み", 100);
+            mSetProsessbarValue(elmName + " 読み込み", 100);
         }
     }
     /// <summary>

@@ -36,10 +36,10 @@ public partial class STBclass20 : object
 
 				StbModelClass.StbMembersClass.StbSlab StbSlab = new StbModelClass.StbMembersClass.StbSlab
 				{
-					id = this.StbNodeAttributeToIdString(xnl[i], "id"),
+					id = this.getNodeAttributeInt(xnl[i], "id"),
 					guid = this.StbNodeAttributeToString(xnl[i], "guid"),
 					name = this.StbNodeAttributeToString(xnl[i], "name"),
-					id_section = this.StbNodeAttributeToIdString(xnl[i], "id_section"),
+					id_section = this.getNodeAttributeInt(xnl[i], "id_section"),
 					kind_structure = this.StbNodeAttributeToString(xnl[i], "kind_structure"),
 					kind_slab = this.StbNodeAttributeToString(xnl[i], "kind_slab"),
 					thickness_add_top = this.SelectStbNodeDoubleAttribute(xnl[i], "thickness_add_top"),
@@ -158,7 +158,7 @@ public partial class STBclass20 : object
 					{
 						StbSlab.StbNodeIdOrder = new StbModelClass.StbNodeIdOrderClass
 						{
-							id = this.StbNodeValueToString(xnl2[j], ' ')
+							id = this.getIntList(xnl2[j], ' ')
 						};
 					}
 					else if (flag7 == true)
@@ -177,7 +177,7 @@ public partial class STBclass20 : object
 							// further down.
 							StbModelClass.StbMembersClass.StbSlab.StbSlabOffsetListClass.StbSlabOffsetClass StbSlabOffset = new StbModelClass.StbMembersClass.StbSlab.StbSlabOffsetListClass.StbSlabOffsetClass
 							{
-								id_node = this.StbNodeAttributeToIdString(xnl2[k], "id_node"),
+								id_node = this.getNodeAttributeInt(xnl2[k], "id_node"),
 								offset_X = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_X"),
 								offset_Y = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_Y"),
 								offset_Z = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_Z")
@@ -195,7 +195,7 @@ public partial class STBclass20 : object
 						{
 							STBclass20.StbModelClass.StbMembersClass.StbSlab.StbOpenIdListClass.StbOpenIdClass StbOpenId = new StbModelClass.StbMembersClass.StbSlab.StbOpenIdListClass.StbOpenIdClass
 							{
-								id = this.StbNodeAttributeToIdString(xnl2[k], "id")
+								id = this.getNodeAttributeInt(xnl2[k], "id")
 							};
 							StbSlab.StbOpenIdList.StbOpenId.Add(StbOpenId);
 						}
@@ -395,10 +395,10 @@ public partial class STBclass20 : object
 				this.ProgressPer(StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbWall StbWall = new StbModelClass.StbMembersClass.StbWall
 				{
-					id = this.StbNodeAttributeToIdString(xnl[i], "id"),
+					id = this.getNodeAttributeInt(xnl[i], "id"),
 					guid = this.StbNodeAttributeToString(xnl[i], "guid"),
 					name = this.StbNodeAttributeToString(xnl[i], "name"),
-					id_section = this.StbNodeAttributeToIdString(xnl[i], "id_section"),
+					id_section = this.getNodeAttributeInt(xnl[i], "id_section"),
 					kind_structure = this.StbNodeAttributeToString(xnl[i], "kind_structure"),
 					kind_layout = this.StbNodeAttributeToString(xnl[i], "kind_layout"),
 					thickness_add_right = this.SelectStbNodeDoubleAttribute(xnl[i], "thickness_add_right"),
@@ -410,7 +410,7 @@ public partial class STBclass20 : object
 					slit_left = this.SelectStbNodeDoubleAttribute(xnl[i], "slit_left"),
 					type_outside = this.StbNodeAttributeToString(xnl[i], "type_outside"),
 					isPress = this.SelectStbNodeBoolAttribute(xnl[i], "isPress", false),
-					sb_kind_bui = this.StbNodeAttributeToIdString(xnl[i], "sb_kind_bui")
+					sb_kind_bui = this.getNodeAttributeInt(xnl[i], "sb_kind_bui")
 				};
 
 
@@ -509,7 +509,7 @@ public partial class STBclass20 : object
 					{
 						StbWall.StbNodeIdOrder = new StbModelClass.StbNodeIdOrderClass
 						{
-							id = this.StbNodeValueToString(xnl2[j], ' ')
+							id = this.getIntList(xnl2[j], ' ')
 						};
 					}
 					else if (flag8 == true)
@@ -522,7 +522,7 @@ public partial class STBclass20 : object
 							// element name. Wrong names are reported only by the validation pass.
 							StbModelClass.StbMembersClass.StbWall.StbWallOffsetListClass.StbWallOffsetClass StbWallOffset = new StbModelClass.StbMembersClass.StbWall.StbWallOffsetListClass.StbWallOffsetClass
 							{
-								id_node = this.StbNodeAttributeToIdString(xnl2[k], "id_node"),
+								id_node = this.getNodeAttributeInt(xnl2[k], "id_node"),
 								offset_X = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_X"),
 								offset_Y = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_Y"),
 								offset_Z = this.SelectStbNodeDoubleAttribute(xnl2[k], "offset_Z")
@@ -538,7 +538,7 @@ public partial class STBclass20 : object
 						{
 							STBclass20.StbModelClass.StbMembersClass.StbWall.StbOpenIdListClass.StbOpenIdClass StbOpenId = new StbModelClass.StbMembersClass.StbWall.StbOpenIdListClass.StbOpenIdClass
 							{
-								id = this.StbNodeAttributeToIdString(xnl2[k], "id")
+								id = this.getNodeAttributeInt(xnl2[k], "id")
 							};
 							StbWall.StbOpenIdList.StbOpenId.Add(StbOpenId);
 						}
@@ -744,12 +744,12 @@ public partial class STBclass20 : object
 				this.ProgressPer(StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbFootingClass StbFooting = new StbModelClass.StbMembersClass.StbFootingClass
 				{
-					id = this.StbNodeAttributeToIdString(xnl[i], "id"),
+					id = this.getNodeAttributeInt(xnl[i], "id"),
 					guid = this.StbNodeAttributeToString(xnl[i], "guid"),
 					name = this.StbNodeAttributeToString(xnl[i], "name"),
-					id_node = this.StbNodeAttributeToIdString(xnl[i], "id_node"),
+					id_node = this.getNodeAttributeInt(xnl[i], "id_node"),
 					rotate = this.SelectStbNodeDoubleAttribute(xnl[i], "rotate"),
-					id_section = this.StbNodeAttributeToIdString(xnl[i], "id_section"),
+					id_section = this.getNodeAttributeInt(xnl[i], "id_section"),
 					offset_X = this.SelectStbNodeDoubleAttribute(xnl[i], "offset_X"),
 					offset_Y = this.SelectStbNodeDoubleAttribute(xnl[i], "offset_Y"),
 					level_bottom = this.SelectStbNodeDoubleAttribute(xnl[i], "level_bottom"),
@@ -865,12 +865,12 @@ public partial class STBclass20 : object
 				this.ProgressPer(this.StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbStripFootingClass StbStripFooting = new StbModelClass.StbMembersClass.StbStripFootingClass
 				{
-					id = this.StbNodeAttributeToIdString(xnl[i], "id"),
+					id = this.getNodeAttributeInt(xnl[i], "id"),
 					guid = this.StbNodeAttributeToString(xnl[i], "guid"),
 					name = this.StbNodeAttributeToString(xnl[i], "name"),
-					id_node_start = this.StbNodeAttributeToIdString(xnl[i], "id_node_start"),
-					id_node_end = this.StbNodeAttributeToIdString(xnl[i], "id_node_end"),
-					id_section = this.StbNodeAttributeToIdString(xnl[i], "id_section"),
+					id_node_start = this.getNodeAttributeInt(xnl[i], "id_node_start"),
+					id_node_end = this.getNodeAttributeInt(xnl[i], "id_node_end"),
+					id_section = this.getNodeAttributeInt(xnl[i], "id_section"),
 					kind_structure = this.StbNodeAttributeToString(xnl[i], "kind_structure"),
 					level = this.SelectStbNodeDoubleAttribute(xnl[i], "level"),
 					offset = this.SelectStbNodeDoubleAttribute(xnl[i], "offset"),

@@ -9,36 +9,36 @@ public partial class STBclass20
     {
         // This label prefixes every progress and warning message below, so it must be set before
         // the first message is sent.
-        aq = "共通情報(StbCommon)";
+        elmName = "共通情報(StbCommon)";
 
         // This progress report at 0 pairs with the report at 100 at the end of the method. The
         // closing report is sent only when a StbCommon element exists, so a file without one
         // leaves progress at 0 for this section.
-        this.bb( aq + " 読み込み", 0);
+        this.pGauge( elmName + " 読み込み", 0);
       
         //----------タグ情報の取得
-        XmlNodeList x_StbCommon = this.bb(m, "StbCommon");
+        XmlNodeList x_StbCommon = this.getElementsByTagName(m, "StbCommon");
 
         // Each list below is fetched by its element name alone, not by a path under StbCommon.
         // They are fetched before the StbCommon check, so all lookups run even when the section is
         // absent. Adding a new apply-condition kind needs a fetch here, a read block below, and an
         // entry in both name checks further down.
-        XmlNodeList x_StbCommon_StbReinforcementStrength = this.bb(m, "StbReinforcementStrength");
-        XmlNodeList x_StbCommon_StbColumn_RC_RebarPositionApply = this.bb(m, "StbColumn_RC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbColumn_RC_BarSpacingApply = this.bb(m, "StbColumn_RC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbColumn_SRC_RebarPositionApply = this.bb(m, "StbColumn_SRC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbColumn_SRC_BarSpacingApply = this.bb(m, "StbColumn_SRC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_RebarPositionApply = this.bb(m, "StbBeam_RC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_BarWebApply = this.bb(m, "StbBeam_RC_BarWebApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_BarSpacingApply = this.bb(m, "StbBeam_RC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_RebarPositionApply = this.bb(m, "StbBeam_SRC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_BarWebApply = this.bb(m, "StbBeam_SRC_BarWebApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_BarSpacingApply = this.bb(m, "StbBeam_SRC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbSlab_RC_BarPositionApply = this.bb(m, "StbSlab_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbWall_RC_BarPositionApply = this.bb(m, "StbWall_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbFoundation_RC_BarPositionApply = this.bb(m, "StbFoundation_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbPile_RC_BarPositionApply = this.bb(m, "StbPile_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbParapet_RC_BarPositionApply = this.bb(m, "StbParapet_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbReinforcementStrength = this.getElementsByTagName(m, "StbReinforcementStrength");
+        XmlNodeList x_StbCommon_StbColumn_RC_RebarPositionApply = this.getElementsByTagName(m, "StbColumn_RC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbColumn_RC_BarSpacingApply = this.getElementsByTagName(m, "StbColumn_RC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbColumn_SRC_RebarPositionApply = this.getElementsByTagName(m, "StbColumn_SRC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbColumn_SRC_BarSpacingApply = this.getElementsByTagName(m, "StbColumn_SRC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_RebarPositionApply = this.getElementsByTagName(m, "StbBeam_RC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_BarWebApply = this.getElementsByTagName(m, "StbBeam_RC_BarWebApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_BarSpacingApply = this.getElementsByTagName(m, "StbBeam_RC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_RebarPositionApply = this.getElementsByTagName(m, "StbBeam_SRC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_BarWebApply = this.getElementsByTagName(m, "StbBeam_SRC_BarWebApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_BarSpacingApply = this.getElementsByTagName(m, "StbBeam_SRC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbSlab_RC_BarPositionApply = this.getElementsByTagName(m, "StbSlab_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbWall_RC_BarPositionApply = this.getElementsByTagName(m, "StbWall_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbFoundation_RC_BarPositionApply = this.getElementsByTagName(m, "StbFoundation_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbPile_RC_BarPositionApply = this.getElementsByTagName(m, "StbPile_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbParapet_RC_BarPositionApply = this.getElementsByTagName(m, "StbParapet_RC_BarPositionApply");
        
         //【StbCommon】
         if (x_StbCommon.Count > 0)
@@ -53,12 +53,12 @@ public partial class STBclass20
             // Only the first StbCommon element supplies these four values. Any further StbCommon
             // elements are still checked for unknown names in the loop at the end, but their
             // values are never stored.
-            StbCommon.guid =                            bp(x_StbCommon[0], "guid");
-            StbCommon.project_name =                    bp(x_StbCommon[0], "project_name");
-            StbCommon.app_name =                        bp(x_StbCommon[0], "app_name");
+            StbCommon.guid =                            getNodeAttributeString(x_StbCommon[0], "guid");
+            StbCommon.project_name =                    getNodeAttributeString(x_StbCommon[0], "project_name");
+            StbCommon.app_name =                        getNodeAttributeString(x_StbCommon[0], "app_name");
             // The concrete strength is stored as returned by the read, with no range or unit check
             // here.
-            StbCommon.strength_concrete =               bp(x_StbCommon[0], "strength_concrete");
+            StbCommon.strength_concrete =               getNodeAttributeString(x_StbCommon[0], "strength_concrete");
             //【StbReinforcementStrengthList】
             if(StbCommon.StbReinforcementStrengthList == null)
             {
@@ -79,8 +79,8 @@ public partial class STBclass20
                         StbCommonX_StbReinforcementStrength = 
                         new StbCommonClass.StbReinforcementStrengthListClass.StbReinforcementStrengthClass()
                         {
-                            D                               = bp(x_StbCommon_StbReinforcementStrength[i], "D"),
-                            strength                        = bp(x_StbCommon_StbReinforcementStrength[i], "strength"),
+                            D                               = getNodeAttributeString(x_StbCommon_StbReinforcementStrength[i], "D"),
+                            strength                        = getNodeAttributeString(x_StbCommon_StbReinforcementStrength[i], "strength"),
                         };
                     // This adds to the existing list. It never replaces an entry, even one that
                     // matches an earlier D.
@@ -108,11 +108,11 @@ public partial class STBclass20
                         StbCommonX_StbColumn_RC_RebarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbColumn_RC_RebarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "depth_cover"),
-                            interval                        = this.bb(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "interval"),
-                            center                          = this.bb(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "center"),
-                            length_to_center                = this.bb(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "length_to_center"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "depth_cover"),
+                            interval                        = this.getNodeAttributeDouble(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "interval"),
+                            center                          = this.getNodeAttributeDouble(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "center"),
+                            length_to_center                = this.getNodeAttributeDouble(x_StbCommon_StbColumn_RC_RebarPositionApply[i], "length_to_center"),
                         };
                     // Entries accumulate; any choice between several set_default entries is left
                     // to the code that consumes this list.
@@ -132,11 +132,11 @@ public partial class STBclass20
                         StbCommonX_StbColumn_RC_BarSpacingApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbColumn_RC_BarSpacingApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "set_default", false),
-                            D_bar_spacing                   = bp(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "D_bar_spacing"),
-                            pitch_bar_spacing               = this.bb(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "pitch_bar_spacing"),
-                            N_bar_spacing_X                 = bo(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "N_bar_spacing_X"),
-                            N_bar_spacing_Y                 = bo(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "N_bar_spacing_Y"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "set_default", false),
+                            D_bar_spacing                   = getNodeAttributeString(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "D_bar_spacing"),
+                            pitch_bar_spacing               = this.getNodeAttributeDouble(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "pitch_bar_spacing"),
+                            N_bar_spacing_X                 = getNodeAttributeInt(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "N_bar_spacing_X"),
+                            N_bar_spacing_Y                 = getNodeAttributeInt(x_StbCommon_StbColumn_RC_BarSpacingApply[i], "N_bar_spacing_Y"),
                         };
                     // The entry is appended after any read earlier for the same kind.
                     StbCommon.StbApplyConditionsList.StbColumn_RC_BarSpacingApply.Add(StbCommonX_StbColumn_RC_BarSpacingApply);
@@ -154,11 +154,11 @@ public partial class STBclass20
                         StbCommonX_StbColumn_SRC_RebarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbColumn_SRC_RebarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "depth_cover"),
-                            interval                        = this.bb(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "interval"),
-                            center                          = this.bb(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "center"),
-                            length_to_center                = this.bb(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "length_to_center"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "depth_cover"),
+                            interval                        = this.getNodeAttributeDouble(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "interval"),
+                            center                          = this.getNodeAttributeDouble(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "center"),
+                            length_to_center                = this.getNodeAttributeDouble(x_StbCommon_StbColumn_SRC_RebarPositionApply[i], "length_to_center"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbColumn_SRC_RebarPositionApply.Add(StbCommonX_StbColumn_SRC_RebarPositionApply);
@@ -175,11 +175,11 @@ public partial class STBclass20
                         StbCommonX_StbColumn_SRC_BarSpacingApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbColumn_SRC_BarSpacingApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "set_default", false),
-                            D_bar_spacing                   = bp(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "D_bar_spacing"),
-                            pitch_bar_spacing               = this.bb(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "pitch_bar_spacing"),
-                            N_bar_spacing_X                 = bo(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "N_bar_spacing_X"),
-                            N_bar_spacing_Y                 = bo(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "N_bar_spacing_Y"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "set_default", false),
+                            D_bar_spacing                   = getNodeAttributeString(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "D_bar_spacing"),
+                            pitch_bar_spacing               = this.getNodeAttributeDouble(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "pitch_bar_spacing"),
+                            N_bar_spacing_X                 = getNodeAttributeInt(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "N_bar_spacing_X"),
+                            N_bar_spacing_Y                 = getNodeAttributeInt(x_StbCommon_StbColumn_SRC_BarSpacingApply[i], "N_bar_spacing_Y"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbColumn_SRC_BarSpacingApply.Add(StbCommonX_StbColumn_SRC_BarSpacingApply);
@@ -198,12 +198,12 @@ public partial class STBclass20
                         StbCommonX_StbBeam_RC_RebarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_RC_RebarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "set_default", false),
-                            depth_cover_side                = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "depth_cover_side"),
-                            depth_cover_top_bottom          = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "depth_cover_top_bottom"),
-                            interval                        = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "interval"),
-                            center_side                     = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "center_side"),
-                            length_to_center                = this.bb(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "length_to_center"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "set_default", false),
+                            depth_cover_side                = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "depth_cover_side"),
+                            depth_cover_top_bottom          = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "depth_cover_top_bottom"),
+                            interval                        = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "interval"),
+                            center_side                     = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "center_side"),
+                            length_to_center                = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_RebarPositionApply[i], "length_to_center"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_RC_RebarPositionApply.Add(StbCommonX_StbBeam_RC_RebarPositionApply);
@@ -220,9 +220,9 @@ public partial class STBclass20
                         StbCommonX_StbBeam_RC_BarWebApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_RC_BarWebApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_RC_BarWebApply[i], "set_default", false),
-                            D_web                           = bp(x_StbCommon_StbBeam_RC_BarWebApply[i], "D_web"),
-                            N_web                           = bo(x_StbCommon_StbBeam_RC_BarWebApply[i], "N_web"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_RC_BarWebApply[i], "set_default", false),
+                            D_web                           = getNodeAttributeString(x_StbCommon_StbBeam_RC_BarWebApply[i], "D_web"),
+                            N_web                           = getNodeAttributeInt(x_StbCommon_StbBeam_RC_BarWebApply[i], "N_web"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_RC_BarWebApply.Add(StbCommonX_StbBeam_RC_BarWebApply);
@@ -240,10 +240,10 @@ public partial class STBclass20
                         StbCommonX_StbBeam_RC_BarSpacingApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_RC_BarSpacingApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "set_default", false),
-                            D_bar_spacing                   = bp(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "D_bar_spacing"),
-                            N_bar_spacing                   = bo(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "N_bar_spacing"),
-                            pitch_bar_spacing               = this.bb(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "pitch_bar_spacing"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "set_default", false),
+                            D_bar_spacing                   = getNodeAttributeString(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "D_bar_spacing"),
+                            N_bar_spacing                   = getNodeAttributeInt(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "N_bar_spacing"),
+                            pitch_bar_spacing               = this.getNodeAttributeDouble(x_StbCommon_StbBeam_RC_BarSpacingApply[i], "pitch_bar_spacing"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_RC_BarSpacingApply.Add(StbCommonX_StbBeam_RC_BarSpacingApply);
@@ -260,13 +260,13 @@ public partial class STBclass20
                         StbCommonX_StbBeam_SRC_RebarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_SRC_RebarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "set_default", false),
-                            depth_cover_side                = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "depth_cover_side"),
-                            depth_cover_top_bottom          = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "depth_cover_top_bottom"),
-                            interval                        = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "interval"),
-                            center_side                     = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "center_side"),
-                            center_top_bottom               = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "center_top_bottom"),
-                            length_to_center                = this.bb(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "length_to_center"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "set_default", false),
+                            depth_cover_side                = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "depth_cover_side"),
+                            depth_cover_top_bottom          = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "depth_cover_top_bottom"),
+                            interval                        = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "interval"),
+                            center_side                     = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "center_side"),
+                            center_top_bottom               = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "center_top_bottom"),
+                            length_to_center                = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_RebarPositionApply[i], "length_to_center"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_SRC_RebarPositionApply.Add(StbCommonX_StbBeam_SRC_RebarPositionApply);
@@ -283,9 +283,9 @@ public partial class STBclass20
                         StbCommonX_StbBeam_SRC_BarWebApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_SRC_BarWebApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_SRC_BarWebApply[i], "set_default", false),
-                            D_web                           = bp(x_StbCommon_StbBeam_SRC_BarWebApply[i], "D_web"),
-                            N_web                           = bo(x_StbCommon_StbBeam_SRC_BarWebApply[i], "N_web"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_SRC_BarWebApply[i], "set_default", false),
+                            D_web                           = getNodeAttributeString(x_StbCommon_StbBeam_SRC_BarWebApply[i], "D_web"),
+                            N_web                           = getNodeAttributeInt(x_StbCommon_StbBeam_SRC_BarWebApply[i], "N_web"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_SRC_BarWebApply.Add(StbCommonX_StbBeam_SRC_BarWebApply);
@@ -302,10 +302,10 @@ public partial class STBclass20
                         StbCommonX_StbBeam_SRC_BarSpacingApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbBeam_SRC_BarSpacingApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "set_default", false),
-                            D_bar_spacing                   = bp(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "D_bar_spacing"),
-                            pitch_bar_spacing               = this.bb(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "pitch_bar_spacing"),
-                            N_bar_spacing                   = bo(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "N_bar_spacing"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "set_default", false),
+                            D_bar_spacing                   = getNodeAttributeString(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "D_bar_spacing"),
+                            pitch_bar_spacing               = this.getNodeAttributeDouble(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "pitch_bar_spacing"),
+                            N_bar_spacing                   = getNodeAttributeInt(x_StbCommon_StbBeam_SRC_BarSpacingApply[i], "N_bar_spacing"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbBeam_SRC_BarSpacingApply.Add(StbCommonX_StbBeam_SRC_BarSpacingApply);
@@ -323,8 +323,8 @@ public partial class STBclass20
                         StbCommonX_StbSlab_RC_BarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbSlab_RC_BarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbSlab_RC_BarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbSlab_RC_BarPositionApply[i], "depth_cover"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbSlab_RC_BarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbSlab_RC_BarPositionApply[i], "depth_cover"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbSlab_RC_BarPositionApply.Add(StbCommonX_StbSlab_RC_BarPositionApply);
@@ -341,8 +341,8 @@ public partial class STBclass20
                         StbCommonX_StbWall_RC_BarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbWall_RC_BarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbWall_RC_BarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbWall_RC_BarPositionApply[i], "depth_cover"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbWall_RC_BarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbWall_RC_BarPositionApply[i], "depth_cover"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbWall_RC_BarPositionApply.Add(StbCommonX_StbWall_RC_BarPositionApply);
@@ -358,8 +358,8 @@ public partial class STBclass20
                         StbCommonX_StbFoundation_RC_BarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbFoundation_RC_BarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbFoundation_RC_BarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbFoundation_RC_BarPositionApply[i], "depth_cover"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbFoundation_RC_BarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbFoundation_RC_BarPositionApply[i], "depth_cover"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbFoundation_RC_BarPositionApply.Add(StbCommonX_StbFoundation_RC_BarPositionApply);
@@ -375,8 +375,8 @@ public partial class STBclass20
                         StbCommonX_StbPile_RC_BarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbPile_RC_BarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbPile_RC_BarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbPile_RC_BarPositionApply[i], "depth_cover"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbPile_RC_BarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbPile_RC_BarPositionApply[i], "depth_cover"),
                         };
                     // The entry is appended in document order.
                     StbCommon.StbApplyConditionsList.StbPile_RC_BarPositionApply.Add(StbCommonX_StbPile_RC_BarPositionApply);
@@ -392,8 +392,8 @@ public partial class STBclass20
                         StbCommonX_StbParapet_RC_BarPositionApply =
                         new StbCommonClass.StbApplyConditionsListClass.StbParapet_RC_BarPositionApplyClass()
                         {
-                            set_default                     = this.bb(x_StbCommon_StbParapet_RC_BarPositionApply[i], "set_default", false),
-                            depth_cover                     = this.bb(x_StbCommon_StbParapet_RC_BarPositionApply[i], "depth_cover"),
+                            set_default                     = this.getNodeAttributeBoolean(x_StbCommon_StbParapet_RC_BarPositionApply[i], "set_default", false),
+                            depth_cover                     = this.getNodeAttributeDouble(x_StbCommon_StbParapet_RC_BarPositionApply[i], "depth_cover"),
                         };
                     // The entry is appended in document order. The unknown-name check follows and
                     // runs after all values are stored, so a warning never stops a value from
@@ -421,7 +421,7 @@ public partial class STBclass20
                     {
                         // Unknown names are only reported. Nothing is thrown, and reading has
                         // already finished by this point.
-                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].Attributes[a].Name + "]");
+                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].Attributes[a].Name + "]");
                     }
                 }
                 //直下の子要素のチェック
@@ -437,7 +437,7 @@ public partial class STBclass20
                     {
                         // This reuses the same message text as the nested checks, so only the
                         // bracketed name tells which level the unknown element was found at.
-                        this.bc(aq + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].Name + "]");
+                        this.add_Unknown(elmName + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].Name + "]");
                     }
                     //下位の子要素のチェック
                     if (string.Compare(x_StbCommon[k].ChildNodes[c].Name, "StbReinforcementStrengthList", true) == 0)
@@ -455,7 +455,7 @@ public partial class STBclass20
                             {
                                 // The warning names only the child element, not which list element
                                 // holds it.
-                                this.bc(aq + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name + "]");
+                                this.add_Unknown(elmName + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name + "]");
                             }
                             //属性のチェック
                             for (int a = 0; x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes != null && a < x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes.Count; a++)
@@ -467,7 +467,7 @@ public partial class STBclass20
                                 if (flg)
                                 {
                                     // Each unknown attribute produces its own message.
-                                    this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                 }
                             }
                         }
@@ -504,7 +504,7 @@ public partial class STBclass20
                             {
                                 // Each unrecognised element gives one message, whatever its
                                 // attributes are.
-                                this.bc(aq + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name + "]");
+                                this.add_Unknown(elmName + "に認識できない子要素があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name + "]");
                             }
                             //属性のチェック
                             if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Name, "StbColumn_RC_RebarPositionApply", true) == 0)
@@ -525,7 +525,7 @@ public partial class STBclass20
                                     if (flg)
                                     {
                                         // The message text is the same for every kind of element.
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -543,7 +543,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_bar_spacing_Y", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -560,7 +560,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "length_to_center", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -578,7 +578,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_bar_spacing_Y", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -598,7 +598,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "length_to_center", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -613,7 +613,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_web", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -629,7 +629,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_bar_spacing", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -649,7 +649,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "length_to_center", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -664,7 +664,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_web", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -680,7 +680,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "N_bar_spacing", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -695,7 +695,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "depth_cover", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -709,7 +709,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "depth_cover", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -723,7 +723,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "depth_cover", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -737,7 +737,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "depth_cover", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -751,7 +751,7 @@ public partial class STBclass20
                                     if (string.Compare(x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name, "depth_cover", true) == 0) flg = false;
                                     if (flg)
                                     {
-                                        this.bc(aq + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
+                                        this.add_Unknown(elmName + "に認識できない属性があります。[" + x_StbCommon[k].ChildNodes[c].ChildNodes[d].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -761,7 +761,7 @@ public partial class STBclass20
             }
             // This completion report is reached only inside the StbCommon branch, so it is sent
             // once per call, and only when the section exists.
-            this.bb( aq + " 読み込み", 100);
+            this.pGauge( elmName + " 読み込み", 100);
         }
     }
 }

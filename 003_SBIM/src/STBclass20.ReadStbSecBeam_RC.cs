@@ -15,15 +15,15 @@ public partial class STBclass20
     /// </summary>
     private void ReadStbSecBeam_RC(XmlDocument doc)
     {
-        // aq is the display label for this section type. Every progress message and warning below
+        // elmName is the display label for this section type. Every progress message and warning below
         // is built from it, so it must be set before the first report.
-        aq = "RC梁断面(StbSecBeam_RC)";
+        elmName = "RC梁断面(StbSecBeam_RC)";
         // Reports 0% before any node is read so the progress display starts at the beginning even
         // when the document has no matching elements.
-        this.bb(aq + " 読み込み", 0);
+        this.pGauge(elmName + " 読み込み", 0);
         // Everything below depends on this list. When it is empty, no list is created, nothing is
         // added, and the final 100% report is skipped as well.
-        var beamNodes = this.bb(doc, "StbSecBeam_RC");
+        var beamNodes = this.getElementsByTagName(doc, "StbSecBeam_RC");
         if (beamNodes.Count > 0)
         {
             // The list is created only when missing, so sections already in the model stay there
@@ -38,22 +38,22 @@ public partial class STBclass20
                 // Percent done after finishing node i, taken as (i + 1) / Count. For example, with
                 // 3 nodes this reports 33, 66 and then 100. The division is done in double so the
                 // result is not truncated to 0 before scaling.
-                this.bb(aq + " 読み込み", (int)((i + 1) / (double)beamNodes.Count * 100));
+                this.pGauge(elmName + " 読み込み", (int)((i + 1) / (double)beamNodes.Count * 100));
 
-                // Top-level attributes are read first. The numeric id goes through bo and the text
-                // fields through bp. The three flags go through the bb overload with false as the
+                // Top-level attributes are read first. The numeric id goes through getNodeAttributeInt and the text
+                // fields through getNodeAttributeString. The three flags go through getNodeAttributeBoolean with false as the
                 // default, so a missing flag reads as false.
                 var beam = new StbModelClass.StbSectionsClass.StbSecBeam_RC
                 {
-                    id = bo(beamNodes[i], "id"),
-                    guid = bp(beamNodes[i], "guid"),
-                    name = bp(beamNodes[i], "name"),
-                    floor = bp(beamNodes[i], "floor"),
-                    kind_beam = bp(beamNodes[i], "kind_beam"),
-                    isFoundation = this.bb(beamNodes[i], "isFoundation", false),
-                    isCanti = this.bb(beamNodes[i], "isCanti", false),
-                    isOutin = this.bb(beamNodes[i], "isOutin", false),
-                    strength_concrete = bp(beamNodes[i], "strength_concrete")
+                    id = getNodeAttributeInt(beamNodes[i], "id"),
+                    guid = getNodeAttributeString(beamNodes[i], "guid"),
+                    name = getNodeAttributeString(beamNodes[i], "name"),
+                    floor = getNodeAttributeString(beamNodes[i], "floor"),
+                    kind_beam = getNodeAttributeString(beamNodes[i], "kind_beam"),
+                    isFoundation = this.getNodeAttributeBoolean(beamNodes[i], "isFoundation", false),
+                    isCanti = this.getNodeAttributeBoolean(beamNodes[i], "isCanti", false),
+                    isOutin = this.getNodeAttributeBoolean(beamNodes[i], "isOutin", false),
+                    strength_concrete = getNodeAttributeString(beamNodes[i], "strength_concrete")
                 };
 
                 // First pass over the direct children. It only creates the empty containers for
@@ -192,8 +192,8 @@ public partial class STBclass20
                             {
                                 beam.StbSecFigureBeam_RC.StbSecBeam_RC_Straight = new StbModelClass.StbSectionsClass.StbSecBeam_RC.StbSecFigureBeam_RCClass.StbSecBeam_RC_StraightClass
                                 {
-                                    width = this.bb(children[n], "width"),
-                                    depth = this.bb(children[n], "depth")
+                                    width = this.getNodeAttributeDouble(children[n], "width"),
+                                    depth = this.getNodeAttributeDouble(children[n], "depth")
                                 };
                             }
                             else if (isTaper)
@@ -209,7 +209,7 @@ public partial class STBclass20
                                 // other value leaves index unchanged, so the child goes to
                                 // whichever slot index last held. That is 0 when no earlier pos
                                 // matched.
-                                posText = bp(children[n], "pos");
+                                posText = getNodeAttributeString(children[n], "pos");
                                 if (posText == "START")
                                 {
                                     index = 0;
@@ -240,9 +240,9 @@ public partial class STBclass20
                                 // case.
                                 beam.StbSecFigureBeam_RC.StbSecBeam_RC_Taper[index] = new StbModelClass.StbSectionsClass.StbSecBeam_RC.StbSecFigureBeam_RCClass.StbSecBeam_RC_TaperClass
                                 {
-                                    pos = bp(children[n], "pos"),
-                                    width = this.bb(children[n], "width"),
-                                    depth = this.bb(children[n], "depth")
+                                    pos = getNodeAttributeString(children[n], "pos"),
+                                    width = this.getNodeAttributeDouble(children[n], "width"),
+                                    depth = this.getNodeAttributeDouble(children[n], "depth")
                                 };
                             }
                             else if (isHaunch)
@@ -257,7 +257,7 @@ public partial class STBclass20
                                 // Slot order is START = 0, CENTER = 1 and END = 2. Code that reads
                                 // the array by position depends on this order. A pos outside these
                                 // three values reuses the previous index.
-                                posText = bp(children[n], "pos");
+                                posText = getNodeAttributeString(children[n], "pos");
                                 if (posText == "START")
                                 {
                                     index = 0;
@@ -295,9 +295,9 @@ public partial class STBclass20
                                 // The last child in document order wins.
                                 beam.StbSecFigureBeam_RC.StbSecBeam_RC_Haunch[index] = new StbModelClass.StbSectionsClass.StbSecBeam_RC.StbSecFigureBeam_RCClass.StbSecBeam_RC_HaunchClass
                                 {
-                                    pos = bp(children[n], "pos"),
-                                    width = this.bb(children[n], "width"),
-                                    depth = this.bb(children[n], "depth")
+                                    pos = getNodeAttributeString(children[n], "pos"),
+                                    width = this.getNodeAttributeDouble(children[n], "width"),
+                                    depth = this.getNodeAttributeDouble(children[n], "depth")
                                 };
                             }
                         }
@@ -336,21 +336,21 @@ public partial class STBclass20
                     {
                         // The cover depths, intervals, centres and bar lengths are attributes of
                         // the bar-arrangement element itself. They are read before its children,
-                        // and each one goes through the same bb reader used for width and depth.
+                        // and each one goes through the same getNodeAttributeDouble reader used for width and depth.
                         barNode = beamNodes[i].ChildNodes[k];
                         children = beamNodes[i].ChildNodes[k].ChildNodes;
 
-                        beam.StbSecBarArrangementBeam_RC.depth_cover_left = this.bb(barNode, "depth_cover_left");
-                        beam.StbSecBarArrangementBeam_RC.depth_cover_right = this.bb(barNode, "depth_cover_right");
-                        beam.StbSecBarArrangementBeam_RC.depth_cover_top = this.bb(barNode, "depth_cover_top");
-                        beam.StbSecBarArrangementBeam_RC.depth_cover_bottom = this.bb(barNode, "depth_cover_bottom");
-                        beam.StbSecBarArrangementBeam_RC.interval = this.bb(barNode, "interval");
-                        beam.StbSecBarArrangementBeam_RC.center_top = this.bb(barNode, "center_top");
-                        beam.StbSecBarArrangementBeam_RC.center_bottom = this.bb(barNode, "center_bottom");
-                        beam.StbSecBarArrangementBeam_RC.center_side = this.bb(barNode, "center_side");
-                        beam.StbSecBarArrangementBeam_RC.center_interval = this.bb(barNode, "center_interval");
-                        beam.StbSecBarArrangementBeam_RC.length_bar_start = this.bb(barNode, "length_bar_start");
-                        beam.StbSecBarArrangementBeam_RC.length_bar_end = this.bb(barNode, "length_bar_end");
+                        beam.StbSecBarArrangementBeam_RC.depth_cover_left = this.getNodeAttributeDouble(barNode, "depth_cover_left");
+                        beam.StbSecBarArrangementBeam_RC.depth_cover_right = this.getNodeAttributeDouble(barNode, "depth_cover_right");
+                        beam.StbSecBarArrangementBeam_RC.depth_cover_top = this.getNodeAttributeDouble(barNode, "depth_cover_top");
+                        beam.StbSecBarArrangementBeam_RC.depth_cover_bottom = this.getNodeAttributeDouble(barNode, "depth_cover_bottom");
+                        beam.StbSecBarArrangementBeam_RC.interval = this.getNodeAttributeDouble(barNode, "interval");
+                        beam.StbSecBarArrangementBeam_RC.center_top = this.getNodeAttributeDouble(barNode, "center_top");
+                        beam.StbSecBarArrangementBeam_RC.center_bottom = this.getNodeAttributeDouble(barNode, "center_bottom");
+                        beam.StbSecBarArrangementBeam_RC.center_side = this.getNodeAttributeDouble(barNode, "center_side");
+                        beam.StbSecBarArrangementBeam_RC.center_interval = this.getNodeAttributeDouble(barNode, "center_interval");
+                        beam.StbSecBarArrangementBeam_RC.length_bar_start = this.getNodeAttributeDouble(barNode, "length_bar_start");
+                        beam.StbSecBarArrangementBeam_RC.length_bar_end = this.getNodeAttributeDouble(barNode, "length_bar_end");
 
                         // The kind of rebar layout is set by the child element: Same (one layout
                         // for the whole length), ThreeTypes (START/CENTER/END), StartEnd
@@ -474,43 +474,43 @@ public partial class STBclass20
                             // overwrites its fields one by one.
                             if (isSame)
                             {
-                                // Bar diameters and strengths are kept as text through bp, while
-                                // bar counts go through bo and pitches through bb, the same
+                                // Bar diameters and strengths are kept as text through getNodeAttributeString, while
+                                // bar counts go through getNodeAttributeInt and pitches through getNodeAttributeDouble, the same
                                 // readers used for the matching top-level fields.
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_main = bp(children[n], "D_main");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_2nd_main = bp(children[n], "D_2nd_main");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_stirrup = bp(children[n], "D_stirrup");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_web = bp(children[n], "D_web");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_bar_spacing = bp(children[n], "D_bar_spacing");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_main = bp(children[n], "strength_main");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_2nd_main = bp(children[n], "strength_2nd_main");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_stirrup = bp(children[n], "strength_stirrup");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_web = bp(children[n], "strength_web");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_bar_spacing = bp(children[n], "strength_bar_spacing");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_1st = bo(children[n], "N_main_top_1st");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_2nd = bo(children[n], "N_main_top_2nd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_3rd = bo(children[n], "N_main_top_3rd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_1st = bo(children[n], "N_main_bottom_1st");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_2nd = bo(children[n], "N_main_bottom_2nd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_3rd = bo(children[n], "N_main_bottom_3rd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_1st = bo(children[n], "N_2nd_main_top_1st");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_2nd = bo(children[n], "N_2nd_main_top_2nd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_3rd = bo(children[n], "N_2nd_main_top_3rd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_1st = bo(children[n], "N_2nd_main_bottom_1st");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_2nd = bo(children[n], "N_2nd_main_bottom_2nd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_3rd = bo(children[n], "N_2nd_main_bottom_3rd");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_stirrup = bo(children[n], "N_stirrup");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.pitch_stirrup = this.bb(children[n], "pitch_stirrup");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_web = bo(children[n], "N_web");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_bar_spacing = bo(children[n], "N_bar_spacing");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.pitch_bar_spacing = this.bb(children[n], "pitch_bar_spacing");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_main = getNodeAttributeString(children[n], "D_main");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_2nd_main = getNodeAttributeString(children[n], "D_2nd_main");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_stirrup = getNodeAttributeString(children[n], "D_stirrup");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_web = getNodeAttributeString(children[n], "D_web");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.D_bar_spacing = getNodeAttributeString(children[n], "D_bar_spacing");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_main = getNodeAttributeString(children[n], "strength_main");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_2nd_main = getNodeAttributeString(children[n], "strength_2nd_main");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_stirrup = getNodeAttributeString(children[n], "strength_stirrup");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_web = getNodeAttributeString(children[n], "strength_web");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.strength_bar_spacing = getNodeAttributeString(children[n], "strength_bar_spacing");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_1st = getNodeAttributeInt(children[n], "N_main_top_1st");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_2nd = getNodeAttributeInt(children[n], "N_main_top_2nd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_top_3rd = getNodeAttributeInt(children[n], "N_main_top_3rd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_1st = getNodeAttributeInt(children[n], "N_main_bottom_1st");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_2nd = getNodeAttributeInt(children[n], "N_main_bottom_2nd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_main_bottom_3rd = getNodeAttributeInt(children[n], "N_main_bottom_3rd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_1st = getNodeAttributeInt(children[n], "N_2nd_main_top_1st");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_2nd = getNodeAttributeInt(children[n], "N_2nd_main_top_2nd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_top_3rd = getNodeAttributeInt(children[n], "N_2nd_main_top_3rd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_1st = getNodeAttributeInt(children[n], "N_2nd_main_bottom_1st");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_2nd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_2nd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_2nd_main_bottom_3rd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_3rd");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_stirrup = getNodeAttributeInt(children[n], "N_stirrup");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.pitch_stirrup = this.getNodeAttributeDouble(children[n], "pitch_stirrup");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_web = getNodeAttributeInt(children[n], "N_web");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.N_bar_spacing = getNodeAttributeInt(children[n], "N_bar_spacing");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_Same.pitch_bar_spacing = this.getNodeAttributeDouble(children[n], "pitch_bar_spacing");
                             }
                             else if (isThreeTypes)
                             {
                                 // index carries over from earlier children inside this bar
                                 // element. A pos outside START/CENTER/END therefore writes into
                                 // the slot used last, or slot 0 if none has matched yet.
-                                posText = bp(children[n], "pos");
+                                posText = getNodeAttributeString(children[n], "pos");
                                 if (posText == "START")
                                 {
                                     index = 0;
@@ -550,41 +550,41 @@ public partial class STBclass20
                                 beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_ThreeTypes[index] = new StbModelClass.StbSectionsClass.StbSecBeam_RC.StbSecBarArrangementBeam_RCClass.StbSecBarBeam_RC_ThreeTypesClass
                                 {
                                     pos = posText,
-                                    pos_name = bp(children[n], "pos_name"),
-                                    D_main = bp(children[n], "D_main"),
-                                    D_2nd_main = bp(children[n], "D_2nd_main"),
-                                    D_stirrup = bp(children[n], "D_stirrup"),
-                                    D_web = bp(children[n], "D_web"),
-                                    D_bar_spacing = bp(children[n], "D_bar_spacing"),
-                                    strength_main = bp(children[n], "strength_main"),
-                                    strength_2nd_main = bp(children[n], "strength_2nd_main"),
-                                    strength_stirrup = bp(children[n], "strength_stirrup"),
-                                    strength_web = bp(children[n], "strength_web"),
-                                    strength_bar_spacing = bp(children[n], "strength_bar_spacing"),
-                                    N_main_top_1st = bo(children[n], "N_main_top_1st"),
-                                    N_main_top_2nd = bo(children[n], "N_main_top_2nd"),
-                                    N_main_top_3rd = bo(children[n], "N_main_top_3rd"),
-                                    N_main_bottom_1st = bo(children[n], "N_main_bottom_1st"),
-                                    N_main_bottom_2nd = bo(children[n], "N_main_bottom_2nd"),
-                                    N_main_bottom_3rd = bo(children[n], "N_main_bottom_3rd"),
-                                    N_2nd_main_top_1st = bo(children[n], "N_2nd_main_top_1st"),
-                                    N_2nd_main_top_2nd = bo(children[n], "N_2nd_main_top_2nd"),
-                                    N_2nd_main_top_3rd = bo(children[n], "N_2nd_main_top_3rd"),
-                                    N_2nd_main_bottom_1st = bo(children[n], "N_2nd_main_bottom_1st"),
-                                    N_2nd_main_bottom_2nd = bo(children[n], "N_2nd_main_bottom_2nd"),
-                                    N_2nd_main_bottom_3rd = bo(children[n], "N_2nd_main_bottom_3rd"),
-                                    N_stirrup = bo(children[n], "N_stirrup"),
-                                    pitch_stirrup = this.bb(children[n], "pitch_stirrup"),
-                                    N_web = bo(children[n], "N_web"),
-                                    N_bar_spacing = bo(children[n], "N_bar_spacing"),
-                                    pitch_bar_spacing = this.bb(children[n], "pitch_bar_spacing")
+                                    pos_name = getNodeAttributeString(children[n], "pos_name"),
+                                    D_main = getNodeAttributeString(children[n], "D_main"),
+                                    D_2nd_main = getNodeAttributeString(children[n], "D_2nd_main"),
+                                    D_stirrup = getNodeAttributeString(children[n], "D_stirrup"),
+                                    D_web = getNodeAttributeString(children[n], "D_web"),
+                                    D_bar_spacing = getNodeAttributeString(children[n], "D_bar_spacing"),
+                                    strength_main = getNodeAttributeString(children[n], "strength_main"),
+                                    strength_2nd_main = getNodeAttributeString(children[n], "strength_2nd_main"),
+                                    strength_stirrup = getNodeAttributeString(children[n], "strength_stirrup"),
+                                    strength_web = getNodeAttributeString(children[n], "strength_web"),
+                                    strength_bar_spacing = getNodeAttributeString(children[n], "strength_bar_spacing"),
+                                    N_main_top_1st = getNodeAttributeInt(children[n], "N_main_top_1st"),
+                                    N_main_top_2nd = getNodeAttributeInt(children[n], "N_main_top_2nd"),
+                                    N_main_top_3rd = getNodeAttributeInt(children[n], "N_main_top_3rd"),
+                                    N_main_bottom_1st = getNodeAttributeInt(children[n], "N_main_bottom_1st"),
+                                    N_main_bottom_2nd = getNodeAttributeInt(children[n], "N_main_bottom_2nd"),
+                                    N_main_bottom_3rd = getNodeAttributeInt(children[n], "N_main_bottom_3rd"),
+                                    N_2nd_main_top_1st = getNodeAttributeInt(children[n], "N_2nd_main_top_1st"),
+                                    N_2nd_main_top_2nd = getNodeAttributeInt(children[n], "N_2nd_main_top_2nd"),
+                                    N_2nd_main_top_3rd = getNodeAttributeInt(children[n], "N_2nd_main_top_3rd"),
+                                    N_2nd_main_bottom_1st = getNodeAttributeInt(children[n], "N_2nd_main_bottom_1st"),
+                                    N_2nd_main_bottom_2nd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_2nd"),
+                                    N_2nd_main_bottom_3rd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_3rd"),
+                                    N_stirrup = getNodeAttributeInt(children[n], "N_stirrup"),
+                                    pitch_stirrup = this.getNodeAttributeDouble(children[n], "pitch_stirrup"),
+                                    N_web = getNodeAttributeInt(children[n], "N_web"),
+                                    N_bar_spacing = getNodeAttributeInt(children[n], "N_bar_spacing"),
+                                    pitch_bar_spacing = this.getNodeAttributeDouble(children[n], "pitch_bar_spacing")
                                 };
                             }
                             else if (isStartEnd)
                             {
                                 // Mapping for the two-slot StartEnd array: START goes to 0 and END
                                 // goes to 1. Other values reuse the previous index.
-                                posText = bp(children[n], "pos");
+                                posText = getNodeAttributeString(children[n], "pos");
                                 if (posText == "START")
                                 {
                                     index = 0;
@@ -611,42 +611,42 @@ public partial class STBclass20
                                 beam.StbSecBarArrangementBeam_RC.StbSecBarBeam_RC_StartEnd[index] = new StbModelClass.StbSectionsClass.StbSecBeam_RC.StbSecBarArrangementBeam_RCClass.StbSecBarBeam_RC_StartEndClass
                                 {
                                     pos = posText,
-                                    pos_name = bp(children[n], "pos_name"),
-                                    D_main = bp(children[n], "D_main"),
-                                    D_2nd_main = bp(children[n], "D_2nd_main"),
-                                    D_stirrup = bp(children[n], "D_stirrup"),
-                                    D_web = bp(children[n], "D_web"),
-                                    D_bar_spacing = bp(children[n], "D_bar_spacing"),
-                                    strength_main = bp(children[n], "strength_main"),
-                                    strength_2nd_main = bp(children[n], "strength_2nd_main"),
-                                    strength_stirrup = bp(children[n], "strength_stirrup"),
-                                    strength_web = bp(children[n], "strength_web"),
-                                    strength_bar_spacing = bp(children[n], "strength_bar_spacing"),
-                                    N_main_top_1st = bo(children[n], "N_main_top_1st"),
-                                    N_main_top_2nd = bo(children[n], "N_main_top_2nd"),
-                                    N_main_top_3rd = bo(children[n], "N_main_top_3rd"),
-                                    N_main_bottom_1st = bo(children[n], "N_main_bottom_1st"),
-                                    N_main_bottom_2nd = bo(children[n], "N_main_bottom_2nd"),
-                                    N_main_bottom_3rd = bo(children[n], "N_main_bottom_3rd"),
-                                    N_2nd_main_top_1st = bo(children[n], "N_2nd_main_top_1st"),
-                                    N_2nd_main_top_2nd = bo(children[n], "N_2nd_main_top_2nd"),
-                                    N_2nd_main_top_3rd = bo(children[n], "N_2nd_main_top_3rd"),
-                                    N_2nd_main_bottom_1st = bo(children[n], "N_2nd_main_bottom_1st"),
-                                    N_2nd_main_bottom_2nd = bo(children[n], "N_2nd_main_bottom_2nd"),
-                                    N_2nd_main_bottom_3rd = bo(children[n], "N_2nd_main_bottom_3rd"),
-                                    N_stirrup = bo(children[n], "N_stirrup"),
-                                    pitch_stirrup = this.bb(children[n], "pitch_stirrup"),
-                                    N_web = bo(children[n], "N_web"),
-                                    N_bar_spacing = bo(children[n], "N_bar_spacing"),
-                                    pitch_bar_spacing = this.bb(children[n], "pitch_bar_spacing")
+                                    pos_name = getNodeAttributeString(children[n], "pos_name"),
+                                    D_main = getNodeAttributeString(children[n], "D_main"),
+                                    D_2nd_main = getNodeAttributeString(children[n], "D_2nd_main"),
+                                    D_stirrup = getNodeAttributeString(children[n], "D_stirrup"),
+                                    D_web = getNodeAttributeString(children[n], "D_web"),
+                                    D_bar_spacing = getNodeAttributeString(children[n], "D_bar_spacing"),
+                                    strength_main = getNodeAttributeString(children[n], "strength_main"),
+                                    strength_2nd_main = getNodeAttributeString(children[n], "strength_2nd_main"),
+                                    strength_stirrup = getNodeAttributeString(children[n], "strength_stirrup"),
+                                    strength_web = getNodeAttributeString(children[n], "strength_web"),
+                                    strength_bar_spacing = getNodeAttributeString(children[n], "strength_bar_spacing"),
+                                    N_main_top_1st = getNodeAttributeInt(children[n], "N_main_top_1st"),
+                                    N_main_top_2nd = getNodeAttributeInt(children[n], "N_main_top_2nd"),
+                                    N_main_top_3rd = getNodeAttributeInt(children[n], "N_main_top_3rd"),
+                                    N_main_bottom_1st = getNodeAttributeInt(children[n], "N_main_bottom_1st"),
+                                    N_main_bottom_2nd = getNodeAttributeInt(children[n], "N_main_bottom_2nd"),
+                                    N_main_bottom_3rd = getNodeAttributeInt(children[n], "N_main_bottom_3rd"),
+                                    N_2nd_main_top_1st = getNodeAttributeInt(children[n], "N_2nd_main_top_1st"),
+                                    N_2nd_main_top_2nd = getNodeAttributeInt(children[n], "N_2nd_main_top_2nd"),
+                                    N_2nd_main_top_3rd = getNodeAttributeInt(children[n], "N_2nd_main_top_3rd"),
+                                    N_2nd_main_bottom_1st = getNodeAttributeInt(children[n], "N_2nd_main_bottom_1st"),
+                                    N_2nd_main_bottom_2nd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_2nd"),
+                                    N_2nd_main_bottom_3rd = getNodeAttributeInt(children[n], "N_2nd_main_bottom_3rd"),
+                                    N_stirrup = getNodeAttributeInt(children[n], "N_stirrup"),
+                                    pitch_stirrup = this.getNodeAttributeDouble(children[n], "pitch_stirrup"),
+                                    N_web = getNodeAttributeInt(children[n], "N_web"),
+                                    N_bar_spacing = getNodeAttributeInt(children[n], "N_bar_spacing"),
+                                    pitch_bar_spacing = this.getNodeAttributeDouble(children[n], "pitch_bar_spacing")
                                 };
                             }
                             else if (isXReinforced)
                             {
                                 // An XReinforced layout holds only the top and bottom main-bar
                                 // counts.
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeamXReinforced.N_main_top = bo(children[n], "N_main_top");
-                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeamXReinforced.N_main_bottom = bo(children[n], "N_main_bottom");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeamXReinforced.N_main_top = getNodeAttributeInt(children[n], "N_main_top");
+                                beam.StbSecBarArrangementBeam_RC.StbSecBarBeamXReinforced.N_main_bottom = getNodeAttributeInt(children[n], "N_main_bottom");
                             }
                         }
                     }
@@ -720,7 +720,7 @@ public partial class STBclass20
                     {
                         // The warning names the section label and the attribute as written in the
                         // file, in brackets.
-                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].Attributes[a].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].Attributes[a].Name + "]");
                     }
                 }
 
@@ -742,7 +742,7 @@ public partial class STBclass20
 
                     if (unknown)
                     {
-                        bc(aq + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].Name + "]");
+                        add_Unknown(elmName + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].Name + "]");
                     }
 
                     // Only a recognised figure element has its own children and attributes
@@ -770,7 +770,7 @@ public partial class STBclass20
 
                             if (unknown)
                             {
-                                bc(aq + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Name + "]");
+                                add_Unknown(elmName + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Name + "]");
                             }
 
                             // A straight shape accepts only width and depth and has no pos, unlike
@@ -792,7 +792,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -819,7 +819,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -846,7 +846,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -917,7 +917,7 @@ public partial class STBclass20
 
                             if (unknown)
                             {
-                                bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].Attributes[a].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].Attributes[a].Name + "]");
                             }
                         }
 
@@ -946,7 +946,7 @@ public partial class STBclass20
 
                             if (unknown)
                             {
-                                bc(aq + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Name + "]");
+                                add_Unknown(elmName + "に認識できない子要素があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Name + "]");
                             }
 
                             // Same accepts the full set of bar fields except pos and pos_name,
@@ -1093,7 +1093,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -1252,7 +1252,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -1409,7 +1409,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -1433,7 +1433,7 @@ public partial class STBclass20
 
                                     if (unknown)
                                     {
-                                        bc(aq + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + beamNodes[i].ChildNodes[c].ChildNodes[g].Attributes[a].Name + "]");
                                     }
                                 }
                             }
@@ -1444,7 +1444,7 @@ public partial class STBclass20
 
             // Final 100% report. It is reached only when at least one node was found, after the
             // validation warnings have been issued.
-            this.bb(aq + " 読み込み", 100);
+            this.pGauge(elmName + " 読み込み", 100);
         }
     }
 }

@@ -11,9 +11,9 @@ public partial class STBclass20
     {
         // This label starts every progress and warning message raised while reading beams, so the
         // messages show which list they came from.
-        aq = "S梁断面(StbSecBeam_S)";
+        elmName = "S梁断面(StbSecBeam_S)";
 
-        _ShowProgress(aq + " 読み込み", 0);
+        _ShowProgress(elmName + " 読み込み", 0);
 
         XmlNodeList xmlList = getElementsByTagName(xmlDoc, "StbSecBeam_S");
 
@@ -33,7 +33,7 @@ public partial class STBclass20
                 // Progress is computed after each section and truncated to an integer. With 3
                 // sections the values are 33, 66 and then 100, because 1/3·100 = 33.3 and 2/3·100
                 // = 66.6.
-                _ShowProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)(xmlList.Count) * 100));
+                _ShowProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)(xmlList.Count) * 100));
                 StbModelClass.StbSectionsClass.StbSecBeam_S buf = new StbModelClass.StbSectionsClass.StbSecBeam_S
                 {
                     id = funcGetInt(xmlList[i], "id"),
@@ -338,14 +338,14 @@ public partial class STBclass20
                     if (String.Compare(xmlList[i].Attributes[j].Name, "kind_beam", true) == 0) { Flg = false; }
                     if (String.Compare(xmlList[i].Attributes[j].Name, "isCanti", true) == 0) { Flg = false; }
                     if (String.Compare(xmlList[i].Attributes[j].Name, "isOutin", true) == 0) { Flg = false; }
-                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].Attributes[j].Name + "]"); }
+                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].Attributes[j].Name + "]"); }
                 }
 
                 for (int j = 0; j < xmlList[i].ChildNodes.Count; j++)
                 {
                     bool Flg = true;
                     if (String.Compare(xmlList[i].ChildNodes[j].Name, "StbSecSteelFigureBeam_S", true) == 0) { Flg = false; }
-                    if (Flg) { funcShowInfo(aq + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].Name + "]"); }
+                    if (Flg) { funcShowInfo(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].Name + "]"); }
                     // Only the figure element is inspected further. Other children have already
                     // been reported and are not read.
                     if (String.Compare(xmlList[i].ChildNodes[j].Name, "StbSecSteelFigureBeam_S", true) == 0)
@@ -357,7 +357,7 @@ public partial class STBclass20
                             // into the model above.
                             if (String.Compare(xmlList[i].ChildNodes[j].Attributes[k].Name, "joint_id_start", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].Attributes[k].Name, "joint_id_end", true) == 0) { Flg = false; }
-                            if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].Attributes[k].Name + "]"); }
+                            if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].Attributes[k].Name + "]"); }
                         }
                         for (int k = 0; k < xmlList[i].ChildNodes[j].ChildNodes.Count; k++)
                         {
@@ -367,7 +367,7 @@ public partial class STBclass20
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Haunch", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Joint", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_FiveTypes", true) == 0) { Flg = false; }
-                            if (Flg) { funcShowInfo(aq + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Name + "]"); }
+                            if (Flg) { funcShowInfo(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Name + "]"); }
                             
                             // Each position element type has its own list of accepted attributes.
                             // Straight has no pos or pos_name, while the other four types share
@@ -380,7 +380,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Taper", true) == 0)
@@ -393,7 +393,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Joint", true) == 0)
@@ -406,7 +406,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Haunch", true) == 0)
@@ -419,7 +419,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_FiveTypes", true) == 0)
@@ -432,7 +432,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(aq + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                         }
@@ -441,7 +441,7 @@ public partial class STBclass20
             }
             // The final call makes sure the bar ends at 100 even if rounding in the loop stopped
             // short.
-            _ShowProgress(aq + " 読み込み", 100);
+            _ShowProgress(elmName + " 読み込み", 100);
         }
     }
 

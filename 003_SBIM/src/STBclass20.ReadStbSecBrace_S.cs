@@ -7,8 +7,8 @@ public partial class STBclass20
     private void StbSecBrace_Read(XmlDocument xmlDocument)
     {
         // The label goes before every progress and error message of this section.
-        aq = "Sブレース断面(StbSecBrace_S)";
-        ProgressBarStep(aq + " 読み込み", 0);
+        elmName = "Sブレース断面(StbSecBrace_S)";
+        ProgressBarStep(elmName + " 読み込み", 0);
 
         // With no matching elements nothing is read or reported, and the final 100% step is not
         // sent either.
@@ -22,7 +22,7 @@ public partial class STBclass20
             {
                 // Progress runs 1..100 by element count. With 4 elements it reports 25, 50, 75,
                 // then 100 on the last one.
-                ProgressBarStep(aq + " 読み込み", (int)((double)(ii + 1) / xmlNodeList.Count * 100));
+                ProgressBarStep(elmName + " 読み込み", (int)((double)(ii + 1) / xmlNodeList.Count * 100));
 
                 StbModelClass.StbSectionsClass.StbSecBrace_S stbSecBrace_S = new StbModelClass.StbSectionsClass.StbSecBrace_S()
                 {
@@ -194,7 +194,7 @@ public partial class STBclass20
                     if (String.Compare(xmlNodeList[ii].Attributes[jj].Name, "name", true) == 0) bl = false;
                     if (String.Compare(xmlNodeList[ii].Attributes[jj].Name, "floor", true) == 0) bl = false;
                     if (String.Compare(xmlNodeList[ii].Attributes[jj].Name, "kind_brace", true) == 0) bl = false;
-                    if (bl) AddError(aq + "に認識できない属性があります。[" + xmlNodeList[ii].Attributes[jj].Name + "]");
+                    if (bl) AddError(elmName + "に認識できない属性があります。[" + xmlNodeList[ii].Attributes[jj].Name + "]");
                 }
                 // Every unknown child of the section is reported. Only figure children are checked
                 // further.
@@ -202,7 +202,7 @@ public partial class STBclass20
                 {
                     bool bl = true;
                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].Name, "StbSecSteelFigureBrace_S", true) == 0) bl = false;
-                    if (bl) AddError(aq + "に認識できない子要素があります。[" + xmlNodeList[ii].ChildNodes[jj].Name + "]");
+                    if (bl) AddError(elmName + "に認識できない子要素があります。[" + xmlNodeList[ii].ChildNodes[jj].Name + "]");
                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].Name, "StbSecSteelFigureBrace_S", true) == 0)
                     {
                         // The children of each figure are checked by their own names here, not by
@@ -213,7 +213,7 @@ public partial class STBclass20
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_Same", true) == 0) bl = false;
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_NotSame", true) == 0) bl = false;
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_ThreeTypes", true) == 0) bl = false;
-                            if (bl) AddError(aq + "に認識できない子要素があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name + "]");
+                            if (bl) AddError(elmName + "に認識できない子要素があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name + "]");
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_Same", true) == 0)
                             {
                                 // A Same child takes no "pos", so a "pos" attribute on it is
@@ -224,7 +224,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "shape", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_main", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_web", true) == 0) bl = false;
-                                    if (bl) AddError(aq + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
+                                    if (bl) AddError(elmName + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
                                 }
                             }
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_NotSame", true) == 0)
@@ -236,7 +236,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "shape", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_main", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_web", true) == 0) bl = false;
-                                    if (bl) AddError(aq + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
+                                    if (bl) AddError(elmName + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
                                 }
                             }
                             if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Name, "StbSecSteelBrace_S_ThreeTypes", true) == 0)
@@ -248,7 +248,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "shape", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_main", true) == 0) bl = false;
                                     if (String.Compare(xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name, "strength_web", true) == 0) bl = false;
-                                    if (bl) AddError(aq + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
+                                    if (bl) AddError(elmName + "に認識できない属性があります。[" + xmlNodeList[ii].ChildNodes[jj].ChildNodes[kk].Attributes[ll].Name + "]");
                                 }
                             }
                         }
@@ -257,7 +257,7 @@ public partial class STBclass20
             }
 
             // Sets the bar to 100% once every section has been read and checked.
-            ProgressBarStep(aq + " 読み込み", 100);
+            ProgressBarStep(elmName + " 読み込み", 100);
         }
     }
 }

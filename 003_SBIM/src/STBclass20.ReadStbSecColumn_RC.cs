@@ -21,12 +21,12 @@ public partial class STBclass20
         {
             // 柱(RC) ------------------------------
 
-            aq = "RC柱断面(StbSecColumn_RC)";
-            bb(aq + " 読み込み", 0);
+            elmName = "RC柱断面(StbSecColumn_RC)";
+            pGauge(elmName + " 読み込み", 0);
 
             // StbSecColumn_RC
             System.Xml.XmlNodeList nodes;
-            nodes = bb(xmlDoc, "StbSecColumn_RC");
+            nodes = getElementsByTagName(xmlDoc, "StbSecColumn_RC");
 
             // With no StbSecColumn_RC elements, nothing below runs: the list stays as it was and
             // the closing 100% step is not sent.
@@ -45,18 +45,18 @@ public partial class STBclass20
                 {
                     // Percent of elements done, cut down to a whole number. With 3 elements the
                     // steps are 33, 66 and 100, because (int)(1/3.0*100) is 33.
-                    bb(aq + " 読み込み", (int)((i + 1) / (double)nodes.Count * 100));
+                    pGauge(elmName + " 読み込み", (int)((i + 1) / (double)nodes.Count * 100));
 
                     // add
                     var item = new StbModelClass.StbSectionsClass.StbSecColumn_RC();
                     // The id is read through a different helper from the text attributes beside
                     // it, so it is kept as a separate kind of value.
-                    item.id = bo(nodes[i], "id");
-                    item.guid = bp(nodes[i], "guid");
-                    item.name = bp(nodes[i], "name");
-                    item.floor = bp(nodes[i], "floor");
-                    item.kind_column = bp(nodes[i], "kind_column");
-                    item.strength_concrete = bp(nodes[i], "strength_concrete");
+                    item.id = getNodeAttributeInt(nodes[i], "id");
+                    item.guid = getNodeAttributeString(nodes[i], "guid");
+                    item.name = getNodeAttributeString(nodes[i], "name");
+                    item.floor = getNodeAttributeString(nodes[i], "floor");
+                    item.kind_column = getNodeAttributeString(nodes[i], "kind_column");
+                    item.strength_concrete = getNodeAttributeString(nodes[i], "strength_concrete");
 
                     // 子タグの存在を確認
                     for (int j = 0; j < nodes[i].ChildNodes.Count; j++)
@@ -169,16 +169,16 @@ public partial class STBclass20
                                 {
                                     item.StbSecFigureColumn_RC.StbSecColumn_RC_Rect = new StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureColumn_RCClass.StbSecColumn_RC_RectClass();
 
-                                    // Width attributes are read through bb, the same helper used
+                                    // Width attributes are read through getNodeAttributeDouble, the same helper used
                                     // for the bar-arrangement measurements.
-                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Rect.width_X = bb(childNodes[q], "width_X");
-                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Rect.width_Y = bb(childNodes[q], "width_Y");
+                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Rect.width_X = getNodeAttributeDouble(childNodes[q], "width_X");
+                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Rect.width_Y = getNodeAttributeDouble(childNodes[q], "width_Y");
                                 }
                                 else if (kStbSecColumn_RC_Circle)
                                 {
                                     item.StbSecFigureColumn_RC.StbSecColumn_RC_Circle = new StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureColumn_RCClass.StbSecColumn_RC_CircleClass();
 
-                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Circle.D = bb(childNodes[q], "D");
+                                    item.StbSecFigureColumn_RC.StbSecColumn_RC_Circle.D = getNodeAttributeDouble(childNodes[q], "D");
                                 }
                             }
                         }
@@ -190,24 +190,24 @@ public partial class STBclass20
                             childNodes = nodes[i].ChildNodes[j].ChildNodes;
 
                             // StbSecBarArrangementColumn_RC
-                            item.StbSecBarArrangementColumn_RC.center_end_X = bb(nodes[i].ChildNodes[j], "center_end_X");
-                            item.StbSecBarArrangementColumn_RC.center_end_Y = bb(nodes[i].ChildNodes[j], "center_end_Y");
-                            item.StbSecBarArrangementColumn_RC.center_interval = bb(nodes[i].ChildNodes[j], "center_interval");
-                            item.StbSecBarArrangementColumn_RC.center_start_X = bb(nodes[i].ChildNodes[j], "center_start_X");
-                            item.StbSecBarArrangementColumn_RC.center_start_Y = bb(nodes[i].ChildNodes[j], "center_start_Y");
-                            item.StbSecBarArrangementColumn_RC.depth_cover_end_X = bb(nodes[i].ChildNodes[j], "depth_cover_end_X");
-                            item.StbSecBarArrangementColumn_RC.depth_cover_end_Y = bb(nodes[i].ChildNodes[j], "depth_cover_end_Y");
-                            item.StbSecBarArrangementColumn_RC.depth_cover_start_X = bb(nodes[i].ChildNodes[j], "depth_cover_start_X");
-                            item.StbSecBarArrangementColumn_RC.depth_cover_start_Y = bb(nodes[i].ChildNodes[j], "depth_cover_start_Y");
-                            item.StbSecBarArrangementColumn_RC.interval = bb(nodes[i].ChildNodes[j], "interval");
+                            item.StbSecBarArrangementColumn_RC.center_end_X = getNodeAttributeDouble(nodes[i].ChildNodes[j], "center_end_X");
+                            item.StbSecBarArrangementColumn_RC.center_end_Y = getNodeAttributeDouble(nodes[i].ChildNodes[j], "center_end_Y");
+                            item.StbSecBarArrangementColumn_RC.center_interval = getNodeAttributeDouble(nodes[i].ChildNodes[j], "center_interval");
+                            item.StbSecBarArrangementColumn_RC.center_start_X = getNodeAttributeDouble(nodes[i].ChildNodes[j], "center_start_X");
+                            item.StbSecBarArrangementColumn_RC.center_start_Y = getNodeAttributeDouble(nodes[i].ChildNodes[j], "center_start_Y");
+                            item.StbSecBarArrangementColumn_RC.depth_cover_end_X = getNodeAttributeDouble(nodes[i].ChildNodes[j], "depth_cover_end_X");
+                            item.StbSecBarArrangementColumn_RC.depth_cover_end_Y = getNodeAttributeDouble(nodes[i].ChildNodes[j], "depth_cover_end_Y");
+                            item.StbSecBarArrangementColumn_RC.depth_cover_start_X = getNodeAttributeDouble(nodes[i].ChildNodes[j], "depth_cover_start_X");
+                            item.StbSecBarArrangementColumn_RC.depth_cover_start_Y = getNodeAttributeDouble(nodes[i].ChildNodes[j], "depth_cover_start_Y");
+                            item.StbSecBarArrangementColumn_RC.interval = getNodeAttributeDouble(nodes[i].ChildNodes[j], "interval");
 
-                            item.StbSecBarArrangementColumn_RC.isSpiral = bb(nodes[i].ChildNodes[j], "center_end_X", false);
-                            item.StbSecBarArrangementColumn_RC.kind_corner = bp(nodes[i].ChildNodes[j], "center_end_X");
+                            item.StbSecBarArrangementColumn_RC.isSpiral = getNodeAttributeBoolean(nodes[i].ChildNodes[j], "center_end_X", false);
+                            item.StbSecBarArrangementColumn_RC.kind_corner = getNodeAttributeString(nodes[i].ChildNodes[j], "center_end_X");
                             // isSpiral and kind_corner are each set twice here. The last
                             // assignment is the value kept, and it reads the attribute of the same
                             // name.
-                            item.StbSecBarArrangementColumn_RC.isSpiral = bb(nodes[i].ChildNodes[j], "isSpiral", false);
-                            item.StbSecBarArrangementColumn_RC.kind_corner = bp(nodes[i].ChildNodes[j], "kind_corner");
+                            item.StbSecBarArrangementColumn_RC.isSpiral = getNodeAttributeBoolean(nodes[i].ChildNodes[j], "isSpiral", false);
+                            item.StbSecBarArrangementColumn_RC.kind_corner = getNodeAttributeString(nodes[i].ChildNodes[j], "kind_corner");
 
                             // StbSecBarArrangementColumn_RCの子要素
                             for (int q = 0; q < childNodes.Count; q++)
@@ -353,35 +353,35 @@ public partial class STBclass20
                                 // overwrites the fields of the first.
                                 if (kStbSecBarColumn_RC_RectSame)
                                 {
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_main = bp(childNodes[q], "D_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_2nd_main = bp(childNodes[q], "D_2nd_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_axial = bp(childNodes[q], "D_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_band = bp(childNodes[q], "D_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_bar_spacing = bp(childNodes[q], "D_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_main = bp(childNodes[q], "strength_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_2nd_main = bp(childNodes[q], "strength_2nd_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_axial = bp(childNodes[q], "strength_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_band = bp(childNodes[q], "strength_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_bar_spacing = bp(childNodes[q], "strength_bar_spacing");
-                                    // Counts and pitches are read through bo and bb, while
-                                    // diameters and strengths go through bp. The field types
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_main = getNodeAttributeString(childNodes[q], "D_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_2nd_main = getNodeAttributeString(childNodes[q], "D_2nd_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_axial = getNodeAttributeString(childNodes[q], "D_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_band = getNodeAttributeString(childNodes[q], "D_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.D_bar_spacing = getNodeAttributeString(childNodes[q], "D_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_main = getNodeAttributeString(childNodes[q], "strength_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_2nd_main = getNodeAttributeString(childNodes[q], "strength_2nd_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_axial = getNodeAttributeString(childNodes[q], "strength_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_band = getNodeAttributeString(childNodes[q], "strength_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.strength_bar_spacing = getNodeAttributeString(childNodes[q], "strength_bar_spacing");
+                                    // Counts and pitches are read through getNodeAttributeInt and getNodeAttributeDouble, while
+                                    // diameters and strengths go through getNodeAttributeString. The field types
                                     // follow that split.
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_X_1st = bo(childNodes[q], "N_main_X_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_X_2nd = bo(childNodes[q], "N_main_X_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_Y_1st = bo(childNodes[q], "N_main_Y_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_Y_2nd = bo(childNodes[q], "N_main_Y_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_X_1st = bo(childNodes[q], "N_2nd_main_X_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_X_2nd = bo(childNodes[q], "N_2nd_main_X_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_Y_1st = bo(childNodes[q], "N_2nd_main_Y_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_Y_2nd = bo(childNodes[q], "N_2nd_main_Y_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_total = bo(childNodes[q], "N_main_total");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_axial = bo(childNodes[q], "N_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.pitch_band = bb(childNodes[q], "pitch_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_band_direction_X = bo(childNodes[q], "N_band_direction_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_band_direction_Y = bo(childNodes[q], "N_band_direction_Y");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.pitch_bar_spacing = bb(childNodes[q], "pitch_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_bar_spacing_X = bo(childNodes[q], "N_bar_spacing_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_bar_spacing_Y = bo(childNodes[q], "N_bar_spacing_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_X_1st = getNodeAttributeInt(childNodes[q], "N_main_X_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_X_2nd = getNodeAttributeInt(childNodes[q], "N_main_X_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_Y_1st = getNodeAttributeInt(childNodes[q], "N_main_Y_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_Y_2nd = getNodeAttributeInt(childNodes[q], "N_main_Y_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_X_1st = getNodeAttributeInt(childNodes[q], "N_2nd_main_X_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_X_2nd = getNodeAttributeInt(childNodes[q], "N_2nd_main_X_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_Y_1st = getNodeAttributeInt(childNodes[q], "N_2nd_main_Y_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_2nd_main_Y_2nd = getNodeAttributeInt(childNodes[q], "N_2nd_main_Y_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_main_total = getNodeAttributeInt(childNodes[q], "N_main_total");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_axial = getNodeAttributeInt(childNodes[q], "N_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.pitch_band = getNodeAttributeDouble(childNodes[q], "pitch_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_band_direction_X = getNodeAttributeInt(childNodes[q], "N_band_direction_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_band_direction_Y = getNodeAttributeInt(childNodes[q], "N_band_direction_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.pitch_bar_spacing = getNodeAttributeDouble(childNodes[q], "pitch_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_bar_spacing_X = getNodeAttributeInt(childNodes[q], "N_bar_spacing_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectSame.N_bar_spacing_Y = getNodeAttributeInt(childNodes[q], "N_bar_spacing_Y");
                                 }
                                 else if (kStbSecBarColumn_RC_RectNotSame)
                                 {
@@ -389,7 +389,7 @@ public partial class STBclass20
                                     // anything else goes to slot 1, including a missing or empty
                                     // pos, or "TOP". With two children for the same slot, the
                                     // later one replaces the earlier.
-                                    r_pos = bp(childNodes[q], "pos");
+                                    r_pos = getNodeAttributeString(childNodes[q], "pos");
                                     r_id = 1;
                                     if (r_pos == "BASE") r_id = 0;
                                     if (r_pos == "BOTTOM") r_id = 0;
@@ -407,58 +407,58 @@ public partial class STBclass20
                                     // The raw pos text is kept as written, even when the
                                     // case-insensitive match changed the slot.
                                     item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].pos = r_pos;
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_main = bp(childNodes[q], "D_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_2nd_main = bp(childNodes[q], "D_2nd_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_axial = bp(childNodes[q], "D_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_band = bp(childNodes[q], "D_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_bar_spacing = bp(childNodes[q], "D_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_main = bp(childNodes[q], "strength_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_2nd_main = bp(childNodes[q], "strength_2nd_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_axial = bp(childNodes[q], "strength_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_band = bp(childNodes[q], "strength_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_bar_spacing = bp(childNodes[q], "strength_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_X_1st = bo(childNodes[q], "N_main_X_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_X_2nd = bo(childNodes[q], "N_main_X_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_Y_1st = bo(childNodes[q], "N_main_Y_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_Y_2nd = bo(childNodes[q], "N_main_Y_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_X_1st = bo(childNodes[q], "N_2nd_main_X_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_X_2nd = bo(childNodes[q], "N_2nd_main_X_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_Y_1st = bo(childNodes[q], "N_2nd_main_Y_1st");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_Y_2nd = bo(childNodes[q], "N_2nd_main_Y_2nd");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_total = bo(childNodes[q], "N_main_total");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_axial = bo(childNodes[q], "N_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].pitch_band = bb(childNodes[q], "pitch_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_band_direction_X = bo(childNodes[q], "N_band_direction_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_band_direction_Y = bo(childNodes[q], "N_band_direction_Y");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].pitch_bar_spacing = bb(childNodes[q], "pitch_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_bar_spacing_X = bo(childNodes[q], "N_bar_spacing_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_bar_spacing_Y = bo(childNodes[q], "N_bar_spacing_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_main = getNodeAttributeString(childNodes[q], "D_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_2nd_main = getNodeAttributeString(childNodes[q], "D_2nd_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_axial = getNodeAttributeString(childNodes[q], "D_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_band = getNodeAttributeString(childNodes[q], "D_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].D_bar_spacing = getNodeAttributeString(childNodes[q], "D_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_main = getNodeAttributeString(childNodes[q], "strength_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_2nd_main = getNodeAttributeString(childNodes[q], "strength_2nd_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_axial = getNodeAttributeString(childNodes[q], "strength_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_band = getNodeAttributeString(childNodes[q], "strength_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].strength_bar_spacing = getNodeAttributeString(childNodes[q], "strength_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_X_1st = getNodeAttributeInt(childNodes[q], "N_main_X_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_X_2nd = getNodeAttributeInt(childNodes[q], "N_main_X_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_Y_1st = getNodeAttributeInt(childNodes[q], "N_main_Y_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_Y_2nd = getNodeAttributeInt(childNodes[q], "N_main_Y_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_X_1st = getNodeAttributeInt(childNodes[q], "N_2nd_main_X_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_X_2nd = getNodeAttributeInt(childNodes[q], "N_2nd_main_X_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_Y_1st = getNodeAttributeInt(childNodes[q], "N_2nd_main_Y_1st");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_2nd_main_Y_2nd = getNodeAttributeInt(childNodes[q], "N_2nd_main_Y_2nd");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_main_total = getNodeAttributeInt(childNodes[q], "N_main_total");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_axial = getNodeAttributeInt(childNodes[q], "N_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].pitch_band = getNodeAttributeDouble(childNodes[q], "pitch_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_band_direction_X = getNodeAttributeInt(childNodes[q], "N_band_direction_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_band_direction_Y = getNodeAttributeInt(childNodes[q], "N_band_direction_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].pitch_bar_spacing = getNodeAttributeDouble(childNodes[q], "pitch_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_bar_spacing_X = getNodeAttributeInt(childNodes[q], "N_bar_spacing_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_RectNotSame[r_id].N_bar_spacing_Y = getNodeAttributeInt(childNodes[q], "N_bar_spacing_Y");
                                 }
                                 else if (kStbSecBarColumn_RC_CircleSame)
                                 {
                                     // The circular layout has a single N_main and N_band, where
                                     // the rectangular one has per-direction and per-layer counts.
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_main = bp(childNodes[q], "D_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_axial = bp(childNodes[q], "D_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_band = bp(childNodes[q], "D_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_bar_spacing = bp(childNodes[q], "D_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_main = bp(childNodes[q], "strength_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_axial = bp(childNodes[q], "strength_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_band = bp(childNodes[q], "strength_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_bar_spacing = bp(childNodes[q], "strength_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_main = bo(childNodes[q], "N_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_axial = bo(childNodes[q], "N_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_band = bo(childNodes[q], "N_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.pitch_band = bb(childNodes[q], "pitch_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.pitch_bar_spacing = bb(childNodes[q], "pitch_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_bar_spacing_X = bo(childNodes[q], "N_bar_spacing_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_bar_spacing_Y = bo(childNodes[q], "N_bar_spacing_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_main = getNodeAttributeString(childNodes[q], "D_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_axial = getNodeAttributeString(childNodes[q], "D_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_band = getNodeAttributeString(childNodes[q], "D_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.D_bar_spacing = getNodeAttributeString(childNodes[q], "D_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_main = getNodeAttributeString(childNodes[q], "strength_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_axial = getNodeAttributeString(childNodes[q], "strength_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_band = getNodeAttributeString(childNodes[q], "strength_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.strength_bar_spacing = getNodeAttributeString(childNodes[q], "strength_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_main = getNodeAttributeInt(childNodes[q], "N_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_axial = getNodeAttributeInt(childNodes[q], "N_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_band = getNodeAttributeInt(childNodes[q], "N_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.pitch_band = getNodeAttributeDouble(childNodes[q], "pitch_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.pitch_bar_spacing = getNodeAttributeDouble(childNodes[q], "pitch_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_bar_spacing_X = getNodeAttributeInt(childNodes[q], "N_bar_spacing_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleSame.N_bar_spacing_Y = getNodeAttributeInt(childNodes[q], "N_bar_spacing_Y");
                                 }
                                 else if (kStbSecBarColumn_RC_CircleNotSame)
                                 {
                                     // Same slot rule as RectNotSame: "BASE" or "BOTTOM" goes to
                                     // slot 0, and every other value to slot 1.
-                                    r_pos = bp(childNodes[q], "pos");
+                                    r_pos = getNodeAttributeString(childNodes[q], "pos");
                                     r_id = 1;
                                     if (r_pos == "BASE") r_id = 0;
                                     if (r_pos == "BOTTOM") r_id = 0;
@@ -472,29 +472,29 @@ public partial class STBclass20
                                     // add
                                     item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id] = new StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecBarArrangementColumn_RCClass.StbSecBarColumn_RC_CircleNotSameClass();
                                     item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].pos = r_pos;
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_main = bp(childNodes[q], "D_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_axial = bp(childNodes[q], "D_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_band = bp(childNodes[q], "D_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_bar_spacing = bp(childNodes[q], "D_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_main = bp(childNodes[q], "strength_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_axial = bp(childNodes[q], "strength_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_band = bp(childNodes[q], "strength_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_bar_spacing = bp(childNodes[q], "strength_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_main = bo(childNodes[q], "N_main");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_axial = bo(childNodes[q], "N_axial");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_band = bo(childNodes[q], "N_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].pitch_band = bb(childNodes[q], "pitch_band");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].pitch_bar_spacing = bb(childNodes[q], "pitch_bar_spacing");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_bar_spacing_X = bo(childNodes[q], "N_bar_spacing_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_bar_spacing_Y = bo(childNodes[q], "N_bar_spacing_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_main = getNodeAttributeString(childNodes[q], "D_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_axial = getNodeAttributeString(childNodes[q], "D_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_band = getNodeAttributeString(childNodes[q], "D_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].D_bar_spacing = getNodeAttributeString(childNodes[q], "D_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_main = getNodeAttributeString(childNodes[q], "strength_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_axial = getNodeAttributeString(childNodes[q], "strength_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_band = getNodeAttributeString(childNodes[q], "strength_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].strength_bar_spacing = getNodeAttributeString(childNodes[q], "strength_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_main = getNodeAttributeInt(childNodes[q], "N_main");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_axial = getNodeAttributeInt(childNodes[q], "N_axial");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_band = getNodeAttributeInt(childNodes[q], "N_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].pitch_band = getNodeAttributeDouble(childNodes[q], "pitch_band");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].pitch_bar_spacing = getNodeAttributeDouble(childNodes[q], "pitch_bar_spacing");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_bar_spacing_X = getNodeAttributeInt(childNodes[q], "N_bar_spacing_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumn_RC_CircleNotSame[r_id].N_bar_spacing_Y = getNodeAttributeInt(childNodes[q], "N_bar_spacing_Y");
                                 }
                                 else if (kStbSecBarColumnXReinforced)
                                 {
                                     // The XReinforced layout carries only the three main-bar
                                     // counts.
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_X = bo(childNodes[q], "N_main_X");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_Y = bo(childNodes[q], "N_main_Y");
-                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_total = bo(childNodes[q], "N_main_total");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_X = getNodeAttributeInt(childNodes[q], "N_main_X");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_Y = getNodeAttributeInt(childNodes[q], "N_main_Y");
+                                    item.StbSecBarArrangementColumn_RC.StbSecBarColumnXReinforced.N_main_total = getNodeAttributeInt(childNodes[q], "N_main_total");
                                 }
                             }
                         }
@@ -526,7 +526,7 @@ public partial class STBclass20
 
                         if (unknown)
                         {
-                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].Attributes[k].Name + "]");
+                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].Attributes[k].Name + "]");
                         }
                     }
 
@@ -542,7 +542,7 @@ public partial class STBclass20
 
                         if (unknown)
                         {
-                            bc(aq + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].Name + "]");
+                            add_Unknown(elmName + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].Name + "]");
                         }
 
                         // The check goes into a child only when its name is known, so the children
@@ -558,7 +558,7 @@ public partial class STBclass20
 
                                 if (unknown)
                                 {
-                                    bc(aq + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Name + "]");
+                                    add_Unknown(elmName + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Name + "]");
                                 }
 
                                 // The Rect shape accepts only width_X and width_Y. Any other
@@ -574,7 +574,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -590,7 +590,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -620,7 +620,7 @@ public partial class STBclass20
 
                                 if (unknown)
                                 {
-                                    bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].Attributes[q].Name + "]");
+                                    add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].Attributes[q].Name + "]");
                                 }
                             }
 
@@ -638,7 +638,7 @@ public partial class STBclass20
 
                                 if (unknown)
                                 {
-                                    bc(aq + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Name + "]");
+                                    add_Unknown(elmName + "に認識できない子要素があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Name + "]");
                                 }
 
                                 // The rectangular Same list has all the fields read for RectSame,
@@ -678,7 +678,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -721,7 +721,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -752,7 +752,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -783,7 +783,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -801,7 +801,7 @@ public partial class STBclass20
 
                                         if (unknown)
                                         {
-                                            bc(aq + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
+                                            add_Unknown(elmName + "に認識できない属性があります。" + "[" + nodes[i].ChildNodes[k].ChildNodes[l].Attributes[q].Name + "]");
                                         }
                                     }
                                 }
@@ -812,7 +812,7 @@ public partial class STBclass20
 
                 // The final 100% is sent after the warning sweep, so it shows only when both
                 // passes have finished for all elements.
-                bb(aq + " 読み込み", 100);
+                pGauge(elmName + " 読み込み", 100);
             }
         }
 

@@ -17,8 +17,8 @@ public partial class STBclass20
     {
         // The label goes in front of every progress message and warning, so the user can see which
         // section the message is about.
-        aq = "S柱断面(StbSecColumn_S)";
-        this.SetProgress(aq + " 読み込み", 0);
+        elmName = "S柱断面(StbSecColumn_S)";
+        this.SetProgress(elmName + " 読み込み", 0);
 
         XmlNodeList stblist = this.GetChildNodes(xmldocument, "StbSecColumn_S");
         #region 親要素
@@ -38,16 +38,16 @@ public partial class STBclass20
             {
                 // Progress is the share of entries started so far. For example, the 3rd of 4
                 // entries gives (2+1)/4*100 = 75, and the last entry always gives 100.
-                this.SetProgress(aq + " 読み込み", (int)((double)(i + 1) / (double)stblist.Count * 100));
+                this.SetProgress(elmName + " 読み込み", (int)((double)(i + 1) / (double)stblist.Count * 100));
 
                 //親必須属性
                 StbModelClass.StbSectionsClass.StbSecColumn_S StbSecColumn_S = new StbModelClass.StbSectionsClass.StbSecColumn_S()
                 {
-                id = CTI(stblist[i], "id")
-                ,guid = CTS(stblist[i], "guid")
-                ,name = CTS(stblist[i], "name")
-                ,floor = CTS(stblist[i], "floor")
-                ,kind_column = CTS(stblist[i], "kind_column")
+                id = getNodeAttributeInt(stblist[i], "id")
+                ,guid = getNodeAttributeString(stblist[i], "guid")
+                ,name = getNodeAttributeString(stblist[i], "name")
+                ,floor = getNodeAttributeString(stblist[i], "floor")
+                ,kind_column = getNodeAttributeString(stblist[i], "kind_column")
                 ,isReferenceDirection = this.GetBool(stblist[i], "isReferenceDirection", true)
                 };
 
@@ -123,9 +123,9 @@ public partial class STBclass20
                         stbnode = stblist[i].ChildNodes[i2];
                         StbSecColumn_S.StbSecSteelFigureColumn_S = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass()
                         {
-                            base_type = CTS(stbnode, "base_type")
-                            ,joint_id_top = CTI(stbnode, "joint_id_top")
-                            ,joint_id_bottom = CTI(stbnode, "joint_id_bottom")
+                            base_type = getNodeAttributeString(stbnode, "base_type")
+                            ,joint_id_top = getNodeAttributeInt(stbnode, "joint_id_top")
+                            ,joint_id_bottom = getNodeAttributeInt(stbnode, "joint_id_bottom")
                         };
                         
                         int pos2;
@@ -158,7 +158,7 @@ public partial class STBclass20
                         // only the last child's values remain.
                         for (i3 = 0; i3 < stbnodelist.Count; i3++)
                         {
-                             if (StbSecSteelColumn_S_Same == true) { StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_Same = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_SameClass() { shape = CTS(stbnodelist[i3], "shape"), strength_main = CTS(stbnodelist[i3], "strength_main"), strength_web = CTS(stbnodelist[i3], "strength_web"), }; }
+                             if (StbSecSteelColumn_S_Same == true) { StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_Same = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_SameClass() { shape = getNodeAttributeString(stbnodelist[i3], "shape"), strength_main = getNodeAttributeString(stbnodelist[i3], "strength_main"), strength_web = getNodeAttributeString(stbnodelist[i3], "strength_web"), }; }
                              else if (StbSecSteelColumn_S_NotSame == true)
                              {
                                 // The array has two slots, which are created once per figure. Slot
@@ -169,7 +169,7 @@ public partial class STBclass20
                                 // in slot 1. If two children map to the same slot, the later one
                                 // replaces the earlier one. The raw pos string is stored as it was
                                 // read.
-                                stbstring = CTS(stbnodelist[i3], "pos"); pos2 = 1;
+                                stbstring = getNodeAttributeString(stbnodelist[i3], "pos"); pos2 = 1;
                                 if (stbstring == "BASE") { pos2 = 0; }
                                 if (stbstring == "BOTTOM") { pos2 = 0; }
                                 // When ReadUpLow is false, pos is also matched in any letter case.
@@ -179,7 +179,7 @@ public partial class STBclass20
                                      if (stbstring.ToUpper() == "BASE") { pos2 = 0; }
                                      if (stbstring.ToUpper() == "BOTTOM") { pos2 = 0; }
                                 }
-                                StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_NotSame[pos2] = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_NotSameClass() { pos = stbstring, shape = CTS(stbnodelist[i3], "shape"), strength_main = CTS(stbnodelist[i3], "strength_main"), strength_web = CTS(stbnodelist[i3], "strength_web"), };
+                                StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_NotSame[pos2] = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_NotSameClass() { pos = stbstring, shape = getNodeAttributeString(stbnodelist[i3], "shape"), strength_main = getNodeAttributeString(stbnodelist[i3], "strength_main"), strength_web = getNodeAttributeString(stbnodelist[i3], "strength_web"), };
                              }
                              else if (StbSecSteelColumn_S_ThreeTypes == true)
                              {
@@ -190,7 +190,7 @@ public partial class STBclass20
                                 // For example, pos "CENTER" gives 1, "BASE" gives 0, and "TOP" or
                                 // a missing value gives 2. A slot with no matching child stays
                                 // null.
-                                stbstring = CTS(stbnodelist[i3], "pos"); pos2 = 2;
+                                stbstring = getNodeAttributeString(stbnodelist[i3], "pos"); pos2 = 2;
                                 if (stbstring == "BASE") { pos2 = 0; }
                                 if (stbstring == "BOTTOM") { pos2 = 0; }
                                 if (stbstring == "CENTER") { pos2 = 1; }
@@ -200,7 +200,7 @@ public partial class STBclass20
                                      if (stbstring.ToUpper() == "BOTTOM") { pos2 = 0; }
                                      if (stbstring.ToUpper() == "CENTER") { pos2 = 1; }
                                 }
-                                StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_ThreeTypes[pos2] = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_ThreeTypesClass() { pos = stbstring, shape = CTS(stbnodelist[i3], "shape"), strength_main = CTS(stbnodelist[i3], "strength_main"), strength_web = CTS(stbnodelist[i3], "strength_web"), };
+                                StbSecColumn_S.StbSecSteelFigureColumn_S.StbSecSteelColumn_S_ThreeTypes[pos2] = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelFigureColumn_SClass.StbSecSteelColumn_S_ThreeTypesClass() { pos = stbstring, shape = getNodeAttributeString(stbnodelist[i3], "shape"), strength_main = getNodeAttributeString(stbnodelist[i3], "strength_main"), strength_web = getNodeAttributeString(stbnodelist[i3], "strength_web"), };
                              }
                         }
                     }
@@ -211,9 +211,9 @@ public partial class STBclass20
                         // value is taken from the attributes of the product element itself.
                         StbSecColumn_S.StbSecBaseProduct_S = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseProduct_SClass()
                         {
-                        product_company = CTS(stbnode, "product_company")
-                        ,product_code = CTS(stbnode, "product_code")
-                        ,direction_type = CTI(stbnode, "direction_type")
+                        product_company = getNodeAttributeString(stbnode, "product_company")
+                        ,product_code = getNodeAttributeString(stbnode, "product_code")
+                        ,direction_type = getNodeAttributeInt(stbnode, "direction_type")
                         ,height_mortar = this.GetDouble(stbnode, "height_mortar")
                         };
                     }
@@ -222,7 +222,7 @@ public partial class STBclass20
                         stbnode = stblist[i].ChildNodes[i2];
                         StbSecColumn_S.StbSecBaseConventional_S = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass()
                         {
-                            height_mortar = CTI(stbnode, "height_mortar")
+                            height_mortar = getNodeAttributeInt(stbnode, "height_mortar")
                         };
                         
                         for (i3 = 0; i3 < stblist[i].ChildNodes[i2].ChildNodes.Count; i3++)
@@ -264,7 +264,7 @@ public partial class STBclass20
                             ,C4_X = this.GetDouble(stbnodelist[i3], "C4_X")
                             ,C4_Y = this.GetDouble(stbnodelist[i3], "C4_Y")
                             ,t = this.GetDouble(stbnodelist[i3], "t")
-                            ,strength = CTS(stbnodelist[i3], "strength")
+                            ,strength = getNodeAttributeString(stbnodelist[i3], "strength")
                             ,D_bolthole = this.GetDouble(stbnodelist[i3], "D_bolthole")
                             ,offset_X = this.GetDouble(stbnodelist[i3], "offset_X")
                             ,offset_Y = this.GetDouble(stbnodelist[i3], "offset_Y")
@@ -274,31 +274,31 @@ public partial class STBclass20
                         {
                             StbSecColumn_S.StbSecBaseConventional_S.StbSecBaseConventional_S_AnchorBolt = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass.StbSecBaseConventional_S_AnchorBoltClass()
                             {
-                            N_X = CTI(stbnodelist[i3], "N_X")
-                            ,N_Y = CTI(stbnodelist[i3], "N_Y")
+                            N_X = getNodeAttributeInt(stbnodelist[i3], "N_X")
+                            ,N_Y = getNodeAttributeInt(stbnodelist[i3], "N_Y")
                             ,D1_X = this.GetDouble(stbnodelist[i3], "D1_X")
                             ,D1_Y = this.GetDouble(stbnodelist[i3], "D1_Y")
                             ,D2_X = this.GetDouble(stbnodelist[i3], "D2_X")
                             ,D2_Y = this.GetDouble(stbnodelist[i3], "D2_Y")
                             ,length_bolt = this.GetDouble(stbnodelist[i3], "length_bolt")
-                            ,kind_bolt = CTS(stbnodelist[i3], "kind_bolt")
-                            ,name_bolt = CTS(stbnodelist[i3], "name_bolt")
-                            ,strength_bolt = CTS(stbnodelist[i3], "strength_bolt")
-                            ,arrangement_bolt = CTS(stbnodelist[i3], "arrangement_bolt")
+                            ,kind_bolt = getNodeAttributeString(stbnodelist[i3], "kind_bolt")
+                            ,name_bolt = getNodeAttributeString(stbnodelist[i3], "name_bolt")
+                            ,strength_bolt = getNodeAttributeString(stbnodelist[i3], "strength_bolt")
+                            ,arrangement_bolt = getNodeAttributeString(stbnodelist[i3], "arrangement_bolt")
                             };
                         }
                         else if (StbSecBaseConventional_S_RibPlate == true)
                         {
                             StbSecColumn_S.StbSecBaseConventional_S.StbSecBaseConventional_S_RibPlate = new StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecBaseConventional_SClass.StbSecBaseConventional_S_RibPlateClass()
                             {
-                            A1 = CTI(stbnodelist[i3], "A1")
-                            ,A2 = CTI(stbnodelist[i3], "A2")
+                            A1 = getNodeAttributeInt(stbnodelist[i3], "A1")
+                            ,A2 = getNodeAttributeInt(stbnodelist[i3], "A2")
                             ,B1 = this.GetDouble(stbnodelist[i3], "B1")
                             ,B2 = this.GetDouble(stbnodelist[i3], "B2")
                             ,t = this.GetDouble(stbnodelist[i3], "t")
-                            ,strength = CTS(stbnodelist[i3], "strength")
-                            ,N_X = CTI(stbnodelist[i3], "N_X")
-                            ,N_Y = CTI(stbnodelist[i3], "N_Y")
+                            ,strength = getNodeAttributeString(stbnodelist[i3], "strength")
+                            ,N_X = getNodeAttributeInt(stbnodelist[i3], "N_X")
+                            ,N_Y = getNodeAttributeInt(stbnodelist[i3], "N_Y")
                             ,length_e_X = this.GetDouble(stbnodelist[i3], "length_e_X")
                             ,length_e_Y = this.GetDouble(stbnodelist[i3], "length_e_Y")
                             };
@@ -334,7 +334,7 @@ public partial class STBclass20
                     {
                         // A warning is raised once for each unrecognised attribute on each entry,
                         // so repeated names produce repeated warnings.
-                        Warning(aq + "に認識できない属性があります。[" + stblist[i].Attributes[i2].Name + "]");
+                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].Attributes[i2].Name + "]");
                     }
                 }
                 
@@ -349,7 +349,7 @@ public partial class STBclass20
                     
                     if (blcheck == true)
                     {
-                        Warning(aq + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].Name + "]");
+                        Warning(elmName + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].Name + "]");
                     }
                     
                     
@@ -366,7 +366,7 @@ public partial class STBclass20
 
                             if (blcheck == true)
                             {
-                                Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
+                                Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
                             }
                         }
                             for (i4 = 0; i4 < stblist[i].ChildNodes[i2].ChildNodes.Count; i4++)
@@ -378,7 +378,7 @@ public partial class STBclass20
                                 
                                 if (blcheck == true)
                                 {
-                                    Warning(aq + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Name + "]");
+                                    Warning(elmName + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Name + "]");
                                 }
                                 
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecSteelColumn_S_Same", true) == 0)
@@ -392,7 +392,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                     }
                                 }
@@ -408,7 +408,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                     }
                                 }
@@ -424,7 +424,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                 }
                             }
@@ -446,7 +446,7 @@ public partial class STBclass20
 
                             if (blcheck == true)
                             {
-                                Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
+                                Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
                             }
                         }
                     }
@@ -463,7 +463,7 @@ public partial class STBclass20
 
                             if (blcheck == true)
                             {
-                                Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
+                                Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].Attributes[i3].Name + "]");
                             }
                         }
                             for (i4 = 0; i4 < stblist[i].ChildNodes[i2].ChildNodes.Count; i4++)
@@ -475,7 +475,7 @@ public partial class STBclass20
                                 
                                 if (blcheck == true)
                                 {
-                                    Warning(aq + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Name + "]");
+                                    Warning(elmName + "に認識できない子要素があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Name + "]");
                                 }
                                 
                                 if (string.Compare(stblist[i].ChildNodes[i2].ChildNodes[i4].Name, "StbSecBaseConventional_S_Plate", true) == 0)
@@ -501,7 +501,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                     }
                                 }
@@ -524,7 +524,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                     }
                                 }
@@ -546,7 +546,7 @@ public partial class STBclass20
                                     
                                     if (blcheck == true)
                                     {
-                                        Warning(aq + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
+                                        Warning(elmName + "に認識できない属性があります。[" + stblist[i].ChildNodes[i2].ChildNodes[i4].Attributes[i3].Name + "]");
                                     }
                                 }
                             }
@@ -558,7 +558,7 @@ public partial class STBclass20
    
             // Progress is set to 100 once the checks are done, so the bar does not drop back after
             // the loop above has already reached 100.
-            this.SetProgress(aq + " 読み込み", 100);
+            this.SetProgress(elmName + " 読み込み", 100);
         }
 
 

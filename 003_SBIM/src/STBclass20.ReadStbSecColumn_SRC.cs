@@ -11,14 +11,14 @@ public partial class STBclass20
     //******************************************************************
     private void ReadStbSecColumn_SRC(XmlDocument xmlDoc)
     {
-        // aq is the section label reused by every progress report and warning below, so the
+        // elmName is the section label reused by every progress report and warning below, so the
         // messages name this element type.
-        aq = "SRC柱断面(StbSecColumn_SRC)";
-        bb(aq + " 読み込み", 0);
+        elmName = "SRC柱断面(StbSecColumn_SRC)";
+        pGauge(elmName + " 読み込み", 0);
 
         // When the file has no StbSecColumn_SRC elements, nothing below runs: the list is not
         // created and no final 100 progress is reported.
-        XmlNodeList secCol_SRC_Nodes = bb(xmlDoc, "StbSecColumn_SRC");
+        XmlNodeList secCol_SRC_Nodes = getElementsByTagName(xmlDoc, "StbSecColumn_SRC");
         if (secCol_SRC_Nodes.Count > 0)
         {
             // The list is created only when absent, so entries already in it are kept and the
@@ -32,15 +32,15 @@ public partial class STBclass20
             {
                 // Progress counts the node just started, so the last node reports 100. With 3
                 // nodes, (1/3)*100 = 33.3 is cut to 33, then 66, then 100.
-                bb(aq + " 読み込み", (int)(((double)(iNode + 1) / (double)secCol_SRC_Nodes.Count) * 100.0));
+                pGauge(elmName + " 読み込み", (int)(((double)(iNode + 1) / (double)secCol_SRC_Nodes.Count) * 100.0));
 
                 STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC crntNode = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC();
-                crntNode.id = bo(secCol_SRC_Nodes[iNode], "id");
-                crntNode.guid = bp(secCol_SRC_Nodes[iNode], "guid");
-                crntNode.name = bp(secCol_SRC_Nodes[iNode], "name");
-                crntNode.floor = bp(secCol_SRC_Nodes[iNode], "floor");
-                crntNode.kind_column = bp(secCol_SRC_Nodes[iNode], "kind_column");
-                crntNode.strength_concrete = bp(secCol_SRC_Nodes[iNode], "strength_concrete");
+                crntNode.id = getNodeAttributeInt(secCol_SRC_Nodes[iNode], "id");
+                crntNode.guid = getNodeAttributeString(secCol_SRC_Nodes[iNode], "guid");
+                crntNode.name = getNodeAttributeString(secCol_SRC_Nodes[iNode], "name");
+                crntNode.floor = getNodeAttributeString(secCol_SRC_Nodes[iNode], "floor");
+                crntNode.kind_column = getNodeAttributeString(secCol_SRC_Nodes[iNode], "kind_column");
+                crntNode.strength_concrete = getNodeAttributeString(secCol_SRC_Nodes[iNode], "strength_concrete");
 
                 // The first pass over the children only creates the empty container objects. The
                 // second pass assigns into them, so those objects already exist whichever order
@@ -189,13 +189,13 @@ public partial class STBclass20
                             if (flg_1_1)
                             {
                                 crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Rect = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureColumn_SRCClass.StbSecColumn_SRC_RectClass();
-                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Rect.width_X = bb(Nodes1[iNodes], "width_X");
-                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Rect.width_Y = bb(Nodes1[iNodes], "width_Y");
+                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Rect.width_X = getNodeAttributeDouble(Nodes1[iNodes], "width_X");
+                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Rect.width_Y = getNodeAttributeDouble(Nodes1[iNodes], "width_Y");
                             }
                             else if (flg_1_2)
                             {
                                 crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Circle = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureColumn_SRCClass.StbSecColumn_SRC_CircleClass();
-                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Circle.D = bb(Nodes1[iNodes], "D");
+                                crntNode.StbSecFigureColumn_SRC.StbSecColumn_SRC_Circle.D = getNodeAttributeDouble(Nodes1[iNodes], "D");
                             }
                         }
                         #endregion
@@ -204,20 +204,20 @@ public partial class STBclass20
                     {
                         #region 配筋図
                         Node = secCol_SRC_Nodes[iNode].ChildNodes[z];
-                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_start_X = bb(Node, "depth_cover_start_X");
-                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_end_X = bb(Node, "depth_cover_end_X");
-                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_start_Y = bb(Node, "depth_cover_start_Y");
-                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_end_Y = bb(Node, "depth_cover_end_Y");
-                        crntNode.StbSecBarArrangementColumn_SRC.interval = bb(Node, "interval");
-                        crntNode.StbSecBarArrangementColumn_SRC.kind_corner = bp(Node, "kind_corner");
+                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_start_X = getNodeAttributeDouble(Node, "depth_cover_start_X");
+                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_end_X = getNodeAttributeDouble(Node, "depth_cover_end_X");
+                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_start_Y = getNodeAttributeDouble(Node, "depth_cover_start_Y");
+                        crntNode.StbSecBarArrangementColumn_SRC.depth_cover_end_Y = getNodeAttributeDouble(Node, "depth_cover_end_Y");
+                        crntNode.StbSecBarArrangementColumn_SRC.interval = getNodeAttributeDouble(Node, "interval");
+                        crntNode.StbSecBarArrangementColumn_SRC.kind_corner = getNodeAttributeString(Node, "kind_corner");
                         // isSpiral is read with an explicit false fallback, unlike the other
                         // attributes here.
-                        crntNode.StbSecBarArrangementColumn_SRC.isSpiral = bb(Node, "isSpiral", false);
-                        crntNode.StbSecBarArrangementColumn_SRC.center_start_X = bb(Node, "center_start_X");
-                        crntNode.StbSecBarArrangementColumn_SRC.center_end_X = bb(Node, "center_end_X");
-                        crntNode.StbSecBarArrangementColumn_SRC.center_start_Y = bb(Node, "center_start_Y");
-                        crntNode.StbSecBarArrangementColumn_SRC.center_end_Y = bb(Node, "center_end_Y");
-                        crntNode.StbSecBarArrangementColumn_SRC.center_interval = bb(Node, "center_interval");
+                        crntNode.StbSecBarArrangementColumn_SRC.isSpiral = getNodeAttributeBoolean(Node, "isSpiral", false);
+                        crntNode.StbSecBarArrangementColumn_SRC.center_start_X = getNodeAttributeDouble(Node, "center_start_X");
+                        crntNode.StbSecBarArrangementColumn_SRC.center_end_X = getNodeAttributeDouble(Node, "center_end_X");
+                        crntNode.StbSecBarArrangementColumn_SRC.center_start_Y = getNodeAttributeDouble(Node, "center_start_Y");
+                        crntNode.StbSecBarArrangementColumn_SRC.center_end_Y = getNodeAttributeDouble(Node, "center_end_Y");
+                        crntNode.StbSecBarArrangementColumn_SRC.center_interval = getNodeAttributeDouble(Node, "center_interval");
 
                         Nodes1 = secCol_SRC_Nodes[iNode].ChildNodes[z].ChildNodes;
                         for (int iNodes = 0; iNodes < Nodes1.Count; iNodes++)
@@ -260,35 +260,35 @@ public partial class STBclass20
                                 // A repeated RectSame child replaces the earlier one, so only the
                                 // last is kept.
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBarArrangementColumn_SRCClass.StbSecBarColumn_SRC_RectSameClass();
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_main = bp(Nodes1[iNodes], "D_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_2nd_main = bp(Nodes1[iNodes], "D_2nd_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_axial = bp(Nodes1[iNodes], "D_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_band = bp(Nodes1[iNodes], "D_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_bar_spacing = bp(Nodes1[iNodes], "D_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_main = bp(Nodes1[iNodes], "strength_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_2nd_main = bp(Nodes1[iNodes], "strength_2nd_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_axial = bp(Nodes1[iNodes], "strength_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_band = bp(Nodes1[iNodes], "strength_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_bar_spacing = bp(Nodes1[iNodes], "strength_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_main = getNodeAttributeString(Nodes1[iNodes], "D_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_2nd_main = getNodeAttributeString(Nodes1[iNodes], "D_2nd_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_axial = getNodeAttributeString(Nodes1[iNodes], "D_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_band = getNodeAttributeString(Nodes1[iNodes], "D_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.D_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "D_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_main = getNodeAttributeString(Nodes1[iNodes], "strength_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_2nd_main = getNodeAttributeString(Nodes1[iNodes], "strength_2nd_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_axial = getNodeAttributeString(Nodes1[iNodes], "strength_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_band = getNodeAttributeString(Nodes1[iNodes], "strength_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.strength_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "strength_bar_spacing");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_X_1st = bo(Nodes1[iNodes], "N_main_X_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_X_2nd = bo(Nodes1[iNodes], "N_main_X_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_Y_1st = bo(Nodes1[iNodes], "N_main_Y_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_Y_2nd = bo(Nodes1[iNodes], "N_main_Y_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_X_1st = bo(Nodes1[iNodes], "N_2nd_main_X_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_X_2nd = bo(Nodes1[iNodes], "N_2nd_main_X_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_Y_1st = bo(Nodes1[iNodes], "N_2nd_main_Y_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_Y_2nd = bo(Nodes1[iNodes], "N_2nd_main_Y_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_total = bo(Nodes1[iNodes], "N_main_total");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_axial = bo(Nodes1[iNodes], "N_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_X_1st = getNodeAttributeInt(Nodes1[iNodes], "N_main_X_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_X_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_main_X_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_Y_1st = getNodeAttributeInt(Nodes1[iNodes], "N_main_Y_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_Y_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_main_Y_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_X_1st = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_X_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_X_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_X_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_Y_1st = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_Y_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_2nd_main_Y_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_Y_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_main_total = getNodeAttributeInt(Nodes1[iNodes], "N_main_total");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_axial = getNodeAttributeInt(Nodes1[iNodes], "N_axial");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.pitch_band = bb(Nodes1[iNodes], "pitch_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_band_direction_X = bo(Nodes1[iNodes], "N_band_direction_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_band_direction_Y = bo(Nodes1[iNodes], "N_band_direction_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.pitch_band = getNodeAttributeDouble(Nodes1[iNodes], "pitch_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_band_direction_X = getNodeAttributeInt(Nodes1[iNodes], "N_band_direction_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_band_direction_Y = getNodeAttributeInt(Nodes1[iNodes], "N_band_direction_Y");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.pitch_bar_spacing = bb(Nodes1[iNodes], "pitch_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_bar_spacing_X = bo(Nodes1[iNodes], "N_bar_spacing_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_bar_spacing_Y = bo(Nodes1[iNodes], "N_bar_spacing_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.pitch_bar_spacing = getNodeAttributeDouble(Nodes1[iNodes], "pitch_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_bar_spacing_X = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectSame.N_bar_spacing_Y = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_Y");
                             }
                             else if (flg_2_2)
                             {
@@ -299,7 +299,7 @@ public partial class STBclass20
                                 {
                                     crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBarArrangementColumn_SRCClass.StbSecBarColumn_SRC_RectNotSameClass[2];
                                 }
-                                pos = bp(Nodes1[iNodes], "pos");
+                                pos = getNodeAttributeString(Nodes1[iNodes], "pos");
                                 // Slot 0 holds BASE or BOTTOM; every other value, including a
                                 // missing or unexpected pos, goes to slot 1. Two children with the
                                 // same slot overwrite each other.
@@ -315,56 +315,56 @@ public partial class STBclass20
                                 }
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos] = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBarArrangementColumn_SRCClass.StbSecBarColumn_SRC_RectNotSameClass();
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].pos = pos;
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_main = bp(Nodes1[iNodes], "D_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_2nd_main = bp(Nodes1[iNodes], "D_2nd_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_axial = bp(Nodes1[iNodes], "D_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_band = bp(Nodes1[iNodes], "D_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_bar_spacing = bp(Nodes1[iNodes], "D_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_main = bp(Nodes1[iNodes], "strength_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_2nd_main = bp(Nodes1[iNodes], "strength_2nd_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_axial = bp(Nodes1[iNodes], "strength_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_band = bp(Nodes1[iNodes], "strength_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_bar_spacing = bp(Nodes1[iNodes], "strength_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_main = getNodeAttributeString(Nodes1[iNodes], "D_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_2nd_main = getNodeAttributeString(Nodes1[iNodes], "D_2nd_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_axial = getNodeAttributeString(Nodes1[iNodes], "D_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_band = getNodeAttributeString(Nodes1[iNodes], "D_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].D_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "D_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_main = getNodeAttributeString(Nodes1[iNodes], "strength_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_2nd_main = getNodeAttributeString(Nodes1[iNodes], "strength_2nd_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_axial = getNodeAttributeString(Nodes1[iNodes], "strength_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_band = getNodeAttributeString(Nodes1[iNodes], "strength_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].strength_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "strength_bar_spacing");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_X_1st = bo(Nodes1[iNodes], "N_main_X_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_X_2nd = bo(Nodes1[iNodes], "N_main_X_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_Y_1st = bo(Nodes1[iNodes], "N_main_Y_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_Y_2nd = bo(Nodes1[iNodes], "N_main_Y_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_X_1st = bo(Nodes1[iNodes], "N_2nd_main_X_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_X_2nd = bo(Nodes1[iNodes], "N_2nd_main_X_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_Y_1st = bo(Nodes1[iNodes], "N_2nd_main_Y_1st");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_Y_2nd = bo(Nodes1[iNodes], "N_2nd_main_Y_2nd");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_total = bo(Nodes1[iNodes], "N_main_total");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_axial = bo(Nodes1[iNodes], "N_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_X_1st = getNodeAttributeInt(Nodes1[iNodes], "N_main_X_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_X_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_main_X_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_Y_1st = getNodeAttributeInt(Nodes1[iNodes], "N_main_Y_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_Y_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_main_Y_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_X_1st = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_X_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_X_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_X_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_Y_1st = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_Y_1st");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_2nd_main_Y_2nd = getNodeAttributeInt(Nodes1[iNodes], "N_2nd_main_Y_2nd");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_main_total = getNodeAttributeInt(Nodes1[iNodes], "N_main_total");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_axial = getNodeAttributeInt(Nodes1[iNodes], "N_axial");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].pitch_band = bb(Nodes1[iNodes], "pitch_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_band_direction_X = bo(Nodes1[iNodes], "N_band_direction_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_band_direction_Y = bo(Nodes1[iNodes], "N_band_direction_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].pitch_band = getNodeAttributeDouble(Nodes1[iNodes], "pitch_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_band_direction_X = getNodeAttributeInt(Nodes1[iNodes], "N_band_direction_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_band_direction_Y = getNodeAttributeInt(Nodes1[iNodes], "N_band_direction_Y");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].pitch_bar_spacing = bb(Nodes1[iNodes], "pitch_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_bar_spacing_X = bo(Nodes1[iNodes], "N_bar_spacing_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_bar_spacing_Y = bo(Nodes1[iNodes], "N_bar_spacing_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].pitch_bar_spacing = getNodeAttributeDouble(Nodes1[iNodes], "pitch_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_bar_spacing_X = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_RectNotSame[k_pos].N_bar_spacing_Y = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_Y");
                             }
                             else if (flg_2_3)
                             {
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBarArrangementColumn_SRCClass.StbSecBarColumn_SRC_CircleSameClass();
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_main = bp(Nodes1[iNodes], "D_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_axial = bp(Nodes1[iNodes], "D_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_band = bp(Nodes1[iNodes], "D_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_bar_spacing = bp(Nodes1[iNodes], "D_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_main = bp(Nodes1[iNodes], "strength_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_axial = bp(Nodes1[iNodes], "strength_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_band = bp(Nodes1[iNodes], "strength_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_bar_spacing = bp(Nodes1[iNodes], "strength_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_main = getNodeAttributeString(Nodes1[iNodes], "D_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_axial = getNodeAttributeString(Nodes1[iNodes], "D_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_band = getNodeAttributeString(Nodes1[iNodes], "D_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.D_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "D_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_main = getNodeAttributeString(Nodes1[iNodes], "strength_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_axial = getNodeAttributeString(Nodes1[iNodes], "strength_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_band = getNodeAttributeString(Nodes1[iNodes], "strength_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.strength_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "strength_bar_spacing");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_main = bo(Nodes1[iNodes], "N_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_axial = bo(Nodes1[iNodes], "N_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_band = bo(Nodes1[iNodes], "N_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_main = getNodeAttributeInt(Nodes1[iNodes], "N_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_axial = getNodeAttributeInt(Nodes1[iNodes], "N_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_band = getNodeAttributeInt(Nodes1[iNodes], "N_band");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.pitch_band = bb(Nodes1[iNodes], "pitch_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.pitch_bar_spacing = bb(Nodes1[iNodes], "pitch_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_bar_spacing_X = bo(Nodes1[iNodes], "N_bar_spacing_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_bar_spacing_Y = bo(Nodes1[iNodes], "N_bar_spacing_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.pitch_band = getNodeAttributeDouble(Nodes1[iNodes], "pitch_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.pitch_bar_spacing = getNodeAttributeDouble(Nodes1[iNodes], "pitch_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_bar_spacing_X = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleSame.N_bar_spacing_Y = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_Y");
                             }
                             else if (flg_2_4)
                             {
@@ -376,7 +376,7 @@ public partial class STBclass20
                                 }
                                 // Here pos is upper-cased before it is matched and stored, so the
                                 // stored value is always upper case, unlike the RectNotSame case.
-                                pos = bp(Nodes1[iNodes], "pos").ToUpper();
+                                pos = getNodeAttributeString(Nodes1[iNodes], "pos").ToUpper();
                                 k_pos = 1;
                                 if (pos == "BASE") k_pos = 0;
                                 if (pos == "BOTTOM") k_pos = 0;
@@ -387,23 +387,23 @@ public partial class STBclass20
                                 }
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos] = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBarArrangementColumn_SRCClass.StbSecBarColumn_SRC_CircleNotSameClass();
                                 crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].pos = pos;
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_main = bp(Nodes1[iNodes], "D_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_axial = bp(Nodes1[iNodes], "D_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_band = bp(Nodes1[iNodes], "D_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_bar_spacing = bp(Nodes1[iNodes], "D_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_main = bp(Nodes1[iNodes], "strength_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_axial = bp(Nodes1[iNodes], "strength_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_band = bp(Nodes1[iNodes], "strength_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_bar_spacing = bp(Nodes1[iNodes], "strength_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_main = getNodeAttributeString(Nodes1[iNodes], "D_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_axial = getNodeAttributeString(Nodes1[iNodes], "D_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_band = getNodeAttributeString(Nodes1[iNodes], "D_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].D_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "D_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_main = getNodeAttributeString(Nodes1[iNodes], "strength_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_axial = getNodeAttributeString(Nodes1[iNodes], "strength_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_band = getNodeAttributeString(Nodes1[iNodes], "strength_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].strength_bar_spacing = getNodeAttributeString(Nodes1[iNodes], "strength_bar_spacing");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_main = bo(Nodes1[iNodes], "N_main");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_axial = bo(Nodes1[iNodes], "N_axial");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_band = bo(Nodes1[iNodes], "N_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_main = getNodeAttributeInt(Nodes1[iNodes], "N_main");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_axial = getNodeAttributeInt(Nodes1[iNodes], "N_axial");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_band = getNodeAttributeInt(Nodes1[iNodes], "N_band");
 
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].pitch_band = bb(Nodes1[iNodes], "pitch_band");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].pitch_bar_spacing = bb(Nodes1[iNodes], "pitch_bar_spacing");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_bar_spacing_X = bo(Nodes1[iNodes], "N_bar_spacing_X");
-                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_bar_spacing_Y = bo(Nodes1[iNodes], "N_bar_spacing_Y");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].pitch_band = getNodeAttributeDouble(Nodes1[iNodes], "pitch_band");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].pitch_bar_spacing = getNodeAttributeDouble(Nodes1[iNodes], "pitch_bar_spacing");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_bar_spacing_X = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_X");
+                                crntNode.StbSecBarArrangementColumn_SRC.StbSecBarColumn_SRC_CircleNotSame[k_pos].N_bar_spacing_Y = getNodeAttributeInt(Nodes1[iNodes], "N_bar_spacing_Y");
                             }
                         }
                         #endregion
@@ -412,10 +412,10 @@ public partial class STBclass20
                     {
                         #region 鉄骨図
                         Node = secCol_SRC_Nodes[iNode].ChildNodes[z];
-                        crntNode.StbSecSteelFigureColumn_SRC.base_type = bp(Node, "base_type");
-                        crntNode.StbSecSteelFigureColumn_SRC.joint_id_top = bo(Node, "joint_id_top");
-                        crntNode.StbSecSteelFigureColumn_SRC.joint_id_bottom = bo(Node, "joint_id_bottom");
-                        crntNode.StbSecSteelFigureColumn_SRC.length_embedded = bb(Node, "length_embedded");
+                        crntNode.StbSecSteelFigureColumn_SRC.base_type = getNodeAttributeString(Node, "base_type");
+                        crntNode.StbSecSteelFigureColumn_SRC.joint_id_top = getNodeAttributeInt(Node, "joint_id_top");
+                        crntNode.StbSecSteelFigureColumn_SRC.joint_id_bottom = getNodeAttributeInt(Node, "joint_id_bottom");
+                        crntNode.StbSecSteelFigureColumn_SRC.length_embedded = getNodeAttributeDouble(Node, "length_embedded");
 
                         // The Same container is created for every steel figure, even when the file
                         // supplies only NotSame or ThreeTypes children.
@@ -496,58 +496,58 @@ public partial class STBclass20
                                     if (flg_3_1_1)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass.StbSecColumn_SRC_SameShapeHClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.strength_main = bp(Nodes2[iNodes2], "strength_main");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.strength_web = bp(Nodes2[iNodes2], "strength_web");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.strength_main = getNodeAttributeString(Nodes2[iNodes2], "strength_main");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.strength_web = getNodeAttributeString(Nodes2[iNodes2], "strength_web");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeH.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_1_2)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass.StbSecColumn_SRC_SameShapeBoxClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeBox.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_1_3)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass.StbSecColumn_SRC_SameShapePipeClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapePipe.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_1_4)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass.StbSecColumn_SRC_SameShapeCrossClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.shape_X = bp(Nodes2[iNodes2], "shape_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.shape_Y = bp(Nodes2[iNodes2], "shape_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_main_X = bp(Nodes2[iNodes2], "strength_main_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_web_X = bp(Nodes2[iNodes2], "strength_web_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_main_Y = bp(Nodes2[iNodes2], "strength_main_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_web_Y = bp(Nodes2[iNodes2], "strength_web_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_XX = bb(Nodes2[iNodes2], "offset_XX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_XY = bb(Nodes2[iNodes2], "offset_XY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_YX = bb(Nodes2[iNodes2], "offset_YX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_YY = bb(Nodes2[iNodes2], "offset_YY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.shape_X = getNodeAttributeString(Nodes2[iNodes2], "shape_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.shape_Y = getNodeAttributeString(Nodes2[iNodes2], "shape_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_main_X = getNodeAttributeString(Nodes2[iNodes2], "strength_main_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_web_X = getNodeAttributeString(Nodes2[iNodes2], "strength_web_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_main_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_main_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.strength_web_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_web_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_XX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_XY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_YX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeCross.offset_YY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YY");
                                     }
                                     else if (flg_3_1_5)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass.StbSecColumn_SRC_SameShapeTClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.shape_H = bp(Nodes2[iNodes2], "shape_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.shape_T = bp(Nodes2[iNodes2], "shape_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_main_H = bp(Nodes2[iNodes2], "strength_main_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_web_H = bp(Nodes2[iNodes2], "strength_web_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_main_T = bp(Nodes2[iNodes2], "strength_main_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_web_T = bp(Nodes2[iNodes2], "strength_web_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_HX = bb(Nodes2[iNodes2], "offset_HX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_HY = bb(Nodes2[iNodes2], "offset_HY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_T = bb(Nodes2[iNodes2], "offset_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.shape_H = getNodeAttributeString(Nodes2[iNodes2], "shape_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.shape_T = getNodeAttributeString(Nodes2[iNodes2], "shape_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_main_H = getNodeAttributeString(Nodes2[iNodes2], "strength_main_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_web_H = getNodeAttributeString(Nodes2[iNodes2], "strength_web_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_main_T = getNodeAttributeString(Nodes2[iNodes2], "strength_main_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.strength_web_T = getNodeAttributeString(Nodes2[iNodes2], "strength_web_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_HX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_HY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same.StbSecColumn_SRC_SameShapeT.offset_T = getNodeAttributeDouble(Nodes2[iNodes2], "offset_T");
                                     }
                                 }
                                 #endregion
@@ -555,7 +555,7 @@ public partial class STBclass20
                             else if (flg_3_2)
                             {
                                 #region 種別：違
-                                pos = bp(Nodes1[iNodes], "pos");
+                                pos = getNodeAttributeString(Nodes1[iNodes], "pos");
                                 // Slot rule as for the bar layout: BASE or BOTTOM go to slot 0,
                                 // anything else goes to slot 1.
                                 int k_pos = 1;
@@ -621,58 +621,58 @@ public partial class STBclass20
                                     if (flg_3_2_1)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_NotSameClass.StbSecColumn_SRC_NotSameShapeHClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.strength_main = bp(Nodes2[iNodes2], "strength_main");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.strength_web = bp(Nodes2[iNodes2], "strength_web");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.strength_main = getNodeAttributeString(Nodes2[iNodes2], "strength_main");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.strength_web = getNodeAttributeString(Nodes2[iNodes2], "strength_web");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeH.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_2_2)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_NotSameClass.StbSecColumn_SRC_NotSameShapeBoxClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeBox.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_2_3)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_NotSameClass.StbSecColumn_SRC_NotSameShapePipeClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapePipe.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_2_4)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_NotSameClass.StbSecColumn_SRC_NotSameShapeCrossClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.shape_X = bp(Nodes2[iNodes2], "shape_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.shape_Y = bp(Nodes2[iNodes2], "shape_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_main_X = bp(Nodes2[iNodes2], "strength_main_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_web_X = bp(Nodes2[iNodes2], "strength_web_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_main_Y = bp(Nodes2[iNodes2], "strength_main_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_web_Y = bp(Nodes2[iNodes2], "strength_web_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_XX = bb(Nodes2[iNodes2], "offset_XX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_XY = bb(Nodes2[iNodes2], "offset_XY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_YX = bb(Nodes2[iNodes2], "offset_YX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_YY = bb(Nodes2[iNodes2], "offset_YY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.shape_X = getNodeAttributeString(Nodes2[iNodes2], "shape_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.shape_Y = getNodeAttributeString(Nodes2[iNodes2], "shape_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_main_X = getNodeAttributeString(Nodes2[iNodes2], "strength_main_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_web_X = getNodeAttributeString(Nodes2[iNodes2], "strength_web_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_main_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_main_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.strength_web_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_web_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_XX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_XY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_YX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeCross.offset_YY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YY");
                                     }
                                     else if (flg_3_2_5)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_NotSameClass.StbSecColumn_SRC_NotSameShapeTClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.shape_H = bp(Nodes2[iNodes2], "shape_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.shape_T = bp(Nodes2[iNodes2], "shape_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_main_H = bp(Nodes2[iNodes2], "strength_main_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_web_H = bp(Nodes2[iNodes2], "strength_web_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_main_T = bp(Nodes2[iNodes2], "strength_main_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_web_T = bp(Nodes2[iNodes2], "strength_web_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_HX = bb(Nodes2[iNodes2], "offset_HX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_HY = bb(Nodes2[iNodes2], "offset_HY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_T = bb(Nodes2[iNodes2], "offset_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.shape_H = getNodeAttributeString(Nodes2[iNodes2], "shape_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.shape_T = getNodeAttributeString(Nodes2[iNodes2], "shape_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_main_H = getNodeAttributeString(Nodes2[iNodes2], "strength_main_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_web_H = getNodeAttributeString(Nodes2[iNodes2], "strength_web_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_main_T = getNodeAttributeString(Nodes2[iNodes2], "strength_main_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.strength_web_T = getNodeAttributeString(Nodes2[iNodes2], "strength_web_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_HX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_HY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_NotSame[k_pos].StbSecColumn_SRC_NotSameShapeT.offset_T = getNodeAttributeDouble(Nodes2[iNodes2], "offset_T");
                                     }
                                 }
                                 #endregion
@@ -680,7 +680,7 @@ public partial class STBclass20
                             else if (flg_3_3)
                             {
                                 #region 種別：三種
-                                pos = bp(Nodes1[iNodes], "pos");
+                                pos = getNodeAttributeString(Nodes1[iNodes], "pos");
                                 // Three slots: BASE or BOTTOM go to 0, CENTER goes to 1, and every
                                 // other or missing pos goes to 2.
                                 int k_pos = 2;
@@ -747,58 +747,58 @@ public partial class STBclass20
                                     if (flg_3_3_1)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_ThreeTypesClass.StbSecColumn_SRC_ThreeTypesShapeHClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.strength_main = bp(Nodes2[iNodes2], "strength_main");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.strength_web = bp(Nodes2[iNodes2], "strength_web");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.strength_main = getNodeAttributeString(Nodes2[iNodes2], "strength_main");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.strength_web = getNodeAttributeString(Nodes2[iNodes2], "strength_web");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeH.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_3_2)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_ThreeTypesClass.StbSecColumn_SRC_ThreeTypesShapeBoxClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeBox.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_3_3)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_ThreeTypesClass.StbSecColumn_SRC_ThreeTypesShapePipeClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.shape = bp(Nodes2[iNodes2], "shape");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.encase_type = bp(Nodes2[iNodes2], "encase_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.strength = bp(Nodes2[iNodes2], "strength");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.offset_X = bb(Nodes2[iNodes2], "offset_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.offset_Y = bb(Nodes2[iNodes2], "offset_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.shape = getNodeAttributeString(Nodes2[iNodes2], "shape");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.encase_type = getNodeAttributeString(Nodes2[iNodes2], "encase_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.strength = getNodeAttributeString(Nodes2[iNodes2], "strength");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.offset_X = getNodeAttributeDouble(Nodes2[iNodes2], "offset_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapePipe.offset_Y = getNodeAttributeDouble(Nodes2[iNodes2], "offset_Y");
                                     }
                                     else if (flg_3_3_4)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_ThreeTypesClass.StbSecColumn_SRC_ThreeTypesShapeCrossClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.shape_X = bp(Nodes2[iNodes2], "shape_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.shape_Y = bp(Nodes2[iNodes2], "shape_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_main_X = bp(Nodes2[iNodes2], "strength_main_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_web_X = bp(Nodes2[iNodes2], "strength_web_X");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_main_Y = bp(Nodes2[iNodes2], "strength_main_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_web_Y = bp(Nodes2[iNodes2], "strength_web_Y");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_XX = bb(Nodes2[iNodes2], "offset_XX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_XY = bb(Nodes2[iNodes2], "offset_XY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_YX = bb(Nodes2[iNodes2], "offset_YX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_YY = bb(Nodes2[iNodes2], "offset_YY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.shape_X = getNodeAttributeString(Nodes2[iNodes2], "shape_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.shape_Y = getNodeAttributeString(Nodes2[iNodes2], "shape_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_main_X = getNodeAttributeString(Nodes2[iNodes2], "strength_main_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_web_X = getNodeAttributeString(Nodes2[iNodes2], "strength_web_X");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_main_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_main_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.strength_web_Y = getNodeAttributeString(Nodes2[iNodes2], "strength_web_Y");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_XX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_XY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_XY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_YX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeCross.offset_YY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_YY");
                                     }
                                     else if (flg_3_3_5)
                                     {
                                         crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_ThreeTypesClass.StbSecColumn_SRC_ThreeTypesShapeTClass();
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.direction_type = bp(Nodes2[iNodes2], "direction_type");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.shape_H = bp(Nodes2[iNodes2], "shape_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.shape_T = bp(Nodes2[iNodes2], "shape_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_main_H = bp(Nodes2[iNodes2], "strength_main_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_web_H = bp(Nodes2[iNodes2], "strength_web_H");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_main_T = bp(Nodes2[iNodes2], "strength_main_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_web_T = bp(Nodes2[iNodes2], "strength_web_T");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_HX = bb(Nodes2[iNodes2], "offset_HX");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_HY = bb(Nodes2[iNodes2], "offset_HY");
-                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_T = bb(Nodes2[iNodes2], "offset_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.direction_type = getNodeAttributeString(Nodes2[iNodes2], "direction_type");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.shape_H = getNodeAttributeString(Nodes2[iNodes2], "shape_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.shape_T = getNodeAttributeString(Nodes2[iNodes2], "shape_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_main_H = getNodeAttributeString(Nodes2[iNodes2], "strength_main_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_web_H = getNodeAttributeString(Nodes2[iNodes2], "strength_web_H");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_main_T = getNodeAttributeString(Nodes2[iNodes2], "strength_main_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.strength_web_T = getNodeAttributeString(Nodes2[iNodes2], "strength_web_T");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_HX = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HX");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_HY = getNodeAttributeDouble(Nodes2[iNodes2], "offset_HY");
+                                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_ThreeTypes[k_pos].StbSecColumn_SRC_ThreeTypesShapeT.offset_T = getNodeAttributeDouble(Nodes2[iNodes2], "offset_T");
                                     }
                                 }
                                 #endregion
@@ -812,10 +812,10 @@ public partial class STBclass20
                         // The product base fills the object created in the first pass; no new
                         // instance is made here.
                         Node = secCol_SRC_Nodes[iNode].ChildNodes[z];
-                        crntNode.StbSecBaseProduct_SRC.product_company = bp(Node, "product_company");
-                        crntNode.StbSecBaseProduct_SRC.product_code = bp(Node, "product_code");
-                        crntNode.StbSecBaseProduct_SRC.direction_type = bo(Node, "direction_type");
-                        crntNode.StbSecBaseProduct_SRC.height_mortar = bb(Node, "height_mortar");
+                        crntNode.StbSecBaseProduct_SRC.product_company = getNodeAttributeString(Node, "product_company");
+                        crntNode.StbSecBaseProduct_SRC.product_code = getNodeAttributeString(Node, "product_code");
+                        crntNode.StbSecBaseProduct_SRC.direction_type = getNodeAttributeInt(Node, "direction_type");
+                        crntNode.StbSecBaseProduct_SRC.height_mortar = getNodeAttributeDouble(Node, "height_mortar");
                         #endregion
                     }
                     else if (flg_5)
@@ -826,7 +826,7 @@ public partial class STBclass20
                         // The conventional base is created again here, replacing the instance from
                         // the first pass.
                         crntNode.StbSecBaseConventional_SRC = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass();
-                        crntNode.StbSecBaseConventional_SRC.height_mortar = bo(Node, "height_mortar");
+                        crntNode.StbSecBaseConventional_SRC.height_mortar = getNodeAttributeInt(Node, "height_mortar");
 
                         Nodes1 = Node.ChildNodes;
                         for (int iNodes = 0; iNodes < Nodes1.Count; iNodes++)
@@ -860,52 +860,52 @@ public partial class STBclass20
                             if (flg_5_1)
                             {
                                 crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_PlateClass();
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X = bb(Nodes1[iNodes], "B_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y = bb(Nodes1[iNodes], "B_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X = bb(Nodes1[iNodes], "C1_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y = bb(Nodes1[iNodes], "C1_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X = bb(Nodes1[iNodes], "C2_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y = bb(Nodes1[iNodes], "C2_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X = bb(Nodes1[iNodes], "C3_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y = bb(Nodes1[iNodes], "C3_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X = bb(Nodes1[iNodes], "C4_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y = bb(Nodes1[iNodes], "C4_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t = bb(Nodes1[iNodes], "t");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength = bp(Nodes1[iNodes], "strength");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole = bb(Nodes1[iNodes], "D_bolthole");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X = bb(Nodes1[iNodes], "offset_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y = bb(Nodes1[iNodes], "offset_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_X = getNodeAttributeDouble(Nodes1[iNodes], "B_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.B_Y = getNodeAttributeDouble(Nodes1[iNodes], "B_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_X = getNodeAttributeDouble(Nodes1[iNodes], "C1_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C1_Y = getNodeAttributeDouble(Nodes1[iNodes], "C1_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_X = getNodeAttributeDouble(Nodes1[iNodes], "C2_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C2_Y = getNodeAttributeDouble(Nodes1[iNodes], "C2_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_X = getNodeAttributeDouble(Nodes1[iNodes], "C3_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C3_Y = getNodeAttributeDouble(Nodes1[iNodes], "C3_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_X = getNodeAttributeDouble(Nodes1[iNodes], "C4_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.C4_Y = getNodeAttributeDouble(Nodes1[iNodes], "C4_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.t = getNodeAttributeDouble(Nodes1[iNodes], "t");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.strength = getNodeAttributeString(Nodes1[iNodes], "strength");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.D_bolthole = getNodeAttributeDouble(Nodes1[iNodes], "D_bolthole");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_X = getNodeAttributeDouble(Nodes1[iNodes], "offset_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_Plate.offset_Y = getNodeAttributeDouble(Nodes1[iNodes], "offset_Y");
                             }
 
                             if (flg_5_2)
                             {
                                 crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_AnchorBoltClass();
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X = bo(Nodes1[iNodes], "N_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y = bo(Nodes1[iNodes], "N_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X = bb(Nodes1[iNodes], "D1_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y = bb(Nodes1[iNodes], "D1_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X = bb(Nodes1[iNodes], "D2_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y = bb(Nodes1[iNodes], "D2_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt = bb(Nodes1[iNodes], "length_bolt");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt = bp(Nodes1[iNodes], "kind_bolt");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt = bp(Nodes1[iNodes], "name_bolt");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt = bp(Nodes1[iNodes], "strength_bolt");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt = bp(Nodes1[iNodes], "arrangement_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_X = getNodeAttributeInt(Nodes1[iNodes], "N_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.N_Y = getNodeAttributeInt(Nodes1[iNodes], "N_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_X = getNodeAttributeDouble(Nodes1[iNodes], "D1_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D1_Y = getNodeAttributeDouble(Nodes1[iNodes], "D1_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_X = getNodeAttributeDouble(Nodes1[iNodes], "D2_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.D2_Y = getNodeAttributeDouble(Nodes1[iNodes], "D2_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.length_bolt = getNodeAttributeDouble(Nodes1[iNodes], "length_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.kind_bolt = getNodeAttributeString(Nodes1[iNodes], "kind_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.name_bolt = getNodeAttributeString(Nodes1[iNodes], "name_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.strength_bolt = getNodeAttributeString(Nodes1[iNodes], "strength_bolt");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_AnchorBolt.arrangement_bolt = getNodeAttributeString(Nodes1[iNodes], "arrangement_bolt");
                             }
 
                             if (flg_5_3)
                             {
                                 crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBaseConventional_SRCClass.StbSecBaseConventional_SRC_RibPlateClass();
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1 = bo(Nodes1[iNodes], "A1");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2 = bo(Nodes1[iNodes], "A2");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B1 = bb(Nodes1[iNodes], "B1");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2 = bb(Nodes1[iNodes], "B2");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.t = bb(Nodes1[iNodes], "t");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.strength = bp(Nodes1[iNodes], "strength");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X = bo(Nodes1[iNodes], "N_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y = bo(Nodes1[iNodes], "N_Y");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X = bb(Nodes1[iNodes], "length_e_X");
-                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y = bb(Nodes1[iNodes], "length_e_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A1 = getNodeAttributeInt(Nodes1[iNodes], "A1");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.A2 = getNodeAttributeInt(Nodes1[iNodes], "A2");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B1 = getNodeAttributeDouble(Nodes1[iNodes], "B1");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.B2 = getNodeAttributeDouble(Nodes1[iNodes], "B2");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.t = getNodeAttributeDouble(Nodes1[iNodes], "t");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.strength = getNodeAttributeString(Nodes1[iNodes], "strength");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_X = getNodeAttributeInt(Nodes1[iNodes], "N_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.N_Y = getNodeAttributeInt(Nodes1[iNodes], "N_Y");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_X = getNodeAttributeDouble(Nodes1[iNodes], "length_e_X");
+                                crntNode.StbSecBaseConventional_SRC.StbSecBaseConventional_SRC_RibPlate.length_e_Y = getNodeAttributeDouble(Nodes1[iNodes], "length_e_Y");
                             }
                         }
                         #endregion
@@ -918,7 +918,7 @@ public partial class STBclass20
             }
 
             // Validation pass. It runs after all sections are read and only reports unknown names
-            // through bc; it never changes the model.
+            // through add_Unknown; it never changes the model.
             for (int x = 0; x < secCol_SRC_Nodes.Count; x++)
             {
                 for (int y = 0; y < secCol_SRC_Nodes[x].Attributes.Count; y++)
@@ -934,7 +934,7 @@ public partial class STBclass20
                     if (String.Compare(secCol_SRC_Nodes[x].Attributes[y].Name, "strength_concrete", true) == 0) flg = false;
                     // Each unknown name is reported separately, so an element with several unknown
                     // attributes produces several messages.
-                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].Attributes[y].Name + "]");
+                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].Attributes[y].Name + "]");
                 }
 
                 for (int z = 0; z < secCol_SRC_Nodes[x].ChildNodes.Count; z++)
@@ -945,7 +945,7 @@ public partial class STBclass20
                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Name, "StbSecSteelFigureColumn_SRC", true) == 0) flg = false;
                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Name, "StbSecBaseProduct_SRC", true) == 0) flg = false;
                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Name, "StbSecBaseConventional_SRC", true) == 0) flg = false;
-                    if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Name + "]");
+                    if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Name + "]");
 
                     #region フリーハンド断面図
                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Name, "StbSecFigureColumn_SRC", true) == 0)
@@ -957,7 +957,7 @@ public partial class STBclass20
                             flg = true;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecColumn_SRC_Rect", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecColumn_SRC_Circle", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name + "]");
 
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecColumn_SRC_Rect", true) == 0)
                             {
@@ -966,7 +966,7 @@ public partial class STBclass20
                                     flg = true;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "width_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "width_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecColumn_SRC_Circle", true) == 0)
@@ -975,7 +975,7 @@ public partial class STBclass20
                                 {
                                     flg = true;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "D", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                         }
@@ -1000,7 +1000,7 @@ public partial class STBclass20
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[k].Name, "center_start_Y", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[k].Name, "center_end_Y", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[k].Name, "center_interval", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[k].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[k].Name + "]");
                         }
 
                         // The list of accepted children here is checked on its own, separately
@@ -1013,7 +1013,7 @@ public partial class STBclass20
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_CircleSame", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_CircleNotSame", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumnXReinforced", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name + "]");
 
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_RectSame", true) == 0)
                             {
@@ -1046,7 +1046,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "pitch_bar_spacing", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_RectNotSame", true) == 0)
@@ -1081,7 +1081,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "pitch_bar_spacing", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_CircleSame", true) == 0)
@@ -1104,7 +1104,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "pitch_bar_spacing", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumn_SRC_CircleNotSame", true) == 0)
@@ -1128,7 +1128,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "pitch_bar_spacing", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_bar_spacing_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Name, "StbSecBarColumnXReinforced", true) == 0)
@@ -1139,7 +1139,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_main_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_main_Y", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name, "N_main_total", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[p].Attributes[k].Name + "]");
                                 }
                             }
                         }
@@ -1156,7 +1156,7 @@ public partial class STBclass20
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "joint_id_top", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "joint_id_bottom", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "length_embedded", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
 
                             for (int k = 0; k < secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes.Count; k++)
                             {
@@ -1164,7 +1164,7 @@ public partial class STBclass20
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_Same", true) == 0) flg = false;
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_NotSame", true) == 0) flg = false;
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_ThreeTypes", true) == 0) flg = false;
-                                if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
+                                if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
 
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_Same", true) == 0)
                                 {
@@ -1173,7 +1173,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapePipe", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeCross", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeT", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
 
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeH", true) == 0)
                                     {
@@ -1184,7 +1184,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeBox", true) == 0)
                                     {
@@ -1195,7 +1195,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapePipe", true) == 0)
                                     {
@@ -1205,7 +1205,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_main", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeCross", true) == 0)
                                     {
@@ -1220,7 +1220,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_XY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YY", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_SameShapeT", true) == 0)
                                     {
@@ -1235,20 +1235,20 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_T", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                 }
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_NotSame", true) == 0)
                                 {
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "pos", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
 
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeH", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeBox", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapePipe", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeCross", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeT", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
 
 
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeH", true) == 0)
@@ -1260,7 +1260,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeBox", true) == 0)
                                     {
@@ -1271,7 +1271,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapePipe", true) == 0)
                                     {
@@ -1281,7 +1281,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_main", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeCross", true) == 0)
                                     {
@@ -1296,7 +1296,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_XY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YY", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_NotSameShapeT", true) == 0)
                                     {
@@ -1311,20 +1311,20 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_T", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                 }
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecSteelColumn_SRC_ThreeTypes", true) == 0)
                                 {
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "pos", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
 
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeH", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeBox", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapePipe", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeCross", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeT", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
 
 
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeH", true) == 0)
@@ -1336,7 +1336,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeBox", true) == 0)
                                     {
@@ -1347,7 +1347,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_web", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapePipe", true) == 0)
                                     {
@@ -1357,7 +1357,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "strength_main", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeCross", true) == 0)
                                     {
@@ -1372,7 +1372,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_XY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_YY", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecColumn_SRC_ThreeTypesShapeT", true) == 0)
                                     {
@@ -1387,7 +1387,7 @@ public partial class STBclass20
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HX", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_HY", true) == 0) flg = false;
                                         if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_T", true) == 0) flg = false;
-                                        if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                        if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                     }
                                 }
                             }
@@ -1405,7 +1405,7 @@ public partial class STBclass20
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "product_code", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "direction_type", true) == 0) flg = false;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "height_mortar", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
                         }
                     }
                     #endregion
@@ -1417,7 +1417,7 @@ public partial class STBclass20
                         {
                             flg = true;
                             if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name, "height_mortar", true) == 0) flg = false;
-                            if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
+                            if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].Attributes[y].Name + "]");
 
                             for (int k = 0; k < secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes.Count; k++)
                             {
@@ -1425,7 +1425,7 @@ public partial class STBclass20
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_Plate", true) == 0) flg = false;
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_AnchorBolt", true) == 0) flg = false;
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_RibPlate", true) == 0) flg = false;
-                                if (flg) bc(aq + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
+                                if (flg) add_Unknown(elmName + "に認識できない子要素があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name + "]");
 
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_Plate", true) == 0)
                                 {
@@ -1444,7 +1444,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "D_bolthole", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "offset_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                 }
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_AnchorBolt", true) == 0)
                                 {
@@ -1459,7 +1459,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "D2_Y", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "N_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "N_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                 }
                                 if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Name, "StbSecBaseConventional_SRC_RibPlate", true) == 0)
                                 {
@@ -1473,7 +1473,7 @@ public partial class STBclass20
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "N_Y", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "length_e_X", true) == 0) flg = false;
                                     if (String.Compare(secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name, "length_e_Y", true) == 0) flg = false;
-                                    if (flg) bc(aq + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
+                                    if (flg) add_Unknown(elmName + "に認識できない属性があります。[" + secCol_SRC_Nodes[x].ChildNodes[z].ChildNodes[k].Attributes[y].Name + "]");
                                 }
                             }
                         }
@@ -1483,7 +1483,7 @@ public partial class STBclass20
             }
             // The final 100 is reported only when at least one section was found, and it comes
             // after validation, so warnings appear before the report completes.
-            bb(aq + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
 }

@@ -10,8 +10,8 @@ public partial class STBclass20
 // 【RC開口断面】読み込み
 private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 {
-	aq="RC開口断面(StbSecOpen_RC)";// 進捗表示文字列
-	func_StatusBarSet(aq + " 読み込み", 0);
+	elmName="RC開口断面(StbSecOpen_RC)";// 進捗表示文字列
+	func_StatusBarSet(elmName + " 読み込み", 0);
 	XmlNodeList xnl_selections0_nodes;
 	xnl_selections0_nodes = getElementsByTagName(xdoc, "StbSecOpen_RC");
 	// When the file has no open sections, the list is left as it was and no final progress is
@@ -28,7 +28,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 		{
 			// Progress counts the current node, so the last one reaches 100. For example, with 3
 			// nodes the steps are 33, 66 and 100.
-			func_StatusBarSet(aq + " 読み込み", (int)Math.Floor((double)(i+1) / (xnl_selections0_nodes.Count) * (100) ));
+			func_StatusBarSet(elmName + " 読み込み", (int)Math.Floor((double)(i+1) / (xnl_selections0_nodes.Count) * (100) ));
 			StbModelClass.StbSectionsClass.StbSecOpen_RC item=new StbModelClass.StbSectionsClass.StbSecOpen_RC();
 			item.id=func_CS_XmlAttribute_int(xnl_selections0_nodes[i], "id");
 			item.guid=func_CS_XmlAttribute_string0(xnl_selections0_nodes[i], "guid");
@@ -161,7 +161,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 				if (string.Compare(xnl_selections0_nodes[i].Attributes[j].Name, ("id"), true)==0) bo=false;
 				if (string.Compare(xnl_selections0_nodes[i].Attributes[j].Name, ("guid"), true)==0) bo=false;
 				if (string.Compare(xnl_selections0_nodes[i].Attributes[j].Name, ("name"), true)==0) bo=false;
-				if (bo) UnknownMessage(aq + "に認識できない属性があります。[" + xnl_selections0_nodes[i].Attributes[j].Name + "]");
+				if (bo) UnknownMessage(elmName + "に認識できない属性があります。[" + xnl_selections0_nodes[i].Attributes[j].Name + "]");
 			}
 			for (int j = 0; j<xnl_selections0_nodes[i].ChildNodes.Count; j+=1)
 			{
@@ -169,7 +169,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 				if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].Name, ("StbSecBarArrangementOpen_RC"), true)==0) bo=false;
 				// Only arrangement elements are walked further; the contents of unknown children
 				// are not checked.
-				if (bo) UnknownMessage(aq + "に認識できない子要素があります。[" + xnl_selections0_nodes[i].ChildNodes[j].Name + "]");
+				if (bo) UnknownMessage(elmName + "に認識できない子要素があります。[" + xnl_selections0_nodes[i].ChildNodes[j].Name + "]");
 				if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].Name, ("StbSecBarArrangementOpen_RC"), true)==0)
 				{
 					for (int j0 = 0; j0<xnl_selections0_nodes[i].ChildNodes[j].ChildNodes.Count; j0+=1)
@@ -177,7 +177,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 						bo=true;
 						if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name, ("StbSecBarOpen_RC_Slab"), true)==0) bo=false;
 						if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name, ("StbSecBarOpen_RC_Wall"), true)==0) bo=false;
-						if (bo) UnknownMessage(aq + "に認識できない子要素があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name + "]");
+						if (bo) UnknownMessage(elmName + "に認識できない子要素があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name + "]");
 						if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name, ("StbSecBarOpen_RC_Slab"), true)==0)
 						{
 							for (int j1 = 0; j1<xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes.Count; j1+=1)
@@ -188,7 +188,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("D"), true)==0) bo=false;
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("N"), true)==0) bo=false;
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("length"), true)==0) bo=false;
-								if (bo) UnknownMessage(aq + "に認識できない属性があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name + "]");
+								if (bo) UnknownMessage(elmName + "に認識できない属性があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name + "]");
 							}
 						}
 						if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Name, ("StbSecBarOpen_RC_Wall"), true)==0)
@@ -201,14 +201,14 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("D"), true)==0) bo=false;
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("N"), true)==0) bo=false;
 								if (string.Compare(xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name, ("length"), true)==0) bo=false;
-								if (bo) UnknownMessage(aq + "に認識できない属性があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name + "]");
+								if (bo) UnknownMessage(elmName + "に認識できない属性があります。[" + xnl_selections0_nodes[i].ChildNodes[j].ChildNodes[j0].Attributes[j1].Name + "]");
 							}
 						}
 					}
 				}
 			}
 		}
-		func_StatusBarSet(aq + " 読み込み", 100);
+		func_StatusBarSet(elmName + " 読み込み", 100);
 	}
 }
 }

@@ -9,11 +9,11 @@ public partial class STBclass20
 	{
 		// The label is reused as the prefix of every warning below, so it names the element both
 		// in Japanese and by its tag.
-		aq = "RCパラペット断面(StbSecParapet_RC)";
-		bb(aq + " 読み込み", 0);
+		elmName = "RCパラペット断面(StbSecParapet_RC)";
+		pGauge(elmName + " 読み込み", 0);
 		// When nothing matches, the whole block is skipped, so no list is created and no final 100
 		// value is passed on.
-		System.Xml.XmlNodeList nodes = bb(doc, "StbSecParapet_RC");
+		System.Xml.XmlNodeList nodes = getElementsByTagName(doc, "StbSecParapet_RC");
 		if (nodes.Count > 0)
 		{
 			// The list is created only when missing, so a second call appends to the sections
@@ -28,14 +28,14 @@ public partial class STBclass20
 			{
 				// Integer progress from 1 to 100, truncated toward zero. With 3 sections the
 				// values are 33, 66 and 100.
-				bb(aq + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100.0));
+				pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodes.Count * 100.0));
 				StbModelClass.StbSectionsClass.StbSecParapet_RC ds = new StbModelClass.StbSectionsClass.StbSecParapet_RC();
 				// The id is read through a different helper than the text attributes, because it
 				// is stored with a different type.
-				ds.id = bo(nodes[i], "id");
-				ds.guid = bp(nodes[i], "guid");
-				ds.name = bp(nodes[i], "name");
-				ds.strength_concrete = bp(nodes[i], "strength_concrete");
+				ds.id = getNodeAttributeInt(nodes[i], "id");
+				ds.guid = getNodeAttributeString(nodes[i], "guid");
+				ds.name = getNodeAttributeString(nodes[i], "name");
+				ds.strength_concrete = getNodeAttributeString(nodes[i], "strength_concrete");
 				// First pass over the children: it only creates the container objects. The second
 				// pass writes into them, so this one must run first or the fills below would hit
 				// null.
@@ -161,25 +161,25 @@ public partial class STBclass20
 							{
 								// TypeL and TypeT share the first five dimension names. TypeT adds
 								// depth_H3, and TypeI uses only t_T and depth_H.
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.t_T = this.bb(ws[k], "t_T");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H = this.bb(ws[k], "depth_H");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.t_T1 = this.bb(ws[k], "t_T1");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H1 = this.bb(ws[k], "depth_H1");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H2 = this.bb(ws[k], "depth_H2");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.t_T = this.getNodeAttributeDouble(ws[k], "t_T");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H = this.getNodeAttributeDouble(ws[k], "depth_H");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.t_T1 = this.getNodeAttributeDouble(ws[k], "t_T1");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H1 = this.getNodeAttributeDouble(ws[k], "depth_H1");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeL.depth_H2 = this.getNodeAttributeDouble(ws[k], "depth_H2");
 							}
 							else if (isEn_StbSecParapet_RC_TypeT)
 							{
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.t_T = this.bb(ws[k], "t_T");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H = this.bb(ws[k], "depth_H");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.t_T1 = this.bb(ws[k], "t_T1");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H1 = this.bb(ws[k], "depth_H1");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H2 = this.bb(ws[k], "depth_H2");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H3 = this.bb(ws[k], "depth_H3");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.t_T = this.getNodeAttributeDouble(ws[k], "t_T");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H = this.getNodeAttributeDouble(ws[k], "depth_H");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.t_T1 = this.getNodeAttributeDouble(ws[k], "t_T1");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H1 = this.getNodeAttributeDouble(ws[k], "depth_H1");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H2 = this.getNodeAttributeDouble(ws[k], "depth_H2");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeT.depth_H3 = this.getNodeAttributeDouble(ws[k], "depth_H3");
 							}
 							else if (isEn_StbSecParapet_RC_TypeI)
 							{
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.t_T = this.bb(ws[k], "t_T");
-								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H = this.bb(ws[k], "depth_H");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.t_T = this.getNodeAttributeDouble(ws[k], "t_T");
+								ds.StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H = this.getNodeAttributeDouble(ws[k], "depth_H");
 							}
 						}
 					}
@@ -188,11 +188,11 @@ public partial class STBclass20
 						// The cover depths and isTipline sit on the arrangement element itself,
 						// not on its bar children.
 						ww = nodes[i].ChildNodes[j];
-						ds.StbSecBarArrangementParapet_RC.depth_cover_outside = this.bb(ww, "depth_cover_outside");
-						ds.StbSecBarArrangementParapet_RC.depth_cover_inside = this.bb(ww, "depth_cover_inside");
+						ds.StbSecBarArrangementParapet_RC.depth_cover_outside = this.getNodeAttributeDouble(ww, "depth_cover_outside");
+						ds.StbSecBarArrangementParapet_RC.depth_cover_inside = this.getNodeAttributeDouble(ww, "depth_cover_inside");
 						// isTipline takes false when the attribute is absent, through the extra
 						// argument.
-						ds.StbSecBarArrangementParapet_RC.isTipline = this.bb(ww, "isTipline", false);
+						ds.StbSecBarArrangementParapet_RC.isTipline = this.getNodeAttributeBoolean(ww, "isTipline", false);
 						ws = nodes[i].ChildNodes[j].ChildNodes;
 						// Fixed-size slot arrays are created before filling, since the fill pass
 						// indexes them by position. Single, Zigzag, DoubleNet and Tip get 2 slots,
@@ -279,7 +279,7 @@ public partial class STBclass20
 							}
 							if (isEn_StbSecBarParapet_RC_Single)
 							{
-								poscse = bp(ws[k], "pos");
+								poscse = getNodeAttributeString(ws[k], "pos");
 								// Any pos other than VERTICAL lands in slot 1, so an unknown or
 								// missing value shares the HORIZONTAL slot. VERTICAL maps to 0 and
 								// HORIZONTAL to 1.
@@ -307,13 +307,13 @@ public partial class STBclass20
 								// Only one bar per slot survives.
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi] = new StbModelClass.StbSectionsClass.StbSecParapet_RC.StbSecBarArrangementParapet_RCClass.StbSecBarParapet_RC_SingleClass();
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].pos = poscse;
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].strength = bp(ws[k], "strength");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].D = bp(ws[k], "D");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].pitch = this.bb(ws[k], "pitch");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].strength = getNodeAttributeString(ws[k], "strength");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].D = getNodeAttributeString(ws[k], "D");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Single[pi].pitch = this.getNodeAttributeDouble(ws[k], "pitch");
 							}
 							else if (isEn_StbSecBarParapet_RC_Zigzag)
 							{
-								poscse = bp(ws[k], "pos");
+								poscse = getNodeAttributeString(ws[k], "pos");
 								// Same slot rule as the single layout: VERTICAL goes to 0, and
 								// everything else goes to 1.
 								int pi = 1;
@@ -338,13 +338,13 @@ public partial class STBclass20
 								}
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi] = new StbModelClass.StbSectionsClass.StbSecParapet_RC.StbSecBarArrangementParapet_RCClass.StbSecBarParapet_RC_ZigzagClass();
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].pos = poscse;
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].strength = bp(ws[k], "strength");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].D = bp(ws[k], "D");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].pitch = this.bb(ws[k], "pitch");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].strength = getNodeAttributeString(ws[k], "strength");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].D = getNodeAttributeString(ws[k], "D");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Zigzag[pi].pitch = this.getNodeAttributeDouble(ws[k], "pitch");
 							}
 							else if (isEn_StbSecBarParapet_RC_DoubleNet)
 							{
-								poscse = bp(ws[k], "pos");
+								poscse = getNodeAttributeString(ws[k], "pos");
 								// Same slot rule: VERTICAL goes to 0, and everything else,
 								// including HORIZONTAL, goes to 1.
 								int pi = 1;
@@ -369,13 +369,13 @@ public partial class STBclass20
 								}
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi] = new StbModelClass.StbSectionsClass.StbSecParapet_RC.StbSecBarArrangementParapet_RCClass.StbSecBarParapet_RC_DoubleNetClass();
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].pos = poscse;
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].strength = bp(ws[k], "strength");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].D = bp(ws[k], "D");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].pitch = this.bb(ws[k], "pitch");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].strength = getNodeAttributeString(ws[k], "strength");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].D = getNodeAttributeString(ws[k], "D");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_DoubleNet[pi].pitch = this.getNodeAttributeDouble(ws[k], "pitch");
 							}
 							else if (isEn_StbSecBarParapet_RC_Tip)
 							{
-								poscse = bp(ws[k], "pos");
+								poscse = getNodeAttributeString(ws[k], "pos");
 								// Tip slots use SHORT_SIDE for 0 and LONG_SIDE for 1, and
 								// unmatched values also fall to 1.
 								int pi = 1;
@@ -400,16 +400,16 @@ public partial class STBclass20
 								}
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi] = new StbModelClass.StbSectionsClass.StbSecParapet_RC.StbSecBarArrangementParapet_RCClass.StbSecBarParapet_RC_TipClass();
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].pos = poscse;
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].strength = bp(ws[k], "strength");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].D = bp(ws[k], "D");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].pitch = this.bb(ws[k], "pitch");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].strength = getNodeAttributeString(ws[k], "strength");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].D = getNodeAttributeString(ws[k], "D");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].pitch = this.getNodeAttributeDouble(ws[k], "pitch");
 								// Tip is the only two-slot kind that also carries a bar count N,
 								// read with the same helper as the section id.
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].N = bo(ws[k], "N");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Tip[pi].N = getNodeAttributeInt(ws[k], "N");
 							}
 							else if (isEn_StbSecBarParapet_RC_Edge)
 							{
-								poscse = bp(ws[k], "pos");
+								poscse = getNodeAttributeString(ws[k], "pos");
 								// Edge has four slots: VERTICAL_START is 0, VERTICAL_END is 1,
 								// HORIZONTAL_TOP is 2 and HORIZONTAL_BOTTOM is 3. Unmatched values
 								// go to slot 1 and share it with VERTICAL_END.
@@ -451,10 +451,10 @@ public partial class STBclass20
 								}
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi] = new StbModelClass.StbSectionsClass.StbSecParapet_RC.StbSecBarArrangementParapet_RCClass.StbSecBarParapet_RC_EdgeClass();
 								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].pos = poscse;
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].strength = bp(ws[k], "strength");
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].D = bp(ws[k], "D");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].strength = getNodeAttributeString(ws[k], "strength");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].D = getNodeAttributeString(ws[k], "D");
 								// Edge bars carry a count N instead of a pitch.
-								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].N = bo(ws[k], "N");
+								ds.StbSecBarArrangementParapet_RC.StbSecBarParapet_RC_Edge[pi].N = getNodeAttributeInt(ws[k], "N");
 							}
 						}
 					}
@@ -490,7 +490,7 @@ public partial class STBclass20
 					}
 					if (fl_err)
 					{
-						bc(aq + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
+						add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].Attributes[j].Name + "]");
 					}
 				}
 				// Every child node is checked, not just elements. A comment or text node inside
@@ -510,7 +510,7 @@ public partial class STBclass20
 					}
 					if (fl_err)
 					{
-						bc(aq + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].Name + "]");
+						add_Unknown(elmName + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].Name + "]");
 					}
 					// Known child elements are then checked one level deeper, and a child matched
 					// here is already known not to have triggered the warning above.
@@ -533,7 +533,7 @@ public partial class STBclass20
 							}
 							if (fl_err)
 							{
-								bc(aq + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							if (string.Compare(nodes[i].ChildNodes[j].ChildNodes[k].Name, "StbSecParapet_RC_TypeL", true) == 0)
 							{
@@ -565,7 +565,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -600,7 +600,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -619,7 +619,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -654,7 +654,7 @@ public partial class STBclass20
 							}
 							if (fl_err)
 							{
-								bc(aq + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない子要素があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							if (string.Compare(nodes[i].ChildNodes[j].ChildNodes[k].Name, "StbSecBarParapet_RC_Single", true) == 0)
 							{
@@ -679,7 +679,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -706,7 +706,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -733,7 +733,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -764,7 +764,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -791,7 +791,7 @@ public partial class STBclass20
 									}
 									if (fl_err)
 									{
-										bc(aq + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodes[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -801,7 +801,7 @@ public partial class STBclass20
 			}
 			// The final 100 is sent after validation, because the per-section values already
 			// reached 100 before the check pass ran.
-			bb(aq + " 読み込み", 100);
+			pGauge(elmName + " 読み込み", 100);
 		}
 	}
 	#endregion

@@ -13,7 +13,7 @@ using System.Xml;
             //プログレスバー初期化
             IncrementProgressBar(desTag + " 読み込み", 0);
             //子断面情報を含めて要素取得
-            XmlNodeList HeadNode = IncrementProgressBar(xd, "StbSecPileProduct");
+            XmlNodeList HeadNode = getElementsByTagName(xd, "StbSecPileProduct");
             // With no StbSecPileProduct elements the whole method does nothing more. The list
             // stays as it was (possibly null), no warning is raised, and the progress bar is not
             // moved to 100.

@@ -15,8 +15,8 @@ public partial class STBclass20
     {
 
         // 杭断面リスト
-        aq = "S杭断面(StbSecPile_S)";
-        ReportProgress(aq + " 読み込み", 0);
+        elmName = "S杭断面(StbSecPile_S)";
+        ReportProgress(elmName + " 読み込み", 0);
         XmlNodeList nod = getElementsByTagName(doc, "StbSecPile_S");
         if (nod.Count > 0)
         {
@@ -31,7 +31,7 @@ public partial class STBclass20
                 // Percent is based on elements started so far. With 4 elements, i = 0 reports 25
                 // and i = 3 reports 100. The cast to double keeps the division from truncating to
                 // 0.
-                ReportProgress(aq + " 読み込み", (int)(((double)(i + 1) / (double)nod.Count) * 100));
+                ReportProgress(elmName + " 読み込み", (int)(((double)(i + 1) / (double)nod.Count) * 100));
                 StbModelClass.StbSectionsClass.StbSecPile_S add = new StbModelClass.StbSectionsClass.StbSecPile_S
                 {
                     id = AttrInt(nod[i], "id"),
@@ -190,7 +190,7 @@ public partial class STBclass20
                     }
                     if (isFound)
                     {
-                        DisplayMessage(aq + "に認識できない属性があります。[" + nod[i].Attributes[n].Name + "]");
+                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].Attributes[n].Name + "]");
                     }
                 }
                 // ChildNodes includes every node type, so non-element children such as comments or
@@ -204,7 +204,7 @@ public partial class STBclass20
                     }
                     if (isFound)
                     {
-                        DisplayMessage(aq + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].Name + "]");
+                        DisplayMessage(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].Name + "]");
                     }
                     // The figure element's own children are only checked when the figure name
                     // itself matched. Children under an unknown element are not inspected further.
@@ -230,7 +230,7 @@ public partial class STBclass20
                             }
                             if (isFound)
                             {
-                                DisplayMessage(aq + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Name + "]");
+                                DisplayMessage(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Name + "]");
                             }
 
                             // 杭配置下位のデータチェック
@@ -270,7 +270,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(aq + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }
@@ -313,7 +313,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(aq + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }
@@ -356,7 +356,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(aq + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }
@@ -366,7 +366,7 @@ public partial class STBclass20
             }
             // Final 100% is sent after validation, because the per-element reports can reach 100
             // before the checking pass has run.
-            ReportProgress(aq + " 読み込み", 100);
+            ReportProgress(elmName + " 読み込み", 100);
         }
     }
 }

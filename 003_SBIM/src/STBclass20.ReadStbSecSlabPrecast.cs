@@ -12,9 +12,9 @@ public partial class STBclass20 {
     /// are added.
     /// </summary>
     private void ReadSlabPrecast(System.Xml.XmlDocument xml) {
-        aq = "既製スラブ断面(StbSecSlabPrecast)";
+        elmName = "既製スラブ断面(StbSecSlabPrecast)";
 
-        Stb_ReadProgressBar_Show(aq + " 読み込み", 0);
+        Stb_ReadProgressBar_Show(elmName + " 読み込み", 0);
 
         System.Xml.XmlNodeList cn = getElementsByTagName(xml, "StbSecSlabPrecast");
 
@@ -29,7 +29,7 @@ public partial class STBclass20 {
             for (int n = 0; n < cn.Count; n++) {
                 // Progress is (n + 1) / Count × 100, truncated. For example, entry 3 of 4 gives
                 // 75, and entry 1 of 3 gives 33.
-                Stb_ReadProgressBar_Show(aq + " 読み込み", (int)(((double)(n + 1) / (double)cn.Count) * 100));
+                Stb_ReadProgressBar_Show(elmName + " 読み込み", (int)(((double)(n + 1) / (double)cn.Count) * 100));
 
                 StbModelClass.StbSectionsClass.StbSecSlabPrecast addStbSecPrecast = new StbModelClass.StbSectionsClass.StbSecSlabPrecast() {
                     id = getNodeAttributeInt(cn[n], "id"),
@@ -342,7 +342,7 @@ public partial class STBclass20 {
                     if (string.Compare(cn[n].Attributes[i].Name, "strength_concrete", true) == 0) isError = false;
 
                     // Logged only, with no effect on the entry already added above.
-                    if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].Attributes[i].Name + "]");
+                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].Attributes[i].Name + "]");
                 }
 
                 //子要素
@@ -354,7 +354,7 @@ public partial class STBclass20 {
 
                     // This is reported for the child itself. The nested checks below then run only
                     // for recognised names.
-                    if (isError) Stb_ReadErrAdd(aq + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].Name + "]");
+                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].Name + "]");
 
 
                     if (string.Compare(cn[n].ChildNodes[i].Name, "StbSecFigureSlabPrecast", true) == 0) {
@@ -362,7 +362,7 @@ public partial class STBclass20 {
                             isError = true;
                             if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Name, "StbSecSlabPrecastStraight", true) == 0) isError = false;
 
-                            if (isError) Stb_ReadErrAdd(aq + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Name + "]");
+                            if (isError) Stb_ReadErrAdd(elmName + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Name + "]");
 
                             if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Name, "StbSecSlabPrecastStraight", true) == 0) {
                                 // The loop variable k here is local to this block and separate
@@ -371,7 +371,7 @@ public partial class STBclass20 {
                                     isError = true;
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "depth_concrete", true) == 0) isError = false;
 
-                                    if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                 }
                             }
                         }
@@ -383,7 +383,7 @@ public partial class STBclass20 {
                             isError = true;
                             if (string.Compare(cn[n].ChildNodes[i].Attributes[j].Name, "depth_cover_top", true) == 0) isError = false;
 
-                            if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].Attributes[j].Name + "]");
+                            if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].Attributes[j].Name + "]");
                         }
                         for (int j = 0; j < cn[n].ChildNodes[i].ChildNodes.Count; j++) {
                             isError = true;
@@ -391,7 +391,7 @@ public partial class STBclass20 {
                             if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Name, "StbSecBarSlabPrecast2Way", true) == 0) isError = false;
                             if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Name, "StbSecBarSlabPrecast1Way", true) == 0) isError = false;
 
-                            if (isError) Stb_ReadErrAdd(aq + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Name + "]");
+                            if (isError) Stb_ReadErrAdd(elmName + "に認識できない子要素があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Name + "]");
 
                             // Standard, 2Way and 1Way share the same allowed attribute set: pos,
                             // strength, D and pitch.
@@ -403,7 +403,7 @@ public partial class STBclass20 {
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "D", true) == 0) isError = false;
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "pitch", true) == 0) isError = false;
 
-                                    if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                 }
                             }
 
@@ -415,7 +415,7 @@ public partial class STBclass20 {
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "D", true) == 0) isError = false;
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "pitch", true) == 0) isError = false;
 
-                                    if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                 }
                             }
 
@@ -427,7 +427,7 @@ public partial class STBclass20 {
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "D", true) == 0) isError = false;
                                     if (string.Compare(cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name, "pitch", true) == 0) isError = false;
 
-                                    if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                    if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                 }
                             }
                         }
@@ -441,7 +441,7 @@ public partial class STBclass20 {
                             if (string.Compare(cn[n].ChildNodes[i].Attributes[j].Name, "product_code", true) == 0) isError = false;
                             if (string.Compare(cn[n].ChildNodes[i].Attributes[j].Name, "depth", true) == 0) isError = false;
 
-                            if (isError) Stb_ReadErrAdd(aq + "に認識できない属性があります。[" + cn[n].ChildNodes[i].Attributes[j].Name + "]");
+                            if (isError) Stb_ReadErrAdd(elmName + "に認識できない属性があります。[" + cn[n].ChildNodes[i].Attributes[j].Name + "]");
                         }
                     }
                 }
@@ -449,7 +449,7 @@ public partial class STBclass20 {
 
             // This forces the bar to a full 100 after the validation pass, which itself reports no
             // progress.
-            Stb_ReadProgressBar_Show(aq + " 読み込み", 100);
+            Stb_ReadProgressBar_Show(elmName + " 読み込み", 100);
         }
     }
 }

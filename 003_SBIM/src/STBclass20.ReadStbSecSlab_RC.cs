@@ -30,9 +30,9 @@ public partial class STBclass20
     // --------------------------------------------------
     private void Read_StbSecSlab_RC(XmlDocument doc)
     {
-        aq = "RCスラブ断面(StbSecSlab_RC)";
+        elmName = "RCスラブ断面(StbSecSlab_RC)";
 
-        ReadStatus_Progress(aq + " 読み込み", 0);
+        ReadStatus_Progress(elmName + " 読み込み", 0);
 
         XmlNodeList StbSecSlab_RCs = this.getElementsByTagName(doc, "StbSecSlab_RC");
 
@@ -52,7 +52,7 @@ public partial class STBclass20
 
                 // Progress is the share of elements started, truncated to int. With 3 elements
                 // this reports 33, 66 and 100.
-                ReadStatus_Progress(aq + " 読み込み", (int)((double)(i + 1) / StbSecSlab_RCs.Count * 100));
+                ReadStatus_Progress(elmName + " 読み込み", (int)((double)(i + 1) / StbSecSlab_RCs.Count * 100));
 
 
                 // ---------------------------------------
@@ -895,7 +895,7 @@ public partial class STBclass20
                     if (attRead == true)
                     {
                         // Unknown attributes are only reported. Reading the file goes on.
-                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].Attributes[j].Name + "]"); // Err-MSG
+                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].Attributes[j].Name + "]"); // Err-MSG
                     }
                 }
 
@@ -917,7 +917,7 @@ public partial class STBclass20
                     // 上記の属性以外
                     if (attRead == true)
                     {
-                        AddErr(aq + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].Name + "]"); // Err-MSG
+                        AddErr(elmName + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].Name + "]"); // Err-MSG
                     }
 
                     // Only the children of a recognised figure element are checked further. An
@@ -944,7 +944,7 @@ public partial class STBclass20
                             // 上記の属性以外
                             if (attRead == true)
                             {
-                                AddErr(aq + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Name + "]"); // Err-MSG
+                                AddErr(elmName + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Name + "]"); // Err-MSG
                             }
 
                             // A Straight article is expected to carry only depth.
@@ -962,7 +962,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -985,7 +985,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
 
                                 }
@@ -1008,7 +1008,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
 
                                 }
@@ -1036,7 +1036,7 @@ public partial class STBclass20
                             // 上記の属性以外
                             if (attRead == true)
                             {
-                                AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].Attributes[k].Name + "]"); // Err-MSG
+                                AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].Attributes[k].Name + "]"); // Err-MSG
                             }
                         }
 
@@ -1070,7 +1070,7 @@ public partial class STBclass20
                             // 上記の属性以外
                             if (attRead == true)
                             {
-                                AddErr(aq + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Name + "]"); // Err-MSG
+                                AddErr(elmName + "に認識できない子要素があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Name + "]"); // Err-MSG
                             }
 
                             // Standard, 2Way, 1Way1 and 1Way2 articles share the attribute set
@@ -1101,7 +1101,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -1131,7 +1131,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -1161,7 +1161,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -1191,7 +1191,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -1227,7 +1227,7 @@ public partial class STBclass20
                                     // 上記の属性以外
                                     if (attRead == true)
                                     {
-                                        AddErr(aq + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
+                                        AddErr(elmName + "に認識できない属性があります。[" + StbSecSlab_RCs[i].ChildNodes[j].ChildNodes[k].Attributes[m].Name + "]"); // Err-MSG
                                     }
                                 }
                             }
@@ -1237,7 +1237,7 @@ public partial class STBclass20
             }
 
             // 処理終了
-            ReadStatus_Progress(aq + " 読み込み", 100);
+            ReadStatus_Progress(elmName + " 読み込み", 100);
         }
     }
 }

@@ -13,8 +13,8 @@ public partial class STBclass20
     /// </summary>
     private void ReadSecSteel(XmlDocument xmlDoc)
     {
-        aq = "鉄骨断面(StbSecSteel)";
-        DevelopmentLibrarySetProcessValue(aq + " 読み込み", 0);
+        elmName = "鉄骨断面(StbSecSteel)";
+        DevelopmentLibrarySetProcessValue(elmName + " 読み込み", 0);
         XmlNodeList items = getElementsByTagName(xmlDoc, "StbSecSteel");
         int increment = 0, count = 0;
         // Every child is visited once in the list-creation pass and once in the fill pass, so the
@@ -45,7 +45,7 @@ public partial class STBclass20
                     // When items exist but have no children, this loop body never runs, so the
                     // division by a zero increment is never reached. The cast truncates: count 1
                     // of increment 3 gives 33.
-                    DevelopmentLibrarySetProcessValue(aq + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
+                    DevelopmentLibrarySetProcessValue(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
                     bool StbSecRoll_H = false;
                     bool StbSecBuild_H = false;
                     bool StbSecRoll_BOX = false;
@@ -169,7 +169,7 @@ public partial class STBclass20
                 for (int loop2 = 0; loop2 < items[loop].ChildNodes.Count; loop2++)
                 {
                     count++;
-                    DevelopmentLibrarySetProcessValue(aq + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
+                    DevelopmentLibrarySetProcessValue(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
                     XmlNode xmlTarget = items[loop].ChildNodes[loop2];
                     bool StbSecRoll_H = false;
                     bool StbSecBuild_H = false;
@@ -457,7 +457,7 @@ public partial class STBclass20
                     // The same element can be reported more than once, once for each StbSecSteel
                     // parent in which it appears, because messages are written per child.
                     if (flag)
-                        DevelopmentMessageOut(aq + "に認識できない子要素があります。[" + items[loop].ChildNodes[loop2].Name + "]");
+                        DevelopmentMessageOut(elmName + "に認識できない子要素があります。[" + items[loop].ChildNodes[loop2].Name + "]");
                     //属性
 
                     if (String.Compare(items[loop].ChildNodes[loop2].Name, "StbSecRoll-H", true) == 0)
@@ -486,7 +486,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -509,7 +509,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -533,7 +533,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -555,7 +555,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -573,7 +573,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -598,7 +598,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -627,7 +627,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -654,7 +654,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -678,7 +678,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -696,7 +696,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -712,7 +712,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(aq + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
                 }
@@ -720,7 +720,7 @@ public partial class STBclass20
             // Sent explicitly because the per-child progress values already end at 100 only when
             // every child was counted. This also covers the case where the StbSecSteel elements
             // have no children.
-            DevelopmentLibrarySetProcessValue(aq + " 読み込み", 100);
+            DevelopmentLibrarySetProcessValue(elmName + " 読み込み", 100);
         }
     }
 }

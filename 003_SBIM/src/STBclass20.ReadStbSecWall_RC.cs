@@ -7,14 +7,14 @@ public partial class STBclass20
     /// Reads every StbSecWall_RC element of the document into StbModel.StbSections.StbSecWalls_RC,
     /// then warns about unrecognised attributes and child elements. Sections are appended, so
     /// calling this twice on the same document adds each wall twice. Every status message starts
-    /// with the label held in aq, so aq has to be set before the first progress call.
+    /// with the label held in elmName, so elmName has to be set before the first progress call.
     /// </summary>
     private void ReadStbSecWall_RC(XmlDocument document)
     {
         // This label is the prefix of every progress and warning message in this method.
-        aq = "RC壁断面(StbSecWall_RC)";
-        this.bb(aq + " 読み込み", 0);
-        var wallNodes = this.bb(document, "StbSecWall_RC");
+        elmName = "RC壁断面(StbSecWall_RC)";
+        this.pGauge(elmName + " 読み込み", 0);
+        var wallNodes = this.getElementsByTagName(document, "StbSecWall_RC");
         var loopCount = wallNodes.Count;
         // When there are no wall elements the method returns here. Progress is left at 0, and the
         // list is left exactly as it was, which may be null.
@@ -27,16 +27,16 @@ public partial class STBclass20
             // Progress is reported as a whole percentage, truncated after each wall is finished.
             // With 3 walls, the values are 33, 66 and 100. It reaches 100 only on the last wall,
             // and the call at the end reports 100 again after validation.
-            this.bb(aq + " 読み込み", (int)((((double)wallIndex + 1) / ((double)loopCount)) * 100d));
+            this.pGauge(elmName + " 読み込み", (int)((((double)wallIndex + 1) / ((double)loopCount)) * 100d));
             // The section attributes are read once per wall. The id is read through a different
             // helper than the text attributes, so its conversion follows that helper.
             STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC sSecWall_RC = new StbModelClass.StbSectionsClass.StbSecWall_RC
             {
-                id = this.bo(wallNodes[wallIndex], "id"),
-                guid = this.bp(wallNodes[wallIndex], "guid"),
-                name = this.bp(wallNodes[wallIndex], "name"),
-                strength_concrete = this.bp(wallNodes[wallIndex], "strength_concrete"),
-                wall_attributes = this.bp(wallNodes[wallIndex], "wall_attributes")
+                id = this.getNodeAttributeInt(wallNodes[wallIndex], "id"),
+                guid = this.getNodeAttributeString(wallNodes[wallIndex], "guid"),
+                name = this.getNodeAttributeString(wallNodes[wallIndex], "name"),
+                strength_concrete = this.getNodeAttributeString(wallNodes[wallIndex], "strength_concrete"),
+                wall_attributes = this.getNodeAttributeString(wallNodes[wallIndex], "wall_attributes")
             };
             // First pass: this only creates empty containers for the figure and the bar
             // arrangement. The second pass writes into these containers by member access, so it
@@ -156,7 +156,7 @@ public partial class STBclass20
                         {
                             sSecWall_RC.StbSecFigureWall_RC.StbSecWall_RC_Straight = new StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecFigureWall_RCClass.StbSecWall_RC_StraightClass
                             {
-                                t = this.bb(childNodes[figureIndex], "t")
+                                t = this.getNodeAttributeDouble(childNodes[figureIndex], "t")
                             };
                         }
                     }
@@ -168,8 +168,8 @@ public partial class STBclass20
                     node = wallNodes[wallIndex].ChildNodes[childIndex];
                     // The cover depths are read from the arrangement element itself, before its
                     // layout children. They are set even when there are no layout children.
-                    sSecWall_RC.StbSecBarArrangementWall_RC.depth_cover_outside = this.bb(node, "depth_cover_outside");
-                    sSecWall_RC.StbSecBarArrangementWall_RC.depth_cover_inside = this.bb(node, "depth_cover_inside");
+                    sSecWall_RC.StbSecBarArrangementWall_RC.depth_cover_outside = this.getNodeAttributeDouble(node, "depth_cover_outside");
+                    sSecWall_RC.StbSecBarArrangementWall_RC.depth_cover_inside = this.getNodeAttributeDouble(node, "depth_cover_inside");
                     childNodes = wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes;
                     // This allocates the fixed-size slot array for each layout type found. The
                     // slot numbers used further down must stay within these sizes: Single, Zigzag
@@ -351,7 +351,7 @@ public partial class STBclass20
                         }
                         if (isSingle)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             // The exact-case checks come first. The upper-case switch below only
                             // runs when ReadUpLow is false, and it can only confirm the same slot
                             // for the same value. Because of this, the result does not depend on
@@ -385,14 +385,14 @@ public partial class STBclass20
                             sSecWall_RC.StbSecBarArrangementWall_RC.StbSecBarWall_RC_Single[slot] = new STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBarArrangementWall_RCClass.StbSecBarWall_RC_SingleClass
                             {
                                 pos = posText,
-                                strength = this.bp(childNodes[barIndex], "strength"),
-                                D = this.bp(childNodes[barIndex], "D"),
-                                pitch = this.bb(childNodes[barIndex], "pitch")
+                                strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                pitch = this.getNodeAttributeDouble(childNodes[barIndex], "pitch")
                             };
                         }
                         else if (isZigzag)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             if (posText == "VERTICAL")
                             {
                                 slot = 0;
@@ -417,14 +417,14 @@ public partial class STBclass20
                             sSecWall_RC.StbSecBarArrangementWall_RC.StbSecBarWall_RC_Zigzag[slot] = new STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBarArrangementWall_RCClass.StbSecBarWall_RC_ZigzagClass
                             {
                                 pos = posText,
-                                strength = this.bp(childNodes[barIndex], "strength"),
-                                D = this.bp(childNodes[barIndex], "D"),
-                                pitch = this.bb(childNodes[barIndex], "pitch")
+                                strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                pitch = this.getNodeAttributeDouble(childNodes[barIndex], "pitch")
                             };
                         }
                         else if (isDoubleNet)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             if (posText == "VERTICAL")
                             {
                                 slot = 0;
@@ -449,17 +449,17 @@ public partial class STBclass20
                             sSecWall_RC.StbSecBarArrangementWall_RC.StbSecBarWall_RC_DoubleNet[slot] = new STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBarArrangementWall_RCClass.StbSecBarWall_RC_DoubleNetClass
                             {
                                 pos = posText,
-                                strength = this.bp(childNodes[barIndex], "strength"),
-                                D = this.bp(childNodes[barIndex], "D"),
-                                pitch = this.bb(childNodes[barIndex], "pitch")
+                                strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                pitch = this.getNodeAttributeDouble(childNodes[barIndex], "pitch")
                             };
                         }
                         else if (isInsideAndOutside)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             // pos2 only exists on InsideAndOutside. It chooses the zone within the
                             // group that pos selects.
-                            pos2Text = this.bp(childNodes[barIndex], "pos2");
+                            pos2Text = this.getNodeAttributeString(childNodes[barIndex], "pos2");
                             // An absent or empty pos2 is treated as ALL, so one element fills all
                             // three zone slots of its group. The stored pos2 then reads "ALL", not
                             // the empty text from the file, and code that reads pos2 back sees
@@ -675,15 +675,15 @@ public partial class STBclass20
                                 {
                                     pos = posText,
                                     pos2 = pos2Text,
-                                    strength = this.bp(childNodes[barIndex], "strength"),
-                                    D = this.bp(childNodes[barIndex], "D"),
-                                    pitch = this.bb(childNodes[barIndex], "pitch")
+                                    strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                    D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                    pitch = this.getNodeAttributeDouble(childNodes[barIndex], "pitch")
                                 };
                             }
                         }
                         else if (isEdge)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             // Edge slots are VERTICAL_START 0, VERTICAL_END 1, HORIZONTAL_BOTTOM 2
                             // and HORIZONTAL_TOP 3, which matches the four-element array. Edge
                             // bars carry a count N instead of a pitch.
@@ -727,14 +727,14 @@ public partial class STBclass20
                             sSecWall_RC.StbSecBarArrangementWall_RC.StbSecBarWall_RC_Edge[slot] = new STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBarArrangementWall_RCClass.StbSecBarWall_RC_EdgeClass
                             {
                                 pos = posText,
-                                strength = this.bp(childNodes[barIndex], "strength"),
-                                D = this.bp(childNodes[barIndex], "D"),
-                                N = this.bo(childNodes[barIndex], "N")
+                                strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                N = this.getNodeAttributeInt(childNodes[barIndex], "N")
                             };
                         }
                         else if (isOpen)
                         {
-                            posText = this.bp(childNodes[barIndex], "pos");
+                            posText = this.getNodeAttributeString(childNodes[barIndex], "pos");
                             // Open slots are VERTICAL 0, HORIZONTAL 1 and DIAGONAL 2, which
                             // matches the three-element array. Open bars carry both a count N and
                             // a length.
@@ -772,10 +772,10 @@ public partial class STBclass20
                             sSecWall_RC.StbSecBarArrangementWall_RC.StbSecBarWall_RC_Open[slot] = new STBclass20.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBarArrangementWall_RCClass.StbSecBarWall_RC_OpenClass
                             {
                                 pos = posText,
-                                strength = this.bp(childNodes[barIndex], "strength"),
-                                D = this.bp(childNodes[barIndex], "D"),
-                                N = this.bo(childNodes[barIndex], "N"),
-                                length = this.bb(childNodes[barIndex], "length")
+                                strength = this.getNodeAttributeString(childNodes[barIndex], "strength"),
+                                D = this.getNodeAttributeString(childNodes[barIndex], "D"),
+                                N = this.getNodeAttributeInt(childNodes[barIndex], "N"),
+                                length = this.getNodeAttributeDouble(childNodes[barIndex], "length")
                             };
                         }
                     }
@@ -820,7 +820,7 @@ public partial class STBclass20
                 {
                     // The message text is shown as it stands, with the offending attribute name in
                     // brackets, so each unknown name produces its own line.
-                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].Attributes[attrIndex].Name + "]");
+                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].Attributes[attrIndex].Name + "]");
                 }
             }
             // An element name outside the known list is reported once, with its name in brackets.
@@ -838,7 +838,7 @@ public partial class STBclass20
                 }
                 if (unknown)
                 {
-                    this.bc(aq + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].Name + "]");
+                    this.add_Unknown(elmName + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].Name + "]");
                 }
                 // Only the Straight element below a figure is checked, and t is its only accepted
                 // attribute.
@@ -853,7 +853,7 @@ public partial class STBclass20
                         }
                         if (unknown)
                         {
-                            this.bc(aq + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[figureIndex].Name + "]");
+                            this.add_Unknown(elmName + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[figureIndex].Name + "]");
                         }
                         if (string.Compare(wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[figureIndex].Name, "StbSecWall_RC_Straight", ignoreCase: true) == 0)
                         {
@@ -869,7 +869,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[figureIndex].Attributes[straightAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[figureIndex].Attributes[straightAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -891,7 +891,7 @@ public partial class STBclass20
                         }
                         if (unknown)
                         {
-                            this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].Attributes[arrangementAttrIndex].Name + "]");
+                            this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].Attributes[arrangementAttrIndex].Name + "]");
                         }
                     }
                     // Each of the six layout kinds accepts its own attribute set. pos2 is accepted
@@ -928,7 +928,7 @@ public partial class STBclass20
                         }
                         if (unknown)
                         {
-                            this.bc(aq + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Name + "]");
+                            this.add_Unknown(elmName + "に認識できない子要素があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Name + "]");
                         }
                         // The attribute checks for each layout kind follow the check of its
                         // element name. They are skipped for elements that were already reported
@@ -956,7 +956,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -983,7 +983,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -1010,7 +1010,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -1043,7 +1043,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -1070,7 +1070,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -1102,7 +1102,7 @@ public partial class STBclass20
                                 }
                                 if (unknown)
                                 {
-                                    this.bc(aq + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
+                                    this.add_Unknown(elmName + "に認識できない属性があります。[" + wallNodes[wallIndex].ChildNodes[childIndex].ChildNodes[barIndex].Attributes[barAttrIndex].Name + "]");
                                 }
                             }
                         }
@@ -1112,6 +1112,6 @@ public partial class STBclass20
         }
         // This final 100 comes after the validation warnings. A wall count of zero never reaches
         // it.
-        this.bb(aq + " 読み込み", 100);
+        this.pGauge(elmName + " 読み込み", 100);
     }
 }

@@ -9,10 +9,10 @@ public partial class STBclass20
 	/// </summary>
 	private void ReadStbSecColumn_CFT(System.Xml.XmlDocument m)
 	{
-		// aq is kept in the shared field because every warning raised below starts with it.
-		aq = "CFT柱断面(StbSecColumn_CFT)";
+		// elmName is kept in the shared field because every warning raised below starts with it.
+		elmName = "CFT柱断面(StbSecColumn_CFT)";
 
-		string ProgressPrifix = aq + " 読み込み";
+		string ProgressPrifix = elmName + " 読み込み";
 
 		// Progress starts at 0 before the element search so the label appears even when no element
 		// is found.
@@ -20,7 +20,7 @@ public partial class STBclass20
 
 
 		// 属性と子要素を取得
-		System.Xml.XmlNodeList xl = STAXML(m, "StbSecColumn_CFT");
+		System.Xml.XmlNodeList xl = getElementsByTagName(m, "StbSecColumn_CFT");
 		// When there are no matching elements, nothing else runs: the list is not created and
 		// progress never reaches 100.
 		if (xl.Count > 0)
@@ -37,15 +37,15 @@ public partial class STBclass20
 				ShowProgress(ProgressPrifix, (int)(((double)(i + 1) / xl.Count) * 100));
 
 				StbModelClass.StbSectionsClass.StbSecColumn_CFT dc = new StbModelClass.StbSectionsClass.StbSecColumn_CFT();
-				dc.id = SATAXX(xl[i], "id");
-				dc.guid = SATAXS(xl[i], "guid");
-				dc.name = SATAXS(xl[i], "name");
-				dc.floor = SATAXS(xl[i], "floor");
-				dc.kind_column = SATAXS(xl[i], "kind_column");
-				dc.strength_concrete = SATAXS(xl[i], "strength_concrete");
-				// isReferenceDirection uses the STAXML overload with a third argument, unlike the
+				dc.id = getNodeAttributeInt(xl[i], "id");
+				dc.guid = getNodeAttributeString(xl[i], "guid");
+				dc.name = getNodeAttributeString(xl[i], "name");
+				dc.floor = getNodeAttributeString(xl[i], "floor");
+				dc.kind_column = getNodeAttributeString(xl[i], "kind_column");
+				dc.strength_concrete = getNodeAttributeString(xl[i], "strength_concrete");
+				// isReferenceDirection uses getNodeAttributeBoolean with a third argument, unlike the
 				// string and numeric attributes above it.
-				dc.isReferenceDirection = STAXML(xl[i], "isReferenceDirection", true);
+				dc.isReferenceDirection = getNodeAttributeBoolean(xl[i], "isReferenceDirection", true);
 
 				// First pass: it only creates an empty object for each known child kind that is
 				// present. The second pass below builds the filled object again for each child.
@@ -114,7 +114,7 @@ public partial class STBclass20
 						// A new figure object replaces the empty one from the first pass, so Same,
 						// NotSame and ThreeTypes always start null for this child.
 						dc.StbSecSteelFigureColumn_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass();
-						dc.StbSecSteelFigureColumn_CFT.base_type = SATAXS(xtp, "base_type");
+						dc.StbSecSteelFigureColumn_CFT.base_type = getNodeAttributeString(xtp, "base_type");
 
 						for (int k = 0; k < xtp.ChildNodes.Count; k++)
 						{
@@ -142,7 +142,7 @@ public partial class STBclass20
 							}
 
 							// When Same appears more than once, only the last one is kept.
-							if (tsm) dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_Same = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_SameClass() { shape = SATAXS(xtp.ChildNodes[k], "shape"), strength = SATAXS(xtp.ChildNodes[k], "strength") };
+							if (tsm) dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_Same = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_SameClass() { shape = getNodeAttributeString(xtp.ChildNodes[k], "shape"), strength = getNodeAttributeString(xtp.ChildNodes[k], "strength") };
 
 							else if (tns)
 							{
@@ -150,7 +150,7 @@ public partial class STBclass20
 								// The two-slot array is created when the first NotSame entry is
 								// seen and reused for the rest in this figure.
 								if (dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_NotSame == null) dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_NotSame = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_NotSameClass[2];
-								string pos = SATAXS(xtp.ChildNodes[k], "pos");
+								string pos = getNodeAttributeString(xtp.ChildNodes[k], "pos");
 								// Slot 0 holds BASE or BOTTOM. Any other pos, including an empty
 								// or unknown value, goes to slot 1. Two entries with the same slot
 								// overwrite each other, and a slot with no entry stays null.
@@ -162,7 +162,7 @@ public partial class STBclass20
 									if (pos.ToUpper() == "BASE") idx = 0;
 									if (pos.ToUpper() == "BOTTOM") idx = 0;
 								}
-								dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_NotSame[idx] = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_NotSameClass { pos = pos, shape = SATAXS(xtp.ChildNodes[k], "shape"), strength = SATAXS(xtp.ChildNodes[k], "strength") };
+								dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_NotSame[idx] = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_NotSameClass { pos = pos, shape = getNodeAttributeString(xtp.ChildNodes[k], "shape"), strength = getNodeAttributeString(xtp.ChildNodes[k], "strength") };
 							}
 
 							else if (tth)
@@ -171,7 +171,7 @@ public partial class STBclass20
 								// The three-slot array is created when the first ThreeTypes entry
 								// is seen and reused for the rest in this figure.
 								if (dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes == null) dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_ThreeTypesClass[3];
-								string pos = SATAXS(xtp.ChildNodes[k], "pos");
+								string pos = getNodeAttributeString(xtp.ChildNodes[k], "pos");
 								// Slot 0 holds BASE or BOTTOM, and slot 1 holds CENTER. Any other
 								// pos, including an empty value, goes to slot 2, so an unknown pos
 								// can overwrite a real top entry. A slot with no entry stays null.
@@ -185,7 +185,7 @@ public partial class STBclass20
 									if (pos.ToUpper() == "BOTTOM") idx = 0;
 									if (pos.ToUpper() == "CENTER") idx = 1;
 								}
-								dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[idx] = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_ThreeTypesClass { pos = pos, shape = SATAXS(xtp.ChildNodes[k], "shape"), strength = SATAXS(xtp.ChildNodes[k], "strength") };
+								dc.StbSecSteelFigureColumn_CFT.StbSecSteelColumn_CFT_ThreeTypes[idx] = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecSteelFigureColumn_CFTClass.StbSecSteelColumn_CFT_ThreeTypesClass { pos = pos, shape = getNodeAttributeString(xtp.ChildNodes[k], "shape"), strength = getNodeAttributeString(xtp.ChildNodes[k], "strength") };
 							}
 						}
 					}
@@ -196,19 +196,19 @@ public partial class STBclass20
 						// read.
 						dc.StbSecBaseProduct_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseProduct_CFTClass()
 						{
-							direction_type = SATAXX(xtp, "direction_type"),
-							height_mortar = STAXML(xtp, "height_mortar"),
-							product_company = SATAXS(xtp, "product_company"),
-							product_code = SATAXS(xtp, "product_code")
+							direction_type = getNodeAttributeInt(xtp, "direction_type"),
+							height_mortar = getNodeAttributeDouble(xtp, "height_mortar"),
+							product_company = getNodeAttributeString(xtp, "product_company"),
+							product_code = getNodeAttributeString(xtp, "product_code")
 						};
 					}
 					else if (cv)
 					{
 						xtp = xl[i].ChildNodes[j];
-						string pos = SATAXS(xtp, "pos");
+						string pos = getNodeAttributeString(xtp, "pos");
 						// A new conventional base object is created each time, so its Plate,
 						// AnchorBolt and RibPlate are filled only from this child's own children.
-						dc.StbSecBaseConventional_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass() { height_mortar = STAXML(xtp, "height_mortar") };
+						dc.StbSecBaseConventional_CFT = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass() { height_mortar = getNodeAttributeDouble(xtp, "height_mortar") };
 
 						for (int k = 0; k < xl[i].ChildNodes[j].ChildNodes.Count; k++)
 						{
@@ -238,48 +238,48 @@ public partial class STBclass20
 							// For each part kind, only the last matching grandchild is kept.
 							if (stp) dc.StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_Plate = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass.StbSecBaseConventional_CFT_PlateClass()
 							{
-								B_X = STAXML(xtp, "B_X"),
-								B_Y = STAXML(xtp, "B_Y"),
-								C1_X = STAXML(xtp, "C1_X"),
-								C1_Y = STAXML(xtp, "C1_Y"),
-								C2_X = STAXML(xtp, "C2_X"),
-								C2_Y = STAXML(xtp, "C2_Y"),
-								C3_X = STAXML(xtp, "C3_X"),
-								C3_Y = STAXML(xtp, "C3_Y"),
-								C4_X = STAXML(xtp, "C4_X"),
-								C4_Y = STAXML(xtp, "C4_Y"),
-								t = STAXML(xtp, "t"),
-								strength = SATAXS(xtp, "strength"),
-								D_bolthole = STAXML(xtp, "D_bolthole"),
-								offset_X = STAXML(xtp, "offset_X"),
-								offset_Y = STAXML(xtp, "offset_Y")
+								B_X = getNodeAttributeDouble(xtp, "B_X"),
+								B_Y = getNodeAttributeDouble(xtp, "B_Y"),
+								C1_X = getNodeAttributeDouble(xtp, "C1_X"),
+								C1_Y = getNodeAttributeDouble(xtp, "C1_Y"),
+								C2_X = getNodeAttributeDouble(xtp, "C2_X"),
+								C2_Y = getNodeAttributeDouble(xtp, "C2_Y"),
+								C3_X = getNodeAttributeDouble(xtp, "C3_X"),
+								C3_Y = getNodeAttributeDouble(xtp, "C3_Y"),
+								C4_X = getNodeAttributeDouble(xtp, "C4_X"),
+								C4_Y = getNodeAttributeDouble(xtp, "C4_Y"),
+								t = getNodeAttributeDouble(xtp, "t"),
+								strength = getNodeAttributeString(xtp, "strength"),
+								D_bolthole = getNodeAttributeDouble(xtp, "D_bolthole"),
+								offset_X = getNodeAttributeDouble(xtp, "offset_X"),
+								offset_Y = getNodeAttributeDouble(xtp, "offset_Y")
 							};
 							else if (sab) dc.StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_AnchorBolt = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass.StbSecBaseConventional_CFT_AnchorBoltClass()
 							{
-								N_X = SATAXX(xtp, "N_X"),
-								N_Y = SATAXX(xtp, "N_Y"),
-								D1_X = STAXML(xtp, "D1_X"),
-								D1_Y = STAXML(xtp, "D1_Y"),
-								D2_X = STAXML(xtp, "D2_X"),
-								D2_Y = STAXML(xtp, "D2_Y"),
-								length_bolt = STAXML(xtp, "length_bolt"),
-								kind_bolt = SATAXS(xtp, "kind_bolt"),
-								name_bolt = SATAXS(xtp, "name_bolt"),
-								strength_bolt = SATAXS(xtp, "strength_bolt"),
-								arrangement_bolt = SATAXS(xtp, "arrangement_bolt")
+								N_X = getNodeAttributeInt(xtp, "N_X"),
+								N_Y = getNodeAttributeInt(xtp, "N_Y"),
+								D1_X = getNodeAttributeDouble(xtp, "D1_X"),
+								D1_Y = getNodeAttributeDouble(xtp, "D1_Y"),
+								D2_X = getNodeAttributeDouble(xtp, "D2_X"),
+								D2_Y = getNodeAttributeDouble(xtp, "D2_Y"),
+								length_bolt = getNodeAttributeDouble(xtp, "length_bolt"),
+								kind_bolt = getNodeAttributeString(xtp, "kind_bolt"),
+								name_bolt = getNodeAttributeString(xtp, "name_bolt"),
+								strength_bolt = getNodeAttributeString(xtp, "strength_bolt"),
+								arrangement_bolt = getNodeAttributeString(xtp, "arrangement_bolt")
 							};
 							else if (srp) dc.StbSecBaseConventional_CFT.StbSecBaseConventional_CFT_RibPlate = new StbModelClass.StbSectionsClass.StbSecColumn_CFT.StbSecBaseConventional_CFTClass.StbSecBaseConventional_CFT_RibPlateClass()
 							{
-								A1 = STAXML(xtp, "A1"),
-								A2 = STAXML(xtp, "A2"),
-								B1 = STAXML(xtp, "B1"),
-								B2 = STAXML(xtp, "B2"),
-								t = STAXML(xtp, "t"),
-								strength = SATAXS(xtp, "strength"),
-								N_X = SATAXX(xtp, "N_X"),
-								N_Y = SATAXX(xtp, "N_Y"),
-								length_e_X = STAXML(xtp, "length_e_X"),
-								length_e_Y = STAXML(xtp, "length_e_Y")
+								A1 = getNodeAttributeDouble(xtp, "A1"),
+								A2 = getNodeAttributeDouble(xtp, "A2"),
+								B1 = getNodeAttributeDouble(xtp, "B1"),
+								B2 = getNodeAttributeDouble(xtp, "B2"),
+								t = getNodeAttributeDouble(xtp, "t"),
+								strength = getNodeAttributeString(xtp, "strength"),
+								N_X = getNodeAttributeInt(xtp, "N_X"),
+								N_Y = getNodeAttributeInt(xtp, "N_Y"),
+								length_e_X = getNodeAttributeDouble(xtp, "length_e_X"),
+								length_e_Y = getNodeAttributeDouble(xtp, "length_e_Y")
 							};
 						}
 					}
@@ -309,7 +309,7 @@ public partial class STBclass20
 
 					// Every unknown attribute name is reported once for each element it appears
 					// on.
-					if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].Attributes[j].Name + "]");
+					if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].Attributes[j].Name + "]");
 				}
 
 				// 子要素解析
@@ -321,7 +321,7 @@ public partial class STBclass20
 					if (string.Compare(xl[i].ChildNodes[j].Name, "StbSecSteelFigureColumn_CFT", true) == 0) st = false;
 					if (string.Compare(xl[i].ChildNodes[j].Name, "StbSecBaseProduct_CFT", true) == 0) st = false;
 					if (string.Compare(xl[i].ChildNodes[j].Name, "StbSecBaseConventional_CFT", true) == 0) st = false;
-					if (st) STAZWL(aq + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].Name + "]");
+					if (st) add_Unknown(elmName + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].Name + "]");
 
 					// StbSecSteelFigureColumn_CFT解析
 					if (string.Compare(xl[i].ChildNodes[j].Name, "StbSecSteelFigureColumn_CFT", true) == 0)
@@ -334,7 +334,7 @@ public partial class STBclass20
 							st = true;
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "base_type", true) == 0) st = false;
 
-							if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
+							if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 
 							// 子要素の解析
@@ -345,7 +345,7 @@ public partial class STBclass20
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_NotSame", true) == 0) st = false;
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_ThreeTypes", true) == 0) st = false;
 
-								if (st) STAZWL(aq + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Name + "]");
+								if (st) add_Unknown(elmName + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Name + "]");
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecSteelColumn_CFT_Same", true) == 0)
 								{
@@ -354,7 +354,7 @@ public partial class STBclass20
 									st = true;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 
@@ -366,7 +366,7 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "pos", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 
@@ -378,7 +378,7 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "pos", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "shape", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "strength", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 							}
@@ -396,7 +396,7 @@ public partial class STBclass20
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "direction_type", true) == 0) st = false;
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "height_mortar", true) == 0) st = false;
 
-							if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
+							if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 					}
 
@@ -410,7 +410,7 @@ public partial class STBclass20
 							// parts are checked in the loop after this one.
 							st = true;
 							if (string.Compare(xl[i].ChildNodes[j].Attributes[k].Name, "height_mortar", true) == 0) st = false;
-							if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
+							if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].Attributes[k].Name + "]");
 						}
 
 							// 子要素の解析
@@ -420,7 +420,7 @@ public partial class STBclass20
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_Plate", true) == 0) st = false;
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_AnchorBolt", true) == 0) st = false;
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_RibPlate", true) == 0) st = false;
-								if (st) STAZWL(aq + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Name + "]");
+								if (st) add_Unknown(elmName + "に認識できない子要素があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Name + "]");
 
 								if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBaseConventional_CFT_Plate", true) == 0)
 								{
@@ -442,7 +442,7 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "D_bolthole", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "offset_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "offset_Y", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 
@@ -462,7 +462,7 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "D2_Y", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "N_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "N_Y", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 
@@ -481,7 +481,7 @@ public partial class STBclass20
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "N_Y", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "length_e_X", true) == 0) st = false;
 									if (string.Compare(xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name, "length_e_Y", true) == 0) st = false;
-									if (st) STAZWL(aq + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
+									if (st) add_Unknown(elmName + "に認識できない属性があります。[" + xl[i].ChildNodes[j].ChildNodes[l].Attributes[k].Name + "]");
 									}
 								}
 							}

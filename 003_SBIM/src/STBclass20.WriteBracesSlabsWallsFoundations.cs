@@ -10,9 +10,9 @@ public partial class STBclass20
     private void WriteStbBraces(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbBraces
-        aq = "ブレース(StbBraces)";
+        elmName = "ブレース(StbBraces)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // The null check comes before Count, so a missing list and an empty list are treated the
         // same: no empty StbBraces wrapper is ever written.
         if (StbModel.StbMembers.StbBraces != null && StbModel.StbMembers.StbBraces.Count > 0)
@@ -24,7 +24,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbBraces.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbBraces.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbBraces.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbBrace");
                 // id Required
@@ -123,7 +123,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -133,9 +133,9 @@ public partial class STBclass20
     private void WriteStbSlabs(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbSlabs
-        aq = "スラブ(StbSlabs)";
+        elmName = "スラブ(StbSlabs)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // As with the other members, the null test must stay ahead of Count to avoid a null
         // dereference on a missing list.
         if (StbModel.StbMembers.StbSlabs != null && StbModel.StbMembers.StbSlabs.Count > 0)
@@ -147,7 +147,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbSlabs.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbSlabs.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbSlabs.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbSlab");
                 // id Required
@@ -279,7 +279,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -290,9 +290,9 @@ public partial class STBclass20
     private void WriteStbWalls(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbWalls
-        aq = "壁(StbWalls)";
+        elmName = "壁(StbWalls)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // The null check is evaluated before Count; with no walls no wrapper is written and
         // progress stays at 0.
         if (StbModel.StbMembers.StbWalls != null && StbModel.StbMembers.StbWalls.Count > 0)
@@ -304,7 +304,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbWalls.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbWalls.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbWalls.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbWall");
                 // id Required
@@ -441,7 +441,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -451,9 +451,9 @@ public partial class STBclass20
     private void WriteStbFootings(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbFootings
-        aq = "フーチング(StbFootings)";
+        elmName = "フーチング(StbFootings)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // A missing and an empty list are handled alike: no wrapper, and no final 100 progress
         // update.
         if (StbModel.StbMembers.StbFootings != null && StbModel.StbMembers.StbFootings.Count > 0)
@@ -464,7 +464,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbFootings.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbFootings.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbFootings.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbFooting");
                 // id Required
@@ -530,7 +530,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -540,9 +540,9 @@ public partial class STBclass20
     private void WriteStbStripFootings(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbStripFootings
-        aq = "布基礎(StbStripFootings)";
+        elmName = "布基礎(StbStripFootings)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // The null test comes first, so a missing list skips the method body.
         if (StbModel.StbMembers.StbStripFootings != null && StbModel.StbMembers.StbStripFootings.Count > 0)
         {
@@ -552,7 +552,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbStripFootings.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbStripFootings.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbStripFootings.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbStripFooting");
                 // id Required
@@ -599,7 +599,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -609,9 +609,9 @@ public partial class STBclass20
     private void WriteStbPiles(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbPiles
-        aq = "杭基礎(StbPiles)";
+        elmName = "杭基礎(StbPiles)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // The null test comes before Count; with no piles neither a wrapper nor a final 100 update
         // is produced.
         if (StbModel.StbMembers.StbPiles != null && StbModel.StbMembers.StbPiles.Count > 0)
@@ -623,7 +623,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbPiles.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbPiles.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbPiles.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbPile");
                 // id Required
@@ -680,7 +680,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -690,9 +690,9 @@ public partial class STBclass20
     private void WriteStbFoundationColumns(XmlDocument xmlDocument, XmlElement rootElement)
     {
         // StbFoundationColumns
-        aq = "基礎柱(StbFoundationColumns)";
+        elmName = "基礎柱(StbFoundationColumns)";
         // Write and increment the progress display
-        this.update_pgrs(aq + " 書き込み", 0);
+        this.update_pgrs(elmName + " 書き込み", 0);
         // A missing or empty list produces no wrapper, and progress stays at 0.
         if (StbModel.StbMembers.StbFoundationColumns != null && StbModel.StbMembers.StbFoundationColumns.Count > 0)
         {
@@ -702,7 +702,7 @@ public partial class STBclass20
             for (int num = 0; num < StbModel.StbMembers.StbFoundationColumns.Count; num++)
             {
                 // Write and increment the progress display
-                this.update_pgrs(aq + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbFoundationColumns.Count * 100.0));
+                this.update_pgrs(elmName + " 書き込み", (int)((double)(num + 1) / (double)StbModel.StbMembers.StbFoundationColumns.Count * 100.0));
                 // Create an element for each line
                 XmlElement xmlElement = xmlDocument.CreateElement("StbFoundationColumn");
                 // id Required
@@ -818,7 +818,7 @@ public partial class STBclass20
             // Add to the end element after finishing the following statements
             rootElement.AppendChild(element);
             // Write and increment the progress display
-            this.update_pgrs(aq + " 書き込み", 100);
+            this.update_pgrs(elmName + " 書き込み", 100);
         }
     }
 }

@@ -14,11 +14,11 @@ public partial class STBclass20
     private void writeStbColumns(XmlDocument doc, XmlElement ele_root)
     {
         //1. 対象部材の指定
-        aq = "柱(StbColumns)";
+        elmName = "柱(StbColumns)";
 
         //2. 対象部材の書き出し
         //2.1. 対象部材の準備
-        this.ProgressSet(aq + " 書き込み", 0);
+        this.ProgressSet(elmName + " 書き込み", 0);
 
         // The StbColumns group is added only when there is at least one column, so a null or empty
         // list leaves no empty element in the file. Progress 0 is still reported above, but the
@@ -33,7 +33,7 @@ public partial class STBclass20
                 // Progress counts the member being written, so it reaches 100 on the last one.
                 // Casting to int truncates: with 3 columns the steps are 33, 66 and 100, not 33,
                 // 67 and 100.
-                this.ProgressSet(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbColumns.Count) * 100.0));
+                this.ProgressSet(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbColumns.Count) * 100.0));
 
                 XmlElement ele41 = doc.CreateElement("StbColumn");
                 ele41.SetAttribute("id", StbModel.StbMembers.StbColumns[i].id.ToString());
@@ -102,7 +102,7 @@ public partial class STBclass20
             // The group is appended after any groups already under ele_root, so the order of the
             // calls decides the order of groups in the file.
             ele_root.AppendChild(ele4);
-            this.ProgressSet(aq + " 書き込み", 100);
+            this.ProgressSet(elmName + " 書き込み", 100);
         }
     }
 
@@ -114,11 +114,11 @@ public partial class STBclass20
     private void writeStbPosts(XmlDocument doc, XmlElement ele_root)
     {
         //1. 対象部材の指定
-        aq = "間柱(StbPosts)";
+        elmName = "間柱(StbPosts)";
 
         //2. 対象部材の書き出し
         //2.1. 対象部材の準備
-        this.ProgressSet(aq + " 書き込み", 0);
+        this.ProgressSet(elmName + " 書き込み", 0);
 
         // The StbPosts group is added only when there is at least one post, so a null or empty
         // list leaves no element. Progress 0 is still reported above, but the final 100 is
@@ -130,7 +130,7 @@ public partial class STBclass20
             {
                 // Same progress formula as for columns: with 4 posts the steps are 25, 50, 75 and
                 // 100.
-                this.ProgressSet(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbPosts.Count) * 100.0));
+                this.ProgressSet(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbPosts.Count) * 100.0));
 
                 XmlElement ele41 = doc.CreateElement("StbPost");
                 ele41.SetAttribute("id", StbModel.StbMembers.StbPosts[i].id.ToString());
@@ -194,7 +194,7 @@ public partial class STBclass20
                 ele4.AppendChild(ele41);
             }
             ele_root.AppendChild(ele4);
-            this.ProgressSet(aq + " 書き込み", 100);
+            this.ProgressSet(elmName + " 書き込み", 100);
         }
     }
 
@@ -206,11 +206,11 @@ public partial class STBclass20
     private void writeStbGirders(XmlDocument doc, XmlElement ele_root)
     {
         //1. 対象部材の指定
-        aq = "大梁(StbGirders)";
+        elmName = "大梁(StbGirders)";
 
         //2. 対象部材の書き出し
         //2.1. 対象部材の準備
-        this.ProgressSet(aq + " 書き込み", 0);
+        this.ProgressSet(elmName + " 書き込み", 0);
 
         // The StbGirders group is added only when there is at least one girder, so a null or empty
         // list leaves no element. Progress 0 is still reported above, but the final 100 is
@@ -222,7 +222,7 @@ public partial class STBclass20
             {
                 // Same progress formula as for columns: with 3 girders the steps are 33, 66 and
                 // 100.
-                this.ProgressSet(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbGirders.Count) * 100.0));
+                this.ProgressSet(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbGirders.Count) * 100.0));
 
                 XmlElement ele41 = doc.CreateElement("StbGirder");
                 ele41.SetAttribute("id", StbModel.StbMembers.StbGirders[i].id.ToString());
@@ -311,7 +311,7 @@ public partial class STBclass20
                 ele4.AppendChild(ele41);
             }
             ele_root.AppendChild(ele4);
-            this.ProgressSet(aq + " 書き込み", 100);
+            this.ProgressSet(elmName + " 書き込み", 100);
         }
     }
 
@@ -323,11 +323,11 @@ public partial class STBclass20
     private void writeStbBeams(XmlDocument doc, XmlElement ele_root)
     {
         //1. 対象部材の指定
-        aq = "小梁(StbBeams)";
+        elmName = "小梁(StbBeams)";
 
         //2. 対象部材の書き出し
         //2.1. 対象部材の準備
-        this.ProgressSet(aq + " 書き込み", 0);
+        this.ProgressSet(elmName + " 書き込み", 0);
 
         // The StbBeams group is added only when there is at least one beam, so a null or empty
         // list leaves no element. Progress 0 is still reported above, but the final 100 is
@@ -338,7 +338,7 @@ public partial class STBclass20
             for (int i = 0; i < StbModel.StbMembers.StbBeams.Count; i++)
             {
                 // Same progress formula as for columns: with 3 beams the steps are 33, 66 and 100.
-                this.ProgressSet(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbBeams.Count) * 100.0));
+                this.ProgressSet(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbMembers.StbBeams.Count) * 100.0));
 
                 XmlElement ele41 = doc.CreateElement("StbBeam");
                 ele41.SetAttribute("id", StbModel.StbMembers.StbBeams[i].id.ToString());
@@ -425,7 +425,7 @@ public partial class STBclass20
                 ele4.AppendChild(ele41);
             }
             ele_root.AppendChild(ele4);
-            this.ProgressSet(aq + " 書き込み", 100);
+            this.ProgressSet(elmName + " 書き込み", 100);
         }
     }
     //---------------------------------------

@@ -7,10 +7,10 @@ public partial class STBclass20
 {
     private void StbJointColumnSizeCross_Read(XmlDocument XmlStb)
     {
-        // aq holds the section name for progress text and for the error message built in
+        // elmName holds the section name for progress text and for the error message built in
         // WriteFile, so it must be set before any work that can throw.
-        aq = "Ｓ柱継手・＋形(StbJointColumnShapeCross)";
-        start_Progress(aq + @" 読み込み", 0);
+        elmName = "Ｓ柱継手・＋形(StbJointColumnShapeCross)";
+        start_Progress(elmName + @" 読み込み", 0);
 
         XmlNodeList NodeList02 = getNodeList(XmlStb, "StbJointColumnShapeCross");
 
@@ -29,7 +29,7 @@ public partial class STBclass20
             {
                 // Progress counts the element about to be read, so with 4 elements it reports 25,
                 // 50, 75 and 100.
-                start_Progress(aq + @" 読み込み", (int)((double)(i + 1) / NodeList02.Count * 100));
+                start_Progress(elmName + @" 読み込み", (int)((double)(i + 1) / NodeList02.Count * 100));
                 STBclass20.StbModelClass.StbJointsClass.StbJointColumnShapeCrossClass CrossJoint = new STBclass20.StbModelClass.StbJointsClass.StbJointColumnShapeCrossClass
                 {
                     id = getAtt_int(NodeList02[i], "id"),
@@ -309,8 +309,8 @@ public partial class STBclass20
     /// </summary>
     private void StbExtensions_Read(XmlDocument XmlStb)
     {
-        aq = "拡張情報(StbExtensions)";
-        start_Progress(aq + @" 読み込み", 0);
+        elmName = "拡張情報(StbExtensions)";
+        start_Progress(elmName + @" 読み込み", 0);
 
         // max counts every grandchild twice, because each object's children are walked in two
         // passes below and both passes advance the progress. Example: two objects with 3 and 5
@@ -398,7 +398,7 @@ public partial class STBclass20
                             now++;
                             // now and max count the same grandchildren, so progress reaches 100 at
                             // the last property of the last object.
-                            start_Progress(aq + @" 読み込み", (int)((double)now / max * 100));
+                            start_Progress(elmName + @" 読み込み", (int)((double)now / max * 100));
 
                             Check = false;
                             if (NodeList01[i].ChildNodes[j].ChildNodes[k].Name == "StbExtProperty")
@@ -423,7 +423,7 @@ public partial class STBclass20
                         for (Int32 k = 0; k < NodeList01[i].ChildNodes[j].ChildNodes.Count; k++)
                         {
                             now++;
-                            start_Progress(aq + @" 読み込み", (int)((double)now / max * 100));
+                            start_Progress(elmName + @" 読み込み", (int)((double)now / max * 100));
 
                             Check = false;
                             if (NodeList01[i].ChildNodes[j].ChildNodes[k].Name == "StbExtProperty")
@@ -482,19 +482,19 @@ public partial class STBclass20
     public String WriteFile(String stbFile, Form form = null, String encoding = "Shift_JIS")
     {
         // The method returns an empty string on success. On failure it returns the error code and
-        // message, plus the name of the section being written when aq is set.
+        // message, plus the name of the section being written when elmName is set.
         String result = "";
         System.Diagnostics.Stopwatch progStackWatch = new System.Diagnostics.Stopwatch();
 
         try
         {
             // 進捗フォームを起動
-            ar = null;
+            pb = null;
             // Progress is shown only when a form is given. The stopwatch starts at the same time,
             // so the form can be held open for a minimum time in the finally block.
             if(form != null)
             {
-                ar = form;
+                pb = form;
                 progStackWatch.Start();
                 pGaugeStart();
             }
@@ -509,14 +509,14 @@ public partial class STBclass20
             XmlDocument XmlStb = new XmlDocument();
 
             // XmlDocumentを作成
-            aq = "";
+            elmName = "";
 
             // XMLの宣言を作成する
             XmlDeclaration xmlDec = XmlStb.CreateXmlDeclaration("1.0", encoding, null);
             XmlStb.AppendChild(xmlDec);
 
             // ★ST_BRIDGEタグ(バージョン)
-            aq = "ST_BRIDGEタグ(バージョン)";
+            elmName = "ST_BRIDGEタグ(バージョン)";
             // Namespaces and version are set as plain attributes on the root. The default xmlns is
             // an attribute only, so child elements created later without a namespace are not
             // placed in it.
@@ -654,10 +654,10 @@ public partial class STBclass20
         }
         catch (Exception e)
         {
-            // aq still names the section whose write was running, and this text identifies it in
+            // elmName still names the section whose write was running, and this text identifies it in
             // the message.
             result = "エラーコード： " + e.HResult + "\r\n" + e.Message 
-                + (aq == "" ? "" : "\r\n\r\n" + aq + "タグの書き込みでエラーが発生しました。");
+                + (elmName == "" ? "" : "\r\n\r\n" + elmName + "タグの書き込みでエラーが発生しました。");
         }
         finally
         {
@@ -684,8 +684,8 @@ public partial class STBclass20
     /// </summary>
     private void write_StbCommon(XmlDocument XmlStb, XmlElement StbST_Bridge)
     {
-        aq = "共通情報(StbCommon)";
-        start_Progress(aq + " 書き込み", 0);
+        elmName = "共通情報(StbCommon)";
+        start_Progress(elmName + " 書き込み", 0);
 
         XmlElement Common = XmlStb.CreateElement("StbCommon");
 
@@ -717,7 +717,7 @@ public partial class STBclass20
 
         StbST_Bridge.AppendChild(Common);
 
-        start_Progress(aq + " 書き込み", 100);
+        start_Progress(elmName + " 書き込み", 100);
     }
 
     /// <summary>
@@ -725,8 +725,8 @@ public partial class STBclass20
     /// </summary>
     private void write_StbNodes(XmlDocument XmlStb, XmlElement StbST_Bridge)
     {
-        aq = "節点(StbNodes)";
-        start_Progress(aq + " 書き込み", 0);
+        elmName = "節点(StbNodes)";
+        start_Progress(elmName + " 書き込み", 0);
         //処理
         if (StbModel.StbNodes.StbNode.Count > 0)
         {
@@ -734,7 +734,7 @@ public partial class STBclass20
 
             for (int i = 0; i < StbModel.StbNodes.StbNode.Count; i++)
             {
-                start_Progress(aq + " 書き込み", (int)((double)(i + 1) / StbModel.StbNodes.StbNode.Count * 100));
+                start_Progress(elmName + " 書き込み", (int)((double)(i + 1) / StbModel.StbNodes.StbNode.Count * 100));
 
                 XmlElement Node = XmlStb.CreateElement("StbNode");
 
@@ -754,7 +754,7 @@ public partial class STBclass20
                 Nodes.AppendChild(Node);
             }
             StbST_Bridge.AppendChild(Nodes);
-            start_Progress(aq + " 書き込み", 100);
+            start_Progress(elmName + " 書き込み", 100);
         }
     }
 
@@ -763,8 +763,8 @@ public partial class STBclass20
     /// </summary>
     private void write_StbAxes(XmlDocument XmlStb, XmlElement StbST_Bridge)
     {
-        aq = "軸(StbAxes)";
-        start_Progress(aq + " 書き込み", 0);
+        elmName = "軸(StbAxes)";
+        start_Progress(elmName + " 書き込み", 0);
 
         // max counts parallel, arc, radial and drawing axes together, so progress is a share of
         // all four kinds.
@@ -785,7 +785,7 @@ public partial class STBclass20
                 for (int i = 0; i < StbModel.StbAxes.StbParallelAxes.Count; i++)
                 {
                     now++;
-                    start_Progress(aq + " 書き込み", (int)((double)now / max * 100));
+                    start_Progress(elmName + " 書き込み", (int)((double)now / max * 100));
                     // Each group is written as a StbParallelAxes element carrying group_name,
                     // origin X and Y, and angle, with one StbParallelAxis child per axis.
                     XmlElement StbParallelAxis = XmlStb.CreateElement("StbParallelAxes");
@@ -819,7 +819,7 @@ public partial class STBclass20
                 }
             }
             StbST_Bridge.AppendChild(StbAxes);
-            start_Progress(aq + " 書き込み", 100);
+            start_Progress(elmName + " 書き込み", 100);
         }
     }
 
@@ -828,8 +828,8 @@ public partial class STBclass20
     /// </summary>
     private void write_StbStories(XmlDocument XmlStb, XmlElement StbST_Bridge)
     {
-        aq = "階(StbStories)";
-        start_Progress(aq + " 書き込み", 0);
+        elmName = "階(StbStories)";
+        start_Progress(elmName + " 書き込み", 0);
         //処理
         if (StbModel.StbStories.StbStory.Count > 0)
         {
@@ -839,7 +839,7 @@ public partial class STBclass20
             {
                 // Progress counts the story being written, so with 5 stories it reports 20, 40,
                 // 60, 80 and 100.
-                start_Progress(aq + " 書き込み", (int)((double)(i+1) / StbModel.StbStories.StbStory.Count * 100));
+                start_Progress(elmName + " 書き込み", (int)((double)(i+1) / StbModel.StbStories.StbStory.Count * 100));
 
                 XmlElement Story = XmlStb.CreateElement("StbStory");
 
@@ -872,7 +872,7 @@ public partial class STBclass20
                 Stories.AppendChild(Story);
             }
             StbST_Bridge.AppendChild(Stories);
-            start_Progress(aq + " 書き込み", 100);
+            start_Progress(elmName + " 書き込み", 100);
         }
     }
 }

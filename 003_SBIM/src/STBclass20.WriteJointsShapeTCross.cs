@@ -11,12 +11,12 @@ using System.Windows.Forms;
 		//============================================================
 		private void WriteStbJointColumnsShapeT(XmlDocument doc, XmlElement root_elem)
 		{
-			// aq is a shared field used as the progress caption. Each writer overwrites it, so it
+			// elmName is a shared field used as the progress caption. Each writer overwrites it, so it
 			// must be set before the first P_Show call below.
-			aq = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
+			elmName = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
 
 			// プログレスバーの表示処理
-			this.P_Show(aq + " 書き込み" ,0);
+			this.P_Show(elmName + " 書き込み" ,0);
 
 			// With a null or empty list nothing is written and the progress bar stays at the 0
 			// shown above; the closing 100 is only reported inside this branch.
@@ -28,7 +28,7 @@ using System.Windows.Forms;
 				for(int i=0; i < StbModel.StbJoints.StbJointColumnsShapeT.Count; i++)
 				{
 					// プログレスバーの表示処理
-					this.P_Show(aq + " 書き込み" ,
+					this.P_Show(elmName + " 書き込み" ,
 						(int)((double)(i+1) / (double)StbModel.StbJoints.StbJointColumnsShapeT.Count * 100.0));
 
 					//  <軸組フレーム継手接合データ>
@@ -204,7 +204,7 @@ using System.Windows.Forms;
 				}
 
 				// プログレスバーの表示処理
-				this.P_Show(aq + " 書き込み", 100);
+				this.P_Show(elmName + " 書き込み", 100);
 			}
 
 		}
@@ -215,11 +215,11 @@ using System.Windows.Forms;
 		private void WriteStbJointColumnsShapeCross(XmlDocument doc, XmlElement root_elem)
 		{
 			// Set the shared caption before any progress is shown; it replaces whatever the
-			// previous writer left in aq.
-			aq = "Ｓ柱継手・＋形(StbJointColumnShapeCross)";
+			// previous writer left in elmName.
+			elmName = "Ｓ柱継手・＋形(StbJointColumnShapeCross)";
 
 			// プログレスバーの表示処理
-			this.P_Show(aq + " 書き込み" ,0);
+			this.P_Show(elmName + " 書き込み" ,0);
 
 			// A null or empty list writes nothing and leaves progress at 0; the final 100 happens
 			// only when at least one joint exists.
@@ -231,7 +231,7 @@ using System.Windows.Forms;
 				for(int i=0; i < StbModel.StbJoints.StbJointColumnsShapeCross.Count; i++ )
 				{
 					// プログレスバーの表示処理
-					this.P_Show(aq + " 書き込み" ,
+					this.P_Show(elmName + " 書き込み" ,
 						(int)((double)(i+1) / (double)StbModel.StbJoints.StbJointColumnsShapeCross.Count * 100.0));
 
 					//  <軸組フレーム継手接合データ>
@@ -422,7 +422,7 @@ using System.Windows.Forms;
 				}
 
 				// プログレスバーの表示処理
-				this.P_Show(aq + " 書き込み", 100);
+				this.P_Show(elmName + " 書き込み", 100);
 			}
 
 		}

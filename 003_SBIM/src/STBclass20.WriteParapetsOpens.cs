@@ -8,8 +8,8 @@ public partial class STBclass20
 	/// </summary>
 	private void writeParapets(XmlDocument xmldocIn, XmlElement rootNode)
 	{
-		aq = "パラペット(StbParapets)";
-		SetProgressBar(aq + " 書き込み", 0);
+		elmName = "パラペット(StbParapets)";
+		SetProgressBar(elmName + " 書き込み", 0);
 		if (StbModel.StbMembers.StbParapets != null && StbModel.StbMembers.StbParapets.Count > 0)
 		{
 			XmlElement xmlElement = xmldocIn.CreateElement("StbParapets");
@@ -17,7 +17,7 @@ public partial class STBclass20
 			{
 				// Percent uses i + 1 so the last element reports exactly 100; for 4 parapets the
 				// steps are 25, 50, 75, 100.
-				SetProgressBar(aq + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbMembers.StbParapets.Count * 100.0));
+				SetProgressBar(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbMembers.StbParapets.Count * 100.0));
 				
 				XmlElement xmlElement2 = xmldocIn.CreateElement("StbParapet");
 				xmlElement2.SetAttribute("id", StbModel.StbMembers.StbParapets[i].id.ToString());
@@ -45,7 +45,7 @@ public partial class STBclass20
 			// an empty StbParapets.
 			rootNode.AppendChild(xmlElement);
 
-			SetProgressBar(aq + " 書き込み", 100);
+			SetProgressBar(elmName + " 書き込み", 100);
 		}
 	}
 
@@ -55,14 +55,14 @@ public partial class STBclass20
 	/// </summary>
 	private void writeOpens(XmlDocument xmldocIn, XmlElement rootNode)
 	{
-		aq = "開口(StbOpens)";
-		SetProgressBar(aq + " 書き込み", 0);
+		elmName = "開口(StbOpens)";
+		SetProgressBar(elmName + " 書き込み", 0);
 		if (StbModel.StbMembers.StbOpens != null && StbModel.StbMembers.StbOpens.Count > 0)
 		{
 			XmlElement xmlElement = xmldocIn.CreateElement("StbOpens");
 			for (int i = 0; i < StbModel.StbMembers.StbOpens.Count; i++)
 			{
-				SetProgressBar(aq + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbMembers.StbOpens.Count * 100.0));
+				SetProgressBar(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbMembers.StbOpens.Count * 100.0));
 			
 				XmlElement xmlElement2 = xmldocIn.CreateElement("StbOpen");
 				xmlElement2.SetAttribute("id", StbModel.StbMembers.StbOpens[i].id.ToString());
@@ -78,7 +78,7 @@ public partial class STBclass20
 			}
 			rootNode.AppendChild(xmlElement);
 
-			SetProgressBar(aq + " 書き込み", 100);
+			SetProgressBar(elmName + " 書き込み", 100);
 		}
 	}
 

@@ -10,9 +10,9 @@ public partial class STBclass20
     /// </summary>
     private void writeStbBraceElementList(XmlDocument XDoc, XmlElement root)
     {
-        // The label in aq is shared by every progress report in this method. It is set before the
+        // The label in elmName is shared by every progress report in this method. It is set before the
         // first GageSet so the 0% report already carries the section name.
-        aq = "Sブレース断面(StbSecBrace_S)"; GageSet(aq + " 書き込み", 0);
+        elmName = "Sブレース断面(StbSecBrace_S)"; GageSet(elmName + " 書き込み", 0);
         if (StbModel.StbSections.StbSecBraces_S != null && StbModel.StbSections.StbSecBraces_S.Count > 0)
         {
             for (int i = 0; i < StbModel.StbSections.StbSecBraces_S.Count; i++)
@@ -21,7 +21,7 @@ public partial class STBclass20
                 // the gauge reads 25, 50, 75, 100. The cast truncates, so 3 sections give 33, 66,
                 // 100. Doing the division in double avoids integer division, which would give 0
                 // until the last item.
-                GageSet(aq + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecBraces_S.Count * 100));
+                GageSet(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecBraces_S.Count * 100));
                 XmlElement element = XDoc.CreateElement("StbSecBrace_S");
 
                 element.SetAttribute("id", StbModel.StbSections.StbSecBraces_S[i].id.ToString());
@@ -95,7 +95,7 @@ public partial class STBclass20
             }
             // This forces the gauge to 100 even if rounding of the last step fell short. It runs
             // only when at least one section was written.
-            GageSet(aq + " 書き込み", 100);
+            GageSet(elmName + " 書き込み", 100);
         }
     }
 
@@ -106,12 +106,12 @@ public partial class STBclass20
     /// </summary>
     private void writeStbSlabElementList_RC(XmlDocument XDoc, XmlElement root)
     {
-        aq = "RCスラブ断面(StbSecSlab_RC)"; GageSet(aq + " 書き込み", 0);
+        elmName = "RCスラブ断面(StbSecSlab_RC)"; GageSet(elmName + " 書き込み", 0);
         if (StbModel.StbSections.StbSecSlabs_RC != null && StbModel.StbSections.StbSecSlabs_RC.Count > 0)
         {
             for (int i = 0; i < StbModel.StbSections.StbSecSlabs_RC.Count; i++)
             {
-                GageSet(aq + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecSlabs_RC.Count * 100));
+                GageSet(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecSlabs_RC.Count * 100));
                 XmlElement element = XDoc.CreateElement("StbSecSlab_RC");
 
                 element.SetAttribute("id", StbModel.StbSections.StbSecSlabs_RC[i].id.ToString());
@@ -264,7 +264,7 @@ public partial class STBclass20
                 // model order.
                 root.AppendChild(element);
             }
-            GageSet(aq + " 書き込み", 100);
+            GageSet(elmName + " 書き込み", 100);
         }
     }
 
@@ -274,14 +274,14 @@ public partial class STBclass20
     /// </summary>
     private void writeStbSlabDeckElementList(XmlDocument XDoc, XmlElement root)
     {
-        aq = "既製プレートスラブ断面(StbSecSlabDeck)"; GageSet(aq + " 書き込み", 0);
+        elmName = "既製プレートスラブ断面(StbSecSlabDeck)"; GageSet(elmName + " 書き込み", 0);
         if (StbModel.StbSections.StbSecSlabsDeck != null && StbModel.StbSections.StbSecSlabsDeck.Count > 0)
         {
             for (int i = 0; i < StbModel.StbSections.StbSecSlabsDeck.Count; i++)
             {
                 // Uses the same i + 1 progress formula as the other writers. For example, 5 decks
                 // report 20, 40, 60, 80, 100.
-                GageSet(aq + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecSlabsDeck.Count * 100));
+                GageSet(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecSlabsDeck.Count * 100));
                 XmlElement element = XDoc.CreateElement("StbSecSlabDeck");
 
                 element.SetAttribute("id", StbModel.StbSections.StbSecSlabsDeck[i].id.ToString());
@@ -374,7 +374,7 @@ public partial class STBclass20
                 // follows the model list order.
                 root.AppendChild(element);
             }
-            GageSet(aq + " 書き込み", 100);
+            GageSet(elmName + " 書き込み", 100);
         }
     }
 }

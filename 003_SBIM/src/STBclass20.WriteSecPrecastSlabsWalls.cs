@@ -12,10 +12,10 @@ public partial class STBclass20
 	/// </summary>
 	private void STBWritePlaneSlabPrecast(XmlDocument writer, XmlElement XmlNode)
 	{
-		// The label is stored in the shared field aq, so the progress text reflects whichever
+		// The label is stored in the shared field elmName, so the progress text reflects whichever
 		// section writer ran last.
-		aq = "既製プレートスラブ断面(StbSecSlabPrecast)";
-		this.STBWriteProgress(aq + " 書き込み", 0);
+		elmName = "既製プレートスラブ断面(StbSecSlabPrecast)";
+		this.STBWriteProgress(elmName + " 書き込み", 0);
 		// A null list and an empty list both leave the parent untouched, and only the 0% progress
 		// report is made.
 		if (StbModel.StbSections.StbSecSlabsPrecast != null)
@@ -27,7 +27,7 @@ public partial class STBclass20
 					// Progress is reported as (s + 1) / Count * 100, truncated to an integer. For
 					// 3 sections this gives 33, 66 and 100. The division is done in double because
 					// integer division would give 0 until the last item.
-					this.STBWriteProgress(aq + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecSlabsPrecast.Count * 100));
+					this.STBWriteProgress(elmName + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecSlabsPrecast.Count * 100));
 					XmlElement XmlNode1 = writer.CreateElement("StbSecSlabPrecast");
 					XmlNode1.SetAttribute("id", StbModel.StbSections.StbSecSlabsPrecast[s].id.ToString());
 					// An empty guid means the attribute is left out; id and name are always
@@ -142,7 +142,7 @@ public partial class STBclass20
 				}
 				// Reports 100% again after the loop, so the final state is explicit even if the
 				// last step's truncation differs.
-				this.STBWriteProgress(aq + " 書き込み", 100);
+				this.STBWriteProgress(elmName + " 書き込み", 100);
 			}
 		}
 	}
@@ -153,15 +153,15 @@ public partial class STBclass20
 	/// </summary>
 	private void STBWritePlaneWall_RC(XmlDocument writer, XmlElement XmlNode)
 	{
-		aq = "RC壁断面(StbSecWall_RC)";
-		this.STBWriteProgress(aq + " 書き込み", 0);
+		elmName = "RC壁断面(StbSecWall_RC)";
+		this.STBWriteProgress(elmName + " 書き込み", 0);
 		if (StbModel.StbSections.StbSecWalls_RC != null)
 		{
 			if (StbModel.StbSections.StbSecWalls_RC.Count > 0)
 			{
 				for (int s = 0; s < StbModel.StbSections.StbSecWalls_RC.Count; s++)
 				{
-					this.STBWriteProgress(aq + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecWalls_RC.Count * 100));
+					this.STBWriteProgress(elmName + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecWalls_RC.Count * 100));
 					XmlElement XmlNode1 = writer.CreateElement("StbSecWall_RC");
 					XmlNode1.SetAttribute("id", StbModel.StbSections.StbSecWalls_RC[s].id.ToString());
 					if (StbModel.StbSections.StbSecWalls_RC[s].guid != "")
@@ -399,7 +399,7 @@ public partial class STBclass20
 					}
 					XmlNode.AppendChild(XmlNode1);
 				}
-				this.STBWriteProgress(aq + " 書き込み", 100);
+				this.STBWriteProgress(elmName + " 書き込み", 100);
 			}
 		}
 	}

@@ -4,12 +4,12 @@ partial class STBclass20
 {
     void WriteStbSecSteel(XmlDocument doc, XmlElement parent)
     {
-        // aq holds the label for the current step and is reused in every progress message bb sends
+        // elmName holds the label for the current step and is reused in every progress message pGauge sends
         // below, so set it before the first call.
-        aq = "鉄骨断面(StbSecSteel)";
+        elmName = "鉄骨断面(StbSecSteel)";
         // Progress starts at 0 even when no steel sections exist. In that case nothing else is
         // reported, because the final 100 sits inside the null check.
-        bb(aq + " 書き込み", 0);
+        pGauge(elmName + " 書き込み", 0);
 
         // When StbSecSteel is null, no element is written and progress stays at 0.
         if (StbModel.StbSections.StbSecSteel != null)
@@ -63,7 +63,7 @@ partial class STBclass20
                     // loop runs, so the division never sees zero. Example: item 3 of 8 gives
                     // 3/8*100 = 37.5, which the cast truncates to 37.
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // XML element names use a hyphen (StbSecRoll-H), while model members use an
                     // underscore (StbSecRoll_H). Keep both spellings as they are.
@@ -87,7 +87,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // Built H sections carry no type and no r attribute, unlike rolled H. Only the
                     // four plate dimensions are written.
@@ -107,7 +107,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     XmlElement section = doc.CreateElement("StbSecRoll-BOX");
                     section.SetAttribute("name", StbModel.StbSections.StbSecSteel.StbSecRoll_BOX[i].name);
@@ -126,7 +126,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // Built boxes write two thicknesses t1 and t2. Rolled boxes write a single t
                     // plus a corner radius r.
@@ -146,7 +146,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecPipe.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // Pipes are described only by diameter D and thickness t.
                     XmlElement section = doc.CreateElement("StbSecPipe");
@@ -163,7 +163,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     XmlElement section = doc.CreateElement("StbSecRoll-T");
                     section.SetAttribute("name", StbModel.StbSections.StbSecSteel.StbSecRoll_T[i].name);
@@ -183,7 +183,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // C and L sections write two radii, r1 and r2, where H and T write a single r.
                     XmlElement section = doc.CreateElement("StbSecRoll-C");
@@ -205,7 +205,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     XmlElement section = doc.CreateElement("StbSecRoll-L");
                     section.SetAttribute("name", StbModel.StbSections.StbSecSteel.StbSecRoll_L[i].name);
@@ -226,7 +226,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecLipC.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     // Lip channels use H, A, C, t instead of the A/B/t1/t2 set used by the other
                     // shapes.
@@ -247,7 +247,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecFlatBar.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     XmlElement section = doc.CreateElement("StbSecFlatBar");
                     section.SetAttribute("name", StbModel.StbSections.StbSecSteel.StbSecFlatBar[i].name);
@@ -263,7 +263,7 @@ partial class STBclass20
                 for (int i = 0; i < StbModel.StbSections.StbSecSteel.StbSecRoundBar.Count; i++)
                 {
                     done += 1;
-                    bb(aq + " 書き込み", (int)((double)done / (double)total * 100));
+                    pGauge(elmName + " 書き込み", (int)((double)done / (double)total * 100));
 
                     XmlElement section = doc.CreateElement("StbSecRoundBar");
                     section.SetAttribute("name", StbModel.StbSections.StbSecSteel.StbSecRoundBar[i].name);
@@ -281,7 +281,7 @@ partial class STBclass20
             }
             // Reports 100 explicitly, including the case where every list was null or empty and
             // the loops never ran.
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 
@@ -292,9 +292,9 @@ partial class STBclass20
     /// </summary>
     void WriteStbJointBeamsShapeH(XmlDocument doc, XmlElement parent)
     {
-        aq = "Ｓ梁継手・Ｈ形(StbJointBeamShapeH)";
+        elmName = "Ｓ梁継手・Ｈ形(StbJointBeamShapeH)";
         // When the list is null or empty, only this 0 is reported and nothing is written.
-        bb(aq + " 書き込み", 0);
+        pGauge(elmName + " 書き込み", 0);
 
         // The Count > 0 check guarantees the divisor in the progress calculation is never zero.
         if (StbModel.StbJoints.StbJointBeamsShapeH != null && StbModel.StbJoints.StbJointBeamsShapeH.Count > 0)
@@ -303,7 +303,7 @@ partial class STBclass20
             {
                 // Progress is per joint within this list alone. Example: joint index 4 of 10 gives
                 // 5/10*100 = 50.
-                bb(aq + " 書き込み",
+                pGauge(elmName + " 書き込み",
                     (int)((double)(i + 1) / StbModel.StbJoints.StbJointBeamsShapeH.Count * 100));
 
                 XmlElement joint = doc.CreateElement("StbJointBeamShapeH");
@@ -386,7 +386,7 @@ partial class STBclass20
                 parent.AppendChild(joint);
             }
             // 100 is reported only when at least one joint was written.
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 
@@ -396,8 +396,8 @@ partial class STBclass20
     /// </summary>
     void WriteStbJointColumnsShapeH(XmlDocument doc, XmlElement parent)
     {
-        aq = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
-        bb(aq + " 書き込み", 0);
+        elmName = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
+        pGauge(elmName + " 書き込み", 0);
 
         // A null or empty list writes nothing and reports only the initial 0.
         if (StbModel.StbJoints.StbJointColumnsShapeH != null && StbModel.StbJoints.StbJointColumnsShapeH.Count > 0)
@@ -405,7 +405,7 @@ partial class STBclass20
             for (int i = 0; i < StbModel.StbJoints.StbJointColumnsShapeH.Count; i++)
             {
                 // Example: the last of 3 joints gives 3/3*100 = 100.
-                bb(aq + " 書き込み",
+                pGauge(elmName + " 書き込み",
                     (int)((double)(i + 1) / StbModel.StbJoints.StbJointColumnsShapeH.Count * 100));
 
                 XmlElement joint = doc.CreateElement("StbJointColumnShapeH");
@@ -480,7 +480,7 @@ partial class STBclass20
                 // children.
                 parent.AppendChild(joint);
             }
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 }

@@ -15,8 +15,8 @@ public partial class STBclass20
     /// <param name="parent">断面要素を追加する親要素</param>
     private void WriteStbSecBeam_RC(XmlDocument doc, XmlElement parent)
     {
-        aq = "RC梁断面(StbSecBeam_RC)";
-        bb(aq + " 書き込み", 0);
+        elmName = "RC梁断面(StbSecBeam_RC)";
+        pGauge(elmName + " 書き込み", 0);
         // When the list is null or empty nothing is appended to parent, and the closing call with
         // 100 below is never reached, so only the opening call with 0 has run.
         if (StbModel.StbSections.StbSecBeams_RC != null && StbModel.StbSections.StbSecBeams_RC.Count > 0)
@@ -26,7 +26,7 @@ public partial class STBclass20
                 // The progress value is computed in double so that it does not stay at 0 until the
                 // last item, as integer division would; the cast then truncates. With 3 sections
                 // the values are 33, 66 and 100.
-                bb(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbSections.StbSecBeams_RC.Count) * 100));
+                pGauge(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbSections.StbSecBeams_RC.Count) * 100));
                 // One StbSecBeam_RC element is written per section, in list order, and it is
                 // appended to parent only after all its attributes and children are filled in.
                 XmlElement beamElement = doc.CreateElement("StbSecBeam_RC");
@@ -490,7 +490,7 @@ public partial class STBclass20
                 parent.AppendChild(beamElement);
             }
             // This repeats 100 after the loop, which already reached 100 on its last pass.
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 }

@@ -6,7 +6,7 @@ public partial class STBclass20
 
     /// <summary>
     /// Writes one StbSecBeam_SRC element under parent for each entry of
-    /// StbModel.StbSections.StbSecBeams_SRC, in list order, and reports progress through bb while
+    /// StbModel.StbSections.StbSecBeams_SRC, in list order, and reports progress through pGauge while
     /// doing so. Nothing is appended when the list is null or empty.
     /// </summary>
     private void WriteStbSecBeam_SRC(XmlDocument doc, XmlElement parent)
@@ -14,11 +14,11 @@ public partial class STBclass20
 
         //SRC梁断面
 
-        aq = "SRC梁断面(StbSecBeam_SRC)";
+        elmName = "SRC梁断面(StbSecBeam_SRC)";
 
         // Reports 0 percent before the null and count check, so the caption is shown even when
         // there is nothing to write.
-        this.bb(aq + " 書き込み", 0);
+        this.pGauge(elmName + " 書き込み", 0);
 
         // 配列に値が入っているとき
 
@@ -30,7 +30,7 @@ public partial class STBclass20
 
                 // Progress is taken after the current item, so the last item reports exactly 100.
                 // The cast truncates: with 3 sections the steps are 33, 66 and 100.
-                this.bb(aq + " 書き込み", (int)((double)(i + 1) / StbModel.StbSections.StbSecBeams_SRC.Count * 100));
+                this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / StbModel.StbSections.StbSecBeams_SRC.Count * 100));
 
                 // The element is built fully before it is attached to parent at the end of the
                 // loop body, so parent receives one finished child per section.
@@ -405,7 +405,7 @@ public partial class STBclass20
 
             // This final report is reached only when the list had entries. With a null or empty
             // list, the 0 from the start is the last value reported.
-            this.bb(aq + " 書き込み", 100);
+            this.pGauge(elmName + " 書き込み", 100);
 
         }
 

@@ -10,9 +10,9 @@ public partial class STBclass20
     /// </summary>
     private void WriteStbSecColumn_S(XmlDocument xD, XmlElement XE_St_Sections)
     {
-        aq = "S柱断面(StbSecColumn_S)";
+        elmName = "S柱断面(StbSecColumn_S)";
 
-        this.bb(aq + " 書き込み", 0);
+        this.pGauge(elmName + " 書き込み", 0);
         // A null or empty list writes no section elements. The call above still runs with 0, but
         // the closing call with 100 below is skipped.
         if (StbModel.StbSections.StbSecColumns_S != null && StbModel.StbSections.StbSecColumns_S.Count != 0)
@@ -22,7 +22,7 @@ public partial class STBclass20
                 // (i + 1) is converted to double before the division, so integer division cannot
                 // floor every step but the last to 0. The int cast then truncates. With 3 sections
                 // the values are 33, 66 and 100; with 4 they are 25, 50, 75 and 100.
-                this.bb(aq + " 書き込み", (int)((double)(i + 1) / StbModel.StbSections.StbSecColumns_S.Count * 100d));
+                this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / StbModel.StbSections.StbSecColumns_S.Count * 100d));
                 XmlElement xE_sec_columns_s = xD.CreateElement("StbSecColumn_S");
                 // id is always written, whatever its value, unlike the optional attributes that
                 // follow.
@@ -209,7 +209,7 @@ public partial class STBclass20
                 // sections appear in the output in list order.
                 XE_St_Sections.AppendChild(xE_sec_columns_s);
             }
-            this.bb(aq + " 書き込み", 100);
+            this.pGauge(elmName + " 書き込み", 100);
         }
     }
 }

@@ -18,10 +18,10 @@ public partial class STBclass20
     {
         // The same label is reused for every value passed on in this method, both before the loop,
         // inside it and after it.
-        aq = "SRC柱断面(StbSecColumn_SRC)";
+        elmName = "SRC柱断面(StbSecColumn_SRC)";
         // This call runs even when the section list is null or empty, so the zero value is always
         // passed once per call of this method.
-        this.bb((aq + " 書き込み"), 0);
+        this.pGauge((elmName + " 書き込み"), 0);
         // A null list and an empty list both end the method without appending anything to the
         // root, and without the final value of 100.
         if (StbModel.StbSections.StbSecColumns_SRC != null)
@@ -36,7 +36,7 @@ public partial class STBclass20
                     // so it rises from above zero to exactly 100 on the last section. With 3
                     // sections it gives 33, 66 and 100; with 7 it gives 14, 28, 42, 57, 71, 85 and
                     // 100.
-                    this.bb((aq + " 書き込み"), ((int)(((double)(t + 1)) / ((double)StbModel.StbSections.StbSecColumns_SRC.Count) * 100)));
+                    this.pGauge((elmName + " 書き込み"), ((int)(((double)(t + 1)) / ((double)StbModel.StbSections.StbSecColumns_SRC.Count) * 100)));
                     XmlElement newChild = doc.CreateElement("StbSecColumn_SRC");
                     // id and name are always written; guid, floor, kind_column and
                     // strength_concrete are written only when they are not the empty string. A
@@ -927,7 +927,7 @@ public partial class STBclass20
                     root.AppendChild(newChild);
                 }
                 // This final value of 100 is only reached when the list held at least one section.
-                this.bb((aq + " 書き込み"), 100);
+                this.pGauge((elmName + " 書き込み"), 100);
             }
         }
     }

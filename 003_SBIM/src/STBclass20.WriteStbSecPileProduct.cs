@@ -6,18 +6,18 @@ public partial class STBclass20
 {
     /// <summary>
     /// Writes one StbSecPile_Product element under parent for each entry in
-    /// StbModel.StbSections.StbSecPilesProduct, in list order. Progress goes to bb with the label
-    /// in aq and a percentage from 0 to 100. When the list is null or empty, nothing is appended
+    /// StbModel.StbSections.StbSecPilesProduct, in list order. Progress goes to pGauge with the label
+    /// in elmName and a percentage from 0 to 100. When the list is null or empty, nothing is appended
     /// and only the 0 report is sent.
     /// </summary>
     private void WriteStbSecPileProduct(XmlDocument doc, XmlElement parent)
     {
-        // aq is kept in a field, so every bb call in this method shows the same section label with
+        // elmName is kept in a field, so every pGauge call in this method shows the same section label with
         // the write suffix.
-        aq = "既製コンクリート杭断面(StbSecPile_Product)";
+        elmName = "既製コンクリート杭断面(StbSecPile_Product)";
         // Report 0 before the null and count check so the label appears even when there is nothing
         // to write.
-        bb(aq + " 書き込み", 0);
+        pGauge(elmName + " 書き込み", 0);
         // The null test comes first. Count is only read on a non-null list, and the loop below
         // relies on Count being above zero so its division never uses a zero divisor.
         if (StbModel.StbSections.StbSecPilesProduct != null && StbModel.StbSections.StbSecPilesProduct.Count > 0)
@@ -29,7 +29,7 @@ public partial class STBclass20
                 // Progress uses i + 1 so the last item reports exactly 100, and the int cast
                 // truncates. With Count 3, items give 33, 66 and 100; with Count 1 the only report
                 // is 100.
-                bb(aq + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbSections.StbSecPilesProduct.Count) * 100));
+                pGauge(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbSections.StbSecPilesProduct.Count) * 100));
                 XmlElement pileElement = doc.CreateElement("StbSecPile_Product");
 
                 // id is always written, even when it is zero.
@@ -465,7 +465,7 @@ public partial class STBclass20
             }
             // The final 100 is sent only on the non-empty path. It repeats the value the last loop
             // pass already reported.
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 }

@@ -7,15 +7,15 @@ public partial class STBclass20
 {
     /// <summary>
     /// Writes one StbSecPile_RC element under XL3 for each reinforced-concrete pile section, in
-    /// list order. Shape data goes first, then reinforcement. Progress is reported through bb as it
+    /// list order. Shape data goes first, then reinforcement. Progress is reported through pGauge as it
     /// goes.
     /// </summary>
     private void WriteStbSecPile_RC(XmlDocument xDoc, XmlElement XL3)//杭断面（RC杭）要素書き込み
     {
-        // aq is shared state. It holds the label for whichever section kind is being written, and
+        // elmName is shared state. It holds the label for whichever section kind is being written, and
         // later writers overwrite it.
-        aq = "RC杭断面(StbSecPile_RC)";
-        bb(aq + " 書き込み", 0);
+        elmName = "RC杭断面(StbSecPile_RC)";
+        pGauge(elmName + " 書き込み", 0);
         // If the list is null or empty, nothing is appended and only the 0% progress call is made.
         // The closing 100% call sits inside this branch, so it is skipped as well.
         if (this.StbModel.StbSections.StbSecPiles_RC != null && this.StbModel.StbSections.StbSecPiles_RC.Count > 0)
@@ -25,7 +25,7 @@ public partial class STBclass20
                 // Progress is (i+1)/Count*100, cast to double first so the division is not integer
                 // division and does not yield 0. The result is then truncated, so with 3 sections
                 // the calls report 33, 66 and 100.
-                bb(aq + " 書き込み", (int)(((double)(i + 1) / (double)this.StbModel.StbSections.StbSecPiles_RC.Count) * 100));
+                pGauge(elmName + " 書き込み", (int)(((double)(i + 1) / (double)this.StbModel.StbSections.StbSecPiles_RC.Count) * 100));
 
                 XmlElement XL4 = xDoc.CreateElement("StbSecPile_RC");
                 // id and name are always written. guid and strength_concrete below are left out
@@ -344,7 +344,7 @@ public partial class STBclass20
             }
 
             //終了表示
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
     /// <summary>
@@ -353,8 +353,8 @@ public partial class STBclass20
     /// </summary>
     private void WriteStbSecPile_S(XmlDocument xDoc, XmlElement XL3)//杭断面（S杭）要素書き込み
     {
-        aq = "S杭断面(StbSecPile_S)";
-        bb(aq + " 書き込み", 0);
+        elmName = "S杭断面(StbSecPile_S)";
+        pGauge(elmName + " 書き込み", 0);
         // An empty or null list gives only the 0% progress call, as in the RC writer.
         if (this.StbModel.StbSections.StbSecPiles_S != null && this.StbModel.StbSections.StbSecPiles_S.Count > 0)
         {
@@ -362,7 +362,7 @@ public partial class STBclass20
             {
                 // This uses the same truncating percentage as the RC writer. For example, with 4
                 // sections it reports 25, 50, 75 and 100.
-                bb(aq + " 書き込み", (int)(((double)(i + 1) / (double)this.StbModel.StbSections.StbSecPiles_S.Count) * 100));
+                pGauge(elmName + " 書き込み", (int)(((double)(i + 1) / (double)this.StbModel.StbSections.StbSecPiles_S.Count) * 100));
 
                 XmlElement XL4 = xDoc.CreateElement("StbSecPile_S");
                 // There is no strength_concrete here; only id, optional guid, and name sit on the
@@ -456,7 +456,7 @@ public partial class STBclass20
                 XL3.AppendChild(XL4);
             }
             //終了表示
-            bb(aq + " 書き込み", 100);
+            pGauge(elmName + " 書き込み", 100);
         }
     }
 }
