@@ -19,9 +19,9 @@ public partial class STBclass20
     private string strTagName { get => elmName; set => elmName = value; }
     private string title { get => elmName; set => elmName = value; }
     // 進捗ゲージ（ReadFile / WriteFile が設定するフォーム）
-    private string at;
-    private int au, av, ax, ay, az, ba;
-    private bool aw;
+    private string gaugeText;
+    private int gaugeValue, gaugePumpedValue, gaugeLeft, gaugeTop, gaugeHeight, gaugeWidth;
+    private bool useGaugePosition;
     // 進捗表示
     private void bar(string msg, int count) => pGauge(msg, count);
     private void SetProgress(string msg, int count) => pGauge(msg, count);

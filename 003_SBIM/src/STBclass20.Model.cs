@@ -1063,14 +1063,14 @@ public partial class STBclass20
 	/****************************/
 	public void GaugePositionSet(bool setFlag, int left, int top, int width, int height)
 	{
-		// When setFlag is false the stored geometry returns to 0,0 with 300x38, and aw is cleared,
+		// When setFlag is false the stored geometry returns to 0,0 with 300x38, and useGaugePosition is cleared,
 		// so pGaugeStart centres the gauge itself.
 		if (setFlag)
 		{
-			ax = left;
-			ay = top;
-			ba = width;
-			az = height;
+			gaugeLeft = left;
+			gaugeTop = top;
+			gaugeWidth = width;
+			gaugeHeight = height;
 		}
 		else
 		{
@@ -1078,12 +1078,12 @@ public partial class STBclass20
 			top = 0;
 			width = 300;
 			height = 38;
-			ax = left;
-			ay = top;
-			ba = width;
-			az = height;
+			gaugeLeft = left;
+			gaugeTop = top;
+			gaugeWidth = width;
+			gaugeHeight = height;
 		}
-		aw = setFlag;
+		useGaugePosition = setFlag;
 	}
 
 	/// <summary>
@@ -1109,12 +1109,12 @@ public partial class STBclass20
 		}
 		left = (pb.ClientSize.Width - width) / 2;
 		top = (pb.ClientSize.Height - height) / 2;
-		if (aw)
+		if (useGaugePosition)
 		{
-			left = ax;
-			top = ay;
-			width = ba;
-			height = az;
+			left = gaugeLeft;
+			top = gaugeTop;
+			width = gaugeWidth;
+			height = gaugeHeight;
 		}
 
 		PictureBox pictureBox1 = new PictureBox
@@ -1138,9 +1138,9 @@ public partial class STBclass20
 		System.Windows.Forms.Application.DoEvents();
 		// Resets the redraw state used by pGauge: the last text, the last value and the last value
 		// at which DoEvents ran.
-		at = "";
-		au = 0;
-		av = 0;
+		gaugeText = "";
+		gaugeValue = 0;
+		gaugePumpedValue = 0;
 	}
 	/// <summary>
 	/// Removes the "Gauge" box if present. Unlike pGaugeStart, this method does not check pb for
@@ -1176,10 +1176,10 @@ public partial class STBclass20
 		System.Drawing.StringFormat format = System.Drawing.StringFormat.GenericDefault;
 		// A new message resets the remembered text and sets the last value to -1, so the first
 		// call under a new caption always draws, even at 0.
-		if (at != msg)
+		if (gaugeText != msg)
 		{
-			at = "";
-			au = -1;
+			gaugeText = "";
+			gaugeValue = -1;
 		}
 		int pgcnt = count;
 		if (count < 0) { pgcnt = 0; }
@@ -1194,7 +1194,7 @@ public partial class STBclass20
 		// Redraws only when the text changes or the percentage rises above the last drawn value,
 		// so repeated calls with the same message and count cost little. An empty message always
 		// redraws.
-		if (at != s || pgcnt > au) { flag = true; }
+		if (gaugeText != s || pgcnt > gaugeValue) { flag = true; }
 		else if (msg=="") { flag= true; }
 		if (flag)
 		{
@@ -1229,14 +1229,14 @@ public partial class STBclass20
 				g.DrawString(s, font_s, brushs, ltx, lty);
 			}
 			pictureBox1.Refresh();
-			at = s;
-			au = count;
+			gaugeText = s;
+			gaugeValue = count;
 			// The message loop is pumped only after the value has moved more than 5 points since
 			// the last pump. This keeps the form responsive without a DoEvents call on every step.
-			if (au - av > 5)
+			if (gaugeValue - gaugePumpedValue > 5)
 			{
 				System.Windows.Forms.Application.DoEvents();
-				av = au;
+				gaugePumpedValue = gaugeValue;
 			}
 		}
 		g.Dispose();
