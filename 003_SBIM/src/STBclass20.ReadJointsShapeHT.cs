@@ -11,7 +11,7 @@
         /// <summary>
         /// StbModel StbJoints StbJointBeamsShapeH 継手情報 軸部材の梁主材の継手情報 H形鋼(StbJointBeamsShapeH) 要素クラス
         /// </summary>
-        void ReadStbJointBeamsShapeH(XmlDocument m)
+        void ReadStbJointBeamsShapeH(XmlDocument doc)
         {
             // The label is kept in the shared elmName field so that every progress message for this
             // section carries the same prefix.
@@ -19,7 +19,7 @@
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each node found here becomes one StbJointBeamShapeH entry in the model, in document
             // order.
-            XmlNodeList cs = this.GetChildNodes(m, "StbJointBeamShapeH");
+            XmlNodeList cs = this.GetChildNodes(doc, "StbJointBeamShapeH");
 
             // When no node is found the list is left untouched, so it stays null if it was null
             // before, and a list already filled is not cleared.
@@ -229,14 +229,14 @@
         /// <summary>
         /// StbModel StbJoints StbJointColumnsShapeH H形鋼 柱主材継手情報 H形鋼 柱主材(StbJointColumnsShapeH) 要素クラス
         /// </summary>
-        void ReadStbJointColumnsShapeH(XmlDocument m)
+        void ReadStbJointColumnsShapeH(XmlDocument doc)
         {
             // This follows the same two-pass pattern as the beam reader, but it writes to the
             // column list and the column part classes.
             elmName = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeH node becomes one entry, in document order.
-            XmlNodeList cs = this.GetChildNodes(m, "StbJointColumnShapeH");
+            XmlNodeList cs = this.GetChildNodes(doc, "StbJointColumnShapeH");
 
             // With no nodes, an existing list is neither created nor cleared.
             if (cs.Count > 0)
@@ -429,14 +429,14 @@
         /// <summary>
         /// StbModel StbJoints StbJointColumnsShapeT T形鋼 柱主材継手情報 T形鋼 柱主材(StbJointColumnsShapeT) 要素クラス
         /// </summary>
-        void ReadStbJointColumnsShapeT(XmlDocument m)
+        void ReadStbJointColumnsShapeT(XmlDocument doc)
         {
             // For T sections the joint has six possible parts, but it uses the same two-pass
             // pattern as the H readers.
             elmName = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeT node becomes one entry, in document order.
-            XmlNodeList cs = this.GetChildNodes(m, "StbJointColumnShapeT");
+            XmlNodeList cs = this.GetChildNodes(doc, "StbJointColumnShapeT");
 
             // With no nodes, the list is left as it was, which may be null.
             if (cs.Count > 0)

@@ -9,13 +9,13 @@ public partial class STBclass20
     /// <summary>
     /// ST-Bridgeファイルから節点情報の読み込み
     /// </summary>
-    /// <param name="すXmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
-    private void mSetsutenyomikomi(XmlDocument すXmlDocument)
+    /// <param name="xmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
+    private void mSetsutenyomikomi(XmlDocument xmlDocument)
     {
         elmName = "節点(StbNodes)";
         mSetProsessbarValue(elmName + " 読み込み", 0);
         XmlNodeList st_XmlNodeList_StbNodes;
-        st_XmlNodeList_StbNodes = mGetXmlNodeList(すXmlDocument, "StbNode");
+        st_XmlNodeList_StbNodes = mGetXmlNodeList(xmlDocument, "StbNode");
         // The node list is created before the count check. After this method the model always
         // holds a list, which stays empty when the file has no StbNode.
         if (StbModel.StbNodes.StbNode == null)
@@ -96,8 +96,8 @@ public partial class STBclass20
     /// <summary>
     /// ST-Bridgeファイルから軸組情報の読み込み
     /// </summary>
-    /// <param name="すXmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
-    private void mJikugumiyomikomi(XmlDocument すXmlDocument)
+    /// <param name="xmlDocument"> STBファイルをロードしたXmlDocumentクラスのデータ</param>
+    private void mJikugumiyomikomi(XmlDocument xmlDocument)
     {
         elmName = "軸(StbAxes)";
         mSetProsessbarValue(elmName + " 読み込み", 0);
@@ -106,10 +106,10 @@ public partial class STBclass20
         XmlNodeList st_XmlNodeList_StbRadialAxes;
         XmlNodeList st_XmlNodeList_StbDrawingAxes;
         STBclass20.StbModelClass.StbAxesClass.StbParallelAxesClass sAxisIndex;
-        st_XmlNodeList_StbParallelAxes = mGetXmlNodeList(すXmlDocument, "StbParallelAxes");
-        st_XmlNodeList_StbArcAxes = mGetXmlNodeList(すXmlDocument, "StbArcAxes");
-        st_XmlNodeList_StbRadialAxes = mGetXmlNodeList(すXmlDocument, "StbRadialAxes");
-        st_XmlNodeList_StbDrawingAxes = mGetXmlNodeList(すXmlDocument, "StbDrawingAxes");
+        st_XmlNodeList_StbParallelAxes = mGetXmlNodeList(xmlDocument, "StbParallelAxes");
+        st_XmlNodeList_StbArcAxes = mGetXmlNodeList(xmlDocument, "StbArcAxes");
+        st_XmlNodeList_StbRadialAxes = mGetXmlNodeList(xmlDocument, "StbRadialAxes");
+        st_XmlNodeList_StbDrawingAxes = mGetXmlNodeList(xmlDocument, "StbDrawingAxes");
 
         // The total of all four axis groups is the denominator for progress. A single shared
         // counter then runs across the parallel, arc and radial loops, so the bar rises once over
@@ -744,12 +744,12 @@ public partial class STBclass20
     /// Reads storeys, loads their node id lists, sorts them by height and reports unknown
     /// attributes and child elements.
     /// </summary>
-    private void mKaijikuyomikomi(XmlDocument すXmlDocument)
+    private void mKaijikuyomikomi(XmlDocument xmlDocument)
     {
         elmName = "階(StbStories)";
         mSetProsessbarValue(elmName + " 読み込み", 0);
         XmlNodeList st_XmlNodeList_StbStories;
-        st_XmlNodeList_StbStories = mGetXmlNodeList(すXmlDocument, "StbStory");
+        st_XmlNodeList_StbStories = mGetXmlNodeList(xmlDocument, "StbStory");
         if (st_XmlNodeList_StbStories.Count > 0)
         {
             // Unlike nodes, the storey list is created only when the file has at least one

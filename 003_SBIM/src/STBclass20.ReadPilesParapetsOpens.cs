@@ -15,11 +15,11 @@ public partial class STBclass20
     /// attribute it does not know. StbModel and its StbMembers must already exist before this is
     /// called.
     /// </summary>
-    private void StbRead_Piles(XmlDocument m)
+    private void StbRead_Piles(XmlDocument doc)
     {
         cmdName = "杭基礎(StbPiles)";
         bar(cmdName + " 読み込み", 0);
-        XmlNodeList ns = stbNodeList(m, "StbPile");
+        XmlNodeList ns = stbNodeList(doc, "StbPile");
         // With no matching elements, the list is left as it was (possibly null) and the bar stays
         // at 0; the final 100 is reported only when something was read.
         if (ns.Count > 0)
@@ -58,24 +58,24 @@ public partial class STBclass20
             {
                 for (int a = 0; a < ns[i].Attributes.Count; a++)
                 {
-                    bool b = true;
+                    bool isUnknown = true;
                     // The comparison ignores case (third argument true), so "ID" or "Offset_x"
                     // count as known here. Each name in this list must match an attribute read in
                     // the initializer above, or it will be read but still reported, or skipped but
                     // not reported.
-                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_node", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "level_top", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_all", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_head", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_foot", true) == 0) { b = false; }
-                    if (b)
+                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_node", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "level_top", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_all", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_head", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_foot", true) == 0) { isUnknown = false; }
+                    if (isUnknown)
                     {
                         msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
@@ -91,11 +91,11 @@ public partial class STBclass20
     /// groups are read with the same pattern, each with its own section id, length, offsets and
     /// four added thicknesses.
     /// </summary>
-    void StbRead_FoundationColumns(XmlDocument m)
+    void StbRead_FoundationColumns(XmlDocument doc)
     {
         cmdName = "基礎柱(StbFoundationColumns)";
         bar(cmdName + " 読み込み", 0);
-        XmlNodeList ns = stbNodeList(m, "StbFoundationColumn");
+        XmlNodeList ns = stbNodeList(doc, "StbFoundationColumn");
         if (ns.Count > 0)
         {
             // Appends to an existing list and creates one only when absent, as for piles.
@@ -137,32 +137,32 @@ public partial class STBclass20
             {
                 for (int a = 0; a < ns[i].Attributes.Count; a++)
                 {
-                    bool b = true;
+                    bool isUnknown = true;
                     // Case is ignored in these comparisons, the same as for piles.
-                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_node", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "rotate", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_Z", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_section_FD", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_FD", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_FD_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_FD_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_start_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_end_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_start_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_end_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_section_WR", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_WR", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_WR_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset_WR_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_start_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_end_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_start_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_end_Y", true) == 0) { b = false; }
-                    if (b)
+                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_node", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "rotate", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_Z", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_section_FD", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_FD", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_FD_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_FD_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_start_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_end_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_start_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_FD_end_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_section_WR", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_WR", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_WR_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset_WR_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_start_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_end_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_start_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_end_Y", true) == 0) { isUnknown = false; }
+                    if (isUnknown)
                     {
                         msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
@@ -175,11 +175,11 @@ public partial class STBclass20
     /// Reads every StbParapet element into StbParapets. A parapet runs between two nodes,
     /// id_node_start and id_node_end, instead of a single id_node.
     /// </summary>
-    void StbRead_Parapets(XmlDocument m)
+    void StbRead_Parapets(XmlDocument doc)
     {
         cmdName = "パラペット(StbParapets)";
         bar(cmdName + " 読み込み", 0);
-        XmlNodeList ns = stbNodeList(m, "StbParapet");
+        XmlNodeList ns = stbNodeList(doc, "StbParapet");
         if (ns.Count > 0)
         {
             // Appends to an existing list and creates one only when absent.
@@ -209,19 +209,19 @@ public partial class STBclass20
             {
                 for (int a = 0; a < ns[i].Attributes.Count; a++)
                 {
-                    bool b = true;
-                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_node_start", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_node_end", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "kind_layout", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "direction", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "offset", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "level", true) == 0) { b = false; }
-                    if (b)
+                    bool isUnknown = true;
+                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_node_start", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_node_end", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "kind_structure", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "kind_layout", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "direction", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "offset", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "level", true) == 0) { isUnknown = false; }
+                    if (isUnknown)
                     {
                         msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
@@ -235,11 +235,11 @@ public partial class STBclass20
     /// Reads every StbOpen element into StbOpens. An opening is placed by position_X/position_Y and
     /// sized by length_X/length_Y, with no node ids.
     /// </summary>
-    void StbRead_Opens(XmlDocument m)
+    void StbRead_Opens(XmlDocument doc)
     {
         cmdName = "開口(StbOpens)";
         bar(cmdName + " 読み込み", 0);
-        XmlNodeList ns = stbNodeList(m, "StbOpen");
+        XmlNodeList ns = stbNodeList(doc, "StbOpen");
         if (ns.Count > 0)
         {
             // Appends to an existing list and creates one only when absent.
@@ -266,17 +266,17 @@ public partial class STBclass20
             {
                 for (int a = 0; a < ns[i].Attributes.Count; a++)
                 {
-                    bool b = true;
-                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "position_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "position_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_X", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "length_Y", true) == 0) { b = false; }
-                    if (string.Compare(ns[i].Attributes[a].Name, "rotate", true) == 0) { b = false; }
-                    if (b)
+                    bool isUnknown = true;
+                    if (string.Compare(ns[i].Attributes[a].Name, "id", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "guid", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "name", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "id_section", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "position_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "position_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_X", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "length_Y", true) == 0) { isUnknown = false; }
+                    if (string.Compare(ns[i].Attributes[a].Name, "rotate", true) == 0) { isUnknown = false; }
+                    if (isUnknown)
                     {
                         msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }

@@ -5,7 +5,7 @@ public partial class STBclass20
 {
     //=====================================================================================
     //"StbCommon"(共通情報)入力
-    private void ReadStbCommon(XmlDocument m)
+    private void ReadStbCommon(XmlDocument doc)
     {
         // This label prefixes every progress and warning message below, so it must be set before
         // the first message is sent.
@@ -17,28 +17,28 @@ public partial class STBclass20
         this.pGauge( elmName + " 読み込み", 0);
       
         //----------タグ情報の取得
-        XmlNodeList x_StbCommon = this.getElementsByTagName(m, "StbCommon");
+        XmlNodeList x_StbCommon = this.getElementsByTagName(doc, "StbCommon");
 
         // Each list below is fetched by its element name alone, not by a path under StbCommon.
         // They are fetched before the StbCommon check, so all lookups run even when the section is
         // absent. Adding a new apply-condition kind needs a fetch here, a read block below, and an
         // entry in both name checks further down.
-        XmlNodeList x_StbCommon_StbReinforcementStrength = this.getElementsByTagName(m, "StbReinforcementStrength");
-        XmlNodeList x_StbCommon_StbColumn_RC_RebarPositionApply = this.getElementsByTagName(m, "StbColumn_RC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbColumn_RC_BarSpacingApply = this.getElementsByTagName(m, "StbColumn_RC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbColumn_SRC_RebarPositionApply = this.getElementsByTagName(m, "StbColumn_SRC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbColumn_SRC_BarSpacingApply = this.getElementsByTagName(m, "StbColumn_SRC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_RebarPositionApply = this.getElementsByTagName(m, "StbBeam_RC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_BarWebApply = this.getElementsByTagName(m, "StbBeam_RC_BarWebApply");
-        XmlNodeList x_StbCommon_StbBeam_RC_BarSpacingApply = this.getElementsByTagName(m, "StbBeam_RC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_RebarPositionApply = this.getElementsByTagName(m, "StbBeam_SRC_RebarPositionApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_BarWebApply = this.getElementsByTagName(m, "StbBeam_SRC_BarWebApply");
-        XmlNodeList x_StbCommon_StbBeam_SRC_BarSpacingApply = this.getElementsByTagName(m, "StbBeam_SRC_BarSpacingApply");
-        XmlNodeList x_StbCommon_StbSlab_RC_BarPositionApply = this.getElementsByTagName(m, "StbSlab_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbWall_RC_BarPositionApply = this.getElementsByTagName(m, "StbWall_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbFoundation_RC_BarPositionApply = this.getElementsByTagName(m, "StbFoundation_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbPile_RC_BarPositionApply = this.getElementsByTagName(m, "StbPile_RC_BarPositionApply");
-        XmlNodeList x_StbCommon_StbParapet_RC_BarPositionApply = this.getElementsByTagName(m, "StbParapet_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbReinforcementStrength = this.getElementsByTagName(doc, "StbReinforcementStrength");
+        XmlNodeList x_StbCommon_StbColumn_RC_RebarPositionApply = this.getElementsByTagName(doc, "StbColumn_RC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbColumn_RC_BarSpacingApply = this.getElementsByTagName(doc, "StbColumn_RC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbColumn_SRC_RebarPositionApply = this.getElementsByTagName(doc, "StbColumn_SRC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbColumn_SRC_BarSpacingApply = this.getElementsByTagName(doc, "StbColumn_SRC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_RebarPositionApply = this.getElementsByTagName(doc, "StbBeam_RC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_BarWebApply = this.getElementsByTagName(doc, "StbBeam_RC_BarWebApply");
+        XmlNodeList x_StbCommon_StbBeam_RC_BarSpacingApply = this.getElementsByTagName(doc, "StbBeam_RC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_RebarPositionApply = this.getElementsByTagName(doc, "StbBeam_SRC_RebarPositionApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_BarWebApply = this.getElementsByTagName(doc, "StbBeam_SRC_BarWebApply");
+        XmlNodeList x_StbCommon_StbBeam_SRC_BarSpacingApply = this.getElementsByTagName(doc, "StbBeam_SRC_BarSpacingApply");
+        XmlNodeList x_StbCommon_StbSlab_RC_BarPositionApply = this.getElementsByTagName(doc, "StbSlab_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbWall_RC_BarPositionApply = this.getElementsByTagName(doc, "StbWall_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbFoundation_RC_BarPositionApply = this.getElementsByTagName(doc, "StbFoundation_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbPile_RC_BarPositionApply = this.getElementsByTagName(doc, "StbPile_RC_BarPositionApply");
+        XmlNodeList x_StbCommon_StbParapet_RC_BarPositionApply = this.getElementsByTagName(doc, "StbParapet_RC_BarPositionApply");
        
         //【StbCommon】
         if (x_StbCommon.Count > 0)

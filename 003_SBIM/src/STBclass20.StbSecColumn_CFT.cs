@@ -7,7 +7,7 @@ public partial class STBclass20
 	/// checks each one again and warns about attribute and child names it does not know. Warnings
 	/// never stop the load.
 	/// </summary>
-	private void ReadStbSecColumn_CFT(System.Xml.XmlDocument m)
+	private void ReadStbSecColumn_CFT(System.Xml.XmlDocument doc)
 	{
 		// elmName is kept in the shared field because every warning raised below starts with it.
 		elmName = "CFT柱断面(StbSecColumn_CFT)";
@@ -20,7 +20,7 @@ public partial class STBclass20
 
 
 		// 属性と子要素を取得
-		System.Xml.XmlNodeList xl = getElementsByTagName(m, "StbSecColumn_CFT");
+		System.Xml.XmlNodeList xl = getElementsByTagName(doc, "StbSecColumn_CFT");
 		// When there are no matching elements, nothing else runs: the list is not created and
 		// progress never reaches 100.
 		if (xl.Count > 0)

@@ -10,7 +10,7 @@ public partial class STBclass20
 	/// list order. Each element's children come in a fixed order: figure, then bar arrangement,
 	/// then product.
 	/// </summary>
-	private void STBWritePlaneSlabPrecast(XmlDocument writer, XmlElement XmlNode)
+	private void STBWritePlaneSlabPrecast(XmlDocument doc, XmlElement parent)
 	{
 		// The label is stored in the shared field elmName, so the progress text reflects whichever
 		// section writer ran last.
@@ -28,7 +28,7 @@ public partial class STBclass20
 					// 3 sections this gives 33, 66 and 100. The division is done in double because
 					// integer division would give 0 until the last item.
 					this.STBWriteProgress(elmName + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecSlabsPrecast.Count * 100));
-					XmlElement XmlNode1 = writer.CreateElement("StbSecSlabPrecast");
+					XmlElement XmlNode1 = doc.CreateElement("StbSecSlabPrecast");
 					XmlNode1.SetAttribute("id", StbModel.StbSections.StbSecSlabsPrecast[s].id.ToString());
 					// An empty guid means the attribute is left out; id and name are always
 					// written.
@@ -46,12 +46,12 @@ public partial class STBclass20
 					}
 					if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecFigureSlabPrecast != null)
 					{
-						XmlElement XmlNode2 = writer.CreateElement("StbSecFigureSlabPrecast");
+						XmlElement XmlNode2 = doc.CreateElement("StbSecFigureSlabPrecast");
 						// If the figure holds no Straight shape, an empty StbSecFigureSlabPrecast
 						// element is still written.
 						if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecFigureSlabPrecast.StbSecSlabPrecastStraight != null)
 						{
-							XmlElement XmlNode3 = writer.CreateElement("StbSecSlabPrecastStraight");
+							XmlElement XmlNode3 = doc.CreateElement("StbSecSlabPrecastStraight");
 							XmlNode3.SetAttribute("depth_concrete", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecFigureSlabPrecast.StbSecSlabPrecastStraight.depth_concrete.ToString());
 							XmlNode2.AppendChild(XmlNode3);
 						}
@@ -59,7 +59,7 @@ public partial class STBclass20
 					}
 					if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast != null)
 					{
-						XmlElement XmlNode4 = writer.CreateElement("StbSecBarArrangementSlabPrecast");
+						XmlElement XmlNode4 = doc.CreateElement("StbSecBarArrangementSlabPrecast");
 						// The three bar kinds are written in the order Standard, 2Way, 1Way, each
 						// keeping its array order. Null array entries are skipped without leaving
 						// a gap.
@@ -69,7 +69,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecastStandard[i] != null)
 								{
-									XmlElement XmlNode5 = writer.CreateElement("StbSecBarSlabPrecastStandard");
+									XmlElement XmlNode5 = doc.CreateElement("StbSecBarSlabPrecastStandard");
 									XmlNode5.SetAttribute("pos", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecastStandard[i].pos);
 									// An empty bar strength means the attribute is left out. pos,
 									// D and pitch are always written.
@@ -89,7 +89,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast2Way[i] != null)
 								{
-									XmlElement XmlNode5 = writer.CreateElement("StbSecBarSlabPrecast2Way");
+									XmlElement XmlNode5 = doc.CreateElement("StbSecBarSlabPrecast2Way");
 									XmlNode5.SetAttribute("pos", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast2Way[i].pos);
 									if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast2Way[i].strength != "")
 									{
@@ -107,7 +107,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast1Way[i] != null)
 								{
-									XmlElement XmlNode5 = writer.CreateElement("StbSecBarSlabPrecast1Way");
+									XmlElement XmlNode5 = doc.CreateElement("StbSecBarSlabPrecast1Way");
 									XmlNode5.SetAttribute("pos", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast1Way[i].pos);
 									if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecBarArrangementSlabPrecast.StbSecBarSlabPrecast1Way[i].strength != "")
 									{
@@ -125,7 +125,7 @@ public partial class STBclass20
 					// product_code and depth are always written.
 					if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecProductSlabPrecast != null)
 					{
-						XmlElement XmlNode2 = writer.CreateElement("StbSecProductSlabPrecast");
+						XmlElement XmlNode2 = doc.CreateElement("StbSecProductSlabPrecast");
 						if (StbModel.StbSections.StbSecSlabsPrecast[s].StbSecProductSlabPrecast.product_company != "")
 						{
 							XmlNode2.SetAttribute("product_company", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecProductSlabPrecast.product_company);
@@ -138,7 +138,7 @@ public partial class STBclass20
 						XmlNode2.SetAttribute("depth", StbModel.StbSections.StbSecSlabsPrecast[s].StbSecProductSlabPrecast.depth.ToString());
 						XmlNode1.AppendChild(XmlNode2);
 					}
-					XmlNode.AppendChild(XmlNode1);
+					parent.AppendChild(XmlNode1);
 				}
 				// Reports 100% again after the loop, so the final state is explicit even if the
 				// last step's truncation differs.
@@ -151,7 +151,7 @@ public partial class STBclass20
 	/// Writes one StbSecWall_RC element per RC wall section under the given parent, in list order.
 	/// It follows the same progress, null and empty rules as the precast slab writer.
 	/// </summary>
-	private void STBWritePlaneWall_RC(XmlDocument writer, XmlElement XmlNode)
+	private void STBWritePlaneWall_RC(XmlDocument doc, XmlElement parent)
 	{
 		elmName = "RC壁断面(StbSecWall_RC)";
 		this.STBWriteProgress(elmName + " 書き込み", 0);
@@ -162,7 +162,7 @@ public partial class STBclass20
 				for (int s = 0; s < StbModel.StbSections.StbSecWalls_RC.Count; s++)
 				{
 					this.STBWriteProgress(elmName + " 書き込み", (int)((double)(s + 1) / StbModel.StbSections.StbSecWalls_RC.Count * 100));
-					XmlElement XmlNode1 = writer.CreateElement("StbSecWall_RC");
+					XmlElement XmlNode1 = doc.CreateElement("StbSecWall_RC");
 					XmlNode1.SetAttribute("id", StbModel.StbSections.StbSecWalls_RC[s].id.ToString());
 					if (StbModel.StbSections.StbSecWalls_RC[s].guid != "")
 					{
@@ -187,12 +187,12 @@ public partial class STBclass20
 					}
 					if (StbModel.StbSections.StbSecWalls_RC[s].StbSecFigureWall_RC != null)
 					{
-						XmlElement XmlNode2 = writer.CreateElement("StbSecFigureWall_RC");
+						XmlElement XmlNode2 = doc.CreateElement("StbSecFigureWall_RC");
 						// If the figure holds no Straight shape, an empty StbSecFigureWall_RC
 						// element is still written.
 						if (StbModel.StbSections.StbSecWalls_RC[s].StbSecFigureWall_RC.StbSecWall_RC_Straight != null)
 						{
-							XmlElement XmlNode3 = writer.CreateElement("StbSecWall_RC_Straight");
+							XmlElement XmlNode3 = doc.CreateElement("StbSecWall_RC_Straight");
 							XmlNode3.SetAttribute("t", StbModel.StbSections.StbSecWalls_RC[s].StbSecFigureWall_RC.StbSecWall_RC_Straight.t.ToString());
 							XmlNode2.AppendChild(XmlNode3);
 						}
@@ -200,7 +200,7 @@ public partial class STBclass20
 					}
 					if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC != null)
 					{
-						XmlElement XmlNode4 = writer.CreateElement("StbSecBarArrangementWall_RC");
+						XmlElement XmlNode4 = doc.CreateElement("StbSecBarArrangementWall_RC");
 						// A cover depth of 0 is treated as unset and left out, so a true zero
 						// cover cannot be expressed in the output.
 						if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.depth_cover_outside != 0)
@@ -225,7 +225,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Single[i] != null)
 								{
-									XmlNode4 = writer.CreateElement("StbSecBarWall_RC_Single");
+									XmlNode4 = doc.CreateElement("StbSecBarWall_RC_Single");
 									XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Single[i].pos);
 									if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Single[i].strength != "")
 									{
@@ -243,7 +243,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Zigzag[i] != null)
 								{
-									XmlNode4 = writer.CreateElement("StbSecBarWall_RC_Zigzag");
+									XmlNode4 = doc.CreateElement("StbSecBarWall_RC_Zigzag");
 									XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Zigzag[i].pos);
 									if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Zigzag[i].strength != "")
 									{
@@ -261,7 +261,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_DoubleNet[i] != null)
 								{
-									XmlNode4 = writer.CreateElement("StbSecBarWall_RC_DoubleNet");
+									XmlNode4 = doc.CreateElement("StbSecBarWall_RC_DoubleNet");
 									XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_DoubleNet[i].pos);
 									if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_DoubleNet[i].strength != "")
 									{
@@ -300,7 +300,7 @@ public partial class STBclass20
 											{
 												if ((StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_InsideAndOutside[i].pos.ToUpper() != "HORIZONTAL_INSIDE" || StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_InsideAndOutside[i].pos2.ToUpper() != "ALL") || !flag3)
 												{
-													XmlNode4 = writer.CreateElement("StbSecBarWall_RC_InsideAndOutside");
+													XmlNode4 = doc.CreateElement("StbSecBarWall_RC_InsideAndOutside");
 													XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_InsideAndOutside[i].pos);
 													// An empty pos2 means the attribute is left out.
 													// pos, D and pitch are always written.
@@ -349,7 +349,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Edge[i] != null)
 								{
-									XmlNode4 = writer.CreateElement("StbSecBarWall_RC_Edge");
+									XmlNode4 = doc.CreateElement("StbSecBarWall_RC_Edge");
 									XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Edge[i].pos);
 									if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Edge[i].strength != "")
 									{
@@ -368,7 +368,7 @@ public partial class STBclass20
 							{
 								if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Open[i] != null)
 								{
-									XmlNode4 = writer.CreateElement("StbSecBarWall_RC_Open");
+									XmlNode4 = doc.CreateElement("StbSecBarWall_RC_Open");
 									XmlNode4.SetAttribute("pos", StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Open[i].pos);
 									if (StbModel.StbSections.StbSecWalls_RC[s].StbSecBarArrangementWall_RC.StbSecBarWall_RC_Open[i].strength != "")
 									{
@@ -397,7 +397,7 @@ public partial class STBclass20
 						// and no bar children.
 						XmlNode1.AppendChild(XmlNode5);
 					}
-					XmlNode.AppendChild(XmlNode1);
+					parent.AppendChild(XmlNode1);
 				}
 				this.STBWriteProgress(elmName + " 書き込み", 100);
 			}
