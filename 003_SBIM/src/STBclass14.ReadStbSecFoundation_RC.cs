@@ -16,7 +16,7 @@ public partial class STBclass14
 
         // processState prefixes every progress and recognition message from this method.
         processState = "RC基礎断面(StbSecFoundation_RC)";
-        countAddStructure(processState + " 読み込み", 0);
+        pGauge(processState + " 読み込み", 0);
 
 
         XmlNodeList StbSecFoundation_RCNodes = GetNodes(xDoc, "StbSecFoundation_RC");
@@ -38,7 +38,7 @@ public partial class STBclass14
 
                 // Progress is the share of elements read so far, truncated to an int. For example,
                 // with 3 elements the steps are 33, 66 and 100.
-                countAddStructure(processState + " 読み込み", (int)(((double)(i + 1) / (double)StbSecFoundation_RCNodes.Count) * 100));
+                pGauge(processState + " 読み込み", (int)(((double)(i + 1) / (double)StbSecFoundation_RCNodes.Count) * 100));
 
                 StbModelClass.StbSectionsClass.StbSecFoundation_RC addStbSecFoundation_RC =
                     new StbModelClass.StbSectionsClass.StbSecFoundation_RC();
@@ -775,7 +775,7 @@ public partial class STBclass14
 
 
 
-            countAddStructure(processState + " 読み込み", 100);
+            pGauge(processState + " 読み込み", 100);
         }
     }
 }

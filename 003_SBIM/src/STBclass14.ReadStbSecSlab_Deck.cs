@@ -43,15 +43,15 @@ public partial class STBclass14
                 StbModelClass.StbSectionsClass.StbSecSlab_Deck newStbSecSlab_Deck = new StbModelClass.StbSectionsClass.StbSecSlab_Deck();
                 // The id is read with the plain accessor while the other strings use the strをnullに
                 // variant, so id is not put through the same conversion.
-                newStbSecSlab_Deck.id = 属性文字取得(currentNode[i], "id");
-                newStbSecSlab_Deck.guid = 属性文字取得strをnullに(currentNode[i], "guid");
-                newStbSecSlab_Deck.name = 属性文字取得strをnullに(currentNode[i], "name");
-                newStbSecSlab_Deck.product_type = 属性文字取得strをnullに(currentNode[i], "product_type");
-                newStbSecSlab_Deck.strength_concrete = 属性文字取得strをnullに(currentNode[i], "strength_concrete");
+                newStbSecSlab_Deck.id = getNodeAttributeInt(currentNode[i], "id");
+                newStbSecSlab_Deck.guid = getNodeAttributeString(currentNode[i], "guid");
+                newStbSecSlab_Deck.name = getNodeAttributeString(currentNode[i], "name");
+                newStbSecSlab_Deck.product_type = getNodeAttributeString(currentNode[i], "product_type");
+                newStbSecSlab_Deck.strength_concrete = getNodeAttributeString(currentNode[i], "strength_concrete");
                 // Depths are stored in the units the file gives them in (mm), like the other sections.
-                newStbSecSlab_Deck.depth_concrete = 属性実数取得_MMをMに(currentNode[i], "depth_concrete");
-                newStbSecSlab_Deck.depth_cover_top = 属性実数取得_MMをMに(currentNode[i], "depth_cover_top");
-                newStbSecSlab_Deck.depth_cover_bottom = 属性実数取得_MMをMに(currentNode[i], "depth_cover_bottom");
+                newStbSecSlab_Deck.depth_concrete = getNodeAttributeDouble(currentNode[i], "depth_concrete");
+                newStbSecSlab_Deck.depth_cover_top = getNodeAttributeDouble(currentNode[i], "depth_cover_top");
+                newStbSecSlab_Deck.depth_cover_bottom = getNodeAttributeDouble(currentNode[i], "depth_cover_bottom");
 
                 // First pass: only creates the child containers. The second pass writes into them,
                 // so both objects must exist before any attribute is copied, whatever order the
@@ -210,7 +210,7 @@ public partial class STBclass14
                             // pos is upper-cased before comparison, so position names match
                             // case-insensitively regardless of readUpLow. The upper-cased form is
                             // also what gets stored.
-                            pos = 属性文字取得strをnullに(currentChildNodes[iii], "pos").ToUpper();
+                            pos = getNodeAttributeString(currentChildNodes[iii], "pos").ToUpper();
                             isStbSecStandard_Slab = false;
                             isStbSec2Way_Slab = false;
                             isStbSec1Way_Slab = false;
@@ -304,10 +304,10 @@ public partial class STBclass14
                                 // from an earlier element at the same pos is kept.
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos] = new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class();
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].pos = pos;
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].strength = 属性文字取得strをnullに(currentChildNodes[iii], "strength");
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].D = 属性文字取得strをnullに(currentChildNodes[iii], "D");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].strength = getNodeAttributeString(currentChildNodes[iii], "strength");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].D = getNodeAttributeString(currentChildNodes[iii], "D");
                                 // pitch is read like the section depths.
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].pitch = 属性実数取得_MMをMに(currentChildNodes[iii], "pitch");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSecStandard_Slab[iPos].pitch = getNodeAttributeDouble(currentChildNodes[iii], "pitch");
                             }
                             if (isStbSec2Way_Slab)
                             {
@@ -331,9 +331,9 @@ public partial class STBclass14
 
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos] = new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec2Way_Slab_Class();
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].pos = pos;
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].strength = 属性文字取得strをnullに(currentChildNodes[iii], "strength");
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].D = 属性文字取得strをnullに(currentChildNodes[iii], "D");
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].pitch = 属性実数取得_MMをMに(currentChildNodes[iii], "pitch");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].strength = getNodeAttributeString(currentChildNodes[iii], "strength");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].D = getNodeAttributeString(currentChildNodes[iii], "D");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec2Way_Slab[iPos].pitch = getNodeAttributeDouble(currentChildNodes[iii], "pitch");
                             }
                             if (isStbSec1Way_Slab)
                             {
@@ -361,9 +361,9 @@ public partial class STBclass14
                                 }
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos] = new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class();
                                 newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].pos = pos;
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].strength = 属性文字取得strをnullに(currentChildNodes[iii], "strength");
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].D = 属性文字取得strをnullに(currentChildNodes[iii], "D");
-                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].pitch = 属性実数取得_MMをMに(currentChildNodes[iii], "pitch");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].strength = getNodeAttributeString(currentChildNodes[iii], "strength");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].D = getNodeAttributeString(currentChildNodes[iii], "D");
+                                newStbSecSlab_Deck.StbSecBar_Arrangement.StbSec1Way_Slab[iPos].pitch = getNodeAttributeDouble(currentChildNodes[iii], "pitch");
                             }
                         }
                     }
@@ -373,9 +373,9 @@ public partial class STBclass14
                     {
                         currentNodeChild = currentNode[i].ChildNodes[ii];
 
-                        newStbSecSlab_Deck.StbSecDeck_Product.product_company = 属性文字取得strをnullに(currentNodeChild, "product_company");
-                        newStbSecSlab_Deck.StbSecDeck_Product.product_code = 属性文字取得strをnullに(currentNodeChild, "product_code");
-                        newStbSecSlab_Deck.StbSecDeck_Product.deck_depth = 属性実数取得_MMをMに(currentNodeChild, "deck_depth");
+                        newStbSecSlab_Deck.StbSecDeck_Product.product_company = getNodeAttributeString(currentNodeChild, "product_company");
+                        newStbSecSlab_Deck.StbSecDeck_Product.product_code = getNodeAttributeString(currentNodeChild, "product_code");
+                        newStbSecSlab_Deck.StbSecDeck_Product.deck_depth = getNodeAttributeDouble(currentNodeChild, "deck_depth");
                     }
                 }
                 // The section is added even when it has no recognised children. Its arrangement

@@ -21,7 +21,7 @@ public partial class STBclass14
         Readhanei(loadTitle + " 読み込み", 0);
 
         //■■■■■StbSections//StbSecSlab_Precast■■■■■■
-        XmlNodeList nodesStbSecSlab_Precast = Nodesforeach(doc, "StbSecSlab_Precast");
+        XmlNodeList nodesStbSecSlab_Precast = getElementsByTagName(doc, "StbSecSlab_Precast");
 
         // With no matching nodes the method does nothing more: it creates no list, gives no
         // warnings, and never sends the final 100 progress report.

@@ -17,7 +17,7 @@ public partial class STBclass14
 	{
 		elmName = "鉄骨断面(StbSecSteel)";
 		UpdateProgress(elmName + " 読み込み", 0);
-		XmlNodeList lists = GetChildNodes(Xdoc, "StbSecSteel");
+		XmlNodeList lists = getElementsByTagName(Xdoc, "StbSecSteel");
 		int kazu = 0;
 		int count = 0;
 		for (int i = 0; i < lists.Count; i++)
@@ -396,9 +396,9 @@ public partial class STBclass14
 					stb.t2 = GetAttributeDouble(elm1, "t2");
 					stb.r1 = GetAttributeDouble(elm1, "r1");
 					stb.r2 = GetAttributeDouble(elm1, "r2");
-					// The side attribute is read through GetAttributeValue, while the numeric
+					// The side attribute is read through getNodeAttributeBoolean, while the numeric
 					// dimensions use GetAttributeDouble.
-					stb.side = GetAttributeValue(elm1, "side");
+					stb.side = getNodeAttributeBoolean(elm1, "side");
 					StbModel.StbSections.StbSecSteel.StbSecRoll_C.Add(stb);
 				}
 				if (kindRSL == true)
@@ -412,7 +412,7 @@ public partial class STBclass14
 					stb.t2 = GetAttributeDouble(elm1, "t2");
 					stb.r1 = GetAttributeDouble(elm1, "r1");
 					stb.r2 = GetAttributeDouble(elm1, "r2");
-					stb.side = GetAttributeValue(elm1, "side");
+					stb.side = getNodeAttributeBoolean(elm1, "side");
 					StbModel.StbSections.StbSecSteel.StbSecRoll_L.Add(stb);
 				}
 				if (kindRSLC == true)
@@ -424,7 +424,7 @@ public partial class STBclass14
 					stb.A = GetAttributeDouble(elm1, "A");
 					stb.C = GetAttributeDouble(elm1, "C");
 					stb.t = GetAttributeDouble(elm1, "t");
-					stb.side = GetAttributeValue(elm1, "side");
+					stb.side = getNodeAttributeBoolean(elm1, "side");
 					StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Add(stb);
 				}
 				if (kindRSFB == true)

@@ -11,7 +11,7 @@ using System.Xml;
             kind_name = "SRC柱断面(StbSecColumn_SRC)";
             // The indicator is reset to 0 before the null and count check. With no SRC sections it
             // stays at 0, because the closing 100 is only sent inside the branch.
-            wrap_progressBarAOE2(kind_name + " 書き込み", 0);
+            pGauge(kind_name + " 書き込み", 0);
             // A null list and an empty list are treated the same: no StbSecColumn_SRC elements are
             // written.
             if (StbModel.StbSections.StbSecColumns_SRC != null
@@ -22,7 +22,7 @@ using System.Xml;
                     // Progress is the share of sections started, including this one, cast to int
                     // (truncated). With 4 sections the values are 25, 50, 75 and 100. With 3
                     // sections the first value is 33, from 33.33.
-                    wrap_progressBarAOE2(kind_name + " 書き込み",
+                    pGauge(kind_name + " 書き込み",
                         (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecColumns_SRC.Count * 100));
                     /// 変数stb_nodeにSRC柱断面を代入 ///
                     XmlElement stb_node = stb_xml.CreateElement("StbSecColumn_SRC");
@@ -621,7 +621,7 @@ using System.Xml;
                 }
                 // Forces the indicator to 100 after the last section, whatever the truncated
                 // per-item values reached.
-                wrap_progressBarAOE2(kind_name + " 書き込み", 100);
+                pGauge(kind_name + " 書き込み", 100);
             }
 
         }

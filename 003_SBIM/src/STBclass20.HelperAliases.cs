@@ -8,39 +8,30 @@ using System.Xml;
 public partial class STBclass20
 {
     // 処理中の要素名（エラー時に elmName として伝える）
-    private string StbStr { get => elmName; set => elmName = value; }
     private string desTag { get => elmName; set => elmName = value; }
     private string elementname { get => elmName; set => elmName = value; }
     private string label_XMLElement { get => elmName; set => elmName = value; }
-    private string message1 { get => elmName; set => elmName = value; }
-    private string nametype { get => elmName; set => elmName = value; }
     private string readTargetName { get => elmName; set => elmName = value; }
     private string sec_name { get => elmName; set => elmName = value; }
     private string strTagName { get => elmName; set => elmName = value; }
-    private string title { get => elmName; set => elmName = value; }
     // 進捗ゲージ（ReadFile / WriteFile が設定するフォーム）
     private string gaugeText;
     private int gaugeValue, gaugePumpedValue, gaugeLeft, gaugeTop, gaugeHeight, gaugeWidth;
     private bool useGaugePosition;
     // 進捗表示
-    private void bar(string msg, int count) => pGauge(msg, count);
     private void SetProgress(string msg, int count) => pGauge(msg, count);
     private void _ShowProgress(string msg, int count) => pGauge(msg, count);
     private void DspProgress(string msg, int count) => pGauge(msg, count);
     private void ProgressBarStep(string msg, int count) => pGauge(msg, count);
     private void ReadStatus_Progress(string msg, int count) => pGauge(msg, count);
-    private void TitleUpdate(string msg, int count) => pGauge(msg, count);
     private void Stb_ReadProgressBar_Show(string msg, int count) => pGauge(msg, count);
     private void progress(string msg, int count) => pGauge(msg, count);
     private void ProgressMessage(string msg, int count) => pGauge(msg, count);
     private void ReportProgress(string msg, int count) => pGauge(msg, count);
-    private void func_StatusBarSet(string msg, int count) => pGauge(msg, count);
-    private void DevelopmentLibrarySetProcessValue(string msg, int count) => pGauge(msg, count);
     private void start_Progress(string msg, int count) => pGauge(msg, count);
     private void ProgressSet(string msg, int count) => pGauge(msg, count);
     private void update_pgrs(string msg, int count) => pGauge(msg, count);
     private void SetProgressBar(string msg, int count) => pGauge(msg, count);
-    private void PodatusBar_ShowSteps(string msg, int count) => pGauge(msg, count);
     private void status_writing(string msg, int count) => pGauge(msg, count);
     private void GageSet(string msg, int count) => pGauge(msg, count);
     private void STBWriteProgress(string msg, int count) => pGauge(msg, count);
@@ -48,14 +39,12 @@ public partial class STBclass20
     private void ShowProgress(string msg, int count) => pGauge(msg, count);
     private void ProgressPer(string msg, int count) => pGauge(msg, count);
     private void SetProgressBarOperation(string msg, int count) => pGauge(msg, count);
-    private void IncrementProgressBar(string msg, int count) => pGauge(msg, count);
     private void P_Show(string msg, int count) => pGauge(msg, count);
     private void print_progress(string msg, int count) => pGauge(msg, count);
     private void mSetProsessbarValue(string msg, int count) => pGauge(msg, count);
     // 要素リスト
     private XmlNodeList mGetXmlNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList stbNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
-    private XmlNodeList GetChildNodes(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList GetNodes(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList SelectStbNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
     private XmlNodeList getNodeList(XmlDocument doc, string tagName) => getElementsByTagName(doc, tagName);
@@ -71,8 +60,6 @@ public partial class STBclass20
     private string stratt(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string getAttributeString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string AttrText(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private string func_CS_XmlAttribute_string0(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
-    private string DevelopmentGetAttributeText(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string getAtt_str(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string GetString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
     private string StbNodeAttributeToString(XmlNode node, string attribute) => getNodeAttributeString(node, attribute);
@@ -85,7 +72,6 @@ public partial class STBclass20
     private int intatt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int getAttributeInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int AttrInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
-    private int func_CS_XmlAttribute_int(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int getAtt_int(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int GetInt(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
     private int GetAttributeID(XmlNode node, string attribute) => getNodeAttributeInt(node, attribute);
@@ -99,8 +85,6 @@ public partial class STBclass20
     private double dblatt(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double getAttributeDouble(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double AttrDouble(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
-    private double func_CS_XmlAttribute_double(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
-    private double DevelopmentGetAttributeDouble(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double getAtt_double(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double SelectStbNodeDoubleAttribute(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
     private double GetAttributeNum(XmlNode node, string attribute) => getNodeAttributeDouble(node, attribute);
@@ -112,22 +96,15 @@ public partial class STBclass20
     private bool SelectStbNodeBoolAttribute(XmlNode node, string attribute, bool defval) => getNodeAttributeBoolean(node, attribute, defval);
     // 認識できない属性・要素の報告
     private void mKaijikuyomikomierror(string str) => add_Unknown(str);
-    private void msg(string str) => add_Unknown(str);
     private void Warning(string str) => add_Unknown(str);
-    private void funcShowInfo(string str) => add_Unknown(str);
     private void AddErrorMessage(string str) => add_Unknown(str);
     private void AddError(string str) => add_Unknown(str);
     private void AddErr(string str) => add_Unknown(str);
-    private void ErrMsgBox(string str) => add_Unknown(str);
     private void Stb_ReadErrAdd(string str) => add_Unknown(str);
     private void outputMessage(string str) => add_Unknown(str);
-    private void AlertMessage(string str) => add_Unknown(str);
-    private void DisplayMessage(string str) => add_Unknown(str);
     private void UnknownMessage(string str) => add_Unknown(str);
-    private void DevelopmentMessageOut(string str) => add_Unknown(str);
     private void AttributeNGmsg(string str) => add_Unknown(str);
     private void AddWarning(string str) => add_Unknown(str);
-    private void msgToEvt(string str) => add_Unknown(str);
     // 読み込みの振り分け
     private void StbModel_StbAxes_StbStories(XmlDocument doc) { mJikugumiyomikomi(doc); mKaijikuyomikomi(doc); }
     private void StbModel_StbJoints(XmlDocument doc) { ReadStbJointBeamsShapeH(doc); ReadStbJointColumnsShapeH(doc); ReadStbJointColumnsShapeT(doc); StbJointColumnSizeCross_Read(doc); }

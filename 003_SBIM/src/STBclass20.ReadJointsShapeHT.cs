@@ -19,7 +19,7 @@
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each node found here becomes one StbJointBeamShapeH entry in the model, in document
             // order.
-            XmlNodeList cs = this.GetChildNodes(doc, "StbJointBeamShapeH");
+            XmlNodeList cs = this.getElementsByTagName(doc, "StbJointBeamShapeH");
 
             // When no node is found the list is left untouched, so it stays null if it was null
             // before, and a list already filled is not cleared.
@@ -236,7 +236,7 @@
             elmName = "Ｓ柱継手・Ｈ形(StbJointColumnShapeH)";
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeH node becomes one entry, in document order.
-            XmlNodeList cs = this.GetChildNodes(doc, "StbJointColumnShapeH");
+            XmlNodeList cs = this.getElementsByTagName(doc, "StbJointColumnShapeH");
 
             // With no nodes, an existing list is neither created nor cleared.
             if (cs.Count > 0)
@@ -436,7 +436,7 @@
             elmName = "Ｓ柱継手・Ｔ形(StbJointColumnShapeT)";
             this.SetProgressBarOperation(elmName + " 読み込み", 0);
             // Each StbJointColumnShapeT node becomes one entry, in document order.
-            XmlNodeList cs = this.GetChildNodes(doc, "StbJointColumnShapeT");
+            XmlNodeList cs = this.getElementsByTagName(doc, "StbJointColumnShapeT");
 
             // With no nodes, the list is left as it was, which may be null.
             if (cs.Count > 0)

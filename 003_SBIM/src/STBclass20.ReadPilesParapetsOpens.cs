@@ -6,19 +6,14 @@ using System.Windows.Forms;
 public partial class STBclass20
 {
     /// <summary>
-    /// Holds the label of the section being read; each StbRead_ method overwrites it, and it
-    /// prefixes both the progress text and the warning messages.
-    /// </summary>
-    String cmdName { get => elmName; set => elmName = value; }
-    /// <summary>
     /// Reads every StbPile element into StbModel.StbMembers.StbPiles, then warns about any
     /// attribute it does not know. StbModel and its StbMembers must already exist before this is
     /// called.
     /// </summary>
     private void StbRead_Piles(XmlDocument doc)
     {
-        cmdName = "杭基礎(StbPiles)";
-        bar(cmdName + " 読み込み", 0);
+        elmName = "杭基礎(StbPiles)";
+        pGauge(elmName + " 読み込み", 0);
         XmlNodeList ns = stbNodeList(doc, "StbPile");
         // With no matching elements, the list is left as it was (possibly null) and the bar stays
         // at 0; the final 100 is reported only when something was read.
@@ -32,7 +27,7 @@ public partial class STBclass20
                 // Progress is the share of elements read so far, rounded down by the int cast.
                 // With 3 piles it reports 33, 66, then 100; the ratio never exceeds 100 because i
                 // + 1 reaches ns.Count only on the last element.
-                bar(cmdName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
+                pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
                 StbModelClass.StbMembersClass.StbPileClass p = new StbModelClass.StbMembersClass.StbPileClass
                 {
                     id = attId(ns[i], "id"),
@@ -77,13 +72,13 @@ public partial class STBclass20
                     if (string.Compare(ns[i].Attributes[a].Name, "length_foot", true) == 0) { isUnknown = false; }
                     if (isUnknown)
                     {
-                        msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
                 }
             }
             // Resets the bar to exactly 100 once the attribute check is done, since the check
             // itself does not move the bar.
-            bar(cmdName + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
     /// <summary>
@@ -93,8 +88,8 @@ public partial class STBclass20
     /// </summary>
     void StbRead_FoundationColumns(XmlDocument doc)
     {
-        cmdName = "基礎柱(StbFoundationColumns)";
-        bar(cmdName + " 読み込み", 0);
+        elmName = "基礎柱(StbFoundationColumns)";
+        pGauge(elmName + " 読み込み", 0);
         XmlNodeList ns = stbNodeList(doc, "StbFoundationColumn");
         if (ns.Count > 0)
         {
@@ -102,7 +97,7 @@ public partial class STBclass20
             if (StbModel.StbMembers.StbFoundationColumns == null) StbModel.StbMembers.StbFoundationColumns = new List<StbModelClass.StbMembersClass.StbFoundationColumn>();
             for (int i = 0; i < ns.Count; i++)
             {
-                bar(cmdName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
+                pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
                 StbModelClass.StbMembersClass.StbFoundationColumn p = new StbModelClass.StbMembersClass.StbFoundationColumn
                 {
                     id = attId(ns[i], "id"),
@@ -164,11 +159,11 @@ public partial class STBclass20
                     if (string.Compare(ns[i].Attributes[a].Name, "thickness_add_WR_end_Y", true) == 0) { isUnknown = false; }
                     if (isUnknown)
                     {
-                        msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
                 }
             }
-            bar(cmdName + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
     /// <summary>
@@ -177,8 +172,8 @@ public partial class STBclass20
     /// </summary>
     void StbRead_Parapets(XmlDocument doc)
     {
-        cmdName = "パラペット(StbParapets)";
-        bar(cmdName + " 読み込み", 0);
+        elmName = "パラペット(StbParapets)";
+        pGauge(elmName + " 読み込み", 0);
         XmlNodeList ns = stbNodeList(doc, "StbParapet");
         if (ns.Count > 0)
         {
@@ -186,7 +181,7 @@ public partial class STBclass20
             if (StbModel.StbMembers.StbParapets == null) StbModel.StbMembers.StbParapets = new List<StbModelClass.StbMembersClass.StbParapet>();
             for (int i = 0; i < ns.Count; i++)
             {
-                bar(cmdName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
+                pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
                 StbModelClass.StbMembersClass.StbParapet m1 = new StbModelClass.StbMembersClass.StbParapet
                 {
                     id = attId(ns[i], "id"),
@@ -223,11 +218,11 @@ public partial class STBclass20
                     if (string.Compare(ns[i].Attributes[a].Name, "level", true) == 0) { isUnknown = false; }
                     if (isUnknown)
                     {
-                        msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
                 }
             }
-            bar(cmdName + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
 
@@ -237,8 +232,8 @@ public partial class STBclass20
     /// </summary>
     void StbRead_Opens(XmlDocument doc)
     {
-        cmdName = "開口(StbOpens)";
-        bar(cmdName + " 読み込み", 0);
+        elmName = "開口(StbOpens)";
+        pGauge(elmName + " 読み込み", 0);
         XmlNodeList ns = stbNodeList(doc, "StbOpen");
         if (ns.Count > 0)
         {
@@ -246,7 +241,7 @@ public partial class STBclass20
             if (StbModel.StbMembers.StbOpens == null) StbModel.StbMembers.StbOpens = new List<StbModelClass.StbMembersClass.StbOpen>();
             for (int i = 0; i < ns.Count; i++)
             {
-                bar(cmdName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
+                pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)ns.Count * 100.0));
                 StbModelClass.StbMembersClass.StbOpen m1 = new StbModelClass.StbMembersClass.StbOpen
                 {
                     id = attId(ns[i], "id"),
@@ -278,11 +273,11 @@ public partial class STBclass20
                     if (string.Compare(ns[i].Attributes[a].Name, "rotate", true) == 0) { isUnknown = false; }
                     if (isUnknown)
                     {
-                        msg(cmdName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + ns[i].Attributes[a].Name + "]");
                     }
                 }
             }
-            bar(cmdName + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
 

@@ -15,10 +15,10 @@ public partial class STBclass20 : object
 	/// </summary>
 	private void ReadStbSlabs(XmlDocument xdoc)
 	{
-		// StbStr is a shared field. Each reader sets it first so that progress text and warnings
+		// elmName is a shared field. Each reader sets it first so that progress text and warnings
 		// from AttributeNGmsg carry this member's label.
-		StbStr = "スラブ(StbSlabs)";
-		this.ProgressPer(StbStr + " 読み込み", 0);
+		elmName = "スラブ(StbSlabs)";
+		this.ProgressPer(elmName + " 読み込み", 0);
 		XmlNodeList xnl = this.SelectStbNodeList(xdoc, "StbSlab");
 		if (xnl.Count > 0)
 		{
@@ -32,7 +32,7 @@ public partial class STBclass20 : object
 				// Progress counts the element being read, so with 4 slabs it reports 25, 50, 75
 				// and 100. It reaches 100 on the last element even before the validation pass
 				// runs.
-				this.ProgressPer(StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
+				this.ProgressPer(elmName + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 
 				StbModelClass.StbMembersClass.StbSlab StbSlab = new StbModelClass.StbMembersClass.StbSlab
 				{
@@ -270,7 +270,7 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
 					}
 				}
 				// Child elements are checked the same way. StbNodeIdOrder's content is not
@@ -293,7 +293,7 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].Name + "]");
 					}
 					// This empty branch keeps StbNodeIdOrder from falling through to the checks on
 					// list contents.
@@ -311,7 +311,7 @@ public partial class STBclass20 : object
 							}
 							if (flag)
 							{
-								this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							for (int l = 0; l < xnl[i].ChildNodes[j].ChildNodes[k].Attributes.Count; l++)
 							{
@@ -334,7 +334,7 @@ public partial class STBclass20 : object
 								}
 								if (flag)
 								{
-									this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+									this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 								}
 							}
 						}
@@ -350,7 +350,7 @@ public partial class STBclass20 : object
 							}
 							if (flag)
 							{
-								this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							for (int l = 0; l < xnl[i].ChildNodes[j].ChildNodes[k].Attributes.Count; l++)
 							{
@@ -361,14 +361,14 @@ public partial class STBclass20 : object
 								}
 								if (flag)
 								{
-									this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+									this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 								}
 							}
 						}
 					}
 				}
 			}
-			this.ProgressPer(StbStr + " 読み込み", 100);
+			this.ProgressPer(elmName + " 読み込み", 100);
 		}
 	}
 
@@ -379,8 +379,8 @@ public partial class STBclass20 : object
 	/// </summary>
 	private void ReadStbWalls(XmlDocument xdoc)
 	{
-		StbStr = "壁(StbWalls)";
-		this.ProgressPer(StbStr + " 読み込み", 0);
+		elmName = "壁(StbWalls)";
+		this.ProgressPer(elmName + " 読み込み", 0);
 		XmlNodeList xnl = this.SelectStbNodeList(xdoc, "StbWall");
 		if (xnl.Count > 0)
 		{
@@ -392,7 +392,7 @@ public partial class STBclass20 : object
 			{
 				// Same progress scheme as for slabs: with 5 walls it reports 20, 40, 60, 80 and
 				// 100.
-				this.ProgressPer(StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
+				this.ProgressPer(elmName + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbWall StbWall = new StbModelClass.StbMembersClass.StbWall
 				{
 					id = this.getNodeAttributeInt(xnl[i], "id"),
@@ -622,7 +622,7 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
 					}
 				}
 				for (int j = 0; j < xnl[i].ChildNodes.Count; j++)
@@ -642,7 +642,7 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].Name + "]");
 					}
 					// The empty branch keeps StbNodeIdOrder away from the list-content checks
 					// below.
@@ -660,7 +660,7 @@ public partial class STBclass20 : object
 							}
 							if (flag)
 							{
-								this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							for (int l = 0; l < xnl[i].ChildNodes[j].ChildNodes[k].Attributes.Count; l++)
 							{
@@ -683,7 +683,7 @@ public partial class STBclass20 : object
 								}
 								if (flag)
 								{
-									this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+									this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 								}
 							}
 						}
@@ -699,7 +699,7 @@ public partial class STBclass20 : object
 							}
 							if (flag)
 							{
-								this.AttributeNGmsg(StbStr + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								this.AttributeNGmsg(elmName + "に認識できない子要素があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 							for (int l = 0; l < xnl[i].ChildNodes[j].ChildNodes[k].Attributes.Count; l++)
 							{
@@ -710,7 +710,7 @@ public partial class STBclass20 : object
 								}
 								if (flag)
 								{
-									this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+									this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 								}
 							}
 						}
@@ -718,7 +718,7 @@ public partial class STBclass20 : object
 				}
 			}
 
-			this.ProgressPer(StbStr + " 読み込み", 100);
+			this.ProgressPer(elmName + " 読み込み", 100);
 		}
 	}
 
@@ -729,8 +729,8 @@ public partial class STBclass20 : object
 	/// </summary>
 	private void ReadStbFootings(XmlDocument xdoc)
 	{
-		StbStr = "フーチング(StbFootings)";
-		this.ProgressPer(StbStr + " 読み込み", 0);
+		elmName = "フーチング(StbFootings)";
+		this.ProgressPer(elmName + " 読み込み", 0);
 		XmlNodeList xnl = this.SelectStbNodeList(xdoc, "StbFooting");
 		if (xnl.Count > 0)
 		{
@@ -741,7 +741,7 @@ public partial class STBclass20 : object
 			for (int i = 0; i < xnl.Count; i++)
 			{
 				// With 2 footings, progress reports 50 and then 100.
-				this.ProgressPer(StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
+				this.ProgressPer(elmName + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbFootingClass StbFooting = new StbModelClass.StbMembersClass.StbFootingClass
 				{
 					id = this.getNodeAttributeInt(xnl[i], "id"),
@@ -835,11 +835,11 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
 					}
 				}
 			}
-			this.ProgressPer(StbStr + " 読み込み", 100);
+			this.ProgressPer(elmName + " 読み込み", 100);
 		}
 	}
 
@@ -849,8 +849,8 @@ public partial class STBclass20 : object
 	/// </summary>
 	private void ReadStbStripFootings(XmlDocument xdoc)
 	{
-		StbStr = "布基礎(StbStripFootings)";
-		this.ProgressPer(this.StbStr + " 読み込み", 0);
+		elmName = "布基礎(StbStripFootings)";
+		this.ProgressPer(this.elmName + " 読み込み", 0);
 		XmlNodeList xnl = this.SelectStbNodeList(xdoc, "StbStripFooting");
 		if (xnl.Count > 0)
 		{
@@ -862,7 +862,7 @@ public partial class STBclass20 : object
 			{
 				// With 8 strip footings, the first step reports 12, because (1/8)*100 = 12.5 is
 				// truncated by the int cast.
-				this.ProgressPer(this.StbStr + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
+				this.ProgressPer(this.elmName + " 読み込み", (int)(((double)(i + 1) / (double)xnl.Count) * 100.0));
 				StbModelClass.StbMembersClass.StbStripFootingClass StbStripFooting = new StbModelClass.StbMembersClass.StbStripFootingClass
 				{
 					id = this.getNodeAttributeInt(xnl[i], "id"),
@@ -935,11 +935,11 @@ public partial class STBclass20 : object
 					}
 					if (flag)
 					{
-						this.AttributeNGmsg(StbStr + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
+						this.AttributeNGmsg(elmName + "に認識できない属性があります。[" + xnl[i].Attributes[j].Name + "]");
 					}
 				}
 			}
-			this.ProgressPer(this.StbStr + " 読み込み", 100);
+			this.ProgressPer(this.elmName + " 読み込み", 100);
 		}
 	}
 

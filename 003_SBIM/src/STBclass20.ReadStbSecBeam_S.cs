@@ -338,14 +338,14 @@ public partial class STBclass20
                     if (String.Compare(xmlList[i].Attributes[j].Name, "kind_beam", true) == 0) { Flg = false; }
                     if (String.Compare(xmlList[i].Attributes[j].Name, "isCanti", true) == 0) { Flg = false; }
                     if (String.Compare(xmlList[i].Attributes[j].Name, "isOutin", true) == 0) { Flg = false; }
-                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].Attributes[j].Name + "]"); }
+                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].Attributes[j].Name + "]"); }
                 }
 
                 for (int j = 0; j < xmlList[i].ChildNodes.Count; j++)
                 {
                     bool Flg = true;
                     if (String.Compare(xmlList[i].ChildNodes[j].Name, "StbSecSteelFigureBeam_S", true) == 0) { Flg = false; }
-                    if (Flg) { funcShowInfo(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].Name + "]"); }
+                    if (Flg) { add_Unknown(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].Name + "]"); }
                     // Only the figure element is inspected further. Other children have already
                     // been reported and are not read.
                     if (String.Compare(xmlList[i].ChildNodes[j].Name, "StbSecSteelFigureBeam_S", true) == 0)
@@ -357,7 +357,7 @@ public partial class STBclass20
                             // into the model above.
                             if (String.Compare(xmlList[i].ChildNodes[j].Attributes[k].Name, "joint_id_start", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].Attributes[k].Name, "joint_id_end", true) == 0) { Flg = false; }
-                            if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].Attributes[k].Name + "]"); }
+                            if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].Attributes[k].Name + "]"); }
                         }
                         for (int k = 0; k < xmlList[i].ChildNodes[j].ChildNodes.Count; k++)
                         {
@@ -367,7 +367,7 @@ public partial class STBclass20
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Haunch", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Joint", true) == 0) { Flg = false; }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_FiveTypes", true) == 0) { Flg = false; }
-                            if (Flg) { funcShowInfo(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Name + "]"); }
+                            if (Flg) { add_Unknown(elmName + "に認識できない子要素があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Name + "]"); }
                             
                             // Each position element type has its own list of accepted attributes.
                             // Straight has no pos or pos_name, while the other four types share
@@ -380,7 +380,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Taper", true) == 0)
@@ -393,7 +393,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Joint", true) == 0)
@@ -406,7 +406,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_Haunch", true) == 0)
@@ -419,7 +419,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                             if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Name, "StbSecSteelBeam_S_FiveTypes", true) == 0)
@@ -432,7 +432,7 @@ public partial class STBclass20
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "shape", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_main", true) == 0) { Flg = false; }
                                     if (String.Compare(xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name, "strength_web", true) == 0) { Flg = false; }
-                                    if (Flg) { funcShowInfo(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
+                                    if (Flg) { add_Unknown(elmName + "に認識できない属性があります。[" + xmlList[i].ChildNodes[j].ChildNodes[k].Attributes[n].Name + "]"); }
                                 }
                             }
                         }

@@ -20,7 +20,7 @@ public partial class STBclass20
         elmName = "S柱断面(StbSecColumn_S)";
         this.SetProgress(elmName + " 読み込み", 0);
 
-        XmlNodeList stblist = this.GetChildNodes(xmldocument, "StbSecColumn_S");
+        XmlNodeList stblist = this.getElementsByTagName(xmldocument, "StbSecColumn_S");
         #region 親要素
         // These counters are shared by all nested loops and reset by each for statement. A loop
         // must not depend on a value left over from a loop that ran before it.

@@ -10,8 +10,8 @@ public partial class STBclass20
     {
         // This label prefixes every progress and diagnostic message below, so the messages name
         // the section kind being read.
-        message1 = "RC基礎断面(StbSecFoundation_RC)";
-        progress(message1 + " 読み込み", 0);
+        elmName = "RC基礎断面(StbSecFoundation_RC)";
+        progress(elmName + " 読み込み", 0);
         // When the file has no such elements, the count is zero and the method does nothing more,
         // not even the final 100% progress report.
         XmlNodeList xn = getElementsByTagName(doc, "StbSecFoundation_RC");
@@ -26,7 +26,7 @@ public partial class STBclass20
                 // Progress is reported after each element as a percentage. For example, with 4
                 // elements the third reports (2+1)/4*100 = 75. Doing the division in double keeps
                 // it from truncating to 0.
-                progress(message1 + " 読み込み", (int)((double)(i + 1) / xn.Count * 100));
+                progress(elmName + " 読み込み", (int)((double)(i + 1) / xn.Count * 100));
                 // Only the four top-level attributes are read here. Any other attributes are
                 // reported later by the check pass, not stored.
                 StbModelClass.StbSectionsClass.StbSecFoundation_RC StbSecFoundation_RC = new StbModelClass.StbSectionsClass.StbSecFoundation_RC
@@ -374,7 +374,7 @@ public partial class STBclass20
                     if (string.Compare(xn[i].Attributes[j].Name, "guid", true) == 0) none = false;
                     if (string.Compare(xn[i].Attributes[j].Name, "name", true) == 0) none = false;
                     if (string.Compare(xn[i].Attributes[j].Name, "strength_concrete", true) == 0) none = false;
-                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].Attributes[j].Name + "]");
+                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].Attributes[j].Name + "]");
                 }
                 
                 // Unknown child elements are reported but never loaded. Known ones are then
@@ -387,7 +387,7 @@ public partial class STBclass20
                     // did not load.
                     if (string.Compare(xn[i].ChildNodes[j].Name, "StbSecFigureFoundation_RC", true) == 0) none = false;
                     if (string.Compare(xn[i].ChildNodes[j].Name, "StbSecBarArrangementFoundation_RC", true) == 0) none = false;
-                    if (none) outputMessage(message1 + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].Name + "]");
+                    if (none) outputMessage(elmName + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].Name + "]");
                     
                     // Below the figure element, only the six shape names are known, and each
                     // shape's own attribute set is checked.
@@ -402,7 +402,7 @@ public partial class STBclass20
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_EquiTriangle", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_Octagon", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_Continuous", true) == 0) none = false;
-                            if (none) outputMessage(message1 + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Name + "]");
+                            if (none) outputMessage(elmName + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Name + "]");
                             
                             // These allowed attribute names must stay in step with the dblatt
                             // calls in the matching loader case. Otherwise an attribute that is
@@ -415,7 +415,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_X", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_Y", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_TaperedRect", true) == 0)
@@ -427,7 +427,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_Y", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth_base", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth_tip", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_Triangle", true) == 0)
@@ -438,7 +438,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_X", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_Y", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecFoundation_RC_EquiTriangle", true) == 0)
@@ -449,7 +449,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_base", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_chamfer", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             // The octagon accepts width_X, width_Y, four pairs of chamfer widths,
@@ -470,7 +470,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_chamfer4_X", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "width_chamfer4_Y", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             // type is allowed here because the continuous shape loader reads it.
@@ -483,7 +483,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth_base", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "depth_tip", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "type", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                         }
@@ -498,7 +498,7 @@ public partial class STBclass20
                             if (string.Compare(xn[i].ChildNodes[j].Attributes[l].Name, "depth_cover_top", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].Attributes[l].Name, "depth_cover_bottom", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].Attributes[l].Name, "depth_cover_side", true) == 0) none = false;
-                            if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].Attributes[l].Name + "]");
+                            if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].Attributes[l].Name + "]");
                         }
                         for (int l = 0; l < xn[i].ChildNodes[j].ChildNodes.Count; l++)
                         {
@@ -507,7 +507,7 @@ public partial class STBclass20
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_Triangle", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_ThreeWay", true) == 0) none = false;
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_Continuous", true) == 0) none = false;
-                            if (none) outputMessage(message1 + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Name + "]");
+                            if (none) outputMessage(elmName + "に認識できない子要素があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Name + "]");
                             // Rectangle, triangle and three-way bar entries allow pos, strength, D
                             // and N.
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_Rect", true) == 0)
@@ -519,7 +519,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "strength", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "D", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "N", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_Triangle", true) == 0)
@@ -531,7 +531,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "strength", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "D", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "N", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Name, "StbSecBarFoundation_RC_ThreeWay", true) == 0)
@@ -543,7 +543,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "strength", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "D", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "N", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                             // Only continuous bar entries also allow pitch, which matches the
@@ -558,7 +558,7 @@ public partial class STBclass20
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "D", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "N", true) == 0) none = false;
                                     if (string.Compare(xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name, "pitch", true) == 0) none = false;
-                                    if (none) outputMessage(message1 + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
+                                    if (none) outputMessage(elmName + "に認識できない属性があります。[" + xn[i].ChildNodes[j].ChildNodes[l].Attributes[m].Name + "]");
                                 }
                             }
                         }
@@ -567,7 +567,7 @@ public partial class STBclass20
             }
             // Progress is set to 100 only after the check pass, so the bar stays below full while
             // the warnings are being produced.
-            progress(message1 + " 読み込み", 100);
+            progress(elmName + " 読み込み", 100);
         }
     }
 }

@@ -11,7 +11,7 @@ public partial class STBclass20
 private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 {
 	elmName="RC開口断面(StbSecOpen_RC)";// 進捗表示文字列
-	func_StatusBarSet(elmName + " 読み込み", 0);
+	pGauge(elmName + " 読み込み", 0);
 	XmlNodeList xnl_selections0_nodes;
 	xnl_selections0_nodes = getElementsByTagName(xdoc, "StbSecOpen_RC");
 	// When the file has no open sections, the list is left as it was and no final progress is
@@ -28,11 +28,11 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 		{
 			// Progress counts the current node, so the last one reaches 100. For example, with 3
 			// nodes the steps are 33, 66 and 100.
-			func_StatusBarSet(elmName + " 読み込み", (int)Math.Floor((double)(i+1) / (xnl_selections0_nodes.Count) * (100) ));
+			pGauge(elmName + " 読み込み", (int)Math.Floor((double)(i+1) / (xnl_selections0_nodes.Count) * (100) ));
 			StbModelClass.StbSectionsClass.StbSecOpen_RC item=new StbModelClass.StbSectionsClass.StbSecOpen_RC();
-			item.id=func_CS_XmlAttribute_int(xnl_selections0_nodes[i], "id");
-			item.guid=func_CS_XmlAttribute_string0(xnl_selections0_nodes[i], "guid");
-			item.name=func_CS_XmlAttribute_string0(xnl_selections0_nodes[i], "name");
+			item.id=getNodeAttributeInt(xnl_selections0_nodes[i], "id");
+			item.guid=getNodeAttributeString(xnl_selections0_nodes[i], "guid");
+			item.name=getNodeAttributeString(xnl_selections0_nodes[i], "name");
 			// All matching arrangement children are scanned first, so the object that remains is
 			// the one made for the last such child. Every later bar is written into that single
 			// object.
@@ -90,7 +90,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 						if (ReadUpLow==false && xnl_selections2_nodes[j2].Name.ToUpper()=="STBSECBAROPEN_RC_WALL") b1=true;
 						if(b0)
 						{
-							ss0=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "pos");
+							ss0=getNodeAttributeString(xnl_selections2_nodes[j2], "pos");
 							// A pos value matching none of the names below keeps index 1, so its
 							// bar overwrites the X_BOTTOM slot rather than being dropped.
 							int ii0=1;
@@ -115,14 +115,14 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 							// bar read for it.
 							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0]=new StbModelClass.StbSectionsClass.StbSecOpen_RC.StbSecBarArrangementOpen_RCClass.StbSecBarOpen_RC_SlabClass();
 							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].pos=ss0;
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].strength=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "strength");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].D=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "D");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].N=func_CS_XmlAttribute_int(xnl_selections2_nodes[j2], "N");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].length=func_CS_XmlAttribute_double(xnl_selections2_nodes[j2], "length");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].strength=getNodeAttributeString(xnl_selections2_nodes[j2], "strength");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].D=getNodeAttributeString(xnl_selections2_nodes[j2], "D");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].N=getNodeAttributeInt(xnl_selections2_nodes[j2], "N");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Slab[ii0].length=getNodeAttributeDouble(xnl_selections2_nodes[j2], "length");
 						}
 						else if(b1)
 						{
-							ss0=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "pos");
+							ss0=getNodeAttributeString(xnl_selections2_nodes[j2], "pos");
 							// A pos value matching none of the names below keeps index 1, so its
 							// bar goes into the HORIZONTAL slot.
 							int ii0=1;
@@ -137,10 +137,10 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 							}
 							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0]=new StbModelClass.StbSectionsClass.StbSecOpen_RC.StbSecBarArrangementOpen_RCClass.StbSecBarOpen_RC_WallClass();
 							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].pos=ss0;
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].strength=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "strength");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].D=func_CS_XmlAttribute_string0(xnl_selections2_nodes[j2], "D");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].N=func_CS_XmlAttribute_int(xnl_selections2_nodes[j2], "N");
-							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].length=func_CS_XmlAttribute_double(xnl_selections2_nodes[j2], "length");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].strength=getNodeAttributeString(xnl_selections2_nodes[j2], "strength");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].D=getNodeAttributeString(xnl_selections2_nodes[j2], "D");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].N=getNodeAttributeInt(xnl_selections2_nodes[j2], "N");
+							item.StbSecBarArrangementOpen_RC.StbSecBarOpen_RC_Wall[ii0].length=getNodeAttributeDouble(xnl_selections2_nodes[j2], "length");
 						}
 					}
 				}
@@ -208,7 +208,7 @@ private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
 				}
 			}
 		}
-		func_StatusBarSet(elmName + " 読み込み", 100);
+		pGauge(elmName + " 読み込み", 100);
 	}
 }
 }

@@ -11,7 +11,7 @@ using System.Xml;
             // warning for this section is built from it.
             desTag = "S杭断面(StbSecPileProduct)";
             //プログレスバー初期化
-            IncrementProgressBar(desTag + " 読み込み", 0);
+            pGauge(desTag + " 読み込み", 0);
             //子断面情報を含めて要素取得
             XmlNodeList HeadNode = getElementsByTagName(xd, "StbSecPileProduct");
             // With no StbSecPileProduct elements the whole method does nothing more. The list
@@ -34,7 +34,7 @@ using System.Xml;
                     // Progress is (r + 1) / Count * 100, truncated to int. With 3 elements the
                     // steps are 33, 66 and 100. The double casts keep integer division from giving
                     // 0 for every step before the last.
-                    IncrementProgressBar(desTag + " 読み込み", (int)(((double)(r + 1) / (double)HeadNode.Count) * 100));
+                    pGauge(desTag + " 読み込み", (int)(((double)(r + 1) / (double)HeadNode.Count) * 100));
                     //『杭断面』要素からオブジェクトを作成して格納する
                     StbModelClass.StbSectionsClass.StbSecPileProduct s
                         = new StbModelClass.StbSectionsClass.StbSecPileProduct()
@@ -387,7 +387,7 @@ using System.Xml;
                         {
                             // The message text starts with desTag, which names the section type
                             // being read.
-                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].Attributes[i].Name + "]");
+                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].Attributes[i].Name + "]");
                         }
                     }
                     // Every child node is tested, comment nodes included. A comment node's name is
@@ -401,7 +401,7 @@ using System.Xml;
                         { findFlag = false; }
                         if (findFlag)
                         {
-                            AlertMessage(desTag + "に認識できない子要素があります。[" + HeadNode[r].ChildNodes[i].Name + "]");
+                            add_Unknown(desTag + "に認識できない子要素があります。[" + HeadNode[r].ChildNodes[i].Name + "]");
                         }
                         // Only figure elements are looked into further. An unknown child is
                         // reported once, and its own content is not checked.
@@ -437,7 +437,7 @@ using System.Xml;
                                 // checked, because none of the type blocks below match its name.
                                 if (findFlag)
                                 {
-                                    AlertMessage(desTag + "に認識できない子要素があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Name + "]");
+                                    add_Unknown(desTag + "に認識できない子要素があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Name + "]");
                                 }
                                 //属性チェック
                                 if (string.Compare(HeadNode[r].ChildNodes[i].ChildNodes[j].Name, "StbSecPileProduct_PHC", true) == 0)
@@ -479,7 +479,7 @@ using System.Xml;
                                         // PHC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -524,7 +524,7 @@ using System.Xml;
                                         // ST element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -560,7 +560,7 @@ using System.Xml;
                                         // SC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -604,7 +604,7 @@ using System.Xml;
                                         // PRC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -648,7 +648,7 @@ using System.Xml;
                                         // CPRC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -688,7 +688,7 @@ using System.Xml;
                                         // nodular PHC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -734,7 +734,7 @@ using System.Xml;
                                         // nodular PRC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -779,7 +779,7 @@ using System.Xml;
                                         // nodular CPRC element.
                                         if (findFlag)
                                         {
-                                            AlertMessage(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
+                                            add_Unknown(desTag + "に認識できない属性があります。[" + HeadNode[r].ChildNodes[i].ChildNodes[j].Attributes[k].Name + "]");
                                         }
                                     }
                                 }
@@ -790,7 +790,7 @@ using System.Xml;
                 }
                 // This sets the bar to full only after the check pass, so the bar does not show
                 // completion while warnings may still be raised.
-                IncrementProgressBar(desTag + " 読み込み", 100);
+                pGauge(desTag + " 読み込み", 100);
             }
 
         }

@@ -13,7 +13,7 @@ public partial class STBclass20
     private void ReadStbSecPile_RC(XmlDocument xmlDoc)
     {
         // readTargetName is shared state that prefixes every progress and alert message raised
-        // below, so it must be set before the first ProgressMessage or AlertMessage call.
+        // below, so it must be set before the first ProgressMessage or add_Unknown call.
         readTargetName = "RC杭断面(StbSecPile_RC)";
         ProgressMessage(readTargetName + " 読み込み", 0);
 
@@ -418,7 +418,7 @@ public partial class STBclass20
                     if (string.Compare(xmlStbSecPile_RC[i].Attributes[l].Name, "guid", true) == 0) { cAlert = false; }
                     if (string.Compare(xmlStbSecPile_RC[i].Attributes[l].Name, "name", true) == 0) { cAlert = false; }
                     if (string.Compare(xmlStbSecPile_RC[i].Attributes[l].Name, "strength_concrete", true) == 0) { cAlert = false; }
-                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].Attributes[l].Name + "]"); }
+                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].Attributes[l].Name + "]"); }
                 }
                 // Every child node is checked by name, so any non-element child node present in
                 // ChildNodes, such as a comment, is reported as an unrecognised child under its
@@ -428,7 +428,7 @@ public partial class STBclass20
                     bool cAlert = true;
                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Name, "StbSecFigurePile_RC", true) == 0) { cAlert = false; }
                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Name, "StbSecBarArrangementPile_RC", true) == 0) { cAlert = false; }
-                    if (cAlert) { AlertMessage(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Name + "]"); }
+                    if (cAlert) { add_Unknown(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Name + "]"); }
                     // Attributes and grandchildren are checked only under recognised children, so
                     // an unknown child is reported once and its own contents are not checked.
                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Name, "StbSecFigurePile_RC", true) == 0)
@@ -442,7 +442,7 @@ public partial class STBclass20
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[p].Name, "length_pipe", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[p].Name, "t_pipe", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[p].Name, "strength_pipe", true) == 0) { cAlert = false; }
-                            if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Attributes[p].Name + "]"); }
+                            if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Attributes[p].Name + "]"); }
                         }
                         for (int s = 0; s < xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes.Count; s++)
                         {
@@ -451,7 +451,7 @@ public partial class STBclass20
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedFoot", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedTop", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedTopFoot", true) == 0) { cAlert = false; }
-                            if (cAlert) { AlertMessage(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name + "]"); }
+                            if (cAlert) { add_Unknown(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name + "]"); }
 
                             // Each shape has its own allowed attribute list, the same as the
                             // fields read for it above. For example, D is accepted only on
@@ -462,7 +462,7 @@ public partial class STBclass20
                                 {
                                     cAlert = true;
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "D", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedFoot", true) == 0)
@@ -474,7 +474,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "D_extended_foot", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "length_extended_foot", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "angle_extended_foot_taper", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedTop", true) == 0)
@@ -485,7 +485,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "D_extended_top", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "D_axial", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "angle_extended_top_taper", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecPile_RC_ExtendedTopFoot", true) == 0)
@@ -499,7 +499,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "length_extended_foot", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "angle_extended_top_taper", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "angle_extended_foot_taper", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                         }
@@ -514,7 +514,7 @@ public partial class STBclass20
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[s].Name, "depth_cover", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[s].Name, "depth_cover_top", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].Attributes[s].Name, "isSpiral", true) == 0) { cAlert = false; }
-                            if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Attributes[s].Name + "]"); }
+                            if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].Attributes[s].Name + "]"); }
                         }
                         for (int s = 0; s < xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes.Count; s++)
                         {
@@ -522,7 +522,7 @@ public partial class STBclass20
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecBarPile_RC_Same", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecBarPile_RC_TopBottom", true) == 0) { cAlert = false; }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecBarPile_RC_TopCenterBottom", true) == 0) { cAlert = false; }
-                            if (cAlert) { AlertMessage(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name + "]"); }
+                            if (cAlert) { add_Unknown(readTargetName + "に認識できない子要素があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name + "]"); }
 
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecBarPile_RC_Same", true) == 0)
                             {
@@ -541,7 +541,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "strength_band", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "D_band", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "pitch_band", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
 
@@ -569,7 +569,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "pitch_band", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "bar_length", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "length_lap_bar", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                             if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Name, "StbSecBarPile_RC_TopCenterBottom", true) == 0)
@@ -592,7 +592,7 @@ public partial class STBclass20
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "pitch_band", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "bar_length", true) == 0) { cAlert = false; }
                                     if (string.Compare(xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name, "length_lap_bar", true) == 0) { cAlert = false; }
-                                    if (cAlert) { AlertMessage(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
+                                    if (cAlert) { add_Unknown(readTargetName + "に認識できない属性があります。[" + xmlStbSecPile_RC[i].ChildNodes[l].ChildNodes[s].Attributes[m].Name + "]"); }
                                 }
                             }
                         }

@@ -190,7 +190,7 @@ public partial class STBclass20
                     }
                     if (isFound)
                     {
-                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].Attributes[n].Name + "]");
+                        add_Unknown(elmName + "に認識できない属性があります。[" + nod[i].Attributes[n].Name + "]");
                     }
                 }
                 // ChildNodes includes every node type, so non-element children such as comments or
@@ -204,7 +204,7 @@ public partial class STBclass20
                     }
                     if (isFound)
                     {
-                        DisplayMessage(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].Name + "]");
+                        add_Unknown(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].Name + "]");
                     }
                     // The figure element's own children are only checked when the figure name
                     // itself matched. Children under an unknown element are not inspected further.
@@ -230,7 +230,7 @@ public partial class STBclass20
                             }
                             if (isFound)
                             {
-                                DisplayMessage(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Name + "]");
+                                add_Unknown(elmName + "に認識できない子要素があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Name + "]");
                             }
 
                             // 杭配置下位のデータチェック
@@ -270,7 +270,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }
@@ -313,7 +313,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }
@@ -356,7 +356,7 @@ public partial class STBclass20
                                     }
                                     if (isFound)
                                     {
-                                        DisplayMessage(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
+                                        add_Unknown(elmName + "に認識できない属性があります。[" + nod[i].ChildNodes[n].ChildNodes[m].Attributes[p].Name + "]");
                                     }
                                 }
                             }

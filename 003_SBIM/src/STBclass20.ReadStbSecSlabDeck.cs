@@ -11,10 +11,10 @@ public partial class STBclass20
 	private void SlabDeck(XmlDocument doc)
 	{
 		// タイトル
-		title = "既製プレートスラブ断面(StbSecSlabDeck)";
+		elmName = "既製プレートスラブ断面(StbSecSlabDeck)";
 
 		// タイトルバー更新
-		TitleUpdate(title + " 読み込み", 0);
+		pGauge(elmName + " 読み込み", 0);
 
 		// ノードリスト取得
 		XmlNodeList nodeList = getElementsByTagName(doc, "StbSecSlabDeck");
@@ -35,7 +35,7 @@ public partial class STBclass20
 			for (int i = 0; i < nodeList.Count; i++)
 			{
 				// タイトルバー更新
-				TitleUpdate(title + " 読み込み", (int)((double)(i + 1) / (double)nodeList.Count * 100));
+				pGauge(elmName + " 読み込み", (int)((double)(i + 1) / (double)nodeList.Count * 100));
 
 				// クラス
 				StbModelClass.StbSectionsClass.StbSecSlabDeck stb_node = new StbModelClass.StbSectionsClass.StbSecSlabDeck
@@ -463,7 +463,7 @@ public partial class STBclass20
 						// An unknown attribute only shows a message and reading continues. One
 						// message is shown for each unknown name, so a file with many unknown
 						// names opens many boxes.
-						ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].Attributes[k].Name + "]");
+						add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].Attributes[k].Name + "]");
 					}
 				}
 
@@ -482,7 +482,7 @@ public partial class STBclass20
 
 					if (check)
 					{
-						ErrMsgBox(title + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].Name + "]");
+						add_Unknown(elmName + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].Name + "]");
 					}
 
 					// 形状
@@ -500,7 +500,7 @@ public partial class STBclass20
 
 							if (check)
 							{
-								ErrMsgBox(title + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 
 							// 属性
@@ -517,7 +517,7 @@ public partial class STBclass20
 
 									if (check)
 									{
-										ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -538,7 +538,7 @@ public partial class STBclass20
 
 							if (check)
 							{
-								ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].Attributes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].Attributes[k].Name + "]");
 							}
 						}
 
@@ -556,7 +556,7 @@ public partial class STBclass20
 
 							if (check)
 							{
-								ErrMsgBox(title + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない子要素があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Name + "]");
 							}
 
 							// 属性
@@ -575,7 +575,7 @@ public partial class STBclass20
 
 									if (check)
 									{
-										ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -595,7 +595,7 @@ public partial class STBclass20
 
 									if (check)
 									{
-										ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -615,7 +615,7 @@ public partial class STBclass20
 
 									if (check)
 									{
-										ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
+										add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].ChildNodes[k].Attributes[l].Name + "]");
 									}
 								}
 							}
@@ -638,7 +638,7 @@ public partial class STBclass20
 
 							if (check)
 							{
-								ErrMsgBox(title + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].Attributes[k].Name + "]");
+								add_Unknown(elmName + "に認識できない属性があります。[" + nodeList[i].ChildNodes[j].Attributes[k].Name + "]");
 							}
 						}
 					}
@@ -646,7 +646,7 @@ public partial class STBclass20
 			}
 
 			// タイトルバー更新
-			TitleUpdate(title + " 読み込み", 100);
+			pGauge(elmName + " 読み込み", 100);
 		}
 	}
 }

@@ -14,7 +14,7 @@ public partial class STBclass20
     private void ReadSecSteel(XmlDocument xmlDoc)
     {
         elmName = "鉄骨断面(StbSecSteel)";
-        DevelopmentLibrarySetProcessValue(elmName + " 読み込み", 0);
+        pGauge(elmName + " 読み込み", 0);
         XmlNodeList items = getElementsByTagName(xmlDoc, "StbSecSteel");
         int increment = 0, count = 0;
         // Every child is visited once in the list-creation pass and once in the fill pass, so the
@@ -45,7 +45,7 @@ public partial class STBclass20
                     // When items exist but have no children, this loop body never runs, so the
                     // division by a zero increment is never reached. The cast truncates: count 1
                     // of increment 3 gives 33.
-                    DevelopmentLibrarySetProcessValue(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
+                    pGauge(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
                     bool StbSecRoll_H = false;
                     bool StbSecBuild_H = false;
                     bool StbSecRoll_BOX = false;
@@ -169,7 +169,7 @@ public partial class STBclass20
                 for (int loop2 = 0; loop2 < items[loop].ChildNodes.Count; loop2++)
                 {
                     count++;
-                    DevelopmentLibrarySetProcessValue(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
+                    pGauge(elmName + " 読み込み", (int)(((double)count / (double)increment) * 100.0));
                     XmlNode xmlTarget = items[loop].ChildNodes[loop2];
                     bool StbSecRoll_H = false;
                     bool StbSecBuild_H = false;
@@ -272,13 +272,13 @@ public partial class STBclass20
                         // attribute becomes.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_HClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_HClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2"),
-                            r = DevelopmentGetAttributeDouble(xmlTarget, "r")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2"),
+                            r = getNodeAttributeDouble(xmlTarget, "r")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoll_H.Add(newNode);
                     }
@@ -288,11 +288,11 @@ public partial class STBclass20
                         // attribute.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_HClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_HClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2"),
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2"),
                         };
                         StbModel.StbSections.StbSecSteel.StbSecBuild_H.Add(newNode);
                     }
@@ -302,12 +302,12 @@ public partial class STBclass20
                         // box section below uses t1 and t2 instead.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_BOXClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_BOXClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t = DevelopmentGetAttributeDouble(xmlTarget, "t"),
-                            r = DevelopmentGetAttributeDouble(xmlTarget, "r")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t = getNodeAttributeDouble(xmlTarget, "t"),
+                            r = getNodeAttributeDouble(xmlTarget, "r")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Add(newNode);
                     }
@@ -316,11 +316,11 @@ public partial class STBclass20
                         // The built-up box section takes name, A, B, t1 and t2, with no type or r.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_BOXClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_BOXClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Add(newNode);
                     }
@@ -329,9 +329,9 @@ public partial class STBclass20
                         // The pipe section is described by name, D and t only.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecPipeClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecPipeClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            D = DevelopmentGetAttributeDouble(xmlTarget, "D"),
-                            t = DevelopmentGetAttributeDouble(xmlTarget, "t"),
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            D = getNodeAttributeDouble(xmlTarget, "D"),
+                            t = getNodeAttributeDouble(xmlTarget, "t"),
                         };
                         StbModel.StbSections.StbSecSteel.StbSecPipe.Add(newNode);
                     }
@@ -339,13 +339,13 @@ public partial class STBclass20
                     {
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_TClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_TClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2"),
-                            r = DevelopmentGetAttributeDouble(xmlTarget, "r")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2"),
+                            r = getNodeAttributeDouble(xmlTarget, "r")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoll_T.Add(newNode);
                     }
@@ -355,14 +355,14 @@ public partial class STBclass20
                         // includes two radii, r1 and r2.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_CClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_CClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2"),
-                            r1 = DevelopmentGetAttributeDouble(xmlTarget, "r1"),
-                            r2 = DevelopmentGetAttributeDouble(xmlTarget, "r2")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2"),
+                            r1 = getNodeAttributeDouble(xmlTarget, "r1"),
+                            r2 = getNodeAttributeDouble(xmlTarget, "r2")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoll_C.Add(newNode);
                     }
@@ -370,14 +370,14 @@ public partial class STBclass20
                     {
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t1 = DevelopmentGetAttributeDouble(xmlTarget, "t1"),
-                            t2 = DevelopmentGetAttributeDouble(xmlTarget, "t2"),
-                            r1 = DevelopmentGetAttributeDouble(xmlTarget, "r1"),
-                            r2 = DevelopmentGetAttributeDouble(xmlTarget, "r2")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t1 = getNodeAttributeDouble(xmlTarget, "t1"),
+                            t2 = getNodeAttributeDouble(xmlTarget, "t2"),
+                            r1 = getNodeAttributeDouble(xmlTarget, "r1"),
+                            r2 = getNodeAttributeDouble(xmlTarget, "r2")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoll_L.Add(newNode);
                     }
@@ -387,12 +387,12 @@ public partial class STBclass20
                         // other channel.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecLipCClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecLipCClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            type = DevelopmentGetAttributeText(xmlTarget, "type"),
-                            H = DevelopmentGetAttributeDouble(xmlTarget, "H"),
-                            A = DevelopmentGetAttributeDouble(xmlTarget, "A"),
-                            C = DevelopmentGetAttributeDouble(xmlTarget, "C"),
-                            t = DevelopmentGetAttributeDouble(xmlTarget, "t")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            type = getNodeAttributeString(xmlTarget, "type"),
+                            H = getNodeAttributeDouble(xmlTarget, "H"),
+                            A = getNodeAttributeDouble(xmlTarget, "A"),
+                            C = getNodeAttributeDouble(xmlTarget, "C"),
+                            t = getNodeAttributeDouble(xmlTarget, "t")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecLipC.Add(newNode);
                     }
@@ -400,9 +400,9 @@ public partial class STBclass20
                     {
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecFlatBarClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecFlatBarClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            B = DevelopmentGetAttributeDouble(xmlTarget, "B"),
-                            t = DevelopmentGetAttributeDouble(xmlTarget, "t")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            B = getNodeAttributeDouble(xmlTarget, "B"),
+                            t = getNodeAttributeDouble(xmlTarget, "t")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecFlatBar.Add(newNode);
                     }
@@ -411,8 +411,8 @@ public partial class STBclass20
                         // The round bar is described by name and R only.
                         StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoundBarClass newNode = new StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoundBarClass
                         {
-                            name = DevelopmentGetAttributeText(xmlTarget, "name"),
-                            R = DevelopmentGetAttributeDouble(xmlTarget, "R")
+                            name = getNodeAttributeString(xmlTarget, "name"),
+                            R = getNodeAttributeDouble(xmlTarget, "R")
                         };
                         StbModel.StbSections.StbSecSteel.StbSecRoundBar.Add(newNode);
                     }
@@ -457,7 +457,7 @@ public partial class STBclass20
                     // The same element can be reported more than once, once for each StbSecSteel
                     // parent in which it appears, because messages are written per child.
                     if (flag)
-                        DevelopmentMessageOut(elmName + "に認識できない子要素があります。[" + items[loop].ChildNodes[loop2].Name + "]");
+                        add_Unknown(elmName + "に認識できない子要素があります。[" + items[loop].ChildNodes[loop2].Name + "]");
                     //属性
 
                     if (String.Compare(items[loop].ChildNodes[loop2].Name, "StbSecRoll-H", true) == 0)
@@ -486,7 +486,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -509,7 +509,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -533,7 +533,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -555,7 +555,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -573,7 +573,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -598,7 +598,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -627,7 +627,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -654,7 +654,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -678,7 +678,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -696,7 +696,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
 
@@ -712,7 +712,7 @@ public partial class STBclass20
                                 flag = false;
 
                             if (flag)
-                                DevelopmentMessageOut(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
+                                add_Unknown(elmName + "に認識できない属性があります。[" + items[loop].ChildNodes[loop2].Attributes[loop3].Name + "]");
                         }
                     }
                 }
@@ -720,7 +720,7 @@ public partial class STBclass20
             // Sent explicitly because the per-child progress values already end at 100 only when
             // every child was counted. This also covers the case where the StbSecSteel elements
             // have no children.
-            DevelopmentLibrarySetProcessValue(elmName + " 読み込み", 100);
+            pGauge(elmName + " 読み込み", 100);
         }
     }
 }

@@ -5,18 +5,16 @@ using System;
 /// </summary>
 public partial class STBclass20
 {
-	string text { get => elmName; set => elmName = value; }
-
 	#region StbModelの書き込み
 	/// <summary>
 	/// StbModelの書き込み：開口の配筋を対象に書き込み
 	/// </summary>
 	private void WriteStbSecOpen_RC(XmlDocument doc, XmlElement stbXml)
 	{
-		text = "RC開口断面(StbSecOpen_RC)";
+		elmName = "RC開口断面(StbSecOpen_RC)";
 		// Progress starts at 0 for this section kind. If the list is null or empty, only this 0 is
 		// reported, because the closing 100 is inside the guarded block.
-		this.pGauge(text + " 書き込み", 0);
+		this.pGauge(elmName + " 書き込み", 0);
 		// A null list and an empty list are treated the same: no StbSecOpen_RC element is added
 		// under stbXml.
 		if (StbModel.StbSections.StbSecOpens_RC != null && StbModel.StbSections.StbSecOpens_RC.Count > 0)
@@ -26,7 +24,7 @@ public partial class STBclass20
 				// The percentage counts the item being written, so with 4 sections the values are
 				// 25, 50, 75 and 100. The double division keeps it from truncating to 0 before the
 				// scaling; the cast then drops any fraction, so 1 of 3 gives 33.
-				this.pGauge(text + " 書き込み", (int)((double)(i + 1) / (double)(StbModel.StbSections.StbSecOpens_RC.Count) * 100));
+				this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / (double)(StbModel.StbSections.StbSecOpens_RC.Count) * 100));
 				XmlElement child_StbSecOpen_RC = doc.CreateElement("StbSecOpen_RC");
 				XmlElement child_StbSecBarOpen_RC_Slab = doc.CreateElement("StbSecOpen_RC");
 
@@ -119,7 +117,7 @@ public partial class STBclass20
 			}
 			// The 100 is reported again after the loop, which also covers the last item's
 			// percentage being rounded down.
-			this.pGauge(text + " 書き込み", 100);
+			this.pGauge(elmName + " 書き込み", 100);
 		}
 	}
 
@@ -128,15 +126,15 @@ public partial class STBclass20
 	/// </summary>
 	private void WriteStbSecParapet_RC(XmlDocument doc, XmlElement stbXml)
 	{
-		text = "RCパラペット断面(StbSecParapet_RC)";
+		elmName = "RCパラペット断面(StbSecParapet_RC)";
 		// The progress pattern matches the opening sections: 0 first, one value per item, and 100
 		// only when the list has items.
-		this.pGauge(text + " 書き込み", 0);
+		this.pGauge(elmName + " 書き込み", 0);
 		if (StbModel.StbSections.StbSecParapets_RC != null && StbModel.StbSections.StbSecParapets_RC.Count > 0)
 		{
 			for (int i = 0; i < StbModel.StbSections.StbSecParapets_RC.Count; i++)
 			{
-				this.pGauge(text + " 書き込み", (int)((double)(i + 1) / (double)(StbModel.StbSections.StbSecParapets_RC.Count) * 100));
+				this.pGauge(elmName + " 書き込み", (int)((double)(i + 1) / (double)(StbModel.StbSections.StbSecParapets_RC.Count) * 100));
 				XmlElement child_StbSecParapet_RC = doc.CreateElement("StbSecParapet_RC");
 				// id and name are always set. guid and strength_concrete are set only when they
 				// are not the empty string.
@@ -334,7 +332,7 @@ public partial class STBclass20
 				//------------------------------------------------
 				stbXml.AppendChild(child_StbSecParapet_RC);
 			}
-			this.pGauge(text + " 書き込み", 100);
+			this.pGauge(elmName + " 書き込み", 100);
 		}
 	}
 	#endregion

@@ -7,9 +7,9 @@ using System.Windows.Forms;
         // 書き込み_____________________________________________________________
         private void StbSecColumnCFT_write(XmlDocument xmldoc, XmlElement stb)
         {
-            // nametype labels every progress message written by this method.
-            nametype = "CFT柱断面(StbSecColumn_CFT)";
-            print_progress(nametype + " 書き込み", 0);
+            // elmName labels every progress message written by this method.
+            elmName = "CFT柱断面(StbSecColumn_CFT)";
+            print_progress(elmName + " 書き込み", 0);
 
             // A null list and an empty list both write nothing, and only the opening 0 progress
             // report is made. The final 100 report is made only when at least one section exists.
@@ -22,7 +22,7 @@ using System.Windows.Forms;
                         // Percent is computed in double and truncated by the int cast, so with 3
                         // sections the reports are 33, 66 and 100. Using i + 1 makes the last
                         // section report 100 rather than a lower value.
-                        print_progress(nametype + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecColumns_CFT.Count * 100.0));
+                        print_progress(elmName + " 書き込み", (int)((double)(i + 1) / (double)StbModel.StbSections.StbSecColumns_CFT.Count * 100.0));
 
                         XmlElement element1 = xmldoc.CreateElement("StbSecColumn_CFT");
 
@@ -173,7 +173,7 @@ using System.Windows.Forms;
                     }
                     // Reported once more after the loop so the display ends at 100 regardless of
                     // the last per-item value.
-                    print_progress(nametype + " 書き込み", 100);
+                    print_progress(elmName + " 書き込み", 100);
                 }
             }
         }

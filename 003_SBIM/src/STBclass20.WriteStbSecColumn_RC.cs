@@ -18,7 +18,7 @@ public partial class STBclass20
     label_XMLElement = "RC柱断面(StbSecColumn_RC)";
 
     // プログレスバーのステップ
-    PodatusBar_ShowSteps(label_XMLElement + " 書き込み", 0);
+    pGauge(label_XMLElement + " 書き込み", 0);
 
 
     // StbSecColumns_RC オブジェクトがないとき「何もしなくてよい
@@ -29,7 +29,7 @@ public partial class STBclass20
       for (int i = 0; i < StbModel.StbSections.StbSecColumns_RC.Count; i++) {
 
         // プログレスバーのステップ
-        PodatusBar_ShowSteps(label_XMLElement + " 書き込み", (int)((double)(i+1) / StbModel.StbSections.StbSecColumns_RC.Count * 100));
+        pGauge(label_XMLElement + " 書き込み", (int)((double)(i+1) / StbModel.StbSections.StbSecColumns_RC.Count * 100));
 
         // StbSecColumns_RCElement
         XmlElement nod = doc.CreateElement("StbSecColumn_RC");
@@ -674,7 +674,7 @@ public partial class STBclass20
       }
 
       // プログレスバーのステップ
-      PodatusBar_ShowSteps(label_XMLElement + " 書き込み", 100);
+      pGauge(label_XMLElement + " 書き込み", 100);
     }
   }
 }

@@ -178,9 +178,9 @@ public partial class STBclass20
             string readVer = getAttribute(doc.DocumentElement, "version");
             if (version != readVer)
             {
-                msgToEvt("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
+                add_Unknown("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
                     "\r\n(本システムはST-Bridgeバージョン " + version + " に対応しています)");
-                msgToEvt("");
+                add_Unknown("");
             }
             // The field now holds the file's version. A later call on the same instance compares
             // against this value instead of the supported 2.0.1, so the mismatch message may not
@@ -316,9 +316,9 @@ public partial class STBclass20
         // The version check only warns. Reading goes on whatever version the file declares.
         if (version != readVer)
         {
-            msgToEvt("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
+            add_Unknown("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
                 "\r\n(本システムはST-Bridgeバージョン " + version + " に対応しています)");
-            msgToEvt("");
+            add_Unknown("");
         }
 
         StbModel_StbAxes_StbStories(doc);
