@@ -8,7 +8,7 @@ using System.Xml.Serialization;
 public partial class STBclass20
 {
 // 【RC開口断面】読み込み
-private void func_LoadSec01_RC_OPEN(System.Xml.XmlDocument xdoc)
+private void ReadStbSecOpen_RC(System.Xml.XmlDocument xdoc)
 {
 	elmName="RC開口断面(StbSecOpen_RC)";// 進捗表示文字列
 	pGauge(elmName + " 読み込み", 0);

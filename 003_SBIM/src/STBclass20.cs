@@ -234,7 +234,7 @@ public partial class STBclass20
             ReadStbSecPile_S(doc);
             ReadXml_SecPileProduct(doc);
             ReadStbSecParapet_RC(doc);
-            func_LoadSec01_RC_OPEN(doc);
+            ReadStbSecOpen_RC(doc);
             ReadSecSteel(doc);
 
 
