@@ -178,9 +178,9 @@ public partial class STBclass20
             string readVer = getAttribute(doc.DocumentElement, "version");
             if (version != readVer)
             {
-                msgToEvt("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
+                add_Unknown("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
                     "\r\n(本システムはST-Bridgeバージョン " + version + " に対応しています)");
-                msgToEvt("");
+                add_Unknown("");
             }
             // The field now holds the file's version. A later call on the same instance compares
             // against this value instead of the supported 2.0.1, so the mismatch message may not
@@ -188,7 +188,7 @@ public partial class STBclass20
             version = readVer;
 
 
-            bb(doc);
+            ReadStbCommon(doc);
             StbModel_StbAxes_StbStories(doc);
 
 
@@ -216,25 +216,25 @@ public partial class STBclass20
             StbModel.StbSections = new StbModelClass.StbSectionsClass();
 
             S柱断面(doc);
-            d(doc);
-            e(doc);
-            E(doc);
+            ReadStbSecColumn_RC(doc);
+            ReadStbSecColumn_SRC(doc);
+            ReadStbSecColumn_CFT(doc);
             StbSec_StbSecPost_S(doc);
             ReadStbSecBeam_S(doc);
-            f(doc);
+            ReadStbSecBeam_RC(doc);
             ReadStRcBeam(doc);
             Read_StbSecSlab_RC(doc);
             SlabDeck(doc);
             ReadSlabPrecast(doc);
-            I(doc);
+            ReadStbSecWall_RC(doc);
             StbSec_StbSecStripFooting_RC(doc);
             readStbSecFoundation_RC(doc);
             StbSecBrace_Read(doc);
             ReadStbSecPile_RC(doc);
-            P(doc);
+            ReadStbSecPile_S(doc);
             ReadXml_SecPileProduct(doc);
-            K(doc);
-            func_LoadSec01_RC_OPEN(doc);
+            ReadStbSecParapet_RC(doc);
+            ReadStbSecOpen_RC(doc);
             ReadSecSteel(doc);
 
 
@@ -316,9 +316,9 @@ public partial class STBclass20
         // The version check only warns. Reading goes on whatever version the file declares.
         if (version != readVer)
         {
-            msgToEvt("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
+            add_Unknown("ST-Bridgeバージョン " + readVer + " には対応していないため一部の情報を読み込めない可能性があります。" +
                 "\r\n(本システムはST-Bridgeバージョン " + version + " に対応しています)");
-            msgToEvt("");
+            add_Unknown("");
         }
 
         StbModel_StbAxes_StbStories(doc);
