@@ -32,34 +32,34 @@ namespace App.Conversion
 
             ModelViewer.Members = new List<ModelViewer.StructMember>();
 
-            foreach (FrameBuilder.FrameMember clmSB in FrameBuilder.Members)
+            foreach (FrameBuilder.FrameMember member in FrameBuilder.Members)
             {
                 try
                 {
-                    var sLocations = clmSB.Ends.Select(l => l.BasePoint).ToList();
+                    var basePoints = member.Ends.Select(l => l.BasePoint).ToList();
 
                     // For a steel member that has both polygons, the steel column or beam is
                     // skipped, so only the other half of the pair is listed. Other steel members
                     // still pass.
-                    if (clmSB.HasBothPolygons && clmSB.Kind == EnumKind.S)
+                    if (member.HasBothPolygons && member.Kind == EnumKind.S)
                     {
-                        if (clmSB.IsColumn || clmSB.IsGirderOrBeam)
+                        if (member.IsColumn || member.IsGirderOrBeam)
                         {
                             continue;
                         }
                     }
 
                     // Members matching none of the earlier flags are treated as slabs.
-                    EnumBuzaiType eBuzai1 = clmSB.IsColumn ? EnumBuzaiType.柱 : clmSB.IsGirder ? EnumBuzaiType.梁 : clmSB.IsBeam ? EnumBuzaiType.小梁 : clmSB.IsWall ? EnumBuzaiType.壁 : clmSB.IsFoundation ? EnumBuzaiType.基礎 : clmSB.IsBrace ? EnumBuzaiType.ブレース : EnumBuzaiType.スラブ;
+                    EnumBuzaiType buzaiType = member.IsColumn ? EnumBuzaiType.柱 : member.IsGirder ? EnumBuzaiType.梁 : member.IsBeam ? EnumBuzaiType.小梁 : member.IsWall ? EnumBuzaiType.壁 : member.IsFoundation ? EnumBuzaiType.基礎 : member.IsBrace ? EnumBuzaiType.ブレース : EnumBuzaiType.スラブ;
 
-                    var XANames = clmSB.XAxisNames;
-                    var YANames = clmSB.YAxisNames;
+                    var xAxisNames = member.XAxisNames;
+                    var yAxisNames = member.YAxisNames;
 
-                    var levName = clmSB.LevelName;
+                    var levelName = member.LevelName;
 
-                    var bn = new ModelViewer.StructMember(sLocations.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(), eBuzai1, clmSB.Guid, clmSB.Mark, levName, XANames, YANames);
+                    var viewerMember = new ModelViewer.StructMember(basePoints.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(), buzaiType, member.Guid, member.Mark, levelName, xAxisNames, yAxisNames);
 
-                    ModelViewer.Members.Add(bn);
+                    ModelViewer.Members.Add(viewerMember);
                 }
                 catch (Exception ex)
                 {
@@ -76,140 +76,140 @@ namespace App.Conversion
         {
             MemberRegistry.Records = new List<MemberRegistry.MemberRecord>();
 
-            var familys = new FilteredElementCollector(RevitModelHelper.Document).OfClass(typeof(Family)).ToElements().OfType<Family>().ToList();
+            var families = new FilteredElementCollector(RevitModelHelper.Document).OfClass(typeof(Family)).ToElements().OfType<Family>().ToList();
 
             FoundationBuilder.CollectEntries();
 
-            foreach (FoundationBuilder.RebarRecord clmTb in FoundationBuilder.Records.ToList())
+            foreach (FoundationBuilder.RebarRecord record in FoundationBuilder.Records.ToList())
             {
                 try
                 {
-                    var sirAts = new List<MemberRegistry.ParamValue>();
+                    var paramValues = new List<MemberRegistry.ParamValue>();
 
-                    if (clmTb.BuzaiType.IsClm() || clmTb.BuzaiType.IsGir() || clmTb.BuzaiType.IsBeam() || clmTb.BuzaiType == EnumBuzai.基礎)
+                    if (record.BuzaiType.IsClm() || record.BuzaiType.IsGir() || record.BuzaiType.IsBeam() || record.BuzaiType == EnumBuzai.基礎)
                     {
-                        var eds1 = new List<DiffCommon.EnumState>();
+                        var states = new List<DiffCommon.EnumState>();
 
-                        foreach (var keTb in clmTb.Families)
+                        foreach (var parameterSet in record.Families)
                         {
-                            var obie = keTb.Family;
-                            var mappingBuzai = obie.GetMappintBuzai(clmTb.BuzaiType.IsBeam());
+                            var familyKind = parameterSet.Family;
+                            var mappingBuzai = familyKind.GetMappintBuzai(record.BuzaiType.IsBeam());
                             // This throws when a family has no mapping, and the error is caught
                             // per record below, so that record is skipped.
-                            var map = MappingTable.MappingsByFamily[(obie, mappingBuzai)];
+                            var map = MappingTable.MappingsByFamily[(familyKind, mappingBuzai)];
 
-                            var family = familys.Find(k => k.Name == map.FamilyName);
+                            var family = families.Find(k => k.Name == map.FamilyName);
 
-                            FamilySymbol fs = null;
+                            FamilySymbol existingType = null;
 
                             if (!AppState.IsAzs)
                             {
-                                fs = RevitModelHelper.FindFamilySymbolByName(family, clmTb.Code);
+                                existingType = RevitModelHelper.FindFamilySymbolByName(family, record.Code);
                             }
                             else
                             {
                                 // In this mode types are matched by a parameter value rather than
                                 // by symbol name, searching alias families in order until one
                                 // matches.
-                                var safeDefaults = map.Aliases;
+                                var aliases = map.Aliases;
 
-                                foreach (var safeDefault in safeDefaults)
+                                foreach (var alias in aliases)
                                 {
-                                    var family2 = familys.Find(k => k.Name == safeDefault);
-                                    if (family2 != null)
+                                    var aliasFamily = families.Find(k => k.Name == alias);
+                                    if (aliasFamily != null)
                                     {
-                                        var familySymbolIds = family2.GetFamilySymbolIds();
+                                        var familySymbolIds = aliasFamily.GetFamilySymbolIds();
                                         foreach (var symbolId in familySymbolIds)
                                         {
                                             if (RevitModelHelper.Document.GetElement(symbolId) is FamilySymbol symbol)
                                             {
-                                                if (RevitModelHelper.GetParameterTextByName(symbol, StringTable.ReadTextAt5386Length18()) == clmTb.Code)
+                                                if (RevitModelHelper.GetParameterTextByName(symbol, StringTable.ReadTextAt5386Length18()) == record.Code)
                                                 {
-                                                    fs = symbol;
+                                                    existingType = symbol;
                                                     break;
                                                 }
                                             }
                                         }
 
-                                        if (fs != null) break;
+                                        if (existingType != null) break;
                                     }
                                 }
                             }
 
                             // With no existing type, every parameter, hidden ones included, is
                             // recorded with no current value.
-                            if (fs == null)
+                            if (existingType == null)
                             {
                                 //新規
 
-                                eds1.Add(DiffCommon.EnumState.追加);
+                                states.Add(DiffCommon.EnumState.追加);
 
-                                foreach (var ssKuTb in keTb.Parameters)
+                                foreach (var entry in parameterSet.Parameters)
                                 {
-                                    var text = ssKuTb.paramNameText;
+                                    var text = entry.paramNameText;
 
-                                    var sirAt = new MemberRegistry.ParamValue(text, null, ssKuTb.Entries.First().Item2, ssKuTb.ParamType, ssKuTb.IsHidden, ssKuTb.Kind.ToDiffEnum());
+                                    var paramValue = new MemberRegistry.ParamValue(text, null, entry.Entries.First().Item2, entry.ParamType, entry.IsHidden, entry.Kind.ToDiffEnum());
 
-                                    sirAts.Add(sirAt);
+                                    paramValues.Add(paramValue);
                                 }
 
                                 continue;
                             }
 
-                            eds1.Add(DiffCommon.EnumState.変更);
+                            states.Add(DiffCommon.EnumState.変更);
 
-                            var params1 = FoundationBuilder.GetElementParts(fs, mappingBuzai, obie);
+                            var typeParams = FoundationBuilder.GetElementParts(existingType, mappingBuzai, familyKind);
 
-                            foreach (var ssKuTb in keTb.Parameters.Where(k => !k.IsHidden))
+                            foreach (var entry in parameterSet.Parameters.Where(k => !k.IsHidden))
                             {
-                                var paramText = ssKuTb.paramNameText;
+                                var paramText = entry.paramNameText;
 
-                                var ss = params1.Find(k => k.paramNameText == paramText);
+                                var existing = typeParams.Find(k => k.paramNameText == paramText);
 
-                                if (ss != null)
+                                if (existing != null)
                                 {
-                                    var sirAt = new MemberRegistry.ParamValue(paramText, ss.Values, ssKuTb.Entries.First().Item2, ssKuTb.ParamType, ssKuTb.IsHidden, ssKuTb.Kind.ToDiffEnum());
+                                    var paramValue = new MemberRegistry.ParamValue(paramText, existing.Values, entry.Entries.First().Item2, entry.ParamType, entry.IsHidden, entry.Kind.ToDiffEnum());
 
-                                    sirAts.Add(sirAt);
+                                    paramValues.Add(paramValue);
                                 }
                             }
                         }
 
                         // If one family of the record is missing, the whole record counts as an
                         // addition.
-                        var eds = eds1.Any(k => k == DiffCommon.EnumState.追加) ? DiffCommon.EnumState.追加 : DiffCommon.EnumState.変更;
+                        var state = states.Any(k => k == DiffCommon.EnumState.追加) ? DiffCommon.EnumState.追加 : DiffCommon.EnumState.変更;
 
                         // A type whose visible parameters all match is left out.
-                        if (eds == DiffCommon.EnumState.変更 && !sirAts.Any(k => !k.ValuesEqual))
+                        if (state == DiffCommon.EnumState.変更 && !paramValues.Any(k => !k.ValuesEqual))
                         {
                             continue;
                         }
 
-                        var sb = new MemberRegistry.MemberRecord(clmTb.BuzaiType.IsClm() ? EnumBuzaiType.柱 : clmTb.BuzaiType.IsBeam() ? EnumBuzaiType.小梁 : clmTb.BuzaiType.IsGir() ? EnumBuzaiType.梁 : EnumBuzaiType.基礎, clmTb.FloorName, clmTb.Title, eds, true, false, false, sirAts);
+                        var memberRecord = new MemberRegistry.MemberRecord(record.BuzaiType.IsClm() ? EnumBuzaiType.柱 : record.BuzaiType.IsBeam() ? EnumBuzaiType.小梁 : record.BuzaiType.IsGir() ? EnumBuzaiType.梁 : EnumBuzaiType.基礎, record.FloorName, record.Title, state, true, false, false, paramValues);
 
-                        sb.ExtraInfo = clmTb;
+                        memberRecord.ExtraInfo = record;
 
-                        MemberRegistry.Records.Add(sb);
+                        MemberRegistry.Records.Add(memberRecord);
                     }
                     else
                     {
-                        var keTb = clmTb.Families[0];
-                        Element fs = null;
+                        var parameterSet = record.Families[0];
+                        Element existingType = null;
 
-                        var mappingBuzai = keTb.Family.GetMappintBuzai(false);
-                        var sBuzaiType = EnumBuzaiType.柱;
+                        var mappingBuzai = parameterSet.Family.GetMappintBuzai(false);
+                        var buzaiType = EnumBuzaiType.柱;
 
-                        var map1 = MappingTable.MappingsByFamily[(keTb.Family, mappingBuzai)];
+                        var mapping = MappingTable.MappingsByFamily[(parameterSet.Family, mappingBuzai)];
 
-                        if (clmTb.BuzaiType == EnumBuzai.ブレース)
+                        if (record.BuzaiType == EnumBuzai.ブレース)
                         {
-                            sBuzaiType = EnumBuzaiType.ブレース;
+                            buzaiType = EnumBuzaiType.ブレース;
 
-                            var family = familys.Find(k => k.Name == map1.FamilyName);
+                            var family = families.Find(k => k.Name == mapping.FamilyName);
 
                             if (!AppState.IsAzs)
                             {
-                                fs = RevitModelHelper.FindFamilySymbolByName(family, clmTb.Code);
+                                existingType = RevitModelHelper.FindFamilySymbolByName(family, record.Code);
                             }
                             else if (family != null)
                             {
@@ -218,40 +218,40 @@ namespace App.Conversion
                                 {
                                     if (RevitModelHelper.Document.GetElement(symbolId) is FamilySymbol symbol)
                                     {
-                                        if (RevitModelHelper.GetParameterTextByName(symbol, StringTable.ReadTextAt5386Length18()) == clmTb.Code)
+                                        if (RevitModelHelper.GetParameterTextByName(symbol, StringTable.ReadTextAt5386Length18()) == record.Code)
                                         {
-                                            fs = symbol;
+                                            existingType = symbol;
                                             break;
                                         }
                                     }
                                 }
                             }
                         }
-                        else if (clmTb.BuzaiType.IsWall())
+                        else if (record.BuzaiType.IsWall())
                         {
-                            sBuzaiType = EnumBuzaiType.壁;
+                            buzaiType = EnumBuzaiType.壁;
 
-                            fs = RevitModelHelper.FindWallTypeByName(clmTb.Code);
+                            existingType = RevitModelHelper.FindWallTypeByName(record.Code);
                         }
-                        else if (clmTb.BuzaiType == EnumBuzai.床)
+                        else if (record.BuzaiType == EnumBuzai.床)
                         {
-                            sBuzaiType = EnumBuzaiType.スラブ;
+                            buzaiType = EnumBuzaiType.スラブ;
 
                             if (!AppState.IsAzs)
                             {
-                                fs = RevitModelHelper.FindFloorTypeByName(clmTb.Code);
+                                existingType = RevitModelHelper.FindFloorTypeByName(record.Code);
                             }
                             else
                             {
-                                var collector4 = new ElementCategoryFilter(BuiltInCategory.OST_Floors);
+                                var floorFilter = new ElementCategoryFilter(BuiltInCategory.OST_Floors);
 
-                                var pcdtypes = new FilteredElementCollector(RevitModelHelper.Document).WherePasses(collector4).WhereElementIsElementType().ToElements().OfType<FloorType>().Where(k => !k.IsFoundationSlab).ToList();
+                                var floorTypes = new FilteredElementCollector(RevitModelHelper.Document).WherePasses(floorFilter).WhereElementIsElementType().ToElements().OfType<FloorType>().Where(k => !k.IsFoundationSlab).ToList();
 
-                                foreach (var clm in pcdtypes)
+                                foreach (var floorType in floorTypes)
                                 {
-                                    if (RevitModelHelper.GetParameterTextByName(clm, StringTable.ReadTextAt5386Length18()) == clmTb.Code)
+                                    if (RevitModelHelper.GetParameterTextByName(floorType, StringTable.ReadTextAt5386Length18()) == record.Code)
                                     {
-                                        fs = clm;
+                                        existingType = floorType;
                                         break;
                                     }
                                 }
@@ -263,51 +263,51 @@ namespace App.Conversion
                             continue;
                         }
 
-                        var eds = DiffCommon.EnumState.no;
+                        var state = DiffCommon.EnumState.no;
 
-                        if (fs == null)
+                        if (existingType == null)
                         {
-                            eds = DiffCommon.EnumState.追加;
+                            state = DiffCommon.EnumState.追加;
 
-                            foreach (var ssKuTb in keTb.Parameters)
+                            foreach (var entry in parameterSet.Parameters)
                             {
-                                var text = ssKuTb.paramNameText;
+                                var text = entry.paramNameText;
 
-                                var sirAt = new MemberRegistry.ParamValue(text, null, ssKuTb.Entries.First().Item2, ssKuTb.ParamType, ssKuTb.IsHidden, ssKuTb.Kind.ToDiffEnum());
+                                var paramValue = new MemberRegistry.ParamValue(text, null, entry.Entries.First().Item2, entry.ParamType, entry.IsHidden, entry.Kind.ToDiffEnum());
 
-                                sirAts.Add(sirAt);
+                                paramValues.Add(paramValue);
                             }
                         }
                         else
                         {
-                            eds = DiffCommon.EnumState.変更;
+                            state = DiffCommon.EnumState.変更;
 
-                            var params1 = FoundationBuilder.GetElementParts(fs, mappingBuzai, keTb.Family);
+                            var typeParams = FoundationBuilder.GetElementParts(existingType, mappingBuzai, parameterSet.Family);
 
-                            foreach (var ssKuTb in keTb.Parameters.Where(k => !k.IsHidden))
+                            foreach (var entry in parameterSet.Parameters.Where(k => !k.IsHidden))
                             {
-                                var paramText = ssKuTb.paramNameText;
+                                var paramText = entry.paramNameText;
 
-                                var ss = params1.Find(k => k.paramNameText == paramText);
+                                var existing = typeParams.Find(k => k.paramNameText == paramText);
 
-                                if (ss != null)
+                                if (existing != null)
                                 {
-                                    var sirAt = new MemberRegistry.ParamValue(paramText, ss.Values, ssKuTb.Entries.First().Item2, ssKuTb.ParamType, ssKuTb.IsHidden, ssKuTb.Kind.ToDiffEnum());
+                                    var paramValue = new MemberRegistry.ParamValue(paramText, existing.Values, entry.Entries.First().Item2, entry.ParamType, entry.IsHidden, entry.Kind.ToDiffEnum());
 
-                                    sirAts.Add(sirAt);
+                                    paramValues.Add(paramValue);
                                 }
                             }
                         }
 
-                        if (eds == DiffCommon.EnumState.変更 && !sirAts.Any(k => !k.ValuesEqual))
+                        if (state == DiffCommon.EnumState.変更 && !paramValues.Any(k => !k.ValuesEqual))
                         {
                             continue;
                         }
 
-                        var sb = new MemberRegistry.MemberRecord(sBuzaiType, clmTb.FloorName, clmTb.Title, eds, true, false, false, sirAts);
-                        sb.ExtraInfo = clmTb;
+                        var memberRecord = new MemberRegistry.MemberRecord(buzaiType, record.FloorName, record.Title, state, true, false, false, paramValues);
+                        memberRecord.ExtraInfo = record;
 
-                        MemberRegistry.Records.Add(sb);
+                        MemberRegistry.Records.Add(memberRecord);
                     }
                 }
                 catch (Exception ex)
@@ -326,7 +326,7 @@ namespace App.Conversion
         /// </summary>
         internal static bool RunSyncTransaction()
         {
-            bool ret1 = true;
+            bool succeeded = true;
 
             var tg = new TransactionGroup(RevitModelHelper.Document, ModelViewer.ElevationLabel + StringTable.LookupText161());
             tg.Start();
@@ -353,7 +353,7 @@ namespace App.Conversion
 
                 if (!HasPendingChanges())
                 {
-                    ret1 = false;
+                    succeeded = false;
                     MessageBox.Show(StringTable.LookupText165(), ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Information);
                 }
             }
@@ -361,12 +361,12 @@ namespace App.Conversion
             {
                 CommonHelpers.LogException(ex, "");
                 MessageBox.Show(StringTable.LookupText166() + ex.Message, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
-                ret1 = false;
+                succeeded = false;
             }
 
             tg.Assimilate();
 
-            return ret1;
+            return succeeded;
         }
 
         /// <summary>
@@ -409,10 +409,10 @@ namespace App.Conversion
                 return true;
             }
 
-            bool ret2 = true;
+            bool succeeded = true;
 
-            var tg = new Transaction(RevitModelHelper.Document, StringTable.LookupText159());
-            tg.Start();
+            var transaction = new Transaction(RevitModelHelper.Document, StringTable.LookupText159());
+            transaction.Start();
             try
             {
                 RevitModelHelper.GetSortedGrids(out List<Grid> gridsX, out List<Grid> gridsY);
@@ -422,43 +422,43 @@ namespace App.Conversion
                 gridsX.ForEach(k => RevitModelHelper.Document.Delete(k.Id));
                 gridsY.ForEach(k => RevitModelHelper.Document.Delete(k.Id));
 
-                foreach (var xx in FrameBuilder.Grid.XAxes)
+                foreach (var axis in FrameBuilder.Grid.XAxes)
                 {
                     // Grid lines overhang the outermost crossing axes by 2000, and extents reach
                     // 2000 past the lowest and highest level. For example, Y axes at 0 and 12000
                     // give a line from -2000 to 14000. First and Last are used as the extremes, so
                     // the axis lists must be in ascending order.
-                    var xsBs = new XYZ(xx.Item2, FrameBuilder.Grid.YAxes.First().Item2 - 2000, 0);
-                    var xsTs = new XYZ(xx.Item2, FrameBuilder.Grid.YAxes.Last().Item2 + 2000, 0);
+                    var start = new XYZ(axis.Item2, FrameBuilder.Grid.YAxes.First().Item2 - 2000, 0);
+                    var end = new XYZ(axis.Item2, FrameBuilder.Grid.YAxes.Last().Item2 + 2000, 0);
 
-                    var grid1 = Grid.Create(RevitModelHelper.Document, Line.CreateBound(xsBs.Toft(), xsTs.Toft()));
+                    var grid = Grid.Create(RevitModelHelper.Document, Line.CreateBound(start.Toft(), end.Toft()));
 
-                    grid1.Name = xx.Item1;
+                    grid.Name = axis.Item1;
 
-                    grid1.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
+                    grid.SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
                 }
 
-                foreach (var xx in FrameBuilder.Grid.YAxes)
+                foreach (var axis in FrameBuilder.Grid.YAxes)
                 {
-                    var xsBs = new XYZ(FrameBuilder.Grid.XAxes.First().Item2 - 2000, xx.Item2, 0);
-                    var xsTs = new XYZ(FrameBuilder.Grid.XAxes.Last().Item2 + 2000, xx.Item2, 0);
+                    var start = new XYZ(FrameBuilder.Grid.XAxes.First().Item2 - 2000, axis.Item2, 0);
+                    var end = new XYZ(FrameBuilder.Grid.XAxes.Last().Item2 + 2000, axis.Item2, 0);
 
                     // Y grids are not renamed here, so they keep the names Revit assigns.
-                    Grid.Create(RevitModelHelper.Document, Line.CreateBound(xsBs.Toft(), xsTs.Toft())).SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
+                    Grid.Create(RevitModelHelper.Document, Line.CreateBound(start.Toft(), end.Toft())).SetVerticalExtents((FrameBuilder.Grid.ZLevels.Min(k => k.Item2) - 2000.0).Toft(), (FrameBuilder.Grid.ZLevels.Max(k => k.Item2) + 2000.0).Toft());
                 }
 
-                tg.Commit();
+                transaction.Commit();
             }
             catch (Exception ex)
             {
-                ret2 = false;
+                succeeded = false;
                 ConfigFormHandler.ShowErrorMessage(StringTable.LookupText160(), ex);
                 CommonHelpers.LogException(ex, "");
 
-                tg.RollBack();
+                transaction.RollBack();
             }
 
-            return ret2;
+            return succeeded;
         }
 
         private static bool UpdateLevels()
@@ -470,59 +470,59 @@ namespace App.Conversion
 
             bool ret = true;
 
-            var tx1 = new Transaction(RevitModelHelper.Document, StringTable.LookupText157());
-            tx1.Start();
+            var transaction = new Transaction(RevitModelHelper.Document, StringTable.LookupText157());
+            transaction.Start();
 
             try
             {
                 List<(Level lv, string lvName)> levels = RevitModelHelper.GetLevels().Select(k => (k, k.Name)).ToList();
 
-                List<ViewFamilyType> viptps = RevitModelHelper.GetViewFamilyTypes();
+                List<ViewFamilyType> viewFamilyTypes = RevitModelHelper.GetViewFamilyTypes();
 
                 // Every existing level is first given a temporary indexed name. Revit requires
                 // level names to be unique, so renaming straight to the target names could clash
                 // with a level that has not been renamed yet. The old names are kept in lvName for
                 // the lookup below.
-                foreach (var xxx in levels.Select((k, l) => (k, l)))
+                foreach (var entry in levels.Select((k, l) => (k, l)))
                 {
-                    var index = xxx.l;
+                    var index = entry.l;
 
-                    var kaiSo = xxx.k.lv;
-                    kaiSo.Name = StringTable.Fragment20436Len42() + StringTable.ReadTextAt180Length2() + index;
+                    var level = entry.k.lv;
+                    level.Name = StringTable.Fragment20436Len42() + StringTable.ReadTextAt180Length2() + index;
                 }
 
                 //必要な階層を作成
                 for (int ii = 0; ii < MemberRegistry.Summaries.Count; ii++)
                 {
-                    var clmHe = MemberRegistry.Summaries[ii];
+                    var summary = MemberRegistry.Summaries[ii];
 
-                    if (clmHe.IsEnabled)
+                    if (summary.IsEnabled)
                     {
-                        var newKaiSo = Level.Create(RevitModelHelper.Document, clmHe.Amount.Toft());
+                        var newLevel = Level.Create(RevitModelHelper.Document, summary.Amount.Toft());
 
-                        newKaiSo.Name = clmHe.Key;
+                        newLevel.Name = summary.Key;
 
                         // Each new level gets a plan view from the first view family type, so at
                         // least one such type must exist.
-                        ViewPlan.Create(RevitModelHelper.Document, viptps.First().Id, newKaiSo.Id);
+                        ViewPlan.Create(RevitModelHelper.Document, viewFamilyTypes.First().Id, newLevel.Id);
                     }
                     else
                     {
                         // Existing levels are found by their name before renaming. If none
                         // matches, lv is null, the assignment throws, and the whole level
                         // transaction rolls back.
-                        var levelBefortu = levels.Find(k => k.lvName == clmHe.Label);
+                        var existing = levels.Find(k => k.lvName == summary.Label);
 
-                        if (levelBefortu.lv.Name != clmHe.Key)
+                        if (existing.lv.Name != summary.Key)
                         {
-                            levelBefortu.lv.Name = clmHe.Key;
+                            existing.lv.Name = summary.Key;
                         }
 
-                        levelBefortu.lv.Elevation = clmHe.Amount.Toft();
+                        existing.lv.Elevation = summary.Amount.Toft();
                     }
                 }
 
-                tx1.Commit();
+                transaction.Commit();
             }
             catch (Exception ex)
             {
@@ -530,7 +530,7 @@ namespace App.Conversion
 
                 ConfigFormHandler.ShowErrorMessage(StringTable.LookupText158(), ex);
 
-                tx1.RollBack();
+                transaction.RollBack();
             }
 
             return ret;
@@ -544,25 +544,25 @@ namespace App.Conversion
         {
             CurrentGroups = new MemberGroups();
 
-            var xksd = RevitModelHelper.CollectStructuralMembers(th);
+            var records = RevitModelHelper.CollectStructuralMembers(th);
 
-            var kiSirs1 = xksd.Where(k => k.MemberType == EnumBuzaiType.柱).ToList();
-            var kiSirs2 = xksd.Where(k => k.MemberType == EnumBuzaiType.梁).ToList();
-            var kiSirs3 = xksd.Where(k => k.MemberType == EnumBuzaiType.小梁).ToList();
+            var columns = records.Where(k => k.MemberType == EnumBuzaiType.柱).ToList();
+            var girders = records.Where(k => k.MemberType == EnumBuzaiType.梁).ToList();
+            var beams = records.Where(k => k.MemberType == EnumBuzaiType.小梁).ToList();
 
-            CurrentGroups.ColumnGroups = GroupByGuid(kiSirs1, false);
-            CurrentGroups.BeamGroups = GroupByGuid(kiSirs2, true);
-            CurrentGroups.SubBeamGroups = GroupByGuid(kiSirs3, true);
+            CurrentGroups.ColumnGroups = GroupByGuid(columns, false);
+            CurrentGroups.BeamGroups = GroupByGuid(girders, true);
+            CurrentGroups.SubBeamGroups = GroupByGuid(beams, true);
 
-            CurrentGroups.BraceFrames = xksd.Where(k => k.MemberType == EnumBuzaiType.ブレース).ToList();
+            CurrentGroups.BraceFrames = records.Where(k => k.MemberType == EnumBuzaiType.ブレース).ToList();
 
-            CurrentGroups.WallFrames = xksd.Where(k => k.MemberType == EnumBuzaiType.壁).ToList();
+            CurrentGroups.WallFrames = records.Where(k => k.MemberType == EnumBuzaiType.壁).ToList();
 
-            CurrentGroups.SlabFrames = xksd.Where(k => k.MemberType == EnumBuzaiType.スラブ).ToList();
+            CurrentGroups.SlabFrames = records.Where(k => k.MemberType == EnumBuzaiType.スラブ).ToList();
 
-            var kisoSirs = xksd.Where(k => k.MemberType == EnumBuzaiType.基礎).ToList();
+            var foundations = records.Where(k => k.MemberType == EnumBuzaiType.基礎).ToList();
 
-            CurrentGroups.FoundationGroups = GroupFoundations(kisoSirs);
+            CurrentGroups.FoundationGroups = GroupFoundations(foundations);
 
             return true;
         }
@@ -614,9 +614,9 @@ namespace App.Conversion
         {
             var ret = new List<FoundationBuilder.ParamEntry>();
 
-            foreach (var keTb in keTbs)
+            foreach (var list in keTbs)
             {
-                ret = ret.Concat(keTb).ToList();
+                ret = ret.Concat(list).ToList();
             }
 
             return ret;
@@ -624,14 +624,14 @@ namespace App.Conversion
 
         private static string JoinNames(RevitModelHelper.MemberRecord[] kiso)
         {
-            var guids = kiso.Select(k => k.Name).Distinct().ToList();
+            var names = kiso.Select(k => k.Name).Distinct().ToList();
 
-            if (guids.Count == 1)
+            if (names.Count == 1)
             {
-                return guids[0];
+                return names[0];
             }
 
-            return guids.ConcatWith(StringTable.LookupText156());
+            return names.ConcatWith(StringTable.LookupText156());
         }
 
         /// <summary>
@@ -697,15 +697,15 @@ namespace App.Conversion
         /// </summary>
         private static void CompareFrameMembers(EnumBuzai buzai)
         {
-            var inetB = buzai.ToEnumBuzaiType();
+            var buzaiType = buzai.ToEnumBuzaiType();
 
             // Columns are grouped by the detailed kind, so columns, studs and foundation columns
             // are compared separately. Other members are grouped by the broad type.
-            var iiks = inetB != EnumBuzaiType.柱 ? FrameBuilder.GroupByBuzaiType(inetB) : FrameBuilder.GroupByBuzai(buzai);
+            var jobGroups = buzaiType != EnumBuzaiType.柱 ? FrameBuilder.GroupByBuzaiType(buzaiType) : FrameBuilder.GroupByBuzai(buzai);
 
-            List<RevitModelHelper.MemberRecord[]> agty()
+            List<RevitModelHelper.MemberRecord[]> GetExistingGroups()
             {
-                switch (inetB)
+                switch (buzaiType)
                 {
                     case EnumBuzaiType.柱:
                         return CurrentGroups.ColumnGroups.Select(k => k).ToList();
@@ -716,33 +716,33 @@ namespace App.Conversion
                 }
             }
 
-            var basks = agty();
+            var existingGroups = GetExistingGroups();
 
-            if (inetB == EnumBuzaiType.柱)
+            if (buzaiType == EnumBuzaiType.柱)
             {
                 var buzaiText = buzai.ToText(false);
 
                 // Existing columns are kept only when their type parameter text matches this kind,
                 // so one column kind never matches another kind's elements.
-                basks = basks.Where(k => RevitModelHelper.GetParameterTextByName(((FamilyInstance)k[0].Element).Symbol, StringTable.TextKa()) == buzaiText).ToList();
+                existingGroups = existingGroups.Where(k => RevitModelHelper.GetParameterTextByName(((FamilyInstance)k[0].Element).Symbol, StringTable.TextKa()) == buzaiText).ToList();
             }
 
             // When comparison is off, existing elements are only shown in the viewer and no change
             // is recorded.
-            var avoidTwinKobetu = AppState.Settings.IsCompareTarget(buzai) && AppState.Settings.Changes.IncludeDetails;
+            var compare = AppState.Settings.IsCompareTarget(buzai) && AppState.Settings.Changes.IncludeDetails;
 
-            if (!avoidTwinKobetu)
+            if (!compare)
             {
-                foreach (var basku in basks)
+                foreach (var group in existingGroups)
                 {
-                    var dato1 = JoinNames(basku);
+                    var names = JoinNames(group);
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        basku[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        inetB,
-                        basku[0].Mark,
-                        dato1,
+                        group[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        buzaiType,
+                        group[0].Mark,
+                        names,
                         "",
                         null,
                         null));
@@ -751,28 +751,28 @@ namespace App.Conversion
                 return;
             }
 
-            foreach (FrameBuilder.FrameMember[] hui in iiks)
+            foreach (FrameBuilder.FrameMember[] jobGroup in jobGroups)
             {
-                var huiGuid = hui[0].Guid;
-                var duen = hui[0].DisplayName;
+                var guid = jobGroup[0].Guid;
+                var displayName = jobGroup[0].DisplayName;
 
-                var id8 = ModelViewer.Members.FindIndex(k => k.Name1 == huiGuid);
+                var memberIndex = ModelViewer.Members.FindIndex(k => k.Name1 == guid);
 
-                var baskFt = basks.Where(k => k[0].Mark == huiGuid).ToList();
+                var matches = existingGroups.Where(k => k[0].Mark == guid).ToList();
 
-                List<FoundationBuilder.ParamEntry> khkkuh = ConcatParams(hui.Select(k => k.Constraints).ToArray());
+                List<FoundationBuilder.ParamEntry> jobParams = ConcatParams(jobGroup.Select(k => k.Constraints).ToArray());
 
                 //新規追加
-                if (!baskFt.Any())
+                if (!matches.Any())
                 {
-                    if (AddMemberByType(inetB, hui[0].Ends, true))
+                    if (AddMemberByType(buzaiType, jobGroup[0].Ends, true))
                     {
-                        var baashe1 = ToParamValues(khkkuh, true);
+                        var values = ToParamValues(jobParams, true);
 
                         // A composite job member needs two element slots, for its RC and S halves.
-                        var iikSelvs = hui.Length != 1 ? new List<Element> { null, null } : new List<Element> { null };
+                        var elementSlots = jobGroup.Length != 1 ? new List<Element> { null, null } : new List<Element> { null };
 
-                        AddCreatedMember(id8, inetB, duen, baashe1, iikSelvs);
+                        AddCreatedMember(memberIndex, buzaiType, displayName, values, elementSlots);
                     }
 
                     continue;
@@ -780,82 +780,82 @@ namespace App.Conversion
 
                 // Only the nearest existing group is compared. The others sharing the mark are
                 // treated as duplicates and deleted.
-                var saamimsann = baskFt.Count > 1 ? FindNearestIndex(baskFt.Select(k => k[0]).ToList(), hui[0]) : 0;
+                var nearestIndex = matches.Count > 1 ? FindNearestIndex(matches.Select(k => k[0]).ToList(), jobGroup[0]) : 0;
 
                 //既存あり
-                foreach (var daito1 in baskFt.Select((k, index) => (k, index)))
+                foreach (var match in matches.Select((k, index) => (k, index)))
                 {
-                    var guit = daito1.k;
-                    var index = daito1.index;
+                    var existing = match.k;
+                    var index = match.index;
 
-                    var doto = JoinNames(guit);
+                    var names = JoinNames(existing);
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        guit[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        inetB,
-                        guit[0].Mark,
-                        doto,
-                        hui[0].LevelName,
-                        hui[0].XAxisNames,
-                        hui[0].YAxisNames));
+                        existing[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        buzaiType,
+                        existing[0].Mark,
+                        names,
+                        jobGroup[0].LevelName,
+                        jobGroup[0].XAxisNames,
+                        jobGroup[0].YAxisNames));
 
-                    var idx1 = ModelViewer.DiffMembers.Count - 1;
+                    var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
-                    var sguiBaskParams = ConcatParams(guit.Select(k => k.Parameters).ToArray());
-                    var derivedElements = guit.Select(k => k.Element).ToList();
+                    var existingParams = ConcatParams(existing.Select(k => k.Parameters).ToArray());
+                    var derivedElements = existing.Select(k => k.Element).ToList();
 
                     // Members outside the selected range are neither changed nor deleted, but they
                     // are still removed below so they are not treated as leftovers.
-                    if (AddMemberByType(inetB, hui[0].Ends, true))
+                    if (AddMemberByType(buzaiType, jobGroup[0].Ends, true))
                     {
-                        if (index == saamimsann)
+                        if (index == nearestIndex)
                         {
-                            ApplyOffset(ref khkkuh, sguiBaskParams, inetB, id8);
+                            ApplyOffset(ref jobParams, existingParams, buzaiType, memberIndex);
 
-                            var sonai = CompareParamsByKey(khkkuh, sguiBaskParams);
+                            var changes = CompareParamsByKey(jobParams, existingParams);
 
-                            AddChangedMember(id8, idx1, inetB, duen, doto, sonai, derivedElements);
+                            AddChangedMember(memberIndex, diffIndex, buzaiType, displayName, names, changes, derivedElements);
                         }
                         else
                         {
-                            var mianSawu = ToParamValues(sguiBaskParams, false);
+                            var values = ToParamValues(existingParams, false);
 
-                            AddDeletedMember(idx1, inetB, duen, mianSawu, derivedElements);
+                            AddDeletedMember(diffIndex, buzaiType, displayName, values, derivedElements);
                         }
                     }
 
-                    // Whatever remains in basks afterward has no job member with its mark.
-                    basks.Remove(guit);
+                    // Whatever remains in existingGroups afterward has no job member with its mark.
+                    existingGroups.Remove(existing);
                 }
             }
 
-            foreach (var iik in basks)
+            foreach (var leftover in existingGroups)
             {
-                var toLavbrDsbSintm = JoinNames(iik);
+                var names = JoinNames(leftover);
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        inetB,
-                        iik[0].Mark,
-                        toLavbrDsbSintm,
+                        leftover[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        buzaiType,
+                        leftover[0].Mark,
+                        names,
                         "",
                         null,
                         null));
 
-                var idx1 = ModelViewer.DiffMembers.Count - 1;
+                var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
                 // Leftover elements are deleted only inside the selected range. Those outside are
                 // only shown.
-                if (IsInsideRange(iik[0].Points))
+                if (IsInsideRange(leftover[0].Points))
                 {
-                    var sdgtSen = ConcatParams(iik.Select(k => k.Parameters).ToArray());
-                    var derivedElements = iik.Select(k => k.Element).ToList();
+                    var leftoverParams = ConcatParams(leftover.Select(k => k.Parameters).ToArray());
+                    var derivedElements = leftover.Select(k => k.Element).ToList();
 
-                    var pbdjesu = ToParamValues(sdgtSen, false);
+                    var values = ToParamValues(leftoverParams, false);
 
-                    AddDeletedMember(idx1, inetB, toLavbrDsbSintm, pbdjesu, derivedElements);
+                    AddDeletedMember(diffIndex, buzaiType, names, values, derivedElements);
                 }
             }
         }
@@ -965,30 +965,30 @@ namespace App.Conversion
 
         private static void ComparePanelMembers(EnumBuzaiType kiso)
         {
-            var nerbaks = kiso == EnumBuzaiType.スラブ ? FrameBuilder.Members.Where(k => k.IsSlab).ToList()
+            var jobMembers = kiso == EnumBuzaiType.スラブ ? FrameBuilder.Members.Where(k => k.IsSlab).ToList()
                 : kiso == EnumBuzaiType.ブレース ? FrameBuilder.Members.Where(k => k.IsBrace).ToList()
                 : kiso == EnumBuzaiType.壁 ? FrameBuilder.Members.Where(k => k.IsWall).ToList()
                 : new List<FrameBuilder.FrameMember>();
 
-            List<RevitModelHelper.MemberRecord> basks = kiso == EnumBuzaiType.スラブ ? CurrentGroups.SlabFrames.Select(k => k).ToList()
+            List<RevitModelHelper.MemberRecord> existingMembers = kiso == EnumBuzaiType.スラブ ? CurrentGroups.SlabFrames.Select(k => k).ToList()
                 : kiso == EnumBuzaiType.ブレース ? CurrentGroups.BraceFrames.Select(k => k).ToList()
                 : kiso == EnumBuzaiType.壁 ? CurrentGroups.WallFrames.Select(k => k).ToList()
                 : new List<RevitModelHelper.MemberRecord>();
 
-            var avoidTwinKobetu = kiso == EnumBuzaiType.スラブ ? AppState.Settings.IncludeSlab : kiso == EnumBuzaiType.ブレース ? AppState.Settings.IncludeBrace : kiso == EnumBuzaiType.壁 ? AppState.Settings.IncludeWall : false;
+            var include = kiso == EnumBuzaiType.スラブ ? AppState.Settings.IncludeSlab : kiso == EnumBuzaiType.ブレース ? AppState.Settings.IncludeBrace : kiso == EnumBuzaiType.壁 ? AppState.Settings.IncludeWall : false;
 
-            if (!(avoidTwinKobetu && AppState.Settings.Changes.IncludeDetails))
+            if (!(include && AppState.Settings.Changes.IncludeDetails))
             {
-                foreach (var baska in basks)
+                foreach (var existing in existingMembers)
                 {
-                    var dato1 = JoinNames(new RevitModelHelper.MemberRecord[] { baska });
+                    var names = JoinNames(new RevitModelHelper.MemberRecord[] { existing });
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        baska.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        existing.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
-                        baska.Mark,
-                        dato1,
+                        existing.Mark,
+                        names,
                         "",
                         null,
                         null));
@@ -997,16 +997,16 @@ namespace App.Conversion
                 return;
             }
 
-            foreach (FrameBuilder.FrameMember nerbk in nerbaks)
+            foreach (FrameBuilder.FrameMember jobMember in jobMembers)
             {
-                var nerbkGuid = nerbk.Guid;
-                var nerbkLev = nerbk.DisplayName;
+                var guid = jobMember.Guid;
+                var displayName = jobMember.DisplayName;
 
-                var idx = ModelViewer.Members.FindIndex(k => k.Name1 == nerbkGuid);
+                var memberIndex = ModelViewer.Members.FindIndex(k => k.Name1 == guid);
 
-                var baskFilt = basks.Where(k => k.Mark == nerbkGuid).ToList();
+                var matches = existingMembers.Where(k => k.Mark == guid).ToList();
 
-                var nerbkParams = nerbk.Constraints.ToList();
+                var jobParams = jobMember.Constraints.ToList();
 
                 var allowSame = true;
 
@@ -1014,116 +1014,116 @@ namespace App.Conversion
                 {
                     // A brace allows the same cell only when its parameter equals the lookup text.
                     // A missing parameter compares as an empty string.
-                    allowSame = ((string)nerbk.Constraints.Find(k => k.paramNameText == StringTable.TextEn())?.Values[0] ?? "") == StringTable.LookupText154();
+                    allowSame = ((string)jobMember.Constraints.Find(k => k.paramNameText == StringTable.TextEn())?.Values[0] ?? "") == StringTable.LookupText154();
                 }
 
                 //新規追加
-                if (!baskFilt.Any())
+                if (!matches.Any())
                 {
-                    if (AddMemberByType(kiso, nerbk.Ends, allowSame))
+                    if (AddMemberByType(kiso, jobMember.Ends, allowSame))
                     {
-                        var mhaakek1 = ToParamValues(nerbkParams, true);
+                        var values = ToParamValues(jobParams, true);
 
-                        AddCreatedMember(idx, kiso, nerbkLev, mhaakek1, new List<Element> { null });
+                        AddCreatedMember(memberIndex, kiso, displayName, values, new List<Element> { null });
                     }
 
                     continue;
                 }
 
-                var iiinose = baskFilt.Count > 1 ? FindNearestIndex(baskFilt, nerbk) : 0;
+                var nearestIndex = matches.Count > 1 ? FindNearestIndex(matches, jobMember) : 0;
 
                 //既存あり
-                foreach (var eeee in baskFilt.Select((k, l) => (k, l)))
+                foreach (var match in matches.Select((k, l) => (k, l)))
                 {
-                    var wkGui1 = eeee.k;
-                    var ertto = eeee.l;
+                    var existing = match.k;
+                    var index = match.l;
 
-                    var doto = JoinNames(new RevitModelHelper.MemberRecord[] { wkGui1 });
+                    var names = JoinNames(new RevitModelHelper.MemberRecord[] { existing });
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        wkGui1.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        existing.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
-                        wkGui1.Mark,
-                        doto,
-                        nerbk.LevelName,
-                        nerbk.XAxisNames,
-                        nerbk.YAxisNames));
+                        existing.Mark,
+                        names,
+                        jobMember.LevelName,
+                        jobMember.XAxisNames,
+                        jobMember.YAxisNames));
 
-                    var idx1 = ModelViewer.DiffMembers.Count - 1;
+                    var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
-                    var wkParams = wkGui1.Parameters;
-                    var tgGuid1 = new List<Element> { wkGui1.Element };
+                    var existingParams = existing.Parameters;
+                    var elements = new List<Element> { existing.Element };
 
-                    if (AddMemberByType(kiso, nerbk.Ends, allowSame))
+                    if (AddMemberByType(kiso, jobMember.Ends, allowSame))
                     {
-                        if (ertto == iiinose)
+                        if (index == nearestIndex)
                         {
-                            var sou = CompareParamsByKey(nerbkParams, wkParams);
+                            var changes = CompareParamsByKey(jobParams, existingParams);
 
-                            AddChangedMember(idx, idx1, kiso, nerbkLev, doto, sou, tgGuid1);
+                            AddChangedMember(memberIndex, diffIndex, kiso, displayName, names, changes, elements);
                         }
                         else
                         {
-                            var sou = ToParamValues(wkParams, false);
+                            var values = ToParamValues(existingParams, false);
 
-                            AddDeletedMember(idx1, kiso, nerbkLev, sou, tgGuid1);
+                            AddDeletedMember(diffIndex, kiso, displayName, values, elements);
                         }
                     }
 
-                    basks.Remove(wkGui1);
+                    existingMembers.Remove(existing);
                 }
             }
 
-            foreach (var iik in basks)
+            foreach (var leftover in existingMembers)
             {
-                var toLavbrDsbSintm = iik.Name;
+                var name = leftover.Name;
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        leftover.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
                         kiso,
-                        iik.Mark,
-                        toLavbrDsbSintm,
+                        leftover.Mark,
+                        name,
                         "",
                         null,
                         null));
 
-                var idx1 = ModelViewer.DiffMembers.Count - 1;
+                var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
-                if (IsInsideRange(iik.Points))
+                if (IsInsideRange(leftover.Points))
                 {
-                    var sdgtSen = iik.Parameters;
+                    var leftoverParams = leftover.Parameters;
 
-                    var tgGuid1 = new List<Element> { iik.Element };
+                    var elements = new List<Element> { leftover.Element };
 
-                    var sou2 = ToParamValues(sdgtSen, false);
+                    var values = ToParamValues(leftoverParams, false);
 
-                    AddDeletedMember(idx1, kiso, toLavbrDsbSintm, sou2, tgGuid1);
+                    AddDeletedMember(diffIndex, kiso, name, values, elements);
                 }
             }
         }
 
         private static void CompareFoundations()
         {
-            var kiso = EnumBuzaiType.基礎;
+            var buzaiType = EnumBuzaiType.基礎;
 
-            var nerbaks = FrameBuilder.Members.Where(k => k.IsFoundation).ToList();
+            var jobMembers = FrameBuilder.Members.Where(k => k.IsFoundation).ToList();
 
-            List<RevitModelHelper.MemberRecord[]> basks = CurrentGroups.FoundationGroups.Select(k => k).ToList();
+            List<RevitModelHelper.MemberRecord[]> existingGroups = CurrentGroups.FoundationGroups.Select(k => k).ToList();
 
             if (!(AppState.Settings.IncludeFootingBase && AppState.Settings.Changes.IncludeDetails))
             {
-                foreach (var iik in basks)
+                foreach (var group in existingGroups)
                 {
-                    var toLavbrDsbSintm = JoinNames(iik);
+                    var names = JoinNames(group);
 
                     ModelViewer.DiffMembers.Add(
                             new ModelViewer.StructMember(
-                            iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                            kiso,
-                            iik[0].Mark,
-                            toLavbrDsbSintm,
+                            group[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                            buzaiType,
+                            group[0].Mark,
+                            names,
                             "",
                             null,
                             null));
@@ -1132,27 +1132,27 @@ namespace App.Conversion
                 return;
             }
 
-            foreach (FrameBuilder.FrameMember nerbk in nerbaks)
+            foreach (FrameBuilder.FrameMember jobMember in jobMembers)
             {
-                var nerbkGuid = nerbk.Guid;
-                var nerbkLev = nerbk.DisplayName;
+                var guid = jobMember.Guid;
+                var displayName = jobMember.DisplayName;
 
-                var idx = ModelViewer.Members.FindIndex(k => k.Name1 == nerbkGuid);
+                var memberIndex = ModelViewer.Members.FindIndex(k => k.Name1 == guid);
 
                 // Only groups headed by a foundation can match. Pile-only groups always end up as
                 // leftovers.
-                var baskFilt = basks.Where(k => k[0].Mark == nerbkGuid && k[0].Role == EnumKind.基礎).ToList();
+                var matches = existingGroups.Where(k => k[0].Mark == guid && k[0].Role == EnumKind.基礎).ToList();
 
-                List<FoundationBuilder.ParamEntry> nerbkParams = nerbk.Constraints.ToList();
+                List<FoundationBuilder.ParamEntry> jobParams = jobMember.Constraints.ToList();
 
                 //新規追加
-                if (!baskFilt.Any())
+                if (!matches.Any())
                 {
-                    if (AddMemberByType(kiso, nerbk.Ends, true))
+                    if (AddMemberByType(buzaiType, jobMember.Ends, true))
                     {
-                        var mhaakek1 = ToParamValues(nerbkParams, true);
+                        var values = ToParamValues(jobParams, true);
 
-                        AddCreatedMember(idx, kiso, nerbkLev, mhaakek1, new List<Element> { null });
+                        AddCreatedMember(memberIndex, buzaiType, displayName, values, new List<Element> { null });
                     }
 
                     continue;
@@ -1160,77 +1160,77 @@ namespace App.Conversion
 
                 // The index is taken among same-mark groups by their first record, which is the
                 // foundation.
-                var iiinose = baskFilt.Count > 1 ? FindNearestIndex(baskFilt.Select(k => k[0]).ToList(), nerbk) : 0;
+                var nearestIndex = matches.Count > 1 ? FindNearestIndex(matches.Select(k => k[0]).ToList(), jobMember) : 0;
 
                 //既存あり
-                foreach (var eeee in baskFilt.Select((k, l) => (k, l)))
+                foreach (var match in matches.Select((k, l) => (k, l)))
                 {
-                    var wkGui1 = eeee.k;
-                    var ertto = eeee.l;
+                    var existing = match.k;
+                    var index = match.l;
 
-                    var doto = wkGui1[0].Name;
+                    var name = existing[0].Name;
 
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        wkGui1[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        kiso,
-                        wkGui1[0].Mark,
-                        doto,
-                        nerbk.LevelName,
-                        nerbk.XAxisNames,
-                        nerbk.YAxisNames));
+                        existing[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        buzaiType,
+                        existing[0].Mark,
+                        name,
+                        jobMember.LevelName,
+                        jobMember.XAxisNames,
+                        jobMember.YAxisNames));
 
-                    var idx1 = ModelViewer.DiffMembers.Count - 1;
+                    var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
-                    var wkParams = ConcatParams(wkGui1.Select(k => k.Parameters).ToArray());
+                    var existingParams = ConcatParams(existing.Select(k => k.Parameters).ToArray());
 
-                    var tgGuid1 = wkGui1.Select(k => k.Element).ToList();
+                    var elements = existing.Select(k => k.Element).ToList();
 
-                    if (AddMemberByType(kiso, nerbk.Ends, true))
+                    if (AddMemberByType(buzaiType, jobMember.Ends, true))
                     {
-                        if (ertto == iiinose)
+                        if (index == nearestIndex)
                         {
-                            var sou = CompareFoundationParams(nerbkParams, wkParams);
+                            var changes = CompareFoundationParams(jobParams, existingParams);
 
-                            AddChangedMember(idx, idx1, kiso, nerbkLev, doto, sou, tgGuid1);
+                            AddChangedMember(memberIndex, diffIndex, buzaiType, displayName, name, changes, elements);
                         }
                         else
                         {
-                            var sou = ToParamValues(wkParams, false);
+                            var values = ToParamValues(existingParams, false);
 
-                            AddDeletedMember(idx1, kiso, nerbkLev, sou, tgGuid1);
+                            AddDeletedMember(diffIndex, buzaiType, displayName, values, elements);
                         }
                     }
 
-                    basks.Remove(wkGui1);
+                    existingGroups.Remove(existing);
                 }
             }
 
-            foreach (var iik in basks)
+            foreach (var leftover in existingGroups)
             {
-                var toLavbrDsbSintm = JoinNames(iik);
+                var names = JoinNames(leftover);
 
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
-                        iik[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        kiso,
-                        iik[0].Mark,
-                        toLavbrDsbSintm,
+                        leftover[0].Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
+                        buzaiType,
+                        leftover[0].Mark,
+                        names,
                         "",
                         null,
                         null));
 
-                var idx1 = ModelViewer.DiffMembers.Count - 1;
+                var diffIndex = ModelViewer.DiffMembers.Count - 1;
 
-                if (IsInsideRange(iik[0].Points))
+                if (IsInsideRange(leftover[0].Points))
                 {
-                    var sdgtSen = ConcatParams(iik.Select(k => k.Parameters).ToArray());
+                    var leftoverParams = ConcatParams(leftover.Select(k => k.Parameters).ToArray());
 
-                    var tgGuid1 = iik.Select(k => k.Element).ToList();
+                    var elements = leftover.Select(k => k.Element).ToList();
 
-                    var sou2 = ToParamValues(sdgtSen, false);
+                    var values = ToParamValues(leftoverParams, false);
 
-                    AddDeletedMember(idx1, kiso, toLavbrDsbSintm, sou2, tgGuid1);
+                    AddDeletedMember(diffIndex, buzaiType, names, values, elements);
                 }
             }
         }
@@ -1244,18 +1244,18 @@ namespace App.Conversion
         {
             var ret = new List<(List<FoundationBuilder.ParamEntry>, Vector3D)>();
 
-            var iStart = khkkuh.Select((l, i) => (l, i)).Where(l => l.l.paramNameText == StringTable.Fragment4054Len8()).ToList();
+            var starts = khkkuh.Select((l, i) => (l, i)).Where(l => l.l.paramNameText == StringTable.Fragment4054Len8()).ToList();
 
-            for (int i = 0; i < iStart.Count; i++)
+            for (int i = 0; i < starts.Count; i++)
             {
-                var strt = iStart[i].i;
-                var end = (i == (iStart.Count - 1)) ? khkkuh.Count : iStart[i + 1].i;
+                var start = starts[i].i;
+                var end = (i == (starts.Count - 1)) ? khkkuh.Count : starts[i + 1].i;
 
-                List<FoundationBuilder.ParamEntry> klut1 = khkkuh.Skip(strt).Take(end - strt).ToList();
+                List<FoundationBuilder.ParamEntry> group = khkkuh.Skip(start).Take(end - start).ToList();
 
-                var einiig = (Vector3D)klut1.Find(k => k.paramNameText == StringTable.TextEnUpper()).Values[0];
+                var position = (Vector3D)group.Find(k => k.paramNameText == StringTable.TextEnUpper()).Values[0];
 
-                ret.Add((klut1, einiig));
+                ret.Add((group, position));
             }
 
             return ret;
@@ -1270,10 +1270,10 @@ namespace App.Conversion
         /// </summary>
         private static List<MemberRegistry.ParamValue> CompareFoundationParams(List<FoundationBuilder.ParamEntry> deste, List<FoundationBuilder.ParamEntry> seki)
         {
-            var sm = deste.Where(k => k.Kind == EnumKind.基礎).ToList();
-            var se = seki.Where(k => k.Kind == EnumKind.基礎).ToList();
+            var foundationParams = deste.Where(k => k.Kind == EnumKind.基礎).ToList();
+            var baseFoundationParams = seki.Where(k => k.Kind == EnumKind.基礎).ToList();
 
-            var ret = CompareParamsByKey(sm, se);
+            var ret = CompareParamsByKey(foundationParams, baseFoundationParams);
 
             var piles = deste.Where(k => k.Kind == EnumKind.杭).ToList();
             var basePiles = seki.Where(k => k.Kind == EnumKind.杭).ToList();
@@ -1283,13 +1283,13 @@ namespace App.Conversion
 
             var baseCount = baseGroups.Count();
 
-            foreach (var sirKui in pileGroups)
+            foreach (var pileGroup in pileGroups)
             {
                 if (baseGroups.Any())
                 {
                     var matched = baseGroups[0];
 
-                    ret.AddRange(CompareParamsByKey(sirKui.Item1, matched.Item1));
+                    ret.AddRange(CompareParamsByKey(pileGroup.Item1, matched.Item1));
 
                     // Each existing group is consumed once, so the next new group pairs with the
                     // next existing one.
@@ -1377,35 +1377,35 @@ namespace App.Conversion
         /// </summary>
         private static List<RevitModelHelper.MemberRecord[]> GroupByGuid(List<RevitModelHelper.MemberRecord> SbStart, bool seki = false)
         {
-            var ret2 = new List<RevitModelHelper.MemberRecord[]>();
+            var groups = new List<RevitModelHelper.MemberRecord[]>();
 
             void AddSingle(RevitModelHelper.MemberRecord record)
             {
-                ret2.Add(new RevitModelHelper.MemberRecord[] { record });
+                groups.Add(new RevitModelHelper.MemberRecord[] { record });
             }
 
             foreach (var guid in SbStart.Select(k => k.Mark).Distinct().ToList())
             {
-                var SbLs = SbStart.Where(k => k.Mark == guid).ToList();
+                var records = SbStart.Where(k => k.Mark == guid).ToList();
 
-                if (SbLs.Count == 1)
+                if (records.Count == 1)
                 {
-                    AddSingle(SbLs[0]);
+                    AddSingle(records[0]);
                 }
-                else if (SbLs.Count == 2)
+                else if (records.Count == 2)
                 {
-                    if (SbLs[0].Role == EnumKind.RC && SbLs[1].Role == EnumKind.S)
+                    if (records[0].Role == EnumKind.RC && records[1].Role == EnumKind.S)
                     {
-                        ret2.Add(new RevitModelHelper.MemberRecord[] { SbLs[0], SbLs[1] });
+                        groups.Add(new RevitModelHelper.MemberRecord[] { records[0], records[1] });
                     }
-                    else if (SbLs[0].Role == EnumKind.S && SbLs[1].Role == EnumKind.RC)
+                    else if (records[0].Role == EnumKind.S && records[1].Role == EnumKind.RC)
                     {
-                        ret2.Add(new RevitModelHelper.MemberRecord[] { SbLs[1], SbLs[0] });
+                        groups.Add(new RevitModelHelper.MemberRecord[] { records[1], records[0] });
                     }
                     else
                     {
-                        AddSingle(SbLs[0]);
-                        AddSingle(SbLs[1]);
+                        AddSingle(records[0]);
+                        AddSingle(records[1]);
                     }
                 }
                 else
@@ -1414,25 +1414,25 @@ namespace App.Conversion
                     // the first unused steel element whose two end points both lie within the RC
                     // half-width, matched in either direction. Each steel element is used at most
                     // once. Unmatched elements become single groups.
-                    var rcs = SbLs.Where(k => k.Role == EnumKind.RC).ToList();
-                    var steels = SbLs.Where(k => k.Role == EnumKind.S).ToList();
+                    var rcs = records.Where(k => k.Role == EnumKind.RC).ToList();
+                    var steels = records.Where(k => k.Role == EnumKind.S).ToList();
 
                     foreach (var rc in rcs)
                     {
                         // Beam groups use the beam section width. Column groups use the largest
                         // column dimension.
-                        var distSb = seki ? GetMaxHalfWidth((FamilyInstance)rc.Element) : GetHalfWidth((FamilyInstance)rc.Element);
+                        var tolerance = seki ? GetMaxHalfWidth((FamilyInstance)rc.Element) : GetHalfWidth((FamilyInstance)rc.Element);
 
-                        var kanou = false;
+                        var paired = false;
 
                         foreach (var steel in steels)
                         {
-                            if (rc.Points[0].DistanceTo(steel.Points[0]) < distSb && rc.Points[1].DistanceTo(steel.Points[1]) < distSb
-                                || rc.Points[0].DistanceTo(steel.Points[1]) < distSb && rc.Points[1].DistanceTo(steel.Points[0]) < distSb)
+                            if (rc.Points[0].DistanceTo(steel.Points[0]) < tolerance && rc.Points[1].DistanceTo(steel.Points[1]) < tolerance
+                                || rc.Points[0].DistanceTo(steel.Points[1]) < tolerance && rc.Points[1].DistanceTo(steel.Points[0]) < tolerance)
                             {
-                                kanou = true;
+                                paired = true;
 
-                                ret2.Add(new RevitModelHelper.MemberRecord[] { rc, steel });
+                                groups.Add(new RevitModelHelper.MemberRecord[] { rc, steel });
 
                                 steels.Remove(steel);
 
@@ -1440,20 +1440,20 @@ namespace App.Conversion
                             }
                         }
 
-                        if (!kanou)
+                        if (!paired)
                         {
-                            ret2.Add(new RevitModelHelper.MemberRecord[] { rc });
+                            groups.Add(new RevitModelHelper.MemberRecord[] { rc });
                         }
                     }
 
                     foreach (var steel in steels)
                     {
-                        ret2.Add(new RevitModelHelper.MemberRecord[] { steel });
+                        groups.Add(new RevitModelHelper.MemberRecord[] { steel });
                     }
                 }
             }
 
-            return ret2;
+            return groups;
         }
 
         /// <summary>
@@ -1462,21 +1462,21 @@ namespace App.Conversion
         /// </summary>
         internal static double GetHalfWidth(FamilyInstance sethetab)
         {
-            var fs64 = sethetab.Symbol;
+            var symbol = sethetab.Symbol;
 
-            var lengh = 0.0;
+            var length = 0.0;
 
-            foreach (var fa in new List<int>() { 0, 1, 2 })
+            foreach (var i in new List<int>() { 0, 1, 2 })
             {
-                var paramNames = fa == 1 ? MappingTable.MappingsByFamily[(EnumFamily.RC角柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextBarredO()].Item1 : fa == 0 ? MappingTable.MappingsByFamily[(EnumFamily.RC角柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextVe()].Item1 : MappingTable.MappingsByFamily[(EnumFamily.RC円柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextIe()].Item1;
+                var paramNames = i == 1 ? MappingTable.MappingsByFamily[(EnumFamily.RC角柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextBarredO()].Item1 : i == 0 ? MappingTable.MappingsByFamily[(EnumFamily.RC角柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextVe()].Item1 : MappingTable.MappingsByFamily[(EnumFamily.RC円柱, EnumMappingBuzai.RC柱)].ComponentLists[StringTable.TextIe()].Item1;
 
-                foreach (var left4 in paramNames)
+                foreach (var name in paramNames)
                 {
-                    lengh = Math.Max(lengh, RevitModelHelper.GetParameterNumberByName(fs64, left4, false));
+                    length = Math.Max(length, RevitModelHelper.GetParameterNumberByName(symbol, name, false));
                 }
             }
 
-            return lengh / 2;
+            return length / 2;
         }
 
         /// <summary>
@@ -1485,49 +1485,49 @@ namespace App.Conversion
         /// </summary>
         internal static double GetMaxHalfWidth(FamilyInstance amfiat)
         {
-            var me = amfiat.Symbol;
+            var symbol = amfiat.Symbol;
 
-            var fns = me.FamilyName;
+            var familyName = symbol.FamilyName;
 
-            var soubok = false;
+            var beamFlag = false;
 
-            var ols3 = soubok ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
+            var mappingBuzai = beamFlag ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
 
-            MappingTable.MappingEntry sbSiro = null;
+            MappingTable.MappingEntry mapping = null;
 
-            foreach (EnumFamily inextFamis in Enum.GetValues(typeof(EnumFamily)))
+            foreach (EnumFamily family in Enum.GetValues(typeof(EnumFamily)))
             {
-                if (inextFamis.GetMappintBuzai(soubok) == ols3 && MappingTable.MappingsByFamily.ContainsKey((inextFamis, ols3)))
+                if (family.GetMappintBuzai(beamFlag) == mappingBuzai && MappingTable.MappingsByFamily.ContainsKey((family, mappingBuzai)))
                 {
-                    var sirTf = MappingTable.MappingsByFamily[(inextFamis, ols3)];
+                    var entry = MappingTable.MappingsByFamily[(family, mappingBuzai)];
 
-                    if (sirTf.FamilyName == fns)
+                    if (entry.FamilyName == familyName)
                     {
-                        sbSiro = sirTf;
+                        mapping = entry;
                     }
                 }
             }
 
-            if (sbSiro == null)
+            if (mapping == null)
             {
                 // Used when the family is not in the mapping table, so matching still has a
                 // tolerance.
                 return 400;
             }
 
-            var lengh = 0.0;
+            var length = 0.0;
 
-            foreach (var fa in new List<int>() { 0, 1 })
+            foreach (var i in new List<int>() { 0, 1 })
             {
-                var paramNames = fa == 0 ? sbSiro.ComponentLists[StringTable.TextVe()].Item1 : sbSiro.ComponentLists[StringTable.TextBarredO()].Item1;
+                var paramNames = i == 0 ? mapping.ComponentLists[StringTable.TextVe()].Item1 : mapping.ComponentLists[StringTable.TextBarredO()].Item1;
 
-                foreach (var left4 in paramNames)
+                foreach (var name in paramNames)
                 {
-                    lengh = Math.Max(lengh, RevitModelHelper.GetParameterNumberByName(me, left4, false));
+                    length = Math.Max(length, RevitModelHelper.GetParameterNumberByName(symbol, name, false));
                 }
             }
 
-            return lengh / 2;
+            return length / 2;
         }
 
         /// <summary>
@@ -1538,7 +1538,7 @@ namespace App.Conversion
         /// </summary>
         private static List<RevitModelHelper.MemberRecord[]> GroupFoundations(List<RevitModelHelper.MemberRecord> kiso)
         {
-            var ret2 = new List<RevitModelHelper.MemberRecord[]>();
+            var result = new List<RevitModelHelper.MemberRecord[]>();
 
             void AddFoundationGroup(RevitModelHelper.MemberRecord foundation, List<RevitModelHelper.MemberRecord> piles)
             {
@@ -1554,14 +1554,14 @@ namespace App.Conversion
                     group.AddRange(piles);
                 }
 
-                ret2.Add(group.ToArray());
+                result.Add(group.ToArray());
             }
 
             foreach (var guid in kiso.Select(k => k.Mark).Distinct().ToList())
             {
-                var bsiT2 = kiso.Where(k => k.Mark == guid).ToList();
-                var foundations = bsiT2.Where(k => k.Role == EnumKind.基礎).ToList();
-                var piles = bsiT2.Where(k => k.Role == EnumKind.杭).ToList();
+                var records = kiso.Where(k => k.Mark == guid).ToList();
+                var foundations = records.Where(k => k.Role == EnumKind.基礎).ToList();
+                var piles = records.Where(k => k.Role == EnumKind.杭).ToList();
 
                 if (foundations.Count == 1)
                 {
@@ -1571,7 +1571,7 @@ namespace App.Conversion
                 {
                     foreach (var pile in piles)
                     {
-                        ret2.Add(new RevitModelHelper.MemberRecord[] { pile });
+                        result.Add(new RevitModelHelper.MemberRecord[] { pile });
                     }
                 }
                 else
@@ -1596,7 +1596,7 @@ namespace App.Conversion
                 }
             }
 
-            return ret2;
+            return result;
         }
 
         #endregion
@@ -1612,7 +1612,7 @@ namespace App.Conversion
         {
             bool result = true;
 
-            var errFgoList = new List<string>();
+            var clashingNames = new List<string>();
 
             var entries = new List<(string, string, string)>();
 
@@ -1675,21 +1675,21 @@ namespace App.Conversion
                 }
             }
 
-            foreach (var fgo in entries.Select(e => e.Item1).Distinct().ToList())
+            foreach (var typeName in entries.Select(e => e.Item1).Distinct().ToList())
             {
-                if (entries.Count(e => e.Item1 == fgo) > 1)
+                if (entries.Count(e => e.Item1 == typeName) > 1)
                 {
-                    errFgoList.Add(fgo);
+                    clashingNames.Add(typeName);
                 }
             }
 
-            if (errFgoList.Any())
+            if (clashingNames.Any())
             {
-                string message = StringTable.LookupText151() + errFgoList.ConcatWith(StringTable.TextYu()) + StringTable.LookupText152();
+                string message = StringTable.LookupText151() + clashingNames.ConcatWith(StringTable.TextYu()) + StringTable.LookupText152();
 
                 // The extra hint is only added when a clashing name belongs to a member that is
                 // pending deletion.
-                if (MemberRegistry.Changes.Any(c => errFgoList.Contains(c.CodeSuffix) && c.State == DiffCommon.EnumState.削除))
+                if (MemberRegistry.Changes.Any(c => clashingNames.Contains(c.CodeSuffix) && c.State == DiffCommon.EnumState.削除))
                 {
                     message += StringTable.LookupText153();
                 }
@@ -1709,18 +1709,18 @@ namespace App.Conversion
         /// </summary>
         internal static bool RunFullSync()
         {
-            var ret5 = true;
+            var succeeded = true;
 
-            DateTime s1 = DateTime.Now;
+            DateTime started = DateTime.Now;
 
-            var tg7 = new TransactionGroup(RevitModelHelper.Document, StringTable.LookupText140());
-            tg7.Start();
+            var transactionGroup = new TransactionGroup(RevitModelHelper.Document, StringTable.LookupText140());
+            transactionGroup.Start();
 
             try
             {
-                using (var frm = new FrmProgressBar(StringTable.LookupText141(), "", 4, "", ""))
+                using (var progress = new FrmProgressBar(StringTable.LookupText141(), "", 4, "", ""))
                 {
-                    frm.Show();
+                    progress.Show();
 
                     // Shared parameters are added only for this transfer type.
                     if (AppState.CurrentTransType == EnumTransType.梓_差分更新)
@@ -1728,21 +1728,21 @@ namespace App.Conversion
                         FoundationBuilder.TryAddSharedParametersInTransaction();
                     }
 
-                    frm.AdvanceProgress(1, StringTable.LookupText142(), "", "");
+                    progress.AdvanceProgress(1, StringTable.LookupText142(), "", "");
                     RecreateGrids();
 
-                    frm.AdvanceProgress(2, StringTable.LookupText143(), "", "");
+                    progress.AdvanceProgress(2, StringTable.LookupText143(), "", "");
                     UpdateLevels();
 
-                    frm.AdvanceProgress(3, StringTable.LookupText144(), "", "");
+                    progress.AdvanceProgress(3, StringTable.LookupText144(), "", "");
                     ImportTypes();
 
-                    frm.AdvanceProgress(4, StringTable.LookupText145(), "", "");
+                    progress.AdvanceProgress(4, StringTable.LookupText145(), "", "");
                     ApplyMembers();
 
                     FoundationBuilder.InitializeProjectParameters();
 
-                    frm.Close();
+                    progress.Close();
                 }
             }
             catch (Exception ex)
@@ -1751,18 +1751,18 @@ namespace App.Conversion
 
                 MessageBox.Show(StringTable.LookupText146() + ex.Message, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
-                ret5 = false;
+                succeeded = false;
             }
 
-            tg7.Assimilate();
+            transactionGroup.Assimilate();
 
-            if (ret5)
+            if (succeeded)
             {
-                DateTime dt = DateTime.Now;
+                DateTime finished = DateTime.Now;
 
-                TimeSpan dt_procend = dt.Subtract(s1);
+                TimeSpan elapsed = finished.Subtract(started);
 
-                LogBuilder.AddEntry(EnumLogType.変換時間, $"{StringTable.LookupText147()}{dt_procend.Hours}{StringTable.LookupText148()}{dt_procend.Minutes}{StringTable.LookupText149()}{dt_procend.Seconds}{StringTable.LookupText150()}", "", "");
+                LogBuilder.AddEntry(EnumLogType.変換時間, $"{StringTable.LookupText147()}{elapsed.Hours}{StringTable.LookupText148()}{elapsed.Minutes}{StringTable.LookupText149()}{elapsed.Seconds}{StringTable.LookupText150()}", "", "");
 
                 using (FrmLog frmLog = new FrmLog(AppState.CurrentTransType == EnumTransType.差分変換 ? EnumLog.差分インポート_部材変換後 : EnumLog.差分インポート_部材変換後_梓, AppState.CurrentTransType))
                 {
@@ -1770,7 +1770,7 @@ namespace App.Conversion
                 }
             }
 
-            return ret5;
+            return succeeded;
         }
 
         #region 部材作成
@@ -1804,115 +1804,115 @@ namespace App.Conversion
         /// </summary>
         private static bool ImportTypes()
         {
-            var txn1 = new Transaction(RevitModelHelper.Document, StringTable.LookupText138());
+            var transaction = new Transaction(RevitModelHelper.Document, StringTable.LookupText138());
 
-            var ret21 = true;
+            var succeeded = true;
 
-            txn1.Start();
+            transaction.Start();
 
             try
             {
-                foreach (var moApMotLibrary in MemberRegistry.Records)
+                foreach (var record in MemberRegistry.Records)
                 {
-                    foreach (var mokuKat in moApMotLibrary.ExtraInfo.Families)
+                    foreach (var parameterSet in record.ExtraInfo.Families)
                     {
                         try
                         {
-                            var obie = mokuKat.Family;
+                            var familyKind = parameterSet.Family;
 
-                            var aKen = MappingTable.MappingsByFamily[(obie, obie.GetMappintBuzai(moApMotLibrary.ExtraInfo.BuzaiType.IsBeam()))];
+                            var mapping = MappingTable.MappingsByFamily[(familyKind, familyKind.GetMappintBuzai(record.ExtraInfo.BuzaiType.IsBeam()))];
 
-                            string spu = moApMotLibrary.ExtraInfo.Code;
+                            string code = record.ExtraInfo.Code;
 
-                            Element hus = null;
+                            Element type = null;
 
-                            if (moApMotLibrary.BuzaiType == EnumBuzaiType.柱 || moApMotLibrary.BuzaiType == EnumBuzaiType.梁 || moApMotLibrary.BuzaiType == EnumBuzaiType.小梁 || moApMotLibrary.BuzaiType == EnumBuzaiType.ブレース || moApMotLibrary.BuzaiType == EnumBuzaiType.基礎)
+                            if (record.BuzaiType == EnumBuzaiType.柱 || record.BuzaiType == EnumBuzaiType.梁 || record.BuzaiType == EnumBuzaiType.小梁 || record.BuzaiType == EnumBuzaiType.ブレース || record.BuzaiType == EnumBuzaiType.基礎)
                             {
-                                var family1 = RevitModelHelper.FindFamilyByName(aKen.FamilyName);
+                                var family = RevitModelHelper.FindFamilyByName(mapping.FamilyName);
 
-                                hus = RevitModelHelper.FindFamilySymbolByName(family1, moApMotLibrary.ExtraInfo.Code);
+                                type = RevitModelHelper.FindFamilySymbolByName(family, record.ExtraInfo.Code);
 
-                                if (hus == null)
+                                if (type == null)
                                 {
                                     // A missing symbol is made by duplicating the family's first
                                     // symbol under the new code.
-                                    hus = RevitModelHelper.DuplicateFirstFamilySymbol(family1, moApMotLibrary.ExtraInfo.Code);
+                                    type = RevitModelHelper.DuplicateFirstFamilySymbol(family, record.ExtraInfo.Code);
                                 }
                             }
-                            else if (moApMotLibrary.BuzaiType == EnumBuzaiType.壁)
+                            else if (record.BuzaiType == EnumBuzaiType.壁)
                             {
-                                if (moApMotLibrary.State == DiffCommon.EnumState.追加)
+                                if (record.State == DiffCommon.EnumState.追加)
                                 {
-                                    hus = RevitModelHelper.DuplicateDefaultWallType(spu);
+                                    type = RevitModelHelper.DuplicateDefaultWallType(code);
                                 }
-                                else if (moApMotLibrary.State == DiffCommon.EnumState.変更)
+                                else if (record.State == DiffCommon.EnumState.変更)
                                 {
-                                    hus = RevitModelHelper.FindWallTypeByName(spu);
+                                    type = RevitModelHelper.FindWallTypeByName(code);
                                 }
                             }
-                            else if (moApMotLibrary.BuzaiType == EnumBuzaiType.スラブ)
+                            else if (record.BuzaiType == EnumBuzaiType.スラブ)
                             {
-                                if (moApMotLibrary.State == DiffCommon.EnumState.追加)
+                                if (record.State == DiffCommon.EnumState.追加)
                                 {
-                                    hus = RevitModelHelper.DuplicateDefaultFloorType(spu);
+                                    type = RevitModelHelper.DuplicateDefaultFloorType(code);
                                 }
-                                else if (moApMotLibrary.State == DiffCommon.EnumState.変更)
+                                else if (record.State == DiffCommon.EnumState.変更)
                                 {
-                                    hus = RevitModelHelper.FindFloorTypeByName(spu);
+                                    type = RevitModelHelper.FindFloorTypeByName(code);
                                 }
                             }
 
-                            var params1 = mokuKat.Parameters;
+                            var parameters = parameterSet.Parameters;
 
                             //新規
-                            if (moApMotLibrary.State == DiffCommon.EnumState.追加)
+                            if (record.State == DiffCommon.EnumState.追加)
                             {
-                                foreach (var movieKa in params1)
+                                foreach (var parameter in parameters)
                                 {
-                                    movieKa.ApplyToElement(hus);
+                                    parameter.ApplyToElement(type);
                                 }
                             }
                             //変更
-                            else if (moApMotLibrary.State == DiffCommon.EnumState.変更)
+                            else if (record.State == DiffCommon.EnumState.変更)
                             {
                                 // Steps 0, 1 and 2 map the three flags onto type, instance and
                                 // common parameters. Only the flagged groups are written.
                                 for (int i = 0; i <= 2; i++)
                                 {
-                                    bool eq;
+                                    bool apply;
 
                                     switch (i)
                                     {
                                         case 0:
-                                            eq = moApMotLibrary.IsFlagged;
+                                            apply = record.IsFlagged;
                                             break;
                                         case 1:
-                                            eq = moApMotLibrary.IsFixed;
+                                            apply = record.IsFixed;
                                             break;
                                         default:
-                                            eq = moApMotLibrary.IsLinked;
+                                            apply = record.IsLinked;
                                             break;
                                     }
 
-                                    if (eq)
+                                    if (apply)
                                     {
-                                        var hayai = i == 0 ? EnumParamType.byType : i == 1 ? EnumParamType.byInstance : EnumParamType.Common;
+                                        var paramType = i == 0 ? EnumParamType.byType : i == 1 ? EnumParamType.byInstance : EnumParamType.Common;
 
-                                        foreach (var boo in params1.Where(k => k.ParamType == hayai).ToList())
+                                        foreach (var parameter in parameters.Where(k => k.ParamType == paramType).ToList())
                                         {
-                                            boo.ApplyToElement(hus);
+                                            parameter.ApplyToElement(type);
                                         }
                                     }
                                 }
                             }
 
-                            if (moApMotLibrary.BuzaiType == EnumBuzaiType.壁)
+                            if (record.BuzaiType == EnumBuzaiType.壁)
                             {
-                                FoundationBuilder.SetWallLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsFlagged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
+                                FoundationBuilder.SetWallLayer(type, record.Parameters, record.IsFlagged, record.IsFixed || record.State == DiffCommon.EnumState.追加);
                             }
-                            else if (moApMotLibrary.BuzaiType == EnumBuzaiType.スラブ)
+                            else if (record.BuzaiType == EnumBuzaiType.スラブ)
                             {
-                                FoundationBuilder.SetSlabLayer(hus, moApMotLibrary.Parameters, moApMotLibrary.IsFlagged, moApMotLibrary.IsFixed || moApMotLibrary.State == DiffCommon.EnumState.追加);
+                                FoundationBuilder.SetSlabLayer(type, record.Parameters, record.IsFlagged, record.IsFixed || record.State == DiffCommon.EnumState.追加);
                             }
                         }
                         catch (Exception ex)
@@ -1922,37 +1922,37 @@ namespace App.Conversion
                     }
                 }
 
-                txn1.Commit();
+                transaction.Commit();
             }
             catch (Exception ex)
             {
-                ret21 = false;
+                succeeded = false;
 
                 ConfigFormHandler.ShowErrorMessage(StringTable.LookupText139(), ex);
-                txn1.RollBack();
+                transaction.RollBack();
             }
 
-            return ret21;
+            return succeeded;
         }
 
         private static bool ApplyMembers()
         {
-            var tg = new Transaction(RevitModelHelper.Document, StringTable.LookupText136());
+            var transaction = new Transaction(RevitModelHelper.Document, StringTable.LookupText136());
 
-            var ret1 = true;
+            var succeeded = true;
 
-            tg.Start();
+            transaction.Start();
             try
             {
                 FoundationBuilder.ResolveCoverType();
 
                 // Joins are disallowed at column ends before any existing column is changed or
                 // deleted.
-                foreach (var paritl in MemberRegistry.Changes.Where(k => k.BuzaiType == EnumBuzaiType.柱 && !(k.State == DiffCommon.EnumState.追加)))
+                foreach (var change in MemberRegistry.Changes.Where(k => k.BuzaiType == EnumBuzaiType.柱 && !(k.State == DiffCommon.EnumState.追加)))
                 {
-                    foreach (var sibat in paritl.Elements)
+                    foreach (var element in change.Elements)
                     {
-                        RevitModelHelper.DisallowJoinsAtEnds((FamilyInstance)sibat);
+                        RevitModelHelper.DisallowJoinsAtEnds((FamilyInstance)element);
                     }
                 }
 
@@ -1971,36 +1971,36 @@ namespace App.Conversion
                     }
                 }
 
-                foreach (var mufuS in MemberRegistry.Changes.Select((k, i) => (k, i)))
+                foreach (var entry in MemberRegistry.Changes.Select((k, i) => (k, i)))
                 {
-                    var sirAeTypeB = mufuS.k;
+                    var change = entry.k;
 
-                    if (sirAeTypeB.State == DiffCommon.EnumState.変更)
+                    if (change.State == DiffCommon.EnumState.変更)
                     {
                         // A failing update leaves that member as it is and moves on to the next
                         // one.
                         try
                         {
-                            switch (sirAeTypeB.BuzaiType)
+                            switch (change.BuzaiType)
                             {
                                 case EnumBuzaiType.柱:
-                                    FoundationBuilder.SyncFrameMembers(sirAeTypeB);
+                                    FoundationBuilder.SyncFrameMembers(change);
                                     break;
                                 case EnumBuzaiType.梁:
                                 case EnumBuzaiType.小梁:
-                                    FoundationBuilder.PlaceSecondaryBeams(sirAeTypeB);
+                                    FoundationBuilder.PlaceSecondaryBeams(change);
                                     break;
                                 case EnumBuzaiType.ブレース:
-                                    FoundationBuilder.UpdateFamilyInstance(sirAeTypeB);
+                                    FoundationBuilder.UpdateFamilyInstance(change);
                                     break;
                                 case EnumBuzaiType.壁:
-                                    FoundationBuilder.ApplyWallData(sirAeTypeB);
+                                    FoundationBuilder.ApplyWallData(change);
                                     break;
                                 case EnumBuzaiType.スラブ:
-                                    FoundationBuilder.ApplyFloorRequest(sirAeTypeB);
+                                    FoundationBuilder.ApplyFloorRequest(change);
                                     break;
                                 case EnumBuzaiType.基礎:
-                                    FoundationBuilder.UpdatePileGroup(sirAeTypeB);
+                                    FoundationBuilder.UpdatePileGroup(change);
                                     break;
                             }
                         }
@@ -2012,43 +2012,43 @@ namespace App.Conversion
 
                 // Deletions run last, after every placement and update, and only for those the
                 // user confirmed.
-                foreach (var mufuS in MemberRegistry.Changes.Where(k => k.State == DiffCommon.EnumState.削除 && k.IsDeleted))
+                foreach (var change in MemberRegistry.Changes.Where(k => k.State == DiffCommon.EnumState.削除 && k.IsDeleted))
                 {
-                    switch (mufuS.BuzaiType)
+                    switch (change.BuzaiType)
                     {
                         case EnumBuzaiType.柱:
                         case EnumBuzaiType.梁:
                         case EnumBuzaiType.小梁:
                         case EnumBuzaiType.ブレース:
-                            foreach (var b in mufuS.Elements)
+                            foreach (var element in change.Elements)
                             {
-                                RevitModelHelper.DeleteWithAnalytical(b);
+                                RevitModelHelper.DeleteWithAnalytical(element);
                             }
                             break;
                         case EnumBuzaiType.壁:
                         case EnumBuzaiType.スラブ:
                             // Walls and slabs hold a single element. A foundation deletes only its
                             // first element.
-                            RevitModelHelper.DeleteWithAnalyticalPanel(mufuS.Elements[0]);
+                            RevitModelHelper.DeleteWithAnalyticalPanel(change.Elements[0]);
                             break;
                         case EnumBuzaiType.基礎:
-                            RevitModelHelper.Document.Delete(mufuS.Elements[0].Id);
+                            RevitModelHelper.Document.Delete(change.Elements[0].Id);
                             break;
                     }
                 }
 
-                tg.Commit();
+                transaction.Commit();
             }
             catch (Exception ex)
             {
-                ret1 = false;
+                succeeded = false;
 
                 ConfigFormHandler.ShowErrorMessage(StringTable.LookupText137(), ex);
 
-                tg.RollBack();
+                transaction.RollBack();
             }
 
-            return ret1;
+            return succeeded;
         }
 
         /// <summary>
@@ -2058,21 +2058,21 @@ namespace App.Conversion
         /// </summary>
         internal static void WriteMember(MemberRegistry.MemberChange kssiko, EnumKind yougoso = EnumKind.no)
         {
-            var guidTb = (string)(kssiko.Params.Find(p => p.Name == StringTable.TextTheta())?.ValueOutput ?? "");
+            var guid = (string)(kssiko.Params.Find(p => p.Name == StringTable.TextTheta())?.ValueOutput ?? "");
 
-            if (guidTb == "")
+            if (guid == "")
             {
                 return;
             }
 
-            var clmTbs = FrameBuilder.Members.Where(m => m.Guid == guidTb).ToList();
-            var clmSB = clmTbs[0];
+            var members = FrameBuilder.Members.Where(m => m.Guid == guid).ToList();
+            var member = members[0];
 
             if (kssiko.BuzaiType == EnumBuzaiType.柱 || kssiko.BuzaiType == EnumBuzaiType.梁 || kssiko.BuzaiType == EnumBuzaiType.小梁)
             {
-                clmSB = clmTbs.Find(m => m.Kind == yougoso);
+                member = members.Find(m => m.Kind == yougoso);
 
-                if (clmSB == null)
+                if (member == null)
                 {
                     return;
                 }
@@ -2082,14 +2082,14 @@ namespace App.Conversion
             {
                 case EnumBuzaiType.柱:
                     {
-                        CCCSTAxStructure sta = clmSB.MemberType == EnumBuzai.柱 ? GarroLor.JobData.CCCSTA[clmSB.TypeIndex] : clmSB.MemberType == EnumBuzai.間柱 ? GarroLor.JobData.PPPSTA[clmSB.TypeIndex] : GarroLor.JobData.FCCSTA[clmSB.TypeIndex];
+                        CCCSTAxStructure column = member.MemberType == EnumBuzai.柱 ? GarroLor.JobData.CCCSTA[member.TypeIndex] : member.MemberType == EnumBuzai.間柱 ? GarroLor.JobData.PPPSTA[member.TypeIndex] : GarroLor.JobData.FCCSTA[member.TypeIndex];
 
-                        bool isStud = clmSB.MemberType == EnumBuzai.間柱;
-                        bool isFoundationColumn = clmSB.MemberType == EnumBuzai.基礎柱;
+                        bool isStud = member.MemberType == EnumBuzai.間柱;
+                        bool isFoundationColumn = member.MemberType == EnumBuzai.基礎柱;
 
-                        if (clmSB.Kind == EnumKind.RC)
+                        if (member.Kind == EnumKind.RC)
                         {
-                            var szTypeUpDown = (double)clmSB.Constraints.Find(p => p.paramNameText == StringTable.TextKaC())?.Values[0];
+                            var angle = (double)member.Constraints.Find(p => p.paramNameText == StringTable.TextKaC())?.Values[0];
 
                             // Studs and foundation columns use a default cover of 40 on every
                             // side. Ordinary columns take cover from their section.
@@ -2097,25 +2097,25 @@ namespace App.Conversion
 
                             if (!isStud && !isFoundationColumn)
                             {
-                                var hai = GarroLor.JobData.CChai[clmSB.SectionIndex];
+                                var section = GarroLor.JobData.CChai[member.SectionIndex];
 
-                                cover = (hai.Kbr.U, hai.Kbr.D, hai.Kbr.R, hai.Kbr.L, hai.Kbr.M);
+                                cover = (section.Kbr.U, section.Kbr.D, section.Kbr.R, section.Kbr.L, section.Kbr.M);
                             }
 
-                            FoundationBuilder.PlaceRcColumn(clmSB.Ends[0], clmSB.Ends[1], szTypeUpDown, guidTb, cover, sta, out _, isStud, isFoundationColumn);
+                            FoundationBuilder.PlaceRcColumn(member.Ends[0], member.Ends[1], angle, guid, cover, column, out _, isStud, isFoundationColumn);
 
                             return;
                         }
 
-                        if (clmSB.Kind == EnumKind.S)
+                        if (member.Kind == EnumKind.S)
                         {
-                            double angle = isStud ? JobLoader.GetAnglePattern(sta, GarroLor.SetDataClass.SetCCChai(GarroLor.JobData.PPhai[clmSB.SectionIndex]), false) : JobLoader.GetAnglePattern(sta, GarroLor.JobData.CChai[clmSB.SectionIndex], false);
+                            double angle = isStud ? JobLoader.GetAnglePattern(column, GarroLor.SetDataClass.SetCCChai(GarroLor.JobData.PPhai[member.SectionIndex]), false) : JobLoader.GetAnglePattern(column, GarroLor.JobData.CChai[member.SectionIndex], false);
 
-                            bool hasJoint = !isStud && GarroLor.JobData.CChai[clmSB.SectionIndex].Joint.Flag == 1;
+                            bool hasJoint = !isStud && GarroLor.JobData.CChai[member.SectionIndex].Joint.Flag == 1;
 
-                            double jointPos = isStud ? 0 : GarroLor.JobData.CChai[clmSB.SectionIndex].Joint.Pos;
+                            double jointPos = isStud ? 0 : GarroLor.JobData.CChai[member.SectionIndex].Joint.Pos;
 
-                            FoundationBuilder.PlaceSteelColumn(clmSB.Ends[0], clmSB.Ends[1], angle, guidTb, hasJoint, jointPos, sta, isStud, false);
+                            FoundationBuilder.PlaceSteelColumn(member.Ends[0], member.Ends[1], angle, guid, hasJoint, jointPos, column, isStud, false);
 
                             return;
                         }
@@ -2128,86 +2128,86 @@ namespace App.Conversion
                     {
                         bool beam = kssiko.BuzaiType == EnumBuzaiType.小梁;
 
-                        GGGSTAxStructure kubun = clmSB.MemberType == EnumBuzai.基礎大梁 ? GarroLor.JobData.FGGSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.大梁 ? GarroLor.JobData.GGGSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.片持基礎大梁 ? GarroLor.JobData.CFGSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.片持大梁 ? GarroLor.JobData.CGGSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.基礎小梁 ? GarroLor.JobData.FBBSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.小梁 ? GarroLor.JobData.BBBSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.片持基礎小梁 ? GarroLor.JobData.CFBSTA[clmSB.TypeIndex] : (clmSB.MemberType == EnumBuzai.片持小梁 ? GarroLor.JobData.CBBSTA[clmSB.TypeIndex] : null)))))));
+                        GGGSTAxStructure girder = member.MemberType == EnumBuzai.基礎大梁 ? GarroLor.JobData.FGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.大梁 ? GarroLor.JobData.GGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持基礎大梁 ? GarroLor.JobData.CFGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持大梁 ? GarroLor.JobData.CGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.基礎小梁 ? GarroLor.JobData.FBBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.小梁 ? GarroLor.JobData.BBBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持基礎小梁 ? GarroLor.JobData.CFBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持小梁 ? GarroLor.JobData.CBBSTA[member.TypeIndex] : null)))))));
 
-                        var shozXK = (clmSB.MemberType == EnumBuzai.基礎大梁 || clmSB.MemberType == EnumBuzai.片持基礎大梁 || clmSB.MemberType == EnumBuzai.基礎小梁 || clmSB.MemberType == EnumBuzai.片持基礎小梁);
+                        var isFoundation = (member.MemberType == EnumBuzai.基礎大梁 || member.MemberType == EnumBuzai.片持基礎大梁 || member.MemberType == EnumBuzai.基礎小梁 || member.MemberType == EnumBuzai.片持基礎小梁);
 
-                        FoundationBuilder.ResolveFamilyPair(kubun, null, out EnumFamily rcFamily, out EnumFamily steelFamily, out EnumOCI oci1);
+                        FoundationBuilder.ResolveFamilyPair(girder, null, out EnumFamily rcFamily, out EnumFamily steelFamily, out EnumOCI oci);
 
-                        if (clmSB.Kind == EnumKind.RC)
+                        if (member.Kind == EnumKind.RC)
                         {
-                            var uiita = (double)clmSB.Constraints.Find(p => p.paramNameText == StringTable.TextKaC())?.Values[0];
+                            var angle = (double)member.Constraints.Find(p => p.paramNameText == StringTable.TextKaC())?.Values[0];
 
-                            var tnatk2 = 0.0;
-                            var tnatu = 0.0;
-                            var taktm = (40.0, 40.0, 40.0, 40.0);
+                            var haunchStart = 0.0;
+                            var haunchEnd = 0.0;
+                            var covers = (40.0, 40.0, 40.0, 40.0);
 
-                            var agmAuxzaiku = 0.0;
-                            var kobetLu2 = 0.0;
+                            var rotation = 0.0;
+                            var offset = 0.0;
 
                             if (!beam)
                             {
-                                var xiGM = GarroLor.JobData.GGhai[clmSB.SectionIndex];
+                                var hai = GarroLor.JobData.GGhai[member.SectionIndex];
 
-                                taktm = (xiGM.Kbr.U, xiGM.Kbr.D, xiGM.Kbr.R, xiGM.Kbr.L);
+                                covers = (hai.Kbr.U, hai.Kbr.D, hai.Kbr.R, hai.Kbr.L);
 
-                                tnatk2 = xiGM.SUIHEIRC.S;
-                                tnatu = xiGM.SUIHEIRC.E;
+                                haunchStart = hai.SUIHEIRC.S;
+                                haunchEnd = hai.SUIHEIRC.E;
 
-                                FoundationBuilder.ResolveFamilyPair(kubun, xiGM, out rcFamily, out steelFamily, out oci1);
+                                FoundationBuilder.ResolveFamilyPair(girder, hai, out rcFamily, out steelFamily, out oci);
                             }
                             else
                             {
-                                agmAuxzaiku = GarroLor.JobData.KOBAhai[clmSB.SectionIndex].Angle;
-                                kobetLu2 = kubun.CDD;
+                                rotation = GarroLor.JobData.KOBAhai[member.SectionIndex].Angle;
+                                offset = girder.CDD;
                             }
 
-                            FoundationBuilder.PlaceRcBeam(clmSB.Ends[0], clmSB.Ends[1], clmSB.MemberType, guidTb, tnatk2, tnatu, taktm, kubun, rcFamily, oci1, beam, shozXK, agmAuxzaiku, kobetLu2);
+                            FoundationBuilder.PlaceRcBeam(member.Ends[0], member.Ends[1], member.MemberType, guid, haunchStart, haunchEnd, covers, girder, rcFamily, oci, beam, isFoundation, rotation, offset);
 
                             return;
                         }
 
-                        if (clmSB.Kind == EnumKind.S)
+                        if (member.Kind == EnumKind.S)
                         {
-                            var sir6 = 0.0;
-                            var sirTu = 0.0;
-                            var taToGM = 0.0;
+                            var haunchStart = 0.0;
+                            var haunchEnd = 0.0;
+                            var length = 0.0;
 
                             int sigStart;
                             int sigEnd;
 
-                            (int, double, int, double) sirasi4 = (0, 0.0, 0, 0.0);
+                            (int, double, int, double) joints = (0, 0.0, 0, 0.0);
 
-                            var U22City = 0.0;
-                            var U22City2 = 0.0;
+                            var rotation = 0.0;
+                            var offset = 0.0;
 
                             if (!beam)
                             {
-                                var xhaj = GarroLor.JobData.GGhai[clmSB.SectionIndex];
+                                var hai = GarroLor.JobData.GGhai[member.SectionIndex];
 
-                                sir6 = xhaj.SUIHEIRC.S;
-                                sirTu = xhaj.SUIHEIRC.E;
+                                haunchStart = hai.SUIHEIRC.S;
+                                haunchEnd = hai.SUIHEIRC.E;
 
-                                FoundationBuilder.ResolveFamilyPair(kubun, xhaj, out rcFamily, out steelFamily, out oci1);
+                                FoundationBuilder.ResolveFamilyPair(girder, hai, out rcFamily, out steelFamily, out oci);
 
-                                taToGM = xhaj.DeLengS;
-                                sigStart = xhaj.Sigu.S;
-                                sigEnd = xhaj.Sigu.E;
+                                length = hai.DeLengS;
+                                sigStart = hai.Sigu.S;
+                                sigEnd = hai.Sigu.E;
 
-                                sirasi4 = (xhaj.Joint.SF, xhaj.Joint.SL, xhaj.Joint.EF, xhaj.Joint.EL);
+                                joints = (hai.Joint.SF, hai.Joint.SL, hai.Joint.EF, hai.Joint.EL);
                             }
                             else
                             {
-                                var kuog = GarroLor.JobData.KOBAhai[clmSB.SectionIndex];
+                                var hai = GarroLor.JobData.KOBAhai[member.SectionIndex];
 
-                                sigStart = kuog.Sigu.S;
-                                sigEnd = kuog.Sigu.E;
-                                U22City = kuog.Angle;
+                                sigStart = hai.Sigu.S;
+                                sigEnd = hai.Sigu.E;
+                                rotation = hai.Angle;
 
-                                U22City2 = kubun.CShape.BB;
+                                offset = girder.CShape.BB;
                             }
 
-                            FoundationBuilder.PlaceSteelBeam(clmSB.Ends[0], clmSB.Ends[1], clmSB.MemberType, guidTb, sir6, sirTu, taToGM, sigStart, sigEnd, sirasi4, kubun, steelFamily, oci1, beam, shozXK, U22City, U22City2);
+                            FoundationBuilder.PlaceSteelBeam(member.Ends[0], member.Ends[1], member.MemberType, guid, haunchStart, haunchEnd, length, sigStart, sigEnd, joints, girder, steelFamily, oci, beam, isFoundation, rotation, offset);
 
                             return;
                         }
@@ -2216,21 +2216,21 @@ namespace App.Conversion
                     }
 
                 case EnumBuzaiType.ブレース:
-                    FoundationBuilder.PlaceBrace(clmSB);
+                    FoundationBuilder.PlaceBrace(member);
                     return;
 
                 case EnumBuzaiType.壁:
-                    var tono = clmSB.MemberType == EnumBuzai.壁 ? GarroLor.JobData.WWhai[clmSB.SectionIndex].Open.Remove0().Select(k => k.GUID).ToList() : GarroLor.JobData.XWhai[clmSB.SectionIndex].Open.Remove0().Select(k => k.GUID).ToList();
+                    var openingGuids = member.MemberType == EnumBuzai.壁 ? GarroLor.JobData.WWhai[member.SectionIndex].Open.Remove0().Select(k => k.GUID).ToList() : GarroLor.JobData.XWhai[member.SectionIndex].Open.Remove0().Select(k => k.GUID).ToList();
 
-                    FoundationBuilder.BuildWall(clmSB.Ends, clmSB.Mark, tono, clmSB.Guid);
+                    FoundationBuilder.BuildWall(member.Ends, member.Mark, openingGuids, member.Guid);
                     return;
 
                 case EnumBuzaiType.スラブ:
-                    FoundationBuilder.CreateFloor(clmSB);
+                    FoundationBuilder.CreateFloor(member);
                     return;
 
                 case EnumBuzaiType.基礎:
-                    FoundationBuilder.CreatePileGroup(clmSB, null);
+                    FoundationBuilder.CreatePileGroup(member, null);
                     break;
 
                 default:
