@@ -1386,26 +1386,26 @@ namespace App.Conversion
 
             foreach (var guid in SbStart.Select(k => k.Mark).Distinct().ToList())
             {
-                var records = SbStart.Where(k => k.Mark == guid).ToList();
+                var sameMark = SbStart.Where(k => k.Mark == guid).ToList();
 
-                if (records.Count == 1)
+                if (sameMark.Count == 1)
                 {
-                    AddSingle(records[0]);
+                    AddSingle(sameMark[0]);
                 }
-                else if (records.Count == 2)
+                else if (sameMark.Count == 2)
                 {
-                    if (records[0].Role == EnumKind.RC && records[1].Role == EnumKind.S)
+                    if (sameMark[0].Role == EnumKind.RC && sameMark[1].Role == EnumKind.S)
                     {
-                        groups.Add(new RevitModelHelper.MemberRecord[] { records[0], records[1] });
+                        groups.Add(new RevitModelHelper.MemberRecord[] { sameMark[0], sameMark[1] });
                     }
-                    else if (records[0].Role == EnumKind.S && records[1].Role == EnumKind.RC)
+                    else if (sameMark[0].Role == EnumKind.S && sameMark[1].Role == EnumKind.RC)
                     {
-                        groups.Add(new RevitModelHelper.MemberRecord[] { records[1], records[0] });
+                        groups.Add(new RevitModelHelper.MemberRecord[] { sameMark[1], sameMark[0] });
                     }
                     else
                     {
-                        AddSingle(records[0]);
-                        AddSingle(records[1]);
+                        AddSingle(sameMark[0]);
+                        AddSingle(sameMark[1]);
                     }
                 }
                 else
@@ -1414,8 +1414,8 @@ namespace App.Conversion
                     // the first unused steel element whose two end points both lie within the RC
                     // half-width, matched in either direction. Each steel element is used at most
                     // once. Unmatched elements become single groups.
-                    var rcs = records.Where(k => k.Role == EnumKind.RC).ToList();
-                    var steels = records.Where(k => k.Role == EnumKind.S).ToList();
+                    var rcs = sameMark.Where(k => k.Role == EnumKind.RC).ToList();
+                    var steels = sameMark.Where(k => k.Role == EnumKind.S).ToList();
 
                     foreach (var rc in rcs)
                     {
@@ -1559,9 +1559,9 @@ namespace App.Conversion
 
             foreach (var guid in kiso.Select(k => k.Mark).Distinct().ToList())
             {
-                var records = kiso.Where(k => k.Mark == guid).ToList();
-                var foundations = records.Where(k => k.Role == EnumKind.基礎).ToList();
-                var piles = records.Where(k => k.Role == EnumKind.杭).ToList();
+                var sameMark = kiso.Where(k => k.Mark == guid).ToList();
+                var foundations = sameMark.Where(k => k.Role == EnumKind.基礎).ToList();
+                var piles = sameMark.Where(k => k.Role == EnumKind.杭).ToList();
 
                 if (foundations.Count == 1)
                 {
