@@ -540,11 +540,11 @@ namespace App.Conversion
 
         #region 情報設定
 
-        internal static bool LoadFrameGroups(bool th = false)
+        internal static bool LoadFrameGroups(bool logMissing = false)
         {
             CurrentGroups = new MemberGroups();
 
-            var records = RevitModelHelper.CollectStructuralMembers(th);
+            var records = RevitModelHelper.CollectStructuralMembers(logMissing);
 
             var columns = records.Where(k => k.MemberType == EnumBuzaiType.柱).ToList();
             var girders = records.Where(k => k.MemberType == EnumBuzaiType.梁).ToList();
@@ -598,23 +598,23 @@ namespace App.Conversion
         /// Returns the index of the existing record nearest to the job member's center. On a tie
         /// the first index wins, and a single record returns 0 without measuring.
         /// </summary>
-        private static int FindNearestIndex(List<RevitModelHelper.MemberRecord> bon, FrameBuilder.FrameMember clmSB)
+        private static int FindNearestIndex(List<RevitModelHelper.MemberRecord> records, FrameBuilder.FrameMember member)
         {
-            if (bon.Count == 1)
+            if (records.Count == 1)
             {
                 return 0;
             }
 
-            var distList = bon.Select(k => k.Centroid.DistanceTo(clmSB.CenterPoint)).ToList();
+            var distList = records.Select(k => k.Centroid.DistanceTo(member.CenterPoint)).ToList();
 
             return distList.FindIndex(l => l == distList.Min());
         }
 
-        private static List<FoundationBuilder.ParamEntry> ConcatParams(List<FoundationBuilder.ParamEntry>[] keTbs)
+        private static List<FoundationBuilder.ParamEntry> ConcatParams(List<FoundationBuilder.ParamEntry>[] lists)
         {
             var ret = new List<FoundationBuilder.ParamEntry>();
 
-            foreach (var list in keTbs)
+            foreach (var list in lists)
             {
                 ret = ret.Concat(list).ToList();
             }
@@ -622,9 +622,9 @@ namespace App.Conversion
             return ret;
         }
 
-        private static string JoinNames(RevitModelHelper.MemberRecord[] kiso)
+        private static string JoinNames(RevitModelHelper.MemberRecord[] records)
         {
-            var names = kiso.Select(k => k.Name).Distinct().ToList();
+            var names = records.Select(k => k.Name).Distinct().ToList();
 
             if (names.Count == 1)
             {
@@ -864,7 +864,7 @@ namespace App.Conversion
         /// Carries the user's manual offset on an existing element over to the new geometry, so a
         /// sync does not snap the element back onto the grid.
         /// </summary>
-        private static void ApplyOffset(ref List<FoundationBuilder.ParamEntry> configParams, List<FoundationBuilder.ParamEntry> sguiBaskParams, EnumBuzaiType sentype5, int index)
+        private static void ApplyOffset(ref List<FoundationBuilder.ParamEntry> configParams, List<FoundationBuilder.ParamEntry> existingParams, EnumBuzaiType buzaiType, int index)
         {
             if (!AppState.Settings.Changes.IncludeSmz)
             {
@@ -874,11 +874,11 @@ namespace App.Conversion
             // For columns, the offset is the planar distance from the existing base point to the
             // existing top position. An offset within 10 counts as none. The new end points and
             // tops are shifted by that offset, and the tops keep their own heights.
-            if (sentype5 == EnumBuzaiType.柱)
+            if (buzaiType == EnumBuzaiType.柱)
             {
-                var basePoints = (List<XYZ>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
+                var basePoints = (List<XYZ>)existingParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
 
-                var offset = GeometryFuncs.GeometryUtils.ToVector3D(((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextUpsilon()).Values[0]).Select(k => k.ToXYZ()).ToList().ToXY()[0] - basePoints[0]);
+                var offset = GeometryFuncs.GeometryUtils.ToVector3D(((List<Vector3D>)existingParams.Find(k => k.paramNameText == StringTable.TextUpsilon()).Values[0]).Select(k => k.ToXYZ()).ToList().ToXY()[0] - basePoints[0]);
 
                 if (offset.IsNear(new Vector3D(0, 0, 0), 10))
                 {
@@ -911,9 +911,9 @@ namespace App.Conversion
 
             // For linear members, start and end offsets are measured separately after both lines
             // are put in the same direction. Offsets within 1 count as none.
-            var baseLine = (List<XYZ>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
+            var baseLine = (List<XYZ>)existingParams.Find(k => k.paramNameText == StringTable.TextEta()).Values[0];
 
-            var targetLine = ((List<Vector3D>)sguiBaskParams.Find(k => k.paramNameText == StringTable.TextZeta()).Values[0]).Select(k => k.ToXYZ()).ToList();
+            var targetLine = ((List<Vector3D>)existingParams.Find(k => k.paramNameText == StringTable.TextZeta()).Values[0]).Select(k => k.ToXYZ()).ToList();
 
             AlignEndpoints(baseLine, ref targetLine);
 
@@ -963,19 +963,19 @@ namespace App.Conversion
             }
         }
 
-        private static void ComparePanelMembers(EnumBuzaiType kiso)
+        private static void ComparePanelMembers(EnumBuzaiType buzaiType)
         {
-            var jobMembers = kiso == EnumBuzaiType.スラブ ? FrameBuilder.Members.Where(k => k.IsSlab).ToList()
-                : kiso == EnumBuzaiType.ブレース ? FrameBuilder.Members.Where(k => k.IsBrace).ToList()
-                : kiso == EnumBuzaiType.壁 ? FrameBuilder.Members.Where(k => k.IsWall).ToList()
+            var jobMembers = buzaiType == EnumBuzaiType.スラブ ? FrameBuilder.Members.Where(k => k.IsSlab).ToList()
+                : buzaiType == EnumBuzaiType.ブレース ? FrameBuilder.Members.Where(k => k.IsBrace).ToList()
+                : buzaiType == EnumBuzaiType.壁 ? FrameBuilder.Members.Where(k => k.IsWall).ToList()
                 : new List<FrameBuilder.FrameMember>();
 
-            List<RevitModelHelper.MemberRecord> existingMembers = kiso == EnumBuzaiType.スラブ ? CurrentGroups.SlabFrames.Select(k => k).ToList()
-                : kiso == EnumBuzaiType.ブレース ? CurrentGroups.BraceFrames.Select(k => k).ToList()
-                : kiso == EnumBuzaiType.壁 ? CurrentGroups.WallFrames.Select(k => k).ToList()
+            List<RevitModelHelper.MemberRecord> existingMembers = buzaiType == EnumBuzaiType.スラブ ? CurrentGroups.SlabFrames.Select(k => k).ToList()
+                : buzaiType == EnumBuzaiType.ブレース ? CurrentGroups.BraceFrames.Select(k => k).ToList()
+                : buzaiType == EnumBuzaiType.壁 ? CurrentGroups.WallFrames.Select(k => k).ToList()
                 : new List<RevitModelHelper.MemberRecord>();
 
-            var include = kiso == EnumBuzaiType.スラブ ? AppState.Settings.IncludeSlab : kiso == EnumBuzaiType.ブレース ? AppState.Settings.IncludeBrace : kiso == EnumBuzaiType.壁 ? AppState.Settings.IncludeWall : false;
+            var include = buzaiType == EnumBuzaiType.スラブ ? AppState.Settings.IncludeSlab : buzaiType == EnumBuzaiType.ブレース ? AppState.Settings.IncludeBrace : buzaiType == EnumBuzaiType.壁 ? AppState.Settings.IncludeWall : false;
 
             if (!(include && AppState.Settings.Changes.IncludeDetails))
             {
@@ -986,7 +986,7 @@ namespace App.Conversion
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
                         existing.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        kiso,
+                        buzaiType,
                         existing.Mark,
                         names,
                         "",
@@ -1010,7 +1010,7 @@ namespace App.Conversion
 
                 var allowSame = true;
 
-                if (kiso == EnumBuzaiType.ブレース)
+                if (buzaiType == EnumBuzaiType.ブレース)
                 {
                     // A brace allows the same cell only when its parameter equals the lookup text.
                     // A missing parameter compares as an empty string.
@@ -1020,11 +1020,11 @@ namespace App.Conversion
                 //新規追加
                 if (!matches.Any())
                 {
-                    if (AddMemberByType(kiso, jobMember.Ends, allowSame))
+                    if (AddMemberByType(buzaiType, jobMember.Ends, allowSame))
                     {
                         var values = ToParamValues(jobParams, true);
 
-                        AddCreatedMember(memberIndex, kiso, displayName, values, new List<Element> { null });
+                        AddCreatedMember(memberIndex, buzaiType, displayName, values, new List<Element> { null });
                     }
 
                     continue;
@@ -1043,7 +1043,7 @@ namespace App.Conversion
                     ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
                         existing.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        kiso,
+                        buzaiType,
                         existing.Mark,
                         names,
                         jobMember.LevelName,
@@ -1055,19 +1055,19 @@ namespace App.Conversion
                     var existingParams = existing.Parameters;
                     var elements = new List<Element> { existing.Element };
 
-                    if (AddMemberByType(kiso, jobMember.Ends, allowSame))
+                    if (AddMemberByType(buzaiType, jobMember.Ends, allowSame))
                     {
                         if (index == nearestIndex)
                         {
                             var changes = CompareParamsByKey(jobParams, existingParams);
 
-                            AddChangedMember(memberIndex, diffIndex, kiso, displayName, names, changes, elements);
+                            AddChangedMember(memberIndex, diffIndex, buzaiType, displayName, names, changes, elements);
                         }
                         else
                         {
                             var values = ToParamValues(existingParams, false);
 
-                            AddDeletedMember(diffIndex, kiso, displayName, values, elements);
+                            AddDeletedMember(diffIndex, buzaiType, displayName, values, elements);
                         }
                     }
 
@@ -1082,7 +1082,7 @@ namespace App.Conversion
                 ModelViewer.DiffMembers.Add(
                         new ModelViewer.StructMember(
                         leftover.Points.Select(k => GeometryFuncs.GeometryUtils.ToVector3D(k)).ToList(),
-                        kiso,
+                        buzaiType,
                         leftover.Mark,
                         name,
                         "",
@@ -1099,7 +1099,7 @@ namespace App.Conversion
 
                     var values = ToParamValues(leftoverParams, false);
 
-                    AddDeletedMember(diffIndex, kiso, name, values, elements);
+                    AddDeletedMember(diffIndex, buzaiType, name, values, elements);
                 }
             }
         }
@@ -1240,18 +1240,18 @@ namespace App.Conversion
         /// markers at indexes 0 and 5 in a list of 9, the groups are [0..4] and [5..8]. Entries
         /// before the first marker belong to no group. A group without the position entry throws.
         /// </summary>
-        internal static List<(List<FoundationBuilder.ParamEntry>, Vector3D)> SplitPileGroups(List<FoundationBuilder.ParamEntry> khkkuh)
+        internal static List<(List<FoundationBuilder.ParamEntry>, Vector3D)> SplitPileGroups(List<FoundationBuilder.ParamEntry> parameters)
         {
             var ret = new List<(List<FoundationBuilder.ParamEntry>, Vector3D)>();
 
-            var starts = khkkuh.Select((l, i) => (l, i)).Where(l => l.l.paramNameText == StringTable.Fragment4054Len8()).ToList();
+            var starts = parameters.Select((l, i) => (l, i)).Where(l => l.l.paramNameText == StringTable.Fragment4054Len8()).ToList();
 
             for (int i = 0; i < starts.Count; i++)
             {
                 var start = starts[i].i;
-                var end = (i == (starts.Count - 1)) ? khkkuh.Count : starts[i + 1].i;
+                var end = (i == (starts.Count - 1)) ? parameters.Count : starts[i + 1].i;
 
-                List<FoundationBuilder.ParamEntry> group = khkkuh.Skip(start).Take(end - start).ToList();
+                List<FoundationBuilder.ParamEntry> group = parameters.Skip(start).Take(end - start).ToList();
 
                 var position = (Vector3D)group.Find(k => k.paramNameText == StringTable.TextEnUpper()).Values[0];
 
@@ -1268,15 +1268,15 @@ namespace App.Conversion
         /// reported as additions. For example, 3 new against 2 existing gives 2 comparisons plus 1
         /// addition.
         /// </summary>
-        private static List<MemberRegistry.ParamValue> CompareFoundationParams(List<FoundationBuilder.ParamEntry> deste, List<FoundationBuilder.ParamEntry> seki)
+        private static List<MemberRegistry.ParamValue> CompareFoundationParams(List<FoundationBuilder.ParamEntry> jobParams, List<FoundationBuilder.ParamEntry> existingParams)
         {
-            var foundationParams = deste.Where(k => k.Kind == EnumKind.基礎).ToList();
-            var baseFoundationParams = seki.Where(k => k.Kind == EnumKind.基礎).ToList();
+            var foundationParams = jobParams.Where(k => k.Kind == EnumKind.基礎).ToList();
+            var baseFoundationParams = existingParams.Where(k => k.Kind == EnumKind.基礎).ToList();
 
             var ret = CompareParamsByKey(foundationParams, baseFoundationParams);
 
-            var piles = deste.Where(k => k.Kind == EnumKind.杭).ToList();
-            var basePiles = seki.Where(k => k.Kind == EnumKind.杭).ToList();
+            var piles = jobParams.Where(k => k.Kind == EnumKind.杭).ToList();
+            var basePiles = existingParams.Where(k => k.Kind == EnumKind.杭).ToList();
 
             var pileGroups = SplitPileGroups(piles);
             var baseGroups = SplitPileGroups(basePiles);
@@ -1317,16 +1317,16 @@ namespace App.Conversion
         /// first list is not reported at all. A key found only in the second list is reported with
         /// no new value. When both sides have the key, the hidden flag comes from the first list.
         /// </summary>
-        private static List<MemberRegistry.ParamValue> CompareParamsByKey(List<FoundationBuilder.ParamEntry> deste, List<FoundationBuilder.ParamEntry> seki)
+        private static List<MemberRegistry.ParamValue> CompareParamsByKey(List<FoundationBuilder.ParamEntry> jobParams, List<FoundationBuilder.ParamEntry> existingParams)
         {
             var ret = new List<MemberRegistry.ParamValue>();
 
-            var keys = deste.Concat(seki).ToList().Select(k => (Type: k.ParamType, Name: k.paramNameText, Kind: k.Kind)).Distinct().ToList();
+            var keys = jobParams.Concat(existingParams).ToList().Select(k => (Type: k.ParamType, Name: k.paramNameText, Kind: k.Kind)).Distinct().ToList();
 
             foreach (var key in keys)
             {
-                var own = deste.Find(k => k.ParamType == key.Type && k.paramNameText == key.Name && k.Kind == key.Kind);
-                var other = seki.Find(k => k.ParamType == key.Type && k.paramNameText == key.Name && k.Kind == key.Kind);
+                var own = jobParams.Find(k => k.ParamType == key.Type && k.paramNameText == key.Name && k.Kind == key.Kind);
+                var other = existingParams.Find(k => k.ParamType == key.Type && k.paramNameText == key.Name && k.Kind == key.Kind);
 
                 if (own != null && other != null)
                 {
@@ -1345,20 +1345,20 @@ namespace App.Conversion
         /// When the flag is true, only the new value is filled, as for a member to be added. When
         /// it is false, only the current value is filled, as for a member to be deleted.
         /// </summary>
-        private static List<MemberRegistry.ParamValue> ToParamValues(List<FoundationBuilder.ParamEntry> desu, bool seki)
+        private static List<MemberRegistry.ParamValue> ToParamValues(List<FoundationBuilder.ParamEntry> parameters, bool isNew)
         {
             var ret = new List<MemberRegistry.ParamValue>();
 
-            if (seki)
+            if (isNew)
             {
-                foreach (var ss in desu)
+                foreach (var ss in parameters)
                 {
                     ret.Add(new MemberRegistry.ParamValue(ss.paramNameText, null, ss.Entries.First().Item2, ss.ParamType, !ss.IncludeInExport, ss.Kind.ToDiffEnum()));
                 }
             }
             else
             {
-                foreach (var ss in desu)
+                foreach (var ss in parameters)
                 {
                     ret.Add(new MemberRegistry.ParamValue(ss.paramNameText, ss.Values, null, ss.ParamType, !ss.IncludeInExport, ss.Kind.ToDiffEnum()));
                 }
@@ -1375,7 +1375,7 @@ namespace App.Conversion
         /// Groups existing frame elements by mark. A pair of one RC and one S element always
         /// becomes a single group with RC first. Any other pair is split into two single groups.
         /// </summary>
-        private static List<RevitModelHelper.MemberRecord[]> GroupByGuid(List<RevitModelHelper.MemberRecord> SbStart, bool seki = false)
+        private static List<RevitModelHelper.MemberRecord[]> GroupByGuid(List<RevitModelHelper.MemberRecord> records, bool isBeam = false)
         {
             var groups = new List<RevitModelHelper.MemberRecord[]>();
 
@@ -1384,9 +1384,9 @@ namespace App.Conversion
                 groups.Add(new RevitModelHelper.MemberRecord[] { record });
             }
 
-            foreach (var guid in SbStart.Select(k => k.Mark).Distinct().ToList())
+            foreach (var guid in records.Select(k => k.Mark).Distinct().ToList())
             {
-                var sameMark = SbStart.Where(k => k.Mark == guid).ToList();
+                var sameMark = records.Where(k => k.Mark == guid).ToList();
 
                 if (sameMark.Count == 1)
                 {
@@ -1421,7 +1421,7 @@ namespace App.Conversion
                     {
                         // Beam groups use the beam section width. Column groups use the largest
                         // column dimension.
-                        var tolerance = seki ? GetMaxHalfWidth((FamilyInstance)rc.Element) : GetHalfWidth((FamilyInstance)rc.Element);
+                        var tolerance = isBeam ? GetMaxHalfWidth((FamilyInstance)rc.Element) : GetHalfWidth((FamilyInstance)rc.Element);
 
                         var paired = false;
 
@@ -1460,9 +1460,9 @@ namespace App.Conversion
         /// Half of the largest value found among the square-column and round-column size parameters
         /// on the symbol. For example, a 600 by 800 section gives 400.
         /// </summary>
-        internal static double GetHalfWidth(FamilyInstance sethetab)
+        internal static double GetHalfWidth(FamilyInstance instance)
         {
-            var symbol = sethetab.Symbol;
+            var symbol = instance.Symbol;
 
             var length = 0.0;
 
@@ -1483,9 +1483,9 @@ namespace App.Conversion
         /// Only small-beam mappings are searched, because the flag is fixed to false. When several
         /// families share the symbol's family name, the last match wins.
         /// </summary>
-        internal static double GetMaxHalfWidth(FamilyInstance amfiat)
+        internal static double GetMaxHalfWidth(FamilyInstance instance)
         {
-            var symbol = amfiat.Symbol;
+            var symbol = instance.Symbol;
 
             var familyName = symbol.FamilyName;
 
@@ -1536,7 +1536,7 @@ namespace App.Conversion
         /// foundations share a mark, each pile goes to the nearest foundation by first point, and
         /// on a tie the earlier foundation is used.
         /// </summary>
-        private static List<RevitModelHelper.MemberRecord[]> GroupFoundations(List<RevitModelHelper.MemberRecord> kiso)
+        private static List<RevitModelHelper.MemberRecord[]> GroupFoundations(List<RevitModelHelper.MemberRecord> records)
         {
             var result = new List<RevitModelHelper.MemberRecord[]>();
 
@@ -1557,9 +1557,9 @@ namespace App.Conversion
                 result.Add(group.ToArray());
             }
 
-            foreach (var guid in kiso.Select(k => k.Mark).Distinct().ToList())
+            foreach (var guid in records.Select(k => k.Mark).Distinct().ToList())
             {
-                var sameMark = kiso.Where(k => k.Mark == guid).ToList();
+                var sameMark = records.Where(k => k.Mark == guid).ToList();
                 var foundations = sameMark.Where(k => k.Role == EnumKind.基礎).ToList();
                 var piles = sameMark.Where(k => k.Role == EnumKind.杭).ToList();
 
@@ -1779,19 +1779,19 @@ namespace App.Conversion
         /// An index of -1 marks a side with no counterpart: no existing element for an addition, no
         /// job member for a deletion.
         /// </summary>
-        internal static void AddCreatedMember(int mfIndex, EnumBuzaiType eBuzai1, string buzaiKey, List<MemberRegistry.ParamValue> ats, List<Element> eles)
+        internal static void AddCreatedMember(int memberIndex, EnumBuzaiType buzaiType, string code, List<MemberRegistry.ParamValue> parameters, List<Element> elements)
         {
-            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(mfIndex, -1, eBuzai1, buzaiKey, "", DiffCommon.EnumState.追加, false, false, false, false, false, false, false, false, false, ats, eles));
+            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(memberIndex, -1, buzaiType, code, "", DiffCommon.EnumState.追加, false, false, false, false, false, false, false, false, false, parameters, elements));
         }
 
-        internal static void AddDeletedMember(int mfIndex, EnumBuzaiType eBuzai1, string buzaiKey, List<MemberRegistry.ParamValue> ats, List<Element> eles)
+        internal static void AddDeletedMember(int diffIndex, EnumBuzaiType buzaiType, string code, List<MemberRegistry.ParamValue> parameters, List<Element> elements)
         {
-            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(-1, mfIndex, eBuzai1, "", buzaiKey, DiffCommon.EnumState.削除, false, false, false, false, false, false, false, false, true, ats, eles));
+            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(-1, diffIndex, buzaiType, "", code, DiffCommon.EnumState.削除, false, false, false, false, false, false, false, false, true, parameters, elements));
         }
 
-        internal static void AddChangedMember(int mfIndex, int toaIndex, EnumBuzaiType eBuzai1, string buzaiKey, string bsoid, List<MemberRegistry.ParamValue> ats, List<Element> eles)
+        internal static void AddChangedMember(int memberIndex, int diffIndex, EnumBuzaiType buzaiType, string codePrefix, string codeSuffix, List<MemberRegistry.ParamValue> parameters, List<Element> elements)
         {
-            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(mfIndex, toaIndex, eBuzai1, buzaiKey, bsoid, DiffCommon.EnumState.変更, false, false, false, false, false, false, false, false, false, ats, eles));
+            MemberRegistry.Changes.Add(new MemberRegistry.MemberChange(memberIndex, diffIndex, buzaiType, codePrefix, codeSuffix, DiffCommon.EnumState.変更, false, false, false, false, false, false, false, false, false, parameters, elements));
         }
 
         #endregion
@@ -2056,9 +2056,9 @@ namespace App.Conversion
         /// parameter, and an empty GUID places nothing. Indexing throws if no job member carries
         /// the GUID.
         /// </summary>
-        internal static void WriteMember(MemberRegistry.MemberChange kssiko, EnumKind yougoso = EnumKind.no)
+        internal static void WriteMember(MemberRegistry.MemberChange change, EnumKind kind = EnumKind.no)
         {
-            var guid = (string)(kssiko.Params.Find(p => p.Name == StringTable.TextTheta())?.ValueOutput ?? "");
+            var guid = (string)(change.Params.Find(p => p.Name == StringTable.TextTheta())?.ValueOutput ?? "");
 
             if (guid == "")
             {
@@ -2068,9 +2068,9 @@ namespace App.Conversion
             var members = FrameBuilder.Members.Where(m => m.Guid == guid).ToList();
             var member = members[0];
 
-            if (kssiko.BuzaiType == EnumBuzaiType.柱 || kssiko.BuzaiType == EnumBuzaiType.梁 || kssiko.BuzaiType == EnumBuzaiType.小梁)
+            if (change.BuzaiType == EnumBuzaiType.柱 || change.BuzaiType == EnumBuzaiType.梁 || change.BuzaiType == EnumBuzaiType.小梁)
             {
-                member = members.Find(m => m.Kind == yougoso);
+                member = members.Find(m => m.Kind == kind);
 
                 if (member == null)
                 {
@@ -2078,7 +2078,7 @@ namespace App.Conversion
                 }
             }
 
-            switch (kssiko.BuzaiType)
+            switch (change.BuzaiType)
             {
                 case EnumBuzaiType.柱:
                     {
@@ -2126,7 +2126,7 @@ namespace App.Conversion
                 case EnumBuzaiType.梁:
                 case EnumBuzaiType.小梁:
                     {
-                        bool beam = kssiko.BuzaiType == EnumBuzaiType.小梁;
+                        bool beam = change.BuzaiType == EnumBuzaiType.小梁;
 
                         GGGSTAxStructure girder = member.MemberType == EnumBuzai.基礎大梁 ? GarroLor.JobData.FGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.大梁 ? GarroLor.JobData.GGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持基礎大梁 ? GarroLor.JobData.CFGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持大梁 ? GarroLor.JobData.CGGSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.基礎小梁 ? GarroLor.JobData.FBBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.小梁 ? GarroLor.JobData.BBBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持基礎小梁 ? GarroLor.JobData.CFBSTA[member.TypeIndex] : (member.MemberType == EnumBuzai.片持小梁 ? GarroLor.JobData.CBBSTA[member.TypeIndex] : null)))))));
 
