@@ -23,38 +23,38 @@ namespace App.Conversion
         /// <summary>
         /// STBの梁断面リストを作成
         /// </summary>
-        /// <param name="f">FrmProgressBar</param>
+        /// <param name="progress">FrmProgressBar</param>
         /// <returns>成功（true）または失敗（false）</returns>
         // ==============================
 
-        bool ExportBeamSections(DalraVik.FrmProgressBar f)
+        bool ExportBeamSections(DalraVik.FrmProgressBar progress)
         {
             // 処理が成功したか判定
-            bool b = true;
+            bool succeeded = true;
             // 進捗メッセージの文字列を取得
-            string st = StringTable.ReadTextAt13234Length6();
+            string progressText = StringTable.ReadTextAt13234Length6();
 
             // 梁の断面情報を取得
-            List<SectionInfo> se = AllSections.Where(DelegateCache.Instance.IsGirderOrBeam).ToList();
+            List<SectionInfo> sections = AllSections.Where(DelegateCache.Instance.IsGirderOrBeam).ToList();
 
             // モデリング対象フレームファミリデータのリストを取得
-            List<RevitModelHelper.MemberRecord[]> ve = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.BeamGroups);
-            ve.AddRange(ModelSync.CurrentGroups.SubBeamGroups);
+            List<RevitModelHelper.MemberRecord[]> groups = new List<RevitModelHelper.MemberRecord[]>(ModelSync.CurrentGroups.BeamGroups);
+            groups.AddRange(ModelSync.CurrentGroups.SubBeamGroups);
 
             // Each list is created only when at least one section of that kind exists, so the Add
             // calls below rely on the same EnumKind test having already run on the full section
             // list.
-            if (se.Any(DelegateCache.Instance.IsRcPart))
+            if (sections.Any(DelegateCache.Instance.IsRcPart))
             {
                 // STBクラス.STB部材断面リストクラス.RC梁断面リスト　の初期化
                 StbData.StbModel.StbSections.StbSecBeams_RC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecBeam_RC>();
             }
-            if (se.Any(DelegateCache.Instance.IsSteelPart))
+            if (sections.Any(DelegateCache.Instance.IsSteelPart))
             {
                 // STBクラス.STB部材断面リストクラス.S梁断面リスト　の初期化
                 StbData.StbModel.StbSections.StbSecBeams_S = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecBeam_S>();
             }
-            if (se.Any(DelegateCache.Instance.IsSrcPart))
+            if (sections.Any(DelegateCache.Instance.IsSrcPart))
             {
                 // STBクラス.STB部材断面リストクラス.SRC梁断面リスト　の初期化
                 StbData.StbModel.StbSections.StbSecBeams_SRC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecBeam_SRC>();
@@ -65,14 +65,14 @@ namespace App.Conversion
             try
             {
                 // プログレスバー部品の最大値を指定
-                int a = ve.Count;
+                int count = groups.Count;
                 // The maximum counts frame groups while the loop advances once per section; if
                 // there are more sections than groups, the value passed to AdvanceProgress can
                 // exceed the maximum.
-                f.progressBar.Maximum = a;
+                progress.progressBar.Maximum = count;
 
                 // 断面ごとにSTBの梁断面を作成
-                foreach (var item in se.Select((a, i) => new { Value = a, Index = i }))
+                foreach (var item in sections.Select((a, i) => new { Value = a, Index = i }))
                 {
                     // The checker carries the section so that its predicate methods can be passed
                     // to Find without a closure.
@@ -84,10 +84,10 @@ namespace App.Conversion
                     SectionInfo sec = checker.sec;
 
                     // プログレスバーのメッセージを更新
-                    f.AdvanceProgress(i + 1, FoundationBuilder.FormatCountText(st, i + 1, a), "", "");
+                    progress.AdvanceProgress(i + 1, FoundationBuilder.FormatCountText(progressText, i + 1, count), "", "");
 
                     // ファミリ要素が含まれるモデリング対象フレームファミリデータを取得
-                    RevitModelHelper.MemberRecord[] frames = ve.Find(checker.MatchesFamiliesB);
+                    RevitModelHelper.MemberRecord[] frames = groups.Find(checker.MatchesFamiliesB);
 
                     // Each branch reads frames[0], so Find must have returned a group with at
                     // least one member; a section with no matching frame group throws here and the
@@ -100,7 +100,7 @@ namespace App.Conversion
                         ConcreteBuzaiFilter filter = new ConcreteBuzaiFilter() { SectionRef = checker };
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
                         EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.RC梁 : EnumMappingBuzai.RC小梁;
-                        List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
+                        List<FoundationBuilder.ParamEntry> typeParams = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         var covers = GetDefaultDimensions(frames[0].Parameters);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
 
@@ -109,9 +109,9 @@ namespace App.Conversion
                             : buzai == EnumBuzai.大梁 || buzai == EnumBuzai.片持大梁 ? EnumBuzai.大梁
                             : buzai == EnumBuzai.基礎小梁 || buzai == EnumBuzai.片持基礎小梁 ? EnumBuzai.基礎小梁
                             : EnumBuzai.小梁;
-                        // If no floor group matches, grp is null and reading Dominant throws,
+                        // If no floor group matches, floorGroup is null and reading Dominant throws,
                         // which ends the export through the outer catch.
-                        RebarCollector.MemberGroup grp = RebarCollector.FloorGroups.Find(filter.MatchesConcreteBuzai);
+                        RebarCollector.MemberGroup floorGroup = RebarCollector.FloorGroups.Find(filter.MatchesConcreteBuzai);
 
                         BeamRc rc = new BeamRc()
                         {
@@ -129,7 +129,7 @@ namespace App.Conversion
                             depth_cover_right = covers.Item4,
                             depth_cover_top = covers.Item1,
                             depth_cover_bottom = covers.Item2,
-                            strength_concrete = grp.Dominant,
+                            strength_concrete = floorGroup.Dominant,
                             strength_reinforcement_main = "",
                             strength_reinforcement_2nd_main = "",
                             strength_stirrup = "",
@@ -141,8 +141,8 @@ namespace App.Conversion
                         rc.StbSecFigure = new BeamRc.StbSecFigureClass();
                         // Tuple order is (start, center, end) and matches the Item1, Item2 and
                         // Item3 use in the cases below; a missing parameter becomes 0.
-                        var depths = (GetDoubleParam(prms, StringTable.ReadTextAt5126Length4(), 0d), GetDoubleParam(prms, StringTable.ReadCenterDepthKey(), 0d), GetDoubleParam(prms, StringTable.ReadTextAt4992Length4(), 0d));
-                        var widths = (GetDoubleParam(prms, StringTable.ReadTextAt20768Length4(), 0d), GetDoubleParam(prms, StringTable.ReadCenterWidthKey(), 0d), GetDoubleParam(prms, StringTable.ReadTextAt4976Length4(), 0d));
+                        var depths = (GetDoubleParam(typeParams, StringTable.ReadTextAt5126Length4(), 0d), GetDoubleParam(typeParams, StringTable.ReadCenterDepthKey(), 0d), GetDoubleParam(typeParams, StringTable.ReadTextAt4992Length4(), 0d));
+                        var widths = (GetDoubleParam(typeParams, StringTable.ReadTextAt20768Length4(), 0d), GetDoubleParam(typeParams, StringTable.ReadCenterWidthKey(), 0d), GetDoubleParam(typeParams, StringTable.ReadTextAt4976Length4(), 0d));
                         // A failure while building the shape is only logged, so the section is
                         // still exported with its figure left partly or wholly empty.
                         try
@@ -203,9 +203,9 @@ namespace App.Conversion
 
                         BarLayout[] bars =
                         {
-                            new BarLayout(prms, 0, sec.Key.SecondaryKey, buzai),
-                            new BarLayout(prms, 1, sec.Key.SecondaryKey, buzai),
-                            new BarLayout(prms, 2, sec.Key.SecondaryKey, buzai),
+                            new BarLayout(typeParams, 0, sec.Key.SecondaryKey, buzai),
+                            new BarLayout(typeParams, 1, sec.Key.SecondaryKey, buzai),
+                            new BarLayout(typeParams, 2, sec.Key.SecondaryKey, buzai),
                         };
                         string[] positions =
                         {
@@ -238,7 +238,7 @@ namespace App.Conversion
                                 count_2nd_main_bottom_3rd = bar.CountPair.Item2,
                                 count_stirrup = bar.Layers,
                                 pitch_stirrup = bar.Pitch,
-                                count_web = GetIntParam(prms, StringTable.ReadTextAt19622Length8(), 0),
+                                count_web = GetIntParam(typeParams, StringTable.ReadTextAt19622Length8(), 0),
                             };
                         }
 
@@ -261,7 +261,7 @@ namespace App.Conversion
                         // ==============================
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
                         EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.S梁 : EnumMappingBuzai.S小梁;
-                        List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
+                        List<FoundationBuilder.ParamEntry> typeParams = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
                         BeamS steel = new BeamS()
                         {
@@ -273,11 +273,11 @@ namespace App.Conversion
                         };
 
                         // 中央・終端・始端の断面寸法
-                        SectionDims center = new SectionDims(prms, "", StringTable.ReadCenterSteelKey());
+                        SectionDims center = new SectionDims(typeParams, "", StringTable.ReadCenterSteelKey());
                         // Start and end dimensions are read with their own prefix and key, while
                         // the center has no prefix.
-                        SectionDims end = new SectionDims(prms, StringTable.ReadTextAt1050Length2(), StringTable.ReadEndSteelKey());
-                        SectionDims start = new SectionDims(prms, StringTable.ReadTextAt1784Length2(), StringTable.ReadStartSteelKey());
+                        SectionDims end = new SectionDims(typeParams, StringTable.ReadTextAt1050Length2(), StringTable.ReadEndSteelKey());
+                        SectionDims start = new SectionDims(typeParams, StringTable.ReadTextAt1784Length2(), StringTable.ReadStartSteelKey());
 
                         string posSame = StringTable.ReadTextAt13344Length6();
                         string posStart = StringTable.ReadTextAt13212Length10();
@@ -395,12 +395,12 @@ namespace App.Conversion
                         }
                         EnumMappingBuzai mapping = sec.BuzaiEnum == EnumBuzaiSB.大梁 ? EnumMappingBuzai.SRC梁 : EnumMappingBuzai.SRC小梁;
                         FamilyInstance inst = (FamilyInstance)frames[0].Element;
-                        List<FoundationBuilder.ParamEntry> prms = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
+                        List<FoundationBuilder.ParamEntry> typeParams = FoundationBuilder.GetElementParts(inst.Symbol, mapping, frames[0].Family);
                         // RC部分と鉄骨部分のパラメータに分ける
-                        List<FoundationBuilder.ParamEntry> rcPrms = prms.Where(DelegateCache.Instance.IsRcKindB).ToList();
+                        List<FoundationBuilder.ParamEntry> rcParams = typeParams.Where(DelegateCache.Instance.IsRcKindB).ToList();
                         // Parameters are split by kind so that the RC figure and steel shapes each
                         // read only their own entries, even when keys overlap.
-                        List<FoundationBuilder.ParamEntry> steelPrms = prms.Where(DelegateCache.Instance.IsSteelKindB).ToList();
+                        List<FoundationBuilder.ParamEntry> steelParams = typeParams.Where(DelegateCache.Instance.IsSteelKindB).ToList();
                         EnumBuzai buzai = RevitModelHelper.GetBuzaiType(inst.Symbol, sec.BuzaiEnum, inst.Symbol.FamilyName);
                         var covers = GetDefaultDimensions(frames[0].Parameters);
 
@@ -424,12 +424,12 @@ namespace App.Conversion
                             // SRC is always written as a haunch with start, center and end values.
                             src.StbSecFigure.StbSecHaunch = new BeamSrc.StbSecFigureClass.StbSecHaunchClass()
                             {
-                                depth_center = GetDoubleParam(rcPrms, StringTable.ReadCenterDepthKey(), 0d),
-                                width_center = GetDoubleParam(rcPrms, StringTable.ReadCenterWidthKey(), 0d),
-                                depth_start = GetDoubleParam(rcPrms, StringTable.ReadTextAt5126Length4(), 0d),
-                                width_start = GetDoubleParam(rcPrms, StringTable.ReadTextAt20768Length4(), 0d),
-                                depth_end = GetDoubleParam(rcPrms, StringTable.ReadTextAt4992Length4(), 0d),
-                                width_end = GetDoubleParam(rcPrms, StringTable.ReadTextAt4976Length4(), 0d),
+                                depth_center = GetDoubleParam(rcParams, StringTable.ReadCenterDepthKey(), 0d),
+                                width_center = GetDoubleParam(rcParams, StringTable.ReadCenterWidthKey(), 0d),
+                                depth_start = GetDoubleParam(rcParams, StringTable.ReadTextAt5126Length4(), 0d),
+                                width_start = GetDoubleParam(rcParams, StringTable.ReadTextAt20768Length4(), 0d),
+                                depth_end = GetDoubleParam(rcParams, StringTable.ReadTextAt4992Length4(), 0d),
+                                width_end = GetDoubleParam(rcParams, StringTable.ReadTextAt4976Length4(), 0d),
                             };
                         }
                         catch (Exception ex)
@@ -438,9 +438,9 @@ namespace App.Conversion
                         }
 
                         // 鉄骨断面（始端・中央・終端）
-                        SectionDims center = new SectionDims(steelPrms, "", StringTable.ReadCenterSteelKey());
-                        SectionDims end = new SectionDims(steelPrms, StringTable.ReadTextAt1050Length2(), StringTable.ReadEndSteelKey());
-                        SectionDims start = new SectionDims(steelPrms, StringTable.ReadTextAt1784Length2(), StringTable.ReadStartSteelKey());
+                        SectionDims center = new SectionDims(steelParams, "", StringTable.ReadCenterSteelKey());
+                        SectionDims end = new SectionDims(steelParams, StringTable.ReadTextAt1050Length2(), StringTable.ReadEndSteelKey());
+                        SectionDims start = new SectionDims(steelParams, StringTable.ReadTextAt1784Length2(), StringTable.ReadStartSteelKey());
                         // SRC steel is always treated as rolled H in three positions, whatever the
                         // encased shape.
                         src.StbSecSteelBeam = new[]
@@ -463,12 +463,12 @@ namespace App.Conversion
             }
             catch (Exception ex)
             {
-                b = false;
-                LogBuilder.AddEntry(DalraVik.EnumLogType.エラー, FormatError(st, ex), "", "");
+                succeeded = false;
+                LogBuilder.AddEntry(DalraVik.EnumLogType.エラー, FormatError(progressText, ex), "", "");
             }
 
             // 処理が成功したか判定
-            return b;
+            return succeeded;
         }
         #endregion
     }

@@ -15,13 +15,13 @@ namespace App.Conversion
         /// <summary>
         /// ブレース情報の取得
         /// </summary>
-        private bool AddBraces(FrmProgressBar f)
+        private bool AddBraces(FrmProgressBar progress)
         {
             //処理結果
             bool result = true;
 
             //インスタンス情報の追加
-            string OutErr = StringTable.ReadTextAt6548Length12();
+            string progressText = StringTable.ReadTextAt6548Length12();
 
             //ブレースがなければ抜ける
             if(!ModelSync.CurrentGroups.BraceFrames.Any()) { return result; }
@@ -29,21 +29,21 @@ namespace App.Conversion
             try
             {
                 //処理対象
-                int n1 = ModelSync.CurrentGroups.BraceFrames.Count();
+                int count = ModelSync.CurrentGroups.BraceFrames.Count();
                 // The progress maximum equals the item count, and the loop reports n + 1, so the
                 // last item fills the bar exactly.
-                f.progressBar.Maximum = n1;
+                progress.progressBar.Maximum = count;
 
                 //ブレース情報初期化
                 StbData.StbModel.StbMembers.StbBraces = new List<STBclass14.StbModelClass.StbMembersClass.StbBrace>();
 
-                foreach (var item1 in ModelSync.CurrentGroups.BraceFrames.Select((val, idx) => new { val, idx }))
+                foreach (var entry in ModelSync.CurrentGroups.BraceFrames.Select((val, idx) => new { val, idx }))
                 {
-                    RevitModelHelper.MemberRecord brace = item1.val;
-                    int n = item1.idx;
+                    RevitModelHelper.MemberRecord brace = entry.val;
+                    int n = entry.idx;
 
                     //プログレスバーの更新
-                    f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
+                    progress.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(progressText, n + 1, count), "", "");
 
                     //GUIDの取得
                     string guid = (string)brace.Parameters.Find(a => a.OriginalName == StringTable.cdl()).Values[0];
@@ -55,12 +55,12 @@ namespace App.Conversion
                     SectionInfo sec = AllSections.Find(o => o.Serial == brace.SectionIndex);
 
                     //始終点情報
-                    List<XYZ> bmoPsArrow = (List<XYZ>)brace.Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
+                    List<XYZ> basePoints = (List<XYZ>)brace.Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
                     // The stored pair is the reference line only when it holds exactly two points.
                     // Otherwise the element's own end points are used, which makes both offsets
                     // zero.
-                    XYZ bs = bmoPsArrow.Count == 2 ? bmoPsArrow[0] : brace.Points[0];
-                    XYZ be = bmoPsArrow.Count == 2 ? bmoPsArrow[1] : brace.Points[1];
+                    XYZ bs = basePoints.Count == 2 ? basePoints[0] : brace.Points[0];
+                    XYZ be = basePoints.Count == 2 ? basePoints[1] : brace.Points[1];
                     int ns = brace.Indices[0];
                     int ne = brace.Indices[1];
                     // The offset is the element end minus the reference end. For example,
@@ -103,7 +103,7 @@ namespace App.Conversion
                 // Any exception ends the whole loop. Records already added stay in the list, and
                 // the caller sees false together with one logged error.
                 result = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(OutErr, err), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, err), "", "");
             }
 
             return result;
@@ -112,13 +112,13 @@ namespace App.Conversion
         /// <summary>
         /// 大梁の取得
         /// </summary>
-        private bool AddGirders(FrmProgressBar f)
+        private bool AddGirders(FrmProgressBar progress)
         {
             //処理結果
             bool result = true;
 
             //インスタンス情報の追加
-            string OutErr = StringTable.ReadTextAt10910Length8();
+            string progressText = StringTable.ReadTextAt10910Length8();
 
             //大梁がなければ抜ける
             if (!ModelSync.CurrentGroups.BeamGroups.Any()) { return result; }
@@ -126,45 +126,45 @@ namespace App.Conversion
             try
             {
                 //処理対象
-                int n1 = ModelSync.CurrentGroups.BeamGroups.Count();
-                f.progressBar.Maximum = n1;
+                int count = ModelSync.CurrentGroups.BeamGroups.Count();
+                progress.progressBar.Maximum = count;
 
                 //大梁情報初期化
                 StbData.StbModel.StbMembers.StbGirders = new List<STBclass14.StbModelClass.StbMembersClass.StbGirder>();
 
-                foreach (var item1 in ModelSync.CurrentGroups.BeamGroups.Select((val, idx) => new { val, idx }))
+                foreach (var entry in ModelSync.CurrentGroups.BeamGroups.Select((val, idx) => new { val, idx }))
                 {
                     // Each group is an array whose first record supplies the name, guid, nodes and
                     // reference points for the whole girder.
-                    RevitModelHelper.MemberRecord[] kb_bols = item1.val;
-                    int n = item1.idx;
+                    RevitModelHelper.MemberRecord[] girder = entry.val;
+                    int n = entry.idx;
 
                     //プログレスバーの更新
-                    f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
+                    progress.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(progressText, n + 1, count), "", "");
 
                     //パラメータ一覧
                     List<FoundationBuilder.ParamEntry> insParamList = new List<FoundationBuilder.ParamEntry>();
                     // Parameters from every record in the group are merged into one list, so the
                     // lookups below see values from all segments of the girder.
-                    kb_bols.ToList().ForEach(a => insParamList.AddRange(a.Parameters));
+                    girder.ToList().ForEach(a => insParamList.AddRange(a.Parameters));
 
                     //GUIDの取得
-                    string guid = (string)kb_bols[0].Parameters.Find(m => m.OriginalName == StringTable.cdl()).Values[0];
+                    string guid = (string)girder[0].Parameters.Find(m => m.OriginalName == StringTable.cdl()).Values[0];
                     // All elements in a girder group share one guid, and it is taken from the
                     // first record.
-                    AssignSharedGuid(ref guid, kb_bols.Select(m => m.Element).ToList());
+                    AssignSharedGuid(ref guid, girder.Select(m => m.Element).ToList());
 
                     //始終点情報
-                    List<XYZ> bmoPsArrow = (List<XYZ>)kb_bols[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
-                    XYZ bs = bmoPsArrow.Count == 2 ? bmoPsArrow[0] : kb_bols[0].Points[0];
-                    XYZ be = bmoPsArrow.Count == 2 ? bmoPsArrow[1] : kb_bols[0].Points[1];
-                    int ns = kb_bols[0].Indices[0];
-                    int ne = kb_bols[0].Indices[1];
-                    XYZ os = kb_bols[0].Points[0] - bs;
-                    XYZ oe = kb_bols[0].Points[1] - be;
+                    List<XYZ> basePoints = (List<XYZ>)girder[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
+                    XYZ bs = basePoints.Count == 2 ? basePoints[0] : girder[0].Points[0];
+                    XYZ be = basePoints.Count == 2 ? basePoints[1] : girder[0].Points[1];
+                    int ns = girder[0].Indices[0];
+                    int ne = girder[0].Indices[1];
+                    XYZ os = girder[0].Points[0] - bs;
+                    XYZ oe = girder[0].Points[1] - be;
 
                     //対応する断面情報を取得
-                    SectionInfo sec = AllSections.Find(o => o.Serial == kb_bols[0].SectionIndex);
+                    SectionInfo sec = AllSections.Find(o => o.Serial == girder[0].SectionIndex);
 
                     //ドロップハンチの判定
                     var dropList = new List<EnumFamily> { EnumFamily.RC梁ドロップハンチ付, EnumFamily.S梁3断面Hドロップハンチ, EnumFamily.S梁3断面BHドロップハンチ };
@@ -195,11 +195,11 @@ namespace App.Conversion
                     string haunch_height_type = haunch_height_h == double.MinValue ? "" : haunch_height_h > 0 ? StringTable.ReadTextAt12760Length10() : haunch_height_h < 0 ? StringTable.ReadTextAt12786Length8() : StringTable.ReadTextAt12816Length8();
 
                     //断面の内外区分
-                    var substitution_member_joint_type = sec.TypeName;
-                    EnumOCI kind = substitution_member_joint_type.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.OCI.ToText()) ? EnumOCI.OCI 
-                        :  substitution_member_joint_type.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.ICO.ToText()) ? EnumOCI.ICO 
-                        :  substitution_member_joint_type.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.ICI.ToText()) ? EnumOCI.ICI 
-                        :  substitution_member_joint_type.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.OCO.ToText()) ? EnumOCI.OCO : EnumOCI.no;
+                    var typeName = sec.TypeName;
+                    EnumOCI kind = typeName.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.OCI.ToText()) ? EnumOCI.OCI 
+                        :  typeName.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.ICO.ToText()) ? EnumOCI.ICO 
+                        :  typeName.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.ICI.ToText()) ? EnumOCI.ICI 
+                        :  typeName.EndsWith(StringTable.ReadTextAt180Length2() + EnumOCI.OCO.ToText()) ? EnumOCI.OCO : EnumOCI.no;
                     kind = EnumOCI.no;     //ここで無しのやつを閉鎖じゃなく表示させる
                     string startsection_io = "";
                     // Both section sides stay empty unless the switch below matches kind.
@@ -237,7 +237,7 @@ namespace App.Conversion
                         id = nextMemberId,
                         guid = guid,
                         id_section = sec.Serial,
-                        name = kb_bols[0].Name,
+                        name = girder[0].Name,
                         idNode_start = ns,
                         idNode_end = ne,
                         offset_start_X = os.X,
@@ -275,7 +275,7 @@ namespace App.Conversion
                     StbData.StbModel.StbMembers.StbGirders.Add(stbGirderTmp);
 
                     //通し番号インスタンスの要素番号に書き込み
-                    foreach (var item in kb_bols)
+                    foreach (var item in girder)
                     {
                         //インスタンス情報に登録
                         RevitModelHelper.SetParameterValue(item.Element.LookupParameter(StringTable.ReadTextAt8760Length14()), sec.Key.PrimaryKey, true, false, false);
@@ -285,7 +285,7 @@ namespace App.Conversion
             catch (Exception err)
             {
                 result = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(OutErr, err), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, err), "", "");
             }
 
             return result;
@@ -294,13 +294,13 @@ namespace App.Conversion
         /// <summary>
         /// 小梁の取得
         /// </summary>
-        private bool AddBeams(FrmProgressBar f)
+        private bool AddBeams(FrmProgressBar progress)
         {
             //処理結果
             bool result = true;
 
             //インスタンス情報の追加
-            string OutErr = StringTable.ReadTextAt10838Length8();
+            string progressText = StringTable.ReadTextAt10838Length8();
 
             //小梁がなければ抜ける
             if (!ModelSync.CurrentGroups.BeamGroups.Any()) { return result; }
@@ -308,19 +308,19 @@ namespace App.Conversion
             try
             {
                 //処理対象
-                int n1 = ModelSync.CurrentGroups.BeamGroups.Count();
-                f.progressBar.Maximum = n1;
+                int count = ModelSync.CurrentGroups.BeamGroups.Count();
+                progress.progressBar.Maximum = count;
 
                 //小梁情報初期化
                 StbData.StbModel.StbMembers.StbBeams = new List<STBclass14.StbModelClass.StbMembersClass.StbBeam>();
 
-                foreach (var item1 in ModelSync.CurrentGroups.BeamGroups.Select((val, idx) => new { val, idx }))
+                foreach (var entry in ModelSync.CurrentGroups.BeamGroups.Select((val, idx) => new { val, idx }))
                 {
-                    RevitModelHelper.MemberRecord[] beam = item1.val;
-                    int n = item1.idx;
+                    RevitModelHelper.MemberRecord[] beam = entry.val;
+                    int n = entry.idx;
 
                     //プログレスバーの更新
-                    f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
+                    progress.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(progressText, n + 1, count), "", "");
 
                     //GUIDの取得
                     string guid = (string)beam[0].Parameters.Find(m => m.OriginalName == StringTable.cdl()).Values[0];
@@ -332,9 +332,9 @@ namespace App.Conversion
                     // As with girders, parameters from all records of the beam are merged before
                     // the haunch and condition lookups.
                     beam.ToList().ForEach(a => insParamList.AddRange(a.Parameters));
-                    List<XYZ> bmoPsArrow = (List<XYZ>)beam[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
-                    XYZ bs = bmoPsArrow.Count == 2 ? bmoPsArrow[0] : beam[0].Points[0];
-                    XYZ be = bmoPsArrow.Count == 2 ? bmoPsArrow[1] : beam[0].Points[1];
+                    List<XYZ> basePoints = (List<XYZ>)beam[0].Parameters.Find(m => m.OriginalName == StringTable.bou()).Values[0];
+                    XYZ bs = basePoints.Count == 2 ? basePoints[0] : beam[0].Points[0];
+                    XYZ be = basePoints.Count == 2 ? basePoints[1] : beam[0].Points[1];
                     int ns = beam[0].Indices[0];
                     int ne = beam[0].Indices[1];
                     XYZ os = beam[0].Points[0] - bs;
@@ -401,7 +401,7 @@ namespace App.Conversion
                 // An exception stops the remaining beams. Beams already added remain and false is
                 // returned.
                 result = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(OutErr, err), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, err), "", "");
             }
 
             return result;
@@ -410,18 +410,18 @@ namespace App.Conversion
         /// <summary>
         /// ブレース断面情報
         /// </summary>
-        private bool AddBraceSections(FrmProgressBar f)
+        private bool AddBraceSections(FrmProgressBar progress)
         {
             //処理結果
             bool result = true;
 
             //インスタンス情報の追加
-            string OutErr = StringTable.ReadTextAt12574Length12();
+            string progressText = StringTable.ReadTextAt12574Length12();
 
             //ブレース断面
-            List<SectionInfo> za_s = AllSections.Where(m => m.EnumBuzai == EnumBuzai.ブレース).ToList();
+            List<SectionInfo> sections = AllSections.Where(m => m.EnumBuzai == EnumBuzai.ブレース).ToList();
             // With no brace sections the list is left untouched and the result is true.
-            if (!za_s.Any()) { return result; }
+            if (!sections.Any()) { return result; }
 
             try
             {
@@ -429,188 +429,188 @@ namespace App.Conversion
                 StbData.StbModel.StbSections.StbSecBraces_S = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecBrace_S>();
 
                 //処理対象
-                int n1 = za_s.Count();
-                f.progressBar.Maximum = n1;
+                int count = sections.Count();
+                progress.progressBar.Maximum = count;
 
-                foreach (var item1 in za_s.Select((val, idx) => new { val, idx }))
+                foreach (var entry in sections.Select((val, idx) => new { val, idx }))
                 {
-                    SectionInfo sec34 = item1.val;
+                    SectionInfo sec = entry.val;
 
                     //SEC情報取得
-                    RevitModelHelper.MemberRecord data_0 = ModelSync.CurrentGroups.BraceFrames.Find(m => m.SectionIndex == item1.val.Serial);
-                    FamilyInstance g_asy = (FamilyInstance)data_0.Element;
+                    RevitModelHelper.MemberRecord brace = ModelSync.CurrentGroups.BraceFrames.Find(m => m.SectionIndex == entry.val.Serial);
+                    FamilyInstance instance = (FamilyInstance)brace.Element;
 
                     //族情報の取得
-                    List<FoundationBuilder.ParamEntry> ex_p = FoundationBuilder.GetElementParts(g_asy.Symbol, EnumMappingBuzai.ブレース, data_0.Family);
+                    List<FoundationBuilder.ParamEntry> typeParams = FoundationBuilder.GetElementParts(instance.Symbol, EnumMappingBuzai.ブレース, brace.Family);
 
                     //ブレース断面の種類
-                    EnumFamily column_kind = sec34.Families[0];
+                    EnumFamily family = sec.Families[0];
 
                     //材料強度
                     string strength_kind = "";
                     // A strength is taken from the element only when the parameter exists and is
                     // non-empty; otherwise it stays "".
-                    FoundationBuilder.ParamEntry tmpExParam = data_0.Parameters.Find(m => m.OriginalName == StringTable.ReadTextAt17362Length24());
-                    if (tmpExParam != null)
+                    FoundationBuilder.ParamEntry strengthParam = brace.Parameters.Find(m => m.OriginalName == StringTable.ReadTextAt17362Length24());
+                    if (strengthParam != null)
                     {
-                        if (tmpExParam.ExportValueStr != "")
+                        if (strengthParam.ExportValueStr != "")
                         {
-                            strength_kind = tmpExParam.ExportValueStr;
+                            strength_kind = strengthParam.ExportValueStr;
                         }
                     }
                     // When AppState.IsAzs is set, the strength is always read from the type
                     // parameter, overriding the value found above.
-                    if (AppState.IsAzs) { strength_kind = RevitModelHelper.GetParameterTextByName(g_asy.Symbol, StringTable.ReadTextAt17362Length24()); }
+                    if (AppState.IsAzs) { strength_kind = RevitModelHelper.GetParameterTextByName(instance.Symbol, StringTable.ReadTextAt17362Length24()); }
 
 
                     //形状情報
-                    SectionDims kp = null;
+                    SectionDims dims = null;
                     string shape = "";
                     // The family picks which dimension parameters are read and which shape builder
                     // runs. The single and double variants differ only in the section name passed
                     // in.
-                    if (column_kind == EnumFamily.ﾌﾞﾚｰｽRollL || column_kind == EnumFamily.ﾌﾞﾚｰｽRoll2L)
+                    if (family == EnumFamily.ﾌﾞﾚｰｽRollL || family == EnumFamily.ﾌﾞﾚｰｽRoll2L)
                     {
-                        bool isL = column_kind == EnumFamily.ﾌﾞﾚｰｽRollL;
-                        kp = new SectionDims()
+                        bool isL = family == EnumFamily.ﾌﾞﾚｰｽRollL;
+                        dims = new SectionDims()
                         {
                             SectionName = isL ? StringTable.AngleFormatText() : StringTable.ReadTextAt5430Length4(),
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            LengthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
-                            SpareValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17426Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            LengthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
+                            SpareValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17426Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollAngle(kp);
+                        shape = AddRollAngle(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽM || column_kind == EnumFamily.ﾌﾞﾚｰｽ2M)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽM || family == EnumFamily.ﾌﾞﾚｰｽ2M)
                     {
-                        bool isM = column_kind == EnumFamily.ﾌﾞﾚｰｽM;
-                        kp = new SectionDims()
+                        bool isM = family == EnumFamily.ﾌﾞﾚｰｽM;
+                        dims = new SectionDims()
                         {
                             SectionName = isM ? StringTable.ReadTextAt104Length2() : StringTable.ReadTextAt4814Length4(),
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
-                            LengthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17426Length4(), 0),
-                            SpareValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17398Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
+                            LengthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17426Length4(), 0),
+                            SpareValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17398Length4(), 0),
                             SectionCode = strength_kind,
                         };
                         // The single and double M families use different shape builders.
-                        shape = isM ? AddRollCSection(kp) : AddRollCAltSection(kp);
+                        shape = isM ? AddRollCSection(dims) : AddRollCAltSection(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽB)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽB)
                     {
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddBoxSection(kp);
+                        shape = AddBoxSection(dims);
 
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽBH)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽBH)
                     {
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddBuildHSection(kp);
+                        shape = AddBuildHSection(dims);
 
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽLipC || column_kind == EnumFamily.ﾌﾞﾚｰｽLip2C)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽLipC || family == EnumFamily.ﾌﾞﾚｰｽLip2C)
                     {
                         //CのWDから形状選定
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            SectionName = (column_kind == EnumFamily.ﾌﾞﾚｰｽLipC) ? StringTable.ReadTextAt104Length2() : StringTable.ReadTextAt4814Length4(),
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
+                            SectionName = (family == EnumFamily.ﾌﾞﾚｰｽLipC) ? StringTable.ReadTextAt104Length2() : StringTable.ReadTextAt4814Length4(),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollLipChannel(kp);
+                        shape = AddRollLipChannel(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽH)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽH)
                     {
                         //H型鋼からの形状選定
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
-                            LengthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17426Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
+                            LengthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17426Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollHSection(kp);
+                        shape = AddRollHSection(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽP)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽP)
                     {
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddPipeSection(kp);
+                        shape = AddPipeSection(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽRollT)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽRollT)
                     {
                         //Tの形を取得
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
-                            FlangeValue = GetDoubleParam(ex_p, StringTable.ReadTextAt20264Length4(), 0),
-                            WebValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17246Length4(), 0),
-                            LengthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17426Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
+                            FlangeValue = GetDoubleParam(typeParams, StringTable.ReadTextAt20264Length4(), 0),
+                            WebValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17246Length4(), 0),
+                            LengthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17426Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollTSection(kp);
+                        shape = AddRollTSection(dims);
                     }
-                    else if (column_kind == EnumFamily.ﾌﾞﾚｰｽFB)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽFB)
                     {
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
-                            DepthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17500Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
+                            DepthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17500Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollFlatBar(kp);
+                        shape = AddRollFlatBar(dims);
                     }
                     else
                     {
                         // Any family not listed above is written as a plain bar with only a width.
-                        kp = new SectionDims()
+                        dims = new SectionDims()
                         {
-                            WidthValue = GetDoubleParam(ex_p, StringTable.ReadTextAt17528Length4(), 0),
+                            WidthValue = GetDoubleParam(typeParams, StringTable.ReadTextAt17528Length4(), 0),
                             SectionCode = strength_kind,
                         };
-                        shape = AddRollBar(kp);
+                        shape = AddRollBar(dims);
                     }
 
                     STBclass14.StbModelClass.StbSectionsClass.StbSecBrace_S stbSecBrace_STmp = new STBclass14.StbModelClass.StbSectionsClass.StbSecBrace_S()
                     {
-                        id = item1.val.Serial,
-                        name = item1.val.Key.PrimaryKey,
+                        id = entry.val.Serial,
+                        name = entry.val.Key.PrimaryKey,
                         floor = "",
                         StbSecSteelBrace = new STBclass14.StbModelClass.StbSectionsClass.StbSecBrace_S.StbSecSteelBraceClass[]{new STBclass14.StbModelClass.StbSectionsClass.StbSecBrace_S.StbSecSteelBraceClass(){
                             // Each section holds exactly one steel entry, and strength_main copies
                             // the strength chosen above.
                             pos = StringTable.ReadTextAt13344Length6(),
                             shape = shape,
-                            strength_main = kp.SectionCode,
+                            strength_main = dims.SectionCode,
                         },
                     }
                     };
@@ -619,13 +619,13 @@ namespace App.Conversion
                     StbData.StbModel.StbSections.StbSecBraces_S.Add(stbSecBrace_STmp);
 
                     //通し番号
-                    RevitModelHelper.SetParameterValue(((FamilySymbol)sec34.SecElements[0]).LookupParameter(StringTable.ReadTextAt5386Length18()), sec34.Key.PrimaryKey, true, false, false);
+                    RevitModelHelper.SetParameterValue(((FamilySymbol)sec.SecElements[0]).LookupParameter(StringTable.ReadTextAt5386Length18()), sec.Key.PrimaryKey, true, false, false);
                 }
             }
             catch (Exception err)
             {
                 result = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(OutErr, err), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, err), "", "");
             }
 
             return result;
@@ -634,17 +634,17 @@ namespace App.Conversion
         /// <summary>
         /// 壁寸法情報
         /// </summary>
-        private bool AddWallSections(FrmProgressBar f)
+        private bool AddWallSections(FrmProgressBar progress)
         {
             //処理結果
             bool result = true;
 
             //インスタンス情報の追加
-            string OutErr = StringTable.ReadTextAt12550Length6();
+            string progressText = StringTable.ReadTextAt12550Length6();
 
             //壁断面
-            List<SectionInfo> za_s = AllSections.Where(m => m.Families.Contains(EnumFamily.壁)).ToList();
-            if (!za_s.Any()) { return result; }
+            List<SectionInfo> sections = AllSections.Where(m => m.Families.Contains(EnumFamily.壁)).ToList();
+            if (!sections.Any()) { return result; }
 
             try
             {
@@ -652,21 +652,21 @@ namespace App.Conversion
                 StbData.StbModel.StbSections.StbSecWalls_RC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecWall_RC>();
 
                 //処理対象
-                int n1 = za_s.Count();
-                f.progressBar.Maximum = n1;
+                int count = sections.Count();
+                progress.progressBar.Maximum = count;
 
-                foreach (var item1 in za_s.Select((val, idx) => new { val, idx }))
+                foreach (var entry in sections.Select((val, idx) => new { val, idx }))
                 {
-                    SectionInfo sec = item1.val;
-                    int n = item1.idx;
+                    SectionInfo sec = entry.val;
+                    int n = entry.idx;
 
                     //プログレスバーの更新
-                    f.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(OutErr, n + 1, n1), "", "");
+                    progress.AdvanceProgress(n + 1, FoundationBuilder.FormatCountText(progressText, n + 1, count), "", "");
 
                     //壁厚さ
-                    FoundationBuilder.ParamEntry tmpExParam = FoundationBuilder.GetElementParts(((Wall)ModelSync.CurrentGroups.WallFrames.Find(m => m.SectionIndex == sec.Serial).Element).WallType, EnumMappingBuzai.壁, EnumFamily.壁).Find(a => a.OriginalName == StringTable.ThicknessText());
+                    FoundationBuilder.ParamEntry thicknessParam = FoundationBuilder.GetElementParts(((Wall)ModelSync.CurrentGroups.WallFrames.Find(m => m.SectionIndex == sec.Serial).Element).WallType, EnumMappingBuzai.壁, EnumFamily.壁).Find(a => a.OriginalName == StringTable.ThicknessText());
                     // A missing thickness parameter gives a depth of 0 instead of an error.
-                    double depth = tmpExParam?.ExportValueDbl ?? 0;
+                    double depth = thicknessParam?.ExportValueDbl ?? 0;
 
                     //壁データの登録
                     STBclass14.StbModelClass.StbSectionsClass.StbSecWall_RC stbSecWall_RC = new STBclass14.StbModelClass.StbSectionsClass.StbSecWall_RC()
@@ -683,7 +683,7 @@ namespace App.Conversion
             catch (Exception err)
             {
                 result = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(OutErr, err), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, err), "", "");
             }
             return result;
         }

@@ -65,26 +65,26 @@ namespace App.Conversion
         /// <summary>
         /// Export Node
         /// </summary>
-        /// <param name="sfrm"></param>
+        /// <param name="progress"></param>
         /// <returns></returns>
-        private static bool ExportNodes(FrmProgressBar sfrm)
+        private static bool ExportNodes(FrmProgressBar progress)
         {
             var ret = true;
-            var gk = StringTable.ReadTextAt13838Length4();
+            var progressText = StringTable.ReadTextAt13838Length4();
             try
             {
                 // The progress maximum equals the frame count, and the shown position is 1-based,
                 // so the last node reaches the maximum exactly.
                 var numrec = ModelSync.Frames.Count;
-                sfrm.progressBar.Maximum = numrec;
+                progress.progressBar.Maximum = numrec;
 
                 StbData.StbModel.StbNodes = new List<STBclass14.StbModelClass.StbNode>();
 
                 //節点データをトランスファー
                 foreach (var (node, index) in ModelSync.Frames.Select((point, i) => (point, i)))
                 {
-                    var prgstr = FoundationBuilder.FormatCountText(gk, index + 1, numrec);
-                    sfrm.AdvanceProgress(index + 1, prgstr, "", "");
+                    var prgstr = FoundationBuilder.FormatCountText(progressText, index + 1, numrec);
+                    progress.AdvanceProgress(index + 1, prgstr, "", "");
                     var sn = new STBclass14.StbModelClass.StbNode
                     {
                         id = node.Index,
@@ -100,7 +100,7 @@ namespace App.Conversion
                 // If a node fails, the ones already added stay in the list and the method reports
                 // false.
                 ret = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(gk, ex), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, ex), "", "");
             }
             return ret;
         }
@@ -108,9 +108,9 @@ namespace App.Conversion
         /// <summary>
         /// AXIS
         /// </summary>
-        /// <param name="sfrm"></param>
+        /// <param name="progress"></param>
         /// <returns></returns>
-        private bool ExportAxes(FrmProgressBar sfrm, AxisLine[] xAxes, AxisLine[] yAxes)
+        private bool ExportAxes(FrmProgressBar progress, AxisLine[] xAxes, AxisLine[] yAxes)
         {
             var ret = true;
             try
@@ -271,35 +271,35 @@ namespace App.Conversion
         /// Every error message starts with the caller's section label, followed by the fixed
         /// connecting text, the exception message and the closing text.
         /// </summary>
-        private static string FormatError(string prefix, Exception pk) => prefix + StringTable.ReadTextAt13526Length30() + pk.Message + StringTable.ReadTextAt23246Length4();
+        private static string FormatError(string prefix, Exception ex) => prefix + StringTable.ReadTextAt13526Length30() + ex.Message + StringTable.ReadTextAt23246Length4();
 
 
         /// <summary>
         /// 柱断面
         /// </summary>
-        /// <param name="sfrm"></param>
+        /// <param name="progress"></param>
         /// <returns></returns>
-        private bool ExportSections(FrmProgressBar sfrm)
+        private bool ExportSections(FrmProgressBar progress)
         {
             var ret = true;
-            string sadd = StringTable.ReadTextAt13384Length6();
+            string progressText = StringTable.ReadTextAt13384Length6();
             // Only column sections are kept, and their count sets the progress maximum before the
             // loop starts.
-            var ll = AllSections.Where(DelegateCache.Instance.IsColumn).ToList();
+            var sections = AllSections.Where(DelegateCache.Instance.IsColumn).ToList();
 
             try
             {
-                int prgmax = ll.Count;
-                sfrm.progressBar.Maximum = prgmax;
+                int prgmax = sections.Count;
+                progress.progressBar.Maximum = prgmax;
 
-                foreach (var (sectionInfo, index) in ll.Select((p, i) => (p, i)))
+                foreach (var (sectionInfo, index) in sections.Select((p, i) => (p, i)))
                 {
                     var entry = new SectionEntry();
                     entry.sec = sectionInfo;
 
                     // The progress text is 1-based so the last section reads as count of count.
-                    var prgstr = FoundationBuilder.FormatCountText(sadd, index + 1, prgmax);
-                    sfrm.AdvanceProgress(index + 1, prgstr, "", "");
+                    var prgstr = FoundationBuilder.FormatCountText(progressText, index + 1, prgmax);
+                    progress.AdvanceProgress(index + 1, prgstr, "", "");
 
                     // The family-sequence search runs over every member set before each section is
                     // processed.
@@ -324,51 +324,51 @@ namespace App.Conversion
                             StbData.StbModel.StbSections.StbSecColumns_RC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC>();
                         }
 
-                        RevitModelHelper.MemberRecord mqp = group[0];
+                        RevitModelHelper.MemberRecord first = group[0];
                         FamilyInstance rvtfam = (FamilyInstance)group[0].Element;
                         // The rectangle or circle choice uses the family of the first member in
                         // the matched group.
-                        var ff = IsColumnFamily(mqp.Family);
+                        var isRect = IsColumnFamily(first.Family);
 
-                        var args1 = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.RC柱, group[0].Family);
-                        var mamed = RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, ((ElementType)rvtfam.Symbol).FamilyName);
+                        var typeParams = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.RC柱, group[0].Family);
+                        var buzai = RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, ((ElementType)rvtfam.Symbol).FamilyName);
 
-                        var ow = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC();
+                        var column = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC();
 
                         // The section id, name and floor come from the section itself, not from
                         // the member, so every column in the group shares them.
-                        ow.id = entry.sec.Serial;
-                        ow.name = entry.sec.Key.PrimaryKey;
-                        ow.floor = entry.sec.Key.SecondaryKey;
+                        column.id = entry.sec.Serial;
+                        column.name = entry.sec.Key.PrimaryKey;
+                        column.floor = entry.sec.Key.SecondaryKey;
 
                         // Cover depths are read from parameters only when GetBuzaiType returns the
                         // default value; otherwise the four cover fields keep their defaults.
-                        if (mamed == default)
+                        if (buzai == default)
                         {
-                            this.ReadRcSectionSizes(mqp.Parameters, mqp.Family, out ow.depth_cover_start_X, out ow.depth_cover_end_X, out ow.depth_cover_start_Y, out ow.depth_cover_end_Y);
+                            this.ReadRcSectionSizes(first.Parameters, first.Family, out column.depth_cover_start_X, out column.depth_cover_end_X, out column.depth_cover_start_Y, out column.depth_cover_end_Y);
                         }
 
-                        ow.StbSecFigure = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass();
+                        column.StbSecFigure = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass();
 
                         // When IsColumnFamily is true, the section is written as a rectangle with
                         // DX and DY. Otherwise it is written as a circle whose diameter comes from
                         // the ColumnR parameter. A missing parameter gives 0.
-                        if (ff)
+                        if (isRect)
                         {
-                            ow.StbSecFigure.StbSecRect = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecRectClass();
+                            column.StbSecFigure.StbSecRect = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecRectClass();
 
-                            ow.StbSecFigure.StbSecRect.DX = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDX, 0);
-                            ow.StbSecFigure.StbSecRect.DY = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnDY, 0);
+                            column.StbSecFigure.StbSecRect.DX = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnDX, 0);
+                            column.StbSecFigure.StbSecRect.DY = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnDY, 0);
                         }
                         else
                         {
-                            ow.StbSecFigure.StbSecCircle = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecCircleClass();
+                            column.StbSecFigure.StbSecCircle = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecCircleClass();
                             // For a circular RC column the ColumnR value is written as the
                             // diameter D.
-                            ow.StbSecFigure.StbSecCircle.D = GetDoubleParam(args1, FoundationBuilder.Cn.ColumnR, 0);
+                            column.StbSecFigure.StbSecCircle.D = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnR, 0);
                         }
 
-                        StbData.StbModel.StbSections.StbSecColumns_RC.Add(ow);
+                        StbData.StbModel.StbSections.StbSecColumns_RC.Add(column);
                     }
                     else if (kind == default)
                     {
@@ -377,125 +377,125 @@ namespace App.Conversion
                             StbData.StbModel.StbSections.StbSecColumns_S = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_S>();
                         }
 
-                        ColumnContext stuscs;
+                        ColumnContext context;
                         FamilyInstance rvtfam = (FamilyInstance)group[0].Element;
-                        stuscs.secRvtParam = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.S柱, group[0].Family);
+                        context.secRvtParam = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.S柱, group[0].Family);
                         RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, ((ElementType)rvtfam.Symbol).FamilyName);
 
-                        var stuSC = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_S();
+                        var column = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_S();
 
-                        stuSC.id = entry.sec.Serial;
-                        stuSC.name = entry.sec.Key.PrimaryKey;
-                        stuSC.floor = entry.sec.Key.SecondaryKey;
+                        column.id = entry.sec.Serial;
+                        column.name = entry.sec.Key.PrimaryKey;
+                        column.floor = entry.sec.Key.SecondaryKey;
 
-                        stuscs.param = new SectionDims();
+                        context.param = new SectionDims();
                         string shape = "";
 
                         switch (entry.sec.Families[0])
                         {
                             case EnumFamily.HR型Y_2:
                             case EnumFamily.BH型Y_2:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8086Length8(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8078Length8(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7998Length10(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt7988Length10(), 0);
-                                stuscs.param.LengthValue = GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8086Length8(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8078Length8(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt7998Length10(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt7988Length10(), 0);
+                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                context.param.SectionCode = "";
                                 // The fallback runs after all parameters are read and before the
                                 // shape is built, and it takes the context by ref so it can
                                 // replace any of the values read above.
-                                entry.ApplyParamFallback(ref stuscs);
+                                entry.ApplyParamFallback(ref context);
 
                                 // LengthValue holds the ColumnHR_Rot parameter. A value of 0,
                                 // which is also what a missing parameter gives, selects the
                                 // built-up H shape, and any other value selects the rolled H
                                 // shape.
-                                shape = stuscs.param.LengthValue == 0 ? AddBuildHSection(stuscs.param) : AddRollHSection(stuscs.param);
+                                shape = context.param.LengthValue == 0 ? AddBuildHSection(context.param) : AddRollHSection(context.param);
                                 break;
 
                             case EnumFamily.HR型X_2:
                             case EnumFamily.BH型X_2:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
-                                stuscs.param.LengthValue = GetDoubleParam(stuscs.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
+                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                context.param.SectionCode = "";
                                 // The X families read a different set of parameter names from the
                                 // Y families but build the shape by the same rule.
-                                entry.ApplyParamFallback(ref stuscs);
+                                entry.ApplyParamFallback(ref context);
 
-                                shape = stuscs.param.LengthValue == 0 ? AddBuildHSection(stuscs.param) : AddRollHSection(stuscs.param);
+                                shape = context.param.LengthValue == 0 ? AddBuildHSection(context.param) : AddRollHSection(context.param);
                                 break;
 
                             case EnumFamily.BR型Y_CFT:
                             case EnumFamily.BR型Y_2:
                             case EnumFamily.B型Y_CFT:
                             case EnumFamily.B型Y_2:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9188Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9012Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8918Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8830Length14(), 0);
-                                stuscs.param.SectionCode = "";
-                                entry.ApplyParamFallback(ref stuscs);
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9188Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9012Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8918Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8830Length14(), 0);
+                                context.param.SectionCode = "";
+                                entry.ApplyParamFallback(ref context);
 
-                                shape = AddBoxSection(stuscs.param);
+                                shape = AddBoxSection(context.param);
                                 break;
 
                             case EnumFamily.BR型X_CFT:
                             case EnumFamily.BR型X_2:
                             case EnumFamily.B型X_CFT:
                             case EnumFamily.B型X_2:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9866Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9778Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9748Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt9654Length14(), 0);
-                                stuscs.param.SectionCode = "";
-                                entry.ApplyParamFallback(ref stuscs);
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9866Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9778Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9748Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt9654Length14(), 0);
+                                context.param.SectionCode = "";
+                                entry.ApplyParamFallback(ref context);
 
-                                shape = AddBoxSection(stuscs.param);
+                                shape = AddBoxSection(context.param);
                                 break;
 
                             // The T families skip the fallback step, so any parameter read as 0
                             // goes straight into the shape.
                             case EnumFamily.T型YR:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12774Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12736Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12660Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12586Length14(), 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12774Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12736Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12660Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12586Length14(), 0);
+                                context.param.SectionCode = "";
 
-                                shape = AddRollTSection(stuscs.param);
+                                shape = AddRollTSection(context.param);
                                 break;
 
                             case EnumFamily.T型YL:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12166Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12072Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt12018Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11946Length14(), 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12166Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12072Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt12018Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt11946Length14(), 0);
+                                context.param.SectionCode = "";
 
-                                shape = AddRollTSection(stuscs.param);
+                                shape = AddRollTSection(context.param);
                                 break;
 
                             case EnumFamily.T型XU:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11488Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11448Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11366Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt11260Length14(), 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt11488Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt11448Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt11366Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt11260Length14(), 0);
+                                context.param.SectionCode = "";
 
-                                shape = AddRollTSection(stuscs.param);
+                                shape = AddRollTSection(context.param);
                                 break;
 
                             case EnumFamily.T型XD:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10594Length12(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10568Length12(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10424Length14(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt10370Length14(), 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt10594Length12(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt10568Length12(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt10424Length14(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt10370Length14(), 0);
+                                context.param.SectionCode = "";
 
-                                shape = AddRollTSection(stuscs.param);
+                                shape = AddRollTSection(context.param);
                                 break;
 
                             case EnumFamily.P型_CFT:
@@ -503,33 +503,33 @@ namespace App.Conversion
                                 // The pipe case replaces the whole dimension object, so depth, web
                                 // and length keep their defaults and only width and flange are
                                 // set.
-                                stuscs.param = new SectionDims()
+                                context.param = new SectionDims()
                                 {
-                                    WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0),
-                                    FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0),
+                                    WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8374Length8(), 0),
+                                    FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8288Length10(), 0),
                                     SectionCode = ""
                                 };
 
-                                shape = AddPipeSection(stuscs.param);
+                                shape = AddPipeSection(context.param);
                                 break;
 
                             case EnumFamily.C型:
-                                stuscs.param.WidthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
-                                stuscs.param.DepthValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
-                                stuscs.param.FlangeValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
-                                stuscs.param.WebValue = GetDoubleParam(stuscs.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
-                                stuscs.param.SectionCode = "";
+                                context.param.WidthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8374Length8(), 0);
+                                context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
+                                context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
+                                context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
+                                context.param.SectionCode = "";
 
                                 // The C case never sets LengthValue here, so the choice between
                                 // built-up and rolled H depends on whatever SectionDims starts
                                 // with.
-                                shape = stuscs.param.LengthValue == 0 ? AddBuildHSection(stuscs.param) : AddRollHSection(stuscs.param);
+                                shape = context.param.LengthValue == 0 ? AddBuildHSection(context.param) : AddRollHSection(context.param);
                                 break;
                         }
 
                         // A steel column always carries exactly one steel element, and its pos
                         // text is the same one that SRC columns use.
-                        stuSC.StbSecSteelColumn = new[]
+                        column.StbSecSteelColumn = new[]
                         {
                             new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_S.StbSecSteelColumnClass
                             {
@@ -539,7 +539,7 @@ namespace App.Conversion
                             }
                         };
 
-                        StbData.StbModel.StbSections.StbSecColumns_S.Add(stuSC);
+                        StbData.StbModel.StbSections.StbSecColumns_S.Add(column);
                     }
                     else if (kind == EnumKind.SRC)
                     {
@@ -558,71 +558,71 @@ namespace App.Conversion
                         {
                             FamilyInstance rvtf = (FamilyInstance)group[0].Element;
 
-                            var args_all = FoundationBuilder.GetElementParts(rvtf.Symbol, EnumMappingBuzai.SRC柱, group[0].Family);
+                            var allParams = FoundationBuilder.GetElementParts(rvtf.Symbol, EnumMappingBuzai.SRC柱, group[0].Family);
 
                             // The SRC parameters are split once by kind, so the concrete outline
                             // reads only RC entries and the steel shapes read only steel entries.
-                            rcArgs = args_all.Where(DelegateCache.Instance.IsRcKind).ToList();
+                            rcArgs = allParams.Where(DelegateCache.Instance.IsRcKind).ToList();
 
-                            steelArgs = args_all.Where(DelegateCache.Instance.IsSteelKind).ToList();
+                            steelArgs = allParams.Where(DelegateCache.Instance.IsSteelKind).ToList();
 
                             RevitModelHelper.GetBuzaiType(rvtf.Symbol, entry.sec.BuzaiEnum, ((ElementType)rvtf.Symbol).FamilyName);
 
                             // The rectangle or circle choice works as in the RC branch, but here
                             // it is based on the section's own family rather than the member's
                             // family.
-                            bool psfRc = IsColumnFamily(entry.sec.Families[0]);
+                            bool isRect = IsColumnFamily(entry.sec.Families[0]);
 
-                            var er = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC();
-                            er.id = entry.sec.Serial;
-                            er.name = entry.sec.Key.PrimaryKey;
-                            er.floor = entry.sec.Key.SecondaryKey;
+                            var column = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC();
+                            column.id = entry.sec.Serial;
+                            column.name = entry.sec.Key.PrimaryKey;
+                            column.floor = entry.sec.Key.SecondaryKey;
 
-                            er.StbSecFigure =
+                            column.StbSecFigure =
                                new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass();
 
-                            if (psfRc)
+                            if (isRect)
                             {
-                                er.StbSecFigure.StbSecRect =
+                                column.StbSecFigure.StbSecRect =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecRectClass();
 
-                                er.StbSecFigure.StbSecRect.DX = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDX, 0);
-                                er.StbSecFigure.StbSecRect.DY = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDY, 0);
+                                column.StbSecFigure.StbSecRect.DX = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDX, 0);
+                                column.StbSecFigure.StbSecRect.DY = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDY, 0);
                             }
                             else
                             {
-                                er.StbSecFigure.StbSecCircle =
+                                column.StbSecFigure.StbSecCircle =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecCircleClass();
 
-                                er.StbSecFigure.StbSecCircle.D = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnR, 0);
+                                column.StbSecFigure.StbSecCircle.D = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnR, 0);
                             }
 
-                            er.StbSecBar_Arrangement =
+                            column.StbSecBar_Arrangement =
                                 new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBar_ArrangementClass();
 
                             // Arrangement type 1 is paired with the same-arrangement rectangular
                             // bar layout created on the next line; a change to one needs a
                             // matching change to the other.
-                            er.StbSecBar_Arrangement.StbSecBar_ArrangementType = 1;
-                            er.StbSecBar_Arrangement.StbSecRect_Column_Same =
+                            column.StbSecBar_Arrangement.StbSecBar_ArrangementType = 1;
+                            column.StbSecBar_Arrangement.StbSecRect_Column_Same =
                                 new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecBar_ArrangementClass.StbSecRect_Column_SameClass();
 
                             // The steel array always has exactly one element, and each case below
                             // fills only the one shape property that matches the family.
-                            er.StbSecSteelColumn_SRC =
+                            column.StbSecSteelColumn_SRC =
                                 new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelColumn_SRC_Class[1];
 
-                            er.StbSecSteelColumn_SRC[0] =
+                            column.StbSecSteelColumn_SRC[0] =
                                 new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelColumn_SRC_Class();
 
-                            er.StbSecSteelColumn_SRC[0].pos = StringTable.ReadTextAt13344Length6();
+                            column.StbSecSteelColumn_SRC[0].pos = StringTable.ReadTextAt13344Length6();
 
                             switch (entry.sec.Families[0])
                             {
                                 case EnumFamily.SRC角柱H形鋼:
                                 case EnumFamily.SRC円柱H形鋼:
 
-                                    var ixsRX = new SectionDims
+                                    var dims = new SectionDims
                                     {
                                         WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
@@ -634,10 +634,10 @@ namespace App.Conversion
 
                                     // As with steel H columns, a rotation value of 0 selects the
                                     // built-up H shape.
-                                    er.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeH =
+                                    column.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeH =
                                         new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelColumn_SRC_Class.StbSecColumn_SRC_ShapeH_Class()
                                         {
-                                            shape = ixsRX.LengthValue == 0 ? AddBuildHSection(ixsRX) : AddRollHSection(ixsRX)
+                                            shape = dims.LengthValue == 0 ? AddBuildHSection(dims) : AddRollHSection(dims)
                                         };
                                     break;
 
@@ -646,7 +646,7 @@ namespace App.Conversion
                                     // The cross shape reads its X web from one set of parameter
                                     // names and its Y web from another, and both are always
                                     // written as built-up H sections whatever their rotation.
-                                    var ixsRX_C = new SectionDims
+                                    var crossX = new SectionDims
                                     {
                                         WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
@@ -655,7 +655,7 @@ namespace App.Conversion
                                         SectionCode = "",
                                     };
 
-                                    var ixsRY_C = new SectionDims
+                                    var crossY = new SectionDims
                                     {
                                         WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8086Length8(), 0),
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8078Length8(), 0),
@@ -664,17 +664,17 @@ namespace App.Conversion
                                         SectionCode = "",
                                     };
 
-                                    er.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeCross =
+                                    column.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeCross =
                                         new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelColumn_SRC_Class.StbSecColumn_SRC_ShapeCross_Class()
                                         {
-                                            shape_X = AddBuildHSection(ixsRX_C),
-                                            shape_Y = AddBuildHSection(ixsRY_C)
+                                            shape_X = AddBuildHSection(crossX),
+                                            shape_Y = AddBuildHSection(crossY)
                                         };
                                     break;
 
                                 case EnumFamily.SRC角柱T型:
                                 case EnumFamily.SRC円柱T型:
-                                    var ixsRX_T = new SectionDims
+                                    var hPart = new SectionDims
                                     {
                                         WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8374Length8(), 0),
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
@@ -685,7 +685,7 @@ namespace App.Conversion
 
                                     // The T part of the SRC T shape reuses the parameter names of
                                     // the T型XD steel family, and the H part is always built-up.
-                                    var ixsRY_T = new SectionDims
+                                    var tPart = new SectionDims
                                     {
                                         WidthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10594Length12(), 0),
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt10568Length12(), 0),
@@ -694,28 +694,28 @@ namespace App.Conversion
                                         SectionCode = "",
                                     };
 
-                                    er.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeT =
+                                    column.StbSecSteelColumn_SRC[0].StbSecColumn_SRC_ShapeT =
                                         new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelColumn_SRC_Class.StbSecColumn_SRC_ShapeT_Class()
                                         {
-                                            shape_H = AddBuildHSection(ixsRX_T),
-                                            shape_T = AddRollTSection(ixsRY_T)
+                                            shape_H = AddBuildHSection(hPart),
+                                            shape_T = AddRollTSection(tPart)
                                         };
                                     // An SRC family not listed in this switch still adds an entry,
                                     // but with no steel shape set.
                                     break;
                             }
 
-                            StbData.StbModel.StbSections.StbSecColumns_SRC.Add(er);
+                            StbData.StbModel.StbSections.StbSecColumns_SRC.Add(column);
                         }
                     }
                 }
             }
-            catch (Exception chFew)
+            catch (Exception ex)
             {
                 // One failure ends the whole loop; sections added before it stay in the output and
                 // the method returns false.
                 ret = false;
-                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(sadd, chFew), "", "");
+                LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, ex), "", "");
             }
             return ret;
         }

@@ -35,32 +35,32 @@ namespace App.Conversion {
             internal double SpareValue;
             internal string SectionCode;
             /// <summary>
-            /// g prefixes the numeric parameter names and h prefixes the name and code parameters.
+            /// prefix goes before the numeric parameter names, namePrefix before the name and code ones.
             /// Both default to empty, which reads the unprefixed names.
             /// </summary>
-            internal SectionDims(System.Collections.Generic.List<FoundationBuilder.ParamEntry> f, string g = "", string h = "")
+            internal SectionDims(System.Collections.Generic.List<FoundationBuilder.ParamEntry> paramList, string prefix = "", string namePrefix = "")
             {
                 // Any exception is logged and swallowed, so fields read before the failure keep
                 // their values and the rest stay at 0 or null.
                 try
                 {
-                    WidthValue = StbExporter.GetDoubleParam(f, g + StringTable.Б(), 0);
-                    DepthValue = StbExporter.GetDoubleParam(f, g + StringTable.В(), 0);
-                    FlangeValue = StbExporter.GetDoubleParam(f, g + StringTable.Г(), 0);
-                    WebValue = StbExporter.GetDoubleParam(f, g + StringTable.Д(), 0);
-                    LengthValue = StbExporter.GetDoubleParam(f, g + StringTable.Е(), 0);
-                    SectionName = StbExporter.GetStringParam(f, h + StringTable.Ж(), "");
+                    WidthValue = StbExporter.GetDoubleParam(paramList, prefix + StringTable.Б(), 0);
+                    DepthValue = StbExporter.GetDoubleParam(paramList, prefix + StringTable.В(), 0);
+                    FlangeValue = StbExporter.GetDoubleParam(paramList, prefix + StringTable.Г(), 0);
+                    WebValue = StbExporter.GetDoubleParam(paramList, prefix + StringTable.Д(), 0);
+                    LengthValue = StbExporter.GetDoubleParam(paramList, prefix + StringTable.Е(), 0);
+                    SectionName = StbExporter.GetStringParam(paramList, namePrefix + StringTable.Ж(), "");
                     // An empty prefixed name falls back to the parameter that carries no prefix,
                     // so an explicit prefix takes precedence.
                     if (SectionName == "")
                     {
-                        SectionName = StbExporter.GetStringParam(f, StringTable.З(), "");
+                        SectionName = StbExporter.GetStringParam(paramList, StringTable.З(), "");
                     }
                     // Same fallback as the name: the prefixed code first, then the unprefixed one.
-                    SectionCode = StbExporter.GetStringParam(f, h + StringTable.И(), "");
+                    SectionCode = StbExporter.GetStringParam(paramList, namePrefix + StringTable.И(), "");
                     if (SectionCode == "")
                     {
-                        SectionCode = StbExporter.GetStringParam(f, StringTable.И(), "");
+                        SectionCode = StbExporter.GetStringParam(paramList, StringTable.И(), "");
                     }
                 }
                 catch (System.Exception ex)
@@ -101,27 +101,27 @@ namespace App.Conversion {
                     return this.Label;
                 }
 
-                internal SectionRecord(System.Collections.Generic.List<FoundationBuilder.ParamEntry> f, string g, string h, string i, string j, string k)
+                internal SectionRecord(System.Collections.Generic.List<FoundationBuilder.ParamEntry> paramList, string kindName, string codeName, string sizeName, string labelName, string noteName)
                 {
-                    this.Kind = StbExporter.GetStringParam(f, g, "");
-                    this.Code = StbExporter.GetStringParam(f, h, "");
-                    this.Size = StbExporter.GetDoubleParam(f, i, 0);
-                    this.Label = StbExporter.GetStringParam(f, j, "");
-                    this.Note = StbExporter.GetStringParam(f, k, "");
+                    this.Kind = StbExporter.GetStringParam(paramList, kindName, "");
+                    this.Code = StbExporter.GetStringParam(paramList, codeName, "");
+                    this.Size = StbExporter.GetDoubleParam(paramList, sizeName, 0);
+                    this.Label = StbExporter.GetStringParam(paramList, labelName, "");
+                    this.Note = StbExporter.GetStringParam(paramList, noteName, "");
                 }
 
                 /// <summary>
                 /// Size is compared with exact double equality, so values that differ only by
                 /// rounding count as different.
                 /// </summary>
-                internal bool SameAs(StbExporter.ReinforcementLayout.SectionRecord f)
+                internal bool SameAs(StbExporter.ReinforcementLayout.SectionRecord other)
                 {
                     return
-                        f.Kind == this.Kind &&
-                        f.Code == this.Code &&
-                        f.Size == this.Size &&
-                        f.Label == this.Label &&
-                        f.Note == this.Note;
+                        other.Kind == this.Kind &&
+                        other.Code == this.Code &&
+                        other.Size == this.Size &&
+                        other.Label == this.Label &&
+                        other.Note == this.Note;
                 }
             }
 
@@ -137,20 +137,20 @@ namespace App.Conversion {
             internal StbExporter.ReinforcementLayout.SectionRecord Group10;
             internal StbExporter.ReinforcementLayout.SectionRecord GroupA;
             internal StbExporter.ReinforcementLayout.SectionRecord GroupB;
-            internal ReinforcementLayout(System.Collections.Generic.List<FoundationBuilder.ParamEntry> f)
+            internal ReinforcementLayout(System.Collections.Generic.List<FoundationBuilder.ParamEntry> paramList)
             {
-                this.Group1 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.Ρ(), StringTable.Σ(), StringTable.Τ(), StringTable.Υ(), StringTable.Φ());
-                this.Group2 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.Χ(), StringTable.Ψ(), StringTable.Ω(), StringTable.Ϊ(), StringTable.Ϋ());
-                this.Group3 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.ά(), StringTable.έ(), StringTable.ή(), StringTable.ί(), StringTable.ΰ());
-                this.Group4 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.α(), StringTable.β(), StringTable.γ(), StringTable.δ(), StringTable.ε());
-                this.Group5 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.ζ(), StringTable.η(), StringTable.θ(), StringTable.ι(), StringTable.κ());
-                this.Group6 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.λ(), StringTable.μ(), StringTable.ν(), StringTable.ξ(), StringTable.ο());
-                this.Group7 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.π(), StringTable.ρ(), StringTable.ς(), StringTable.σ(), StringTable.τ());
-                this.Group8 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.υ(), StringTable.φ(), StringTable.χ(), StringTable.ψ(), StringTable.ω());
-                this.Group9 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.ϊ(), StringTable.ϋ(), StringTable.ό(), StringTable.ύ(), StringTable.ώ());
-                this.Group10 = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.Ё(), StringTable.Ђ(), StringTable.Ѓ(), StringTable.Є(), StringTable.Ѕ());
-                this.GroupA = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.І(), StringTable.Ї(), StringTable.Ј(), StringTable.Љ(), StringTable.Њ());
-                this.GroupB = new StbExporter.ReinforcementLayout.SectionRecord(f, StringTable.Ћ(), StringTable.Ќ(), StringTable.Ў(), StringTable.Џ(), StringTable.А());
+                this.Group1 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.Ρ(), StringTable.Σ(), StringTable.Τ(), StringTable.Υ(), StringTable.Φ());
+                this.Group2 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.Χ(), StringTable.Ψ(), StringTable.Ω(), StringTable.Ϊ(), StringTable.Ϋ());
+                this.Group3 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.ά(), StringTable.έ(), StringTable.ή(), StringTable.ί(), StringTable.ΰ());
+                this.Group4 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.α(), StringTable.β(), StringTable.γ(), StringTable.δ(), StringTable.ε());
+                this.Group5 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.ζ(), StringTable.η(), StringTable.θ(), StringTable.ι(), StringTable.κ());
+                this.Group6 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.λ(), StringTable.μ(), StringTable.ν(), StringTable.ξ(), StringTable.ο());
+                this.Group7 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.π(), StringTable.ρ(), StringTable.ς(), StringTable.σ(), StringTable.τ());
+                this.Group8 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.υ(), StringTable.φ(), StringTable.χ(), StringTable.ψ(), StringTable.ω());
+                this.Group9 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.ϊ(), StringTable.ϋ(), StringTable.ό(), StringTable.ύ(), StringTable.ώ());
+                this.Group10 = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.Ё(), StringTable.Ђ(), StringTable.Ѓ(), StringTable.Є(), StringTable.Ѕ());
+                this.GroupA = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.І(), StringTable.Ї(), StringTable.Ј(), StringTable.Љ(), StringTable.Њ());
+                this.GroupB = new StbExporter.ReinforcementLayout.SectionRecord(paramList, StringTable.Ћ(), StringTable.Ќ(), StringTable.Ў(), StringTable.Џ(), StringTable.А());
             }
 
             /// <summary>

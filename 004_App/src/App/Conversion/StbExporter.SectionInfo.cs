@@ -11,10 +11,10 @@ namespace App.Conversion
 
         static int nextMemberId = 1;
 
-        private string AddRollAngle(SectionDims f)
+        private string AddRollAngle(SectionDims dims)
         {
-             var g = new AngleRollState();
-            g.paramS = f;
+             var matcher = new AngleRollState();
+            matcher.paramS = dims;
             // The section tree is created lazily, level by level, so this works on a fresh model
             // and on one that already holds sections. Each level is created only when it is null.
             if (StbData.StbModel.StbSections == null)
@@ -25,31 +25,31 @@ namespace App.Conversion
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class>(); }
             // The name joins the section name with all six dimensions, so two angles that differ
             // in any dimension get different names and both get registered.
-            g.name = $"{g.paramS.SectionName}{StringTable.Fragment4704Len2()}{g.paramS.WidthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.DepthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.FlangeValue}{StringTable.ReadTextAt178Length2()}{g.paramS.WebValue}{StringTable.ReadTextAt178Length2()}{g.paramS.LengthValue}{StringTable.ReadTextAt178Length2()}{g.paramS.SpareValue}";
+            matcher.name = $"{matcher.paramS.SectionName}{StringTable.Fragment4704Len2()}{matcher.paramS.WidthValue}{StringTable.ReadTextAt178Length2()}{matcher.paramS.DepthValue}{StringTable.ReadTextAt178Length2()}{matcher.paramS.FlangeValue}{StringTable.ReadTextAt178Length2()}{matcher.paramS.WebValue}{StringTable.ReadTextAt178Length2()}{matcher.paramS.LengthValue}{StringTable.ReadTextAt178Length2()}{matcher.paramS.SpareValue}";
             // The name is the only dedup key: an angle whose name already exists is not added
             // again, and the existing entry's dimensions are left unchanged. The name is returned
             // either way, so callers can reference it.
-            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Any(g.MatchesRollLName))
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Any(matcher.MatchesRollLName))
             {
-                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class()
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class entry = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_L_Class()
                 {
-                    type = g.paramS.SectionName,
-                    name = g.name,
-                    A = g.paramS.WidthValue,
-                    B = g.paramS.DepthValue,
-                    t1 = g.paramS.FlangeValue,
-                    t2 = g.paramS.WebValue,
-                    r1 = g.paramS.LengthValue,
-                    r2 = g.paramS.SpareValue,
+                    type = matcher.paramS.SectionName,
+                    name = matcher.name,
+                    A = matcher.paramS.WidthValue,
+                    B = matcher.paramS.DepthValue,
+                    t1 = matcher.paramS.FlangeValue,
+                    t2 = matcher.paramS.WebValue,
+                    r1 = matcher.paramS.LengthValue,
+                    r2 = matcher.paramS.SpareValue,
                 };
-                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Add(b);
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Add(entry);
             }
-            return g.name;
+            return matcher.name;
         }
 
-        private string AddRollLipChannel(SectionDims f)
+        private string AddRollLipChannel(SectionDims dims)
         {
-            var g = new LipChannelRollState();
+            var matcher = new LipChannelRollState();
             if (StbData.StbModel.StbSections == null)
             { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
             if (StbData.StbModel.StbSections.StbSecSteel == null)
@@ -58,32 +58,32 @@ namespace App.Conversion
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class>(); }
             // Only four dimensions go into the lipped channel name. Any other dimension is neither
             // named nor stored for this shape.
-            g.name = $"{StringTable.ReadTextAt4794Length6()}{f.SectionName}{StringTable.Fragment4704Len2()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}";
+            matcher.name = $"{StringTable.ReadTextAt4794Length6()}{dims.SectionName}{StringTable.Fragment4704Len2()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}";
 
             // As with angles, a matching name is treated as the same section, and the first
             // registration wins.
-            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Any(g.MatchesLippedCName))
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Any(matcher.MatchesLippedCName))
             {
-                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class()
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class entry = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_LipC_Class()
                 {
-                    type = f.SectionName,
-                    name = g.name,
-                    H = f.WidthValue,
-                    A = f.DepthValue,
-                    C = f.FlangeValue,
-                    t = f.WebValue,
+                    type = dims.SectionName,
+                    name = matcher.name,
+                    H = dims.WidthValue,
+                    A = dims.DepthValue,
+                    C = dims.FlangeValue,
+                    t = dims.WebValue,
                 };
                 // The side flag is set only when the section name equals this one fixed text. It
                 // is recorded only on the first registration of the name.
-                if (f.SectionName == StringTable.ReadTextAt4814Length4()) { b.side = true; }
-                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Add(b);
+                if (dims.SectionName == StringTable.ReadTextAt4814Length4()) { entry.side = true; }
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Add(entry);
             }
-            return g.name;
+            return matcher.name;
         }
 
-        private string AddRollBar(SectionDims f)
+        private string AddRollBar(SectionDims dims)
         {
-            var g = new BarRollState();
+            var matcher = new BarRollState();
             if (StbData.StbModel.StbSections == null)
             { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
             if (StbData.StbModel.StbSections.StbSecSteel == null)
@@ -91,23 +91,23 @@ namespace App.Conversion
             if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar == null)
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class>(); }
             // A round bar is keyed by WidthValue alone, which is also stored as R.
-            g.name = $"{StringTable.ReadTextAt4742Length4()}{f.WidthValue}";
+            matcher.name = $"{StringTable.ReadTextAt4742Length4()}{dims.WidthValue}";
 
-            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Any(g.MatchesRollBarName))
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Any(matcher.MatchesRollBarName))
             {
-                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class()
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class entry = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_Bar_Class()
                 {
-                    name = g.name,
-                    R = f.WidthValue,
+                    name = matcher.name,
+                    R = dims.WidthValue,
                 };
-                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Add(b);
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Add(entry);
             }
-            return g.name;
+            return matcher.name;
         }
 
-        private string AddRollFlatBar(SectionDims f)
+        private string AddRollFlatBar(SectionDims dims)
         {
-            var g = new FlatBarMatcher();
+            var matcher = new FlatBarMatcher();
             if (StbData.StbModel.StbSections == null)
             { StbData.StbModel.StbSections = new STBclass14.StbModelClass.StbSectionsClass(); }
             if (StbData.StbModel.StbSections.StbSecSteel == null)
@@ -115,35 +115,35 @@ namespace App.Conversion
             if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB == null)
             { StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class>(); }
             // A flat bar is keyed by WidthValue and DepthValue, which are stored as B and t.
-            g.name = $"{StringTable.ReadTextAt4700Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}";
+            matcher.name = $"{StringTable.ReadTextAt4700Length6()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}";
 
-            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Any(g.MatchesFlatBarName))
+            if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Any(matcher.MatchesFlatBarName))
             {
-                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class b = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class()
+                STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class entry = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_FB_Class()
                 {
-                    name = g.name,
-                    B = f.WidthValue,
-                    t = f.DepthValue,
+                    name = matcher.name,
+                    B = dims.WidthValue,
+                    t = dims.DepthValue,
                 };
-                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Add(b);
+                StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Add(entry);
             }
-            return g.name;
+            return matcher.name;
         }
         /// <summary>
         /// This returns the first entry's value for the first parameter whose name matches, or the
         /// default when none matches. The cast is an unboxing, so an entry of a different runtime
         /// type throws instead of converting.
         /// </summary>
-        internal static double GetDoubleParam(List<FoundationBuilder.ParamEntry> f, string g, double h = 0.0)
+        internal static double GetDoubleParam(List<FoundationBuilder.ParamEntry> paramList, string name, double defaultValue = 0.0)
 
         {
-            var k = new DoubleParamFinder();
-            k.paramName = g;
+            var finder = new DoubleParamFinder();
+            finder.paramName = name;
             // When names are duplicated, List.Find takes the first match.
-            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameA);
+            FoundationBuilder.ParamEntry i = paramList.Find(finder.MatchesOriginalNameA);
             if (i == null)
             {
-                return h;
+                return defaultValue;
             }
             // An entry with an empty Entries list throws here, not falling back to the default.
             return (double)i.Entries[0].Item2;
@@ -151,27 +151,27 @@ namespace App.Conversion
         /// <summary>
         /// Same lookup as GetDoubleParam. A boxed double or long will not unbox to int and throws.
         /// </summary>
-        internal static int GetIntParam(List<FoundationBuilder.ParamEntry> f, string g, int h = 0)
+        internal static int GetIntParam(List<FoundationBuilder.ParamEntry> paramList, string name, int defaultValue = 0)
 
         {
-            var k = new IntParamFinder();
-            k.paramName = g;
-            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameB);
+            var finder = new IntParamFinder();
+            finder.paramName = name;
+            FoundationBuilder.ParamEntry i = paramList.Find(finder.MatchesOriginalNameB);
             if (i == null)
             {
-                return h;
+                return defaultValue;
             }
             return (int)i.Entries[0].Item2;
         }
-        internal static string GetStringParam(List<FoundationBuilder.ParamEntry> f, string g, string h = "")
+        internal static string GetStringParam(List<FoundationBuilder.ParamEntry> paramList, string name, string defaultValue = "")
 
         {
-            var k = new ParamOriginalNameMatcherC();
-            k.paramName = g;
-            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameC);
+            var finder = new ParamOriginalNameMatcherC();
+            finder.paramName = name;
+            FoundationBuilder.ParamEntry i = paramList.Find(finder.MatchesOriginalNameC);
             if (i == null)
             {
-                return h;
+                return defaultValue;
             }
             return (string)i.Entries[0].Item2;
         }
@@ -179,15 +179,15 @@ namespace App.Conversion
         /// A missing boolean parameter defaults to true, not false, unless the caller passes a
         /// default.
         /// </summary>
-        internal static bool GetBoolParam(List<FoundationBuilder.ParamEntry> f, string g, bool h = true)
+        internal static bool GetBoolParam(List<FoundationBuilder.ParamEntry> paramList, string name, bool defaultValue = true)
 
         {
-            var k = new BoolParamFinder();
-            k.paramName = g;
-            FoundationBuilder.ParamEntry i = f.Find(k.MatchesOriginalNameD);
+            var finder = new BoolParamFinder();
+            finder.paramName = name;
+            FoundationBuilder.ParamEntry i = paramList.Find(finder.MatchesOriginalNameD);
             if (i == null)
             {
-                return h;
+                return defaultValue;
             }
             return (bool)i.Entries[0].Item2;
         }
@@ -196,29 +196,29 @@ namespace App.Conversion
         /// 文字列のGUIDを生成する
         /// </summary>
         /// <returns></returns>
-        private static string NewGuidString(string f = "N")
+        private static string NewGuidString(string format = "N")
         {
-            return Guid.NewGuid().ToString(f);
+            return Guid.NewGuid().ToString(format);
         }
 
         /// <summary>
         /// GUIDが生成される
         /// </summary>
-        /// <param name="f"></param>
-        /// <param name="g"></param>
-        private static void AssignSharedGuid(ref string f, List<Autodesk.Revit.DB.Element> g)
+        /// <param name="guid"></param>
+        /// <param name="elements"></param>
+        private static void AssignSharedGuid(ref string guid, List<Autodesk.Revit.DB.Element> elements)
         {
             // A GUID is created only when the id is still empty. It is then written to every given
             // element, so they all share it. A non-empty id is left as is and nothing is written.
-            if (f == "")
+            if (guid == "")
             {
-                f = NewGuidString(StringTable.з());
-                foreach (var e in g)
+                guid = NewGuidString(StringTable.з());
+                foreach (var e in elements)
                 {
                     // LookupParameter returns null when the element has no parameter of that name.
                     // What happens then depends on SetParameterValue.
                     Autodesk.Revit.DB.Parameter p = e.LookupParameter(StringTable.Θ());
-                    RevitModelHelper.SetParameterValue(p, f, true, false, false);
+                    RevitModelHelper.SetParameterValue(p, guid, true, false, false);
                 }
             }
         }
@@ -226,29 +226,29 @@ namespace App.Conversion
         /// <summary>
         /// 重複名を排除
         /// </summary>
-        /// <param name="f"></param>
-        /// <param name="g"></param>
+        /// <param name="baseName"></param>
+        /// <param name="usedNames"></param>
         /// <returns></returns>
-        internal static string NextUniqueName(string f, List<string> g)
+        internal static string NextUniqueName(string baseName, List<string> usedNames)
 
         {
-            string h = "";
+            string candidate = "";
             for (int j = 0; j < NameSuffixes.Length; j++)
             {
-                h = $"{f}{NameSuffixes[j]}";
-                if (g.Contains(h) == false)
+                candidate = $"{baseName}{NameSuffixes[j]}";
+                if (usedNames.Contains(candidate) == false)
                 {
-                    return h;
+                    return candidate;
                 }
             }
             for (int j = 0; j < NameSuffixes.Length; j++)
             {
                 for (int l = 0; l < NameSuffixes.Length; l++)
                 {
-                    h = $"{f}{NameSuffixes[j]}{NameSuffixes[l]}";
-                    if (g.Contains(h) == false)
+                    candidate = $"{baseName}{NameSuffixes[j]}{NameSuffixes[l]}";
+                    if (usedNames.Contains(candidate) == false)
                     {
-                        return h;
+                        return candidate;
                     }
                 }
             }
@@ -258,10 +258,10 @@ namespace App.Conversion
                 {
                     for (int m = 0; m < NameSuffixes.Length; m++)
                     {
-                        h = $"{f}{NameSuffixes[j]}{NameSuffixes[l]}{NameSuffixes[m]}";
-                        if (g.Contains(h) == false)
+                        candidate = $"{baseName}{NameSuffixes[j]}{NameSuffixes[l]}{NameSuffixes[m]}";
+                        if (usedNames.Contains(candidate) == false)
                         {
-                            return h;
+                            return candidate;
                         }
                     }
                 }
@@ -269,7 +269,7 @@ namespace App.Conversion
             // When every candidate is taken, the event is logged and the last candidate tried is
             // returned. That name is already in the list, so it is a duplicate.
             CommonHelpers.LogException(null, StringTable.ReadTextAt21466Length14());
-            return h;
+            return candidate;
         }
 
         /// <summary>
@@ -309,9 +309,9 @@ namespace App.Conversion
         /// Only these four families count as columns. Any family not listed here is reported as not
         /// a column.
         /// </summary>
-        internal static bool IsColumnFamily(DalraVik.EnumFamily fa)
+        internal static bool IsColumnFamily(DalraVik.EnumFamily family)
         {
-            switch (fa)
+            switch (family)
             {
                 case DalraVik.EnumFamily.RC角柱:
                 case DalraVik.EnumFamily.SRC角柱H形鋼:
@@ -326,8 +326,8 @@ namespace App.Conversion
         {
             // This is true for the four foundation beam kinds, plain and cantilever, large and
             // small.
-            var KisoBuzai = (enumKind == DalraVik.EnumBuzai.基礎大梁 || enumKind == DalraVik.EnumBuzai.片持基礎大梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁);
-            return KisoBuzai;
+            var isFoundation = (enumKind == DalraVik.EnumBuzai.基礎大梁 || enumKind == DalraVik.EnumBuzai.片持基礎大梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁);
+            return isFoundation;
 
         }
         internal static bool IsCantileverBeam(DalraVik.EnumBuzai enumKind)
@@ -349,9 +349,9 @@ namespace App.Conversion
         /// </summary>
         internal static bool IsSmallBeam(DalraVik.EnumBuzai enumKind)
         {
-            var ko = (enumKind == DalraVik.EnumBuzai.小梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁 || enumKind == DalraVik.EnumBuzai.片持小梁);
+            var isSmallBeam = (enumKind == DalraVik.EnumBuzai.小梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁 || enumKind == DalraVik.EnumBuzai.片持小梁);
 
-            return ko;
+            return isSmallBeam;
         }
         internal static string GetBuzaiLabel(DalraVik.EnumBuzai enumKind)
         {
@@ -416,27 +416,27 @@ namespace App.Conversion
                 /// Only Primary and Secondary keys are compared. Fgo_Origin keeps the constructor's
                 /// first argument even if PrimaryKey is later reassigned.
                 /// </summary>
-                internal bool SameKeyAs(FamilyKey f)
+                internal bool SameKeyAs(FamilyKey other)
                 {
-                    if (f.PrimaryKey != PrimaryKey)
+                    if (other.PrimaryKey != PrimaryKey)
                     {
                         return false;
                     }
-                    if (f.SecondaryKey != SecondaryKey)
+                    if (other.SecondaryKey != SecondaryKey)
                     {
                         return false;
                     }
                     return true;
                 }
-                internal FamilyKey(string f, string g)
+                internal FamilyKey(string primaryKey, string secondaryKey)
                 {
-                    Fgo_Origin = f;
-                    PrimaryKey = f;
-                    SecondaryKey = g;
+                    Fgo_Origin = primaryKey;
+                    PrimaryKey = primaryKey;
+                    SecondaryKey = secondaryKey;
                 }
             }
 
-            internal SectionInfo(FamilyKey f, DalraVik.EnumFamily[] g, string h, DalraVik.EnumBuzai i, bool j = false, List<FoundationBuilder.ParamEntry> k = null, List<Autodesk.Revit.DB.Element> l = null)
+            internal SectionInfo(FamilyKey key, DalraVik.EnumFamily[] families, string typeName, DalraVik.EnumBuzai buzai, bool isBeam = false, List<FoundationBuilder.ParamEntry> paramList = null, List<Autodesk.Revit.DB.Element> elements = null)
             {
                 // Serial comes from a static counter shared by all instances, and it is never
                 // reset here. Serials keep rising across exports in the same session and are not
@@ -444,42 +444,42 @@ namespace App.Conversion
                 Serial = ElementCounter;
 
                 ElementCounter++;
-                Key = f;
-                Families = g;
-                TypeName = h;
+                Key = key;
+                Families = families;
+                TypeName = typeName;
                 // The mapping uses only the first family, so an empty family array throws here.
-                enumMappingBuzai = DalraVik.ExtEnum.GetMappintBuzai(Families[0], j);
-                SecParamList 	= k == null ? new List<FoundationBuilder.ParamEntry>() : k;
-                EnumBuzai 		= i;
-                SecElements		= l;
+                enumMappingBuzai = DalraVik.ExtEnum.GetMappintBuzai(Families[0], isBeam);
+                SecParamList 	= paramList == null ? new List<FoundationBuilder.ParamEntry>() : paramList;
+                EnumBuzai 		= buzai;
+                SecElements		= elements;
             }
 
             /// <summary>
             /// A match needs equal keys, the same families in the same order, and the same type
             /// name. Reordering the families counts as a different section.
             /// </summary>
-            internal bool MatchesKey(DalraVik.EnumFamily[] f, FamilyKey g, string h)
+            internal bool MatchesKey(DalraVik.EnumFamily[] families, FamilyKey key, string typeName)
             {
-                if (Key.PrimaryKey != g.PrimaryKey)
+                if (Key.PrimaryKey != key.PrimaryKey)
                 {
                     return false;
                 }
-                if (Key.SecondaryKey != g.SecondaryKey)
+                if (Key.SecondaryKey != key.SecondaryKey)
                 {
                     return false;
                 }
 
-                if (Families.Count() != f.Count())
+                if (Families.Count() != families.Count())
                 {
                     return false;
                 }
 
                 for (int j = 0; j < Families.Count(); j++)
                 {
-                    if (Families[j] != f[j]) { return false; }
+                    if (Families[j] != families[j]) { return false; }
                 }
 
-                if (TypeName != h)
+                if (TypeName != typeName)
                 {
                     return false;
                 }
@@ -618,10 +618,10 @@ namespace App.Conversion
             {
                 internal int First;
                 internal int Second;
-                internal IndexPair(int f, int g)
+                internal IndexPair(int first, int second)
                 {
-                    First = f;
-                    Second = g;
+                    First = first;
+                    Second = second;
                 }
             }
         }
@@ -660,25 +660,25 @@ namespace App.Conversion
             {
             }
 
-            internal bool MatchesRecord(ColumnParams f)
+            internal bool MatchesRecord(ColumnParams other)
             {
-                return this.Family == f.Family
-                && this.Grade == f.Grade
-                && this.SteelGrade == f.SteelGrade
-                && this.Shape == f.Shape
-                && this.Depth == f.Depth
-                && this.Width == f.Width
-                && this.WebThickness == f.WebThickness
-                && this.FlangeThickness == f.FlangeThickness
-                && this.Radius == f.Radius
-                && this.Length == f.Length
-                && this.Pitch == f.Pitch
-                && this.Count == f.Count
-                && this.Material == f.Material
-                && this.Finish == f.Finish
-                && this.Rows == f.Rows
-                && this.Columns == f.Columns
-                && this.Cover == f.Cover;
+                return this.Family == other.Family
+                && this.Grade == other.Grade
+                && this.SteelGrade == other.SteelGrade
+                && this.Shape == other.Shape
+                && this.Depth == other.Depth
+                && this.Width == other.Width
+                && this.WebThickness == other.WebThickness
+                && this.FlangeThickness == other.FlangeThickness
+                && this.Radius == other.Radius
+                && this.Length == other.Length
+                && this.Pitch == other.Pitch
+                && this.Count == other.Count
+                && this.Material == other.Material
+                && this.Finish == other.Finish
+                && this.Rows == other.Rows
+                && this.Columns == other.Columns
+                && this.Cover == other.Cover;
             }
 
             internal int MainNum
@@ -705,48 +705,48 @@ namespace App.Conversion
             internal int Layers;
             internal double Pitch;
 
-            internal BarLayout(List<FoundationBuilder.ParamEntry> f, int g, string h, DalraVik.EnumBuzai i)
+            internal BarLayout(List<FoundationBuilder.ParamEntry> paramList, int index, string floorName, DalraVik.EnumBuzai buzai)
             {
-                var j = new RebarFilter();
-                j.fName = h;
-                j.enumBuzai = i;
-                j.Owner = this;
-                string k = null;
+                var filter = new RebarFilter();
+                filter.fName = floorName;
+                filter.enumBuzai = buzai;
+                filter.Owner = this;
+                string prefix = null;
                 // The group index chooses the parameter name prefix. Index 0 and 1 have their own
                 // prefixes, and every other value shares the third one.
-                switch (g)
+                switch (index)
                 {
                     case 0:
-                        k = StringTable.Л();
+                        prefix = StringTable.Л();
                         break;
                     case 1:
-                        k = StringTable.К();
+                        prefix = StringTable.К();
                         break;
                     default:
-                        k = StringTable.Й();
+                        prefix = StringTable.Й();
                         break;
                 }
 
                 //主筋の鉄筋種類
-                this.MainBarNames = (ReadParamText(f, k + StringTable.М(), ""), ReadParamText(f, k + StringTable.Н(), ""));
-                this.BarSizes = (GetIntParam(f, k + StringTable.О(), 0), GetIntParam(f, k + StringTable.П(), 0));
-                this.SpacingPair = (GetIntParam(f, k + StringTable.Р(), 0), GetIntParam(f, k + StringTable.С(), 0));
-                this.LengthPair = (GetIntParam(f, k + StringTable.Т(), 0), GetIntParam(f, k + StringTable.У(), 0));
-                this.OffsetPair = (GetIntParam(f, k + StringTable.Ф(), 0), GetIntParam(f, k + StringTable.Ч(), 0));
-                this.ExtraPair = (GetIntParam(f, k + StringTable.Ц(), 0), GetIntParam(f, k + StringTable.Fragment3032Len18(), 0));
-                this.CountPair = (GetIntParam(f, k + StringTable.Ш(), 0), GetIntParam(f, k + StringTable.Щ(), 0));
+                this.MainBarNames = (ReadParamText(paramList, prefix + StringTable.М(), ""), ReadParamText(paramList, prefix + StringTable.Н(), ""));
+                this.BarSizes = (GetIntParam(paramList, prefix + StringTable.О(), 0), GetIntParam(paramList, prefix + StringTable.П(), 0));
+                this.SpacingPair = (GetIntParam(paramList, prefix + StringTable.Р(), 0), GetIntParam(paramList, prefix + StringTable.С(), 0));
+                this.LengthPair = (GetIntParam(paramList, prefix + StringTable.Т(), 0), GetIntParam(paramList, prefix + StringTable.У(), 0));
+                this.OffsetPair = (GetIntParam(paramList, prefix + StringTable.Ф(), 0), GetIntParam(paramList, prefix + StringTable.Ч(), 0));
+                this.ExtraPair = (GetIntParam(paramList, prefix + StringTable.Ц(), 0), GetIntParam(paramList, prefix + StringTable.Fragment3032Len18(), 0));
+                this.CountPair = (GetIntParam(paramList, prefix + StringTable.Ш(), 0), GetIntParam(paramList, prefix + StringTable.Щ(), 0));
                 //帯筋の鉄筋種類
-                this.Label = ReadParamText(f, k + StringTable.Ъ(), k + StringTable.Ы());
+                this.Label = ReadParamText(paramList, prefix + StringTable.Ъ(), prefix + StringTable.Ы());
                 //帯筋の本数
-                this.Layers = GetIntParam(f, k + StringTable.Ь(), 0);
-                this.Pitch = GetDoubleParam(f, k + StringTable.Э(), 0.0);
-                j.EnumRebarBui = DalraVik.EnumRebarBui.主筋;
+                this.Layers = GetIntParam(paramList, prefix + StringTable.Ь(), 0);
+                this.Pitch = GetDoubleParam(paramList, prefix + StringTable.Э(), 0.0);
+                filter.EnumRebarBui = DalraVik.EnumRebarBui.主筋;
                 // EnumRebarBui must be set before each Find, because the filter reads it when
                 // called. Main bar lookups use main bar placement, and the next lookup switches to
                 // shear reinforcement. A missing group gives an empty string.
-                this.ShearBarNames = (RebarCollector.RebarGroups.Find(j.MatchesRebar)?.Dominant ?? "", RebarCollector.RebarGroups.Find(j.MatchesPrimary)?.Dominant ?? "");
-                j.EnumRebarBui = DalraVik.EnumRebarBui.せん断補強筋;
-                this.ShearBarName = RebarCollector.RebarGroups.Find(j.MatchesSecondary)?.Dominant ?? "";
+                this.ShearBarNames = (RebarCollector.RebarGroups.Find(filter.MatchesRebar)?.Dominant ?? "", RebarCollector.RebarGroups.Find(filter.MatchesPrimary)?.Dominant ?? "");
+                filter.EnumRebarBui = DalraVik.EnumRebarBui.せん断補強筋;
+                this.ShearBarName = RebarCollector.RebarGroups.Find(filter.MatchesSecondary)?.Dominant ?? "";
             }
 
             internal sealed partial class RebarFilter

@@ -18,15 +18,15 @@ namespace App.Conversion
         /// <summary>
         /// Stb断面床の追加
         /// </summary>
-        private void AddPrecastSection(SectionInfo f)
+        private void AddPrecastSection(SectionInfo section)
         {
-            var paramList = f.SecParamList;
+            var paramList = section.SecParamList;
 
             // STBに出力する厚さ
-            double depth = GetDoubleParam(f.SecParamList, StringTable.OutputDepthKey(), 0);
+            double depth = GetDoubleParam(section.SecParamList, StringTable.OutputDepthKey(), 0);
 
             // デッキ名
-            string deckName = GetStringParam(f.SecParamList, StringTable.ReadTextAt17132Length18(), StringTable.DeckNameDefault());
+            string deckName = GetStringParam(section.SecParamList, StringTable.ReadTextAt17132Length18(), StringTable.DeckNameDefault());
 
             // 床が直交する辺の座標(開口を考慮しない)
             double crossCoord = GetDoubleParam(paramList, StringTable.ReadTextAt4034Length12(), 0);
@@ -39,23 +39,23 @@ namespace App.Conversion
             if (crossCoordOpening != 0 && crossCoord != 0 && depth != absCrossCoord)
             {
                 LogBuilder.AddEntry( EnumLogType.警告,
-                    StringTable.ReadTextAt6392Length72() + f.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
+                    StringTable.ReadTextAt6392Length72() + section.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
             }
 
             // Bar groups are read from the same parameter list as the depth, so each Group used
             // below must exist in that list.
-            ReinforcementLayout layout = new ReinforcementLayout(f.SecParamList);
-            var secsp = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast
+            ReinforcementLayout layout = new ReinforcementLayout(section.SecParamList);
+            var precast = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast
             {
-                id = f.Serial,
-                name = f.Key.PrimaryKey,
+                id = section.Serial,
+                name = section.Key.PrimaryKey,
                 depth_concrete = depth, // stbに出力する厚さを使用
                 StbSecBar_Arrangement = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass()
             };
 
             // The section name is written to the first floor type only. SecElements must hold at
             // least one element, and it must be a FloorType or the cast throws.
-            RevitModelHelper.SetParameterValue(((FloorType)f.SecElements[0]).LookupParameter(StringTable.ReadTextAt5386Length18()), f.Key.PrimaryKey, true, false, false);
+            RevitModelHelper.SetParameterValue(((FloorType)section.SecElements[0]).LookupParameter(StringTable.ReadTextAt5386Length18()), section.Key.PrimaryKey, true, false, false);
 
 
             // 1方向が主筋ならば
@@ -66,7 +66,7 @@ namespace App.Conversion
             // the file says.
             if (isOneWay)
             {
-                secsp.StbSecBar_Arrangement.StbSec1Way_Slab = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class[]
+                precast.StbSecBar_Arrangement.StbSec1Way_Slab = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class[]
                 {
                     new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class
                     {
@@ -100,7 +100,7 @@ namespace App.Conversion
             }
             else
             {
-                secsp.StbSecBar_Arrangement.StbSecStandard_Slab = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class[]
+                precast.StbSecBar_Arrangement.StbSecStandard_Slab = new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class[]
                 {
                     new STBclass14.StbModelClass.StbSectionsClass.StbSecSlab_Precast.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
                     {
@@ -196,17 +196,17 @@ namespace App.Conversion
                 // The message text switches on isOneWay, so this check must come after the layout
                 // has been decided.
                 LogBuilder.AddEntry(EnumLogType.警告,
-                    StringTable.ReadTextAt7544Length28() + (isOneWay ? StringTable.ReadTextAt7334Length6() : StringTable.ReadTextAt282Length4()) + StringTable.ReadTextAt10980Length30() + f.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
+                    StringTable.ReadTextAt7544Length28() + (isOneWay ? StringTable.ReadTextAt7334Length6() : StringTable.ReadTextAt282Length4()) + StringTable.ReadTextAt10980Length30() + section.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
             }
             else if (deckName == StringTable.ReadTextAt100Length2())
                 {
                 LogBuilder.AddEntry(EnumLogType.警告,
-                    StringTable.ReadTextAt7152Length42() + f.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
+                    StringTable.ReadTextAt7152Length42() + section.Key.PrimaryKey + StringTable.ReadTextAt23246Length4(), "", "");
             }
 
             // The section is appended without a duplicate check. Each call adds one entry, so the
             // caller must call this once per section.
-            StbData.StbModel.StbSections.StbSecSlabs_Precast.Add(secsp);
+            StbData.StbModel.StbSections.StbSecSlabs_Precast.Add(precast);
         }
 
         /// <summary>
@@ -622,8 +622,8 @@ namespace App.Conversion
             // Both corner radii come from a lookup by the four dimensions and become part of the
             // name. Equal dimensions therefore always give equal names, so dedup is by dimensions
             // alone.
-            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var res1, out var res2);
-            string name = $"{StringTable.ReadTextAt4816Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{res1}{StringTable.ReadTextAt178Length2()}{res2}"; // 名称作成
+            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var radius1, out var radius2);
+            string name = $"{StringTable.ReadTextAt4816Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Any(aha => aha.name == name))
@@ -637,8 +637,8 @@ namespace App.Conversion
                     B = f.DepthValue,
                     t1 = f.FlangeValue,
                     t2 = f.WebValue,
-                    r1 = res1,
-                    r2 = res2
+                    r1 = radius1,
+                    r2 = radius2
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Add(res);
             }
@@ -668,8 +668,8 @@ namespace App.Conversion
 
             // The radii come from the same lookup as the other channel method. Only the name
             // prefix and the type label differ.
-            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var res1, out var res2);
-            string name = $"{StringTable.ReadTextAt4814Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{res1}{StringTable.ReadTextAt178Length2()}{res2}"; // 名称作成
+            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var radius1, out var radius2);
+            string name = $"{StringTable.ReadTextAt4814Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Any(aha => aha.name == name))
@@ -683,8 +683,8 @@ namespace App.Conversion
                     B = f.DepthValue,
                     t1 = f.FlangeValue,
                     t2 = f.WebValue,
-                    r1 = res1,
-                    r2 = res2
+                    r1 = radius1,
+                    r2 = radius2
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Add(res);
             }

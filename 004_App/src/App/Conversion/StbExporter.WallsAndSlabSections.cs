@@ -12,13 +12,13 @@ namespace App.Conversion
 		/// <summary>
 		/// STB出力実行（壁）
 		/// </summary>
-		/// <param name="f"></param>
+		/// <param name="progress"></param>
 		/// <returns></returns>
-		private bool ConvertWalls(FrmProgressBar f)
+		private bool ConvertWalls(FrmProgressBar progress)
 		{
 			var flag = true;
 			// This label is used both in the progress text and in the error log entry.
-			var noKoujiBusyouStr = StringTable.ReadTextAt7804Length6();
+			var progressText = StringTable.ReadTextAt7804Length6();
 
 			// 壁部材の対象部材がない場合は制御を戻す
 			if (!ModelSync.CurrentGroups.WallFrames.Any())
@@ -49,12 +49,12 @@ namespace App.Conversion
 
 				// プログレスバーの初期化
 				var maximum = ModelSync.CurrentGroups.WallFrames.Count;
-				f.progressBar.Maximum = maximum;
+				progress.progressBar.Maximum = maximum;
 
 				foreach (var (wallInfo, index) in ModelSync.CurrentGroups.WallFrames.Select((value, index) => (value, index)))
 				{
 					// Progress is 1-based so the last wall shows maximum/maximum.
-					f.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(noKoujiBusyouStr, index + 1, maximum), "", "");
+					progress.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(progressText, index + 1, maximum), "", "");
 
 					//------------------------------
 					// 壁情報を取得
@@ -67,20 +67,20 @@ namespace App.Conversion
 					var points = (List<XYZ>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OutlinePointsKey())!.Values[0];
 
 					var walPoints = wallInfo.Parameters.Find(p => p.OriginalName == StringTable.XyCoordinatesKey())!.Values[0];
-					var asixPoints = ((List<DiffCommon.Vector3D>)walPoints)
+					var axisPoints = ((List<DiffCommon.Vector3D>)walPoints)
 						.Select(e => e.St_XZYtoS_XYZ()).ToList();
 
 					// 断面情報取得
-					var floorSegment = AllSections.Find(p => p.Serial == wallInfo.SectionIndex);
+					var section = AllSections.Find(p => p.Serial == wallInfo.SectionIndex);
 					// isPress is true only for sections of the 雑壁 kind.
-					var isPress = floorSegment.EnumBuzai == EnumBuzai.雑壁;
+					var isPress = section.EnumBuzai == EnumBuzai.雑壁;
 
 					// 構造情報
 					var stbWall = new StbModelClass.StbMembersClass.StbWall
 					{
 						id = nextMemberId,
 						guid = guid,
-						id_section = floorSegment.Serial,
+						id_section = section.Serial,
 						name = wallInfo.Name,
 						kind_structure = StringTable.ReadTextAt1778Length4(),
 						kind_layout = StringTable.ReadTextAt12458Length18(),
@@ -100,7 +100,7 @@ namespace App.Conversion
 
 					// Fall back to the axis points when the wall has no top points. The node count
 					// and offset count below then follow the axis list.
-					var setPoints = points.Any() ? points : asixPoints;
+					var setPoints = points.Any() ? points : axisPoints;
 
 					// 属性として保持している座標リストをSTB部材の節点情報にセットする
 					for (var topChildIndex = 0; topChildIndex < setPoints.Count; topChildIndex++)
@@ -113,8 +113,8 @@ namespace App.Conversion
 						});
 
 						// オフセット座標取得
-						var diffXYZ = (setPoints.Count == asixPoints.Count ?
-							asixPoints[topChildIndex] :
+						var diffXYZ = (setPoints.Count == axisPoints.Count ?
+							axisPoints[topChildIndex] :
 							setPoints[topChildIndex]) - setPoints[topChildIndex];
 
 						var stbWallOffsetList = new StbModelClass.StbMembersClass.StbWall.StbWallOffset
@@ -129,12 +129,12 @@ namespace App.Conversion
 					var floorOpenings = (List<DiffCommon.Vector3D[]>)wallInfo.Parameters.Find(p => p.OriginalName == StringTable.OpeningCoordinatesKey())!.Values[0];
 
 					var refPlanePoints = RevitModelHelper.GetWallOutline((Wall)wallInfo.Element, false);
-					var refPlinVec = (refPlanePoints[1] - refPlanePoints[0]).Normalize();
-					// refD puts the plane with normal refPlinVec through the wall's first outline
+					var refDirection = (refPlanePoints[1] - refPlanePoints[0]).Normalize();
+					// refD puts the plane with normal refDirection through the wall's first outline
 					// point, so n·p + d = 0 there. |n·p + d| is then the distance along the wall
 					// from its start. For example, with start (0,0,0), direction (1,0,0) and
 					// corner x = 2.5, the result is 2.5.
-					var refD = -(refPlinVec.X * refPlanePoints[0].X + refPlinVec.Y * refPlanePoints[0].Y + refPlinVec.Z * refPlanePoints[0].Z);
+					var refD = -(refDirection.X * refPlanePoints[0].X + refDirection.Y * refPlanePoints[0].Y + refDirection.Z * refPlanePoints[0].Z);
 
 					foreach (var openingPoints in floorOpenings)
 					{
@@ -164,7 +164,7 @@ namespace App.Conversion
 
 						// The opening position is the distance of the chosen corner from the plane
 						// through the wall start, computed with the refD plane above.
-						var openPosXThickness = Math.Abs((refPlinVec.X * posX.X + refPlinVec.Y * posX.Y + refPlinVec.Z * posX.Z + refD));
+						var openPosXThickness = Math.Abs((refDirection.X * posX.X + refDirection.Y * posX.Y + refDirection.Z * posX.Z + refD));
 
 						var stbOpen = new StbModelClass.StbMembersClass.StbWall.StbOpen()
 						{
@@ -191,7 +191,7 @@ namespace App.Conversion
 				// One failing wall stops the rest. Walls already added stay in StbWalls, and the
 				// method returns false.
 				flag = false;
-				LogBuilder.AddEntry(EnumLogType.エラー, FormatError(noKoujiBusyouStr, ex), "", "");
+				LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, ex), "", "");
 			}
 
 			return flag;
@@ -200,13 +200,13 @@ namespace App.Conversion
 		/// <summary>
 		/// STB出力実行（床）
 		/// </summary>
-		/// <param name="f"></param>
+		/// <param name="progress"></param>
 		/// <returns></returns>
-		private bool ConvertSlabs(FrmProgressBar f)
+		private bool ConvertSlabs(FrmProgressBar progress)
 		{
 			// 戻り値
 			var ret = true;
-			var noKoujiBusyouStr = StringTable.ReadTextAt12224Length10();
+			var progressText = StringTable.ReadTextAt12224Length10();
 			
 			var outputSections = AllSections.Where(p => p.EnumBuzai == EnumBuzai.床).ToList();
 			// Only in this branch is the slab list reset, the progress bar driven and exceptions
@@ -224,13 +224,13 @@ namespace App.Conversion
 				var sectionCount = outputSections.Count;
 				// The progress maximum is set even when there are no sections, in which case it is
 				// zero.
-				f.progressBar.Maximum = sectionCount; // プログレスバー上限
+				progress.progressBar.Maximum = sectionCount; // プログレスバー上限
 				try
 				{
 					foreach (var (section, index) in outputSections.Select((value, index) => (value, index)))
 					{
 						// プログレスバー
-						f.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(noKoujiBusyouStr, index + 1, sectionCount), "", "");
+						progress.AdvanceProgress(index + 1, FoundationBuilder.FormatCountText(progressText, index + 1, sectionCount), "", "");
 
 						// Every section is passed the same type string, so AddSlabSection only
 						// ever takes the branch comparing against that string.
@@ -242,7 +242,7 @@ namespace App.Conversion
 					// エラーログメッセージ
 					ret = false;
 					// 断面情報で例外が発生
-					LogBuilder.AddEntry(EnumLogType.エラー, FormatError(noKoujiBusyouStr, ex), "", "");
+					LogBuilder.AddEntry(EnumLogType.エラー, FormatError(progressText, ex), "", "");
 				}
 			}
 			else
@@ -275,7 +275,7 @@ namespace App.Conversion
 			var deckThickness = Math.Abs(haunchLength);
 
 			// 配筋情報を取得
-			var esRebarClass = new ReinforcementLayout(value.SecParamList);
+			var layout = new ReinforcementLayout(value.SecParamList);
 
 			#region 断面情報の記入
 
@@ -362,7 +362,7 @@ namespace App.Conversion
 
 			// When AllMatch is true, four 1-way entries are written. Otherwise the twelve-entry
 			// standard layout is written.
-			var is1Way = esRebarClass.AllMatch();
+			var is1Way = layout.AllMatch();
 			if (is1Way == true)
 			{
 				stbSecSlab.StbSecBar_Arrangement.StbSec1Way_Slab_1 = new[]
@@ -370,30 +370,30 @@ namespace App.Conversion
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSec1Way_Slab_1_Class
 					{
 						pos = StringTable.ReadTextAt10964Length16(),
-						D = esRebarClass.Group5.Key,
-						pitch = esRebarClass.Group5.Size,
-						strength = esRebarClass.Group5.GetLabel(),
+						D = layout.Group5.Key,
+						pitch = layout.Group5.Size,
+						strength = layout.Group5.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSec1Way_Slab_1_Class
 					{
 						pos = StringTable.ReadTextAt10888Length22(),
-						D = esRebarClass.Group6.Key,
-						pitch = esRebarClass.Group6.Size,
-						strength = esRebarClass.Group6.GetLabel(),        
+						D = layout.Group6.Key,
+						pitch = layout.Group6.Size,
+						strength = layout.Group6.GetLabel(),        
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSec1Way_Slab_1_Class
 					{
 						pos = StringTable.ReadTextAt10634Length26(),
-						D = esRebarClass.GroupA.Key,
-						pitch = esRebarClass.GroupA.Size,
-						strength = esRebarClass.GroupA.GetLabel(),
+						D = layout.GroupA.Key,
+						pitch = layout.GroupA.Size,
+						strength = layout.GroupA.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSec1Way_Slab_1_Class
 					{
 						pos = StringTable.ReadTextAt10510Length32(),
-						D = esRebarClass.GroupB.Key,
-						pitch = esRebarClass.GroupB.Size,
-						strength = esRebarClass.GroupB.GetLabel(),
+						D = layout.GroupB.Key,
+						pitch = layout.GroupB.Size,
+						strength = layout.GroupB.GetLabel(),
 					},
 				};
 			}
@@ -404,86 +404,86 @@ namespace App.Conversion
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10334Length32(),
-						D = esRebarClass.Group5.Key,
-						pitch = esRebarClass.Group5.Size,
-						strength = esRebarClass.Group5.GetLabel(),
+						D = layout.Group5.Key,
+						pitch = layout.Group5.Size,
+						strength = layout.Group5.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10162Length40(),
-						D = esRebarClass.Group3.Key,
-						pitch = esRebarClass.Group3.Size,
-						strength = esRebarClass.Group3.GetLabel(),
+						D = layout.Group3.Key,
+						pitch = layout.Group3.Size,
+						strength = layout.Group3.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt12924Length34(),
-						D = esRebarClass.Group1.Key,
-						pitch = esRebarClass.Group1.Size,
-						strength = esRebarClass.Group1.GetLabel(),
+						D = layout.Group1.Key,
+						pitch = layout.Group1.Size,
+						strength = layout.Group1.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9616Length38(),
-						D = esRebarClass.Group6.Key,
-						pitch = esRebarClass.Group6.Size,
-						strength = esRebarClass.Group6.GetLabel(),
+						D = layout.Group6.Key,
+						pitch = layout.Group6.Size,
+						strength = layout.Group6.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9402Length46(),
-						D = esRebarClass.Group4.Key,
-						pitch = esRebarClass.Group4.Size,
-						strength = esRebarClass.Group4.GetLabel(),
+						D = layout.Group4.Key,
+						pitch = layout.Group4.Size,
+						strength = layout.Group4.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9024Length40(),
-						D = esRebarClass.Group2.Key,
-						pitch = esRebarClass.Group2.Size,
-						strength = esRebarClass.Group2.GetLabel(),
+						D = layout.Group2.Key,
+						pitch = layout.Group2.Size,
+						strength = layout.Group2.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8800Length30(),
-						D = esRebarClass.GroupA.Key,
-						pitch = esRebarClass.GroupA.Size,
-						strength = esRebarClass.GroupA.GetLabel(),
+						D = layout.GroupA.Key,
+						pitch = layout.GroupA.Size,
+						strength = layout.GroupA.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8568Length38(),
-						D = esRebarClass.Group9.Key,
-						pitch = esRebarClass.Group9.Size,
-						strength = esRebarClass.Group9.GetLabel(),
+						D = layout.Group9.Key,
+						pitch = layout.Group9.Size,
+						strength = layout.Group9.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8328Length32(),
-						D = esRebarClass.Group7.Key,
-						pitch = esRebarClass.Group7.Size,
-						strength = esRebarClass.Group7.GetLabel(),
+						D = layout.Group7.Key,
+						pitch = layout.Group7.Size,
+						strength = layout.Group7.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8094Length36(),
-						D = esRebarClass.GroupB.Key,
-						pitch = esRebarClass.GroupB.Size,
-						strength = esRebarClass.GroupB.GetLabel(),
+						D = layout.GroupB.Key,
+						pitch = layout.GroupB.Size,
+						strength = layout.GroupB.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt7944Length44(),
-						D = esRebarClass.Group10.Key,
-						pitch = esRebarClass.Group10.Size,
-						strength = esRebarClass.Group10.GetLabel(),
+						D = layout.Group10.Key,
+						pitch = layout.Group10.Size,
+						strength = layout.Group10.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt7738Length38(),
-						D = esRebarClass.Group8.Key,
-						pitch = esRebarClass.Group8.Size,
-						strength = esRebarClass.Group8.GetLabel(),
+						D = layout.Group8.Key,
+						pitch = layout.Group8.Size,
+						strength = layout.Group8.GetLabel(),
 					}
 				};
 			}
@@ -519,7 +519,7 @@ namespace App.Conversion
 			var deckThickness = Math.Abs(haunchLength);
 
 			// 配筋情報を取得
-			var esRebarClass = new ReinforcementLayout(value.SecParamList);
+			var layout = new ReinforcementLayout(value.SecParamList);
 
 			// Unlike the RC slab, this warning compares the thickness, not the haunch length, with
 			// the absolute haunch value.
@@ -540,7 +540,7 @@ namespace App.Conversion
 			// The section name is written back onto the model's floor type, as for RC slabs.
 			RevitModelHelper.SetParameterValue(((FloorType)value.SecElements[0]).LookupParameter(StringTable.ReadTextAt5386Length18()), value.Key.PrimaryKey, true, false, false);
 
-			var is1Way = esRebarClass.AllMatch();
+			var is1Way = layout.AllMatch();
 			if (is1Way == true)
 			{
 				stbSecSlab.StbSecBar_Arrangement.StbSec1Way_Slab = new[]
@@ -548,30 +548,30 @@ namespace App.Conversion
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10964Length16(),
-						D = esRebarClass.Group5.Key,
-						pitch = esRebarClass.Group5.Size,
-						strength = esRebarClass.Group5.GetLabel(),
+						D = layout.Group5.Key,
+						pitch = layout.Group5.Size,
+						strength = layout.Group5.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10888Length22(),
-						D = esRebarClass.Group6.Key,
-						pitch = esRebarClass.Group6.Size,
-						strength = esRebarClass.Group6.GetLabel(),
+						D = layout.Group6.Key,
+						pitch = layout.Group6.Size,
+						strength = layout.Group6.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10634Length26(),
-						D = esRebarClass.GroupA.Key,
-						pitch = esRebarClass.GroupA.Size,
-						strength = esRebarClass.GroupA.GetLabel(),
+						D = layout.GroupA.Key,
+						pitch = layout.GroupA.Size,
+						strength = layout.GroupA.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSec1Way_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10510Length32(),
-						D = esRebarClass.GroupB.Key,
-						pitch = esRebarClass.GroupB.Size,
-						strength = esRebarClass.GroupB.GetLabel(),
+						D = layout.GroupB.Key,
+						pitch = layout.GroupB.Size,
+						strength = layout.GroupB.GetLabel(),
 					},
 				};
 			}
@@ -582,86 +582,86 @@ namespace App.Conversion
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10334Length32(),
-						D = esRebarClass.Group5.Key,
-						pitch = esRebarClass.Group5.Size,
-						strength = esRebarClass.Group5.GetLabel(),
+						D = layout.Group5.Key,
+						pitch = layout.Group5.Size,
+						strength = layout.Group5.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt10162Length40(),
-						D = esRebarClass.Group3.Key,
-						pitch = esRebarClass.Group3.Size,
-						strength = esRebarClass.Group3.GetLabel(),
+						D = layout.Group3.Key,
+						pitch = layout.Group3.Size,
+						strength = layout.Group3.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt12924Length34(),
-						D = esRebarClass.Group1.Key,
-						pitch = esRebarClass.Group1.Size,
-						strength = esRebarClass.Group1.GetLabel(),
+						D = layout.Group1.Key,
+						pitch = layout.Group1.Size,
+						strength = layout.Group1.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9616Length38(),
-						D = esRebarClass.Group6.Key,
-						pitch = esRebarClass.Group6.Size,
-						strength = esRebarClass.Group6.GetLabel(),
+						D = layout.Group6.Key,
+						pitch = layout.Group6.Size,
+						strength = layout.Group6.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9402Length46(),
-						D = esRebarClass.Group4.Key,
-						pitch = esRebarClass.Group4.Size,
-						strength = esRebarClass.Group4.GetLabel(),
+						D = layout.Group4.Key,
+						pitch = layout.Group4.Size,
+						strength = layout.Group4.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt9024Length40(),
-						D = esRebarClass.Group2.Key,
-						pitch = esRebarClass.Group2.Size,
-						strength = esRebarClass.Group2.GetLabel(),
+						D = layout.Group2.Key,
+						pitch = layout.Group2.Size,
+						strength = layout.Group2.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8800Length30(),
-						D = esRebarClass.GroupA.Key,
-						pitch = esRebarClass.GroupA.Size,
-						strength = esRebarClass.GroupA.GetLabel(),
+						D = layout.GroupA.Key,
+						pitch = layout.GroupA.Size,
+						strength = layout.GroupA.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8568Length38(),
-						D = esRebarClass.Group9.Key,
-						pitch = esRebarClass.Group9.Size,
-						strength = esRebarClass.Group9.GetLabel(),
+						D = layout.Group9.Key,
+						pitch = layout.Group9.Size,
+						strength = layout.Group9.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8328Length32(),
-						D = esRebarClass.Group7.Key,
-						pitch = esRebarClass.Group7.Size,
-						strength = esRebarClass.Group7.GetLabel(),
+						D = layout.Group7.Key,
+						pitch = layout.Group7.Size,
+						strength = layout.Group7.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt8094Length36(),
-						D = esRebarClass.GroupB.Key,
-						pitch = esRebarClass.GroupB.Size,
-						strength = esRebarClass.GroupB.GetLabel(),
+						D = layout.GroupB.Key,
+						pitch = layout.GroupB.Size,
+						strength = layout.GroupB.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt7944Length44(),
-						D = esRebarClass.Group10.Key,
-						pitch = esRebarClass.Group10.Size,
-						strength = esRebarClass.Group10.GetLabel(),
+						D = layout.Group10.Key,
+						pitch = layout.Group10.Size,
+						strength = layout.Group10.GetLabel(),
 					},
 					new StbModelClass.StbSectionsClass.StbSecSlab_Deck.StbSecBar_ArrangementClass.StbSecStandard_Slab_Class
 					{
 						pos = StringTable.ReadTextAt7738Length38(),
-						D = esRebarClass.Group8.Key,
-						pitch = esRebarClass.Group8.Size,
-						strength = esRebarClass.Group8.GetLabel(),
+						D = layout.Group8.Key,
+						pitch = layout.Group8.Size,
+						strength = layout.Group8.GetLabel(),
 
 					}
 				};
