@@ -27,11 +27,11 @@ namespace App.Conversion
         /// <summary>
         /// [床]取込処理をセットする配列を作成する。
         /// </summary>
-        /// <param name="f"></param>
+        /// <param name="floor"></param>
         /// <param name="rvtPoints"></param>
         /// <param name="rvtPointsHeight"></param>
         /// <returns></returns>
-        internal static List<ParamEntry> BuildFloorParameters(Floor f, List<XYZ> rvtPoints, List<XYZ> rvtPointsHeight)
+        internal static List<ParamEntry> BuildFloorParameters(Floor floor, List<XYZ> rvtPoints, List<XYZ> rvtPointsHeight)
         {
             var res = new List<ParamEntry>();
 
@@ -42,26 +42,26 @@ namespace App.Conversion
             {
                 //AZS450の板（床）の情報を取り込む場合は、文書の値を取得し、
                 //取得できない場合は、床の名称を取り込む
-                string name = RevitModelHelper.GetParameterTextByName(f, StringTable.ReadTextAt8760Length14());
+                string name = RevitModelHelper.GetParameterTextByName(floor, StringTable.ReadTextAt8760Length14());
                 if (name.Trim() == "")
                 {
-                    name = f.Name;
+                    name = floor.Name;
                 }
                 res.Add(new ParamEntry(StringTable.Fragment4054Len8(), (object)name, etype, EnumKind.no, false, false, true));
             }
             else
             {
-                res.Add(new ParamEntry(StringTable.Fragment4054Len8(), f.Name, etype, EnumKind.no, false, false, true));
+                res.Add(new ParamEntry(StringTable.Fragment4054Len8(), floor.Name, etype, EnumKind.no, false, false, true));
             }
 
-            AddGroupValues(res, MappingTable.MappingsByFamily[(EnumFamily.床, EnumMappingBuzai.床)], f.FloorType, StringTable.Ή(), etype, EnumKind.no, false, false);
+            AddGroupValues(res, MappingTable.MappingsByFamily[(EnumFamily.床, EnumMappingBuzai.床)], floor.FloorType, StringTable.Ή(), etype, EnumKind.no, false, false);
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
             res.Add(new ParamEntry(StringTable.Ζ(), rvtPoints.Select(GeometryFuncs.GeometryUtils.ToVector3D).ToList(), etype, EnumKind.no, false, false, true));
             res.Add(new ParamEntry(StringTable.Η(), rvtPointsHeight, etype, EnumKind.no, true, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
-            var pos = FindLevelIndexById(f.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId());
+            var pos = FindLevelIndexById(floor.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId());
             if (!AppState.IsAzs)
             {
                 res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, EnumKind.no, false, false, true));
@@ -76,46 +76,46 @@ namespace App.Conversion
 
 
             etype = DiffCommon.EnumParamType.部材その他;
-            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(f, StringTable.Θ()), etype, EnumKind.no, true, false, false));
+            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(floor, StringTable.Θ()), etype, EnumKind.no, true, false, false));
             return res;
         }
 
         /// <summary>
         /// [床]取込処理の処理を行います。
         /// </summary>
-        /// <param name="m"></param>
-        internal static void ApplyFloorRequest(MemberRegistry.MemberChange m)
+        /// <param name="change"></param>
+        internal static void ApplyFloorRequest(MemberRegistry.MemberChange change)
         {
-            if (!m.Elements.Any()) { return; }
+            if (!change.Elements.Any()) { return; }
 
-            var rvtItem = m.Elements[0];
-            var sItems = m.Params;
-            if (m.IsNameChanged)
+            var rvtItem = change.Elements[0];
+            var parameters = change.Params;
+            if (change.IsNameChanged)
             {
                 // The type is looked up by the new name taken from the parameter list. The
                 // null-forgiving operator assumes a floor type with that name exists.
-                var ft_new = RevitModelHelper.FindFloorTypeByName((string)sItems.Find(s => s.Name == StringTable.Fragment4054Len8()).Value)!;
-                rvtItem.ChangeTypeId(ft_new.Id);
+                var newType = RevitModelHelper.FindFloorTypeByName((string)parameters.Find(s => s.Name == StringTable.Fragment4054Len8()).Value)!;
+                rvtItem.ChangeTypeId(newType.Id);
             }
             // The document is regenerated after the type change so the following geometry reads
             // and edits see the new type.
             RevitModelHelper.Document.Regenerate();
-            if (m.IsSizeChanged)
+            if (change.IsSizeChanged)
             {
-                var sTrans = sItems.Find(s => s.Name == StringTable.Ζ());
-                var sMove = sItems.Find(s => s.Name == StringTable.Η());
-                var xyzs_new = ((List<DiffCommon.Vector3D>)sTrans.Value).Select(s => s.ToXYZ()).ToList();
-                var xyzs = ((List<DiffCommon.Vector3D>)sTrans.Args[0]).Select(s => s.ToXYZ()).ToList();
-                var b = (List<XYZ>)sMove.Value;
+                var pointsParam = parameters.Find(s => s.Name == StringTable.Ζ());
+                var heightsParam = parameters.Find(s => s.Name == StringTable.Η());
+                var newPoints = ((List<DiffCommon.Vector3D>)pointsParam.Value).Select(s => s.ToXYZ()).ToList();
+                var oldPoints = ((List<DiffCommon.Vector3D>)pointsParam.Args[0]).Select(s => s.ToXYZ()).ToList();
+                var heightPoints = (List<XYZ>)heightsParam.Value;
                 // MovePanelInstance gets the element by ref, so when it returns true rvtItem may
                 // already be another element and the rebuild below is skipped; a false result
                 // means the floor could not be moved in place and must be deleted and recreated.
-                if (!MovePanelInstance(ref rvtItem, xyzs_new, xyzs, b, (List<XYZ>)sMove.Args[0]))
+                if (!MovePanelInstance(ref rvtItem, newPoints, oldPoints, heightPoints, (List<XYZ>)heightsParam.Args[0]))
                 {
                     // The floor type and level id are read before the delete, because once the
                     // element and its analytical panel are removed neither can be read from it.
-                    var e_ft = ((Floor)rvtItem).FloorType;
-                    var id_lvl = rvtItem.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId();
+                    var floorType = ((Floor)rvtItem).FloorType;
+                    var levelId = rvtItem.get_Parameter(BuiltInParameter.LEVEL_PARAM).AsElementId();
                     List<Curve> list = new List<Curve>();
 
                     #region 傾斜フロアの場合
@@ -123,9 +123,9 @@ namespace App.Conversion
                     // The new outline must lie on one plane. If it does not, the old floor is
                     // kept, so a warning naming the failing point and the comment key
                     // is logged and nothing is rebuilt for this member.
-                    if (!RevitModelHelper.TryGetPlaneFromOutline(xyzs_new.ToList(), out var normalVec, out var errorIndex))
+                    if (!RevitModelHelper.TryGetPlaneFromOutline(newPoints.ToList(), out var normalVec, out var errorIndex))
                     {
-                        string pkey = (string)sItems.Find(s => s.Name == StringTable.Θ()).Value;
+                        string pkey = (string)parameters.Find(s => s.Name == StringTable.Θ()).Value;
                         LogPlacementWarning(errorIndex, pkey, EnumBuzai.床);
                         return;
                     }
@@ -135,11 +135,11 @@ namespace App.Conversion
                     RevitModelHelper.DeleteWithAnalyticalPanel(rvtItem);
 
                     #region レベル/参照レベルの取得
-                    var l = RevitModelHelper.Document.GetElement(id_lvl) as Level;
+                    var level = RevitModelHelper.Document.GetElement(levelId) as Level;
                     #endregion
 
                     #region 最小の高さを取得
-                    var minLayoutZ = xyzs_new.Min(x => x.Z);
+                    var minLayoutZ = newPoints.Min(x => x.Z);
                     #endregion
 
                     //傾斜部材
@@ -147,10 +147,10 @@ namespace App.Conversion
 
                     #region 3次元線分の外周を作成(X-Y平面)
                     //線分の作成
-                    for (int i = 0; i < xyzs_new.Count; i++)
+                    for (int i = 0; i < newPoints.Count; i++)
                     {
-                        XYZ PA = xyzs_new[i];
-                        XYZ PB = (i == xyzs_new.Count - 1) ? xyzs_new[0] : xyzs_new[i + 1];
+                        XYZ PA = newPoints[i];
+                        XYZ PB = (i == newPoints.Count - 1) ? newPoints[0] : newPoints[i + 1];
 
                         // A sloped floor is drawn flat at the lowest Z and then tilted by the
                         // slope arrow below. Feeding the raw 3D points to Floor.Create would give
@@ -173,12 +173,12 @@ namespace App.Conversion
                     #endregion
 
                     List<Curve> list3 = new List<Curve>();
-                    // The analytical loop is built from the stored height points b, not from the
+                    // The analytical loop is built from the stored heightPoints, not from the
                     // flattened outline, so a sloped panel keeps its true 3D shape.
-                    for (int j = 0; j < b.Count; j++)
+                    for (int j = 0; j < heightPoints.Count; j++)
                     {
-                        XYZ PA = b[j];
-                        XYZ PB = (j == b.Count - 1) ? b[0] : b[j + 1];
+                        XYZ PA = heightPoints[j];
+                        XYZ PB = (j == heightPoints.Count - 1) ? heightPoints[0] : heightPoints[j + 1];
 
                         if (PA.DistanceTo(PB).Toft() > RevitModelHelper.Document.Application.ShortCurveTolerance)
                         {
@@ -201,7 +201,7 @@ namespace App.Conversion
                         // The slope axis starts at an outline point at the lowest Z. That is the
                         // same height the flattened boundary was drawn at, so the tilt pivots
                         // about that edge.
-                        var p = xyzs_new.Find(x => x.Z == minLayoutZ).Toft();
+                        var p = newPoints.Find(x => x.Z == minLayoutZ).Toft();
 
                         Line axis = Line.CreateBound(p, p + dir);
 
@@ -214,13 +214,13 @@ namespace App.Conversion
                             angle = -angle;
                         }
 
-                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, e_ft.Id, l.Id, true, axis, angle);
+                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, floorType.Id, level.Id, true, axis, angle);
                     }
 
                     #endregion
                     else
                     {
-                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, e_ft.Id, l.Id, true, null, 0);
+                        rvtItem = Floor.Create(RevitModelHelper.Document, list2, floorType.Id, level.Id, true, null, 0);
                     }
 
 
@@ -242,22 +242,22 @@ namespace App.Conversion
                     }
 
                     //高さ
-                    var dm = minLayoutZ.Toft() - l.ProjectElevation;
-                    RevitModelHelper.SetParameterValue(rvtItem.get_Parameter(BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM), dm, false, false, false);
+                    var heightOffset = minLayoutZ.Toft() - level.ProjectElevation;
+                    RevitModelHelper.SetParameterValue(rvtItem.get_Parameter(BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM), heightOffset, false, false, false);
 
                     //コメント
-                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), sItems.Find(s => s.Name == StringTable.Θ()).ValueOutput, true, false, false);
+                    RevitModelHelper.SetParameterValue(rvtItem.LookupParameter(StringTable.Θ()), parameters.Find(s => s.Name == StringTable.Θ()).ValueOutput, true, false, false);
                 }
             }
 
             // Level changes are applied last, to whichever element rvtItem refers to at this
             // point. That may be the floor just recreated above.
-            if (m.IsParamChanged)
+            if (change.IsParamChanged)
             {
-                var sLevel = sItems.Find(s => s.Name == StringTable.Һ());
+                var sLevel = parameters.Find(s => s.Name == StringTable.Һ());
                 // This block runs only when IsParamChanged is true, so the ternary always takes
                 // Value; Args[0] is never read here.
-                var pos = (int)(m.IsParamChanged ? sLevel.Value : sLevel.Args[0]);
+                var pos = (int)(change.IsParamChanged ? sLevel.Value : sLevel.Args[0]);
 
                 var level_new = RevitModelHelper.Levels[pos];
                 RevitModelHelper.SetParameterValue(rvtItem.get_Parameter(BuiltInParameter.LEVEL_PARAM), level_new.Id, true, false, false);
@@ -290,38 +290,38 @@ namespace App.Conversion
 
         internal static void CreatePileGroup(FrameBuilder.FrameMember member, Dictionary<string, Element> basePlates = null)
         {
-            // Members whose cell position fails IsCellTupleAllowed are skipped. bya supplies the
+            // Members whose cell position fails IsCellTupleAllowed are skipped. GridIndex supplies the
             // X, Y and Z grid indices used for the level lookup and the join key.
             if (!IsCellTupleAllowed(member.Ends[0].GridIndex, false)) { return; }
 
-            var pos20 = member.Ends[0].GridIndex.Item1;
-            var pos21 = member.Ends[0].GridIndex.Item2;
-            var pos22 = member.Ends[0].GridIndex.Item3;
+            var gridX = member.Ends[0].GridIndex.Item1;
+            var gridY = member.Ends[0].GridIndex.Item2;
+            var gridZ = member.Ends[0].GridIndex.Item3;
             var fffsta = JobData.FFFSTA[member.TypeIndex];
-            CreatePileInstances(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, out var rvtItems_kui);
+            CreatePileInstances(member.Mark, gridX, gridY, gridZ, member.Guid, fffsta, out var piles);
             // Piles are placed before the footing. If the footing is not created, the piles
             // already placed stay ungrouped.
-            if (!CreateFootingInstance(member.Mark, pos20, pos21, pos22, member.Guid, fffsta, member.MainPolygon, member.Ends[0].BasePoint, out var rvtItem)) { return; }
+            if (!CreateFootingInstance(member.Mark, gridX, gridY, gridZ, member.Guid, fffsta, member.MainPolygon, member.Ends[0].BasePoint, out var footing)) { return; }
 
             //同一位置の部材があれば基礎と結合
-            var keyBasePlate = $"{pos20}{StringTable.Fragment4704Len2()}{pos21}{StringTable.Fragment4704Len2()}{pos22}";
+            var keyBasePlate = $"{gridX}{StringTable.Fragment4704Len2()}{gridY}{StringTable.Fragment4704Len2()}{gridZ}";
 
             if (basePlates != null && basePlates.ContainsKey(keyBasePlate))
             {
-                JoinGeometryUtils.JoinGeometry(RevitModelHelper.Document, basePlates[keyBasePlate], rvtItem);
+                JoinGeometryUtils.JoinGeometry(RevitModelHelper.Document, basePlates[keyBasePlate], footing);
             }
 
             //GroupするIDをセット
             ICollection<ElementId> ids = null;
-            if (rvtItems_kui.Any())
+            if (piles.Any())
             {
                 // GetValidTypes is used only to obtain an ElementId collection, which is cleared
                 // and refilled with the pile ids.
-                ids = rvtItem.GetValidTypes();
+                ids = footing.GetValidTypes();
                 ids.Clear();
-                foreach (var kui in rvtItems_kui)
+                foreach (var pile in piles)
                 {
-                    ids.Add(kui.Id);
+                    ids.Add(pile.Id);
                 }
             }
 
@@ -329,12 +329,12 @@ namespace App.Conversion
             // ungrouped.
             if (ids != null)
             {
-                ids.Add(rvtItem.Id);
+                ids.Add(footing.Id);
                 RevitModelHelper.Document.Create.NewGroup(ids);
             }
         }
 
-        private static bool CreateFootingInstance(string mark, int pos20, int pos21, int pos22, string guid, FFFSTAxStructure fffsta, Polygon3DArrayxStructure polygon, XYZ point, out FamilyInstance footing)
+        private static bool CreateFootingInstance(string mark, int gridX, int gridY, int gridZ, string guid, FFFSTAxStructure fffsta, Polygon3DArrayxStructure polygon, XYZ point, out FamilyInstance footing)
         {
             footing = null;
             if (!AppState.Settings.IncludeFootingBase)
@@ -343,27 +343,27 @@ namespace App.Conversion
             }
             var category = VALDANIAExt.GetFamily(fffsta);
 
-            MappingTable.MappingEntry ms = MappingTable.MappingsByFamily[(category, EnumMappingBuzai.基礎杭)];
-            var f = RevitModelHelper.FindFamilyByName(ms.FamilyName);
+            MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(category, EnumMappingBuzai.基礎杭)];
+            var family = RevitModelHelper.FindFamilyByName(mapping.FamilyName);
             string name = BuildLabel(mark, -1, true, EnumOCI.no);
-            var ft = RevitModelHelper.FindFamilySymbolByName(f, name);
+            var symbol = RevitModelHelper.FindFamilySymbolByName(family, name);
 
-            var ce = VALDANIAExt.GetFoundationAngle(polygon, fffsta);
+            var angle = VALDANIAExt.GetFoundationAngle(polygon, fffsta);
 
-            // pos22 is 1-based, so the grid level table bwx is indexed with pos22 - 1. Item1 gives
+            // gridZ is 1-based, so the grid level table ZLevels is indexed with gridZ - 1. Item1 gives
             // the level and Item2 the height subtracted to get the offset.
-            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
-            var s = point.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2;
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[gridZ - 1].Item1);
+            var offset = point.Z - FrameBuilder.Grid.ZLevels[gridZ - 1].Item2;
             // The document is regenerated before each placement so that lookups and levels reflect
             // earlier edits in the same transaction.
             RevitModelHelper.Document.Regenerate();
-            footing = RevitModelHelper.CreateFoundationInstance(ft, point.Toft(), level, s);
+            footing = RevitModelHelper.CreateFoundationInstance(symbol, point.Toft(), level, offset);
 
             //回転
-            if (ce != 0d)
+            if (angle != 0d)
             {
-                var ax = Line.CreateBound(point.Toft(), point.Toft() + XYZ.BasisZ);
-                footing.Location.Rotate(ax, ce);
+                var axis = Line.CreateBound(point.Toft(), point.Toft() + XYZ.BasisZ);
+                footing.Location.Rotate(axis, angle);
             }
 
             //コメント
@@ -372,7 +372,7 @@ namespace App.Conversion
             //コンクリート強度
             {
                 int fty = 1;
-                string fc = JobData.GetMateFC(pos22, fty);
+                string fc = JobData.GetMateFC(gridZ, fty);
                 RevitModelHelper.SetParameterValue(footing.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), fc, true, true, false);
             }
 
@@ -380,86 +380,86 @@ namespace App.Conversion
             if (category == EnumFamily.BOX基礎テーパ付 && fffsta.CX > 0 && fffsta.CY > 0)
             {
                 var list = polygon.Solids[2].Points.Select(x => x.ToXYZ()).ToList();
-                SetMappedParameters(footing, ms, StringTable.В(), list[5].DistanceTo(list[6]), true, false, false);
-                SetMappedParameters(footing, ms, StringTable.Ө(), list[6].DistanceTo(list[7]), true, false, false);
+                SetMappedParameters(footing, mapping, StringTable.В(), list[5].DistanceTo(list[6]), true, false, false);
+                SetMappedParameters(footing, mapping, StringTable.Ө(), list[6].DistanceTo(list[7]), true, false, false);
                 var p22 = (list[5] + list[6]) / 2;
                 var p23 = (list[7] + list[8]) / 2;
                 // Each offset is the distance from the insertion point to the line joining the
                 // midpoints of opposite taper edges, measured in plan.
                 GeometryUtils.ProjectPointOnLine(point.ToXY(), p22.ToXY(), p23.ToXY(), out double d, out _, out _, false);
-                SetMappedParameters(footing, ms, StringTable.ә(), d, true, false, false);
+                SetMappedParameters(footing, mapping, StringTable.ә(), d, true, false, false);
                 var p32 = (list[5] + list[8]) / 2;
                 var p33 = (list[6] + list[7]) / 2;
                 GeometryUtils.ProjectPointOnLine(point.ToXY(), p32.ToXY(), p33.ToXY(), out d, out _, out _, false);
-                SetMappedParameters(footing, ms, StringTable.Ә(), d, true, false, false);
+                SetMappedParameters(footing, mapping, StringTable.Ә(), d, true, false, false);
             }
 
             //エレメント登録
             if (AppState.Settings.IsDetailed)
             {
-                var kuiF = new DetailCollector.DetailBox();
-                kuiF.StartX = pos20;
-                kuiF.StartY = pos21;
-                kuiF.StartZ = pos22;
-                kuiF.ElementId = footing.Id;
-                DetailCollector.WallBoxes.Add(kuiF);
+                var box = new DetailCollector.DetailBox();
+                box.StartX = gridX;
+                box.StartY = gridY;
+                box.StartZ = gridZ;
+                box.ElementId = footing.Id;
+                DetailCollector.WallBoxes.Add(box);
             }
             return true;
         }
 
-        private static bool CreatePileInstances(string mark, int pos20, int pos21, int pos22, string guid, FFFSTAxStructure fffsta, out List<Element> piles)
+        private static bool CreatePileInstances(string mark, int gridX, int gridY, int gridZ, string guid, FFFSTAxStructure fffsta, out List<Element> piles)
         {
             piles = new List<Element>();
-            MappingTable.MappingEntry tL = MappingTable.MappingsByFamily[(EnumFamily.杭, EnumMappingBuzai.基礎杭)];
-            if (tL.FamilyName == "")
+            MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(EnumFamily.杭, EnumMappingBuzai.基礎杭)];
+            if (mapping.FamilyName == "")
             {
                 return true;
             }
 
             // Piles come from the polygon set with code 2052 for this guid. When there is none, or
             // no pile family is mapped, no piles are made, yet the method still returns true.
-            var cl = FrameBuilder.FindPolygonByGuid(guid, 2052);
-            if (cl == null)
+            var polygon = FrameBuilder.FindPolygonByGuid(guid, 2052);
+            if (polygon == null)
             {
                 return true;
             }
 
-            var level = FindLevel(FrameBuilder.Grid.ZLevels[pos22 - 1].Item1);
-            var f = RevitModelHelper.FindFamilyByName(tL.FamilyName);
+            var level = FindLevel(FrameBuilder.Grid.ZLevels[gridZ - 1].Item1);
+            var family = RevitModelHelper.FindFamilyByName(mapping.FamilyName);
             string name = BuildLabel(mark, -1, true, EnumOCI.no);
-            var ft = RevitModelHelper.FindFamilySymbolByName(f, name);
+            var symbol = RevitModelHelper.FindFamilySymbolByName(family, name);
 
             // The loop starts at 1, so solid 0 is not treated as a pile. Each pile sits at point 2
             // of its solid shifted by the offset.
-            for (int i = 1; i < cl.Solids.Count(); i++)
+            for (int i = 1; i < polygon.Solids.Count(); i++)
             {
-                var p = cl.Solids[i].Points[2].ToXYZ() + AppState.Settings.Offset;
+                var point = polygon.Solids[i].Points[2].ToXYZ() + AppState.Settings.Offset;
                 // The offset is taken from the level height and also lowered by the pile depth
                 // KUIDep.
-                var s = p.Z - FrameBuilder.Grid.ZLevels[pos22 - 1].Item2 - fffsta.KUIDep;
+                var offset = point.Z - FrameBuilder.Grid.ZLevels[gridZ - 1].Item2 - fffsta.KUIDep;
                 RevitModelHelper.Document.Regenerate();
-                var g = RevitModelHelper.CreateFoundationInstance(ft, p.Toft(), level, s);
-                RevitModelHelper.SetParameterValue(g.LookupParameter(StringTable.Θ()), guid, true, false, false);
-                SetMappedParameters(g, tL, StringTable.ҹ(), fffsta.KEI, true, false, false);
-                SetMappedParameters(g, tL, StringTable.Ҹ(), fffsta.KUIL, true, false, false);
+                var pile = RevitModelHelper.CreateFoundationInstance(symbol, point.Toft(), level, offset);
+                RevitModelHelper.SetParameterValue(pile.LookupParameter(StringTable.Θ()), guid, true, false, false);
+                SetMappedParameters(pile, mapping, StringTable.ҹ(), fffsta.KEI, true, false, false);
+                SetMappedParameters(pile, mapping, StringTable.Ҹ(), fffsta.KUIL, true, false, false);
 
                 //コンクリート強度
                 var ty = 2;
-                string fc = JobData.GetMateFC(pos22, ty);
-                RevitModelHelper.SetParameterValue(g.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), fc, true, true, false);
+                string fc = JobData.GetMateFC(gridZ, ty);
+                RevitModelHelper.SetParameterValue(pile.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), fc, true, true, false);
 
-                piles.Add(g);
+                piles.Add(pile);
 
                 //エレメント登録
                 if (AppState.Settings.IsDetailed)
                 {
-                    var kuiN = new DetailCollector.DetailBox();
-                    kuiN.StartX = pos20;
-                    kuiN.StartY = pos21;
-                    kuiN.StartZ = pos22;
-                    kuiN.ElementId = g.Id;
+                    var box = new DetailCollector.DetailBox();
+                    box.StartX = gridX;
+                    box.StartY = gridY;
+                    box.StartZ = gridZ;
+                    box.ElementId = pile.Id;
                     // Piles are registered in FloorBoxes while footings go to WallBoxes.
-                    DetailCollector.FloorBoxes.Add(kuiN);
+                    DetailCollector.FloorBoxes.Add(box);
                 }
             }
             return true;
@@ -471,45 +471,45 @@ namespace App.Conversion
         /// <summary>
         /// [基礎]取込処理をセットする配列を作成する。
         /// </summary>
-        /// <param name="pc"></param>
-        /// <param name="xyz"></param>
+        /// <param name="footing"></param>
+        /// <param name="point"></param>
         /// <returns></returns>
-        internal static List<ParamEntry> BuildFootingParameters(FamilyInstance pc, XYZ xyz)
+        internal static List<ParamEntry> BuildFootingParameters(FamilyInstance footing, XYZ point)
         {
             var res = new List<ParamEntry>();
-            var cat = MappingTable.FindFamilyForBuzai(pc.Symbol.FamilyName, EnumMappingBuzai.基礎杭);
-            MappingTable.MappingEntry col = MappingTable.MappingsByFamily[(cat, EnumMappingBuzai.基礎杭)];
+            var family = MappingTable.FindFamilyForBuzai(footing.Symbol.FamilyName, EnumMappingBuzai.基礎杭);
+            MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, EnumMappingBuzai.基礎杭)];
 
-            EnumKind pt = EnumKind.基礎;
+            EnumKind kind = EnumKind.基礎;
             DiffCommon.EnumParamType etype = DiffCommon.EnumParamType.部材の符号;
-            res.Add(new ParamEntry(StringTable.ҝ(), col.FamilyName, etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Fragment4054Len8(), pc.Name, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.ҝ(), mapping.FamilyName, etype, kind, false, false, true));
+            res.Add(new ParamEntry(StringTable.Fragment4054Len8(), footing.Name, etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(xyz.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(xyz), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(point.ToXY()), etype, kind, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(point), etype, kind, false, false, false));
 
-            AddGroupWithMode(res, col, pc, StringTable.В(), etype, pt, false, true);
-            AddGroupWithMode(res, col, pc, StringTable.Ө(), etype, pt, false, true);
-            AddGroupWithMode(res, col, pc, StringTable.ә(), etype, pt, false, true);
-            AddGroupWithMode(res, col, pc, StringTable.Ә(), etype, pt, false, true);
+            AddGroupWithMode(res, mapping, footing, StringTable.В(), etype, kind, false, true);
+            AddGroupWithMode(res, mapping, footing, StringTable.Ө(), etype, kind, false, true);
+            AddGroupWithMode(res, mapping, footing, StringTable.ә(), etype, kind, false, true);
+            AddGroupWithMode(res, mapping, footing, StringTable.Ә(), etype, kind, false, true);
 
             etype = DiffCommon.EnumParamType.部材のレベル;
-            var pos = FindLevelIndexById(pc.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
-            res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(pc, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
+            var pos = FindLevelIndexById(footing.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, kind, false, false, true));
+            res.Add(new ParamEntry(StringTable.Һ(), pos, etype, kind, true, false, false));
+            res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(footing, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材の回転;
             // Rotation is the plan angle from X to the instance's hand orientation, measured about
             // Z and converted with ToAng.
-            res.Add(new ParamEntry(StringTable.Ҝ(), XYZ.BasisX.AngleOnPlaneTo(pc.HandOrientation, XYZ.BasisZ).ToAng(), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ҝ(), XYZ.BasisX.AngleOnPlaneTo(footing.HandOrientation, XYZ.BasisZ).ToAng(), etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のコンクリート強度;
-            res.Add(new ParamEntry(StringTable.ҳ(), RevitModelHelper.GetParameterText(pc, BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.ҳ(), RevitModelHelper.GetParameterText(footing, BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材その他;
-            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(pc, StringTable.Θ()), etype, pt, true, false, false));
+            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(footing, StringTable.Θ()), etype, kind, true, false, false));
 
             return res;
         }
@@ -517,37 +517,37 @@ namespace App.Conversion
         /// <summary>
         /// [杭]取込処理をセットする配列を作成する。
         /// </summary>
-        /// <param name="g"></param>
-        /// <param name="h"></param>
+        /// <param name="pile"></param>
+        /// <param name="point"></param>
         /// <returns></returns>
-        internal static List<ParamEntry> BuildPileParameters(FamilyInstance g, XYZ h)
+        internal static List<ParamEntry> BuildPileParameters(FamilyInstance pile, XYZ point)
         {
             var res = new List<ParamEntry>();
 
-            MappingTable.MappingEntry col = MappingTable.MappingsByFamily[(EnumFamily.杭, EnumMappingBuzai.基礎杭)];
+            MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(EnumFamily.杭, EnumMappingBuzai.基礎杭)];
 
-            EnumKind pt = EnumKind.杭;
+            EnumKind kind = EnumKind.杭;
             DiffCommon.EnumParamType etype = DiffCommon.EnumParamType.部材の符号;
-            res.Add(new ParamEntry(StringTable.Fragment4054Len8(), g.Name, etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.Fragment4054Len8(), pile.Name, etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のXY座標;
-            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(h.ToXY()), etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(h), etype, pt, false, false, false));
+            res.Add(new ParamEntry(StringTable.LookupText267(), GeometryFuncs.GeometryUtils.ToVector3D(point.ToXY()), etype, kind, false, false, true));
+            res.Add(new ParamEntry(StringTable.Ң(), GeometryFuncs.GeometryUtils.ToVector3D(point), etype, kind, false, false, false));
 
             etype = DiffCommon.EnumParamType.部材のレベル;
-            var pos = FindLevelIndexById(g.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
-            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, pt, false, false, true));
-            res.Add(new ParamEntry(StringTable.Һ(), pos, etype, pt, true, false, false));
-            res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(g, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, pt, false, false, true));
+            var pos = FindLevelIndexById(pile.get_Parameter(BuiltInParameter.FAMILY_LEVEL_PARAM).AsElementId());
+            res.Add(new ParamEntry(StringTable.г(), MemberRegistry.Summaries[pos].Key, etype, kind, false, false, true));
+            res.Add(new ParamEntry(StringTable.Һ(), pos, etype, kind, true, false, false));
+            res.Add(new ParamEntry(StringTable.һ(), RevitModelHelper.GetParameterNumber(pile, BuiltInParameter.FLOOR_HEIGHTABOVELEVEL_PARAM, false), etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材のコンクリート強度;
-            res.Add(new ParamEntry(StringTable.ҳ(), RevitModelHelper.GetParameterText(g, BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), etype, pt, false, false, true));
+            res.Add(new ParamEntry(StringTable.ҳ(), RevitModelHelper.GetParameterText(pile, BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), etype, kind, false, false, true));
 
             etype = DiffCommon.EnumParamType.部材その他;
-            AddGroupWithMode(res, col, g, StringTable.ҹ(), etype, pt, false, false);
-            AddGroupWithMode(res, col, g, StringTable.Ҹ(), etype, pt, false, false);
+            AddGroupWithMode(res, mapping, pile, StringTable.ҹ(), etype, kind, false, false);
+            AddGroupWithMode(res, mapping, pile, StringTable.Ҹ(), etype, kind, false, false);
 
-            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(g, StringTable.Θ()), etype, pt, true, false, false));
+            res.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(pile, StringTable.Θ()), etype, kind, true, false, false));
             return res;
         }
 
