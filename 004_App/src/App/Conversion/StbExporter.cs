@@ -86,7 +86,7 @@ internal partial class StbExporter
 		}
 		BuzaiOption option = new BuzaiOption();
 		option.Value = 0;
-		// Value 0 handles the bcm groups as columns and Value 1 handles the bcn groups as beams.
+		// Value 0 handles BeamGroups as columns and Value 1 handles SubBeamGroups as beams.
 		// The beam flag on SectionInfo is set only for pass 1.
 		while (option.Value < 2)
 		{
