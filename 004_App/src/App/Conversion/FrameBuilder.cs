@@ -60,21 +60,21 @@ namespace App.Conversion
             internal List<FoundationBuilder.ParamEntry> Constraints;   // 追加パラメータ
 
             // コンストラクタ
-            internal FrameMember(string strGUID, int iHaitek_Index, int iArray_Index, Polygon3DArrayxStructure poly, List<MemberEnd> poly3D, string keyFugo, EnumBuzai enumBuzai, EnumKind _Kind = EnumKind.no, bool _AreaScanFlg = false, List<FoundationBuilder.ParamEntry> parametes = null)
+            internal FrameMember(string guid, int typeIndex, int sectionIndex, Polygon3DArrayxStructure mainPolygon, List<MemberEnd> ends, string mark, EnumBuzai memberType, EnumKind kind = EnumKind.no, bool hasBothPolygons = false, List<FoundationBuilder.ParamEntry> constraints = null)
             {
-                Guid = strGUID;
-                TypeIndex = iHaitek_Index;
-                SectionIndex = iArray_Index;
-                MainPolygon = poly;
-                Ends = poly3D;
-                Mark = keyFugo;
-                MemberType = enumBuzai;
-                Kind = _Kind;
-                HasBothPolygons = _AreaScanFlg;
-                Constraints = parametes == null ? new List<FoundationBuilder.ParamEntry>() : parametes;
+                Guid = guid;
+                TypeIndex = typeIndex;
+                SectionIndex = sectionIndex;
+                MainPolygon = mainPolygon;
+                Ends = ends;
+                Mark = mark;
+                MemberType = memberType;
+                Kind = kind;
+                HasBothPolygons = hasBothPolygons;
+                Constraints = constraints == null ? new List<FoundationBuilder.ParamEntry>() : constraints;
                 // The display name comes from the first value of a matching parameter, falling
                 // back to the mark.
-                DisplayName = Constraints.Find(x => x.paramNameText == StringTable.Fragment4054Len8())?.Values[0].ToString() ?? keyFugo;
+                DisplayName = Constraints.Find(x => x.paramNameText == StringTable.Fragment4054Len8())?.Values[0].ToString() ?? mark;
             }
             // 所属メソッド
             internal bool IsGirderOrBeam => IsGirder || IsBeam;
@@ -125,17 +125,17 @@ namespace App.Conversion
             internal Polygon3DArrayxStructure SelectedPolygon;  // 繋がる部材  自分長辺に一番近い部材　親子部材用
             internal XYZ BasePoint;  // 上図の座標
             // コンストラクタ 
-            internal MemberEnd(XYZ _xyz, int x, int y, int z, List<Polygon3DArrayxStructure> _intf, XYZ? _xyz_p, XYZ? _xyzp_p)
+            internal MemberEnd(XYZ point, int x, int y, int z, List<Polygon3DArrayxStructure> polygons, XYZ? basePoint, XYZ? adjustedPoint)
             {
-                Point = _xyz;
+                Point = point;
                 GridIndex = (x, y, z);
-                Polygons = _intf;
+                Polygons = polygons;
                 SelectedPolygon = null;
-                BasePoint = _xyz_p;
+                BasePoint = basePoint;
                 // A null adjusted point leaves AdjustedPoint unset. IsAnalyFlg treats that member
                 // as unresolved.
-                if (_xyzp_p != null)
-                    AdjustedPoint = _xyzp_p;
+                if (adjustedPoint != null)
+                    AdjustedPoint = adjustedPoint;
             }
             // 原点分移動する
             internal void ShiftByOrigin()

@@ -18,14 +18,14 @@ namespace App.Conversion
         /// <summary>
         /// 多数決で最大のstringを決める
         /// </summary>
-        internal static string PickMostCommon(List<string> f)
+        internal static string PickMostCommon(List<string> values)
         {
             // An empty list gives an empty string rather than throwing. A single distinct value
             // returns at once and skips the counting pass.
-            if (!f.Any()) return "";
-            List<string> tempStrList = f.Distinct().ToList();
+            if (!values.Any()) return "";
+            List<string> tempStrList = values.Distinct().ToList();
             if (tempStrList.Count == 1) return tempStrList[0];
-            List<int> distinctCntList = tempStrList.Select(eo => f.Count(eu => eu == eo)).ToList();
+            List<int> distinctCntList = tempStrList.Select(eo => values.Count(eu => eu == eo)).ToList();
             // On a tie the first value reached in Distinct order wins, which is the order of first
             // appearance in the input. For example, ["a","b","b","a"] gives "a".
             int maxIdx = distinctCntList.FindIndex(w => w == distinctCntList.Max());
@@ -40,7 +40,7 @@ namespace App.Conversion
             RebarGroups = new List<RebarGroup>();
             foreach (StbExporter.SectionInfo sec in StbExporter.AllSections)
             {
-                EnumBuzai enumBuzQd = sec.EnumBuzai;
+                EnumBuzai buzai = sec.EnumBuzai;
                 EnumRebarBui rebarBui = EnumRebarBui.主筋;
                 // Only sections with a nonzero beam kind of 大梁 or 小梁 are tallied. Every other
                 // section adds no rebar group.
@@ -51,10 +51,10 @@ namespace App.Conversion
                         // These four remaps decide which Buzai value the rebar key stores.
                         // Matching code has to use the same mapping, or its lookups will miss
                         // these groups.
-                        if (enumBuzQd == EnumBuzai.片持基礎大梁) enumBuzQd = EnumBuzai.基礎大梁;
-                        if (enumBuzQd == EnumBuzai.大梁) enumBuzQd = EnumBuzai.片持大梁;
-                        if (enumBuzQd == EnumBuzai.基礎小梁) enumBuzQd = EnumBuzai.片持基礎小梁;
-                        if (enumBuzQd == EnumBuzai.小梁) enumBuzQd = EnumBuzai.片持小梁;
+                        if (buzai == EnumBuzai.片持基礎大梁) buzai = EnumBuzai.基礎大梁;
+                        if (buzai == EnumBuzai.大梁) buzai = EnumBuzai.片持大梁;
+                        if (buzai == EnumBuzai.基礎小梁) buzai = EnumBuzai.片持基礎小梁;
+                        if (buzai == EnumBuzai.小梁) buzai = EnumBuzai.片持小梁;
 
                         rebarBui = EnumRebarBui.主筋;
                         {
@@ -73,7 +73,7 @@ namespace App.Conversion
                             AddRebar(StringTable.LookupText134(), StringTable.LookupText135());
                         }
 
-                        // This is a local function, so it reads enumBuzQd, rebarBui and sec as
+                        // This is a local function, so it reads buzai, rebarBui and sec as
                         // they stand at each call. That is why rebarBui is set before each block
                         // of calls.
                         void AddRebar(string rebarName, string rebarCntName)
@@ -88,27 +88,27 @@ namespace App.Conversion
                             // across all sections.
                             if (GarroLor.BasicTool.get_RebarDiameterList(false).Contains(strrebarName))
                             {
-                                RebarGroup findEr = RebarGroups.Find(f =>
-                                    f.Key.Buzai == enumBuzQd &&
+                                RebarGroup existing = RebarGroups.Find(f =>
+                                    f.Key.Buzai == buzai &&
                                     f.Key.RebarKind == rebarBui &&
                                     f.Key.Label == strrebarName &&
                                     f.Key.Location == sec.Key.PrimaryKey);
-                                if (findEr == null)
+                                if (existing == null)
                                 {
-                                    RebarGroups.Add(new RebarGroup(strrebarCnt, enumBuzQd, rebarBui, sec.Key.PrimaryKey, strrebarName));
+                                    RebarGroups.Add(new RebarGroup(strrebarCnt, buzai, rebarBui, sec.Key.PrimaryKey, strrebarName));
                                 }
                                 else
-                                    findEr.AddValue(strrebarCnt);
+                                    existing.AddValue(strrebarCnt);
                             }
                             else
                             {
-                                RebarGroup findEr = RebarGroups.Find(f => f.Key.Label == strrebarName);
-                                if (findEr == null)
+                                RebarGroup existing = RebarGroups.Find(f => f.Key.Label == strrebarName);
+                                if (existing == null)
                                 {
                                     RebarGroups.Add(new RebarGroup(strrebarCnt, strrebarName));
                                 }
                                 else
-                                    findEr.AddValue(strrebarCnt);
+                                    existing.AddValue(strrebarCnt);
                             }
                         }
                     }
@@ -155,8 +155,8 @@ namespace App.Conversion
                 }
 
                 // Beam groups 0 to 3 use only RC or SRC members and take the first record of each
-                // group. Floors in group 4 use bcq as it is, with no kind or role filter.
-                List<RevitModelHelper.MemberRecord> famwArr =
+                // group. Floors in group 4 use SlabFrames as they are, with no kind or role filter.
+                List<RevitModelHelper.MemberRecord> records =
                     0 <= e && e <= 1 ? ModelSync.CurrentGroups.BeamGroups.Where(f =>
                           enumBuzaiList.Contains(f[0].Kind) &&
                           (f[0].Role == EnumKind.RC || f[0].Role == EnumKind.SRC)).Select(f => f[0]).ToList() :
@@ -166,7 +166,7 @@ namespace App.Conversion
                     e == 4 ? ModelSync.CurrentGroups.SlabFrames :
                     new List<RevitModelHelper.MemberRecord>();
 
-                foreach (RevitModelHelper.MemberRecord famw in famwArr)
+                foreach (RevitModelHelper.MemberRecord record in records)
                 {
                     string effStrength = "";
 
@@ -176,20 +176,20 @@ namespace App.Conversion
                         // throws otherwise. The instance value is used first, and the type value
                         // only when it is empty.
                         case int f when (0 <= f && f <= 3):
-                           var fi = (FamilyInstance)famw.Element;
+                           var instance = (FamilyInstance)record.Element;
                             //family直接
-                            effStrength = RevitModelHelper.GetParameterText(fi, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                            effStrength = RevitModelHelper.GetParameterText(instance, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             if (effStrength == "")
                             { //type
-                                effStrength = RevitModelHelper.GetParameterText(fi.Symbol, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                                effStrength = RevitModelHelper.GetParameterText(instance.Symbol, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             }
                             break;
                         case 4:
-                            var fr = (Floor)famw.Element;
-                            effStrength = RevitModelHelper.GetParameterText(fr, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                            var floor = (Floor)record.Element;
+                            effStrength = RevitModelHelper.GetParameterText(floor, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             if (effStrength == "")
                             { //type
-                                effStrength = RevitModelHelper.GetParameterText(fr.FloorType, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
+                                effStrength = RevitModelHelper.GetParameterText(floor.FloorType, BuiltInParameter.STRUCTURAL_CONCRETE_STRENGTH);
                             }
                             break;
                         default:
@@ -197,13 +197,13 @@ namespace App.Conversion
                     }
 
                     effStrength = StripStrengthSuffix(effStrength);
-                    string levelName = famw.Note;
+                    string levelName = record.Note;
 
                     //床の場合はレベル情報は意味をもたないので、入れ替える
                     if (e == 4)
                     {
                         //最も0に近い最下部の床を基準にする
-                        double minZ = famw.Points.Min(f => f.Z);
+                        double minZ = record.Points.Min(f => f.Z);
                         //GL情報を取っていないので、すべてのLevelから取る
                         List<double> levelElevDList = RevitModelHelper.Levels.Select(lv => Math.Abs(Ext.Tomm(lv.Elevation) - minZ)).ToList();
                         double distMin = levelElevDList.Min();
@@ -214,11 +214,11 @@ namespace App.Conversion
                     }
                     // Groups are keyed on the first kind in each list, so cantilever and regular
                     // members share one group per level.
-                    MemberGroup findEq = FloorGroups.Find(f => f.Key.Buzai == enumBuzaiList[0] && f.Key.Name == levelName);
-                    if (findEq == null)
+                    MemberGroup existing = FloorGroups.Find(f => f.Key.Buzai == enumBuzaiList[0] && f.Key.Name == levelName);
+                    if (existing == null)
                         FloorGroups.Add(new MemberGroup(effStrength, enumBuzaiList[0], levelName));
                     else
-                        findEq.AddValue(effStrength);
+                        existing.AddValue(effStrength);
                 }
             }
 
@@ -230,9 +230,9 @@ namespace App.Conversion
         /// <summary>
         /// 梁、柱の←のあとのデータを削除する
         /// </summary>
-        private static string StripStrengthSuffix(string f)
+        private static string StripStrengthSuffix(string strength)
         {
-            string resString = f;
+            string resString = strength;
             // Every occurrence of the lookup text is removed, not only a trailing part.
             if (resString.Contains(StringTable.LookupText117()))
             {
@@ -265,15 +265,15 @@ namespace App.Conversion
             /// Values are compared by exact string equality, so differences in case or spacing
             /// produce separate entries.
             /// </summary>
-            internal void AddValue(string f)
+            internal void AddValue(string value)
             {
-                string str = f;
+                string str = value;
 
-                TallyItem kh = Entries.Find(krs => krs.Value == str);
-                if (kh != null)
+                TallyItem item = Entries.Find(krs => krs.Value == str);
+                if (item != null)
                 {
                     //見つかったらカウントを足す
-                    kh.Count++;
+                    item.Count++;
                 }
                 else
                 {
@@ -294,9 +294,9 @@ namespace App.Conversion
                 Dominant = Entries.Find(a => a.Count == Entries.Max(b => b.Count)).Value;
             }
 
-            internal ValueTally(string f)
+            internal ValueTally(string value)
             {
-                Entries = new List<TallyItem>() {new TallyItem(f)};
+                Entries = new List<TallyItem>() {new TallyItem(value)};
             }
 
             internal class TallyItem
@@ -304,9 +304,9 @@ namespace App.Conversion
                 internal string Value;
                 internal int Count;
 
-                internal TallyItem(string f)
+                internal TallyItem(string value)
                 {
-                    Value = f;
+                    Value = value;
                     Count = 1;
                 }
             }
@@ -319,9 +319,9 @@ namespace App.Conversion
         {
             internal MemberKey Key;
 
-            internal MemberGroup(string f, EnumBuzai g, string h) : base(f)
+            internal MemberGroup(string value, EnumBuzai buzai, string name) : base(value)
             {
-                Key = new MemberKey { Buzai = g, Name = h };
+                Key = new MemberKey { Buzai = buzai, Name = name };
             }
 
             /// <summary>
@@ -333,9 +333,9 @@ namespace App.Conversion
                 internal string Name;
 
                 //非比較要素を含む比較
-                internal bool Matches(EnumBuzai f, string g)
+                internal bool Matches(EnumBuzai buzai, string name)
                 {
-                    return Buzai == f && g == Name;
+                    return Buzai == buzai && name == Name;
                 }
             }
         }
@@ -347,18 +347,18 @@ namespace App.Conversion
         {
             internal RebarKey Key;
 
-            internal RebarGroup(string f, EnumBuzai g, EnumRebarBui h, string i, string j) : base(f)
+            internal RebarGroup(string value, EnumBuzai buzai, EnumRebarBui rebarKind, string location, string label) : base(value)
             {
-                Key = new RebarKey { Buzai = g, RebarKind = h, Location = i, Label = j };
+                Key = new RebarKey { Buzai = buzai, RebarKind = rebarKind, Location = location, Label = label };
             }
 
             /// <summary>
             /// This constructor leaves Buzai, RebarKind and Location at their defaults. It is used
             /// for labels that are not in the diameter list.
             /// </summary>
-            internal RebarGroup(string f, string j) : base(f)
+            internal RebarGroup(string value, string label) : base(value)
             {
-                Key = new RebarKey { Label = j };
+                Key = new RebarKey { Label = label };
             }
 
             internal class RebarKey
@@ -369,14 +369,14 @@ namespace App.Conversion
                 internal string Label;
 
                 //非比較要素を含む比較
-                internal bool MatchesRebar(string f, EnumRebarBui g, string h, EnumBuzai i)
+                internal bool MatchesRebar(string label, EnumRebarBui rebarKind, string location, EnumBuzai buzai)
                 {
                     // For labels in the diameter list, the member kind is remapped before
                     // comparing. This mapping is separate from the remap done in CollectRebar.
-                    if (GarroLor.BasicTool.get_RebarDiameterList(false).Contains(f))
+                    if (GarroLor.BasicTool.get_RebarDiameterList(false).Contains(label))
                     {
                         int id;
-                        switch (i)
+                        switch (buzai)
                         {
                             //Revitの定義が元でそれに合わせたのでこれはしようがない
                             case EnumBuzai.片持基礎大梁:
@@ -392,20 +392,20 @@ namespace App.Conversion
                                 id = 8;
                                 break;
                             default:
-                                id = (int) i;
+                                id = (int) buzai;
                                 break;
                         }
 
-                        EnumBuzai idzai = (EnumBuzai) id;
+                        EnumBuzai mappedBuzai = (EnumBuzai) id;
 
-                        return Label == f && RebarKind == g && Buzai == idzai && Location == h;
+                        return Label == label && RebarKind == rebarKind && Buzai == mappedBuzai && Location == location;
                     }
                     else
                     {
                         // Labels outside the diameter list are matched on label and rebar kind
                         // only, but RebarGroups built for those labels leave RebarKind at its
                         // default.
-                        return Label == f && RebarKind == g;
+                        return Label == label && RebarKind == rebarKind;
                     }
                 }
             }
