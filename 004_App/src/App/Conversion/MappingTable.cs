@@ -132,17 +132,17 @@ namespace App.Conversion
 		/// <summary>
 		/// マッピングテーブルのcsvを格納する
 		/// </summary>
-		internal static bool BuildMappings(EnumTransType yoh)
+		internal static bool BuildMappings(EnumTransType transType)
 		{
 			_ = Fnam_MappingTable;
 			// The log is reset here, so entries from an earlier run cannot block this one. ReadCSV
 			// failures are logged into this fresh list.
 			CsvLog.entries = new List<CsvLog.LogEntry>();
-			List<EnumFamily> lstTour = FoundationBuilder.GetFamilies();
+			List<EnumFamily> families = FoundationBuilder.GetFamilies();
 			List<string> lst;
 			if (!ReadCSV(out lst))
 			{
-				using (FrmLog frm = new FrmLog(EnumLog.初期変換_変換前確認_Mapping, yoh))
+				using (FrmLog frm = new FrmLog(EnumLog.初期変換_変換前確認_Mapping, transType))
 				{
 					frm.ShowDialog();
 				}
@@ -335,7 +335,7 @@ namespace App.Conversion
 								// FoundationBuilder.GetFamilies.
 								if (family == null)
 								{
-									if (lstTour.Contains(enFamily))
+									if (families.Contains(enFamily))
 									{
 										if (enFamily == EnumFamily.杭)
 										{
@@ -371,22 +371,22 @@ namespace App.Conversion
 							// When IsCheck is off, rows are condition lists for the most recently
 							// parsed family and member type. The second field is the condition key
 							// and the remaining non-empty fields are its values.
-							string class3 = spD[1];
-							List<string> key4List = new List<string>();
-							bool blnChange = false;
+							string conditionKey = spD[1];
+							List<string> values = new List<string>();
+							bool isFamName = false;
 							for (int i = 2; i < spD.Count(); i++)
 							{
 								if (spD[i] != "")
 								{
-									key4List.Add(spD[i]);
+									values.Add(spD[i]);
 								}
 							}
 							// If no values are given, the condition key itself becomes the single
 							// value, and the flag records this.
-							if (!key4List.Any())
+							if (!values.Any())
 							{
-								key4List.Add(class3);
-								blnChange = true;
+								values.Add(conditionKey);
+								isFamName = true;
 							}
 
 							try
@@ -394,7 +394,7 @@ namespace App.Conversion
 								// Add throws on a duplicate condition key or when no entry exists
 								// for the pair. Either case is dropped, so the first list for a
 								// key is the one kept.
-								MappingsByFamily[(enFamily, mappingBuzai)].ComponentLists.Add(class3, (key4List, blnChange));
+								MappingsByFamily[(enFamily, mappingBuzai)].ComponentLists.Add(conditionKey, (values, isFamName));
 							}
 							catch
 							{
@@ -414,7 +414,7 @@ namespace App.Conversion
 			// exception handler above.
 			if (CsvLog.entries.Any())
 			{
-				using (FrmLog frm = new FrmLog(EnumLog.初期変換_変換前確認_Mapping, yoh))
+				using (FrmLog frm = new FrmLog(EnumLog.初期変換_変換前確認_Mapping, transType))
 				{
 					frm.ShowDialog();
 				}
