@@ -73,150 +73,150 @@ internal class ConfigFormHandler
     {
     }
 
-    internal static void ReadFormSettings(FrmConfInitial f)
+    internal static void ReadFormSettings(FrmConfInitial form)
     {
         // The combo labels are numbered index + 1, so adding 1 gives the 1-based axis number shown
         // to the user. Min and Max below keep each range as (low, high) whichever end the user
         // picked first.
-        int num = f.cmbXStart.SelectedIndex + 1;
-        int num2 = f.cmbXEnd.SelectedIndex + 1;
-        int num3 = f.cmbYStart.SelectedIndex + 1;
-        int num4 = f.cmbYEnd.SelectedIndex + 1;
+        int xStart = form.cmbXStart.SelectedIndex + 1;
+        int xEnd = form.cmbXEnd.SelectedIndex + 1;
+        int yStart = form.cmbYStart.SelectedIndex + 1;
+        int yEnd = form.cmbYEnd.SelectedIndex + 1;
         // The level lists are shown in reverse, so the selected index is not the level number. The
         // number is read back from the label text instead.
-        int num5 = ParseComboIndex(f.cmbLevelStart.Text);
-        int num6 = ParseComboIndex(f.cmbLevelEnd.Text);
+        int levelStart = ParseComboIndex(form.cmbLevelStart.Text);
+        int levelEnd = ParseComboIndex(form.cmbLevelEnd.Text);
 
         AppState.Settings = new AppState.MemberSettings {
-            Name = f.txtJobFile.Text,
-            IsEnabled = f.chkUseRange.Checked,
-            IncludeFoundation = f.chkIncludeFoundation.Checked,
-            HeightRange = (Math.Min(num, num2), Math.Max(num, num2)),
-            SpanRange = (Math.Min(num3, num4), Math.Max(num3, num4)),
-            DepthRange = (Math.Min(num5, num6), Math.Max(num5, num6)),
-            IncludeColumn = f.chkColumn.Checked,
-            IncludeMidColumn = f.chkMidColumn.Checked,
-            IncludeFootingColumn = f.chkFootingColumn.Checked,
-            IncludeGirder = f.chkGirder.Checked,
-            IncludeSmallBeam = f.chkSmallBeam.Checked,
-            IncludeWall = f.chkWall.Checked,
-            IncludeBrace = f.chkBrace.Checked,
-            IncludeSlab = f.chkSlab.Checked,
-            IncludeFootingBase = f.chkFootingBase.Checked,
-            Offset = new XYZ((double)f.numOffsetX.Value, (double)f.numOffsetY.Value, 0.0),
-            ShowTitle = f.chkShowTitle.Checked,
-            Title = f.txtTitle.Text
+            Name = form.txtJobFile.Text,
+            IsEnabled = form.chkUseRange.Checked,
+            IncludeFoundation = form.chkIncludeFoundation.Checked,
+            HeightRange = (Math.Min(xStart, xEnd), Math.Max(xStart, xEnd)),
+            SpanRange = (Math.Min(yStart, yEnd), Math.Max(yStart, yEnd)),
+            DepthRange = (Math.Min(levelStart, levelEnd), Math.Max(levelStart, levelEnd)),
+            IncludeColumn = form.chkColumn.Checked,
+            IncludeMidColumn = form.chkMidColumn.Checked,
+            IncludeFootingColumn = form.chkFootingColumn.Checked,
+            IncludeGirder = form.chkGirder.Checked,
+            IncludeSmallBeam = form.chkSmallBeam.Checked,
+            IncludeWall = form.chkWall.Checked,
+            IncludeBrace = form.chkBrace.Checked,
+            IncludeSlab = form.chkSlab.Checked,
+            IncludeFootingBase = form.chkFootingBase.Checked,
+            Offset = new XYZ((double)form.numOffsetX.Value, (double)form.numOffsetY.Value, 0.0),
+            ShowTitle = form.chkShowTitle.Checked,
+            Title = form.txtTitle.Text
         };
         if (AppState.CurrentTransType == EnumTransType.初期変換)
         {
             if (IsExtendedMode)
             {
-                AppState.Settings.IsDetailed = f.chkDetailed.Checked;
-                AppState.Settings.IsOutputEnabled = f.chkOutput.Checked;
+                AppState.Settings.IsDetailed = form.chkDetailed.Checked;
+                AppState.Settings.IsOutputEnabled = form.chkOutput.Checked;
 
-                num = f.cmbDetailXStart.SelectedIndex + 1;
-                num2 = f.cmbDetailXEnd.SelectedIndex + 1;
-                num3 = f.cmbDetailYStart.SelectedIndex + 1;
-                num4 = f.cmbDetailYEnd.SelectedIndex + 1;
-                num5 = ParseComboIndex(f.cmbDetailLevelStart.Text);
-                num6 = ParseComboIndex(f.cmbDetailLevelEnd.Text);
-                AppState.Settings.ExtraRangeA = (Math.Min(num, num2), Math.Max(num, num2));
-                AppState.Settings.ExtraRangeB = (Math.Min(num3, num4), Math.Max(num3, num4));
-                AppState.Settings.ExtraRangeC = (Math.Min(num5, num6), Math.Max(num5, num6));
+                xStart = form.cmbDetailXStart.SelectedIndex + 1;
+                xEnd = form.cmbDetailXEnd.SelectedIndex + 1;
+                yStart = form.cmbDetailYStart.SelectedIndex + 1;
+                yEnd = form.cmbDetailYEnd.SelectedIndex + 1;
+                levelStart = ParseComboIndex(form.cmbDetailLevelStart.Text);
+                levelEnd = ParseComboIndex(form.cmbDetailLevelEnd.Text);
+                AppState.Settings.ExtraRangeA = (Math.Min(xStart, xEnd), Math.Max(xStart, xEnd));
+                AppState.Settings.ExtraRangeB = (Math.Min(yStart, yEnd), Math.Max(yStart, yEnd));
+                AppState.Settings.ExtraRangeC = (Math.Min(levelStart, levelEnd), Math.Max(levelStart, levelEnd));
 
-                AppState.Settings.CheckWallSection = f.chkCheckWallSection.Checked;
-                AppState.Settings.CheckBeamSection = f.chkCheckBeamSection.Checked;
-                AppState.Settings.CheckColumn = f.chkCheckColumn.Checked;
-                AppState.Settings.CheckBrace = f.chkCheckBrace.Checked;
-                AppState.Settings.CheckFoundation = f.chkCheckFoundation.Checked;
-                AppState.Settings.CheckSlab = f.chkCheckSlab.Checked;
-                AppState.Settings.CheckHeight = f.chkCheckHeight.Checked;
-                AppState.Settings.CheckLength = f.chkCheckLength.Checked;
-                AppState.Settings.CheckWidth = f.chkCheckWidth.Checked;
-                AppState.Settings.CheckJoint = f.chkCheckJoint.Checked;
-                AppState.Settings.CheckFixture = f.chkCheckFixture.Checked;
+                AppState.Settings.CheckWallSection = form.chkCheckWallSection.Checked;
+                AppState.Settings.CheckBeamSection = form.chkCheckBeamSection.Checked;
+                AppState.Settings.CheckColumn = form.chkCheckColumn.Checked;
+                AppState.Settings.CheckBrace = form.chkCheckBrace.Checked;
+                AppState.Settings.CheckFoundation = form.chkCheckFoundation.Checked;
+                AppState.Settings.CheckSlab = form.chkCheckSlab.Checked;
+                AppState.Settings.CheckHeight = form.chkCheckHeight.Checked;
+                AppState.Settings.CheckLength = form.chkCheckLength.Checked;
+                AppState.Settings.CheckWidth = form.chkCheckWidth.Checked;
+                AppState.Settings.CheckJoint = form.chkCheckJoint.Checked;
+                AppState.Settings.CheckFixture = form.chkCheckFixture.Checked;
             }
         }
         else if (AppState.CurrentTransType == EnumTransType.差分変換)
         {
-            AppState.Settings.Tolerance = (double)f.numTolerance.Value;
+            AppState.Settings.Tolerance = (double)form.numTolerance.Value;
             AppState.Settings.Changes = new App.Project.MemberRegistry.ReportBuilder {
-                IncludeNames = f.chkIncludeNames.Checked,
-                IncludeFlags = f.chkIncludeFlags.Checked,
-                IncludeDetails = f.chkIncludeDetails.Checked
+                IncludeNames = form.chkIncludeNames.Checked,
+                IncludeFlags = form.chkIncludeFlags.Checked,
+                IncludeDetails = form.chkIncludeDetails.Checked
             };
             if (LicenseManager.HasSmzFeature)
             {
-                AppState.Settings.Changes.IncludeSmz = f.chkIncludeSmz.Checked;
+                AppState.Settings.Changes.IncludeSmz = form.chkIncludeSmz.Checked;
             }
         }
     }
 
-    internal static void SetAllCheckBoxes(FrmConfInitial f, bool g)
+    internal static void SetAllCheckBoxes(FrmConfInitial form, bool isChecked)
     {
         // Only enabled member boxes change. The dependent check groups are then recomputed from
         // the new states.
-        CollectEnabledCheckBoxes(f).ForEach(checkBox => checkBox.Checked = g);
-        UpdateDependentCheckStates(f);
+        CollectEnabledCheckBoxes(form).ForEach(checkBox => checkBox.Checked = isChecked);
+        UpdateDependentCheckStates(form);
     }
 
-    internal static List<CheckBox> CollectEnabledCheckBoxes(FrmConfInitial f)
+    internal static List<CheckBox> CollectEnabledCheckBoxes(FrmConfInitial form)
     {
-        List<CheckBox> cret = new ();
+        List<CheckBox> checkBoxes = new ();
         void AddIfEnabled(CheckBox checkBox)
         {
             if (checkBox.Enabled)
             {
-                cret.Add(checkBox);
+                checkBoxes.Add(checkBox);
             }
         }
 
-        AddIfEnabled(f.chkColumn);
-        AddIfEnabled(f.chkMidColumn);
-        AddIfEnabled(f.chkFootingColumn);
-        AddIfEnabled(f.chkGirder);
-        AddIfEnabled(f.chkSmallBeam);
-        AddIfEnabled(f.chkWall);
-        AddIfEnabled(f.chkBrace);
-        AddIfEnabled(f.chkSlab);
-        AddIfEnabled(f.chkFootingBase);
+        AddIfEnabled(form.chkColumn);
+        AddIfEnabled(form.chkMidColumn);
+        AddIfEnabled(form.chkFootingColumn);
+        AddIfEnabled(form.chkGirder);
+        AddIfEnabled(form.chkSmallBeam);
+        AddIfEnabled(form.chkWall);
+        AddIfEnabled(form.chkBrace);
+        AddIfEnabled(form.chkSlab);
+        AddIfEnabled(form.chkFootingBase);
 
-        return cret;
+        return checkBoxes;
     }
 
-    internal static bool ValidateAndInitialize(FrmConfInitial f)
+    internal static bool ValidateAndInitialize(FrmConfInitial form)
     {
-        string text = f.txtJobFile.Text;
+        string text = form.txtJobFile.Text;
         // With no job file chosen yet, the file dialog opens in the data folder saved from the
         // last pick.
         if (text == "") {
             text = DalraVik.ClsMain.Conf.Current.SbDataFolder;
         }
 
-        if (!CommonHelpers.ShowOpenFileDialog(f, ref text, StringTable.LookupText095(), StringTable.LookupText096(), StringTable.LookupText097(), false)) {
+        if (!CommonHelpers.ShowOpenFileDialog(form, ref text, StringTable.LookupText095(), StringTable.LookupText096(), StringTable.LookupText097(), false)) {
             return false;
         }
 
-        bool flag = false;
+        bool loaded = false;
         try {
             // The form is disabled while the job loads. The finally block turns it back on even if
             // loading throws, so the dialog can't stay locked.
-            f.Enabled = false;
-            f.txtJobFile.Text = text;
+            form.Enabled = false;
+            form.txtJobFile.Text = text;
             // The order matters: the job file must load, FoundationBuilder.CheckJobNames must
             // return false, and only then are the levels compared with the model. The dialog is
             // filled only when all three pass.
-            if (JobLoader.TryLoadJobFile(text) && !FoundationBuilder.CheckJobNames() && ValidateLevels(f)) {
-                PopulateFromJob(f);
-                flag = true;
+            if (JobLoader.TryLoadJobFile(text) && !FoundationBuilder.CheckJobNames() && ValidateLevels(form)) {
+                PopulateFromJob(form);
+                loaded = true;
             }
         } catch (Exception ex) {
             CommonHelpers.LogException(ex, "");
         } finally {
-            f.Enabled = true;
+            form.Enabled = true;
         }
 
-        SetLevelInputsEnabled(f, flag);
+        SetLevelInputsEnabled(form, loaded);
         // The job file's folder is saved as the next starting folder even when loading failed. Any
         // exception from building the path is swallowed, so a bad path never blocks the dialog.
         try {
@@ -224,40 +224,40 @@ internal class ConfigFormHandler
         } catch {
         }
 
-        return flag;
+        return loaded;
     }
 
-    internal static bool ValidateLevels(FrmConfInitial f)
+    internal static bool ValidateLevels(FrmConfInitial form)
     {
         if (AppState.CurrentTransType == EnumTransType.差分変換
             || AppState.CurrentTransType == EnumTransType.梓_差分更新)
         {
-            double offsetX = f == null ? 0.0 : (double)f.numOffsetX.Value;
-            double offsetY = f == null ? 0.0 : (double)f.numOffsetY.Value;
+            double offsetX = form == null ? 0.0 : (double)form.numOffsetX.Value;
+            double offsetY = form == null ? 0.0 : (double)form.numOffsetY.Value;
             FrameBuilder.BuildGrid(new XYZ(offsetX, offsetY, 0.0));
 
             List<Level> levels = RevitModelHelper.GetLevels();
-            List<(string LevelName, double Height)> list = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
-            List<(string Name, double Height)> list2 = (from level in levels
+            List<(string LevelName, double Height)> jobLevels = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
+            List<(string Name, double Height)> modelLevels = (from level in levels
                 select (level.Name, level.ProjectElevation.Tomm())).ToList();
 
             // A differing level count is rejected before any names are compared.
-            if (list.Count != list2.Count) {
+            if (jobLevels.Count != modelLevels.Count) {
                 MessageBox.Show(StringTable.LookupText092() + App.Project.ModelViewer.PlanLabel + StringTable.LookupText093(), ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
 
-            bool flag = true;
+            bool namesMatch = true;
             // Names are compared by position, so both lists must be in the same order.
             // RunInitialSetup sorts the model levels by elevation before the dialog opens.
-            for (int i = 0; i < list.Count; i++) {
-                if (list[i].Item1 != list2[i].Name) {
-                    flag = false;
+            for (int i = 0; i < jobLevels.Count; i++) {
+                if (jobLevels[i].Item1 != modelLevels[i].Name) {
+                    namesMatch = false;
                     break;
                 }
             }
 
-            if (!flag) {
+            if (!namesMatch) {
                 MessageBox.Show(StringTable.LookupText094(), ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
@@ -268,103 +268,103 @@ internal class ConfigFormHandler
         return true;
     }
 
-    private static void PopulateFromJob(FrmConfInitial f)
+    private static void PopulateFromJob(FrmConfInitial form)
     {
-        f.Enabled = true;
-        SetLevelInputsEnabled(f, true);
+        form.Enabled = true;
+        SetLevelInputsEnabled(form, true);
 
-        var list = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Xname).Select((name, index) => $"{StringTable.XAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
-        var list2 = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Yname).Select((name, index) => $"{StringTable.YAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
+        var xNames = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Xname).Select((name, index) => $"{StringTable.XAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
+        var yNames = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Yname).Select((name, index) => $"{StringTable.YAxisPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").ToList();
         // Levels are listed top level first. The start combo selects the last item, the lowest
         // level, and the end combo selects the first, so the default range covers every level.
-        var list3 = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Zname).Select((name, index) => $"{StringTable.LevelPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").Reverse().ToList();
-        f.chkUseRange.Checked = true;
-        f.grpJobSelect.Enabled = false;
-        FillComboBox(f.cmbXStart, list.ToArray(), true);
-        FillComboBox(f.cmbXEnd, list.ToArray(), false);
-        FillComboBox(f.cmbYStart, list2.ToArray(), true);
-        FillComboBox(f.cmbYEnd, list2.ToArray(), false);
-        FillComboBox(f.cmbLevelStart, list3.ToArray(), false);
-        FillComboBox(f.cmbLevelEnd, list3.ToArray(), true);
+        var levelNames = DiffCommon.EnumerableExt.Remove0(GarroLor.JobData.JikuName.Zname).Select((name, index) => $"{StringTable.LevelPrefix()}{index + 1}{StringTable.AxisIndexSeparator()}{name}{StringTable.AxisLabelSuffix()}").Reverse().ToList();
+        form.chkUseRange.Checked = true;
+        form.grpJobSelect.Enabled = false;
+        FillComboBox(form.cmbXStart, xNames.ToArray(), true);
+        FillComboBox(form.cmbXEnd, xNames.ToArray(), false);
+        FillComboBox(form.cmbYStart, yNames.ToArray(), true);
+        FillComboBox(form.cmbYEnd, yNames.ToArray(), false);
+        FillComboBox(form.cmbLevelStart, levelNames.ToArray(), false);
+        FillComboBox(form.cmbLevelEnd, levelNames.ToArray(), true);
 
         // A member type is offered only when its job array holds at least two entries.
         // SyncCheckedToEnabled then checks exactly the offered types.
-        f.chkColumn.Enabled = GarroLor.JobData.CCCSTA.Length >= 2;
-        f.chkMidColumn.Enabled = GarroLor.JobData.PPPSTA.Length >= 2;
-        f.chkFootingColumn.Enabled = GarroLor.JobData.FCCSTA.Length >= 2;
+        form.chkColumn.Enabled = GarroLor.JobData.CCCSTA.Length >= 2;
+        form.chkMidColumn.Enabled = GarroLor.JobData.PPPSTA.Length >= 2;
+        form.chkFootingColumn.Enabled = GarroLor.JobData.FCCSTA.Length >= 2;
         // Girders and small beams each count as present if any of their four related arrays
         // qualifies.
-        f.chkGirder.Enabled = ((GarroLor.JobData.GGGSTA.Length >= 2 || GarroLor.JobData.CGGSTA.Length >= 2 || GarroLor.JobData.FGGSTA.Length >= 2) || GarroLor.JobData.CFGSTA.Length >= 2);
-        f.chkSmallBeam.Enabled = ((GarroLor.JobData.BBBSTA.Length >= 2 || GarroLor.JobData.CBBSTA.Length >= 2 || GarroLor.JobData.FBBSTA.Length >= 2) || GarroLor.JobData.CFBSTA.Length >= 2);
-        f.chkWall.Enabled = (GarroLor.JobData.WWWSTA.Length >= 2 || GarroLor.JobData.OWWSTA.Length >= 2);
-        f.chkBrace.Enabled = GarroLor.JobData.BRACSTA.Length >= 2;
-        f.chkSlab.Enabled = GarroLor.JobData.SSSSTA.Length >= 2;
-        f.chkFootingBase.Enabled = GarroLor.JobData.FFFSTA.Length >= 2;
-        SyncCheckedToEnabled(f.chkColumn);
-        SyncCheckedToEnabled(f.chkMidColumn);
-        SyncCheckedToEnabled(f.chkFootingColumn);
-        SyncCheckedToEnabled(f.chkGirder);
-        SyncCheckedToEnabled(f.chkSmallBeam);
-        SyncCheckedToEnabled(f.chkWall);
-        SyncCheckedToEnabled(f.chkBrace);
-        SyncCheckedToEnabled(f.chkSlab);
-        SyncCheckedToEnabled(f.chkFootingBase);
+        form.chkGirder.Enabled = ((GarroLor.JobData.GGGSTA.Length >= 2 || GarroLor.JobData.CGGSTA.Length >= 2 || GarroLor.JobData.FGGSTA.Length >= 2) || GarroLor.JobData.CFGSTA.Length >= 2);
+        form.chkSmallBeam.Enabled = ((GarroLor.JobData.BBBSTA.Length >= 2 || GarroLor.JobData.CBBSTA.Length >= 2 || GarroLor.JobData.FBBSTA.Length >= 2) || GarroLor.JobData.CFBSTA.Length >= 2);
+        form.chkWall.Enabled = (GarroLor.JobData.WWWSTA.Length >= 2 || GarroLor.JobData.OWWSTA.Length >= 2);
+        form.chkBrace.Enabled = GarroLor.JobData.BRACSTA.Length >= 2;
+        form.chkSlab.Enabled = GarroLor.JobData.SSSSTA.Length >= 2;
+        form.chkFootingBase.Enabled = GarroLor.JobData.FFFSTA.Length >= 2;
+        SyncCheckedToEnabled(form.chkColumn);
+        SyncCheckedToEnabled(form.chkMidColumn);
+        SyncCheckedToEnabled(form.chkFootingColumn);
+        SyncCheckedToEnabled(form.chkGirder);
+        SyncCheckedToEnabled(form.chkSmallBeam);
+        SyncCheckedToEnabled(form.chkWall);
+        SyncCheckedToEnabled(form.chkBrace);
+        SyncCheckedToEnabled(form.chkSlab);
+        SyncCheckedToEnabled(form.chkFootingBase);
         // In extended new-conversion mode the detail ranges default to the full axis and level
         // span. The detailed option ends up unchecked after this block, while the output option
         // stays checked.
         if (AppState.CurrentTransType == EnumTransType.初期変換
             && IsExtendedMode)
         {
-            f.chkDetailed.Checked = true;
-            f.chkOutput.Checked = true;
-            FillComboBox(f.cmbDetailXStart, list.ToArray(), true);
-            FillComboBox(f.cmbDetailXEnd, list.ToArray(), false);
-            FillComboBox(f.cmbDetailYStart, list2.ToArray(), true);
-            FillComboBox(f.cmbDetailYEnd, list2.ToArray(), false);
-            FillComboBox(f.cmbDetailLevelStart, list3.ToArray(), false);
-            FillComboBox(f.cmbDetailLevelEnd, list3.ToArray(), true);
-            f.grpDetailRange.Enabled = true;
-            SyncCheckedToEnabled(f.chkCheckWallSection);
-            SyncCheckedToEnabled(f.chkCheckBeamSection);
-            SyncCheckedToEnabled(f.chkCheckColumn);
-            SyncCheckedToEnabled(f.chkCheckBrace);
-            SyncCheckedToEnabled(f.chkCheckHeight);
-            SyncCheckedToEnabled(f.chkCheckLength);
+            form.chkDetailed.Checked = true;
+            form.chkOutput.Checked = true;
+            FillComboBox(form.cmbDetailXStart, xNames.ToArray(), true);
+            FillComboBox(form.cmbDetailXEnd, xNames.ToArray(), false);
+            FillComboBox(form.cmbDetailYStart, yNames.ToArray(), true);
+            FillComboBox(form.cmbDetailYEnd, yNames.ToArray(), false);
+            FillComboBox(form.cmbDetailLevelStart, levelNames.ToArray(), false);
+            FillComboBox(form.cmbDetailLevelEnd, levelNames.ToArray(), true);
+            form.grpDetailRange.Enabled = true;
+            SyncCheckedToEnabled(form.chkCheckWallSection);
+            SyncCheckedToEnabled(form.chkCheckBeamSection);
+            SyncCheckedToEnabled(form.chkCheckColumn);
+            SyncCheckedToEnabled(form.chkCheckBrace);
+            SyncCheckedToEnabled(form.chkCheckHeight);
+            SyncCheckedToEnabled(form.chkCheckLength);
             // Foundation and slab checks always start unchecked, whatever their enabled state.
-            f.chkCheckFoundation.Checked = false;
-            f.chkCheckSlab.Checked = false;
-            SyncCheckedToEnabled(f.chkCheckWidth);
-            SyncCheckedToEnabled(f.chkCheckJoint);
-            SyncCheckedToEnabled(f.chkCheckFixture);
-            f.chkDetailed.Checked = false;
+            form.chkCheckFoundation.Checked = false;
+            form.chkCheckSlab.Checked = false;
+            SyncCheckedToEnabled(form.chkCheckWidth);
+            SyncCheckedToEnabled(form.chkCheckJoint);
+            SyncCheckedToEnabled(form.chkCheckFixture);
+            form.chkDetailed.Checked = false;
         }
 
         if (AppState.CurrentTransType == EnumTransType.差分変換)
         {
-            f.chkIncludeFlags.Enabled = false;
+            form.chkIncludeFlags.Enabled = false;
 
-            var isDiffBaseData = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
-            List<(string Name, double Height)> list4 = RevitModelHelper.GetLevels().Select(level => (level.Name, level.ProjectElevation.Tomm())).ToList();
+            var jobLevels = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
+            List<(string Name, double Height)> modelLevels = RevitModelHelper.GetLevels().Select(level => (level.Name, level.ProjectElevation.Tomm())).ToList();
 
             // Heights are compared level by level at the same index. ValidateLevels has already
             // required equal level counts for this mode, so both lists have the same length. The
             // height flags option is offered only when at least one height differs.
-            for (int i = 0; i < isDiffBaseData.Count; i++)
+            for (int i = 0; i < jobLevels.Count; i++)
             {
-                if (isDiffBaseData[i].Item2 != list4[i].Height)
+                if (jobLevels[i].Item2 != modelLevels[i].Height)
                 {
-                    f.chkIncludeFlags.Enabled = true;
+                    form.chkIncludeFlags.Enabled = true;
                     break;
                 }
             }
-            SyncCheckedToEnabled(f.chkIncludeFlags);
+            SyncCheckedToEnabled(form.chkIncludeFlags);
 
-            f.chkIncludeNames.Enabled = false;
-            RevitModelHelper.GetSortedGrids(out var list5, out var list6);
-            bool flag = false;
-            if (list5.Count == FrameBuilder.Grid.XAxes.Count)
+            form.chkIncludeNames.Enabled = false;
+            RevitModelHelper.GetSortedGrids(out var gridsX, out var gridsY);
+            bool gridsMatch = false;
+            if (gridsX.Count == FrameBuilder.Grid.XAxes.Count)
             {
-                bool flag2 = true;
+                bool linesMatch = true;
                 for (int i = 0; i < FrameBuilder.Grid.XAxes.Count; i++)
                 {
                     var (Name, Height) = FrameBuilder.Grid.XAxes[i];
@@ -373,21 +373,21 @@ internal class ConfigFormHandler
                     // from 2000 below the first Y axis to 2000 past the last one. For an X axis at
                     // 6000 with Y axes from 0 to 12000, the line must run from (6000, -2000) to
                     // (6000, 14000), each end within 1 mm.
-                    XYZ ptIsBase1 = new XYZ(Height, FrameBuilder.Grid.YAxes[0].Item2 - 2000.0, 0.0);
-                    XYZ ptIsBase2 = new XYZ(Height, FrameBuilder.Grid.YAxes.Last().Item2 + 2000.0, 0.0);
+                    XYZ expectedStart = new XYZ(Height, FrameBuilder.Grid.YAxes[0].Item2 - 2000.0, 0.0);
+                    XYZ expectedEnd = new XYZ(Height, FrameBuilder.Grid.YAxes.Last().Item2 + 2000.0, 0.0);
 
-                    Grid grid = list5[i];
-                    XYZ ptWrkSta1 = grid.Curve.GetEndPoint(0).ToXY().Tomm();
-                    XYZ ptWrkSta2 = grid.Curve.GetEndPoint(1).ToXY().Tomm();
+                    Grid grid = gridsX[i];
+                    XYZ start = grid.Curve.GetEndPoint(0).ToXY().Tomm();
+                    XYZ end = grid.Curve.GetEndPoint(1).ToXY().Tomm();
 
-                    if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(ptWrkSta1, ptIsBase1, 1.0) || !GeometryFuncs.GeometryUtils.IsAlmostEqual(ptWrkSta2, ptIsBase2, 1.0))
+                    if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(start, expectedStart, 1.0) || !GeometryFuncs.GeometryUtils.IsAlmostEqual(end, expectedEnd, 1.0))
                     {
-                        flag2 = false;
+                        linesMatch = false;
                         break;
                     }
                 }
 
-                if (flag2 && list6.Count == FrameBuilder.Grid.YAxes.Count)
+                if (linesMatch && gridsY.Count == FrameBuilder.Grid.YAxes.Count)
                 {
                     for (int i = 0; i < FrameBuilder.Grid.YAxes.Count; i++)
                     {
@@ -396,51 +396,51 @@ internal class ConfigFormHandler
                         // Y grid lines get the same rule with the roles swapped: they span from
                         // 2000 before the first X axis to 2000 past the last one, at the Y axis
                         // position.
-                        XYZ ptIsBase1 = new XYZ(FrameBuilder.Grid.XAxes[0].Item2 - 2000.0, Height, 0.0);
-                        XYZ ptIsBase2 = new XYZ(FrameBuilder.Grid.XAxes.Last().Item2 + 2000.0, Height, 0.0);
+                        XYZ expectedStart = new XYZ(FrameBuilder.Grid.XAxes[0].Item2 - 2000.0, Height, 0.0);
+                        XYZ expectedEnd = new XYZ(FrameBuilder.Grid.XAxes.Last().Item2 + 2000.0, Height, 0.0);
 
-                        Grid grid2 = list6[i];
-                        XYZ ptWrkSta3 = grid2.Curve.GetEndPoint(0).ToXY().Tomm();
-                        XYZ ptWrkSta4 = grid2.Curve.GetEndPoint(1).ToXY().Tomm();
+                        Grid grid = gridsY[i];
+                        XYZ start = grid.Curve.GetEndPoint(0).ToXY().Tomm();
+                        XYZ end = grid.Curve.GetEndPoint(1).ToXY().Tomm();
 
-                        if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(ptWrkSta3, ptIsBase1, 1.0) || !GeometryFuncs.GeometryUtils.IsAlmostEqual(ptWrkSta4, ptIsBase2, 1.0))
+                        if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(start, expectedStart, 1.0) || !GeometryFuncs.GeometryUtils.IsAlmostEqual(end, expectedEnd, 1.0))
                         {
-                            flag2 = false;
+                            linesMatch = false;
                             break;
                         }
                     }
 
-                    flag = flag2;
+                    gridsMatch = linesMatch;
                 }
             }
             // The grid names option is offered only when the model's grids differ from the job's
             // in count or end points. When every grid matches, it stays disabled and unchecked.
-            f.chkIncludeNames.Enabled = !flag;
-            SyncCheckedToEnabled(f.chkIncludeNames);
+            form.chkIncludeNames.Enabled = !gridsMatch;
+            SyncCheckedToEnabled(form.chkIncludeNames);
 
-            f.chkIncludeDetails.Checked = true;
+            form.chkIncludeDetails.Checked = true;
         }
     }
 
-    internal static void SetLevelInputsEnabled(FrmConfInitial f, bool g)
+    internal static void SetLevelInputsEnabled(FrmConfInitial form, bool enabled)
     {
-        f.grpRange.Enabled = g;
-        f.grpMembers.Enabled = g;
-        f.grpCheckItems.Enabled = g;
-        f.grpOffset.Enabled = g;
-        f.btnOk.Enabled = g;
+        form.grpRange.Enabled = enabled;
+        form.grpMembers.Enabled = enabled;
+        form.grpCheckItems.Enabled = enabled;
+        form.grpOffset.Enabled = enabled;
+        form.btnOk.Enabled = enabled;
 
         // This runs after the group enabling above, so in difference conversion the offsets and
         // title stay locked even when the range groups are on.
         if (AppState.CurrentTransType == EnumTransType.差分変換)
         {
-            f.numOffsetX.Enabled = false;
-            f.numOffsetY.Enabled = false;
-            f.grpTitle.Enabled = false;
+            form.numOffsetX.Enabled = false;
+            form.numOffsetY.Enabled = false;
+            form.grpTitle.Enabled = false;
         }
     }
 
-    internal static void UpdateDependentCheckStates(FrmConfInitial f)
+    internal static void UpdateDependentCheckStates(FrmConfInitial form)
     {
         // In difference conversion the check group states are left as they are.
         if (AppState.CurrentTransType == EnumTransType.差分変換)
@@ -448,70 +448,70 @@ internal class ConfigFormHandler
             return;
         }
 
-        f.grpCheckItems.Enabled = f.chkColumn.Checked || f.chkFootingColumn.Checked || f.chkGirder.Checked || f.chkSmallBeam.Checked || f.chkFootingBase.Checked;
-        f.grpDetailRange.Enabled = f.chkDetailed.Checked;
-        f.grpExtraOption.Enabled = f.chkExtraOption.Checked;
+        form.grpCheckItems.Enabled = form.chkColumn.Checked || form.chkFootingColumn.Checked || form.chkGirder.Checked || form.chkSmallBeam.Checked || form.chkFootingBase.Checked;
+        form.grpDetailRange.Enabled = form.chkDetailed.Checked;
+        form.grpExtraOption.Enabled = form.chkExtraOption.Checked;
 
-        f.grpColumnChecks.Enabled = f.chkColumn.Checked || f.chkFootingColumn.Checked;
-        f.grpGirderChecks.Enabled = f.chkGirder.Checked;
-        f.grpBeamChecks.Enabled = f.chkSmallBeam.Checked;
-        f.grpFootingChecks.Enabled = f.chkFootingBase.Checked;
+        form.grpColumnChecks.Enabled = form.chkColumn.Checked || form.chkFootingColumn.Checked;
+        form.grpGirderChecks.Enabled = form.chkGirder.Checked;
+        form.grpBeamChecks.Enabled = form.chkSmallBeam.Checked;
+        form.grpFootingChecks.Enabled = form.chkFootingBase.Checked;
 
         // Width and joint checks depend on either the girder or the beam condition, and the
         // fixture check on the beam condition alone.
-        var enable1 = f.grpGirderChecks.Enabled && (f.chkCheckColumn.Checked || f.chkCheckBrace.Checked);
-        var enable2 = f.grpBeamChecks.Enabled && (f.chkCheckFoundation.Checked || f.chkCheckSlab.Checked);
+        var enable1 = form.grpGirderChecks.Enabled && (form.chkCheckColumn.Checked || form.chkCheckBrace.Checked);
+        var enable2 = form.grpBeamChecks.Enabled && (form.chkCheckFoundation.Checked || form.chkCheckSlab.Checked);
 
-        f.chkCheckWidth.Enabled = enable1 || enable2;
-        f.chkCheckJoint.Enabled = enable1 || enable2;
-        f.chkCheckFixture.Enabled = enable2;
+        form.chkCheckWidth.Enabled = enable1 || enable2;
+        form.chkCheckJoint.Enabled = enable1 || enable2;
+        form.chkCheckFixture.Enabled = enable2;
     }
 
-    internal static bool ValidateSelection(FrmConfInitial f)
+    internal static bool ValidateSelection(FrmConfInitial form)
     {
-        List<string> list = new ();
-        bool flag = (from x in CollectEnabledCheckBoxes(f)
+        List<string> errors = new ();
+        bool anyChecked = (from x in CollectEnabledCheckBoxes(form)
                    where x.Checked
                    select x).Any();
-        if (!flag) {
-            list.Add(StringTable.LookupText090());
+        if (!anyChecked) {
+            errors.Add(StringTable.LookupText090());
         }
 
-        if (list.Any()) {
-            MessageBox.Show(StringTable.LookupText091() + (from x in list
-                select x).ConcatWith(StringTable.Fragment16Len4()), f.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+        if (errors.Any()) {
+            MessageBox.Show(StringTable.LookupText091() + (from x in errors
+                select x).ConcatWith(StringTable.Fragment16Len4()), form.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
             return false;
         }
 
         return true;
     }
 
-    internal static void ConfirmAndClose(FrmConfInitial f)
+    internal static void ConfirmAndClose(FrmConfInitial form)
     {
-        if (!ValidateSelection(f)) {
+        if (!ValidateSelection(form)) {
             return;
         }
-        ReadFormSettings(f);
-        if (!JobLoader.InitializeJob(f.txtJobFile.Text, true)) {
+        ReadFormSettings(form);
+        if (!JobLoader.InitializeJob(form.txtJobFile.Text, true)) {
             return;
         }
 
-        f.DialogResult = DialogResult.OK;
-        f.Close();
+        form.DialogResult = DialogResult.OK;
+        form.Close();
     }
 
-    internal static void ConfirmDifferenceAndClose(FrmConfInitial f)
+    internal static void ConfirmDifferenceAndClose(FrmConfInitial form)
     {
-        if (!ValidateSelection(f)) {
+        if (!ValidateSelection(form)) {
             return;
         }
         // Settings are read before the job is initialised, and each later step runs only if the
         // previous one succeeded. A failure leaves the dialog open.
-        ReadFormSettings(f);
-        if (!JobLoader.InitializeJob(f.txtJobFile.Text, false)) {
+        ReadFormSettings(form);
+        if (!JobLoader.InitializeJob(form.txtJobFile.Text, false)) {
             return;
         }
-        if (!ValidateLevelData(f)) {
+        if (!ValidateLevelData(form)) {
             return;
         }
         if (!MappingTable.BuildMappings(EnumTransType.差分変換)) {
@@ -523,67 +523,67 @@ internal class ConfigFormHandler
         // The main dialog is hidden while the confirmation dialog is open and shown again
         // afterwards. It closes only if the confirmation returned OK.
         using (FrmDiffConfirm frmDiffConfirm = new ()) {
-            f.Visible = false;
+            form.Visible = false;
             if (frmDiffConfirm.ShowDialog() == DialogResult.OK) {
-                f.DialogResult = DialogResult.OK;
+                form.DialogResult = DialogResult.OK;
             }
 
-            f.Visible = true;
+            form.Visible = true;
         }
-        if (f.DialogResult == DialogResult.OK) {
-            f.Close();
+        if (form.DialogResult == DialogResult.OK) {
+            form.Close();
         }
     }
 
-    internal static void LoadOffsetFromSettings(FrmConfInitial f)
+    internal static void LoadOffsetFromSettings(FrmConfInitial form)
     {
         if (AppState.CurrentTransType == EnumTransType.差分変換) {
             // The stored value has the form "x,y". The offsets are applied only when both parts
             // parse as decimals; otherwise the form keeps its current values.
             string[] array = FoundationBuilder.GetParameterText(1).Split(',');
             if (array.Length == 2 && decimal.TryParse(array[0], out var result) && decimal.TryParse(array[1], out var result2)) {
-                f.numOffsetX.Value = result;
-                f.numOffsetY.Value = result2;
+                form.numOffsetX.Value = result;
+                form.numOffsetY.Value = result2;
             }
         }
     }
 
-    internal static void LoadDifferenceOptions(FrmConfInitial f)
+    internal static void LoadDifferenceOptions(FrmConfInitial form)
     {
         if (AppState.CurrentTransType == EnumTransType.差分変換) {
             string[] array = FoundationBuilder.GetParameterText(2).Split(',');
             // The stored value has the form "flag,title". It is applied only when there are
             // exactly two parts.
             if (array.Length == 2) {
-                f.chkShowTitle.Checked = array[0] == StringTable.TrueFlagText();
-                f.txtTitle.Text = array[1].Trim();
+                form.chkShowTitle.Checked = array[0] == StringTable.TrueFlagText();
+                form.txtTitle.Text = array[1].Trim();
             }
 
-            f.grpTitle.Enabled = false;
+            form.grpTitle.Enabled = false;
         }
     }
 
-    internal static void CheckLevelCount(FrmConfInitial f)
+    internal static void CheckLevelCount(FrmConfInitial form)
     {
         var flag = ((GarroLor.JobData.JikuName.Zname.Length - 1)!= RevitModelHelper.GetLevels().Count); //レべル数は軸名 - 1
     }
 
-    internal static void ShowErrorMessage(string f, Exception g)
+    internal static void ShowErrorMessage(string message, Exception ex)
     {
-        f = f + StringTable.Fragment16Len4() + g.Message;
-        MessageBox.Show(f, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
-        CommonHelpers.LogException(g, "");
+        message = message + StringTable.Fragment16Len4() + ex.Message;
+        MessageBox.Show(message, ClsMain.SystemName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+        CommonHelpers.LogException(ex, "");
     }
 
-    internal static bool ValidateLevelData(FrmConfInitial f)
+    internal static bool ValidateLevelData(FrmConfInitial form)
     {
         bool flag = true;
 
         if (!AppState.IsAzs)
         {
             // A null form means zero offset.
-            double offsetX = f == null ? 0.0 : (double)f.numOffsetX.Value;
-            double offsetY = f == null ? 0.0 : (double)f.numOffsetY.Value;
+            double offsetX = form == null ? 0.0 : (double)form.numOffsetX.Value;
+            double offsetY = form == null ? 0.0 : (double)form.numOffsetY.Value;
             FrameBuilder.BuildGrid(new XYZ(offsetX, offsetY, 0.0));
         }
         else
@@ -592,52 +592,52 @@ internal class ConfigFormHandler
         }
 
         var levels = RevitModelHelper.GetLevels();
-        List<(string LevelName, double Height)> list = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
-        List<(string Name, double Height)> listWrk = (from level in levels
+        List<(string LevelName, double Height)> jobLevels = FrameBuilder.Grid.ZLevels.Select(x => x).ToList();
+        List<(string Name, double Height)> modelLevels = (from level in levels
             select (level.Name, level.ProjectElevation.Tomm())).ToList();
         // In this mode the model's own levels are used on both sides. This method always returns
         // true.
         if (AppState.IsAzs)
         {
-            list = listWrk;
+            jobLevels = modelLevels;
         }
 
-        App.Project.LevelComparer.CompareLevels(list, listWrk);
+        App.Project.LevelComparer.CompareLevels(jobLevels, modelLevels);
         return flag;
     }
 
-    private static void FillComboBox(ComboBox f, string[] g, bool h = true)
+    private static void FillComboBox(ComboBox comboBox, string[] items, bool selectFirst = true)
     {
-        f.Items.Clear();
-        f.Items.AddRange(g);
-        // When h is true the first item is selected, otherwise the last one.
-        f.SelectedIndex = h ? 0 : (g.Length - 1);
+        comboBox.Items.Clear();
+        comboBox.Items.AddRange(items);
+        // When selectFirst is true the first item is selected, otherwise the last one.
+        comboBox.SelectedIndex = selectFirst ? 0 : (items.Length - 1);
     }
 
-    internal static void EnableEscapeToClose(Form f)
+    internal static void EnableEscapeToClose(Form form)
     {
-        f.KeyDown += OnFormKeyDown;
+        form.KeyDown += OnFormKeyDown;
         // KeyPreview lets the form see Escape before the focused control does.
-        f.KeyPreview = true;
+        form.KeyPreview = true;
     }
 
     /// <summary>
     /// Escape disposes the form directly. Marking the key as handled stops it from reaching other
     /// handlers.
     /// </summary>
-    private static void OnFormKeyDown(object f, KeyEventArgs g)
+    private static void OnFormKeyDown(object sender, KeyEventArgs e)
     {
-        if (g.KeyCode == Keys.Escape) {
-            g.Handled = true;
-            ((Form)f).Dispose();
+        if (e.KeyCode == Keys.Escape) {
+            e.Handled = true;
+            ((Form)sender).Dispose();
         }
     }
 
     internal static string BuildVersionText() => $"{StringTable.LookupText082()}{Assembly.GetExecutingAssembly().GetName().Version}{StringTable.LookupText083()}";
 
-    internal static void DeleteDirectory(string f)
+    internal static void DeleteDirectory(string path)
     {
-        DirectoryInfo directoryInfo = new (f);
+        DirectoryInfo directoryInfo = new (path);
         ClearReadOnlyAttributes(directoryInfo);
         directoryInfo.Delete(recursive: true);
     }
@@ -646,20 +646,20 @@ internal class ConfigFormHandler
     /// Read-only attributes are cleared on the directory, its files and every subdirectory first,
     /// because a recursive delete fails on read-only entries.
     /// </summary>
-    internal static void ClearReadOnlyAttributes(DirectoryInfo f)
+    internal static void ClearReadOnlyAttributes(DirectoryInfo directory)
     {
-        if (f.Attributes.HasFlag(FileAttributes.ReadOnly)) {
-            f.Attributes = FileAttributes.Normal;
+        if (directory.Attributes.HasFlag(FileAttributes.ReadOnly)) {
+            directory.Attributes = FileAttributes.Normal;
         }
 
-        FileInfo[] files = f.GetFiles();
+        FileInfo[] files = directory.GetFiles();
         foreach (FileInfo fileInfo in files) {
             if (fileInfo.Attributes.HasFlag(FileAttributes.ReadOnly)) {
                 fileInfo.Attributes = FileAttributes.Normal;
             }
         }
 
-        DirectoryInfo[] directories = f.GetDirectories();
+        DirectoryInfo[] directories = directory.GetDirectories();
         foreach (DirectoryInfo directoryInfo in directories) {
             ClearReadOnlyAttributes(directoryInfo);
         }
