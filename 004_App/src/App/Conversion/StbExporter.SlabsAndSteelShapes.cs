@@ -353,7 +353,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-H形鋼
         /// </summary>
-        private string AddRollHSection(SectionDims f)
+        private string AddRollHSection(SectionDims dims)
         {
             // Each level of the section tree is created on first use. This lets any steel section
             // method run first, in any order.
@@ -373,11 +373,11 @@ namespace App.Conversion
             }
 
             // 材質によって接頭の文字を変える
-            string type = f.SectionName == StringTable.ReadTextAt5224Length4() ? StringTable.ReadTextAt5224Length4() : StringTable.RollHTypeDefault();
+            string type = dims.SectionName == StringTable.ReadTextAt5224Length4() ? StringTable.ReadTextAt5224Length4() : StringTable.RollHTypeDefault();
             // The name joins every dimension, so two shapes differing in any value get distinct
             // entries. Identical dimensions reuse one entry, and the same name is returned in both
             // cases.
-            string name = $"{type}{StringTable.Fragment4704Len2()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{f.LengthValue}"; // 名称作成
+            string name = $"{type}{StringTable.Fragment4704Len2()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}{StringTable.ReadTextAt178Length2()}{dims.LengthValue}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Any(aha => aha.name == name && aha.type == type))
@@ -387,11 +387,11 @@ namespace App.Conversion
                 {
                     type = type,
                     name = name,
-                    A = f.WidthValue,
-                    B = f.DepthValue,
-                    t1 = f.FlangeValue,
-                    t2 = f.WebValue,
-                    r = f.LengthValue
+                    A = dims.WidthValue,
+                    B = dims.DepthValue,
+                    t1 = dims.FlangeValue,
+                    t2 = dims.WebValue,
+                    r = dims.LengthValue
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Add(res);
             }
@@ -402,7 +402,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-組H形鋼
         /// </summary>
-        private string AddBuildHSection(SectionDims f)
+        private string AddBuildHSection(SectionDims dims)
         {
             if (StbData.StbModel.StbSections == null)
             {
@@ -422,7 +422,7 @@ namespace App.Conversion
 
             // The radius is not part of this name, so built-up shapes that differ only in it
             // collapse into one entry.
-            string name = $"{StringTable.ReadTextAt5262Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}"; // 名称作成
+            string name = $"{StringTable.ReadTextAt5262Length6()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Any(aha => aha.name == name))
@@ -431,10 +431,10 @@ namespace App.Conversion
                 var res = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_H_Class
                 {
                     name = name,
-                    A = f.WidthValue,
-                    B = f.DepthValue,
-                    t1 = f.FlangeValue,
-                    t2 = f.WebValue
+                    A = dims.WidthValue,
+                    B = dims.DepthValue,
+                    t1 = dims.FlangeValue,
+                    t2 = dims.WebValue
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Add(res);
             }
@@ -445,7 +445,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-角形鋼
         /// </summary>
-        private string AddBoxSection(SectionDims f)
+        private string AddBoxSection(SectionDims dims)
         {
             string name;
 
@@ -461,7 +461,7 @@ namespace App.Conversion
 
             // A positive corner radius selects the rolled tube list. Zero or a negative value
             // falls to the built-up box list, which stores the web thickness instead.
-            if (f.LengthValue > 0) // 角パイプ
+            if (dims.LengthValue > 0) // 角パイプ
             {
                 if (StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX == null)
                 {
@@ -469,10 +469,10 @@ namespace App.Conversion
                 }
                 // Rolled and built boxes share the same prefix but live in separate lists, so the
                 // same name may appear in both.
-                name = $"{StringTable.ReadTextAt5194Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.LengthValue}"; // 名称作成
+                name = $"{StringTable.ReadTextAt5194Length4()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.LengthValue}"; // 名称作成
 
                 // 冷間ロールか溶接かを名称から仮判定する
-                var boxType = f.SectionCode.Contains(StringTable.ReadTextAt16346Length6()) ? StringTable.ReadTextAt16346Length6() : f.SectionCode.Contains(StringTable.ReadTextAt3102Length6()) ? StringTable.ReadTextAt3102Length6() : f.SectionCode.Contains(StringTable.ReadTextAt5118Length8()) ? StringTable.ReadTextAt5118Length8() : StringTable.ReadTextAt4996Length8();
+                var boxType = dims.SectionCode.Contains(StringTable.ReadTextAt16346Length6()) ? StringTable.ReadTextAt16346Length6() : dims.SectionCode.Contains(StringTable.ReadTextAt3102Length6()) ? StringTable.ReadTextAt3102Length6() : dims.SectionCode.Contains(StringTable.ReadTextAt5118Length8()) ? StringTable.ReadTextAt5118Length8() : StringTable.ReadTextAt4996Length8();
 
                 if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Any(aha => aha.name == name))
                 {
@@ -481,10 +481,10 @@ namespace App.Conversion
                     {
                         name = name,
                         type = boxType,
-                        A = f.WidthValue,
-                        B = f.DepthValue,
-                        t = f.FlangeValue,
-                        R = f.LengthValue
+                        A = dims.WidthValue,
+                        B = dims.DepthValue,
+                        t = dims.FlangeValue,
+                        R = dims.LengthValue
                     };
                     StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Add(res);
                 }
@@ -495,7 +495,7 @@ namespace App.Conversion
                 {
                     StbData.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX = new List<STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_BOX_Class>();
                 }
-                name = $"{StringTable.ReadTextAt5194Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}"; // 名称作成
+                name = $"{StringTable.ReadTextAt5194Length4()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}"; // 名称作成
 
 
                 if (!StbData.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Any(aha => aha.name == name))
@@ -504,10 +504,10 @@ namespace App.Conversion
                     var res = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecBuild_BOX_Class
                     {
                         name = name,
-                        A = f.WidthValue,
-                        B = f.DepthValue,
-                        t1 = f.FlangeValue,
-                        t2 = f.WebValue
+                        A = dims.WidthValue,
+                        B = dims.DepthValue,
+                        t1 = dims.FlangeValue,
+                        t2 = dims.WebValue
                     };
                     StbData.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Add(res);
                 }
@@ -519,7 +519,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-丸形鋼
         /// </summary>
-        private string AddPipeSection(SectionDims f)
+        private string AddPipeSection(SectionDims dims)
         {
             if (StbData.StbModel.StbSections == null)
             {
@@ -539,7 +539,7 @@ namespace App.Conversion
 
             // A pipe is identified only by diameter and thickness. Depth, web and radius are
             // ignored in both the name and the entry.
-            string name = $"{StringTable.ReadTextAt4972Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}"; // 名称作成
+            string name = $"{StringTable.ReadTextAt4972Length4()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecPipe.Any(aha => aha.name == name))
@@ -548,8 +548,8 @@ namespace App.Conversion
                 var res = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecPipe_Class
                 {
                     name = name,
-                    D = f.WidthValue,
-                    t = f.FlangeValue
+                    D = dims.WidthValue,
+                    t = dims.FlangeValue
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecPipe.Add(res);
             }
@@ -560,7 +560,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-T形鋼
         /// </summary>
-        private string AddRollTSection(SectionDims f)
+        private string AddRollTSection(SectionDims dims)
         {
             if (StbData.StbModel.StbSections == null)
             {
@@ -578,7 +578,7 @@ namespace App.Conversion
             }
 
 
-            string name = $"{StringTable.ReadTextAt4936Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{f.LengthValue}"; // 名称作成
+            string name = $"{StringTable.ReadTextAt4936Length4()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}{StringTable.ReadTextAt178Length2()}{dims.LengthValue}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Any(aha => aha.name == name))
@@ -587,11 +587,11 @@ namespace App.Conversion
                 var res = new STBclass14.StbModelClass.StbSectionsClass.StbSecSteel_Class.StbSecRoll_T_Class
                 {
                     name = name,
-                    A = f.WidthValue,
-                    B = f.DepthValue,
-                    t1 = f.FlangeValue,
-                    t2 = f.WebValue,
-                    r = f.LengthValue
+                    A = dims.WidthValue,
+                    B = dims.DepthValue,
+                    t1 = dims.FlangeValue,
+                    t2 = dims.WebValue,
+                    r = dims.LengthValue
                 };
                 StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Add(res);
             }
@@ -602,7 +602,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-溝形鋼
         /// </summary>
-        private string AddRollCSection(SectionDims f)
+        private string AddRollCSection(SectionDims dims)
         {
             if (StbData.StbModel.StbSections == null)
             {
@@ -622,8 +622,8 @@ namespace App.Conversion
             // Both corner radii come from a lookup by the four dimensions and become part of the
             // name. Equal dimensions therefore always give equal names, so dedup is by dimensions
             // alone.
-            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var radius1, out var radius2);
-            string name = $"{StringTable.ReadTextAt4816Length4()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
+            JobLoader.FindChannelSteel(dims.WidthValue, dims.DepthValue, dims.FlangeValue, dims.WebValue, out var radius1, out var radius2);
+            string name = $"{StringTable.ReadTextAt4816Length4()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Any(aha => aha.name == name))
@@ -633,10 +633,10 @@ namespace App.Conversion
                 {
                     type = StringTable.ReadTextAt104Length2(),
                     name = name,
-                    A = f.WidthValue,
-                    B = f.DepthValue,
-                    t1 = f.FlangeValue,
-                    t2 = f.WebValue,
+                    A = dims.WidthValue,
+                    B = dims.DepthValue,
+                    t1 = dims.FlangeValue,
+                    t2 = dims.WebValue,
                     r1 = radius1,
                     r2 = radius2
                 };
@@ -649,7 +649,7 @@ namespace App.Conversion
         /// <summary>
         /// 型鋼-溝形鋼
         /// </summary>
-        private string AddRollCAltSection(SectionDims f)
+        private string AddRollCAltSection(SectionDims dims)
         {
             if (StbData.StbModel.StbSections == null)
             {
@@ -668,8 +668,8 @@ namespace App.Conversion
 
             // The radii come from the same lookup as the other channel method. Only the name
             // prefix and the type label differ.
-            JobLoader.FindChannelSteel(f.WidthValue, f.DepthValue, f.FlangeValue, f.WebValue, out var radius1, out var radius2);
-            string name = $"{StringTable.ReadTextAt4814Length6()}{f.WidthValue}{StringTable.ReadTextAt178Length2()}{f.DepthValue}{StringTable.ReadTextAt178Length2()}{f.FlangeValue}{StringTable.ReadTextAt178Length2()}{f.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
+            JobLoader.FindChannelSteel(dims.WidthValue, dims.DepthValue, dims.FlangeValue, dims.WebValue, out var radius1, out var radius2);
+            string name = $"{StringTable.ReadTextAt4814Length6()}{dims.WidthValue}{StringTable.ReadTextAt178Length2()}{dims.DepthValue}{StringTable.ReadTextAt178Length2()}{dims.FlangeValue}{StringTable.ReadTextAt178Length2()}{dims.WebValue}{StringTable.ReadTextAt178Length2()}{radius1}{StringTable.ReadTextAt178Length2()}{radius2}"; // 名称作成
 
             // 断面についてすでにstbに出力リストにあるか判定
             if (!StbData.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Any(aha => aha.name == name))
@@ -679,10 +679,10 @@ namespace App.Conversion
                 {
                     type = StringTable.ReadTextAt4814Length4(),
                     name = name,
-                    A = f.WidthValue,
-                    B = f.DepthValue,
-                    t1 = f.FlangeValue,
-                    t2 = f.WebValue,
+                    A = dims.WidthValue,
+                    B = dims.DepthValue,
+                    t1 = dims.FlangeValue,
+                    t2 = dims.WebValue,
                     r1 = radius1,
                     r2 = radius2
                 };
