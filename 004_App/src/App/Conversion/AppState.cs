@@ -86,7 +86,7 @@ namespace App.Conversion
         internal class FileOptions
         {
             internal string FilePath = "";
-            internal string blb = "";
+            internal string NodeConfigPath = "";
         }
     }
 }

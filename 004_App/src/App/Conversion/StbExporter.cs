@@ -264,7 +264,7 @@ internal partial class StbExporter
 			makeToriJiku.CalcMode = 2;
 			makeToriJiku.CalcBlockArea = 1000.0;
 			makeToriJiku.CalcBlockGirderEdge = true;
-			makeToriJiku.NodeConfigPath = AppState.Options.blb;
+			makeToriJiku.NodeConfigPath = AppState.Options.NodeConfigPath;
 			makeToriJiku.CalcToriJiku(true, null);
 			int spanCountX = makeToriJiku.Nspx;
 			int spanCountY = makeToriJiku.Nspy;
