@@ -47,7 +47,7 @@ namespace App.Conversion
                 {
                     name = floor.Name;
                 }
-                res.Add(new ParamEntry(StringTable.Fragment4054Len8(), (object)name, etype, EnumKind.no, false, false, true));
+                res.Add(new ParamEntry(StringTable.Fragment4054Len8(), name, etype, EnumKind.no, false, false, true));
             }
             else
             {

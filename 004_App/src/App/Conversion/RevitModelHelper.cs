@@ -140,7 +140,7 @@ namespace App.Conversion
             if (family == null) return null;
             foreach (ElementId symbolId in family.GetFamilySymbolIds())
             {
-                if (Document.GetElement(symbolId) is FamilySymbol symbol && MatchesName((Element)symbol, name)) return symbol;
+                if (Document.GetElement(symbolId) is FamilySymbol symbol && MatchesName(symbol, name)) return symbol;
             }
             return null;
         }
@@ -184,7 +184,7 @@ namespace App.Conversion
             List<WallType> wallTypes = Enumerable.ToList(Enumerable.Where(Enumerable.OfType<WallType>(new FilteredElementCollector(Document).WherePasses(filter).WhereElementIsElementType().ToElements()), (WallType item) => item.Kind == WallKind.Basic));
             foreach (WallType wallType in wallTypes)
             {
-                if (MatchesName((Element)wallType, name)) return wallType;
+                if (MatchesName(wallType, name)) return wallType;
             }
             return null;
         }
@@ -214,7 +214,7 @@ namespace App.Conversion
             List<FloorType> floorTypes = Enumerable.ToList(Enumerable.Where(Enumerable.OfType<FloorType>(new FilteredElementCollector(Document).WherePasses(filter).WhereElementIsElementType().ToElements()), (FloorType item) => !item.IsFoundationSlab));
             foreach (FloorType floorType in floorTypes)
             {
-                if (MatchesName((Element)floorType, name)) return floorType;
+                if (MatchesName(floorType, name)) return floorType;
             }
             return null;
         }

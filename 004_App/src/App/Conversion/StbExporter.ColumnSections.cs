@@ -331,7 +331,7 @@ namespace App.Conversion
                         var isRect = IsColumnFamily(first.Family);
 
                         var typeParams = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.RC柱, group[0].Family);
-                        var buzai = RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, ((ElementType)rvtfam.Symbol).FamilyName);
+                        var buzai = RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, rvtfam.Symbol.FamilyName);
 
                         var column = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC();
 
@@ -380,7 +380,7 @@ namespace App.Conversion
                         ColumnContext context;
                         FamilyInstance rvtfam = (FamilyInstance)group[0].Element;
                         context.secRvtParam = FoundationBuilder.GetElementParts(rvtfam.Symbol, EnumMappingBuzai.S柱, group[0].Family);
-                        RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, ((ElementType)rvtfam.Symbol).FamilyName);
+                        RevitModelHelper.GetBuzaiType(rvtfam.Symbol, EnumBuzaiSB.柱, rvtfam.Symbol.FamilyName);
 
                         var column = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_S();
 
@@ -566,7 +566,7 @@ namespace App.Conversion
 
                             steelArgs = allParams.Where(DelegateCache.Instance.IsSteelKind).ToList();
 
-                            RevitModelHelper.GetBuzaiType(rvtf.Symbol, entry.sec.BuzaiEnum, ((ElementType)rvtf.Symbol).FamilyName);
+                            RevitModelHelper.GetBuzaiType(rvtf.Symbol, entry.sec.BuzaiEnum, rvtf.Symbol.FamilyName);
 
                             // The rectangle or circle choice works as in the RC branch, but here
                             // it is based on the section's own family rather than the member's

@@ -203,7 +203,7 @@ namespace App.Conversion
                     // The joint height is read only when the flag parameter equals 1; any other
                     // value leaves it at zero.
                     double jointBottom = GetIntParam(list, StringTable.Fragment7432Len10(), 0) == 1
-                        ? (double)GetDoubleParam(list, StringTable.Fragment9468Len8(), 0.0)
+                        ? GetDoubleParam(list, StringTable.Fragment9468Len8(), 0.0)
                         : 0.0;
                     // If no section matches, section is null and reading Serial throws, which the
                     // catch below records as a failure.
