@@ -101,9 +101,7 @@ namespace App.Conversion
                     // null.
                     if (Ends.Count != 2)
                         return null;
-                    var SenHaitiDir = (Ends[1].BasePoint - Ends[0].BasePoint).Normalize();
-
-                    return SenHaitiDir;
+                    return (Ends[1].BasePoint - Ends[0].BasePoint).Normalize();
                 }
             }
             ///<summary> 平面中心点を取得する </summary>

@@ -267,9 +267,7 @@ namespace App.Conversion
             /// </summary>
             internal void AddValue(string value)
             {
-                string str = value;
-
-                TallyItem item = Entries.Find(krs => krs.Value == str);
+                TallyItem item = Entries.Find(krs => krs.Value == value);
                 if (item != null)
                 {
                     //見つかったらカウントを足す
@@ -278,7 +276,7 @@ namespace App.Conversion
                 else
                 {
                     //見つからなかったらあたらしく登録する
-                    Entries.Add(new TallyItem(str));
+                    Entries.Add(new TallyItem(value));
                 }
             }
 

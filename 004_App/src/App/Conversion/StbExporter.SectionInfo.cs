@@ -326,8 +326,7 @@ namespace App.Conversion
         {
             // This is true for the four foundation beam kinds, plain and cantilever, large and
             // small.
-            var isFoundation = (enumKind == DalraVik.EnumBuzai.基礎大梁 || enumKind == DalraVik.EnumBuzai.片持基礎大梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁);
-            return isFoundation;
+            return (enumKind == DalraVik.EnumBuzai.基礎大梁 || enumKind == DalraVik.EnumBuzai.片持基礎大梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁);
 
         }
         internal static bool IsCantileverBeam(DalraVik.EnumBuzai enumKind)
@@ -349,9 +348,7 @@ namespace App.Conversion
         /// </summary>
         internal static bool IsSmallBeam(DalraVik.EnumBuzai enumKind)
         {
-            var isSmallBeam = (enumKind == DalraVik.EnumBuzai.小梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁 || enumKind == DalraVik.EnumBuzai.片持小梁);
-
-            return isSmallBeam;
+            return (enumKind == DalraVik.EnumBuzai.小梁 || enumKind == DalraVik.EnumBuzai.基礎小梁 || enumKind == DalraVik.EnumBuzai.片持基礎小梁 || enumKind == DalraVik.EnumBuzai.片持小梁);
         }
         internal static string GetBuzaiLabel(DalraVik.EnumBuzai enumKind)
         {
