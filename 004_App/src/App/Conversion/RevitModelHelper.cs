@@ -728,7 +728,7 @@ namespace App.Conversion
         internal static double RoundFeetToMm(double feet, int exponent = 0, int digits = 1)
         {
             int divisor = (int)Math.Pow(10, exponent);
-            return Math.Round(feet * 304.8 * Math.Pow(10, digits),
+            return Math.Round(feet * MmPerFoot * Math.Pow(10, digits),
             MidpointRounding.AwayFromZero) / Math.Pow(10, digits) / divisor;
         }
         internal static XYZ RoundPointFeetToMm(XYZ point, int exponent = 0, int digits = 1)
@@ -742,7 +742,7 @@ namespace App.Conversion
         internal static double MmToFeet(double mm, int exponent = 0)
         {
             int factor = (int)Math.Pow(10, exponent);
-            return mm / 304.8 * factor;
+            return mm / MmPerFoot * factor;
         }
         internal static XYZ ConvertPointMmToFeet(XYZ point, int exponent = 0)
         {
@@ -815,7 +815,7 @@ namespace App.Conversion
                 {
                     // A moment in internal units is scaled by 304.8², the feet-to-millimetre
                     // factor applied twice.
-                    return parameter.AsDouble() * Math.Pow(304.8, 2);
+                    return parameter.AsDouble() * Math.Pow(MmPerFoot, 2);
                 }
                 else if (dataType == SpecTypeId.Force)
                 {
