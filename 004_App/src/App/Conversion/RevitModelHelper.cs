@@ -140,7 +140,7 @@ namespace App.Conversion
             if (family == null) return null;
             foreach (ElementId symbolId in family.GetFamilySymbolIds())
             {
-                if (Document.GetElement(symbolId) is FamilySymbol symbol && MatchesName((Element)symbol, name)) return symbol;
+                if (Document.GetElement(symbolId) is FamilySymbol symbol && MatchesName(symbol, name)) return symbol;
             }
             return null;
         }
@@ -184,7 +184,7 @@ namespace App.Conversion
             List<WallType> wallTypes = Enumerable.ToList(Enumerable.Where(Enumerable.OfType<WallType>(new FilteredElementCollector(Document).WherePasses(filter).WhereElementIsElementType().ToElements()), (WallType item) => item.Kind == WallKind.Basic));
             foreach (WallType wallType in wallTypes)
             {
-                if (MatchesName((Element)wallType, name)) return wallType;
+                if (MatchesName(wallType, name)) return wallType;
             }
             return null;
         }
@@ -214,7 +214,7 @@ namespace App.Conversion
             List<FloorType> floorTypes = Enumerable.ToList(Enumerable.Where(Enumerable.OfType<FloorType>(new FilteredElementCollector(Document).WherePasses(filter).WhereElementIsElementType().ToElements()), (FloorType item) => !item.IsFoundationSlab));
             foreach (FloorType floorType in floorTypes)
             {
-                if (MatchesName((Element)floorType, name)) return floorType;
+                if (MatchesName(floorType, name)) return floorType;
             }
             return null;
         }
@@ -728,7 +728,7 @@ namespace App.Conversion
         internal static double RoundFeetToMm(double feet, int exponent = 0, int digits = 1)
         {
             int divisor = (int)Math.Pow(10, exponent);
-            return Math.Round(feet * 304.8 * Math.Pow(10, digits),
+            return Math.Round(feet * MmPerFoot * Math.Pow(10, digits),
             MidpointRounding.AwayFromZero) / Math.Pow(10, digits) / divisor;
         }
         internal static XYZ RoundPointFeetToMm(XYZ point, int exponent = 0, int digits = 1)
@@ -742,7 +742,7 @@ namespace App.Conversion
         internal static double MmToFeet(double mm, int exponent = 0)
         {
             int factor = (int)Math.Pow(10, exponent);
-            return mm / 304.8 * factor;
+            return mm / MmPerFoot * factor;
         }
         internal static XYZ ConvertPointMmToFeet(XYZ point, int exponent = 0)
         {
@@ -815,7 +815,7 @@ namespace App.Conversion
                 {
                     // A moment in internal units is scaled by 304.8², the feet-to-millimetre
                     // factor applied twice.
-                    return parameter.AsDouble() * Math.Pow(304.8, 2);
+                    return parameter.AsDouble() * Math.Pow(MmPerFoot, 2);
                 }
                 else if (dataType == SpecTypeId.Force)
                 {

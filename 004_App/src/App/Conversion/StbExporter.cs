@@ -86,7 +86,7 @@ internal partial class StbExporter
 		}
 		BuzaiOption option = new BuzaiOption();
 		option.Value = 0;
-		// Value 0 handles the bcm groups as columns and Value 1 handles the bcn groups as beams.
+		// Value 0 handles BeamGroups as columns and Value 1 handles SubBeamGroups as beams.
 		// The beam flag on SectionInfo is set only for pass 1.
 		while (option.Value < 2)
 		{
@@ -264,7 +264,7 @@ internal partial class StbExporter
 			makeToriJiku.CalcMode = 2;
 			makeToriJiku.CalcBlockArea = 1000.0;
 			makeToriJiku.CalcBlockGirderEdge = true;
-			makeToriJiku.NodeConfigPath = AppState.Options.blb;
+			makeToriJiku.NodeConfigPath = AppState.Options.NodeConfigPath;
 			makeToriJiku.CalcToriJiku(true, null);
 			int spanCountX = makeToriJiku.Nspx;
 			int spanCountY = makeToriJiku.Nspy;
