@@ -110,11 +110,11 @@ namespace App.Conversion
                 // second is added; if just the second is set, the first is added; if both or
                 // neither are set, nothing is added for this prefix. For example, first missing
                 // and second flagged false adds the second name.
-                bool firstSet = !mapping.ComponentLists.ContainsKey(firstKey) || mapping.ComponentLists[firstKey].Item2;
-                bool secondSet = !mapping.ComponentLists.ContainsKey(secondKey) || mapping.ComponentLists[secondKey].Item2;
+                bool firstFlag = !mapping.ComponentLists.ContainsKey(firstKey) || mapping.ComponentLists[firstKey].Item2;
+                bool secondFlag = !mapping.ComponentLists.ContainsKey(secondKey) || mapping.ComponentLists[secondKey].Item2;
                 // An empty string means "skip", so the check below must stay in step with this
                 // rule.
-                string targetKey = firstSet && secondSet ? "" : firstSet ? secondKey : secondSet ? firstKey : "";
+                string targetKey = firstFlag && secondFlag ? "" : firstFlag ? secondKey : secondFlag ? firstKey : "";
 
                 if (targetKey != "")
                 {

@@ -167,23 +167,23 @@ namespace App.Conversion
 		{
 			EnumFamily familyRC = column.GetFamilyRC();
 			// The indexer expects the (family, RC column) pair to be present in the table.
-			MappingTable.MappingEntry fy = MappingTable.MappingsByFamily[(familyRC, EnumMappingBuzai.RC柱)];
-			Family family = RevitModelHelper.FindFamilyByName(fy.FamilyName);
+			MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(familyRC, EnumMappingBuzai.RC柱)];
+			Family family = RevitModelHelper.FindFamilyByName(mapping.FamilyName);
 			for (int i = column.Bkai; i <= column.Tkai; i++)
 			{
-				bool flag = false;
-				// A foundation column is written once under floor 1, and flag marks that case. The
-				// flag clears the floor names, skips IsCellAllowed, and is passed to BuildLabel.
+				bool isFoundation = false;
+				// A foundation column is written once under floor 1, and isFoundation marks that
+				// case. It clears the floor names, skips IsCellAllowed, and is passed to BuildLabel.
 				if (buzai == EnumBuzai.基礎柱)
 				{
 					i = 1;
-					flag = true;
+					isFoundation = true;
 				}
 				// For ordinary columns, a floor gets a type only when IsCellAllowed accepts it.
-				if (flag || IsCellAllowed(i, false))
+				if (isFoundation || IsCellAllowed(i, false))
 				{
 					string text = column.Fugo;
-					string name = BuildLabel(column.Fugo, i, flag, EnumOCI.no);
+					string name = BuildLabel(column.Fugo, i, isFoundation, EnumOCI.no);
 					FamilySymbol familySymbol = RevitModelHelper.FindFamilySymbolByName(family, name);
 					// An existing type with the same label is reused and overwritten. A second run
 					// therefore updates the types instead of adding copies.
@@ -191,132 +191,132 @@ namespace App.Conversion
 					{
 						familySymbol = RevitModelHelper.DuplicateFirstFamilySymbol(family, name);
 					}
-					SetMappedParameters(familySymbol, fy, StringTable.Έ(), text, true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Έ(), text, true, false, false);
 					// Floor names are taken from Zname indexed by floor number. A foundation
 					// column gets an empty name, so the array is not read for it.
-					SetMappedParameters(familySymbol, fy, StringTable.LookupText285(), flag ? "" : GarroLor.JobData.JikuName.Zname[i], true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.LookupText286(), flag ? "" : GarroLor.JobData.JikuName.Zname[i], true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.LookupText285(), isFoundation ? "" : GarroLor.JobData.JikuName.Zname[i], true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.LookupText286(), isFoundation ? "" : GarroLor.JobData.JikuName.Zname[i], true, false, false);
 					RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(StringTable.қ()), buzai.ToText(false), true, false, false);
 					// A rectangular section writes DX and DY to separate width and depth fields.
 					if (column.IsRect())
 					{
-						SetMappedParameters(familySymbol, fy, StringTable.В(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.Ө(), column.DY, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.ReadText19270Len6(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.ReadText19222Len6(), column.DY, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.В(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.Ө(), column.DY, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.ReadText19270Len6(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.ReadText19222Len6(), column.DY, true, false, false);
 					}
 					else
 					{
 						// A non-rectangular section gets a radius equal to half the larger side,
 						// for example DX 600 and DY 500 give 300. All width-type fields then
 						// receive DX alone.
-						SetMappedParameters(familySymbol, fy, StringTable.Е(), Math.Max(column.DX, column.DY) / 2.0, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.В(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.Ө(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.ReadText19338Len6(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.ReadText19270Len6(), column.DX, true, false, false);
-						SetMappedParameters(familySymbol, fy, StringTable.ReadText19222Len6(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.Е(), Math.Max(column.DX, column.DY) / 2.0, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.В(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.Ө(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.ReadText19338Len6(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.ReadText19270Len6(), column.DX, true, false, false);
+						SetMappedParameters(familySymbol, mapping, StringTable.ReadText19222Len6(), column.DX, true, false, false);
 					}
 					// The floor passed to GetRebarSpec is 0 for a foundation column and the loop
 					// floor otherwise.
-					int num = ((buzai == EnumBuzai.基礎柱) ? 0 : i);
-					SetMappedTextParameters(familySymbol, fy, column.TKIN.FKEI, StringTable.ReadText7840Len12(), "");
-					SetMappedTextParameters(familySymbol, fy, column.TKIN.HKEI, StringTable.ReadText7710Len12(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7644Len24(), column.TKIN.x1futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7468Len24(), column.TKIN.x1hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7310Len24(), column.TKIN.x2futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7194Len24(), column.TKIN.x2hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7040Len24(), column.TKIN.y1futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment6826Len24(), column.TKIN.y1hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment6686Len24(), column.TKIN.y2futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment6596Len24(), column.TKIN.y2hoso, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.THOOP.KEI, StringTable.ReadText19210Len12(), StringTable.ReadText20628Len14());
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment19042Len16(), column.THOOP.XNUM, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment18916Len16(), column.THOOP.YNUM, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment18848Len16(), column.THOOP.PIT, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.TSIN.FKEI, StringTable.ReadText14502Len14(), "");
-					SetMappedTextParameters(familySymbol, fy, column.TSIN.HKEI, StringTable.ReadText14440Len14(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18574Len20(), column.TSIN.xfuto, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18486Len20(), column.TSIN.xhoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18404Len20(), column.TSIN.yfuto, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18276Len20(), column.TSIN.yhoso, false, false, false);
+					int floorIndex = ((buzai == EnumBuzai.基礎柱) ? 0 : i);
+					SetMappedTextParameters(familySymbol, mapping, column.TKIN.FKEI, StringTable.ReadText7840Len12(), "");
+					SetMappedTextParameters(familySymbol, mapping, column.TKIN.HKEI, StringTable.ReadText7710Len12(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7644Len24(), column.TKIN.x1futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7468Len24(), column.TKIN.x1hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7310Len24(), column.TKIN.x2futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7194Len24(), column.TKIN.x2hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7040Len24(), column.TKIN.y1futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment6826Len24(), column.TKIN.y1hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment6686Len24(), column.TKIN.y2futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment6596Len24(), column.TKIN.y2hoso, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.THOOP.KEI, StringTable.ReadText19210Len12(), StringTable.ReadText20628Len14());
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment19042Len16(), column.THOOP.XNUM, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment18916Len16(), column.THOOP.YNUM, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment18848Len16(), column.THOOP.PIT, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.TSIN.FKEI, StringTable.ReadText14502Len14(), "");
+					SetMappedTextParameters(familySymbol, mapping, column.TSIN.HKEI, StringTable.ReadText14440Len14(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18574Len20(), column.TSIN.xfuto, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18486Len20(), column.TSIN.xhoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18404Len20(), column.TSIN.yfuto, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18276Len20(), column.TSIN.yhoso, false, false, false);
 					// The spacing values Dsx and Dsy are written only when HasBothKeys is true.
 					// Otherwise 0.0 is written, so an earlier value on a reused type is cleared.
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18168Len24(), column.TSIN.HasBothKeys() ? column.TSIN.Dsx : 0.0, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText18006Len24(), column.TSIN.HasBothKeys() ? column.TSIN.Dsy : 0.0, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.THABA.KEI, StringTable.ReadText17822Len14(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText17790Len18(), column.THABA.PIT, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.BKIN.FKEI, StringTable.ReadText14662Len12(), "");
-					SetMappedTextParameters(familySymbol, fy, column.BKIN.HKEI, StringTable.ReadText3212Len12(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment17504Len24(), column.BKIN.x1futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment17402Len24(), column.BKIN.x1hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment20026Len24(), column.BKIN.x2futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment17084Len24(), column.BKIN.x2hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment16908Len24(), column.BKIN.y1futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment16746Len24(), column.BKIN.y1hoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment16590Len24(), column.BKIN.y2futo, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment16460Len24(), column.BKIN.y2hoso, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.BHOOP.KEI, StringTable.ReadText16334Len12(), StringTable.ReadText16250Len14());
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment16106Len16(), column.BHOOP.XNUM, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment15982Len16(), column.BHOOP.YNUM, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment15874Len16(), column.BHOOP.PIT, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.BSIN.FKEI, StringTable.ReadText14340Len14(), "");
-					SetMappedTextParameters(familySymbol, fy, column.BSIN.HKEI, StringTable.ReadText14224Len14(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15686Len20(), column.BSIN.xfuto, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15566Len20(), column.BSIN.xhoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15400Len20(), column.BSIN.yfuto, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15296Len20(), column.BSIN.yhoso, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15220Len24(), column.BSIN.HasBothKeys() ? column.BSIN.Dsx : 0.0, false, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText15076Len24(), column.BSIN.HasBothKeys() ? column.BSIN.Dsy : 0.0, false, false, false);
-					SetMappedTextParameters(familySymbol, fy, column.BHABA.KEI, StringTable.ReadText14858Len14(), "");
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14812Len18(), column.BHABA.PIT, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18168Len24(), column.TSIN.HasBothKeys() ? column.TSIN.Dsx : 0.0, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText18006Len24(), column.TSIN.HasBothKeys() ? column.TSIN.Dsy : 0.0, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.THABA.KEI, StringTable.ReadText17822Len14(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText17790Len18(), column.THABA.PIT, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.BKIN.FKEI, StringTable.ReadText14662Len12(), "");
+					SetMappedTextParameters(familySymbol, mapping, column.BKIN.HKEI, StringTable.ReadText3212Len12(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment17504Len24(), column.BKIN.x1futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment17402Len24(), column.BKIN.x1hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment20026Len24(), column.BKIN.x2futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment17084Len24(), column.BKIN.x2hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment16908Len24(), column.BKIN.y1futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment16746Len24(), column.BKIN.y1hoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment16590Len24(), column.BKIN.y2futo, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment16460Len24(), column.BKIN.y2hoso, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.BHOOP.KEI, StringTable.ReadText16334Len12(), StringTable.ReadText16250Len14());
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment16106Len16(), column.BHOOP.XNUM, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment15982Len16(), column.BHOOP.YNUM, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment15874Len16(), column.BHOOP.PIT, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.BSIN.FKEI, StringTable.ReadText14340Len14(), "");
+					SetMappedTextParameters(familySymbol, mapping, column.BSIN.HKEI, StringTable.ReadText14224Len14(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15686Len20(), column.BSIN.xfuto, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15566Len20(), column.BSIN.xhoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15400Len20(), column.BSIN.yfuto, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15296Len20(), column.BSIN.yhoso, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15220Len24(), column.BSIN.HasBothKeys() ? column.BSIN.Dsx : 0.0, false, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText15076Len24(), column.BSIN.HasBothKeys() ? column.BSIN.Dsy : 0.0, false, false, false);
+					SetMappedTextParameters(familySymbol, mapping, column.BHABA.KEI, StringTable.ReadText14858Len14(), "");
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14812Len18(), column.BHABA.PIT, false, false, false);
 					// The second spec argument is 6 when TCFT matches this string and 5 otherwise.
 					// It applies to every GetRebarSpec call below.
-					int num2 = ((column.TCFT == StringTable.ReadTextAt312Length2()) ? 6 : 5);
-					int num3 = 0;
+					int specKind = ((column.TCFT == StringTable.ReadTextAt312Length2()) ? 6 : 5);
+					int specIndex = 0;
 					// The third GetRebarSpec argument selects the bar category: 0 for the main and
 					// core bars here, 1 for hoops, and 2 for the last pair. The writes must stay
-					// under the matching num3 assignment.
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7840Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.TKIN.FKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment7710Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.TKIN.HKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment14662Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BKIN.FKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText3212Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BKIN.HKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14502Len18(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.TSIN.FKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14440Len18(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.TSIN.HKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14340Len18(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BSIN.FKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14224Len18(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BSIN.HKEI), true, false, false);
-					num3 = 1;
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment15646Len14(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.THOOP.KEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.Fragment14086Len14(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BHOOP.KEI), true, false, false);
-					num3 = 2;
+					// under the matching specIndex assignment.
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7840Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.TKIN.FKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment7710Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.TKIN.HKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment14662Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BKIN.FKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText3212Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BKIN.HKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14502Len18(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.TSIN.FKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14440Len18(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.TSIN.HKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14340Len18(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BSIN.FKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14224Len18(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BSIN.HKEI), true, false, false);
+					specIndex = 1;
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment15646Len14(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.THOOP.KEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Fragment14086Len14(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BHOOP.KEI), true, false, false);
+					specIndex = 2;
 					// Both fields of this pair are derived from BSIN.HKEI.
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText14040Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BSIN.HKEI), true, false, false);
-					SetMappedParameters(familySymbol, fy, StringTable.ReadText13954Len16(), JobLoader.GetRebarSpec(num, num2, num3, 0, column.BSIN.HKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText14040Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BSIN.HKEI), true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.ReadText13954Len16(), JobLoader.GetRebarSpec(floorIndex, specKind, specIndex, 0, column.BSIN.HKEI), true, false, false);
 					// Bar-count totals are written only for rectangular columns whose family name
 					// lacks this prefix. The first pass handles the top set and the second the
 					// bottom set.
 					if (column.IsRect() && !familySymbol.FamilyName.StartsWith(StringTable.LookupText172()))
 					{
-						for (int j = 0; j <= 1; j++)
+						for (int side = 0; side <= 1; side++)
 						{
-							string text2 = ((j == 0) ? StringTable.ReadText5938Len4() : StringTable.ReadText3212Len4());
-							string text3 = text2 + StringTable.ReadText13730Len16();
-							string text4 = text2 + StringTable.ReadText13600Len16();
+							string prefix = ((side == 0) ? StringTable.ReadText5938Len4() : StringTable.ReadText3212Len4());
+							string firstKey = prefix + StringTable.ReadText13730Len16();
+							string secondKey = prefix + StringTable.ReadText13600Len16();
 							// A component counts as excluded when it is missing from
 							// ComponentLists or its Item2 is true.
-							bool flag2 = !fy.ComponentLists.ContainsKey(text3) || fy.ComponentLists[text3].Item2;
-							bool flag3 = !fy.ComponentLists.ContainsKey(text4) || fy.ComponentLists[text4].Item2;
+							bool firstFlag = !mapping.ComponentLists.ContainsKey(firstKey) || mapping.ComponentLists[firstKey].Item2;
+							bool secondFlag = !mapping.ComponentLists.ContainsKey(secondKey) || mapping.ComponentLists[secondKey].Item2;
 							// The total goes to whichever of the two fields is still usable. If
-							// both are excluded, nothing is written. When both are usable, dt is
-							// also empty, so nothing is written in that case either.
-							string dt = ((flag2 && flag3) ? "" : (flag2 ? text4 : (flag3 ? text3 : "")));
-							if (dt != "")
+							// both are excluded, nothing is written. When both are usable, targetKey
+							// is also empty, so nothing is written in that case either.
+							string targetKey = ((firstFlag && secondFlag) ? "" : (firstFlag ? secondKey : (secondFlag ? firstKey : "")));
+							if (targetKey != "")
 							{
 								// The total is the sum of the four counts times two, minus four.
 								// For counts 3, 2, 3 and 2 this gives 20 − 4 = 16. When all counts
 								// are 0 the result is −4, which Math.Max turns into 0.
-								int df2 = ((j == 0) ? (((column.TSIN.xfuto + column.TSIN.xhoso + column.TSIN.yfuto + column.TSIN.yhoso) * 2) - 4) : (((column.BSIN.xfuto + column.BSIN.xhoso + column.BSIN.yfuto + column.BSIN.yhoso) * 2) - 4));
-								SetMappedParameters(familySymbol, fy, dt, Math.Max(0, df2), false, false, false);
+								int count = ((side == 0) ? (((column.TSIN.xfuto + column.TSIN.xhoso + column.TSIN.yfuto + column.TSIN.yhoso) * 2) - 4) : (((column.BSIN.xfuto + column.BSIN.xhoso + column.BSIN.yfuto + column.BSIN.yhoso) * 2) - 4));
+								SetMappedParameters(familySymbol, mapping, targetKey, Math.Max(0, count), false, false, false);
 							}
 						}
 					}
@@ -325,19 +325,19 @@ namespace App.Conversion
 					// and the top set; the second adds a prefix and uses the bottom set.
 					if (LicenseManager.HasSmzFeature)
 					{
-						for (int k = 0; k <= 1; k++)
+						for (int side = 0; side <= 1; side++)
 						{
-							string text5 = ((k == 0) ? "" : StringTable.ReadText112Len2());
-							GarroLor.FileFormat.CCCSTAxStructure.RCCSTAxSiguHoop rCCSTAxSiguHoop = ((k == 0) ? column.TSiguHoop : column.BSiguHoop);
-							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(text5 + StringTable.ReadText13442Len18()), rCCSTAxSiguHoop.KEI, true, false, false);
-							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(text5 + StringTable.ReadText13390Len20()), rCCSTAxSiguHoop.Mate, true, false, false);
-							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(text5 + StringTable.ReadText13240Len26()), rCCSTAxSiguHoop.XNUM, true, false, false);
-							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(text5 + StringTable.ReadText13040Len26()), rCCSTAxSiguHoop.YNUM, true, false, false);
-							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(text5 + StringTable.ReadText12876Len22()), rCCSTAxSiguHoop.PIT, true, false, false);
+							string prefix = ((side == 0) ? "" : StringTable.ReadText112Len2());
+							GarroLor.FileFormat.CCCSTAxStructure.RCCSTAxSiguHoop hoop = ((side == 0) ? column.TSiguHoop : column.BSiguHoop);
+							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(prefix + StringTable.ReadText13442Len18()), hoop.KEI, true, false, false);
+							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(prefix + StringTable.ReadText13390Len20()), hoop.Mate, true, false, false);
+							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(prefix + StringTable.ReadText13240Len26()), hoop.XNUM, true, false, false);
+							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(prefix + StringTable.ReadText13040Len26()), hoop.YNUM, true, false, false);
+							RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(prefix + StringTable.ReadText12876Len22()), hoop.PIT, true, false, false);
 						}
 					}
 				}
-				if (flag)
+				if (isFoundation)
 				{
 					break;
 				}

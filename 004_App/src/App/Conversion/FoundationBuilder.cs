@@ -365,7 +365,7 @@ namespace App.Conversion
 
             if (data.ST == 2 || data.ST == 3)
             {
-                PlaceColumnInstances(data, enumBuzai);
+                WriteSteelColumnParams(data, enumBuzai);
             }
         }
 
