@@ -28,9 +28,8 @@ namespace App.Conversion
             typeMatched = false;
             // Records that are not steel stop here with EnumFamily.no, so none of the shape
             // comparisons below run for them.
-            bool flag = !lbuS.IsS();
             EnumFamily result;
-            if (flag)
+            if (!lbuS.IsS())
             {
                 result = EnumFamily.no;
             }
@@ -38,43 +37,37 @@ namespace App.Conversion
             {
                 // The single-shape families in this chain key on the center shape alone and are
                 // tested before TypeS, so their result does not depend on TypeS or the end shapes.
-                bool flag2 = lbuS.CShape.KEI == StringTable.Ҹ();
-                if (flag2)
+                if (lbuS.CShape.KEI == StringTable.Ҹ())
                 {
                     result = EnumFamily.S梁RollL;
                 }
                 else
                 {
-                    bool flag3 = lbuS.CShape.KEI == StringTable.ReadTextAt5430Length4();
-                    if (flag3)
+                    if (lbuS.CShape.KEI == StringTable.ReadTextAt5430Length4())
                     {
                         result = EnumFamily.S梁Roll2L;
                     }
                     else
                     {
-                        bool flag4 = lbuS.CShape.KEI == StringTable.ReadTextAt5416Length4();
-                        if (flag4)
+                        if (lbuS.CShape.KEI == StringTable.ReadTextAt5416Length4())
                         {
                             result = EnumFamily.S梁Roll2C;
                         }
                         else
                         {
-                            bool flag5 = lbuS.CShape.KEI == StringTable.ReadTextAt104Length2();
-                            if (flag5)
+                            if (lbuS.CShape.KEI == StringTable.ReadTextAt104Length2())
                             {
                                 result = EnumFamily.S梁LipC;
                             }
                             else
                             {
-                                bool flag6 = lbuS.CShape.KEI == StringTable.ReadTextAt4814Length4();
-                                if (flag6)
+                                if (lbuS.CShape.KEI == StringTable.ReadTextAt4814Length4())
                                 {
                                     result = EnumFamily.S梁Lip2C;
                                 }
                                 else
                                 {
-                                    bool flag7 = lbuS.CShape.KEI == StringTable.ReadTextAt5312Length4();
-                                    if (flag7)
+                                    if (lbuS.CShape.KEI == StringTable.ReadTextAt5312Length4())
                                     {
                                         result = EnumFamily.S梁RollT;
                                     }
@@ -83,21 +76,17 @@ namespace App.Conversion
                                         // From here on, this TypeS value sends the record to a
                                         // drop-haunch family, and neither the P/B tests nor the
                                         // end-length tests below apply to it.
-                                        bool flag8 = lbuS.TypeS == StringTable.Ө();
-                                        if (flag8)
+                                        if (lbuS.TypeS == StringTable.Ө())
                                         {
                                             // All three shapes must fall in the same group of
                                             // three KEI values for the H drop-haunch family. If
                                             // any one shape falls outside it, control drops out of
                                             // the nested ifs to the BH drop-haunch result.
-                                            bool flag9 = lbuS.CShape.KEI == StringTable.Б() || lbuS.CShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.CShape.KEI == StringTable.ReadTextAt5190Length4();
-                                            if (flag9)
+                                            if (lbuS.CShape.KEI == StringTable.Б() || lbuS.CShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.CShape.KEI == StringTable.ReadTextAt5190Length4())
                                             {
-                                                bool flag10 = lbuS.LShape.KEI == StringTable.Б() || lbuS.LShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.LShape.KEI == StringTable.ReadTextAt5190Length4();
-                                                if (flag10)
+                                                if (lbuS.LShape.KEI == StringTable.Б() || lbuS.LShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.LShape.KEI == StringTable.ReadTextAt5190Length4())
                                                 {
-                                                    bool flag11 = lbuS.RShape.KEI == StringTable.Б() || lbuS.RShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.RShape.KEI == StringTable.ReadTextAt5190Length4();
-                                                    if (flag11)
+                                                    if (lbuS.RShape.KEI == StringTable.Б() || lbuS.RShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.RShape.KEI == StringTable.ReadTextAt5190Length4())
                                                     {
                                                         result = EnumFamily.S梁3断面Hドロップハンチ;
                                                         // Returns early because the BH assignment after
@@ -114,15 +103,13 @@ namespace App.Conversion
                                             // This test and the next one look at any of the three
                                             // shapes, so one matching end is enough to pick the
                                             // whole family.
-                                            bool flag12 = lbuS.CShape.KEI == StringTable.ReadTextAt818Length2() || lbuS.LShape.KEI == StringTable.ReadTextAt818Length2() || lbuS.RShape.KEI == StringTable.ReadTextAt818Length2();
-                                            if (flag12)
+                                            if (lbuS.CShape.KEI == StringTable.ReadTextAt818Length2() || lbuS.LShape.KEI == StringTable.ReadTextAt818Length2() || lbuS.RShape.KEI == StringTable.ReadTextAt818Length2())
                                             {
                                                 result = EnumFamily.S梁P;
                                             }
                                             else
                                             {
-                                                bool flag13 = lbuS.CShape.KEI == StringTable.В() || lbuS.LShape.KEI == StringTable.В() || lbuS.RShape.KEI == StringTable.В();
-                                                if (flag13)
+                                                if (lbuS.CShape.KEI == StringTable.В() || lbuS.LShape.KEI == StringTable.В() || lbuS.RShape.KEI == StringTable.В())
                                                 {
                                                     result = EnumFamily.S梁B;
                                                 }
@@ -144,31 +131,26 @@ namespace App.Conversion
                                                     // forced onto the uniform path. This overrides both
                                                     // the size test and the IsAzs rule above, because it
                                                     // is applied last.
-                                                    bool flag15 = lbuS.LLLS == 9999.0 && lbuS.RLLS == 9999.0;
-                                                    if (flag15)
+                                                    if (lbuS.LLLS == 9999.0 && lbuS.RLLS == 9999.0)
                                                     {
                                                         flag14 = true;
                                                     }
-                                                    bool flag16 = flag14;
-                                                    if (flag16)
+                                                    if (flag14)
                                                     {
                                                         // When there is no placement record, the value is 0,
                                                         // which selects the plain family with no cantilever.
                                                         // A positive value picks the right-cantilever
                                                         // family, and a negative one picks the left.
                                                         double num = (double)((haiS != null) ? haiS.DeLengS : 0.0);
-                                                        bool flag17 = lbuS.CShape.KEI == StringTable.Б() || lbuS.CShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.CShape.KEI == StringTable.ReadTextAt5190Length4();
-                                                        if (flag17)
+                                                        if (lbuS.CShape.KEI == StringTable.Б() || lbuS.CShape.KEI == StringTable.ReadTextAt5224Length4() || lbuS.CShape.KEI == StringTable.ReadTextAt5190Length4())
                                                         {
-                                                            bool flag18 = num > 0.0;
-                                                            if (flag18)
+                                                            if (num > 0.0)
                                                             {
                                                                 result = EnumFamily.S梁右跳出梁H;
                                                             }
                                                             else
                                                             {
-                                                                bool flag19 = num < 0.0;
-                                                                if (flag19)
+                                                                if (num < 0.0)
                                                                 {
                                                                     result = EnumFamily.S梁左跳出梁H;
                                                                 }
@@ -180,18 +162,15 @@ namespace App.Conversion
                                                         }
                                                         else
                                                         {
-                                                            bool flag20 = lbuS.CShape.KEI == StringTable.ReadTextAt5146Length4();
-                                                            if (flag20)
+                                                            if (lbuS.CShape.KEI == StringTable.ReadTextAt5146Length4())
                                                             {
-                                                                bool flag21 = num > 0.0;
-                                                                if (flag21)
+                                                                if (num > 0.0)
                                                                 {
                                                                     result = EnumFamily.S梁右跳出梁BH;
                                                                 }
                                                                 else
                                                                 {
-                                                                    bool flag22 = num < 0.0;
-                                                                    if (flag22)
+                                                                    if (num < 0.0)
                                                                     {
                                                                         result = EnumFamily.S梁左跳出梁BH;
                                                                     }
@@ -206,15 +185,13 @@ namespace App.Conversion
                                                                 // The channel-shaped center gets no cantilever
                                                                 // variant. The choice between CL and C depends only
                                                                 // on the placement record's Ho and OsaeS.
-                                                                bool flag23 = lbuS.CShape.KEI == StringTable.ReadText240Len2();
-                                                                if (flag23)
+                                                                if (lbuS.CShape.KEI == StringTable.ReadText240Len2())
                                                                 {
                                                                     // True when Ho == 1 and OsaeS matches, or when Ho !=
                                                                     // 1 and OsaeS does not match; this is an equality of
                                                                     // the two conditions. A null haiS always gives the
                                                                     // plain RollC family.
-                                                                    bool flag24 = haiS != null && ((haiS.Ho == 1L && haiS.StartPressing == StringTable.Е()) || (haiS.Ho != 1L && haiS.StartPressing != StringTable.Е()));
-                                                                    if (flag24)
+                                                                    if (haiS != null && ((haiS.Ho == 1L && haiS.StartPressing == StringTable.Е()) || (haiS.Ho != 1L && haiS.StartPressing != StringTable.Е())))
                                                                     {
                                                                         result = EnumFamily.S梁RollCL;
                                                                     }
@@ -227,15 +204,13 @@ namespace App.Conversion
                                                                 {
                                                                     // Any other center KEI is treated like the BH branch
                                                                     // above and gets the same cantilever choice.
-                                                                    bool flag25 = num > 0.0;
-                                                                    if (flag25)
+                                                                    if (num > 0.0)
                                                                     {
                                                                         result = EnumFamily.S梁右跳出梁BH;
                                                                     }
                                                                     else
                                                                     {
-                                                                        bool flag26 = num < 0.0;
-                                                                        if (flag26)
+                                                                        if (num < 0.0)
                                                                         {
                                                                             result = EnumFamily.S梁左跳出梁BH;
                                                                         }
@@ -253,8 +228,7 @@ namespace App.Conversion
                                                         // This is the only place typeMatched is set. It
                                                         // needs both the TypeS match and a placement record,
                                                         // and it does not change which family is returned.
-                                                        bool flag27 = lbuS.TypeS == StringTable.ReadTextAt88Length2() && haiS != null;
-                                                        if (flag27)
+                                                        if (lbuS.TypeS == StringTable.ReadTextAt88Length2() && haiS != null)
                                                         {
                                                             typeMatched = true;
                                                         }
@@ -262,8 +236,7 @@ namespace App.Conversion
                                                         // Checked before the all-three BH test, so one
                                                         // channel-shaped end outranks everything else on the
                                                         // three-section path.
-                                                        bool flag28 = lbuS.CShape.KEI == StringTable.ReadText240Len2() || lbuS.LShape.KEI == StringTable.ReadText240Len2() || lbuS.RShape.KEI == StringTable.ReadText240Len2();
-                                                        if (flag28)
+                                                        if (lbuS.CShape.KEI == StringTable.ReadText240Len2() || lbuS.LShape.KEI == StringTable.ReadText240Len2() || lbuS.RShape.KEI == StringTable.ReadText240Len2())
                                                         {
                                                             result = EnumFamily.S梁3断面RollC;
                                                         }
@@ -271,18 +244,15 @@ namespace App.Conversion
                                                         {
                                                             // BH three-section needs all three shapes to match.
                                                             // Mixed sections fall through to the H branch below.
-                                                            bool flag29 = lbuS.CShape.KEI == StringTable.ReadTextAt5146Length4() && lbuS.LShape.KEI == StringTable.ReadTextAt5146Length4() && lbuS.RShape.KEI == StringTable.ReadTextAt5146Length4();
-                                                            if (flag29)
+                                                            if (lbuS.CShape.KEI == StringTable.ReadTextAt5146Length4() && lbuS.LShape.KEI == StringTable.ReadTextAt5146Length4() && lbuS.RShape.KEI == StringTable.ReadTextAt5146Length4())
                                                             {
-                                                                bool flag30 = DeL > 0.0;
-                                                                if (flag30)
+                                                                if (DeL > 0.0)
                                                                 {
                                                                     result = EnumFamily.S梁右跳出梁BH;
                                                                 }
                                                                 else
                                                                 {
-                                                                    bool flag31 = DeL < 0.0;
-                                                                    if (flag31)
+                                                                    if (DeL < 0.0)
                                                                     {
                                                                         result = EnumFamily.S梁左跳出梁BH;
                                                                     }
@@ -294,15 +264,13 @@ namespace App.Conversion
                                                             }
                                                             else
                                                             {
-                                                                bool flag32 = DeL > 0.0;
-                                                                if (flag32)
+                                                                if (DeL > 0.0)
                                                                 {
                                                                     result = EnumFamily.S梁右跳出梁H;
                                                                 }
                                                                 else
                                                                 {
-                                                                    bool flag33 = DeL < 0.0;
-                                                                    if (flag33)
+                                                                    if (DeL < 0.0)
                                                                     {
                                                                         result = EnumFamily.S梁左跳出梁H;
                                                                     }
@@ -339,22 +307,19 @@ namespace App.Conversion
             // haiGuid wins. Find returns null when nothing matches, and that null is handled on
             // the next line.
             var plgR = GarroLor.JobData.PolygonArray.Remove0().ToList().Find((Polygon3DArrayxStructure r) => r.GUID.Trim().EndsWith(haiGuid));
-            var flag = plgR == null || plgR.SolidNum != 2;
-            if (!flag)
+            if (plgR != null && plgR.SolidNum == 2)
             {
                 for (var i = 0; i <= 1; i++)
                 {
                     // Solids are read at indices 1 and 2, so the collection is used 1-based here.
                     Polygon3DArrayxStructure.Polygon3DSolid rpolygon3DSolid = plgR.Solids[i + 1];
-                    bool flag2 = rpolygon3DSolid.PointNum == 8;
-                    if (flag2)
+                    if (rpolygon3DSolid.PointNum == 8)
                     {
                         List<XYZ> toList = (from o in rpolygon3DSolid.Points select o.ToXYZ()).ToList();
                         // Points are read at indices 1 to 8, which is also 1-based. Each point is
                         // compared with the one four places later, so 1 with 5, 2 with 6, 3 with 7
                         // and 4 with 8, pairing the first four points with the last four.
-                        bool flag3 = GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[4], toList[8], 1.0);
-                        if (flag3)
+                        if (GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[1], toList[5], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[2], toList[6], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[3], toList[7], 1.0) && GeometryFuncs.GeometryUtils.IsAlmostEqual(toList[4], toList[8], 1.0))
                         {
                             return false;
                         }
@@ -378,8 +343,7 @@ namespace App.Conversion
             var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
-            bool flag2 = familySymbol == null;
-            if (flag2)
+            if (familySymbol == null)
             {
                 // When no type has the label yet, a new one is created by duplicating the family's
                 // first type, so any parameter not written below keeps that first type's value.
@@ -393,8 +357,7 @@ namespace App.Conversion
             RevitModelHelper.SetParameterValue(familySymbol.LookupParameter(StringTable.қ()), buzType.ToText(false), true, false, false);
             SetMappedParameters(familySymbol, mappingS, StringTable.Ө(), stb.CDD, true, false, false);
             SetMappedParameters(familySymbol, mappingS, StringTable.В(), stb.CBB, true, false, false);
-            bool flag3 = family == EnumFamily.RC梁ドロップハンチ付;
-            if (flag3)
+            if (family == EnumFamily.RC梁ドロップハンチ付)
             {
                 SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt5126Length4(), stb.LDD, true, false, false);
                 SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt20768Length4(), stb.LBB, true, false, false);
@@ -405,8 +368,7 @@ namespace App.Conversion
             {
                 // Only this haunch family swaps its end depths and widths by orientation. The
                 // drop-haunch family above writes the raw left and right values without swapping.
-                bool flag4 = family == EnumFamily.RC梁ハンチ付;
-                if (flag4)
+                if (family == EnumFamily.RC梁ハンチ付)
                 {
                     double num = stb.LDD;
                     double num2 = stb.LBB;
@@ -425,16 +387,14 @@ namespace App.Conversion
                 {
                     // One-sided families write only the ends shown here, so the other end's
                     // parameters keep whatever values the type already held.
-                    bool flag5 = family == EnumFamily.RC梁ハンチ付Plus || family == EnumFamily.RC梁左跳出梁;
-                    if (flag5)
+                    if (family == EnumFamily.RC梁ハンチ付Plus || family == EnumFamily.RC梁左跳出梁)
                     {
                         SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt5126Length4(), stb.LDD, true, false, false);
                         SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt20768Length4(), stb.LBB, true, false, false);
                     }
                     else
                     {
-                        bool flag6 = family == EnumFamily.RC梁ハンチ付Minus || family == EnumFamily.RC梁右跳出梁;
-                        if (flag6)
+                        if (family == EnumFamily.RC梁ハンチ付Minus || family == EnumFamily.RC梁右跳出梁)
                         {
                             SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt4992Length4(), stb.RDD, true, false, false);
                             SetMappedParameters(familySymbol, mappingS, StringTable.ReadTextAt4976Length4(), stb.RBB, true, false, false);
@@ -558,8 +518,7 @@ namespace App.Conversion
             var mappingS = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isAriS))];
             var family2 = RevitModelHelper.FindFamilyByName(mappingS.GetFamilyName(buzType));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(family2, getText);
-            bool flag2 = familySymbol == null;
-            if (flag2)
+            if (familySymbol == null)
             {
                 familySymbol = RevitModelHelper.DuplicateFirstFamilySymbol(family2, getText);
             }
@@ -632,8 +591,7 @@ namespace App.Conversion
                         // The three radius parameters are forced to 0 only when the placed type
                         // really belongs to this BH family's mapped family. This overrides the
                         // GetRR values written above.
-                        bool flag3 = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, enumFamily3.GetMappintBuzai(isAriS))].FamilyName == familySymbol.FamilyName;
-                        if (flag3)
+                        if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, enumFamily3.GetMappintBuzai(isAriS))].FamilyName == familySymbol.FamilyName)
                         {
                             SetMappedParameters(familySymbol, mappingS, StringTable.Е(), 0, true, false, false);
                             SetMappedParameters(familySymbol, mappingS, StringTable.LookupText340(), 0, true, false, false);
@@ -669,8 +627,7 @@ namespace App.Conversion
                         JobLoader.FindChannelSteel(sggstAxSHAPE.HH, sggstAxSHAPE.BB, sggstAxSHAPE.TW, sggstAxSHAPE.TF, out num, out num2);
                         SetMappedParameters(familySymbol, mappingS, StringTable.LookupText345(), num, true, false, false);
                         SetMappedParameters(familySymbol, mappingS, StringTable.LookupText346(), num2, true, false, false);
-                        bool flag4 = family == EnumFamily.S梁3断面RollC;
-                        if (flag4)
+                        if (family == EnumFamily.S梁3断面RollC)
                         {
                             // Three-section channels also look up each end, after the exchange.
                             // The right shape fills the 349/350 pair and the left fills 347/348.
@@ -696,8 +653,7 @@ namespace App.Conversion
             // The keynote is set when the SMZ feature and IsAzs are both off, or when the family's
             // text contains neither marker. So with either flag on, families that carry a marker
             // keep their current keynote.
-            bool flag6 = (!LicenseManager.HasSmzFeature && !AppState.IsAzs) || !(ExtEnum.ToText(family).Contains(StringTable.LookupText357()) || ExtEnum.ToText(family).Contains(StringTable.LookupText358()));
-            if (flag6)
+            if ((!LicenseManager.HasSmzFeature && !AppState.IsAzs) || !(ExtEnum.ToText(family).Contains(StringTable.LookupText357()) || ExtEnum.ToText(family).Contains(StringTable.LookupText358())))
             {
                 RevitModelHelper.SetParameterValue(familySymbol.get_Parameter(BuiltInParameter.KEYNOTE_PARAM), text2, true, false, true);
             }
@@ -705,8 +661,7 @@ namespace App.Conversion
             if (smzFlg)
             {
                 var text3 = ExtEnum.ToText(family);
-                bool flag7 = text3.Contains(StringTable.LookupText359()) || text3.Contains(StringTable.LookupText360());
-                if (flag7)
+                if (text3.Contains(StringTable.LookupText359()) || text3.Contains(StringTable.LookupText360()))
                 {
                     // Writes 1 when the family text contains the first marker and 2 otherwise.
                     // This step runs only when one of the two markers is present.

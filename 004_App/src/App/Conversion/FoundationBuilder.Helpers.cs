@@ -25,9 +25,8 @@ namespace App.Conversion
 
 		internal static string NormalizeName(string s)
 		{
-			bool flag = s != "";
 			string result;
-			if (flag)
+			if (s != "")
 			{
 				result = s;
 			}
@@ -40,9 +39,8 @@ namespace App.Conversion
 
 		internal static string NormalizeLabel(string s)
 		{
-			bool flag = s != "";
 			string result;
-			if (flag)
+			if (s != "")
 			{
 				result = s;
 			}
@@ -70,8 +68,7 @@ namespace App.Conversion
 					{
 						string text = enumerator.Current;
 						Definition definition = definitionGroup.Definitions.get_Item(text);
-						bool flag = definition == null;
-						if (flag)
+						if (definition == null)
 						{
 							ExternalDefinitionCreationOptions externalDefinitionCreationOptions = new ExternalDefinitionCreationOptions(text, SpecTypeId.String.Text);
 							externalDefinitionCreationOptions.Visible = true;
@@ -93,8 +90,7 @@ namespace App.Conversion
 						string item2 = item.Item1;
 						int item3 = item.Item2;
 						Parameter parameter = projectInformation.LookupParameter(item2);
-						bool flag2 = parameter != null;
-						if (flag2)
+						if (parameter != null)
 						{
 							int num = item3;
 							int num2 = num;
@@ -141,9 +137,8 @@ namespace App.Conversion
 		{
 			Element projectInformation = RevitModelHelper.Document.ProjectInformation;
 			// Out-of-range indices and missing or unset parameters all give an empty string.
-			bool flag = g < 0 || g >= FoundationBuilder.SharedParamNames.Count;
 			string result;
-			if (flag)
+			if (g < 0 || g >= FoundationBuilder.SharedParamNames.Count)
 			{
 				result = "";
 			}
@@ -160,9 +155,8 @@ namespace App.Conversion
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
 			// ChangeMode is forced to move just above, so this branch and the copy/delete path
 			// below never run; callers always get the move behaviour.
-			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
 			bool result;
-			if (flag)
+			if (FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert)
 			{
 				result = false;
 			}
@@ -174,18 +168,15 @@ namespace App.Conversion
 				XYZ a = -n[0] + l[0];
 				XYZ a2 = -n[1] + l[1];
 				double num = 0.01;
-				bool flag2 = a.DistanceTo(a2) < num;
-				if (flag2)
+				if (a.DistanceTo(a2) < num)
 				{
-					bool flag3 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
-					if (flag3)
+					if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 					{
 						// Coordinates are converted with Toft before reaching the Revit API, which
 						// works in internal feet.
 						ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)i).Id, DalraVik.Ext.Toft(a));
 						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember((Element)i);
-						bool flag4 = analyticalMember == null;
-						if (flag4)
+						if (analyticalMember == null)
 						{
 							// The physical member has already been moved when this returns false,
 							// so the move is not undone here.
@@ -204,13 +195,11 @@ namespace App.Conversion
 						// replaced through ref.
 						i = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
 						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember((Element)i);
-						bool flag6 = analyticalMember2 != null;
-						if (flag6)
+						if (analyticalMember2 != null)
 						{
 							XYZ a3 = -k[0] + m[0];
 							XYZ a4 = -k[1] + m[1];
-							bool flag7 = a3.DistanceTo(a4) < num;
-							if (flag7)
+							if (a3.DistanceTo(a4) < num)
 							{
 								try
 								{
@@ -240,9 +229,8 @@ namespace App.Conversion
 		internal static bool MovePanelInstance(ref Element e, List<XYZ> l2, List<XYZ> n2, List<XYZ> m2, List<XYZ> k2)
 		{
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
-			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
 			bool result;
-			if (flag)
+			if (FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert)
 			{
 				result = false;
 			}
@@ -251,8 +239,7 @@ namespace App.Conversion
 				XYZ s;
 				// ComputeOffset matches the two outlines as rigid copies; if no vertex order gives
 				// one common shift, the panel is left untouched and false is returned.
-				bool flag2 = !FoundationBuilder.ComputeOffset(n2, l2, out s);
-				if (flag2)
+				if (!FoundationBuilder.ComputeOffset(n2, l2, out s))
 				{
 					result = false;
 				}
@@ -260,16 +247,13 @@ namespace App.Conversion
 				{
 					// Shifts under 0.1 count as zero and the element is not moved, but the
 					// analytical outline is still refreshed below.
-					bool flag3 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(s, new XYZ(), 0.1);
-					if (flag3)
+					if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(s, new XYZ(), 0.1))
 					{
-						bool flag4 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
-						if (flag4)
+						if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 						{
 							ElementTransformUtils.MoveElement(RevitModelHelper.Document, e.Id, DalraVik.Ext.Toft(s));
 							AnalyticalPanel analyticalPanel = RevitModelHelper.GetAnalyticalPanel(e);
-							bool flag5 = analyticalPanel == null;
-							if (!flag5)
+							if (analyticalPanel != null)
 							{
 								List<Curve> list = new List<Curve>();
 								// Closes the polygon by joining the last vertex back to the first.
@@ -280,8 +264,7 @@ namespace App.Conversion
 								{
 									XYZ xyz = m2[i];
 									XYZ xyz2 = (i == m2.Count - 1) ? m2[0] : m2[i + 1];
-									bool flag6 = DalraVik.Ext.Toft(xyz.DistanceTo(xyz2)) > RevitModelHelper.Document.Application.ShortCurveTolerance;
-									if (flag6)
+									if (DalraVik.Ext.Toft(xyz.DistanceTo(xyz2)) > RevitModelHelper.Document.Application.ShortCurveTolerance)
 									{
 										list.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz), DalraVik.Ext.Toft(xyz2)));
 									}
@@ -300,17 +283,14 @@ namespace App.Conversion
 						}
 					}
 					AnalyticalPanel analyticalPanel2 = RevitModelHelper.GetAnalyticalPanel(e);
-					bool flag8 = analyticalPanel2 != null;
-					if (flag8)
+					if (analyticalPanel2 != null)
 					{
 						XYZ t;
 						// When the analytical outline k2 matches m2 by a pure shift it is moved;
 						// otherwise its contour is rebuilt from m2.
-						bool flag9 = FoundationBuilder.ComputeOffset(k2, m2, out t);
-						if (flag9)
+						if (FoundationBuilder.ComputeOffset(k2, m2, out t))
 						{
-							bool flag10 = !GeometryFuncs.GeometryUtils.IsAlmostEqual(t, new XYZ(), 0.1);
-							if (flag10)
+							if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(t, new XYZ(), 0.1))
 							{
 								try
 								{
@@ -330,8 +310,7 @@ namespace App.Conversion
 							{
 								XYZ xyz3 = m2[j];
 								XYZ xyz4 = (j == m2.Count - 1) ? m2[0] : m2[j + 1];
-								bool flag11 = DalraVik.Ext.Toft(xyz3.DistanceTo(xyz4)) > RevitModelHelper.Document.Application.ShortCurveTolerance;
-								if (flag11)
+								if (DalraVik.Ext.Toft(xyz3.DistanceTo(xyz4)) > RevitModelHelper.Document.Application.ShortCurveTolerance)
 								{
 									list2.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz3), DalraVik.Ext.Toft(xyz4)));
 								}
@@ -356,9 +335,8 @@ namespace App.Conversion
 			offset = new XYZ();
 			SearchTolerance tolerance;
 			tolerance.Tolerance = 0.1;
-			bool flag = tmp1.Count != tmp2.Count;
 			bool result;
-			if (flag)
+			if (tmp1.Count != tmp2.Count)
 			{
 				result = false;
 			}
@@ -374,8 +352,7 @@ namespace App.Conversion
 						List<XYZ> list2 = list.Skip(j).ToList<XYZ>();
 						List<XYZ> list3 = list.Take(j).ToList<XYZ>();
 						list2.AddRange(list3);
-						bool flag2 = FoundationBuilder.IsWithinTolerance(list2, tmp2, ref tolerance);
-						if (flag2)
+						if (FoundationBuilder.IsWithinTolerance(list2, tmp2, ref tolerance))
 						{
 							offset = -list2[0] + tmp2[0];
 							return true;
@@ -397,8 +374,7 @@ namespace App.Conversion
 			for (int i = 1; i < tmp1.Count; i++)
 			{
 				XYZ current = -tmp1[i] + tmp2[i];
-				bool flag = first.DistanceTo(current) >= tolerance.Tolerance;
-				if (flag)
+				if (first.DistanceTo(current) >= tolerance.Tolerance)
 				{
 					return false;
 				}
@@ -409,9 +385,8 @@ namespace App.Conversion
 		internal static bool MoveFamilyBy(ref FamilyInstance x, XYZ s3, XYZ e3)
 		{
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
-			bool flag = FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert;
 			bool result;
-			if (flag)
+			if (FoundationBuilder.ChangeMode == EnumChangeInstance.deleteInsert)
 			{
 				result = false;
 			}
@@ -419,8 +394,7 @@ namespace App.Conversion
 			{
 				// Moves by s3 − e3, i.e. from e3 to s3.
 				XYZ s4 = -e3 + s3;
-				bool flag2 = FoundationBuilder.ChangeMode == EnumChangeInstance.move;
-				if (flag2)
+				if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 				{
 					ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)x).Id, DalraVik.Ext.Toft(s4));
 				}
@@ -437,9 +411,8 @@ namespace App.Conversion
 
 		private static FoundationBuilder.EnumSBeamRotate ClassifyRotation(double z, bool isBeam = false)
 		{
-			bool flag = !isBeam;
 			FoundationBuilder.EnumSBeamRotate result;
-			if (flag)
+			if (!isBeam)
 			{
 				result = FoundationBuilder.EnumSBeamRotate.Otherwise;
 			}
@@ -447,15 +420,13 @@ namespace App.Conversion
 			{
 				// Exact equality on degrees: 90.0000001 falls to Otherwise. Negative angles are
 				// folded with Math.Abs.
-				bool flag2 = Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0;
-				if (flag2)
+				if (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0)
 				{
 					result = FoundationBuilder.EnumSBeamRotate.Rot90or270;
 				}
 				else
 				{
-					bool flag3 = Math.Abs(z) == 180.0;
-					if (flag3)
+					if (Math.Abs(z) == 180.0)
 					{
 						result = FoundationBuilder.EnumSBeamRotate.Rot180;
 					}
@@ -473,8 +444,7 @@ namespace App.Conversion
 			// Only oblique members turned by 90 or 270 are lowered by half their depth at both
 			// ends; for the three listed families the depth is doubled first, so they drop by the
 			// full h.
-			bool flag = isOblique && (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0);
-			if (flag)
+			if (isOblique && (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0))
 			{
 				if (en == EnumFamily.S梁Lip2C || en == EnumFamily.S梁Roll2C || en == EnumFamily.S梁Roll2L)
 				{
@@ -519,15 +489,13 @@ namespace App.Conversion
 		private static string BuildLabel(string name, int ashiba, bool isOmit = false, EnumOCI oci = EnumOCI.no)
 		{
 			string text = "";
-			bool flag = !isOmit;
-			if (flag)
+			if (!isOmit)
 			{
 				// Takes the text after the first "(" in the floor name; with no "(" IndexOf gives
 				// −1 and the whole name is kept. An empty remainder falls back to "F" plus the
 				// index, e.g. "F3".
 				string text2 = JikuName.Zname[ashiba].Substring(JikuName.Zname[ashiba].IndexOf("(") + 1);
-				bool flag2 = text2 == "";
-				if (flag2)
+				if (text2 == "")
 				{
 					text2 = string.Format("F{0}", ashiba);
 				}
@@ -540,8 +508,7 @@ namespace App.Conversion
 				text += text2;
 			}
 			text += name;
-			bool flag3 = oci != EnumOCI.no;
-			if (flag3)
+			if (oci != EnumOCI.no)
 			{
 				text += oci.ToText();
 			}
@@ -553,8 +520,7 @@ namespace App.Conversion
 			string SSC_KaburiName = "0kabutyo";
 			List<RebarCoverType> list = RevitModelHelper.GetRebarCoverTypes();
 			FoundationBuilder.coverType = list.Find((RebarCoverType t) => t.Name == SSC_KaburiName);
-			bool flag = FoundationBuilder.coverType == null;
-			if (flag)
+			if (FoundationBuilder.coverType == null)
 			{
 				// When the cover type is missing, the first existing one is duplicated under the
 				// new name; this throws if the document has no rebar cover types.
@@ -577,8 +543,7 @@ namespace App.Conversion
 		{
 			foreach (KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> keyValuePair in MappingTable.MappingsByFamily.Where((KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> x) => x.Key.Item2 == enumMappingBuzai))
 			{
-				bool flag = keyValuePair.Value.FamilyName == name;
-				if (flag)
+				if (keyValuePair.Value.FamilyName == name)
 				{
 					return keyValuePair.Key.Item1;
 				}
@@ -632,11 +597,9 @@ namespace App.Conversion
 			// Same first grid index, or both indices rising or both falling together, counts as
 			// one diagonal sense and takes a negative eo; any other pairing takes a positive eo.
 			// The en2 sign flips between Start and End.
-			bool flag = sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2);
-			if (flag)
+			if (sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2))
 			{
-				bool flag2 = en == EnumKind.S;
-				if (flag2)
+				if (en == EnumKind.S)
 				{
 					eo = -nx264;
 					en2 = -ny;
@@ -649,8 +612,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.S;
-				if (flag3)
+				if (en == EnumKind.S)
 				{
 					eo = nx264;
 					en2 = ny;
@@ -667,11 +629,9 @@ namespace App.Conversion
 		{
 			// Same rule as the grid version but with coordinates: ends closer than 50 in X count
 			// as vertical.
-			bool flag = Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y);
-			if (flag)
+			if (Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y))
 			{
-				bool flag2 = en == EnumKind.S;
-				if (flag2)
+				if (en == EnumKind.S)
 				{
 					eo = -nx264;
 					en2 = -ny;
@@ -684,8 +644,7 @@ namespace App.Conversion
 			}
 			else
 			{
-				bool flag3 = en == EnumKind.S;
-				if (flag3)
+				if (en == EnumKind.S)
 				{
 					eo = nx264;
 					en2 = ny;
@@ -700,24 +659,20 @@ namespace App.Conversion
 
 		private static double ToRadiansAdjusted(double tmp, string s, EnumFamily ef)
 		{
-			bool flag = !s.StartsWith("!");
-			if (flag)
+			if (!s.StartsWith("!"))
 			{
 				// For these column families, a section whose name equals the mapped S柱 family of
 				// the base type is turned a further 90 degrees, wrapped into 0–360. Names starting
 				// with "!" skip this. Only the upper bound is wrapped: 300 becomes 30, but a
 				// negative input stays negative.
-				bool flag2 = ef == EnumFamily.HR型X_2 || ef == EnumFamily.BH型X_2 || ef == EnumFamily.BR型X_CFT || ef == EnumFamily.BR型X_2 || ef == EnumFamily.B型X_CFT || ef == EnumFamily.B型X_2;
-				if (flag2)
+				if (ef == EnumFamily.HR型X_2 || ef == EnumFamily.BH型X_2 || ef == EnumFamily.BR型X_CFT || ef == EnumFamily.BR型X_2 || ef == EnumFamily.B型X_CFT || ef == EnumFamily.B型X_2)
 				{
 					string a = s;
 					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
-					bool flag3 = a == item;
-					if (flag3)
+					if (a == item)
 					{
 						tmp += 90.0;
-						bool flag4 = tmp > 360.0;
-						if (flag4)
+						if (tmp > 360.0)
 						{
 							tmp -= 360.0;
 						}
@@ -744,9 +699,8 @@ namespace App.Conversion
 				get
 				{
 					// −1 means no floor and gives an empty name.
-					bool flag = FloorIndex != -1;
 					string result;
-					if (flag)
+					if (FloorIndex != -1)
 					{
 						result = JikuName.Zname[FloorIndex];
 					}
@@ -868,9 +822,8 @@ namespace App.Conversion
 			{
 				get
 				{
-					bool flag = this.ExportValue != null;
 					double result;
-					if (flag)
+					if (this.ExportValue != null)
 					{
 						// Unboxing cast; a value that is not a boxed double, e.g. an int, throws.
 						result = (double)this.ExportValue;
@@ -887,9 +840,8 @@ namespace App.Conversion
 			{
 				get
 				{
-					bool flag = this.ExportValue != null;
 					string result;
-					if (flag)
+					if (this.ExportValue != null)
 					{
 						result = (string)this.ExportValue;
 					}
