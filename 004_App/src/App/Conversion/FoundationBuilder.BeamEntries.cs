@@ -26,9 +26,9 @@ internal partial class FoundationBuilder
 		{
 			// The temp holds a clone of the old right, so the swap still works after right is
 			// overwritten on the next line.
-			FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK rGGSTAxMAINTEK = right.Clone();
+			FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK oldRight = right.Clone();
 			right = left.Clone();
-			left = rGGSTAxMAINTEK.Clone();
+			left = oldRight.Clone();
 		}
 		else
 		{
@@ -54,9 +54,9 @@ internal partial class FoundationBuilder
 	{
 		if (orientation == EnumOCI.ICO)
 		{
-			FileFormat.GGGSTAxStructure.RGGSTAxSTP rGGSTAxSTP = right.Clone();
+			FileFormat.GGGSTAxStructure.RGGSTAxSTP oldRight = right.Clone();
 			right = left.Clone();
-			left = rGGSTAxSTP.Clone();
+			left = oldRight.Clone();
 		}
 		else
 		{
@@ -79,9 +79,9 @@ internal partial class FoundationBuilder
 	{
 		if (orientation == EnumOCI.ICO)
 		{
-			FileFormat.GGGSTAxStructure.SGGSTAxSHAPE sGGSTAxSHAPE = right.Clone();
+			FileFormat.GGGSTAxStructure.SGGSTAxSHAPE oldRight = right.Clone();
 			right = left.Clone();
-			left = sGGSTAxSHAPE.Clone();
+			left = oldRight.Clone();
 		}
 		else
 		{
@@ -103,36 +103,36 @@ internal partial class FoundationBuilder
 	/// </summary>
 	private static void BuildEntries(FileFormat.GGGSTAxStructure girder, EnumBuzai buzai)
 	{
-		bool flag = buzai.IsBeam();
+		bool isBeam = buzai.IsBeam();
 		// Beams and the two foundation-girder kinds are not tied to a floor. For them the level is
 		// forced to 1, the floor check is skipped, and the record level is -1.
-		bool flag2 = flag || buzai == EnumBuzai.基礎大梁 || buzai == EnumBuzai.片持基礎大梁;
+		bool ignoreLevel = isBeam || buzai == EnumBuzai.基礎大梁 || buzai == EnumBuzai.片持基礎大梁;
 		for (int i = girder.Bkai; i <= girder.Tkai; i++)
 		{
 			// For beam-like members every pass of the loop uses level 1, so a range of several
 			// floors produces the same candidates once per floor.
-			int num = ((!flag2) ? i : 1);
-			if (!flag2 && !IsCellAllowed(num, true))
+			int level = ((!ignoreLevel) ? i : 1);
+			if (!ignoreLevel && !IsCellAllowed(level, true))
 			{
 				continue;
 			}
-			List<(EnumFamily, EnumFamily, EnumOCI)> list = BuildFamilyCandidates(girder, num, buzai);
-			foreach (var item in list)
+			List<(EnumFamily, EnumFamily, EnumOCI)> candidates = BuildFamilyCandidates(girder, level, buzai);
+			foreach (var candidate in candidates)
 			{
-				EnumFamily item2 = item.Item1;
-				EnumFamily item3 = item.Item2;
-				EnumOCI item4 = item.Item3;
+				EnumFamily rcFamily = candidate.Item1;
+				EnumFamily steelFamily = candidate.Item2;
+				EnumOCI oci = candidate.Item3;
 				// The record key is the symbol with its orientation suffix. The label is built
 				// from the trimmed symbol, the level, and the orientation.
-				string text = BuildLabel(girder.Fugo.Trim(), num, flag2, item4);
-				RebarRecord record = new RebarRecord(girder.Fugo + item4.ToText(), text, buzai, flag2 ? (-1) : num);
+				string label = BuildLabel(girder.Fugo.Trim(), level, ignoreLevel, oci);
+				RebarRecord record = new RebarRecord(girder.Fugo + oci.ToText(), label, buzai, ignoreLevel ? (-1) : level);
 				// In this mode, a candidate that has both an RC family and a steel family becomes
 				// one combined parameter set under the haunched SRC family instead of two separate
 				// sets.
-				if (AppState.IsAzs && item2 != 0 && item3 != 0)
+				if (AppState.IsAzs && rcFamily != 0 && steelFamily != 0)
 				{
-					RebarRecord.ParameterSet rcSet = BuildFamilyParams(girder, buzai, flag, flag2, num, EnumFamily.ハンチ付きSRC梁, item4);
-					RebarRecord.ParameterSet steelSet = CreateBeamParams(girder, buzai, flag, flag2, num, EnumFamily.ハンチ付きSRC梁, item4);
+					RebarRecord.ParameterSet rcSet = BuildFamilyParams(girder, buzai, isBeam, ignoreLevel, level, EnumFamily.ハンチ付きSRC梁, oci);
+					RebarRecord.ParameterSet steelSet = CreateBeamParams(girder, buzai, isBeam, ignoreLevel, level, EnumFamily.ハンチ付きSRC梁, oci);
 					RebarRecord.ParameterSet mergedSet = new RebarRecord.ParameterSet(EnumFamily.ハンチ付きSRC梁);
 					// The RC parameters are copied first and the steel ones appended after them,
 					// so the RC entries always come first in the merged list. ToList keeps the
@@ -145,13 +145,13 @@ internal partial class FoundationBuilder
 				{
 					// A zero family means that side is absent. Each side that is present gets its
 					// own parameter set.
-					if (item2 != 0)
+					if (rcFamily != 0)
 					{
-						record.Families.Add(BuildFamilyParams(girder, buzai, flag, flag2, num, item2, item4));
+						record.Families.Add(BuildFamilyParams(girder, buzai, isBeam, ignoreLevel, level, rcFamily, oci));
 					}
-					if (item3 != 0)
+					if (steelFamily != 0)
 					{
-						record.Families.Add(CreateBeamParams(girder, buzai, flag, flag2, num, item3, item4));
+						record.Families.Add(CreateBeamParams(girder, buzai, isBeam, ignoreLevel, level, steelFamily, oci));
 					}
 				}
 				Records.Add(record);
@@ -165,44 +165,44 @@ internal partial class FoundationBuilder
 	/// </summary>
 	private static void CollectFamilies(FileFormat.GGGSTAxStructure girder, EnumBuzai buzai, ref List<EnumFamily> families)
 	{
-		bool flag = buzai.IsBeam() || buzai == EnumBuzai.基礎大梁 || buzai == EnumBuzai.片持基礎大梁;
+		bool ignoreLevel = buzai.IsBeam() || buzai == EnumBuzai.基礎大梁 || buzai == EnumBuzai.片持基礎大梁;
 		for (int j = girder.Bkai; j <= girder.Tkai; j++)
 		{
 			// Uses the same level rule as BuildEntries: beam-like members always use level 1 and
 			// skip the floor check.
-			int num = (flag ? 1 : j);
-			if (!flag && !IsCellAllowed(num, true))
+			int level = (ignoreLevel ? 1 : j);
+			if (!ignoreLevel && !IsCellAllowed(level, true))
 			{
 				continue;
 			}
-			List<(EnumFamily, EnumFamily, EnumOCI)> list = BuildFamilyCandidates(girder, num, buzai);
+			List<(EnumFamily, EnumFamily, EnumOCI)> candidates = BuildFamilyCandidates(girder, level, buzai);
 			// Outside differential update, both families of every candidate are listed as they
 			// are, with no merging.
 			if (AppState.CurrentTransType != EnumTransType.梓_差分更新)
 			{
 				{
-					foreach (var item2 in list)
+					foreach (var candidate in candidates)
 					{
-						if (item2.Item1 != 0)
+						if (candidate.Item1 != 0)
 						{
-							families.Add(item2.Item1);
+							families.Add(candidate.Item1);
 						}
-						if (item2.Item2 != 0)
+						if (candidate.Item2 != 0)
 						{
-							families.Add(item2.Item2);
+							families.Add(candidate.Item2);
 						}
 					}
 					continue;
 				}
 			}
-			foreach (var (item, item3, _) in list)
+			foreach (var (rcFamily, steelFamily, _) in candidates)
 			{
 				// In differential update, an RC plus steel pair is only supported when the steel
 				// family is one of the listed H/BH beam types. In that case the pair is replaced
 				// by the haunched SRC family.
-				if (item != 0 && item3 != 0)
+				if (rcFamily != 0 && steelFamily != 0)
 				{
-					if (item3 == EnumFamily.S梁H || item3 == EnumFamily.S梁BH || item3 == EnumFamily.S梁3断面H || item3 == EnumFamily.S梁3断面BH || item3 == EnumFamily.S梁3断面Hドロップハンチ || item3 == EnumFamily.S梁3断面BHドロップハンチ || item3 == EnumFamily.S梁右跳出梁H || item3 == EnumFamily.S梁右跳出梁BH || item3 == EnumFamily.S梁左跳出梁H || item3 == EnumFamily.S梁左跳出梁BH)
+					if (steelFamily == EnumFamily.S梁H || steelFamily == EnumFamily.S梁BH || steelFamily == EnumFamily.S梁3断面H || steelFamily == EnumFamily.S梁3断面BH || steelFamily == EnumFamily.S梁3断面Hドロップハンチ || steelFamily == EnumFamily.S梁3断面BHドロップハンチ || steelFamily == EnumFamily.S梁右跳出梁H || steelFamily == EnumFamily.S梁右跳出梁BH || steelFamily == EnumFamily.S梁左跳出梁H || steelFamily == EnumFamily.S梁左跳出梁BH)
 					{
 						families.Add(EnumFamily.ハンチ付きSRC梁);
 						continue;
@@ -221,13 +221,13 @@ internal partial class FoundationBuilder
 				}
 				else
 				{
-					if (item != 0)
+					if (rcFamily != 0)
 					{
-						families.Add(item);
+						families.Add(rcFamily);
 					}
-					if (item3 != 0)
+					if (steelFamily != 0)
 					{
-						families.Add(item3);
+						families.Add(steelFamily);
 					}
 				}
 			}
@@ -293,7 +293,7 @@ internal partial class FoundationBuilder
 			AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadTextAt4976Length4(), girder.RBB, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		selectParamType = DiffCommon.EnumParamType.配筋情報;
-		int num = JobLoader.GetBeamCode(buzai);
+		int beamCode = JobLoader.GetBeamCode(buzai);
 		int kai = 0;
 		int variant = 0;
 		// The bar data is cloned so that the orientation exchange below never changes the girder's
@@ -327,8 +327,8 @@ internal partial class FoundationBuilder
 		// written.
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText119(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText121(), JobLoader.GetRebarSpec(level, num, kai, variant, lTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText119(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, lTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText121(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, lTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		AddPairedParameters(paramSet.Parameters, entry, symbol, lSTP.KEI, selectParamType, StringTable.LookupText374(), pKind, isAlwaysSet: false, StringTable.LookupText375());
 		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText376(), lSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
@@ -336,7 +336,7 @@ internal partial class FoundationBuilder
 		kai = 1;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText131(), JobLoader.GetRebarSpec(level, num, kai, variant, lSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText131(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, lSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		// Only the full-span families get center bars. Other families skip this block.
 		switch (family)
@@ -362,8 +362,8 @@ internal partial class FoundationBuilder
 			kai = 0;
 			if (!AppState.IsAzs)
 			{
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText123(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText125(), JobLoader.GetRebarSpec(level, num, kai, variant, cTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText123(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, cTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText125(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, cTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			}
 			AddPairedParameters(paramSet.Parameters, entry, symbol, cSTP.KEI, selectParamType, StringTable.LookupText132(), pKind, isAlwaysSet: false, StringTable.LookupText390());
 			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText391(), cSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
@@ -371,53 +371,53 @@ internal partial class FoundationBuilder
 			kai = 1;
 			if (!AppState.IsAzs)
 			{
-				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText133(), JobLoader.GetRebarSpec(level, num, kai, variant, cSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+				AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText133(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, cSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 			}
 			break;
 		}
 		// The full-span RC families take their right end from rTEK/rSTP. Every other family,
 		// including the haunched SRC family, takes it from the center data instead.
-		FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK rGGSTAxMAINTEK = family switch
+		FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK rightEndTek = family switch
 		{
 			EnumFamily.RC梁 => rTEK, 
 			EnumFamily.RC梁ドロップハンチ付 => rTEK, 
 			EnumFamily.RC梁ハンチ付 => rTEK, 
 			_ => cTEK, 
 		};
-		FileFormat.GGGSTAxStructure.RGGSTAxSTP rGGSTAxSTP = family switch
+		FileFormat.GGGSTAxStructure.RGGSTAxSTP rightEndStp = family switch
 		{
 			EnumFamily.RC梁 => rSTP, 
 			EnumFamily.RC梁ドロップハンチ付 => rSTP, 
 			EnumFamily.RC梁ハンチ付 => rSTP, 
 			_ => cSTP, 
 		};
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.FKEI, selectParamType, StringTable.LookupText126(), pKind, isAlwaysSet: false, "");
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxMAINTEK.HKEI, selectParamType, StringTable.LookupText128(), pKind, isAlwaysSet: false, "");
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText393(), rGGSTAxMAINTEK.u1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText394(), rGGSTAxMAINTEK.u1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText395(), rGGSTAxMAINTEK.u2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText8234Len24(), rGGSTAxMAINTEK.u2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText16122Len24(), rGGSTAxMAINTEK.u3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21518Len24(), rGGSTAxMAINTEK.u3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21418Len24(), rGGSTAxMAINTEK.d1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21178Len24(), rGGSTAxMAINTEK.d1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20988Len24(), rGGSTAxMAINTEK.d2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20940Len24(), rGGSTAxMAINTEK.d2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20712Len24(), rGGSTAxMAINTEK.d3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20522Len24(), rGGSTAxMAINTEK.d3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rightEndTek.FKEI, selectParamType, StringTable.LookupText126(), pKind, isAlwaysSet: false, "");
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rightEndTek.HKEI, selectParamType, StringTable.LookupText128(), pKind, isAlwaysSet: false, "");
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText393(), rightEndTek.u1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText394(), rightEndTek.u1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText395(), rightEndTek.u2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText8234Len24(), rightEndTek.u2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText16122Len24(), rightEndTek.u3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21518Len24(), rightEndTek.u3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21418Len24(), rightEndTek.d1futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText21178Len24(), rightEndTek.d1hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20988Len24(), rightEndTek.d2futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20940Len24(), rightEndTek.d2hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20712Len24(), rightEndTek.d3futo, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText20522Len24(), rightEndTek.d3hoso, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		kai = 0;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText127(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText129(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxMAINTEK.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText127(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, rightEndTek.FKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText129(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, rightEndTek.HKEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
-		AddPairedParameters(paramSet.Parameters, entry, symbol, rGGSTAxSTP.KEI, selectParamType, StringTable.ReadText20102Len16(), pKind, isAlwaysSet: false, StringTable.ReadText19982Len18());
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText19922Len18(), rGGSTAxSTP.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
-		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText2134Len20(), rGGSTAxSTP.PIT, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddPairedParameters(paramSet.Parameters, entry, symbol, rightEndStp.KEI, selectParamType, StringTable.ReadText20102Len16(), pKind, isAlwaysSet: false, StringTable.ReadText19982Len18());
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText19922Len18(), rightEndStp.NUM, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+		AddMappedEntry(paramSet.Parameters, entry, StringTable.ReadText2134Len20(), rightEndStp.PIT, selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		kai = 1;
 		if (!AppState.IsAzs)
 		{
-			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText135(), JobLoader.GetRebarSpec(level, num, kai, variant, rGGSTAxSTP.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
+			AddMappedEntry(paramSet.Parameters, entry, StringTable.LookupText135(), JobLoader.GetRebarSpec(level, beamCode, kai, variant, rightEndStp.KEI), selectParamType, pKind, isAlwaysSet: false, IsDelr: true);
 		}
 		AddPairedParameters(paramSet.Parameters, entry, symbol, girder.HARK, selectParamType, StringTable.ReadText19644Len6(), pKind, isAlwaysSet: false, "");
 		// This entry receives twice HARD. For example, HARD 100 writes 200 here, while the next
