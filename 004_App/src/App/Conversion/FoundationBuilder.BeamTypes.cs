@@ -141,7 +141,7 @@ namespace App.Conversion
                                                         // which selects the plain family with no cantilever.
                                                         // A positive value picks the right-cantilever
                                                         // family, and a negative one picks the left.
-                                                        double deLength = (double)((gghai != null) ? gghai.DeLengS : 0.0);
+                                                        double deLength = gghai != null ? gghai.DeLengS : 0.0;
                                                         if (staItem.CShape.KEI == StringTable.Б() || staItem.CShape.KEI == StringTable.ReadTextAt5224Length4() || staItem.CShape.KEI == StringTable.ReadTextAt5190Length4())
                                                         {
                                                             if (deLength > 0.0)
@@ -232,7 +232,7 @@ namespace App.Conversion
                                                         {
                                                             typeMatched = true;
                                                         }
-                                                        double deLength = (double)((gghai != null) ? gghai.DeLengS : 0.0);
+                                                        double deLength = gghai != null ? gghai.DeLengS : 0.0;
                                                         // Checked before the all-three BH test, so one
                                                         // channel-shaped end outranks everything else on the
                                                         // three-section path.
@@ -586,12 +586,10 @@ namespace App.Conversion
                                 }
                                 break;
                         }
-                        EnumFamily enumFamily2 = bhFamily;
-                        EnumFamily enumFamily3 = enumFamily2;
                         // The three radius parameters are forced to 0 only when the placed type
                         // really belongs to this BH family's mapped family. This overrides the
                         // GetRR values written above.
-                        if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(enumFamily3, enumFamily3.GetMappintBuzai(isBeam))].FamilyName == familySymbol.FamilyName)
+                        if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(bhFamily, bhFamily.GetMappintBuzai(isBeam))].FamilyName == familySymbol.FamilyName)
                         {
                             SetMappedParameters(familySymbol, mapping, StringTable.Е(), 0, true, false, false);
                             SetMappedParameters(familySymbol, mapping, StringTable.LookupText340(), 0, true, false, false);

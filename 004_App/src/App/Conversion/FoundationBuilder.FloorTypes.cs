@@ -17,7 +17,7 @@ namespace App.Conversion
         private static bool ImportFloors(FrmProgressBar g)
         {
             var material = MappingTable.MappingsByFamily[(EnumFamily.床, EnumMappingBuzai.床)];
-            var slabSections = ((IEnumerable<SSSSTAxStructure>)JobData.SSSSTA).Remove0().ToList();
+            var slabSections = JobData.SSSSTA.Remove0().ToList();
             int structCount = slabSections.Count;
             g.progressBar.Maximum = structCount;
             foreach ((var 床断面, int iIdx) in slabSections.Select((value, i) => (value, i)))
@@ -25,7 +25,7 @@ namespace App.Conversion
                 g.AdvanceProgress(iIdx + 1, BuildProgressText(ExtEnumText.ToText(EnumBuzai.床, false) + StringTable.LookupText332(), 床断面.Fugo, iIdx + 1, structCount), "", "");
                 // A slab configuration belongs to this section when its mark equals the
                 // section's Fugo exactly, so marks must match without trimming here.
-                var 床configs = ((IEnumerable<SLBTHAIxStructure>)JobData.SLABhai).Remove0().Where(床config => 床断面.Fugo == 床config.Fugo).ToList();
+                var 床configs = JobData.SLABhai.Remove0().Where(床config => 床断面.Fugo == 床config.Fugo).ToList();
                 List<int> Idangrans = new List<int>();
                 foreach (var 床config in 床configs)
                 {

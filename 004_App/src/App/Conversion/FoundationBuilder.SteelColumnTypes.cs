@@ -184,17 +184,16 @@ internal partial class FoundationBuilder
             }
             if(familyKind == EnumFamily.BH型X_2 || familyKind == EnumFamily.BH型Y_2 || familyKind == EnumFamily.B型X_2 || familyKind == EnumFamily.B型X_CFT || familyKind == EnumFamily.B型Y_2 || familyKind == EnumFamily.B型Y_CFT)
             {
-                // These integers are cast to EnumFamily to name a related family. The mapping for
-                // that family is then compared by family name with the type being edited, and all
+                // Each of these families names its rounded counterpart. The mapping for that
+                // family is then compared by family name with the type being edited, and all
                 // radius parameters are written only when the two match.
-                int idx =
-                    familyKind == EnumFamily.BH型X_2 ? 5 :
-                    familyKind == EnumFamily.B型X_2 ? 12 :
-                    familyKind == EnumFamily.BH型Y_2 ? 3 :
-                    familyKind == EnumFamily.B型X_CFT ? 11 :
-                    familyKind == EnumFamily.B型Y_2 ? 8 :
-                    familyKind == EnumFamily.B型Y_CFT ? 7 : 0;
-                var roundedFamily = (EnumFamily)idx;
+                var roundedFamily =
+                    familyKind == EnumFamily.BH型X_2 ? EnumFamily.HR型X_2 :
+                    familyKind == EnumFamily.B型X_2 ? EnumFamily.BR型X_2 :
+                    familyKind == EnumFamily.BH型Y_2 ? EnumFamily.HR型Y_2 :
+                    familyKind == EnumFamily.B型X_CFT ? EnumFamily.BR型X_CFT :
+                    familyKind == EnumFamily.B型Y_2 ? EnumFamily.BR型Y_2 :
+                    familyKind == EnumFamily.B型Y_CFT ? EnumFamily.BR型Y_CFT : EnumFamily.no;
                 if (MappingTable.MappingsByFamily[(roundedFamily, EnumMappingBuzai.S柱)].FamilyName == symbol.FamilyName)
                 {
                     SetMappedParameters(symbol, mapping, StringTable.RadiusBottomXName(), item.BXShape.RR, true, false, false);
@@ -278,7 +277,7 @@ internal partial class FoundationBuilder
             {
                 
                 var materialName = Ltx != "" ? Ltx : Lty != "" ? Lty : cs2tx != "" ? cs2tx  : cs2ty;
-                RevitModelHelper.SetParameterValue(symbol.get_Parameter((BuiltInParameter)(-1005500)), materialName, true, false, true);
+                RevitModelHelper.SetParameterValue(symbol.get_Parameter(StructuralMaterialParam), materialName, true, false, true);
             }
 
             if (isFoundation)

@@ -75,7 +75,7 @@ namespace App.Conversion
 
             // その他
             data = DiffCommon.EnumParamType.部材その他;
-            props.Add(new ParamEntry(StringTable.Λ(), RevitModelHelper.GetParameterText(family, (BuiltInParameter)(-1005500)), data, EnumKind.no, false, true, false));
+            props.Add(new ParamEntry(StringTable.Λ(), RevitModelHelper.GetParameterText(family, StructuralMaterialParam), data, EnumKind.no, false, true, false));
             props.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(family, StringTable.Θ()), data, EnumKind.no, true, false, false));
 
             return props;
@@ -241,7 +241,7 @@ namespace App.Conversion
             }
             if (updated)
             {
-                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter((BuiltInParameter)(-1005500)), mntul.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
+                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter(StructuralMaterialParam), mntul.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
             }
             #endregion
         }
@@ -362,7 +362,7 @@ namespace App.Conversion
             var analyticalWall = AnalyticalPanel.Create(RevitModelHelper.Document, curveLoopDisp);
             if (analyticalWall != null)
             {
-                var ap = analyticalWall.get_Parameter((BuiltInParameter)(-1013453));
+                var ap = analyticalWall.get_Parameter(AnalyticalFlagParam);
                 if (ap != null)
                 {
                     // The panel parameter is set only when the panel exists and exposes it.
