@@ -20,13 +20,13 @@ namespace App.Conversion
         {
             // Each brace record left after Remove0 is paired with its position in that filtered
             // list. The position is not the index in the raw job data.
-            var s = GarroLor.JobData.BRACSTA.Remove0().ToList().
+            var braces = GarroLor.JobData.BRACSTA.Remove0().ToList().
                 Select((x, i) =>
                 {
                     return new { data = x, index = i };
                 });
 
-            foreach (var item in s)
+            foreach (var item in braces)
             {
                 //ブレース情報
                 GarroLor.FileFormat.BRACSTAxStructure brace = item.data;
@@ -37,11 +37,11 @@ namespace App.Conversion
 
                 string fugo = brace.Fugo.Trim();
 
-                DalraVik.EnumFamily fami = brace.GetFamilyBrace();
+                DalraVik.EnumFamily family = brace.GetFamilyBrace();
                 // The dictionary indexer throws KeyNotFoundException when no mapping exists for
                 // this family as a brace. That aborts the whole collection, including braces not
                 // yet processed.
-                MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(fami, DalraVik.EnumMappingBuzai.ブレース)];
+                MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, DalraVik.EnumMappingBuzai.ブレース)];
                 RevitModelHelper.FindFamilyByName(mapping.FamilyName);
                 //左右
                 for (int i = 0; i < 2; i++)
@@ -56,7 +56,7 @@ namespace App.Conversion
 
                     // The label is built from the trimmed mark with fixed arguments, so every side
                     // of the same brace starts from the same label.
-                    string fugo_ = BuildLabel(fugo, -1, true
+                    string label = BuildLabel(fugo, -1, true
                         , DalraVik.EnumOCI.no
                         );
 
@@ -64,38 +64,38 @@ namespace App.Conversion
                     {
                         // The reverse suffix is appended only after the shared label is built, so
                         // the reverse side differs from the forward side only by this suffix.
-                        fugo_ += StringTable.LookupReverseSuffix();
+                        label += StringTable.LookupReverseSuffix();
                     }
 
                     // The record keeps the trimmed mark next to the display label, and one record
                     // is created per processed side.
-                    RebarRecord excelRecord = new RebarRecord(fugo, fugo_, DalraVik.EnumBuzai.ブレース, -1);
+                    RebarRecord record = new RebarRecord(fugo, label, DalraVik.EnumBuzai.ブレース, -1);
 
-                    var lst_gui = new RebarRecord.ParameterSet(fami);
+                    var paramSet = new RebarRecord.ParameterSet(family);
 
 
                     // The same parameter type is shared by every entry that follows. It is set to
                     // 断面寸法 before the dimensions and is also used for the steel grade.
-                    DiffCommon.EnumParamType type1;
+                    DiffCommon.EnumParamType paramType;
 
                     // 記号
-                    type1 = DiffCommon.EnumParamType.no;
+                    paramType = DiffCommon.EnumParamType.no;
                     // The mark is stored under the symbol key with parameter type no. This keeps
                     // it apart from the dimension entries.
-                    AddMappedEntry(lst_gui.Parameters, mapping,
+                    AddMappedEntry(paramSet.Parameters, mapping,
                         StringTable.LookupSymbolKey(), fugo,
-                        type1
+                        paramType
                         , EnumKind.no
                         , false, true, false
                         );
 
                     // 断面
-                    type1 = DiffCommon.EnumParamType.断面寸法;
+                    paramType = DiffCommon.EnumParamType.断面寸法;
                     // The section name comes straight from KEI. It is written for every family,
                     // before any shape-specific dimensions.
-                    AddMappedEntry(lst_gui.Parameters, mapping,
+                    AddMappedEntry(paramSet.Parameters, mapping,
                         StringTable.LookupText336(), brace.Shape.KEI
-                        , type1
+                        , paramType
                         , EnumKind.no
                         , false, true, false
                         );
@@ -105,152 +105,152 @@ namespace App.Conversion
                     // order, and only the rolled and channel shapes also get derived outer sizes.
                     // A family that matches none of these branches still gets a record with just
                     // the mark, the section name and, when enabled, the steel grade.
-                    if (fami == EnumFamily.ﾌﾞﾚｰｽRollL
-                        || fami == EnumFamily.ﾌﾞﾚｰｽRoll2L)
+                    if (family == EnumFamily.ﾌﾞﾚｰｽRollL
+                        || family == EnumFamily.ﾌﾞﾚｰｽRoll2L)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
 
                         //外寸を求めて入力
-                        double w, d;
+                        double width, depth;
                         // The outer width and depth are derived from P1 to P3 and not read from
                         // the record. The width goes to the 17246 key and the depth to the 17426
                         // key.
                         JobLoader.FindRolledSteel(
                             brace.Shape.P1, brace.Shape.P2, brace.Shape.P3,
-                            out w, out d
+                            out width, out depth
                             );
 
-                        AddMappedEntry(lst_gui.Parameters, mapping,
-                            StringTable.ReadTextAt17246Length4(), w
-                            , type1
+                        AddMappedEntry(paramSet.Parameters, mapping,
+                            StringTable.ReadTextAt17246Length4(), width
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
-                            StringTable.ReadTextAt17426Length4(), d
-                            , type1
+                        AddMappedEntry(paramSet.Parameters, mapping,
+                            StringTable.ReadTextAt17426Length4(), depth
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽM
-                        || fami == EnumFamily.ﾌﾞﾚｰｽ2M)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽM
+                        || family == EnumFamily.ﾌﾞﾚｰｽ2M)
                     {
 
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17246Length4(), brace.Shape.P4
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
 
                         //外寸を求めて入力
-                        double w, d;
+                        double width, depth;
                         // For the channel families the derived width goes to the 17426 key and the
                         // depth to the 17398 key. These are different keys from the rolled branch,
                         // because P4 already fills 17246 here.
                         JobLoader.FindChannelSteel(
                             brace.Shape.P1, brace.Shape.P2, brace.Shape.P3, brace.Shape.P4,
-                            out w, out d
+                            out width, out depth
                             );
 
-                        AddMappedEntry(lst_gui.Parameters, mapping,
-                            StringTable.ReadTextAt17426Length4(), w
-                            , type1
+                        AddMappedEntry(paramSet.Parameters, mapping,
+                            StringTable.ReadTextAt17426Length4(), width
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
-                            StringTable.ReadTextAt17398Length4(), d
-                            , type1
+                        AddMappedEntry(paramSet.Parameters, mapping,
+                            StringTable.ReadTextAt17398Length4(), depth
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽB)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽB)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽBH)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽBH)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17246Length4(), brace.Shape.P4
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
@@ -258,30 +258,30 @@ namespace App.Conversion
 
 
                     // ﾘｯﾌﾟ形鋼の場合以下を細分化させる
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽLipC
-                        || fami == EnumFamily.ﾌﾞﾚｰｽLip2C)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽLipC
+                        || family == EnumFamily.ﾌﾞﾚｰｽLip2C)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17246Length4(), brace.Shape.P4
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
@@ -289,103 +289,103 @@ namespace App.Conversion
 
 
                     // H型鋼の場合以下を細分化させる
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽH)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽH)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17246Length4(), brace.Shape.P4
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                         // A zero P5 is replaced by 0.5 before it is written, so P5 = 0 becomes 0.5
                         // while P5 = 12 stays 12. The parameter therefore never receives zero from
                         // this branch.
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17426Length4(), brace.Shape.P5 == 0 ? 0.5 : brace.Shape.P5
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽP)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽP)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽR)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽR)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                     }
 
 
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽRollT)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽRollT)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt20264Length4(), brace.Shape.P3
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17246Length4(), brace.Shape.P4
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
                         // The same rule applies as for the H branch: a zero P5 is written as 0.5,
                         // and any other value passes through unchanged.
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17426Length4(), brace.Shape.P5 == 0 ? 0.5 : brace.Shape.P5
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
@@ -393,17 +393,17 @@ namespace App.Conversion
 
 
                     // FB型鋼の場合以下を細分化させる
-                    else if (fami == EnumFamily.ﾌﾞﾚｰｽFB)
+                    else if (family == EnumFamily.ﾌﾞﾚｰｽFB)
                     {
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17528Length4(), brace.Shape.P1
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
-                        AddMappedEntry(lst_gui.Parameters, mapping,
+                        AddMappedEntry(paramSet.Parameters, mapping,
                             StringTable.ReadTextAt17500Length4(), brace.Shape.P2
-                            , type1
+                            , paramType
                             , EnumKind.no
                             , false, true, false
                             );
@@ -412,19 +412,19 @@ namespace App.Conversion
                     // When B and BH map to the same family name, both shapes write into the same
                     // parameters. BH then sets the 17426 key to 0, so that the shared family gets
                     // an explicit value for it.
-                    if (fami == EnumFamily.ﾌﾞﾚｰｽBH)
+                    if (family == EnumFamily.ﾌﾞﾚｰｽBH)
                     {
                         //もし、ブレース(B)とブレース(BH)のマッピング先ファミリが同じなら
-                        EnumFamily fami_ = EnumFamily.ﾌﾞﾚｰｽB;
+                        EnumFamily plainFamily = EnumFamily.ﾌﾞﾚｰｽB;
                         // This lookup runs only for BH braces. Because it uses the dictionary
                         // indexer, it throws if the B brace family has no mapping entry, even
                         // though the BH mapping exists.
-                        if (MappingTable.MappingsByFamily[(fami_, DalraVik.EnumMappingBuzai.ブレース)].FamilyName == mapping.FamilyName)
+                        if (MappingTable.MappingsByFamily[(plainFamily, DalraVik.EnumMappingBuzai.ブレース)].FamilyName == mapping.FamilyName)
                         {
                             //それぞれが登録される場所が同じだから「0」に登録する
-                            AddMappedEntry(lst_gui.Parameters, mapping,
+                            AddMappedEntry(paramSet.Parameters, mapping,
                                 StringTable.ReadTextAt17426Length4(), 0
-                                , type1
+                                , paramType
                                 , EnumKind.no
                                 , false, true, false
                                 );
@@ -436,9 +436,9 @@ namespace App.Conversion
                     // flag is true, unlike the other entries.
                     if (AppState.IsAzs)
                     {
-                        AddEntry(lst_gui.Parameters,
+                        AddEntry(paramSet.Parameters,
                             StringTable.ReadTextAt17362Length24(), GarroLor.JobData.GetMateSteel(brace.Shape.MM),
-                            type1
+                            paramType
                             , EnumKind.no
                             , false, true, true
                             );
@@ -446,8 +446,8 @@ namespace App.Conversion
 
                     // The parameter set is attached only after every entry has been added, so a
                     // record in Records is never left partially filled.
-                    excelRecord.Families.Add(lst_gui);
-                    Records.Add(excelRecord);
+                    record.Families.Add(paramSet);
+                    Records.Add(record);
 
                 }
             }
@@ -460,29 +460,29 @@ namespace App.Conversion
         /// <summary>
         /// 壁情報一覧を元に壁を作成
         /// </summary>
-        /// <param name="gao"></param>
-        /// <param name="kaiInfoList"></param>
-		private static bool ConvertStructureList(DalraVik.FrmProgressBar gao, List<GarroLor.FileFormat.WWWSTAxStructure> kaiInfoList, EnumBuzai enumBuzai)
+        /// <param name="progress"></param>
+        /// <param name="walls"></param>
+		private static bool ConvertStructureList(DalraVik.FrmProgressBar progress, List<GarroLor.FileFormat.WWWSTAxStructure> walls, EnumBuzai enumBuzai)
         {
 
             // The progress maximum equals the wall count. An empty list creates no walls and
             // leaves the maximum at 0.
-            int cnt = kaiInfoList.Count;
-            gao.progressBar.Maximum = cnt;
+            int count = walls.Count;
+            progress.progressBar.Maximum = count;
 
-            foreach (var item in kaiInfoList.Select((x, i) => { return new { data = x, index = i }; }))
+            foreach (var item in walls.Select((x, i) => { return new { data = x, index = i }; }))
             {
-                GarroLor.FileFormat.WWWSTAxStructure kai = item.data;
+                GarroLor.FileFormat.WWWSTAxStructure wall = item.data;
                 int index = item.index;
 
                 // The progress position is 1-based, so the last wall sets the bar to exactly
                 // Maximum. The text shows the member kind, the wall's mark and "n of count".
-                gao.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(enumBuzai, true) + StringTable.LookupText332()
-                    , kai.Fugo, index + 1, cnt), "", "");
+                progress.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(enumBuzai, true) + StringTable.LookupText332()
+                    , wall.Fugo, index + 1, count), "", "");
 
                 // The wall is created after the progress update, so the displayed mark always
                 // names the wall currently being built.
-                CreateWall(kai, enumBuzai);
+                CreateWall(wall, enumBuzai);
 
             }
 

@@ -182,7 +182,7 @@ namespace App.Conversion
 				// For ordinary columns, a floor gets a type only when IsCellAllowed accepts it.
 				if (isFoundation || IsCellAllowed(i, false))
 				{
-					string text = column.Fugo;
+					string fugo = column.Fugo;
 					string name = BuildLabel(column.Fugo, i, isFoundation, EnumOCI.no);
 					FamilySymbol familySymbol = RevitModelHelper.FindFamilySymbolByName(family, name);
 					// An existing type with the same label is reused and overwritten. A second run
@@ -191,7 +191,7 @@ namespace App.Conversion
 					{
 						familySymbol = RevitModelHelper.DuplicateFirstFamilySymbol(family, name);
 					}
-					SetMappedParameters(familySymbol, mapping, StringTable.Έ(), text, true, false, false);
+					SetMappedParameters(familySymbol, mapping, StringTable.Έ(), fugo, true, false, false);
 					// Floor names are taken from Zname indexed by floor number. A foundation
 					// column gets an empty name, so the array is not read for it.
 					SetMappedParameters(familySymbol, mapping, StringTable.LookupText285(), isFoundation ? "" : GarroLor.JobData.JikuName.Zname[i], true, false, false);

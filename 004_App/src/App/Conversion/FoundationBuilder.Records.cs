@@ -65,7 +65,7 @@ namespace App.Conversion
                 }
                 if (AppState.Settings.IncludeSlab)
                 {
-                    BuildRebarRecords();
+                    CollectSlabRecords();
                 }
                 if (AppState.Settings.IncludeFootingBase)
                 {
@@ -223,7 +223,7 @@ namespace App.Conversion
                     }
                     if (structure.ST == 2 || structure.ST == 3)
                     {
-                        bool isSteel = true; ret.Add(structure.GetFamily(isSteel));
+                        bool isTop = true; ret.Add(structure.GetFamily(isTop));
                     }
                 }
                 if (isFoundation) break;
