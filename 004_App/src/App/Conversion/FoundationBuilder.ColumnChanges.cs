@@ -556,7 +556,7 @@ namespace App.Conversion
         /// <summary>
         /// グローバル配置基準の大梁と小梁の取込みを行う
         /// </summary>
-        private static bool ExportBeamStructures(DalraVik.FrmProgressBar g)
+        private static bool PlaceBeamsWithProgress(DalraVik.FrmProgressBar g)
         {
             // 取込む場合
             if (AppState.Settings.IncludeGirder == true)

@@ -51,7 +51,7 @@ namespace App.Conversion
         /// <returns></returns>
         #region WFバージョンVer.15
 
-        private static bool CollectRebarElements(FrmProgressBar progress, out Dictionary<string, Element> createdElements)
+        private static bool PlaceColumnsWithProgress(FrmProgressBar progress, out Dictionary<string, Element> createdElements)
         {
             // The dictionary is always returned and is filled only by foundation RC columns. The
             // method always returns true; individual failures appear only as log entries.
@@ -64,9 +64,9 @@ namespace App.Conversion
                 // Each member group resets the progress bar maximum, so progress restarts for each
                 // group rather than running across all of them.
                 progress.progressBar.Maximum = total;
-                foreach (var (x, T) in members.Select((x, t) => (x, t)))
+                foreach (var (x, index) in members.Select((x, t) => (x, t)))
                 {
-                    progress.AdvanceProgress(T + 1, FormatCountText(EnumBuzai.柱.ToText(false) + StringTable.LookupText283(), T + 1, total), "", "");
+                    progress.AdvanceProgress(index + 1, FormatCountText(EnumBuzai.柱.ToText(false) + StringTable.LookupText283(), index + 1, total), "", "");
                     // Members are filtered only by the start end's grid cell; the end cell is not
                     // checked.
                     if (IsCellTupleAllowed(x.Ends[0].GridIndex, false))
@@ -96,9 +96,9 @@ namespace App.Conversion
                 List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.MemberType == EnumBuzai.間柱).ToList();
                 int total = members.Count;
                 progress.progressBar.Maximum = total;
-                foreach (var (x, T) in members.Select((x, t) => (x, t)))
+                foreach (var (x, index) in members.Select((x, t) => (x, t)))
                 {
-                    progress.AdvanceProgress(T + 1, FormatCountText(EnumBuzai.間柱.ToText(false) + StringTable.LookupText283(), T + 1, total), "", "");
+                    progress.AdvanceProgress(index + 1, FormatCountText(EnumBuzai.間柱.ToText(false) + StringTable.LookupText283(), index + 1, total), "", "");
                     if (IsCellTupleAllowed(x.Ends[0].GridIndex, false))
                     {
                         //準備
@@ -131,9 +131,9 @@ namespace App.Conversion
                 List<FrameBuilder.FrameMember> members = FrameBuilder.Members.Where(x => x.MemberType == EnumBuzai.基礎柱).ToList();
                 int total = members.Count;
                 progress.progressBar.Maximum = total;
-                foreach (var (x, T) in members.Select((x, t) => (x, t)))
+                foreach (var (x, index) in members.Select((x, t) => (x, t)))
                 {
-                    progress.AdvanceProgress(T + 1, FormatCountText(EnumBuzai.基礎柱.ToText(false) + StringTable.LookupText283(), T + 1, total), "", "");
+                    progress.AdvanceProgress(index + 1, FormatCountText(EnumBuzai.基礎柱.ToText(false) + StringTable.LookupText283(), index + 1, total), "", "");
                     if (IsCellTupleAllowed(x.Ends[0].GridIndex, false))
                     {
                         //準備

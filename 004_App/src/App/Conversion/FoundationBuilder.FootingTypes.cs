@@ -11,7 +11,7 @@ namespace App.Conversion
 {
     internal partial class FoundationBuilder
     {
-        private static List<ParamEntry> BuildFootingParams(Element element, MappingTable.MappingEntry mapping)
+        private static List<ParamEntry> CollectFloorParams(Element element, MappingTable.MappingEntry mapping)
         {
             List<ParamEntry> list = new(0);
             var noType = EnumParamType.no;
@@ -107,16 +107,16 @@ namespace App.Conversion
 
             // Size and reinforcement entries are kept apart by their parameter type, size for the
             // layer width and reinforcement for the material name.
-            var ss = EnumParamType.断面寸法;
+            var widthType = EnumParamType.断面寸法;
 
             // The cast to FloorType throws if the element is of any other type, so this builder
             // only works on floor types. The width of layer 0 is reported in millimetres.
-            AddEntry(list, StringTable.Κ(), ((FloorType)element).GetCompoundStructure().GetLayerWidth(0).Tomm(), ss, EnumKind.no, false, true, false);
-            var ds = EnumParamType.配筋情報;
+            AddEntry(list, StringTable.Κ(), ((FloorType)element).GetCompoundStructure().GetLayerWidth(0).Tomm(), widthType, EnumKind.no, false, true, false);
+            var rebarType = EnumParamType.配筋情報;
             // A layer 0 with no material (an invalid id) gives an empty material name.
             var materialId = ((FloorType)element).GetCompoundStructure().GetMaterialId(0);
             var materialName = RevitModelHelper.Document.GetElement(materialId)?.Name ?? "";
-            AddEntry(list, StringTable.Fragment19228Len16(), materialName, ds, EnumKind.no, false, true, false);
+            AddEntry(list, StringTable.Fragment19228Len16(), materialName, rebarType, EnumKind.no, false, true, false);
 
             return list;
         }

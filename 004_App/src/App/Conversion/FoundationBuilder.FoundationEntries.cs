@@ -202,26 +202,26 @@ namespace App.Conversion
                     // Find can return null, and Solids[1] assumes at least two solids. The point
                     // indices below assume the point order of each family's outline, so every
                     // index refers to that order.
-                    var on_list = JobData.PolygonArray.Remove0().ToList().Find(polygonFilter.MatchesLineAndGuid).Solids[1].Points.Select(DelegateCache.Instance.ConvertPolygonPointToXyzAlternateTwo).ToList();
+                    var outline = JobData.PolygonArray.Remove0().ToList().Find(polygonFilter.MatchesLineAndGuid).Solids[1].Points.Select(DelegateCache.Instance.ConvertPolygonPointToXyzAlternateTwo).ToList();
 
                     if (family == EnumFamily.基礎３１)
                     {
                         // For 基礎３１, the axis runs between the midpoint of points 1 and 6 and the
                         // midpoint of points 3 and 4. The first dimension is the distance between
                         // the projections of points 2 and 3 onto that axis.
-                        var XYZ_a = (on_list[1] + on_list[6]) / 2; var XYZ_b = (on_list[3] + on_list[4]) / 2;
-                        GeometryUtils.ProjectPointOnLine(on_list[2], XYZ_a, XYZ_b, out _, out var XYZ_c, out _);
-                        GeometryUtils.ProjectPointOnLine(on_list[3], XYZ_a, XYZ_b, out _, out var XYZ_d, out _);
+                        var XYZ_a = (outline[1] + outline[6]) / 2; var XYZ_b = (outline[3] + outline[4]) / 2;
+                        GeometryUtils.ProjectPointOnLine(outline[2], XYZ_a, XYZ_b, out _, out var XYZ_c, out _);
+                        GeometryUtils.ProjectPointOnLine(outline[3], XYZ_a, XYZ_b, out _, out var XYZ_d, out _);
                         // Shape dimensions pass EnumKind.no instead of kind, unlike the fixed
                         // section values.
                         AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_c - XYZ_d).GetLength(), paramType, EnumKind.no);
-                        GeometryUtils.ProjectPointOnLine(on_list[2], on_list[3], on_list[4], out _, out var XYZ_e, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_e - on_list[3]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[2], outline[3], outline[4], out _, out var XYZ_e, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_e - outline[3]).GetLength(), paramType, EnumKind.no);
                         // This repeats the projection of point 2 onto line 3–4, so XYZ_f equals
                         // XYZ_e. The third dimension is then the distance along that line from
                         // point 2's projection to point 1's.
-                        GeometryUtils.ProjectPointOnLine(on_list[2], on_list[3], on_list[4], out _, out var XYZ_f, out _);
-                        GeometryUtils.ProjectPointOnLine(on_list[1], on_list[3], on_list[4], out _, out var XYZ_g, out _);
+                        GeometryUtils.ProjectPointOnLine(outline[2], outline[3], outline[4], out _, out var XYZ_f, out _);
+                        GeometryUtils.ProjectPointOnLine(outline[1], outline[3], outline[4], out _, out var XYZ_g, out _);
                         AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText312(), (XYZ_f - XYZ_g).GetLength(), paramType, EnumKind.no);
                     }
                     else if (family == EnumFamily.基礎３２)
@@ -230,35 +230,35 @@ namespace App.Conversion
                         // two lengths are the distances from that foot to point 3 and back to
                         // point 4. For example, point 3 at (0,0), point 2 at (10,0) and point 4 at
                         // (3,4) give 3 and 4.
-                        GeometryUtils.ProjectPointOnLine(on_list[4], on_list[2], on_list[3], out _, out var XYZ_a, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - on_list[3]).GetLength(), paramType, EnumKind.no);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - on_list[4]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[4], outline[2], outline[3], out _, out var XYZ_a, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - outline[3]).GetLength(), paramType, EnumKind.no);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - outline[4]).GetLength(), paramType, EnumKind.no);
                     }
                     else if (family == EnumFamily.基礎３３)
                     {
-                        GeometryUtils.ProjectPointOnLine(on_list[2], on_list[1], on_list[6], out var _, out var XYZ_a, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - on_list[1]).GetLength(), paramType, EnumKind.no);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - on_list[2]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[2], outline[1], outline[6], out var _, out var XYZ_a, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - outline[1]).GetLength(), paramType, EnumKind.no);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - outline[2]).GetLength(), paramType, EnumKind.no);
                     }
                     else if (family == EnumFamily.基礎４１Ｘ)
                     {
-                        GeometryUtils.ProjectPointOnLine(on_list[2], on_list[3], on_list[4], out _, out var XYZ_a, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - on_list[3]).GetLength(), paramType, EnumKind.no);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - on_list[2]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[2], outline[3], outline[4], out _, out var XYZ_a, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - outline[3]).GetLength(), paramType, EnumKind.no);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - outline[2]).GetLength(), paramType, EnumKind.no);
                     }
                     else if (family == EnumFamily.基礎４１Ｙ)
                     {
-                        GeometryUtils.ProjectPointOnLine(on_list[4], on_list[2], on_list[3], out _, out var XYZ_a, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - on_list[3]).GetLength(), paramType, EnumKind.no);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - on_list[4]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[4], outline[2], outline[3], out _, out var XYZ_a, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - outline[3]).GetLength(), paramType, EnumKind.no);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText311(), (XYZ_a - outline[4]).GetLength(), paramType, EnumKind.no);
                     }
                     else if (family == EnumFamily.六角基礎Ｘ
                         || family == EnumFamily.六角基礎Ｙ)
                     {
                         // Both hexagon orientations use one dimension: the distance from point 2
                         // to the projection of point 1 onto line 2–3.
-                        GeometryUtils.ProjectPointOnLine(on_list[1], on_list[2], on_list[3], out _, out var XYZ_a, out _);
-                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - on_list[2]).GetLength(), paramType, EnumKind.no);
+                        GeometryUtils.ProjectPointOnLine(outline[1], outline[2], outline[3], out _, out var XYZ_a, out _);
+                        AddMappedEntry(parameterSet.Parameters, mapping, StringTable.LookupText310(), (XYZ_a - outline[2]).GetLength(), paramType, EnumKind.no);
                     }
                 }
             }

@@ -164,7 +164,7 @@ namespace App.Conversion
 
                 case EnumMappingBuzai.ブレース: return CollectBraceParams(element, Info);
                 case EnumMappingBuzai.壁: return CollectWallParams(element, Info);
-                case EnumMappingBuzai.床: return BuildFootingParams(element, Info);
+                case EnumMappingBuzai.床: return CollectFloorParams(element, Info);
 
                 case EnumMappingBuzai.基礎杭:
                     // A foundation-pile mapping whose family name differs from the standard pile

@@ -246,21 +246,21 @@ namespace App.Conversion
         }
 
         //床を作成
-        private static bool RunWithProgress(FrmProgressBar proc)
+        private static bool PlaceFloorsWithProgress(FrmProgressBar progress)
         {
             // Slabs are created only when the setting is on. The progress bar advances before each
             // slab, and an exception from one slab is swallowed so the rest are still tried.
             if (AppState.Settings.IncludeSlab)
             {
-                var ssss = FrameBuilder.Members.Where(p => p.IsSlab).ToList();
-                var TOTAL = ssss.Count;
-                proc.progressBar.Maximum = TOTAL;
-                foreach (var (oneSss, index) in ssss.Select((value, i) => (value, i)))
+                var slabs = FrameBuilder.Members.Where(p => p.IsSlab).ToList();
+                var count = slabs.Count;
+                progress.progressBar.Maximum = count;
+                foreach (var (slab, index) in slabs.Select((value, i) => (value, i)))
                 {
-                    proc.AdvanceProgress(index + 1, FormatCountText(StringTable.LookupText270(), index + 1, TOTAL), "", "");
+                    progress.AdvanceProgress(index + 1, FormatCountText(StringTable.LookupText270(), index + 1, count), "", "");
                     try
                     {
-                        CreateFloor(oneSss);
+                        CreateFloor(slab);
                     }
                     catch (Exception)
                     {

@@ -306,14 +306,14 @@ namespace App.Conversion
                     }
 
                     // The steps are chained with && so that a step that returns false skips all
-                    // later ones; hp from the rebar collection step is needed by the pile group
+                    // later ones; basePlates from the column step is needed by the pile group
                     // step.
-                    if (CollectRebarElements(frm, out var hp) 
-                        && ExportBeamStructures(frm) 
+                    if (PlaceColumnsWithProgress(frm, out var basePlates) 
+                        && PlaceBeamsWithProgress(frm) 
                         && PlaceBracesWithProgress(frm) 
                         && BuildAllWalls(frm) 
-                        && RunWithProgress(frm) 
-                        && CreatePileGroupsWithProgress(frm, hp))
+                        && PlaceFloorsWithProgress(frm) 
+                        && CreatePileGroupsWithProgress(frm, basePlates))
                     {
                         // The progress form is hidden on success before the log dialog appears.
                         frm.Visible = false;
@@ -336,17 +336,17 @@ namespace App.Conversion
             return flag;
         }
 
-        private static string BuildProgressText(string s, string v, int i, int j) => s + StringTable.ReadText19630Len10() + v + StringTable.ReadText19574Len6() + i + StringTable.ReadText19546Len6() + j + StringTable.LookupTextSuffix();
+        private static string BuildProgressText(string label, string fugo, int index, int count) => label + StringTable.ReadText19630Len10() + fugo + StringTable.ReadText19574Len6() + index + StringTable.ReadText19546Len6() + count + StringTable.LookupTextSuffix();
 
-        internal static string FormatCountText(string s, int i, int j) => s + StringTable.LookupTextSeparator() + i + StringTable.ReadText19546Len6() + j + StringTable.LookupTextSuffix();
+        internal static string FormatCountText(string label, int index, int count) => label + StringTable.LookupTextSeparator() + index + StringTable.ReadText19546Len6() + count + StringTable.LookupTextSuffix();
 
-        private static void ConvertStructureList(FrmProgressBar frm, List<CCCSTAxStructure> accc, EnumBuzai enumBuzai)
+        private static void ConvertStructureList(FrmProgressBar frm, List<CCCSTAxStructure> columns, EnumBuzai enumBuzai)
         {
-            int max = accc.Count();
+            int max = columns.Count();
             // The bar maximum is reset for each member list, so progress restarts at 1 for each
             // kind of member.
             frm.progressBar.Maximum = max;
-            foreach (var item in accc.Select((x, i) => (x, i)))
+            foreach (var item in columns.Select((x, i) => (x, i)))
             {
                 (var data, int i) = item;
                 frm.AdvanceProgress(i + 1, BuildProgressText(enumBuzai.ToText(false) + "編集：", data.Fugo, i + 1, max), "", "");
@@ -374,12 +374,12 @@ namespace App.Conversion
         /// value, as a number for non-string storage and as text otherwise. key2 names are always
         /// recorded as text. A group is added only if it found at least one parameter.
         /// </summary>
-        internal static void AddParameterValues(List<ParamEntry> lst, MappingTable.MappingEntry nsj, Element el, DiffCommon.EnumParamType type, string key, EnumKind enumKind = EnumKind.no, string key2 = "")
+        internal static void AddParameterValues(List<ParamEntry> lst, MappingTable.MappingEntry mapping, Element el, DiffCommon.EnumParamType type, string key, EnumKind enumKind = EnumKind.no, string key2 = "")
         {
-            if (nsj.ComponentLists.ContainsKey(key))
+            if (mapping.ComponentLists.ContainsKey(key))
             {
                 List<(string Key, object Value)> parametersVals = new();
-                foreach (var item in nsj.ComponentLists[key].Item1)
+                foreach (var item in mapping.ComponentLists[key].Item1)
                 {
                     var pm = el.LookupParameter(item);
                     if (pm != null && !pm.IsReadOnly)
@@ -401,10 +401,10 @@ namespace App.Conversion
                 }
             }
 
-            if (key2 != "" && nsj.ComponentLists.ContainsKey(key2))
+            if (key2 != "" && mapping.ComponentLists.ContainsKey(key2))
             {
                 List<(string Key, object Value)> parametersVals2 = new();
-                foreach (var item in nsj.ComponentLists[key2].Item1)
+                foreach (var item in mapping.ComponentLists[key2].Item1)
                 {
                     if (RevitModelHelper.HasWritableParameter(el, item))
                     {
@@ -444,13 +444,13 @@ namespace App.Conversion
             lst.Add(new(key, parametersVals, type, false, enumKind, false, IsDelr));
         }
 
-        internal static void AddGroupValues(List<ParamEntry> lst, MappingTable.MappingEntry nsj, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isNotDefCheck = false, bool IsDelr = true)
+        internal static void AddGroupValues(List<ParamEntry> lst, MappingTable.MappingEntry mapping, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isNotDefCheck = false, bool IsDelr = true)
         {
-            if (!nsj.ComponentLists.ContainsKey(key))
+            if (!mapping.ComponentLists.ContainsKey(key))
                 return;
 
             List<(string Key, object Value)> parametersVals = new();
-            foreach (var item in nsj.ComponentLists[key].Item1)
+            foreach (var item in mapping.ComponentLists[key].Item1)
             {
                 if (RevitModelHelper.HasWritableParameter(el, item))
                 {
@@ -464,13 +464,13 @@ namespace App.Conversion
             lst.Add(new(key, parametersVals, type, false, enumKind, false, IsDelr));
         }
 
-        internal static void AddGroupWithMode(List<ParamEntry> lst, MappingTable.MappingEntry nsj, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isNotDefCheck = false, bool IsDelr = true)
+        internal static void AddGroupWithMode(List<ParamEntry> lst, MappingTable.MappingEntry mapping, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isNotDefCheck = false, bool IsDelr = true)
         {
-            if (!nsj.ComponentLists.ContainsKey(key))
+            if (!mapping.ComponentLists.ContainsKey(key))
                 return;
 
             List<(string Key, object Value)> parametersVals = new();
-            foreach (var item in nsj.ComponentLists[key].Item1)
+            foreach (var item in mapping.ComponentLists[key].Item1)
             {
                 if (RevitModelHelper.HasWritableParameter(el, item))
                 {
@@ -486,13 +486,13 @@ namespace App.Conversion
             lst.Add(new(key, parametersVals, type, false, enumKind, false, IsDelr));
         }
 
-        internal static void AddGroupIdValues(List<ParamEntry> lst, MappingTable.MappingEntry nsj, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool IsDelr = true)
+        internal static void AddGroupIdValues(List<ParamEntry> lst, MappingTable.MappingEntry mapping, Element el, string key, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool IsDelr = true)
         {
-            if (!nsj.ComponentLists.ContainsKey(key))
+            if (!mapping.ComponentLists.ContainsKey(key))
                 return;
 
             List<(string Key, object Value)> parametersVals = new();
-            foreach (var item in nsj.ComponentLists[key].Item1)
+            foreach (var item in mapping.ComponentLists[key].Item1)
             {
                 if (RevitModelHelper.HasWritableParameter(el, item))
                 {
@@ -511,26 +511,26 @@ namespace App.Conversion
             lst.Add(new(key, value, type, enumKind, isNotDefCheck, isAlwaysSet, IsDelr));
         }
 
-        internal static void AddMappedEntry(List<ParamEntry> lst, MappingTable.MappingEntry nsj, string key, object value, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isAlwaysSet = false, bool IsDelr = true, bool isNotDefCheck = false)
+        internal static void AddMappedEntry(List<ParamEntry> lst, MappingTable.MappingEntry mapping, string key, object value, DiffCommon.EnumParamType type, EnumKind enumKind = EnumKind.no, bool isAlwaysSet = false, bool IsDelr = true, bool isNotDefCheck = false)
         {
             // Adds the entry only when the mapping table has a list for key.
-            if (!nsj.ComponentLists.ContainsKey(key))
+            if (!mapping.ComponentLists.ContainsKey(key))
                 return;
 
-            lst.Add(new(nsj, key, value, type, enumKind, isAlwaysSet, isNotDefCheck, IsDelr));
+            lst.Add(new(mapping, key, value, type, enumKind, isAlwaysSet, isNotDefCheck, IsDelr));
         }
 
-        internal static void AddPairedParameters(List<ParamEntry> lst, MappingTable.MappingEntry nsj, Element el, string key, DiffCommon.EnumParamType type, string key2, EnumKind enumKind, bool isAlwaysSet = false, string key3 = "")
+        internal static void AddPairedParameters(List<ParamEntry> lst, MappingTable.MappingEntry mapping, Element el, string key, DiffCommon.EnumParamType type, string key2, EnumKind enumKind, bool isAlwaysSet = false, string key3 = "")
         {
             // Splits key into a text part s1 and a numeric part s2. For key2, string parameters
             // receive the whole key text, while missing, read-only or non-string ones receive s2,
             // so they are added even when the element does not have them.
             JobLoader.SplitUnitText(key, out string s1, out double s2);
 
-            if (nsj.ComponentLists.ContainsKey(key2))
+            if (mapping.ComponentLists.ContainsKey(key2))
             {
                 List<(string Key, object Value)> parametersVals = new();
-                foreach (var item in nsj.ComponentLists[key2].Item1)
+                foreach (var item in mapping.ComponentLists[key2].Item1)
                 {
                     var p = el?.LookupParameter(item);
                     if (p == null || p.IsReadOnly || p.StorageType != StorageType.String)
@@ -546,10 +546,10 @@ namespace App.Conversion
                 lst.Add(new(key2, parametersVals, type, isAlwaysSet, enumKind, false, true));
             }
 
-            if (key3 != "" && nsj.ComponentLists.ContainsKey(key3))
+            if (key3 != "" && mapping.ComponentLists.ContainsKey(key3))
             {
                 List<(string Key, object Value)> parametersVals2 = new();
-                foreach (var item in nsj.ComponentLists[key3].Item1)
+                foreach (var item in mapping.ComponentLists[key3].Item1)
                 {
                     // key3 parameters always receive the text part s1, with no check against the
                     // element.
