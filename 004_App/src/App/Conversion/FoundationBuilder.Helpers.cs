@@ -150,7 +150,7 @@ namespace App.Conversion
 			return result;
 		}
 
-		internal static bool MoveFamilyInstance(ref FamilyInstance i, List<XYZ> l, List<XYZ> n, List<XYZ> m, List<XYZ> k)
+		internal static bool MoveFamilyInstance(ref FamilyInstance instance, List<XYZ> targetPoints, List<XYZ> currentPoints, List<XYZ> targetAnalytical, List<XYZ> currentAnalytical)
 		{
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
 			// ChangeMode is forced to move just above, so this branch and the copy/delete path
@@ -165,17 +165,17 @@ namespace App.Conversion
 				// Offset of each end from its current to its target position. The element is moved
 				// only when both ends shift by the same vector (within 0.01), i.e. a pure
 				// translation; a stretched or rotated member returns false.
-				XYZ a = -n[0] + l[0];
-				XYZ a2 = -n[1] + l[1];
-				double num = 0.01;
-				if (a.DistanceTo(a2) < num)
+				XYZ startShift = -currentPoints[0] + targetPoints[0];
+				XYZ endShift = -currentPoints[1] + targetPoints[1];
+				double tolerance = 0.01;
+				if (startShift.DistanceTo(endShift) < tolerance)
 				{
 					if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 					{
 						// Coordinates are converted with Toft before reaching the Revit API, which
 						// works in internal feet.
-						ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)i).Id, DalraVik.Ext.Toft(a));
-						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember((Element)i);
+						ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(startShift));
+						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember((Element)instance);
 						if (analyticalMember == null)
 						{
 							// The physical member has already been moved when this returns false,
@@ -183,36 +183,36 @@ namespace App.Conversion
 							return false;
 						}
 						// The analytical curve is set directly to the target end points rather
-						// than moved, so it lands on m even if it did not follow the physical
+						// than moved, so it lands on targetAnalytical even if it did not follow the physical
 						// member exactly.
-						analyticalMember.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(m[0]), DalraVik.Ext.Toft(m[1])));
+						analyticalMember.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(targetAnalytical[0]), DalraVik.Ext.Toft(targetAnalytical[1])));
 					}
 					else
 					{
-						ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)i).Id, DalraVik.Ext.Toft(a));
-						RevitModelHelper.Document.Delete(((Element)i).Id);
+						ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(startShift));
+						RevitModelHelper.Document.Delete(((Element)instance).Id);
 						// Copy then delete changes the element id, so the caller's reference is
 						// replaced through ref.
-						i = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
-						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember((Element)i);
+						instance = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember((Element)instance);
 						if (analyticalMember2 != null)
 						{
-							XYZ a3 = -k[0] + m[0];
-							XYZ a4 = -k[1] + m[1];
-							if (a3.DistanceTo(a4) < num)
+							XYZ analyticalStartShift = -currentAnalytical[0] + targetAnalytical[0];
+							XYZ analyticalEndShift = -currentAnalytical[1] + targetAnalytical[1];
+							if (analyticalStartShift.DistanceTo(analyticalEndShift) < tolerance)
 							{
 								try
 								{
-									ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)analyticalMember2).Id, DalraVik.Ext.Toft(a3));
+									ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)analyticalMember2).Id, DalraVik.Ext.Toft(analyticalStartShift));
 								}
 								catch
 								{
-									num += 0.0;
+									tolerance += 0.0;
 								}
 							}
 							else
 							{
-								analyticalMember2.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(m[0]), DalraVik.Ext.Toft(m[1])));
+								analyticalMember2.SetCurve(Line.CreateBound(DalraVik.Ext.Toft(targetAnalytical[0]), DalraVik.Ext.Toft(targetAnalytical[1])));
 							}
 						}
 					}
@@ -226,7 +226,7 @@ namespace App.Conversion
 			return result;
 		}
 
-		internal static bool MovePanelInstance(ref Element e, List<XYZ> l2, List<XYZ> n2, List<XYZ> m2, List<XYZ> k2)
+		internal static bool MovePanelInstance(ref Element element, List<XYZ> targetOutline, List<XYZ> currentOutline, List<XYZ> targetAnalytical, List<XYZ> currentAnalytical)
 		{
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
 			bool result;
@@ -236,10 +236,10 @@ namespace App.Conversion
 			}
 			else
 			{
-				XYZ s;
+				XYZ shift;
 				// ComputeOffset matches the two outlines as rigid copies; if no vertex order gives
 				// one common shift, the panel is left untouched and false is returned.
-				if (!FoundationBuilder.ComputeOffset(n2, l2, out s))
+				if (!FoundationBuilder.ComputeOffset(currentOutline, targetOutline, out shift))
 				{
 					result = false;
 				}
@@ -247,12 +247,12 @@ namespace App.Conversion
 				{
 					// Shifts under 0.1 count as zero and the element is not moved, but the
 					// analytical outline is still refreshed below.
-					if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(s, new XYZ(), 0.1))
+					if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(shift, new XYZ(), 0.1))
 					{
 						if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 						{
-							ElementTransformUtils.MoveElement(RevitModelHelper.Document, e.Id, DalraVik.Ext.Toft(s));
-							AnalyticalPanel analyticalPanel = RevitModelHelper.GetAnalyticalPanel(e);
+							ElementTransformUtils.MoveElement(RevitModelHelper.Document, element.Id, DalraVik.Ext.Toft(shift));
+							AnalyticalPanel analyticalPanel = RevitModelHelper.GetAnalyticalPanel(element);
 							if (analyticalPanel != null)
 							{
 								List<Curve> list = new List<Curve>();
@@ -260,43 +260,44 @@ namespace App.Conversion
 								// Edges not longer than the application's ShortCurveTolerance are
 								// dropped so CurveLoop.Create does not get degenerate lines;
 								// consecutive duplicate points therefore collapse to one edge.
-								for (int i = 0; i < m2.Count; i++)
+								for (int i = 0; i < targetAnalytical.Count; i++)
 								{
-									XYZ xyz = m2[i];
-									XYZ xyz2 = (i == m2.Count - 1) ? m2[0] : m2[i + 1];
+									XYZ xyz = targetAnalytical[i];
+									XYZ xyz2 = (i == targetAnalytical.Count - 1) ? targetAnalytical[0] : targetAnalytical[i + 1];
 									if (DalraVik.Ext.Toft(xyz.DistanceTo(xyz2)) > RevitModelHelper.Document.Application.ShortCurveTolerance)
 									{
 										list.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz), DalraVik.Ext.Toft(xyz2)));
 									}
 								}
 								analyticalPanel.SetOuterContour(CurveLoop.Create(list));
-								// After a real move the contour was rebuilt from m2, so the
+								// After a real move the contour was rebuilt from targetAnalytical, so the
 								// analytical follow-up below is skipped.
 								return true;
 							}
 						}
 						else
 						{
-							ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, e.Id, DalraVik.Ext.Toft(s));
-							RevitModelHelper.Document.Delete(e.Id);
-							e = RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+							ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, element.Id, DalraVik.Ext.Toft(shift));
+							RevitModelHelper.Document.Delete(element.Id);
+							element = RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
 						}
 					}
-					AnalyticalPanel analyticalPanel2 = RevitModelHelper.GetAnalyticalPanel(e);
+					AnalyticalPanel analyticalPanel2 = RevitModelHelper.GetAnalyticalPanel(element);
 					if (analyticalPanel2 != null)
 					{
-						XYZ t;
-						// When the analytical outline k2 matches m2 by a pure shift it is moved;
-						// otherwise its contour is rebuilt from m2.
-						if (FoundationBuilder.ComputeOffset(k2, m2, out t))
+						XYZ analyticalShift;
+						// When the analytical outline currentAnalytical matches targetAnalytical by
+						// a pure shift it is moved; otherwise its contour is rebuilt from
+						// targetAnalytical.
+						if (FoundationBuilder.ComputeOffset(currentAnalytical, targetAnalytical, out analyticalShift))
 						{
-							if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(t, new XYZ(), 0.1))
+							if (!GeometryFuncs.GeometryUtils.IsAlmostEqual(analyticalShift, new XYZ(), 0.1))
 							{
 								try
 								{
 									// A failed analytical move is ignored and the method still
 									// reports success.
-									ElementTransformUtils.MoveElement(RevitModelHelper.Document, analyticalPanel2.Id, DalraVik.Ext.Toft(t));
+									ElementTransformUtils.MoveElement(RevitModelHelper.Document, analyticalPanel2.Id, DalraVik.Ext.Toft(analyticalShift));
 								}
 								catch
 								{
@@ -306,10 +307,10 @@ namespace App.Conversion
 						else
 						{
 							List<Curve> list2 = new List<Curve>();
-							for (int j = 0; j < m2.Count; j++)
+							for (int j = 0; j < targetAnalytical.Count; j++)
 							{
-								XYZ xyz3 = m2[j];
-								XYZ xyz4 = (j == m2.Count - 1) ? m2[0] : m2[j + 1];
+								XYZ xyz3 = targetAnalytical[j];
+								XYZ xyz4 = (j == targetAnalytical.Count - 1) ? targetAnalytical[0] : targetAnalytical[j + 1];
 								if (DalraVik.Ext.Toft(xyz3.DistanceTo(xyz4)) > RevitModelHelper.Document.Application.ShortCurveTolerance)
 								{
 									list2.Add(Line.CreateBound(DalraVik.Ext.Toft(xyz3), DalraVik.Ext.Toft(xyz4)));
@@ -382,7 +383,7 @@ namespace App.Conversion
 			return true;
 		}
 
-		internal static bool MoveFamilyBy(ref FamilyInstance x, XYZ s3, XYZ e3)
+		internal static bool MoveFamilyBy(ref FamilyInstance instance, XYZ target, XYZ origin)
 		{
 			FoundationBuilder.ChangeMode = EnumChangeInstance.move;
 			bool result;
@@ -392,24 +393,24 @@ namespace App.Conversion
 			}
 			else
 			{
-				// Moves by s3 − e3, i.e. from e3 to s3.
-				XYZ s4 = -e3 + s3;
+				// Moves by target − origin, i.e. from origin to target.
+				XYZ shift = -origin + target;
 				if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 				{
-					ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)x).Id, DalraVik.Ext.Toft(s4));
+					ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(shift));
 				}
 				else
 				{
-					ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)x).Id, DalraVik.Ext.Toft(s4));
-					RevitModelHelper.Document.Delete(((Element)x).Id);
-					x = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
+					ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(shift));
+					RevitModelHelper.Document.Delete(((Element)instance).Id);
+					instance = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
 				}
 				result = true;
 			}
 			return result;
 		}
 
-		private static FoundationBuilder.EnumSBeamRotate ClassifyRotation(double z, bool isBeam = false)
+		private static FoundationBuilder.EnumSBeamRotate ClassifyRotation(double angle, bool isBeam = false)
 		{
 			FoundationBuilder.EnumSBeamRotate result;
 			if (!isBeam)
@@ -420,13 +421,13 @@ namespace App.Conversion
 			{
 				// Exact equality on degrees: 90.0000001 falls to Otherwise. Negative angles are
 				// folded with Math.Abs.
-				if (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0)
+				if (Math.Abs(angle) == 90.0 || Math.Abs(angle) == 270.0)
 				{
 					result = FoundationBuilder.EnumSBeamRotate.Rot90or270;
 				}
 				else
 				{
-					if (Math.Abs(z) == 180.0)
+					if (Math.Abs(angle) == 180.0)
 					{
 						result = FoundationBuilder.EnumSBeamRotate.Rot180;
 					}
@@ -439,32 +440,32 @@ namespace App.Conversion
 			return result;
 		}
 
-		private static FoundationBuilder.EnumSBeamRotate AdjustForRotation(ref XYZ aa, ref XYZ ee, double h, double z, EnumFamily en, bool isOblique = false)
+		private static FoundationBuilder.EnumSBeamRotate AdjustForRotation(ref XYZ start, ref XYZ end, double depth, double angle, EnumFamily family, bool isOblique = false)
 		{
 			// Only oblique members turned by 90 or 270 are lowered by half their depth at both
 			// ends; for the three listed families the depth is doubled first, so they drop by the
-			// full h.
-			if (isOblique && (Math.Abs(z) == 90.0 || Math.Abs(z) == 270.0))
+			// full depth.
+			if (isOblique && (Math.Abs(angle) == 90.0 || Math.Abs(angle) == 270.0))
 			{
-				if (en == EnumFamily.S梁Lip2C || en == EnumFamily.S梁Roll2C || en == EnumFamily.S梁Roll2L)
+				if (family == EnumFamily.S梁Lip2C || family == EnumFamily.S梁Roll2C || family == EnumFamily.S梁Roll2L)
 				{
-					h *= 2.0;
+					depth *= 2.0;
 				}
-				aa -= h / 2.0 * new XYZ(0.0, 0.0, 1.0);
-				ee -= h / 2.0 * new XYZ(0.0, 0.0, 1.0);
+				start -= depth / 2.0 * new XYZ(0.0, 0.0, 1.0);
+				end -= depth / 2.0 * new XYZ(0.0, 0.0, 1.0);
 			}
 			// The classification uses isOblique as the beam flag, so non-oblique members always
 			// come back as Otherwise and get Top justification.
-			return FoundationBuilder.ClassifyRotation(z, isOblique);
+			return FoundationBuilder.ClassifyRotation(angle, isOblique);
 		}
 
-		private static void ApplyZJustification(FoundationBuilder.EnumSBeamRotate enr, FamilyInstance x)
+		private static void ApplyZJustification(FoundationBuilder.EnumSBeamRotate rotation, FamilyInstance instance)
 		{
 			ZJustification zjustification;
 			// Rot180 maps to Bottom, Rot90or270 to Center, everything else to Top.
-			if (enr != FoundationBuilder.EnumSBeamRotate.Rot180)
+			if (rotation != FoundationBuilder.EnumSBeamRotate.Rot180)
 			{
-				if (enr != FoundationBuilder.EnumSBeamRotate.Rot90or270)
+				if (rotation != FoundationBuilder.EnumSBeamRotate.Rot90or270)
 				{
 					zjustification = ZJustification.Top;
 				}
@@ -478,7 +479,7 @@ namespace App.Conversion
 				zjustification = ZJustification.Bottom;
 			}
 			ZJustification val = zjustification;
-			RevitModelHelper.SetParameterValue(((Element)x).get_Parameter(BuiltInParameter.Z_JUSTIFICATION), val, true, false, false);
+			RevitModelHelper.SetParameterValue(((Element)instance).get_Parameter(BuiltInParameter.Z_JUSTIFICATION), val, true, false, false);
 		}
 
 		internal static Level FindLevel(string name)
@@ -486,45 +487,45 @@ namespace App.Conversion
 			return RevitModelHelper.GetLevels().Find((Level x) => x.Name == name);
 		}
 
-		private static string BuildLabel(string name, int ashiba, bool isOmit = false, EnumOCI oci = EnumOCI.no)
+		private static string BuildLabel(string name, int floor, bool isOmit = false, EnumOCI oci = EnumOCI.no)
 		{
-			string text = "";
+			string label = "";
 			if (!isOmit)
 			{
 				// Takes the text after the first "(" in the floor name; with no "(" IndexOf gives
 				// −1 and the whole name is kept. An empty remainder falls back to "F" plus the
 				// index, e.g. "F3".
-				string text2 = JikuName.Zname[ashiba].Substring(JikuName.Zname[ashiba].IndexOf("(") + 1);
-				if (text2 == "")
+				string floorLabel = JikuName.Zname[floor].Substring(JikuName.Zname[floor].IndexOf("(") + 1);
+				if (floorLabel == "")
 				{
-					text2 = string.Format("F{0}", ashiba);
+					floorLabel = string.Format("F{0}", floor);
 				}
 				bool h = AppState.Settings.ShowTitle;
 				if (h)
 				{
 					// In DB mode the title text is stripped from the floor label.
-					text2 = text2.Replace(AppState.Settings.Title, "");
+					floorLabel = floorLabel.Replace(AppState.Settings.Title, "");
 				}
-				text += text2;
+				label += floorLabel;
 			}
-			text += name;
+			label += name;
 			if (oci != EnumOCI.no)
 			{
-				text += oci.ToText();
+				label += oci.ToText();
 			}
-			return text;
+			return label;
 		}
 
 		internal static void ResolveCoverType()
 		{
-			string SSC_KaburiName = "0kabutyo";
+			string coverTypeName = "0kabutyo";
 			List<RebarCoverType> list = RevitModelHelper.GetRebarCoverTypes();
-			FoundationBuilder.coverType = list.Find((RebarCoverType t) => t.Name == SSC_KaburiName);
+			FoundationBuilder.coverType = list.Find((RebarCoverType t) => t.Name == coverTypeName);
 			if (FoundationBuilder.coverType == null)
 			{
 				// When the cover type is missing, the first existing one is duplicated under the
 				// new name; this throws if the document has no rebar cover types.
-				FoundationBuilder.coverType = (RebarCoverType)list.First<RebarCoverType>().Duplicate(SSC_KaburiName);
+				FoundationBuilder.coverType = (RebarCoverType)list.First<RebarCoverType>().Duplicate(coverTypeName);
 			}
 			// Cover distance is always reset to zero, even on an existing type.
 			FoundationBuilder.coverType.CoverDistance = RevitModelHelper.MmToFeet(0.0, 0);
@@ -552,10 +553,10 @@ namespace App.Conversion
 			return EnumFamily.no;
 		}
 
-		internal static int GetBuzaiCode(EnumBuzai m)
+		internal static int GetBuzaiCode(EnumBuzai buzai)
 		{
 			int result;
-			switch (m)
+			switch (buzai)
 			{
 				case EnumBuzai.大梁:
 					result = 10;
@@ -589,97 +590,97 @@ namespace App.Conversion
 			return result;
 		}
 
-		internal static void ComputeDirectionalOffsets(EnumOCI nx, EnumKind en, FrameBuilder.MemberEnd sc, FrameBuilder.MemberEnd ec, double nx264, double ny, out double eo, out double en2)
+		internal static void ComputeDirectionalOffsets(EnumOCI oci, EnumKind kind, FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, double startValue, double endValue, out double startOffset, out double endOffset)
 		{
 			// The two distances may be swapped according to orientation before the signs are
 			// chosen.
-			FoundationBuilder.SwapByOrientation<double>(nx, ref ny, ref nx264);
+			FoundationBuilder.SwapByOrientation<double>(oci, ref endValue, ref startValue);
 			// Same first grid index, or both indices rising or both falling together, counts as
-			// one diagonal sense and takes a negative eo; any other pairing takes a positive eo.
-			// The en2 sign flips between Start and End.
-			if (sc.GridIndex.Item1 == ec.GridIndex.Item1 || (sc.GridIndex.Item1 < ec.GridIndex.Item1 && sc.GridIndex.Item2 < ec.GridIndex.Item2) || (sc.GridIndex.Item1 > ec.GridIndex.Item1 && sc.GridIndex.Item2 > ec.GridIndex.Item2))
+			// one diagonal sense and takes a negative startOffset; any other pairing takes a
+			// positive startOffset. The endOffset sign flips between Start and End.
+			if (start.GridIndex.Item1 == end.GridIndex.Item1 || (start.GridIndex.Item1 < end.GridIndex.Item1 && start.GridIndex.Item2 < end.GridIndex.Item2) || (start.GridIndex.Item1 > end.GridIndex.Item1 && start.GridIndex.Item2 > end.GridIndex.Item2))
 			{
-				if (en == EnumKind.S)
+				if (kind == EnumKind.S)
 				{
-					eo = -nx264;
-					en2 = -ny;
+					startOffset = -startValue;
+					endOffset = -endValue;
 				}
 				else
 				{
-					eo = -nx264;
-					en2 = ny;
+					startOffset = -startValue;
+					endOffset = endValue;
 				}
 			}
 			else
 			{
-				if (en == EnumKind.S)
+				if (kind == EnumKind.S)
 				{
-					eo = nx264;
-					en2 = ny;
+					startOffset = startValue;
+					endOffset = endValue;
 				}
 				else
 				{
-					eo = nx264;
-					en2 = -ny;
+					startOffset = startValue;
+					endOffset = -endValue;
 				}
 			}
 		}
 
-		internal static void ComputeVectorOffsets(EnumKind en, XYZ sc, XYZ ec, double nx264, double ny, out double eo, out double en2)
+		internal static void ComputeVectorOffsets(EnumKind kind, XYZ start, XYZ end, double startValue, double endValue, out double startOffset, out double endOffset)
 		{
 			// Same rule as the grid version but with coordinates: ends closer than 50 in X count
 			// as vertical.
-			if (Math.Abs(sc.X - ec.X) < 50.0 || (sc.X < ec.X && sc.Y < ec.Y) || (sc.X > ec.X && sc.Y > ec.Y))
+			if (Math.Abs(start.X - end.X) < 50.0 || (start.X < end.X && start.Y < end.Y) || (start.X > end.X && start.Y > end.Y))
 			{
-				if (en == EnumKind.S)
+				if (kind == EnumKind.S)
 				{
-					eo = -nx264;
-					en2 = -ny;
+					startOffset = -startValue;
+					endOffset = -endValue;
 				}
 				else
 				{
-					eo = -nx264;
-					en2 = ny;
+					startOffset = -startValue;
+					endOffset = endValue;
 				}
 			}
 			else
 			{
-				if (en == EnumKind.S)
+				if (kind == EnumKind.S)
 				{
-					eo = nx264;
-					en2 = ny;
+					startOffset = startValue;
+					endOffset = endValue;
 				}
 				else
 				{
-					eo = nx264;
-					en2 = -ny;
+					startOffset = startValue;
+					endOffset = -endValue;
 				}
 			}
 		}
 
-		private static double ToRadiansAdjusted(double tmp, string s, EnumFamily ef)
+		private static double ToRadiansAdjusted(double angle, string typeName, EnumFamily family)
 		{
-			if (!s.StartsWith("!"))
+			if (!typeName.StartsWith("!"))
 			{
 				// For these column families, a section whose name equals the mapped S柱 family of
 				// the base type is turned a further 90 degrees, wrapped into 0–360. Names starting
 				// with "!" skip this. Only the upper bound is wrapped: 300 becomes 30, but a
 				// negative input stays negative.
-				if (ef == EnumFamily.HR型X_2 || ef == EnumFamily.BH型X_2 || ef == EnumFamily.BR型X_CFT || ef == EnumFamily.BR型X_2 || ef == EnumFamily.B型X_CFT || ef == EnumFamily.B型X_2)
+				if (family == EnumFamily.HR型X_2 || family == EnumFamily.BH型X_2 || family == EnumFamily.BR型X_CFT || family == EnumFamily.BR型X_2 || family == EnumFamily.B型X_CFT || family == EnumFamily.B型X_2)
 				{
-					string a = s;
-					string item = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((ef == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((ef == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((ef == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((ef != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
-					if (a == item)
+					string a = typeName;
+					string baseFamilyName = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((family == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((family == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((family == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((family == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((family == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((family != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
+					if (a == baseFamilyName)
 					{
-						tmp += 90.0;
-						if (tmp > 360.0)
+						angle += 90.0;
+						if (angle > 360.0)
 						{
-							tmp -= 360.0;
+							angle -= 360.0;
 						}
 					}
 				}
 			}
-			return tmp.ToRad();
+			return angle.ToRad();
 		}
 
 		internal class RebarRecord
@@ -712,12 +713,12 @@ namespace App.Conversion
 				}
 			}
 
-			internal RebarRecord(string ng, string en, EnumBuzai en2, int nt = -1)
+			internal RebarRecord(string title, string code, EnumBuzai buzai, int floorIndex = -1)
 			{
-				Title = ng;
-				Code = en;
-				FloorIndex = nt;
-				BuzaiType = en2;
+				Title = title;
+				Code = code;
+				FloorIndex = floorIndex;
+				BuzaiType = buzai;
 				Families = new List<FoundationBuilder.RebarRecord.ParameterSet>();
 			}
 
@@ -727,9 +728,9 @@ namespace App.Conversion
 
 				internal List<FoundationBuilder.ParamEntry> Parameters;
 
-				internal ParameterSet(EnumFamily un)
+				internal ParameterSet(EnumFamily family)
 				{
-					Family = un;
+					Family = family;
 					Parameters = new List<FoundationBuilder.ParamEntry>();
 				}
 			}
@@ -749,44 +750,44 @@ namespace App.Conversion
 
 			internal bool IncludeInExport;
 
-			internal ParamEntry(MappingTable.MappingEntry bcf, string cr, object gi, EnumParamType en, EnumKind en2, bool nz = false, bool nx = false, bool ng2 = true)
+			internal ParamEntry(MappingTable.MappingEntry mapping, string name, object value, EnumParamType paramType, EnumKind kind, bool isHidden = false, bool keepExisting = false, bool includeInExport = true)
 			{
-				this.OriginalName = cr;
-				// One entry for every component name that the mapping lists under cr, all sharing
-				// the same value gi; throws if cr is not in ComponentLists.
-				List<ValueTuple<string, object>> list = (from x in bcf.ComponentLists[cr].Item1
-														 select new ValueTuple<string, object>(x, gi)).ToList<ValueTuple<string, object>>();
-				this.Entries = list;
-				this.IsHidden = nz;
-				this.ParamType = en;
-				this.Kind = en2;
-				this.KeepExisting = nx;
-				this.IncludeInExport = ng2;
+				this.OriginalName = name;
+				// One entry for every component name that the mapping lists under name, all sharing
+				// the same value; throws if name is not in ComponentLists.
+				List<ValueTuple<string, object>> entries = (from x in mapping.ComponentLists[name].Item1
+														 select new ValueTuple<string, object>(x, value)).ToList<ValueTuple<string, object>>();
+				this.Entries = entries;
+				this.IsHidden = isHidden;
+				this.ParamType = paramType;
+				this.Kind = kind;
+				this.KeepExisting = keepExisting;
+				this.IncludeInExport = includeInExport;
 			}
 
-			internal ParamEntry(string cr, object gi, EnumParamType en, EnumKind en2 = EnumKind.no, bool nz = false, bool nx = false, bool ng2 = true)
+			internal ParamEntry(string name, object value, EnumParamType paramType, EnumKind kind = EnumKind.no, bool isHidden = false, bool keepExisting = false, bool includeInExport = true)
 			{
-				this.OriginalName = cr;
+				this.OriginalName = name;
 				this.Entries = new List<ValueTuple<string, object>>
 				{
-					new ValueTuple<string, object>(cr, gi)
+					new ValueTuple<string, object>(name, value)
 				};
-				this.IsHidden = nz;
-				this.ParamType = en;
-				this.Kind = en2;
-				this.KeepExisting = nx;
-				this.IncludeInExport = ng2;
+				this.IsHidden = isHidden;
+				this.ParamType = paramType;
+				this.Kind = kind;
+				this.KeepExisting = keepExisting;
+				this.IncludeInExport = includeInExport;
 			}
 
-			internal ParamEntry(string cr, List<ValueTuple<string, object>> u2, EnumParamType en, bool nz = false, EnumKind en2 = EnumKind.no, bool nx = false, bool ng2 = true)
+			internal ParamEntry(string name, List<ValueTuple<string, object>> entries, EnumParamType paramType, bool isHidden = false, EnumKind kind = EnumKind.no, bool keepExisting = false, bool includeInExport = true)
 			{
-				this.OriginalName = cr;
-				this.Entries = u2;
-				this.IsHidden = nz;
-				this.ParamType = en;
-				this.Kind = en2;
-				this.KeepExisting = nx;
-				this.IncludeInExport = ng2;
+				this.OriginalName = name;
+				this.Entries = entries;
+				this.IsHidden = isHidden;
+				this.ParamType = paramType;
+				this.Kind = kind;
+				this.KeepExisting = keepExisting;
+				this.IncludeInExport = includeInExport;
 			}
 
 			internal string OriginalName { get; private set; }
@@ -853,7 +854,7 @@ namespace App.Conversion
 				}
 			}
 
-			internal void ApplyToElement(Element e)
+			internal void ApplyToElement(Element element)
 			{
 				using (List<ValueTuple<string, object>>.Enumerator enumerator = this.Entries.GetEnumerator())
 				{
@@ -862,7 +863,7 @@ namespace App.Conversion
 						ValueTuple<string, object> param = enumerator.Current;
 						// Every entry is written by name; KeepExisting is passed through to
 						// SetParameterValue.
-						RevitModelHelper.SetParameterValue(e.LookupParameter(param.Item1), param.Item2, true, this.KeepExisting, false);
+						RevitModelHelper.SetParameterValue(element.LookupParameter(param.Item1), param.Item2, true, this.KeepExisting, false);
 					}
 				}
 			}
