@@ -174,8 +174,8 @@ namespace App.Conversion
 					{
 						// Coordinates are converted with Toft before reaching the Revit API, which
 						// works in internal feet.
-						ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(startShift));
-						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember((Element)instance);
+						ElementTransformUtils.MoveElement(RevitModelHelper.Document, instance.Id, DalraVik.Ext.Toft(startShift));
+						AnalyticalMember analyticalMember = RevitModelHelper.GetAnalyticalMember(instance);
 						if (analyticalMember == null)
 						{
 							// The physical member has already been moved when this returns false,
@@ -189,12 +189,12 @@ namespace App.Conversion
 					}
 					else
 					{
-						ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(startShift));
-						RevitModelHelper.Document.Delete(((Element)instance).Id);
+						ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, instance.Id, DalraVik.Ext.Toft(startShift));
+						RevitModelHelper.Document.Delete(instance.Id);
 						// Copy then delete changes the element id, so the caller's reference is
 						// replaced through ref.
 						instance = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
-						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember((Element)instance);
+						AnalyticalMember analyticalMember2 = RevitModelHelper.GetAnalyticalMember(instance);
 						if (analyticalMember2 != null)
 						{
 							XYZ analyticalStartShift = -currentAnalytical[0] + targetAnalytical[0];
@@ -203,7 +203,7 @@ namespace App.Conversion
 							{
 								try
 								{
-									ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)analyticalMember2).Id, DalraVik.Ext.Toft(analyticalStartShift));
+									ElementTransformUtils.MoveElement(RevitModelHelper.Document, analyticalMember2.Id, DalraVik.Ext.Toft(analyticalStartShift));
 								}
 								catch
 								{
@@ -397,12 +397,12 @@ namespace App.Conversion
 				XYZ shift = -origin + target;
 				if (FoundationBuilder.ChangeMode == EnumChangeInstance.move)
 				{
-					ElementTransformUtils.MoveElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(shift));
+					ElementTransformUtils.MoveElement(RevitModelHelper.Document, instance.Id, DalraVik.Ext.Toft(shift));
 				}
 				else
 				{
-					ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, ((Element)instance).Id, DalraVik.Ext.Toft(shift));
-					RevitModelHelper.Document.Delete(((Element)instance).Id);
+					ICollection<ElementId> collection = ElementTransformUtils.CopyElement(RevitModelHelper.Document, instance.Id, DalraVik.Ext.Toft(shift));
+					RevitModelHelper.Document.Delete(instance.Id);
 					instance = (FamilyInstance)RevitModelHelper.Document.GetElement(collection.ToList<ElementId>()[0]);
 				}
 				result = true;
@@ -478,8 +478,7 @@ namespace App.Conversion
 			{
 				zjustification = ZJustification.Bottom;
 			}
-			ZJustification val = zjustification;
-			RevitModelHelper.SetParameterValue(((Element)instance).get_Parameter(BuiltInParameter.Z_JUSTIFICATION), val, true, false, false);
+			RevitModelHelper.SetParameterValue(instance.get_Parameter(BuiltInParameter.Z_JUSTIFICATION), zjustification, true, false, false);
 		}
 
 		internal static Level FindLevel(string name)
@@ -500,8 +499,7 @@ namespace App.Conversion
 				{
 					floorLabel = string.Format("F{0}", floor);
 				}
-				bool h = AppState.Settings.ShowTitle;
-				if (h)
+				if (AppState.Settings.ShowTitle)
 				{
 					// In DB mode the title text is stripped from the floor label.
 					floorLabel = floorLabel.Replace(AppState.Settings.Title, "");
@@ -668,9 +666,8 @@ namespace App.Conversion
 				// negative input stays negative.
 				if (family == EnumFamily.HR型X_2 || family == EnumFamily.BH型X_2 || family == EnumFamily.BR型X_CFT || family == EnumFamily.BR型X_2 || family == EnumFamily.B型X_CFT || family == EnumFamily.B型X_2)
 				{
-					string a = typeName;
 					string baseFamilyName = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(((family == EnumFamily.HR型X_2) ? EnumFamily.BH型X_2 : ((family == EnumFamily.BH型X_2) ? EnumFamily.BH型X_2 : ((family == EnumFamily.BR型X_CFT) ? EnumFamily.BR型X_2 : ((family == EnumFamily.BR型X_2) ? EnumFamily.BR型X_2 : ((family == EnumFamily.B型X_CFT) ? EnumFamily.B型X_2 : ((family != EnumFamily.B型X_2) ? EnumFamily.no : EnumFamily.B型X_2)))))), EnumMappingBuzai.S柱)].FamilyName;
-					if (a == baseFamilyName)
+					if (typeName == baseFamilyName)
 					{
 						angle += 90.0;
 						if (angle > 360.0)
