@@ -128,7 +128,7 @@ namespace App.Conversion
     /// </summary>
     internal static void PlaceSecondaryBeams(MemberRegistry.MemberChange change)
     {
-      bool isZan = change.BuzaiType == EnumBuzaiType.小梁;
+      bool isSmallBeam = change.BuzaiType == EnumBuzaiType.小梁;
 
       for (int i = 0; i <= 1; i++)
       {
@@ -156,7 +156,7 @@ namespace App.Conversion
           continue;
         }
 
-        EnumMappingBuzai enumMappingBuzai = isZan ? EnumMappingBuzai.S小梁 : EnumMappingBuzai.S梁;
+        EnumMappingBuzai enumMappingBuzai = isSmallBeam ? EnumMappingBuzai.S小梁 : EnumMappingBuzai.S梁;
 
         MemberRegistry.ParamValue familyValue = list.Find(DelegateCache.Instance.IsKindKaAlt);
         MemberRegistry.ParamValue typeValue = list.Find(DelegateCache.Instance.IsKindCsgAlt);
@@ -207,7 +207,7 @@ namespace App.Conversion
           // The angle takes the new value only for added members; on edits, the stored angle is
           // reused.
           double angle = change.IsAdded ? (double)angleValue.Value : (double)angleValue.Args[0];
-          EnumSBeamRotate enumSBeamRotate = ClassifyRotation(angle, isZan && !isInstance);
+          EnumSBeamRotate enumSBeamRotate = ClassifyRotation(angle, isSmallBeam && !isInstance);
           MemberRegistry.ParamValue levelValue = list.Find(DelegateCache.Instance.IsKindCsh);
           int index = change.IsParamChanged ? (int)levelValue.Value : (int)levelValue.Args[0];
           Level level = RevitModelHelper.Levels[index];
@@ -218,7 +218,7 @@ namespace App.Conversion
           {
             FamilySymbol symbol = state.Instance.Symbol;
             RevitModelHelper.DeleteWithAnalytical(state.Instance);
-            state.Instance = RevitModelHelper.CreateBracedFraming(symbol, newPoints[0].Toft(), newPoints[1].Toft(), newAdjusted[0].Toft(), newAdjusted[1].Toft(), level, isZan);
+            state.Instance = RevitModelHelper.CreateBracedFraming(symbol, newPoints[0].Toft(), newPoints[1].Toft(), newAdjusted[0].Toft(), newAdjusted[1].Toft(), level, isSmallBeam);
             ApplyZJustification(enumSBeamRotate, state.Instance);
             RevitModelHelper.SetParameterValue(state.Instance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), convertLength: true, darkMaterial: false, copyMaterial: false);
             RevitModelHelper.SetParameterValue(state.Instance.LookupParameter(StringTable.TextTheta()), list.Find(DelegateCache.Instance.IsKindThetaAlt).ValueOutput, convertLength: true, darkMaterial: false, copyMaterial: false);
@@ -272,7 +272,7 @@ namespace App.Conversion
         if (recreated || change.IsSizeChanged || AppState.Settings.Changes.IncludeNames)
         {
           SetMappedParameters(state.Instance, mapping, StringTable.Fragment12862Len14(), list.Find(DelegateCache.Instance.IsKindCtaAlt)?.ValueOutput, true, false, false);
-          if (!isZan)
+          if (!isSmallBeam)
           {
             SetMappedParameters(state.Instance, mapping, StringTable.Fragment10322Len12(), list.Find(DelegateCache.Instance.IsKindCsz)?.ValueOutput, true, false, false);
             SetMappedParameters(state.Instance, mapping, StringTable.Fragment10230Len12(), list.Find(DelegateCache.Instance.IsKindCsy)?.ValueOutput, true, false, false);
@@ -301,7 +301,7 @@ namespace App.Conversion
         {
           SetMappedParameters(state.Instance, mapping, StringTable.Fragment9906Len14(), list.Find(DelegateCache.Instance.IsKindCsv)?.ValueOutput, true, false, false);
           SetMappedParameters(state.Instance, mapping, StringTable.Fragment9820Len14(), list.Find(DelegateCache.Instance.IsKindCsu)?.ValueOutput, true, false, false);
-          if (!isZan)
+          if (!isSmallBeam)
           {
             SetMappedParameters(state.Instance, mapping, StringTable.Fragment9762Len16(), list.Find(DelegateCache.Instance.IsKindCst)?.ValueOutput, true, false, false);
             SetMappedParameters(state.Instance, mapping, StringTable.Fragment7426Len16(), list.Find(DelegateCache.Instance.IsKindCss)?.ValueOutput, true, false, false);
@@ -310,7 +310,7 @@ namespace App.Conversion
           }
           if (LicenseManager.HasSmzFeature)
           {
-            if (isZan)
+            if (isSmallBeam)
             {
               SetMappedParameters(state.Instance, mapping, StringTable.Fragment9342Len18(), list.Find(DelegateCache.Instance.IsKindCsp)?.ValueOutput, true, false, false);
               SetMappedParameters(state.Instance, mapping, StringTable.Fragment9228Len18(), list.Find(DelegateCache.Instance.IsKindCso)?.ValueOutput, true, false, false);

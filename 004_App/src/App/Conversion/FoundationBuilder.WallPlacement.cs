@@ -21,76 +21,76 @@ namespace App.Conversion
         /// 自由形ブレース(筋かい@垂直ブレース)プロパティ取得
         /// </summary>
         internal static List<ParamEntry> BuildInstanceParams(
-            FamilyInstance family
-            , EnumFamily VALDANIAFamily
+            FamilyInstance brace
+            , EnumFamily family
             , List<XYZ> points
         )
         {
             List<ParamEntry> props = new List<ParamEntry>();
-            var famBraceFtMapping = MappingTable.MappingsByFamily[(VALDANIAFamily, EnumMappingBuzai.ブレース)];
-            var data = DiffCommon.EnumParamType.部材の符号;
-            props.Add(new ParamEntry(StringTable.ҝ(), family.Symbol.FamilyName, data, EnumKind.no, false, false, true));
+            var mapping = MappingTable.MappingsByFamily[(family, EnumMappingBuzai.ブレース)];
+            var paramType = DiffCommon.EnumParamType.部材の符号;
+            props.Add(new ParamEntry(StringTable.ҝ(), brace.Symbol.FamilyName, paramType, EnumKind.no, false, false, true));
             // Under this mode the type name is read from a named parameter and falls back to the
             // symbol name when blank.
             if (AppState.IsAzs)
             {
-                string name = RevitModelHelper.GetParameterTextByName(family, StringTable.ReadTextAt8760Length14());
-                if (name.Trim() == "") name = family.Symbol.Name;
-                props.Add(new ParamEntry(StringTable.Fragment4054Len8(), name, data, EnumKind.no, false, false, true));
+                string name = RevitModelHelper.GetParameterTextByName(brace, StringTable.ReadTextAt8760Length14());
+                if (name.Trim() == "") name = brace.Symbol.Name;
+                props.Add(new ParamEntry(StringTable.Fragment4054Len8(), name, paramType, EnumKind.no, false, false, true));
             }
             else
             {
-                props.Add(new ParamEntry(StringTable.Fragment4054Len8(), family.Symbol.Name, data, EnumKind.no, false, false, true));
+                props.Add(new ParamEntry(StringTable.Fragment4054Len8(), brace.Symbol.Name, paramType, EnumKind.no, false, false, true));
             }
-            AddGroupValues(props, famBraceFtMapping, family.Symbol, StringTable.Έ(), data, EnumKind.no, false, false);
+            AddGroupValues(props, mapping, brace.Symbol, StringTable.Έ(), paramType, EnumKind.no, false, false);
 
-            data = DiffCommon.EnumParamType.部材のXY座標;
+            paramType = DiffCommon.EnumParamType.部材のXY座標;
             // 座標
-            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Ζ(), new List<DiffCommon.Vector3D> { GeometryFuncs.GeometryUtils.ToVector3D(points[0].ToXY()), GeometryFuncs.GeometryUtils.ToVector3D(points[1].ToXY()) }, paramType, EnumKind.no, false, false, true));
 
             // 中心線表示
-            props.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(family), data, EnumKind.no, true, false, false));
+            props.Add(new ParamEntry(StringTable.Η(), RevitModelHelper.GetMemberEndpoints(brace), paramType, EnumKind.no, true, false, false));
             // 構造と非構造
-            bool isStructure = family.StructuralUsage == StructuralInstanceUsage.Brace;
-            props.Add(new ParamEntry(StringTable.ң(), isStructure ? StringTable.LookupText154() : StringTable.Б(), data, EnumKind.no, false, false, false));
+            bool isStructure = brace.StructuralUsage == StructuralInstanceUsage.Brace;
+            props.Add(new ParamEntry(StringTable.ң(), isStructure ? StringTable.LookupText154() : StringTable.Б(), paramType, EnumKind.no, false, false, false));
 
             // 入力レベル
-            data = DiffCommon.EnumParamType.部材のレベル;
+            paramType = DiffCommon.EnumParamType.部材のレベル;
             // The input level is editable only outside that mode.
             bool enabledTopLevel = !AppState.IsAzs;
             // FindLevelIndexById gives an index into MemberRegistry.Summaries that is also stored
             // so the update can look up RevitModelHelper.Levels.
-            int levelID = FindLevelIndexById(family.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM).AsElementId());
-            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].Key, data, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
-            props.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelID, data, EnumKind.no, true, false, false));
+            int levelID = FindLevelIndexById(brace.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM).AsElementId());
+            props.Add(new ParamEntry(StringTable.д(), MemberRegistry.Summaries[levelID].Key, paramType, EnumKind.no, enabledTopLevel, false, enabledTopLevel));
+            props.Add(new ParamEntry(StringTable.Fragment8606Len20(), levelID, paramType, EnumKind.no, true, false, false));
             // 入力始端レベル
-            props.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Fragment8474Len14(), points[0].Z, paramType, EnumKind.no, false, false, true));
             // 入力終端レベル
-            props.Add(new ParamEntry(StringTable.Fragment8360Len14(), points[1].Z, data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Fragment8360Len14(), points[1].Z, paramType, EnumKind.no, false, false, true));
 
             // 回転
-            data = DiffCommon.EnumParamType.部材の回転;
+            paramType = DiffCommon.EnumParamType.部材の回転;
 
-            props.Add(new ParamEntry(StringTable.Ҝ(), RevitModelHelper.GetParameterNumber(family, BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE, false).ToAng(), data, EnumKind.no, false, false, true));
+            props.Add(new ParamEntry(StringTable.Ҝ(), RevitModelHelper.GetParameterNumber(brace, BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE, false).ToAng(), paramType, EnumKind.no, false, false, true));
 
             // その他
-            data = DiffCommon.EnumParamType.部材その他;
-            props.Add(new ParamEntry(StringTable.Λ(), RevitModelHelper.GetParameterText(family, StructuralMaterialParam), data, EnumKind.no, false, true, false));
-            props.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(family, StringTable.Θ()), data, EnumKind.no, true, false, false));
+            paramType = DiffCommon.EnumParamType.部材その他;
+            props.Add(new ParamEntry(StringTable.Λ(), RevitModelHelper.GetParameterText(brace, StructuralMaterialParam), paramType, EnumKind.no, false, true, false));
+            props.Add(new ParamEntry(StringTable.Θ(), RevitModelHelper.GetParameterTextByName(brace, StringTable.Θ()), paramType, EnumKind.no, true, false, false));
 
             return props;
         }
         #endregion
         #region 通常部材
-        internal static void UpdateFamilyInstance(MemberChange elm)
+        internal static void UpdateFamilyInstance(MemberChange change)
         {
-            BuildState wk = new BuildState();
+            BuildState state = new BuildState();
             // An empty element list means there is nothing to update.
-            if (!elm.Elements.Any()) return;
-            wk.FamilyInstance = (FamilyInstance)elm.Elements[0];
-            var mntul = elm.Params;
-            var name = mntul.Find(m => m.Name == StringTable.ҝ());
-            var symbol = mntul.Find(m => m.Name == StringTable.Fragment4054Len8());
+            if (!change.Elements.Any()) return;
+            state.FamilyInstance = (FamilyInstance)change.Elements[0];
+            var values = change.Params;
+            var familyValue = values.Find(m => m.Name == StringTable.ҝ());
+            var typeValue = values.Find(m => m.Name == StringTable.Fragment4054Len8());
 
             bool isMove = false;
 
@@ -99,122 +99,122 @@ namespace App.Conversion
             RevitModelHelper.Document.Regenerate();
 
             #region 始終端を移動
-            if (elm.IsSizeChanged || elm.IsParamChanged)
+            if (change.IsSizeChanged || change.IsParamChanged)
             {
-                var pt = mntul.Find(m => m.Name == StringTable.Ζ());
-                var mLevelSta = mntul.Find(m => m.Name == StringTable.Fragment8474Len14());
-                var mLevelEnd = mntul.Find(m => m.Name == StringTable.Fragment8360Len14());
+                var xyValue = values.Find(m => m.Name == StringTable.Ζ());
+                var startZValue = values.Find(m => m.Name == StringTable.Fragment8474Len14());
+                var endZValue = values.Find(m => m.Name == StringTable.Fragment8360Len14());
 
                 // Args[0] holds the previous values and Value the current ones; these points
                 // combine the previous plan points with the previous start and end levels.
-                var ptSta = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)mLevelSta.Args[0];
-                var ptEnd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)mLevelEnd.Args[0];
-                var pts = new List<XYZ> { ptSta, ptEnd };
+                var oldStart = ((List<DiffCommon.Vector3D>)xyValue.Args[0])[0].ToXYZ() + XYZ.BasisZ * (double)startZValue.Args[0];
+                var oldEnd = ((List<DiffCommon.Vector3D>)xyValue.Args[0])[1].ToXYZ() + XYZ.BasisZ * (double)endZValue.Args[0];
+                var oldPoints = new List<XYZ> { oldStart, oldEnd };
 
-                XYZ ptSt;
-                XYZ ptEd;
+                XYZ newStart;
+                XYZ newEnd;
                 // Plan points take the new values only on a size change, and levels only on a
                 // parameter change, so each part changes independently.
-                if (elm.IsSizeChanged)
+                if (change.IsSizeChanged)
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Value)[0].ToXYZ();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Value)[1].ToXYZ();
+                    newStart = ((List<DiffCommon.Vector3D>)xyValue.Value)[0].ToXYZ();
+                    newEnd = ((List<DiffCommon.Vector3D>)xyValue.Value)[1].ToXYZ();
                 }
                 else
                 {
-                    ptSt = ((List<DiffCommon.Vector3D>)pt.Args[0])[0].ToXYZ();
-                    ptEd = ((List<DiffCommon.Vector3D>)pt.Args[0])[1].ToXYZ();
+                    newStart = ((List<DiffCommon.Vector3D>)xyValue.Args[0])[0].ToXYZ();
+                    newEnd = ((List<DiffCommon.Vector3D>)xyValue.Args[0])[1].ToXYZ();
                 }
-                if (elm.IsParamChanged)
+                if (change.IsParamChanged)
                 {
-                    ptSt = ptSt + XYZ.BasisZ * (double)mLevelSta.Value;
-                    ptEd = ptEd + XYZ.BasisZ * (double)mLevelEnd.Value;
+                    newStart = newStart + XYZ.BasisZ * (double)startZValue.Value;
+                    newEnd = newEnd + XYZ.BasisZ * (double)endZValue.Value;
                 }
                 else
                 {
-                    ptSt = ptSt + XYZ.BasisZ * (double)mLevelSta.Args[0];
-                    ptEd = ptEd + XYZ.BasisZ * (double)mLevelEnd.Args[0];
+                    newStart = newStart + XYZ.BasisZ * (double)startZValue.Args[0];
+                    newEnd = newEnd + XYZ.BasisZ * (double)endZValue.Args[0];
                 }
-                var ptsOld = new List<XYZ> { ptSt, ptEd };
-                var ptLevel = mntul.Find(m => m.Name == StringTable.Η());
-                var ptOldME = (List<XYZ>)ptLevel.Value;
-                var ptOld = (List<XYZ>)ptLevel.Args[0];
-                var iLevel = mntul.Find(m => m.Name == StringTable.Fragment8606Len20());
+                var newPoints = new List<XYZ> { newStart, newEnd };
+                var adjustedValue = values.Find(m => m.Name == StringTable.Η());
+                var newAdjusted = (List<XYZ>)adjustedValue.Value;
+                var oldAdjusted = (List<XYZ>)adjustedValue.Args[0];
+                var levelValue = values.Find(m => m.Name == StringTable.Fragment8606Len20());
                 // The level index follows the same rule as the levels: new only when parameters
                 // changed.
-                var iLevelValue = elm.IsParamChanged ? (int)iLevel.Value : (int)iLevel.Args[0];
-                var level = RevitModelHelper.Levels[iLevelValue];
-                var l = mntul.Find(m => m.Name == StringTable.ң());
-                var mValue = (string)l.Value;
-                var mValueOld = (string)l.Args[0];
+                var levelIndex = change.IsParamChanged ? (int)levelValue.Value : (int)levelValue.Args[0];
+                var level = RevitModelHelper.Levels[levelIndex];
+                var usageValue = values.Find(m => m.Name == StringTable.ң());
+                var usage = (string)usageValue.Value;
+                var oldUsage = (string)usageValue.Args[0];
                 // The structural flag follows the new usage value only on a size change.
-                var isSt = (elm.IsSizeChanged ? mValue : mValueOld) == StringTable.LookupText154();
+                var isStructural = (change.IsSizeChanged ? usage : oldUsage) == StringTable.LookupText154();
 
-                bool bIns;
+                bool moved;
                 // A structural/non-structural switch cannot be applied by moving, so the instance
                 // is always deleted and re-created when the size changed with a different usage
                 // value.
-                if (elm.IsSizeChanged && mValue != mValueOld)
-                    bIns = false;
+                if (change.IsSizeChanged && usage != oldUsage)
+                    moved = false;
                 else
-                    bIns = MoveFamilyInstance(ref wk.FamilyInstance, ptsOld, pts, ptOldME, ptOld);
+                    moved = MoveFamilyInstance(ref state.FamilyInstance, newPoints, oldPoints, newAdjusted, oldAdjusted);
                 // When the move fails or is skipped, the brace is rebuilt from the same symbol at
                 // the new points; the comment is copied again because the new instance does not
                 // carry it.
-                if (!bIns)
+                if (!moved)
                 {
-                    var symbol2 = wk.FamilyInstance.Symbol;
-                    RevitModelHelper.DeleteWithAnalytical(wk.FamilyInstance);
-                    wk.FamilyInstance
+                    var braceSymbol = state.FamilyInstance.Symbol;
+                    RevitModelHelper.DeleteWithAnalytical(state.FamilyInstance);
+                    state.FamilyInstance
                         = RevitModelHelper.CreateFramingWithRole(
-                            symbol2
-                            , ptsOld[0].Toft()
-                            , ptsOld[1].Toft()
-                            , ptOldME[0].Toft()
-                            , ptOldME[1].Toft()
+                            braceSymbol
+                            , newPoints[0].Toft()
+                            , newPoints[1].Toft()
+                            , newAdjusted[0].Toft()
+                            , newAdjusted[1].Toft()
                             , level
-                            , isSt);
+                            , isStructural);
                     // コメント
-                    var cmts = mntul.Find(m => m.Name == StringTable.Θ());
-                    RevitModelHelper.SetParameterValue(wk.FamilyInstance.LookupParameter(StringTable.Θ()), cmts.ValueOutput, true, false, false);
+                    var commentValue = values.Find(m => m.Name == StringTable.Θ());
+                    RevitModelHelper.SetParameterValue(state.FamilyInstance.LookupParameter(StringTable.Θ()), commentValue.ValueOutput, true, false, false);
 
                     isMove = true;
                 }
-                else if (elm.IsParamChanged)
+                else if (change.IsParamChanged)
                 {
                     // The reference level is set only on the in-place move path; a re-created
                     // instance gets its level from the creation call.
-                    RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, true, false, false);
+                    RevitModelHelper.SetParameterValue(state.FamilyInstance.get_Parameter(BuiltInParameter.INSTANCE_REFERENCE_LEVEL_PARAM), level.Id, true, false, false);
                 }
             }
             #endregion
             #region 回転
             // Rotation is reapplied only when the instance was re-created or is newly added, since
             // a moved instance keeps its bend angle.
-            if (isMove || elm.IsAdded)
+            if (isMove || change.IsAdded)
             {
-                var aa = mntul.Find(m => m.Name == StringTable.Ҝ());
-                double ang;
+                var angleValue = values.Find(m => m.Name == StringTable.Ҝ());
+                double angle;
                 if (isMove)
                 {
                     // After a re-creation the old angle is restored unless the element is new, in
                     // which case the new value from the change is used.
-                    ang = elm.IsAdded ? (double)aa.Value : (double)aa.Args[0];
+                    angle = change.IsAdded ? (double)angleValue.Value : (double)angleValue.Args[0];
                 }
                 else
                 {
-                    ang = (double)aa.Value;
+                    angle = (double)angleValue.Value;
                 }
-                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), ang.ToRad(), true, false, false);
+                RevitModelHelper.SetParameterValue(state.FamilyInstance.get_Parameter(BuiltInParameter.STRUCTURAL_BEND_DIR_ANGLE), angle.ToRad(), true, false, false);
             }
             #endregion
             #region タイプ変換
-            if (elm.IsNameChanged)
+            if (change.IsNameChanged)
             {
-                var ot = (string)name.Value;
-                var nt = (string)symbol.Value;
-                var newSymbol = RevitModelHelper.FindFamilySymbolByName(RevitModelHelper.FindFamilyByName(ot), nt);
-                wk.FamilyInstance.ChangeTypeId(newSymbol.Id);
+                var familyName = (string)familyValue.Value;
+                var typeName = (string)typeValue.Value;
+                var newSymbol = RevitModelHelper.FindFamilySymbolByName(RevitModelHelper.FindFamilyByName(familyName), typeName);
+                state.FamilyInstance.ChangeTypeId(newSymbol.Id);
             }
             #endregion
             #region その他
@@ -224,24 +224,24 @@ namespace App.Conversion
             if (isMove)
             {
                 updated = true;
-            }else if (elm.IsNameChanged)
+            }else if (change.IsNameChanged)
             {
                 updated = true;
             }
             else
             {
-                var ty = MemberRegistry.Records.Find(wk.MatchesTypeName);
-                if (ty != null)
+                var record = MemberRegistry.Records.Find(state.MatchesTypeName);
+                if (record != null)
                 {
-                    if (ty.State == EnumState.追加)
+                    if (record.State == EnumState.追加)
                         updated = true;
-                    else if (ty.IsLinked)
+                    else if (record.IsLinked)
                         updated = true;
                 }
             }
             if (updated)
             {
-                RevitModelHelper.SetParameterValue(wk.FamilyInstance.get_Parameter(StructuralMaterialParam), mntul.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
+                RevitModelHelper.SetParameterValue(state.FamilyInstance.get_Parameter(StructuralMaterialParam), values.Find(m => m.Name == StringTable.Λ())?.ValueOutput, true, false, true);
             }
             #endregion
         }
@@ -252,33 +252,33 @@ namespace App.Conversion
         /// 壁を一括作成
         /// </summary>
         private static bool BuildAllWalls(
-            FrmProgressBar frmP
+            FrmProgressBar progress
             )
         {
             // Walls are built only when the setting is on.
             if (AppState.Settings.IncludeWall)
             {
-                var target = FrameBuilder.Members.Where(a => a.IsWall).ToList();
-                var steelsNum = target.Count;
+                var walls = FrameBuilder.Members.Where(a => a.IsWall).ToList();
+                var count = walls.Count;
 
-                frmP.progressBar.Maximum = steelsNum;
-                foreach ((var steel, var index) in target.Select((v, i) => (v, i)))
+                progress.progressBar.Maximum = count;
+                foreach ((var wall, var index) in walls.Select((v, i) => (v, i)))
                 {
 
-                    frmP.AdvanceProgress(index + 1, FormatCountText(StringTable.ReadTextAt7804Length6(), index + 1, steelsNum), "", "");
+                    progress.AdvanceProgress(index + 1, FormatCountText(StringTable.ReadTextAt7804Length6(), index + 1, count), "", "");
 
                     // Opening GUIDs come from the wall table for wall members and from the other
                     // table otherwise, both indexed by the section index.
-                    var points = steel.MemberType == EnumBuzai.壁
-                        ? GarroLor.JobData.WWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList()
-                        : GarroLor.JobData.XWhai[steel.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList();
+                    var openings = wall.MemberType == EnumBuzai.壁
+                        ? GarroLor.JobData.WWhai[wall.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList()
+                        : GarroLor.JobData.XWhai[wall.SectionIndex].Open.Remove0().Select(a => a.GUID).ToList();
                     try
                     {
                         BuildWall(
-                            steel.Ends
-                            , steel.Mark
-                            , points
-                            , steel.Guid
+                            wall.Ends
+                            , wall.Mark
+                            , openings
+                            , wall.Guid
                             );
                     }
                     catch (Exception)
@@ -297,9 +297,9 @@ namespace App.Conversion
         /// </summary>
         internal static void BuildWall(
             List<FrameBuilder.MemberEnd> pts
-            , string raId
+            , string mark
             , List<string> openings
-            , string cmt)
+            , string comment)
         {
             // Walls whose grid extent has no cell in range are not built.
             if (!AnyCellInRange(
@@ -319,14 +319,14 @@ namespace App.Conversion
                 pts.Select(a => a.BasePoint).ToList()
                 , out XYZ startPt
                 , out int startLevelID
-                )) { LogPlacementWarning(startLevelID, cmt, EnumBuzai.壁); return; }
+                )) { LogPlacementWarning(startLevelID, comment, EnumBuzai.壁); return; }
             // Level indexes of zero are excluded and the rest are one-based, hence the minus one.
             var minEle = pts.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
             var startLevel = FindLevel(FrameBuilder.Grid.ZLevels[minEle - 1].Item1);
             var maxEle = pts.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3);
             var endLevel = FindLevel(FrameBuilder.Grid.ZLevels[maxEle - 1].Item1);
             // 壁の線分
-            var crvs = new List<Curve>();
+            var curves = new List<Curve>();
             for (int i = 0; i < pts.Count; i++)
             {
                 var pt1 = pts[i].BasePoint;
@@ -335,7 +335,7 @@ namespace App.Conversion
                 // them when building lines.
                 if (pt1.DistanceTo(pt2).Toft() > RevitModelHelper.Document.Application.ShortCurveTolerance)
                 {
-                    crvs.Add(Line.CreateBound(pt1.Toft(), pt2.Toft()));
+                    curves.Add(Line.CreateBound(pt1.Toft(), pt2.Toft()));
                 }
             }
             // 表示部材の線分
@@ -352,29 +352,29 @@ namespace App.Conversion
                 }
             }
 
-            var symbol = RevitModelHelper.FindWallTypeByName(BuildLabel(raId, minEle, false, EnumOCI.no));
+            var wallType = RevitModelHelper.FindWallTypeByName(BuildLabel(mark, minEle, false, EnumOCI.no));
 
             // Regenerate before creating the wall so the looked-up type and levels are current.
             RevitModelHelper.Document.Regenerate();
-            var wall = Wall.Create(RevitModelHelper.Document, crvs, symbol.Id, startLevel.Id, true);
+            var wall = Wall.Create(RevitModelHelper.Document, curves, wallType.Id, startLevel.Id, true);
 
             var curveLoopDisp = CurveLoop.Create(curveloopDisps);
             var analyticalWall = AnalyticalPanel.Create(RevitModelHelper.Document, curveLoopDisp);
             if (analyticalWall != null)
             {
-                var ap = analyticalWall.get_Parameter(AnalyticalFlagParam);
-                if (ap != null)
+                var flagParam = analyticalWall.get_Parameter(AnalyticalFlagParam);
+                if (flagParam != null)
                 {
                     // The panel parameter is set only when the panel exists and exposes it.
-                    ap.Set(6);
+                    flagParam.Set(6);
                 }
-                var mapping = AnalyticalToPhysicalAssociationManager.GetAnalyticalToPhysicalAssociationManager(RevitModelHelper.Document);
+                var associationManager = AnalyticalToPhysicalAssociationManager.GetAnalyticalToPhysicalAssociationManager(RevitModelHelper.Document);
                 // Links the analytical panel to the physical wall so they are treated as one
                 // member.
-                mapping.AddAssociation(analyticalWall.Id, wall.Id);
+                associationManager.AddAssociation(analyticalWall.Id, wall.Id);
             }
             // コメント
-            RevitModelHelper.SetParameterValue(wall.LookupParameter(StringTable.Θ()), cmt, true, false, false);
+            RevitModelHelper.SetParameterValue(wall.LookupParameter(StringTable.Θ()), comment, true, false, false);
 
             // 位置高さ
             RevitModelHelper.SetParameterValue(wall.get_Parameter(BuiltInParameter.WALL_BASE_OFFSET), updatedPts.Min(p => p.Z).Toft() - startLevel.ProjectElevation, false, false, false);
@@ -384,10 +384,10 @@ namespace App.Conversion
                 // 上部拘束タイプ　レベル
                 RevitModelHelper.SetParameterValue(wall.get_Parameter(BuiltInParameter.WALL_HEIGHT_TYPE), new ElementId(-1L), true, false, false);
                 // 上部拘束　オフセット
-                var topOfft = updatedPts.Max(p => p.Z) - updatedPts.Min(p => p.Z);
+                var height = updatedPts.Max(p => p.Z) - updatedPts.Min(p => p.Z);
                 // Unconnected height is the Z spread of the base points, e.g. Z from 3000 to 6500
                 // gives 3500, passed without Toft unlike the base and top offsets.
-                RevitModelHelper.SetParameterValue(wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM), topOfft, true, false, false);
+                RevitModelHelper.SetParameterValue(wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM), height, true, false, false);
             }
             else
             {
@@ -404,27 +404,27 @@ namespace App.Conversion
             // Regenerate so the wall has geometry before openings are cut into it.
             RevitModelHelper.Document.Regenerate();
             // 開口
-            foreach (var pt in openings)
+            foreach (var guid in openings)
             {
-                var series = FrameBuilder.FindPolygonByGuid(pt, 2652);
-                if (series == null) continue;
+                var polygon = FrameBuilder.FindPolygonByGuid(guid, 2652);
+                if (polygon == null) continue;
 
-                foreach (var it in series.Solids.Remove0().ToList())
+                foreach (var solid in polygon.Solids.Remove0().ToList())
                 {
                     // Each opening corner is the midpoint of two solid vertices shifted by the
                     // global offset; e.g. points 1 and 5 at Z 0 and 200 give Z 100.
-                    var p1 = ((it.Points[1].ToXYZ() + it.Points[5].ToXYZ()) / 2) + AppState.Settings.Offset;
-                    var p2 = ((it.Points[3].ToXYZ() + it.Points[7].ToXYZ()) / 2) + AppState.Settings.Offset;
+                    var p1 = ((solid.Points[1].ToXYZ() + solid.Points[5].ToXYZ()) / 2) + AppState.Settings.Offset;
+                    var p2 = ((solid.Points[3].ToXYZ() + solid.Points[7].ToXYZ()) / 2) + AppState.Settings.Offset;
 
                     try
                     {
                         RevitModelHelper.Document.Create.NewOpening(wall, p1.Toft(), p2.Toft());
                     }
-                    catch (Exception er)
+                    catch (Exception ex)
                     {
                         // A failed opening is logged and skipped, leaving the wall and other
                         // openings in place.
-                        CommonHelpers.LogException(er, "");
+                        CommonHelpers.LogException(ex, "");
                         continue;
                     }
                 }
@@ -436,43 +436,43 @@ namespace App.Conversion
 
 
         #region 壁のパラメータ
-        internal static List<ParamEntry> CollectWallParams(List<FrameBuilder.MemberEnd> points, string raId, List<string> openings, string cmt)
+        internal static List<ParamEntry> CollectWallParams(List<FrameBuilder.MemberEnd> points, string mark, List<string> openings, string comment)
         {
             var props = new List<ParamEntry>();
             // 選択するタイプ
             var level = points.Where(a => a.GridIndex.Item3 != 0).Min(p => p.GridIndex.Item3);
-            var plb = FrameBuilder.Grid.ZLevels[level - 1];
-            var data = DiffCommon.EnumParamType.部材の符号;
-            AddEntry(props, StringTable.Fragment4054Len8(), BuildLabel(raId, level, false, EnumOCI.no), data, EnumKind.no, false, true, false);
+            var zLevel = FrameBuilder.Grid.ZLevels[level - 1];
+            var paramType = DiffCommon.EnumParamType.部材の符号;
+            AddEntry(props, StringTable.Fragment4054Len8(), BuildLabel(mark, level, false, EnumOCI.no), paramType, EnumKind.no, false, true, false);
             // 座標
-            data = DiffCommon.EnumParamType.部材のXY座標;
-            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryFuncs.GeometryUtils.ToVector3D(a.BasePoint)).ToList(), data, EnumKind.no, false, true, false);
+            paramType = DiffCommon.EnumParamType.部材のXY座標;
+            AddEntry(props, StringTable.Ζ(), points.Select(a => GeometryFuncs.GeometryUtils.ToVector3D(a.BasePoint)).ToList(), paramType, EnumKind.no, false, true, false);
             // 開口部 複数用
-            var ops = new List<DiffCommon.Vector3D[]>();
-            foreach (var pt in openings)
+            var openingPoints = new List<DiffCommon.Vector3D[]>();
+            foreach (var guid in openings)
             {
-                var series = FrameBuilder.FindPolygonByGuid(pt, 2652);
-                if (series == null) continue;
+                var polygon = FrameBuilder.FindPolygonByGuid(guid, 2652);
+                if (polygon == null) continue;
 
-                foreach (var it in series.Solids.Remove0().ToList())
+                foreach (var solid in polygon.Solids.Remove0().ToList())
                 {
                     // Same opening corners as in BuildWall, so recorded parameters match the built
                     // openings.
-                    var p1 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[1].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[5].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
-                    var p2 = (GeometryFuncs.GeometryUtils.ToVector3D(it.Points[3].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(it.Points[7].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
-                    ops.Add(new DiffCommon.Vector3D[2] { p1, p2 });
+                    var p1 = (GeometryFuncs.GeometryUtils.ToVector3D(solid.Points[1].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(solid.Points[5].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
+                    var p2 = (GeometryFuncs.GeometryUtils.ToVector3D(solid.Points[3].ToXYZ()) + GeometryFuncs.GeometryUtils.ToVector3D(solid.Points[7].ToXYZ())) / 2 + GeometryFuncs.GeometryUtils.ToVector3D(AppState.Settings.Offset);
+                    openingPoints.Add(new DiffCommon.Vector3D[2] { p1, p2 });
                 }
             }
-            props.Add(new ParamEntry(StringTable.ө(), null, data, EnumKind.no, false, false, false));
-            AddEntry(props, StringTable.Ι(), ops, data, EnumKind.no, false, false, false);
-            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3), data, EnumKind.no, false, false, false);
+            props.Add(new ParamEntry(StringTable.ө(), null, paramType, EnumKind.no, false, false, false));
+            AddEntry(props, StringTable.Ι(), openingPoints, paramType, EnumKind.no, false, false, false);
+            AddEntry(props, StringTable.LookupText276(), points.Where(a => a.GridIndex.Item3 != 0).Max(p => p.GridIndex.Item3), paramType, EnumKind.no, false, false, false);
             // 階
-            data = DiffCommon.EnumParamType.部材のレベル;
-            AddEntry(props, StringTable.г(), plb.Item1, data, EnumKind.no, false, true, false);
-            AddEntry(props, StringTable.Һ(), level, data, EnumKind.no, true, false, false);
+            paramType = DiffCommon.EnumParamType.部材のレベル;
+            AddEntry(props, StringTable.г(), zLevel.Item1, paramType, EnumKind.no, false, true, false);
+            AddEntry(props, StringTable.Һ(), level, paramType, EnumKind.no, true, false, false);
             // その他
-            data = DiffCommon.EnumParamType.部材その他;
-            AddEntry(props, StringTable.Θ(), cmt, data, EnumKind.no, true, false, false);
+            paramType = DiffCommon.EnumParamType.部材その他;
+            AddEntry(props, StringTable.Θ(), comment, paramType, EnumKind.no, true, false, false);
 
 
             return props;
