@@ -158,7 +158,7 @@ namespace App.Conversion
             ((FloorType)element).SetCompoundStructure(structure);
         }
 
-        private static List<int> DistinctNodeIds(List<int> nodeIds)
+        private static List<int> DistinctNodeLevels(List<int> nodeIds)
         {
             var result = new List<int>();
 
@@ -213,11 +213,11 @@ namespace App.Conversion
                 }
             }
 
-            // The second wall source filters the raw node list through DistinctNodeIds, so here a
+            // The second wall source filters the raw node list through DistinctNodeLevels, so here a
             // level of -1 is read as 1, while GetWallNodeIds above keeps -1 as it is.
             foreach (var wall in JobData.XWhai.Remove0().ToList().Where(filter.MatchesXwtWFugo).ToList())
             {
-                var zIndexes = DistinctNodeIds(wall.Point.Remove0().Select(DelegateCache.Instance.GetXwwNodeId).ToList());
+                var zIndexes = DistinctNodeLevels(wall.Point.Remove0().Select(DelegateCache.Instance.GetXwwNodeId).ToList());
                 if (zIndexes.Any())
                 {
                     var minId = zIndexes.Min();
