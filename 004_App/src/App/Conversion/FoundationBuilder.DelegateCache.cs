@@ -605,23 +605,23 @@ namespace App.Conversion
 			/// Returns the level's elevation in Revit internal units (feet), so ordering or
 			/// comparing by this value needs no unit conversion.
 			/// </summary>
-			internal double GetLevelElevation(Level @as)
+			internal double GetLevelElevation(Level level)
 			{
-				return @as.Elevation;
+				return level.Elevation;
 			}
 
 			/// <summary>
 			/// Pairs a level with its position in the source sequence, so the original order
 			/// survives later sorting or filtering; the index is taken as given and never checked.
 			/// </summary>
-			internal ValueTuple<Level, int> PairLevelWithIndex(Level @as, int bu)
+			internal ValueTuple<Level, int> PairLevelWithIndex(Level level, int index)
 			{
-				return new ValueTuple<Level, int>(@as, bu);
+				return new ValueTuple<Level, int>(level, index);
 			}
 
-			internal ValueTuple<ValueTuple<string, double>, int> PairNamedValueWithIndex(ValueTuple<string, double> @as, int bu)
+			internal ValueTuple<ValueTuple<string, double>, int> PairNamedValueWithIndex(ValueTuple<string, double> namedValue, int index)
 			{
-				return new ValueTuple<ValueTuple<string, double>, int>(@as, bu);
+				return new ValueTuple<ValueTuple<string, double>, int>(namedValue, index);
 			}
 
 			/// <summary>
@@ -629,33 +629,33 @@ namespace App.Conversion
 			/// fragment is selected, and several levels can match at once. A null level name would
 			/// throw here.
 			/// </summary>
-			internal bool LevelNameMatches(Level @as)
+			internal bool LevelNameMatches(Level level)
 			{
-				return @as.Name.Contains(StringTable.Fragment20436Len42());
+				return level.Name.Contains(StringTable.Fragment20436Len42());
 			}
 
-			internal ElementId GetLevelId(Level @as)
+			internal ElementId GetLevelId(Level level)
 			{
-				return @as.Id;
+				return level.Id;
 			}
 
 			/// <summary>
 			/// Only structural plan view types pass; floor plans and other families are excluded
 			/// even when they would also fit a level.
 			/// </summary>
-			internal bool IsTargetViewFamilyType(ViewFamilyType @as)
+			internal bool IsTargetViewFamilyType(ViewFamilyType viewFamilyType)
 			{
-				return @as.ViewFamily == ViewFamily.StructuralPlan;
+				return viewFamilyType.ViewFamily == ViewFamily.StructuralPlan;
 			}
 
-			internal double GetLevelElevationAlternate(Level @as)
+			internal double GetLevelElevationAlternate(Level level)
 			{
-				return @as.Elevation;
+				return level.Elevation;
 			}
 
-			internal ElementId GetLevelIdAlternate(Level @as)
+			internal ElementId GetLevelIdAlternate(Level level)
 			{
-				return @as.Id;
+				return level.Id;
 			}
 
 			/// <summary>
@@ -663,29 +663,29 @@ namespace App.Conversion
 			/// unchanged; which meaning applies depends only on which delegate the caller picks,
 			/// not on the tuple itself.
 			/// </summary>
-			internal double GetNamedValueAmount(ValueTuple<string, double> @as)
+			internal double GetNamedValueAmount(ValueTuple<string, double> namedValue)
 			{
-				return @as.Item2;
+				return namedValue.Item2;
 			}
 
-			internal double GetNamedValueOffset(ValueTuple<string, double> @as)
+			internal double GetNamedValueOffset(ValueTuple<string, double> namedValue)
 			{
-				return @as.Item2;
+				return namedValue.Item2;
 			}
 
-			internal double GetNamedValueWidth(ValueTuple<string, double> @as)
+			internal double GetNamedValueWidth(ValueTuple<string, double> namedValue)
 			{
-				return @as.Item2;
+				return namedValue.Item2;
 			}
 
-			internal double GetNamedValueDepth(ValueTuple<string, double> @as)
+			internal double GetNamedValueDepth(ValueTuple<string, double> namedValue)
 			{
-				return @as.Item2;
+				return namedValue.Item2;
 			}
 
-			internal ValueTuple<GarroLor.FileFormat.CCCSTAxStructure, int> PairCccWithIndex(GarroLor.FileFormat.CCCSTAxStructure @as, int bu)
+			internal ValueTuple<GarroLor.FileFormat.CCCSTAxStructure, int> PairCccWithIndex(GarroLor.FileFormat.CCCSTAxStructure sta, int index)
 			{
-				return new ValueTuple<GarroLor.FileFormat.CCCSTAxStructure, int>(@as, bu);
+				return new ValueTuple<GarroLor.FileFormat.CCCSTAxStructure, int>(sta, index);
 			}
 
 			/// <summary>
@@ -693,19 +693,19 @@ namespace App.Conversion
 			/// and stud columns share one entry builder and reach different Revit families through
 			/// that kind.
 			/// </summary>
-			internal void AssignColumnType2(GarroLor.FileFormat.CCCSTAxStructure @as)
+			internal void AssignColumnType2(GarroLor.FileFormat.CCCSTAxStructure sta)
 			{
-				FoundationBuilder.AddColumnEntries(@as, EnumBuzai.柱);
+				FoundationBuilder.AddColumnEntries(sta, EnumBuzai.柱);
 			}
 
-			internal void AssignFoundationColumnType2(GarroLor.FileFormat.CCCSTAxStructure @as)
+			internal void AssignFoundationColumnType2(GarroLor.FileFormat.CCCSTAxStructure sta)
 			{
-				FoundationBuilder.AddColumnEntries(@as, EnumBuzai.基礎柱);
+				FoundationBuilder.AddColumnEntries(sta, EnumBuzai.基礎柱);
 			}
 
-			internal void AssignStudType2(GarroLor.FileFormat.CCCSTAxStructure @as)
+			internal void AssignStudType2(GarroLor.FileFormat.CCCSTAxStructure sta)
 			{
-				FoundationBuilder.AddColumnEntries(@as, EnumBuzai.間柱);
+				FoundationBuilder.AddColumnEntries(sta, EnumBuzai.間柱);
 			}
 
 			/// <summary>
@@ -713,117 +713,117 @@ namespace App.Conversion
 			/// foundation variants are separate kinds, so a member sent through the wrong action
 			/// ends up in the wrong category.
 			/// </summary>
-			internal void AssignGirderType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignGirderType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.大梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.大梁);
 			}
 
-			internal void AssignCantileverGirderType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignCantileverGirderType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.片持大梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.片持大梁);
 			}
 
-			internal void AssignFoundationGirderType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignFoundationGirderType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.基礎大梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.基礎大梁);
 			}
 
-			internal void AssignCantileverFoundationGirderType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignCantileverFoundationGirderType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.片持基礎大梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.片持基礎大梁);
 			}
 
-			internal void AssignJoistType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignJoistType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.小梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.小梁);
 			}
 
-			internal void AssignCantileverJoistType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignCantileverJoistType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.片持小梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.片持小梁);
 			}
 
-			internal void AssignFoundationJoistType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignFoundationJoistType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.基礎小梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.基礎小梁);
 			}
 
-			internal void AssignCantileverFoundationJoistType2(GarroLor.FileFormat.GGGSTAxStructure @as)
+			internal void AssignCantileverFoundationJoistType2(GarroLor.FileFormat.GGGSTAxStructure sta)
 			{
-				FoundationBuilder.BuildEntries(@as, EnumBuzai.片持基礎小梁);
+				FoundationBuilder.BuildEntries(sta, EnumBuzai.片持基礎小梁);
 			}
 
 			/// <summary>
 			/// The brace family comes from the brace record itself; this selector only forwards it
 			/// so it can be used in grouping queries.
 			/// </summary>
-			internal EnumFamily GetBraceFamily(BRACSTAxStructure @as)
+			internal EnumFamily GetBraceFamily(BRACSTAxStructure sta)
 			{
-				return @as.GetFamilyBrace();
+				return sta.GetFamilyBrace();
 			}
 
 			/// <summary>
 			/// These actions overwrite the entry's Kind, so running both the RC and the steel
 			/// action on the same entry leaves whichever ran last.
 			/// </summary>
-			internal void AssignRcKind2(FoundationBuilder.ParamEntry @as)
+			internal void AssignRcKind2(FoundationBuilder.ParamEntry entry)
 			{
-				@as.Kind = EnumKind.RC;
+				entry.Kind = EnumKind.RC;
 			}
 
-			internal void AssignSteelKind2(FoundationBuilder.ParamEntry @as)
+			internal void AssignSteelKind2(FoundationBuilder.ParamEntry entry)
 			{
-				@as.Kind = EnumKind.S;
+				entry.Kind = EnumKind.S;
 			}
 
-			internal ValueTuple<GGGSTAxStructure, int> PairGggWithIndex(GGGSTAxStructure @as, int bu)
+			internal ValueTuple<GGGSTAxStructure, int> PairGggWithIndex(GGGSTAxStructure sta, int index)
 			{
-				return new ValueTuple<GGGSTAxStructure, int>(@as, bu);
+				return new ValueTuple<GGGSTAxStructure, int>(sta, index);
 			}
 
-			internal XYZ ConvertPolygonPointToXyz(Polygon3DArrayxStructure.Polygon3DPoint @as)
+			internal XYZ ConvertPolygonPointToXyz(Polygon3DArrayxStructure.Polygon3DPoint point)
 			{
-				return @as.ToXYZ();
+				return point.ToXYZ();
 			}
 
-			internal void AssignRcKindAlternate2(FoundationBuilder.ParamEntry @as)
+			internal void AssignRcKindAlternate2(FoundationBuilder.ParamEntry entry)
 			{
-				@as.Kind = EnumKind.RC;
+				entry.Kind = EnumKind.RC;
 			}
 
-			internal void AssignSteelKindAlternate2(FoundationBuilder.ParamEntry @as)
+			internal void AssignSteelKindAlternate2(FoundationBuilder.ParamEntry entry)
 			{
-				@as.Kind = EnumKind.S;
+				entry.Kind = EnumKind.S;
 			}
 
-			internal ValueTuple<BRACSTAxStructure, int> PairBracWithIndex(BRACSTAxStructure @as, int bu)
+			internal ValueTuple<BRACSTAxStructure, int> PairBracWithIndex(BRACSTAxStructure sta, int index)
 			{
-				return new ValueTuple<BRACSTAxStructure, int>(@as, bu);
+				return new ValueTuple<BRACSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<BRACSTAxStructure, int> PairBracWithIndexAlternate(BRACSTAxStructure @as, int bu)
+			internal ValueTuple<BRACSTAxStructure, int> PairBracWithIndexAlternate(BRACSTAxStructure sta, int index)
 			{
-				return new ValueTuple<BRACSTAxStructure, int>(@as, bu);
+				return new ValueTuple<BRACSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<WWWSTAxStructure, int> PairWwwWithIndex(WWWSTAxStructure @as, int bu)
+			internal ValueTuple<WWWSTAxStructure, int> PairWwwWithIndex(WWWSTAxStructure sta, int index)
 			{
-				return new ValueTuple<WWWSTAxStructure, int>(@as, bu);
+				return new ValueTuple<WWWSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<SSSSTAxStructure, int> PairSssWithIndex(SSSSTAxStructure @as, int bu)
+			internal ValueTuple<SSSSTAxStructure, int> PairSssWithIndex(SSSSTAxStructure sta, int index)
 			{
-				return new ValueTuple<SSSSTAxStructure, int>(@as, bu);
+				return new ValueTuple<SSSSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<WWWSTAxStructure, int> PairWwwWithIndexAlternate(WWWSTAxStructure @as, int bu)
+			internal ValueTuple<WWWSTAxStructure, int> PairWwwWithIndexAlternate(WWWSTAxStructure sta, int index)
 			{
-				return new ValueTuple<WWWSTAxStructure, int>(@as, bu);
+				return new ValueTuple<WWWSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<SSSSTAxStructure, int> PairSssWithIndexAlternate(SSSSTAxStructure @as, int bu)
+			internal ValueTuple<SSSSTAxStructure, int> PairSssWithIndexAlternate(SSSSTAxStructure sta, int index)
 			{
-				return new ValueTuple<SSSSTAxStructure, int>(@as, bu);
+				return new ValueTuple<SSSSTAxStructure, int>(sta, index);
 			}
 
 			/// <summary>
@@ -831,42 +831,42 @@ namespace App.Conversion
 			/// index passed in; the index comes from the caller, and its range is checked, if at
 			/// all, by the lookup.
 			/// </summary>
-			internal string GetMateFcName(int @as)
+			internal string GetMateFcName(int floor)
 			{
-				return JobData.GetMateFC(@as, 18);
+				return JobData.GetMateFC(floor, 18);
 			}
 
-			internal string GetItemName(FoundationBuilder.RebarRecord @as)
+			internal string GetItemName(FoundationBuilder.RebarRecord record)
 			{
-				return @as.Title;
+				return record.Title;
 			}
 
 			/// <summary>
 			/// The name must equal the fragment exactly, case and all; this test and the alternate
 			/// below compare against the same fragment, so both accept the same values.
 			/// </summary>
-			internal bool ElementValidity(MemberRegistry.ParamValue @as)
+			internal bool ElementValidity(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.Fragment19228Len16();
+				return value.Name == StringTable.Fragment19228Len16();
 			}
 
 			/// <summary>
 			/// Exact name comparison; the alternate version further down performs the identical
 			/// check.
 			/// </summary>
-			internal bool IsKappaKind(MemberRegistry.ParamValue @as)
+			internal bool IsKappaKind(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.KappaFragment();
+				return value.Name == StringTable.KappaFragment();
 			}
 
-			internal bool IsCtoKindAlternate(MemberRegistry.ParamValue @as)
+			internal bool IsCtoKindAlternate(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.Fragment19228Len16();
+				return value.Name == StringTable.Fragment19228Len16();
 			}
 
-			internal bool IsKappaKindAlternate(MemberRegistry.ParamValue @as)
+			internal bool IsKappaKindAlternate(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.KappaFragment();
+				return value.Name == StringTable.KappaFragment();
 			}
 
 			/// <summary>
@@ -874,166 +874,166 @@ namespace App.Conversion
 			/// opening and slab outlines be matched to analysis nodes by id instead of by
 			/// coordinates.
 			/// </summary>
-			internal int GetXwwNodeId(XWTHAIxStructure.XWWPOINTxStructure @as)
+			internal int GetXwwNodeId(XWTHAIxStructure.XWWPOINTxStructure hai)
 			{
-				return @as.NodeID;
+				return hai.NodeID;
 			}
 
-			internal int GetWwwNodeId(WWWHAIxStructure.WWWPOINTxStructure @as)
+			internal int GetWwwNodeId(WWWHAIxStructure.WWWPOINTxStructure hai)
 			{
-				return @as.NodeID;
+				return hai.NodeID;
 			}
 
-			internal int GetSlbNodeId(SLBTHAIxStructure.SLBPOINTxStructure @as)
+			internal int GetSlbNodeId(SLBTHAIxStructure.SLBPOINTxStructure hai)
 			{
-				return @as.NodeID;
+				return hai.NodeID;
 			}
 
-			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndex(FFFSTAxStructure @as, int bu)
+			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndex(FFFSTAxStructure sta, int index)
 			{
-				return new ValueTuple<FFFSTAxStructure, int>(@as, bu);
+				return new ValueTuple<FFFSTAxStructure, int>(sta, index);
 			}
 
-			internal XYZ ConvertPolygonPointToXyzAlternate(Polygon3DArrayxStructure.Polygon3DPoint @as)
+			internal XYZ ConvertPolygonPointToXyzAlternate(Polygon3DArrayxStructure.Polygon3DPoint point)
 			{
-				return @as.ToXYZ();
+				return point.ToXYZ();
 			}
 
-			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndexAlternate(FFFSTAxStructure @as, int bu)
+			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndexAlternate(FFFSTAxStructure sta, int index)
 			{
-				return new ValueTuple<FFFSTAxStructure, int>(@as, bu);
+				return new ValueTuple<FFFSTAxStructure, int>(sta, index);
 			}
 
-			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndexAlternateTwo(FFFSTAxStructure @as, int bu)
+			internal ValueTuple<FFFSTAxStructure, int> PairFffWithIndexAlternateTwo(FFFSTAxStructure sta, int index)
 			{
-				return new ValueTuple<FFFSTAxStructure, int>(@as, bu);
+				return new ValueTuple<FFFSTAxStructure, int>(sta, index);
 			}
 
 			/// <summary>
 			/// The foundation family is decided by the record's own GetFamily; this only exposes it
 			/// so it can be used as a grouping key.
 			/// </summary>
-			internal EnumFamily GetFffFamily(FFFSTAxStructure @as)
+			internal EnumFamily GetFffFamily(FFFSTAxStructure sta)
 			{
-				return @as.GetFamily();
+				return sta.GetFamily();
 			}
 
-			internal XYZ ConvertPolygonPointToXyzAlternateTwo(Polygon3DArrayxStructure.Polygon3DPoint @as)
+			internal XYZ ConvertPolygonPointToXyzAlternateTwo(Polygon3DArrayxStructure.Polygon3DPoint point)
 			{
-				return @as.ToXYZ();
+				return point.ToXYZ();
 			}
 
 			/// <summary>
 			/// Exact comparison of member kinds, so foundation columns and studs never pass the
 			/// column test; each has its own predicate below.
 			/// </summary>
-			internal bool IsComponentColumn(FrameBuilder.FrameMember @as)
+			internal bool IsComponentColumn(FrameBuilder.FrameMember member)
 			{
-				return @as.MemberType == EnumBuzai.柱;
+				return member.MemberType == EnumBuzai.柱;
 			}
 
-			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndex(FrameBuilder.FrameMember @as, int bu)
+			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndex(FrameBuilder.FrameMember member, int index)
 			{
-				return new ValueTuple<FrameBuilder.FrameMember, int>(@as, bu);
+				return new ValueTuple<FrameBuilder.FrameMember, int>(member, index);
 			}
 
-			internal bool IsComponentStud(FrameBuilder.FrameMember @as)
+			internal bool IsComponentStud(FrameBuilder.FrameMember member)
 			{
-				return @as.MemberType == EnumBuzai.間柱;
+				return member.MemberType == EnumBuzai.間柱;
 			}
 
-			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndexAlternate(FrameBuilder.FrameMember @as, int bu)
+			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndexAlternate(FrameBuilder.FrameMember member, int index)
 			{
-				return new ValueTuple<FrameBuilder.FrameMember, int>(@as, bu);
+				return new ValueTuple<FrameBuilder.FrameMember, int>(member, index);
 			}
 
-			internal bool IsComponentFoundationColumn(FrameBuilder.FrameMember @as)
+			internal bool IsComponentFoundationColumn(FrameBuilder.FrameMember member)
 			{
-				return @as.MemberType == EnumBuzai.基礎柱;
+				return member.MemberType == EnumBuzai.基礎柱;
 			}
 
-			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndexAlternateTwo(FrameBuilder.FrameMember @as, int bu)
+			internal ValueTuple<FrameBuilder.FrameMember, int> PairComponentWithIndexAlternateTwo(FrameBuilder.FrameMember member, int index)
 			{
-				return new ValueTuple<FrameBuilder.FrameMember, int>(@as, bu);
+				return new ValueTuple<FrameBuilder.FrameMember, int>(member, index);
 			}
 
 			/// <summary>
 			/// This is a direct cast, so any element that is not a FamilyInstance throws
 			/// InvalidCastException; the input must already be restricted to family instances.
 			/// </summary>
-			internal FamilyInstance ToFamilyInstance(Element @as)
+			internal FamilyInstance ToFamilyInstance(Element element)
 			{
-				return (FamilyInstance)@as;
+				return (FamilyInstance)element;
 			}
 
 			/// <summary>
 			/// IsValidObject turns false once the element is deleted or its document is closed;
 			/// checking it before reading anything else avoids exceptions from stale references.
 			/// </summary>
-			internal bool IsValidFamilyInstance(FamilyInstance @as)
+			internal bool IsValidFamilyInstance(FamilyInstance instance)
 			{
-				return @as.IsValidObject;
+				return instance.IsValidObject;
 			}
 
 			/// <summary>
 			/// The usable and unusable predicates are exact complements over the same steel test,
 			/// so together they split a set of instances with no overlap and nothing left out.
 			/// </summary>
-			internal bool IsUsableFamilyInstance(FamilyInstance @as)
+			internal bool IsUsableFamilyInstance(FamilyInstance instance)
 			{
-				return RevitModelHelper.IsSteelFamilyInstance(@as);
+				return RevitModelHelper.IsSteelFamilyInstance(instance);
 			}
 
-			internal bool IsUnusableFamilyInstance(FamilyInstance @as)
+			internal bool IsUnusableFamilyInstance(FamilyInstance instance)
 			{
-				return !RevitModelHelper.IsSteelFamilyInstance(@as);
+				return !RevitModelHelper.IsSteelFamilyInstance(instance);
 			}
 
 			/// <summary>
 			/// Only the value is tested for null; a present but empty value still counts as having
 			/// detail.
 			/// </summary>
-			internal bool HasDetail(MemberRegistry.ParamValue @as)
+			internal bool HasDetail(MemberRegistry.ParamValue value)
 			{
-				return @as.Value != null;
+				return value.Value != null;
 			}
 
 			/// <summary>
 			/// Each kind matcher compares the parameter name exactly with its own fragment, so a
 			/// parameter matches at most one of these four kinds.
 			/// </summary>
-			internal bool IsYKind(MemberRegistry.ParamValue @as)
+			internal bool IsYKind(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.YFragment();
+				return value.Name == StringTable.YFragment();
 			}
 
-			internal bool IsCtnKind(MemberRegistry.ParamValue @as)
+			internal bool IsCtnKind(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.Fragment11468Len20();
+				return value.Name == StringTable.Fragment11468Len20();
 			}
 
-			internal bool IsCtmKind(MemberRegistry.ParamValue @as)
+			internal bool IsCtmKind(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.Fragment11318Len20();
+				return value.Name == StringTable.Fragment11318Len20();
 			}
 
-			internal bool IsEtaKind(MemberRegistry.ParamValue @as)
+			internal bool IsEtaKind(MemberRegistry.ParamValue value)
 			{
-				return @as.Name == StringTable.EtaFragment();
+				return value.Name == StringTable.EtaFragment();
 			}
 
 			/// <summary>
 			/// Both converters forward to ToRevitXyz with no change, so any unit or axis conversion
 			/// happens there and is the same for both.
 			/// </summary>
-			internal XYZ ConvertDiffPointToXyz(DiffCommon.Vector3D @as)
+			internal XYZ ConvertDiffPointToXyz(DiffCommon.Vector3D point)
 			{
-				return @as.ToXYZ();
+				return point.ToXYZ();
 			}
 
-			internal XYZ ConvertDiffPointToXyzAlternate(DiffCommon.Vector3D @as)
+			internal XYZ ConvertDiffPointToXyzAlternate(DiffCommon.Vector3D point)
 			{
-				return @as.ToXYZ();
+				return point.ToXYZ();
 			}
 		}
 	}

@@ -33,11 +33,11 @@ namespace App.Conversion
 
         private sealed partial class KisoStaHolder
         {
-            internal bool MatchesFugo(KUISTAxStructure g)
+            internal bool MatchesFugo(KUISTAxStructure sta)
             {
                 // The kisoSta field is declared in another part of this class; the match is by
                 // exact, case-sensitive mark equality.
-                return g.Fugo == kisoSta.Fugo;
+                return sta.Fugo == kisoSta.Fugo;
             }
         }
 
@@ -45,9 +45,9 @@ namespace App.Conversion
         {
             public FFFSTAxStructure SourceSta;
 
-            internal bool MatchesFugo(FFFHAIxStructure g)
+            internal bool MatchesFugo(FFFHAIxStructure hai)
             {
-                return g.Fugo == SourceSta.Fugo;
+                return hai.Fugo == SourceSta.Fugo;
             }
         }
 
@@ -55,12 +55,12 @@ namespace App.Conversion
         {
             public FFFHAIxStructure SourceHai;
 
-            internal bool MatchesLineAndGuid(Polygon3DArrayxStructure g)
+            internal bool MatchesLineAndGuid(Polygon3DArrayxStructure polygon)
             {
                 // Matches only outline polygons whose LineID is 2002 and whose GUID equals the
                 // source record's GUID; a polygon with the right GUID but a different LineID is
                 // skipped.
-                return g.LineID == 2002 && g.GUID == SourceHai.GUID;
+                return polygon.LineID == 2002 && polygon.GUID == SourceHai.GUID;
             }
         }
 
@@ -68,9 +68,9 @@ namespace App.Conversion
         {
             public FFFSTAxStructure kisoSta;
 
-            internal bool MatchesFugo(KUISTAxStructure g)
+            internal bool MatchesFugo(KUISTAxStructure sta)
             {
-                return g.Fugo == kisoSta.Fugo;
+                return sta.Fugo == kisoSta.Fugo;
             }
         }
 
@@ -79,18 +79,18 @@ namespace App.Conversion
             public ElementId levelId;
             public string levelName;
 
-            internal bool MatchesLevelId(Level g)
+            internal bool MatchesLevelId(Level level)
             {
                 // ElementId equality compares the numeric ids, so this finds the level by id
                 // whatever its current name.
-                return g.Id == levelId;
+                return level.Id == levelId;
             }
 
-            internal bool MatchesLevelName(MemberRegistry.MemberSummary g)
+            internal bool MatchesLevelName(MemberRegistry.MemberSummary summary)
             {
                 // Matches the registry summary's Label, not its Key; name matching is exact and
                 // case-sensitive.
-                return g.Label == levelName;
+                return summary.Label == levelName;
             }
         }
 
@@ -98,10 +98,10 @@ namespace App.Conversion
         {
             public string sirLevelName;
 
-            internal bool MatchesSirLevelName(MemberRegistry.MemberSummary g)
+            internal bool MatchesSirLevelName(MemberRegistry.MemberSummary summary)
             {
                 // Matches the registry Key, unlike MatchesLevelName, which matches Label.
-                return g.Key == sirLevelName;
+                return summary.Key == sirLevelName;
             }
         }
 
@@ -114,16 +114,16 @@ namespace App.Conversion
             /// Returns every stored value of the chosen parameter kind; it does not check which
             /// instance the value belongs to.
             /// </summary>
-            internal bool MatchesParamKind(MemberRegistry.ParamValue g)
+            internal bool MatchesParamKind(MemberRegistry.ParamValue value)
             {
-                return g.Kind == paramKind;
+                return value.Kind == paramKind;
             }
 
-            internal bool MatchesTypeName(MemberRegistry.MemberRecord g)
+            internal bool MatchesTypeName(MemberRegistry.MemberRecord record)
             {
                 // Compares against the placed instance's current type name, so Instance must be
                 // set and its Symbol loaded before this is used as a predicate.
-                return g.TypeName == Instance.Symbol.Name;
+                return record.TypeName == Instance.Symbol.Name;
             }
         }
 
@@ -132,14 +132,14 @@ namespace App.Conversion
             public EnumParamKind paramKind;
             public FamilyInstance Instance;
 
-            internal bool MatchesParamKind(MemberRegistry.ParamValue g)
+            internal bool MatchesParamKind(MemberRegistry.ParamValue value)
             {
-                return g.Kind == paramKind;
+                return value.Kind == paramKind;
             }
 
-            internal bool MatchesTypeName(MemberRegistry.MemberRecord g)
+            internal bool MatchesTypeName(MemberRegistry.MemberRecord record)
             {
-                return g.TypeName == Instance.Symbol.Name;
+                return record.TypeName == Instance.Symbol.Name;
             }
         }
     }

@@ -85,7 +85,7 @@ using DiffCommon;
             return false;
         }
 
-        internal static bool ConfirmConversion(DalraVik.EnumTransType g)
+        internal static bool ConfirmConversion(DalraVik.EnumTransType transType)
         {
             // The log is replaced on every call, so entries left over from an earlier check cannot
             // block this conversion.
@@ -105,9 +105,9 @@ using DiffCommon;
 
             if (LogBuilder.entries.Any())
             {
-                using (var f = new FrmLog(EnumLog.初期変換_変換前確認_断面, g))
+                using (var form = new FrmLog(EnumLog.初期変換_変換前確認_断面, transType))
                 {
-                    f.ShowDialog();
+                    form.ShowDialog();
                 }
                 // Any logged entry stops conversion, whether it came from the wall checks or the
                 // slab check.

@@ -1209,11 +1209,11 @@ internal partial class FoundationBuilder
     {
         public FamilyInstance FamilyInstance;
 
-        internal bool MatchesTypeName(MemberRegistry.MemberRecord g)
+        internal bool MatchesTypeName(MemberRegistry.MemberRecord record)
         {
             // Compares against the placed instance's symbol name; FamilyInstance must be set
             // before this is used.
-            return g.TypeName == FamilyInstance.Symbol.Name;
+            return record.TypeName == FamilyInstance.Symbol.Name;
         }
     }
 
@@ -1221,12 +1221,12 @@ internal partial class FoundationBuilder
     {
         public double minLayoutZ;
 
-        internal bool IsAtMinLayoutZ(FrameBuilder.MemberEnd g)
+        internal bool IsAtMinLayoutZ(FrameBuilder.MemberEnd end)
         {
             // Exact double equality. This matches only if minLayoutZ was taken from these same
             // BasePoint values, for example as their minimum; a Z computed another way can miss by
             // rounding.
-            return g.BasePoint.Z == minLayoutZ;
+            return end.BasePoint.Z == minLayoutZ;
         }
     }
 
@@ -1234,11 +1234,11 @@ internal partial class FoundationBuilder
     {
         public double minLayoutZ;
 
-        internal bool IsAtMinLayoutZPoint(XYZ g)
+        internal bool IsAtMinLayoutZPoint(XYZ point)
         {
             // Exact equality, as in LayoutState. minLayoutZ must come from the same points for any
             // match to occur.
-            return g.Z == minLayoutZ;
+            return point.Z == minLayoutZ;
         }
     }
 
@@ -1248,10 +1248,10 @@ internal partial class FoundationBuilder
 
         public Predicate<MemberRegistry.MemberRecord> TypeMatcher;
 
-        internal bool MatchesKisoTypeName(MemberRegistry.MemberRecord g)
+        internal bool MatchesKisoTypeName(MemberRegistry.MemberRecord record)
         {
             // kisoIns must be assigned first; a null instance throws.
-            return g.TypeName == kisoIns.Symbol.Name;
+            return record.TypeName == kisoIns.Symbol.Name;
         }
     }
 
@@ -1259,10 +1259,10 @@ internal partial class FoundationBuilder
     {
         public string name;
 
-        internal bool MatchesLevelName(Level g)
+        internal bool MatchesLevelName(Level level)
         {
             // Exact, case-sensitive level name comparison.
-            return g.Name == name;
+            return level.Name == name;
         }
     }
 
@@ -1270,10 +1270,10 @@ internal partial class FoundationBuilder
     {
         public string SSC_KaburiName;
 
-        internal bool MatchesCoverTypeName(RebarCoverType g)
+        internal bool MatchesCoverTypeName(RebarCoverType candidateType)
         {
             // Exact, case-sensitive cover type name comparison.
-            return g.Name == SSC_KaburiName;
+            return candidateType.Name == SSC_KaburiName;
         }
     }
 
@@ -1283,19 +1283,19 @@ internal partial class FoundationBuilder
 
         public List<double> diffList;
 
-        internal double AbsDiffFromTargetZ(ValueTuple<string, double> g)
+        internal double AbsDiffFromTargetZ(ValueTuple<string, double> zLevel)
         {
             // Distance from TargetZ in either direction. For example, entries at Z 3.0 and 5.0
             // against a TargetZ of 4.2 give diffs of 1.2 and 0.8.
-            return Math.Abs(g.Item2 - TargetZ);
+            return Math.Abs(zLevel.Item2 - TargetZ);
         }
 
-        internal bool IsMinimumDiff(double g)
+        internal bool IsMinimumDiff(double diff)
         {
             // Min() is recomputed over diffList on every call, so a scan of n items costs O(n²).
             // Every entry tied for the smallest diff matches, and an empty diffList throws
             // InvalidOperationException.
-            return g == diffList.Min();
+            return diff == diffList.Min();
         }
     }
 
@@ -1305,11 +1305,11 @@ internal partial class FoundationBuilder
 
         public Func<KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry>, bool> MappingPredicate;
 
-        internal bool MatchesMappingBuzai(KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> g)
+        internal bool MatchesMappingBuzai(KeyValuePair<ValueTuple<EnumFamily, EnumMappingBuzai>, MappingTable.MappingEntry> pair)
         {
             // Matches on the member kind only and ignores the family half of the key, so one kind
             // can match several families.
-            return g.Key.Item2 == enumMappingBuzai;
+            return pair.Key.Item2 == enumMappingBuzai;
         }
     }
 
@@ -1317,59 +1317,59 @@ internal partial class FoundationBuilder
     {
         public List<EnumFamily> Results;
 
-        internal void CollectColumn(CCCSTAxStructure g)
+        internal void CollectColumn(CCCSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.柱, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.柱, ref Results);
         }
 
-        internal void CollectFoundationColumn(CCCSTAxStructure g)
+        internal void CollectFoundationColumn(CCCSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.基礎柱, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.基礎柱, ref Results);
         }
 
-        internal void CollectPostColumn(CCCSTAxStructure g)
+        internal void CollectPostColumn(CCCSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.間柱, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.間柱, ref Results);
         }
 
-        internal void CollectGirder(GGGSTAxStructure g)
+        internal void CollectGirder(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.大梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.大梁, ref Results);
         }
 
-        internal void CollectCantileverGirder(GGGSTAxStructure g)
+        internal void CollectCantileverGirder(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.片持大梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.片持大梁, ref Results);
         }
 
-        internal void CollectFoundationGirder(GGGSTAxStructure g)
+        internal void CollectFoundationGirder(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.基礎大梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.基礎大梁, ref Results);
         }
 
-        internal void CollectCantileverFoundationGirder(GGGSTAxStructure g)
+        internal void CollectCantileverFoundationGirder(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.片持基礎大梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.片持基礎大梁, ref Results);
         }
 
-        internal void CollectBeam(GGGSTAxStructure g)
+        internal void CollectBeam(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.小梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.小梁, ref Results);
         }
 
-        internal void CollectCantileverBeam(GGGSTAxStructure g)
+        internal void CollectCantileverBeam(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.片持小梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.片持小梁, ref Results);
         }
 
-        internal void CollectFoundationBeam(GGGSTAxStructure g)
+        internal void CollectFoundationBeam(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.基礎小梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.基礎小梁, ref Results);
         }
 
-        internal void CollectCantileverFoundationBeam(GGGSTAxStructure g)
+        internal void CollectCantileverFoundationBeam(GGGSTAxStructure sta)
         {
-            FoundationBuilder.CollectFamilies(g, EnumBuzai.片持基礎小梁, ref Results);
+            FoundationBuilder.CollectFamilies(sta, EnumBuzai.片持基礎小梁, ref Results);
         }
     }
 
@@ -1379,18 +1379,18 @@ internal partial class FoundationBuilder
 
         public int Kai;
 
-        internal bool MatchesFugo(GGGHAIxStructure s)
+        internal bool MatchesFugo(GGGHAIxStructure hai)
         {
-            // Trims both Fugo values so that surrounding spaces do not stop a match. A null s is
+            // Trims both Fugo values so that surrounding spaces do not stop a match. A null hai is
             // rejected, but a null Fugo on either side throws.
-            return s != null && s.Fugo.Trim() == Sta.Fugo.Trim();
+            return hai != null && hai.Fugo.Trim() == Sta.Fugo.Trim();
         }
 
-        internal bool MatchesStaKai(GGGHAIxStructure s)
+        internal bool MatchesStaKai(GGGHAIxStructure hai)
         {
             // Keeps only members whose start and end nodes resolve to the floor number stored in
             // Kai.
-            return GarroLor.CalcSub.GetPolyNodeStaKai(s.SNodeID, s.ENodeID) == Kai;
+            return GarroLor.CalcSub.GetPolyNodeStaKai(hai.SNodeID, hai.ENodeID) == Kai;
         }
     }
 
@@ -1402,10 +1402,10 @@ internal partial class FoundationBuilder
 
         public EnumOCI OciKind;
 
-        internal bool MatchesFamilyOci(ValueTuple<EnumFamily, EnumFamily, EnumOCI> ctp)
+        internal bool MatchesFamilyOci(ValueTuple<EnumFamily, EnumFamily, EnumOCI> candidate)
         {
             // All three parts must match: the RC family, the steel family and the OCI kind.
-            return ctp.Item1 == RcFamily && ctp.Item2 == SteelFamily && ctp.Item3 == OciKind;
+            return candidate.Item1 == RcFamily && candidate.Item2 == SteelFamily && candidate.Item3 == OciKind;
         }
     }
 
