@@ -133,18 +133,18 @@ namespace App.Conversion
 			return result;
 		}
 
-		internal static string GetParameterText(int g)
+		internal static string GetParameterText(int index)
 		{
 			Element projectInformation = RevitModelHelper.Document.ProjectInformation;
 			// Out-of-range indices and missing or unset parameters all give an empty string.
 			string result;
-			if (g < 0 || g >= FoundationBuilder.SharedParamNames.Count)
+			if (index < 0 || index >= FoundationBuilder.SharedParamNames.Count)
 			{
 				result = "";
 			}
 			else
 			{
-				Parameter parameter = projectInformation.LookupParameter(FoundationBuilder.SharedParamNames[g]);
+				Parameter parameter = projectInformation.LookupParameter(FoundationBuilder.SharedParamNames[index]);
 				result = ((parameter != null) ? parameter.AsString() : null) ?? "";
 			}
 			return result;
