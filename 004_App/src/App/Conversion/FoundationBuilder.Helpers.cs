@@ -87,12 +87,12 @@ namespace App.Conversion
 					while (enumerator2.MoveNext())
 					{
 						ValueTuple<string, int> item = enumerator2.Current;
-						string item2 = item.Item1;
-						int item3 = item.Item2;
-						Parameter parameter = projectInformation.LookupParameter(item2);
+						string name = item.Item1;
+						int index = item.Item2;
+						Parameter parameter = projectInformation.LookupParameter(name);
 						if (parameter != null)
 						{
-							int num = item3;
+							int num = index;
 							int num2 = num;
 							string text;
 							// The index in SharedParamNames decides the value, so that list order

@@ -152,11 +152,11 @@ namespace App.Conversion
 		/// </summary>
 		private static List<ParamEntry> CollectMergedParams(Element element, MappingTable.MappingEntry mapping, EnumFamily family)
 		{
-			var list = CollectParams(element, mapping);
-			var list2 = CollectParams(element, mapping, family);
-			list.ForEach(DelegateCache.Instance.AssignRcKind2);
-			list2.ForEach(DelegateCache.Instance.AssignSteelKind2);
-			return list.Concat(list2).ToList();
+			var rcEntries = CollectParams(element, mapping);
+			var steelEntries = CollectParams(element, mapping, family);
+			rcEntries.ForEach(DelegateCache.Instance.AssignRcKind2);
+			steelEntries.ForEach(DelegateCache.Instance.AssignSteelKind2);
+			return rcEntries.Concat(steelEntries).ToList();
 		}
 		/// <summary>
 		/// Writes one family type per floor from Bkai to Tkai for an RC column, creating missing

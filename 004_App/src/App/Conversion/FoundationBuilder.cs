@@ -70,7 +70,7 @@ namespace App.Conversion
         //通り芯・レベルを作る
         internal static bool ReplaceLevels()
         {
-            bool flag = true;
+            bool succeeded = true;
 
             using Transaction tran = new(RevitModelHelper.Document, "通り芯・レベル");
             tran.Start();
@@ -124,17 +124,17 @@ namespace App.Conversion
             }
             catch (Exception e)
             {
-                flag = false;
+                succeeded = false;
                 ConfigFormHandler.ShowErrorMessage("通り芯・レベルの作成エラー", e);
                 tran.RollBack();
             }
 
-            return flag;
+            return succeeded;
         }
 
         internal static bool ResetLevels()
         {
-            bool flag = true;
+            bool succeeded = true;
 
             using Transaction tran = new(RevitModelHelper.Document, "通り芯・レベル");
             tran.Start();
@@ -153,16 +153,16 @@ namespace App.Conversion
 
                 RevitModelHelper.Document.Delete(lstID);
 
-                bool flag2 = true;
+                bool isFirst = true;
                 foreach (var level in FrameBuilder.Grid.ZLevels)
                 {
-                    if (flag2)
+                    if (isFirst)
                     {
                         Level lev2 = lev[0];
                         lev2.Elevation = RevitModelHelper.MmToFeet(level.Item2, 0);
                         lev2.Name = level.Item1;
 
-                        flag2 = false;
+                        isFirst = false;
                     }
                     else
                     {
@@ -179,17 +179,17 @@ namespace App.Conversion
             }
             catch (Exception e)
             {
-                flag = false;
+                succeeded = false;
                 CommonHelpers.LogException(e, "");
                 tran.RollBack();
             }
 
-            return flag;
+            return succeeded;
         }
 
         internal static bool CreateGrids()
         {
-            bool flag = true;
+            bool succeeded = true;
 
             using Transaction tran = new(RevitModelHelper.Document, StringTable.ReadText19976Len6());
             tran.Start();
@@ -228,12 +228,12 @@ namespace App.Conversion
             }
             catch (Exception e)
             {
-                flag = false;
+                succeeded = false;
                 ConfigFormHandler.ShowErrorMessage(StringTable.ReadText19940Len22(), e);
                 tran.RollBack();
             }
 
-            return flag;
+            return succeeded;
         }
 
         internal static bool ConvertMembers()
@@ -241,7 +241,7 @@ namespace App.Conversion
             // Stays false unless every placement step after the member lists succeeds. The
             // transaction is still committed when a later step returns false, so the members
             // already placed are kept while the caller stops the run.
-            bool flag = false;
+            bool succeeded = false;
 
             using Transaction tran = new(RevitModelHelper.Document, "組部材配置");
             tran.Start();
@@ -317,7 +317,7 @@ namespace App.Conversion
                     {
                         // The progress form is hidden on success before the log dialog appears.
                         frm.Visible = false;
-                        flag = true;
+                        succeeded = true;
                     }
                     tran.Commit();
                 }
@@ -333,7 +333,7 @@ namespace App.Conversion
                 frm.Close();
             }
 
-            return flag;
+            return succeeded;
         }
 
         private static string BuildProgressText(string label, string fugo, int index, int count) => label + StringTable.ReadText19630Len10() + fugo + StringTable.ReadText19574Len6() + index + StringTable.ReadText19546Len6() + count + StringTable.LookupTextSuffix();
