@@ -92,12 +92,10 @@ namespace App.Conversion
 						Parameter parameter = projectInformation.LookupParameter(name);
 						if (parameter != null)
 						{
-							int num = index;
-							int num2 = num;
 							string text;
 							// The index in SharedParamNames decides the value, so that list order
 							// must stay in step with these cases.
-							switch (num2)
+							switch (index)
 							{
 								case 0:
 									text = Path.GetFileName(AppState.Settings.Name) + "_" + App.Project.ModelViewer.PlanLabel + "_" + DateTime.Now.ToString("yyyy/MM/dd_HH:mm");
@@ -113,7 +111,7 @@ namespace App.Conversion
 									parameter.Set(CommonHelpers.AssemblyVersion);
 									break;
 								default:
-									if (num2 == 4)
+									if (index == 4)
 									{
 										parameter.Set(DalraVik.ClsMain.SystemName2);
 									}
