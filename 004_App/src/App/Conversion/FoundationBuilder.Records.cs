@@ -65,7 +65,7 @@ namespace App.Conversion
                 }
                 if (AppState.Settings.IncludeSlab)
                 {
-                    BuildRebarRecords();
+                    CollectSlabRecords();
                 }
                 if (AppState.Settings.IncludeFootingBase)
                 {
@@ -164,7 +164,7 @@ namespace App.Conversion
 
                 case EnumMappingBuzai.ブレース: return CollectBraceParams(element, Info);
                 case EnumMappingBuzai.壁: return CollectWallParams(element, Info);
-                case EnumMappingBuzai.床: return BuildFootingParams(element, Info);
+                case EnumMappingBuzai.床: return CollectFloorParams(element, Info);
 
                 case EnumMappingBuzai.基礎杭:
                     // A foundation-pile mapping whose family name differs from the standard pile
@@ -223,7 +223,7 @@ namespace App.Conversion
                     }
                     if (structure.ST == 2 || structure.ST == 3)
                     {
-                        bool isSteel = true; ret.Add(structure.GetFamily(isSteel));
+                        bool isTop = true; ret.Add(structure.GetFamily(isTop));
                     }
                 }
                 if (isFoundation) break;
