@@ -34,65 +34,65 @@ Partial Public Module FromSTB14
         ' box, built box, pipe, flat bar, round bar. Within one list the lowest index wins.
         Dim Error_flag As Integer = -1
         'STBの鋼材リストから部材を作成する
-        If (ws.StbModel.StbSections.StbSecSteel IsNot Nothing) Then
+        If (StbDocument.StbModel.StbSections.StbSecSteel IsNot Nothing) Then
             ' An empty name skips every list and ends in the not-found placeholder at I_End.
             If Section定義 = "" Then
                 'エラーがでる
             Else
                 Dim i As Integer
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).name = Section定義 Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).name = Section定義 Then
                             ' Unlike the other lists, KEI is copied from the file's type
                             ' field, not from a cSym constant.
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).type, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t2, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).r}
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).type, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t2, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).r}
                             ' Only for this app name is a rolled H with zero RR reclassified
                             ' as built-up H. And evaluates both sides.
-                            If ws.StbCommon.app_name = cSym.一貫計算 And Steel.RR = 0.0R Then Steel.KEI = cSym.ビルドH
+                            If StbDocument.StbCommon.app_name = cSym.一貫計算 And Steel.RR = 0.0R Then Steel.KEI = cSym.ビルドH
                             Section置換 = cSym.複雑三角型
                             Error_flag = 0
                             GoTo I_End
                         End If
                     Next
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).name = Section定義 Then
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.ビルドH, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t2} 'RR:ない
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).name = Section定義 Then
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.ビルドH, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t2} 'RR:ない
                             Section置換 = cSym.複雑三角型
                             Error_flag = 0
                             GoTo I_End
                         End If
                     Next
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).name = Section定義 Then
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.三角型, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r}
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).name = Section定義 Then
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.三角型, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r}
                             Section置換 = cSym.これで許可
                             Error_flag = 0
                             GoTo I_End
                         End If
                     Next
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC IsNot Nothing) Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC IsNot Nothing) Then
                     ' BeamBraceKozaiTypeAdded changes both matching and mapping. With it set,
                     ' an entry is used only when its upper-cased type equals one of the two
                     ' constants. An entry with the right name but another type is skipped, and
                     ' the search goes on to later lists. Without it, any name match is used.
                     If BasicTool.DevelopmentFlag.BeamBraceKozaiTypeAdded Then
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).type.ToUpper = cSym.開腐食代 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name <> Section定義 Then Continue For
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).type.ToUpper = cSym.開腐食代 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name <> Section定義 Then Continue For
                                 ' With the flag, HH is H, BB is A, TW carries C and TF carries
                                 ' t.
-                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).C, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t} 'RR:ない
+                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).C, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t} 'RR:ない
                                 Section置換 = cSym.開腐食代
                                 Error_flag = 0
                                 GoTo I_End
-                            ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).type.ToUpper = cSym.リップ付Csq Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = Section定義 Then
-                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.リップ付Csq, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).C, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t} 'RR:ない
+                            ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).type.ToUpper = cSym.リップ付Csq Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = Section定義 Then
+                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.リップ付Csq, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).C, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t} 'RR:ない
                                     Section置換 = cSym.開腐食代
                                     Error_flag = 0
                                     GoTo I_End
@@ -100,12 +100,12 @@ Partial Public Module FromSTB14
                             End If
                         Next
                     Else
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = Section定義 Then
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = Section定義 Then
                                 ' Without the flag, thickness t goes into both TW and TF and C
                                 ' is not used. The shape is still accepted, but エラー内容 carries
                                 ' cSym.形状不適合.
-                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t, .RR = 0.0R}
+                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).H, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).A, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).t, .RR = 0.0R}
                                 エラー内容 = cSym.形状不適合
                                 Section置換 = cSym.開腐食代
                                 Error_flag = 0
@@ -114,22 +114,22 @@ Partial Public Module FromSTB14
                         Next
                     End If
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C IsNot Nothing) Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C IsNot Nothing) Then
                     If BasicTool.DevelopmentFlag.BeamBraceKozaiTypeAdded Then
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type.ToUpper = cSym.開腐食代 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name <> Section定義 Then
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type.ToUpper = cSym.開腐食代 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name <> Section定義 Then
                                     Continue For
                                 End If
                                 ' Both C types here report cSym.Csq as the replacement and
                                 ' differ only in KEI. RR takes r1.
-                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.Csq, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
+                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.Csq, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
                                 Section置換 = cSym.Csq
                                 Error_flag = 0
                                 GoTo I_End
-                            ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type.ToUpper = cSym.リップ付Csq Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = Section定義 Then
-                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.リップ溝形, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
+                            ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type.ToUpper = cSym.リップ付Csq Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = Section定義 Then
+                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.リップ溝形, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
                                     Section置換 = cSym.Csq
                                     Error_flag = 0
                                     GoTo I_End
@@ -137,11 +137,11 @@ Partial Public Module FromSTB14
                             End If
                         Next
                     Else
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = Section定義 Then
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = Section定義 Then
                                 ' Without the flag, a C section gets KEI and replacement
                                 ' cSym.開腐食代, the same as a lipped C.
-                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
+                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.開腐食代, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).r1}
                                 Section置換 = cSym.開腐食代
                                 Error_flag = 0
                                 GoTo I_End
@@ -149,22 +149,22 @@ Partial Public Module FromSTB14
                         Next
                     End If
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L IsNot Nothing) Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L IsNot Nothing) Then
                     If BasicTool.DevelopmentFlag.BeamBraceKozaiTypeAdded Then
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).type.ToUpper = cSym.等辺 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name <> Section定義 Then
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).type.ToUpper = cSym.等辺 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name <> Section定義 Then
                                     Continue For
                                 End If
                                 ' Only t1 is read, and TF copies TW. Both equal and unequal
                                 ' angles report cSym.等辺 as the replacement name.
-                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.等辺, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).t1} : Steel.TF = Steel.TW
+                                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.等辺, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).t1} : Steel.TF = Steel.TW
                                 Section置換 = cSym.等辺
                                 Error_flag = 0
                                 GoTo I_End
-                            ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).type.ToUpper = cSym.不等辺 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = Section定義 Then
-                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.不等辺, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).t1} : Steel.TF = Steel.TW
+                            ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).type.ToUpper = cSym.不等辺 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = Section定義 Then
+                                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.不等辺, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).t1} : Steel.TF = Steel.TW
                                     Section置換 = cSym.等辺
                                     Error_flag = 0
                                     GoTo I_End
@@ -172,8 +172,8 @@ Partial Public Module FromSTB14
                             End If
                         Next
                     Else
-                        For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = Section定義 Then
+                        For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = Section定義 Then
                                 ' Without the flag, angles are not converted. The 99/99/9/9
                                 ' placeholder is returned with cSym.L定義不可 and the default
                                 ' replacement name.
@@ -185,33 +185,33 @@ Partial Public Module FromSTB14
                         Next
                     End If
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).name = Section定義 Then
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).R} 'RR:ある 外径に一致するため
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).name = Section定義 Then
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).R} 'RR:ある 外径に一致するため
                             Section置換 = cSym.角パイプ
                             Error_flag = 0
                             GoTo I_End
                         End If
                     Next
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).name = Section定義 Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).name = Section定義 Then
                             ' The built box keeps separate t1 and t2 thicknesses and leaves RR
                             ' unset, unlike the rolled box.
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).B, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t2}
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).B, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t2}
                             Section置換 = cSym.角パイプ
                             Error_flag = 0
                             GoTo I_End
                         End If
                     Next
                 End If
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecPipe IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).name = Section定義 Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).name = Section定義 Then
                             ' D fills both HH and BB, and t fills both TW and TF.
-                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.円パイプ, .HH = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .TW = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t} 'RR:ない
+                            Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.円パイプ, .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t} 'RR:ない
                             Section置換 = cSym.円パイプ 'MSCとSTBは外形に一致するため
 
                             ' The combined check must run before the two single checks. Once
@@ -237,9 +237,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
 
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(i).name = Section定義 Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(i).name = Section定義 Then
                             ' Flat bars and round bars are found but not converted. Like the
                             ' other placeholders, they still return 0.
                             Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.複雑三角型, .HH = 99.0R, .BB = 99.0R, .TW = 9.0R, .TF = 9.0R}
@@ -250,9 +250,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
 
-                If (ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar IsNot Nothing) Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(i).name = Section定義 Then
+                If (StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar IsNot Nothing) Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(i).name = Section定義 Then
                             Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.複雑三角型, .HH = 99.0R, .BB = 99.0R, .TW = 9.0R, .TF = 9.0R}
                             エラー内容 = cSym.BAR不可
                             Error_flag = 0

@@ -441,10 +441,10 @@ Partial Public Module FromSTB14
 					' A node id mapped to -1 keeps ZS from the previous matching girder, since ZS
 					' and ZE are declared outside the loop.
 					If IND1 <> -1 Then
-						ZS = wx.Zpos(IND1)
+						ZS = NodeAxes.Zpos(IND1)
 					End If
 					If IND2 <> -1 Then
-						ZE = wx.Zpos(IND2)
+						ZE = NodeAxes.Zpos(IND2)
 					End If
 
 					' Zero is the unset marker, so a start node really at Z = 0 does not fix F and

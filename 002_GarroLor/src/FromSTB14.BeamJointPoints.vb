@@ -48,23 +48,23 @@ Partial Public Module FromSTB14
         If ConvData.ConvSettings.Kaburi_Flag = 0 Then
             ' sectionId indexes rcSecIndex and srcSecIndex directly, so those arrays must reach
             ' the largest section id and give that section's position in its list.
-            Dim sectionId As Integer = ws.StbModel.StbMembers.StbBeams(beamNo - 1).id_section '断面ID
+            Dim sectionId As Integer = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).id_section '断面ID
             Dim secIndex As Integer = 0
             ' DefST 1 reads the RC section list and DefST 3 the SRC one. Any other DefST keeps the
             ' form values.
             Select Case ConvData.gGirPos(beamNo).DefST
                 Case 1
                     secIndex = rcSecIndex(sectionId)
-                    If ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left > 0 Then coverL = ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left
-                    If ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_right > 0 Then coverR = ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_right
-                    If ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_bottom > 0 Then coverD = ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_bottom
-                    If ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_top > 0 Then coverU = ws.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_top
+                    If StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left > 0 Then coverL = StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_left
+                    If StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_right > 0 Then coverR = StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_right
+                    If StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_bottom > 0 Then coverD = StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_bottom
+                    If StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_top > 0 Then coverU = StbDocument.StbModel.StbSections.StbSecBeams_RC(secIndex).depth_cover_top
                 Case 3
                     secIndex = srcSecIndex(sectionId)
-                    If ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_left > 0 Then coverL = ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_left
-                    If ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_right > 0 Then coverR = ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_right
-                    If ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_bottom > 0 Then coverD = ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_bottom
-                    If ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_top > 0 Then coverU = ws.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_top
+                    If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_left > 0 Then coverL = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_left
+                    If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_right > 0 Then coverR = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_right
+                    If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_bottom > 0 Then coverD = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_bottom
+                    If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_top > 0 Then coverU = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secIndex).depth_cover_top
             End Select
         End If
 
@@ -110,20 +110,20 @@ Partial Public Module FromSTB14
     Private Sub xl(ByVal beamNo As Integer, ByVal startIdx As Integer, ByVal endIdx As Integer,
                    ByRef ofsSX As Double, ByRef ofsSY As Double, ByRef ofsSZ As Double,
                    ByRef ofsEX As Double, ByRef ofsEY As Double, ByRef ofsEZ As Double)
-        Dim nodeSX As Double = ws.StbModel.StbNodes(startIdx).x
-        Dim nodeSY As Double = ws.StbModel.StbNodes(startIdx).y
-        Dim nodeSZ As Double = ws.StbModel.StbNodes(startIdx).z
-        Dim nodeEX As Double = ws.StbModel.StbNodes(endIdx).x
-        Dim nodeEY As Double = ws.StbModel.StbNodes(endIdx).y
-        Dim nodeEZ As Double = ws.StbModel.StbNodes(endIdx).z
-        Dim offStartX As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_X
-        Dim offStartY As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_Y
-        Dim offStartZ As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_Z
-        Dim offEndX As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_X
-        Dim offEndY As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_Y
-        Dim offEndZ As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_Z
-        Dim beamOffset As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset
-        Dim beamLevel As Double = ws.StbModel.StbMembers.StbBeams(beamNo - 1).level
+        Dim nodeSX As Double = StbDocument.StbModel.StbNodes(startIdx).x
+        Dim nodeSY As Double = StbDocument.StbModel.StbNodes(startIdx).y
+        Dim nodeSZ As Double = StbDocument.StbModel.StbNodes(startIdx).z
+        Dim nodeEX As Double = StbDocument.StbModel.StbNodes(endIdx).x
+        Dim nodeEY As Double = StbDocument.StbModel.StbNodes(endIdx).y
+        Dim nodeEZ As Double = StbDocument.StbModel.StbNodes(endIdx).z
+        Dim offStartX As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_X
+        Dim offStartY As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_Y
+        Dim offStartZ As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_start_Z
+        Dim offEndX As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_X
+        Dim offEndY As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_Y
+        Dim offEndZ As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset_end_Z
+        Dim beamOffset As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset
+        Dim beamLevel As Double = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).level
 
         ' With LevelSet_Flag 1 the Z offsets and the level all take Standard_Level(1). If that
         ' value is non-zero, sumStart and sumEnd are non-zero, so the explicit branch at the
@@ -138,7 +138,7 @@ Partial Public Module FromSTB14
         Dim sumEnd As Double = Math.Abs(offEndX) + Math.Abs(offEndY) + Math.Abs(offEndZ)
         ' sumOffset reads offset and level straight from the data, so the Standard_Level override
         ' above does not change this value.
-        Dim sumOffset As Double = Math.Abs(ws.StbModel.StbMembers.StbBeams(beamNo - 1).offset) + Math.Abs(ws.StbModel.StbMembers.StbBeams(beamNo - 1).level)
+        Dim sumOffset As Double = Math.Abs(StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).offset) + Math.Abs(StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).level)
         ' Explicit start and end offsets win over the lateral offset and level. Only when all of
         ' them are zero is the beam left on its node line.
         If sumStart = 0 And sumEnd = 0 And sumOffset = 0 Then
@@ -225,49 +225,49 @@ Partial Public Module FromSTB14
         endCrossY = 0.0#
         endCrossZ = 0.0#
 
-        startNodeId = ws.StbModel.StbMembers.StbBeams(beamNo - 1).idNode_start
-        endNodeId = ws.StbModel.StbMembers.StbBeams(beamNo - 1).idNode_end
-        startIdx = xb(startNodeId)
-        endIdx = xb(endNodeId)
-        Dim beamId As Integer = ws.StbModel.StbMembers.StbBeams(beamNo - 1).id '作業中の梁フレームのID
+        startNodeId = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).idNode_start
+        endNodeId = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).idNode_end
+        startIdx = NodeIndexById(startNodeId)
+        endIdx = NodeIndexById(endNodeId)
+        Dim beamId As Integer = StbDocument.StbModel.StbMembers.StbBeams(beamNo - 1).id '作業中の梁フレームのID
         If startIdx > -1 And endIdx > -1 Then
             ' The column search runs unless both end nodes are of kind apw. An apw end node whose
             ' id_member is another member is marked found here so the column loop skips it, and
             ' its point is still zero afterwards.
-            If ws.StbModel.StbNodes(startIdx).kind <> ab.di.apw() Or ws.StbModel.StbNodes(endIdx).kind <> ab.di.apw() Then
-                If ws.StbModel.StbNodes(startIdx).kind = ab.di.apw() Then
-                    If beamId <> ws.StbModel.StbNodes(startIdx).id_member Then startFound = True
+            If StbDocument.StbModel.StbNodes(startIdx).kind <> ab.di.apw() Or StbDocument.StbModel.StbNodes(endIdx).kind <> ab.di.apw() Then
+                If StbDocument.StbModel.StbNodes(startIdx).kind = ab.di.apw() Then
+                    If beamId <> StbDocument.StbModel.StbNodes(startIdx).id_member Then startFound = True
                 End If
-                If ws.StbModel.StbNodes(endIdx).kind = ab.di.apw() Then
-                    If beamId <> ws.StbModel.StbNodes(endIdx).id_member Then endFound = True
+                If StbDocument.StbModel.StbNodes(endIdx).kind = ab.di.apw() Then
+                    If beamId <> StbDocument.StbModel.StbNodes(endIdx).id_member Then endFound = True
                 End If
-                If Not ws.StbModel.StbMembers.StbColumns Is Nothing Then
-                    For colNo As Integer = 1 To ws.StbModel.StbMembers.StbColumns.Count
-                        Dim colBottomIdx As Integer = xb(ws.StbModel.StbMembers.StbColumns(colNo - 1).idNode_bottom)
-                        Dim colTopIdx As Integer = xb(ws.StbModel.StbMembers.StbColumns(colNo - 1).idNode_top)
+                If Not StbDocument.StbModel.StbMembers.StbColumns Is Nothing Then
+                    For colNo As Integer = 1 To StbDocument.StbModel.StbMembers.StbColumns.Count
+                        Dim colBottomIdx As Integer = NodeIndexById(StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).idNode_bottom)
+                        Dim colTopIdx As Integer = NodeIndexById(StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).idNode_top)
                         If colBottomIdx > -1 And colTopIdx > -1 Then
-                            Dim botOfsX As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_X
-                            Dim botOfsY As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_Y
-                            Dim botOfsZ As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_Z
-                            Dim topOfsX As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_X
-                            Dim topOfsY As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_Y
-                            Dim topOfsZ As Double = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_Z
+                            Dim botOfsX As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_X
+                            Dim botOfsY As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_Y
+                            Dim botOfsZ As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_bottom_Z
+                            Dim topOfsX As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_X
+                            Dim topOfsY As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_Y
+                            Dim topOfsZ As Double = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_top_Z
                             ' A column end whose three per-end offsets are all zero falls back to
                             ' the column's offset_X and offset_Y. Z stays zero in that case.
                             If botOfsX = 0.0 And botOfsY = 0.0 And botOfsZ = 0.0 Then
-                                botOfsX = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_X
-                                botOfsY = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_Y
+                                botOfsX = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_X
+                                botOfsY = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_Y
                             End If
                             If topOfsX = 0.0 And topOfsY = 0.0 And topOfsZ = 0.0 Then
-                                topOfsX = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_X
-                                topOfsY = ws.StbModel.StbMembers.StbColumns(colNo - 1).offset_Y
+                                topOfsX = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_X
+                                topOfsY = StbDocument.StbModel.StbMembers.StbColumns(colNo - 1).offset_Y
                             End If
-                            Dim colBottomX As Double = ws.StbModel.StbNodes(colBottomIdx).x + botOfsX
-                            Dim colBottomY As Double = ws.StbModel.StbNodes(colBottomIdx).y + botOfsY
-                            Dim colBottomZ As Double = ws.StbModel.StbNodes(colBottomIdx).z + botOfsZ
-                            Dim colTopX As Double = ws.StbModel.StbNodes(colTopIdx).x + topOfsX
-                            Dim colTopY As Double = ws.StbModel.StbNodes(colTopIdx).y + topOfsY
-                            Dim colTopZ As Double = ws.StbModel.StbNodes(colTopIdx).z + topOfsZ
+                            Dim colBottomX As Double = StbDocument.StbModel.StbNodes(colBottomIdx).x + botOfsX
+                            Dim colBottomY As Double = StbDocument.StbModel.StbNodes(colBottomIdx).y + botOfsY
+                            Dim colBottomZ As Double = StbDocument.StbModel.StbNodes(colBottomIdx).z + botOfsZ
+                            Dim colTopX As Double = StbDocument.StbModel.StbNodes(colTopIdx).x + topOfsX
+                            Dim colTopY As Double = StbDocument.StbModel.StbNodes(colTopIdx).y + topOfsY
+                            Dim colTopZ As Double = StbDocument.StbModel.StbNodes(colTopIdx).z + topOfsZ
 
                             If startFound = False Then
                                 Dim crossKind As Integer = CoordTool.CalcCross3D(startX, startY, startZ, endX, endY, endZ, colBottomX, colBottomY, colBottomZ, colTopX, colTopY, colTopZ, crossX, crossY, crossZ, cross2X, cross2Y, cross2Z, 0.01)
@@ -310,25 +310,25 @@ Partial Public Module FromSTB14
         startFound = False
         endFound = False
         If startIdx > -1 And endIdx > -1 Then
-            If ws.StbModel.StbNodes(startIdx).kind = ab.di.apw() Then
-                If beamId <> ws.StbModel.StbNodes(startIdx).id_member Then
-                    If Not ws.StbModel.StbMembers.StbGirders Is Nothing Then
-                        targetId = ws.StbModel.StbNodes(startIdx).id_member
+            If StbDocument.StbModel.StbNodes(startIdx).kind = ab.di.apw() Then
+                If beamId <> StbDocument.StbModel.StbNodes(startIdx).id_member Then
+                    If Not StbDocument.StbModel.StbMembers.StbGirders Is Nothing Then
+                        targetId = StbDocument.StbModel.StbNodes(startIdx).id_member
                         If targetId > 0 Then
-                            For memberNo = 1 To ws.StbModel.StbMembers.StbGirders.Count
+                            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
                                 ' Girders are searched before beams for the same id, so if a
                                 ' girder and a beam share an id, the girder is used.
-                                If ws.StbModel.StbMembers.StbGirders(memberNo - 1).id = targetId Then
-                                    otherStartIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
-                                    otherEndIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
+                                If StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id = targetId Then
+                                    otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
+                                    otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
                                         xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                                        Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                                        Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                                        Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                                        Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                                        Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                                        Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                                        Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                                        Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                                        Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                                        Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                                        Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                                        Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
                                         ' Going to CheckEndNode skips the beam lookup once a
@@ -339,23 +339,23 @@ Partial Public Module FromSTB14
                             Next memberNo
                         End If
                     End If
-                    If Not ws.StbModel.StbMembers.StbBeams Is Nothing Then
-                        targetId = ws.StbModel.StbNodes(startIdx).id_member
+                    If Not StbDocument.StbModel.StbMembers.StbBeams Is Nothing Then
+                        targetId = StbDocument.StbModel.StbNodes(startIdx).id_member
                         If targetId > 0 Then
-                            For memberNo = 1 To ws.StbModel.StbMembers.StbBeams.Count
-                                If ws.StbModel.StbMembers.StbBeams(memberNo - 1).id = targetId Then
-                                    otherStartIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
-                                    otherEndIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
+                            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
+                                If StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id = targetId Then
+                                    otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
+                                    otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
                                         ' memberNo is a 1-based position in StbBeams, not an id,
                                         ' matching the beamNo - 1 indexing inside xl.
                                         xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                                        Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                                        Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                                        Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                                        Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                                        Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                                        Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                                        Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                                        Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                                        Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                                        Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                                        Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                                        Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
                                         Exit For
@@ -367,23 +367,23 @@ Partial Public Module FromSTB14
                 End If
             End If
 CheckEndNode:
-            If ws.StbModel.StbNodes(endIdx).kind = ab.di.apw() Then
-                If beamId <> ws.StbModel.StbNodes(endIdx).id_member Then
-                    If Not ws.StbModel.StbMembers.StbGirders Is Nothing Then
-                        targetId = ws.StbModel.StbNodes(endIdx).id_member
+            If StbDocument.StbModel.StbNodes(endIdx).kind = ab.di.apw() Then
+                If beamId <> StbDocument.StbModel.StbNodes(endIdx).id_member Then
+                    If Not StbDocument.StbModel.StbMembers.StbGirders Is Nothing Then
+                        targetId = StbDocument.StbModel.StbNodes(endIdx).id_member
                         If targetId > 0 Then
-                            For memberNo = 1 To ws.StbModel.StbMembers.StbGirders.Count
-                                If ws.StbModel.StbMembers.StbGirders(memberNo - 1).id = targetId Then
-                                    otherStartIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
-                                    otherEndIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
+                            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
+                                If StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id = targetId Then
+                                    otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
+                                    otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
                                         xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                                        Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                                        Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                                        Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                                        Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                                        Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                                        Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                                        Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                                        Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                                        Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                                        Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                                        Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                                        Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True
                                         ' Going to CheckOthers skips the beam lookup once a girder
@@ -395,21 +395,21 @@ CheckEndNode:
                         End If
                     End If
 
-                    If Not ws.StbModel.StbMembers.StbBeams Is Nothing Then
-                        targetId = ws.StbModel.StbNodes(endIdx).id_member
+                    If Not StbDocument.StbModel.StbMembers.StbBeams Is Nothing Then
+                        targetId = StbDocument.StbModel.StbNodes(endIdx).id_member
                         If targetId > 0 Then
-                            For memberNo = 1 To ws.StbModel.StbMembers.StbBeams.Count
-                                If ws.StbModel.StbMembers.StbBeams(memberNo - 1).id = targetId Then
-                                    otherStartIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
-                                    otherEndIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
+                            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
+                                If StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id = targetId Then
+                                    otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
+                                    otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
                                         xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                                        Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                                        Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                                        Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                                        Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                                        Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                                        Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                                        Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                                        Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                                        Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                                        Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                                        Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                                        Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True
                                         Exit For
@@ -425,24 +425,24 @@ CheckOthers:
 
         If startFound = True And endFound = True Then Exit Sub
 
-        If Not ws.StbModel.StbMembers.StbGirders Is Nothing Then
-            For memberNo = 1 To ws.StbModel.StbMembers.StbGirders.Count
-                otherStartIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
-                otherEndIdx = xb(ws.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
+        If Not StbDocument.StbModel.StbMembers.StbGirders Is Nothing Then
+            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
+                otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
+                otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                 If otherStartIdx > -1 And otherEndIdx > -1 Then
                     xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                    Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                    Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                    Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                    Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                    Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                    Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                    Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                    Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                    Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                    Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                    Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                    Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
 
                     If startFound = False Then
                         ' Only girders whose start node has the same Zpos as this beam's start
                         ' node are tried. The end check compares the two end nodes in the same
                         ' way.
-                        If wx.Zpos(startIdx) = wx.Zpos(otherStartIdx) Then
+                        If NodeAxes.Zpos(startIdx) = NodeAxes.Zpos(otherStartIdx) Then
                             Dim crossKind As Integer = CoordTool.CalcCross(startX, startY, endX, endY, memStartX, memStartY, memEndX, memEndY, crossX, crossY)
                             If crossKind > -1 Then
                                 If FromStBridgeAutoConvert.PointOnSegmentCheck(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
@@ -459,7 +459,7 @@ CheckOthers:
                                         ' the end joint in the same scan.
                                         GoTo NextGirder
                                     End If
-                                    xk(ws.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    xk(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
@@ -471,7 +471,7 @@ CheckOthers:
                     End If
 
                     If endFound = False Then
-                        If wx.Zpos(endIdx) = wx.Zpos(otherEndIdx) Then
+                        If NodeAxes.Zpos(endIdx) = NodeAxes.Zpos(otherEndIdx) Then
                             Dim crossKind As Integer = CoordTool.CalcCross(startX, startY, endX, endY, memStartX, memStartY, memEndX, memEndY, crossX, crossY)
                             If crossKind > -1 Then
                                 If FromStBridgeAutoConvert.PointOnSegmentCheck(memStartX, memStartY, memEndX, memEndY, crossX, crossY) = 1 Then
@@ -481,7 +481,7 @@ CheckOthers:
                                         endFound = True
                                         GoTo NextGirder
                                     End If
-                                    xk(ws.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    xk(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True
@@ -501,21 +501,21 @@ NextGirder:
 
         If startFound = True And endFound = True Then Exit Sub
 
-        If Not ws.StbModel.StbMembers.StbBeams Is Nothing Then
-            For memberNo = 1 To ws.StbModel.StbMembers.StbBeams.Count
-                otherStartIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
-                otherEndIdx = xb(ws.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
+        If Not StbDocument.StbModel.StbMembers.StbBeams Is Nothing Then
+            For memberNo = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
+                otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
+                otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                 If otherStartIdx > -1 And otherEndIdx > -1 Then
                     xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
-                    Dim memStartX As Double = ws.StbModel.StbNodes(otherStartIdx).x + ofsSX
-                    Dim memStartY As Double = ws.StbModel.StbNodes(otherStartIdx).y + ofsSY
-                    Dim memStartZ As Double = ws.StbModel.StbNodes(otherStartIdx).z + ofsSZ
-                    Dim memEndX As Double = ws.StbModel.StbNodes(otherEndIdx).x + ofsEX
-                    Dim memEndY As Double = ws.StbModel.StbNodes(otherEndIdx).y + ofsEY
-                    Dim memEndZ As Double = ws.StbModel.StbNodes(otherEndIdx).z + ofsEZ
+                    Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
+                    Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
+                    Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
+                    Dim memEndX As Double = StbDocument.StbModel.StbNodes(otherEndIdx).x + ofsEX
+                    Dim memEndY As Double = StbDocument.StbModel.StbNodes(otherEndIdx).y + ofsEY
+                    Dim memEndZ As Double = StbDocument.StbModel.StbNodes(otherEndIdx).z + ofsEZ
 
                     If startFound = False Then
-                        If wx.Zpos(startIdx) = wx.Zpos(otherStartIdx) Then
+                        If NodeAxes.Zpos(startIdx) = NodeAxes.Zpos(otherStartIdx) Then
                             Dim angle As Double = CoordTool.LineLineDegree(
                                 startX, startY,
                                 endX, endY,
@@ -537,7 +537,7 @@ NextGirder:
                                     End If
                                     ' Beams, unlike girders, have no aat check here and rely on
                                     ' the angle window above.
-                                    xk(ws.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    xk(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
@@ -549,7 +549,7 @@ NextGirder:
                     End If
 
                     If endFound = False Then
-                        If wx.Zpos(endIdx) = wx.Zpos(otherEndIdx) Then
+                        If NodeAxes.Zpos(endIdx) = NodeAxes.Zpos(otherEndIdx) Then
                             Dim angle As Double = CoordTool.LineLineDegree(
                                 startX, startY,
                                 endX, endY,
@@ -564,7 +564,7 @@ NextGirder:
                                         endFound = True
                                         GoTo NextBeam
                                     End If
-                                    xk(ws.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    xk(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True

@@ -21,12 +21,12 @@ Partial Module FromSTB14
 		
 		' With no beams the routine does nothing at all: no progress is shown and nothing is
 		' written to the job database.
-		If ws.StbModel.StbMembers.StbBeams Is Nothing = False Then
+		If StbDocument.StbModel.StbMembers.StbBeams Is Nothing = False Then
 			Dim intI As Integer
 			Dim intCnt As Integer = 0
 			intI = 0
-			intCnt = ws.StbModel.StbMembers.StbBeams.Count
-			BasicTool.GaugeProgress.GaugePercent(intI, wt(18))
+			intCnt = StbDocument.StbModel.StbMembers.StbBeams.Count
+			BasicTool.GaugeProgress.GaugePercent(intI, GaugeCaptions(18))
 			Dim intSecBeamBN(0) As Integer
 			Dim intSecBeamTS(0) As Integer
 			Dim intSecBeamS(0) As Integer
@@ -35,11 +35,11 @@ Partial Module FromSTB14
 			Dim secId As Integer
 			
 			secCntMax = 0
-			If ws.StbModel.StbSections.StbSecBeams_RC Is Nothing = False Then
-				secCntMax = ws.StbModel.StbSections.StbSecBeams_RC.Count
+			If StbDocument.StbModel.StbSections.StbSecBeams_RC Is Nothing = False Then
+				secCntMax = StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
 				ReDim intSecBeamBN(secCntMax)
-				For i = 1 To ws.StbModel.StbSections.StbSecBeams_RC.Count
-					secId = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).id
+				For i = 1 To StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
+					secId = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).id
 					' The lookup is indexed by section id and holds the position of that section
 					' in the list. It grows in steps of id+100 so that scattered large ids do not
 					' force a resize on every entry. Example: ids 5, 2, 210 in a list of 3 give
@@ -56,11 +56,11 @@ Partial Module FromSTB14
 				ReDim Preserve intSecBeamBN(secCntMax)
 			End If
 			
-			If ws.StbModel.StbSections.StbSecBeams_SRC Is Nothing = False Then
-				secCntMax = ws.StbModel.StbSections.StbSecBeams_SRC.Count
+			If StbDocument.StbModel.StbSections.StbSecBeams_SRC Is Nothing = False Then
+				secCntMax = StbDocument.StbModel.StbSections.StbSecBeams_SRC.Count
 				ReDim intSecBeamTS(secCntMax)
-				For i = 1 To ws.StbModel.StbSections.StbSecBeams_SRC.Count
-					secId = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id
+				For i = 1 To StbDocument.StbModel.StbSections.StbSecBeams_SRC.Count
+					secId = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).id
 					If UBound(intSecBeamTS) < secId Then
 						ReDim Preserve intSecBeamTS(secId + 100)
 					End If
@@ -72,11 +72,11 @@ Partial Module FromSTB14
 				ReDim Preserve intSecBeamTS(secCntMax)
 			End If
 			
-			If ws.StbModel.StbSections.StbSecBeams_S Is Nothing = False Then
-				secCntMax = ws.StbModel.StbSections.StbSecBeams_S.Count
+			If StbDocument.StbModel.StbSections.StbSecBeams_S Is Nothing = False Then
+				secCntMax = StbDocument.StbModel.StbSections.StbSecBeams_S.Count
 				ReDim intSecBeamS(secCntMax)
-				For i = 1 To ws.StbModel.StbSections.StbSecBeams_S.Count
-					secId = ws.StbModel.StbSections.StbSecBeams_S(i - 1).id
+				For i = 1 To StbDocument.StbModel.StbSections.StbSecBeams_S.Count
+					secId = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).id
 					If UBound(intSecBeamS) < secId Then
 						ReDim Preserve intSecBeamS(secId + 100)
 					End If
@@ -90,30 +90,30 @@ Partial Module FromSTB14
 			
 			
 			' Records fill slots 1..cy. The loop never writes slot 0.
-			ReDim SB(ws.StbModel.StbMembers.StbBeams.Count)
+			ReDim SB(StbDocument.StbModel.StbMembers.StbBeams.Count)
 			
 			intI = 0
-			BasicTool.GaugeProgress.GaugePercent(0, wt(18))
-			For i = 1 To ws.StbModel.StbMembers.StbBeams.Count
+			BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(18))
+			For i = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
 				intI = intI + 1
 				' Example: beam 3 of 8 gives 37.5, which CInt rounds to 38. intCnt cannot be 0
 				' here because the loop runs only when Count is at least 1.
-				BasicTool.GaugeProgress.GaugePercent(CInt(intI / intCnt * 100), wt(18))
+				BasicTool.GaugeProgress.GaugePercent(CInt(intI / intCnt * 100), GaugeCaptions(18))
 				
 				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
 					.stbBuzai = ab.di.apy(),
-					.stbId = ws.StbModel.StbMembers.StbBeams(i - 1).id,
-					.stbName = ws.StbModel.StbMembers.StbBeams(i - 1).name,
-					.stbIdsec = ws.StbModel.StbMembers.StbBeams(i - 1).id_section,
+					.stbId = StbDocument.StbModel.StbMembers.StbBeams(i - 1).id,
+					.stbName = StbDocument.StbModel.StbMembers.StbBeams(i - 1).name,
+					.stbIdsec = StbDocument.StbModel.StbMembers.StbBeams(i - 1).id_section,
 					.stbidnum = 2}
-				ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_start
-				ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_end
-				idX = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_start
-				idY = ws.StbModel.StbMembers.StbBeams(i - 1).idNode_end
+				ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbBeams(i - 1).idNode_start
+				ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbDocument.StbModel.StbMembers.StbBeams(i - 1).idNode_end
+				idX = StbDocument.StbModel.StbMembers.StbBeams(i - 1).idNode_start
+				idY = StbDocument.StbModel.StbMembers.StbBeams(i - 1).idNode_end
 				
-				' xb maps a model node id to an index used for both wx and StbNodes. A value of -1
+				' NodeIndexById maps a model node id to an index used for both NodeAxes and StbNodes. A value of -1
 				' means the node was not placed, and the beam is reported and skipped.
-				endIndexS = xb(idX)
+				endIndexS = NodeIndexById(idX)
 				If endIndexS = -1 Then
 					' Only the two node failures mark aao(i) with -1. The later skips leave aao(i)
 					' unchanged. aao is indexed by i, while StbBeams is indexed by i - 1.
@@ -124,12 +124,12 @@ Partial Module FromSTB14
 					Continue For
 				End If
 				
-				jsX = wx.Xpos(endIndexS)
-				jsY = wx.Ypos(endIndexS)
-				jsZ = wx.Zpos(endIndexS)
+				jsX = NodeAxes.Xpos(endIndexS)
+				jsY = NodeAxes.Ypos(endIndexS)
+				jsZ = NodeAxes.Zpos(endIndexS)
 				SpE = JikuTool.INDNODE(jsX, jsY, jsZ)
 				
-				endIndexE = xb(idY)
+				endIndexE = NodeIndexById(idY)
 				If endIndexE = -1 Then
 					ConvData.gGirPos(i).STBHaichiInd = -1
 					ConvData.gGirPos(i).STBSectionID = -1
@@ -138,9 +138,9 @@ Partial Module FromSTB14
 					Continue For
 				End If
 				
-				jeX = wx.Xpos(endIndexE)
-				jeY = wx.Ypos(endIndexE)
-				jeZ = wx.Zpos(endIndexE)
+				jeX = NodeAxes.Xpos(endIndexE)
+				jeY = NodeAxes.Ypos(endIndexE)
+				jeZ = NodeAxes.Zpos(endIndexE)
 				EpE = JikuTool.INDNODE(jeX, jeY, jeZ)
 				
 				'  オフセット集計
@@ -149,12 +149,12 @@ Partial Module FromSTB14
 				'始点・終点座標をオフセットで修正
 				Dim wStartX, wStartY, wStartZ As Double
 				Dim wEndX, wEndY, wEndZ As Double
-				wStartX = ws.StbModel.StbNodes(endIndexS).x + wSOffX
-				wStartY = ws.StbModel.StbNodes(endIndexS).y + wSOffY
-				wStartZ = ws.StbModel.StbNodes(endIndexS).z + wSOffZ
-				wEndX = ws.StbModel.StbNodes(endIndexE).x + wEOffX
-				wEndY = ws.StbModel.StbNodes(endIndexE).y + wEOffY
-				wEndZ = ws.StbModel.StbNodes(endIndexE).z + wEOffZ
+				wStartX = StbDocument.StbModel.StbNodes(endIndexS).x + wSOffX
+				wStartY = StbDocument.StbModel.StbNodes(endIndexS).y + wSOffY
+				wStartZ = StbDocument.StbModel.StbNodes(endIndexS).z + wSOffZ
+				wEndX = StbDocument.StbModel.StbNodes(endIndexE).x + wEOffX
+				wEndY = StbDocument.StbModel.StbNodes(endIndexE).y + wEOffY
+				wEndZ = StbDocument.StbModel.StbNodes(endIndexE).z + wEOffZ
 				
 				ConvCommon.ConvLog.MemberRec.Wx(0) = wStartX
 				ConvCommon.ConvLog.MemberRec.Wy(0) = wStartY
@@ -181,7 +181,7 @@ Partial Module FromSTB14
 				End If
 				
 				Dim dblHeight, dblWidth As Double
-				If ws.StbModel.StbMembers.StbBeams(i - 1).kind_structure = ab.di.Έ() Then
+				If StbDocument.StbModel.StbMembers.StbBeams(i - 1).kind_structure = ab.di.Έ() Then
 					ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcj()
 					Call ConvCommon.ConvLog.AddMemberLog()
 					Continue For
@@ -223,12 +223,12 @@ Partial Module FromSTB14
 				Call xk(i, wStartX, wStartY, wStartZ, wEndX, wEndY, wEndZ, soffsetXazi, soffsetYazi, soffsetZazi, eoffsetXazi, eoffsetYazi, eoffsetZazi)
 				
 				'始点終点座標をリブ部のオフセットで修正
-				wStartX = ws.StbModel.StbNodes(endIndexS).x + wSOffX + soffsetXazi
-				wStartY = ws.StbModel.StbNodes(endIndexS).y + wSOffY + soffsetYazi
-				wStartZ = ws.StbModel.StbNodes(endIndexS).z + wSOffZ + soffsetZazi
-				wEndX = ws.StbModel.StbNodes(endIndexE).x + wEOffX + eoffsetXazi
-				wEndY = ws.StbModel.StbNodes(endIndexE).y + wEOffY + eoffsetYazi
-				wEndZ = ws.StbModel.StbNodes(endIndexE).z + wEOffZ + eoffsetZazi
+				wStartX = StbDocument.StbModel.StbNodes(endIndexS).x + wSOffX + soffsetXazi
+				wStartY = StbDocument.StbModel.StbNodes(endIndexS).y + wSOffY + soffsetYazi
+				wStartZ = StbDocument.StbModel.StbNodes(endIndexS).z + wSOffZ + soffsetZazi
+				wEndX = StbDocument.StbModel.StbNodes(endIndexE).x + wEOffX + eoffsetXazi
+				wEndY = StbDocument.StbModel.StbNodes(endIndexE).y + wEOffY + eoffsetYazi
+				wEndZ = StbDocument.StbModel.StbNodes(endIndexE).z + wEOffZ + eoffsetZazi
 				
 				' Offsets are re-expressed relative to the program's own node position (KeiNode),
 				' not the model node, and rounded through the aan format. Each record therefore
@@ -245,7 +245,7 @@ Partial Module FromSTB14
 				' Mirrored beams are reversed unless xf is True. The start and end then swap in
 				' the node ids, the grid ids, the offsets and, further down, the end conditions. Z
 				' is read from whichever node becomes the start.
-				If xf = False And ws.StbModel.StbMembers.StbBeams(i - 1).isMirror Then
+				If xf = False And StbDocument.StbModel.StbMembers.StbBeams(i - 1).isMirror Then
 					FlagS = True
 				End If
 				
@@ -292,10 +292,10 @@ Partial Module FromSTB14
 				If sType = 1 OrElse sType = 3 Then
 					
 					srb.Fks = New FileFormat.KOBTHAIxStructure.FUKASIxStructure With {
-						.LW = ws.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_left,
-						.RW = ws.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_right,
-						.DW = ws.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_bottom,
-						.UW = ws.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_top}
+						.LW = StbDocument.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_left,
+						.RW = StbDocument.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_right,
+						.DW = StbDocument.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_bottom,
+						.UW = StbDocument.StbModel.StbMembers.StbBeams(i - 1).thickness_ex_top}
 					
 					Call xk(srb, i, intSecBeamBN, intSecBeamTS)
 					
@@ -314,14 +314,14 @@ Partial Module FromSTB14
 				' A condition in the model overrides the default set by type. Any other value
 				' keeps the default. This must run before the swap below so that a reversed beam
 				' carries the model's conditions to the correct ends.
-				If ws.StbModel.StbMembers.StbBeams(i - 1).condition_start = ab.di.aqc() Then
+				If StbDocument.StbModel.StbMembers.StbBeams(i - 1).condition_start = ab.di.aqc() Then
 					srb.Sigu.S = 1
-				ElseIf ws.StbModel.StbMembers.StbBeams(i - 1).condition_start = ab.di.aqd() Then 
+				ElseIf StbDocument.StbModel.StbMembers.StbBeams(i - 1).condition_start = ab.di.aqd() Then 
 					srb.Sigu.S = 0
 				End If
-				If ws.StbModel.StbMembers.StbBeams(i - 1).condition_end = ab.di.aqc() Then
+				If StbDocument.StbModel.StbMembers.StbBeams(i - 1).condition_end = ab.di.aqc() Then
 					srb.Sigu.E = 1
-				ElseIf ws.StbModel.StbMembers.StbBeams(i - 1).condition_end = ab.di.aqd() Then 
+				ElseIf StbDocument.StbModel.StbMembers.StbBeams(i - 1).condition_end = ab.di.aqd() Then 
 					srb.Sigu.E = 0
 				End If
 				
@@ -329,16 +329,16 @@ Partial Module FromSTB14
 					Call CoordTool.SwapValue(srb.Sigu.S, srb.Sigu.E)
 				End If
 				
-				srb.Angle = ws.StbModel.StbMembers.StbBeams(i - 1).rotate
+				srb.Angle = StbDocument.StbModel.StbMembers.StbBeams(i - 1).rotate
 				
-				secId = ws.StbModel.StbMembers.StbBeams(i - 1).id_section
+				secId = StbDocument.StbModel.StbMembers.StbBeams(i - 1).id_section
 				
 				' secNo comes from the id lookup built above. Type 1 reads the RC table and type 3
 				' the SRC table. Type 2 records no materials.
 				Select Case ConvData.gGirPos(i).DefST
 					Case 1
 						secNo = intSecBeamBN(secId)
-						Dim strFc As String = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_concrete
+						Dim strFc As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_concrete
 						Dim strFcShu As String = ""
 						Dim dblFc As Double = 0
 						Call xk(strFc, strFcShu, dblFc, "")
@@ -367,74 +367,74 @@ Partial Module FromSTB14
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main <> "" Then
+						If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main <> "" Then
 							' The first character is dropped and Val reads the leading number of
 							' the rest. A value of 13 after the prefix gives 13, and text with no
 							' leading digit gives 0. Main bars are taken without checking the
 							' prefix. Stirrup, web and spacing bars below require the first
 							' character to equal amc().
-							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main.Substring(1))))
+							barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
 								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
 								Else
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_main
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main <> "" Then
-							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main <> "" Then
+							barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_2nd_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
 								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
 								Else
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_2nd_main
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_stirrup.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_stirrup
 									End If
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_reinforcement_web.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_reinforcement_web
 									End If
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).D_bar_spacing.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
@@ -442,18 +442,18 @@ Partial Module FromSTB14
 										' bars. When both map to the same barNo, the spacing grade
 										' is the one kept. Likewise the 2nd main grade replaces
 										' the main grade for a shared barNo.
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo).strength_bar_spacing
 									End If
 								End If
 							End If
 						End If
 					Case 3
 						secNo = intSecBeamTS(secId)
-						Dim strFc As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_concrete
+						Dim strFc As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_concrete
 						Dim strFcShu As String = ""
 						Dim dblFc As Double = 0
 						Call xk(strFc, strFcShu, dblFc, "")
@@ -473,77 +473,77 @@ Partial Module FromSTB14
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main <> "" Then
-							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main <> "" Then
+							barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
 								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
 								Else
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_main
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main <> "" Then
-							barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main <> "" Then
+							barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_2nd_main.Substring(1))))
 							If barNo > 0 Then
 								floorNo = srb.Z
 								If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
-									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).FBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
 								Else
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
-									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
+									JobData.MateRebarZs(floorNo - 1, barNo).BBB.MainY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_2nd_main
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_stirrup.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.HokyoY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.HokyoY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_stirrup
 									End If
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_reinforcement_web.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_reinforcement_web
 									End If
 								End If
 							End If
 						End If
 						
-						If ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing <> "" Then
-							If Mid(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
-								barNo = g_aryRebar(CInt(VB.Val(ws.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing.Substring(1))))
+						If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing <> "" Then
+							If Mid(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing, 1, 1) = ab.di.amc() Then
+								barNo = g_aryRebar(CInt(VB.Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).D_bar_spacing.Substring(1))))
 								If barNo > 0 Then
 									floorNo = srb.Z
 									If ConvData.gGirPos(i).GirKIND = ab.di.apx() Or ConvData.gGirPos(i).GirKIND = ab.di.º() Then
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
-										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).FBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
 									Else
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
-										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = ws.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherX.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
+										JobData.MateRebarZs(floorNo - 1, barNo).BBB.OtherY.BarMate = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo).strength_bar_spacing
 									End If
 								End If
 							End If
@@ -553,18 +553,18 @@ Partial Module FromSTB14
 				cy = cy + 1
 				SB(cy) = New FileFormat.KOBTHAIxStructure
 				SB(cy) = srb
-				' xd is a module-level running id that is not reset here, so GIDs continue from
+				' placementGid is a module-level running id that is not reset here, so GIDs continue from
 				' whatever members were numbered before.
-				xd = xd + 1
+				placementGid = placementGid + 1
 				Dim m_strGuid As String
 				' A fresh GUID, with the characters given by ab.di.ϊ() removed, is used only when
 				' the model gives none for this beam.
 				m_strGuid = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-				If ws.StbModel.StbMembers.StbBeams(i - 1).guid <> "" Then
+				If StbDocument.StbModel.StbMembers.StbBeams(i - 1).guid <> "" Then
 					' 実行時にGUIDが変化するのを防止
-					m_strGuid = ws.StbModel.StbMembers.StbBeams(i - 1).guid
+					m_strGuid = StbDocument.StbModel.StbMembers.StbBeams(i - 1).guid
 				End If
-				SB(cy).GID = xd
+				SB(cy).GID = placementGid
 				SB(cy).GUID = m_strGuid
 				
 			Next 
@@ -573,7 +573,7 @@ Partial Module FromSTB14
 			' skipped beams. If none passed, only slot 0 remains.
 			ReDim Preserve SB(cy)
 			
-			BasicTool.GaugeProgress.GaugePercent(100, wt(18))
+			BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(18))
 			
 			BasicTool.GaugeProgress.GaugePercent(100, ab.di.aqe())
 			

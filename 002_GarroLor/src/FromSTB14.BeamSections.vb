@@ -8,10 +8,10 @@ Partial Public Module FromSTB14
     ''' member's offset at pointIdx, so node plus offset stays where it was. memberNo is 1-based.
     ''' </summary>
     Private Sub xk(memberNo As Integer, members() As bq, nodeIdx As Integer, pointIdx As Integer, gridX As Integer, gridY As Integer, gridZ As Integer)
-        wx.Xpos(nodeIdx) = gridX
-        wx.Ypos(nodeIdx) = gridY
-        wx.Zpos(nodeIdx) = gridZ
-        wx.Kind(nodeIdx) = 1
+        NodeAxes.Xpos(nodeIdx) = gridX
+        NodeAxes.Ypos(nodeIdx) = gridY
+        NodeAxes.Zpos(nodeIdx) = gridZ
+        NodeAxes.Kind(nodeIdx) = 1
         Dim offsetX As Double = 0 'オフセット移動量X
         Dim offsetY As Double = 0 'オフセット移動量Y
         Dim offsetZ As Double = 0 'オフセット移動量Z
@@ -23,9 +23,9 @@ Partial Public Module FromSTB14
         Dim oldZ As Double 'もともとの節点座標Z
         ' The old coordinates must be read before the node is overwritten further down, or the
         ' offset change would come out as zero.
-        oldX = ws.StbModel.StbNodes(nodeIdx).X
-        oldY = ws.StbModel.StbNodes(nodeIdx).Y
-        oldZ = ws.StbModel.StbNodes(nodeIdx).Z
+        oldX = StbDocument.StbModel.StbNodes(nodeIdx).X
+        oldY = StbDocument.StbModel.StbNodes(nodeIdx).Y
+        oldZ = StbDocument.StbModel.StbNodes(nodeIdx).Z
         newX = ab.b.node(gridX, gridY, gridZ).x
         newY = ab.b.node(gridX, gridY, gridZ).y
         newZ = ab.b.node(gridX, gridY, gridZ).z
@@ -41,9 +41,9 @@ Partial Public Module FromSTB14
         members(memberNo - 1).offset_x(pointIdx) = offsetX
         members(memberNo - 1).offset_y(pointIdx) = offsetY
         members(memberNo - 1).offset_z(pointIdx) = offsetZ
-        ws.StbModel.StbNodes(nodeIdx).X = ab.b.node(gridX, gridY, gridZ).x
-        ws.StbModel.StbNodes(nodeIdx).Y = ab.b.node(gridX, gridY, gridZ).y
-        ws.StbModel.StbNodes(nodeIdx).Z = ab.b.node(gridX, gridY, gridZ).z
+        StbDocument.StbModel.StbNodes(nodeIdx).X = ab.b.node(gridX, gridY, gridZ).x
+        StbDocument.StbModel.StbNodes(nodeIdx).Y = ab.b.node(gridX, gridY, gridZ).y
+        StbDocument.StbModel.StbNodes(nodeIdx).Z = ab.b.node(gridX, gridY, gridZ).z
     End Sub
     ''' <summary>
     ''' Reorders the polygon vertices of member memberNo (1-based) into one turn direction and
@@ -80,14 +80,14 @@ Partial Public Module FromSTB14
         ReDim ptY(pointCount)
         ReDim ptZ(pointCount)
         ' ptX, ptY and ptZ are filled from index 1. Slot 0 and any vertex whose node is not found
-        ' (xb = -1) stay at 0.
+        ' (NodeIndexById = -1) stay at 0.
         For i = 1 To pointCount
             Dim nodeIdx As Integer
-            nodeIdx = xb(ids(i - 1))
+            nodeIdx = NodeIndexById(ids(i - 1))
             If nodeIdx <> -1 Then
-                ptX(i) = ws.StbModel.StbNodes(nodeIdx).X
-                ptY(i) = ws.StbModel.StbNodes(nodeIdx).Y
-                ptZ(i) = ws.StbModel.StbNodes(nodeIdx).Z
+                ptX(i) = StbDocument.StbModel.StbNodes(nodeIdx).X
+                ptY(i) = StbDocument.StbModel.StbNodes(nodeIdx).Y
+                ptZ(i) = StbDocument.StbModel.StbNodes(nodeIdx).Z
             Else
             End If
         Next
@@ -113,34 +113,34 @@ Partial Public Module FromSTB14
         ' The first vertex in seq must resolve to a node. Unlike the loop below, there is no -1
         ' check here.
         memberId = members(memberNo - 1).id(seq(0))
-        firstIdx = xb(memberId)
-        minZ = wx.Zpos(firstIdx)
+        firstIdx = NodeIndexById(memberId)
+        minZ = NodeAxes.Zpos(firstIdx)
         startPos = 0
-        firstZ = ws.StbModel.StbNodes(firstIdx).Z
+        firstZ = StbDocument.StbModel.StbNodes(firstIdx).Z
         For j = 1 To pointCount - 1
             i = seq(j)
             memberId = members(memberNo - 1).id(i)
-            curIdx = xb(memberId)
+            curIdx = NodeIndexById(memberId)
             If curIdx <> -1 Then
                 Dim curZ As Double
-                curZ = ws.StbModel.StbNodes(curIdx).Z
+                curZ = StbDocument.StbModel.StbNodes(curIdx).Z
                 ' A vertex becomes the start when its grid Z is not above minZ and its grid X or Y
                 ' is smaller than that of the first vertex in seq, not smaller than that of the
                 ' current choice.
-                If minZ >= wx.Zpos(curIdx) Then
-                    If wx.Xpos(firstIdx) > wx.Xpos(curIdx) Then
-                        minZ = wx.Zpos(curIdx)
+                If minZ >= NodeAxes.Zpos(curIdx) Then
+                    If NodeAxes.Xpos(firstIdx) > NodeAxes.Xpos(curIdx) Then
+                        minZ = NodeAxes.Zpos(curIdx)
                         startPos = j
                     Else
                     End If
-                    If wx.Ypos(firstIdx) > wx.Ypos(curIdx) Then
-                        minZ = wx.Zpos(curIdx)
+                    If NodeAxes.Ypos(firstIdx) > NodeAxes.Ypos(curIdx) Then
+                        minZ = NodeAxes.Zpos(curIdx)
                         startPos = j
                     Else
                     End If
-                    If minZ = wx.Zpos(curIdx) And wx.Xpos(startPos) = wx.Xpos(curIdx) And wx.Ypos(startPos) = wx.Ypos(curIdx) Then
+                    If minZ = NodeAxes.Zpos(curIdx) And NodeAxes.Xpos(startPos) = NodeAxes.Xpos(curIdx) And NodeAxes.Ypos(startPos) = NodeAxes.Ypos(curIdx) Then
                         If firstZ > curZ Then
-                            minZ = wx.Zpos(curIdx)
+                            minZ = NodeAxes.Zpos(curIdx)
                             startPos = j
                         Else
                         End If
@@ -211,20 +211,20 @@ Partial Public Module FromSTB14
         ids(pointCount) = 0
         pos = 0
         While pos <= pointCount - 2
-            idxA = xb(ids(pos))
-            idxB = xb(ids(pos + 1))
-            idxC = xb(ids(pos + 2))
+            idxA = NodeIndexById(ids(pos))
+            idxB = NodeIndexById(ids(pos + 1))
+            idxC = NodeIndexById(ids(pos + 2))
             ' Edge vectors use node plus offset, so the test works on the placed positions, not on
             ' the bare nodes.
-            v1X = ws.StbModel.StbNodes(idxB).X + offX(pos + 1) - (ws.StbModel.StbNodes(idxA).X + offX(pos))
-            v1Y = ws.StbModel.StbNodes(idxB).Y + offY(pos + 1) - (ws.StbModel.StbNodes(idxA).Y + offY(pos))
-            v1Z = ws.StbModel.StbNodes(idxB).Z + offZ(pos + 1) - (ws.StbModel.StbNodes(idxA).Z + offZ(pos))
+            v1X = StbDocument.StbModel.StbNodes(idxB).X + offX(pos + 1) - (StbDocument.StbModel.StbNodes(idxA).X + offX(pos))
+            v1Y = StbDocument.StbModel.StbNodes(idxB).Y + offY(pos + 1) - (StbDocument.StbModel.StbNodes(idxA).Y + offY(pos))
+            v1Z = StbDocument.StbModel.StbNodes(idxB).Z + offZ(pos + 1) - (StbDocument.StbModel.StbNodes(idxA).Z + offZ(pos))
             Dim v2X As Double
             Dim v2Y As Double
             Dim v2Z As Double
-            v2X = ws.StbModel.StbNodes(idxC).X + offX(pos + 2) - (ws.StbModel.StbNodes(idxB).X + offX(pos + 1))
-            v2Y = ws.StbModel.StbNodes(idxC).Y + offY(pos + 2) - (ws.StbModel.StbNodes(idxB).Y + offY(pos + 1))
-            v2Z = ws.StbModel.StbNodes(idxC).Z + offZ(pos + 2) - (ws.StbModel.StbNodes(idxB).Z + offZ(pos + 1))
+            v2X = StbDocument.StbModel.StbNodes(idxC).X + offX(pos + 2) - (StbDocument.StbModel.StbNodes(idxB).X + offX(pos + 1))
+            v2Y = StbDocument.StbModel.StbNodes(idxC).Y + offY(pos + 2) - (StbDocument.StbModel.StbNodes(idxB).Y + offY(pos + 1))
+            v2Z = StbDocument.StbModel.StbNodes(idxC).Z + offZ(pos + 2) - (StbDocument.StbModel.StbNodes(idxB).Z + offZ(pos + 1))
             ' When the two edges meeting at the middle vertex differ in angle by at most 2, that
             ' vertex is dropped. pos is not advanced, so the next vertex is then tested against
             ' the same start vertex.
@@ -274,29 +274,29 @@ Partial Public Module FromSTB14
         Dim cnt2 As Integer
         Dim cnt3 As Integer
         Dim cnt4 As Integer
-        BasicTool.GaugeProgress.GaugePercent(progress, wt(17))
-        If ws.StbModel.StbSections.StbSecBeams_RC IsNot Nothing Then
-            total = ws.StbModel.StbSections.StbSecBeams_RC.Count
-            rcCount = ws.StbModel.StbSections.StbSecBeams_RC.Count
+        BasicTool.GaugeProgress.GaugePercent(progress, GaugeCaptions(17))
+        If StbDocument.StbModel.StbSections.StbSecBeams_RC IsNot Nothing Then
+            total = StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
+            rcCount = StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
         Else
         End If
-        If ws.StbModel.StbSections.StbSecBeams_SRC IsNot Nothing Then
-            total += ws.StbModel.StbSections.StbSecBeams_SRC.Count
-            srcCount = ws.StbModel.StbSections.StbSecBeams_SRC.Count
+        If StbDocument.StbModel.StbSections.StbSecBeams_SRC IsNot Nothing Then
+            total += StbDocument.StbModel.StbSections.StbSecBeams_SRC.Count
+            srcCount = StbDocument.StbModel.StbSections.StbSecBeams_SRC.Count
         Else
         End If
-        If ws.StbModel.StbSections.StbSecBeams_S IsNot Nothing Then
-            total += ws.StbModel.StbSections.StbSecBeams_S.Count
-            sCount = ws.StbModel.StbSections.StbSecBeams_S.Count
+        If StbDocument.StbModel.StbSections.StbSecBeams_S IsNot Nothing Then
+            total += StbDocument.StbModel.StbSections.StbSecBeams_S.Count
+            sCount = StbDocument.StbModel.StbSections.StbSecBeams_S.Count
         Else
         End If
-        If ws.StbModel.StbMembers.StbBeams Is Nothing Then
+        If StbDocument.StbModel.StbMembers.StbBeams Is Nothing Then
             ReDim ConvData.gGirPos(0)
         Else
             ' ConvData.gGirPos is 1-based. Slot 0 is filled too, so no entry is Nothing.
-            ReDim ConvData.gGirPos(ws.StbModel.StbMembers.StbBeams.Count)
+            ReDim ConvData.gGirPos(StbDocument.StbModel.StbMembers.StbBeams.Count)
             ConvData.gGirPos(0) = New ConvData.GirPosInfo
-            For i = 1 To ws.StbModel.StbMembers.StbBeams.Count
+            For i = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
                 ConvData.gGirPos(i) = New ConvData.GirPosInfo
             Next
         End If
@@ -305,31 +305,31 @@ Partial Public Module FromSTB14
         Else
             For i = 1 To rcCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
-                    .SecID = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).id,
-                    .SecName = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).name,
-                    .SecFloor = ws.StbModel.StbSections.StbSecBeams_RC(i - 1).floor,
+                    .SecID = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).id,
+                    .SecName = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).name,
+                    .SecFloor = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).floor,
                     .SecBuzai = ab.di.aqn()}
                 xp(records, recordCount, 1, i)
             Next
             For i = 1 To sCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
-                    .SecID = ws.StbModel.StbSections.StbSecBeams_S(i - 1).id,
-                    .SecName = ws.StbModel.StbSections.StbSecBeams_S(i - 1).name,
-                    .SecFloor = ws.StbModel.StbSections.StbSecBeams_S(i - 1).floor,
+                    .SecID = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).id,
+                    .SecName = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).name,
+                    .SecFloor = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).floor,
                     .SecBuzai = ab.di.aqo()}
                 SetSTBGirFugoOyobi(records, recordCount, 2, i)
             Next
             For i = 1 To srcCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), wt(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
-                    .SecID = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id,
-                    .SecName = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name,
-                    .SecFloor = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor,
+                    .SecID = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).id,
+                    .SecName = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).name,
+                    .SecFloor = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor,
                     .SecBuzai = ab.di.aqp()}
                 SetGirderDT(records, recordCount, 3, i)
             Next
@@ -374,7 +374,7 @@ Partial Public Module FromSTB14
                     Case Else
                 End Select
             Next
-            BasicTool.GaugeProgress.GaugePercent(100, wt(17))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(17))
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.aqq())
             Dim jobDb As DB = New DB(BasicTool.JobFile, "")
             Dim result As Integer = 0

@@ -31,34 +31,34 @@ Partial Public Module FromSTB14
         ' -1 means not yet found. Each later list is searched only while ret is still -1.
         ret = -1
         '  STB梁断面配置Ｓ
-        If ws.StbModel.StbSections.StbSecSteel Is Nothing = False Then
+        If StbDocument.StbModel.StbSections.StbSecSteel Is Nothing = False Then
             ' An empty name skips the rolled lists but still reaches the pipe, box, FB and prefix
             ' searches.
             If sname <> "" Then
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing = False Then
-                    For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing = False Then
+                    For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
                         ' type is upper-cased before the comparison. An entry whose type matches
                         ' neither constant is passed over even when its name matches.
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).type.ToUpper = ab.di.shape05 Then
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).name = sname Then
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).type.ToUpper = ab.di.shape05 Then
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                  .KEI = ab.di.shape05,
-                                 .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).H,
-                                 .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).A,
-                                 .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).C,
-                                 .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).t
+                                 .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).H,
+                                 .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).A,
+                                 .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).C,
+                                 .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).t
                              }
                                 ret = 0
                                 Exit For
                             End If
-                        ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).type.ToUpper = ab.di.shape01 Then
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).name = sname Then
+                        ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).type.ToUpper = ab.di.shape01 Then
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                  .KEI = ab.di.shape01,
-                                 .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).H,
-                                 .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).A,
-                                 .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).C,
-                                 .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).t
+                                 .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).H,
+                                 .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).A,
+                                 .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).C,
+                                 .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(j).t
                              }
                                 ret = 0
                                 Exit For
@@ -68,30 +68,30 @@ Partial Public Module FromSTB14
                 End If
                 If ret = -1 Then
                     ' C型鋼の場合
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).type.ToUpper = ab.di.shape05 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).type.ToUpper = ab.di.shape05 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).name = sname Then
                                     ' C-channel types are mapped to different KEI codes: shape05
                                     ' becomes shape12 and shape01 becomes shape11.
                                     s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shape12,
-                                  .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).A,
-                                  .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).B,
-                                  .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t1,
-                                  .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t2
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t1,
+                                  .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t2
                               }
                                     ret = 0
                                     Exit For
                                 End If
-                            ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).type.ToUpper = ab.di.shape01 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).name = sname Then
+                            ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).type.ToUpper = ab.di.shape01 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).name = sname Then
                                     s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shape11,
-                                  .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).A,
-                                  .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).B,
-                                  .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t1,
-                                  .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t2
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t1,
+                                  .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(j).t2
                               }
                                     ret = 0
                                     Exit For
@@ -102,26 +102,26 @@ Partial Public Module FromSTB14
                 End If
                 '--- ２価の角の場合
                 If ret = -1 Then
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).type.ToUpper = ab.di.shape18 Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).type.ToUpper = ab.di.shape18 Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).name = sname Then
                                     s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shape18,
-                                  .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).A,
-                                  .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).B,
-                                  .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).t1
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).t1
                               }
                                     ret = 0
                                     Exit For
                                 End If
-                            ElseIf ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).type.ToUpper = ab.di.shapeL Then
-                                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).name = sname Then
+                            ElseIf StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).type.ToUpper = ab.di.shapeL Then
+                                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).name = sname Then
                                     s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shapeL,
-                                  .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).A,
-                                  .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).B,
-                                  .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).t1
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(j).t1
                               }
                                     ret = 0
                                     Exit For
@@ -132,18 +132,18 @@ Partial Public Module FromSTB14
                 End If
                 If ret = -1 Then
                     ' H形鋼・T型鋼の場合
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).name = sname Then
                                 ' KEI is copied straight from the entry's type with no mapping,
                                 ' unlike the other lists.
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
-                                 .KEI = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).type,
-                                 .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).A,
-                                 .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).B,
-                                 .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t1,
-                                 .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t2,
-                                 .P5 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).r
+                                 .KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).type,
+                                 .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).A,
+                                 .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).B,
+                                 .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t1,
+                                 .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t2,
+                                 .P5 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).r
                              }
                                 ret = 0
                                 Exit For
@@ -154,16 +154,16 @@ Partial Public Module FromSTB14
                 '--- T形鋼の場合その２
                 If ret = -1 Then
                     '  H形鋼・T型鋼の場合
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shape15,
-                                  .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).A,
-                                  .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).B,
-                                  .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t1,
-                                  .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t2,
-                                  .P5 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).r
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t1,
+                                  .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t2,
+                                  .P5 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).r
                               }
                                 ret = 0
                                 Exit For
@@ -173,15 +173,15 @@ Partial Public Module FromSTB14
                 End If
                 If ret = -1 Then
                     ' 組立H形鋼
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                  .KEI = ab.di.shape14,
-                                 .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).A,
-                                 .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).B,
-                                 .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).t1,
-                                 .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).t2
+                                 .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).A,
+                                 .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).B,
+                                 .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).t1,
+                                 .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(j).t2
                              }
                                 ret = 0
                                 Exit For
@@ -191,12 +191,12 @@ Partial Public Module FromSTB14
                 End If
                 If ret = -1 Then
                     ' 線材
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing = False Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(j).name = sname Then
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing = False Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                  .KEI = ab.di.shape13,
-                                 .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(j).R
+                                 .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(j).R
                              }
                                 ret = 0
                                 Exit For
@@ -207,13 +207,13 @@ Partial Public Module FromSTB14
             End If
             ' STB　パイプ断面配置Ｓ
             If ret = -1 Then
-                If ws.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing = False Then
-                    For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecPipe(j).name = sname Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing = False Then
+                    For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(j).name = sname Then
                             s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                              .KEI = ab.di.shape02,
-                             .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(j).D,
-                             .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(j).t
+                             .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(j).D,
+                             .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(j).t
                          }
                             warnflag = False
                             ' A zero diameter or thickness is replaced with 99 or 9 and sets
@@ -238,16 +238,16 @@ Partial Public Module FromSTB14
             ' BOX SHAPE
             If ret = -1 Then
                 ' BOXの場合
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing = False Then
-                    For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).name = sname Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing = False Then
+                    For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).name = sname Then
                             s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                              .KEI = ab.di.shape03,
-                             .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).A,
-                             .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).B,
-                             .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).t,
-                             .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).t,
-                             .P5 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).R
+                             .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).A,
+                             .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).B,
+                             .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).t,
+                             .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).t,
+                             .P5 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(j).R
                          }
                             ret = 0
                             Exit For
@@ -257,15 +257,15 @@ Partial Public Module FromSTB14
             End If
             If ret = -1 Then
                 ' 組立BOX
-                If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing = False Then
-                    For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).name = sname Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing = False Then
+                    For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).name = sname Then
                             s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                              .KEI = ab.di.shape03,
-                             .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).A,
-                             .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).B,
-                             .P3 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).t1,
-                             .P4 = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).t2
+                             .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).A,
+                             .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).B,
+                             .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).t1,
+                             .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(j).t2
                          }
                             ret = 0
                             Exit For
@@ -274,24 +274,24 @@ Partial Public Module FromSTB14
                 End If
             End If
             If ret = -1 Then
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing = False Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing = False Then
                     ' When the flag is on, FB is kept as shapeFB with B and t. Otherwise the match
                     ' becomes the shape08 placeholder and the name is added to warn3.
                     If BasicTool.DevelopmentFlag.BeamBraceKozaiTypeAdded = fgflag Then
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).name = sname Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                      .KEI = ab.di.shapeFB,
-                                     .P1 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).B,
-                                     .P2 = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).t
+                                     .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).B,
+                                     .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).t
                                  }
                                 ret = 0
                                 Exit For
                             End If
                         Next
                     Else
-                        For j As Integer = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).name = sname Then
+                        For j As Integer = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                  .KEI = ab.di.shape08,
                                  .P1 = 99, .P2 = 99, .P3 = 9, .P4 = 9
@@ -370,9 +370,9 @@ Partial Public Module FromSTB14
         Dim stbipass As Integer
         Dim pp As Integer
 
-        If ws.StbModel.StbMembers.StbBraces Is Nothing = False Then
-            For i As Integer = 1 To ws.StbModel.StbMembers.StbBraces.Count
-                stbipass = ws.StbModel.StbMembers.StbBraces(i - 1).id_section
+        If StbDocument.StbModel.StbMembers.StbBraces Is Nothing = False Then
+            For i As Integer = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
+                stbipass = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id_section
                 If stbipass = selname Then
                     nummem += 1
                     ReDim Preserve selSec(nummem)
@@ -419,21 +419,21 @@ Partial Public Module FromSTB14
         XY_Hcodea(0) = New FileFormat.BRATHAIxStructure
         Dim bb2 As New FileFormat.BRATHAIxStructure
 
-        If ws.StbModel.StbMembers.StbBraces Is Nothing = False Then
+        If StbDocument.StbModel.StbMembers.StbBraces Is Nothing = False Then
             Dim ix As Integer = 0
             Dim ixe As Integer = 0
             ix = 0
-            ixe = ws.StbModel.StbMembers.StbBraces.Count
-            BasicTool.GaugeProgress.GaugePercent(ix, wt(9))
+            ixe = StbDocument.StbModel.StbMembers.StbBraces.Count
+            BasicTool.GaugeProgress.GaugePercent(ix, GaugeCaptions(9))
             Dim sss(0) As Integer   '   断面のポインタ
             Dim maxSSid As Integer = 0
             Dim wSSid As Integer = 0
             Dim ijk As Integer
-            If ws.StbModel.StbSections.StbSecBraces_S Is Nothing = False Then
-                maxSSid = ws.StbModel.StbSections.StbSecBraces_S.Count
+            If StbDocument.StbModel.StbSections.StbSecBraces_S Is Nothing = False Then
+                maxSSid = StbDocument.StbModel.StbSections.StbSecBraces_S.Count
                 ReDim sss(maxSSid)
-                For i As Integer = 1 To ws.StbModel.StbSections.StbSecBraces_S.Count
-                    wSSid = ws.StbModel.StbSections.StbSecBraces_S(i - 1).id
+                For i As Integer = 1 To StbDocument.StbModel.StbSections.StbSecBraces_S.Count
+                    wSSid = StbDocument.StbModel.StbSections.StbSecBraces_S(i - 1).id
                     If UBound(sss) < wSSid Then
                         ReDim Preserve sss(wSSid + 100)
                     End If
@@ -443,37 +443,37 @@ Partial Public Module FromSTB14
                 ReDim Preserve sss(maxSSid)
             End If
 
-            ReDim XY_Hcodea(ws.StbModel.StbMembers.StbBraces.Count)
+            ReDim XY_Hcodea(StbDocument.StbModel.StbMembers.StbBraces.Count)
             ix = 0
-            BasicTool.GaugeProgress.GaugePercent(0, wt(12))
-            For i As Integer = 1 To ws.StbModel.StbMembers.StbBraces.Count
+            BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(12))
+            For i As Integer = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
                 ix += 1
                 ' CInt rounds the share done, so 1 of 3 braces shows 33. The loop runs only when
                 ' Count is at least 1, so ixe is never 0 here.
-                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), wt(12))
+                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), GaugeCaptions(12))
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                     .stbBuzai = ab.di.brace08,
-                    .stbId = ws.StbModel.StbMembers.StbBraces(i - 1).id,
-                    .stbName = ws.StbModel.StbMembers.StbBraces(i - 1).name,
-                    .stbIdsec = ws.StbModel.StbMembers.StbBraces(i - 1).id_section,
+                    .stbId = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id,
+                    .stbName = StbDocument.StbModel.StbMembers.StbBraces(i - 1).name,
+                    .stbIdsec = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id_section,
                     .stbidnum = 2
                 }
 
-                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_start
-                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_end
-                dxp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_X
-                dyp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_Y
-                dzp1 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_start_Z
-                dxp2 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_end_X
-                dyp2 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_end_Y
-                dzp2 = ws.StbModel.StbMembers.StbBraces(i - 1).offset_end_Z
+                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbBraces(i - 1).idNode_start
+                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbDocument.StbModel.StbMembers.StbBraces(i - 1).idNode_end
+                dxp1 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_start_X
+                dyp1 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_start_Y
+                dzp1 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_start_Z
+                dxp2 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_end_X
+                dyp2 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_end_Y
+                dzp2 = StbDocument.StbModel.StbMembers.StbBraces(i - 1).offset_end_Z
 
-                sNode = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_start
-                eNode = ws.StbModel.StbMembers.StbBraces(i - 1).idNode_end
+                sNode = StbDocument.StbModel.StbMembers.StbBraces(i - 1).idNode_start
+                eNode = StbDocument.StbModel.StbMembers.StbBraces(i - 1).idNode_end
 
-                ' xb maps an STB node id to an index into StbNodes and wx, and -1 means no node.
-                ' The id must lie within xb's bounds.
-                jsNode = xb(sNode)
+                ' NodeIndexById maps an STB node id to an index into StbNodes and NodeAxes, and -1 means no node.
+                ' The id must lie within NodeIndexById's bounds.
+                jsNode = NodeIndexById(sNode)
 
                 '20170510
                 If jsNode = -1 Then
@@ -486,16 +486,16 @@ Partial Public Module FromSTB14
                     GoTo nextSB
                 End If
 
-                ixp1 = wx.Xpos(jsNode)
-                iyp1 = wx.Ypos(jsNode)
-                izp1 = wx.Zpos(jsNode)
+                ixp1 = NodeAxes.Xpos(jsNode)
+                iyp1 = NodeAxes.Ypos(jsNode)
+                izp1 = NodeAxes.Zpos(jsNode)
 
                 ' zv turns the grid indices into a KeiNode index, which later supplies the grid
                 ' lines and level for the record.
                 jsZahyoSN = JikuTool.INDNODE(ixp1, iyp1, izp1)
-                Dim js_x1 As Double = ws.StbModel.StbNodes(jsNode).x + dxp1
-                Dim js_y1 As Double = ws.StbModel.StbNodes(jsNode).y + dyp1
-                Dim js_z1 As Double = ws.StbModel.StbNodes(jsNode).z + dzp1
+                Dim js_x1 As Double = StbDocument.StbModel.StbNodes(jsNode).x + dxp1
+                Dim js_y1 As Double = StbDocument.StbModel.StbNodes(jsNode).y + dyp1
+                Dim js_z1 As Double = StbDocument.StbModel.StbNodes(jsNode).z + dzp1
                 ' The stored offset is relative to the grid node (zv), not the STB node. The point
                 ' is the STB node plus its raw offset, and the grid position is taken away from
                 ' it. Example: node x 6000, offset 50, grid node at 5900, stored value 150. This
@@ -504,7 +504,7 @@ Partial Public Module FromSTB14
                 dyp1 = Format(js_y1 - JobData.KeiNode(jsZahyoSN).PosiY, ab.b.aan)
                 dzp1 = Format(js_z1 - JobData.KeiNode(jsZahyoSN).PosiZ, ab.b.aan)
 
-                jeNode = xb(eNode)
+                jeNode = NodeIndexById(eNode)
 
                 '20170510
                 If jeNode = -1 Then
@@ -516,14 +516,14 @@ Partial Public Module FromSTB14
                 End If
 
 
-                ixp2 = wx.Xpos(jeNode)
-                iyp2 = wx.Ypos(jeNode)
-                izp2 = wx.Zpos(jeNode)
+                ixp2 = NodeAxes.Xpos(jeNode)
+                iyp2 = NodeAxes.Ypos(jeNode)
+                izp2 = NodeAxes.Zpos(jeNode)
 
                 jsZahyoEN = JikuTool.INDNODE(ixp2, iyp2, izp2)
-                Dim je_x2 As Double = ws.StbModel.StbNodes(jeNode).x + dxp2
-                Dim je_y2 As Double = ws.StbModel.StbNodes(jeNode).y + dyp2
-                Dim je_z2 As Double = ws.StbModel.StbNodes(jeNode).z + dzp2
+                Dim je_x2 As Double = StbDocument.StbModel.StbNodes(jeNode).x + dxp2
+                Dim je_y2 As Double = StbDocument.StbModel.StbNodes(jeNode).y + dyp2
+                Dim je_z2 As Double = StbDocument.StbModel.StbNodes(jeNode).z + dzp2
                 dxp2 = Format(je_x2 - JobData.KeiNode(jsZahyoEN).PosiX, ab.b.aan)
                 dyp2 = Format(je_y2 - JobData.KeiNode(jsZahyoEN).PosiY, ab.b.aan)
                 dzp2 = Format(je_z2 - JobData.KeiNode(jsZahyoEN).PosiZ, ab.b.aan)
@@ -550,7 +550,7 @@ Partial Public Module FromSTB14
                     GoTo nextSB
                 End If
 
-                wSSid = ws.StbModel.StbMembers.StbBraces(i - 1).id_section '断面のid
+                wSSid = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id_section '断面のid
 
                 ' sss turns a section id into its zero-based position in StbSecBraces_S, so ijk
                 ' indexes that list and not the id itself.
@@ -558,9 +558,9 @@ Partial Public Module FromSTB14
 
                 Dim Keijyo_Zumen As Integer = 0
                 ' Kind is 1 for Br_Maru and 2 for Br_kaku. Any other kind_brace leaves it 0.
-                If ws.StbModel.StbSections.StbSecBraces_S(ijk).kind_brace = ab.di.Br_Maru Then
+                If StbDocument.StbModel.StbSections.StbSecBraces_S(ijk).kind_brace = ab.di.Br_Maru Then
                     Keijyo_Zumen = 1
-                ElseIf ws.StbModel.StbSections.StbSecBraces_S(ijk).kind_brace = ab.di.Br_kaku Then
+                ElseIf StbDocument.StbModel.StbSections.StbSecBraces_S(ijk).kind_brace = ab.di.Br_kaku Then
                     Keijyo_Zumen = 2
                 End If
                 bb2 = New FileFormat.BRATHAIxStructure With {
@@ -573,7 +573,7 @@ Partial Public Module FromSTB14
                     .ENX = JobData.KeiNode(jsZahyoEN).VID1,
                     .ENY = JobData.KeiNode(jsZahyoEN).VID2,
                     .Ekai = JobData.KeiNode(jsZahyoEN).HID,
-                    .Angle = ws.StbModel.StbMembers.StbBraces(i - 1).rotate,
+                    .Angle = StbDocument.StbModel.StbMembers.StbBraces(i - 1).rotate,
                     .Keijyo = 0,
                     .Kind = Keijyo_Zumen
                 }
@@ -590,39 +590,39 @@ Partial Public Module FromSTB14
                 bb2.Sigu.S = 1
                 bb2.Sigu.E = 1
 
-                If ws.StbModel.StbMembers.StbBraces(i - 1).condition_start = ab.di.Br_con_Haichi Then
+                If StbDocument.StbModel.StbMembers.StbBraces(i - 1).condition_start = ab.di.Br_con_Haichi Then
                     bb2.Sigu.S = 1
-                ElseIf ws.StbModel.StbMembers.StbBraces(i - 1).condition_start = ab.di.Br_con_Hai Then
+                ElseIf StbDocument.StbModel.StbMembers.StbBraces(i - 1).condition_start = ab.di.Br_con_Hai Then
                     bb2.Sigu.S = 0
                 End If
-                If ws.StbModel.StbMembers.StbBraces(i - 1).condition_end = ab.di.Br_con_Haichi Then
+                If StbDocument.StbModel.StbMembers.StbBraces(i - 1).condition_end = ab.di.Br_con_Haichi Then
                     bb2.Sigu.E = 1
-                ElseIf ws.StbModel.StbMembers.StbBraces(i - 1).condition_end = ab.di.Br_con_Hai Then
+                ElseIf StbDocument.StbModel.StbMembers.StbBraces(i - 1).condition_end = ab.di.Br_con_Hai Then
                     bb2.Sigu.E = 0
                 End If
 
                 jsZahyo += 1
                 XY_Hcodea(jsZahyo) = New FileFormat.BRATHAIxStructure
                 XY_Hcodea(jsZahyo) = bb2
-                ' xd is a module-level count that nothing here resets, so GID continues from
+                ' placementGid is a module-level count that nothing here resets, so GID continues from
                 ' whatever value earlier code left in it.
-                xd += 1
+                placementGid += 1
 
                 ' A fresh GUID with ab.di.hyph removed is used only when the STB brace has no guid
                 ' of its own.
                 Dim zguid As String = Guid.NewGuid.ToString().Replace(ab.di.hyph, "")
                 '20180219
-                If ws.StbModel.StbMembers.StbBraces(i - 1).guid <> "" Then
-                    zguid = ws.StbModel.StbMembers.StbBraces(i - 1).guid
+                If StbDocument.StbModel.StbMembers.StbBraces(i - 1).guid <> "" Then
+                    zguid = StbDocument.StbModel.StbMembers.StbBraces(i - 1).guid
                 End If
-                XY_Hcodea(jsZahyo).GID = xd
+                XY_Hcodea(jsZahyo).GID = placementGid
                 XY_Hcodea(jsZahyo).GUID = zguid
 nextSB:
             Next
 
             ReDim Preserve XY_Hcodea(jsZahyo)
 
-            BasicTool.GaugeProgress.GaugePercent(100, wt(12))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(12))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.label14)
             Dim BraDB As New DB(BasicTool.JobFile, "")

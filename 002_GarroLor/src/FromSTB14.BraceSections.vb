@@ -23,7 +23,7 @@ Partial Public Module FromSTB14
         Dim w_STBIchiMax As Integer
         Dim w_STBSameIti As Integer
 
-        GaugeProgress.GaugePercent(pGaugeCnt, wt(11))
+        GaugeProgress.GaugePercent(pGaugeCnt, GaugeCaptions(11))
 
         Dim j As Integer
         Dim w_JanleTableEnd As Boolean
@@ -35,53 +35,53 @@ Partial Public Module FromSTB14
         Dim ii_ST As Integer = 0
         Dim w_ST(0) As FileFormat.BRACSTAxStructure
         Dim w_TableSet As FileFormat.BRACSTAxStructure
-        If (ws.StbModel.StbMembers.StbBraces Is Nothing) Then
+        If (StbDocument.StbModel.StbMembers.StbBraces Is Nothing) Then
             ConvData.gGirPos = New ConvData.GirPosInfo(0) {}
         Else
             ' ReDim gives Count + 1 slots. Placed braces use 1 to Count and slot 0 stays unused,
             ' so it is the only slot when no braces exist.
-            ReDim ConvData.gGirPos(ws.StbModel.StbMembers.StbBraces.Count)
-            For i = 1 To ws.StbModel.StbMembers.StbBraces.Count
+            ReDim ConvData.gGirPos(StbDocument.StbModel.StbMembers.StbBraces.Count)
+            For i = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
                 ConvData.gGirPos(i) = New ConvData.GirPosInfo
             Next
 
         End If
-        If (ws.StbModel.StbSections.StbSecBraces_S IsNot Nothing) Then
+        If (StbDocument.StbModel.StbSections.StbSecBraces_S IsNot Nothing) Then
 
             'ブレースの断面数分ループ
             i = 0
             w_JanleTableEnd = False
             'データテーブルの末端を調べる
-            For i = 1 To ws.StbModel.StbSections.StbSecBraces_S.Count
-                If databaseKaishaku(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name, True) = False Then
+            For i = 1 To StbDocument.StbModel.StbSections.StbSecBraces_S.Count
+                If databaseKaishaku(StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name, True) = False Then
                     Exit For
                 End If
             Next
             ' The For loop ends with i = Count + 1 only when every name passed the check. Exit For
             ' leaves i at or below Count, so the end flag stays False.
-            If (i > ws.StbModel.StbSections.StbSecBraces_S.Count) Then
+            If (i > StbDocument.StbModel.StbSections.StbSecBraces_S.Count) Then
                 w_JanleTableEnd = True
             End If
-            GaugeMaxValue = ws.StbModel.StbSections.StbSecBraces_S.Count
-            For i = 1 To ws.StbModel.StbSections.StbSecBraces_S.Count
+            GaugeMaxValue = StbDocument.StbModel.StbSections.StbSecBraces_S.Count
+            For i = 1 To StbDocument.StbModel.StbSections.StbSecBraces_S.Count
                 w_TableSet = New FileFormat.BRACSTAxStructure
                 pGaugeCnt += 1
                 ' For example, section 3 of 12 shows 25 percent.
-                GaugeProgress.GaugePercent(CInt(pGaugeCnt / GaugeMaxValue * 100), wt(11))
+                GaugeProgress.GaugePercent(CInt(pGaugeCnt / GaugeMaxValue * 100), GaugeCaptions(11))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure()
-                ConvCommon.ConvLog.SecLog.SecID = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id 'id
-                ConvCommon.ConvLog.SecLog.SecName = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'name
+                ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id 'id
+                ConvCommon.ConvLog.SecLog.SecName = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'name
                 ConvCommon.ConvLog.SecLog.SecBuzai = BuzaiKindText.STBBuzaiKind_Brace_Steel
                 ' Fills w_STBcgArray from index 1 with the placed braces that use this section id.
                 ' Index 0 is never read.
-                Call sbGetStb(ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id, w_STBEdaKakudantaiCount, w_STBcgArray)
+                Call sbGetStb(StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id, w_STBEdaKakudantaiCount, w_STBcgArray)
                 w_STBEdaKakudantaiSU = w_STBEdaKakudantaiCount
                 ' A section with no steel-brace data gets no table row, but still goes through the
                 ' brace linking below.
-                If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace Is Nothing) Then
+                If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace Is Nothing) Then
                 Else
                     w_TableSet = New FileFormat.BRACSTAxStructure
-                    w_TableSet.Fugo = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'チェックする
+                    w_TableSet.Fugo = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'チェックする
                     'DimはVBの古い書き方で指定限度数を入力する そのため添え字は2(3-1)までだが3つ取れる
                     Dim buff(2) As String 'SHAPE
                     Dim buff2(2) As String 'STKK
@@ -89,52 +89,52 @@ Partial Public Module FromSTB14
                     Dim k As Integer 'SetBuff Count
                     Dim kakuss2 As Integer
                     kakuss2 = 0
-                    If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace Is Nothing) Then
+                    If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace Is Nothing) Then
 
                     Else
-                        For kakuss As Integer = 1 To ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace.Count
-                            If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1) Is Nothing) Then
+                        For kakuss As Integer = 1 To StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace.Count
+                            If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1) Is Nothing) Then
                                 ' Only a missing second entry sets kakuss2. It later selects
                                 ' BraceEXERR instead of BraceNon.
                                 If (kakuss = 2) Then
                                     kakuss2 = 1
                                 End If
                             Else
-                                Select Case ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).pos
+                                Select Case StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).pos
                                     ' Position A fills all three slots and ends the loop, so
                                     ' entries listed after an A entry are ignored and any
                                     ' EX/EXK/EXKK entry read before it is overwritten.
                                     Case BuzaiPositionType.BUZAI_A 'A位置
                                         For k = 0 To 2
-                                            buff(k) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
-                                            buff2(k) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
-                                            buff3(k) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
+                                            buff(k) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
+                                            buff2(k) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
+                                            buff3(k) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
                                             ' Any non-empty wood value replaces the main strength
                                             ' with STBWoodStrengthMain.
-                                            If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
+                                            If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
                                                 buff2(k) = ab.di.bda
                                             End If
                                         Next
                                         Exit For
                                     Case BuzaiPositionType.BUZAI_EX 'EX位置
-                                        buff(0) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
-                                        buff2(0) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
-                                        buff3(0) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
-                                        If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
+                                        buff(0) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
+                                        buff2(0) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
+                                        buff3(0) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
+                                        If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
                                             buff2(0) = ab.di.bda
                                         End If
                                     Case BuzaiPositionType.BUZAI_EXK 'EXK位置
-                                        buff(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
-                                        buff2(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
-                                        buff3(1) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
-                                        If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
+                                        buff(1) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
+                                        buff2(1) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
+                                        buff3(1) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
+                                        If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
                                             buff2(1) = ab.di.bda
                                         End If
                                     Case BuzaiPositionType.BUZAI_EXKK 'EXKK位置
-                                        buff(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
-                                        buff2(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
-                                        buff3(2) = ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
-                                        If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
+                                        buff(2) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).shape
+                                        buff2(2) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_main
+                                        buff3(2) = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).strength_web
+                                        If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace(kakuss - 1).wood <> "") Then
                                             buff2(2) = ab.di.bda
                                         End If
                                     Case Else
@@ -192,7 +192,7 @@ Partial Public Module FromSTB14
                         Dim w_sybtake1 As String
 
                         w_sybtake1 = ""
-                        Select Case ws.StbModel.StbSections.StbSecBraces_S(i - 1).kind2_brace
+                        Select Case StbDocument.StbModel.StbSections.StbSecBraces_S(i - 1).kind2_brace
                             Case BraceKindType.KIND_VBrace, BraceKindType.KIND_VBrace4, BraceKindType.KIND_VBrace15, BraceKindType.KIND_VBrace13, BraceKindType.KIND_VBrace16
                                 '0813変更・・山形を単材へ
                                 ii_j = 1
@@ -200,7 +200,7 @@ Partial Public Module FromSTB14
                                 ' flat-bar kind text before the shape is built.
                                 buff(ii_j) = BuzaiKindText.STBBuzaiKind_Brace_Flat
                                 sbSecFind(w_TableSet.Shape, buff(ii_j), w_sybtake1)
-                                w_sybtake1 = ws.StbModel.StbSections.StbSecBraces_S(i - 1).kind2_brace
+                                w_sybtake1 = StbDocument.StbModel.StbSections.StbSecBraces_S(i - 1).kind2_brace
                                 If (w_sybtake1 = BraceKindType.KIND_VBrace4) Then
                                     w_sybtake1 = BuzaiErrMsg.BraceHanasiCOFF
                                 End If
@@ -277,7 +277,7 @@ Partial Public Module FromSTB14
 
                     ' Every placed brace found for this section takes the normalized mark, before
                     ' any rename below.
-                    If (ws.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace IsNot Nothing) Then
+                    If (StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).StbSecSteelBrace IsNot Nothing) Then
                         For w_STBIchiMax = 1 To w_STBEdaKakudantaiCount
                             w_STBcgArray(w_STBIchiMax).DefFugo = w_TableSet.Fugo
                         Next
@@ -358,8 +358,8 @@ Partial Public Module FromSTB14
 
                 End If
                 ' This runs for every section, including one whose StbSecSteelBrace is Nothing.
-                If (ws.StbModel.StbMembers.StbBraces IsNot Nothing) Then
-                    For w_STBIchiMax = 1 To ws.StbModel.StbMembers.StbBraces.Count
+                If (StbDocument.StbModel.StbMembers.StbBraces IsNot Nothing) Then
+                    For w_STBIchiMax = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
                         For w_STBSameIti = 1 To w_STBEdaKakudantaiCount
                             ' STBHaichiInd is 0-based while ConvData.gGirPos is 1-based, hence the minus
                             ' one. DefST = 1 marks the brace as linked.
@@ -381,7 +381,7 @@ Partial Public Module FromSTB14
             ReDim Preserve w_ST(ii_ST)
             'Kaku compleat
             Append(w_ST)
-            GaugeProgress.GaugePercent(100, wt(11))
+            GaugeProgress.GaugePercent(100, GaugeCaptions(11))
             GaugeProgress.GaugePercent(100, "")
             w_db = New DB(JobFile, "")
             w_ret = 0

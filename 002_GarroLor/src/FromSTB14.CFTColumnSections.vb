@@ -50,10 +50,10 @@ Partial Public Module FromSTB14
         '-----------------------------------------
         If pos = 0 Then
             ' 柱
-            xk(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
+            xk(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
         Else
             ' 間柱
-            xk(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
+            xk(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
         End If
 
         ' With no placements found, a main column is kept only when its kind is the corner kind or
@@ -61,19 +61,19 @@ Partial Public Module FromSTB14
         ' without any entry.
         If Dstcnt <= 0 Then
             If pos = 0 Then
-                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> ab.di.axx And _
-                    ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> "") = True Then
+                If (StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> ab.di.axx And _
+                    StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column <> "") = True Then
                     Exit Sub
                 End If
             Else
-                If (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column = ab.di.axy) = False Then
+                If (StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).kind_column = ab.di.axy) = False Then
                     Exit Sub
                 End If
             End If
 
             ' A blank floor attribute spans storeys 1 to JobData.Nspz. When Kisokai_Flag is 1, the
             ' bottom moves up one storey.
-            If ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor = "" Then
+            If StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor = "" Then
                 BSTno = 1
                 TSTno = JobData.Nspz
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -81,12 +81,12 @@ Partial Public Module FromSTB14
                 End If
 
             Else
-                For k As Integer = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+                For k As Integer = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
                     ' The floor attribute matches either by number (Val = k + 1) or by storey
                     ' name. The section then spans a single storey, for example k = 2 gives BSTno
                     ' 3 and TSTno 4.
-                    If (Val(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor) = (k + 1) Or _
-                        ws.StbModel.StbStories.StbStory(k).name = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor) = True Then
+                    If (Val(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor) = (k + 1) Or _
+                        StbDocument.StbModel.StbStories.StbStory(k).name = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor) = True Then
                         BSTno = k + 1
                         TSTno = BSTno + 1
                         If ConvData.ConvSettings.Kisokai_Flag = 1 Then ' 基礎工周り検討
@@ -99,7 +99,7 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        Dim makeF As String = Trim(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor)
+        Dim makeF As String = Trim(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor)
         Call hantei(ab.di.anr, BSTno, TSTno, BKai, TKai)
 
         ' When Kisokai_Flag is 1, a range starting at storey 2 is widened down to storey 1.
@@ -118,25 +118,25 @@ Partial Public Module FromSTB14
         ' 一時配列へ情報を設定
         TmpSec.Bkai = BKai
         TmpSec.Tkai = TKai
-        TmpSec.Fugo = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).name   ' 符号
-        TmpSec.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).name, BKai)
+        TmpSec.Fugo = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).name   ' 符号
+        TmpSec.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).name, BKai)
 
 
         ' 2005/04/01 追加　Start-------------------------------------------------- 
         '「X方向柱せいを部材の方向」とする
-        Dim TmpDirect As Boolean = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).direction
+        Dim TmpDirect As Boolean = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).direction
 
         ' 強度指定がない
-        Dim TmpStrength As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).strength_concrete
+        Dim TmpStrength As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).strength_concrete
 
         ' 2005/04/01 追加　End--------------------------------------------------
 
         '------------------------------------------------
         '   特殊配筋の鋼材判定
         '------------------------------------------------
-        For k As Integer = 0 To (ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT.Count - 1)
-            If ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k) IsNot Nothing Then
-                Dim gsthataru As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).pos
+        For k As Integer = 0 To (StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT.Count - 1)
+            If StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k) IsNot Nothing Then
+                Dim gsthataru As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).pos
                 Dim SCIZE As Integer = 0
                 Dim shape_name As String = ""
                 ' Bottom fills only the B slots, top fills only the T slots, and any other
@@ -160,14 +160,14 @@ Partial Public Module FromSTB14
                 End If
 
                 '形鋼の名称
-                Dim steel_SS As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).shape
+                Dim steel_SS As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).shape
                 Dim Kaz As String = ""
                 '各鋼材の形状と寸法を取得
                 Dim sh1x As New FileFormat.CCCSTAxStructure.SCCSTAxSHAPE
                 Call 鋼材形状取得(sh1x, steel_SS, shape_name, Kaz, 1)
 
                 ' 鋼材 強度 設定
-                sh1x.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).strength_main)
+                sh1x.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecSteelColumn_CFT(k).strength_main)
 
                 ' For a CFT shape, the direction flag puts the shape in the X slot when True and
                 ' the Y slot otherwise. An SS shape always goes in the X slot. Any other shape
@@ -449,9 +449,9 @@ NextKai:
         ' the column list or the post list is scanned, depending on pos.
         If Dstcnt > 0 Then
             If pos = 0 Then
-                k_start = ws.StbModel.StbMembers.StbColumns.Count
+                k_start = StbDocument.StbModel.StbMembers.StbColumns.Count
             Else
-                k_start = ws.StbModel.StbMembers.StbPosts.Count
+                k_start = StbDocument.StbModel.StbMembers.StbPosts.Count
             End If
         End If
 
@@ -478,7 +478,7 @@ NextKai:
         Dim TmpCBP As New FileFormat.CBPSTAxStructure
         ' A base plate is recorded only when the section has a base product, and only on the
         ' bottom storey BKai.
-        If ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct IsNot Nothing Then
 
 
             For k As Integer = BKai To BKai
@@ -486,8 +486,8 @@ NextKai:
 
                 TmpCBP.Fugo = TmpSec.Fugo
 
-                Dim prod_com As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct.product_company
-                Dim model As String = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct.product_code
+                Dim prod_com As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct.product_company
+                Dim model As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).StbSecBaseProduct.product_code
 
                 ' メーカー、形名から処理フェーズを決定する
                 ab.b.aat(prod_com, model)

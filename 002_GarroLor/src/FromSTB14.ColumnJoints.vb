@@ -11,231 +11,231 @@ Partial Public Module FromSTB14
     Private Sub CheckColJoGs()
         ' And binds tighter than OrElse, so this reads: no StbJoints, or all three lists missing.
         ' OrElse short-circuits, so the And operands are evaluated only when StbJoints exists.
-        If ws.StbModel.StbJoints Is Nothing OrElse
-                ws.StbModel.StbJoints.StbJointColumn_H Is Nothing And ws.StbModel.StbJoints.StbJointColumn_T Is Nothing And ws.StbModel.StbJoints.StbJointColumn_CROSS Is Nothing Then Return
+        If StbDocument.StbModel.StbJoints Is Nothing OrElse
+                StbDocument.StbModel.StbJoints.StbJointColumn_H Is Nothing And StbDocument.StbModel.StbJoints.StbJointColumn_T Is Nothing And StbDocument.StbModel.StbJoints.StbJointColumn_CROSS Is Nothing Then Return
         Dim i As Integer
         Dim last As Integer
         Dim total As Integer = 0
         ReDim JobData.CJTSTA(0)
-        ' xg is kept parallel to JobData.CJTSTA. xg(k) holds the file id of joint k, and xg(0)
+        ' columnJointIds is kept parallel to JobData.CJTSTA. columnJointIds(k) holds the file id of joint k, and columnJointIds(0)
         ' stays 0 for the placeholder.
-        ReDim xg(0)
+        ReDim columnJointIds(0)
         JobData.CJTSTA(0) = New FileFormat.CJTSTAxStructure
-        If ws.StbModel.StbJoints.StbJointColumn_H IsNot Nothing Then
+        If StbDocument.StbModel.StbJoints.StbJointColumn_H IsNot Nothing Then
             ' An empty list gives last = -1, so the loop body is skipped.
-            last = ws.StbModel.StbJoints.StbJointColumn_H.Count - 1
+            last = StbDocument.StbModel.StbJoints.StbJointColumn_H.Count - 1
             For i = 0 To last
                 total += 1
-                ' Both arrays grow together so that xg(total) and CJTSTA(total) describe the same
+                ' Both arrays grow together so that columnJointIds(total) and CJTSTA(total) describe the same
                 ' joint. Resizing one without the other breaks that pairing for every later entry.
                 ReDim Preserve JobData.CJTSTA(total)
-                ReDim Preserve xg(total)
-                xg(total) = ws.StbModel.StbJoints.StbJointColumn_H(i).id
+                ReDim Preserve columnJointIds(total)
+                columnJointIds(total) = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).id
                 ' H joints fill only XFlange and XWebH3. The Y parts, XWebH4, ShapeHX and ShapeHY
                 ' stay at their defaults. isZigzag stores chidori as 1 or 0.
                 JobData.CJTSTA(total) = New FileFormat.CJTSTAxStructure With {
-                    .Fugo = ws.StbModel.StbJoints.StbJointColumn_H(i).joint_name,
+                    .Fugo = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).joint_name,
                     .Type = ab.di.Θ,
-                    .BoltKEI = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.name_bolt,
-                    .BoltMate = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.strength_bolt,
-                    .PlateMM = ab.b.aau(ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.strength_plate),
-                    .ShapeClearance = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.clearance,
+                    .BoltKEI = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.name_bolt,
+                    .BoltMate = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.strength_bolt,
+                    .PlateMM = ab.b.aau(StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.strength_plate),
+                    .ShapeClearance = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H.clearance,
                     .XFlange = New FileFormat.CJTSTAxStructure.FlangexStructure With {
-                        .nf = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.nf,
-                        .mf = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.mf,
-                        .g1 = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.g1,
-                        .g2 = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.g2,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.aki,
-                        .pitch = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.pitch,
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.chidori, 1, 0),
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_thickness,
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_wide,
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_length,
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_thickness,
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_wide,
-                        .InsideLength = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.bolt_length},
+                        .nf = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.nf,
+                        .mf = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.mf,
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.g1,
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.g2,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.aki,
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.pitch,
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.chidori, 1, 0),
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_thickness,
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_wide,
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.outside_length,
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_thickness,
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_wide,
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.inside_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_flange.bolt_length},
                     .XWebH3 = New FileFormat.CJTSTAxStructure.WebH3xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.bolt_length}
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_H(i).StbJoint_H_web.bolt_length}
                 }
             Next
         End If
-        If ws.StbModel.StbJoints.StbJointColumn_T IsNot Nothing Then
-            last = ws.StbModel.StbJoints.StbJointColumn_T.Count - 1
+        If StbDocument.StbModel.StbJoints.StbJointColumn_T IsNot Nothing Then
+            last = StbDocument.StbModel.StbJoints.StbJointColumn_T.Count - 1
             For i = 0 To last
                 total += 1
                 ReDim Preserve JobData.CJTSTA(total)
-                ReDim Preserve xg(total)
-                xg(total) = ws.StbModel.StbJoints.StbJointColumn_T(i).id
+                ReDim Preserve columnJointIds(total)
+                columnJointIds(total) = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).id
                 ' T joints add XWebH4, YFlange, YWebH3 and ShapeHX to the H fields. YWebH4 and
                 ' ShapeHY stay at their defaults.
                 JobData.CJTSTA(total) = New FileFormat.CJTSTAxStructure With {
-                    .Fugo = ws.StbModel.StbJoints.StbJointColumn_T(i).joint_name,
+                    .Fugo = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).joint_name,
                     .Type = ab.di.σ,
-                    .BoltKEI = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.name_bolt,
-                    .BoltMate = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.strength_bolt,
-                    .PlateMM = ab.b.aau(ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.strength_plate),
-                    .ShapeHX = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.offset_T,
-                    .ShapeClearance = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.clearance,
+                    .BoltKEI = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.name_bolt,
+                    .BoltMate = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.strength_bolt,
+                    .PlateMM = ab.b.aau(StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.strength_plate),
+                    .ShapeHX = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.offset_T,
+                    .ShapeClearance = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_T.clearance,
                     .XFlange = New FileFormat.CJTSTAxStructure.FlangexStructure With {
-                        .nf = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.nf,
-                        .mf = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.mf,
-                        .g1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.g1,
-                        .g2 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.g2,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.aki,
-                        .pitch = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.pitch,
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.chidori, 1, 0),
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_thickness,
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_wide,
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_length,
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_thickness,
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_wide,
-                        .InsideLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.bolt_length},
+                        .nf = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.nf,
+                        .mf = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.mf,
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.g1,
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.g2,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.aki,
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.pitch,
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.chidori, 1, 0),
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_thickness,
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_wide,
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.outside_length,
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_thickness,
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_wide,
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.inside_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TH_flange.bolt_length},
                     .XWebH3 = New FileFormat.CJTSTAxStructure.WebH3xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.bolt_length},
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THL_web.bolt_length},
                     .XWebH4 = New FileFormat.CJTSTAxStructure.WebH4xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.bolt_length},
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_THS_web.bolt_length},
                     .YFlange = New FileFormat.CJTSTAxStructure.FlangexStructure With {
-                        .nf = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.nf,
-                        .mf = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.mf,
-                        .g1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.g1,
-                        .g2 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.g2,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.aki,
-                        .pitch = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.pitch,
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.chidori, 1, 0),
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_thickness,
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_wide,
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_length,
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_thickness,
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_wide,
-                        .InsideLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.bolt_length},
+                        .nf = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.nf,
+                        .mf = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.mf,
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.g1,
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.g2,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.aki,
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.pitch,
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.chidori, 1, 0),
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_thickness,
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_wide,
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.outside_length,
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_thickness,
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_wide,
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.inside_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_flange.bolt_length},
                     .YWebH3 = New FileFormat.CJTSTAxStructure.WebH3xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.bolt_length}
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_T(i).StbJoint_TT_web.bolt_length}
                 }
             Next
         End If
-        If ws.StbModel.StbJoints.StbJointColumn_CROSS IsNot Nothing Then
-            last = ws.StbModel.StbJoints.StbJointColumn_CROSS.Count - 1
+        If StbDocument.StbModel.StbJoints.StbJointColumn_CROSS IsNot Nothing Then
+            last = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS.Count - 1
             For i = 0 To last
                 total += 1
                 ReDim Preserve JobData.CJTSTA(total)
-                ReDim Preserve xg(total)
-                xg(total) = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).id
+                ReDim Preserve columnJointIds(total)
+                columnJointIds(total) = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).id
                 ' CROSS joints fill all four flange and web groups for both X and Y, plus both
                 ' ShapeHX and ShapeHY.
                 JobData.CJTSTA(total) = New FileFormat.CJTSTAxStructure With {
-                    .Fugo = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).joint_name,
+                    .Fugo = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).joint_name,
                     .Type = ab.di.aig,
-                    .BoltKEI = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.name_bolt,
-                    .BoltMate = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.strength_bolt,
-                    .PlateMM = ab.b.aau(ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.strength_plate),
-                    .ShapeHX = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.offset_HX,
-                    .ShapeHY = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.offset_HY,
-                    .ShapeClearance = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.clearance,
+                    .BoltKEI = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.name_bolt,
+                    .BoltMate = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.strength_bolt,
+                    .PlateMM = ab.b.aau(StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.strength_plate),
+                    .ShapeHX = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.offset_HX,
+                    .ShapeHY = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.offset_HY,
+                    .ShapeClearance = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_C.clearance,
                     .XFlange = New FileFormat.CJTSTAxStructure.FlangexStructure With {
-                        .nf = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.nf,
-                        .mf = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.mf,
-                        .g1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.g1,
-                        .g2 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.g2,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.aki,
-                        .pitch = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.pitch,
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.chidori, 1, 0),
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_thickness,
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_wide,
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_length,
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_thickness,
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_wide,
-                        .InsideLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.bolt_length},
+                        .nf = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.nf,
+                        .mf = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.mf,
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.g1,
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.g2,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.aki,
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.pitch,
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.chidori, 1, 0),
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_thickness,
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_wide,
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.outside_length,
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_thickness,
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_wide,
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.inside_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHX_flange.bolt_length},
                     .XWebH3 = New FileFormat.CJTSTAxStructure.WebH3xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.bolt_length},
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXL_web.bolt_length},
                     .XWebH4 = New FileFormat.CJTSTAxStructure.WebH4xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.bolt_length},
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHXS_web.bolt_length},
                     .YFlange = New FileFormat.CJTSTAxStructure.FlangexStructure With {
-                        .nf = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.nf,
-                        .mf = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.mf,
-                        .g1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.g1,
-                        .g2 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.g2,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.aki,
-                        .pitch = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.pitch,
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.chidori, 1, 0),
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_thickness,
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_wide,
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_length,
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_thickness,
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_wide,
-                        .InsideLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.bolt_length},
+                        .nf = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.nf,
+                        .mf = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.mf,
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.g1,
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.g2,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.aki,
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.pitch,
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.chidori, 1, 0),
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_thickness,
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_wide,
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.outside_length,
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_thickness,
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_wide,
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.inside_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHY_flange.bolt_length},
                     .YWebH3 = New FileFormat.CJTSTAxStructure.WebH3xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.bolt_length},
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYL_web.bolt_length},
                     .YWebH4 = New FileFormat.CJTSTAxStructure.WebH4xStructure With {
-                        .mw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.mw,
-                        .nw = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.nw,
-                        .pC = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.pC,
-                        .pL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.pL,
-                        .e1 = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.aki,
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_thickness,
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_wide,
-                        .PlateLength = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_length,
-                        .KubiL = ws.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.bolt_length}
+                        .mw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.mw,
+                        .nw = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.nw,
+                        .pC = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.pC,
+                        .pL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.pL,
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.aki,
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_thickness,
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_wide,
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.plate_length,
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointColumn_CROSS(i).StbJoint_CHYS_web.bolt_length}
                 }
             Next
         End If
@@ -263,24 +263,24 @@ Partial Public Module FromSTB14
         memberCount = 0
         bottomFloor = 0
         topFloor = 0
-        If ws.StbModel.StbMembers.StbPosts IsNot Nothing Then
-            For postNo = 1 To ws.StbModel.StbMembers.StbPosts.Count
-                postSection = ws.StbModel.StbMembers.StbPosts(postNo - 1).id_section
+        If StbDocument.StbModel.StbMembers.StbPosts IsNot Nothing Then
+            For postNo = 1 To StbDocument.StbModel.StbMembers.StbPosts.Count
+                postSection = StbDocument.StbModel.StbMembers.StbPosts(postNo - 1).id_section
                 If postSection = sectionId Then
                     memberCount += 1
                     ReDim Preserve members(memberCount)
                     members(memberCount) = New ConvData.GirPosInfo With {.STBHaichiInd = (postNo - 1), .STBSectionID = postSection}
-                    bottomNode = ws.StbModel.StbMembers.StbPosts(postNo - 1).idNode_bottom
-                    topNode = ws.StbModel.StbMembers.StbPosts(postNo - 1).idNode_top
-                    ' Node ids index xb directly, so xb must be sized past the largest node id. A
+                    bottomNode = StbDocument.StbModel.StbMembers.StbPosts(postNo - 1).idNode_bottom
+                    topNode = StbDocument.StbModel.StbMembers.StbPosts(postNo - 1).idNode_top
+                    ' Node ids index NodeIndexById directly, so NodeIndexById must be sized past the largest node id. A
                     ' value of -1 marks a node with no entry, and its Zpos lookup is skipped.
-                    Dim bottomIndex As Integer = xb(bottomNode)
-                    Dim topIndex As Integer = xb(topNode)
+                    Dim bottomIndex As Integer = NodeIndexById(bottomNode)
+                    Dim topIndex As Integer = NodeIndexById(topNode)
                     If bottomIndex <> -1 Then
-                        bottomZ = wx.Zpos(bottomIndex)
+                        bottomZ = NodeAxes.Zpos(bottomIndex)
                     End If
                     If topIndex <> -1 Then
-                        topZ = wx.Zpos(topIndex)
+                        topZ = NodeAxes.Zpos(topIndex)
                     End If
                     ' 0 doubles as "not set yet". Whenever bottomFloor is 0, the next post's level
                     ' replaces it outright, even a higher one.
@@ -329,14 +329,14 @@ Partial Public Module FromSTB14
         topFloor = 0
         Dim sameFloor As Integer = 0
         Dim mirror As Integer = 0
-        If ws.StbModel.StbMembers.StbColumns IsNot Nothing Then
-            For columnNo = 1 To ws.StbModel.StbMembers.StbColumns.Count
-                columnSection = ws.StbModel.StbMembers.StbColumns(columnNo - 1).id_section
+        If StbDocument.StbModel.StbMembers.StbColumns IsNot Nothing Then
+            For columnNo = 1 To StbDocument.StbModel.StbMembers.StbColumns.Count
+                columnSection = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).id_section
                 If columnSection = sectionId Then
                     ' mirror is assigned only inside this block. With ab.b.zq False it stays 0, so
                     ' Colmirror is never set and no column is skipped.
                     If ab.b.zq Then
-                        mirror = ws.StbModel.StbMembers.StbColumns(columnNo - 1).mirror
+                        mirror = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).mirror
                         ' When ab.b.zq is set, this keeps or drops a column based on mirrorMode
                         ' and its mirror value. Mode 1 drops mirror = 0 and keeps mirror > 0. Mode
                         ' 0 drops mirror > 0 and keeps mirror = 0. A negative mirror is kept in
@@ -352,17 +352,17 @@ Partial Public Module FromSTB14
                     If mirrorMode = 1 And mirror > 0 Then
                         members(memberCount).Colmirror = mirror
                     End If
-                    bottomNode = ws.StbModel.StbMembers.StbColumns(columnNo - 1).idNode_bottom
-                    topNode = ws.StbModel.StbMembers.StbColumns(columnNo - 1).idNode_top
-                    ' Node ids index xb directly, so xb must be sized past the largest node id. A
+                    bottomNode = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).idNode_bottom
+                    topNode = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).idNode_top
+                    ' Node ids index NodeIndexById directly, so NodeIndexById must be sized past the largest node id. A
                     ' value of -1 marks a node with no entry, and its Zpos lookup is skipped.
-                    Dim bottomIndex As Integer = xb(bottomNode)
-                    Dim topIndex As Integer = xb(topNode)
+                    Dim bottomIndex As Integer = NodeIndexById(bottomNode)
+                    Dim topIndex As Integer = NodeIndexById(topNode)
                     If bottomIndex <> -1 Then
-                        bottomZ = wx.Zpos(bottomIndex)
+                        bottomZ = NodeAxes.Zpos(bottomIndex)
                     End If
                     If topIndex <> -1 Then
-                        topZ = wx.Zpos(topIndex)
+                        topZ = NodeAxes.Zpos(topIndex)
                     End If
                     ' A level of 0 is excluded because 0 is also the starting value before any end
                     ' node has been resolved.
@@ -385,10 +385,10 @@ Partial Public Module FromSTB14
                     ' falling back to its top joint. Later columns never replace it, and jointId
                     ' stays 0 when no column has either flag.
                     If jointId = 0 Then
-                        If ws.StbModel.StbMembers.StbColumns(columnNo - 1).joint_bottom > 0 Then
-                            jointId = ws.StbModel.StbMembers.StbColumns(columnNo - 1).joint_id_bottom
-                        ElseIf ws.StbModel.StbMembers.StbColumns(columnNo - 1).joint_top > 0 Then
-                            jointId = ws.StbModel.StbMembers.StbColumns(columnNo - 1).joint_id_top
+                        If StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).joint_bottom > 0 Then
+                            jointId = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).joint_id_bottom
+                        ElseIf StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).joint_top > 0 Then
+                            jointId = StbDocument.StbModel.StbMembers.StbColumns(columnNo - 1).joint_id_top
                         End If
                     End If
                 End If
@@ -408,9 +408,9 @@ Partial Public Module FromSTB14
         ' and returns at once, so members keeps only its placeholder and the floors keep the
         ' values set above.
         If memberCount = 0 Then
-            If ws.StbModel.StbMembers.StbFoundationColumns IsNot Nothing Then
-                For columnNo = 1 To ws.StbModel.StbMembers.StbFoundationColumns.Count
-                    columnSection = ws.StbModel.StbMembers.StbFoundationColumns(columnNo - 1).id_section
+            If StbDocument.StbModel.StbMembers.StbFoundationColumns IsNot Nothing Then
+                For columnNo = 1 To StbDocument.StbModel.StbMembers.StbFoundationColumns.Count
+                    columnSection = StbDocument.StbModel.StbMembers.StbFoundationColumns(columnNo - 1).id_section
                     If columnSection = sectionId Then
                         isFoundation = True
                         Return

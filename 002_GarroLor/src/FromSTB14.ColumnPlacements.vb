@@ -34,12 +34,12 @@ Partial Public Module FromSTB14
             Next
         Next
         ' Without a column list, nothing is written and the progress gauge is left untouched.
-        If ws.StbModel.StbMembers.StbColumns IsNot Nothing Then            '柱データがある場合
+        If StbDocument.StbModel.StbMembers.StbColumns IsNot Nothing Then            '柱データがある場合
             Dim i0CNT As Integer = 0
             Dim i1CNT As Integer = 0
             i0CNT = 0
-            i1CNT = ws.StbModel.StbMembers.StbColumns.Count      '柱データの数
-            BasicTool.GaugeProgress.GaugePercent(i0CNT, wt(3))
+            i1CNT = StbDocument.StbModel.StbMembers.StbColumns.Count      '柱データの数
+            BasicTool.GaugeProgress.GaugePercent(i0CNT, GaugeCaptions(3))
             ' These maps stay {0} when a section list is missing, so for that type only section id
             ' 0 can be looked up.
             Dim sec_type_columns_RC() As Integer = New Integer() {0}           'RC柱のセクション配列番号を設定
@@ -49,16 +49,16 @@ Partial Public Module FromSTB14
             Dim cnt_max As Integer = 0
             If True Then
                 cnt_max = 0
-                If ws.StbModel.StbSections.StbSecColumns_RC IsNot Nothing = True Then                        '柱断面リストがある場合
-                    cnt_max = ws.StbModel.StbSections.StbSecColumns_RC.Count()
+                If StbDocument.StbModel.StbSections.StbSecColumns_RC IsNot Nothing = True Then                        '柱断面リストがある場合
+                    cnt_max = StbDocument.StbModel.StbSections.StbSecColumns_RC.Count()
                     ' Each map is indexed by STB section id and holds the zero-based position of
                     ' that section in its list. The array starts at Count, grows to id + 100 when
                     ' an id passes the bound, and is then trimmed to the largest id. For ids 5,
                     ' 250 and 7 in a list of three, the size goes 3, then 105, then 350, and is
                     ' trimmed to 250.
                     ReDim sec_type_columns_RC(cnt_max)
-                    For i = 1 To ws.StbModel.StbSections.StbSecColumns_RC.Count
-                        id_sec = ws.StbModel.StbSections.StbSecColumns_RC(i - 1).id               'id(セクションid)
+                    For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
+                        id_sec = StbDocument.StbModel.StbSections.StbSecColumns_RC(i - 1).id               'id(セクションid)
                         If UBound(sec_type_columns_RC) < id_sec Then ReDim Preserve sec_type_columns_RC(id_sec + 100)       'データが多ければ再定義
                         ' A repeated id keeps the position of its last occurrence. Ids that never
                         ' occur read 0, the same value as the first entry's position.
@@ -69,22 +69,22 @@ Partial Public Module FromSTB14
                     ' slots.
                     ReDim Preserve sec_type_columns_RC(cnt_max)
                 End If
-                If ws.StbModel.StbSections.StbSecColumns_SRC IsNot Nothing = True Then                        '柱断面リストがある場合
-                    cnt_max = ws.StbModel.StbSections.StbSecColumns_SRC.Count()
+                If StbDocument.StbModel.StbSections.StbSecColumns_SRC IsNot Nothing = True Then                        '柱断面リストがある場合
+                    cnt_max = StbDocument.StbModel.StbSections.StbSecColumns_SRC.Count()
                     ReDim sec_type_columns_SRC(cnt_max)
-                    For i = 1 To ws.StbModel.StbSections.StbSecColumns_SRC.Count
-                        id_sec = ws.StbModel.StbSections.StbSecColumns_SRC(i - 1).id               'id(セクションid)
+                    For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_SRC.Count
+                        id_sec = StbDocument.StbModel.StbSections.StbSecColumns_SRC(i - 1).id               'id(セクションid)
                         If UBound(sec_type_columns_SRC) < id_sec Then ReDim Preserve sec_type_columns_SRC(id_sec + 100)       'データが多ければ再定義
                         sec_type_columns_SRC(id_sec) = i - 1
                         If cnt_max < id_sec Then cnt_max = id_sec
                     Next
                     ReDim Preserve sec_type_columns_SRC(cnt_max)
                 End If
-                If ws.StbModel.StbSections.StbSecColumns_CFT IsNot Nothing = True Then                        '柱断面リストがある場合
-                    cnt_max = ws.StbModel.StbSections.StbSecColumns_CFT.Count()
+                If StbDocument.StbModel.StbSections.StbSecColumns_CFT IsNot Nothing = True Then                        '柱断面リストがある場合
+                    cnt_max = StbDocument.StbModel.StbSections.StbSecColumns_CFT.Count()
                     ReDim sec_type_columns_CFT(cnt_max)
-                    For i = 1 To ws.StbModel.StbSections.StbSecColumns_CFT.Count
-                        id_sec = ws.StbModel.StbSections.StbSecColumns_CFT(i - 1).id               'id(セクションid)
+                    For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_CFT.Count
+                        id_sec = StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id               'id(セクションid)
                         If UBound(sec_type_columns_CFT) < id_sec Then ReDim Preserve sec_type_columns_CFT(id_sec + 100)       'データが多ければ再定義
                         sec_type_columns_CFT(id_sec) = i - 1
                         If cnt_max < id_sec Then cnt_max = id_sec
@@ -93,57 +93,57 @@ Partial Public Module FromSTB14
                 End If
             End If
             ' Slot 0 is left unused. Records are stored from index 1, and CchaixSt counts them.
-            ReDim CchaixDt(ws.StbModel.StbMembers.StbColumns.Count)      'データ数＋１にする
+            ReDim CchaixDt(StbDocument.StbModel.StbMembers.StbColumns.Count)      'データ数＋１にする
             i0CNT = 0
-            For m As Integer = 1 To ws.StbModel.StbMembers.StbColumns.Count
+            For m As Integer = 1 To StbDocument.StbModel.StbMembers.StbColumns.Count
                 i0CNT = i0CNT + 1
                 ' i1CNT is at least 1 inside this loop. VB / is floating division, so column 1 of
                 ' 4 gives 25.
-                BasicTool.GaugeProgress.GaugePercent(i0CNT / i1CNT * 100, wt(3))
+                BasicTool.GaugeProgress.GaugePercent(i0CNT / i1CNT * 100, GaugeCaptions(3))
                 ' aas is rebuilt for each column before any error branch, because those branches
                 ' write stbErrorMes into it. aao is indexed from 1, so aao(m) pairs with
                 ' StbColumns(m - 1).
-                ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.kyu(), .stbId = ws.StbModel.StbMembers.StbColumns(m - 1).id, .stbName = ws.StbModel.StbMembers.StbColumns(m - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbColumns(m - 1).id_section, .stbidnum = 2}
-                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom                           '柱の開始節点No(FromSTB)
-                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top                              '柱の終了節点No(FromSTB)
-                gdx0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_X
-                gdy0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_Y
-                gdx1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_top_X
-                gdy1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_top_Y
+                ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.kyu(), .stbId = StbDocument.StbModel.StbMembers.StbColumns(m - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbColumns(m - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbColumns(m - 1).id_section, .stbidnum = 2}
+                ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom                           '柱の開始節点No(FromSTB)
+                ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_top                              '柱の終了節点No(FromSTB)
+                gdx0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_X
+                gdy0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_Y
+                gdx1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_top_X
+                gdy1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_top_Y
                 ' The single offset_X and offset_Y are used only when all four per-end XY offsets
                 ' are below 1e-5 in magnitude, and then they apply to both ends. The Z offsets
                 ' never fall back.
                 If Math.Abs(gdx0) < 0.00001 And Math.Abs(gdy0) < 0.00001 And Math.Abs(gdx1) < 0.00001 And Math.Abs(gdy1) < 0.00001 Then    'すべてゼロの場合
-                    gdx0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_X
-                    gdy0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_Y
-                    gdx1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_X
-                    gdy1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_Y
+                    gdx0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_X
+                    gdy0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_Y
+                    gdx1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_X
+                    gdy1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_Y
                 End If
-                gdz0 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_Z
-                gdz1 = ws.StbModel.StbMembers.StbColumns(m - 1).offset_top_Z
+                gdz0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_bottom_Z
+                gdz1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).offset_top_Z
                 '①柱の開始節点がSBD内の節点であること、その節点の格子座標がもともとのSTBに指定されている節点位置であることの確認
                 '1番目の柱開始節点が存在する
                 'ソースの節点の格子座標を求める
-                Mn0 = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom              '柱の開始節点No(FromSTB)
-                Mn1 = ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top                 '柱の終了節点No(FromSTB)
-                Mn0 = xb(Mn0)
+                Mn0 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom              '柱の開始節点No(FromSTB)
+                Mn1 = StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_top                 '柱の終了節点No(FromSTB)
+                Mn0 = NodeIndexById(Mn0)
                 ' An unresolved bottom node marks this column's aao entry with -1. The column is
                 ' then skipped without adding a record or moving CchaixSt.
                 If Mn0 = -1 Then
                     ConvData.gGirPos(m).STBHaichiInd = -1
                     ConvData.gGirPos(m).STBSectionID = -1
-                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axh() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom & ab.di.anx()
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axh() & StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_bottom & ab.di.anx()
                     ConvCommon.ConvLog.AddMemberLog()
                     Continue For
                 End If
-                MnX0 = wx.Xpos(Mn0)             'ソースの節点の格子座標を求める
-                MnY0 = wx.Ypos(Mn0)             'ソースの節点の格子座標を求める
-                MnZ0 = wx.Zpos(Mn0)             'ソースの節点の格子座標を求める
+                MnX0 = NodeAxes.Xpos(Mn0)             'ソースの節点の格子座標を求める
+                MnY0 = NodeAxes.Ypos(Mn0)             'ソースの節点の格子座標を求める
+                MnZ0 = NodeAxes.Zpos(Mn0)             'ソースの節点の格子座標を求める
                 gakai0 = JikuTool.INDNODE(MnX0, MnY0, MnZ0)    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
-                ' StbNodes is indexed by the value xb returned, not by the STB node id read above.
-                Dim mgCordX As Double = ws.StbModel.StbNodes(Mn0).x + gdx0    '柱の端部組修正
-                Dim mgCordY As Double = ws.StbModel.StbNodes(Mn0).y + gdy0    '柱の端部組修正
-                Dim mgCordZ As Double = ws.StbModel.StbNodes(Mn0).z + gdz0    '柱の端部組修正
+                ' StbNodes is indexed by the value NodeIndexById returned, not by the STB node id read above.
+                Dim mgCordX As Double = StbDocument.StbModel.StbNodes(Mn0).x + gdx0    '柱の端部組修正
+                Dim mgCordY As Double = StbDocument.StbModel.StbNodes(Mn0).y + gdy0    '柱の端部組修正
+                Dim mgCordZ As Double = StbDocument.StbModel.StbNodes(Mn0).z + gdz0    '柱の端部組修正
                 ' Format returns a string that is converted back to Double, so the offset is
                 ' rounded to the output precision in ab.b.aan before it is stored. The offset is
                 ' re-based from the STB node to the grid node. With node x 6000, offset 50 and
@@ -153,23 +153,23 @@ Partial Public Module FromSTB14
                 gdz0 = Format(mgCordZ - JobData.KeiNode(gakai0).PosiZ, ab.b.aan)        'CCCHAIxへの転記用に出力精度を定義
                 '2番目の節点が存在する
                 'ソースの節点の格子座標を求める
-                Mn1 = xb(Mn1)
+                Mn1 = NodeIndexById(Mn1)
                 ' The top node gets the same handling, and the bottom offsets already computed are
                 ' dropped with the column.
                 If Mn1 = -1 Then
                     ConvData.gGirPos(m).STBHaichiInd = -1
                     ConvData.gGirPos(m).STBSectionID = -1
-                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axi() & ws.StbModel.StbMembers.StbColumns(m - 1).idNode_top & ab.di.anx()
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axi() & StbDocument.StbModel.StbMembers.StbColumns(m - 1).idNode_top & ab.di.anx()
                     ConvCommon.ConvLog.AddMemberLog()
                     Continue For
                 End If
-                MnX1 = wx.Xpos(Mn1)           'ソースの節点の格子座標を求める
-                MnY1 = wx.Ypos(Mn1)           'ソースの節点の格子座標を求める
-                MnZ1 = wx.Zpos(Mn1)           'ソースの節点の格子座標を求める
+                MnX1 = NodeAxes.Xpos(Mn1)           'ソースの節点の格子座標を求める
+                MnY1 = NodeAxes.Ypos(Mn1)           'ソースの節点の格子座標を求める
+                MnZ1 = NodeAxes.Zpos(Mn1)           'ソースの節点の格子座標を求める
                 gakai1 = JikuTool.INDNODE(MnX1, MnY1, MnZ1)   'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
-                Dim mgCordX1 As Double = ws.StbModel.StbNodes(Mn1).x + gdx1    '柱の端部組修正
-                Dim mgCordY1 As Double = ws.StbModel.StbNodes(Mn1).y + gdy1    '柱の端部組修正
-                Dim mgCordZ1 As Double = ws.StbModel.StbNodes(Mn1).z + gdz1    '柱の端部組修正
+                Dim mgCordX1 As Double = StbDocument.StbModel.StbNodes(Mn1).x + gdx1    '柱の端部組修正
+                Dim mgCordY1 As Double = StbDocument.StbModel.StbNodes(Mn1).y + gdy1    '柱の端部組修正
+                Dim mgCordZ1 As Double = StbDocument.StbModel.StbNodes(Mn1).z + gdz1    '柱の端部組修正
                 gdx1 = Format(mgCordX1 - JobData.KeiNode(gakai1).PosiX, ab.b.aan)       'CCCHAIxへの転記用に出力精度を定義
                 gdy1 = Format(mgCordY1 - JobData.KeiNode(gakai1).PosiY, ab.b.aan)       'CCCHAIxへの転記用に出力精度を定義
                 gdz1 = Format(mgCordZ1 - JobData.KeiNode(gakai1).PosiZ, ab.b.aan)       'CCCHAIxへの転記用に出力精度を定義
@@ -206,14 +206,14 @@ Partial Public Module FromSTB14
                     sgt_FinZ(2) = MnZ1
                 End If
                 If (0 And ConvData.ConvSettings.Kisokai_Flag = 1 And MnZ0 = 2) <> 0 Then           '基礎伏図かつ天端(SGT=2)を基礎階始点とする場合)
-                    If ws.StbModel.StbMembers.StbFoundationColumns Is Nothing = False Then         '基礎柱がある場合
+                    If StbDocument.StbModel.StbMembers.StbFoundationColumns Is Nothing = False Then         '基礎柱がある場合
                         'XY座標で一致するFCの有無
-                        For k As Integer = 1 To ws.StbModel.StbMembers.StbFoundationColumns.Count()
-                            Dim stbDt_id_node As Integer = ws.StbModel.StbMembers.StbFoundationColumns(k - 1).idNode
-                            Dim nix As Integer = xb(stbDt_id_node)
-                            Dim Col_KX As Integer = wx.Xpos(nix)             'ソースの節点の格子座標を求める
-                            Dim Col_KY As Integer = wx.Ypos(nix)
-                            Dim Col_KZ As Integer = wx.Zpos(nix)
+                        For k As Integer = 1 To StbDocument.StbModel.StbMembers.StbFoundationColumns.Count()
+                            Dim stbDt_id_node As Integer = StbDocument.StbModel.StbMembers.StbFoundationColumns(k - 1).idNode
+                            Dim nix As Integer = NodeIndexById(stbDt_id_node)
+                            Dim Col_KX As Integer = NodeAxes.Xpos(nix)             'ソースの節点の格子座標を求める
+                            Dim Col_KY As Integer = NodeAxes.Ypos(nix)
+                            Dim Col_KZ As Integer = NodeAxes.Zpos(nix)
                             If MnX0 = Col_KX And MnY0 = Col_KY Then          '一致している
                                 sgt_Cnt = 1
                                 sgt_GaiZ(1) = MnZ0
@@ -252,18 +252,18 @@ Partial Public Module FromSTB14
                     If sgt_Cnt = 2 And v = 1 Then c2.AutoFlagB = 1                  '柱頭あり(0)、自動設定(1)
                     Select Case ConvData.gGirPos(m).DefST                                 'CCCHAIxへの転記(共通)
                         Case 1, 3                                                    '鉄筋コンクリート柱,SRC柱かつBOX柱の場合
-                            c2.AngleRC = ws.StbModel.StbMembers.StbColumns(m - 1).rotate
+                            c2.AngleRC = StbDocument.StbModel.StbMembers.StbColumns(m - 1).rotate
                             Dim flagBox As Boolean = False  'Box柱
                             ' SectId is set only in this branch. The SRC steel step and the
                             ' anchorage step below rely on it, and both run only for DefST 1 or 3,
                             ' where it has been set for this column.
-                            SectId = ws.StbModel.StbMembers.StbColumns(m - 1).id_section   'セクションID
+                            SectId = StbDocument.StbModel.StbMembers.StbColumns(m - 1).id_section   'セクションID
                             If ConvData.gGirPos(m).DefST = 1 Then
                                 id_sec = sec_type_columns_RC(SectId)
-                                If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
+                                If StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
                             ElseIf ConvData.gGirPos(m).DefST = 3 Then
                                 id_sec = sec_type_columns_SRC(SectId)
-                                If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
+                                If StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).StbSecFigure.StbSecFigureType = FileFormat.StbAisleSecFigureType.BOX Then flagBox = True
                             End If
                             ' A BOX section keeps only one thickness, start X, in MW. Other
                             ' sections take all four side thicknesses, and MW stays 0.
@@ -272,12 +272,12 @@ Partial Public Module FromSTB14
                                 .RW = 0,
                                 .DW = 0,
                                 .UW = 0,
-                                .MW = ws.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_X}     'CCCHAIxへの転記
+                                .MW = StbDocument.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_X}     'CCCHAIxへの転記
                             Else
-                                c2.Fks = New FileFormat.CCCHAIxStructure.FUKASIxStructure With {.LW = ws.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_X,
-                                .RW = ws.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_end_X,
-                                .DW = ws.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_Y,
-                                .UW = ws.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_end_Y,
+                                c2.Fks = New FileFormat.CCCHAIxStructure.FUKASIxStructure With {.LW = StbDocument.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_X,
+                                .RW = StbDocument.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_end_X,
+                                .DW = StbDocument.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_start_Y,
+                                .UW = StbDocument.StbModel.StbMembers.StbColumns(m - 1).thickness_ex_end_Y,
                                 .MW = 0}
                             End If
                             Dim KLs As Double = 0                              '主筋によるカバー厚さとして使用
@@ -295,20 +295,20 @@ Partial Public Module FromSTB14
                             ' Kaburi_Flag is 0 and the value is positive. M follows the start-X
                             ' (L) side.
                             If ConvData.ConvSettings.Kaburi_Flag = 0 Then
-                                SectId = ws.StbModel.StbMembers.StbColumns(m - 1).id_section
+                                SectId = StbDocument.StbModel.StbMembers.StbColumns(m - 1).id_section
                                 Select Case ConvData.gGirPos(m).DefST
                                     Case 1
                                         id_sec = sec_type_columns_RC(SectId)
-                                        If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X > 0 Then KLs = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X
-                                        If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_X > 0 Then KRs = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_X
-                                        If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_Y > 0 Then KDs = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_Y
-                                        If ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_Y > 0 Then KUs = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_Y
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X > 0 Then KLs = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_X
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_X > 0 Then KRs = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_X
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_Y > 0 Then KDs = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_start_Y
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_Y > 0 Then KUs = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).depth_cover_end_Y
                                     Case 3
                                         id_sec = sec_type_columns_SRC(SectId)
-                                        If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_X > 0 Then KLs = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_X
-                                        If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_X > 0 Then KRs = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_X
-                                        If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_Y > 0 Then KDs = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_Y
-                                        If ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_Y > 0 Then KUs = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_Y
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_X > 0 Then KLs = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_X
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_X > 0 Then KRs = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_X
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_Y > 0 Then KDs = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_start_Y
+                                        If StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_Y > 0 Then KUs = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).depth_cover_end_Y
                                 End Select
                                 KMs = KLs
                             End If
@@ -322,26 +322,26 @@ Partial Public Module FromSTB14
                             .T = 0}                            '仕口データの転記
                     ' An end gets 1 only when its condition string equals ab.di.aqc(); anything
                     ' else leaves 0.
-                    If ws.StbModel.StbMembers.StbColumns(m - 1).condition_bottom = ab.di.aqc() Then c2.Sigu.B = 1                'Hinge(1)
-                    If ws.StbModel.StbMembers.StbColumns(m - 1).condition_top = ab.di.aqc() Then c2.Sigu.T = 1                'Hinge(1)
+                    If StbDocument.StbModel.StbMembers.StbColumns(m - 1).condition_bottom = ab.di.aqc() Then c2.Sigu.B = 1                'Hinge(1)
+                    If StbDocument.StbModel.StbMembers.StbColumns(m - 1).condition_top = ab.di.aqc() Then c2.Sigu.T = 1                'Hinge(1)
                     Select Case ConvData.gGirPos(m).DefST                                  'CCCHAIxへの転記(共通)
                         Case 2, 3, 4                                                'S柱,SRC柱かつBOX柱の場合
                             ' Steel rotation uses the same rotate value on both axes.
-                            c2.AngleS = New FileFormat.CCCHAIxStructure.AnglexStructure With {.X = ws.StbModel.StbMembers.StbColumns(m - 1).rotate,
-                        .Y = ws.StbModel.StbMembers.StbColumns(m - 1).rotate}            'CCCHAIxへの転記
+                            c2.AngleS = New FileFormat.CCCHAIxStructure.AnglexStructure With {.X = StbDocument.StbModel.StbMembers.StbColumns(m - 1).rotate,
+                        .Y = StbDocument.StbModel.StbMembers.StbColumns(m - 1).rotate}            'CCCHAIxへの転記
                             ' joint_bottom takes precedence. joint_top is read only when
                             ' joint_bottom is zero or negative.
-                            If ws.StbModel.StbMembers.StbColumns(m - 1).joint_bottom > 0 Then    'ジョイント位置の設定
+                            If StbDocument.StbModel.StbMembers.StbColumns(m - 1).joint_bottom > 0 Then    'ジョイント位置の設定
                                 c2.Joint = New FileFormat.CCCHAIxStructure.JointxStructure With {.Flag = 1,
-                                .Pos = ws.StbModel.StbMembers.StbColumns(m - 1).joint_bottom}
+                                .Pos = StbDocument.StbModel.StbMembers.StbColumns(m - 1).joint_bottom}
                             Else
-                                If ws.StbModel.StbMembers.StbColumns(m - 1).joint_top > 0 Then    'ジョイント位置の設定
+                                If StbDocument.StbModel.StbMembers.StbColumns(m - 1).joint_top > 0 Then    'ジョイント位置の設定
                                     ' A top joint distance is turned into a distance from the
                                     ' bottom: corrected top height minus corrected bottom height
                                     ' minus joint_top. With bottom 0 + 0, top 3500 - 100 and
                                     ' joint_top 1000, Pos is 2400. When the result is zero or
                                     ' negative, no joint is written.
-                                    Dim t_1 As Double = JobData.KeiNode(gakai1).PosiZ + gdz1 - (JobData.KeiNode(gakai0).PosiZ + gdz0) - ws.StbModel.StbMembers.StbColumns(m - 1).joint_top
+                                    Dim t_1 As Double = JobData.KeiNode(gakai1).PosiZ + gdz1 - (JobData.KeiNode(gakai0).PosiZ + gdz0) - StbDocument.StbModel.StbMembers.StbColumns(m - 1).joint_top
                                     If t_1 > 0 Then
                                         c2.Joint = New FileFormat.CCCHAIxStructure.JointxStructure With {.Flag = 1,
                                                             .Pos = t_1}
@@ -352,11 +352,11 @@ Partial Public Module FromSTB14
                     If ConvData.gGirPos(m).DefST = 3 Then                            'かつSRC柱の場合
                         If ab.b.zq Then
                             Dim ix As Integer = 0                           'SRCの鉄骨部の場合
-                            For n0 As Integer = 1 To ws.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC.Count()
-                                If ws.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1) Is Nothing = False Then
-                                    Dim stbDt_build_up_shape As String = Trim(ws.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1).build_up_shape)
+                            For n0 As Integer = 1 To StbDocument.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC.Count()
+                                If StbDocument.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1) Is Nothing = False Then
+                                    Dim stbDt_build_up_shape As String = Trim(StbDocument.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1).build_up_shape)
                                     If stbDt_build_up_shape = ab.di.σ() Then
-                                        Dim stbDt_direction_type As String = ws.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1).StbSecColumn_SRC_ShapeT.direction_type
+                                        Dim stbDt_direction_type As String = StbDocument.StbModel.StbSections.StbSecColumns_SRC(sec_type_columns_SRC(SectId)).StbSecSteelColumn_SRC(n0 - 1).StbSecColumn_SRC_ShapeT.direction_type
                                         If stbDt_direction_type = ab.di.ays() Then
                                             If ix > 0 Then c2.AngleS.X = 180       'CCCHAIxでは仮定とする
                                         ElseIf stbDt_direction_type = ab.di.ayt() Then
@@ -394,10 +394,10 @@ Partial Public Module FromSTB14
                                 Dim mgBar As String = ""                                           'D
                                 If ConvData.gGirPos(m).DefST = 1 Then
                                     id_sec = sec_type_columns_RC(SectId)
-                                    mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_main          'D
+                                    mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_main          'D
                                 Else
                                     id_sec = sec_type_columns_SRC(SectId)
-                                    mgBar = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_main          'D
+                                    mgBar = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_main          'D
                                 End If
                                 c2.Teichaku.Top.KEI = JobData.BLDSTD.Rebar.ColumnTeichaku.MinKei
                                 ' Top and bottom take identical values from the same settings and
@@ -422,13 +422,13 @@ Partial Public Module FromSTB14
                             End If                                        'CCCHAIxへの転記の定着の有無
                     End Select
                     '以下で鉄筋関連(主筋、帯筋、そのた筋(あばら筋・サイドバー)等)を作成する
-                    Dim id As Integer = ws.StbModel.StbMembers.StbColumns(m - 1).id_section             'セクションＩＤ
+                    Dim id As Integer = StbDocument.StbModel.StbMembers.StbColumns(m - 1).id_section             'セクションＩＤ
                     Select Case ConvData.gGirPos(m).DefST
                         Case 1                                'RC柱の場合
                             'セクション(16)
                             '柱符号のｲﾝﾃﾞｯｸｽに入れる(CCCHAIxへの転記のコンクリート強度をセット)
                             id_sec = sec_type_columns_RC(id)       'セクション配列番号
-                            Dim stbDt_strength_concrete_A As String = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_concrete      'コンクリート強度
+                            Dim stbDt_strength_concrete_A As String = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_concrete      'コンクリート強度
                             Dim strength_concrete As String = ""       'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""                  '復元力特性
@@ -452,8 +452,8 @@ Partial Public Module FromSTB14
                             Dim mgBar As String = ""                                        'D
                             Dim mgBsz As String = ""                                        '鉄筋強度
                             Dim bari As Integer = 0                                         '鉄筋種類配列番号
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_main         'D
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_main  '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_main         'D
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_main  '鉄筋強度
                             ' The guard is needed because Substring(1) throws on an empty string.
                             ' Val reads the leading digits of the rest, so "D25" gives 25, and
                             ' text without leading digits gives 0.
@@ -468,8 +468,8 @@ Partial Public Module FromSTB14
                             End If
                             ' Second-layer bars write the same Main.BarMate slot, so for an equal
                             ' bar size they overwrite the main bar grade.
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_2nd_main      '２段筋     
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_2nd_main
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_2nd_main      '２段筋     
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_2nd_main
                             If mgBar <> "" Then                                                                    '鉄筋種類データがある場合転記
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
                                 If bari > 0 Then
@@ -478,8 +478,8 @@ Partial Public Module FromSTB14
                                     Next
                                 End If
                             End If
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_band            'BAND
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_band     '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_band            'BAND
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_band     '鉄筋強度
                             '帯筋(鉄筋種類にセット)
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then                                                                 '鉄筋種類データがある場合転記
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -492,8 +492,8 @@ Partial Public Module FromSTB14
                             End If
                             ' Spacing data writes the same Hokyo and Other slots as the band data,
                             ' and for an equal bar size it overwrites them.
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_bar_spacing                     'D
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_bar_spacing       '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_bar_spacing                     'D
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_bar_spacing       '鉄筋強度
                             '帯筋間隔に帯筋の情報がある場合 20181121 帯筋間隔の鉄筋種類がある場合記載なし
                             If mgBar <> "" Then
                                 If Mid(mgBar, 1, 1) = ab.di.amc() Then                                                                 '鉄筋種類データがある場合転記
@@ -508,8 +508,8 @@ Partial Public Module FromSTB14
                             End If
                             ' Axial bars are written last and overwrite Main.BarMate for an equal
                             ' bar size.
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_axial            '軸筋
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_axial     '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).D_reinforcement_axial            '軸筋
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_RC(id_sec).strength_reinforcement_axial     '鉄筋強度
                             '鉄筋種類データがある場合転記
                             If mgBar <> "" Then
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -523,7 +523,7 @@ Partial Public Module FromSTB14
                             'セクション(17)
                             '柱符号のｲﾝﾃﾞｯｸｽに入れる(CCCHAIxへの転記のコンクリート強度をセット)
                             id_sec = sec_type_columns_SRC(id)
-                            Dim stbDt_strength_concrete_A As String = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_concrete      'コンクリート強度
+                            Dim stbDt_strength_concrete_A As String = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_concrete      'コンクリート強度
                             Dim strength_concrete As String = ""  'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""             '復元力特性
@@ -541,8 +541,8 @@ Partial Public Module FromSTB14
                             Dim mgBar As String = ""                 '主筋符号
                             Dim mgBsz As String = ""                 '主筋強度
                             Dim bari As Integer = 0                  '鉄筋種類配列番号
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_main         'D
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_main  '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_main         'D
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_main  '鉄筋強度
                             '主筋データがある場合転記
                             If mgBar <> "" Then
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -552,8 +552,8 @@ Partial Public Module FromSTB14
                                     Next
                                 End If
                             End If
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_2nd_main      '２段筋     
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_2nd_main
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_2nd_main      '２段筋     
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_2nd_main
                             '２段筋データがある場合転記
                             If mgBar <> "" Then
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -564,8 +564,8 @@ Partial Public Module FromSTB14
                                 End If
                             End If
                             '帯筋
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_band         'BAND
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_band  '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_reinforcement_band         'BAND
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_reinforcement_band  '鉄筋強度
                             '鉄筋種類データがある場合転記
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -577,8 +577,8 @@ Partial Public Module FromSTB14
                                 End If
                             End If
                             '帯筋間隔(鉄筋種類にセット)
-                            mgBar = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_bar_spacing               'D
-                            mgBsz = ws.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_bar_spacing        '鉄筋強度
+                            mgBar = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).D_bar_spacing               'D
+                            mgBsz = StbDocument.StbModel.StbSections.StbSecColumns_SRC(id_sec).strength_bar_spacing        '鉄筋強度
                             '帯筋間隔に帯筋の情報がある場合 20181108　帯筋間隔の鉄筋種類にデータがある場合記載なし
                             If Mid(mgBar, 1, 1) = ab.di.amc() Then                                      '鉄筋種類データがある場合転記
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
@@ -593,7 +593,7 @@ Partial Public Module FromSTB14
                             'セクション(18)
                             '柱符号のｲﾝﾃﾞｯｸｽに入れる(CCCHAIxへの転記のコンクリート強度をセット)
                             id_sec = sec_type_columns_CFT(id)       'セクション配列番号
-                            Dim stbDt_strength_concrete_A As String = ws.StbModel.StbSections.StbSecColumns_CFT(id_sec).strength_concrete      'コンクリート強度
+                            Dim stbDt_strength_concrete_A As String = StbDocument.StbModel.StbSections.StbSecColumns_CFT(id_sec).strength_concrete      'コンクリート強度
                             Dim strength_concrete As String = ""       'コンクリート強度(8文字)
                             Dim gm_Fc As Double = 0
                             Dim fukuin As String = ""                  '復元力特性
@@ -662,16 +662,16 @@ Partial Public Module FromSTB14
                         Mv_UwGrid(MnX0, MnY0) = sgt_GaiZ(v)
                         Mv_UwGridSgt(MnX0, MnY0) = CchaixSt
                     End If
-                    ' xd is shared beyond this method and advances once per record, so GID
+                    ' placementGid is shared beyond this method and advances once per record, so GID
                     ' continues numbering from its value on entry.
-                    xd = xd + 1
+                    placementGid = placementGid + 1
                     Dim chsgs As String              '柱のGUID
                     '初期値はNEW
                     chsgs = Guid.NewGuid().ToString().Replace(ab.di.ϊ(), "")
-                    If ws.StbModel.StbMembers.StbColumns(m - 1).guid <> "" Then         '柱のGUIDがすでにある場合
-                        chsgs = ws.StbModel.StbMembers.StbColumns(m - 1).guid
+                    If StbDocument.StbModel.StbMembers.StbColumns(m - 1).guid <> "" Then         '柱のGUIDがすでにある場合
+                        chsgs = StbDocument.StbModel.StbMembers.StbColumns(m - 1).guid
                     End If
-                    CchaixDt(CchaixSt).GID = xd       ' idを計算(0からall通しの通し番号)
+                    CchaixDt(CchaixSt).GID = placementGid       ' idを計算(0からall通しの通し番号)
                     CchaixDt(CchaixSt).GUID = chsgs
                 Next
             Next
@@ -693,7 +693,7 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            BasicTool.GaugeProgress.GaugePercent(100, wt(3))          '進捗状況
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(3))          '進捗状況
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axt())          '進捗状況
             ' All records are written in one call. A nonzero result is reported through ConvCommon.ConvLog.ErrorList
             ' and does not stop the method.

@@ -47,15 +47,15 @@ Partial Public Module FromSTB14
                 Dim cnt1 As Integer = .id(ii)
                 idd(ii) = cnt1
                 ddid(ii) = ii
-                Dim cnt_g As Integer = xb(idd(ii))
-                cnt_x(ii) = ws.StbModel.StbNodes(cnt_g).X + [suB](ik - 1).offset_x(ii)
-                cnt_y(ii) = ws.StbModel.StbNodes(cnt_g).Y + [suB](ik - 1).offset_y(ii)
+                Dim cnt_g As Integer = NodeIndexById(idd(ii))
+                cnt_x(ii) = StbDocument.StbModel.StbNodes(cnt_g).X + [suB](ik - 1).offset_x(ii)
+                cnt_y(ii) = StbDocument.StbModel.StbNodes(cnt_g).Y + [suB](ik - 1).offset_y(ii)
                 ' The Z offset is applied only when app_name contains this text. The same test
                 ' below decides whether offset_z is rewritten.
-                If InStr(ws.StbCommon.app_name, Now_App.言語.壁開口未処理) > 0 Then
-                    cnt_z(ii) = ws.StbModel.StbNodes(cnt_g).Z + [suB](ik - 1).offset_z(ii)
+                If InStr(StbDocument.StbCommon.app_name, Now_App.言語.壁開口未処理) > 0 Then
+                    cnt_z(ii) = StbDocument.StbModel.StbNodes(cnt_g).Z + [suB](ik - 1).offset_z(ii)
                 Else
-                    cnt_z(ii) = ws.StbModel.StbNodes(cnt_g).Z
+                    cnt_z(ii) = StbDocument.StbModel.StbNodes(cnt_g).Z
                 End If
             Next ii
 
@@ -133,7 +133,7 @@ Partial Public Module FromSTB14
                     ' Each source is read before any write reaches it.
                     [suB](ik - 1).offset_x(ii) = [suB](ik - 1).offset_x(ddid(ii))
                     [suB](ik - 1).offset_y(ii) = [suB](ik - 1).offset_y(ddid(ii))
-                    If InStr(ws.StbCommon.app_name, Now_App.言語.壁開口未処理) > 0 Then
+                    If InStr(StbDocument.StbCommon.app_name, Now_App.言語.壁開口未処理) > 0 Then
                         [suB](ik - 1).offset_z(ii) = [suB](ik - 1).offset_z(ddid(ii))
                     End If
 
@@ -150,7 +150,7 @@ Partial Public Module FromSTB14
     Private Sub hantei(ByVal a1 As String, ByVal h1 As Integer, ByVal h2 As Integer, _
                        ByRef aStart As Integer, ByRef aEnd As Integer)
         Dim sect As String
-        sect = ws.StbCommon.app_name
+        sect = StbDocument.StbCommon.app_name
         Select Case UCase(a1)
             Case Now_App.言語.施工.表示する()
                 If h1 = h2 Then
@@ -230,7 +230,7 @@ Partial Public Module FromSTB14
         If idan = 0 Then
             Exit Function
         End If
-        stbStoryname = ws.StbModel.StbStories.StbStory(idan - 1).name
+        stbStoryname = StbDocument.StbModel.StbStories.StbStory(idan - 1).name
         strname(1) = stbStoryname
         strname(2) = strname(1)
         strname(3) = strname(1)
@@ -294,18 +294,18 @@ Partial Public Module FromSTB14
         Dim ii As Integer, js As Integer, j1 As Integer
 
         userStoryname2 = False
-        For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-            Select Case Trim(ws.StbModel.StbStories.StbStory(ii).name)
+        For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+            Select Case Trim(StbDocument.StbModel.StbStories.StbStory(ii).name)
                 Case Now_App.言語.床_CG_EN(), Now_App.言語.床_CG()
-                    ws.StbModel.StbStories.StbStory(ii).name = ""
+                    StbDocument.StbModel.StbStories.StbStory(ii).name = ""
             End Select
         Next ii
 
         js = 0
-        For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-            If InStr(Hname, ws.StbModel.StbStories.StbStory(ii).name) = 1 Then
-                If Len(ws.StbModel.StbStories.StbStory(ii).name) > js Then
-                    js = Len(ws.StbModel.StbStories.StbStory(ii).name)
+        For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+            If InStr(Hname, StbDocument.StbModel.StbStories.StbStory(ii).name) = 1 Then
+                If Len(StbDocument.StbModel.StbStories.StbStory(ii).name) > js Then
+                    js = Len(StbDocument.StbModel.StbStories.StbStory(ii).name)
                 End If
             End If
         Next ii
@@ -336,10 +336,10 @@ Partial Public Module FromSTB14
         l1 = UBound(am)
         ReDim lb(l1)
         ac = 0
-        For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-            Select Case Trim(ws.StbModel.StbStories.StbStory(ii).name)
+        For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+            Select Case Trim(StbDocument.StbModel.StbStories.StbStory(ii).name)
                 Case Now_App.言語.床_CG_EN(), Now_App.言語.床_CG()
-                    ws.StbModel.StbStories.StbStory(ii).name = ""
+                    StbDocument.StbModel.StbStories.StbStory(ii).name = ""
             End Select
         Next ii
 
@@ -347,17 +347,17 @@ Partial Public Module FromSTB14
         ' The others use only story Bkai (1-based).
         For jj = 1 To l1
             If a2 = 1 Or am(jj).Bkai = 0 Then
-                For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If InStr(am(jj).Fugo, ws.StbModel.StbStories.StbStory(ii).name) = 1 Then
-                        If Len(ws.StbModel.StbStories.StbStory(ii).name) > lb(jj) Then
-                            lb(jj) = Len(ws.StbModel.StbStories.StbStory(ii).name)
+                For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If InStr(am(jj).Fugo, StbDocument.StbModel.StbStories.StbStory(ii).name) = 1 Then
+                        If Len(StbDocument.StbModel.StbStories.StbStory(ii).name) > lb(jj) Then
+                            lb(jj) = Len(StbDocument.StbModel.StbStories.StbStory(ii).name)
                         End If
                     End If
                 Next ii
             Else
 
                 ik = am(jj).Bkai
-                lk = ws.StbModel.StbStories.StbStory(ik - 1).name
+                lk = StbDocument.StbModel.StbStories.StbStory(ik - 1).name
                 If InStr(am(jj).Fugo, lk) = 1 Then
                     lb(jj) = Len(lk)
                 End If
@@ -412,26 +412,26 @@ Partial Public Module FromSTB14
         l1 = UBound(am)
         ReDim lb(l1)
         ac = 0
-        For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-            Select Case Trim(ws.StbModel.StbStories.StbStory(ii).name)
+        For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+            Select Case Trim(StbDocument.StbModel.StbStories.StbStory(ii).name)
                 Case Now_App.言語.床_CG_EN(), Now_App.言語.床_CG()
-                    ws.StbModel.StbStories.StbStory(ii).name = ""
+                    StbDocument.StbModel.StbStories.StbStory(ii).name = ""
             End Select
         Next ii
 
         For jj = 1 To l1
             If a2 = 1 Or am(jj).Bkai = 0 Then
-                For ii = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If InStr(am(jj).Fugo, ws.StbModel.StbStories.StbStory(ii).name) = 1 Then
-                        If Len(ws.StbModel.StbStories.StbStory(ii).name) > lb(jj) Then
-                            lb(jj) = Len(ws.StbModel.StbStories.StbStory(ii).name)
+                For ii = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If InStr(am(jj).Fugo, StbDocument.StbModel.StbStories.StbStory(ii).name) = 1 Then
+                        If Len(StbDocument.StbModel.StbStories.StbStory(ii).name) > lb(jj) Then
+                            lb(jj) = Len(StbDocument.StbModel.StbStories.StbStory(ii).name)
                         End If
                     End If
                 Next ii
             Else
 
                 ik = am(jj).Bkai
-                lk = ws.StbModel.StbStories.StbStory(ik - 1).name
+                lk = StbDocument.StbModel.StbStories.StbStory(ik - 1).name
                 If InStr(am(jj).Fugo, lk) = 1 Then
                     lb(jj) = Len(lk)
                 End If

@@ -21,32 +21,32 @@ Partial Public Module FromSTB14
         io = 1
         jo = 1
         ko = 1
-        If ws.StbModel.StbMembers.StbFootings Is Nothing And ws.StbModel.StbMembers.StbStrip_Footings Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbMembers.StbFootings Is Nothing And StbDocument.StbModel.StbMembers.StbStrip_Footings Is Nothing Then Exit Sub
         If footCount <= 0 Then Exit Sub
         For i = 0 To footCount     'もし複数の位置にあるときは，一番小さい(深い)ものを設定する
             ' DefST 6 marks a strip footing record, which has a start node rather than a
             ' single node.
             If footings(1).DefST <> 6 Then
-                SttID = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).idNode
+                SttID = StbDocument.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).idNode
             Else
-                SttID = ws.StbModel.StbMembers.StbStrip_Footings(footings(1).STBHaichiInd).idNode_start
+                SttID = StbDocument.StbModel.StbMembers.StbStrip_Footings(footings(1).STBHaichiInd).idNode_start
             End If
 
-            Dim arrNodeInd As Integer = xb(SttID)
+            Dim arrNodeInd As Integer = NodeIndexById(SttID)
 
-            ' -1 in xb means the STB node has no table node, so the footing is skipped.
+            ' -1 in NodeIndexById means the STB node has no table node, so the footing is skipped.
             If arrNodeInd <> -1 Then
-                Dim NodeZ As Double = ws.StbModel.StbNodes(arrNodeInd).z
-                io = wx.Xpos(arrNodeInd)    '通り芯番号に
-                jo = wx.Ypos(arrNodeInd)
-                zIndex = wx.Zpos(arrNodeInd)
+                Dim NodeZ As Double = StbDocument.StbModel.StbNodes(arrNodeInd).z
+                io = NodeAxes.Xpos(arrNodeInd)    '通り芯番号に
+                jo = NodeAxes.Ypos(arrNodeInd)
+                zIndex = NodeAxes.Zpos(arrNodeInd)
                 ' With Kisokai_Flag = 1 the grid level index is forced to 1, whatever level
                 ' the node itself sits on.
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then zIndex = 1
                 If footings(1).DefST <> 6 Then
-                    topLevel = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).level_bottom
+                    topLevel = StbDocument.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).level_bottom
                 Else
-                    topLevel = ws.StbModel.StbMembers.StbStrip_Footings(footings(1).STBHaichiInd).level
+                    topLevel = StbDocument.StbModel.StbMembers.StbStrip_Footings(footings(1).STBHaichiInd).level
                 End If
                 ' Footing level measured against the grid level at the node's grid position.
                 ' For example, NodeZ 0, level -1500 and grid z -200 give Dz = -1300.
@@ -131,51 +131,51 @@ Partial Public Module FromSTB14
             End If
         End If
         ' secIndex is 1-based.
-        arrKbnSecID = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex - 1).id
+        arrKbnSecID = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex - 1).id
         Dim boltaC As Boolean = False
         Dim OffsetX(0) As Double
         Dim OffsetY(0) As Double
-        If ws.StbModel.StbMembers.StbFootings IsNot Nothing Then
+        If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing Then
             ' OffsetX/OffsetY are indexed by the footing's STB index, so later lookups by
             ' STBHaichiInd land on the matching footing.
-            ReDim OffsetX(ws.StbModel.StbMembers.StbFootings.Count)
-            ReDim OffsetY(ws.StbModel.StbMembers.StbFootings.Count)
-            For p As Integer = 1 To ws.StbModel.StbMembers.StbFootings.Count
-                OffsetX(p - 1) = ws.StbModel.StbMembers.StbFootings(p - 1).offset_X
-                OffsetY(p - 1) = ws.StbModel.StbMembers.StbFootings(p - 1).offset_Y
+            ReDim OffsetX(StbDocument.StbModel.StbMembers.StbFootings.Count)
+            ReDim OffsetY(StbDocument.StbModel.StbMembers.StbFootings.Count)
+            For p As Integer = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
+                OffsetX(p - 1) = StbDocument.StbModel.StbMembers.StbFootings(p - 1).offset_X
+                OffsetY(p - 1) = StbDocument.StbModel.StbMembers.StbFootings(p - 1).offset_Y
             Next
         End If
 
         If ab.b.zq = True Then
             If kind = 32 Or kind = 33 Then
                 '天端基準の時、基礎の柱心を杭芯からずれないように、オフセット補正を行う
-                If ws.StbModel.StbMembers.StbFootings IsNot Nothing And ws.StbModel.StbMembers.StbPiles IsNot Nothing Then
-                    For t As Integer = 1 To ws.StbModel.StbMembers.StbFootings.Count
-                        If ws.StbModel.StbMembers.StbFootings(t - 1).id_section = arrKbnSecID Then
-                            For u As Integer = 1 To ws.StbModel.StbNodes.Count
-                                If ws.StbModel.StbNodes(u - 1).id = ws.StbModel.StbMembers.StbFootings(t - 1).idNode Then
+                If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing And StbDocument.StbModel.StbMembers.StbPiles IsNot Nothing Then
+                    For t As Integer = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
+                        If StbDocument.StbModel.StbMembers.StbFootings(t - 1).id_section = arrKbnSecID Then
+                            For u As Integer = 1 To StbDocument.StbModel.StbNodes.Count
+                                If StbDocument.StbModel.StbNodes(u - 1).id = StbDocument.StbModel.StbMembers.StbFootings(t - 1).idNode Then
                                     Dim sumXr As Double = 0
                                     Dim sumYr As Double = 0
                                     Dim nR As Integer = 0
-                                    For p As Integer = 1 To ws.StbModel.StbMembers.StbPiles.Count
-                                        If ws.StbModel.StbMembers.StbFootings(t - 1).idNode = ws.StbModel.StbMembers.StbPiles(p - 1).idNode Then
+                                    For p As Integer = 1 To StbDocument.StbModel.StbMembers.StbPiles.Count
+                                        If StbDocument.StbModel.StbMembers.StbFootings(t - 1).idNode = StbDocument.StbModel.StbMembers.StbPiles(p - 1).idNode Then
                                             nR = nR + 1
-                                            sumXr = sumXr + ws.StbModel.StbNodes(u - 1).x + ws.StbModel.StbMembers.StbPiles(p - 1).offset_X
-                                            sumYr = sumYr + ws.StbModel.StbNodes(u - 1).y + ws.StbModel.StbMembers.StbPiles(p - 1).offset_Y
+                                            sumXr = sumXr + StbDocument.StbModel.StbNodes(u - 1).x + StbDocument.StbModel.StbMembers.StbPiles(p - 1).offset_X
+                                            sumYr = sumYr + StbDocument.StbModel.StbNodes(u - 1).y + StbDocument.StbModel.StbMembers.StbPiles(p - 1).offset_Y
                                         End If
                                     Next
                                     If nR > 0 Then
                                         ' Mean pile position relative to the node. For
                                         ' example, node x 1000 with pile offsets -500 and +700
                                         ' gives dRX = 100.
-                                        Dim dRX As Double = sumXr / nR - ws.StbModel.StbNodes(u - 1).x   '基礎と杭心補正分
-                                        Dim dRY As Double = sumYr / nR - ws.StbModel.StbNodes(u - 1).y
+                                        Dim dRX As Double = sumXr / nR - StbDocument.StbModel.StbNodes(u - 1).x   '基礎と杭心補正分
+                                        Dim dRY As Double = sumYr / nR - StbDocument.StbModel.StbNodes(u - 1).y
                                         ' The footing offset is replaced only when it differs
                                         ' from the pile mean by 1 or more.
-                                        If Abs(ws.StbModel.StbMembers.StbFootings(t - 1).offset_X - dRX) >= 1 Then
+                                        If Abs(StbDocument.StbModel.StbMembers.StbFootings(t - 1).offset_X - dRX) >= 1 Then
                                             OffsetX(t - 1) = dRX
                                         End If
-                                        If Abs(ws.StbModel.StbMembers.StbFootings(t - 1).offset_Y - dRY) >= 1 Then
+                                        If Abs(StbDocument.StbModel.StbMembers.StbFootings(t - 1).offset_Y - dRY) >= 1 Then
                                             OffsetY(t - 1) = dRY
                                         End If
                                     End If
@@ -187,9 +187,9 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        If ws.StbModel.StbMembers.StbFootings IsNot Nothing Then
-            For u As Integer = 1 To ws.StbModel.StbMembers.StbFootings.Count
-                If ws.StbModel.StbMembers.StbFootings(u - 1).id_section = arrKbnSecID Then
+        If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing Then
+            For u As Integer = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
+                If StbDocument.StbModel.StbMembers.StbFootings(u - 1).id_section = arrKbnSecID Then
                     footCount = footCount + 1       '同一区分ID内の基礎数 index用に使う
                     ReDim Preserve footings(footCount)
                     footings(footCount) = New ConvData.GirPosInfo
@@ -205,12 +205,12 @@ Partial Public Module FromSTB14
                         pilePattern = 0  'その基礎の杭数
                         ' boltaC is set only when a pile list exists, so without piles every
                         ' footing passes through here with zero piles.
-                        If ws.StbModel.StbMembers.StbPiles IsNot Nothing Then
-                            For t As Integer = 1 To ws.StbModel.StbMembers.StbPiles.Count
-                                If ws.StbModel.StbMembers.StbFootings(u - 1).idNode = ws.StbModel.StbMembers.StbPiles(t - 1).idNode Then
-                                    Dim pilenodeID As Integer = ws.StbModel.StbMembers.StbPiles(t - 1).idNode
-                                    For q As Integer = 1 To ws.StbModel.StbNodes.Count
-                                        If ws.StbModel.StbNodes(q - 1).id = pilenodeID Then
+                        If StbDocument.StbModel.StbMembers.StbPiles IsNot Nothing Then
+                            For t As Integer = 1 To StbDocument.StbModel.StbMembers.StbPiles.Count
+                                If StbDocument.StbModel.StbMembers.StbFootings(u - 1).idNode = StbDocument.StbModel.StbMembers.StbPiles(t - 1).idNode Then
+                                    Dim pilenodeID As Integer = StbDocument.StbModel.StbMembers.StbPiles(t - 1).idNode
+                                    For q As Integer = 1 To StbDocument.StbModel.StbNodes.Count
+                                        If StbDocument.StbModel.StbNodes(q - 1).id = pilenodeID Then
                                             ' Until the recoding below, pilePattern holds the
                                             ' raw pile count.
                                             pilePattern = pilePattern + 1
@@ -222,8 +222,8 @@ Partial Public Module FromSTB14
                                                 ReDim Preserve KuiY(pilePattern + 10)
                                             End If
                                             ori(pilePattern) = t - 1
-                                            KuiX(pilePattern) = ws.StbModel.StbNodes(q - 1).x + ws.StbModel.StbMembers.StbPiles(t - 1).offset_X
-                                            KuiY(pilePattern) = ws.StbModel.StbNodes(q - 1).y + ws.StbModel.StbMembers.StbPiles(t - 1).offset_Y
+                                            KuiX(pilePattern) = StbDocument.StbModel.StbNodes(q - 1).x + StbDocument.StbModel.StbMembers.StbPiles(t - 1).offset_X
+                                            KuiY(pilePattern) = StbDocument.StbModel.StbNodes(q - 1).y + StbDocument.StbModel.StbMembers.StbPiles(t - 1).offset_Y
 
                                             Exit For
                                         End If
@@ -246,15 +246,15 @@ Partial Public Module FromSTB14
             ' no piles.
             If pilePattern > 0 Then
                 ' footings(1) is the footing the piles were read from.
-                Dim z1 As Double = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).level_bottom
-                Dim z2 As Double = ws.StbModel.StbMembers.StbPiles(ori(1)).level_top
+                Dim z1 As Double = StbDocument.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).level_bottom
+                Dim z2 As Double = StbDocument.StbModel.StbMembers.StbPiles(ori(1)).level_top
                 ' Pile top minus footing bottom. For example, footing bottom -1500 and pile
                 ' top -1400 give 100.
                 pileTopGap = z2 - z1
                 For i = 1 To pilePattern
                     ' If any pile top differs from the first, the gap falls back to 100, as it
                     ' does when the gap is 0.
-                    If z2 <> ws.StbModel.StbMembers.StbPiles(ori(i)).level_top Then
+                    If z2 <> StbDocument.StbModel.StbMembers.StbPiles(ori(i)).level_top Then
                         pileTopGap = 100
                         Exit For
                     End If
@@ -262,15 +262,15 @@ Partial Public Module FromSTB14
                 If pileTopGap = 0 Then pileTopGap = 100
 
 
-                If ws.StbModel.StbSections.StbSecPiles_RC IsNot Nothing Then
-                    For r As Integer = 1 To ws.StbModel.StbSections.StbSecPiles_RC.Count
+                If StbDocument.StbModel.StbSections.StbSecPiles_RC IsNot Nothing Then
+                    For r As Integer = 1 To StbDocument.StbModel.StbSections.StbSecPiles_RC.Count
                         For i = 1 To pilePattern
                             ' Takes the first RC pile section in section order that any of the
                             ' piles uses; length comes from that pile.
-                            If ws.StbModel.StbMembers.StbPiles(ori(i)).id_section = ws.StbModel.StbSections.StbSecPiles_RC(r - 1).id Then
+                            If StbDocument.StbModel.StbMembers.StbPiles(ori(i)).id_section = StbDocument.StbModel.StbSections.StbSecPiles_RC(r - 1).id Then
                                 tatemao = 1
                                 ei = r - 1
-                                pileLength = ws.StbModel.StbMembers.StbPiles(ori(i)).length_all
+                                pileLength = StbDocument.StbModel.StbMembers.StbPiles(ori(i)).length_all
                                 GoTo label0
                             End If
                         Next
@@ -285,24 +285,24 @@ label0:
                         shapeKind = 1
                         ' The first non-empty figure wins. Straight gives shapeKind 1; the
                         ' extended shapes give 2.
-                        If ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecStraight IsNot Nothing Then
-                            pileDiaTop = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecStraight.D
+                        If StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecStraight IsNot Nothing Then
+                            pileDiaTop = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecStraight.D
                             pileDiaAxial = pileDiaTop
                             pileDiaFoot = pileDiaTop
-                        ElseIf ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot IsNot Nothing Then
-                            pileDiaTop = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot.D_axial
+                        ElseIf StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot IsNot Nothing Then
+                            pileDiaTop = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot.D_axial
                             pileDiaAxial = pileDiaTop
-                            pileDiaFoot = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot.D_extended_foot
+                            pileDiaFoot = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Foot.D_extended_foot
                             shapeKind = 2
-                        ElseIf ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top IsNot Nothing Then
-                            pileDiaTop = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_extended_top
-                            pileDiaAxial = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_axial
-                            pileDiaFoot = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_axial
+                        ElseIf StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top IsNot Nothing Then
+                            pileDiaTop = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_extended_top
+                            pileDiaAxial = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_axial
+                            pileDiaFoot = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top.D_axial
                             shapeKind = 2
-                        ElseIf ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot IsNot Nothing Then
-                            pileDiaTop = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_extended_top
-                            pileDiaAxial = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_axial
-                            pileDiaFoot = ws.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_extended_foot
+                        ElseIf StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot IsNot Nothing Then
+                            pileDiaTop = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_extended_top
+                            pileDiaAxial = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_axial
+                            pileDiaFoot = StbDocument.StbModel.StbSections.StbSecPiles_RC(ei).StbSecFigure.StbSecExtended_Top_Foot.D_extended_foot
                             shapeKind = 2
                             ' A missing top diameter is replaced by the axial diameter and
                             ' reported through message.
@@ -313,16 +313,16 @@ label0:
                         End If
                     End If
 
-                    Dim ftID As Integer = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).idNode
+                    Dim ftID As Integer = StbDocument.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).idNode
                     Dim X(0 To 4) As Double
                     Dim Y(0 To 4) As Double
                     ' If the footing node is not found, all corners stay at 0.
-                    For i = 1 To ws.StbModel.StbNodes.Count
-                        If ws.StbModel.StbNodes(i - 1).id = ftID Then
+                    For i = 1 To StbDocument.StbModel.StbNodes.Count
+                        If StbDocument.StbModel.StbNodes(i - 1).id = ftID Then
                             Dim Kx, Ky, Kr As Double
-                            Kx = ws.StbModel.StbNodes(i - 1).x + OffsetX(footings(1).STBHaichiInd)
-                            Ky = ws.StbModel.StbNodes(i - 1).y + OffsetY(footings(1).STBHaichiInd)
-                            Kr = ws.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).rotate
+                            Kx = StbDocument.StbModel.StbNodes(i - 1).x + OffsetX(footings(1).STBHaichiInd)
+                            Ky = StbDocument.StbModel.StbNodes(i - 1).y + OffsetY(footings(1).STBHaichiInd)
+                            Kr = StbDocument.StbModel.StbMembers.StbFootings(footings(1).STBHaichiInd).rotate
                             ' Outline corners run (-,-), (+,-), (+,+), (-,+) around the
                             ' footing centre, which includes the footing offset. Edges join
                             ' each corner to the next.
@@ -622,9 +622,9 @@ label100:
         End If
 
         '-------------------------------------
-        If ws.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
-            For u As Integer = 1 To ws.StbModel.StbMembers.StbStrip_Footings.Count
-                If ws.StbModel.StbMembers.StbStrip_Footings(u - 1).id_section = arrKbnSecID Then
+        If StbDocument.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
+            For u As Integer = 1 To StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
+                If StbDocument.StbModel.StbMembers.StbStrip_Footings(u - 1).id_section = arrKbnSecID Then
                     ' Strip footings get DefST 6 and no pile data.
                     isStrip = True
 

@@ -28,7 +28,7 @@ Partial Public Module FromSTB14
         haiData(0) = New FileFormat.FFFHAIxStructure
 
         ' With no footings, the result is haiCount = 0 and a single empty slot.
-        If ws.StbModel.StbMembers.StbFootings Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbMembers.StbFootings Is Nothing Then Exit Sub
         Dim jobDb As DB = New DB(BasicTool.JobFile, "")
         ' FFFSTA must be loaded before the triangle lookup further down.
         jobDb.ReadFFFSTA(JobData.FFFSTA)
@@ -39,22 +39,22 @@ Partial Public Module FromSTB14
         j = 0
         ' Strip footings are counted but not read here, so with strip footings present the gauge
         ' stops short of 100% in this method.
-        rAll = ws.StbModel.StbMembers.StbFootings.Count
-        If ws.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
-            rAll = rAll + ws.StbModel.StbMembers.StbStrip_Footings.Count
+        rAll = StbDocument.StbModel.StbMembers.StbFootings.Count
+        If StbDocument.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
+            rAll = rAll + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
         End If
-        BasicTool.GaugeProgress.GaugePercent(j, wt(10))
+        BasicTool.GaugeProgress.GaugePercent(j, GaugeCaptions(10))
         Dim IDsectionNo(0) As Integer
         Dim ID As Integer = 0
         Dim maxid As Integer = 0
         ' Builds a map from section ID to its zero-based position in StbSecFoundations_RC. For
         ' example, IDs 5 then 12 give IDsectionNo(5) = 0 and IDsectionNo(12) = 1, and the array is
         ' trimmed to 12. IDs that are not listed keep 0, so they resolve to the first section.
-        If ws.StbModel.StbSections.StbSecFoundations_RC IsNot Nothing Then
-            maxid = ws.StbModel.StbSections.StbSecFoundations_RC.Count
+        If StbDocument.StbModel.StbSections.StbSecFoundations_RC IsNot Nothing Then
+            maxid = StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
             ReDim IDsectionNo(maxid)
-            For i = 1 To ws.StbModel.StbSections.StbSecFoundations_RC.Count
-                ID = ws.StbModel.StbSections.StbSecFoundations_RC(i - 1).id
+            For i = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
+                ID = StbDocument.StbModel.StbSections.StbSecFoundations_RC(i - 1).id
                 If UBound(IDsectionNo) < ID Then
                     ReDim Preserve IDsectionNo(ID + 100)
                 End If
@@ -67,13 +67,13 @@ Partial Public Module FromSTB14
         End If
 
         ' One slot per footing plus slot 0. It is trimmed to haiCount at the end.
-        ReDim haiData(ws.StbModel.StbMembers.StbFootings.Count)
+        ReDim haiData(StbDocument.StbModel.StbMembers.StbFootings.Count)
         j = 0
-        BasicTool.GaugeProgress.GaugePercent(0, wt(10))
-        For i = 1 To ws.StbModel.StbMembers.StbFootings.Count
+        BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(10))
+        For i = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
             j = j + 1
             ' "/" is floating division, so 3 of 12 gives 25.
-            BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, wt(10))
+            BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, GaugeCaptions(10))
             '略符号が配置されていない
             If GlobalModule.Fig_DefST(i).DefFugo = "" Then
                 ' Fig_DefST is indexed by the 1-based footing number i.
@@ -82,21 +82,21 @@ Partial Public Module FromSTB14
 
             GlobalModule.TateBuzai = New GlobalModule.BuzaiInfo
             GlobalModule.TateBuzai.stbBuzai = ab.di.ath()
-            GlobalModule.TateBuzai.stbId = ws.StbModel.StbMembers.StbFootings(i - 1).id '部材ID
-            GlobalModule.TateBuzai.stbName = ws.StbModel.StbMembers.StbFootings(i - 1).name '部材名
-            GlobalModule.TateBuzai.stbIdsec = ws.StbModel.StbMembers.StbFootings(i - 1).id_section '断面ID
+            GlobalModule.TateBuzai.stbId = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id '部材ID
+            GlobalModule.TateBuzai.stbName = StbDocument.StbModel.StbMembers.StbFootings(i - 1).name '部材名
+            GlobalModule.TateBuzai.stbIdsec = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id_section '断面ID
             GlobalModule.TateBuzai.stbidnum = 1  ' バイアスクラスのコレクション数 ＝ 1
-            GlobalModule.TateBuzai.stbIdNo(1) = ws.StbModel.StbMembers.StbFootings(i - 1).idNode '節点ID
+            GlobalModule.TateBuzai.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbFootings(i - 1).idNode '節点ID
 
             '梁中心位置
-            ST_X = ws.StbModel.StbMembers.StbFootings(i - 1).offset_X
-            ST_Y = ws.StbModel.StbMembers.StbFootings(i - 1).offset_Y
-            ST_Level = ws.StbModel.StbMembers.StbFootings(i - 1).level_bottom
+            ST_X = StbDocument.StbModel.StbMembers.StbFootings(i - 1).offset_X
+            ST_Y = StbDocument.StbModel.StbMembers.StbFootings(i - 1).offset_Y
+            ST_Level = StbDocument.StbModel.StbMembers.StbFootings(i - 1).level_bottom
 
-            idN = ws.StbModel.StbMembers.StbFootings(i - 1).idNode
+            idN = StbDocument.StbModel.StbMembers.StbFootings(i - 1).idNode
             ' An unknown node records an error entry, marks the symbol with -1 and skips the
             ' footing. The message always carries -1.
-            r = xb(idN)
+            r = NodeIndexById(idN)
             If r = -1 Then
                 GlobalModule.Fig_DefST(i).STBHaichiInd = -1
                 GlobalModule.Fig_DefST(i).STBSectionID = -1
@@ -104,9 +104,9 @@ Partial Public Module FromSTB14
                 GlobalModule.TateBuzaiAdd()
                 Continue For
             End If
-            LX = wx.Xpos(r)
-            LY = wx.Ypos(r)
-            LZ = wx.Zpos(r)
+            LX = NodeAxes.Xpos(r)
+            LY = NodeAxes.Ypos(r)
+            LZ = NodeAxes.Zpos(r)
             ' With this flag set, every footing is placed on level 1 whatever the node's Z is.
             If GlobalModule.KisoKanriFlag.Kisokai_Flag = 1 Then LZ = 1
             ' KIndex is the grid node. The next three lines turn the node's absolute coordinate
@@ -116,21 +116,21 @@ Partial Public Module FromSTB14
             KIndex = GlobalModule.KiSNum(LX, LY, LZ)
 
             '座標基点が絶対SBIM図の節点No０の場合
-            ST_X = Format(ws.StbModel.StbNodes(r).x + ST_X - JobData.KeiNode(KIndex).PosiX, GlobalModule.PosFormat)
-            ST_Y = Format(ws.StbModel.StbNodes(r).y + ST_Y - JobData.KeiNode(KIndex).PosiY, GlobalModule.PosFormat)
-            ST_Level = Format(ws.StbModel.StbNodes(r).z + ST_Level - JobData.KeiNode(KIndex).PosiZ, GlobalModule.PosFormat)
+            ST_X = Format(StbDocument.StbModel.StbNodes(r).x + ST_X - JobData.KeiNode(KIndex).PosiX, GlobalModule.PosFormat)
+            ST_Y = Format(StbDocument.StbModel.StbNodes(r).y + ST_Y - JobData.KeiNode(KIndex).PosiY, GlobalModule.PosFormat)
+            ST_Level = Format(StbDocument.StbModel.StbNodes(r).z + ST_Level - JobData.KeiNode(KIndex).PosiZ, GlobalModule.PosFormat)
 
             'IDsectionNo
-            ID = ws.StbModel.StbMembers.StbFootings(i - 1).id_section
+            ID = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id_section
             '"それを保有するID_sectionの　インデックス"
             Dim sectionInd As Integer = IDsectionNo(ID)
             ' Degrees, as used by Sin and Cos below.
-            Rot = ws.StbModel.StbMembers.StbFootings(i - 1).rotate
+            Rot = StbDocument.StbModel.StbMembers.StbFootings(i - 1).rotate
             Dim PS As Double = 0.0R
             Dim PE As Double = 0.0R
             ' When this block is skipped, Rot stays as read and PS and PE stay 0.
             If (BasicTool.DevelopmentFlag.FFFstaSS7typeAdded And GlobalModule.kaiteki_flg And GlobalModule.KisoKanriFlag.KuiKisoInputType = 0) <> True Then
-                BZ_Type = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType
+                BZ_Type = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType
                 ' Types 3 and 9 turn by -90, type 10 keeps the file angle, and every other type
                 ' adds the symbol's own Rot.
                 Select Case BZ_Type
@@ -138,7 +138,7 @@ Partial Public Module FromSTB14
                         Rot = Rot - 90 '終り 
                     Case 9 '　四角プロテクト付き円
                         ' A type 9 section keeps its angle when B1 >= B2.
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbStbSecSirType_41.B1 >= ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbStbSecSirType_41.B2 Then Exit Select
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbStbSecSirType_41.B1 >= StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbStbSecSirType_41.B2 Then Exit Select
                         Rot = Rot - 90 '終り 
                     Case 10 '　多角形
                     Case Else
@@ -151,7 +151,7 @@ Partial Public Module FromSTB14
                 ' + 270 stays 620.
                 If GlobalModule.kaiteki_flg = True Then
                     If GlobalModule.Fig_DefST(i).DefST = 32 Then '上下フーチング  4,5,6,7
-                        DefF = ws.StbModel.StbMembers.StbFootings(i - 1).direction
+                        DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 4 'X+
                                 Rot = 90
@@ -171,7 +171,7 @@ Partial Public Module FromSTB14
                                 Rot = Rot + 90
                         End Select
                     ElseIf GlobalModule.Fig_DefST(i).DefST = 33 Then '上下フーチング  0,1,2,3
-                        DefF = ws.StbModel.StbMembers.StbFootings(i - 1).direction
+                        DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 4 'X-
                                 Rot = Rot + 90
@@ -186,7 +186,7 @@ Partial Public Module FromSTB14
                     ElseIf GlobalModule.Fig_DefST(i).DefST = 71 Then '斜めフーチング  
                         Rot = Rot + 90
                     ElseIf GlobalModule.Fig_DefST(i).DefST = 34 Then '壁フーチング  0,1,2,3
-                        DefF = ws.StbModel.StbMembers.StbFootings(i - 1).direction
+                        DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 0 'X+
                                 Rot = Rot + 0
@@ -203,7 +203,7 @@ Partial Public Module FromSTB14
                 ' For triangle sections, the first FFFSTA entry with the same symbol decides. Only
                 ' Type 31 gets the shift, and FileFormat.FFS is left holding that entry either
                 ' way. Index 0 is not searched.
-                If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType = 4 Then
+                If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType = 4 Then
                     Dim Fugo As String = GlobalModule.Fig_DefST(i).DefFugo
                     For c As Integer = 1 To UBound(JobData.FFFSTA)
                         If JobData.FFFSTA(c).Fugo = Fugo Then
@@ -211,8 +211,8 @@ Partial Public Module FromSTB14
                             If FileFormat.FFS.Type <> 31 Then
                                 Exit For
                             End If
-                            Dim c_B As Double = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecEqi_Triangle.B
-                            Dim c_C As Double = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecEqi_Triangle.C
+                            Dim c_B As Double = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecEqi_Triangle.B
+                            Dim c_C As Double = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecEqi_Triangle.C
                             ' cw simplifies to (B+C)·√3/4 − (B/2+C)·√3/3. For example, B = 1200
                             ' and C = 300 give c_S ≈ 1558.8 and cw ≈ 649.5 − 519.6 = 129.9.
                             Dim c_S As Double = ((c_B / 2 + c_C) * Math.Sqrt(3))
@@ -245,16 +245,16 @@ Partial Public Module FromSTB14
             '杭関連
             '頭処理法
             '軸断面情報
-            hh.Fks.DW = ws.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_start_Y  '梁せいＤＷ
-            hh.Fks.UW = ws.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_end_Y   '梁せいＵＷ
-            hh.Fks.LW = ws.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_start_X  '内法巾ＬＷ
-            hh.Fks.RW = ws.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_end_X  '内法巾ＲＷ
+            hh.Fks.DW = StbDocument.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_start_Y  '梁せいＤＷ
+            hh.Fks.UW = StbDocument.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_end_Y   '梁せいＵＷ
+            hh.Fks.LW = StbDocument.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_start_X  '内法巾ＬＷ
+            hh.Fks.RW = StbDocument.StbModel.StbMembers.StbFootings(i - 1).thickness_ex_end_X  '内法巾ＲＷ
 
             '梁関連情報
             'かぶり設定
-            hh.Kbr.Btm = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_bottom '下かぶり 
-            hh.Kbr.Top = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_top '標準上かぶり
-            hh.Kbr.Com = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_side '標準横かぶり
+            hh.Kbr.Btm = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_bottom '下かぶり 
+            hh.Kbr.Top = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_top '標準上かぶり
+            hh.Kbr.Com = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).depth_cover_side '標準横かぶり
             ' A cover of 0 is taken as not given and replaced by 70.
             If hh.Kbr.Btm = 0.0R Then hh.Kbr.Btm = 70.0R
             If hh.Kbr.Top = 0.0R Then hh.Kbr.Top = 70.0R
@@ -262,7 +262,7 @@ Partial Public Module FromSTB14
 
             '配筋指定
             'コンクリート情報
-            Dim Fc As String = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).strength_concrete
+            Dim Fc As String = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).strength_concrete
             Dim ZZFc As String = ""
             Dim ZZZFc As Double = 0
             ConvertFcCode(ZZFc, ZZZFc, Fc, "", 0)
@@ -282,13 +282,13 @@ Partial Public Module FromSTB14
             Dim ii As Integer
             ' Types 1, 2, 3 and 5 are handled alike over different bar lists. Any other type
             ' leaves the rebar tables untouched.
-            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecBar_ArrangementType
+            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecBar_ArrangementType
                 Case 1 'この場合再配筋情報はない
-                    If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect IsNot Nothing Then
-                        For k As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1) Is Nothing Then Continue For
-                            D2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1).D
-                            Strength2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1).strength
+                    If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect IsNot Nothing Then
+                        For k As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1) Is Nothing Then Continue For
+                            D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1).D
+                            Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecRect(k - 1).strength
                             If D2 = "" Then Continue For
                             ' The first character of D is dropped and the leading number is
                             ' parsed, so "D13" gives 13. A result of ii <= 0 skips the bar. Main,
@@ -309,11 +309,11 @@ Partial Public Module FromSTB14
                         Next
                     End If
                 Case 2 'この場合再配筋情報はない
-                    If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle IsNot Nothing Then
-                        For k As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1) Is Nothing Then Continue For
-                            D2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).D
-                            Strength2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).strength
+                    If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle IsNot Nothing Then
+                        For k As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1) Is Nothing Then Continue For
+                            D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).D
+                            Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).strength
                             If D2 = "" Then Continue For
                             ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
                             If ii > 0 Then
@@ -329,11 +329,11 @@ Partial Public Module FromSTB14
                         Next k
                     End If
                 Case 3 'この場合再配筋情報はない
-                    If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay IsNot Nothing Then
-                        For k As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1) Is Nothing Then Continue For
-                            D2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).D
-                            Strength2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).strength
+                    If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay IsNot Nothing Then
+                        For k As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1) Is Nothing Then Continue For
+                            D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).D
+                            Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).strength
                             If D2 = "" Then Continue For
                             ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
                             If ii > 0 Then
@@ -349,11 +349,11 @@ Partial Public Module FromSTB14
                         Next k
                     End If
                 Case 5 'この場合再配筋情報はない
-                    If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType IsNot Nothing Then
-                        For k As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1) Is Nothing Then Continue For
-                            D2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).D
-                            Strength2 = ws.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).strength
+                    If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType IsNot Nothing Then
+                        For k As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1) Is Nothing Then Continue For
+                            D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).D
+                            Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).strength
                             If D2 = "" Then Continue For
                             ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
                             If ii > 0 Then
@@ -374,13 +374,13 @@ Partial Public Module FromSTB14
             haiCount = haiCount + 1
             haiData(haiCount) = New FileFormat.FFFHAIxStructure
             haiData(haiCount) = hh
-            xd = xd + 1
+            placementGid = placementGid + 1
             ' The generated GUID is used only when the file gives none.
             Dim uid As String = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "") '新規にGUIDを付与する
-            If ws.StbModel.StbMembers.StbFootings(i - 1).guid <> "" Then
-                uid = ws.StbModel.StbMembers.StbFootings(i - 1).guid
+            If StbDocument.StbModel.StbMembers.StbFootings(i - 1).guid <> "" Then
+                uid = StbDocument.StbModel.StbMembers.StbFootings(i - 1).guid
             End If
-            haiData(haiCount).GID = xd
+            haiData(haiCount).GID = placementGid
             haiData(haiCount).GUID = uid
         Next i
         ' If every footing was skipped, only the empty slot 0 remains.

@@ -30,7 +30,7 @@ Partial Public Module FromSTB14
     ''' <remarks></remarks>
     Private ReadOnly Property p14nodeid As Integer()
         Get
-            Return xb
+            Return NodeIndexById
         End Get
     End Property
 

@@ -55,24 +55,24 @@ Partial Public Module FromSTB14
         Dim aran As Integer()
         Dim sindex As Integer()
         ' Nothing is written to the database when either collection is missing.
-        If ws.StbModel.StbMembers.StbFoundationColumns Is Nothing Then Exit Sub 'データがない場合は処理中止
-        If ws.StbModel.StbSections.StbSecColumns_RC Is Nothing Then Exit Sub 'データがない場合は処理中止
+        If StbDocument.StbModel.StbMembers.StbFoundationColumns Is Nothing Then Exit Sub 'データがない場合は処理中止
+        If StbDocument.StbModel.StbSections.StbSecColumns_RC Is Nothing Then Exit Sub 'データがない場合は処理中止
 
         Dim ix_start As Integer = 0
-        Dim ix_end As Integer = ws.StbModel.StbMembers.StbFoundationColumns.Count
-        BasicTool.GaugeProgress.GaugePercent(ix_start, wt(4))
+        Dim ix_end As Integer = StbDocument.StbModel.StbMembers.StbFoundationColumns.Count
+        BasicTool.GaugeProgress.GaugePercent(ix_start, GaugeCaptions(4))
         Dim ixCount As Integer = 0
         Dim secNo As Integer
 
         ' aran maps an STB section id to its index in StbSecColumns_RC, with -1 where no section
         ' has that id.
-        ReDim aran(ws.StbModel.StbSections.StbSecColumns_RC.Count)
+        ReDim aran(StbDocument.StbModel.StbSections.StbSecColumns_RC.Count)
         aran1 = 0
-        For i = 1 To ws.StbModel.StbSections.StbSecColumns_RC.Count
+        For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
             aran(i - 1) = -1
         Next i
-        For i = 1 To ws.StbModel.StbSections.StbSecColumns_RC.Count
-            newid = ws.StbModel.StbSections.StbSecColumns_RC(i - 1).id
+        For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
+            newid = StbDocument.StbModel.StbSections.StbSecColumns_RC(i - 1).id
             If UBound(aran) < newid Then
                 ReDim Preserve aran(newid + 100)
                 For j As Integer = newid + 1 To 100
@@ -85,66 +85,66 @@ Partial Public Module FromSTB14
             End If
         Next i
         ReDim Preserve aran(aran1)
-        ReDim Preserve dat(icol + ws.StbModel.StbMembers.StbFoundationColumns.Count)
+        ReDim Preserve dat(icol + StbDocument.StbModel.StbMembers.StbFoundationColumns.Count)
         ' sindex caches, per section index, the row in sdat. This way AddCCCSTA_RC is called
         ' only once per section.
-        ReDim sindex(ws.StbModel.StbSections.StbSecColumns_RC.Count)
-        For i = 1 To ws.StbModel.StbSections.StbSecColumns_RC.Count
+        ReDim sindex(StbDocument.StbModel.StbSections.StbSecColumns_RC.Count)
+        For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
             sindex(i - 1) = -1
         Next i
-        For n = 1 To ws.StbModel.StbMembers.StbFoundationColumns.Count
+        For n = 1 To StbDocument.StbModel.StbMembers.StbFoundationColumns.Count
             ixCount += 1
             ' For example, member 3 of 12 shows 25 percent. ix_end is at least 1 whenever the loop
             ' runs.
-            BasicTool.GaugeProgress.GaugePercent(CInt(ixCount / ix_end * 100.0), wt(4))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ixCount / ix_end * 100.0), GaugeCaptions(4))
 
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                 .stbBuzai = ab.di.axo,
-                .stbId = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id,
-                .stbName = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).name,
-                .stbIdsec = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section,
+                .stbId = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).id,
+                .stbName = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).name,
+                .stbIdsec = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section,
                 .stbidnum = 1
                 }
-            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
             'ID>配列
-            If ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section > UBound(aran) Then
+            If StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section > UBound(aran) Then
                 aran1 = -1
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
-            aran1 = aran(ws.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section)
-            ityou = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_X
-            jtyou = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_Y
-            iZ = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_Z
+            aran1 = aran(StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).id_section)
+            ityou = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_X
+            jtyou = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_Y
+            iZ = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).offset_Z
             iX = ityou
             iY = jtyou
             ' The top end lies one member length below the bottom offset. For example, offset_Z 0
             ' and length 1500 give jZ = -1500. iX and iY keep the raw X/Y offsets for the top end,
             ' because ityou and jtyou are reused below.
-            jZ = iZ - ws.StbModel.StbMembers.StbFoundationColumns(n - 1).length
+            jZ = iZ - StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).length
 
             'ｉ端節点
-            iNode = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
+            iNode = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).idNode
             ' Both ends use the same STB node. The top end differs only by grid level 2 and by the
             ' member length applied through jZ.
             jNode = iNode
-            ' xb maps a node id to its index in StbNodes and wx. A value of -1 means the node is
+            ' NodeIndexById maps a node id to its index in StbNodes and NodeAxes. A value of -1 means the node is
             ' unknown, so the member is logged and skipped before any position is read.
-            colid = xb(iNode)
+            colid = NodeIndexById(iNode)
             If colid = -1 Then
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw & iNode & ab.di.anx
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
-            ixg = wx.Xpos(colid)
-            iyg = wx.Ypos(colid)
-            izg = wx.Zpos(colid)
+            ixg = NodeAxes.Xpos(colid)
+            iyg = NodeAxes.Ypos(colid)
+            izg = NodeAxes.Zpos(colid)
             izg = 1
             itdan = JikuTool.INDNODE(ixg, iyg, izg) '通し番号
-            Dim nx As Double = ws.StbModel.StbNodes(colid).x + ityou
-            Dim ny As Double = ws.StbModel.StbNodes(colid).y + jtyou
-            Dim nz As Double = ws.StbModel.StbNodes(colid).z + iZ
+            Dim nx As Double = StbDocument.StbModel.StbNodes(colid).x + ityou
+            Dim ny As Double = StbDocument.StbModel.StbNodes(colid).y + jtyou
+            Dim nz As Double = StbDocument.StbModel.StbNodes(colid).z + iZ
 
             ' Offsets become relative to the matched grid node and are rounded through Format with
             ' ab.b.aan. For example, 5230.4 against a node at 5000 gives about 230.4.
@@ -157,15 +157,15 @@ Partial Public Module FromSTB14
                 iZ = CDbl(Format(nz - JobData.KeiNode(itdan).PosiZ, ab.b.aan))
             End If
             'ｊ端節点
-            jcolid = xb(jNode)
-            jxg = wx.Xpos(jcolid)
-            jyg = wx.Ypos(jcolid)
-            jzg = wx.Zpos(jcolid)
+            jcolid = NodeIndexById(jNode)
+            jxg = NodeAxes.Xpos(jcolid)
+            jyg = NodeAxes.Ypos(jcolid)
+            jzg = NodeAxes.Zpos(jcolid)
             jzg = 2
             jtdan = JikuTool.INDNODE(jxg, jyg, jzg) '通し番号
-            Dim jnx As Double = ws.StbModel.StbNodes(jcolid).x + iX
-            Dim jny As Double = ws.StbModel.StbNodes(jcolid).y + iY
-            Dim jnz As Double = ws.StbModel.StbNodes(jcolid).z + jZ
+            Dim jnx As Double = StbDocument.StbModel.StbNodes(jcolid).x + iX
+            Dim jny As Double = StbDocument.StbModel.StbNodes(jcolid).y + iY
+            Dim jnz As Double = StbDocument.StbModel.StbNodes(jcolid).z + jZ
 
             iX = CDbl(Format(jnx - JobData.KeiNode(jtdan).PosiX, ab.b.aan))
             iY = CDbl(Format(jny - JobData.KeiNode(jtdan).PosiY, ab.b.aan))
@@ -189,13 +189,13 @@ Partial Public Module FromSTB14
                 Continue For
             End If
             ' Members of length 1 or less, up or down, are rejected.
-            If Math.Abs(ws.StbModel.StbMembers.StbFoundationColumns(n - 1).length) <= 1 Then
+            If Math.Abs(StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).length) <= 1 Then
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.axp
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
-            Fugo = ws.StbModel.StbSections.StbSecColumns_RC(aran1).name
+            Fugo = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).name
             p = New FileFormat.CCCHAIxStructure With {
                 .ST = 1,
                 .TNodeID = jtdan,
@@ -205,7 +205,7 @@ Partial Public Module FromSTB14
                 .Bkai = JobData.KeiNode(itdan).HID,
                 .Tkai = JobData.KeiNode(jtdan).HID,
                 .Fugo = Fugo,
-                .AngleRC = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).rotate,
+                .AngleRC = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).rotate,
                 .OffsetRC = New FileFormat.CCCHAIxStructure.OFFSETxStructure With {
                     .TX = iX,
                     .TY = iY,
@@ -230,7 +230,7 @@ Partial Public Module FromSTB14
 
             Dim gf As Boolean = False
             secNo = aran1
-            If ws.StbModel.StbSections.StbSecColumns_RC(secNo).StbSecFigure.StbSecFigureType = 2 Then
+            If StbDocument.StbModel.StbSections.StbSecColumns_RC(secNo).StbSecFigure.StbSecFigureType = 2 Then
                 gf = True
 
             End If
@@ -241,14 +241,14 @@ Partial Public Module FromSTB14
                     .RW = 0,
                     .DW = 0,
                     .UW = 0,
-                    .MW = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_X  '管厚
+                    .MW = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_X  '管厚
                 }
             Else
                 p.Fks = New FileFormat.CCCHAIxStructure.FUKASIxStructure With {
-                    .LW = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_X,
-                    .RW = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_end_X,
-                    .DW = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_Y,
-                    .UW = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_end_Y,
+                    .LW = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_X,
+                    .RW = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_end_X,
+                    .DW = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_start_Y,
+                    .UW = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).thickness_ex_end_Y,
                     .MW = 0
                 }
             End If
@@ -265,7 +265,7 @@ Partial Public Module FromSTB14
             End If
             p.Fugo = sdat(sindex(aran1)).Fugo
             '種別,強度
-            Dim fcStr As String = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_concrete
+            Dim fcStr As String = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_concrete
             Dim bc As String = ""
             Dim fcv As Double = 0
             Dim fcRest As String = ""
@@ -279,8 +279,8 @@ Partial Public Module FromSTB14
                 JobData.MateFcZs(fi).CCC.Fc = fcv
             End If
 
-            bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_main
-            bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_main
+            bc1 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_main
+            bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_main
             If bc1 <> "" Then
                 ' The first character is dropped and Val reads the leading number. For example,
                 ' "D25" gives 25. A result of 0 or less from aak leaves the materials unchanged.
@@ -290,8 +290,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_2nd_main
-            bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_2nd_main
+            bc1 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_2nd_main
+            bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_2nd_main
             If bc1 <> "" Then
                 gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
@@ -299,8 +299,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_band
-            bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_band
+            bc1 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_band
+            bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_band
             If bc1 <> "" Then
                 ' The band bar is applied only when its first character equals ab.di.amc.
                 If Mid(bc1, 1, 1) = ab.di.amc Then
@@ -312,8 +312,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_bar_spacing
-            bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_bar_spacing
+            bc1 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).D_bar_spacing
+            bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_bar_spacing
             If bc1 <> "" Then
                 gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
@@ -322,8 +322,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            bc1 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_axial
-            bc2 = ws.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_axial
+            bc1 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).D_reinforcement_axial
+            bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_axial
             If bc1 <> "" Then
                 gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
@@ -372,20 +372,20 @@ Partial Public Module FromSTB14
                 .AutoFlagB = p.AutoFlagB
             }
 
-            ' xd is module-level, so GIDs keep counting across calls within the module.
-            xd += 1
+            ' placementGid is module-level, so GIDs keep counting across calls within the module.
+            placementGid += 1
             ' A fresh GUID, with ab.di.ϊ removed, is used only when the STB member has no guid.
             Dim s As String = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ, "")
-            If ws.StbModel.StbMembers.StbFoundationColumns(n - 1).guid <> "" Then
-                s = ws.StbModel.StbMembers.StbFoundationColumns(n - 1).guid
+            If StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).guid <> "" Then
+                s = StbDocument.StbModel.StbMembers.StbFoundationColumns(n - 1).guid
             End If
-            dat(icol).GID = xd
+            dat(icol).GID = placementGid
             dat(icol).GUID = s
 
         Next n
         ReDim Preserve dat(icol)
         ReDim Preserve sdat(st)
-        BasicTool.GaugeProgress.GaugePercent(100, wt(4))
+        BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(4))
         BasicTool.GaugeProgress.GaugePercent(100, ab.di.axr)
         ' Write errors are collected in ConvCommon.ConvLog.ErrorList instead of stopping, so sdat is written even if
         ' dat fails.

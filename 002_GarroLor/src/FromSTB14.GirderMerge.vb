@@ -16,7 +16,7 @@ Partial Public Module FromSTB14
                    )
         ' Joins same-mark beam segments that meet end to end, then splits beams at interior grid
         ' lines where a column or a crossing beam is found, and finally numbers every beam with
-        ' xd and a new GUID. GA is ByRef and may come back shorter or longer. P and Q are
+        ' placementGid and a new GUID. GA is ByRef and may come back shorter or longer. P and Q are
         ' ByVal, but the merge writes to their elements still reach the caller, because only the
         ' array reference is copied.
         Dim i As Integer
@@ -823,11 +823,11 @@ DYContinue:
         ' GUID values.
         If MergeFlg = False And SubBeamFlg = False Then '---- つまり（マージしていない かつ マージされた梁（マージした梁の反対のマージされたもの）がない場合
             For i = 1 To UBound(GA)
-                xd = xd + 1
+                placementGid = placementGid + 1
                 Dim guid1 As String
                 ' The text returned by ab.di.ϊ() is removed from the GUID string.
                 guid1 = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                GA(i).GID = xd
+                GA(i).GID = placementGid
                 GA(i).GUID = guid1
 
             Next
@@ -842,7 +842,7 @@ DYContinue:
             '全てを複製（マージされたｊの梁のみ削除）複製の複製
             Dim IntCnt As Integer
             IntCnt = 0
-            ' Beams with an empty Fugo in GA2 are dropped. The rest are numbered from xd
+            ' Beams with an empty Fugo in GA2 are dropped. The rest are numbered from placementGid
             ' in their old order, and the new pieces follow them.
             For i = 1 To UBound(GA2)
                 If GA2(i).Fugo <> "" Then
@@ -870,10 +870,10 @@ DYContinue:
                     GA(IntCnt).SUIHEIRC = GA2(i).SUIHEIRC
                     GA(IntCnt).SUIHEIS = GA2(i).SUIHEIS
 
-                    xd = xd + 1
+                    placementGid = placementGid + 1
                     Dim guid1 As String
                     guid1 = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                    GA(IntCnt).GID = xd
+                    GA(IntCnt).GID = placementGid
                     GA(IntCnt).GUID = guid1
 
                 End If
@@ -906,10 +906,10 @@ DYContinue:
 
                 '追加お方を追加
 
-                xd = xd + 1
+                placementGid = placementGid + 1
                 Dim guid1 As String
                 guid1 = System.Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                GA(IntCnt).GID = xd
+                GA(IntCnt).GID = placementGid
                 GA(IntCnt).GUID = guid1
             Next
             ' Trims GA to the beams actually written. Entry 0 stays as left by the ReDim.

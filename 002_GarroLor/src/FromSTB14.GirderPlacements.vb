@@ -202,9 +202,9 @@ Partial Public Module FromSTB14
                 ConvCommon.ConvLog.AddMemberLog()
                 GoTo NextBeam
             End If
-            Jx1 = wx.Xpos(sIDNO)
-            Jy1 = wx.Ypos(sIDNO)
-            Js = wx.Zpos(sIDNO)
+            Jx1 = NodeAxes.Xpos(sIDNO)
+            Jy1 = NodeAxes.Ypos(sIDNO)
+            Js = NodeAxes.Zpos(sIDNO)
 
             eIDNO = NodeIndexTable(eNodeID)
             If eIDNO = -1 Then
@@ -214,9 +214,9 @@ Partial Public Module FromSTB14
                 ConvCommon.ConvLog.AddMemberLog()
                 GoTo NextBeam
             End If
-            Jx2 = wx.Xpos(eIDNO)
-            Jy2 = wx.Ypos(eIDNO)
-            Je = wx.Zpos(eIDNO)
+            Jx2 = NodeAxes.Xpos(eIDNO)
+            Jy2 = NodeAxes.Ypos(eIDNO)
+            Je = NodeAxes.Zpos(eIDNO)
 
             If ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderH Or ConvData.gGirPos(gnum).GirKIND = SBCmatch14.ConstGirderS Then    '//小梁追加 
                 ' A zero level index on a CNode end takes the other end's level, so both ends look
@@ -1354,17 +1354,17 @@ ds2:
             ' file GUID is used when it is non-empty. A girder with neither gets no GID or GUID
             ' here. Any girder given a GID clears bunseki.
             If NewGuidFlag1 Or NewGuidFlag2 Then
-                xd = xd + 1
+                placementGid = placementGid + 1
                 Dim GIRguid As String = System.Guid.NewGuid().ToString()
-                gga_uchi(firstFlag).GID = xd
+                gga_uchi(firstFlag).GID = placementGid
                 GIRguid = GIRguid.Replace(ab.di.ϊ(), "")
 
                 gga_uchi(firstFlag).GUID = GIRguid
                 bunseki = False
             Else
                 If StbData.StbModel.StbMembers.StbGirders(gnum - 1).guid <> "" Then
-                    xd = xd + 1
-                    gga_uchi(firstFlag).GID = xd
+                    placementGid = placementGid + 1
+                    gga_uchi(firstFlag).GID = placementGid
                     gga_uchi(firstFlag).GUID = StbData.StbModel.StbMembers.StbGirders(gnum - 1).guid
                     bunseki = False
                 End If

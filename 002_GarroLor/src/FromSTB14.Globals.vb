@@ -15,7 +15,7 @@ Partial Public Module FromSTB14
     End Property
 
     ' The model OnStb14Clicked reads (stb14), under the names the other files give it.
-    Private ReadOnly Property ws As STBclass14
+    Private ReadOnly Property StbDocument As STBclass14
         Get
             Return stb14
         End Get
@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
 
     ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
     Private wori As ConvData.NodeAxisInfo
-    Private ReadOnly Property wx As ConvData.NodeAxisInfo
+    Private ReadOnly Property NodeAxes As ConvData.NodeAxisInfo
         Get
             Return wori
         End Get
@@ -82,7 +82,7 @@ Partial Public Module FromSTB14
             Return rimanNodeid
         End Get
     End Property
-    Private ReadOnly Property xb As Integer()
+    Private ReadOnly Property NodeIndexById As Integer()
         Get
             Return rimanNodeid
         End Get
@@ -92,12 +92,12 @@ Partial Public Module FromSTB14
     ''' Joint numbers whose index i lines up with JobData.CJTSTA(i) (filled by CheckColJoGs). Slot 0
     ''' is unused.
     ''' </summary>
-    Private xg() As Integer
+    Private columnJointIds() As Integer
     ''' <summary>
-    ''' xh is matched against JointSTA, and its index also reads JobData.GJTSTA, so both must
+    ''' beamJointIds is matched against JointSTA, and its index also reads JobData.GJTSTA, so both must
     ''' stay in the same order.
     ''' </summary>
-    Private xh() As Integer
+    Private beamJointIds() As Integer
     ''' <summary>
     ''' When False, every placed beam takes the first-pass result and the mirror pass is
     ''' skipped. No file sets it.
@@ -109,11 +109,11 @@ Partial Public Module FromSTB14
         End Get
     End Property
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
-    Private xd As Integer
+    Private placementGid As Integer
 
     ' The gauge captions of the step running (GaugeTitle, set by OnStb14Clicked), under the names
-    ' the other files give them. wt(1) is the gauge caption, so wt needs at least two entries.
-    Private ReadOnly Property wt As String()
+    ' the other files give them. GaugeCaptions(1) is the gauge caption, so GaugeCaptions needs at least two entries.
+    Private ReadOnly Property GaugeCaptions As String()
         Get
             Return GaugeTitle
         End Get

@@ -41,18 +41,18 @@ Partial Public Module FromSTB14
         Next
 
         BasicTool.GaugeProgress.GaugePercent(0,
-            (wt(1)))
+            (GaugeCaptions(1)))
 
         ' Total step count across the rebar, story and steel phases, so the gauge keeps rising
         ' through all three subs. For example, 10 grades, Nspz = 4, 20 rolled and 5 built-up
         ' sections give prog = 40, and this sub ends at 10 / 40 * 100 = 25 %.
-        prog = ws.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
-        If ws.StbModel.StbSections.StbSecSteel IsNot Nothing Then
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
-                prog += ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
+        prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
+        If StbDocument.StbModel.StbSections.StbSecSteel IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
+                prog += StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
             End If
-            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
-                prog += ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
+                prog += StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
             End If
         End If
 
@@ -61,15 +61,15 @@ Partial Public Module FromSTB14
         For i = 0 To UBound(bars)
             TF(i) = False
         Next
-        For i = 0 To ws.StbCommon.StbReinforcement_Strength_List.Count - 1
+        For i = 0 To StbDocument.StbCommon.StbReinforcement_Strength_List.Count - 1
 
             ' "/" is floating division, so the ratio is fractional before CInt rounds the
             ' percentage.
             BasicTool.GaugeProgress.GaugePercent(CInt(i / prog * 100),
-                (wt(1)))
+                (GaugeCaptions(1)))
             ' Upper-cased because the match against bars is an exact, case-sensitive comparison.
-            rebardiastr = UCase(ws.StbCommon.StbReinforcement_Strength_List(i).D)
-            rebarstrs = ws.StbCommon.StbReinforcement_Strength_List(i).SD
+            rebardiastr = UCase(StbDocument.StbCommon.StbReinforcement_Strength_List(i).D)
+            rebarstrs = StbDocument.StbCommon.StbReinforcement_Strength_List(i).SD
 
             '24.2.15 規格を厳格化
             For i1 = 0 To UBound(modDefine.rebar_strs1)
@@ -117,8 +117,8 @@ Partial Public Module FromSTB14
             Call AddMENUONOFF(1022, 1)
         End If
 
-        BasicTool.GaugeProgress.GaugePercent(CInt(ws.StbCommon.StbReinforcement_Strength_List.Count / prog * 100),
-               (wt(1)))
+        BasicTool.GaugeProgress.GaugePercent(CInt(StbDocument.StbCommon.StbReinforcement_Strength_List.Count / prog * 100),
+               (GaugeCaptions(1)))
     End Sub
     'MATEFC
     Private Sub ReadConcreteStrength()
@@ -143,24 +143,24 @@ Partial Public Module FromSTB14
         Next
 
         ' prog starts after the rebar step's share of the total.
-        prog = ws.StbCommon.StbReinforcement_Strength_List.Count
-        prog_all = ws.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
+        prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count
+        prog_all = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
 
-        If ws.StbModel.StbSections.StbSecSteel IsNot Nothing Then
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
-                prog_all += ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
+        If StbDocument.StbModel.StbSections.StbSecSteel IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
+                prog_all += StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
             End If
-            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
-                prog_all += ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
+                prog_all += StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
             End If
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                   (wt(1)))
+                   (GaugeCaptions(1)))
 
         ' ConvertFcCode records no parse error, so errmsg stays empty. fcshu and fc are used as
         ' returned, and every member type below gets the same model-wide value.
-        Call ConvertFcCode(fcshu, fc, ws.StbCommon.concrete_strength, fcshu, fc)
+        Call ConvertFcCode(fcshu, fc, StbDocument.StbCommon.concrete_strength, fcshu, fc)
         If errmsg <> "" Then
             'fc出力エラー
             modDefine.ErrMsgList.Add(errmsg)
@@ -192,14 +192,14 @@ Partial Public Module FromSTB14
         For s = JobData.Nspz To 0 Step -1
             prog += 1
             BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-               (wt(1)))
+               (GaugeCaptions(1)))
 
             Dim storyfcshu As String = fcshu
             Dim storyfc As Double = fc
             ' StbStory(s) is indexed by story number, so StbStory must hold at least Nspz + 1
             ' entries in that order. ConvertFcCode resets to the model-wide default for each
             ' story, so an empty story code means the model-wide grade.
-            Call ConvertFcCode(storyfcshu, storyfc, ws.StbModel.StbStories.StbStory(s).concrete_strength, fcshu, fc)
+            Call ConvertFcCode(storyfcshu, storyfc, StbDocument.StbModel.StbStories.StbStory(s).concrete_strength, fcshu, fc)
 
             JobData.MateFcZs(s) = New FileFormat.MATESTDxStructure With
             {
@@ -243,18 +243,18 @@ Partial Public Module FromSTB14
         For s = JobData.Nspz To 0 Step -1
             Dim storyfcshu As String = fcshu
             Dim storyfc As Double = fc
-            For hj = 0 To ws.StbModel.StbStories.StbConcrete_strength.Count - 1
+            For hj = 0 To StbDocument.StbModel.StbStories.StbConcrete_strength.Count - 1
                 Dim n1 As Integer = 0
                 Dim n2 As Integer = 0
-                Dim K1 As Integer = ws.StbModel.StbStories.StbConcrete_strength(hj).start_id
-                Dim K2 As Integer = ws.StbModel.StbStories.StbConcrete_strength(hj).end_id
-                For ij = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If ws.StbModel.StbStories.StbStory(ij).id = K1 Then
+                Dim K1 As Integer = StbDocument.StbModel.StbStories.StbConcrete_strength(hj).start_id
+                Dim K2 As Integer = StbDocument.StbModel.StbStories.StbConcrete_strength(hj).end_id
+                For ij = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If StbDocument.StbModel.StbStories.StbStory(ij).id = K1 Then
                         n1 = ij : Exit For
                     End If
                 Next
-                For ij = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If ws.StbModel.StbStories.StbStory(ij).id = K2 Then
+                For ij = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If StbDocument.StbModel.StbStories.StbStory(ij).id = K2 Then
                         n2 = ij : Exit For
                     End If
                 Next
@@ -262,9 +262,9 @@ Partial Public Module FromSTB14
                 ' because of the Exit For below. A start or end id with no matching story leaves
                 ' n1 or n2 at 0.
                 If n1 <= s And s <= n2 Then
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc, fcshu, fc)
                         JobData.MateFcZs(s).CCC.FcShu = storyfcshu
                         JobData.MateFcZs(s).CCC.Fc = storyfc
                         If modDefine.gDgKind.Kisokai_Flag = 1 Then
@@ -274,9 +274,9 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     End If
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).GirderFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).GirderFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).GirderFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).GirderFc, fcshu, fc)
                         JobData.MateFcZs(s).GGG.FcShu = storyfcshu
                         JobData.MateFcZs(s).GGG.Fc = storyfc
                         JobData.MateFcZs(s).FGG.FcShu = storyfcshu
@@ -291,9 +291,9 @@ Partial Public Module FromSTB14
                         End If
                     End If
 
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).WallFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).WallFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).WallFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).WallFc, fcshu, fc)
                         JobData.MateFcZs(s).WWW.FcShu = storyfcshu
                         JobData.MateFcZs(s).WWW.Fc = storyfc
                         If modDefine.gDgKind.Kisokai_Flag = 1 Then
@@ -303,9 +303,9 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     End If
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).SlabFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).SlabFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).SlabFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).SlabFc, fcshu, fc)
                         JobData.MateFcZs(s).SSS.FcShu = storyfcshu
                         JobData.MateFcZs(s).SSS.Fc = storyfc
                         If modDefine.gDgKind.Kisokai_Flag = 1 Then
@@ -315,9 +315,9 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     End If
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).BeamFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).BeamFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).BeamFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).BeamFc, fcshu, fc)
                         JobData.MateFcZs(s).BBB.FcShu = storyfcshu
                         JobData.MateFcZs(s).BBB.Fc = storyfc
                         If modDefine.gDgKind.Kisokai_Flag = 1 Then
@@ -329,9 +329,9 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     End If
-                    If ws.StbModel.StbStories.StbConcrete_strength(hj).CantiGirFc <> "" Then
+                    If StbDocument.StbModel.StbStories.StbConcrete_strength(hj).CantiGirFc <> "" Then
                         Call ConvertFcCode(storyfcshu, storyfc,
-                               ws.StbModel.StbStories.StbConcrete_strength(hj).CantiGirFc, fcshu, fc)
+                               StbDocument.StbModel.StbStories.StbConcrete_strength(hj).CantiGirFc, fcshu, fc)
                         JobData.MateFcZs(s).CGG.FcShu = storyfcshu
                         JobData.MateFcZs(s).CGG.Fc = storyfc
                         JobData.MateFcZs(s).CFG.FcShu = storyfcshu
@@ -364,9 +364,9 @@ Partial Public Module FromSTB14
         End If
 
         ' Sets the gauge to the end of this step even when Kisokai_Flag cut the story loop short.
-        prog = ws.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
+        prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-              (wt(1)))
+              (GaugeCaptions(1)))
     End Sub
     'SYZS
     Private Sub ReadSyzs()
@@ -386,19 +386,19 @@ Partial Public Module FromSTB14
 
         ' With no steel section data this sub writes nothing and leaves the gauge where the
         ' concrete step ended.
-        If ws.StbModel.StbSections.StbSecSteel IsNot Nothing Then
-            prog = ws.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
-            prog_all = ws.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
-                prog_all = prog_all + ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
+        If StbDocument.StbModel.StbSections.StbSecSteel IsNot Nothing Then
+            prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
+            prog_all = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
+                prog_all = prog_all + StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count
             End If
-            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
-                prog_all = prog_all + ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
+                prog_all = prog_all + StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count
             End If
 
             '-----------------------------------------------------------------------
             'ROLH
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H IsNot Nothing Then
                 Dim tRolH(1) As FileFormat.RolHCtrlxStructure
                 tRolH(0) = New FileFormat.RolHCtrlxStructure
                 tRolH(1) = New FileFormat.RolHCtrlxStructure With {
@@ -408,19 +408,19 @@ Partial Public Module FromSTB14
                     }
                 ' The table is one-based: slot 0 is a blank entry and section ij goes to ij + 1.
                 ' Likewise only index 1 of tRolH carries data.
-                ReDim tRolH(1).TblRolH(ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count)
+                ReDim tRolH(1).TblRolH(StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count)
                 tRolH(1).TblRolH(0) = New FileFormat.RolHxStructure
-                For ij = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
+                For ij = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
                     prog += 1
                     BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (wt(1)))
+                        (GaugeCaptions(1)))
                     tRolH(1).TblRolH(ij + 1) = New FileFormat.RolHxStructure With {
-                   .KEI = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).type,
-                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).A,
-                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).B,
-                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).t1,
-                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).t2,
-                   .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).r
+                   .KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).type,
+                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).A,
+                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).B,
+                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).t1,
+                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).t2,
+                   .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).r
                    }
                     ' Sections with no type get the SteelStiffnessOption value.
                     If tRolH(1).TblRolH(ij + 1).KEI = "" Then
@@ -435,12 +435,12 @@ Partial Public Module FromSTB14
             End If
             '-----------------------------------------------------------------------
             'BldH
-            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H IsNot Nothing Then
                 ' Built-up sections advance the gauge by one step for the whole table, and the
                 ' gauge is forced to 100 at the end.
                 prog += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (wt(1)))
+                        (GaugeCaptions(1)))
                 Dim tBldH(1) As FileFormat.BldHCtrlxStructure
                 tBldH(0) = New FileFormat.BldHCtrlxStructure
                 tBldH(1) = New FileFormat.BldHCtrlxStructure With {
@@ -448,15 +448,15 @@ Partial Public Module FromSTB14
                     .TableName = BaseSettingData.Calc.SteelSectionRolledH,
                     .UseFlag = BaseSettingData.Calc.UseFlagDefault
                     }
-                ReDim tBldH(1).TblBldH(ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count)
+                ReDim tBldH(1).TblBldH(StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count)
                 tBldH(1).TblBldH(0) = New FileFormat.BldHxStructure
-                For ij = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
+                For ij = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
                     tBldH(1).TblBldH(ij + 1) = New FileFormat.BldHxStructure With {
                      .KEI = BaseSettingData.Calc.SteelSectionBuildHLib,
-                     .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).A,
-                     .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).B,
-                     .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).t1,
-                     .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).t2
+                     .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).A,
+                     .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).B,
+                     .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).t1,
+                     .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ij).t2
                      }
                 Next
                 ' A failed write is recorded, and the remaining section tables are still
@@ -468,40 +468,40 @@ Partial Public Module FromSTB14
             End If
             '-----------------------------------------------------------------------
             'PC
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX IsNot Nothing Then
             End If
             '-----------------------------------------------------------------------
             'BX
-            If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX IsNot Nothing Then
             End If
             '-----------------------------------------------------------------------
             '丸鋼管
-            If ws.StbModel.StbSections.StbSecSteel.StbSecPipe IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe IsNot Nothing Then
             End If
             '-----------------------------------------------------------------------
             'RolT
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T IsNot Nothing Then
             End If
             '-----------------------------------------------------------------------
             'RolC
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C IsNot Nothing Then
             End If
             '-----------------------------------------------------------------------
             'RolL
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L IsNot Nothing Then
             End If
             'lipc
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC IsNot Nothing Then
             End If
             'FB
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB IsNot Nothing Then
             End If
             'BAR
-            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar IsNot Nothing Then
             End If
             prog = 100
             BasicTool.GaugeProgress.GaugePercent(prog,
-        (wt(1)))
+        (GaugeCaptions(1)))
         End If
     End Sub
 

@@ -64,23 +64,23 @@ Partial Public Module FromSTB14
         Dim girderEndY As Double
         Dim girderEndZ, girderOffset, girderLevel As Double
 
-        startNodeX = ws.StbModel.StbNodes(startNodeIdx).x
-        startNodeY = ws.StbModel.StbNodes(startNodeIdx).y
-        startNodeZ = ws.StbModel.StbNodes(startNodeIdx).z
+        startNodeX = StbDocument.StbModel.StbNodes(startNodeIdx).x
+        startNodeY = StbDocument.StbModel.StbNodes(startNodeIdx).y
+        startNodeZ = StbDocument.StbModel.StbNodes(startNodeIdx).z
 
-        endNodeX = ws.StbModel.StbNodes(endNodeIdx).x
-        endNodeY = ws.StbModel.StbNodes(endNodeIdx).y
-        endNodeZ = ws.StbModel.StbNodes(endNodeIdx).z
+        endNodeX = StbDocument.StbModel.StbNodes(endNodeIdx).x
+        endNodeY = StbDocument.StbModel.StbNodes(endNodeIdx).y
+        endNodeZ = StbDocument.StbModel.StbNodes(endNodeIdx).z
 
-        girderStartX = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_X
-        girderStartY = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_Y
-        girderStartZ = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_Z
-        girderEndX = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_X
-        girderEndY = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_Y
-        girderEndZ = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_Z
+        girderStartX = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_X
+        girderStartY = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_Y
+        girderStartZ = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_start_Z
+        girderEndX = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_X
+        girderEndY = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_Y
+        girderEndZ = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset_end_Z
 
-        girderOffset = ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset
-        girderLevel = ws.StbModel.StbMembers.StbGirders(girderNo - 1).level
+        girderOffset = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset
+        girderLevel = StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).level
         ' With LevelSet_Flag 1, both end Z values and the level are replaced by Standard_Level(0)
         ' before the joint mode is chosen.
         If ConvData.ConvSettings.LevelSet_Flag = 1 Then
@@ -95,7 +95,7 @@ Partial Public Module FromSTB14
         Dim endSum As Double = Math.Abs(girderEndX) + Math.Abs(girderEndY) + Math.Abs(girderEndZ)
         ' This sum reads the raw offset and level, so the LevelSet_Flag override above changes
         ' startSum, endSum and girderLevel but not this test.
-        Dim offsetLevelSum As Double = Math.Abs(ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset) + Math.Abs(ws.StbModel.StbMembers.StbGirders(girderNo - 1).level)
+        Dim offsetLevelSum As Double = Math.Abs(StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset) + Math.Abs(StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).level)
 
         '■START
         'オフセットの全てがO設定である柱及び梁の座標取得方法を"0"とする
@@ -148,7 +148,7 @@ Partial Public Module FromSTB14
                 '<２次オフセット、オフセット芯両設定>梁の取り合い方法（STB:joint_type）がLとし、２次オフセット設定が
                 '0でない、かつオフセット芯設定が0でない場合　→オフセット位置で接合となるケース（梁心を通る移動）
 
-                If Math.Abs(ws.StbModel.StbMembers.StbGirders(girderNo - 1).offset) = 0.0# Then
+                If Math.Abs(StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).offset) = 0.0# Then
                     '２次オフセットが0設定の場合　RowNo = 4の場合
                     startOffX = girderStartX
                     startOffY = girderStartY
@@ -185,7 +185,7 @@ Partial Public Module FromSTB14
                     endOffY = girderEndY
                 End If
                 '■END
-                If Math.Abs(ws.StbModel.StbMembers.StbGirders(girderNo - 1).level) = 0.0# Then
+                If Math.Abs(StbDocument.StbModel.StbMembers.StbGirders(girderNo - 1).level) = 0.0# Then
                     'レベル設定が0の場合
                     startOffZ = girderStartZ
                     endOffZ = girderEndZ
@@ -222,19 +222,19 @@ Partial Public Module FromSTB14
         Dim counts(1) As Integer
         Dim maxCount, footingIdx, nodeId, nodeIdx, listIdx, searchIdx As Integer
 
-        If ws.StbModel.StbMembers.StbFootings IsNot Nothing Then
-            For footingIdx = 0 To ws.StbModel.StbMembers.StbFootings.Count - 1
+        If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing Then
+            For footingIdx = 0 To StbDocument.StbModel.StbMembers.StbFootings.Count - 1
                 '独立基礎データー
-                nodeId = ws.StbModel.StbMembers.StbFootings(footingIdx).idNode
-                For nodeIdx = 0 To ws.StbModel.StbNodes.Count - 1
-                    If ws.StbModel.StbNodes(nodeIdx).id = nodeId Then
-                        Dim nodeX As Double = ws.StbModel.StbNodes(nodeIdx).x
-                        Dim nodeY As Double = ws.StbModel.StbNodes(nodeIdx).y
+                nodeId = StbDocument.StbModel.StbMembers.StbFootings(footingIdx).idNode
+                For nodeIdx = 0 To StbDocument.StbModel.StbNodes.Count - 1
+                    If StbDocument.StbModel.StbNodes(nodeIdx).id = nodeId Then
+                        Dim nodeX As Double = StbDocument.StbModel.StbNodes(nodeIdx).x
+                        Dim nodeY As Double = StbDocument.StbModel.StbNodes(nodeIdx).y
 
                         ' CInt rounds to the nearest integer and sends ties to the even value. A
                         ' node z of 1000 with level_bottom -2500.5 gives -1500.5, which becomes
                         ' -1500.
-                        Dim level As Integer = CInt(ws.StbModel.StbNodes(nodeIdx).z + ws.StbModel.StbMembers.StbFootings(footingIdx).level_bottom)
+                        Dim level As Integer = CInt(StbDocument.StbModel.StbNodes(nodeIdx).z + StbDocument.StbModel.StbMembers.StbFootings(footingIdx).level_bottom)
                         Dim foundIdx As Integer = 0
 
                         For searchIdx = 1 To heightCount
@@ -257,12 +257,12 @@ Partial Public Module FromSTB14
             Next footingIdx
         End If
 
-        If ws.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
-            For footingIdx = 0 To ws.StbModel.StbMembers.StbStrip_Footings.Count - 1
+        If StbDocument.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
+            For footingIdx = 0 To StbDocument.StbModel.StbMembers.StbStrip_Footings.Count - 1
                 '布基礎データー
-                nodeId = ws.StbModel.StbMembers.StbStrip_Footings(footingIdx).idNode_start
+                nodeId = StbDocument.StbModel.StbMembers.StbStrip_Footings(footingIdx).idNode_start
                 ' nodeIdx holds the end node id here, not an index.
-                nodeIdx = ws.StbModel.StbMembers.StbStrip_Footings(footingIdx).idNode_end
+                nodeIdx = StbDocument.StbModel.StbMembers.StbStrip_Footings(footingIdx).idNode_end
                 Dim startZ As Double
 
                 Dim endZ As Double
@@ -270,15 +270,15 @@ Partial Public Module FromSTB14
                 ' startZ and endZ are declared inside the footing loop without initializers, so
                 ' they keep their values between iterations. An end node id that is not found
                 ' reuses the z of the previous strip footing, or 0 for the first one.
-                For stpIdx As Integer = 0 To ws.StbModel.StbNodes.Count - 1
-                    If ws.StbModel.StbNodes(stpIdx).id = nodeId Then
-                        startZ = ws.StbModel.StbNodes(stpIdx).z
+                For stpIdx As Integer = 0 To StbDocument.StbModel.StbNodes.Count - 1
+                    If StbDocument.StbModel.StbNodes(stpIdx).id = nodeId Then
+                        startZ = StbDocument.StbModel.StbNodes(stpIdx).z
                     End If
-                    If ws.StbModel.StbNodes(stpIdx).id = nodeIdx Then
-                        endZ = ws.StbModel.StbNodes(stpIdx).z
+                    If StbDocument.StbModel.StbNodes(stpIdx).id = nodeIdx Then
+                        endZ = StbDocument.StbModel.StbNodes(stpIdx).z
                     End If
                 Next
-                Dim level As Integer = CInt((startZ + endZ) / 2 + ws.StbModel.StbMembers.StbStrip_Footings(footingIdx).level)
+                Dim level As Integer = CInt((startZ + endZ) / 2 + StbDocument.StbModel.StbMembers.StbStrip_Footings(footingIdx).level)
                 Dim foundIdx As Integer = 0
 
                 For searchIdx = 1 To heightCount
@@ -336,7 +336,7 @@ Partial Public Module FromSTB14
         Dim message As DataCheck.ReturnMessage
 
 
-        BasicTool.GaugeProgress.GaugePercent(0, wt(1))
+        BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(1))
         'ストーリー構成
         '  ＳＴＢでは上をプラス
         '  ＫＥＩでは下をマイナス
@@ -369,9 +369,9 @@ Partial Public Module FromSTB14
         '│                              │   　Kaselaが作成する基礎階　1
         '│          １Ｆ    │
         '└────┘
-        storyCount = ws.StbModel.StbStories.StbStory.Count
+        storyCount = StbDocument.StbModel.StbStories.StbStory.Count
         'データー数を１つ増やし、最終データーを複製する
-        ws.StbModel.StbStories.StbStory.Add(ws.StbModel.StbStories.StbStory(storyCount - 1))
+        StbDocument.StbModel.StbStories.StbStory.Add(StbDocument.StbModel.StbStories.StbStory(storyCount - 1))
 
         'レベル-1から逆順に１つ前にデーターを１つ移す
         Dim shiftIdx As Integer
@@ -379,13 +379,13 @@ Partial Public Module FromSTB14
         ' a new instance built from the fields of slot k-1, which leaves slot 0 free to become the
         ' foundation story without changing the original first story, now in slot 1.
         For shiftIdx = storyCount + 1 To 2 Step -1
-            ws.StbModel.StbStories.StbStory(shiftIdx - 1) = New STBclass14.StbModelClass.StbStoriesClass.StbStoryClass With {
-                .id = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).id,
-                .name = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).name,
-                .kind = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).kind,
-                .height = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).height,
-                .concrete_strength = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).concrete_strength,
-                .StbNodeid_List = ws.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).StbNodeid_List
+            StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1) = New STBclass14.StbModelClass.StbStoriesClass.StbStoryClass With {
+                .id = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).id,
+                .name = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).name,
+                .kind = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).kind,
+                .height = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).height,
+                .concrete_strength = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).concrete_strength,
+                .StbNodeid_List = StbDocument.StbModel.StbStories.StbStory(shiftIdx - 1 - 1).StbNodeid_List
             }
         Next shiftIdx
 
@@ -393,40 +393,40 @@ Partial Public Module FromSTB14
         Dim storyGuid As String = Guid.NewGuid.ToString.Replace(ab.di.ϊ, "")
         ' Only id, name and height are replaced. The kind, concrete strength and node list of the
         ' original first story remain on the foundation story.
-        ws.StbModel.StbStories.StbStory(0).id = 9999999
-        ws.StbModel.StbStories.StbStory(0).name = ab.di.aus
+        StbDocument.StbModel.StbStories.StbStory(0).id = 9999999
+        StbDocument.StbModel.StbStories.StbStory(0).name = ab.di.aus
         ' -1 from xo means no footing height was found. A footing at -1500 under a first story at
         ' 0 sets the foundation story to -1500 and Kisokai_Height to 1500. Otherwise, a first
         ' story at 0 and a Kisokai_Height of 1000 give -1000.
-        If myKisokaiHeight <> -1 And myKisokaiHeight < ws.StbModel.StbStories.StbStory(1).height Then
-            ws.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
-            ConvData.ConvSettings.Kisokai_Height = CInt(ws.StbModel.StbStories.StbStory(1).height - ws.StbModel.StbStories.StbStory(0).height)
+        If myKisokaiHeight <> -1 And myKisokaiHeight < StbDocument.StbModel.StbStories.StbStory(1).height Then
+            StbDocument.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
+            ConvData.ConvSettings.Kisokai_Height = CInt(StbDocument.StbModel.StbStories.StbStory(1).height - StbDocument.StbModel.StbStories.StbStory(0).height)
         Else
-            myKisokaiHeight = CInt(ws.StbModel.StbStories.StbStory(1).height) - ConvData.ConvSettings.Kisokai_Height
-            ws.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
+            myKisokaiHeight = CInt(StbDocument.StbModel.StbStories.StbStory(1).height) - ConvData.ConvSettings.Kisokai_Height
+            StbDocument.StbModel.StbStories.StbStory(0).height = myKisokaiHeight
         End If
         ' ww holds the negated foundation story height, for example 1500 for a height of -1500.
-        ww = -ws.StbModel.StbStories.StbStory(0).height
+        ww = -StbDocument.StbModel.StbStories.StbStory(0).height
 
         JobData.KEI001.KKAI = 1
         JobData.KEI001.GL = 0.0R
         ' Takes the first story with height >= 0. Heights -1500, -100, 3000 give KKAI 2 and GL
         ' 100. Heights -1500, 0, 3500 give KKAI 2 and GL 0, because |-1500| is not below |0|. If
         ' no height is >= 0, the defaults KKAI 1 and GL 0 stay.
-        For storyIdx = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+        For storyIdx = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
             '最終データーの高さがマイナスであれば、GLは最終データーの高さの絶対値である。
-            If ws.StbModel.StbStories.StbStory(storyIdx).height >= 0.0# Then
+            If StbDocument.StbModel.StbStories.StbStory(storyIdx).height >= 0.0# Then
                 If storyIdx = 0 Then
                     JobData.KEI001.KKAI = CShort(storyIdx + 1)
-                    JobData.KEI001.GL = -CInt(ws.StbModel.StbStories.StbStory(storyIdx).height)
+                    JobData.KEI001.GL = -CInt(StbDocument.StbModel.StbStories.StbStory(storyIdx).height)
                     Exit For
-                ElseIf storyIdx > 0 And Math.Abs(ws.StbModel.StbStories.StbStory(storyIdx - 1).height) < Math.Abs(ws.StbModel.StbStories.StbStory(storyIdx).height) Then
+                ElseIf storyIdx > 0 And Math.Abs(StbDocument.StbModel.StbStories.StbStory(storyIdx - 1).height) < Math.Abs(StbDocument.StbModel.StbStories.StbStory(storyIdx).height) Then
                     JobData.KEI001.KKAI = CShort(storyIdx)
-                    JobData.KEI001.GL = -CInt(ws.StbModel.StbStories.StbStory(storyIdx - 1).height)
+                    JobData.KEI001.GL = -CInt(StbDocument.StbModel.StbStories.StbStory(storyIdx - 1).height)
                     Exit For
                 Else
                     JobData.KEI001.KKAI = CShort(storyIdx + 1)
-                    JobData.KEI001.GL = -CInt(ws.StbModel.StbStories.StbStory(storyIdx).height)
+                    JobData.KEI001.GL = -CInt(StbDocument.StbModel.StbStories.StbStory(storyIdx).height)
                     Exit For
                 End If
             End If
@@ -435,19 +435,19 @@ Partial Public Module FromSTB14
         '屋上階数→最上階であるが、地下階（KIND = CG）の場合含まれないので
         'しらべなければならない
         Dim idx As Integer = 0
-        For kindIdx As Integer = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+        For kindIdx As Integer = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
             ' Counts stories whose kind equals ab.di.aut; this count becomes Zkai3.
-            If ws.StbModel.StbStories.StbStory(kindIdx).kind = ab.di.aut Then
+            If StbDocument.StbModel.StbStories.StbStory(kindIdx).kind = ab.di.aut Then
                 idx = idx + 1
             End If
         Next
         If JobData.KEI001.KKAI = 1 Then
             JobData.KEI001.Zkai1 = 0
-            JobData.KEI001.Zkai2 = CShort(ws.StbModel.StbStories.StbStory.Count - 1 - idx)
+            JobData.KEI001.Zkai2 = CShort(StbDocument.StbModel.StbStories.StbStory.Count - 1 - idx)
             JobData.KEI001.Zkai3 = CShort(idx)
         Else
             JobData.KEI001.Zkai1 = CShort(JobData.KEI001.KKAI - 1)
-            JobData.KEI001.Zkai2 = CShort(ws.StbModel.StbStories.StbStory.Count - 1 - JobData.KEI001.Zkai1 - idx)
+            JobData.KEI001.Zkai2 = CShort(StbDocument.StbModel.StbStories.StbStory.Count - 1 - JobData.KEI001.Zkai1 - idx)
             JobData.KEI001.Zkai3 = CShort(idx)
         End If
         JobData.Nspx = JobData.KEI001.Xspan
@@ -486,7 +486,7 @@ Partial Public Module FromSTB14
         ' -1500, 0, 3500 give spans 1500 and 3500.
         ReDim g_dblZSpan(JobData.Nspz)
         For levelNo As Integer = 1 To JobData.Nspz
-            g_dblZSpan(levelNo) = CInt(ws.StbModel.StbStories.StbStory(levelNo).height) - CInt(ws.StbModel.StbStories.StbStory(levelNo - 1).height)
+            g_dblZSpan(levelNo) = CInt(StbDocument.StbModel.StbStories.StbStory(levelNo).height) - CInt(StbDocument.StbModel.StbStories.StbStory(levelNo - 1).height)
         Next
         ReDim JobData.KEI002.Zspan(JobData.Nspz)
         For levelNo As Integer = 1 To JobData.Nspz

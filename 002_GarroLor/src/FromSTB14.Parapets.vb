@@ -34,20 +34,20 @@ Partial Public Module FromSTB14
         Dim wallDef As New FileFormat.XWTHAIxStructure
         Dim parapetCount As Integer
         parapetCount = 0
-        If ws.StbModel.StbMembers.StbParapets IsNot Nothing Then
-            parapetCount = ws.StbModel.StbMembers.StbParapets.Count
+        If StbDocument.StbModel.StbMembers.StbParapets IsNot Nothing Then
+            parapetCount = StbDocument.StbModel.StbMembers.StbParapets.Count
         End If
 
         Dim sectionMap() As Integer
         Dim maxSectionId As Integer
         maxSectionId = 0
         ReDim sectionMap(0)
-        If ws.StbModel.StbSections.StbSecParapets_RC IsNot Nothing Then
-            maxSectionId = ws.StbModel.StbSections.StbSecParapets_RC.Count
+        If StbDocument.StbModel.StbSections.StbSecParapets_RC IsNot Nothing Then
+            maxSectionId = StbDocument.StbModel.StbSections.StbSecParapets_RC.Count
             ReDim sectionMap(maxSectionId)
-            For sectionNo As Integer = 1 To ws.StbModel.StbSections.StbSecParapets_RC.Count
+            For sectionNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecParapets_RC.Count
                 Dim sectionId As Integer
-                sectionId = ws.StbModel.StbSections.StbSecParapets_RC(sectionNo - 1).id
+                sectionId = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionNo - 1).id
                 ' Grows with 100 spare slots so scattered ids don't reallocate each time. Example:
                 ' with Count 3 and an id of 250, the array grows to 350, and the trim below cuts
                 ' it back to 250.
@@ -65,7 +65,7 @@ Partial Public Module FromSTB14
         Dim progressValue As Integer, progressMax As Integer
         progressValue = 0 : progressMax = 0
         progressValue = 0 : progressMax = parapetCount
-        GaugeProgress.GaugePercent(progressValue, wt(16))
+        GaugeProgress.GaugePercent(progressValue, GaugeCaptions(16))
         ' Room for every parapet up front; the final ReDim trims to the records actually written.
         ReDim Preserve wallData(wallCount + parapetCount)
 
@@ -74,19 +74,19 @@ Partial Public Module FromSTB14
             progressValue = progressValue + 1
             ' progressMax is nonzero here because the loop only runs when parapetCount is at least
             ' 1. Example: 3 of 8 gives 37.5, which CInt rounds to 38.
-            GaugeProgress.GaugePercent(CInt(progressValue / progressMax * 100), wt(16))
+            GaugeProgress.GaugePercent(CInt(progressValue / progressMax * 100), GaugeCaptions(16))
 
             ' Filled before any check so each error branch below reports this parapet's id, name
             ' and end nodes.
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
             With ConvCommon.ConvLog.MemberRec
                 .stbBuzai = ab.di.aqx
-                .stbId = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).id
-                .stbName = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).name
-                .stbIdsec = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).id_section
+                .stbId = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).id
+                .stbName = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).name
+                .stbIdsec = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).id_section
                 .stbidnum = 2
-                .stbIdNo(1) = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_start
-                .stbIdNo(2) = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_end
+                .stbIdNo(1) = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_start
+                .stbIdNo(2) = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_end
 
             End With
 
@@ -99,10 +99,10 @@ Partial Public Module FromSTB14
                 ' parapet without a message.
                 If ab.b.aap(parapetNo).STBSectionID <> -1 AndAlso ab.b.aap(parapetNo).STBHaichiInd <> -1 Then
 
-                    startNodeId = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_start
-                    endNodeId = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_end
+                    startNodeId = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_start
+                    endNodeId = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).idNode_end
 
-                    startIndex = xb(startNodeId)
+                    startIndex = NodeIndexById(startNodeId)
                     If startIndex = -1 Then
                         ' Setting both to -1 leaves this entry in the same state as one skipped by
                         ' the check above.
@@ -111,41 +111,41 @@ Partial Public Module FromSTB14
                         ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.apz & startNodeId & ab.di.anx
                         ConvCommon.ConvLog.AddMemberLog()
                     Else
-                        startGridX = wx.Xpos(startIndex) : startGridY = wx.Ypos(startIndex) : startGridZ = wx.Zpos(startIndex)
+                        startGridX = NodeAxes.Xpos(startIndex) : startGridY = NodeAxes.Ypos(startIndex) : startGridZ = NodeAxes.Zpos(startIndex)
                         startKei = JikuTool.INDNODE(startGridX, startGridY, startGridZ)
 
-                        endIndex = xb(endNodeId)
+                        endIndex = NodeIndexById(endNodeId)
                         If endIndex = -1 Then
                             ab.b.aap(parapetNo).STBHaichiInd = -1
                             ab.b.aap(parapetNo).STBSectionID = -1
                             ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.aqa & endNodeId & ab.di.anx
                             ConvCommon.ConvLog.AddMemberLog()
                         Else
-                            endGridX = wx.Xpos(endIndex) : endGridY = wx.Ypos(endIndex) : endGridZ = wx.Zpos(endIndex)
+                            endGridX = NodeAxes.Xpos(endIndex) : endGridY = NodeAxes.Ypos(endIndex) : endGridZ = NodeAxes.Zpos(endIndex)
                             endKei = JikuTool.INDNODE(endGridX, endGridY, endGridZ)
 
                             startOffsetX = 0 : startOffsetY = 0 : startOffsetZ = 0
                             endOffsetX = 0 : endOffsetY = 0 : endOffsetZ = 0
 
                             'パラペットオフセット
-                            If ws.StbModel.StbMembers.StbParapets(parapetNo - 1).offset <> 0 Then
+                            If StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).offset <> 0 Then
                                 ' Only the X and Y shifts are set, so startOffsetZ and endOffsetZ
                                 ' stay 0 from the reset above.
-                                xk(ws.StbModel.StbMembers.StbParapets(parapetNo - 1).offset, _
-                                   ws.StbModel.StbNodes(startIndex).x, ws.StbModel.StbNodes(startIndex).y, ws.StbModel.StbNodes(startIndex).z, _
-                                   ws.StbModel.StbNodes(endIndex).x, ws.StbModel.StbNodes(endIndex).y, ws.StbModel.StbNodes(endIndex).z, _
+                                xk(StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).offset, _
+                                   StbDocument.StbModel.StbNodes(startIndex).x, StbDocument.StbModel.StbNodes(startIndex).y, StbDocument.StbModel.StbNodes(startIndex).z, _
+                                   StbDocument.StbModel.StbNodes(endIndex).x, StbDocument.StbModel.StbNodes(endIndex).y, StbDocument.StbModel.StbNodes(endIndex).z, _
                                    startOffsetX, startOffsetY, endOffsetX, endOffsetY)
                             End If
 
                             Dim startPosX As Double : Dim startPosY As Double : Dim startPosZ As Double
                             Dim endPosX As Double : Dim endPosY As Double : Dim endPosZ As Double
 
-                            startPosX = ws.StbModel.StbNodes(startIndex).x + startOffsetX
-                            startPosY = ws.StbModel.StbNodes(startIndex).y + startOffsetY
-                            startPosZ = ws.StbModel.StbNodes(startIndex).z + startOffsetZ
-                            endPosX = ws.StbModel.StbNodes(endIndex).x + endOffsetX
-                            endPosY = ws.StbModel.StbNodes(endIndex).y + endOffsetY
-                            endPosZ = ws.StbModel.StbNodes(endIndex).z + endOffsetZ
+                            startPosX = StbDocument.StbModel.StbNodes(startIndex).x + startOffsetX
+                            startPosY = StbDocument.StbModel.StbNodes(startIndex).y + startOffsetY
+                            startPosZ = StbDocument.StbModel.StbNodes(startIndex).z + startOffsetZ
+                            endPosX = StbDocument.StbModel.StbNodes(endIndex).x + endOffsetX
+                            endPosY = StbDocument.StbModel.StbNodes(endIndex).y + endOffsetY
+                            endPosZ = StbDocument.StbModel.StbNodes(endIndex).z + endOffsetZ
                             ' From here on, startOffset* and endOffset* no longer hold the
                             ' perpendicular shift. They hold the distance from the KeiNode of the
                             ' grid point to the shifted point, rounded by the ab.b.aan format.
@@ -163,8 +163,8 @@ Partial Public Module FromSTB14
                             sectionIdUsed = ab.b.aap(parapetNo).STBSectionID
                             ' Depth is looked up through STBSectionID, while the rebar overload
                             ' looks the section up by the parapet's own id_section.
-                            Dim depth As Double = ws.StbModel.StbSections.StbSecParapets_RC(sectionMap(sectionIdUsed)).depth_H
-                            Dim level As Double = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).level
+                            Dim depth As Double = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionMap(sectionIdUsed)).depth_H
+                            Dim level As Double = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).level
 
                             wallDef = New FileFormat.XWTHAIxStructure
                             With wallDef
@@ -271,17 +271,17 @@ Partial Public Module FromSTB14
                             Next
                             ' タテ通りキー梁オフセット対応
                             If ab.b.zq Then
-                                ' xb is indexed by the NodeID stored on corners 1 and 2. Point 2
+                                ' NodeIndexById is indexed by the NodeID stored on corners 1 and 2. Point 2
                                 ' only decides the direction; the beam match below tests point 1
                                 ' alone.
-                                Dim point1Index As Integer = xb(wallData(wallCount).Point(1).NodeID)
-                                Dim point2Index As Integer = xb(wallData(wallCount).Point(2).NodeID)
-                                Dim point1X As Integer = wx.Xpos(point1Index)
-                                Dim point1Y As Integer = wx.Ypos(point1Index)
-                                Dim point1Z As Integer = wx.Zpos(point1Index)
-                                Dim point2X As Integer = wx.Xpos(point2Index)
-                                Dim point2Y As Integer = wx.Ypos(point2Index)
-                                Dim point2Z As Integer = wx.Zpos(point2Index)
+                                Dim point1Index As Integer = NodeIndexById(wallData(wallCount).Point(1).NodeID)
+                                Dim point2Index As Integer = NodeIndexById(wallData(wallCount).Point(2).NodeID)
+                                Dim point1X As Integer = NodeAxes.Xpos(point1Index)
+                                Dim point1Y As Integer = NodeAxes.Ypos(point1Index)
+                                Dim point1Z As Integer = NodeAxes.Zpos(point1Index)
+                                Dim point2X As Integer = NodeAxes.Xpos(point2Index)
+                                Dim point2Y As Integer = NodeAxes.Ypos(point2Index)
+                                Dim point2Z As Integer = NodeAxes.Zpos(point2Index)
 
                                 ' 0 when both ends share the X grid, 1 when they share the Y grid.
                                 ' A wall on neither grid line keeps -1 and gets no beam offset.
@@ -307,16 +307,16 @@ Partial Public Module FromSTB14
                                     ' supplies OffsetRC.SZ. With no match the offset stays 0.
                                     ' Entry 0 of beams is never examined.
                                     For beamNo As Integer = 1 To UBound(beams)
-                                        Dim beamStartIndex As Integer = xb(beams(beamNo).SNodeID)
-                                        Dim beamEndIndex As Integer = xb(beams(beamNo).ENodeID)
-                                        Dim beamStartZ As Integer = wx.Zpos(beamStartIndex)
-                                        Dim beamEndZ As Integer = wx.Zpos(beamEndIndex)
+                                        Dim beamStartIndex As Integer = NodeIndexById(beams(beamNo).SNodeID)
+                                        Dim beamEndIndex As Integer = NodeIndexById(beams(beamNo).ENodeID)
+                                        Dim beamStartZ As Integer = NodeAxes.Zpos(beamStartIndex)
+                                        Dim beamEndZ As Integer = NodeAxes.Zpos(beamEndIndex)
                                         If point1Z = beamStartZ Then
                                             ' Zが同じ
-                                            Dim beamStartX As Integer = wx.Xpos(beamStartIndex)
-                                            Dim beamStartY As Integer = wx.Ypos(beamStartIndex)
-                                            Dim beamEndX As Integer = wx.Xpos(beamEndIndex)
-                                            Dim beamEndY As Integer = wx.Ypos(beamEndIndex)
+                                            Dim beamStartX As Integer = NodeAxes.Xpos(beamStartIndex)
+                                            Dim beamStartY As Integer = NodeAxes.Ypos(beamStartIndex)
+                                            Dim beamEndX As Integer = NodeAxes.Xpos(beamEndIndex)
+                                            Dim beamEndY As Integer = NodeAxes.Ypos(beamEndIndex)
                                             Select Case direction
                                                 Case 0
                                                     If beamStartX = beamEndX And beamStartX = point1X Then
@@ -347,15 +347,15 @@ Partial Public Module FromSTB14
                                 End If
                             End If
                             'レコードID取得
-                            xd = xd + 1
+                            placementGid = placementGid + 1
 
                             'ユニークGUID取得
                             guidText = Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
                             ' A guid from the file wins; a fresh one is used only when the file
                             ' gives none.
-                            If ws.StbModel.StbMembers.StbParapets(parapetNo - 1).guid <> "" Then guidText = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).guid
+                            If StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).guid <> "" Then guidText = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).guid
 
-                            wallData(wallCount).GID = xd
+                            wallData(wallCount).GID = placementGid
                             wallData(wallCount).GUID = guidText
 
                             ' Parapets carry no openings. Open(0) holds an empty entry so the
@@ -384,7 +384,7 @@ Partial Public Module FromSTB14
     ''' </summary>
     Private Sub xk(ByVal parapetNo As Integer, ByVal sectionMap() As Integer, ByVal startHid As Integer, ByVal endHid As Integer)
         Dim sectionId As Integer
-        sectionId = ws.StbModel.StbMembers.StbParapets(parapetNo - 1).id_section
+        sectionId = StbDocument.StbModel.StbMembers.StbParapets(parapetNo - 1).id_section
         Dim sectionIndex As Integer
         sectionIndex = sectionMap(sectionId)
 
@@ -393,11 +393,11 @@ Partial Public Module FromSTB14
 
         Dim rebarIndex As Integer, rebarSub As Integer
         rebarIndex = 0 : rebarSub = 0
-        If ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement IsNot Nothing Then
-            If ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle.Count
-                    barName = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).D
-                    strength = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).strength
+        If StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle.Count
+                    barName = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).D
+                    strength = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).strength
 
                     If barName <> "" Then
                         Dim found As Integer
@@ -412,10 +412,10 @@ Partial Public Module FromSTB14
                         End If
                     End If
                 Next
-            ElseIf ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag.Count
-                    barName = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).D
-                    strength = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).strength
+            ElseIf StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag.Count
+                    barName = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).D
+                    strength = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).strength
 
                     If barName <> "" Then
                         Dim found As Integer
@@ -428,10 +428,10 @@ Partial Public Module FromSTB14
                         End If
                     End If
                 Next
-            ElseIf ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net.Count
-                    barName = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).D
-                    strength = ws.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).strength
+            ElseIf StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net.Count
+                    barName = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).D
+                    strength = StbDocument.StbModel.StbSections.StbSecParapets_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).strength
 
                     If barName <> "" Then
                         Dim found As Integer
@@ -454,7 +454,7 @@ Partial Public Module FromSTB14
         ' in turn. A bar name in a later kind overwrites the strength set by an earlier one, and
         ' Nothing entries are skipped. The floor range again excludes endHid.
         Dim sectionId As Integer
-        sectionId = ws.StbModel.StbMembers.StbWalls(wallNo - 1).id_section
+        sectionId = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).id_section
         Dim sectionIndex As Integer
         sectionIndex = sectionMap(sectionId)
 
@@ -464,13 +464,13 @@ Partial Public Module FromSTB14
 
         Dim rebarIndex As Integer, rebarSub As Integer
         rebarIndex = 0 : rebarSub = 0
-        If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement IsNot Nothing Then
             ' 単配筋
-            If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle.Count
-                    If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1) IsNot Nothing Then
-                        barName = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).D
-                        strength = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).strength
+            If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle.Count
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1) IsNot Nothing Then
+                        barName = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).D
+                        strength = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecSingle(barNo - 1).strength
 
                         If barName <> "" Then
                             Dim found As Integer
@@ -486,12 +486,12 @@ Partial Public Module FromSTB14
                 Next
             End If
             ' ジグザグ配筋
-            If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag.Count
-                    If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1) IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag.Count
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1) IsNot Nothing Then
 
-                        barName = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).D
-                        strength = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).strength
+                        barName = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).D
+                        strength = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecZigzag(barNo - 1).strength
 
                         If barName <> "" Then
                             Dim found As Integer
@@ -507,11 +507,11 @@ Partial Public Module FromSTB14
                 Next
             End If
             ' ダブル配筋
-            If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net.Count
-                    If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1) IsNot Nothing Then
-                        barName = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).D
-                        strength = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).strength
+            If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net.Count
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1) IsNot Nothing Then
+                        barName = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).D
+                        strength = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecDouble_Net(barNo - 1).strength
 
                         If barName <> "" Then
                             Dim found As Integer
@@ -527,11 +527,11 @@ Partial Public Module FromSTB14
                 Next
             End If
             ' 内外配筋
-            If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
-                    If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1) IsNot Nothing Then
-                        barName = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1).D
-                        strength = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1).strength
+            If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1) IsNot Nothing Then
+                        barName = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1).D
+                        strength = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecInside_And_Outside(barNo - 1).strength
 
                         If barName <> "" Then
                             Dim found As Integer
@@ -548,12 +548,12 @@ Partial Public Module FromSTB14
             End If
 
             ' 開口補強配筋
-            If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
-                For barNo As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall.Count
-                    If ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1) IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
+                For barNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall.Count
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1) IsNot Nothing Then
 
-                        barName = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1).D
-                        strength = ws.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1).strength
+                        barName = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1).D
+                        strength = StbDocument.StbModel.StbSections.StbSecWalls_RC(sectionIndex).StbSecBar_Arrangement.StbSecOpen_Wall(barNo - 1).strength
 
                         If barName <> "" Then
                             ' The number after the first character of the bar name picks the
@@ -599,26 +599,26 @@ Partial Public Module FromSTB14
         dirX = dirX / length : dirY = dirY / length
 
         '①RC壁開口に壁心芯寄せを行う
-        If InStr(ws.StbCommon.app_name, ab.di.bca) > 0 Then
+        If InStr(StbDocument.StbCommon.app_name, ab.di.bca) > 0 Then
             Dim offsetX As Double, offsetY As Double, offsetZ As Double
 
             offsetX = offsets(wallNo - 1).offset_x(0)
             offsetY = offsets(wallNo - 1).offset_y(0)
             offsetZ = offsets(wallNo - 1).offset_z(0)
 
-            If InStr(ws.StbCommon.app_name, ab.di.bca) > 0 Then
+            If InStr(StbDocument.StbCommon.app_name, ab.di.bca) > 0 Then
                 If side = 1 Then
-                    openX = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X + (offsetX * dirX + offsetY * dirY)
+                    openX = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X + (offsetX * dirX + offsetY * dirY)
                 Else
-                    openX = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X - (offsetX * dirX + offsetY * dirY)
+                    openX = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X - (offsetX * dirX + offsetY * dirY)
                 End If
             Else
-                openX = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X
+                openX = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X
             End If
-            openY = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_Y + offsetZ
+            openY = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_Y + offsetZ
         Else
-            openX = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X
-            openY = ws.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_Y
+            openX = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_X
+            openY = StbDocument.StbModel.StbMembers.StbWalls(wallNo - 1).StbOpens(openNo - 1).position_Y
         End If
 
         ' Example: direction (1,0), offset_x 50, position_X 1000. Side 1 gives 1050; side -1 gives

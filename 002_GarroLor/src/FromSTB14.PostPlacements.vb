@@ -2,9 +2,9 @@ Imports SCLIB
 Partial Public Module FromSTB14
 
     ''' <summary>
-    ''' Reads every post of the loaded file model ws into a list of column placements, and writes
-    ''' that list to the job database in one call. It relies on xb mapping a node id to one index
-    ''' shared by wx and ws.StbModel.StbNodes, with -1 for an unknown node. ConvData.gGirPos is read 1-based
+    ''' Reads every post of the loaded file model StbDocument into a list of column placements, and writes
+    ''' that list to the job database in one call. It relies on NodeIndexById mapping a node id to one index
+    ''' shared by NodeAxes and StbDocument.StbModel.StbNodes, with -1 for an unknown node. ConvData.gGirPos is read 1-based
     ''' in step with the posts, so entry i belongs to post i - 1. If the file has no posts, nothing
     ''' is read, set or written.
     ''' </summary>
@@ -65,11 +65,11 @@ Partial Public Module FromSTB14
         haichiList(0) = New FileFormat.PPTHAIxStructure()
 
 
-        If ws.StbModel.StbMembers.StbPosts IsNot Nothing Then
+        If StbDocument.StbModel.StbMembers.StbPosts IsNot Nothing Then
             Dim postNo As Integer = 0, postCount As Integer
             postNo = 0
-            postCount = ws.StbModel.StbMembers.StbPosts.Count()
-            BasicTool.GaugeProgress.GaugePercent(postNo, wt(6))
+            postCount = StbDocument.StbModel.StbMembers.StbPosts.Count()
+            BasicTool.GaugeProgress.GaugePercent(postNo, GaugeCaptions(6))
 
             Dim rcIndex(0) As Integer
             Dim srcIndex(0) As Integer
@@ -78,8 +78,8 @@ Partial Public Module FromSTB14
             secId = 0
 
             maxId = 0
-            If ws.StbModel.StbSections.StbSecColumns_RC IsNot Nothing Then
-                maxId = ws.StbModel.StbSections.StbSecColumns_RC.Count
+            If StbDocument.StbModel.StbSections.StbSecColumns_RC IsNot Nothing Then
+                maxId = StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
                 ' Builds a lookup from RC section id to the section's zero-based position in the
                 ' list. The array starts with Count + 1 slots, grows to id + 100 when an id lies
                 ' beyond it, and is trimmed to the largest id at the end. For ids 5, 12 and 250 in
@@ -88,11 +88,11 @@ Partial Public Module FromSTB14
                 ' as 0, the first section. The SRC and CFT lookups below are built the same way,
                 ' each trimmed to its own largest id.
                 ReDim rcIndex(maxId)
-                Dim rcCount As Integer = ws.StbModel.StbSections.StbSecColumns_RC.Count
+                Dim rcCount As Integer = StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
                 idx = 1
                 Do While idx <= rcCount
 
-                    secId = ws.StbModel.StbSections.StbSecColumns_RC(idx - 1).id
+                    secId = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx - 1).id
                     If UBound(rcIndex) < secId Then
                         ReDim Preserve rcIndex(secId + 100)
                     End If
@@ -105,14 +105,14 @@ Partial Public Module FromSTB14
                 Loop
                 ReDim Preserve rcIndex(maxId)
             End If
-            If ws.StbModel.StbSections.StbSecColumns_SRC IsNot Nothing Then
-                maxId = ws.StbModel.StbSections.StbSecColumns_SRC.Count
+            If StbDocument.StbModel.StbSections.StbSecColumns_SRC IsNot Nothing Then
+                maxId = StbDocument.StbModel.StbSections.StbSecColumns_SRC.Count
                 ReDim srcIndex(maxId)
-                Dim srcCount As Integer = ws.StbModel.StbSections.StbSecColumns_SRC.Count
+                Dim srcCount As Integer = StbDocument.StbModel.StbSections.StbSecColumns_SRC.Count
                 idx = 1
                 Do While idx <= srcCount
 
-                    secId = ws.StbModel.StbSections.StbSecColumns_SRC(idx - 1).id
+                    secId = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx - 1).id
                     If UBound(srcIndex) < secId Then
                         ReDim Preserve srcIndex(secId + 100)
                     End If
@@ -125,14 +125,14 @@ Partial Public Module FromSTB14
                 Loop
                 ReDim Preserve srcIndex(maxId)
             End If
-            If ws.StbModel.StbSections.StbSecColumns_CFT IsNot Nothing Then
-                maxId = ws.StbModel.StbSections.StbSecColumns_CFT.Count
+            If StbDocument.StbModel.StbSections.StbSecColumns_CFT IsNot Nothing Then
+                maxId = StbDocument.StbModel.StbSections.StbSecColumns_CFT.Count
                 ReDim cftIndex(maxId)
-                Dim cftCount As Integer = ws.StbModel.StbSections.StbSecColumns_CFT.Count
+                Dim cftCount As Integer = StbDocument.StbModel.StbSections.StbSecColumns_CFT.Count
                 idx = 1
                 Do While idx <= cftCount
 
-                    secId = ws.StbModel.StbSections.StbSecColumns_CFT(idx - 1).id
+                    secId = StbDocument.StbModel.StbSections.StbSecColumns_CFT(idx - 1).id
                     If UBound(cftIndex) < secId Then
                         ReDim Preserve cftIndex(secId + 100)
                     End If
@@ -149,59 +149,59 @@ Partial Public Module FromSTB14
 
             ' Sized for every post plus slot 0, which stays unused. Skipped posts leave trailing
             ' slots that the trim after the loop removes.
-            ReDim haichiList(ws.StbModel.StbMembers.StbPosts.Count)
+            ReDim haichiList(StbDocument.StbModel.StbMembers.StbPosts.Count)
 
             '柱データの取り込み
 
             postNo = 0
-            Dim postTotal As Integer = ws.StbModel.StbMembers.StbPosts.Count()
+            Dim postTotal As Integer = StbDocument.StbModel.StbMembers.StbPosts.Count()
             Dim i As Integer = 1
             Do While i <= postTotal
 
                 postNo += 1
                 ' postNo / postCount gives a Double in VB, so the third of twelve posts shows 25.
-                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, wt(6))
+                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, GaugeCaptions(6))
 
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
                 With ConvCommon.ConvLog.MemberRec
                     .stbBuzai = ab.di.axg()
-                    .stbId = ws.StbModel.StbMembers.StbPosts(i - 1).id
-                    .stbName = ws.StbModel.StbMembers.StbPosts(i - 1).name
-                    .stbIdsec = ws.StbModel.StbMembers.StbPosts(i - 1).id_section
+                    .stbId = StbDocument.StbModel.StbMembers.StbPosts(i - 1).id
+                    .stbName = StbDocument.StbModel.StbMembers.StbPosts(i - 1).name
+                    .stbIdsec = StbDocument.StbModel.StbMembers.StbPosts(i - 1).id_section
                     .stbidnum = 2
-                    .stbIdNo(1) = ws.StbModel.StbMembers.StbPosts(i - 1).idNode_bottom
-                    .stbIdNo(2) = ws.StbModel.StbMembers.StbPosts(i - 1).idNode_top
+                    .stbIdNo(1) = StbDocument.StbModel.StbMembers.StbPosts(i - 1).idNode_bottom
+                    .stbIdNo(2) = StbDocument.StbModel.StbMembers.StbPosts(i - 1).idNode_top
                 End With
 
-                secId = ws.StbModel.StbMembers.StbPosts(i - 1).id_section
-                offsetBX = ws.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_X
-                offsetBY = ws.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_Y
-                offsetBZ = ws.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_Z
+                secId = StbDocument.StbModel.StbMembers.StbPosts(i - 1).id_section
+                offsetBX = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_X
+                offsetBY = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_Y
+                offsetBZ = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_bottom_Z
 
                 ' When all three bottom offsets are zero, the post-wide offset_X and offset_Y are
                 ' used instead. Z stays zero, since no post-wide Z offset is read. The top end
                 ' below follows the same rule on its own.
                 If offsetBX = 0 And offsetBY = 0 And offsetBZ = 0 Then
-                    offsetBX = ws.StbModel.StbMembers.StbPosts(i - 1).offset_X
-                    offsetBY = ws.StbModel.StbMembers.StbPosts(i - 1).offset_Y
+                    offsetBX = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_X
+                    offsetBY = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_Y
                 End If
 
 
-                offsetTX = ws.StbModel.StbMembers.StbPosts(i - 1).offset_top_X
-                offsetTY = ws.StbModel.StbMembers.StbPosts(i - 1).offset_top_Y
-                offsetTZ = ws.StbModel.StbMembers.StbPosts(i - 1).offset_top_Z
+                offsetTX = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_top_X
+                offsetTY = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_top_Y
+                offsetTZ = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_top_Z
 
                 If offsetTX = 0 And offsetTY = 0 And offsetTZ = 0 Then
-                    offsetTX = ws.StbModel.StbMembers.StbPosts(i - 1).offset_X
-                    offsetTY = ws.StbModel.StbMembers.StbPosts(i - 1).offset_Y
+                    offsetTX = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_X
+                    offsetTY = StbDocument.StbModel.StbMembers.StbPosts(i - 1).offset_Y
                 End If
 
 
-                bottomNodeId = ws.StbModel.StbMembers.StbPosts(i - 1).idNode_bottom
+                bottomNodeId = StbDocument.StbModel.StbMembers.StbPosts(i - 1).idNode_bottom
 
-                topNodeId = ws.StbModel.StbMembers.StbPosts(i - 1).idNode_top
+                topNodeId = StbDocument.StbModel.StbMembers.StbPosts(i - 1).idNode_top
 
-                bottomNodeIndex = xb(bottomNodeId)
+                bottomNodeIndex = NodeIndexById(bottomNodeId)
                 ' If the bottom node is not found, both aao fields are set to -1, the message is
                 ' set and ConvCommon.ConvLog.AddMemberLog() is called, and the post is skipped. The top node is then not
                 ' looked up, so the post gives only one message.
@@ -214,15 +214,15 @@ Partial Public Module FromSTB14
 
                 Else
 
-                    bottomX = wx.Xpos(bottomNodeIndex)
-                    bottomY = wx.Ypos(bottomNodeIndex)
-                    bottomZ = wx.Zpos(bottomNodeIndex)
+                    bottomX = NodeAxes.Xpos(bottomNodeIndex)
+                    bottomY = NodeAxes.Ypos(bottomNodeIndex)
+                    bottomZ = NodeAxes.Zpos(bottomNodeIndex)
 
                     bottomKeiNode = JikuTool.INDNODE(bottomX, bottomY, bottomZ)
 
-                    Dim bottomWX As Double = ws.StbModel.StbNodes(bottomNodeIndex).x + offsetBX
-                    Dim bottomWY As Double = ws.StbModel.StbNodes(bottomNodeIndex).y + offsetBY
-                    Dim bottomWZ As Double = ws.StbModel.StbNodes(bottomNodeIndex).z + offsetBZ
+                    Dim bottomWX As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).x + offsetBX
+                    Dim bottomWY As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).y + offsetBY
+                    Dim bottomWZ As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).z + offsetBZ
 
                     ' The offset is measured from the grid node chosen by ab.b.zv, not from the
                     ' file node: world position minus grid position. For example, a node at x 6025
@@ -235,7 +235,7 @@ Partial Public Module FromSTB14
 
                     ' The top node is looked up only after the bottom one was found. The bottom
                     ' offsets computed above are used only if this one is found too.
-                    topNodeIndex = xb(topNodeId)
+                    topNodeIndex = NodeIndexById(topNodeId)
                     If topNodeIndex = -1 Then
                         ConvData.gGirPos(i).STBHaichiInd = -1
                         ConvData.gGirPos(i).STBSectionID = -1
@@ -244,15 +244,15 @@ Partial Public Module FromSTB14
                         ConvCommon.ConvLog.AddMemberLog()
 
                     Else
-                        topX = wx.Xpos(topNodeIndex)
-                        topY = wx.Ypos(topNodeIndex)
-                        topZ = wx.Zpos(topNodeIndex)
+                        topX = NodeAxes.Xpos(topNodeIndex)
+                        topY = NodeAxes.Ypos(topNodeIndex)
+                        topZ = NodeAxes.Zpos(topNodeIndex)
 
                         topKeiNode = JikuTool.INDNODE(topX, topY, topZ)
 
-                        Dim topWX As Double = ws.StbModel.StbNodes(topNodeIndex).x + offsetTX
-                        Dim topWY As Double = ws.StbModel.StbNodes(topNodeIndex).y + offsetTY
-                        Dim topWZ As Double = ws.StbModel.StbNodes(topNodeIndex).z + offsetTZ
+                        Dim topWX As Double = StbDocument.StbModel.StbNodes(topNodeIndex).x + offsetTX
+                        Dim topWY As Double = StbDocument.StbModel.StbNodes(topNodeIndex).y + offsetTY
+                        Dim topWZ As Double = StbDocument.StbModel.StbNodes(topNodeIndex).z + offsetTZ
 
                         offsetTX = Format(topWX - JobData.KeiNode(topKeiNode).PosiX, ab.b.aan)
                         offsetTY = Format(topWY - JobData.KeiNode(topKeiNode).PosiY, ab.b.aan)
@@ -319,14 +319,14 @@ Partial Public Module FromSTB14
                             ' both.
                             Select Case ConvData.gGirPos(i).DefST
                                 Case 1, 3
-                                    haichi.AngleRC = ws.StbModel.StbMembers.StbPosts(i - 1).rotate
+                                    haichi.AngleRC = StbDocument.StbModel.StbMembers.StbPosts(i - 1).rotate
                             End Select
 
                             Select Case ConvData.gGirPos(i).DefST
                                 Case 2, 3, 4
                                     haichi.AngleS = New FileFormat.PPTHAIxStructure.AnglexStructure
-                                    haichi.AngleS.X = ws.StbModel.StbMembers.StbPosts(i - 1).rotate
-                                    haichi.AngleS.Y = ws.StbModel.StbMembers.StbPosts(i - 1).rotate
+                                    haichi.AngleS.X = StbDocument.StbModel.StbMembers.StbPosts(i - 1).rotate
+                                    haichi.AngleS.Y = StbDocument.StbModel.StbMembers.StbPosts(i - 1).rotate
 
                             End Select
 
@@ -338,15 +338,15 @@ Partial Public Module FromSTB14
                             ' Only the values from ab.di.aqc() and ab.di.aqd() set the end fixity,
                             ' to 1 and 0. Any other value keeps what the new SiguxStructure starts
                             ' with.
-                            If ws.StbModel.StbMembers.StbPosts(i - 1).condition_bottom = ab.di.aqc() Then
+                            If StbDocument.StbModel.StbMembers.StbPosts(i - 1).condition_bottom = ab.di.aqc() Then
                                 haichi.Sigu.B = 1
-                            ElseIf ws.StbModel.StbMembers.StbPosts(i - 1).condition_bottom = ab.di.aqd() Then
+                            ElseIf StbDocument.StbModel.StbMembers.StbPosts(i - 1).condition_bottom = ab.di.aqd() Then
                                 haichi.Sigu.B = 0
 
                             End If
-                            If ws.StbModel.StbMembers.StbPosts(i - 1).condition_top = ab.di.aqc() Then
+                            If StbDocument.StbModel.StbMembers.StbPosts(i - 1).condition_top = ab.di.aqc() Then
                                 haichi.Sigu.T = 1
-                            ElseIf ws.StbModel.StbMembers.StbPosts(i - 1).condition_top = ab.di.aqd() Then
+                            ElseIf StbDocument.StbModel.StbMembers.StbPosts(i - 1).condition_top = ab.di.aqd() Then
                                 haichi.Sigu.T = 0
 
                             End If
@@ -359,7 +359,7 @@ Partial Public Module FromSTB14
                                     idx = rcIndex(secId)
 
                                     Dim strength As String
-                                    strength = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_concrete
+                                    strength = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_concrete
                                     Dim fcShu As String, fcNote As String
                                     fcShu = ""
                                     Dim fc As Double
@@ -380,8 +380,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'RC断面柱の主筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_main
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_main
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_main
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_main
                                     If barDia <> "" Then
                                         ' The first character of the diameter is dropped and the
                                         ' rest is read with Val, so "D25" gives 25. ab.b.aak turns
@@ -398,8 +398,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'RC断面柱のニ段筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_2nd_main
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_2nd_main
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_2nd_main
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_2nd_main
                                     If barDia <> "" Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -411,8 +411,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'RC断面柱の帯筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_band
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_band
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_band
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_band
                                     ' Band and spacing bars are taken only when their first
                                     ' character equals ab.di.amc(), while main bars only need a
                                     ' non-empty value.
@@ -427,8 +427,8 @@ Partial Public Module FromSTB14
                                         End If
                                     End If
 
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_bar_spacing
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_bar_spacing
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).D_bar_spacing
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_bar_spacing
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -441,8 +441,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'RC断面柱の軸方向鉄筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_axial
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_axial
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).D_reinforcement_axial
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_axial
                                     If barDia <> "" Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -459,7 +459,7 @@ Partial Public Module FromSTB14
                                     idx = srcIndex(secId)
 
                                     Dim strength As String
-                                    strength = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_concrete
+                                    strength = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).strength_concrete
                                     Dim fcShu As String, fcNote As String
                                     fcShu = ""
                                     Dim fc As Double
@@ -476,8 +476,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'SRC断面柱の主筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_main
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_main
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_main
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_main
                                     If barDia <> "" Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -489,8 +489,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'SRC断面柱のニ段筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_2nd_main
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_2nd_main
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_2nd_main
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_2nd_main
                                     If barDia <> "" Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -502,8 +502,8 @@ Partial Public Module FromSTB14
                                     End If
 
                                     'SRC断面柱の帯筋
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_band
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_band
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).D_reinforcement_band
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).strength_reinforcement_band
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -515,8 +515,8 @@ Partial Public Module FromSTB14
                                         End If
                                     End If
 
-                                    barDia = ws.StbModel.StbSections.StbSecColumns_SRC(idx).D_bar_spacing
-                                    barMate = ws.StbModel.StbSections.StbSecColumns_SRC(idx).strength_bar_spacing
+                                    barDia = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).D_bar_spacing
+                                    barMate = StbDocument.StbModel.StbSections.StbSecColumns_SRC(idx).strength_bar_spacing
                                     If Mid(barDia, 1, 1) = ab.di.amc() Then
                                         barIndex = g_aryRebar(Val(barDia.Substring(1)))
                                         If barIndex > 0 Then
@@ -536,7 +536,7 @@ Partial Public Module FromSTB14
                                     idx = cftIndex(secId)
 
                                     Dim strength As String
-                                    strength = ws.StbModel.StbSections.StbSecColumns_CFT(idx).strength_concrete
+                                    strength = StbDocument.StbModel.StbSections.StbSecColumns_CFT(idx).strength_concrete
                                     Dim fcShu As String, fcNote As String
                                     fcShu = ""
                                     Dim fc As Double
@@ -594,17 +594,17 @@ Partial Public Module FromSTB14
                             haichiList(haichiCount).AutoFlagT = haichi.AutoFlagT
                             haichiList(haichiCount).AutoFlagB = haichi.AutoFlagB
 
-                            ' xd is module level and not reset here, so GIDs keep counting across
+                            ' placementGid is module level and not reset here, so GIDs keep counting across
                             ' imports. Only placements that reach the list use a number.
-                            xd = xd + 1
+                            placementGid = placementGid + 1
                             Dim guidText As String
                             ' A fresh GUID with ab.di.ϊ() removed is kept only when the post
                             ' carries no GUID of its own.
                             guidText = Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                            If ws.StbModel.StbMembers.StbPosts(i - 1).guid <> "" Then
-                                guidText = ws.StbModel.StbMembers.StbPosts(i - 1).guid
+                            If StbDocument.StbModel.StbMembers.StbPosts(i - 1).guid <> "" Then
+                                guidText = StbDocument.StbModel.StbMembers.StbPosts(i - 1).guid
                             End If
-                            haichiList(haichiCount).GID = xd
+                            haichiList(haichiCount).GID = placementGid
                             haichiList(haichiCount).GUID = guidText
 
                         End If
@@ -617,7 +617,7 @@ Partial Public Module FromSTB14
             ' slot 0.
             ReDim Preserve haichiList(haichiCount)
 
-            BasicTool.GaugeProgress.GaugePercent(100, wt(6))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(6))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axn())
 

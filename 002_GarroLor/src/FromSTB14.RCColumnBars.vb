@@ -1,7 +1,7 @@
 Partial Public Module FromSTB14
 
     ''' <summary>
-    ''' Fills column from the RC column section at position index of ws, which must be a valid index
+    ''' Fills column from the RC column section at position index of StbDocument, which must be a valid index
     ''' into StbSecColumns_RC. BKIN and TKIN are replaced with new objects. BSIN, TSIN, BHOOP,
     ''' THOOP, BHABA and THABA are written field by field, so they must already exist on column, and
     ''' any field not set here keeps the value it had.
@@ -16,18 +16,18 @@ Partial Public Module FromSTB14
 
         'Dimension equal to Width & Depth of Column section
 
-        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecFigureType = 2 Then 'circle
+        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecFigureType = 2 Then 'circle
             ' Only figure type 2 is treated as a circle. Every other value falls to the rectangle
             ' branch and reads StbSecRect.
             column.KEIJYO = ab.di.Ы()
             ' For a circle DX is 0, so the later DX >= DY tests take their Else branch whenever
             ' the diameter is positive.
             column.DX = 0
-            column.DY = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecCircle.D
+            column.DY = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecCircle.D
         Else 'rectangle
             column.KEIJYO = ab.di.Щ()
-            column.DX = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecRect.DX
-            column.DY = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecRect.DY
+            column.DX = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecRect.DX
+            column.DY = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecFigure.StbSecRect.DY
         End If
 
         ' Fresh objects, so any main-bar count not written below stays at its default instead of
@@ -38,24 +38,24 @@ Partial Public Module FromSTB14
         ' Base and top read the same diameter fields, so main, axial, hoop and spacing-bar
         ' diameters never differ between the B and T members. The equality checks in Cases 2 and 4
         ' therefore skip diameters.
-        column.BKIN.FKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_main            'ε (mm)L
-        column.BKIN.HKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_main
+        column.BKIN.FKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_main            'ε (mm)L
+        column.BKIN.HKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_main
 
-        column.TKIN.FKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_main            '΅
-        column.TKIN.HKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_main
+        column.TKIN.FKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_main            '΅
+        column.TKIN.HKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_main
 
         ' BSIN and TSIN are not recreated, so their counts and centres start from whatever column
         ' already held.
-        column.BSIN.FKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_axial           'LiL
-        column.BSIN.HKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_axial
+        column.BSIN.FKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_axial           'LiL
+        column.BSIN.HKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_axial
 
-        column.TSIN.FKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_axial          '΅
-        column.TSIN.HKEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_axial
+        column.TSIN.FKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_axial          '΅
+        column.TSIN.HKEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_2nd_axial
 
-        column.BHOOP.KEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_band           '̃uL
-        column.THOOP.KEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_band           'A
+        column.BHOOP.KEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_band           '̃uL
+        column.THOOP.KEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_reinforcement_band           'A
         ' A strength prefix is added to the hoop diameter only when both are present.
-        Dim sfv As String = ws.StbModel.StbSections.StbSecColumns_RC(index).strength_reinforcement_band
+        Dim sfv As String = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).strength_reinforcement_band
         ' In VB a Nothing string compares equal to "", so a missing strength also skips this
         ' block.
         If sfv <> "" Then
@@ -74,16 +74,16 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        column.BHABA.KEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_bar_spacing                 'ΉXlϋΊΉpL
-        column.THABA.KEI = ws.StbModel.StbSections.StbSecColumns_RC(index).D_bar_spacing                 'Ž
+        column.BHABA.KEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_bar_spacing                 'ΉXlϋΊΉpL
+        column.THABA.KEI = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).D_bar_spacing                 'Ž
 
         ' With no arrangement, counts, pitches and TypeRC keep the values column already had. Only
         ' the final equality check at the end can still change TypeRC.
-        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement IsNot Nothing Then
 
             ' Type 2 is rectangle with different base and top, 3 is circle same, and 4 is circle
             ' different. Any other value is handled as rectangle same in Case Else.
-            Select Case ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecBar_ArrangementType
+            Select Case StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecBar_ArrangementType
                 Case 2  'Argument type : Rectangle
                     ' Starts as σ and is switched to apj below only if every compared base and top
                     ' value matches.
@@ -91,22 +91,22 @@ Partial Public Module FromSTB14
                     ' Element 0 fills the B members and element 1 the T members.
                     ' StbSecRect_Column_Not_Same needs at least two entries, or indexing element 1
                     ' throws.
-                    column.BKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_1st                 'x1ϋ
-                    column.BKIN.x2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_2nd                 'x2ϋ
-                    column.BKIN.y1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_Y_1st                 'y1ϋ
-                    column.BKIN.y2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_Y_2nd                 'y2ϋ
+                    column.BKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_1st                 'x1ϋ
+                    column.BKIN.x2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_X_2nd                 'x2ϋ
+                    column.BKIN.y1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_Y_1st                 'y1ϋ
+                    column.BKIN.y2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_main_Y_2nd                 'y2ϋ
 
-                    column.BKIN.x1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_X_1st             'x1΄
-                    column.BKIN.x2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_X_2nd             'x2΄
-                    column.BKIN.y1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_Y_1st             'y1΄
-                    column.BKIN.y2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_Y_2nd             'y2΄
+                    column.BKIN.x1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_X_1st             'x1΄
+                    column.BKIN.x2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_X_2nd             'x2΄
+                    column.BKIN.y1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_Y_1st             'y1΄
+                    column.BKIN.y2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_main_Y_2nd             'y2΄
 
                     ' Corner rule: when a direction has no second-layer bars (x2futo + x2hoso = 0,
                     ' or the same for y), that direction's x2futo or y2futo is forced to 2. For
                     ' example, x2futo 0 and x2hoso 0 gives x2futo 2, while x2futo 0 and x2hoso 1
                     ' leaves it at 0. A corner kind matching none of the three cases changes
                     ' nothing.
-                    Select Case ws.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
+                    Select Case StbDocument.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
                         Case ab.di.axu() ' ja-JP: xA
                             If column.BKIN.x2futo + column.BKIN.x2hoso = 0 Then
                                 column.BKIN.x2futo = 2
@@ -127,7 +127,7 @@ Partial Public Module FromSTB14
                     ' The total axial count is split only when n >= 4. Below 4, xfuto and yfuto
                     ' keep their previous values. When DX >= DY, i goes to the x count and x to
                     ' the y count; otherwise they swap.
-                    n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial         'LiL{
+                    n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial         'LiL{
                     If n >= 4 Then
                         ab.b.aav(n, i, x)
                         If column.DX >= column.DY Then
@@ -140,17 +140,17 @@ Partial Public Module FromSTB14
                     End If
                     ' These explicit per-direction counts run after the split, so a positive value
                     ' overrides it and zero keeps the split result. Keep this order.
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_X > 0 Then
-                        column.BSIN.xfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_X
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_X > 0 Then
+                        column.BSIN.xfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_X
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_Y > 0 Then
-                        column.BSIN.yfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_Y
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_Y > 0 Then
+                        column.BSIN.yfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_axial_Y
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_X > 0 Then
-                        column.BSIN.xhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_X
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_X > 0 Then
+                        column.BSIN.xhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_X
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_Y > 0 Then
-                        column.BSIN.yhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_Y
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_Y > 0 Then
+                        column.BSIN.yhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_2nd_axial_Y
                     End If
 
                     ' Centre distances are taken only when at least one axial bar exists. A centre
@@ -158,8 +158,8 @@ Partial Public Module FromSTB14
                     ' centre fields.
                     If column.BSIN.xfuto + column.BSIN.xhoso + column.BSIN.yfuto + column.BSIN.yhoso > 0 Then
                         Dim bKgcenter_X#, bKgcenter_Y#
-                        bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
-                        bKgcenter_Y = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
+                        bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                        bKgcenter_Y = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
 
                         If bKgcenter_X > 0 Then
                             column.BSIN.Dsx = bKgcenter_X
@@ -171,35 +171,35 @@ Partial Public Module FromSTB14
 
                     ' Hoop and spacing-bar pitch and hoop counts per direction come from element 0
                     ' only.
-                    column.BHOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).pitch_band        '%s
+                    column.BHOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).pitch_band        '%s
 
-                    column.BHOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_X
-                    column.BHOOP.YNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_Y
+                    column.BHOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_X
+                    column.BHOOP.YNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).count_band_dir_Y
 
 
                     ' A non-spiral band sets TYPS to "", so an earlier value never survives.
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).isSpiral_band = True Then         'őtgpł
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).isSpiral_band = True Then         'őtgpł
                         column.BHOOP.TYPS = ab.di.Β() '̃uL őt
                     Else
                         column.BHOOP.TYPS = ""
                     End If
 
-                    column.BHABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).pitch_bar_spacing        '%s   'ΉXlϋΊΉpL
+                    column.BHABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(0).pitch_bar_spacing        '%s   'ΉXlϋΊΉpL
 
 
                     ' Top half follows exactly the same rules as the base half above, reading
                     ' element 1.
-                    column.TKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_X_1st                 'x1ϋ
-                    column.TKIN.x2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_X_2nd                  'x2ϋ
-                    column.TKIN.y1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_Y_1st                  'y1ϋ
-                    column.TKIN.y2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_Y_2nd                  'y2ϋ
+                    column.TKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_X_1st                 'x1ϋ
+                    column.TKIN.x2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_X_2nd                  'x2ϋ
+                    column.TKIN.y1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_Y_1st                  'y1ϋ
+                    column.TKIN.y2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_main_Y_2nd                  'y2ϋ
 
-                    column.TKIN.x1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_X_1st              'x1΄
-                    column.TKIN.x2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_X_2nd              'x2΄
-                    column.TKIN.y1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_Y_1st              'y1΄
-                    column.TKIN.y2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_Y_2nd              'y2΄
+                    column.TKIN.x1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_X_1st              'x1΄
+                    column.TKIN.x2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_X_2nd              'x2΄
+                    column.TKIN.y1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_Y_1st              'y1΄
+                    column.TKIN.y2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_main_Y_2nd              'y2΄
 
-                    Select Case ws.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
+                    Select Case StbDocument.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
                         Case ab.di.axu() ' ja-JP: xA
                             If column.TKIN.x2futo + column.TKIN.x2hoso = 0 Then
                                 column.TKIN.x2futo = 2
@@ -219,7 +219,7 @@ Partial Public Module FromSTB14
 
                     ' n is reread for the top. i and x are overwritten only if n >= 4; otherwise
                     ' the base split values remain unused.
-                    n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial         'LiL{
+                    n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial         'LiL{
                     If n >= 4 Then
                         ab.b.aav(n, i, x)
                         If column.DX >= column.DY Then
@@ -230,25 +230,25 @@ Partial Public Module FromSTB14
                             column.TSIN.yfuto = i
                         End If
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_X > 0 Then
-                        column.TSIN.xfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_X
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_X > 0 Then
+                        column.TSIN.xfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_X
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_Y > 0 Then
-                        column.TSIN.yfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_Y
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_Y > 0 Then
+                        column.TSIN.yfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_axial_Y
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_X > 0 Then
-                        column.TSIN.xhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_X
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_X > 0 Then
+                        column.TSIN.xhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_X
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_Y > 0 Then
-                        column.TSIN.yhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_Y
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_Y > 0 Then
+                        column.TSIN.yhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_2nd_axial_Y
                     End If
 
                     ' Same centre fields as the base, so base and top Dsx and Dsy differ only when
                     ' one side has no axial bars.
                     If column.TSIN.xfuto + column.TSIN.xhoso + column.TSIN.yfuto + column.TSIN.yhoso > 0 Then
                         Dim bKgcenter_X#, bKgcenter_Y#
-                        bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
-                        bKgcenter_Y = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
+                        bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                        bKgcenter_Y = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
 
                         If bKgcenter_X > 0 Then
                             column.TSIN.Dsx = bKgcenter_X
@@ -259,16 +259,16 @@ Partial Public Module FromSTB14
                     End If
 
 
-                    column.THOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).pitch_band      '%s
-                    column.THOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_X
-                    column.THOOP.YNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_Y
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).isSpiral_band = True Then 'čtgpł
+                    column.THOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).pitch_band      '%s
+                    column.THOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_X
+                    column.THOOP.YNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).count_band_dir_Y
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).isSpiral_band = True Then 'čtgpł
                         column.THOOP.TYPS = ab.di.Β()
                     Else
                         column.THOOP.TYPS = ""
                     End If
 
-                    column.THABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).pitch_bar_spacing      '%s     'ΉXlϋΊΉpL
+                    column.THABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Not_Same(1).pitch_bar_spacing      '%s     'ΉXlϋΊΉpL
 
 
                     ' Counts, centres, pitches, hoop counts and spiral type must all match for the
@@ -303,14 +303,14 @@ Partial Public Module FromSTB14
 
                     ' Only x1futo is set for main bars. The other main counts keep the defaults
                     ' from the new BKIN.
-                    column.BKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_main       'ϋe
-                    n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_axial     'LiL
+                    column.BKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_main       'ϋe
+                    n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_axial     'LiL
                     If n >= 4 Then
                         ' The whole axial count goes into xfuto with no split. Dsy copies Dsx
                         ' because only the X centre is read for circles.
                         column.BSIN.xfuto = n
                         Dim bKgcenter_X#
-                        bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                        bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
 
                         If bKgcenter_X > 0.0 Then
                             column.BSIN.Dsx = bKgcenter_X
@@ -319,17 +319,17 @@ Partial Public Module FromSTB14
                     End If
 
                     ' Circles have a single hoop count, stored in XNUM. YNUM is left as it was.
-                    column.BHOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_band       'uL\qi
+                    column.BHOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.count_band       'uL\qi
 
-                    column.BHOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.pitch_band        '%s
+                    column.BHOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.pitch_band        '%s
 
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.isSpiral_band = True Then  'őtgpł
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.isSpiral_band = True Then  'őtgpł
                         column.BHOOP.TYPS = ab.di.Β() '̃uL őt
                     Else
                         column.BHOOP.TYPS = ""
                     End If
 
-                    column.BHABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.pitch_bar_spacing        '%s       'ΉXlϋΊΉpL
+                    column.BHABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Same.pitch_bar_spacing        '%s       'ΉXlϋΊΉpL
 
                     ' Top is assigned from base, so the apj marking above holds for every group.
                     column.TKIN = column.BKIN
@@ -346,36 +346,36 @@ Partial Public Module FromSTB14
                     column.TSIN.HKEI = ""
 
                     ' As in Case 3, only x1futo, xfuto and the centre are read per element.
-                    column.BKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_main       'ϋe
-                    n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_axial         'LiL
+                    column.BKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_main       'ϋe
+                    n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_axial         'LiL
                     If n >= 4 Then
                         column.BSIN.xfuto = n
 
                         Dim bKgcenter_X#
-                        bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                        bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
 
                         If bKgcenter_X > 0.0 Then
                             column.BSIN.Dsx = bKgcenter_X
                             column.BSIN.Dsy = bKgcenter_X
                         End If
                     End If
-                    column.BHOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_band       'uL\qi
-                    column.BHOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).pitch_band        '%s
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).isSpiral_band = True Then  'őtgpł
+                    column.BHOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).count_band       'uL\qi
+                    column.BHOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).pitch_band        '%s
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).isSpiral_band = True Then  'őtgpł
                         column.BHOOP.TYPS = ab.di.Β() '̃uL őt
                     Else
                         column.BHOOP.TYPS = ""
                     End If
-                    column.BHABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).pitch_bar_spacing        '%s          'ΉXlϋΊΉpL
+                    column.BHABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(0).pitch_bar_spacing        '%s          'ΉXlϋΊΉpL
 
 
-                    column.TKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_main       'ϋe
-                    n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_axial         'LiL
+                    column.TKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_main       'ϋe
+                    n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_axial         'LiL
                     If n >= 4 Then
                         column.TSIN.xfuto = n
 
                         Dim bKgcenter_X#
-                        bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                        bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
 
                         If bKgcenter_X > 0.0 Then
                             column.TSIN.Dsx = bKgcenter_X
@@ -383,14 +383,14 @@ Partial Public Module FromSTB14
                         End If
 
                     End If
-                    column.THOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_band       'uL\qi
-                    column.THOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_band        '%s
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).isSpiral_band = True Then  'čtgpł
+                    column.THOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).count_band       'uL\qi
+                    column.THOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_band        '%s
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).isSpiral_band = True Then  'čtgpł
                         column.THOOP.TYPS = ab.di.Β()
                     Else
                         column.THOOP.TYPS = ""
                     End If
-                    column.THABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_bar_spacing        '%s       'ΉXlϋΊΉpL
+                    column.THABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecCircle_Column_Not_Same(1).pitch_bar_spacing        '%s       'ΉXlϋΊΉpL
 
                     ' Fields that circles never write, such as x2futo, yfuto or YNUM, compare
                     ' whatever values they already held. Those still equal on both sides do not
@@ -420,18 +420,18 @@ Partial Public Module FromSTB14
 
                     ' Same rules as Case 2, but a single record fills the base, which is then
                     ' given to the top.
-                    If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same IsNot Nothing Then   'ϋe\qi gpŇ«Ąžą
-                        column.BKIN.x1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_1st           'x1ϋ
-                        column.BKIN.x2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_2nd           'x2ϋ
-                        column.BKIN.y1futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_Y_1st           'y1ϋ
-                        column.BKIN.y2futo = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_Y_2nd           'y2ϋ
+                    If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same IsNot Nothing Then   'ϋe\qi gpŇ«Ąžą
+                        column.BKIN.x1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_1st           'x1ϋ
+                        column.BKIN.x2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_X_2nd           'x2ϋ
+                        column.BKIN.y1futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_Y_1st           'y1ϋ
+                        column.BKIN.y2futo = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_main_Y_2nd           'y2ϋ
 
-                        column.BKIN.x1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_X_1st       'x1΄
-                        column.BKIN.x2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_X_2nd       'x2΄
-                        column.BKIN.y1hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_Y_1st       'y1΄
-                        column.BKIN.y2hoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_Y_2nd       'y2΄
+                        column.BKIN.x1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_X_1st       'x1΄
+                        column.BKIN.x2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_X_2nd       'x2΄
+                        column.BKIN.y1hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_Y_1st       'y1΄
+                        column.BKIN.y2hoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_main_Y_2nd       'y2΄
 
-                        Select Case ws.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
+                        Select Case StbDocument.StbModel.StbSections.StbSecColumns_RC(index).kind_reinforcement_corner
                             Case ab.di.axu() ' ja-JP: xA
                                 If column.BKIN.x2futo + column.BKIN.x2hoso = 0 Then
                                     column.BKIN.x2futo = 2
@@ -451,7 +451,7 @@ Partial Public Module FromSTB14
 
                         ' Same order as in Case 2: the split comes first and explicit direction
                         ' counts override it afterwards.
-                        n = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial       'LiL{
+                        n = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial       'LiL{
                         If n >= 4 Then
                             ab.b.aav(n, i, x)
                             If column.DX >= column.DY Then
@@ -462,23 +462,23 @@ Partial Public Module FromSTB14
                                 column.BSIN.yfuto = i
                             End If
                         End If
-                        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_X > 0 Then
-                            column.BSIN.xfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_X
+                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_X > 0 Then
+                            column.BSIN.xfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_X
                         End If
-                        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_Y > 0 Then
-                            column.BSIN.yfuto = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_Y
+                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_Y > 0 Then
+                            column.BSIN.yfuto = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_axial_Y
                         End If
-                        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_X > 0 Then
-                            column.BSIN.xhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_X
+                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_X > 0 Then
+                            column.BSIN.xhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_X
                         End If
-                        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_Y > 0 Then
-                            column.BSIN.yhoso = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_Y
+                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_Y > 0 Then
+                            column.BSIN.yhoso = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_2nd_axial_Y
                         End If
 
                         If column.BSIN.xfuto + column.BSIN.xhoso + column.BSIN.yfuto + column.BSIN.yhoso > 0 Then
                             Dim bKgcenter_X#, bKgcenter_Y#
-                            bKgcenter_X = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
-                            bKgcenter_Y = ws.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
+                            bKgcenter_X = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_X
+                            bKgcenter_Y = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).center_reinforcement_axial_Y
 
                             If bKgcenter_X > 0 Then
                                 column.BSIN.Dsx = bKgcenter_X
@@ -489,18 +489,18 @@ Partial Public Module FromSTB14
 
                         End If
 
-                        column.BHOOP.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.pitch_band          '%s
+                        column.BHOOP.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.pitch_band          '%s
 
-                        column.BHOOP.XNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_X
-                        column.BHOOP.YNUM = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_Y
+                        column.BHOOP.XNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_X
+                        column.BHOOP.YNUM = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.count_band_dir_Y
 
-                        If ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.isSpiral_band = True Then               'őtgpł
+                        If StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.isSpiral_band = True Then               'őtgpł
                             column.BHOOP.TYPS = ab.di.Β() '̃uL őt
                         Else
                             column.BHOOP.TYPS = ""
                         End If
 
-                        column.BHABA.PIT = ws.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.pitch_bar_spacing        '%s    'ΉXlϋΊΉpL
+                        column.BHABA.PIT = StbDocument.StbModel.StbSections.StbSecColumns_RC(index).StbSecBar_Arrangement.StbSecRect_Column_Same.pitch_bar_spacing        '%s    'ΉXlϋΊΉpL
 
                         ' Top is assigned from base, matching the apj set at the start of this
                         ' case.

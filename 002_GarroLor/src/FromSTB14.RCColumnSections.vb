@@ -35,28 +35,28 @@ Partial Public Module FromSTB14
         Dim ColFlgFlag As Boolean = False
 
         If tp = 0 Then
-            xk(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
+            xk(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
         Else
-            xk(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
+            xk(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
         End If
         ' A jW2 of zero or less means no placed member refers to this section. It continues only
         ' for kind_column AXX or empty when tp is 0, or AXY otherwise, and then derives the floor
         ' range from the section's own floor.
         If jW2 <= 0 Then
             If tp = 0 Then
-                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axx Or ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = "" Then
+                If StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axx Or StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = "" Then
                 Else
                     Exit Sub
                 End If
             Else
-                If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axy Then
+                If StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).kind_column = ab.di.axy Then
                 Else
                     Exit Sub
                 End If
             End If
             ' An empty floor spans floors 1 to JobData.Nspz. With Kisokai_Flag 1 the start moves
             ' up one, so 1..Nspz becomes 2..Nspz.
-            If ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor = "" Then
+            If StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor = "" Then
                 jW0 = 1
                 jW1 = JobData.Nspz
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -66,8 +66,8 @@ Partial Public Module FromSTB14
                 ' A story matches either by the numeric value of floor or by story name. For
                 ' example, the third story gives jW0 = 3 and jW1 = 4, or 4 and 5 with Kisokai_Flag
                 ' 1.
-                For jS = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If Val(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor) = jS + 1 Or ws.StbModel.StbStories.StbStory(jS).name = ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor Then
+                For jS = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If Val(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor) = jS + 1 Or StbDocument.StbModel.StbStories.StbStory(jS).name = StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor Then
                         jW0 = jS + 1
                         jW1 = jW0 + 1
                         If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -85,7 +85,7 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        Dim SectionFloor As String = Trim(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor)
+        Dim SectionFloor As String = Trim(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).floor)
         hantei(ab.di.anr, jW0, jW1, DefTopFlange, DefTopFlangeHoso)
         ' With Kisokai_Flag 1, a bottom floor of 2 is pulled down to 1.
         If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -95,8 +95,8 @@ Partial Public Module FromSTB14
         End If
         TmpCCCSTAxStruct.Bkai = DefTopFlange
         TmpCCCSTAxStruct.Tkai = DefTopFlangeHoso
-        TmpCCCSTAxStruct.Fugo = ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name
-        TmpCCCSTAxStruct.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name, DefTopFlange)
+        TmpCCCSTAxStruct.Fugo = StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name
+        TmpCCCSTAxStruct.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).name, DefTopFlange)
         xk(TmpCCCSTAxStruct, secInd - 1)
         ' The trimmed name is the base for duplicate suffixes and the matching key, so trim before
         ' keeping befFugo.
@@ -239,9 +239,9 @@ Partial Public Module FromSTB14
         Dim mcx As Integer = 0
         If jW2 > 0 Then
             If tp = 0 Then
-                mcx = ws.StbModel.StbMembers.StbColumns.Count
+                mcx = StbDocument.StbModel.StbMembers.StbColumns.Count
             Else
-                mcx = ws.StbModel.StbMembers.StbPosts.Count
+                mcx = StbDocument.StbModel.StbMembers.StbPosts.Count
             End If
         End If
         For j = 1 To mcx

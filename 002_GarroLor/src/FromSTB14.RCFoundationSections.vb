@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
 
         Dim ProgCnt As Integer = 0
         Dim ProgMax As Integer = 0
-        BasicTool.GaugeProgress.GaugePercent(ProgCnt, wt(9))
+        BasicTool.GaugeProgress.GaugePercent(ProgCnt, GaugeCaptions(9))
         Dim StKousen(0) As ConvData.GirPosInfo
         StKousen(0) = New ConvData.GirPosInfo
         Dim staxCnt As Integer = 0
@@ -29,15 +29,15 @@ Partial Public Module FromSTB14
         Dim MaxPercent As Double = 100
         Dim NrmOnNum As Integer = 0
         Dim NrmHaNum As Integer = 0
-        If ws.StbModel.StbMembers.StbFootings IsNot Nothing Then
-            NrmOnNum = ws.StbModel.StbMembers.StbFootings.Count
+        If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing Then
+            NrmOnNum = StbDocument.StbModel.StbMembers.StbFootings.Count
         End If
-        If ws.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
-            NrmHaNum = ws.StbModel.StbMembers.StbStrip_Footings.Count
+        If StbDocument.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
+            NrmHaNum = StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
         End If
         ' With nothing placed, the method returns before anything is built or written.
         If NrmOnNum + NrmHaNum = 0 Then Return
-        If ws.StbModel.StbSections.StbSecFoundations_RC Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbSections.StbSecFoundations_RC Is Nothing Then Exit Sub
         ' ConvData.gGirPos is 1-based, with footings in slots 1..NrmOnNum and strip footings after them.
         ' Every slot starts as an empty entry, so members never matched later still have one.
         ReDim ConvData.gGirPos(NrmOnNum + NrmHaNum)
@@ -50,26 +50,26 @@ Partial Public Module FromSTB14
         Dim bDifferenceEnables As Boolean = False
 
         '基礎梁
-        For IndexStrip = 1 To ws.StbModel.StbSections.StbSecFoundations_RC.Count
-            If Not databaseKaishaku(ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, True) Then
+        For IndexStrip = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
+            If Not databaseKaishaku(StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, True) Then
                 Exit For
             End If
         Next
-        If IndexStrip > ws.StbModel.StbSections.StbSecFoundations_RC.Count Then
+        If IndexStrip > StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count Then
             bDifferenceEnables = True
         End If
 
-        ProgMax = ws.StbModel.StbSections.StbSecFoundations_RC.Count
-        For IndexStrip = 1 To ws.StbModel.StbSections.StbSecFoundations_RC.Count
+        ProgMax = StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
+        For IndexStrip = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
             staxInfo = New FileFormat.FFFSTAxStructure
             ProgCnt = ProgCnt + 1
             ' ProgMax is at least 1 inside this loop. CInt rounds halves to even, so 3 of 8
             ' sections is 37.5 and shows 38.
-            BasicTool.GaugeProgress.GaugePercent(CInt(ProgCnt / ProgMax * 100), wt(9))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ProgCnt / ProgMax * 100), GaugeCaptions(9))
 
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
-            ConvCommon.ConvLog.SecLog.SecID = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id
-            ConvCommon.ConvLog.SecLog.SecName = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name
+            ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id
+            ConvCommon.ConvLog.SecLog.SecName = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name
             ConvCommon.ConvLog.SecLog.SecBuzai = "RC"
 
             Dim dim_id As Integer = 0
@@ -96,87 +96,87 @@ Partial Public Module FromSTB14
             Dim bottomRectY As Integer = 0
 
             Dim less_Dimension_CheckBoxID As Integer = 0
-            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect IsNot Nothing Then
                 dim_id = 1
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.DX
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.DY
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.DX
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.DY
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecRect.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect IsNot Nothing Then
                 dim_id = 2
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.DX
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.DY
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.depth_base
-                DepthTip = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.depth_tip
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle IsNot Nothing Then
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.DX
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.DY
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.depth_base
+                DepthTip = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTapered_Rect.depth_tip
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle IsNot Nothing Then
                 dim_id = 3
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.DX
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.DY
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.DX
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.DY
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecTriangle.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle IsNot Nothing Then
                 dim_id = 4
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.B
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.C
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.B
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.C
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecEqi_Triangle.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon IsNot Nothing Then
                 dim_id = 5
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.DX
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.DY
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.DX
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.DY
                 ReDim Dm1(4)
                 ReDim Dm2(4)
-                Dm1(1) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX1
-                Dm1(2) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX2
-                Dm1(3) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX3
-                Dm1(4) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX4
+                Dm1(1) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX1
+                Dm1(2) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX2
+                Dm1(3) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX3
+                Dm1(4) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CX4
 
-                Dm2(1) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY1
-                Dm2(2) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY2
-                Dm2(3) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY3
-                Dm2(4) = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY4
+                Dm2(1) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY1
+                Dm2(2) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY2
+                Dm2(3) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY3
+                Dm2(4) = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.CY4
 
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.depth
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecOctagon.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous IsNot Nothing Then
                 dim_id = 6
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.B
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.B
                 DD1Dim = DD2Dim
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.depth_base
-                DepthTip = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.depth_tip
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32 IsNot Nothing Then
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.depth_base
+                DepthTip = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbSecContinuous.depth_tip
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32 IsNot Nothing Then
                 less_Dimension_CheckBoxID = 32
                 dim_id = 33
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.B1
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.B2
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.B1
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.B2
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_32.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33 IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33 IsNot Nothing Then
                 dim_id = 33
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.B1
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.B2
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.B1
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.B2
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_33.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41 IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41 IsNot Nothing Then
                 dim_id = 41
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.B1
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.B2
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.B1
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.B2
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_41.depth
                 DepthTip = DepthBase
-            ElseIf ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71 IsNot Nothing Then
+            ElseIf StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71 IsNot Nothing Then
                 dim_id = 71
                 less_Dimension_CheckBoxID = dim_id
-                DD2Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.B1
-                DD1Dim = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.B2
-                DepthBase = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.depth
+                DD2Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.B1
+                DD1Dim = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.B2
+                DepthBase = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecFigure.StbStbSecSirType_71.depth
                 DepthTip = DepthBase
             End If
 
@@ -185,10 +185,10 @@ Partial Public Module FromSTB14
             ' strRectRebar(0 To 7), so a value outside 0–7 raises IndexOutOfRangeException.
             ' Directions 0–3 add up to headRectY and 4–7 to bottomRectY.
             If ab.b.zq = True And (dim_id = 32 Or dim_id = 33) Then '近似モードかつソイル柱について
-                If ws.StbModel.StbMembers.StbFootings IsNot Nothing Then
-                    For jt As Integer = 1 To ws.StbModel.StbMembers.StbFootings.Count
-                        If ws.StbModel.StbMembers.StbFootings(jt - 1).id_section = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id Then
-                            strRectRebar(ws.StbModel.StbMembers.StbFootings(jt - 1).direction) = strRectRebar(ws.StbModel.StbMembers.StbFootings(jt - 1).direction) + 1
+                If StbDocument.StbModel.StbMembers.StbFootings IsNot Nothing Then
+                    For jt As Integer = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
+                        If StbDocument.StbModel.StbMembers.StbFootings(jt - 1).id_section = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id Then
+                            strRectRebar(StbDocument.StbModel.StbMembers.StbFootings(jt - 1).direction) = strRectRebar(StbDocument.StbModel.StbMembers.StbFootings(jt - 1).direction) + 1
                         End If
                     Next
                 End If
@@ -272,11 +272,11 @@ Partial Public Module FromSTB14
                         Case 0
                             '主筋状況がなし(インデックス0)の場合は、主筋一括オプションに関わらず、とりあえず主筋を入れてもらう。
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                                                .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip,
+                                                .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip,
                                                  .CX = 600, .CY = 600, .STE = 50, .GRI = 100}
                         Case Else
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                     .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                     .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                      .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                      .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                     End Select
@@ -300,19 +300,19 @@ Partial Public Module FromSTB14
                     Select Case StTekkinLayerMax
                         Case 0 '(1)
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 11, .KEI = 600, .KEI2 = 600, .KEI3 = 600,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 11, .KEI = 600, .KEI2 = 600, .KEI3 = 600,
                              .PIT = 0, .Aki = 0, .KUIL = 10000, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                             ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeNothing
                             ConvCommon.ConvLog.AddSecLog(0)
                         Case 1
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = 0, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                         Case Else
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                             ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeSameBar
@@ -334,19 +334,19 @@ Partial Public Module FromSTB14
                     Select Case StTekkinLayerMax
                         Case 0
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 31, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 31, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                             ConvCommon.ConvLog.SecLog.SecErrorMes = p_SIR2
                             ConvCommon.ConvLog.AddSecLog(0)
                         Case 3
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                              .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                              .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                         Case Else
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                      .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                      .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                       .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                       .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                             ConvCommon.ConvLog.SecLog.SecErrorMes = p_SIR4
@@ -364,14 +364,14 @@ Partial Public Module FromSTB14
                     If StTekkinLayerMax = 0 Then
 
                         staxInfo = New FileFormat.FFFSTAxStructure With {
-                         .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 0, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip,
+                         .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 0, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                         ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeOctagon
                         ConvCommon.ConvLog.AddSecLog(0)
                     Else
 
                         staxInfo = New FileFormat.FFFSTAxStructure With {
-                         .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                         .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                          .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                         Select Case StError
@@ -394,34 +394,34 @@ Partial Public Module FromSTB14
                         ConvCommon.ConvLog.SecLog.SecErrorMes = p_ValsbArrengeFoundation
                         ConvCommon.ConvLog.AddSecLog(0)
                         staxInfo = New FileFormat.FFFSTAxStructure With {
-                         .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 1, .BB1 = BB1Dim, .BB2 = 0, .FH1 = DepthBase, .FH2 = DepthTip,
+                         .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 1, .BB1 = BB1Dim, .BB2 = 0, .FH1 = DepthBase, .FH2 = DepthTip,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
                     End If
 
                     '配置データより、StbStrip_Footings情報取り出し
-                    'StbStrip_Footings.idNode_endとStbStrip_Footings.idNode_start→xb()→StbNodes
+                    'StbStrip_Footings.idNode_endとStbStrip_Footings.idNode_start→NodeIndexById()→StbNodes
 
                     For i_DD As Integer = 1 To StTekkinCount
 
                         ' STBHaichiInd is a 0-based index into StbStrip_Footings, and kyi receives
-                        ' it plus one. When xb returns -1 for either node, the member is skipped
+                        ' it plus one. When NodeIndexById returns -1 for either node, the member is skipped
                         ' and its consistedrectY stays 0.
                         Dim tmpId As Integer = StKousen(i_DD).STBHaichiInd
-                        Dim NEnd As Integer = ws.StbModel.StbMembers.StbStrip_Footings(tmpId).idNode_end
-                        Dim NStart As Integer = ws.StbModel.StbMembers.StbStrip_Footings(tmpId).idNode_start
-                        Dim IED As Integer = xb(NEnd)
-                        Dim ISD As Integer = xb(NStart)
+                        Dim NEnd As Integer = StbDocument.StbModel.StbMembers.StbStrip_Footings(tmpId).idNode_end
+                        Dim NStart As Integer = StbDocument.StbModel.StbMembers.StbStrip_Footings(tmpId).idNode_start
+                        Dim IED As Integer = NodeIndexById(NEnd)
+                        Dim ISD As Integer = NodeIndexById(NStart)
                         If ISD = -1 OrElse IED = -1 Then
                         Else
                             kyi(tmpId + 1, ISD, IED, PntXMove, PntYMove, PntZMove, EndXMove, EndYMove, EndZMove)
 
-                            Dim PntX As Double = ws.StbModel.StbNodes(ISD).x + PntXMove
-                            Dim PntY As Double = ws.StbModel.StbNodes(ISD).y + PntYMove
-                            Dim PntZ As Double = ws.StbModel.StbNodes(ISD).z + PntZMove
-                            Dim EndX As Double = ws.StbModel.StbNodes(IED).x + EndXMove
-                            Dim EndY As Double = ws.StbModel.StbNodes(IED).y + EndYMove
-                            Dim EndZ As Double = ws.StbModel.StbNodes(IED).z + EndZMove
-                            Dim stbLen As Double = ws.StbModel.StbMembers.StbStrip_Footings(tmpId).length_ex_start
+                            Dim PntX As Double = StbDocument.StbModel.StbNodes(ISD).x + PntXMove
+                            Dim PntY As Double = StbDocument.StbModel.StbNodes(ISD).y + PntYMove
+                            Dim PntZ As Double = StbDocument.StbModel.StbNodes(ISD).z + PntZMove
+                            Dim EndX As Double = StbDocument.StbModel.StbNodes(IED).x + EndXMove
+                            Dim EndY As Double = StbDocument.StbModel.StbNodes(IED).y + EndYMove
+                            Dim EndZ As Double = StbDocument.StbModel.StbNodes(IED).z + EndZMove
+                            Dim stbLen As Double = StbDocument.StbModel.StbMembers.StbStrip_Footings(tmpId).length_ex_start
                             Dim Xtmp As Double = PntX
                             Dim Ytmp As Double = PntY
                             Dim EXTmp As Double = EndX
@@ -432,7 +432,7 @@ Partial Public Module FromSTB14
                             ' and zero leaves the point where it is. Only X and Y move; the
                             ' distance still uses the Z values of the nodes plus their offsets.
                             If stbLen <> 0 Then CoordTool.CalcMove(PntX, PntY, PntX, PntY, EndX, EndY, -stbLen, Xtmp, Ytmp)
-                            stbLen = ws.StbModel.StbMembers.StbStrip_Footings(tmpId).length_ex_end
+                            stbLen = StbDocument.StbModel.StbMembers.StbStrip_Footings(tmpId).length_ex_end
                             If stbLen <> 0 Then CoordTool.CalcMove(EndX, EndY, EndX, EndY, PntX, PntY, -stbLen, EXTmp, EYTmp)
 
                             ' The member length is rounded up to 5: 5997.3 gives Int(6002.2 / 5) *
@@ -440,7 +440,7 @@ Partial Public Module FromSTB14
                             consistedrectY(i_DD) = Int((CoordTool.PointPointDist3D(Xtmp, Ytmp, PntZ, EXTmp, EYTmp, EndZ) + 4.9) / 5) * 5
 
                             staxInfo = New FileFormat.FFFSTAxStructure With {
-                             .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 1, .BB1 = BB1Dim,
+                             .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = 1, .BB1 = BB1Dim,
                              .BB2 = consistedrectY(1), .FH1 = DepthBase, .FH2 = DepthTip, .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
 
                         End If
@@ -452,7 +452,7 @@ Partial Public Module FromSTB14
                     '20.8（1） D_11～_17はD-1.0の為、STbfootingsには番号が。
 
                     staxInfo = New FileFormat.FFFSTAxStructure With {
-                         .Fugo = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
+                         .Fugo = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).name, .Type = StError, .KEI = StKEI, .KEI2 = StKEI2, .KEI3 = StKEI3,
                          .PIT = StPIT, .Aki = StAki, .KUIL = StKUIL, .KUIT = StKUIT, .BB1 = BB1Dim, .BB2 = BB2Dim, .FH1 = DepthBase, .FH2 = DepthTip, .KUIDep = MaxPercent,
                          .CX = 600, .CY = 600, .STE = 50, .GRI = 100, .DXY = fTitle}
 
@@ -467,75 +467,75 @@ Partial Public Module FromSTB14
             End Select
 
             '========================主筋の処理=========================================
-            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement IsNot Nothing Then
-                Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecBar_ArrangementType
+            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement IsNot Nothing Then
+                Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecBar_ArrangementType
                     Case 1 'Rect
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect Is Nothing Then GoTo NextSection
-                        For ShubarNo As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1) Is Nothing Then Continue For
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect Is Nothing Then GoTo NextSection
+                        For ShubarNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1) Is Nothing Then Continue For
                             ' pos picks the slot. The Z constants fill UKIN and the D constants
                             ' fill DKIN; Y fills YKEI/YNUM and X fills TKEI/TNUM. Entries that are
                             ' Nothing are skipped, and a later entry with the same pos overwrites
                             ' an earlier one.
-                            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).pos
+                            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).pos
                                 Case p_DangaZY
-                                    staxInfo.UKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
-                                    staxInfo.UKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
+                                    staxInfo.UKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
+                                    staxInfo.UKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
 
                                 Case p_DangaDY
-                                    staxInfo.DKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
-                                    staxInfo.DKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
+                                    staxInfo.DKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
+                                    staxInfo.DKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
 
                                 Case p_DangaZX
-                                    staxInfo.UKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
-                                    staxInfo.UKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
+                                    staxInfo.UKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
+                                    staxInfo.UKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
 
                                 Case p_DangaDX
-                                    staxInfo.DKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
-                                    staxInfo.DKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
+                                    staxInfo.DKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).D
+                                    staxInfo.DKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecRect(ShubarNo - 1).count
 
                                 Case p_DangaNone
 
                             End Select
                         Next
                     Case 2 'Triangle
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle Is Nothing Then GoTo NextSection
-                        For ShubarNo As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1) Is Nothing Then Continue For
-                            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).pos
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle Is Nothing Then GoTo NextSection
+                        For ShubarNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1) Is Nothing Then Continue For
+                            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).pos
                                 Case p_DangaZY_2
-                                    staxInfo.UKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
-                                    staxInfo.UKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
+                                    staxInfo.UKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
+                                    staxInfo.UKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
                                 Case p_DangaDY_2
-                                    staxInfo.DKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
-                                    staxInfo.DKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
+                                    staxInfo.DKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
+                                    staxInfo.DKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
                                 Case p_DangaZX_2
-                                    staxInfo.UKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
-                                    staxInfo.UKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
+                                    staxInfo.UKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
+                                    staxInfo.UKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
                                 Case p_DangaDX_2
-                                    staxInfo.DKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
-                                    staxInfo.DKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
+                                    staxInfo.DKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).D
+                                    staxInfo.DKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecTriangle(ShubarNo - 1).count
                                 Case p_DangaNone
                             End Select
                         Next
                     Case 3 'ThreeWay
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay Is Nothing Then GoTo NextSection
-                        For ShubarNo As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1) Is Nothing Then Continue For
-                            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).pos
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay Is Nothing Then GoTo NextSection
+                        For ShubarNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1) Is Nothing Then Continue For
+                            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).pos
                                 Case p_DangaZY_2
-                                    staxInfo.UKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
-                                    staxInfo.UKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
+                                    staxInfo.UKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
+                                    staxInfo.UKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
                                 Case p_DangaDY_2
-                                    staxInfo.DKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
-                                    staxInfo.DKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
+                                    staxInfo.DKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
+                                    staxInfo.DKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
                                 Case p_DangaZX_3
-                                    staxInfo.UKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
-                                    staxInfo.UKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
+                                    staxInfo.UKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
+                                    staxInfo.UKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
 
                                 Case p_DangaDX_3
-                                    staxInfo.DKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
-                                    staxInfo.DKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
+                                    staxInfo.DKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).D
+                                    staxInfo.DKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecThreeWay(ShubarNo - 1).count
 
                                 Case p_DangaNone
 
@@ -543,17 +543,17 @@ Partial Public Module FromSTB14
                         Next
                     Case 4 'Continuous
                         Dim iPitch As Double = 0
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous Is Nothing Then GoTo NextSection
-                        For ShubarNo As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1) Is Nothing Then Continue For
-                            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pos
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous Is Nothing Then GoTo NextSection
+                        For ShubarNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1) Is Nothing Then Continue For
+                            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pos
                                 Case p_DangaZY_2
-                                    iPitch = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pitch
+                                    iPitch = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pitch
                                     For SS As Integer = 1 To StTekkinCount
                                         consistedBARY(SS) = ab.b.aat(consistedrectY(SS), iPitch)
                                     Next
 
-                                    staxInfo.UKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
+                                    staxInfo.UKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
                                     ' The count is only set when the pitch is positive, a diameter
                                     ' is given and at least one member was placed. Otherwise YNUM
                                     ' keeps what it had.
@@ -562,23 +562,23 @@ Partial Public Module FromSTB14
                                     End If
 
                                 Case p_DangaDY_2
-                                    iPitch = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pitch
+                                    iPitch = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).pitch
                                     For SS As Integer = 1 To StTekkinCount
                                         consistedBARY1(SS) = ab.b.aat(consistedrectY(SS), iPitch)
                                     Next
 
-                                    staxInfo.DKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
+                                    staxInfo.DKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
                                     If iPitch > 0 And staxInfo.DKIN.YKEI <> "" And StTekkinCount > 0 Then
                                         staxInfo.DKIN.YNUM = consistedBARY1(1)
                                     End If
 
                                 Case p_DangaZX_2
-                                    staxInfo.UKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
-                                    If staxInfo.UKIN.TKEI <> "" Then staxInfo.UKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).count
+                                    staxInfo.UKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
+                                    If staxInfo.UKIN.TKEI <> "" Then staxInfo.UKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).count
 
                                 Case p_DangaDX_2
-                                    staxInfo.DKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
-                                    If staxInfo.DKIN.TKEI <> "" Then staxInfo.DKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).count
+                                    staxInfo.DKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).D
+                                    If staxInfo.DKIN.TKEI <> "" Then staxInfo.DKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecContinuous(ShubarNo - 1).count
 
                                 Case p_DangaNone
 
@@ -586,22 +586,22 @@ Partial Public Module FromSTB14
                         Next
                         '※連続筋の記述であることに注意※
                     Case 5 'SirType
-                        If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType Is Nothing Then GoTo NextSection
-                        For ShubarNo As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType.Count
-                            If ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1) Is Nothing Then Continue For
-                            Select Case ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).pos
+                        If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType Is Nothing Then GoTo NextSection
+                        For ShubarNo As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType.Count
+                            If StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1) Is Nothing Then Continue For
+                            Select Case StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).pos
                                 Case p_DangaZY
-                                    staxInfo.UKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
-                                    staxInfo.UKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
+                                    staxInfo.UKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
+                                    staxInfo.UKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
                                 Case p_DangaDY
-                                    staxInfo.DKIN.YKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
-                                    staxInfo.DKIN.YNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
+                                    staxInfo.DKIN.YKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
+                                    staxInfo.DKIN.YNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
                                 Case p_DangaZX
-                                    staxInfo.UKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
-                                    staxInfo.UKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
+                                    staxInfo.UKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
+                                    staxInfo.UKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
                                 Case p_DangaDX
-                                    staxInfo.DKIN.TKEI = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
-                                    staxInfo.DKIN.TNUM = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
+                                    staxInfo.DKIN.TKEI = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).D
+                                    staxInfo.DKIN.TNUM = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).StbSecBar_Arrangement.StbSecSirType(ShubarNo - 1).count
                                 Case p_DangaNone
                             End Select
                         Next
@@ -828,10 +828,10 @@ Partial Public Module FromSTB14
                                                         .CX = staxInfo.CX, .CY = staxInfo.CY, .KSOU = staxInfo.KSOU, .KLVL = staxInfo.KLVL
                                                        }
                             Dim CntFoo As Integer = 0
-                            For Footings_FU As Integer = 1 To ws.StbModel.StbMembers.StbFootings.Count
-                                If ws.StbModel.StbMembers.StbFootings(Footings_FU - 1).id_section = ws.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id Then
+                            For Footings_FU As Integer = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
+                                If StbDocument.StbModel.StbMembers.StbFootings(Footings_FU - 1).id_section = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id Then
                                     CntFoo = CntFoo + 1
-                                    Select Case ws.StbModel.StbMembers.StbFootings(Footings_FU - 1).direction
+                                    Select Case StbDocument.StbModel.StbMembers.StbFootings(Footings_FU - 1).direction
                                         Case 0 To 3
                                             StKousen(CntFoo).DefFugo = staxInfo.Fugo
                                             StKousen(CntFoo).DefST = 33
@@ -885,7 +885,7 @@ NextSection:
 
         ConvCommon.ConvLog.AddSecLog(staxStruct)
 
-        BasicTool.GaugeProgress.GaugePercent(100, wt(9))
+        BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(9))
         BasicTool.GaugeProgress.GaugePercent(100, DefAddProgressBarCaption & p_Val2MOJI)
 
         Dim dbSTA As DB

@@ -19,17 +19,17 @@ Partial Module FromSTB14
 		InfBeams(0) = New ConvData.GirPosInfo
 		Dim GG As New FileFormat.GGGSTAxStructure
 		GG.ST = stNo
-		Dim bSecID As Integer = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).id
-		Dim CantiFG As Boolean = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isCanti
+		Dim bSecID As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).id
+		Dim CantiFG As Boolean = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isCanti
 		Dim SYKAISTRT As Integer, SYKAIEND As Integer, IBARU As Integer
 		Call GetSTBTaisyou(bSecID, SYKAISTRT, SYKAIEND, IBARU, InfBeams, CantiFG, 0)                      '断面の開始層と終了層を探す
 		' IBARU <= 0 means no placed girder was found for this section. The story range is then
 		' taken from the section's own floor text, but only when kind_beam equals ab.di.awp or is
 		' empty. Any other kind ends the method.
 		If IBARU <= 0 Then
-			If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).kind_beam = ab.di.awp Or ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).kind_beam = "" Then
+			If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).kind_beam = ab.di.awp Or StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).kind_beam = "" Then
 				'われ情報なしか空文字なら
-				If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor = "" Then
+				If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor = "" Then
 					'指定がないので最下階だろう、ということにする
 					SYKAISTRT = 1 : SYKAIEND = JobData.Nspz + 1
 				Else
@@ -43,9 +43,9 @@ Partial Module FromSTB14
 					' digits gives 0, which no story index matches, so only the name test applies.
 					' The first story that matches wins. If none matches, SYKAISTRT and SYKAIEND
 					' keep the values xk left.
-					For v = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+					For v = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
 						'数字で指定がある場合。もしくは、名前で指定されていたら。
-						If Val(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor) = v + 1 Or ws.StbModel.StbStories.StbStory(v).name = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor Then
+						If Val(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor) = v + 1 Or StbDocument.StbModel.StbStories.StbStory(v).name = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor Then
 							SYKAISTRT = v + 1
 							SYKAIEND = SYKAISTRT
 							Exit For
@@ -57,19 +57,19 @@ Partial Module FromSTB14
 				Exit Sub
 			End If
 		End If
-		Trim(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor)
+		Trim(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).floor)
 		Dim Bkai As Integer, Tkai As Integer
 		Call hantei(ab.di.ans, SYKAISTRT, SYKAIEND, Bkai, Tkai)                                          '梁の開始層と終了層を探す
 		GG.Bkai = Bkai
 		GG.Tkai = Tkai
-		GG.Fugo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name
-		GG.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name, Bkai)								'階段の時は階を付加 0n10/02-04追加
+		GG.Fugo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name
+		GG.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name, Bkai)								'階段の時は階を付加 0n10/02-04追加
 		Dim MirrorFG As Boolean = False
 		If xf Then
 			' One mirrored girder is enough to need the mirrored variant, so the scan stops at the
 			' first one. When xf is False, MirrorFG stays False and no variant is built.
 			For m As Integer = 1 To IBARU
-				If ws.StbModel.StbMembers.StbGirders(InfBeams(m).STBHaichiInd).isMirror Then
+				If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(m).STBHaichiInd).isMirror Then
 					MirrorFG = True
 					Exit For
 				End If
@@ -77,8 +77,8 @@ Partial Module FromSTB14
 		End If
 
 		'ラーメン構造断面形状
-		Dim FoundationFG As Boolean = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isFoundation
-		Dim bCanti As Boolean = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isCanti
+		Dim FoundationFG As Boolean = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isFoundation
+		Dim bCanti As Boolean = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).isCanti
 		Const ONEE As Integer = 1
 		'梁が1階か基礎梁なら
 		If SYKAISTRT = ONEE And SYKAIEND = ONEE Then
@@ -105,8 +105,8 @@ Partial Module FromSTB14
 
 		' The section-level diameters apply to all three positions. Per-position values replace
 		' them below only when ab.b.zq is set and the value in the file is not empty.
-		GG.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_main
-		GG.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_2nd_main
+		GG.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_main
+		GG.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_2nd_main
 		GG.LTEK.FKEI = GG.CTEK.FKEI
 		GG.LTEK.HKEI = GG.CTEK.HKEI
 		GG.RTEK.FKEI = GG.CTEK.FKEI
@@ -117,12 +117,12 @@ Partial Module FromSTB14
 		GG.LSTP = New FileFormat.GGGSTAxStructure.RGGSTAxSTP
 		GG.RSTP = New FileFormat.GGGSTAxStructure.RGGSTAxSTP
 
-		GG.CSTP.KEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_stirrup
+		GG.CSTP.KEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_stirrup
 		GG.LSTP.KEI = GG.CSTP.KEI
 		GG.RSTP.KEI = GG.CSTP.KEI
 
 		'スターラップの強度   0n01/12/12
-		Dim ststrengthstr As String = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).strength_stirrup
+		Dim ststrengthstr As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).strength_stirrup
 		' The strength prefix is added only when the strength text, the stirrup diameter and the
 		' prefix returned by ab.b.aau are all non-empty. Otherwise KEI stays the plain diameter
 		' for all three positions.
@@ -140,7 +140,7 @@ Partial Module FromSTB14
 		End If
 
 		'First（長期）断面配筋ストラップ径(大梁せい方向の筋の太さ)
-		GG.HARK = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_web
+		GG.HARK = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).D_reinforcement_web
 
 		'断面個別配筋が0なら全体配置があれば
 		Dim Lzz As Integer
@@ -148,29 +148,29 @@ Partial Module FromSTB14
 		' count after a start/center/end list, which overrides the 1 when both exist. It is passed
 		' to xk only when it is positive and ab.b.zq is set.
 		Lzz = -1
-		If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement IsNot Nothing Then
-			If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
+		If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement IsNot Nothing Then
+			If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
 				Lzz = 1
-				GG.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
-				GG.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
-				GG.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
-				GG.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
-				GG.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
-				GG.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
-				GG.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
-				GG.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
-				GG.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
-				GG.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
-				GG.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
-				GG.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
-				GG.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
-				GG.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
-				If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup Then
+				GG.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
+				GG.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
+				GG.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
+				GG.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
+				GG.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
+				GG.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
+				GG.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
+				GG.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
+				GG.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
+				GG.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
+				GG.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
+				GG.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
+				GG.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
+				GG.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
+				If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup Then
 					GG.CSTP.TYPS = ab.di.Β
 				End If
 				' An even count such as 4 gives 2. The start/center/end and start/end lists below
 				' overwrite this value.
-				GG.HARD = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2
+				GG.HARD = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2
 				' Nothing here has assigned GG.TypeRC yet, so the value tested comes from the
 				' calls above or from a newly created record. The promotion happens only when that
 				' value is already ab.di.τ.
@@ -215,97 +215,97 @@ Partial Module FromSTB14
 			' worksp holds the last positive pitch read from an entry matching ab.di.aqj. The
 			' other two positions fall back to it only when their own pitch is 0 and that entry
 			' comes earlier in the list, so the order of the entries matters.
-			If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
+			If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
 				worksp = 0
-				Lzz = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count
+				Lzz = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count
 				Dim v As Integer
-				For v = 0 To ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
-					Select Case ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pos
+				For v = 0 To StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
+					Select Case StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pos
 						Case ab.di.aqj
-							GG.LTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
-							GG.LTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
-							GG.LTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
-							GG.LTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
-							GG.LTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
-							GG.LTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
-							GG.LTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
-							GG.LTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
-							GG.LTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
-							GG.LTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
-							GG.LTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
-							GG.LTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
-							GG.LSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
-							GG.LSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
-							If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup > 0.0# Then
-								worksp = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
+							GG.LTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
+							GG.LTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
+							GG.LTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
+							GG.LTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
+							GG.LTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
+							GG.LTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
+							GG.LTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
+							GG.LTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
+							GG.LTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
+							GG.LTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
+							GG.LTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
+							GG.LTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
+							GG.LSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
+							GG.LSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
+							If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup > 0.0# Then
+								worksp = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
 							End If
 							If ab.b.zq Then
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
-									GG.LTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
+									GG.LTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
 								End If
 								' An empty second-main diameter leaves HKEI at the section-level
 								' value. Exit Select skips only that assignment.
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main = "" Then
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main = "" Then
 									Exit Select
 								End If
-								GG.LTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
+								GG.LTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
 							End If
 							Exit Select
 						Case ab.di.aoi
-							GG.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
-							GG.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
-							GG.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
-							GG.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
-							GG.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
-							GG.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
-							GG.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
-							GG.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
-							GG.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
-							GG.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
-							GG.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
-							GG.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
-							GG.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
-							GG.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
+							GG.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
+							GG.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
+							GG.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
+							GG.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
+							GG.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
+							GG.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
+							GG.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
+							GG.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
+							GG.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
+							GG.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
+							GG.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
+							GG.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
+							GG.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
+							GG.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
 							If GG.CSTP.PIT = 0.0# And worksp > 0 Then GG.CSTP.PIT = worksp
 							If ab.b.zq Then
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
-									GG.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
+									GG.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
 								End If
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main = "" Then
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main = "" Then
 									Exit Select
 								End If
-								GG.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
+								GG.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
 							End If
 							Exit Select
 						Case ab.di.aqk
-							GG.RTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
-							GG.RTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
-							GG.RTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
-							GG.RTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
-							GG.RTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
-							GG.RTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
-							GG.RTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
-							GG.RTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
-							GG.RTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
-							GG.RTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
-							GG.RTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
-							GG.RTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
-							GG.RSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
-							GG.RSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
+							GG.RTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_1st
+							GG.RTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_2nd
+							GG.RTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_bottom_3rd
+							GG.RTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_1st
+							GG.RTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_2nd
+							GG.RTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_bottom_3rd
+							GG.RTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_1st
+							GG.RTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_2nd
+							GG.RTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_main_top_3rd
+							GG.RTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_1st
+							GG.RTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_2nd
+							GG.RTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_2nd_main_top_3rd
+							GG.RSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).pitch_stirrup
+							GG.RSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_stirrup
 							If GG.RSTP.PIT = 0.0# And worksp > 0 Then GG.RSTP.PIT = worksp
 							If ab.b.zq Then
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
-									GG.RTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main <> "" Then
+									GG.RTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_main
 								End If
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main <> "" Then
-									GG.RTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main <> "" Then
+									GG.RTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).D_reinforcement_2nd_main
 								End If
 							End If
 							Exit Select
 					End Select
 					' HARD is overwritten by every entry, including ones whose pos matches no
 					' case, so the last entry in the list decides it.
-					GG.HARD = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_web / 2.0#
+					GG.HARD = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(v).count_web / 2.0#
 				Next v
 				' Any start/center/end list resets TypeRC here, whatever was set above. It is then
 				' promoted when ISECOND > 0.
@@ -314,37 +314,37 @@ Partial Module FromSTB14
 			End If
 			If ab.b.zq Then
 				If Lzz > 0 Then
-					Call GetSTBBeamData(Lzz, GG, ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement)
+					Call GetSTBBeamData(Lzz, GG, StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement)
 				End If
 			End If
 
 			' ２．距離による断面形状指定(start-end)＊＊＊＊1999/07
-			If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
+			If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
 				' In this list the pos matched at 242 against the R arrays fills the C arrays. The
 				' aqj entry fills L and is copied to R, so both ends come out equal. workes
 				' carries a positive aqj pitch to a later zero-pitch aqk entry, in the same way as
 				' worksp.
 				Dim workes As Double = 0.0#
 				Dim v As Integer
-				For v = 0 To ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
-					Select Case ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pos
+				For v = 0 To StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
+					Select Case StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pos
 						Case ab.di.aqj
-							GG.LTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_1st
-							GG.LTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_2nd
-							GG.LTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_3rd
-							GG.LTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_1st
-							GG.LTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_2nd
-							GG.LTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_3rd
-							GG.LTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_1st
-							GG.LTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_2nd
-							GG.LTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_3rd
-							GG.LTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_1st
-							GG.LTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_2nd
-							GG.LTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_3rd
-							GG.LSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
-							GG.LSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_stirrup
-							If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup > 0.0# Then
-								workes = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
+							GG.LTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_1st
+							GG.LTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_2nd
+							GG.LTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_3rd
+							GG.LTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_1st
+							GG.LTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_2nd
+							GG.LTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_3rd
+							GG.LTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_1st
+							GG.LTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_2nd
+							GG.LTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_3rd
+							GG.LTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_1st
+							GG.LTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_2nd
+							GG.LTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_3rd
+							GG.LSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
+							GG.LSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_stirrup
+							If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup > 0.0# Then
+								workes = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
 							End If
 							GG.RTEK.d1futo = GG.LTEK.d1futo
 							GG.RTEK.d2futo = GG.LTEK.d2futo
@@ -364,44 +364,44 @@ Partial Module FromSTB14
 							' When ab.b.zq is not set, the counts copied to R above still stand;
 							' only the per-position diameters are skipped.
 							If Not ab.b.zq Then Exit Select
-							If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main <> "" Then
-								GG.LTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main
+							If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main <> "" Then
+								GG.LTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main
 								GG.RTEK.FKEI = GG.LTEK.FKEI
 							End If
-							If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main <> "" Then
-								GG.LTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main
+							If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main <> "" Then
+								GG.LTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main
 								GG.RTEK.HKEI = GG.LTEK.HKEI
 							End If
 							Exit Select
 						Case ab.di.aqk
-							GG.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_1st
-							GG.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_2nd
-							GG.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_3rd
-							GG.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_1st
-							GG.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_2nd
-							GG.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_3rd
-							GG.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_1st
-							GG.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_2nd
-							GG.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_3rd
-							GG.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_1st
-							GG.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_2nd
-							GG.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_3rd
-							GG.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
-							GG.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_stirrup
+							GG.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_1st
+							GG.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_2nd
+							GG.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_bottom_3rd
+							GG.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_1st
+							GG.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_2nd
+							GG.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_bottom_3rd
+							GG.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_1st
+							GG.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_2nd
+							GG.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_main_top_3rd
+							GG.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_1st
+							GG.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_2nd
+							GG.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_2nd_main_top_3rd
+							GG.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).pitch_stirrup
+							GG.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_stirrup
 							If GG.CSTP.PIT = 0.0# And workes > 0 Then GG.CSTP.PIT = workes
 							'リストの初期値とする
 							If ab.b.zq Then
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main <> "" Then
-									GG.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main <> "" Then
+									GG.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_main
 								End If
-								If ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main <> "" Then
-									GG.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main
+								If StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main <> "" Then
+									GG.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).D_reinforcement_2nd_main
 								End If
 
 							End If
 							Exit Select
 					End Select
-					GG.HARD = ws.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_web / 2.0#
+					GG.HARD = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(v).count_web / 2.0#
 				Next v
 				' A start/end list changes ab.di.apj to ab.di.ρ. Other values are kept unless
 				' ISECOND > 0.
@@ -650,7 +650,7 @@ Partial Module FromSTB14
 							If Not xf Then InfBeams(k).DefSectionNo = j
 							'MirrorFGTrueの時
 							If xf Then
-								If Not ws.StbModel.StbMembers.StbGirders(
+								If Not StbDocument.StbModel.StbMembers.StbGirders(
 									InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefSectionNo = j
 								End If
@@ -676,7 +676,7 @@ Partial Module FromSTB14
 							If Not xf Then InfBeams(k).DefFugo = GG.Fugo
 							'MirrorFGTrueの時
 							If xf Then
-								If Not ws.StbModel.StbMembers.StbGirders(
+								If Not StbDocument.StbModel.StbMembers.StbGirders(
 									InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefFugo = GG.Fugo
 								End If
@@ -755,7 +755,7 @@ NextKai:
 				If Not xf Then InfBeams(k).DefSectionNo = sectionCount : InfBeams(k).GirKIND = GG.KIND
 				'MirrorFGTrueの時
 				If xf Then
-					If Not ws.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
+					If Not StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 						InfBeams(k).DefSectionNo = sectionCount
 						InfBeams(k).GirKIND = GG.KIND
 					End If
@@ -832,7 +832,7 @@ NextKai:
 						If bNOLG Then
 							For k As Integer = 1 To IBARU
 								'鏡BeamならBeam断面番号セット
-								If ws.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
+								If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefSectionNo = j
 								End If
 								InfBeams(k).GirKIND = GG.KIND
@@ -845,7 +845,7 @@ NextKai:
 							GG.Fugo = fugostr & CStr(Chr(Asc("a") + oyaku))
 							For k As Integer = 1 To IBARU
 								'鏡Beamならfugo変更
-								If ws.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
+								If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefFugo = GG.Fugo
 								End If
 							Next
@@ -910,7 +910,7 @@ NextMirrorKai:
 				' others keep the first-pass results.
 				For k As Integer = 1 To IBARU
 					'鏡Beamならbeam断面番号セット
-					If ws.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
+					If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 						InfBeams(k).DefSectionNo = sectionCount
 						InfBeams(k).GirKIND = GG.KIND
 						InfBeams(k).DefFugo = GG.Fugo
@@ -921,8 +921,8 @@ NextMirrorKai:
 		'それぞれのBeamの断面形状番号を入れる
 		Dim GNum As Integer = 0      'STBGirder の数
 		' With no girder list, GNum stays 0 and no girder record is updated.
-		If ws.StbModel.StbMembers.StbGirders IsNot Nothing Then
-			GNum = ws.StbModel.StbMembers.StbGirders.Count
+		If StbDocument.StbModel.StbMembers.StbGirders IsNot Nothing Then
+			GNum = StbDocument.StbModel.StbMembers.StbGirders.Count
 		End If
 
 		' ConvData.gGirPos is 1-based by girder, so record i belongs to StbGirders(i - 1), the girder

@@ -17,16 +17,16 @@ Partial Public Module FromSTB14
         Dim xStart, yStart, zStart, xEnd, yEnd, zEnd As Double
         Dim nodeLabel As String = ""
 
-        If ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch IsNot Nothing Then
             '意匠図
             '梁断面
             'ハンチ寸法を取得　None対応　20131122
-            Dim dBB As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_start
-            Dim dCBB As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_center
-            Dim dRBB As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_end
-            Dim dDD As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_start
-            Dim dCDD As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_center
-            Dim dRDD As Double = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_end
+            Dim dBB As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_start
+            Dim dCBB As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_center
+            Dim dRBB As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.width_end
+            Dim dDD As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_start
+            Dim dCDD As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_center
+            Dim dRDD As Double = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecHaunch.depth_end
             Dim dLLLRC As Double = 0
             Dim dRLLRC As Double = 0
             Dim valueHaunchS As Double = 0
@@ -38,13 +38,13 @@ Partial Public Module FromSTB14
                 Dim isHaunch As Boolean = False
                 For n As Integer = 1 To memberCount Step 1
                     If isBeam Then
-                        valueHaunchS = ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_start
+                        valueHaunchS = StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_start
                         If valueHaunchS > 0.0 Then
                             ' The first member with a positive length sets the reference. That
                             ' same member alone decides isHaunchKind for this end.
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dLLLRC = valueHaunchS
@@ -55,8 +55,8 @@ Partial Public Module FromSTB14
                                 ' 900 keeps 900 and reports 900.
                                 If dLLLRC <> valueHaunchS Then
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
                                     ConvCommon.ConvLog.AddSecLog(0)
                                     ' The beam path stops at the first mismatch.
@@ -65,11 +65,11 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     Else
-                        valueHaunchS = ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_start
+                        valueHaunchS = StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_start
                         If valueHaunchS > 0.0 Then
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dLLLRC = valueHaunchS
@@ -77,8 +77,8 @@ Partial Public Module FromSTB14
                             Else
                                 If dLLLRC <> valueHaunchS Then
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(dLLLRC, "") & ab.di.awe()
                                     ' The girder path keeps scanning, so every further differing
                                     ' length is reported again and the largest one wins.
@@ -95,11 +95,11 @@ Partial Public Module FromSTB14
                 Dim isHaunch As Boolean = False
                 For n As Integer = 1 To memberCount Step 1
                     If isBeam Then
-                        valueHaunchE = ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_end
+                        valueHaunchE = StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_end
                         If valueHaunchE > 0.0 Then
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dRLLRC = valueHaunchE
@@ -107,8 +107,8 @@ Partial Public Module FromSTB14
                             Else
                                 If dRLLRC <> valueHaunchE Then
                                     If dRLLRC < valueHaunchE Then dRLLRC = valueHaunchE
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
                                     ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
@@ -116,11 +116,11 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     Else
-                        valueHaunchE = ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_end
+                        valueHaunchE = StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_end
                         If valueHaunchE > 0.0 Then
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dRLLRC = valueHaunchE
@@ -128,8 +128,8 @@ Partial Public Module FromSTB14
                             Else
                                 If dRLLRC <> valueHaunchE Then
                                     If dRLLRC < valueHaunchE Then dRLLRC = valueHaunchE
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(dRLLRC, "") & ab.di.awe()
                                     ConvCommon.ConvLog.AddSecLog(0)
                                 End If
@@ -159,9 +159,9 @@ Partial Public Module FromSTB14
             Else
                 beamSection.TypeRC = ab.di.τ()
             End If
-        ElseIf ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight IsNot Nothing Then
-            beamSection.CBB = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight.width
-            beamSection.CDD = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight.depth
+        ElseIf StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight IsNot Nothing Then
+            beamSection.CBB = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight.width
+            beamSection.CDD = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecStraight.depth
             beamSection.LBB = beamSection.CBB
             beamSection.LDD = beamSection.CDD
             beamSection.RBB = beamSection.CBB
@@ -170,10 +170,10 @@ Partial Public Module FromSTB14
         Else
             ' In a taper, the start dimensions become the end pair, and the end dimensions fill
             ' the centre pair.
-            beamSection.LBB = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.width_start
-            beamSection.LDD = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.depth_start
-            beamSection.CBB = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.width_end
-            beamSection.CDD = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.depth_end
+            beamSection.LBB = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.width_start
+            beamSection.LDD = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.depth_start
+            beamSection.CBB = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.width_end
+            beamSection.CDD = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).StbSecFigure.StbSecTaper.depth_end
             ' The right side mirrors the left, so the taper is drawn symmetric.
             beamSection.RBB = beamSection.LBB
             beamSection.RDD = beamSection.LDD
@@ -185,13 +185,13 @@ Partial Public Module FromSTB14
                 Dim isHaunch As Boolean = False
                 For n As Integer = 1 To memberCount Step 1
                     If isBeam Then
-                        valueHaunchS = ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_start
+                        valueHaunchS = StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).haunch_start
                         ' For a cantilever section with no start haunch, the taper length falls
                         ' back to the member's plan length.
-                        If valueHaunchS = 0.0 And ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
+                        If valueHaunchS = 0.0 And StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
                             nodeLabel = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
-                                If GetNode(ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
                                     ' Only X and Y are used, so a sloped member is measured in
                                     ' plan. Nodes at (0,0) and (3000,4000) give 5000. Both node
                                     ' lookups must succeed, or the length stays 0.
@@ -202,7 +202,7 @@ Partial Public Module FromSTB14
                         If valueHaunchS > 0.0 Then
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dLLLRC = valueHaunchS
@@ -210,8 +210,8 @@ Partial Public Module FromSTB14
                             Else
                                 If dLLLRC <> valueHaunchS Then
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
                                     ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
@@ -219,13 +219,13 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     Else
-                        valueHaunchS = ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_start
+                        valueHaunchS = StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).haunch_start
                         ' Same cantilever fallback for girders. The coordinates from any previous
                         ' member are overwritten only when the lookups succeed.
-                        If valueHaunchS = 0.0 And ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
+                        If valueHaunchS = 0.0 And StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).isCanti = True Then
                             nodeLabel = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
-                                If GetNode(ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_start, xStart, yStart, zStart, nodeLabel) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).idNode_end, xEnd, yEnd, zEnd, nodeLabel) Then
                                     valueHaunchS = Math.Sqrt(((xStart - xEnd) ^ 2) + ((yStart - yEnd) ^ 2))
                                 End If
                             End If
@@ -233,7 +233,7 @@ Partial Public Module FromSTB14
                         If valueHaunchS > 0.0 Then
                             If Not isHaunch Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     isHaunchKind = True
                                 End If
                                 dLLLRC = valueHaunchS
@@ -241,8 +241,8 @@ Partial Public Module FromSTB14
                             Else
                                 If dLLLRC <> valueHaunchS Then
                                     If dLLLRC < valueHaunchS Then dLLLRC = valueHaunchS
-                                    Dim secid As Integer = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
-                                    Dim secname As String = ws.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
+                                    Dim secid As Integer = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).id
+                                    Dim secname As String = StbDocument.StbModel.StbSections.StbSecBeams_RC(sectionNo - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg() & Format(dLLLRC, "") & ab.di.awe()
                                     ConvCommon.ConvLog.AddSecLog(0)
                                 End If
@@ -268,7 +268,7 @@ Partial Public Module FromSTB14
         jointType = 0
         For n As Integer = 1 To memberCount Step 1
             ''始端の接合条件をチェックする
-            Select Case ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).section_io_start
+            Select Case StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).section_io_start
                 Case ab.di.avq()
                     jointType = 1
                     ' Continue For skips the end check below, so one member yields at most one
@@ -279,7 +279,7 @@ Partial Public Module FromSTB14
                     Continue For
             End Select
             ''終端の接合条件をチェックする
-            Select Case ws.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).section_io_end
+            Select Case StbDocument.StbModel.StbMembers.StbGirders(members(n).STBHaichiInd).section_io_end
                 Case ab.di.avq()
                     jointType = 2
                 Case ab.di.avo()

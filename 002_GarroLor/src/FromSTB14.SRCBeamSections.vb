@@ -21,7 +21,7 @@ Partial Public Module FromSTB14
         Dim isAddCheckFugo As Boolean = False
         Dim isCheckingFugo As Boolean = False
         ' Later chooses between the cantilever and the normal KIND values.
-        Dim cantiBeam As Boolean = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).isCanti
+        Dim cantiBeam As Boolean = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).isCanti
 
         Dim st_st As Integer, st_ed As Integer
         Dim I As Integer
@@ -31,28 +31,28 @@ Partial Public Module FromSTB14
         Dim isRectSection As Boolean
 
         '適合断面をSTB Sectionから選ぶ
-        GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).id, st_st, st_ed, lenDTLR, DT_LR, isAddCheckFugo, isCheckingFugo)
+        GetSTBTaisyou(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).id, st_st, st_ed, lenDTLR, DT_LR, isAddCheckFugo, isCheckingFugo)
 
         ' No placed beam uses this section. Only a section of kind ab.di.aqf is still registered,
         ' with a floor range worked out here. It is linked to no beam, because the loops over
         ' DT_LR run from 1 to lenDTLR.
         If lenDTLR <= 0 Then
 
-            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).kind_beam <> ab.di.aqf Then GoTo ExitPart
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).kind_beam <> ab.di.aqf Then GoTo ExitPart
 
             '階の指定がないときは、すべてに配置し複数階用に加工（登録後に編集の必要があります）
-            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor = "" Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor = "" Then
                 ' An empty floor spans stories 1 to JobData.Nspz + 1.
                 st_st = 1
                 st_ed = JobData.Nspz + 1
             Else
                 'stbModelを使用
-                For I = 0 To ws.StbModel.StbStories.StbStory.Count - 1I
+                For I = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1I
                     ' Val reads leading digits, so floor "2" or "2F" matches the second story (I =
                     ' 1). A floor with no leading digit gives 0, which never equals I + 1, so only
                     ' the name can match. The first match wins. If nothing matches, st_st and
                     ' st_ed keep the values from FindSTBSectionGirder.
-                    If Val(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor) = I + 1I Or ws.StbModel.StbStories.StbStory(I).name = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor Then
+                    If Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor) = I + 1I Or StbDocument.StbModel.StbStories.StbStory(I).name = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor Then
                         st_st = I + 1I
                         st_ed = st_st
                         Exit For
@@ -72,7 +72,7 @@ Partial Public Module FromSTB14
 
 
             For I = 1I To lenDTLR
-                If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror Then
+                If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror Then
                     Existmirror = True
                     Exit For
                 End If
@@ -84,15 +84,15 @@ Partial Public Module FromSTB14
         isAddCheckFugo = False
         isCheckingFugo = True
 
-        Dim Floor As String = Trim(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor)
+        Dim Floor As String = Trim(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).floor)
 
         ' BK and TP are derived from st_st and st_ed, so the floor range has to be settled before
         ' this call.
         hantei(ab.di.ans, st_st, st_ed, BK, TP)
         dt.Bkai = BK
         dt.Tkai = TP
-        dt.Fugo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name
-        dt.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name, BK)
+        dt.Fugo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name
+        dt.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).name, BK)
         Dim cold As Double
         Dim cole As Double
 
@@ -102,7 +102,7 @@ Partial Public Module FromSTB14
         xl(dt, isSEW, isRectSection, Indx, DT_LR, lenDTLR, True)
 
         '芯々レベル
-        cold = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).level
+        cold = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).level
         '変更Ver.15.0 2018.8
         If cold = 0 Or ab.b.zq = True Then cold = 125
         ' A level of 0 is treated as unset, as is any level while ab.b.zq is true. All three
@@ -112,7 +112,7 @@ Partial Public Module FromSTB14
         dt.RKbr.e1 = cold
 
         '芯々許容差
-        cole = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).offset
+        cole = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).offset
         dt.LKbr.e2 = cole
         dt.CKbr.e2 = cole
         dt.RKbr.e2 = cole
@@ -123,8 +123,8 @@ Partial Public Module FromSTB14
         dt.LTEK = New GGGSTAxStructure.RGGSTAxMAINTEK
         dt.RTEK = New GGGSTAxStructure.RGGSTAxMAINTEK
 
-        dt.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_main
-        dt.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_2nd_main
+        dt.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_main
+        dt.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_2nd_main
         '上端始端側
         dt.LTEK.FKEI = dt.CTEK.FKEI
         dt.LTEK.HKEI = dt.CTEK.HKEI
@@ -133,11 +133,11 @@ Partial Public Module FromSTB14
         dt.CSTP = New GGGSTAxStructure.RGGSTAxSTP
         dt.LSTP = New GGGSTAxStructure.RGGSTAxSTP
         dt.RSTP = New GGGSTAxStructure.RGGSTAxSTP
-        dt.CSTP.KEI = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_stirrup
+        dt.CSTP.KEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_stirrup
         dt.LSTP.KEI = dt.CSTP.KEI
         dt.RSTP.KEI = dt.CSTP.KEI
         Dim strK As String
-        strK = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).strength_stirrup
+        strK = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).strength_stirrup
         ' The strength goes in front of the diameter only when ab.b.aau returns text. An empty
         ' strength, an empty diameter or an empty result leaves KEI as the bare diameter. KEI
         ' stays equal at all three positions either way.
@@ -154,37 +154,37 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        dt.HARK = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_web
+        dt.HARK = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).D_reinforcement_web
 
         ' Without a bar arrangement, the counts, pitches and web bars keep their initial values.
         ' When a same-section layout and a positional layout are both present, the positional one
         ' runs later and overrides the positions it lists.
-        If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement IsNot Nothing Then
 
-            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
 
-                dt.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
-                dt.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
-                dt.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
-                dt.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
-                dt.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
-                dt.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
-                dt.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
-                dt.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
-                dt.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
-                dt.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
-                dt.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
-                dt.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
+                dt.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
+                dt.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
+                dt.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
+                dt.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
+                dt.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
+                dt.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
+                dt.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
+                dt.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
+                dt.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
+                dt.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
+                dt.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
+                dt.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
 
-                dt.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
-                dt.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
+                dt.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
+                dt.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
 
                 ' Spiral is flagged on the centre only and reaches the ends through the copies
                 ' below.
-                If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup = True Then dt.CSTP.TYPS = ab.di.Β
+                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup = True Then dt.CSTP.TYPS = ab.di.Β
                 ' The "/" gives a Double, and CInt rounds halves to even. count_web 4 gives 2, 3
                 ' gives 2 (1.5), 5 gives 2 (2.5), and 1 gives 0 (0.5).
-                dt.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2)
+                dt.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2)
 
                 '複筋かどうかは後で判断する
 
@@ -225,80 +225,80 @@ Partial Public Module FromSTB14
 
             End If
             '交番配置
-            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
                 Dim pitch_stirrups_center As Double = 0
-                For I = 0 To ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
-                    Select Case ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pos
+                For I = 0 To StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
+                    Select Case StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pos
                         Case ab.di.aqj
                             '始端部
 
-                            dt.LTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
-                            dt.LTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
-                            dt.LTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
-                            dt.LTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
-                            dt.LTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
-                            dt.LTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
-                            dt.LTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
-                            dt.LTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
-                            dt.LTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
-                            dt.LTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
-                            dt.LTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
-                            dt.LTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
+                            dt.LTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
+                            dt.LTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
+                            dt.LTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
+                            dt.LTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
+                            dt.LTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
+                            dt.LTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
+                            dt.LTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
+                            dt.LTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
+                            dt.LTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
+                            dt.LTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
+                            dt.LTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
+                            dt.LTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
 
-                            dt.LSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
-                            dt.LSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
+                            dt.LSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
+                            dt.LSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
                             ' Only a positive start pitch is remembered. The centre and end take
                             ' it when their own pitch is 0, and only if the start entry came
                             ' earlier in the list.
-                            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup > 0 Then pitch_stirrups_center = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
+                            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup > 0 Then pitch_stirrups_center = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
 
                         Case ab.di.aoi
                             '中央部
-                            dt.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
-                            dt.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
-                            dt.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
-                            dt.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
-                            dt.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
-                            dt.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
-                            dt.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
-                            dt.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
-                            dt.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
-                            dt.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
-                            dt.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
-                            dt.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
+                            dt.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
+                            dt.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
+                            dt.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
+                            dt.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
+                            dt.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
+                            dt.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
+                            dt.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
+                            dt.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
+                            dt.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
+                            dt.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
+                            dt.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
+                            dt.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
 
 
-                            dt.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
-                            dt.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
+                            dt.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
+                            dt.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
 
                             If dt.CSTP.PIT = 0 And pitch_stirrups_center > 0 Then dt.CSTP.PIT = pitch_stirrups_center
 
 
                         Case ab.di.aqk
                             '終端部
-                            dt.RTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
-                            dt.RTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
-                            dt.RTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
-                            dt.RTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
-                            dt.RTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
-                            dt.RTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
-                            dt.RTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
-                            dt.RTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
-                            dt.RTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
-                            dt.RTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
-                            dt.RTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
-                            dt.RTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
+                            dt.RTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_1st
+                            dt.RTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_2nd
+                            dt.RTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_bottom_3rd
+                            dt.RTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_1st
+                            dt.RTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_2nd
+                            dt.RTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_bottom_3rd
+                            dt.RTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_1st
+                            dt.RTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_2nd
+                            dt.RTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_main_top_3rd
+                            dt.RTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_1st
+                            dt.RTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_2nd
+                            dt.RTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_2nd_main_top_3rd
 
 
-                            dt.RSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
-                            dt.RSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
+                            dt.RSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).pitch_stirrup
+                            dt.RSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_stirrup
 
                             If dt.RSTP.PIT = 0 And pitch_stirrups_center > 0 Then dt.RSTP.PIT = pitch_stirrups_center
 
                     End Select
                     ' HARD is overwritten for every entry, so the web count of the last listed
                     ' position wins.
-                    dt.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_web / 2)
+                    dt.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(I).count_web / 2)
                 Next
                 ' Only apj is promoted. Any other TypeRC value is kept.
                 If dt.TypeRC = ab.di.apj Then
@@ -313,29 +313,29 @@ Partial Public Module FromSTB14
             ' both ends match. The ab.di.aqk entry fills the centre. Because the copy sits inside
             ' the start case, list order does not matter for the ends. The centre pitch fallback
             ' still needs the start entry to come first.
-            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
                 Dim pitch_stirrups_center As Double = 0
-                For I = 0 To ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
-                    Select Case ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pos
+                For I = 0 To StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
+                    Select Case StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pos
                         Case ab.di.aqj
                             '始端部
 
-                            dt.RTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_1st
-                            dt.RTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_2nd
-                            dt.RTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_3rd
-                            dt.RTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_1st
-                            dt.RTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_2nd
-                            dt.RTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_3rd
-                            dt.RTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_1st
-                            dt.RTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_2nd
-                            dt.RTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_3rd
-                            dt.RTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_1st
-                            dt.RTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_2nd
-                            dt.RTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_3rd
-                            dt.RSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
-                            dt.RSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_stirrup
+                            dt.RTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_1st
+                            dt.RTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_2nd
+                            dt.RTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_3rd
+                            dt.RTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_1st
+                            dt.RTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_2nd
+                            dt.RTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_3rd
+                            dt.RTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_1st
+                            dt.RTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_2nd
+                            dt.RTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_3rd
+                            dt.RTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_1st
+                            dt.RTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_2nd
+                            dt.RTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_3rd
+                            dt.RSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
+                            dt.RSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_stirrup
 
-                            If ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup > 0 Then pitch_stirrups_center = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
+                            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup > 0 Then pitch_stirrups_center = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
                             dt.LTEK.d1futo = dt.RTEK.d1futo
                             dt.LTEK.d2futo = dt.RTEK.d2futo
                             dt.LTEK.d3futo = dt.RTEK.d3futo
@@ -356,26 +356,26 @@ Partial Public Module FromSTB14
 
                         Case ab.di.aqk
                             '終端部
-                            dt.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_1st
-                            dt.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_2nd
-                            dt.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_3rd
-                            dt.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_1st
-                            dt.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_2nd
-                            dt.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_3rd
-                            dt.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_1st
-                            dt.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_2nd
-                            dt.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_3rd
-                            dt.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_1st
-                            dt.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_2nd
-                            dt.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_3rd
+                            dt.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_1st
+                            dt.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_2nd
+                            dt.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_bottom_3rd
+                            dt.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_1st
+                            dt.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_2nd
+                            dt.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_bottom_3rd
+                            dt.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_1st
+                            dt.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_2nd
+                            dt.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_main_top_3rd
+                            dt.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_1st
+                            dt.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_2nd
+                            dt.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_2nd_main_top_3rd
 
-                            dt.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
-                            dt.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_stirrup
+                            dt.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).pitch_stirrup
+                            dt.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_stirrup
                             If dt.CSTP.PIT = 0 And pitch_stirrups_center > 0 Then dt.CSTP.PIT = pitch_stirrups_center
 
 
                     End Select
-                    dt.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_web / 2)
+                    dt.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(Indx - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(I).count_web / 2)
                 Next
                 If dt.TypeRC = ab.di.apj Then
 
@@ -666,7 +666,7 @@ Partial Public Module FromSTB14
                         If isMirrorUse = False Then
                             DT_LR(I).DefSectionNo = w
                         Else
-                            If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
+                            If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
                                 '一致したsectionNoをindxに入れる
                                 DT_LR(I).DefSectionNo = w
                             End If
@@ -690,7 +690,7 @@ Partial Public Module FromSTB14
                         If isMirrorUse = False Then
                             DT_LR(I).DefFugo = dt.Fugo
                         Else
-                            If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
+                            If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
                                 DT_LR(I).DefFugo = dt.Fugo
                             End If
                         End If
@@ -857,7 +857,7 @@ Partial Public Module FromSTB14
 
             Else
 
-                If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
+                If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = False Then
                     DT_LR(I).DefSectionNo = DT_GG_no
 
                     DT_LR(I).GirKIND = dt.KIND
@@ -1031,7 +1031,7 @@ BeamTypeF:
 
                             ' Only mirrored beams are linked to w. GirKIND is set on all beams,
                             ' with the same KIND as before.
-                            If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
+                            If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
                                 '一致したsectionNoをindxに入れる
                                 DT_LR(I).DefSectionNo = w
                             End If
@@ -1048,7 +1048,7 @@ BeamTypeF:
                         dt.Fugo = StartFugo & Chr(97 + AlfaMir)
 
                         For I = 1 To lenDTLR
-                            If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
+                            If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
                                 DT_LR(I).DefFugo = dt.Fugo
                             End If
                         Next
@@ -1202,7 +1202,7 @@ BeamTypeF:
             ' before BeamTypeF.
             For I = 1 To lenDTLR
 
-                If ws.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
+                If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
 
                     DT_LR(I).DefSectionNo = DT_GG_no
 
@@ -1218,8 +1218,8 @@ BeamTypeE:
 
 
         '下記のうちタイプを出力する
-        If ws.StbModel.StbMembers.StbBeams IsNot Nothing Then
-            For I = 1 To ws.StbModel.StbMembers.StbBeams.Count
+        If StbDocument.StbModel.StbMembers.StbBeams IsNot Nothing Then
+            For I = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
                 For w = 1 To lenDTLR
                     If I - 1 = DT_LR(w).STBHaichiInd Then
                         ConvData.gGirPos(I).STBHaichiInd = DT_LR(w).STBHaichiInd

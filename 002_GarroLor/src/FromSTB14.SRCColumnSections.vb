@@ -625,12 +625,12 @@ KaiNext:
             .BHABA = cstax.BHABA, .TypeS = cstax.TypeS, .TPat = cstax.TPat, .TXShape = cstax.TXShape, .TYShape = cstax.TYShape,
             .TKbr = cstax.TKbr, .TCFT = cstax.TCFT, .BPat = cstax.BPat, .BXShape = cstax.BXShape, .BYShape = cstax.BYShape,
             .BKbr = cstax.BKbr, .BCFT = cstax.BCFT, .TOSI = cstax.TOSI}
-            ' xg and CJTSTA are read with the same index from 1, and the first xg value
+            ' columnJointIds and CJTSTA are read with the same index from 1, and the first columnJointIds value
             ' equal to ZikanGentyo supplies the joint code.
-            If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(xg) > 0 Then
+            If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(columnJointIds) > 0 Then
                 '自動生成の柱梁継手符号がある場合追加
-                For i As Integer = 1 To UBound(xg)
-                    If ZikanGentyo = xg(i) Then
+                For i As Integer = 1 To UBound(columnJointIds)
+                    If ZikanGentyo = columnJointIds(i) Then
                         CCCSTAX(BANC).JCFugo = CJTSTA(i).Fugo
                         Exit For
                     End If

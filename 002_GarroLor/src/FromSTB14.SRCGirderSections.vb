@@ -38,7 +38,7 @@ Partial Public Module FromSTB14
         ' ST is one of the merge keys, so records read with different j are never merged.
         GAXstr = New FileFormat.GGGSTAxStructure With {.ST = j}
         '梁配置スパンを求める
-        Call GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).id, AnchorKaisou, EndKaisou, Anchor_Girder_V, GirderSecposArray, ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti, JointKey)
+        Call GetSTBTaisyou(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).id, AnchorKaisou, EndKaisou, Anchor_Girder_V, GirderSecposArray, StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti, JointKey)
 
         Dim Boolmirror As Boolean
         Dim IsF As Boolean
@@ -49,16 +49,16 @@ Partial Public Module FromSTB14
         ' the first storey whose number or name matches is used. If nothing matches, the range
         ' stays as GetSTBTaisyou left it.
         If Anchor_Girder_V <= 0 Then
-            If (ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak() Or ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = "") = False Then Exit Sub
-            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor = "" Then
+            If (StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak() Or StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).kind_beam = "") = False Then Exit Sub
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor = "" Then
                 AnchorKaisou = 1
                 EndKaisou = JobData.Nspz + 1
             Else
-                For FLCurrentBeam = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+                For FLCurrentBeam = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
                     ' This matches either by number or by name. Val reads leading digits, so floor
                     ' "3" or "3FL" both match the third storey (FLCurrentBeam 2). A floor equal to
                     ' a storey's name also matches that storey. The first hit wins.
-                    If Val(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor) = FLCurrentBeam + 1 Or ws.StbModel.StbStories.StbStory(FLCurrentBeam).name = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor Then
+                    If Val(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor) = FLCurrentBeam + 1 Or StbDocument.StbModel.StbStories.StbStory(FLCurrentBeam).name = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor Then
                         AnchorKaisou = FLCurrentBeam + 1 : EndKaisou = AnchorKaisou
                         Exit For
                     End If
@@ -66,18 +66,18 @@ Partial Public Module FromSTB14
             End If
         End If
         '同じ梁符号があるか検索-1
-        Trim(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor)
+        Trim(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).floor)
         ' hantei turns the storey range into AnchorApndx and EndApndx. These become the record's
         ' Bkai and Tkai and drive the storey loops of both merge passes.
         Call hantei(AppCommon.FixedStr.BaseKaisou(), AnchorKaisou, EndKaisou, AnchorApndx, EndApndx)
         With GAXstr
             .Bkai = AnchorApndx : .Tkai = EndApndx
         End With
-        GAXstr.Fugo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name
+        GAXstr.Fugo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).name
         ' The stored name is the section name as adjusted by chizu4 for the first
         ' storey of the range. The foundation prefix test and the merge step both use this
         ' adjusted name.
-        GAXstr.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).name, AnchorApndx)
+        GAXstr.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).name, AnchorApndx)
 
         Boolmirror = False
         ' Boolmirror is raised only with xf and only when at least one linked girder is
@@ -85,15 +85,15 @@ Partial Public Module FromSTB14
         If xf Then
             For MirrorInd = 1 To Anchor_Girder_V
                 ' STBHaichiInd is a 0-based index into StbGirders.
-                If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(MirrorInd).STBHaichiInd).isMirror Then
+                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(MirrorInd).STBHaichiInd).isMirror Then
                     Boolmirror = True
                     Exit For
                 End If
             Next
         End If
 
-        IsF = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).isFoundation
-        IsW = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti
+        IsF = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).isFoundation
+        IsW = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti
 
         '基礎柱、地中梁チェック
         If AppCommon.StbData.ImportOption.Kisokai_Flag = 1 Then
@@ -110,7 +110,7 @@ Partial Public Module FromSTB14
 
         'レベルチェック
         Dim level#
-        level = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).level
+        level = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).level
         ' A level of zero is treated as unset. Full-data mode always uses 125, whatever the
         ' imported level. The value goes to e1 of all three ends, while the offset goes to e2 of
         ' all three.
@@ -121,7 +121,7 @@ Partial Public Module FromSTB14
         GAXstr.CKbr.e1 = level
         GAXstr.RKbr.e1 = level
         Dim Offset#
-        Offset = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).offset
+        Offset = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).offset
         GAXstr.LKbr.e2 = Offset
         GAXstr.CKbr.e2 = Offset
         GAXstr.RKbr.e2 = Offset
@@ -132,8 +132,8 @@ Partial Public Module FromSTB14
         GAXstr.RTEK = New FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK
         ' The section's main bar diameters apply to all three ends. In full-data mode, an
         ' arrangement entry can replace them per end further down.
-        GAXstr.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_main
-        GAXstr.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_2nd_main
+        GAXstr.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_main
+        GAXstr.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_2nd_main
         GAXstr.LTEK.FKEI = GAXstr.CTEK.FKEI
         GAXstr.LTEK.HKEI = GAXstr.CTEK.HKEI
         GAXstr.RTEK.FKEI = GAXstr.CTEK.FKEI
@@ -143,11 +143,11 @@ Partial Public Module FromSTB14
         GAXstr.CSTP = New FileFormat.GGGSTAxStructure.RGGSTAxSTP
         GAXstr.LSTP = New FileFormat.GGGSTAxStructure.RGGSTAxSTP
         GAXstr.RSTP = New FileFormat.GGGSTAxStructure.RGGSTAxSTP
-        GAXstr.CSTP.KEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_stirrup
+        GAXstr.CSTP.KEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_stirrup
         GAXstr.LSTP.KEI = GAXstr.CSTP.KEI
         GAXstr.RSTP.KEI = GAXstr.CSTP.KEI
         Dim StrSpr As String
-        StrSpr = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).strength_stirrup
+        StrSpr = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).strength_stirrup
         ' The stirrup grade text is put in front of the diameter only when both the grade and the
         ' diameter are non-empty and EditStrenth returns something. Otherwise KEI stays the bare
         ' diameter. All three ends get the same result.
@@ -166,36 +166,36 @@ Partial Public Module FromSTB14
         '}
 
         'SRC配置
-        GAXstr.HARK = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_web
+        GAXstr.HARK = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).D_reinforcement_web
         ' The three arrangement forms are read in this order, and each overwrites what the
         ' previous one set. If several are present, the last one wins for the fields it fills.
         ' Without any arrangement, the type-code checks below are skipped and TypeRC and TypeS
         ' stay as they came.
-        If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement IsNot Nothing Then
-            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section IsNot Nothing Then
 
                 '主筋
-                GAXstr.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
-                GAXstr.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
-                GAXstr.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
-                GAXstr.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
-                GAXstr.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
-                GAXstr.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
-                GAXstr.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
-                GAXstr.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
-                GAXstr.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
-                GAXstr.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
-                GAXstr.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
-                GAXstr.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
+                GAXstr.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_1st
+                GAXstr.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_2nd
+                GAXstr.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_bottom_3rd
+                GAXstr.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_1st
+                GAXstr.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_2nd
+                GAXstr.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_bottom_3rd
+                GAXstr.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_1st
+                GAXstr.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_2nd
+                GAXstr.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_main_top_3rd
+                GAXstr.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_1st
+                GAXstr.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_2nd
+                GAXstr.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_2nd_main_top_3rd
                 '{ フープ
-                GAXstr.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
-                GAXstr.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
+                GAXstr.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.pitch_stirrup
+                GAXstr.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_stirrup
                 ' TYPS is set only for spiral stirrups and otherwise stays as created. It still
                 ' takes part in the merge test.
-                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup Then GAXstr.CSTP.TYPS = AppCommon.FixedStr.SpiralTypeStr()
+                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.isSpiral_stirrup Then GAXstr.CSTP.TYPS = AppCommon.FixedStr.SpiralTypeStr()
 
                 'SRC配置
-                GAXstr.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2.0)
+                GAXstr.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Same_Section.count_web / 2.0)
                 ' Here TypeRC changes only if it is already forced. The start-centre-end and
                 ' start-end forms set it themselves.
                 If GAXstr.TypeRC = AppCommon.FixedStr.ForcedTypeStr() AndAlso CompGirderType > 0 Then
@@ -247,7 +247,7 @@ Partial Public Module FromSTB14
             ' is used for a zero centre or right pitch. This works only if the start entry comes
             ' before them in the list. Example: start pitch 100 followed by centre pitch 0 gives a
             ' centre pitch of 100, but the reverse order leaves the centre at 0.
-            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section IsNot Nothing Then
 
                 'ＳＲＣ梁配置　始端ー中央部ー終端
                 Dim Pst1 As Double
@@ -255,106 +255,106 @@ Partial Public Module FromSTB14
 
                 ' HARD is reassigned after every entry whatever its pos, so the last entry's
                 ' count_web decides it.
-                For iy = 0 To ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
+                For iy = 0 To StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section.Count - 1
 
-                    Select Case ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pos
+                    Select Case StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pos
                         Case AppCommon.FixedStr.LeftSideStr()  '始部
                             '主筋
-                            GAXstr.LTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
-                            GAXstr.LTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
-                            GAXstr.LTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
-                            GAXstr.LTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
-                            GAXstr.LTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
-                            GAXstr.LTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
-                            GAXstr.LTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
-                            GAXstr.LTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
-                            GAXstr.LTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
-                            GAXstr.LTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
-                            GAXstr.LTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
-                            GAXstr.LTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
+                            GAXstr.LTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
+                            GAXstr.LTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
+                            GAXstr.LTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
+                            GAXstr.LTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
+                            GAXstr.LTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
+                            GAXstr.LTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
+                            GAXstr.LTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
+                            GAXstr.LTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
+                            GAXstr.LTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
+                            GAXstr.LTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
+                            GAXstr.LTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
+                            GAXstr.LTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
 
                             '{ フープ
-                            GAXstr.LSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
-                            GAXstr.LSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
+                            GAXstr.LSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
+                            GAXstr.LSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
                             '}
                             '最大ピッチ
-                            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup > 0 Then
-                                Pst1 = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
+                            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup > 0 Then
+                                Pst1 = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
                             End If
                             If AppCommon.StbData.ReadFullData = True Then
                                 '主筋
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
-                                    GAXstr.LTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
+                                    GAXstr.LTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
                                 End If
                                 ' Exit Select skips only the rest of this Case. The HARD
                                 ' assignment after End Select still runs for this entry.
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main = "" Then Exit Select
-                                GAXstr.LTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main = "" Then Exit Select
+                                GAXstr.LTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
                             End If
 
                         Case AppCommon.FixedStr.CenterBarStr()  '中央部
                             '主筋
-                            GAXstr.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
-                            GAXstr.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
-                            GAXstr.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
-                            GAXstr.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
-                            GAXstr.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
-                            GAXstr.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
-                            GAXstr.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
-                            GAXstr.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
-                            GAXstr.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
-                            GAXstr.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
-                            GAXstr.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
-                            GAXstr.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
+                            GAXstr.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
+                            GAXstr.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
+                            GAXstr.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
+                            GAXstr.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
+                            GAXstr.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
+                            GAXstr.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
+                            GAXstr.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
+                            GAXstr.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
+                            GAXstr.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
+                            GAXstr.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
+                            GAXstr.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
+                            GAXstr.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
                             '{ フープ
-                            GAXstr.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
-                            GAXstr.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
+                            GAXstr.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
+                            GAXstr.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
                             '}
                             If GAXstr.CSTP.PIT = 0 And Pst1 > 0 Then
                                 GAXstr.CSTP.PIT = Pst1
                             End If
                             If AppCommon.StbData.ReadFullData = True Then
                                 '主筋
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
-                                    GAXstr.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
+                                    GAXstr.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
                                 End If
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main = "" Then Exit Select
-                                GAXstr.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main = "" Then Exit Select
+                                GAXstr.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
                             End If
 
                         Case AppCommon.FixedStr.RightSideStr()  '終部
                             '主筋
-                            GAXstr.RTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
-                            GAXstr.RTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
-                            GAXstr.RTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
-                            GAXstr.RTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
-                            GAXstr.RTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
-                            GAXstr.RTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
-                            GAXstr.RTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
-                            GAXstr.RTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
-                            GAXstr.RTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
-                            GAXstr.RTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
-                            GAXstr.RTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
-                            GAXstr.RTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
+                            GAXstr.RTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_1st
+                            GAXstr.RTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_2nd
+                            GAXstr.RTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_bottom_3rd
+                            GAXstr.RTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_1st
+                            GAXstr.RTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_2nd
+                            GAXstr.RTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_bottom_3rd
+                            GAXstr.RTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_1st
+                            GAXstr.RTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_2nd
+                            GAXstr.RTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_main_top_3rd
+                            GAXstr.RTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_1st
+                            GAXstr.RTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_2nd
+                            GAXstr.RTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_2nd_main_top_3rd
                             '{ フープ
-                            GAXstr.RSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
-                            GAXstr.RSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
+                            GAXstr.RSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).pitch_stirrup
+                            GAXstr.RSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_stirrup
                             '}
                             If GAXstr.RSTP.PIT = 0 And Pst1 > 0 Then
                                 GAXstr.RSTP.PIT = Pst1
                             End If
                             If AppCommon.StbData.ReadFullData = True Then
                                 '主筋
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
-                                    GAXstr.RTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main <> "" Then
+                                    GAXstr.RTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_main
                                 End If
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main <> "" Then
-                                    GAXstr.RTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main <> "" Then
+                                    GAXstr.RTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).D_reinforcement_2nd_main
                                 End If
                             End If
                     End Select
                     'SRC配置
-                    GAXstr.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_web / 2.0)
+                    GAXstr.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_Center_End_Section(iy).count_web / 2.0)
                 Next iy
                 ' After this form, TypeRC is always forced, or block-forced when CompGirderType is
                 ' positive. This replaces whatever the single-section form set.
@@ -366,38 +366,38 @@ Partial Public Module FromSTB14
             ' In this two-position form the start entry fills the left end and is then copied to
             ' the right end. The RightSide entry fills the centre slot, not the right end. Both
             ' ends therefore carry the start data.
-            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section IsNot Nothing Then
 
                 'ＳＲＣ梁配置　始端ー終端
                 Dim Pst As Double
                 Pst = 0
                 ' Pst fills only a zero centre pitch, and only when the start entry comes first.
                 ' HARD is reassigned after every entry, so the last one decides it.
-                For i4 = 0 To ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
+                For i4 = 0 To StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section.Count - 1
 
-                    Select Case ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pos
+                    Select Case StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pos
                         Case AppCommon.FixedStr.LeftSideStr()
                             '主筋
-                            GAXstr.LTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_1st
-                            GAXstr.LTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_2nd
-                            GAXstr.LTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_3rd
-                            GAXstr.LTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_1st
-                            GAXstr.LTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_2nd
-                            GAXstr.LTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_3rd
-                            GAXstr.LTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_1st
-                            GAXstr.LTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_2nd
-                            GAXstr.LTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_3rd
-                            GAXstr.LTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_1st
-                            GAXstr.LTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_2nd
-                            GAXstr.LTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_3rd
+                            GAXstr.LTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_1st
+                            GAXstr.LTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_2nd
+                            GAXstr.LTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_3rd
+                            GAXstr.LTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_1st
+                            GAXstr.LTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_2nd
+                            GAXstr.LTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_3rd
+                            GAXstr.LTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_1st
+                            GAXstr.LTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_2nd
+                            GAXstr.LTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_3rd
+                            GAXstr.LTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_1st
+                            GAXstr.LTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_2nd
+                            GAXstr.LTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_3rd
                             '{ フープ
-                            GAXstr.LSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
-                            GAXstr.LSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_stirrup
+                            GAXstr.LSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
+                            GAXstr.LSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_stirrup
                             '}
 
                             '最大ピッチ
-                            If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup > 0 Then
-                                Pst = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
+                            If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup > 0 Then
+                                Pst = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
                             End If
 
                             '右端
@@ -421,34 +421,34 @@ Partial Public Module FromSTB14
                             '}
                             If AppCommon.StbData.ReadFullData = True Then
                                 '主筋
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main <> "" Then
-                                    GAXstr.LTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main <> "" Then
+                                    GAXstr.LTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main
                                     GAXstr.RTEK.FKEI = GAXstr.LTEK.FKEI
                                 End If
 
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main = "" Then Exit Select
-                                GAXstr.LTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main = "" Then Exit Select
+                                GAXstr.LTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main
                                 GAXstr.RTEK.HKEI = GAXstr.LTEK.HKEI
                             End If
 
                         Case AppCommon.FixedStr.RightSideStr()
                             '主筋
-                            GAXstr.CTEK.d1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_1st
-                            GAXstr.CTEK.d2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_2nd
-                            GAXstr.CTEK.d3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_3rd
-                            GAXstr.CTEK.d1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_1st
-                            GAXstr.CTEK.d2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_2nd
-                            GAXstr.CTEK.d3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_3rd
-                            GAXstr.CTEK.u1futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_1st
-                            GAXstr.CTEK.u2futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_2nd
-                            GAXstr.CTEK.u3futo = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_3rd
-                            GAXstr.CTEK.u1hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_1st
-                            GAXstr.CTEK.u2hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_2nd
-                            GAXstr.CTEK.u3hoso = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_3rd
+                            GAXstr.CTEK.d1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_1st
+                            GAXstr.CTEK.d2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_2nd
+                            GAXstr.CTEK.d3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_bottom_3rd
+                            GAXstr.CTEK.d1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_1st
+                            GAXstr.CTEK.d2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_2nd
+                            GAXstr.CTEK.d3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_bottom_3rd
+                            GAXstr.CTEK.u1futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_1st
+                            GAXstr.CTEK.u2futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_2nd
+                            GAXstr.CTEK.u3futo = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_main_top_3rd
+                            GAXstr.CTEK.u1hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_1st
+                            GAXstr.CTEK.u2hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_2nd
+                            GAXstr.CTEK.u3hoso = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_2nd_main_top_3rd
 
                             '{ フープ
-                            GAXstr.CSTP.PIT = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
-                            GAXstr.CSTP.NUM = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_stirrup
+                            GAXstr.CSTP.PIT = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).pitch_stirrup
+                            GAXstr.CSTP.NUM = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_stirrup
                             '}
                             If GAXstr.CSTP.PIT = 0 And Pst > 0 Then
                                 GAXstr.CSTP.PIT = Pst
@@ -456,16 +456,16 @@ Partial Public Module FromSTB14
 
                             If AppCommon.StbData.ReadFullData = True Then
                                 '主筋
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main <> "" Then
-                                    GAXstr.CTEK.FKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main <> "" Then
+                                    GAXstr.CTEK.FKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_main
                                 End If
-                                If ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main <> "" Then
-                                    GAXstr.CTEK.HKEI = ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main
+                                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main <> "" Then
+                                    GAXstr.CTEK.HKEI = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).D_reinforcement_2nd_main
                                 End If
                             End If
                     End Select
                     'SRC配置
-                    GAXstr.HARD = CInt(ws.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_web / 2.0)
+                    GAXstr.HARD = CInt(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).StbSecBar_Arrangement.StbSecBeam_Start_End_Section(i4).count_web / 2.0)
                 Next i4
                 ' Substitute2 is stepped down to substitute here; the equality checks below may
                 ' raise it again.
@@ -911,7 +911,7 @@ Partial Public Module FromSTB14
                             If xf = False Then
                                 GirderSecposArray(ijijij).DefSectionNo = Itemp1
                             Else
-                                If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
                                     GirderSecposArray(ijijij).DefSectionNo = Itemp1
                                 End If
                             End If
@@ -934,7 +934,7 @@ Partial Public Module FromSTB14
                         If xf = False Then
                             GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                         Else
-                            If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
+                            If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
                                 GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                             End If
                         End If
@@ -989,7 +989,7 @@ esame1:
                 If xf = False Then
                     GirderSecposArray(ijijij).DefSectionNo = BKaiSou
                     GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
-                ElseIf ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
+                ElseIf StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
                     GirderSecposArray(ijijij).DefSectionNo = BKaiSou
                     GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
                 End If
@@ -1153,7 +1153,7 @@ esame1:
                             ' Only mirrored girders take this record's number; GirKIND is set on
                             ' every girder.
                             For ijijij = 1 To Anchor_Girder_V        'is case of left/right mirror input. Record is found.
-                                If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
                                     GirderSecposArray(ijijij).DefSectionNo = Itemp1
                                 End If
                                 GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
@@ -1169,7 +1169,7 @@ esame1:
                             If xf = False Then
                                 GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                             Else
-                                If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
                                     GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                                 End If
                             End If
@@ -1210,7 +1210,7 @@ esame1_2:
                 ' Mirrored girders get the new record number, kind and mirrored name. Unmirrored
                 ' girders keep what the first pass gave them.
                 For ijijij = 1 To Anchor_Girder_V
-                    If ws.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
+                    If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
                         GirderSecposArray(ijijij).DefSectionNo = BKaiSou
                         GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
                         GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
@@ -1220,12 +1220,12 @@ esame1_2:
         End If
 
         ' The joint name lookup runs only when the development flag is set, JointKey is positive
-        ' and xh has entries past index 0. xh and JobData.GJTSTA are read with the same
+        ' and beamJointIds has entries past index 0. beamJointIds and JobData.GJTSTA are read with the same
         ' index, so the two must stay aligned. The name is written to the entry at index BKaiSou,
         ' the most recently appended record.
-        If BasicTool.DevelopmentFlag.ColGirJointSTA AndAlso JointKey > 0 AndAlso UBound(xh) > 0 Then '梁柱接合
-            For XhInd = 1 To UBound(xh)
-                If JointKey = xh(XhInd) Then
+        If BasicTool.DevelopmentFlag.ColGirJointSTA AndAlso JointKey > 0 AndAlso UBound(beamJointIds) > 0 Then '梁柱接合
+            For XhInd = 1 To UBound(beamJointIds)
+                If JointKey = beamJointIds(XhInd) Then
                     GAXArray(BKaiSou).JGFugo = JobData.GJTSTA(XhInd).Fugo
                     Exit For
                 End If
@@ -1236,8 +1236,8 @@ esame1_2:
         ' STBHaichiInd is 0-based. Example: the girder at STBHaichiInd 4 is written to
         ' StbGirderSecpos(5). Girders not placed with this section are left untouched, and DefST
         ' is set to 3 for every girder linked here.
-        If ws.StbModel.StbMembers.StbGirders IsNot Nothing Then
-            For GirderInd = 1 To ws.StbModel.StbMembers.StbGirders.Count
+        If StbDocument.StbModel.StbMembers.StbGirders IsNot Nothing Then
+            For GirderInd = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
                 For ijijij = 1 To Anchor_Girder_V
                     If GirderInd - 1 = GirderSecposArray(ijijij).STBHaichiInd Then
                         AppCommon.StbData.StbGirderSecpos(GirderInd).STBHaichiInd = GirderSecposArray(ijijij).STBHaichiInd

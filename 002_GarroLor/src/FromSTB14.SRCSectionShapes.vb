@@ -24,8 +24,8 @@ Partial Public Module FromSTB14
 
         ' Figure precedence is haunch, then straight. When neither is present, the taper figure is
         ' read.
-        If ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecHaunch IsNot Nothing Then
-            With ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecHaunch
+        If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecHaunch IsNot Nothing Then
+            With StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecHaunch
                 Dim LBB As Double = .width_start
                 Dim CBB As Double = .width_center
                 Dim RBB As Double = .width_end
@@ -43,14 +43,14 @@ Partial Public Module FromSTB14
                     Dim f As Boolean = False
                     For k As Integer = 1 To itemCount
                         If isBeam Then
-                            RRRR = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
+                            RRRR = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
                             If RRRR > 0 Then
                                 ' The first member with a positive length sets the length and the
                                 ' haunch kind. Later members are only checked against that length.
                                 If Not f Then
                                     hasHaunch = True
-                                    LLLS = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
-                                    If ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                    LLLS = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
+                                    If StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                         isHaunchKind = True
                                     End If
                                     LLLS = RRRR
@@ -61,8 +61,8 @@ Partial Public Module FromSTB14
                                     ' 600 then 800 keeps 800.
                                     If LLLS < RRRR Then LLLS = RRRR
 
-                                    Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                    Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                    Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                    Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
                                     ConvCommon.ConvLog.AddSecLog(0)
@@ -70,11 +70,11 @@ Partial Public Module FromSTB14
                                 End If
                             End If
                         Else
-                            RRRR = ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
+                            RRRR = StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
                             If RRRR > 0 Then
                                 If Not f Then
                                     hasHaunch = True
-                                    If ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                    If StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                         isHaunchKind = True
                                     End If
                                     LLLS = RRRR
@@ -82,8 +82,8 @@ Partial Public Module FromSTB14
                                 ElseIf LLLS <> RRRR Then
                                     If LLLS < RRRR Then LLLS = RRRR
 
-                                    Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                    Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                    Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                    Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt & Format(LLLS, "") & ab.di.awe
                                     ConvCommon.ConvLog.AddSecLog(0)
@@ -100,11 +100,11 @@ Partial Public Module FromSTB14
                     Dim f As Boolean = False
                     For k As Integer = 1 To itemCount
                         If isBeam Then
-                            RRRR = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_end
+                            RRRR = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_end
                             If RRRR > 0 Then
                                 If Not f Then
                                     hasHaunch = True
-                                    If ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
+                                    If StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
                                         isHaunchKind = True
                                     End If
                                     RLLS = RRRR
@@ -112,19 +112,19 @@ Partial Public Module FromSTB14
                                 ElseIf RLLS <> RRRR Then
                                     If RLLS < RRRR Then RLLS = RRRR
 
-                                    Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                    Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                    Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                    Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
                                     ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                         Else
-                            RRRR = ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_end
+                            RRRR = StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_end
                             If RRRR > 0 Then
                                 If Not f Then
                                     hasHaunch = True
-                                    If ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
+                                    If StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
                                         isHaunchKind = True
                                     End If
                                     RLLS = RRRR
@@ -132,8 +132,8 @@ Partial Public Module FromSTB14
                                 ElseIf RLLS <> RRRR Then
                                     If RLLS < RRRR Then RLLS = RRRR
 
-                                    Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                    Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                    Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                    Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                     'stb1295
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
                                     ConvCommon.ConvLog.AddSecLog(0)
@@ -166,11 +166,11 @@ Partial Public Module FromSTB14
                     sec.TypeRC = ab.di.τ
                 End If
             End With
-        ElseIf ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight IsNot Nothing Then
+        ElseIf StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight IsNot Nothing Then
             ' A straight section carries one size, so the start, center and end values are all the
             ' same.
-            sec.CBB = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight.width
-            sec.CDD = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight.depth
+            sec.CBB = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight.width
+            sec.CDD = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecStraight.depth
             sec.LBB = sec.CBB
             sec.LDD = sec.CDD
             sec.RBB = sec.CBB
@@ -178,10 +178,10 @@ Partial Public Module FromSTB14
             sec.TypeRC = ab.di.apj
         Else
             'テーパーははり
-            sec.LBB = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.width_start
-            sec.LDD = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.depth_start
-            sec.CBB = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.width_end
-            sec.CDD = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.depth_end
+            sec.LBB = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.width_start
+            sec.LDD = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.depth_start
+            sec.CBB = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.width_end
+            sec.CDD = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecFigure.StbSecTaper.depth_end
             ' For a taper, the start size is stored at both ends and the end size is stored as the
             ' center. The right end therefore always mirrors the left.
             sec.RBB = sec.LBB
@@ -196,13 +196,13 @@ Partial Public Module FromSTB14
                 Dim f As Boolean = False
                 For k As Integer = 1 To itemCount
                     If isBeam Then
-                        aaaa = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
+                        aaaa = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
                         ' The cantilever fallback only replaces a zero length. A stated positive
                         ' haunch length is always used as given.
-                        If aaaa = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        If aaaa = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     ' A cantilever with no haunch length takes the plan distance
                                     ' between its two end nodes, ignoring z. For example, nodes
                                     ' (0,0,0) and (3000,4000,500) give 5000. If either node id is
@@ -214,7 +214,7 @@ Partial Public Module FromSTB14
                         If aaaa > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 LLL = aaaa
@@ -222,19 +222,19 @@ Partial Public Module FromSTB14
                             ElseIf LLL <> aaaa Then
                                 If LLL < aaaa Then LLL = aaaa
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
                     Else
-                        aaaa = ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
-                        If aaaa = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        aaaa = StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
+                        If aaaa = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     aaaa = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                                 End If
                             End If
@@ -242,7 +242,7 @@ Partial Public Module FromSTB14
                         If aaaa > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 LLL = aaaa
@@ -250,8 +250,8 @@ Partial Public Module FromSTB14
                             ElseIf LLL <> aaaa Then
                                 If LLL < aaaa Then LLL = aaaa
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLL, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                             End If
@@ -268,20 +268,20 @@ Partial Public Module FromSTB14
 
         ' The steel shape is worked out separately from the concrete outline and sets its own type
         ' and lengths in TypeS, LLLS and RLLS.
-        If ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam IsNot Nothing Then
             Dim hasCenter As Boolean = False
             Dim hasLeft As Boolean = False
             Dim hasRight As Boolean = False
             ' The steel entries list is 0-based while k runs from 1, hence k - 1. Empty entries
             ' are skipped.
-            For k As Integer = 1 To ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam.Count
-                If ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1) IsNot Nothing Then
+            For k As Integer = 1 To StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam.Count
+                If StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1) IsNot Nothing Then
 
-                    Dim I As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).pos
-                    Dim J As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).shape
+                    Dim I As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).pos
+                    Dim J As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).shape
                     Dim L As String = ""
                     Dim Mesm As String = ""
-                    Dim MM As Integer = ab.b.aau(ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).strength_main)
+                    Dim MM As Integer = ab.b.aau(StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).StbSecSteelBeam(k - 1).strength_main)
 
                     ' An entry for all positions fills the left shape and copies it to the center
                     ' and right. An entry for one position that is read later overwrites only that
@@ -422,11 +422,11 @@ Partial Public Module FromSTB14
                 Dim f As Boolean = False
                 For k As Integer = 1 To itemCount
                     If isBeam Then
-                        LLLR = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
-                        If LLLR = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        LLLR = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_start
+                        If LLLR = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     LLLR = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                                 End If
                             End If
@@ -434,7 +434,7 @@ Partial Public Module FromSTB14
                         If LLLR > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 LLLS = LLLR
@@ -442,19 +442,19 @@ Partial Public Module FromSTB14
                             ElseIf LLLS <> LLLR Then
                                 If LLLS < LLLR Then LLLS = LLLR
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
                     Else
-                        LLLR = ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
-                        If LLLR = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        LLLR = StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_start
+                        If LLLR = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     LLLR = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                                 End If
                             End If
@@ -462,7 +462,7 @@ Partial Public Module FromSTB14
                         If LLLR > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_start = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 LLLS = LLLR
@@ -470,8 +470,8 @@ Partial Public Module FromSTB14
                             ElseIf LLLS <> LLLR Then
                                 If LLLS < LLLR Then LLLS = LLLR
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awg & Format(LLLS, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                             End If
@@ -491,11 +491,11 @@ Partial Public Module FromSTB14
                 Dim f As Boolean = False
                 For k As Integer = 1 To itemCount
                     If isBeam Then
-                        RLLR = ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_end
-                        If RLLR = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        RLLR = StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).haunch_end
+                        If RLLR = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     RLLR = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                                 End If
                             End If
@@ -503,7 +503,7 @@ Partial Public Module FromSTB14
                         If RLLR > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 RLLS = RLLR
@@ -511,19 +511,19 @@ Partial Public Module FromSTB14
                             ElseIf RLLS <> RLLR Then
                                 If RLLS < RLLR Then RLLS = RLLR
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                                 Exit For
                             End If
                         End If
                     Else
-                        RLLR = ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_end
-                        If RLLR = 0 And ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
+                        RLLR = StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).haunch_end
+                        If RLLR = 0 And StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).isCanti = True Then
                             Mes = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
-                                If GetNode(ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_start, x1, y1, z1, Mes) Then
+                                If GetNode(StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).idNode_end, x2, y2, z2, Mes) Then
                                     RLLR = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                                 End If
                             End If
@@ -531,7 +531,7 @@ Partial Public Module FromSTB14
                         If RLLR > 0 Then
                             If Not f Then
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(items(k).STBHaichiInd).kind_haunch_end = ab.di.awd Then
                                     isHaunchKind = True
                                 End If
                                 RLLS = RLLR
@@ -539,8 +539,8 @@ Partial Public Module FromSTB14
                             ElseIf RLLS <> RLLR Then
                                 If RLLS < RLLR Then RLLS = RLLR
 
-                                Dim IDD As Integer = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
-                                Dim NAMAE As String = ws.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
+                                Dim IDD As Integer = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).id
+                                Dim NAMAE As String = StbDocument.StbModel.StbSections.StbSecBeams_SRC(secNo - 1).name
                                 ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf & Format(RLLS, "") & ab.di.awe
                                 ConvCommon.ConvLog.AddSecLog(0)
                             End If
@@ -592,67 +592,67 @@ Partial Public Module FromSTB14
     ''' Rebuilds the bolted joint table for steel H beams from the model's joint list.
     ''' </summary>
     Private Sub CheckGirderJoints()
-        ' With no joints in the model, the routine leaves JobData.GJTSTA and xh exactly as they
+        ' With no joints in the model, the routine leaves JobData.GJTSTA and beamJointIds exactly as they
         ' were.
-        If ws.StbModel.StbJoints Is Nothing Then Exit Sub
-        If ws.StbModel.StbJoints.StbJointBeam_H Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbJoints Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbJoints.StbJointBeam_H Is Nothing Then Exit Sub
 
         Dim cnt As Integer = 0
         ' Index 0 is kept as a blank entry, and joints are stored from 1 upward.
         ReDim JobData.GJTSTA(0)
-        ReDim xh(0)
+        ReDim beamJointIds(0)
 
         JobData.GJTSTA(0) = New FileFormat.GJTSTAxStructure
 
-        If ws.StbModel.StbJoints.StbJointBeam_H IsNot Nothing Then
-            For k As Integer = 0 To ws.StbModel.StbJoints.StbJointBeam_H.Count - 1
+        If StbDocument.StbModel.StbJoints.StbJointBeam_H IsNot Nothing Then
+            For k As Integer = 0 To StbDocument.StbModel.StbJoints.StbJointBeam_H.Count - 1
                 cnt = cnt + 1
                 ReDim Preserve JobData.GJTSTA(cnt)
-                ReDim Preserve xh(cnt)
-                ' xh runs parallel to GJTSTA and holds the source joint id at the same index. This
+                ReDim Preserve beamJointIds(cnt)
+                ' beamJointIds runs parallel to GJTSTA and holds the source joint id at the same index. This
                 ' maps each stored joint back to the model.
-                xh(cnt) = ws.StbModel.StbJoints.StbJointBeam_H(k).id
+                beamJointIds(cnt) = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).id
 
                 JobData.GJTSTA(cnt) = New FileFormat.GJTSTAxStructure
 
                 With JobData.GJTSTA(cnt)
-                    .Fugo = ws.StbModel.StbJoints.StbJointBeam_H(k).joint_name
-                    .BoltKEI = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.name_bolt
-                    .BoltMate = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.strength_bolt
-                    .PlateMM = ab.b.aau(ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.strength_plate)
-                    .ShapeClearance = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.clearance
+                    .Fugo = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).joint_name
+                    .BoltKEI = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.name_bolt
+                    .BoltMate = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.strength_bolt
+                    .PlateMM = ab.b.aau(StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.strength_plate)
+                    .ShapeClearance = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H.clearance
 
                     .Flange = New FileFormat.GJTSTAxStructure.FlangexStructure
                     With .Flange
-                        .mf = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.mf
-                        .nf = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.nf
-                        .pitch = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.pitch
+                        .mf = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.mf
+                        .nf = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.nf
+                        .pitch = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.pitch
                         ' The zigzag flag is stored as 1 or 0, not as a Boolean.
-                        .isZigzag = IIf(ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.chidori <> 0, 1, 0)
+                        .isZigzag = IIf(StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.chidori <> 0, 1, 0)
                         ' The source aki value is stored as e1.
-                        .e1 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.aki
-                        .g1 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.g1
-                        .g2 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.g2
-                        .OutsideThickness = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_thickness
-                        .OutsideWidth = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_wide
-                        .OutsideLength = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_length
-                        .InsideThickness = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_thickness
-                        .InsideWidth = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_wide
-                        .InsideLength = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_length
-                        .KubiL = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.bolt_length
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.aki
+                        .g1 = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.g1
+                        .g2 = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.g2
+                        .OutsideThickness = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_thickness
+                        .OutsideWidth = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_wide
+                        .OutsideLength = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.outside_length
+                        .InsideThickness = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_thickness
+                        .InsideWidth = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_wide
+                        .InsideLength = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.inside_length
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_flange.bolt_length
                     End With
 
                     .Web = New FileFormat.GJTSTAxStructure.WebxStructure
                     With .Web
-                        .mw = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.mw
-                        .nw = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.nw
-                        .pC = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.pC
-                        .pL = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.pL
-                        .e1 = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.aki
-                        .PlateThickness = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_thickness
-                        .PlateWidth = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_wide
-                        .PlateLength = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_length
-                        .KubiL = ws.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.bolt_length
+                        .mw = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.mw
+                        .nw = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.nw
+                        .pC = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.pC
+                        .pL = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.pL
+                        .e1 = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.aki
+                        .PlateThickness = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_thickness
+                        .PlateWidth = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_wide
+                        .PlateLength = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.plate_length
+                        .KubiL = StbDocument.StbModel.StbJoints.StbJointBeam_H(k).StbJoint_H_web.bolt_length
                     End With
                 End With
             Next
@@ -673,13 +673,13 @@ Partial Public Module FromSTB14
     Private Function GetNode(nodeId As Integer, ByRef px As Double, ByRef py As Double, ByRef pz As Double, ByRef kind As String) As Boolean
         Dim i As Integer
         Dim found As Boolean = False
-        For i = 0 To ws.StbModel.StbNodes.Count - 1
+        For i = 0 To StbDocument.StbModel.StbNodes.Count - 1
             ' Only the first node with a matching id is used.
-            If ws.StbModel.StbNodes(i).id = nodeId Then
-                px = ws.StbModel.StbNodes(i).x
-                py = ws.StbModel.StbNodes(i).y
-                pz = ws.StbModel.StbNodes(i).z
-                kind = ws.StbModel.StbNodes(i).kind
+            If StbDocument.StbModel.StbNodes(i).id = nodeId Then
+                px = StbDocument.StbModel.StbNodes(i).x
+                py = StbDocument.StbModel.StbNodes(i).y
+                pz = StbDocument.StbModel.StbNodes(i).z
+                kind = StbDocument.StbModel.StbNodes(i).kind
                 found = True
                 Exit For
             End If

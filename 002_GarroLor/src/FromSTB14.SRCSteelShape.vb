@@ -40,18 +40,18 @@ Partial Public Module FromSTB14
         ' kijunD and kijunB hold the column's outer size. A circle uses D for both, and a
         ' rectangle uses DX for kijunD and DY for kijunB. They are read only by the T case, as
         ' full widths that get halved.
-        If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecFigureType = STBSecFigureType.Circle Then
-            kijunD = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecCircle.D
+        If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecFigureType = STBSecFigureType.Circle Then
+            kijunD = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecCircle.D
             kijunB = kijunD
         Else
-            kijunD = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecRect.DX
-            kijunB = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecRect.DY
+            kijunD = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecRect.DX
+            kijunB = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecFigure.StbSecRect.DY
         End If
 
         Select Case _DirectionType
             Case ab.di.Θ
-                If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH Is Nothing Then
-                    kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.shape
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH Is Nothing Then
+                    kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.shape
 
                     鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
@@ -64,27 +64,27 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.strength_main)
+                    _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.strength_main)
                     ' Which offset pair receives the values records the H section's own
                     ' orientation. The other pair is zeroed.
-                    If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.direction_type = ab.di.Θ Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.direction_type = ab.di.Θ Then
 
-                        _OffsetY1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_Y
-                        _OffsetX1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_X
+                        _OffsetY1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_Y
+                        _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_X
                         _OffsetY2 = 0
                         _OffsetX2 = 0
                     Else
                         _OffsetY1 = 0
                         _OffsetX1 = 0
-                        _OffsetY2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_Y
-                        _OffsetX2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_X
+                        _OffsetY2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_Y
+                        _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeH.offset_X
                     End If
 
                 End If
 
             Case ab.di.ayp
-                If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox Is Nothing Then
-                    kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.shape
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox Is Nothing Then
+                    kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.shape
 
                     鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
@@ -95,18 +95,18 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.strength_main)
+                    _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.strength_main)
                     ' For box and pipe, both Y offsets are always 0. offset_X goes to _OffsetX1
                     ' and offset_Y goes to _OffsetX2.
                     _OffsetY1 = 0
-                    _OffsetX1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.offset_X
+                    _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.offset_X
                     _OffsetY2 = 0
-                    _OffsetX2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.offset_Y
+                    _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeBox.offset_Y
 
                 End If
             Case ab.di.ayq
-                If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe Is Nothing Then
-                    kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.shape
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe Is Nothing Then
+                    kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.shape
 
                     鋼材形状取得(_Shape1, kind, KIndexTmp, strTmp, 0)
 
@@ -117,22 +117,22 @@ Partial Public Module FromSTB14
 
                     End If
 
-                    _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.strength_main)
+                    _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.strength_main)
                     _OffsetY1 = 0
-                    _OffsetX1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.offset_X
+                    _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.offset_X
                     _OffsetY2 = 0
-                    _OffsetX2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.offset_Y
+                    _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapePipe.offset_Y
 
                 End If
 
             Case ab.di.ayr
 
-                If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross Is Nothing Then
-                    kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_X
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross Is Nothing Then
+                    kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_X
 
                     鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
-                    kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_Y
+                    kind2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.shape_Y
 
                     鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
@@ -149,29 +149,29 @@ Partial Public Module FromSTB14
                     End If
 
 
-                    _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.strength_main_X)
-                    _Shape2.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.strength_main_Y)
+                    _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.strength_main_X)
+                    _Shape2.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.strength_main_Y)
 
-                    If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XY = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XY = 0 Then
                         _OffsetY1 = 0
                     Else
-                        _OffsetY1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XY
+                        _OffsetY1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XY
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XX = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XX = 0 Then
                         _OffsetX1 = 0
                     Else
-                        _OffsetX1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XX
+                        _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XX
                     End If
 
-                    If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX = 0 Then
                         _OffsetY2 = 0
                     Else
-                        _OffsetY2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY
+                        _OffsetY2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY
                     End If
-                    If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY = 0 Then
                         _OffsetX2 = 0
                     Else
-                        _OffsetX2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX
+                        _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX
                     End If
 
                 End If
@@ -182,19 +182,19 @@ Partial Public Module FromSTB14
                 ' matches the request (mirror = 1 needs a flag > 0, otherwise it needs 0). If
                 ' ab.b.zq is off, the list is Nothing, or nothing matches, offset_wx and offset_wy
                 ' stay 0.
-                If ab.b.zq AndAlso ws.StbModel.StbMembers.StbColumns IsNot Nothing Then
-                    For cf = 0 To ws.StbModel.StbMembers.StbColumns.Count - 1
-                        If ws.StbModel.StbMembers.StbColumns(cf).id_section = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).id Then
+                If ab.b.zq AndAlso StbDocument.StbModel.StbMembers.StbColumns IsNot Nothing Then
+                    For cf = 0 To StbDocument.StbModel.StbMembers.StbColumns.Count - 1
+                        If StbDocument.StbModel.StbMembers.StbColumns(cf).id_section = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).id Then
                             If mirror = 1 Then
-                                If ws.StbModel.StbMembers.StbColumns(cf).mirror > 0 Then
-                                    offset_wx = ws.StbModel.StbMembers.StbColumns(cf).offset_X
-                                    offset_wy = ws.StbModel.StbMembers.StbColumns(cf).offset_Y
+                                If StbDocument.StbModel.StbMembers.StbColumns(cf).mirror > 0 Then
+                                    offset_wx = StbDocument.StbModel.StbMembers.StbColumns(cf).offset_X
+                                    offset_wy = StbDocument.StbModel.StbMembers.StbColumns(cf).offset_Y
                                     Exit For
                                 End If
                             Else
-                                If ws.StbModel.StbMembers.StbColumns(cf).mirror = 0 Then
-                                    offset_wx = ws.StbModel.StbMembers.StbColumns(cf).offset_X
-                                    offset_wy = ws.StbModel.StbMembers.StbColumns(cf).offset_Y
+                                If StbDocument.StbModel.StbMembers.StbColumns(cf).mirror = 0 Then
+                                    offset_wx = StbDocument.StbModel.StbMembers.StbColumns(cf).offset_X
+                                    offset_wy = StbDocument.StbModel.StbMembers.StbColumns(cf).offset_Y
                                     Exit For
                                 End If
                             End If
@@ -204,8 +204,8 @@ Partial Public Module FromSTB14
 
                 End If
 
-                If Not ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT Is Nothing Then
-                    Dim tmp_t As String = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.direction_type
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT Is Nothing Then
+                    Dim tmp_t As String = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.direction_type
                     ' Mirroring maps ays to ayo and ayt to ayn, so with mirror = 1 only ayo or ayn
                     ' reach the branches below.
                     If mirror = 1 Then
@@ -220,11 +220,11 @@ Partial Public Module FromSTB14
                         ' ayn/ayt branch swaps them, and the offsets go to the opposite slots as
                         ' well.
                         Case ab.di.ayo, ab.di.ays
-                            kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
+                            kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
 
                             鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
-                            kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
+                            kind2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
 
                             鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
@@ -248,26 +248,26 @@ Partial Public Module FromSTB14
                                     _Shape2.KEI = ab.di.awa
                             End Select
 
-                            _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_H)
-                            _Shape2.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_T)
+                            _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_H)
+                            _Shape2.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_T)
 
                             ' The H part is placed along the column's kijunB width, shifted by the
                             ' matching column's offset_wy.
-                            CalcTOffset(tmp_t, ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY, kijunB, offset_wy, mirror, _OffsetY1)
+                            CalcTOffset(tmp_t, StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY, kijunB, offset_wy, mirror, _OffsetY1)
 
 
-                            If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX = 0 Then
+                            If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX = 0 Then
                                 _OffsetX1 = 0
                             Else
-                                _OffsetX1 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX
+                                _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX
                             End If
 
-                            If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T = 0 Then
+                            If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T = 0 Then
                                 _OffsetY2 = 0
                             Else
                                 ' Measured from the column edge, e.g. kijunD = 800 and offset_T =
                                 ' -100 gives 300. An offset_T of 0 yields 0, not kijunD / 2.
-                                _OffsetY2 = (kijunD / 2) + ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T
+                                _OffsetY2 = (kijunD / 2) + StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T
                             End If
 
                             ' _OffsetX2 is a side flag here, not a distance: -1 for ayo and 1 for
@@ -282,11 +282,11 @@ Partial Public Module FromSTB14
 
 
                         Case ab.di.ayn, ab.di.ayt
-                            kind = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
+                            kind = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_T
 
                             鋼材形状取得(_Shape1, kind, strtmp3, strTmp, 0)
 
-                            kind2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
+                            kind2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.shape_H
 
                             鋼材形状取得(_Shape2, kind2, strtmp4, strTmp2, 0)
 
@@ -307,24 +307,24 @@ Partial Public Module FromSTB14
                                     _Shape1.KEI = ab.di.awa
                             End Select
 
-                            _Shape1.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_T)
-                            _Shape2.MM = ab.b.aau(ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_H)
+                            _Shape1.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_T)
+                            _Shape2.MM = ab.b.aau(StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.strength_main_H)
 
                             ' Same rule as the other branch, but along kijunD with offset_wx, and
                             ' the result goes to the second pair.
-                            CalcTOffset(tmp_t, ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX, kijunD, offset_wx, mirror, _OffsetY2)
+                            CalcTOffset(tmp_t, StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HX, kijunD, offset_wx, mirror, _OffsetY2)
 
 
-                            If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY = 0 Then
+                            If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY = 0 Then
                                 _OffsetX2 = 0
                             Else
-                                _OffsetX2 = ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY
+                                _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_HY
                             End If
 
-                            If ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T = 0 Then
+                            If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T = 0 Then
                                 _OffsetY1 = 0
                             Else
-                                _OffsetY1 = (kijunB / 2) + ws.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T
+                                _OffsetY1 = (kijunB / 2) + StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeT.offset_T
                             End If
 
                             ' Side flag as above. With mirror = 1 only ayn gets here, so it is

@@ -30,76 +30,76 @@ Partial Public Module FromSTB14
         断面情報を作成 = -1
         ' If there are no steel sections or the name is empty, the lookups are skipped and the
         ' name goes to the direct-entry handling below.
-        If (Not ws.StbModel.StbSections.StbSecSteel Is Nothing) AndAlso (断面リスト名 <> "") Then
+        If (Not StbDocument.StbModel.StbSections.StbSecSteel Is Nothing) AndAlso (断面リスト名 <> "") Then
 
             '柱梁
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).name = 断面リスト名 Then
-                        SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).type, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).A, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).B, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).t1, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).t2, _
-                                                   .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).r}
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).name = 断面リスト名 Then
+                        SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).type, _
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).A, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).B, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).t1, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).t2, _
+                                                   .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ii).r}
                         SS_KEI = GGUT14.constCls.SHAPE_H
-                        If (ws.StbCommon.app_name = GGUT14.constCls.APP_NAME_HIBS) And (SS.RR = 0) Then SS.KEI = GGUT14.constCls.SHAPE_I
+                        If (StbDocument.StbCommon.app_name = GGUT14.constCls.APP_NAME_HIBS) And (SS.RR = 0) Then SS.KEI = GGUT14.constCls.SHAPE_I
                         断面情報を作成 = 0
                         Exit Function
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_I, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).A, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).B, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).t1, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).t2}
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).A, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).B, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).t1, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(ii).t2}
                         SS_KEI = GGUT14.constCls.SHAPE_H
                         断面情報を作成 = 0
                         Exit Function
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_BOX, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).A, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).B, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).t, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).t, _
-                                                   .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).R}
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).A, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).B, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).t, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).t, _
+                                                   .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(ii).R}
                         SS_KEI = GGUT14.constCls.SHAPE_BOX
                         断面情報を作成 = 0
                         Exit Function
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_BOX, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).A, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).B, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).t1, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).t2}
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).A, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).B, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).t1, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(ii).t2}
                         SS_KEI = GGUT14.constCls.SHAPE_BOX
                         断面情報を作成 = 0
                         Exit Function
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_PIPE, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).D, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).D, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).t, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).t}
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).D, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).D, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).t, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(ii).t}
                         SS_KEI = GGUT14.constCls.SHAPE_PIPE
                         ' The combined check has to run before the single checks. Once HH and TF
                         ' are set to 99 and 9, the later tests see nonzero values and keep the
@@ -123,24 +123,24 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).name = 断面リスト名 Then
                         ' A zero radius means a plain T. A nonzero radius keeps the radius and
                         ' uses the GTR shape. Both cases report the L family.
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).r = 0 Then
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).r = 0 Then
                             SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_T, _
-                                                       .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).A, _
-                                                       .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).B, _
-                                                       .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t1, _
-                                                       .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t2}
+                                                       .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).A, _
+                                                       .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).B, _
+                                                       .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t1, _
+                                                       .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t2}
                         Else
                             SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_GTR, _
-                                                       .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).A, _
-                                                       .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).B, _
-                                                       .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t1, _
-                                                       .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t2, _
-                                                       .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).r}
+                                                       .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).A, _
+                                                       .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).B, _
+                                                       .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t1, _
+                                                       .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).t2, _
+                                                       .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(ii).r}
                         End If
                         SS_KEI = GGUT14.constCls.SHAPE_L
                         断面情報を作成 = 0
@@ -148,15 +148,15 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).name = 断面リスト名 Then
-                        Dim kei As String = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).type
-                        Dim dir As Boolean = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).side 'True=背中合せの場合
-                        Dim AA As Double = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).A
-                        Dim BB As Double = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).B
-                        Dim t1 As Double = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).t1
-                        Dim t2 As Double = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).t2
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).name = 断面リスト名 Then
+                        Dim kei As String = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).type
+                        Dim dir As Boolean = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).side 'True=背中合せの場合
+                        Dim AA As Double = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).A
+                        Dim BB As Double = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).B
+                        Dim t1 As Double = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).t1
+                        Dim t2 As Double = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(ii).t2
                         ' The type is upper-cased so that lower-case values in the file still
                         ' match the constants.
                         Select Case kei.ToUpper
@@ -207,9 +207,9 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(ii).name = 断面リスト名 Then
                         ' L sections are not converted. Only the placeholder and a message are
                         ' returned.
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_H, .HH = 99, .BB = 99, .TW = 9, .TF = 9}
@@ -219,17 +219,17 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).name = 断面リスト名 Then
                         ' Lip channels keep their real dimensions, with HH from H, BB from A and t
                         ' for both thicknesses, but a message is still set. SS_KEI is not assigned
                         ' and stays H.
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_C, _
-                                                   .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).H, _
-                                                   .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).A, _
-                                                   .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).t, _
-                                                   .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).t, _
+                                                   .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).H, _
+                                                   .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).A, _
+                                                   .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).t, _
+                                                   .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(ii).t, _
                                                    .RR = 0}
                         ErrMSG = GGUT14.constCls.SHAPE_LSC
                         断面情報を作成 = 0
@@ -237,9 +237,9 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_H, .HH = 99, .BB = 99, .TW = 9, .TF = 9}
                         ErrMSG = GGUT14.constCls.SHAPE_FB
                         断面情報を作成 = 0
@@ -247,9 +247,9 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            If Not ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing Then
-                For ii = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
-                    If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(ii).name = 断面リスト名 Then
+            If Not StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing Then
+                For ii = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
+                    If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(ii).name = 断面リスト名 Then
                         SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_H, .HH = 99, .BB = 99, .TW = 9, .TF = 9}
                         ErrMSG = GGUT14.constCls.SHAPE_BAR
                         断面情報を作成 = 0

@@ -91,12 +91,12 @@ Partial Public Module FromSTB14
         ReDim columnNo(0)
         ReDim breNo(0)
         SlabMarks.Clear()
-        xd = 0
+        placementGid = 0
     End Sub
 
     ''' <summary>
-    ''' Puts the file's nodes on the grid (FromSTB14_Nodes: each node's grid numbers in wx, the
-    ''' node id map xb, the grid points the nodes move, saved as node corrections) so that
+    ''' Puts the file's nodes on the grid (FromSTB14_Nodes: each node's grid numbers in NodeAxes, the
+    ''' node id map NodeIndexById, the grid points the nodes move, saved as node corrections) so that
     ''' JikuTool.CalcJikuAll then rebuilds the job's nodes. The grid is built again first, as the
     ''' foundation story step may have added a story, and the nodes are raised like the grid so
     ''' that the first story stands at 0 (elev, GL1 when no story was added).

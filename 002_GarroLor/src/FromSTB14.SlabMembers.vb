@@ -30,7 +30,7 @@ Partial Public Module FromSTB14
         '/*----必要なし   Zone = -1  段伏図の指定なし  必要なし---- */
         '/*----------------------------------------------------------*/
 
-        With ws.StbModel.StbMembers
+        With StbDocument.StbModel.StbMembers
             If Not .StbSlabs Is Nothing Then
                 For ii = 1 To .StbSlabs.Count
                     If .StbSlabs(ii - 1).id_section = LREGID Then
@@ -89,7 +89,7 @@ Partial Public Module FromSTB14
         '/*------------------------------------------------------------------------*/
 
 
-        With ws.StbModel.StbMembers
+        With StbDocument.StbModel.StbMembers
             If Not .StbSlabs Is Nothing Then
                 For ii = 1 To .StbSlabs.Count
                     If .StbSlabs(ii - 1).id_section = LREGID Then
@@ -147,12 +147,12 @@ Partial Public Module FromSTB14
                             ID1 = .StbSlabs(ii - 1).StbNodeid_List(0).id
                             ID2 = .StbSlabs(ii - 1).StbNodeid_List(1).id
 
-                            ' xb maps a node ID to an index into wx.Zpos; -1 means the node has no
+                            ' NodeIndexById maps a node ID to an index into NodeAxes.Zpos; -1 means the node has no
                             ' entry, and its height is then not read.
-                            IKJ = xb(ID1)
-                            IKJ2 = xb(ID2)
-                            If IKJ <> -1 Then Zpos1 = wx.Zpos(IKJ)
-                            If IKJ2 <> -1 Then Zpos2 = wx.Zpos(IKJ2)
+                            IKJ = NodeIndexById(ID1)
+                            IKJ2 = NodeIndexById(ID2)
+                            If IKJ <> -1 Then Zpos1 = NodeAxes.Zpos(IKJ)
+                            If IKJ2 <> -1 Then Zpos2 = NodeAxes.Zpos(IKJ2)
 
                             ' Zero is taken as "not yet set", so a node height of 0 never becomes
                             ' the range limit. The low end comes from the first node and the high

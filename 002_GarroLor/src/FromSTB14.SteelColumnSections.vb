@@ -30,13 +30,13 @@ Partial Public Module FromSTB14
         section.ST = structType
 
         If memberKind = 0 Then
-            Dim sectionId As Integer = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id
+            Dim sectionId As Integer = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id
             Dim extraFlag As Boolean = False
             ' Only columns pass jointNo, so the JCFugo lookup further down can only find a joint
             ' for columns.
             xk(sectionId, bottomStory, topStory, memberCount, placements, extraFlag, jointNo, 0)
         Else
-            xk(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id, bottomStory, topStory, memberCount, placements)
+            xk(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id, bottomStory, topStory, memberCount, placements)
         End If
 
         ' With no placed members, the story range comes from the section's floor attribute. A
@@ -44,13 +44,13 @@ Partial Public Module FromSTB14
         ' is recorded and the products array is not trimmed.
         If memberCount <= 0 Then
             If memberKind = 0 Then
-                If Not (ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = ab.di.axx Or ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = "") Then Exit Sub
+                If Not (StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = ab.di.axx Or StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = "") Then Exit Sub
             Else
-                If Not ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = ab.di.axy Then GoTo L640
+                If Not StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).kind_column = ab.di.axy Then GoTo L640
             End If
             ' A blank floor spans stories 1 to JobData.Nspz. Kisokai_Flag = 1 moves only the
             ' bottom story up by one.
-            If ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor = "" Then
+            If StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor = "" Then
                 bottomStory = 1
                 topStory = JobData.Nspz
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then bottomStory = bottomStory + 1
@@ -58,8 +58,8 @@ Partial Public Module FromSTB14
                 ' The floor matches either by number or by story name, and the first match wins.
                 ' For example, floor "3" gives stories 3 to 4, or 4 to 5 when Kisokai_Flag = 1. If
                 ' nothing matches, both stories stay 0.
-                For i = 0 To ws.StbModel.StbStories.StbStory.Count - 1
-                    If Val(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor) = i + 1 Or ws.StbModel.StbStories.StbStory(i).name = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor Then
+                For i = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
+                    If Val(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor) = i + 1 Or StbDocument.StbModel.StbStories.StbStory(i).name = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor Then
                         bottomStory = i + 1
                         topStory = bottomStory + 1
                         If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -72,21 +72,21 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        Trim(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor)
+        Trim(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).floor)
 
         ' Converts the story range into the bottom and top floor numbers used for every comparison
         ' below.
         hantei(ab.di.anr, bottomStory, topStory, bottomFloor, topFloor)
         section.Bkai = bottomFloor
         section.Tkai = topFloor
-        section.Fugo = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name
-        section.Fugo = chizu4(ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name, bottomFloor)
+        section.Fugo = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name
+        section.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).name, bottomFloor)
 
-        Dim isXDirection As Boolean = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).direction
+        Dim isXDirection As Boolean = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).direction
         ' partKind 1 fills the bottom end, 2 the top end, and 3 both ends. Parts at position aoi
         ' are ignored. A later part overwrites shapes set by an earlier one.
-        For partIndex = 0 To ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn.Count - 1
-            Dim position As String = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).pos
+        For partIndex = 0 To StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn.Count - 1
+            Dim position As String = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).pos
             Dim partKind As Integer = 0
             Dim pattern As String = ""
             If position = ab.di.asy Then
@@ -102,10 +102,10 @@ Partial Public Module FromSTB14
                 partKind = 3
             End If
 
-            Dim shapeName As String = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).shape
-            Dim materialName As String = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).strength_main
+            Dim shapeName As String = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).shape
+            Dim materialName As String = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).strength_main
             ' A wood entry replaces the main strength as the material.
-            If ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).wood <> "" Then materialName = ab.di.bda
+            If StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecSteelColumn(partIndex).wood <> "" Then materialName = ab.di.bda
             Dim shapeError As String = ""
             Dim shape As New FileFormat.CCCSTAxStructure.SCCSTAxSHAPE
             Dim materialNo As Integer = ab.b.aau(materialName)
@@ -389,10 +389,10 @@ Partial Public Module FromSTB14
 
             If BasicTool.DevelopmentFlag.ColGirJointSTA Then
                 If jointNo > 0 Then
-                    ' The scan starts at 1 because slot 0 of xg is unused.
-                    If UBound(xg) > 0 Then
-                        For i = 1 To UBound(xg)
-                            If jointNo = xg(i) Then
+                    ' The scan starts at 1 because slot 0 of columnJointIds is unused.
+                    If UBound(columnJointIds) > 0 Then
+                        For i = 1 To UBound(columnJointIds)
+                            If jointNo = columnJointIds(i) Then
                                 sections(sectionCount).JCFugo = JobData.CJTSTA(i).Fugo
                                 Exit For
                             End If
@@ -409,9 +409,9 @@ Partial Public Module FromSTB14
 
         If memberCount > 0 Then
             If memberKind = 0 Then
-                memberTotal = ws.StbModel.StbMembers.StbColumns.Count() '柱
+                memberTotal = StbDocument.StbModel.StbMembers.StbColumns.Count() '柱
             Else
-                memberTotal = ws.StbModel.StbMembers.StbPosts.Count() '間柱
+                memberTotal = StbDocument.StbModel.StbMembers.StbPosts.Count() '間柱
             End If
         Else
             memberTotal = 0
@@ -435,20 +435,20 @@ Partial Public Module FromSTB14
         'STB部材符号とBPに記載された符号の照合 (JOB BP) 2016.04.06
         product = New FileFormat.CBPSTAxStructure()
         ' A base-plate product is recorded only for the bottom floor.
-        If ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct IsNot Nothing Then
             For productFloor = bottomFloor To bottomFloor
                 '基準法改正による商品コードの変換
-                Dim company As String = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company
-                Dim modelCode As String = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code
+                Dim company As String = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company
+                Dim modelCode As String = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code
                 ' The company and code are written back to the model after this call, so later
                 ' reads of the model see the values it returns.
                 ab.b.aat(company, modelCode)
-                ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company = company
-                ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code = modelCode
+                StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company = company
+                StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code = modelCode
                 product.Kai = productFloor
                 product.Fugo = section.Fugo
-                product.ProductName = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company
-                product.ModelName = ws.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code
+                product.ProductName = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_company
+                product.ModelName = StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).StbSecBaseProduct.product_code
 
                 matched = False
                 ' Products are unique by floor and symbol. The first product recorded for a pair

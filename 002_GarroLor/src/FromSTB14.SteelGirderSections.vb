@@ -31,23 +31,23 @@ Partial Public Module FromSTB14
 
         '一端の場合()
 
-        Call GetSTBTaisyou(ws.StbModel.StbSections.StbSecBeams_S(d - 1).id, Bk, Tk, Dn, BArray, ws.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti, JointSTA)
+        Call GetSTBTaisyou(StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).id, Bk, Tk, Dn, BArray, StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti, JointSTA)
 
         ' When GetSTBTaisyou reports no placed girders, only sections whose kind_beam equals the beam kind (BEAM) or is
         ' empty get a floor range. Any other kind leaves here without adding an entry or
         ' writing ConvData.gGirPos.
         If Dn <= 0 Then
-            If ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak Or ws.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
-                If ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor = "" Then
+            If StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = AppCommon.FixedStr.StbParamKindBeamWeak Or StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).kind_beam = "" Then
+                If StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).floor = "" Then
                     ' An empty floor spans the whole building, floor 1 to Nspz + 1.
                     Bk = 1
                     Tk = JobData.Nspz + 1
                 Else
-                    For i As Integer = 0 To ws.StbModel.StbStories.StbStory.Count - 1
+                    For i As Integer = 0 To StbDocument.StbModel.StbStories.StbStory.Count - 1
                         ' The floor may be a 1-based story number or a story name, and the
                         ' first story matching either way wins. With no match, Bk and Tk keep
                         ' the values xk returned.
-                        If Val(ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor) = i + 1 Or ws.StbModel.StbStories.StbStory(i).name = ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor Then
+                        If Val(StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).floor) = i + 1 Or StbDocument.StbModel.StbStories.StbStory(i).name = StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).floor Then
                             Bk = i + 1
                             Tk = Bk
                             Exit For
@@ -60,7 +60,7 @@ Partial Public Module FromSTB14
 
         End If
 
-        Dim FloorS As String = Trim(ws.StbModel.StbSections.StbSecBeams_S(d - 1).floor)
+        Dim FloorS As String = Trim(StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).floor)
 
         'エラーはないよ
         Call hantei(ab.di.ans, Bk, Tk, Bkai, Tkai)
@@ -69,15 +69,15 @@ Partial Public Module FromSTB14
         ssss.Tkai = Tkai
 
 
-        ssss.Fugo = ws.StbModel.StbSections.StbSecBeams_S(d - 1).name
-        ssss.Fugo = chizu4(ws.StbModel.StbSections.StbSecBeams_S(d - 1).name, Bkai)
+        ssss.Fugo = StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).name
+        ssss.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).name, Bkai)
 
 
         Dim isMirror As Boolean = False
         If xf Then
             For u As Integer = 1 To Dn
                 ' One mirrored placed beam is enough to run the whole mirror pass below.
-                If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
+                If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
                     isMirror = True
                     Exit For
                 End If
@@ -86,7 +86,7 @@ Partial Public Module FromSTB14
 
         Dim jj As Integer = 0
 
-        Dim flgCanti As Boolean = ws.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti
+        Dim flgCanti As Boolean = StbDocument.StbModel.StbSections.StbSecBeams_S(d - 1).isCanti
 
         '部材の符号を書くかどうか()
 
@@ -214,7 +214,7 @@ Partial Public Module FromSTB14
                             If xf = False Then
                                 BArray(u).DefSectionNo = ij
                             Else
-                                If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
                                     BArray(u).DefSectionNo = ij
                                 End If
                             End If
@@ -243,7 +243,7 @@ Partial Public Module FromSTB14
                             If xf = False Then
                                 BArray(u).DefFugo = ssss.Fugo
                             Else
-                                If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
                                     BArray(u).DefFugo = ssss.Fugo
                                 End If
                             End If
@@ -282,11 +282,11 @@ Lp1:
             a(b) = New FileFormat.GGGSTAxStructure With {.Bkai = Bkai, .Tkai = Tkai, .Fugo = ssss.Fugo, .KIND = ssss.KIND, .ST = ssss.ST, .TypeS = ssss.TypeS, .LLLS = ssss.LLLS, .RLLS = ssss.RLLS, .LShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.LShape.KEI, .HH = ssss.LShape.HH, .BB = ssss.LShape.BB, .TW = ssss.LShape.TW, .TF = ssss.LShape.TF, .RR = ssss.LShape.RR, .MM = ssss.LShape.MM}, .CShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.CShape.KEI, .HH = ssss.CShape.HH, .BB = ssss.CShape.BB, .TW = ssss.CShape.TW, .TF = ssss.CShape.TF, .RR = ssss.CShape.RR, .MM = ssss.CShape.MM}, .RShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.RShape.KEI, .HH = ssss.RShape.HH, .BB = ssss.RShape.BB, .TW = ssss.RShape.TW, .TF = ssss.RShape.TF, .RR = ssss.RShape.RR, .MM = ssss.RShape.MM}}
             If BasicTool.DevelopmentFlag.ColGirJointSTA Then
                 If JointSTA > 0 Then
-                    If UBound(xh) > 0 Then
-                        For uj As Integer = 1 To UBound(xh)
-                            ' xh and JobData.GJTSTA share indices, so a match at uj takes the
+                    If UBound(beamJointIds) > 0 Then
+                        For uj As Integer = 1 To UBound(beamJointIds)
+                            ' beamJointIds and JobData.GJTSTA share indices, so a match at uj takes the
                             ' joint name from GJTSTA(uj). Slot 0 is skipped.
-                            If JointSTA = xh(uj) Then
+                            If JointSTA = beamJointIds(uj) Then
                                 'JGFugo
                                 a(b).JGFugo = JobData.GJTSTA(uj).Fugo
                                 Exit For
@@ -306,7 +306,7 @@ Lp1:
                     BArray(u).DefSectionNo = b
                     BArray(u).GirKIND = ssss.KIND
                 Else
-                    If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
+                    If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
                         BArray(u).DefSectionNo = b
                         BArray(u).GirKIND = ssss.KIND
                     End If
@@ -362,7 +362,7 @@ Lp1:
 
                         If cvf Then
                             For u As Integer = 1 To Dn
-                                If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
                                     BArray(u).DefSectionNo = ij
                                 End If
 
@@ -377,7 +377,7 @@ Lp1:
                             ssss.Fugo = Cn + Chr(97 + id)
 
                             For u As Integer = 1 To Dn
-                                If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
                                     BArray(u).DefFugo = ssss.Fugo
                                 End If
                             Next
@@ -406,9 +406,9 @@ Lp2:
                 a(b) = New FileFormat.GGGSTAxStructure With {.Bkai = Bkai, .Tkai = Tkai, .Fugo = ssss.Fugo, .KIND = ssss.KIND, .ST = ssss.ST, .TypeS = ssss.TypeS, .LLLS = ssss.LLLS, .RLLS = ssss.RLLS, .LShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.LShape.KEI, .HH = ssss.LShape.HH, .BB = ssss.LShape.BB, .TW = ssss.LShape.TW, .TF = ssss.LShape.TF, .RR = ssss.LShape.RR, .MM = ssss.LShape.MM}, .CShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.CShape.KEI, .HH = ssss.CShape.HH, .BB = ssss.CShape.BB, .TW = ssss.CShape.TW, .TF = ssss.CShape.TF, .RR = ssss.CShape.RR, .MM = ssss.CShape.MM}, .RShape = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = ssss.RShape.KEI, .HH = ssss.RShape.HH, .BB = ssss.RShape.BB, .TW = ssss.RShape.TW, .TF = ssss.RShape.TF, .RR = ssss.RShape.RR, .MM = ssss.RShape.MM}}
                 If BasicTool.DevelopmentFlag.ColGirJointSTA Then
                     If JointSTA > 0 Then
-                        If UBound(xh) > 0 Then
-                            For uj As Integer = 1 To UBound(xh)
-                                If JointSTA = xh(uj) Then
+                        If UBound(beamJointIds) > 0 Then
+                            For uj As Integer = 1 To UBound(beamJointIds)
+                                If JointSTA = beamJointIds(uj) Then
                                     'JGFugo
                                     a(b).JGFugo = JobData.GJTSTA(uj).Fugo
                                     Exit For
@@ -422,7 +422,7 @@ Lp2:
                 End If
                 '２つめ以降(新規追加して，部材符号をつける．)()
                 For u As Integer = 1 To Dn
-                    If ws.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
+                    If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
                         BArray(u).DefSectionNo = b
                         BArray(u).GirKIND = ssss.KIND
 
@@ -437,8 +437,8 @@ Lp2:
 
         End If
 
-        If ws.StbModel.StbMembers.StbGirders IsNot Nothing Then
-            For i As Integer = 1 To ws.StbModel.StbMembers.StbGirders.Count
+        If StbDocument.StbModel.StbMembers.StbGirders IsNot Nothing Then
+            For i As Integer = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
                 For u As Integer = 1 To Dn
                     ' STBHaichiInd is a 0-based index into StbGirders while Ba is 1-based, so
                     ' Ba(i) pairs with StbGirders(i - 1).

@@ -17,21 +17,21 @@ Partial Public Module FromSTB14
         hasSpecialHaunch = False
         Dim err_advanced As String = ""
         ' Without steel entries the beam is left untouched and no error is raised.
-        If ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam IsNot Nothing Then
             Dim i As Integer
             Dim FlgHasLShapeMember As Boolean = False
             Dim FlgHasCShapeMember As Boolean = False
             Dim FlgHasRShapeMember As Boolean = False
-            For i = 1 To ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam.Count
-                If ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1) IsNot Nothing Then
-                    Dim sSteelPos As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).pos
-                    Dim sSteelShape As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).shape
+            For i = 1 To StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam.Count
+                If StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1) IsNot Nothing Then
+                    Dim sSteelPos As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).pos
+                    Dim sSteelShape As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).shape
                     Dim sOut As String = ""
                     Dim sErr As String = ""
-                    Dim sSteelStrength As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).strength_main
+                    Dim sSteelStrength As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).strength_main
                     ' A non-empty wood value replaces the main strength before the key lookup, so
                     ' wood entries share one strength key.
-                    If ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).wood <> "" Then
+                    If StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).StbSecSteelBeam(i - 1).wood <> "" Then
                         sSteelStrength = ab.di.bda()
                     End If
                     ' The key is computed for every entry, including positions that are later
@@ -170,15 +170,15 @@ Partial Public Module FromSTB14
                     Dim hunchLen As Double
 
                     If isBeam = True Then
-                        hunchLen = ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).haunch_start
+                        hunchLen = StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).haunch_start
                         ' When a cantilever section has no start haunch length, the length becomes
                         ' the plan distance between the member's start and end nodes, using only
                         ' the first two values xk returns for each node. For example, nodes at (0,
                         ' 0) and (3000, 4000) give 5000. If either node lookup fails, the length
                         ' stays 0 and this member adds nothing.
-                        If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
+                        If hunchLen = 0.0# And StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -190,7 +190,7 @@ Partial Public Module FromSTB14
                             If bFlgCheckL = False Then
                                 'そのハンチ長さをセットしてしまう
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     hasSpecialHaunch = True
                                 End If
                                 LlenL = hunchLen
@@ -205,8 +205,8 @@ Partial Public Module FromSTB14
                                     If LlenL < hunchLen Then
                                         LlenL = hunchLen
                                     End If
-                                    Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
-                                    Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
+                                    Dim pos_id_tmp As Integer = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
+                                    Dim pos_name_tmp As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
                                     Call ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
@@ -215,10 +215,10 @@ Partial Public Module FromSTB14
                         End If
                     Else
                         ' This mirrors the beam branch, reading from StbGirders.
-                        hunchLen = ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_start
-                        If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
+                        hunchLen = StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_start
+                        If hunchLen = 0.0# And StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -227,7 +227,7 @@ Partial Public Module FromSTB14
                             If bFlgCheckL = False Then
                                 'そのハンチ長さをセットしてしまう
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).kind_haunch_start = ab.di.awd() Then
                                     hasSpecialHaunch = True
                                 End If
                                 LlenL = hunchLen
@@ -238,8 +238,8 @@ Partial Public Module FromSTB14
                                     If LlenL < hunchLen Then
                                         LlenL = hunchLen
                                     End If
-                                    Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
-                                    Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
+                                    Dim pos_id_tmp As Integer = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
+                                    Dim pos_name_tmp As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.kyt() & Format(LlenL, "") & ab.di.awe()
                                     Call ConvCommon.ConvLog.AddSecLog(0)
                                 End If
@@ -257,10 +257,10 @@ Partial Public Module FromSTB14
                     Dim hunchLen As Double
 
                     If isBeam = True Then
-                        hunchLen = ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).haunch_end
-                        If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
+                        hunchLen = StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).haunch_end
+                        If hunchLen = 0.0# And StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -269,7 +269,7 @@ Partial Public Module FromSTB14
                             If bFlgFistR = False Then
                                 'そのハンチ長さをセットしてしまう
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbBeams(members(i2).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
                                     hasSpecialHaunch = True
                                 End If
                                 LlenR = hunchLen
@@ -280,8 +280,8 @@ Partial Public Module FromSTB14
                                     If LlenR < hunchLen Then
                                         LlenR = hunchLen
                                     End If
-                                    Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
-                                    Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
+                                    Dim pos_id_tmp As Integer = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
+                                    Dim pos_name_tmp As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
                                     Call ConvCommon.ConvLog.AddSecLog(0)
                                     Exit For
@@ -289,10 +289,10 @@ Partial Public Module FromSTB14
                             End If
                         End If
                     Else
-                        hunchLen = ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_end
-                        If hunchLen = 0.0# And ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
+                        hunchLen = StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).haunch_end
+                        If hunchLen = 0.0# And StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).isCanti Then 'ハンチ長さがテキストに無ければ、節点座標から求める
                             err_advanced = ""
-                            If GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
+                            If GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_start, HLK, HLM, HLJ, err_advanced) AndAlso GetNode(StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).idNode_end, HRK, HRM, HRJ, err_advanced) Then
                                 hunchLen = Math.Sqrt((HLK - HRK) ^ 2 + (HLM - HRM) ^ 2)
                             End If
                         End If
@@ -301,7 +301,7 @@ Partial Public Module FromSTB14
                             If bFlgFistR = False Then
                                 'そのハンチ長さをセットしてしまう
                                 hasHaunch = True
-                                If ws.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(members(i2).STBHaichiInd).kind_haunch_end = ab.di.awd() Then
                                     hasSpecialHaunch = True
                                 End If
                                 LlenR = hunchLen
@@ -312,8 +312,8 @@ Partial Public Module FromSTB14
                                     If LlenR < hunchLen Then
                                         LlenR = hunchLen
                                     End If
-                                    Dim pos_id_tmp As Integer = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
-                                    Dim pos_name_tmp As String = ws.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
+                                    Dim pos_id_tmp As Integer = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).id
+                                    Dim pos_name_tmp As String = StbDocument.StbModel.StbSections.StbSecBeams_S(secIndex - 1).name
                                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.awf() & Format(LlenR, "") & ab.di.awe()
                                     Call ConvCommon.ConvLog.AddSecLog(0)
                                 End If

@@ -35,19 +35,19 @@ Partial Public Module FromSTB14
         ndx = -1
         ' With no steel sections or an empty name, control falls through to the undefined-section
         ' fallback at OK_LINE.
-        If ws.StbModel.StbSections.StbSecSteel Is Nothing = False Then
+        If StbDocument.StbModel.StbSections.StbSecSteel Is Nothing = False Then
             If sec_name <> "" Then
                 Dim i As Integer
                 ''H ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).name = sec_name Then
                             ' Rolled H takes its kind from the file's type field and keeps the
                             ' fillet radius; built H below uses a fixed kind and leaves RR unset.
-                            sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).type,
-                                        .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).B,
-                                        .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t2,
-                                        .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).r}
+                            sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).type,
+                                        .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).B,
+                                        .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).t2,
+                                        .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(i).r}
                             tp = gEleTypeStee
                             ndx = 0
                             GoTo OK_LINE
@@ -55,12 +55,12 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''H ビルド
-                If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).name = sec_name Then
                             sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeBuildH,
-                                        .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).B,
-                                        .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t2}
+                                        .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).B,
+                                        .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H(i).t2}
                             tp = gEleTypeStee
                             ndx = 0
                             GoTo OK_LINE
@@ -68,15 +68,15 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''角ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).name = sec_name Then
                             ' For box sections HH is taken from B and BB from A, the reverse of
                             ' the H sections above.
                             sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH,
-                                        .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).B, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).A,
-                                        .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t,
-                                        .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).R}
+                                        .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).B, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).A,
+                                        .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).t,
+                                        .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_BOX(i).R}
                             tp = gEleTypeSteelH
                             ndx = 0
                             GoTo OK_LINE
@@ -84,12 +84,12 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''角ビルド
-                If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).name = sec_name Then
                             sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH,
-                                        .HH = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).B, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).A,
-                                        .TW = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t2}
+                                        .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).B, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).A,
+                                        .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_BOX(i).t2}
                             tp = gEleTypeSteelH
                             ndx = 0
                             GoTo OK_LINE
@@ -97,14 +97,14 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''丸 鋼管
-                If ws.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).name = sec_name Then
                             ' A pipe has one diameter and one thickness, so D fills both HH and BB
                             ' and t fills both TW and TF.
                             sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelPipe,
-                                        .HH = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D,
-                                        .TW = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t}
+                                        .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).D,
+                                        .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecPipe(i).t}
                             tp = gEleTypeSteelPipe
                             ' The both-zero check must come first. It replaces HH and TF, so the
                             ' two single checks below no longer match and the CHA note is kept.
@@ -127,20 +127,20 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''T ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).name = sec_name Then
                             ' A zero radius selects the TBH kind with no RR; a nonzero radius
                             ' keeps it as RR. tp is the same for both.
-                            If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r = 0 Then
+                            If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r = 0 Then
                                 sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelTBH,
-                                            .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B,
-                                            .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2}
+                                            .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B,
+                                            .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2}
                             Else
                                 sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelT,
-                                            .HH = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B,
-                                            .TW = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2,
-                                            .RR = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r}
+                                            .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).A, .BB = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).B,
+                                            .TW = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t1, .TF = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).t2,
+                                            .RR = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(i).r}
                             End If
                             tp = gEleTypeSteelTType
                             ndx = 0
@@ -149,21 +149,21 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''C ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).name = sec_name Then
                             Dim Hh As Double
                             Dim Bb As Double
                             Dim tw As Double
                             Dim tf As Double
                             Dim s_type As String = ""
                             Dim s_side As Boolean
-                            s_type = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type
-                            s_side = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).side
-                            Hh = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A
-                            Bb = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B
-                            tw = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1
-                            tf = ws.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2
+                            s_type = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).type
+                            s_side = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).side
+                            Hh = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).A
+                            Bb = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).B
+                            tw = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1
+                            tf = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2
 
                             ' Only the two channel types below are handled. Any other type leaves
                             ' sh as the caller passed it and tp at gEleTypeStee, yet ndx is still
@@ -212,9 +212,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''L ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_L(i).name = sec_name Then
                             ' No dimensions are read for L, lip channel, flat bar or bar sections.
                             ' Each gets the 99 by 9 placeholder and a note that depends on t.
                             If t = 1 Then
@@ -232,9 +232,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''リップ ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_LipC(i).name = sec_name Then
                             If t = 1 Then
                                 '大梁
                                 sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = 99.0, .BB = 99.0, .TW = 9.0, .TF = 9.0}
@@ -250,9 +250,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''FB ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_FB(i).name = sec_name Then
                             If t = 1 Then
                                 '大梁
                                 sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = 99.0, .BB = 99.0, .TW = 9.0, .TF = 9.0}
@@ -268,9 +268,9 @@ Partial Public Module FromSTB14
                     Next
                 End If
                 ''Bar ロール
-                If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing = False Then
-                    For i = 0 To ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
-                        If ws.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(i).name = sec_name Then
+                If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar Is Nothing = False Then
+                    For i = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar.Count - 1
+                        If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_Bar(i).name = sec_name Then
                             If t = 1 Then
                                 '大梁
                                 sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = 99.0, .BB = 99.0, .TW = 9.0, .TF = 9.0}

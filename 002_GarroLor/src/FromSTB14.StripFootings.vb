@@ -25,34 +25,34 @@ Partial Public Module FromSTB14
         Dim offZ2 As Double = 0
         Dim startKei As Integer = 0
         Dim endKei As Integer = 0
-        If ws.StbModel.StbMembers.StbStrip_Footings Is Nothing Then Exit Sub
+        If StbDocument.StbModel.StbMembers.StbStrip_Footings Is Nothing Then Exit Sub
 
         ' Strip footings follow the plain footings in the progress count and in ConvData.gGirPos. With 10
         ' footings and 30 strip footings the gauge starts at 25% and each strip footing adds about
         ' 2.5%.
         Dim gaug As Integer = 0
-        If Not (ws.StbModel.StbMembers.StbFootings Is Nothing) Then
-            gaug = ws.StbModel.StbMembers.StbFootings.Count
+        If Not (StbDocument.StbModel.StbMembers.StbFootings Is Nothing) Then
+            gaug = StbDocument.StbModel.StbMembers.StbFootings.Count
         End If
 
         Dim ct As Integer = 0
         Dim ct1 As Integer = 0
         ct = gaug
         ' ct1 is 0 when both lists are empty, so the percentage has no valid value.
-        ct1 = gaug + ws.StbModel.StbMembers.StbStrip_Footings.Count
+        ct1 = gaug + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
 
-        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), wt(10))
+        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
 
         ' Builds a lookup from foundation section id to its position in StbSecFoundations_RC. For
         ' ids 5 and 12 in that order, slot 5 holds 0 and slot 12 holds 1.
         Dim stbSecFoundationRCid(0) As Integer
         Dim stbSecFoundationRCid1 As Integer = 0
         Dim stbSecFoundationRCmaxid As Integer = 0
-        If Not (ws.StbModel.StbSections.StbSecFoundations_RC Is Nothing) Then
-            stbSecFoundationRCmaxid = ws.StbModel.StbSections.StbSecFoundations_RC.Count
+        If Not (StbDocument.StbModel.StbSections.StbSecFoundations_RC Is Nothing) Then
+            stbSecFoundationRCmaxid = StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
             ReDim stbSecFoundationRCid(stbSecFoundationRCmaxid)
-            For i As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC.Count
-                stbSecFoundationRCid1 = ws.StbModel.StbSections.StbSecFoundations_RC(i - 1).id
+            For i As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC.Count
+                stbSecFoundationRCid1 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(i - 1).id
                 If UBound(stbSecFoundationRCid, 1) < stbSecFoundationRCid1 Then
                     ' Grows the array with 100 spare slots past the id, then trims it back to the
                     ' highest id after the loop.
@@ -67,12 +67,12 @@ Partial Public Module FromSTB14
         ' Room is made for every strip footing. Skipped ones leave no record, so the array is
         ' trimmed again at the end.
         lastIndex = UBound(haiData, 1)
-        ReDim Preserve haiData(lastIndex + ws.StbModel.StbMembers.StbStrip_Footings.Count)
-        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), wt(10))
+        ReDim Preserve haiData(lastIndex + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count)
+        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
 
-        For footNo As Integer = 1 To ws.StbModel.StbMembers.StbStrip_Footings.Count
+        For footNo As Integer = 1 To StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
             ct = ct + 1
-            BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), wt(10))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
             ' ConvData.gGirPos is indexed 1-based, footings first, so strip footing footNo sits at gaug +
             ' footNo.
             If ConvData.gGirPos(gaug + footNo).DefFugo = "" Then Continue For
@@ -81,17 +81,17 @@ Partial Public Module FromSTB14
             ' sits on a record that already names the footing and its nodes.
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
             ConvCommon.ConvLog.MemberRec.stbBuzai = ab.di.atg()
-            ConvCommon.ConvLog.MemberRec.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
-            ConvCommon.ConvLog.MemberRec.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
-            ConvCommon.ConvLog.MemberRec.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
+            ConvCommon.ConvLog.MemberRec.stbId = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
+            ConvCommon.ConvLog.MemberRec.stbName = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
+            ConvCommon.ConvLog.MemberRec.stbIdsec = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
             ConvCommon.ConvLog.MemberRec.stbidnum = 2
-            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
-            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
+            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
 
-            startId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
-            ' xb maps a node id to an index used for both wx and StbNodes. -1 means the node was
+            startId = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
+            ' NodeIndexById maps a node id to an index used for both NodeAxes and StbNodes. -1 means the node was
             ' not found.
-            startIdx = xb(startId)
+            startIdx = NodeIndexById(startId)
             If startIdx = -1 Then
                 ' Marks the entry as unplaced and drops this footing.
                 ConvData.gGirPos(gaug + footNo).STBHaichiInd = -1
@@ -100,9 +100,9 @@ Partial Public Module FromSTB14
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
-                startGX = wx.Xpos(startIdx)
-                startGY = wx.Ypos(startIdx)
-                startGZ = wx.Zpos(startIdx)
+                startGX = NodeAxes.Xpos(startIdx)
+                startGY = NodeAxes.Ypos(startIdx)
+                startGZ = NodeAxes.Zpos(startIdx)
                 ' With Kisokai_Flag = 1 both ends are taken at grid level 1, whatever their node
                 ' level.
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
@@ -111,8 +111,8 @@ Partial Public Module FromSTB14
                 startKei = JikuTool.INDNODE(startGX, startGY, startGZ)
             End If
 
-            endId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
-            endIdx = xb(endId)
+            endId = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
+            endIdx = NodeIndexById(endId)
             If endIdx = -1 Then
                 ConvData.gGirPos(gaug + footNo).STBHaichiInd = -1
                 ConvData.gGirPos(gaug + footNo).STBSectionID = -1
@@ -120,9 +120,9 @@ Partial Public Module FromSTB14
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
-                endGX = wx.Xpos(endIdx)
-                endGY = wx.Ypos(endIdx)
-                endGZ = wx.Zpos(endIdx)
+                endGX = NodeAxes.Xpos(endIdx)
+                endGY = NodeAxes.Ypos(endIdx)
+                endGZ = NodeAxes.Zpos(endIdx)
                 If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                     endGZ = 1
                 End If
@@ -137,26 +137,26 @@ Partial Public Module FromSTB14
             Dim x2 As Double = 0
             Dim y2 As Double = 0
             Dim z2 As Double = 0
-            x1 = ws.StbModel.StbNodes(startIdx).x + offX1
-            y1 = ws.StbModel.StbNodes(startIdx).y + offY1
-            z1 = ws.StbModel.StbNodes(startIdx).z + offZ1
-            x2 = ws.StbModel.StbNodes(endIdx).x + offX2
-            y2 = ws.StbModel.StbNodes(endIdx).y + offY2
-            z2 = ws.StbModel.StbNodes(endIdx).z + offZ2
+            x1 = StbDocument.StbModel.StbNodes(startIdx).x + offX1
+            y1 = StbDocument.StbModel.StbNodes(startIdx).y + offY1
+            z1 = StbDocument.StbModel.StbNodes(startIdx).z + offZ1
+            x2 = StbDocument.StbModel.StbNodes(endIdx).x + offX2
+            y2 = StbDocument.StbModel.StbNodes(endIdx).y + offY2
+            z2 = StbDocument.StbModel.StbNodes(endIdx).z + offZ2
 
-            stbSecFoundationRCid1 = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
+            stbSecFoundationRCid1 = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
             Dim secIndex As Integer = stbSecFoundationRCid(stbSecFoundationRCid1)
 
             ' Rebuilt with the world coordinates, which already include the offsets from kyi, and
             ' the grid indices of both ends.
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
             ConvCommon.ConvLog.MemberRec.stbBuzai = ab.di.atg()
-            ConvCommon.ConvLog.MemberRec.stbId = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
-            ConvCommon.ConvLog.MemberRec.stbName = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
-            ConvCommon.ConvLog.MemberRec.stbIdsec = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
+            ConvCommon.ConvLog.MemberRec.stbId = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id
+            ConvCommon.ConvLog.MemberRec.stbName = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).name
+            ConvCommon.ConvLog.MemberRec.stbIdsec = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).id_section
             ConvCommon.ConvLog.MemberRec.stbidnum = 2
-            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
-            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_start
+            ConvCommon.ConvLog.MemberRec.stbIdNo(2) = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).idNode_end
             ConvCommon.ConvLog.MemberRec.Wx(0) = x1
             ConvCommon.ConvLog.MemberRec.Wy(0) = y1
             ConvCommon.ConvLog.MemberRec.Wz(0) = z1
@@ -215,14 +215,14 @@ Partial Public Module FromSTB14
                 .Z = offZ1
             }
 
-            dat.Kbr.Btm = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_bottom
-            dat.Kbr.Top = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_top
-            dat.Kbr.Com = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_side
+            dat.Kbr.Btm = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_bottom
+            dat.Kbr.Top = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_top
+            dat.Kbr.Com = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).depth_cover_side
             ' A cover of 0 means none was given; 70 is used instead.
             If dat.Kbr.Btm = 0.0# Then dat.Kbr.Btm = 70
             If dat.Kbr.Top = 0.0# Then dat.Kbr.Top = 70
             If dat.Kbr.Com = 0.0# Then dat.Kbr.Com = 70
-            Dim c1 As String = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).strength_concrete
+            Dim c1 As String = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).strength_concrete
             Dim fcShu As String = ""
             Dim fcValue As Double = 0
             Dim fcOther As String = ""
@@ -238,14 +238,14 @@ Partial Public Module FromSTB14
             Dim c2 As String = ""
             Dim c3 As String = ""
 
-            Dim shuType As Integer = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecBar_ArrangementType
+            Dim shuType As Integer = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecBar_ArrangementType
             ' Rebar tables are filled only for arrangement type 4 with continuous bars.
-            If shuType = 4 AndAlso ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous IsNot Nothing Then
-                For i As Integer = 1 To ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous.Count
-                    If ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1) Is Nothing Then Continue For
+            If shuType = 4 AndAlso StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous IsNot Nothing Then
+                For i As Integer = 1 To StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous.Count
+                    If StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1) Is Nothing Then Continue For
 
-                    c2 = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1).D
-                    c3 = ws.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1).strength
+                    c2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1).D
+                    c3 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(secIndex).StbSecBar_Arrangement.StbSecContinuous(i - 1).strength
                     If c2 = "" Then Continue For
 
                     ' The size is read after the first character, so "D13" gives 13 before
@@ -275,15 +275,15 @@ Partial Public Module FromSTB14
             haiData(lastIndex) = New FileFormat.FFFHAIxStructure
             haiData(lastIndex) = dat
 
-            ' xd is module-wide, so GIDs keep counting across calls and only count records
+            ' placementGid is module-wide, so GIDs keep counting across calls and only count records
             ' actually written.
-            xd = xd + 1
+            placementGid = placementGid + 1
             ' A fresh GUID is used only when the footing has no guid of its own.
             Dim guidText As String = System.Guid.NewGuid().ToString().Replace(ab.di.ϊ(), "")
-            If ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).guid <> "" Then
-                guidText = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).guid
+            If StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).guid <> "" Then
+                guidText = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).guid
             End If
-            haiData(lastIndex).GID = xd
+            haiData(lastIndex).GID = placementGid
             haiData(lastIndex).GUID = guidText
 
         Next
@@ -303,21 +303,21 @@ Partial Public Module FromSTB14
         Dim offX2 As Double = 0
         Dim offY2 As Double = 0
         Dim offZ2 As Double = 0
-        Dim startX As Double = ws.StbModel.StbNodes(startIdx).x
-        Dim startY As Double = ws.StbModel.StbNodes(startIdx).y
-        Dim startZ As Double = ws.StbModel.StbNodes(startIdx).z
-        Dim endX As Double = ws.StbModel.StbNodes(endIdx).x
-        Dim endY As Double = ws.StbModel.StbNodes(endIdx).y
-        Dim endZ As Double = ws.StbModel.StbNodes(endIdx).z
+        Dim startX As Double = StbDocument.StbModel.StbNodes(startIdx).x
+        Dim startY As Double = StbDocument.StbModel.StbNodes(startIdx).y
+        Dim startZ As Double = StbDocument.StbModel.StbNodes(startIdx).z
+        Dim endX As Double = StbDocument.StbModel.StbNodes(endIdx).x
+        Dim endY As Double = StbDocument.StbModel.StbNodes(endIdx).y
+        Dim endZ As Double = StbDocument.StbModel.StbNodes(endIdx).z
 
-        Dim ofs As Double = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).offset
-        Dim lev As Double = ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).level
+        Dim ofs As Double = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).offset
+        Dim lev As Double = StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).level
 
         ' offX1 to offZ2 are still 0 here, so sei1 and sei2 are 0 and the branch taken depends
         ' only on offset and level.
         Dim sei1 As Double = System.Math.Abs(offX1) + System.Math.Abs(offY1) + System.Math.Abs(offZ1)
         Dim sei2 As Double = System.Math.Abs(offX2) + System.Math.Abs(offY2) + System.Math.Abs(offZ2)
-        Dim sei As Double = System.Math.Abs(ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).offset) + System.Math.Abs(ws.StbModel.StbMembers.StbStrip_Footings(footNo - 1).level)
+        Dim sei As Double = System.Math.Abs(StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).offset) + System.Math.Abs(StbDocument.StbModel.StbMembers.StbStrip_Footings(footNo - 1).level)
         If (sei1 = 0) And (sei2 = 0) And (sei = 0) Then
             outX1 = 0
             outY1 = 0

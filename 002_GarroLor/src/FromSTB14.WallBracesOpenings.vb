@@ -5,7 +5,7 @@ Partial Public Module FromSTB14
 #Region "プロパティ"
     ''' <summary>
     ''' ArrayNodeID maps a wall's node id, and ArrayNodeKey a brace loop key, to an index into
-    ''' ws.StbModel.StbNodes.
+    ''' StbDocument.StbModel.StbNodes.
     ''' </summary>
     Private ArrayNodeID() As Integer
     Private ArrayNodeKey() As Integer
@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
     Private Sub SearchBrace(ByRef inpL As bq)
         ' Replaces inpL with the brace's closed node loop, where each segment is followed by the
         ' grid nodes it crosses. ArrayNodeKey must map every key in inpL.id to a node index valid
-        ' in both SSGdata and ws.StbModel.StbNodes.
+        ' in both SSGdata and StbDocument.StbModel.StbNodes.
         Dim KeyNo(inpL.id.Count - 1) As Integer
         Dim NodeNo(inpL.id.Count - 1) As Integer
         Dim SSxyz(inpL.id.Count - 1) As Integer
@@ -48,9 +48,9 @@ Partial Public Module FromSTB14
             IchiZ(i) = SSGdata.Zpos(NodeNo(i))
 
             SSxyz(i) = JikuTool.INDNODE(IchiX(i), IchiY(i), IchiZ(i))
-            NotSS(i) = ws.StbModel.StbNodes(NodeNo(i)).x + inpL.offset_x(i)
-            NotSS2(i) = ws.StbModel.StbNodes(NodeNo(i)).y + inpL.offset_y(i)
-            NotSS3(i) = ws.StbModel.StbNodes(NodeNo(i)).z + inpL.offset_z(i)
+            NotSS(i) = StbDocument.StbModel.StbNodes(NodeNo(i)).x + inpL.offset_x(i)
+            NotSS2(i) = StbDocument.StbModel.StbNodes(NodeNo(i)).y + inpL.offset_y(i)
+            NotSS3(i) = StbDocument.StbModel.StbNodes(NodeNo(i)).z + inpL.offset_z(i)
         Next
 
         outL = New bq
@@ -255,9 +255,9 @@ Partial Public Module FromSTB14
 
         ReDim WxNo.Open(0)
         WxNo.Open(0) = New FileFormat.WWKHAIxStructure
-        If ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens Is Nothing Then
+        If StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens Is Nothing Then
         Else
-            Dim cnt As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Count
+            Dim cnt As Integer = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Count
             ReDim WxNo.Open(cnt)
             For j = 1 To cnt
                 Dim st_ichi_X As Double = JobData.KeiNode(JikuTool.INDNODE(IchiX(0), IchiY(0), IchiZ(0))).PosiX
@@ -273,8 +273,8 @@ Partial Public Module FromSTB14
                 Dim Name As String = ""
                 ' With an empty name, the opening is matched by position and size only and named
                 ' from the registry or by default.
-                If ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name <> "" Then
-                    Name = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name
+                If StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name <> "" Then
+                    Name = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name
                 End If
 
                 Dim k As Integer = 0
@@ -284,8 +284,8 @@ Partial Public Module FromSTB14
                 For k = 1 To UBound(ab.b.aaq)
                     If (Name = "" Or (ab.b.aaq(k).Fugo = Name)) AndAlso
                         ab.b.aaq(k).position_X = WXX AndAlso ab.b.aaq(k).position_Y = WYY AndAlso
-                        ab.b.aaq(k).length_X = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X AndAlso
-                        ab.b.aaq(k).length_Y = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y Then
+                        ab.b.aaq(k).length_X = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X AndAlso
+                        ab.b.aaq(k).length_Y = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y Then
                         AreadyFlag = True
                     End If
                     If AreadyFlag = True Then
@@ -312,14 +312,14 @@ Partial Public Module FromSTB14
                     ' entry and the wall opening each generate their own, so without a file guid
                     ' they differ.
                     Dim NewGu As String = Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                    If ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "" Then
-                        NewGu = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
+                    If StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "" Then
+                        NewGu = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
                     End If
                     ab.b.aaq(k) = New ab.b.ci With {.Fugo = Name,
                                                   .position_X = WXX,
                                                   .position_Y = WYY,
-                                                  .length_X = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
-                                                  .length_Y = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y,
+                                                  .length_X = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
+                                                  .length_Y = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y,
                                                   .GID = GIDNo,
                                                   .GUID = NewGu}
                 End If
@@ -330,8 +330,8 @@ Partial Public Module FromSTB14
                                                                      .XLL = WXX,
                                                                      .YIT = ab.di.aia(),
                                                                      .YLL = WYY,
-                                                                     .WWW = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
-                                                                     .HHH = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y,
+                                                                     .WWW = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
+                                                                     .HHH = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y,
                                                                      .WallID = WallID,
                                                                      .SYU = ab.di.app(),
                                                                      .KTYP = 11,
@@ -346,16 +346,16 @@ Partial Public Module FromSTB14
 
                 ' Requires at least two entries in the wall's node list and an ArrayNodeID entry
                 ' for each. The two differences give the wall's run in plan.
-                Dim sndpid1 As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(0).id
+                Dim sndpid1 As Integer = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(0).id
                 Dim snode1 As Integer = ArrayNodeID(sndpid1)
-                Dim sndpid2 As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(1).id
+                Dim sndpid2 As Integer = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(1).id
                 Dim snode2 As Integer = ArrayNodeID(sndpid2)
-                Dim ydiv As Double = ws.StbModel.StbNodes(snode1).x - ws.StbModel.StbNodes(snode2).x
-                Dim xdiv As Double = ws.StbModel.StbNodes(snode1).y - ws.StbModel.StbNodes(snode2).y
+                Dim ydiv As Double = StbDocument.StbModel.StbNodes(snode1).x - StbDocument.StbModel.StbNodes(snode2).x
+                Dim xdiv As Double = StbDocument.StbModel.StbNodes(snode1).y - StbDocument.StbModel.StbNodes(snode2).y
                 ' A wall counts as lying along an axis when its run across that axis is under 0.1
                 ' model units.
                 Dim wdiv As Double = 0.1
-                If ws.StbModel.StbNodes(snode1).kind = ab.di.aqt() Then
+                If StbDocument.StbModel.StbNodes(snode1).kind = ab.di.aqt() Then
                     If (WxNo.Point(1).Offset.X = 0 And Math.Abs(xdiv) < wdiv) Or (WxNo.Point(1).Offset.Y = 0 And Math.Abs(ydiv) < wdiv) Then
                         WxNo.Open(j).XIT = ab.di.ό()
                     End If
@@ -390,40 +390,40 @@ Partial Public Module FromSTB14
                     End If
                 End If
 
-                If ws.StbModel.StbSections.StbSecOpens_RC Is Nothing = False Then
-                    Dim Count As Integer = ws.StbModel.StbSections.StbSecOpens_RC.Count
+                If StbDocument.StbModel.StbSections.StbSecOpens_RC Is Nothing = False Then
+                    Dim Count As Integer = StbDocument.StbModel.StbSections.StbSecOpens_RC.Count
                     Dim LoopQ As Integer
                     For H = 1 To Count
-                        If ws.StbModel.StbSections.StbSecOpens_RC(H - 1).id = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).id Then
+                        If StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).id = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).id Then
                             ' Only the first section whose id equals the opening's id is read.
                             ' Without a bar arrangement the three reinforcement records stay at
                             ' their defaults.
-                            If ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement Is Nothing OrElse
-                                ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall Is Nothing Then Exit For
+                            If StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement Is Nothing OrElse
+                                StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall Is Nothing Then Exit For
                             ' Count is reused for the bar list. The For bound was fixed when the
                             ' loop began, and Exit For follows, so the section loop is not
                             ' affected.
-                            Count = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
+                            Count = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
                             LoopQ = 1
                             Do While LoopQ <= Count
                                 '配筋情報取り込み(開口・壁)
-                                If ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).pos Is Nothing Then
+                                If StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).pos Is Nothing Then
                                 Else
                                     ' Bars without a position are skipped. If two bars share a
                                     ' position, the later one overwrites the earlier.
-                                    Select Case ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).pos
+                                    Select Case StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).pos
                                         Case ab.di.aqu()
-                                            WxNo.Open(j).OpenTTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
-                                            WxNo.Open(j).OpenTTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
-                                            WxNo.Open(j).OpenTTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
+                                            WxNo.Open(j).OpenTTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
+                                            WxNo.Open(j).OpenTTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
+                                            WxNo.Open(j).OpenTTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
                                         Case ab.di.aqv()
-                                            WxNo.Open(j).OpenYTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
-                                            WxNo.Open(j).OpenYTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
-                                            WxNo.Open(j).OpenYTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
+                                            WxNo.Open(j).OpenYTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
+                                            WxNo.Open(j).OpenYTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
+                                            WxNo.Open(j).OpenYTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
                                         Case ab.di.aqw()
-                                            WxNo.Open(j).OpenNTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
-                                            WxNo.Open(j).OpenNTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
-                                            WxNo.Open(j).OpenNTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
+                                            WxNo.Open(j).OpenNTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).D
+                                            WxNo.Open(j).OpenNTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).count
+                                            WxNo.Open(j).OpenNTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(H - 1).StbSecBar_Arrangement.StbSecOpen_Wall(LoopQ - 1).length
                                     End Select
                                 End If
                                 LoopQ += 1
@@ -434,8 +434,8 @@ Partial Public Module FromSTB14
                 End If
                 GIDNo += 1
                 Dim Gu As String = Guid.NewGuid.ToString.Replace(ab.di.ϊ(), "")
-                If ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "" Then
-                    Gu = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
+                If StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "" Then
+                    Gu = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
                 End If
                 WxNo.Open(j).GID = GIDNo
                 WxNo.Open(j).GUID = Gu

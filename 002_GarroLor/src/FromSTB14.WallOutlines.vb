@@ -16,8 +16,8 @@ Partial Public Module FromSTB14
         Dim wwwItem As New FileFormat.WWWHAIxStructure
 
         nb = 0
-        If ws.StbModel.StbMembers.StbWalls IsNot Nothing Then
-            nb = ws.StbModel.StbMembers.StbWalls.Count
+        If StbDocument.StbModel.StbMembers.StbWalls IsNot Nothing Then
+            nb = StbDocument.StbModel.StbMembers.StbWalls.Count
         End If
 
         Dim njcnt As Integer = 0
@@ -27,7 +27,7 @@ Partial Public Module FromSTB14
         ' step in the first loop and one in the writing loop. Split pieces add steps only in
         ' the writing loop.
         NumMaltipleStbCheckList = nb * 3
-        GaugeProgress.GaugePercent(njcnt, wt(14))
+        GaugeProgress.GaugePercent(njcnt, GaugeCaptions(14))
 
         ' With no walls the sub returns before the job file is opened, and thisWall is left as
         ' passed.
@@ -48,7 +48,7 @@ Partial Public Module FromSTB14
             For i = 0 To UBound(GetInd)
                 If GetInd(i) = n Then
                     Dim nodeNo = GetInd(i)
-                    If ws.StbModel.StbNodes(nodeNo).kind = sty.Stb_NODE_KIND_KBASE Then
+                    If StbDocument.StbModel.StbNodes(nodeNo).kind = sty.Stb_NODE_KIND_KBASE Then
                         mdinfo(pni, pnj, pnk) = i
                         Exit For
                     End If
@@ -74,8 +74,8 @@ Partial Public Module FromSTB14
                                     ' back into the node id it borrowed, so it yields the same
                                     ' node as its source.
                                     Dim tno As Integer = Math.Abs(mdinfo(ti, tj, k))
-                                    Dim tnoBA As Double = ws.StbModel.StbNodes(GetInd(tno)).x - KeiNode(zv(i, j, k)).PosiX
-                                    Dim tnoBB As Double = ws.StbModel.StbNodes(GetInd(tno)).y - KeiNode(zv(i, j, k)).PosiY
+                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).x - KeiNode(zv(i, j, k)).PosiX
+                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).y - KeiNode(zv(i, j, k)).PosiY
                                     If tmin > Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2) Then
                                         tmin = Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2)
                                         tminInd = tno
@@ -101,11 +101,11 @@ Partial Public Module FromSTB14
         Dim strucID As Integer = 0
         Dim n_mem As Integer = 0
         Dim intmem(0) As Integer
-        If ws.StbModel.StbSections.StbSecWalls_RC IsNot Nothing Then
-            n_mem = ws.StbModel.StbSections.StbSecWalls_RC.Count
+        If StbDocument.StbModel.StbSections.StbSecWalls_RC IsNot Nothing Then
+            n_mem = StbDocument.StbModel.StbSections.StbSecWalls_RC.Count
             ReDim intmem(n_mem)
-            For ii = 1 To ws.StbModel.StbSections.StbSecWalls_RC.Count
-                strucID = ws.StbModel.StbSections.StbSecWalls_RC(ii - 1).id
+            For ii = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC.Count
+                strucID = StbDocument.StbModel.StbSections.StbSecWalls_RC(ii - 1).id
                 If UBound(intmem) < strucID Then
                     ReDim Preserve intmem(strucID + 100)
                 End If
@@ -157,10 +157,10 @@ Partial Public Module FromSTB14
         ' visited here. The writing loop reads nb again and does cover them.
         For nn = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), wt(14))
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
             ' sectionCS is rebuilt for each wall so that every error message below names this
             ' wall.
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
+            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
 
             ' A wall that has a section but no assigned symbol is reported as an error. A wall
             ' whose section is already -1 falls to the next branch and is dropped without a
@@ -174,31 +174,31 @@ Partial Public Module FromSTB14
             ElseIf comm.WfugoData(nn).STBSectionID = -1 Then
                 comm.WfugoData(nn).STBHaichiInd = -1
                 comm.WfugoData(nn).STBSectionID = -1
-            ElseIf ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List Is Nothing Then
+            ElseIf StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List Is Nothing Then
                 comm.WfugoData(nn).STBHaichiInd = -1
                 comm.WfugoData(nn).STBSectionID = -1
                 comm.sectionCS.stbErrorMes = "STB壁節点要素がありません。"
                 comm.CheckSection()  'エラーメッセージ書き込み
             Else
                 thisWall(nn - 1) = New bq()
-                ReDim thisWall(nn - 1).id(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                For j = 1 To ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
-                    thisWall(nn - 1).id(j - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List(j - 1).id
+                ReDim thisWall(nn - 1).id(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                For j = 1 To StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
+                    thisWall(nn - 1).id(j - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List(j - 1).id
                 Next j
 
                 ' Per-corner offsets are read from the model only when the source application
                 ' name contains the SCTOOL marker. Every other source gets zero offsets. The
                 ' offset list is indexed in step with the node list.
-                If InStr(ws.StbCommon.app_name, sty.DeveloperUse_SCTOOL) > 0 Then
+                If InStr(StbDocument.StbCommon.app_name, sty.DeveloperUse_SCTOOL) > 0 Then
                     'SCTOOLからの変換のときはオフセットの設定あり
-                    ReDim thisWall(nn - 1).offset_x(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    ReDim thisWall(nn - 1).offset_y(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    ReDim thisWall(nn - 1).offset_z(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    For j = 1 To ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
-                        If ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List IsNot Nothing Then
-                            thisWall(nn - 1).offset_x(j - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_x
-                            thisWall(nn - 1).offset_y(j - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_y
-                            thisWall(nn - 1).offset_z(j - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_z
+                    ReDim thisWall(nn - 1).offset_x(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    ReDim thisWall(nn - 1).offset_y(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    ReDim thisWall(nn - 1).offset_z(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    For j = 1 To StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
+                        If StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List IsNot Nothing Then
+                            thisWall(nn - 1).offset_x(j - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_x
+                            thisWall(nn - 1).offset_y(j - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_y
+                            thisWall(nn - 1).offset_z(j - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(j - 1).offset_z
                         Else
                             thisWall(nn - 1).offset_x(j - 1) = 0.0
                             thisWall(nn - 1).offset_y(j - 1) = 0.0
@@ -206,10 +206,10 @@ Partial Public Module FromSTB14
                         End If
                     Next j
                 Else
-                    ReDim thisWall(nn - 1).offset_x(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    ReDim thisWall(nn - 1).offset_y(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    ReDim thisWall(nn - 1).offset_z(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                    For j = 1 To ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
+                    ReDim thisWall(nn - 1).offset_x(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    ReDim thisWall(nn - 1).offset_y(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    ReDim thisWall(nn - 1).offset_z(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                    For j = 1 To StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
                         thisWall(nn - 1).offset_x(j - 1) = 0.0
                         thisWall(nn - 1).offset_y(j - 1) = 0.0
                         thisWall(nn - 1).offset_z(j - 1) = 0.0
@@ -268,19 +268,19 @@ Partial Public Module FromSTB14
                     posY(iii) = xc.Ypos(nodeInds(iii))
                     posZ(iii) = xc.Zpos(nodeInds(iii))
                     keiNo(iii) = zv(posX(iii), posY(iii), posZ(iii))
-                    nodeKind(iii) = ws.StbModel.StbNodes(nodeInds(iii)).kind
+                    nodeKind(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).kind
                     offX(iii) = 0.0
                     offY(iii) = 0.0
                     offZ(iii) = 0.0
-                    nodeX(iii) = ws.StbModel.StbNodes(nodeInds(iii)).x
-                    nodeY(iii) = ws.StbModel.StbNodes(nodeInds(iii)).y
-                    nodeZ(iii) = ws.StbModel.StbNodes(nodeInds(iii)).z
+                    nodeX(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).x
+                    nodeY(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).y
+                    nodeZ(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).z
                     offX(iii) = thisWall(nn - 1).offset_x(iii)
                     offY(iii) = thisWall(nn - 1).offset_y(iii)
                     offZ(iii) = thisWall(nn - 1).offset_z(iii)
-                    wallX(iii) = ws.StbModel.StbNodes(nodeInds(iii)).x + offX(iii)
-                    wallY(iii) = ws.StbModel.StbNodes(nodeInds(iii)).y + offY(iii)
-                    wallZ(iii) = ws.StbModel.StbNodes(nodeInds(iii)).z + offZ(iii)
+                    wallX(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).x + offX(iii)
+                    wallY(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).y + offY(iii)
+                    wallZ(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).z + offZ(iii)
 
                     baseX(iii) = KeiNode(keiNo(iii)).PosiX
                     baseY(iii) = KeiNode(keiNo(iii)).PosiY
@@ -293,12 +293,12 @@ Partial Public Module FromSTB14
                     ' itself. That change is visible to the shear test below and to every
                     ' later wall sharing the node.
                     If CoordTool.PointPointDist3D(nodeX(iii), nodeY(iii), nodeZ(iii), baseX(iii), baseY(iii), baseZ(iii)) < 0.00001 Then
-                        ws.StbModel.StbNodes(nodeInds(iii)).kind = sty.Stb_NODE_KIND_KBASE
+                        StbDocument.StbModel.StbNodes(nodeInds(iii)).kind = sty.Stb_NODE_KIND_KBASE
                     End If
                     ' For walls not yet of shear layout, hole nodes get grid X and Y set to 0.
                     ' That index lies outside the 1 to Nsp+1 range the cell fill above walks.
-                    If ws.StbModel.StbMembers.StbWalls(nn - 1).kind_layout <> sty.Stb_VECTOR_SHEAR Then
-                        If ws.StbModel.StbNodes(nodeInds(iii)).kind = sty.Stb_NODE_KIND_hole Then
+                    If StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_layout <> sty.Stb_VECTOR_SHEAR Then
+                        If StbDocument.StbModel.StbNodes(nodeInds(iii)).kind = sty.Stb_NODE_KIND_hole Then
                             posX(iii) = 0
                             posY(iii) = 0
                         End If
@@ -310,15 +310,15 @@ Partial Public Module FromSTB14
                 ' A wall already of shear layout keeps judge True. Any other wall is promoted
                 ' only when every one of its nodes is base-kind. The writing loop accepts
                 ' shear-layout walls only, so this test decides whether the wall is written.
-                If ws.StbModel.StbMembers.StbWalls(nn - 1).kind_layout <> sty.Stb_VECTOR_SHEAR Then
+                If StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_layout <> sty.Stb_VECTOR_SHEAR Then
                     For ii = 0 To thisWall(nn - 1).id.Count - 1
-                        If ws.StbModel.StbNodes(nodeInds(ii)).kind <> sty.Stb_NODE_KIND_KBASE Then
+                        If StbDocument.StbModel.StbNodes(nodeInds(ii)).kind <> sty.Stb_NODE_KIND_KBASE Then
                             judge = False : Exit For
                         End If
                     Next
                 End If
                 If judge Then
-                    ws.StbModel.StbMembers.StbWalls(nn - 1).kind_layout = sty.Stb_VECTOR_SHEAR
+                    StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_layout = sty.Stb_VECTOR_SHEAR
                 End If
 
                 '凹や捩れがある場合を求める
@@ -367,10 +367,10 @@ Partial Public Module FromSTB14
                         If posZ(i) = posZ(ip1) And posZ(i) = posZ(ip2) And posZ(i) = posZ(baseIdx) Then
                             Dim lineDist As Double = CoordTool.LinePointDist(ii1, ii2, ii3, ii4, ii5, ii6)
                             If Not (Math.Abs(lineDist) < 1.0) Then
-                                If ws.StbModel.StbMembers.StbGirders IsNot Nothing Then
-                                    For j = 0 To ws.StbModel.StbMembers.StbGirders.Count - 1
-                                        Dim iitmi = ws.StbModel.StbMembers.StbGirders(j).idNode_start
-                                        Dim iitmj = ws.StbModel.StbMembers.StbGirders(j).idNode_end
+                                If StbDocument.StbModel.StbMembers.StbGirders IsNot Nothing Then
+                                    For j = 0 To StbDocument.StbModel.StbMembers.StbGirders.Count - 1
+                                        Dim iitmi = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_start
+                                        Dim iitmj = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_end
                                         Dim tmi = GetInd(iitmi)
                                         Dim tmj = GetInd(iitmj)
                                         Dim startX = xc.Xpos(tmi)
@@ -409,8 +409,8 @@ Partial Public Module FromSTB14
                         Dim gy = 0
                         Dim gz = 0
                         '最初の要素節点構築(thisWallの節点構成を変更する)
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List = New List(Of STBclass14.StbNodeid)
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List = New List(Of STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List = New List(Of STBclass14.StbNodeid)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List = New List(Of STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset)
                         '始点
                         gx = posX(baseIdx)
                         gy = posY(baseIdx)
@@ -418,13 +418,13 @@ Partial Public Module FromSTB14
                         Dim wn As New STBclass14.StbNodeid With {
                             .id = mdinfo(gx, gy, gz)
                         }
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                         Dim wn1 As New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                             .offset_x = offX(baseIdx),
                             .offset_y = offY(baseIdx),
                             .offset_z = offZ(baseIdx)
                         }
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
                         '２つ目の節点
                         gx = posX(splitIdx(1))
                         gy = posY(splitIdx(1))
@@ -437,13 +437,13 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
                             }
-                            ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                            StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                             wn1 = New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                                 .offset_x = dsx,
                                 .offset_y = dsy,
@@ -453,14 +453,14 @@ Partial Public Module FromSTB14
                             wn = New STBclass14.StbNodeid With {
                                 .id = mdinfo(gx, gy, gz)
                             }
-                            ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                            StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                             wn1 = New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                                 .offset_x = offX(splitIdx(1)),
                                 .offset_y = offY(splitIdx(1)),
                                 .offset_z = offZ(splitIdx(1))
                             }
                         End If
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
                         '３番目の節点
                         gx = posX(splitIdx(1))
                         gy = posY(splitIdx(1))
@@ -468,13 +468,13 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
                             }
-                            ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                            StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                             wn1 = New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                                 .offset_x = dsx,
                                 .offset_y = dsy,
@@ -484,14 +484,14 @@ Partial Public Module FromSTB14
                             wn = New STBclass14.StbNodeid With {
                                 .id = mdinfo(gx, gy, gz)
                             }
-                            ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                            StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                             wn1 = New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                                 .offset_x = offX(splitIdx(1)),
                                 .offset_y = offY(splitIdx(1)),
                                 .offset_z = offZ(topIdx)
                             }
                         End If
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
                         '４番目の節点
                         gx = posX(baseIdx)
                         gy = posY(baseIdx)
@@ -499,26 +499,26 @@ Partial Public Module FromSTB14
                         wn = New STBclass14.StbNodeid With {
                             .id = mdinfo(gx, gy, gz)
                         }
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Add(wn)
                         wn1 = New STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset With {
                             .offset_x = offX(baseIdx),
                             .offset_y = offY(baseIdx),
                             .offset_z = offZ(topIdx)
                         }
-                        ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
+                        StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List.Add(wn1)
 
                         thisWall(nn - 1) = New bq()
-                        ReDim thisWall(nn - 1).id(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                        For i = 1 To ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
-                            thisWall(nn - 1).id(i - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List(i - 1).id
+                        ReDim thisWall(nn - 1).id(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                        For i = 1 To StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
+                            thisWall(nn - 1).id(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List(i - 1).id
                         Next i
-                        ReDim thisWall(nn - 1).offset_x(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                        ReDim thisWall(nn - 1).offset_y(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                        ReDim thisWall(nn - 1).offset_z(ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
-                        For i = 1 To ws.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
-                            thisWall(nn - 1).offset_x(i - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_x
-                            thisWall(nn - 1).offset_y(i - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_y
-                            thisWall(nn - 1).offset_z(i - 1) = ws.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_z
+                        ReDim thisWall(nn - 1).offset_x(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                        ReDim thisWall(nn - 1).offset_y(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                        ReDim thisWall(nn - 1).offset_z(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
+                        For i = 1 To StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count
+                            thisWall(nn - 1).offset_x(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_x
+                            thisWall(nn - 1).offset_y(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_y
+                            thisWall(nn - 1).offset_z(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbWallOffset_List(i - 1).offset_z
                         Next i
                         Dim m As Integer
                         ' Each remaining pair of adjacent split points becomes a new wall. It
@@ -527,22 +527,22 @@ Partial Public Module FromSTB14
                         For m = 1 To UBound(splitIdx) - 1
                             '4節点の壁を生成
                             Dim thisDa1 = New STBclass14.StbModelClass.StbMembersClass.StbWall With {
-                                .id = ws.StbModel.StbMembers.StbWalls(nn - 1).id,
-                                .id_section = ws.StbModel.StbMembers.StbWalls(nn - 1).id_section,
-                                .name = ws.StbModel.StbMembers.StbWalls(nn - 1).name,
-                                .isPress = ws.StbModel.StbMembers.StbWalls(nn - 1).isPress,
-                                .kind_layout = ws.StbModel.StbMembers.StbWalls(nn - 1).kind_layout,
-                                .kind_structure = ws.StbModel.StbMembers.StbWalls(nn - 1).kind_structure,
-                                .kind_wall = ws.StbModel.StbMembers.StbWalls(nn - 1).kind_wall,
-                                .offset = ws.StbModel.StbMembers.StbWalls(nn - 1).offset,
-                                .slit_bottom = ws.StbModel.StbMembers.StbWalls(nn - 1).slit_bottom,
-                                .slit_left = ws.StbModel.StbMembers.StbWalls(nn - 1).slit_left,
-                                .slit_right = ws.StbModel.StbMembers.StbWalls(nn - 1).slit_right,
-                                .slit_upper = ws.StbModel.StbMembers.StbWalls(nn - 1).slit_upper,
-                                .thickness_ex_left = ws.StbModel.StbMembers.StbWalls(nn - 1).thickness_ex_left,
-                                .thickness_ex_right = ws.StbModel.StbMembers.StbWalls(nn - 1).thickness_ex_right,
-                                .type_outside = ws.StbModel.StbMembers.StbWalls(nn - 1).type_outside,
-                                .sb_kind_bui = ws.StbModel.StbMembers.StbWalls(nn - 1).sb_kind_bui
+                                .id = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id,
+                                .id_section = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section,
+                                .name = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name,
+                                .isPress = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).isPress,
+                                .kind_layout = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_layout,
+                                .kind_structure = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_structure,
+                                .kind_wall = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).kind_wall,
+                                .offset = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).offset,
+                                .slit_bottom = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).slit_bottom,
+                                .slit_left = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).slit_left,
+                                .slit_right = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).slit_right,
+                                .slit_upper = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).slit_upper,
+                                .thickness_ex_left = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).thickness_ex_left,
+                                .thickness_ex_right = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).thickness_ex_right,
+                                .type_outside = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).type_outside,
+                                .sb_kind_bui = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).sb_kind_bui
                             }
                             thisDa1.StbNodeid_List = New List(Of STBclass14.StbNodeid)
                             thisDa1.StbWallOffset_List = New List(Of STBclass14.StbModelClass.StbMembersClass.StbWall.StbWallOffset)
@@ -553,8 +553,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -584,8 +584,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -615,8 +615,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -646,8 +646,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - ws.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - ws.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -676,7 +676,7 @@ Partial Public Module FromSTB14
                             ' in step. Its symbol record is a copy of the source's, including
                             ' the placement index.
                             nb = nb + 1
-                            ws.StbModel.StbMembers.StbWalls.Add(thisDa1)
+                            StbDocument.StbModel.StbMembers.StbWalls.Add(thisDa1)
                             ReDim Preserve comm.WfugoData(nb)
                             comm.WfugoData(nb) = New ConvData.GirPosInfo With {
                                 .DefFugo = comm.WfugoData(nn).DefFugo,
@@ -691,17 +691,17 @@ Partial Public Module FromSTB14
 
                             ReDim Preserve thisWall(nb - 1)
                             thisWall(nb - 1) = New bq()
-                            ReDim thisWall(nb - 1).id(ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
-                            For i = 1 To ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count
-                                thisWall(nb - 1).id(i - 1) = ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List(i - 1).id
+                            ReDim thisWall(nb - 1).id(StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
+                            For i = 1 To StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count
+                                thisWall(nb - 1).id(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List(i - 1).id
                             Next i
-                            ReDim thisWall(nb - 1).offset_x(ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
-                            ReDim thisWall(nb - 1).offset_y(ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
-                            ReDim thisWall(nb - 1).offset_z(ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
-                            For i = 1 To ws.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count
-                                thisWall(nb - 1).offset_x(i - 1) = ws.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_x
-                                thisWall(nb - 1).offset_y(i - 1) = ws.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_y
-                                thisWall(nb - 1).offset_z(i - 1) = ws.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_z
+                            ReDim thisWall(nb - 1).offset_x(StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
+                            ReDim thisWall(nb - 1).offset_y(StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
+                            ReDim thisWall(nb - 1).offset_z(StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count - 1)
+                            For i = 1 To StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbNodeid_List.Count
+                                thisWall(nb - 1).offset_x(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_x
+                                thisWall(nb - 1).offset_y(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_y
+                                thisWall(nb - 1).offset_z(i - 1) = StbDocument.StbModel.StbMembers.StbWalls(nb - 1).StbWallOffset_List(i - 1).offset_z
                             Next i
                         Next
                     End If
@@ -718,12 +718,12 @@ no_fx:
         wwwCount = 0
         For liy = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), wt(14))
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = ws.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = ws.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = ws.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
+            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
 
             ' Only walls that still have a symbol, a section and a placement index, and are of
             ' shear layout, are written.
-            If comm.WfugoData(liy).DefFugo <> "" AndAlso comm.WfugoData(liy).STBSectionID <> -1 AndAlso comm.WfugoData(liy).STBHaichiInd <> -1 AndAlso ws.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
+            If comm.WfugoData(liy).DefFugo <> "" AndAlso comm.WfugoData(liy).STBSectionID <> -1 AndAlso comm.WfugoData(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
                 If thisWall(liy - 1).id.Count = 3 Then
                     ReDim Preserve thisWall(liy - 1).id(4)
                     ReDim Preserve thisWall(liy - 1).offset_x(4)
@@ -764,16 +764,16 @@ no_fx:
                     posY(k) = xc.Ypos(nodeInds(k))
                     posZ(k) = xc.Zpos(nodeInds(k))
                     keiNo(k) = zv(posX(k), posY(k), posZ(k))
-                    nodeKind(k) = ws.StbModel.StbNodes(nodeInds(k)).kind
+                    nodeKind(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).kind
                     offX(k) = thisWall(liy - 1).offset_x(k)
                     offY(k) = thisWall(liy - 1).offset_y(k)
                     offZ(k) = thisWall(liy - 1).offset_z(k)
                     If Not (offX(k) = 0.0 And offY(k) = 0.0 And offZ(k) = 0.0) Then
                         hasOffset = True
                     End If
-                    nodeX(k) = ws.StbModel.StbNodes(nodeInds(k)).x
-                    nodeY(k) = ws.StbModel.StbNodes(nodeInds(k)).y
-                    nodeZ(k) = ws.StbModel.StbNodes(nodeInds(k)).z
+                    nodeX(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).x
+                    nodeY(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).y
+                    nodeZ(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).z
                     baseX(k) = KeiNode(keiNo(k)).PosiX
                     baseY(k) = KeiNode(keiNo(k)).PosiY
                     baseZ(k) = KeiNode(keiNo(k)).PosiZ
@@ -798,10 +798,10 @@ no_fx:
                     ' every node along the unit normal of the plane through nodes 0 to 2.
                     ' Four-node walls call xk on edges 0-1 and 3-2, which sets X and Y offsets
                     ' only and leaves Z at 0.
-                    If ws.StbModel.StbMembers.StbWalls(liy - 1).offset <> 0.0 Then
+                    If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).offset <> 0.0 Then
                         If thisWall(liy - 1).id.Count <> 4 Then
                             CoordTool.CalcMartinNewell(nodeX(0), nodeY(0), nodeZ(0), nodeX(1), nodeY(1), nodeZ(1), nodeX(2), nodeY(2), nodeZ(2), pa, pb, pc, pd)
-                            Dim moveLen As Double = ws.StbModel.StbMembers.StbWalls(liy - 1).offset
+                            Dim moveLen As Double = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).offset
                             For k = 0 To thisWall(liy - 1).id.Count - 1
                                 Dim mvX As Double = 0.0
                                 Dim mvY As Double = 0.0
@@ -812,8 +812,8 @@ no_fx:
                                 offZ(k) = mvZ - nodeZ(k)
                             Next k
                         Else
-                            Call xk(ws.StbModel.StbMembers.StbWalls(liy - 1).offset, nodeX(0), nodeY(0), nodeZ(0), nodeX(1), nodeY(1), nodeZ(1), offX(0), offY(0), offX(1), offY(1))
-                            Call xk(ws.StbModel.StbMembers.StbWalls(liy - 1).offset, nodeX(3), nodeY(3), nodeZ(3), nodeX(2), nodeY(2), nodeZ(2), offX(3), offY(3), offX(2), offY(2))
+                            Call xk(StbDocument.StbModel.StbMembers.StbWalls(liy - 1).offset, nodeX(0), nodeY(0), nodeZ(0), nodeX(1), nodeY(1), nodeZ(1), offX(0), offY(0), offX(1), offY(1))
+                            Call xk(StbDocument.StbModel.StbMembers.StbWalls(liy - 1).offset, nodeX(3), nodeY(3), nodeZ(3), nodeX(2), nodeY(2), nodeZ(2), offX(3), offY(3), offX(2), offY(2))
                         End If
                         For k = 0 To thisWall(liy - 1).id.Count - 1
                             ' Offset components smaller than 1.0 in size are dropped before
@@ -907,7 +907,7 @@ no_fx:
                 ' The kind is read from the wall at the placement index, not from wall liy -
                 ' 1. For a four-corner wall, kind 1 clears the flag of edge 2 (corners 2 to
                 ' 3), and kind 2 clears edge 0 (corners 0 to 1).
-                Dim buiKind As Integer = ws.StbModel.StbMembers.StbWalls(comm.WfugoData(liy).STBHaichiInd).sb_kind_bui
+                Dim buiKind As Integer = StbDocument.StbModel.StbMembers.StbWalls(comm.WfugoData(liy).STBHaichiInd).sb_kind_bui
                 wwwItem.Bui = buiKind
                 If thisWall(liy - 1).id.Count = 4 AndAlso buiKind > 0 Then
                     If buiKind = 1 Then
@@ -946,17 +946,17 @@ no_fx:
                         .AutoFlag = autoFlag(k - 1)
                     }
                 Next k
-                wwwItem.Fks.RW = ws.StbModel.StbMembers.StbWalls(liy - 1).thickness_ex_right
-                wwwItem.Fks.LW = ws.StbModel.StbMembers.StbWalls(liy - 1).thickness_ex_left
+                wwwItem.Fks.RW = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).thickness_ex_right
+                wwwItem.Fks.LW = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).thickness_ex_left
                 ' A slit flag is set only when the slit width is above 0. slit_upper has no
                 ' flag here.
-                If ws.StbModel.StbMembers.StbWalls(liy - 1).slit_bottom > 0.0 Then
+                If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).slit_bottom > 0.0 Then
                     wwwItem.Slit.Bflag = 1
                 End If
-                If ws.StbModel.StbMembers.StbWalls(liy - 1).slit_left > 0.0 Then
+                If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).slit_left > 0.0 Then
                     wwwItem.Slit.Sflag = 1
                 End If
-                If ws.StbModel.StbMembers.StbWalls(liy - 1).slit_right > 0.0 Then
+                If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).slit_right > 0.0 Then
                     wwwItem.Slit.Eflag = 1
                 End If
                 Call xl(liy, intmem, wwwItem.BHID, wwwItem.THID)
@@ -1011,8 +1011,8 @@ no_fx:
                 GIDcount = GIDcount + 1
                 Dim wallGuid As Guid = Guid.NewGuid()
                 Dim guidText As String = wallGuid.ToString().Replace(sty.HIphunkigo, "")
-                If ws.StbModel.StbMembers.StbWalls(liy - 1).guid <> "" Then
-                    guidText = ws.StbModel.StbMembers.StbWalls(liy - 1).guid
+                If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid <> "" Then
+                    guidText = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid
                 End If
                 wwwHai(wwwCount).GID = GIDcount
                 wwwHai(wwwCount).GUID = guidText

@@ -22,9 +22,9 @@ Partial Public Module FromSTB14
         ReDim xwtho.Open(0)
         xwtho.Open(0) = New FileFormat.XWKHAIxStructure
 
-        If (ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens Is Nothing = False) Then
+        If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens Is Nothing = False) Then
 
-            Dim Open_cnt As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Count()
+            Dim Open_cnt As Integer = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Count()
             ' ReDim without Preserve drops the entry made at 28, so with openings Open(0) is
             ' Nothing and only 1 to Open_cnt are filled.
             ReDim xwtho.Open(Open_cnt)
@@ -49,8 +49,8 @@ Partial Public Module FromSTB14
                 Call CalcWindowPosition(x0, y0, z0, x1, y1, z1, buzAll, i, j, pn,
                                                        CrossProduct, DfLength)
 
-                If (ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name <> "") Then
-                    WT_name = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name
+                If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name <> "") Then
+                    WT_name = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).name
                 Else
                     WT_name = ""
                 End If
@@ -67,7 +67,7 @@ Partial Public Module FromSTB14
                     ' compared with exact Double equality.
                     If (WT_name = "" Or dbx.Door(k).Fugo = WT_name) Then
                         If (dbx.Door(k).position_X = Math.Abs(CrossProduct) AndAlso
-                                dbx.Door(k).position_Y = Math.Abs(DfLength) AndAlso dbx.Door(k).length_X = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X AndAlso dbx.Door(k).length_Y = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y) Then
+                                dbx.Door(k).position_Y = Math.Abs(DfLength) AndAlso dbx.Door(k).length_X = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X AndAlso dbx.Door(k).length_Y = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y) Then
                             Bflag = True
                         End If
                     End If
@@ -93,18 +93,18 @@ Partial Public Module FromSTB14
                         WT_name = ab.di.aqr() & k
                     End If
 
-                    xd = xd + 1
+                    placementGid = placementGid + 1
 
                     ' A random GUID with hyphens removed gives 32 hex digits. A non-empty guid
                     ' from the file takes its place.
                     WT_guid = System.Guid.NewGuid.ToString().Replace("-", "")
-                    If (ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "") Then
-                        WT_guid = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
+                    If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "") Then
+                        WT_guid = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
                     End If
 
                     dbx.Door(k) = New dbx.DoorData With {.Fugo = WT_name, .position_X = Math.Abs(CrossProduct),
-                            .position_Y = Math.Abs(DfLength), .length_X = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
-                            .length_Y = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y, .GID = xd, .GUID = WT_guid}
+                            .position_Y = Math.Abs(DfLength), .length_X = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X,
+                            .length_Y = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y, .GID = placementGid, .GUID = WT_guid}
 
                 End If
 
@@ -115,8 +115,8 @@ Partial Public Module FromSTB14
                 xwtho.Open(j).XLL = Math.Abs(CrossProduct)
                 xwtho.Open(j).YIT = ab.di.aia()
                 xwtho.Open(j).YLL = Math.Abs(DfLength)
-                xwtho.Open(j).WWW = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X
-                xwtho.Open(j).HHH = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y
+                xwtho.Open(j).WWW = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_X
+                xwtho.Open(j).HHH = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).length_Y
                 xwtho.Open(j).WallID = WT_id
 
                 xwtho.Open(j).SYU = ab.di.app()
@@ -131,55 +131,55 @@ Partial Public Module FromSTB14
 
                 ' wz maps a node id to its index in StbNodes; only the wall's first node
                 ' decides XIT and YIT.
-                Dim nodeId As Integer = ws.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(0).id
+                Dim nodeId As Integer = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbNodeid_List(0).id
 
                 Dim kstid As Integer = wz(nodeId)
 
-                If (ws.StbModel.StbNodes(kstid).kind = ab.di.aqt()) Then
+                If (StbDocument.StbModel.StbNodes(kstid).kind = ab.di.aqt()) Then
                     xwtho.Open(j).XIT = ab.di.ό()
                     xwtho.Open(j).YIT = ab.di.ό()
                 End If
 
                 '開口情報
-                If (ws.StbModel.StbSections.StbSecOpens_RC Is Nothing = False) Then
+                If (StbDocument.StbModel.StbSections.StbSecOpens_RC Is Nothing = False) Then
 
-                    Dim RC_Open_cnt As Integer = ws.StbModel.StbSections.StbSecOpens_RC.Count()
+                    Dim RC_Open_cnt As Integer = StbDocument.StbModel.StbSections.StbSecOpens_RC.Count()
 
                     ' Only the first section whose id matches the opening is used. If it has
                     ' no bar arrangement, the search stops and the three bar records keep
                     ' their defaults.
                     For n As Integer = 1 To RC_Open_cnt
 
-                        If (ws.StbModel.StbSections.StbSecOpens_RC(n - 1).id = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Item(j - 1).id) Then
-                            If (ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement Is Nothing = True OrElse ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall Is Nothing = True) Then
+                        If (StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).id = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens.Item(j - 1).id) Then
+                            If (StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement Is Nothing = True OrElse StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall Is Nothing = True) Then
                                 Exit For
                             End If
 
-                            Dim kz = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count()
+                            Dim kz = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count()
                             For i2 As Integer = 1 To kz
 
-                                If (ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).pos Is Nothing = False) Then
+                                If (StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).pos Is Nothing = False) Then
                                     ' A later entry with the same pos overwrites an earlier
                                     ' one. Entries without pos are skipped.
-                                    Select Case ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).pos
+                                    Select Case StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).pos
 
                                         Case ab.di.aqu()
 
-                                            xwtho.Open(j).OpenTTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
-                                            xwtho.Open(j).OpenTTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
-                                            xwtho.Open(j).OpenTTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
+                                            xwtho.Open(j).OpenTTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
+                                            xwtho.Open(j).OpenTTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
+                                            xwtho.Open(j).OpenTTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
 
                                         Case ab.di.aqv()
 
-                                            xwtho.Open(j).OpenYTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
-                                            xwtho.Open(j).OpenYTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
-                                            xwtho.Open(j).OpenYTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
+                                            xwtho.Open(j).OpenYTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
+                                            xwtho.Open(j).OpenYTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
+                                            xwtho.Open(j).OpenYTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
 
                                         Case ab.di.aqw()
 
-                                            xwtho.Open(j).OpenNTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
-                                            xwtho.Open(j).OpenNTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
-                                            xwtho.Open(j).OpenNTEK.Length = ws.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
+                                            xwtho.Open(j).OpenNTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).D
+                                            xwtho.Open(j).OpenNTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).count
+                                            xwtho.Open(j).OpenNTEK.Length = StbDocument.StbModel.StbSections.StbSecOpens_RC(n - 1).StbSecBar_Arrangement.StbSecOpen_Wall(i2 - 1).length
 
                                     End Select
                                 End If
@@ -192,16 +192,16 @@ Partial Public Module FromSTB14
 
                 End If
 
-                xd = xd + 1
+                placementGid = placementGid + 1
 
                 WT_guid = System.Guid.NewGuid.ToString().Replace("-", "")
                 ' With a file guid, the opening and the new door created for it carry the same
                 ' GUID, but each has its own GID.
-                If (ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "") Then
-                    WT_guid = ws.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
+                If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid <> "") Then
+                    WT_guid = StbDocument.StbModel.StbMembers.StbWalls(i - 1).StbOpens(j - 1).guid
                 End If
 
-                xwtho.Open(j).GID = xd
+                xwtho.Open(j).GID = placementGid
                 xwtho.Open(j).GUID = WT_guid
 
             Next
@@ -240,7 +240,7 @@ Partial Public Module FromSTB14
         LL = 0
         WT_cnt = WallData_Count
 
-        BasicTool.GaugeProgress.GaugePercent(LL, wt(14))
+        BasicTool.GaugeProgress.GaugePercent(LL, GaugeCaptions(14))
 
         If (WT_cnt = 0) Then
             Exit Sub
@@ -255,17 +255,17 @@ Partial Public Module FromSTB14
         Dim StbSec_RC_SEC_WALL_TO_List_id As Integer()
         ReDim StbSec_RC_SEC_WALL_TO_List_id(0)
 
-        If (ws.StbModel.StbSections.StbSecWalls_RC Is Nothing = False) Then
+        If (StbDocument.StbModel.StbSections.StbSecWalls_RC Is Nothing = False) Then
 
-            StbSec_RC_SEC_WALL_TO_List_id_Count = ws.StbModel.StbSections.StbSecWalls_RC.Count()
+            StbSec_RC_SEC_WALL_TO_List_id_Count = StbDocument.StbModel.StbSections.StbSecWalls_RC.Count()
             ' Maps a section id to its zero-based index in StbSecWalls_RC. The array grows by
             ' 100 past the id to avoid a resize per section, then is trimmed to the larger of
             ' the count and the highest id. For example, 2 sections with ids 3 and 250 resize
             ' to 103, then 350, then end at 250.
             ReDim StbSec_RC_SEC_WALL_TO_List_id(StbSec_RC_SEC_WALL_TO_List_id_Count)
 
-            For i1 As Integer = 1 To ws.StbModel.StbSections.StbSecWalls_RC.Count()
-                MaxWallId = ws.StbModel.StbSections.StbSecWalls_RC(i1 - 1).id
+            For i1 As Integer = 1 To StbDocument.StbModel.StbSections.StbSecWalls_RC.Count()
+                MaxWallId = StbDocument.StbModel.StbSections.StbSecWalls_RC(i1 - 1).id
 
                 If UBound(StbSec_RC_SEC_WALL_TO_List_id) < MaxWallId Then
 
@@ -290,16 +290,16 @@ Partial Public Module FromSTB14
 
             LL = LL + 1
             ' For example, wall 3 of 8 gives 37.5, which CInt rounds to 38.
-            BasicTool.GaugeProgress.GaugePercent(CInt(LL / WT_cnt * 100), wt(15))
+            BasicTool.GaugeProgress.GaugePercent(CInt(LL / WT_cnt * 100), GaugeCaptions(15))
 
             ' The record is reset before the skip checks so an error listed at 328 describes
             ' this wall only.
             dbx.WallDatas = New dbx.WallDataStruct With
         {
         .stbBuzai = ab.di.aqz(),
-        .stbId = ws.StbModel.StbMembers.StbWalls(i - 1).id,
-        .stbName = ws.StbModel.StbMembers.StbWalls(i - 1).name,
-        .stbIdsec = ws.StbModel.StbMembers.StbWalls(i - 1).id_section,
+        .stbId = StbDocument.StbModel.StbMembers.StbWalls(i - 1).id,
+        .stbName = StbDocument.StbModel.StbMembers.StbWalls(i - 1).name,
+        .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(i - 1).id_section,
         .stbidnum = 0
         }
 
@@ -316,7 +316,7 @@ Partial Public Module FromSTB14
                 Continue For
             End If
 
-            If (ws.StbModel.StbMembers.StbWalls(i - 1).kind_layout = ab.di.apv()) Then
+            If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).kind_layout = ab.di.apv()) Then
                 Continue For
             End If
 
@@ -351,10 +351,10 @@ Partial Public Module FromSTB14
             For n As Integer = 1 To buzAll(i - 1).id.Count()
 
                 WT_GnumStb(n - 1) = buzAll(i - 1).id(n - 1)
-                ' xb maps a node id to an index into wx and StbNodes. -1 means the node is
+                ' NodeIndexById maps a node id to an index into NodeAxes and StbNodes. -1 means the node is
                 ' unknown: the wall is marked unusable, the error is listed, and the rest of
                 ' this wall is skipped.
-                WT_GnumXWT(n - 1) = xb(WT_GnumStb(n - 1))
+                WT_GnumXWT(n - 1) = NodeIndexById(WT_GnumStb(n - 1))
 
                 If (WT_GnumXWT(n - 1) = -1) Then
                     dbx.WallBuzai(i).STBHaichiInd = -1
@@ -364,17 +364,17 @@ Partial Public Module FromSTB14
                     GoTo mm1
                 End If
 
-                WT_minX(n - 1) = wx.Xpos(WT_GnumXWT(n - 1))
-                WT_minY(n - 1) = wx.Ypos(WT_GnumXWT(n - 1))
-                WT_minZ(n - 1) = wx.Zpos(WT_GnumXWT(n - 1))
+                WT_minX(n - 1) = NodeAxes.Xpos(WT_GnumXWT(n - 1))
+                WT_minY(n - 1) = NodeAxes.Ypos(WT_GnumXWT(n - 1))
+                WT_minZ(n - 1) = NodeAxes.Zpos(WT_GnumXWT(n - 1))
 
                 WT_GnumX(n - 1) = dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))
 
-                NodeName(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).kind
+                NodeName(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).kind
 
                 ' File offsets are taken only when app_name contains ab.di.bca(); otherwise
                 ' every corner starts with zero offset.
-                If (InStr(ws.StbCommon.app_name, ab.di.bca()) > 0) Then 'OffSetの取扱い(2014_0926)
+                If (InStr(StbDocument.StbCommon.app_name, ab.di.bca()) > 0) Then 'OffSetの取扱い(2014_0926)
                     WT_OffSet_x(n - 1) = buzAll(i - 1).offset_x(n - 1)
                     WT_OffSet_y(n - 1) = buzAll(i - 1).offset_y(n - 1)
                     WT_OffSet_z(n - 1) = buzAll(i - 1).offset_z(n - 1)
@@ -387,22 +387,22 @@ Partial Public Module FromSTB14
                     offsetflag = True
                 End If
 
-                WT_X(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).x
-                WT_Y(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).y
-                WT_Z(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).z
+                WT_X(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).x
+                WT_Y(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).y
+                WT_Z(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).z
 
                 ' Absolute corner position including the offset, copied to Wx, Wy and Wz
                 ' below.
-                WT_MinX_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1)
-                WT_MinY_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1)
-                WT_MinZ_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1)
+                WT_MinX_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1)
+                WT_MinY_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1)
+                WT_MinZ_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1)
 
                 ' The offset becomes relative to the program's grid node: file coordinate plus
                 ' file offset minus grid node position. For example, a node at x 6050 with no
                 ' file offset over a grid node at 6000 gives 50.
-                WT_OffSet_x(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiX
-                WT_OffSet_y(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiY
-                WT_OffSet_z(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiZ
+                WT_OffSet_x(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiX
+                WT_OffSet_y(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiY
+                WT_OffSet_z(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiZ
 
                 WT_x0(n - 1) = JobData.KeiNode(WT_GnumX(n - 1)).PosiX
                 WT_y0(n - 1) = JobData.KeiNode(WT_GnumX(n - 1)).PosiY
@@ -413,12 +413,12 @@ Partial Public Module FromSTB14
             ' The wall's own offset is applied only when no corner carries a file offset. The
             ' calls below read corners 0 to 3, so such a wall must have at least four nodes.
             If (offsetflag = False) Then
-                If (ws.StbModel.StbMembers.StbWalls(i - 1).offset <> 0) Then
-                    Call xk(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(0), WT_Y(0), WT_Z(0),
+                If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).offset <> 0) Then
+                    Call xk(StbDocument.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(0), WT_Y(0), WT_Z(0),
                                                        WT_X(1), WT_Y(1), WT_Z(1), WT_OffSet_x(0), WT_OffSet_y(0),
                                                        WT_OffSet_x(1), WT_OffSet_y(1))
 
-                    Call xk(ws.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(3), WT_Y(3), WT_Z(3),
+                    Call xk(StbDocument.StbModel.StbMembers.StbWalls(i - 1).offset, WT_X(3), WT_Y(3), WT_Z(3),
                                                        WT_X(2), WT_Y(2), WT_Z(2), WT_OffSet_x(3), WT_OffSet_y(3),
                                                        WT_OffSet_x(2), WT_OffSet_y(2))
 
@@ -436,13 +436,13 @@ Partial Public Module FromSTB14
                             WT_OffSet_z(n - 1) = 0
                         End If
 
-                        WT_MinX_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1)
-                        WT_MinY_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1)
-                        WT_MinZ_OffSet(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1)
+                        WT_MinX_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1)
+                        WT_MinY_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1)
+                        WT_MinZ_OffSet(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1)
 
-                        WT_OffSet_x(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiX
-                        WT_OffSet_y(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiY
-                        WT_OffSet_z(n - 1) = ws.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiZ
+                        WT_OffSet_x(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).x + WT_OffSet_x(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiX
+                        WT_OffSet_y(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).y + WT_OffSet_y(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiY
+                        WT_OffSet_z(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).z + WT_OffSet_z(n - 1) - JobData.KeiNode(WT_GnumX(n - 1)).PosiZ
 
                     Next
 
@@ -487,14 +487,14 @@ Partial Public Module FromSTB14
 
             WTdf.Fks = New FileFormat.XWTHAIxStructure.FUKASIxStructure
 
-            WTdf.Fks.RW = ws.StbModel.StbMembers.StbWalls(i - 1).thickness_ex_right
-            WTdf.Fks.LW = ws.StbModel.StbMembers.StbWalls(i - 1).thickness_ex_left
+            WTdf.Fks.RW = StbDocument.StbModel.StbMembers.StbWalls(i - 1).thickness_ex_right
+            WTdf.Fks.LW = StbDocument.StbModel.StbMembers.StbWalls(i - 1).thickness_ex_left
 
             Dim xxb_num As Integer
 
             ' The side is read from the wall at STBHaichiInd, which need not be the wall at i
             ' - 1.
-            xxb_num = ws.StbModel.StbMembers.StbWalls(dbx.WallBuzai(i).STBHaichiInd).sb_kind_bui
+            xxb_num = StbDocument.StbModel.StbMembers.StbWalls(dbx.WallBuzai(i).STBHaichiInd).sb_kind_bui
 
             WTdf.Bui = xxb_num
 
@@ -593,25 +593,25 @@ jj:
             ReDim xwtho(n_xwtho).Open(0)
             xwtho(n_xwtho).Open(0) = New FileFormat.XWKHAIxStructure
 
-            ' The wall takes its GID from the shared counter before its openings are built. xd
+            ' The wall takes its GID from the shared counter before its openings are built. placementGid
             ' still holds that value at 550, so each opening's WallID refers to this wall.
-            xd = xd + 1
+            placementGid = placementGid + 1
 
             Dim WT_guid As String
 
             WT_guid = System.Guid.NewGuid.ToString().Replace("-", "")
-            If (ws.StbModel.StbMembers.StbWalls(i - 1).guid <> "") Then
-                WT_guid = ws.StbModel.StbMembers.StbWalls(i - 1).guid
+            If (StbDocument.StbModel.StbMembers.StbWalls(i - 1).guid <> "") Then
+                WT_guid = StbDocument.StbModel.StbMembers.StbWalls(i - 1).guid
             End If
 
-            xwtho(n_xwtho).GID = xd
+            xwtho(n_xwtho).GID = placementGid
             xwtho(n_xwtho).GUID = WT_guid
 
             ''2016_0408 139 start
             dbx.WallBuzai(i).DefFugo = ""
 
             Dim SC_KK As Integer = 1
-            Call KanrenWallOpen(i, buzAll, WT_minX, WT_minY, WT_minZ, SC_KK, xwtho(n_xwtho), xd)
+            Call KanrenWallOpen(i, buzAll, WT_minX, WT_minY, WT_minZ, SC_KK, xwtho(n_xwtho), placementGid)
 
 ' Target for walls whose nodes could not be found.
 mm1:

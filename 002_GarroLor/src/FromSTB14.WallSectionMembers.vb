@@ -9,11 +9,11 @@ Partial Public Module FromSTB14
         ReDim ei_hc(0)
         ei_hc(0) = New ConvData.GirPosInfo
         id_hc = 0
-        If ws.StbModel.StbMembers.StbParapets Is Nothing = False Then
+        If StbDocument.StbModel.StbMembers.StbParapets Is Nothing = False Then
             Dim endInd, wsid As Integer
-            endInd = ws.StbModel.StbMembers.StbParapets.Count
+            endInd = StbDocument.StbModel.StbMembers.StbParapets.Count
             For i = 1 To endInd
-                wsid = ws.StbModel.StbMembers.StbParapets(i - 1).id_section
+                wsid = StbDocument.StbModel.StbMembers.StbParapets(i - 1).id_section
                 If wsid = x Then
                     id_hc += 1
                     ReDim Preserve ei_hc(id_hc)
@@ -30,15 +30,15 @@ Partial Public Module FromSTB14
         ei_hc(0) = New ConvData.GirPosInfo
         isPress = False
         id_hc = 0
-        If ws.StbModel.StbMembers.StbWalls Is Nothing = False Then
+        If StbDocument.StbModel.StbMembers.StbWalls Is Nothing = False Then
             Dim endInd, wsid As Integer
-            endInd = ws.StbModel.StbMembers.StbWalls.Count
+            endInd = StbDocument.StbModel.StbMembers.StbWalls.Count
             For i = 1 To endInd
-                wsid = ws.StbModel.StbMembers.StbWalls(i - 1).id_section
+                wsid = StbDocument.StbModel.StbMembers.StbWalls(i - 1).id_section
                 If wsid = x Then
                     id_hc += 1
                     ' isPress ends True if any one matching wall is pressure-bearing.
-                    If ws.StbModel.StbMembers.StbWalls(i - 1).isPress Then
+                    If StbDocument.StbModel.StbMembers.StbWalls(i - 1).isPress Then
                         isPress = True
                     End If
                     ReDim Preserve ei_hc(id_hc)

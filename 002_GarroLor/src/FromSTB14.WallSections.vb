@@ -38,20 +38,20 @@ Partial Public Module FromSTB14
         Dim Buf_HaichiData(0) As ConvData.GirPosInfo
         Buf_HaichiData(0) = New ConvData.GirPosInfo
 
-        If ws.StbModel.StbSections.StbSecWalls_RC IsNot Nothing Then
+        If StbDocument.StbModel.StbSections.StbSecWalls_RC IsNot Nothing Then
             ' Member counts are taken only when the matching section list exists. With no sections
             ' the member tables get no usable slots even if members are present.
-            z_All = ws.StbModel.StbSections.StbSecWalls_RC.Count       ' šX‹‘•ÉìÚ
-            z_tyu_W = ws.StbModel.StbSections.StbSecWalls_RC.Count       ' šX’†Š±•Ç
-            If ws.StbModel.StbMembers.StbWalls IsNot Nothing Then
-                z_TigmTOZA_W = ws.StbModel.StbMembers.StbWalls.Count    ' šŽž“_“ÁˆÙ“_
+            z_All = StbDocument.StbModel.StbSections.StbSecWalls_RC.Count       ' šX‹‘•ÉìÚ
+            z_tyu_W = StbDocument.StbModel.StbSections.StbSecWalls_RC.Count       ' šX’†Š±•Ç
+            If StbDocument.StbModel.StbMembers.StbWalls IsNot Nothing Then
+                z_TigmTOZA_W = StbDocument.StbModel.StbMembers.StbWalls.Count    ' šŽž“_“ÁˆÙ“_
             End If
         End If
-        If ws.StbModel.StbSections.StbSecParapets_RC IsNot Nothing Then
-            z_All = z_All + ws.StbModel.StbSections.StbSecParapets_RC.Count    ' šX‹‘•ÉìÚ
-            z_tyu_P = ws.StbModel.StbSections.StbSecParapets_RC.Count    ' šX’†Š±•Ç
-            If ws.StbModel.StbMembers.StbParapets IsNot Nothing Then
-                z_Member = ws.StbModel.StbMembers.StbParapets.Count    ' šŽž“_“ÁˆÙ“_
+        If StbDocument.StbModel.StbSections.StbSecParapets_RC IsNot Nothing Then
+            z_All = z_All + StbDocument.StbModel.StbSections.StbSecParapets_RC.Count    ' šX‹‘•ÉìÚ
+            z_tyu_P = StbDocument.StbModel.StbSections.StbSecParapets_RC.Count    ' šX’†Š±•Ç
+            If StbDocument.StbModel.StbMembers.StbParapets IsNot Nothing Then
+                z_Member = StbDocument.StbModel.StbMembers.StbParapets.Count    ' šŽž“_“ÁˆÙ“_
             End If
         End If
 
@@ -104,7 +104,7 @@ Partial Public Module FromSTB14
         ' IsReWriteID ends True only when every wall section name starts with a story name
         ' (userStoryname2). The loop leaves at the first name without one, so i stays at or below z_tyu_W.
         For i = 1 To z_tyu_W  ''šXŒŸ¸
-            Dim findname As String = ws.StbModel.StbSections.StbSecWalls_RC(i - 1).name
+            Dim findname As String = StbDocument.StbModel.StbSections.StbSecWalls_RC(i - 1).name
             IsReWriteID = FromSTB14.userStoryname2(findname, True)
             If Not IsReWriteID Then Exit For
 
@@ -131,21 +131,21 @@ Partial Public Module FromSTB14
             ' A fresh Err_Mes per section makes every warning logged in this iteration carry this
             ' section's id and name.
             SCsimai.Sims.Err_Mes = New SCsimai.Sims.ClsErrMes
-            SCsimai.Sims.Err_Mes.SecID = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id
-            SCsimai.Sims.Err_Mes.SecName = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name
+            SCsimai.Sims.Err_Mes.SecID = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id
+            SCsimai.Sims.Err_Mes.SecName = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name
             SCsimai.Sims.Err_Mes.SecBuzai = ksKABE
 
             Dim isKai As Boolean = False
             ' After this call the code reads z_Haichi_W as the number of placements for this
             ' section and Buf_HaichiData(1) to Buf_HaichiData(z_Haichi_W) as those placements.
             ' isKai selects the numbered-row layout used below.
-            FromSTB14.xk(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData, isKai)
+            FromSTB14.xk(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData, isKai)
 
             Dim dep As Double = 0
             Dim Tcl As String = ""
             Dim Tbz As String = ""
 
-            dep = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).depth  ''©“®ƒ¿‚¢
+            dep = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).depth  ''©“®ƒ¿‚¢
             ' Thin walls are not converted when the setting flag is 1 and the depth is at or below
             ' NonConvert_Watu. Every placement of the section gets STBSectionID = -1 and the jump
             ' to KK10 still records the placements, but no table entry is made. Both sides of And
@@ -163,7 +163,7 @@ Partial Public Module FromSTB14
                 SimaiErrorMessage(0)
             End If
             Tcl = ksGENERAL
-            Tbz = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).wall_attributes
+            Tbz = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).wall_attributes
             If Tbz = "" Then Tbz = ksOther
             ' InStr searches for a substring, so any attribute found anywhere inside
             ' ksTaisinBUZAILIST is kept. An attribute not found there becomes ksOther.
@@ -183,7 +183,7 @@ Partial Public Module FromSTB14
             WallC = New FileFormat.WWWSTAxStructure()
             With WallC
 
-                .Fugo = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name   ''•”Ş‹L†
+                .Fugo = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name   ''•”Ş‹L†
 
                 .KIND = Tcl    ' ì–Ú
                 .OIB = Tbz    ' •”ˆ—pr
@@ -201,24 +201,24 @@ Partial Public Module FromSTB14
                     ' With no bar arrangement none of the bar fields are filled and
                     ' BANG_CHK_AX_ADD is not called. The section is still added below with empty
                     ' bar data.
-                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement IsNot Nothing Then    ''ŽÀ‚ÌŠçŽÎ®‚Å”z‹Ê¶¬‚·‚éê‡
+                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement IsNot Nothing Then    ''ŽÀ‚ÌŠçŽÎ®‚Å”z‹Ê¶¬‚·‚éê‡
                         Dim cou As Integer = 0
                         If isKai Then
                             .SYU = ksBarberYU
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
                                 .HTyp = ksTandanAV ' P’Pˆê
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
                                 For kk = 1 To cou
                                     ' In the isKai layout the ksUpAV entry fills row 1 of the T
                                     ' side and copies it to rows 2 and 3. The ksLeftAV entry does
                                     ' the same for the Y side.
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
                                         ' SeparateRebarName returning 2 means two diameter indexes, t1d
                                         ' and t2d, both into buzailist. Returning 1 means one
                                         ' index, t1d. Any other result leaves the KEI fields as
                                         ' they were, but the pitch is still taken. The indexes
                                         ' must lie within buzailist.
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -227,7 +227,7 @@ Partial Public Module FromSTB14
                                                 .T1OTEK.KEI1 = kg
                                                 .T1OTEK.KEI2 = ""
                                         End Select
-                                        .T1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                        .T1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
 
                                         .T2OTEK.KEI1 = .T1OTEK.KEI1
                                         .T2OTEK.KEI2 = .T1OTEK.KEI2
@@ -237,8 +237,8 @@ Partial Public Module FromSTB14
                                         .T3OTEK.KEI2 = .T1OTEK.KEI2
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
-                                    ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                    ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -247,7 +247,7 @@ Partial Public Module FromSTB14
                                                 .Y1OTEK.KEI1 = kg
                                                 .Y1OTEK.KEI2 = ""
                                         End Select
-                                        .Y1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                        .Y1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
 
                                         .Y2OTEK.KEI1 = .Y1OTEK.KEI1
                                         .Y2OTEK.KEI2 = .Y1OTEK.KEI2
@@ -263,12 +263,12 @@ Partial Public Module FromSTB14
                             ' When several arrangement kinds are present, each later block
                             ' overwrites HTyp, so the last present kind decides. The order is
                             ' Single, Zigzag, Double_Net, then Inside_And_Outside.
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
                                 .HTyp = ksZigZagAV ' ƒWƒOƒUƒOQd
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -277,7 +277,7 @@ Partial Public Module FromSTB14
                                                 .T1OTEK.KEI1 = kg
                                                 .T1OTEK.KEI2 = ""
                                         End Select
-                                        .T1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                        .T1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
                                         .T2OTEK.KEI1 = .T1OTEK.KEI1
                                         .T2OTEK.KEI2 = .T1OTEK.KEI2
@@ -287,8 +287,8 @@ Partial Public Module FromSTB14
                                         .T3OTEK.KEI2 = .T1OTEK.KEI2
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
-                                    ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                    ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -297,7 +297,7 @@ Partial Public Module FromSTB14
                                                 .Y1OTEK.KEI1 = kg
                                                 .Y1OTEK.KEI2 = ""
                                         End Select
-                                        .Y1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                        .Y1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
                                         .Y2OTEK.KEI1 = .Y1OTEK.KEI1
                                         .Y2OTEK.KEI2 = .Y1OTEK.KEI2
@@ -317,12 +317,12 @@ Partial Public Module FromSTB14
                                 .YITEK.PIT = .YOTEK.PIT
 
                             End If
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
                                 .HTyp = ksDoubleAxis ' “ïdŒü‚«
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .T1OTEK.KEI1 = buzailist(t1d)
                                                 .T1OTEK.KEI2 = buzailist(t2d)
@@ -331,7 +331,7 @@ Partial Public Module FromSTB14
                                                 .T1OTEK.KEI1 = kg
                                                 .T1OTEK.KEI2 = ""
                                         End Select
-                                        .T1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                        .T1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
                                         .T2OTEK.KEI1 = .T1OTEK.KEI1
                                         .T2OTEK.KEI2 = .T1OTEK.KEI2
@@ -341,8 +341,8 @@ Partial Public Module FromSTB14
                                         .T3OTEK.KEI2 = .T1OTEK.KEI2
                                         .T3OTEK.PIT = .T1OTEK.PIT
 
-                                    ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
-                                        Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                    ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                             Case 2 ' AŒa
                                                 .Y1OTEK.KEI1 = buzailist(t1d)
                                                 .Y1OTEK.KEI2 = buzailist(t2d)
@@ -351,7 +351,7 @@ Partial Public Module FromSTB14
                                                 .Y1OTEK.KEI1 = kg
                                                 .Y1OTEK.KEI2 = ""
                                         End Select
-                                        .Y1OTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                        .Y1OTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
                                         .Y2OTEK.KEI1 = .Y1OTEK.KEI1
                                         .Y2OTEK.KEI2 = .Y1OTEK.KEI2
@@ -371,15 +371,15 @@ Partial Public Module FromSTB14
                                 .YITEK.PIT = .YOTEK.PIT
 
                             End If
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
                                 .HTyp = ksInOutAV ' “àŠO“Ê
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1) IsNot Nothing Then
-                                        Dim kD As String = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D
-                                        Dim kp As Double = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1) IsNot Nothing Then
+                                        Dim kD As String = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D
+                                        Dim kp As Double = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
                                         Dim kha As Integer = ab.b.SeparateRebarName(kD, t1d, t2d)
-                                        Dim kps As String = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos
+                                        Dim kps As String = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos
                                         ' For Inside_And_Outside, pos picks the field group.
                                         ' ksInsideUpAV goes to the T OTEK rows, ksOutsideDownAV to
                                         ' the Y OTEK rows, ksInsideDownAV to the T ITEK rows and
@@ -392,7 +392,7 @@ Partial Public Module FromSTB14
                                                 ' and ksOtherKeyAV only row 1. Entry order matters:
                                                 ' a ksTopAV entry that comes after a ksDownAV entry
                                                 ' overwrites row 3 again.
-                                                Select Case ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
+                                                Select Case StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
                                                     Case ksTopAV
                                                         If kha = 2 Then
                                                             .T1OTEK.KEI1 = buzailist(t1d)
@@ -447,7 +447,7 @@ Partial Public Module FromSTB14
                                                 End Select
 
                                             Case ksOutsideDownAV ' ŠO‘¤‰º’[
-                                                Select Case ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
+                                                Select Case StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
                                                     Case ksTopAV
                                                         If kha = 2 Then
                                                             .Y1OTEK.KEI1 = buzailist(t1d)
@@ -502,7 +502,7 @@ Partial Public Module FromSTB14
                                                 End Select
 
                                             Case ksInsideDownAV ' “àg‰º’[
-                                                Select Case ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
+                                                Select Case StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
                                                     Case ksTopAV
                                                         If kha = 2 Then
                                                             .T1ITEK.KEI1 = buzailist(t1d)
@@ -556,7 +556,7 @@ Partial Public Module FromSTB14
                                                         .T1ITEK.PIT = kp
                                                 End Select
                                             Case ksOutsideUpAV ' ŠO‘¤ã’[
-                                                Select Case ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
+                                                Select Case StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos2
                                                     Case ksTopAV
                                                         If kha = 2 Then
                                                             .Y1ITEK.KEI1 = buzailist(t1d)
@@ -659,14 +659,14 @@ Partial Public Module FromSTB14
                             Dim sw(2) As Integer
                             sw(1) = 0
                             sw(2) = 0
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
                                 .HTyp = ksTandanAV ' P’Pˆê
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1) IsNot Nothing Then
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1) IsNot Nothing Then
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 1
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -675,11 +675,11 @@ Partial Public Module FromSTB14
                                                     .TOTEK.KEI1 = kg
                                                     .TOTEK.KEI2 = ""
                                             End Select
-                                            .TOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                            .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 1
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -688,20 +688,20 @@ Partial Public Module FromSTB14
                                                     .YOTEK.KEI1 = kg
                                                     .YOTEK.KEI2 = ""
                                             End Select
-                                            .YOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                            .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
 
                                         End If
                                     End If
                                 Next kk
                             End If
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
                                 .HTyp = ksZigZagAV ' ƒWƒOƒUƒOQd
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1) IsNot Nothing Then
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1) IsNot Nothing Then
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 2
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -710,11 +710,11 @@ Partial Public Module FromSTB14
                                                     .TOTEK.KEI1 = kg
                                                     .TOTEK.KEI2 = ""
                                             End Select
-                                            .TOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                            .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 2
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -723,7 +723,7 @@ Partial Public Module FromSTB14
                                                     .YOTEK.KEI1 = kg
                                                     .YOTEK.KEI2 = ""
                                             End Select
-                                            .YOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                            .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
                                         End If
                                     End If
@@ -739,14 +739,14 @@ Partial Public Module FromSTB14
                                 .YITEK.KEI2 = .YOTEK.KEI2
                                 .YITEK.PIT = .YOTEK.PIT
                             End If
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
                                 .HTyp = ksDoubleAxis ' “ïdŒü‚«
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1) IsNot Nothing Then
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1) IsNot Nothing Then
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then '  ã’[ 
                                             sw(1) = 3
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -755,11 +755,11 @@ Partial Public Module FromSTB14
                                                     .TOTEK.KEI1 = kg
                                                     .TOTEK.KEI2 = ""
                                             End Select
-                                            .TOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                            .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then '  ¶’[
                                             sw(2) = 3
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -768,7 +768,7 @@ Partial Public Module FromSTB14
                                                     .YOTEK.KEI1 = kg
                                                     .YOTEK.KEI2 = ""
                                             End Select
-                                            .YOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                            .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
                                         End If
                                     End If
@@ -781,19 +781,19 @@ Partial Public Module FromSTB14
                                 .YITEK.KEI2 = .YOTEK.KEI2
                                 .YITEK.PIT = .YOTEK.PIT
                             End If
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then
                                 .HTyp = ksInOutAV ' “àŠO“Ê
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside.Count
                                 For kk = 1 To cou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1) IsNot Nothing Then
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1) IsNot Nothing Then
                                         ' In the non-isKai layout, ksInsideDownAV goes to TITEK,
                                         ' ksInsideUpAV to TOTEK, ksOutsideUpAV to YITEK and
                                         ' ksOutsideDownAV to YOTEK. Both inside positions count as
                                         ' the top side for sw and both outside positions as the
                                         ' left side.
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideDownAV Then
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideDownAV Then
                                             sw(1) = 4
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TITEK.KEI1 = buzailist(t1d)
                                                     .TITEK.KEI2 = buzailist(t2d)
@@ -802,11 +802,11 @@ Partial Public Module FromSTB14
                                                     .TITEK.KEI1 = kg
                                                     .TITEK.KEI2 = ""
                                             End Select
-                                            .TITEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
+                                            .TITEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideUpAV Then
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksInsideUpAV Then
                                             sw(1) = 4
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .TOTEK.KEI1 = buzailist(t1d)
                                                     .TOTEK.KEI2 = buzailist(t2d)
@@ -815,11 +815,11 @@ Partial Public Module FromSTB14
                                                     .TOTEK.KEI1 = kg
                                                     .TOTEK.KEI2 = ""
                                             End Select
-                                            .TOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
+                                            .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideUpAV Then
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideUpAV Then
                                             sw(2) = 4
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YITEK.KEI1 = buzailist(t1d)
                                                     .YITEK.KEI2 = buzailist(t2d)
@@ -828,11 +828,11 @@ Partial Public Module FromSTB14
                                                     .YITEK.KEI1 = kg
                                                     .YITEK.KEI2 = ""
                                             End Select
-                                            .YITEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
+                                            .YITEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
 
-                                        ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideDownAV Then
+                                        ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pos = ksOutsideDownAV Then
                                             sw(2) = 4
-                                            Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
+                                            Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).D, t1d, t2d)
                                                 Case 2 ' AŒa
                                                     .YOTEK.KEI1 = buzailist(t1d)
                                                     .YOTEK.KEI2 = buzailist(t2d)
@@ -841,7 +841,7 @@ Partial Public Module FromSTB14
                                                     .YOTEK.KEI1 = kg
                                                     .YOTEK.KEI2 = ""
                                             End Select
-                                            .YOTEK.PIT = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
+                                            .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside(kk - 1).pitch
 
                                         End If
                                     End If
@@ -906,16 +906,16 @@ Partial Public Module FromSTB14
                             ' Cross-sectional-area entries are not turned into bar fields. They
                             ' only produce a warning built from each side's A and pitch. A side
                             ' with no entry leaves tx or ty empty in the message.
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area IsNot Nothing Then
                                 Dim tx As String = ""
                                 Dim ty As String = ""
-                                cou = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area.Count
+                                cou = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area.Count
                                 For kk = 1 To cou
 
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pos = ksUpAV Then
-                                        tx = ksKAIMENSEKI & ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).A & ksDOT5 & ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pitch & ksMMTO5
-                                    ElseIf ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pos = ksLeftAV Then
-                                        ty = ksKAIMENSEKI & ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).A & ksDOT5 & ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pitch & ksMMTO5
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pos = ksUpAV Then
+                                        tx = ksKAIMENSEKI & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).A & ksDOT5 & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pitch & ksMMTO5
+                                    ElseIf StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pos = ksLeftAV Then
+                                        ty = ksKAIMENSEKI & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).A & ksDOT5 & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pitch & ksMMTO5
                                     End If
                                 Next kk
                                 SCsimai.Sims.Err_Mes.SecErrorMes = ksCrossArea & tx & ksHUHEIWA & ty
@@ -925,23 +925,23 @@ Partial Public Module FromSTB14
                             ' Opening reinforcement given on the wall section itself is stored by
                             ' pos into OpenTTEK, OpenYTEK or OpenNTEK. A later entry with the same
                             ' pos overwrites an earlier one.
-                            If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
-                                Dim OpenCou As Integer = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
+                            If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
+                                Dim OpenCou As Integer = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
                                 Dim kki As Integer
 
                                 For kki = 1 To OpenCou
-                                    If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1) IsNot Nothing Then
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksUpAV Then
-                                            .OpenTTEK.KEI = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                            .OpenTTEK.NUM = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                    If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1) IsNot Nothing Then
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksUpAV Then
+                                            .OpenTTEK.KEI = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                            .OpenTTEK.NUM = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
                                         End If
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksLeftAV Then
-                                            .OpenYTEK.KEI = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                            .OpenYTEK.NUM = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksLeftAV Then
+                                            .OpenYTEK.KEI = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                            .OpenYTEK.NUM = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
                                         End If
-                                        If ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksTisincenterlineAV Then
-                                            .OpenNTEK.KEI = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                            .OpenNTEK.NUM = ws.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                        If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksTisincenterlineAV Then
+                                            .OpenNTEK.KEI = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                            .OpenNTEK.NUM = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
                                         End If
                                     End If
                                 Next kki
@@ -951,29 +951,29 @@ Partial Public Module FromSTB14
                             ' in STBHaichiInd. The first opening section found for any placement
                             ' is applied, and the jump to KKK ends the search, so the section
                             ' holds one set of opening values for all its placements.
-                            If ws.StbModel.StbSections.StbSecOpens_RC IsNot Nothing Then
+                            If StbDocument.StbModel.StbSections.StbSecOpens_RC IsNot Nothing Then
                                 For k = 1 To z_Haichi_W
                                     Dim jj As Integer = Buf_HaichiData(k).STBHaichiInd
-                                    If ws.StbModel.StbMembers.StbWalls(jj).StbOpens IsNot Nothing Then
-                                        For kk = 1 To ws.StbModel.StbMembers.StbWalls(jj).StbOpens.Count
+                                    If StbDocument.StbModel.StbMembers.StbWalls(jj).StbOpens IsNot Nothing Then
+                                        For kk = 1 To StbDocument.StbModel.StbMembers.StbWalls(jj).StbOpens.Count
                                             Dim OpenCou As Integer
                                             Dim jjj As Integer
-                                            For jjj = 1 To ws.StbModel.StbSections.StbSecOpens_RC.Count
-                                                If ws.StbModel.StbMembers.StbWalls(jj).StbOpens(kk - 1).id_section = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).id AndAlso _
-                                                   ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement IsNot Nothing AndAlso _
-                                                   ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
+                                            For jjj = 1 To StbDocument.StbModel.StbSections.StbSecOpens_RC.Count
+                                                If StbDocument.StbModel.StbMembers.StbWalls(jj).StbOpens(kk - 1).id_section = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).id AndAlso _
+                                                   StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement IsNot Nothing AndAlso _
+                                                   StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall IsNot Nothing Then
                                                     Dim kki As Integer
-                                                    OpenCou = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
+                                                    OpenCou = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall.Count
                                                     For kki = 1 To OpenCou
-                                                        If ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksUpAV Then
-                                                            .OpenTTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                                            .OpenTTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
-                                                        ElseIf ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksLeftAV Then
-                                                            .OpenYTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                                            .OpenYTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
-                                                        ElseIf ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksTisincenterlineAV Then
-                                                            .OpenNTEK.KEI = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
-                                                            .OpenNTEK.NUM = ws.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                                        If StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksUpAV Then
+                                                            .OpenTTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                                            .OpenTTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                                        ElseIf StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksLeftAV Then
+                                                            .OpenYTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                                            .OpenYTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
+                                                        ElseIf StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).pos = ksTisincenterlineAV Then
+                                                            .OpenNTEK.KEI = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).D
+                                                            .OpenNTEK.NUM = StbDocument.StbModel.StbSections.StbSecOpens_RC(jjj - 1).StbSecBar_Arrangement.StbSecOpen_Wall(kki - 1).count
                                                         End If
                                                     Next
                                                     GoTo KKK
@@ -1243,7 +1243,7 @@ KK10:
         ' The check for parapets restarts from False so the wall result does not carry over.
         IsReWriteID = False
         For W_z = 1 To z_tyu_P   ''šXŒŸ¸
-            Dim findname As String = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
+            Dim findname As String = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
             IsReWriteID = FromSTB14.userStoryname2(findname, True)
             If Not IsReWriteID Then Exit For
 
@@ -1261,21 +1261,21 @@ KK10:
             Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeMsg(13))
 
             SCsimai.Sims.Err_Mes = New SCsimai.Sims.ClsErrMes
-            SCsimai.Sims.Err_Mes.SecID = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id
-            SCsimai.Sims.Err_Mes.SecName = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
+            SCsimai.Sims.Err_Mes.SecID = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id
+            SCsimai.Sims.Err_Mes.SecName = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
             SCsimai.Sims.Err_Mes.SecBuzai = ksHANKANKABE
 
 
             ' Parapet placements never take the isKai path, so no numbered-row layout is read for
             ' them.
-            FromSTB14.xl(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData)
+            FromSTB14.xl(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id, z_Haichi_W, Buf_HaichiData)
 
             Dim dep As Double = 0
             Dim Tcl As String = ""
             Dim Tbz As String = ""
 
             ' Parapets use depth_T as their thickness, and the same thin-wall threshold applies.
-            dep = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).depth_T   ''‚Ø‚´@
+            dep = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).depth_T   ''‚Ø‚´@
             ' The parapet skip follows the same rule as for walls. It also logs a message naming
             ' the threshold before jumping to KK20.
             If SCsimai.Sims.ConvSetting.NonConvert_Watu_Flag = 1 And dep <= SCsimai.Sims.ConvSetting.NonConvert_Watu Then
@@ -1295,7 +1295,7 @@ KK10:
             WallC = New FileFormat.WWWSTAxStructure()
             With WallC
 
-                .Fugo = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name   ''•”Ş‹L†
+                .Fugo = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name   ''•”Ş‹L†
                 ' Parapets always get KIND ksGENERAL and OIB ksOther. Their Inside_And_Outside,
                 ' cross-sectional-area and opening data are not read, so their opening fields keep
                 ' default values.
@@ -1309,14 +1309,14 @@ KK10:
                 Dim kg As String = ""
 
                 Do   ''
-                    If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement IsNot Nothing Then    ''ŽÀ‚ÌŠçŽÎ®‚Å”z‹Ê¶¬‚·‚éê‡
-                        If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
+                    If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement IsNot Nothing Then    ''ŽÀ‚ÌŠçŽÎ®‚Å”z‹Ê¶¬‚·‚éê‡
+                        If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle IsNot Nothing Then
                             .HTyp = ksTandanAV ' P’Pˆê
                             Dim cou As Integer
-                            cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
+                            cou = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle.Count
                             For kk = 1 To cou
-                                If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksUpAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1325,9 +1325,9 @@ KK10:
                                             .TOTEK.KEI1 = kg
                                             .TOTEK.KEI2 = ""
                                     End Select
-                                    .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
-                                ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
+                                    .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                ElseIf StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pos = ksLeftAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1336,18 +1336,18 @@ KK10:
                                             .YOTEK.KEI1 = kg
                                             .YOTEK.KEI2 = ""
                                     End Select
-                                    .YOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
+                                    .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecSingle(kk - 1).pitch
 
                                 End If
                             Next kk
                         End If
-                        If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
+                        If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag IsNot Nothing Then
                             .HTyp = ksZigZagAV ' ƒWƒOƒUƒOQd
                             Dim cou As Integer
-                            cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
+                            cou = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag.Count
                             For kk = 1 To cou
-                                If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksUpAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1356,10 +1356,10 @@ KK10:
                                             .TOTEK.KEI1 = kg
                                             .TOTEK.KEI2 = ""
                                     End Select
-                                    .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                    .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
 
-                                ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
+                                ElseIf StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pos = ksLeftAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1368,7 +1368,7 @@ KK10:
                                             .YOTEK.KEI1 = kg
                                             .YOTEK.KEI2 = ""
                                     End Select
-                                    .YOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
+                                    .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecZigzag(kk - 1).pitch
                                 End If
                             Next kk
                             ' As for walls, the inner fields are copied from the outer ones after
@@ -1382,13 +1382,13 @@ KK10:
                             .YITEK.PIT = .YOTEK.PIT
 
                         End If
-                        If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
+                        If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
                             .HTyp = ksDoubleAxis ' “ïdŒü‚«
                             Dim cou As Integer
-                            cou = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
+                            cou = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net.Count
                             For kk = 1 To cou
-                                If ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                If StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksUpAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .TOTEK.KEI1 = buzailist(t1d)
                                             .TOTEK.KEI2 = buzailist(t2d)
@@ -1397,10 +1397,10 @@ KK10:
                                             .TOTEK.KEI1 = kg
                                             .TOTEK.KEI2 = ""
                                     End Select
-                                    .TOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                    .TOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
-                                ElseIf ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then
-                                    Select Case ab.b.SeparateRebarName(ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
+                                ElseIf StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pos = ksLeftAV Then
+                                    Select Case ab.b.SeparateRebarName(StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).D, t1d, t2d)
                                         Case 2
                                             .YOTEK.KEI1 = buzailist(t1d)
                                             .YOTEK.KEI2 = buzailist(t2d)
@@ -1409,7 +1409,7 @@ KK10:
                                             .YOTEK.KEI1 = kg
                                             .YOTEK.KEI2 = ""
                                     End Select
-                                    .YOTEK.PIT = ws.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
+                                    .YOTEK.PIT = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net(kk - 1).pitch
 
                                 End If
                             Next kk

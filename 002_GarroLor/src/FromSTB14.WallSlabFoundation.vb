@@ -275,7 +275,7 @@ Partial Public Module FromSTB14
 
     ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: GetInd is the node
     ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
-    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (xd).
+    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (placementGid).
     Private ReadOnly Property GetInd As Integer()
         Get
             Return rimanNodeid
@@ -291,10 +291,10 @@ Partial Public Module FromSTB14
     End Function
     Private Property GIDcount As Integer
         Get
-            Return xd
+            Return placementGid
         End Get
         Set(value As Integer)
-            xd = value
+            placementGid = value
         End Set
     End Property
 
@@ -406,7 +406,7 @@ Partial Public Module FromSTB14
 
     ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle), the
     ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
-    ' running GID (xd).
+    ' running GID (placementGid).
     Private ReadOnly Property WriteTitle As String()
         Get
             Return GaugeTitle
@@ -424,10 +424,10 @@ Partial Public Module FromSTB14
     End Property
     Private Property sbiCount As Integer
         Get
-            Return xd
+            Return placementGid
         End Get
         Set(value As Integer)
-            xd = value
+            placementGid = value
         End Set
     End Property
 

@@ -34,7 +34,7 @@ Public Class GirderJointTests
 
         Dim joints = JobData.GJTSTA
         Assert.Equal(2, UBound(joints))
-        Assert.Equal({0, 71, 72}, CType(Field("xh").GetValue(Nothing), Integer()))
+        Assert.Equal({0, 71, 72}, CType(Field("beamJointIds").GetValue(Nothing), Integer()))
         Dim first = joints(1)
         Assert.Equal("GJ1", first.Fugo)
         Assert.Equal("M20", first.BoltKEI)
@@ -63,7 +63,7 @@ Public Class GirderJointTests
         Run("CheckColJoGs")
 
         Dim joints = JobData.CJTSTA
-        Assert.Equal({0, 81, 82, 83}, CType(Field("xg").GetValue(Nothing), Integer()))
+        Assert.Equal({0, 81, 82, 83}, CType(Field("columnJointIds").GetValue(Nothing), Integer()))
         Assert.Equal({"CJH", "CJT", "CJX"}, joints.Skip(1).Select(Function(j) j.Fugo).ToArray())
         ' H: one flange and web group, no offsets.
         Assert.Equal({2, 2, 1}, {joints(1).XFlange.nf, joints(1).XFlange.mf, joints(1).XFlange.isZigzag})

@@ -104,7 +104,7 @@ Public Class WallConversionTests
         GridNodes()
         Dim model As STBclass14 = CType(Field("stb14").GetValue(Nothing), STBclass14)
         ConvCommon.ConvLog.MemberLogList.Clear()
-        Field("xd").SetValue(Nothing, 100)
+        Field("placementGid").SetValue(Nothing, 100)
 
         Dim count As Integer = 0
         Dim rec(0) As FileFormat.XWTHAIxStructure
