@@ -12,7 +12,7 @@ Imports GarroLor.CoordTool
 Public Class CalcSub
 
     ''' <summary>Distance below which two points count as one, and the reach of a probe line.</summary>
-    Public Const qp As Double = 0.001
+    Public Const Tolerance As Double = 0.001
 
 #Region "節点"
     ''' <summary>The node of the job with this ID; a new node (ID 0) when there is none.</summary>
@@ -59,12 +59,12 @@ Public Class CalcSub
         Return Math.Min(zb, zt)
     End Function
 
-    ''' <summary>The nodes standing at this point (within qp), each with its grid numbers.</summary>
+    ''' <summary>The nodes standing at this point (within Tolerance), each with its grid numbers.</summary>
     Public Shared Function GetPolyNodes3d(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Poly3D.PolyNodeClass()
         Dim ret(-1) As Poly3D.PolyNodeClass
         For i As Integer = 1 To UBound(JobData.KeiNode)
             Dim n As FileFormat.KEINODExStructure = JobData.KeiNode(i)
-            If PointPointDist3D(n.PosiX, n.PosiY, n.PosiZ, X, Y, Z) > qp Then Continue For
+            If PointPointDist3D(n.PosiX, n.PosiY, n.PosiZ, X, Y, Z) > Tolerance Then Continue For
             Dim pn As New Poly3D.PolyNodeClass With {.Node = n}
             GetPolyNodeXYZ(n, pn.X, pn.Y, pn.Z)
             ReDim Preserve ret(ret.Length)
@@ -138,12 +138,12 @@ Public Class CalcSub
         CalcAxesY(sPoint, ePoint, VecX, VecY, VecZ)
     End Sub
 
-    Public Shared Sub qt(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
+    Public Shared Sub MemberAxes(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
         Translato(sPoint, ePoint, VecX, VecY, VecZ)
     End Sub
 
     ''' <summary>Member axes as numbers: X, Y and Z axis of the member from start to end.</summary>
-    Public Shared Sub qt(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double,
+    Public Shared Sub MemberAxes(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double,
                          ByRef xx As Double, ByRef xy As Double, ByRef xz As Double, ByRef yx As Double, ByRef yy As Double, ByRef yz As Double,
                          ByRef zx As Double, ByRef zy As Double, ByRef zz As Double)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
@@ -154,15 +154,15 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>As above, with the member length first.</summary>
-    Public Shared Sub qt(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double, ByRef length As Double,
+    Public Shared Sub MemberAxes(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double, ByRef length As Double,
                          ByRef xx As Double, ByRef xy As Double, ByRef xz As Double, ByRef yx As Double, ByRef yy As Double, ByRef yz As Double,
                          ByRef zx As Double, ByRef zy As Double, ByRef zz As Double)
         length = PointPointDist3D(sx, sy, sz, ex, ey, ez)
-        qt(sx, sy, sz, ex, ey, ez, xx, xy, xz, yx, yy, yz, zx, zy, zz)
+        MemberAxes(sx, sy, sz, ex, ey, ez, xx, xy, xz, yx, yy, yz, zx, zy, zz)
     End Sub
 
     ''' <summary>The angle in radians of (x, y) seen from the centre (cx, cy).</summary>
-    Public Shared Sub qr(ByRef angle As Double, ByVal x As Double, ByVal y As Double, ByVal cx As Double, ByVal cy As Double)
+    Public Shared Sub AngleFromCentre(ByRef angle As Double, ByVal x As Double, ByVal y As Double, ByVal cx As Double, ByVal cy As Double)
         angle = Math.Atan2(y - cy, x - cx)
     End Sub
 #End Region
@@ -189,7 +189,7 @@ Public Class CalcSub
         CalcMove3D(x, y, z, a, b, ux, uy, uz, vx, vy, vz, ox, oy, oz)
     End Sub
 
-    Public Shared Sub qr(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal a As Double, ByVal b As Double,
+    Public Shared Sub MoveAlongAxes(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal a As Double, ByVal b As Double,
                          ByVal ux As Double, ByVal uy As Double, ByVal uz As Double, ByVal vx As Double, ByVal vy As Double, ByVal vz As Double,
                          ByRef ox As Double, ByRef oy As Double, ByRef oz As Double)
         CalcMove3D(x, y, z, a, b, ux, uy, uz, vx, vy, vz, ox, oy, oz)
@@ -219,12 +219,12 @@ Public Class CalcSub
         If p(0) Is Nothing Then p(0) = New Point3D
     End Sub
 
-    Public Shared Sub qr(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
+    Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
         CoordWidth3D(p1, p2, w, p)
     End Sub
 
     ''' <summary>Turns the eight corners by deg degrees about the member axis from s to e.</summary>
-    Public Shared Sub qr(ByVal deg As Double, ByVal s As Point3D, ByVal e As Point3D, ByRef p() As Point3D)
+    Public Shared Sub RotateCorners(ByVal deg As Double, ByVal s As Point3D, ByVal e As Point3D, ByRef p() As Point3D)
         If deg = 0 Then Exit Sub
         For i As Integer = 1 To UBound(p)
             Dim o As Point3D = Nothing
@@ -246,7 +246,7 @@ Public Class CalcSub
         Next
     End Sub
 
-    Public Shared Sub qr(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
+    Public Shared Sub CutBoxEnd(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
         CoordMoveRotate3D(p, Plane, Side)
     End Sub
 
@@ -261,7 +261,7 @@ Public Class CalcSub
         Solids(UBound(Solids)) = sol
     End Sub
 
-    Public Shared Sub qr(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
+    Public Shared Sub AddSolid(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
         CoordToCollisionData(p, Solids, Index)
     End Sub
 #End Region
@@ -281,7 +281,7 @@ Public Class CalcSub
     End Sub
 
     Private Shared Sub AddEdge(ByVal Lines As Poly3D.ArrangeLines, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
-        If Math.Abs(x1 - x2) < qp AndAlso Math.Abs(y1 - y2) < qp Then Exit Sub
+        If Math.Abs(x1 - x2) < Tolerance AndAlso Math.Abs(y1 - y2) < Tolerance Then Exit Sub
         If Not Lines.Contains(x1, y1, x2, y2) Then Lines.AddLine(x1, y1, x2, y2)
     End Sub
 
@@ -298,7 +298,7 @@ Public Class CalcSub
         Next
     End Sub
 
-    Public Shared Sub qr(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
+    Public Shared Sub DrawBoxEdges(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
                          ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
         CoordToCollisionData(sCode, Plane, LineID, Solid, p, Lines, Hidden)
     End Sub
@@ -326,7 +326,7 @@ Public Class CalcSub
         SolidToLineBy2dimension(sCode, Solid, Lines)
     End Sub
 
-    Public Shared Sub qr(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
+    Public Shared Sub DrawSolidOutline(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
         SolidToLineBy2dimension(sCode, Solid, Lines)
     End Sub
 
@@ -367,7 +367,7 @@ Public Class CalcSub
             If FromIndex > 0 AndAlso j = FromIndex Then Continue For
             Dim bmn As Point3D = Nothing, bmx As Point3D = Nothing
             Extent(other, bmn, bmx)
-            If amn.x > bmx.x + qp OrElse bmn.x > amx.x + qp OrElse amn.y > bmx.y + qp OrElse bmn.y > amx.y + qp OrElse amn.z > bmx.z + qp OrElse bmn.z > amx.z + qp Then Continue For
+            If amn.x > bmx.x + Tolerance OrElse bmn.x > amx.x + Tolerance OrElse amn.y > bmx.y + Tolerance OrElse bmn.y > amx.y + Tolerance OrElse amn.z > bmx.z + Tolerance OrElse bmn.z > amx.z + Tolerance Then Continue For
             Dim part As Integer = 0
             If Inside(Polygon.SinSx, Polygon.SinSy, Polygon.SinSz, bmn, bmx) Then
                 part = 1
@@ -402,7 +402,7 @@ Public Class CalcSub
     End Function
 
     Private Shared Function Inside(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal mn As Point3D, ByVal mx As Point3D) As Boolean
-        Return x >= mn.x - qp AndAlso x <= mx.x + qp AndAlso y >= mn.y - qp AndAlso y <= mx.y + qp AndAlso z >= mn.z - qp AndAlso z <= mx.z + qp
+        Return x >= mn.x - Tolerance AndAlso x <= mx.x + Tolerance AndAlso y >= mn.y - Tolerance AndAlso y <= mx.y + Tolerance AndAlso z >= mn.z - Tolerance AndAlso z <= mx.z + Tolerance
     End Function
 
     Public Shared Function KAI1SingleArrangeB(ByVal FromIndex As Integer, ByVal Polygon As FileFormat.Polygon3DArrayxStructure, ByVal Mode As Integer) As FileFormat.Polygon3DArrayxStructure.Polygon3DConnect()
@@ -468,7 +468,7 @@ Public Class CalcSub
     ''' A point one unit from the middle point Mid, square (in plan) to the edge Index to Index + 1
     ''' of the closed ring Ring (1-based) and on the side away from the ring's centre.
     ''' </summary>
-    Public Shared Function qr(ByVal Index As Integer, ByVal Mid As Point3D, ByVal Ring() As Point3D) As Point3D
+    Public Shared Function OutwardPoint(ByVal Index As Integer, ByVal Mid As Point3D, ByVal Ring() As Point3D) As Point3D
         Dim n As Integer = UBound(Ring)
         Dim a As Point3D = Ring(Index)
         Dim b As Point3D = Ring(If(Index >= n, 1, Index + 1))
@@ -488,7 +488,7 @@ Public Class CalcSub
     ''' Splits the ring of points (1-based, seen in the view) into triangles by cutting ears.
     ''' Groups(g, 0) holds the count of group g and Groups(g, 1..3) its point numbers.
     ''' </summary>
-    Public Shared Sub qr(ByVal Points() As Point3D, ByRef Groups(,) As Integer)
+    Public Shared Sub Triangulate(ByVal Points() As Point3D, ByRef Groups(,) As Integer)
         Dim n As Integer = UBound(Points)
         Dim idx As New List(Of Integer)
         For i As Integer = 1 To n

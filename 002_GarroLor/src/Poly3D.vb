@@ -23,7 +23,7 @@ Public Class Poly3D
         Public ReadOnly Lines As New List(Of Double())
 
         Private Shared Function Same(ByVal l() As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Boolean
-            Const tol As Double = CalcSub.qp
+            Const tol As Double = CalcSub.Tolerance
             Return (Math.Abs(l(0) - x1) < tol AndAlso Math.Abs(l(1) - y1) < tol AndAlso Math.Abs(l(2) - x2) < tol AndAlso Math.Abs(l(3) - y2) < tol) OrElse
                    (Math.Abs(l(0) - x2) < tol AndAlso Math.Abs(l(1) - y2) < tol AndAlso Math.Abs(l(2) - x1) < tol AndAlso Math.Abs(l(3) - y1) < tol)
         End Function
@@ -315,7 +315,7 @@ Public Class Poly3D
                 Dim w As Double = shape.P2 / 2, d As Double = shape.P1 / 2
                 Dim p() As Point3D = Nothing
                 CalcSub.CoordBox3D(s, e, {-w, w, w, -w}, {-d, -d, d, d}, p)
-                CalcSub.qr(hai.Angle, s, e, p)
+                CalcSub.RotateCorners(hai.Angle, s, e, p)
                 CalcSub.CoordToCollisionData(p, solids, 0)
             End If
             ret.Add(New FileFormat.Polygon3DArrayxStructure With {
@@ -350,7 +350,7 @@ Public Class Poly3D
             Dim w As Double = sta.BB1 / 2, d As Double = sta.BB2 / 2
             Dim p() As Point3D = Nothing
             CalcSub.CoordBox3D(b, t, {-w, w, w, -w}, {-d, -d, d, d}, p)
-            CalcSub.qr(hai.Angle, b, t, p)
+            CalcSub.RotateCorners(hai.Angle, b, t, p)
             Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
             CalcSub.CoordToCollisionData(p, solids, 0)
             ret.Add(New FileFormat.Polygon3DArrayxStructure With {

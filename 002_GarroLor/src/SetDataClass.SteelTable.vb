@@ -17,8 +17,8 @@ Partial Public Class SetDataClass
         For c As Integer = 1 To UBound(ctrl)
             If ctrl(c).UseFlag <> Global.Queries.SqlQueryText.UseFlagOn OrElse ctrl(c).TblRolC Is Nothing Then Continue For
             For Each r As FileFormat.RolCxStructure In ctrl(c).TblRolC.Skip(1)
-                If Math.Abs(r.Depth - H) < CalcSub.qp AndAlso Math.Abs(r.Width10 - B) < CalcSub.qp AndAlso
-                   Math.Abs(r.WebThickness - T1) < CalcSub.qp AndAlso Math.Abs(r.FlangeThickness - T2) < CalcSub.qp Then
+                If Math.Abs(r.Depth - H) < CalcSub.Tolerance AndAlso Math.Abs(r.Width10 - B) < CalcSub.Tolerance AndAlso
+                   Math.Abs(r.WebThickness - T1) < CalcSub.Tolerance AndAlso Math.Abs(r.FlangeThickness - T2) < CalcSub.Tolerance Then
                     RootRadius = r.RootRadius
                     ToeRadius = r.ToeRadius
                     Return True
@@ -37,7 +37,7 @@ Partial Public Class SetDataClass
         For c As Integer = 1 To UBound(ctrl)
             If ctrl(c).UseFlag <> Global.Queries.SqlQueryText.UseFlagOn OrElse ctrl(c).TblRolL Is Nothing Then Continue For
             For Each r As FileFormat.RolLxStructure In ctrl(c).TblRolL.Skip(1)
-                If Math.Abs(r.LegLength - A) < CalcSub.qp AndAlso Math.Abs(r.LegWidth - B) < CalcSub.qp AndAlso Math.Abs(r.Thickness - T) < CalcSub.qp Then
+                If Math.Abs(r.LegLength - A) < CalcSub.Tolerance AndAlso Math.Abs(r.LegWidth - B) < CalcSub.Tolerance AndAlso Math.Abs(r.Thickness - T) < CalcSub.Tolerance Then
                     RootRadius = r.RootRadius
                     ToeRadius = r.ToeRadius
                     Return True

@@ -284,7 +284,7 @@ Partial Public Class SetDataClass
 
     ''' <summary>
     ''' The column joint of the part Pos whose X shape is XH by XB and Y shape YH by YB (within
-    ''' CalcSub.qp), set as CjjStaticData.
+    ''' CalcSub.Tolerance), set as CjjStaticData.
     ''' </summary>
     Public Shared Function SetCJJstaData(ByVal Pos As Integer, ByVal XH As Double, ByVal XB As Double, ByVal YH As Double, ByVal YB As Double) As Integer
         Dim col As FileFormat.CCCSTAxStructure = FileFormat.ColumnStaticData
@@ -293,8 +293,8 @@ Partial Public Class SetDataClass
         For i As Integer = 1 To UBound(JobData.CJJSTA)
             Dim j As FileFormat.CJJSTAxStructure = JobData.CJJSTA(i)
             If SCLib4.NoSpc(j.PAT) <> pat Then Continue For
-            If Math.Abs(j.XShape.HH - XH) < CalcSub.qp AndAlso Math.Abs(j.XShape.BB - XB) < CalcSub.qp AndAlso
-               Math.Abs(j.YShape.HH - YH) < CalcSub.qp AndAlso Math.Abs(j.YShape.BB - YB) < CalcSub.qp Then
+            If Math.Abs(j.XShape.HH - XH) < CalcSub.Tolerance AndAlso Math.Abs(j.XShape.BB - XB) < CalcSub.Tolerance AndAlso
+               Math.Abs(j.YShape.HH - YH) < CalcSub.Tolerance AndAlso Math.Abs(j.YShape.BB - YB) < CalcSub.Tolerance Then
                 FileFormat.CjjStaticData = j.Clone
                 Return i
             End If

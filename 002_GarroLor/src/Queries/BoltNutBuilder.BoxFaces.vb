@@ -22,22 +22,22 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         ' Each box gets cut1, then cut2, then the caps. All eight corners are rewritten for every
         ' box before this point, so reusing the corners array carries nothing over from the box
         ' before.
-        CalcSub.qr(cut1, startPoint, endPoint, corners)
-        CalcSub.qr(cut2, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
         ' Bit 1 of capFlags selects the lower cap and bit 2 the upper one; both, either or neither
         ' may apply. The plane is built from lowerPoint.z alone, so the cap is level whatever the
         ' member direction. The last argument is 0 for the lower cap and 1 for the upper.
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         For side = 0 To 1
             Select Case side
@@ -46,16 +46,16 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut1, startPoint, endPoint, corners)
-        CalcSub.qr(cut2, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         For side = 0 To 1
             Select Case side
@@ -64,16 +64,16 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut1, startPoint, endPoint, corners)
-        CalcSub.qr(cut2, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
     End Sub
 
     ''' <summary>
@@ -94,16 +94,16 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         ' Only one cut is applied here, against two in AddCappedBoxFaces and AddSlantedBoxFaces.
-        CalcSub.qr(cut, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         For side = 0 To 1
             Select Case side
@@ -112,15 +112,15 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         For side = 0 To 1
             Select Case side
@@ -129,15 +129,15 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2 + webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2 + webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2 + webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2 + webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         For side = 0 To 1
             Select Case side
@@ -146,15 +146,15 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, width / 2 - webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2 - webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2 - webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2 - webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
     End Sub
 
     ''' <summary>
@@ -217,16 +217,16 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut1, startPoint, endPoint, corners)
-        CalcSub.qr(cut2, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
 
         offset = 0
         ' A zero or negative gap starts the middle box on the axis; gap 10 starts it at 5.
@@ -238,16 +238,16 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.qr(px, py, pz, -innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.qr(px, py, pz, innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.qr(px, py, pz, innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.qr(px, py, pz, -innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
-        CalcSub.qr(cut1, startPoint, endPoint, corners)
-        CalcSub.qr(cut2, startPoint, endPoint, corners)
-        If (capFlags And 1) = 1 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
-        If (capFlags And 2) = 2 Then CalcSub.qr(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
-        CalcSub.qr(corners, solids, index)
+        CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
+        CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
+        If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
+        If (capFlags And 2) = 2 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -upperPoint.z), 1)
+        CalcSub.AddSolid(corners, solids, index)
     End Sub
 
     ''' <summary>

@@ -46,7 +46,7 @@ Partial Friend Class BoltNutBuilder
         count = 8
         ' With count 8 the step is 45 degrees, about 0.785 radians.
         stepAngle = 360 / count * PI / 180
-        Call CalcSub.qr(baseAngle, startX, startY, centerX, centerY)
+        Call CalcSub.AngleFromCentre(baseAngle, startX, startY, centerX, centerY)
         For idx = 1 To count
             ' Vertex 1 sits at baseAngle and the others follow in equal steps. This order matters
             ' because the edge loop below pairs each vertex with the next one.
@@ -60,7 +60,7 @@ Partial Friend Class BoltNutBuilder
             ringRadius = Sqrt((altX - centerX) * (altX - centerX) + (altY - centerY) * (altY - centerY))
             count = 8
             stepAngle = 360 / count * PI / 180
-            Call CalcSub.qr(baseAngle, altX, altY, centerX, centerY)
+            Call CalcSub.AngleFromCentre(baseAngle, altX, altY, centerX, centerY)
             For idx = 1 To count
                 angle = baseAngle + (idx - 1) * stepAngle
                 altRingX(idx) = centerX + ringRadius * Cos(angle)
@@ -559,7 +559,7 @@ Partial Friend Class BoltNutBuilder
             ' ANKLL 400 gives a bottom at -400 and a top at 50.
             bottomX = baseX : bottomY = baseY : bottomZ = baseZ - length
             topX = baseX : topY = baseY : topZ = baseZ + 50
-            Call CalcSub.qt(bottomX, bottomY, bottomZ, topX, topY, topZ, work1X, work1Y, work1Z, work2X, work2Y, work2Z, resultX, resultY, resultZ)
+            Call CalcSub.MemberAxes(bottomX, bottomY, bottomZ, topX, topY, topZ, work1X, work1Y, work1Z, work2X, work2Y, work2Z, resultX, resultY, resultZ)
             outX(row, 1) = bottomX : outY(row, 1) = bottomY : outZ(row, 1) = bottomZ
             outX(row, 2) = topX : outY(row, 2) = topY : outZ(row, 2) = topZ
             ' Columns 3 and 4 both receive the same result point.

@@ -381,7 +381,7 @@ Partial Friend Class BoltNutBuilder
                 endZ = bottomZ + boltLT
 
                 'ボルト孔
-                CalcSub.qt(startX, startY, startZ, endX, endY, endZ, outLength, out1X, out1Y, out1Z, out2X, out2Y, out2Z, out3X, out3Y, out3Z)
+                CalcSub.MemberAxes(startX, startY, startZ, endX, endY, endZ, outLength, out1X, out1Y, out1Z, out2X, out2Y, out2Z, out3X, out3Y, out3Z)
                 holeX(i, 1) = startX : holeY(i, 1) = startY : holeZ(i, 1) = startZ
                 holeX(i, 2) = endX : holeY(i, 2) = endY : holeZ(i, 2) = endZ
                 holeX(i, 3) = out3X : holeY(i, 3) = out3Y : holeZ(i, 3) = out3Z

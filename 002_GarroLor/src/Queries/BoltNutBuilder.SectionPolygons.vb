@@ -108,7 +108,7 @@ Namespace Global.Queries
                 If BY_S1 > 0.0 And BY_S2 = 0.0 Then BY_S2 = BY_S1
             End If
 
-            CalcSub.qt(pP1, pP2, nbar, mbar, lbar)
+            CalcSub.MemberAxes(pP1, pP2, nbar, mbar, lbar)
 
             ' There are two slots: index 0 for the pP1 end and 1 for the pP2 end. ComputeCutPoints
             ' keeps its shifted points here between calls.

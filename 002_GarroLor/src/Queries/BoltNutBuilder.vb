@@ -666,7 +666,7 @@ Namespace Global.Queries
                     Dim vEPoint As New GarroLor.CoordTool.Point3D(vA.Solids(i).Points(2).x, vA.Solids(i).Points(2).y, vA.Solids(i).Points(2).z)
                     ' The corner value is taken from PointFlag and changed to Double.
                     Dim vCorner As Double = vA.Solids(i).PointFlag
-                    GarroLor.CalcSub.qr(vSPoint, vEPoint, vCorner, vPointDef)
+                    GarroLor.CalcSub.SquareBoxCorners(vSPoint, vEPoint, vCorner, vPointDef)
                     Dim vNormalVectXDouble As Double
                     Dim vNormalVectYDouble As Double
                     Dim vNormalVectZDouble As Double
@@ -676,19 +676,19 @@ Namespace Global.Queries
 
                     ' Both planes share the same normal. This one is anchored at the start point
                     ' and tagged 0.
-                    GarroLor.CalcSub.qr(vPointDef, New GarroLor.CoordTool.Plane3D(vSPoint.x, vSPoint.y, vSPoint.z, vNormalVectXDouble, vNormalVectYDouble, vNormalVectZDouble), 0)
+                    GarroLor.CalcSub.CutBoxEnd(vPointDef, New GarroLor.CoordTool.Plane3D(vSPoint.x, vSPoint.y, vSPoint.z, vNormalVectXDouble, vNormalVectYDouble, vNormalVectZDouble), 0)
                     ' This plane is anchored at the end point and tagged 1, using the same normal
                     ' as the start plane.
-                    GarroLor.CalcSub.qr(vPointDef, New GarroLor.CoordTool.Plane3D(vEPoint.x, vEPoint.y, vEPoint.z, vNormalVectXDouble, vNormalVectYDouble, vNormalVectZDouble), 1)
+                    GarroLor.CalcSub.CutBoxEnd(vPointDef, New GarroLor.CoordTool.Plane3D(vEPoint.x, vEPoint.y, vEPoint.z, vNormalVectXDouble, vNormalVectYDouble, vNormalVectZDouble), 1)
                     ' The simple and detailed outputs get identical arguments. They differ only in
                     ' the target collection.
-                    GarroLor.CalcSub.qr(vATypeName, vPlane, vA.LineID, vA.Solids(i), vPointDef, vRet.Simple, False)
-                    GarroLor.CalcSub.qr(vATypeName, vPlane, vA.LineID, vA.Solids(i), vPointDef, vRet.Detail, False)
+                    GarroLor.CalcSub.DrawBoxEdges(vATypeName, vPlane, vA.LineID, vA.Solids(i), vPointDef, vRet.Simple, False)
+                    GarroLor.CalcSub.DrawBoxEdges(vATypeName, vPlane, vA.LineID, vA.Solids(i), vPointDef, vRet.Detail, False)
                 Else
                     ' Every other solid goes to both outputs through the shorter overload, without
                     ' the nine-point step.
-                    GarroLor.CalcSub.qr(vATypeName, vA.Solids(i), vRet.Simple)
-                    GarroLor.CalcSub.qr(vATypeName, vA.Solids(i), vRet.Detail)
+                    GarroLor.CalcSub.DrawSolidOutline(vATypeName, vA.Solids(i), vRet.Simple)
+                    GarroLor.CalcSub.DrawSolidOutline(vATypeName, vA.Solids(i), vRet.Detail)
                 End If
             Next i
 

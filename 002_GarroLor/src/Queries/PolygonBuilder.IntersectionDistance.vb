@@ -55,7 +55,7 @@ Partial Friend Class PolygonBuilder
             For igyou As Integer = 1 To UBound(polygonPoints) + 1
                 polygon1(igyou) = New GarroLor.CoordTool.Point3D(polygonPoints(igyou - 1))
             Next
-            targetPoint = GarroLor.CalcSub.qr(pointIndex, midPoint, polygon1)
+            targetPoint = GarroLor.CalcSub.OutwardPoint(pointIndex, midPoint, polygon1)
 
             ' Slot 0 is a placeholder so collected records start at 1, and connections(0) is
             ' skipped likewise. Repeated records are not filtered. They add the same faces again,
@@ -281,7 +281,7 @@ Partial Friend Class PolygonBuilder
 
                                         ' The face tables below index solidPoints up to 8, so this
                                         ' form must yield eight points.
-                                        GarroLor.CalcSub.qr(axisStart, axisEnd, halfWidth, solidPoints)
+                                        GarroLor.CalcSub.SquareBoxCorners(axisStart, axisEnd, halfWidth, solidPoints)
                                     Else
                                         ReDim solidPoints(GarroLor.Poly3D.rt.PolygonArray(polyIndex).Solids(seq1).PointNum)
                                         For ptNo As Integer = 1 To GarroLor.Poly3D.rt.PolygonArray(polyIndex).Solids(seq1).PointNum
@@ -402,9 +402,9 @@ Partial Friend Class PolygonBuilder
                                 If (boxes(planeNo).Zmin <= crossPoint.z And crossPoint.z <= boxes(planeNo).Zmax) Then
                                     Dim dist As Double = 0
                                     dist = GarroLor.CoordTool.PointPointDist3D(midPoint, crossPoint)
-                                    ' The crossing must lie within qp plus that face's depth of
+                                    ' The crossing must lie within Tolerance plus that face's depth of
                                     ' the midpoint.
-                                    If (dist <= GarroLor.CalcSub.qp + depths(planeNo)) Then
+                                    If (dist <= GarroLor.CalcSub.Tolerance + depths(planeNo)) Then
                                         ' The winner is ranked by distance to targetPoint, but the
                                         ' returned value is the distance from midPoint. On a tie
                                         ' the first face found is kept.
@@ -455,26 +455,26 @@ Partial Friend Class PolygonBuilder
                     Dim ptAfter As New GarroLor.CoordTool.Point3D(offsetPoints(idxAfter))
                     Dim crossPt As New GarroLor.CoordTool.Point3D()
                     ' When the previous edge turns less than 30 degrees from this edge, ptPrev
-                    ' goes through CalcMove3D with the midpoint-to-target line and qp before it
+                    ' goes through CalcMove3D with the midpoint-to-target line and Tolerance before it
                     ' serves as the far end of the line cut against the hit plane. The same
                     ' applies to ptAfter below.
                     If (GarroLor.CoordTool.VectorVectorDegree3D(ptCurrent.x - ptPrev.x, ptCurrent.y - ptPrev.y, ptCurrent.z - ptPrev.z, ptNext.x - ptCurrent.x, ptNext.y - ptCurrent.y, ptNext.z - ptCurrent.z, 0.0001) < 30) Then
-                        GarroLor.CoordTool.CalcMove3D(ptCurrent, midPoint, targetPoint, GarroLor.CalcSub.qp, ptPrev)
+                        GarroLor.CoordTool.CalcMove3D(ptCurrent, midPoint, targetPoint, GarroLor.CalcSub.Tolerance, ptPrev)
                     End If
                     If (GarroLor.CoordTool.VectorVectorDegree3D(ptNext.x - ptCurrent.x, ptNext.y - ptCurrent.y, ptNext.z - ptCurrent.z, ptAfter.x - ptNext.x, ptAfter.y - ptNext.y, ptAfter.z - ptNext.z, 0.0001) < 30) Then
-                        GarroLor.CoordTool.CalcMove3D(ptNext, midPoint, targetPoint, GarroLor.CalcSub.qp, ptAfter)
+                        GarroLor.CoordTool.CalcMove3D(ptNext, midPoint, targetPoint, GarroLor.CalcSub.Tolerance, ptAfter)
                     End If
 
                     If (GarroLor.CoordTool.CalcCrossLinePlane(ptCurrent, ptPrev, hitPlane, crossPt) <> -1) Then
                         ' The move is measured as a sum of absolute differences, so a shift of
                         ' (3,4,0) counts as 7, not 5. The limit is strict, unlike the earlier
                         ' inclusive test. A point that fails the test keeps its place.
-                        If (Math.Abs(ptCurrent.x - crossPt.x) + Math.Abs(ptCurrent.y - crossPt.y) + Math.Abs(ptCurrent.z - crossPt.z) < GarroLor.CalcSub.qp + hitDepth) Then
+                        If (Math.Abs(ptCurrent.x - crossPt.x) + Math.Abs(ptCurrent.y - crossPt.y) + Math.Abs(ptCurrent.z - crossPt.z) < GarroLor.CalcSub.Tolerance + hitDepth) Then
                             offsetPoints(idxCurrent) = New GarroLor.CoordTool.Point3D(crossPt)
                         End If
                     End If
                     If (GarroLor.CoordTool.CalcCrossLinePlane(ptNext, ptAfter, hitPlane, crossPt) <> -1) Then
-                        If (Math.Abs(ptNext.x - crossPt.x) + Math.Abs(ptNext.y - crossPt.y) + Math.Abs(ptNext.z - crossPt.z) < GarroLor.CalcSub.qp + hitDepth) Then
+                        If (Math.Abs(ptNext.x - crossPt.x) + Math.Abs(ptNext.y - crossPt.y) + Math.Abs(ptNext.z - crossPt.z) < GarroLor.CalcSub.Tolerance + hitDepth) Then
                             offsetPoints(idxNext) = New GarroLor.CoordTool.Point3D(crossPt)
                         End If
                     End If

@@ -29,7 +29,7 @@ Partial Friend Class PolygonBuilder
                 TBP(ivtb) = New CoordTool.Point3D(basePoints(ivtb - 1))
             Next
             '鉛直線の生成
-            Dim vsector As CoordTool.Point3D = CalcSub.qr(pointIndex, tnpoint, TBP)
+            Dim vsector As CoordTool.Point3D = CalcSub.OutwardPoint(pointIndex, tnpoint, TBP)
             '壁芯ポイントを含む面を求める
             Dim tHHAI() As Integer
             ' tHHAI is one-based, and slot 0 is never used. A UBound of 0 means no face was found.
@@ -226,7 +226,7 @@ Partial Friend Class PolygonBuilder
                                         Dim Y2 As Double = Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).PointFlag
                                         Dim LP0 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).X, Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Y, Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Z) '始点X,Y,Z
                                         Dim LP1 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).X, Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Y, Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Z) '終点X,Y,Z
-                                        CalcSub.qr(LP0, LP1, Y2, TBox)
+                                        CalcSub.SquareBoxCorners(LP0, LP1, Y2, TBox)
                                     Else
                                         'ポイント数の指定があるとき
                                         ReDim TBox(Poly3D.rt.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum)
@@ -358,9 +358,9 @@ Partial Friend Class PolygonBuilder
                             ' A face is a candidate only if the line through the midpoint and the
                             ' vertical point meets its plane, and the crossing lies inside the
                             ' face's box, with inclusive bounds. The crossing must also be no
-                            ' farther from the midpoint than CalcSub.qp plus that face's chamfer
+                            ' farther from the midpoint than CalcSub.Tolerance plus that face's chamfer
                             ' width.
-                            If d2w <= CalcSub.qp + tchamferwidettharray(tpolygon3d0) Then
+                            If d2w <= CalcSub.Tolerance + tchamferwidettharray(tpolygon3d0) Then
                                 Dim d3w As Double = 0
                                 d3w = CoordTool.PointPointDist3D(vsector, tcrosspoint3d)
                                 ' Candidates are ranked by their distance from the vertical point,
@@ -409,20 +409,20 @@ Partial Friend Class PolygonBuilder
                     pm.X - pmm.X, pm.Y - pmm.Y, pm.Z - pmm.Z, pp.X - pm.X, pp.Y - pm.Y, pp.Z - pm.Z, 0.0001) < 30 Then
                         '同一面状のポイントの場合
                         'ポイントの壁芯ポイントを含む平面への射影
-                        CoordTool.CalcMove3D(pm, tnpoint, vsector, CalcSub.qp, pmm)
+                        CoordTool.CalcMove3D(pm, tnpoint, vsector, CalcSub.Tolerance, pmm)
                     End If
                     ' This is the same straight-run test for pp, using ppp as the next point.
                     If CoordTool.VectorVectorDegree3D( _
                     pp.X - pm.X, pp.Y - pm.Y, pp.Z - pm.Z, ppp.X - pp.X, ppp.Y - pp.Y, ppp.Z - pp.Z, 0.0001) < 30 Then
                         '同一面状のポイントの場合
                         'ポイントの壁芯ポイントを含む平面への射影
-                        CoordTool.CalcMove3D(pp, tnpoint, vsector, CalcSub.qp, ppp)
+                        CoordTool.CalcMove3D(pp, tnpoint, vsector, CalcSub.Tolerance, ppp)
                     End If
                     '前後ポイントの平面との交点
-                    If CoordTool.CalcCrossLinePlane(pm, pmm, tbestpolyplane, pm2) <> -1 AndAlso Math.Abs(pm.X - pm2.X) + Math.Abs(pm.Y - pm2.Y) + Math.Abs(pm.Z - pm2.Z) < CalcSub.qp + tbestpolychamferwidth Then
+                    If CoordTool.CalcCrossLinePlane(pm, pmm, tbestpolyplane, pm2) <> -1 AndAlso Math.Abs(pm.X - pm2.X) + Math.Abs(pm.Y - pm2.Y) + Math.Abs(pm.Z - pm2.Z) < CalcSub.Tolerance + tbestpolychamferwidth Then
                         outPoints(listM) = New CoordTool.Point3D(pm2)
                     End If
-                    If CoordTool.CalcCrossLinePlane(pp, ppp, tbestpolyplane, pp2) <> -1 AndAlso Math.Abs(pp.X - pp2.X) + Math.Abs(pp.Y - pp2.Y) + Math.Abs(pp.Z - pp2.Z) < CalcSub.qp + tbestpolychamferwidth Then
+                    If CoordTool.CalcCrossLinePlane(pp, ppp, tbestpolyplane, pp2) <> -1 AndAlso Math.Abs(pp.X - pp2.X) + Math.Abs(pp.Y - pp2.Y) + Math.Abs(pp.Z - pp2.Z) < CalcSub.Tolerance + tbestpolychamferwidth Then
                         outPoints(listP) = New CoordTool.Point3D(pp2)
                     End If
                 End If

@@ -57,7 +57,7 @@ Partial Friend Class PolygonBuilder
                 observed(i) = New GarroLor.CoordTool.Point3D(x, y, z)
             Next
             Dim indexTable(0, 0) As Integer
-            Call GarroLor.CalcSub.qr(observed, indexTable)
+            Call GarroLor.CalcSub.Triangulate(observed, indexTable)
             ReDim groups(indexTable.GetUpperBound(0), indexTable.GetUpperBound(1)) '配列の再定義 0,0はゼロで初期化(Matlab仕様) 2016.10.9
             For i As Integer = 1 To indexTable.GetUpperBound(0)
                 groups(i, 0) = New GarroLor.CoordTool.Point3D(CDbl(indexTable(i, 0)), 0, 0) '0行目にベクトル数

@@ -78,7 +78,7 @@ Partial Friend Class PolygonBuilder
                                 Dim th As Double = pointy(j, 0)
                                 Dim p0 As New Point3D(pointx(j, 1), pointy(j, 1), pointz(j, 1))
                                 Dim p1 As New Point3D(pointx(j, 2), pointy(j, 2), pointz(j, 2))
-                                Call qr(p0, p1, th, width, vs)
+                                Call AxisSolidCorners(p0, p1, th, width, vs)
 
                             Else
 
