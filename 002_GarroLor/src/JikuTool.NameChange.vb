@@ -9,13 +9,13 @@ Partial Public Class JikuTool
     ''' 通り名称ファイルからレイヤ，通り名称を変更する
     ''' </summary>
     Public Shared Sub JikuNameChange(Optional IOjob As String = "")
-        ' An empty argument reuses the job name kept in ki from an earlier call.
+        ' An empty argument reuses the job name kept in selectedJob from an earlier call.
         If IOjob <> "" Then
-            ki = IOjob
+            selectedJob = IOjob
         End If
         ' AutoAccess is off, so Open and Close are called explicitly. Every return after Open
         ' must Close.
-        Dim jobDb As DB = New DB(ki, "") With {.AutoAccess = False}
+        Dim jobDb As DB = New DB(selectedJob, "") With {.AutoAccess = False}
 
         jobDb.Open()
         ' The name counts are one more than Nspx, Nspy and Nspz, matching the 1 to N+1 loops

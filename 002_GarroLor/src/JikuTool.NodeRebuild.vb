@@ -12,22 +12,22 @@ Partial Public Class JikuTool
     ''' </summary>
     Public Const JikuAki As Double = 2000
     ''' <summary>
-    ''' Outer X bounds (kj, kk), Y bounds (kl, km) and Z bounds (kn, ko), including the JikuAki
+    ''' Outer X bounds (outerMinX, outerMaxX), Y bounds (outerMinY, outerMaxY) and Z bounds (outerMinZ, outerMaxZ), including the JikuAki
     ''' margin. kxo and kxp set them, and the crossing helpers read them.
     ''' </summary>
-    Private Shared kj As Double
-    Private Shared kk As Double
-    Private Shared kl As Double
-    Private Shared km As Double
-    Private Shared kn As Double
-    Private Shared ko As Double
+    Private Shared outerMinX As Double
+    Private Shared outerMaxX As Double
+    Private Shared outerMinY As Double
+    Private Shared outerMaxY As Double
+    Private Shared outerMinZ As Double
+    Private Shared outerMaxZ As Double
     ''' <summary>
-    ''' Map a grid index from 0 to N+2 to the axis ID stored in a node: kr for X into VID1, kt for Y
-    ''' into VID2, ku for Z into HID.
+    ''' Map a grid index from 0 to N+2 to the axis ID stored in a node: xAxisIds for X into VID1, yAxisIds for Y
+    ''' into VID2, zAxisIds for Z into HID.
     ''' </summary>
-    Private Shared kr As Integer()
-    Private Shared kt As Integer()
-    Private Shared ku As Integer()
+    Private Shared xAxisIds As Integer()
+    Private Shared yAxisIds As Integer()
+    Private Shared zAxisIds As Integer()
 
     ''' <summary>
     ''' Re-points every node reference in the stock data to the node found for the same HID, VID1
@@ -168,19 +168,19 @@ Partial Public Class JikuTool
         Dim EL2 As New CoordTool.Point2D
         Dim CP As New CoordTool.Point2D
 
-        ' HenkouJiku = 1 gives the line x = NewPosi across the Y bounds kl..km; any other value
-        ' gives y = NewPosi across kj..kk. These bounds come from the last kxo or kxp run, so one
+        ' HenkouJiku = 1 gives the line x = NewPosi across the Y bounds outerMinY..outerMaxY; any other value
+        ' gives y = NewPosi across outerMinX..outerMaxX. These bounds come from the last kxo or kxp run, so one
         ' of them must run first.
         If HenkouJiku = 1 Then
             EL1.x = NewPosi
-            EL1.y = kl
+            EL1.y = outerMinY
             EL2.x = NewPosi
-            EL2.y = km
+            EL2.y = outerMaxY
         Else
             EL1.y = NewPosi
-            EL1.x = kj
+            EL1.x = outerMinX
             EL2.y = NewPosi
-            EL2.x = kk
+            EL2.x = outerMaxX
         End If
 
         For i = 1 To UBound(JobData.KeiNode)
@@ -236,14 +236,14 @@ ExitSub:
 
         If HenkouJiku = 1 Then
             EL1.x = NewPosi
-            EL1.y = kl
+            EL1.y = outerMinY
             EL2.x = NewPosi
-            EL2.y = km
+            EL2.y = outerMaxY
         Else
             EL1.y = NewPosi
-            EL1.x = kj
+            EL1.x = outerMinX
             EL2.y = NewPosi
-            EL2.x = kk
+            EL2.x = outerMaxX
         End If
 
         For i = 1 To UBound(knKZ)
@@ -298,7 +298,7 @@ ExitSub:
         Dim LowEnko As Integer
         Dim LcEnko As Integer
 
-        Dim db As New DB(ki, "")
+        Dim db As New DB(selectedJob, "")
         retCode = db.ReadKEI002(JobData.KEI002)
 
         ' Returns -1 before any gauge is shown when the read fails or when there is no X or Y span
@@ -371,12 +371,12 @@ ExitSub:
         JobData.KEI001.MaxNID = 0
 
         ' Store the bounds the crossing helpers use for their full-width lines.
-        kj = Xst(0)
-        kk = Xst(JobData.Nspx + 2)
-        kl = Yst(0)
-        km = Yst(JobData.Nspy + 2)
-        kn = Zst(0)
-        ko = Zst(JobData.Nspz + 2)
+        outerMinX = Xst(0)
+        outerMaxX = Xst(JobData.Nspx + 2)
+        outerMinY = Yst(0)
+        outerMaxY = Yst(JobData.Nspy + 2)
+        outerMinZ = Zst(0)
+        outerMaxZ = Zst(JobData.Nspz + 2)
 
         CurrentNID = 0
         iy = 0
@@ -426,9 +426,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -439,9 +439,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -451,9 +451,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP2.x,
                                     .PosiY = CP2.y,
@@ -490,9 +490,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -528,9 +528,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -544,9 +544,9 @@ ExitSub:
                             CurrentNID = JobData.KEI001.MaxNID + 1
                             JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                 .ID = CurrentNID,
-                                .HID = ku(iz),
-                                .VID1 = kr(i4),
-                                .VID2 = kt(i3),
+                                .HID = zAxisIds(iz),
+                                .VID1 = xAxisIds(i4),
+                                .VID2 = yAxisIds(i3),
                                 .GroupID = 0,
                                 .PosiX = Xst(i4),
                                 .PosiY = Yst(i3),
@@ -571,9 +571,9 @@ ExitSub:
                         CurrentNID = JobData.KEI001.MaxNID + 1
                         JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                             .ID = CurrentNID,
-                            .HID = ku(i5),
-                            .VID1 = kr(i7),
-                            .VID2 = kt(i6),
+                            .HID = zAxisIds(i5),
+                            .VID1 = xAxisIds(i7),
+                            .VID2 = yAxisIds(i6),
                             .GroupID = 0,
                             .PosiX = Xst(i7),
                             .PosiY = Yst(i6),
@@ -618,7 +618,7 @@ ExitSub:
     Private Shared Function kxp(ByVal KoujinData As Boolean) As Integer
         Dim retCode As Integer
 
-        Dim db As New DB(ki, "")
+        Dim db As New DB(selectedJob, "")
         retCode = db.ReadKEI002(JobData.KEI002)
 
         If retCode <> 0 Or
@@ -667,12 +667,12 @@ ExitSub:
         Zst(JobData.Nspz + 2) = Zst(JobData.Nspz + 1) + JikuAki
 
         ' Refresh the bounds for the crossing helpers, as kxo does.
-        kj = Xst(0)
-        kk = Xst(JobData.Nspx + 2)
-        kl = Yst(0)
-        km = Yst(JobData.Nspy + 2)
-        kn = Zst(0)
-        ko = Zst(JobData.Nspz + 2)
+        outerMinX = Xst(0)
+        outerMaxX = Xst(JobData.Nspx + 2)
+        outerMinY = Yst(0)
+        outerMaxY = Yst(JobData.Nspy + 2)
+        outerMinZ = Zst(0)
+        outerMaxZ = Zst(JobData.Nspz + 2)
 
         Dim iy As Integer
         Dim iz As Integer

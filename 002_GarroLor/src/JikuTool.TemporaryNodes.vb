@@ -36,7 +36,7 @@ Partial Public Class JikuTool
         Dim DA As DB
 
         '201404
-        DA = New DB(ki, "")
+        DA = New DB(selectedJob, "")
         ' Needs a read result of 0 and at least one record from index 1 upward. Otherwise KeiNode
         ' is neither changed nor written.
         If DA.ReadKEI402(KEI402, "") = 0 And UBound(KEI402) > 0 Then
@@ -418,14 +418,14 @@ Partial Public Class JikuTool
 
     '201502 Dimension
     Private Shared Function NODEARRAY(Xn As Integer, Yn As Integer, Zn As Integer, ByRef Z As Integer, ByRef X As Integer, ByRef Y As Integer, ByRef IDX As Integer) As Integer
-        ' X, Y and Z are set from kr, kt and ku on both paths. With no nodes loaded, a new ID is
+        ' X, Y and Z are set from xAxisIds, yAxisIds and zAxisIds on both paths. With no nodes loaded, a new ID is
         ' taken from KEI001.MaxNID (10 gives IDX 11 and MaxNID 11) and 0 is returned. Otherwise
         ' IDX and the result both equal NodeIndex at that position.
         Dim IDXT As Integer
 
-        Z = ku(Zn)
-        X = kr(Xn)
-        Y = kt(Yn)
+        Z = zAxisIds(Zn)
+        X = xAxisIds(Xn)
+        Y = yAxisIds(Yn)
 
         IDXT = 0
         If KeiNode Is Nothing OrElse UBound(KeiNode) = 0 Then
@@ -496,7 +496,7 @@ Partial Public Class JikuTool
             Exit Function
         End If
 
-        Dim DA As DB = New DB(ki, "")
+        Dim DA As DB = New DB(selectedJob, "")
         DA.ReadKEI002(KEI002)
 
         ' Index 0 is unused; spans are copied from index 1.
@@ -600,7 +600,7 @@ Partial Public Class JikuTool
             .Kai2 = NSPZ + 1
         }
 
-        Dim DA As DB = New DB(ki, "")
+        Dim DA As DB = New DB(selectedJob, "")
         DA.WriteVerticalPlane(VerticalPlane)
         ' MaxVID equals the last VID, so IDs reserved later by INXPLANE follow on.
         KEI001.MaxVID = NSPX + NSPY + 6
@@ -642,7 +642,7 @@ Partial Public Class JikuTool
         .ConnectHID = 0
         }
 
-        Dim DA As DB = New DB(ki, "")
+        Dim DA As DB = New DB(selectedJob, "")
         Call DA.WriteHorizontalPlane(HorizontalPlane)
         KEI001.MaxHID = NSPZ + 3
     End Sub
@@ -784,7 +784,7 @@ Partial Public Class JikuTool
     Private Shared Sub CopyJobData(ByRef tempstk As JobData.StockData)
         JobData.JobDataInitialize()
         Call JobData.ReadAllJobData("", "", 0, -1)
-        JobData.ReadSpan(ki)
+        JobData.ReadSpan(selectedJob)
 
         tempstk = New JobData.StockData
         Call tempstk.CopyFromJobData()
@@ -799,7 +799,7 @@ Partial Public Class JikuTool
         End If
         ' AutoAccess is off and the connection is opened here, so all the writes below share it
         ' until Close.
-        Dim DA As DB = New DB(ki, "") With {
+        Dim DA As DB = New DB(selectedJob, "") With {
             .AutoAccess = False
         }
 

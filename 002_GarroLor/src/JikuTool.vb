@@ -22,7 +22,7 @@ Partial Public Class JikuTool
     Shared NumZ As Integer
     Shared VIDIndex() As VHXYZ
     Shared HIDIndex() As VHXYZ
-    Shared ki As String = BasicTool.JobFile
+    Shared selectedJob As String = BasicTool.JobFile
 
     ''' <summary>
     ''' 道通り番号から座標インデックスを求める
@@ -43,9 +43,9 @@ Partial Public Class JikuTool
 
         ' Each axis has slots 0 to Num+1. Tno -1 maps to slot 0 and -2 to the last slot, so Nspx=3
         ' gives X slots 0 to 5.
-        ReDim kr(NumX + 1)    'X軸道通り番号(座標インデックス)
-        ReDim kt(NumY + 1)    'Y軸道通り番号(座標インデックス)
-        ReDim ku(NumZ + 1)    'Z軸道通り番号(座標インデックス)
+        ReDim xAxisIds(NumX + 1)    'X軸道通り番号(座標インデックス)
+        ReDim yAxisIds(NumY + 1)    'Y軸道通り番号(座標インデックス)
+        ReDim zAxisIds(NumZ + 1)    'Z軸道通り番号(座標インデックス)
 
         Dim MaxVID As Integer = 0
         Dim MaxHID As Integer = 0
@@ -77,7 +77,7 @@ Partial Public Class JikuTool
                     n3 = NumX + 1
                 End If
 
-                kr(n3) = n2
+                xAxisIds(n3) = n2
                 VIDIndex(n2) = New VHXYZ With {.Tno = n3, .Syu = 1}
             ElseIf JobData.VerticalPlane(i).Syu = 2 Then   'Y通り
                 n3 = JobData.VerticalPlane(i).Tno
@@ -87,7 +87,7 @@ Partial Public Class JikuTool
                     n3 = NumY + 1
                 End If
 
-                kt(n3) = n2
+                yAxisIds(n3) = n2
                 VIDIndex(n2) = New VHXYZ With {.Tno = n3, .Syu = 2}
             End If
         Next
@@ -101,7 +101,7 @@ Partial Public Class JikuTool
                     n3 = NumZ + 1
                 End If
 
-                ku(n3) = JobData.HorizontalPlane(i).HID
+                zAxisIds(n3) = JobData.HorizontalPlane(i).HID
                 HIDIndex(JobData.HorizontalPlane(i).HID) = New VHXYZ With {.Tno = n3, .Syu = 3}
             End If
         Next
@@ -175,12 +175,12 @@ Partial Public Class JikuTool
     Public Shared Sub CalcJikuAll(Optional ByVal GaugeFlag As Boolean = True, Optional ByVal IOjob As String = "", Optional ByVal NodeUpdate As Boolean = False)
         ' ジョブ名が指定された時に
         If IOjob <> "" Then
-            ' ki is shared, so this job stays selected for later calls, including the DB used
+            ' selectedJob is shared, so this job stays selected for later calls, including the DB used
             ' by CalcNearPoint.
-            JikuTool.ki = IOjob
+            JikuTool.selectedJob = IOjob
         End If
 
-        Dim DB As New DB(JikuTool.ki, "")
+        Dim DB As New DB(JikuTool.selectedJob, "")
 
         'ＤＢのレベル“KEI001”を読み込む
         Dim ret As Integer = 0
@@ -255,9 +255,9 @@ Partial Public Class JikuTool
         If UBound(JobData.KeiNode) >= 1 Then
             '　ジョブ名が指定された時に，変更する
             If IOjob <> "" Then
-                JikuTool.ki = IOjob
+                JikuTool.selectedJob = IOjob
             End If
-            Dim DB As DB = New DB(JikuTool.ki, "")
+            Dim DB As DB = New DB(JikuTool.selectedJob, "")
 
             Dim GaugeTxt(1) As String
             GaugeTxt(1) = ab.di.bms()
@@ -319,7 +319,7 @@ Partial Public Class JikuTool
         GaugePer2(1) = 0
 
         Dim mIndex As Integer = 1, Showflag As Boolean = True
-        Dim DB As New DB(ki, "")
+        Dim DB As New DB(selectedJob, "")
 
         ' ゲージ表示
         If GaugeFlag Then
