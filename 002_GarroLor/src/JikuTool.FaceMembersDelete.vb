@@ -7,7 +7,7 @@ Imports System.Data.SQLite
 
 Partial Public Class JikuTool
     '断面削除用
-    Private Shared Sub la(ByRef stock As JobData.StockData, faceNo As Integer, faceKind As Integer, Optional frameFace() As Integer = Nothing)
+    Private Shared Sub DeleteFaceMembers(ByRef stock As JobData.StockData, faceNo As Integer, faceKind As Integer, Optional frameFace() As Integer = Nothing)
         '   stock:StockData, faceNo:面番号, faceKind:0=X面,1=Y面,2=Z面, frameFace:配列は、sunhaiが接続している断面が何面なのか調べるため使用
         Dim lastIdx, i As Integer    '要素数
         ' delCount is reset to 0 before each array. While an array is scanned, its live entries
@@ -15,7 +15,7 @@ Partial Public Class JikuTool
         Dim delCount As Integer        'カウント数
         ' faceKind picks the node field each member's node is compared with: 0 uses
         ' KeiNode(...).HID, 1 uses VID1 and 2 uses VID2. Any other value matches no Case, so
-        ' nothing is removed here, though la(stock) at the end still runs. Every array is treated
+        ' nothing is removed here, though RepointNodes(stock) at the end still runs. Every array is treated
         ' as 1-based. Slot 0 is never tested and survives every ReDim Preserve, so an array that
         ' loses all its entries ends with upper bound 0 rather than becoming Nothing.
         Select Case faceKind
@@ -1149,9 +1149,9 @@ Partial Public Class JikuTool
         End Select
 
         ' faceNo and faceKind are required in this signature, so this one-argument call binds to
-        ' another overload of la. It runs after every array above has been compacted, and it runs
+        ' RepointNodes. It runs after every array above has been compacted, and it runs
         ' even when faceKind matched no Case.
-        la(stock)   'JikuToolによる削除
+        RepointNodes(stock)   'JikuToolによる削除
 
     End Sub
 End Class

@@ -461,16 +461,16 @@ Partial Public Class JikuTool
         End If
     End Sub
 
-    Private Shared Function la(ByVal stock As JobData.StockData, ByVal hid As Integer, ByVal vid1 As Integer, ByVal vid2 As Integer) As Integer
+    Private Shared Function FindNodeIndex(ByVal stock As JobData.StockData, ByVal hid As Integer, ByVal vid1 As Integer, ByVal vid2 As Integer) As Integer
         ' Returns the first 1-based KeiNode index with matching HID, VID1 and VID2, or -1 when
         ' there is none. INDNODE returns 0 for not found instead, so callers of this function
         ' must test for -1.
         If stock.KeiNode Is Nothing = True Then Return -1
         If UBound(stock.KeiNode) = 0 Then Return -1
-        la = -1
+        FindNodeIndex = -1
         For ib As Integer = 1 To UBound(stock.KeiNode)
             If stock.KeiNode(ib).HID = hid And stock.KeiNode(ib).VID1 = vid1 And stock.KeiNode(ib).VID2 = vid2 Then
-                la = ib
+                FindNodeIndex = ib
                 Exit Function
             End If
         Next

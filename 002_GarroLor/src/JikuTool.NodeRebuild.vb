@@ -35,25 +35,25 @@ Partial Public Class JikuTool
     ''' still index that array when this runs. Null arrays are skipped, and index 0 of every array
     ''' is never touched.
     ''' </summary>
-    Private Shared Sub la(ByRef hs As JobData.StockData)
+    Private Shared Sub RepointNodes(ByRef hs As JobData.StockData)
 
         If hs.FFhai IsNot Nothing Then
             For i = 1 To UBound(hs.FFhai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.FFhai(i).NodeID).HID, JobData.KeiNode(hs.FFhai(i).NodeID).VID1, JobData.KeiNode(hs.FFhai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.FFhai(i).NodeID).HID, JobData.KeiNode(hs.FFhai(i).NodeID).VID1, JobData.KeiNode(hs.FFhai(i).NodeID).VID2)
                 hs.FFhai(i).NodeID = NewHTNo
             Next
         End If
 
         If hs.NNhai IsNot Nothing Then
             For i = 1 To UBound(hs.NNhai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.NNhai(i).NodeID).HID, JobData.KeiNode(hs.NNhai(i).NodeID).VID1, JobData.KeiNode(hs.NNhai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.NNhai(i).NodeID).HID, JobData.KeiNode(hs.NNhai(i).NodeID).VID1, JobData.KeiNode(hs.NNhai(i).NodeID).VID2)
                 hs.NNhai(i).NodeID = NewHTNo
             Next
         End If
 
         If hs.FChai IsNot Nothing Then
             For i = 1 To UBound(hs.FChai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.FChai(i).NodeID).HID, JobData.KeiNode(hs.FChai(i).NodeID).VID1, JobData.KeiNode(hs.FChai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.FChai(i).NodeID).HID, JobData.KeiNode(hs.FChai(i).NodeID).VID1, JobData.KeiNode(hs.FChai(i).NodeID).VID2)
                 hs.FChai(i).NodeID = NewHTNo
             Next
         End If
@@ -63,9 +63,9 @@ Partial Public Class JikuTool
         If hs.CChai IsNot Nothing Then
             For i = 1 To UBound(hs.CChai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.CChai(i).BNodeID).HID, JobData.KeiNode(hs.CChai(i).BNodeID).VID1, JobData.KeiNode(hs.CChai(i).BNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.CChai(i).BNodeID).HID, JobData.KeiNode(hs.CChai(i).BNodeID).VID1, JobData.KeiNode(hs.CChai(i).BNodeID).VID2)
                 hs.CChai(i).BNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.CChai(i).TNodeID).HID, JobData.KeiNode(hs.CChai(i).TNodeID).VID1, JobData.KeiNode(hs.CChai(i).TNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.CChai(i).TNodeID).HID, JobData.KeiNode(hs.CChai(i).TNodeID).VID1, JobData.KeiNode(hs.CChai(i).TNodeID).VID2)
                 hs.CChai(i).TNodeID = NewHTNo2
             Next
         End If
@@ -73,9 +73,9 @@ Partial Public Class JikuTool
         If hs.PPhai IsNot Nothing Then
             For i = 1 To UBound(hs.PPhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.PPhai(i).BNodeID).HID, JobData.KeiNode(hs.PPhai(i).BNodeID).VID1, JobData.KeiNode(hs.PPhai(i).BNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.PPhai(i).BNodeID).HID, JobData.KeiNode(hs.PPhai(i).BNodeID).VID1, JobData.KeiNode(hs.PPhai(i).BNodeID).VID2)
                 hs.PPhai(i).BNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.PPhai(i).TNodeID).HID, JobData.KeiNode(hs.PPhai(i).TNodeID).VID1, JobData.KeiNode(hs.PPhai(i).TNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.PPhai(i).TNodeID).HID, JobData.KeiNode(hs.PPhai(i).TNodeID).VID1, JobData.KeiNode(hs.PPhai(i).TNodeID).VID2)
                 hs.PPhai(i).TNodeID = NewHTNo2
             Next
         End If
@@ -83,9 +83,9 @@ Partial Public Class JikuTool
         If hs.GGhai IsNot Nothing Then
             For i = 1 To UBound(hs.GGhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.GGhai(i).SNodeID).HID, JobData.KeiNode(hs.GGhai(i).SNodeID).VID1, JobData.KeiNode(hs.GGhai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.GGhai(i).SNodeID).HID, JobData.KeiNode(hs.GGhai(i).SNodeID).VID1, JobData.KeiNode(hs.GGhai(i).SNodeID).VID2)
                 hs.GGhai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.GGhai(i).ENodeID).HID, JobData.KeiNode(hs.GGhai(i).ENodeID).VID1, JobData.KeiNode(hs.GGhai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.GGhai(i).ENodeID).HID, JobData.KeiNode(hs.GGhai(i).ENodeID).VID1, JobData.KeiNode(hs.GGhai(i).ENodeID).VID2)
                 hs.GGhai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -95,7 +95,7 @@ Partial Public Class JikuTool
                 ' Only Point(1) through Point(Corner) are remapped; points beyond Corner keep
                 ' their old IDs.
                 For j = 1 To hs.WWhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID2)
                     hs.WWhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -104,7 +104,7 @@ Partial Public Class JikuTool
         If hs.XWhai IsNot Nothing Then
             For i = 1 To UBound(hs.XWhai)
                 For j = 1 To hs.XWhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID2)
                     hs.XWhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -113,9 +113,9 @@ Partial Public Class JikuTool
         If hs.BRAThai IsNot Nothing Then
             For i = 1 To UBound(hs.BRAThai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.BRAThai(i).SNodeID).HID, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID1, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.BRAThai(i).SNodeID).HID, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID1, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID2)
                 hs.BRAThai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.BRAThai(i).ENodeID).HID, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID1, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.BRAThai(i).ENodeID).HID, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID1, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID2)
                 hs.BRAThai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -123,9 +123,9 @@ Partial Public Class JikuTool
         If hs.KOBAhai IsNot Nothing Then
             For i = 1 To UBound(hs.KOBAhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.KOBAhai(i).SNodeID).HID, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.KOBAhai(i).SNodeID).HID, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID2)
                 hs.KOBAhai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.KOBAhai(i).ENodeID).HID, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.KOBAhai(i).ENodeID).HID, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID2)
                 hs.KOBAhai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -134,7 +134,7 @@ Partial Public Class JikuTool
             For i = 1 To UBound(hs.SLABhai)
                 Dim HTNo As Integer = hs.SLABhai(i).HID
                 For j = 1 To hs.SLABhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID2)
                     hs.SLABhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -142,7 +142,7 @@ Partial Public Class JikuTool
 
         If hs.SCSIGD IsNot Nothing Then
             For i = 1 To UBound(hs.SCSIGD)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.SCSIGD(i).NodeID).HID, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID1, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.SCSIGD(i).NodeID).HID, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID1, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID2)
                 hs.SCSIGD(i).NodeID = NewHTNo
             Next
         End If
@@ -155,8 +155,8 @@ Partial Public Class JikuTool
     ''' when the node array is empty, when either node is missing, or when CalcCross gives a
     ''' negative result.
     ''' </summary>
-    Private Shared Function la(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double) As Integer
-        la = -1
+    Private Shared Function CrossAtPosition(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double) As Integer
+        CrossAtPosition = -1
 
         If JobData.KeiNode Is Nothing Then GoTo ExitSub
         If UBound(JobData.KeiNode) <= 0 Then GoTo ExitSub
@@ -212,17 +212,17 @@ Partial Public Class JikuTool
 
         newVID1 = CP.x
         newVID2 = CP.y
-        la = 0
+        CrossAtPosition = 0
 
 ExitSub:
-        Return la
+        Return CrossAtPosition
     End Function
 
     ''' <summary>
     ''' Same as the overload above, but searches knKZ instead of JobData.KeiNode.
     ''' </summary>
-    Private Shared Function la(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double, knKZ() As FileFormat.KEINODExStructure) As Integer
-        la = -1
+    Private Shared Function CrossAtPosition(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double, knKZ() As FileFormat.KEINODExStructure) As Integer
+        CrossAtPosition = -1
 
         If knKZ Is Nothing Then GoTo ExitSub
         If UBound(knKZ) <= 0 Then GoTo ExitSub
@@ -273,10 +273,10 @@ ExitSub:
 
         newVID1 = CP.x
         newVID2 = CP.y
-        la = 0
+        CrossAtPosition = 0
 
 ExitSub:
-        Return la
+        Return CrossAtPosition
     End Function
 
     ''' <summary>

@@ -33,7 +33,7 @@ Partial Public Class JikuTool
         If OffsetX > 0 Then
             ' These are looked up before the planes are renumbered, so HID1 and HID2 are, in the
             ' old numbering, the axes on each side of where the new one goes. They are passed to
-            ' la.
+            ' CrossAtPosition.
             HID1 = INXPLANE(Xno, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
             HID2 = INXPLANE(Xno + 1, 1, JobClone.Nspx, JobClone.Nspy, JobClone.KEI001, JobClone.VerticalPlane)
         Else
@@ -213,7 +213,7 @@ Partial Public Class JikuTool
             If JobClone.KeiNode(Nnd).VID1 = w_XVID Then
                 ' A negative result means no nearby point was found, and the copy is then the
                 ' original shifted by OffsetX with the same PosiY.
-                If la(JobClone.KeiNode(Nnd).HID, HID1, HID2, JobClone.KeiNode(Nnd).VID2,
+                If CrossAtPosition(JobClone.KeiNode(Nnd).HID, HID1, HID2, JobClone.KeiNode(Nnd).VID2,
                                     JobClone.KeiNode(Nnd).PosiX + OffsetX, 1, NewX, NewY,
                                     JobClone.KeiNode) < 0 Then
                     NewX = JobClone.KeiNode(Nnd).PosiX + OffsetX
@@ -266,7 +266,7 @@ Partial Public Class JikuTool
             End If
 
             If JobClone.KeiTori(Nnd).VID1 = w_XVID Then
-                If la(JobClone.KeiTori(Nnd).HID, HID1, HID2, JobClone.KeiTori(Nnd).VID2,
+                If CrossAtPosition(JobClone.KeiTori(Nnd).HID, HID1, HID2, JobClone.KeiTori(Nnd).VID2,
                                     JobClone.KeiTori(Nnd).PosiX + OffsetX, 1, NewX, NewY,
                                     JobClone.KeiTori) < 0 Then
                     NewX = JobClone.KeiTori(Nnd).PosiX + OffsetX

@@ -352,7 +352,7 @@ Partial Public Class JikuTool
 
 
         '各種断面・展開図の横通し再定義--------------------------
-        Call la(JobClone, VID, 1)
+        Call DeleteFaceMembers(JobClone, VID, 1)
 
         If GaugeFlag Then
             GaugePer(1) = 100

@@ -182,11 +182,11 @@ Partial Public Class JikuTool
             End If
             '追加するY列のノードを探してくる
             If JobClone.KeiNode(Temp).VID2 = StartInnY Then
-                ' When la returns a negative value, the node is copied straight across
+                ' When CrossAtPosition returns a negative value, the node is copied straight across
                 ' by OffsetY. Otherwise the coordinates it returns are used.
                 Temp2 = JobClone.KeiNode(Temp).HID
                 'XYの交点座標を得る
-                If la(Temp2, MinInnY, MaxInnY, JobClone.KeiNode(Temp).VID2, JobClone.KeiNode(Temp).PosiY + OffsetY, 2,
+                If CrossAtPosition(Temp2, MinInnY, MaxInnY, JobClone.KeiNode(Temp).VID2, JobClone.KeiNode(Temp).PosiY + OffsetY, 2,
                     GomiX, GomiY, JobClone.KeiNode) < 0 Then
                     GomiY = JobClone.KeiNode(Temp).PosiY + OffsetY
                     GomiX = JobClone.KeiNode(Temp).PosiX
@@ -239,7 +239,7 @@ Partial Public Class JikuTool
             If JobClone.KeiTori(Temp).VID2 = StartInnY Then
                 Temp2 = JobClone.KeiTori(Temp).HID
                 'XYの交点座標を得る
-                If la(Temp2, MinInnY, MaxInnY, JobClone.KeiTori(Temp).VID2, JobClone.KeiTori(Temp).PosiY + OffsetY, 2,
+                If CrossAtPosition(Temp2, MinInnY, MaxInnY, JobClone.KeiTori(Temp).VID2, JobClone.KeiTori(Temp).PosiY + OffsetY, 2,
                     GomiX, GomiY, JobClone.KeiTori) < 0 Then
                     GomiY = JobClone.KeiTori(Temp).PosiY + OffsetY
                     GomiX = JobClone.KeiTori(Temp).PosiX

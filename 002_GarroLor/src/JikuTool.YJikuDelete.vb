@@ -380,7 +380,7 @@ Partial Public Class JikuTool
         End If
 
         'point配列の更新
-        la(JobClone, YnoB, 2)
+        DeleteFaceMembers(JobClone, YnoB, 2)
         If GaugeFlag Then
             GaugePer(1) = 100
             BasicTool.GaugeProgress.GaugePercent(GaugePer(1), GaugeTxt(1))

@@ -476,7 +476,7 @@ Jump28:
         Call lc(JobClone, Zno, OffsetZ)
         Call ld(JobClone, Zno, OffsetZ)
         Call InsertMateArray(JobClone, Zno, OffsetZ)
-        Call lb(JobClone, Zno, OffsetZ)
+        Call DuplicateMateRebarRow(JobClone, Zno, OffsetZ)
 
 
         ' Near-point progress uses gauge slot 2.

@@ -39,7 +39,7 @@ Partial Public Class JikuTool
         NZ2 = JobClone.KEI001.Zkai1 + JobClone.KEI001.Zkai2 + JobClone.KEI001.Zkai3 + 1
         ReDim ZX11(NZ2 + 1)
         ' ZX11 maps each Syu = 1 plane's Zno to its HID under the old numbering, with Zno -1 going
-        ' to slot 0 and -2 to slot NZ2 + 1. la gets it at the end, so it must be built
+        ' to slot 0 and -2 to slot NZ2 + 1. DeleteFaceMembers gets it at the end, so it must be built
         ' before HorizontalPlane is renumbered.
         For m = 1 To UBound(JobClone.HorizontalPlane) Step 1
             If JobClone.HorizontalPlane(m).Syu = 1 Then
@@ -399,9 +399,9 @@ Partial Public Class JikuTool
         lc(JobClone, Zno)
         ld(JobClone, Zno)
         DeleteMateArray(JobClone, Zno)
-        lb(JobClone, Zno)
+        DeleteMateRebarRow(JobClone, Zno)
 
-        la(JobClone, nb, 0, ZX11)
+        DeleteFaceMembers(JobClone, nb, 0, ZX11)
 
         If GaugeFlag = True Then
             GaugePer(1) = 100

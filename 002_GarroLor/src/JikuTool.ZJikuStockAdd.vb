@@ -16,7 +16,7 @@ Partial Public Class JikuTool
     ''' at j + 1, and old rows after j move down one place. For example, old rows 1..3 = A, B, C
     ''' with j = 2 become new rows 1..4 = A, B, B, C. The column count n does not change.
     ''' </summary>
-    Private Shared Sub lb(ByRef Stock As JobData.StockData, ByVal j As Integer, ByVal d As Double)
+    Private Shared Sub DuplicateMateRebarRow(ByRef Stock As JobData.StockData, ByVal j As Integer, ByVal d As Double)
 
         Dim m As Integer
         Dim n As Integer

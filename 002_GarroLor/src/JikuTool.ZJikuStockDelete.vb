@@ -5,7 +5,7 @@ Partial Public Class JikuTool
     ''' <summary>
     ''' 通り芯を削除する
     ''' </summary>
-    Private Shared Sub lb(ByRef st As JobData.StockData, ByVal nX As Integer)
+    Private Shared Sub DeleteMateRebarRow(ByRef st As JobData.StockData, ByVal nX As Integer)
 
         ' Removes grid line nX from the first dimension of MateRebarZs and moves every later line
         ' up by one. The second dimension is not touched, so each cell keeps its column index. A
