@@ -107,7 +107,7 @@ Partial Public Module FromSTB14
     ''' Start and end offsets from the data take priority. If they are all zero, the lateral offset
     ''' and level are applied. If those are zero too, every output is zero.
     ''' </summary>
-    Private Sub xl(ByVal beamNo As Integer, ByVal startIdx As Integer, ByVal endIdx As Integer,
+    Private Sub BeamOffsets(ByVal beamNo As Integer, ByVal startIdx As Integer, ByVal endIdx As Integer,
                    ByRef ofsSX As Double, ByRef ofsSY As Double, ByRef ofsSZ As Double,
                    ByRef ofsEX As Double, ByRef ofsEY As Double, ByRef ofsEZ As Double)
         Dim nodeSX As Double = StbDocument.StbModel.StbNodes(startIdx).x
@@ -322,7 +322,7 @@ Partial Public Module FromSTB14
                                     otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
                                     otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
-                                        xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                                        GirderOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                                         Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                                         Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                                         Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -348,8 +348,8 @@ Partial Public Module FromSTB14
                                     otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
                                         ' memberNo is a 1-based position in StbBeams, not an id,
-                                        ' matching the beamNo - 1 indexing inside xl.
-                                        xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                                        ' matching the beamNo - 1 indexing inside BeamOffsets.
+                                        BeamOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                                         Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                                         Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                                         Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -377,7 +377,7 @@ CheckEndNode:
                                     otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
                                     otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
-                                        xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                                        GirderOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                                         Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                                         Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                                         Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -403,7 +403,7 @@ CheckEndNode:
                                     otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
                                     otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                                     If otherStartIdx > -1 And otherEndIdx > -1 Then
-                                        xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                                        BeamOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                                         Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                                         Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                                         Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -430,7 +430,7 @@ CheckOthers:
                 otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_start)
                 otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).idNode_end)
                 If otherStartIdx > -1 And otherEndIdx > -1 Then
-                    xk(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                    GirderOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                     Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                     Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                     Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -459,7 +459,7 @@ CheckOthers:
                                         ' the end joint in the same scan.
                                         GoTo NextGirder
                                     End If
-                                    xk(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    GetSectionSize(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
@@ -481,7 +481,7 @@ CheckOthers:
                                         endFound = True
                                         GoTo NextGirder
                                     End If
-                                    xk(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    GetSectionSize(StbDocument.StbModel.StbMembers.StbGirders(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True
@@ -506,7 +506,7 @@ NextGirder:
                 otherStartIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_start)
                 otherEndIdx = NodeIndexById(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).idNode_end)
                 If otherStartIdx > -1 And otherEndIdx > -1 Then
-                    xl(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
+                    BeamOffsets(memberNo, otherStartIdx, otherEndIdx, ofsSX, ofsSY, ofsSZ, ofsEX, ofsEY, ofsEZ)
                     Dim memStartX As Double = StbDocument.StbModel.StbNodes(otherStartIdx).x + ofsSX
                     Dim memStartY As Double = StbDocument.StbModel.StbNodes(otherStartIdx).y + ofsSY
                     Dim memStartZ As Double = StbDocument.StbModel.StbNodes(otherStartIdx).z + ofsSZ
@@ -537,7 +537,7 @@ NextGirder:
                                     End If
                                     ' Beams, unlike girders, have no aat check here and rely on
                                     ' the angle window above.
-                                    xk(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    GetSectionSize(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(1, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, startCrossX, startCrossY, startCrossZ)
                                         startFound = True
@@ -564,7 +564,7 @@ NextGirder:
                                         endFound = True
                                         GoTo NextBeam
                                     End If
-                                    xk(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
+                                    GetSectionSize(StbDocument.StbModel.StbMembers.StbBeams(memberNo - 1).id_section, sectionSize, sectionSize2)
                                     If dist <= sectionSize Then
                                         ab.b.aat(2, startX, startY, startZ, endX, endY, endZ, memStartX, memStartY, memStartZ, memEndX, memEndY, memEndZ, endCrossX, endCrossY, endCrossZ)
                                         endFound = True

@@ -144,7 +144,7 @@ Partial Module FromSTB14
 				EpE = JikuTool.INDNODE(jeX, jeY, jeZ)
 				
 				'  オフセット集計
-				Call xl(i, endIndexS, endIndexE, wSOffX, wSOffY, wSOffZ, wEOffX, wEOffY, wEOffZ)
+				Call BeamOffsets(i, endIndexS, endIndexE, wSOffX, wSOffY, wSOffZ, wEOffX, wEOffY, wEOffZ)
 				
 				'始点・終点座標をオフセットで修正
 				Dim wStartX, wStartY, wStartZ As Double

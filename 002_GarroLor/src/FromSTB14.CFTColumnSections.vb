@@ -50,10 +50,10 @@ Partial Public Module FromSTB14
         '-----------------------------------------
         If pos = 0 Then
             ' 柱
-            xk(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
+            CollectColumnsOfSection(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst, False, 0, 0)    ' 現在処理している柱の階
         Else
             ' 間柱
-            xk(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
+            CollectPostsOfSection(StbDocument.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, BSTno, TSTno, Dstcnt, Dst)
         End If
 
         ' With no placements found, a main column is kept only when its kind is the corner kind or

@@ -251,7 +251,7 @@ Partial Public Module FromSTB14
     ''' members(0) is a blank placeholder, and STBHaichiInd is the zero-based index into StbPosts.
     ''' bottomFloor and topFloor end as the lowest bottom and highest top level among them.
     ''' </summary>
-    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo())
+    Private Sub CollectPostsOfSection(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo())
         Dim postNo As Integer
         Dim postSection As Integer
         Dim bottomNode As Integer
@@ -313,7 +313,7 @@ Partial Public Module FromSTB14
     ''' columns, and jointId as the first joint id found. isFoundation is only ever set to True
     ''' here, never reset, so the caller must start it as False.
     ''' </summary>
-    Private Sub xk(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo(), Optional ByRef isFoundation As Boolean = False,
+    Private Sub CollectColumnsOfSection(ByVal sectionId As Integer, ByRef bottomFloor As Integer, ByRef topFloor As Integer, ByRef memberCount As Integer, ByRef members As ConvData.GirPosInfo(), Optional ByRef isFoundation As Boolean = False,
                    Optional ByRef jointId As Integer = 0, Optional ByVal mirrorMode As Integer = 0)
         Dim columnNo As Integer
         Dim columnSection As Integer

@@ -236,7 +236,7 @@ Partial Public Module FromSTB14
 
             ' The offsets filled here move both ends off their STB nodes. pointBN and pointEN are
             ' the actual end points.
-            Call xk(gnum, sIDNO, eIDNO, LSx, LSy, LSz, LEx, LEy, LEz)
+            Call GirderOffsets(gnum, sIDNO, eIDNO, LSx, LSy, LSz, LEx, LEy, LEz)
 
             pointBN.x = StbData.StbModel.StbNodes(sIDNO).x + LSx
             pointBN.y = StbData.StbModel.StbNodes(sIDNO).y + LSy

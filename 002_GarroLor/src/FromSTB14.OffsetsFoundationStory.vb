@@ -50,7 +50,7 @@ Partial Public Module FromSTB14
     ''' Returns the joint mode: 0 for no offsets, 2 for offset or level only, 1 for end offsets set.
     ''' girderNo is 1-based, while startNodeIdx and endNodeIdx index StbNodes directly.
     ''' </summary>
-    Private Function xk(ByVal girderNo As Integer, ByVal startNodeIdx As Integer, ByVal endNodeIdx As Integer, ByRef startOffX As Double, ByRef startOffY As Double, ByRef startOffZ As Double, ByRef endOffX As Double, ByRef endOffY As Double, ByRef endOffZ As Double) As Integer
+    Private Function GirderOffsets(ByVal girderNo As Integer, ByVal startNodeIdx As Integer, ByVal endNodeIdx As Integer, ByRef startOffX As Double, ByRef startOffY As Double, ByRef startOffZ As Double, ByRef endOffX As Double, ByRef endOffY As Double, ByRef endOffZ As Double) As Integer
         '梁のオフセットをStb情報から作成
 
         Dim startNodeX, startNodeY As Double
@@ -114,7 +114,7 @@ Partial Public Module FromSTB14
             endOffY = 0.0
             endOffZ = 0.0
             jointMode = 0
-            xk = jointMode
+            GirderOffsets = jointMode
 
         Else
 
@@ -202,7 +202,7 @@ Partial Public Module FromSTB14
                 End If
                 jointMode = 1
             End If
-            xk = jointMode
+            GirderOffsets = jointMode
         End If
         '梁端部Jointの座標をＳＢＩＭで取得する為
         'オフセットがない場合は梁始端座標となる

@@ -35,7 +35,7 @@ Partial Public Module FromSTB14
         Dim isCantilever As Boolean = StbModel.StbSections.StbSecBeams_RC(beamNo - 1).isCanti
 
         'e_STBSecRC_BEAM(汎用IO)の梁断面に紐付くkk_STBSecRC_BEAM(ZALNONEX)のIndexをX(d)に設定する
-        xk(StbModel.StbSections.StbSecBeams_RC(beamNo - 1).id, startFloor, endFloor, linkCount, beamLinks, isDefaultFugo, checkPrefix)
+        CollectColumnsOfSection(StbModel.StbSections.StbSecBeams_RC(beamNo - 1).id, startFloor, endFloor, linkCount, beamLinks, isDefaultFugo, checkPrefix)
 
         Dim upperName As String
         ' No placed beam uses this section. It is still converted only when kind_beam is
@@ -50,7 +50,7 @@ Partial Public Module FromSTB14
                     endFloor = JobData.Nspz + 1
                 Else
                     ' If no story matches, startFloor and endFloor keep the values left in them by
-                    ' the earlier xk call.
+                    ' the earlier CollectColumnsOfSection call.
                     For storyNo As Integer = 0 To StbModel.StbStories.StbStory.Count - 1
                         ' floor may hold a 1-based story number or a story name. Val reads leading
                         ' digits, so "2" selects the second story. A name without leading digits

@@ -35,9 +35,9 @@ Partial Public Module FromSTB14
         Dim ColFlgFlag As Boolean = False
 
         If tp = 0 Then
-            xk(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
+            CollectColumnsOfSection(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd, ColFlgFlag, 0, 0)
         Else
-            xk(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
+            CollectPostsOfSection(StbDocument.StbModel.StbSections.StbSecColumns_RC(secInd - 1).id, jW0, jW1, jW2, TmpDefInd)
         End If
         ' A jW2 of zero or less means no placed member refers to this section. It continues only
         ' for kind_column AXX or empty when tp is 0, or AXY otherwise, and then derives the floor

@@ -96,7 +96,7 @@ Partial Module FromSTB14
 		Dim bShapeFG As Boolean, bBARAFG As Boolean
 		Call xm(GG, bShapeFG, bBARAFG, secNo, InfBeams, IBARU, False)		'梁断面形状
 		Dim ISECOND As Integer
-		Call xk(ISECOND, InfBeams, IBARU)					'２段筋断面梁を記録
+		Call GetJointType(ISECOND, InfBeams, IBARU)					'２段筋断面梁を記録
 
 		'First（長期）断面リードII
 		GG.CTEK = New FileFormat.GGGSTAxStructure.RGGSTAxMAINTEK

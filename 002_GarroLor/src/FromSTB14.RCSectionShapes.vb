@@ -264,7 +264,7 @@ Partial Public Module FromSTB14
     ''' members(1) to members(memberCount) are read, and the last member that has a matching code
     ''' decides the result.
     ''' </summary>
-    Private Sub xk(ByRef jointType As Integer, ByVal members() As ConvData.GirPosInfo, ByVal memberCount As Integer)
+    Private Sub GetJointType(ByRef jointType As Integer, ByVal members() As ConvData.GirPosInfo, ByVal memberCount As Integer)
         jointType = 0
         For n As Integer = 1 To memberCount Step 1
             ''始端の接合条件をチェックする

@@ -25,12 +25,12 @@ Partial Public Module FromSTB14
 
         If k0 = 0 Then '柱
             Dim StbCsj As Integer = StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id
-            xk(StbCsj, stbkai, stbtkai, mem, defsec, False, ZikanGentyo, KabujanJc)
+            CollectColumnsOfSection(StbCsj, stbkai, stbtkai, mem, defsec, False, ZikanGentyo, KabujanJc)
             ' With KabujanJc = 1, a column with no default member returns here. Nothing is written
             ' and CBPSTAX is not trimmed.
             If KabujanJc = 1 And mem = 0 Then Exit Sub
         Else '間柱
-            xk(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id, stbkai, stbtkai, mem, defsec)
+            CollectPostsOfSection(StbFile.StbModel.StbSections.StbSecColumns_SRC(Stbi - 1).id, stbkai, stbtkai, mem, defsec)
         End If
 
 

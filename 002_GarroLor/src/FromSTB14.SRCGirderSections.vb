@@ -106,7 +106,7 @@ Partial Public Module FromSTB14
 
         ' CompGirderType drives the later handling. Any positive value turns a forced type into
         ' block-forced, and a value of 2 also exchanges the left and right end data.
-        Call xk(CompGirderType, GirderSecposArray, Anchor_Girder_V)
+        Call GetJointType(CompGirderType, GirderSecposArray, Anchor_Girder_V)
 
         'レベルチェック
         Dim level#

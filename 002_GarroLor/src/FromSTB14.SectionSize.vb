@@ -10,7 +10,7 @@ Imports GarroLor.FileFormat.GGGSTAxStructure
 Partial Public Module FromSTB14
 
     'STB→構造伏図
-    Private Sub xk(ByVal secId As Integer, ByRef width As Double, ByRef depth As Double)
+    Private Sub GetSectionSize(ByVal secId As Integer, ByRef width As Double, ByRef depth As Double)
         ' Both outputs are reset so that a section id found in no list returns 0 and 0. Callers
         ' must treat zero as not found.
         width = 0 : depth = 0

@@ -34,9 +34,9 @@ Partial Public Module FromSTB14
             Dim extraFlag As Boolean = False
             ' Only columns pass jointNo, so the JCFugo lookup further down can only find a joint
             ' for columns.
-            xk(sectionId, bottomStory, topStory, memberCount, placements, extraFlag, jointNo, 0)
+            CollectColumnsOfSection(sectionId, bottomStory, topStory, memberCount, placements, extraFlag, jointNo, 0)
         Else
-            xk(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id, bottomStory, topStory, memberCount, placements)
+            CollectPostsOfSection(StbDocument.StbModel.StbSections.StbSecColumns_S(secIndex - 1).id, bottomStory, topStory, memberCount, placements)
         End If
 
         ' With no placed members, the story range comes from the section's floor attribute. A

@@ -93,7 +93,7 @@ Partial Public Module FromSTB14
         Call xk(ssss, LSide, RSide, d, BArray, Dn, False)
 
         '片持ちの場合に実間反転の片持ちがあれば、シァープレートの向きが間違っているので反転する
-        Call xk(Side, BArray, Dn)
+        Call GetJointType(Side, BArray, Dn)
         If ssss.TypeS = "ｶﾀﾓﾁ" Then
             ' Side 2 swaps the left and right shapes and LLLS/RLLS. Side 1 or any other value
             ' leaves them as read, and TypeS is unchanged either way.
