@@ -9,13 +9,13 @@ Partial Public Class JikuTool
     ''' 通り名称ファイルからレイヤ，通り名称を変更する
     ''' </summary>
     Public Shared Sub JikuNameChange(Optional IOjob As String = "")
-        ' An empty argument reuses the job name kept in ki from an earlier call.
+        ' An empty argument reuses the job name kept in selectedJob from an earlier call.
         If IOjob <> "" Then
-            ki = IOjob
+            selectedJob = IOjob
         End If
         ' AutoAccess is off, so Open and Close are called explicitly. Every return after Open
         ' must Close.
-        Dim jobDb As DB = New DB(ki, "") With {.AutoAccess = False}
+        Dim jobDb As DB = New DB(selectedJob, "") With {.AutoAccess = False}
 
         jobDb.Open()
         ' The name counts are one more than Nspx, Nspy and Nspz, matching the 1 to N+1 loops
@@ -461,16 +461,16 @@ Partial Public Class JikuTool
         End If
     End Sub
 
-    Private Shared Function la(ByVal stock As JobData.StockData, ByVal hid As Integer, ByVal vid1 As Integer, ByVal vid2 As Integer) As Integer
+    Private Shared Function FindNodeIndex(ByVal stock As JobData.StockData, ByVal hid As Integer, ByVal vid1 As Integer, ByVal vid2 As Integer) As Integer
         ' Returns the first 1-based KeiNode index with matching HID, VID1 and VID2, or -1 when
         ' there is none. INDNODE returns 0 for not found instead, so callers of this function
         ' must test for -1.
         If stock.KeiNode Is Nothing = True Then Return -1
         If UBound(stock.KeiNode) = 0 Then Return -1
-        la = -1
+        FindNodeIndex = -1
         For ib As Integer = 1 To UBound(stock.KeiNode)
             If stock.KeiNode(ib).HID = hid And stock.KeiNode(ib).VID1 = vid1 And stock.KeiNode(ib).VID2 = vid2 Then
-                la = ib
+                FindNodeIndex = ib
                 Exit Function
             End If
         Next

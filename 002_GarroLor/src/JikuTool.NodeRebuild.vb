@@ -12,22 +12,22 @@ Partial Public Class JikuTool
     ''' </summary>
     Public Const JikuAki As Double = 2000
     ''' <summary>
-    ''' Outer X bounds (kj, kk), Y bounds (kl, km) and Z bounds (kn, ko), including the JikuAki
+    ''' Outer X bounds (outerMinX, outerMaxX), Y bounds (outerMinY, outerMaxY) and Z bounds (outerMinZ, outerMaxZ), including the JikuAki
     ''' margin. kxo and kxp set them, and the crossing helpers read them.
     ''' </summary>
-    Private Shared kj As Double
-    Private Shared kk As Double
-    Private Shared kl As Double
-    Private Shared km As Double
-    Private Shared kn As Double
-    Private Shared ko As Double
+    Private Shared outerMinX As Double
+    Private Shared outerMaxX As Double
+    Private Shared outerMinY As Double
+    Private Shared outerMaxY As Double
+    Private Shared outerMinZ As Double
+    Private Shared outerMaxZ As Double
     ''' <summary>
-    ''' Map a grid index from 0 to N+2 to the axis ID stored in a node: kr for X into VID1, kt for Y
-    ''' into VID2, ku for Z into HID.
+    ''' Map a grid index from 0 to N+2 to the axis ID stored in a node: xAxisIds for X into VID1, yAxisIds for Y
+    ''' into VID2, zAxisIds for Z into HID.
     ''' </summary>
-    Private Shared kr As Integer()
-    Private Shared kt As Integer()
-    Private Shared ku As Integer()
+    Private Shared xAxisIds As Integer()
+    Private Shared yAxisIds As Integer()
+    Private Shared zAxisIds As Integer()
 
     ''' <summary>
     ''' Re-points every node reference in the stock data to the node found for the same HID, VID1
@@ -35,25 +35,25 @@ Partial Public Class JikuTool
     ''' still index that array when this runs. Null arrays are skipped, and index 0 of every array
     ''' is never touched.
     ''' </summary>
-    Private Shared Sub la(ByRef hs As JobData.StockData)
+    Private Shared Sub RepointNodes(ByRef hs As JobData.StockData)
 
         If hs.FFhai IsNot Nothing Then
             For i = 1 To UBound(hs.FFhai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.FFhai(i).NodeID).HID, JobData.KeiNode(hs.FFhai(i).NodeID).VID1, JobData.KeiNode(hs.FFhai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.FFhai(i).NodeID).HID, JobData.KeiNode(hs.FFhai(i).NodeID).VID1, JobData.KeiNode(hs.FFhai(i).NodeID).VID2)
                 hs.FFhai(i).NodeID = NewHTNo
             Next
         End If
 
         If hs.NNhai IsNot Nothing Then
             For i = 1 To UBound(hs.NNhai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.NNhai(i).NodeID).HID, JobData.KeiNode(hs.NNhai(i).NodeID).VID1, JobData.KeiNode(hs.NNhai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.NNhai(i).NodeID).HID, JobData.KeiNode(hs.NNhai(i).NodeID).VID1, JobData.KeiNode(hs.NNhai(i).NodeID).VID2)
                 hs.NNhai(i).NodeID = NewHTNo
             Next
         End If
 
         If hs.FChai IsNot Nothing Then
             For i = 1 To UBound(hs.FChai)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.FChai(i).NodeID).HID, JobData.KeiNode(hs.FChai(i).NodeID).VID1, JobData.KeiNode(hs.FChai(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.FChai(i).NodeID).HID, JobData.KeiNode(hs.FChai(i).NodeID).VID1, JobData.KeiNode(hs.FChai(i).NodeID).VID2)
                 hs.FChai(i).NodeID = NewHTNo
             Next
         End If
@@ -63,9 +63,9 @@ Partial Public Class JikuTool
         If hs.CChai IsNot Nothing Then
             For i = 1 To UBound(hs.CChai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.CChai(i).BNodeID).HID, JobData.KeiNode(hs.CChai(i).BNodeID).VID1, JobData.KeiNode(hs.CChai(i).BNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.CChai(i).BNodeID).HID, JobData.KeiNode(hs.CChai(i).BNodeID).VID1, JobData.KeiNode(hs.CChai(i).BNodeID).VID2)
                 hs.CChai(i).BNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.CChai(i).TNodeID).HID, JobData.KeiNode(hs.CChai(i).TNodeID).VID1, JobData.KeiNode(hs.CChai(i).TNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.CChai(i).TNodeID).HID, JobData.KeiNode(hs.CChai(i).TNodeID).VID1, JobData.KeiNode(hs.CChai(i).TNodeID).VID2)
                 hs.CChai(i).TNodeID = NewHTNo2
             Next
         End If
@@ -73,9 +73,9 @@ Partial Public Class JikuTool
         If hs.PPhai IsNot Nothing Then
             For i = 1 To UBound(hs.PPhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.PPhai(i).BNodeID).HID, JobData.KeiNode(hs.PPhai(i).BNodeID).VID1, JobData.KeiNode(hs.PPhai(i).BNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.PPhai(i).BNodeID).HID, JobData.KeiNode(hs.PPhai(i).BNodeID).VID1, JobData.KeiNode(hs.PPhai(i).BNodeID).VID2)
                 hs.PPhai(i).BNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.PPhai(i).TNodeID).HID, JobData.KeiNode(hs.PPhai(i).TNodeID).VID1, JobData.KeiNode(hs.PPhai(i).TNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.PPhai(i).TNodeID).HID, JobData.KeiNode(hs.PPhai(i).TNodeID).VID1, JobData.KeiNode(hs.PPhai(i).TNodeID).VID2)
                 hs.PPhai(i).TNodeID = NewHTNo2
             Next
         End If
@@ -83,9 +83,9 @@ Partial Public Class JikuTool
         If hs.GGhai IsNot Nothing Then
             For i = 1 To UBound(hs.GGhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.GGhai(i).SNodeID).HID, JobData.KeiNode(hs.GGhai(i).SNodeID).VID1, JobData.KeiNode(hs.GGhai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.GGhai(i).SNodeID).HID, JobData.KeiNode(hs.GGhai(i).SNodeID).VID1, JobData.KeiNode(hs.GGhai(i).SNodeID).VID2)
                 hs.GGhai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.GGhai(i).ENodeID).HID, JobData.KeiNode(hs.GGhai(i).ENodeID).VID1, JobData.KeiNode(hs.GGhai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.GGhai(i).ENodeID).HID, JobData.KeiNode(hs.GGhai(i).ENodeID).VID1, JobData.KeiNode(hs.GGhai(i).ENodeID).VID2)
                 hs.GGhai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -95,7 +95,7 @@ Partial Public Class JikuTool
                 ' Only Point(1) through Point(Corner) are remapped; points beyond Corner keep
                 ' their old IDs.
                 For j = 1 To hs.WWhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.WWhai(i).Point(j).NodeID).VID2)
                     hs.WWhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -104,7 +104,7 @@ Partial Public Class JikuTool
         If hs.XWhai IsNot Nothing Then
             For i = 1 To UBound(hs.XWhai)
                 For j = 1 To hs.XWhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.XWhai(i).Point(j).NodeID).VID2)
                     hs.XWhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -113,9 +113,9 @@ Partial Public Class JikuTool
         If hs.BRAThai IsNot Nothing Then
             For i = 1 To UBound(hs.BRAThai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.BRAThai(i).SNodeID).HID, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID1, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.BRAThai(i).SNodeID).HID, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID1, JobData.KeiNode(hs.BRAThai(i).SNodeID).VID2)
                 hs.BRAThai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.BRAThai(i).ENodeID).HID, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID1, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.BRAThai(i).ENodeID).HID, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID1, JobData.KeiNode(hs.BRAThai(i).ENodeID).VID2)
                 hs.BRAThai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -123,9 +123,9 @@ Partial Public Class JikuTool
         If hs.KOBAhai IsNot Nothing Then
             For i = 1 To UBound(hs.KOBAhai)
                 Dim NewHTNo2 As Integer
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.KOBAhai(i).SNodeID).HID, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.KOBAhai(i).SNodeID).HID, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).SNodeID).VID2)
                 hs.KOBAhai(i).SNodeID = NewHTNo2
-                NewHTNo2 = la(hs, JobData.KeiNode(hs.KOBAhai(i).ENodeID).HID, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID2)
+                NewHTNo2 = FindNodeIndex(hs, JobData.KeiNode(hs.KOBAhai(i).ENodeID).HID, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID1, JobData.KeiNode(hs.KOBAhai(i).ENodeID).VID2)
                 hs.KOBAhai(i).ENodeID = NewHTNo2
             Next
         End If
@@ -134,7 +134,7 @@ Partial Public Class JikuTool
             For i = 1 To UBound(hs.SLABhai)
                 Dim HTNo As Integer = hs.SLABhai(i).HID
                 For j = 1 To hs.SLABhai(i).Corner
-                    Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID2)
+                    Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).HID, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID1, JobData.KeiNode(hs.SLABhai(i).Point(j).NodeID).VID2)
                     hs.SLABhai(i).Point(j).NodeID = NewHTNo
                 Next
             Next
@@ -142,7 +142,7 @@ Partial Public Class JikuTool
 
         If hs.SCSIGD IsNot Nothing Then
             For i = 1 To UBound(hs.SCSIGD)
-                Dim NewHTNo As Integer = la(hs, JobData.KeiNode(hs.SCSIGD(i).NodeID).HID, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID1, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID2)
+                Dim NewHTNo As Integer = FindNodeIndex(hs, JobData.KeiNode(hs.SCSIGD(i).NodeID).HID, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID1, JobData.KeiNode(hs.SCSIGD(i).NodeID).VID2)
                 hs.SCSIGD(i).NodeID = NewHTNo
             Next
         End If
@@ -155,8 +155,8 @@ Partial Public Class JikuTool
     ''' when the node array is empty, when either node is missing, or when CalcCross gives a
     ''' negative result.
     ''' </summary>
-    Private Shared Function la(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double) As Integer
-        la = -1
+    Private Shared Function CrossAtPosition(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double) As Integer
+        CrossAtPosition = -1
 
         If JobData.KeiNode Is Nothing Then GoTo ExitSub
         If UBound(JobData.KeiNode) <= 0 Then GoTo ExitSub
@@ -168,19 +168,19 @@ Partial Public Class JikuTool
         Dim EL2 As New CoordTool.Point2D
         Dim CP As New CoordTool.Point2D
 
-        ' HenkouJiku = 1 gives the line x = NewPosi across the Y bounds kl..km; any other value
-        ' gives y = NewPosi across kj..kk. These bounds come from the last kxo or kxp run, so one
+        ' HenkouJiku = 1 gives the line x = NewPosi across the Y bounds outerMinY..outerMaxY; any other value
+        ' gives y = NewPosi across outerMinX..outerMaxX. These bounds come from the last kxo or kxp run, so one
         ' of them must run first.
         If HenkouJiku = 1 Then
             EL1.x = NewPosi
-            EL1.y = kl
+            EL1.y = outerMinY
             EL2.x = NewPosi
-            EL2.y = km
+            EL2.y = outerMaxY
         Else
             EL1.y = NewPosi
-            EL1.x = kj
+            EL1.x = outerMinX
             EL2.y = NewPosi
-            EL2.x = kk
+            EL2.x = outerMaxX
         End If
 
         For i = 1 To UBound(JobData.KeiNode)
@@ -212,17 +212,17 @@ Partial Public Class JikuTool
 
         newVID1 = CP.x
         newVID2 = CP.y
-        la = 0
+        CrossAtPosition = 0
 
 ExitSub:
-        Return la
+        Return CrossAtPosition
     End Function
 
     ''' <summary>
     ''' Same as the overload above, but searches knKZ instead of JobData.KeiNode.
     ''' </summary>
-    Private Shared Function la(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double, knKZ() As FileFormat.KEINODExStructure) As Integer
-        la = -1
+    Private Shared Function CrossAtPosition(PrevHID As Integer, PrevVID1 As Integer, NextVID1 As Integer, PrevVID2 As Integer, NewPosi As Double, HenkouJiku As Integer, ByRef newVID1 As Double, ByRef newVID2 As Double, knKZ() As FileFormat.KEINODExStructure) As Integer
+        CrossAtPosition = -1
 
         If knKZ Is Nothing Then GoTo ExitSub
         If UBound(knKZ) <= 0 Then GoTo ExitSub
@@ -236,14 +236,14 @@ ExitSub:
 
         If HenkouJiku = 1 Then
             EL1.x = NewPosi
-            EL1.y = kl
+            EL1.y = outerMinY
             EL2.x = NewPosi
-            EL2.y = km
+            EL2.y = outerMaxY
         Else
             EL1.y = NewPosi
-            EL1.x = kj
+            EL1.x = outerMinX
             EL2.y = NewPosi
-            EL2.x = kk
+            EL2.x = outerMaxX
         End If
 
         For i = 1 To UBound(knKZ)
@@ -273,10 +273,10 @@ ExitSub:
 
         newVID1 = CP.x
         newVID2 = CP.y
-        la = 0
+        CrossAtPosition = 0
 
 ExitSub:
-        Return la
+        Return CrossAtPosition
     End Function
 
     ''' <summary>
@@ -298,7 +298,7 @@ ExitSub:
         Dim LowEnko As Integer
         Dim LcEnko As Integer
 
-        Dim db As New DB(ki, "")
+        Dim db As New DB(selectedJob, "")
         retCode = db.ReadKEI002(JobData.KEI002)
 
         ' Returns -1 before any gauge is shown when the read fails or when there is no X or Y span
@@ -371,12 +371,12 @@ ExitSub:
         JobData.KEI001.MaxNID = 0
 
         ' Store the bounds the crossing helpers use for their full-width lines.
-        kj = Xst(0)
-        kk = Xst(JobData.Nspx + 2)
-        kl = Yst(0)
-        km = Yst(JobData.Nspy + 2)
-        kn = Zst(0)
-        ko = Zst(JobData.Nspz + 2)
+        outerMinX = Xst(0)
+        outerMaxX = Xst(JobData.Nspx + 2)
+        outerMinY = Yst(0)
+        outerMaxY = Yst(JobData.Nspy + 2)
+        outerMinZ = Zst(0)
+        outerMaxZ = Zst(JobData.Nspz + 2)
 
         CurrentNID = 0
         iy = 0
@@ -426,9 +426,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -439,9 +439,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -451,9 +451,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP2.x,
                                     .PosiY = CP2.y,
@@ -490,9 +490,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -528,9 +528,9 @@ ExitSub:
                                 CurrentNID = JobData.KEI001.MaxNID + 1
                                 JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                     .ID = CurrentNID,
-                                    .HID = ku(iz),
-                                    .VID1 = kr(i4),
-                                    .VID2 = kt(i3),
+                                    .HID = zAxisIds(iz),
+                                    .VID1 = xAxisIds(i4),
+                                    .VID2 = yAxisIds(i3),
                                     .GroupID = 0,
                                     .PosiX = CP1.x,
                                     .PosiY = CP1.y,
@@ -544,9 +544,9 @@ ExitSub:
                             CurrentNID = JobData.KEI001.MaxNID + 1
                             JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                                 .ID = CurrentNID,
-                                .HID = ku(iz),
-                                .VID1 = kr(i4),
-                                .VID2 = kt(i3),
+                                .HID = zAxisIds(iz),
+                                .VID1 = xAxisIds(i4),
+                                .VID2 = yAxisIds(i3),
                                 .GroupID = 0,
                                 .PosiX = Xst(i4),
                                 .PosiY = Yst(i3),
@@ -571,9 +571,9 @@ ExitSub:
                         CurrentNID = JobData.KEI001.MaxNID + 1
                         JobData.KeiNode(CurrentNID) = New FileFormat.KEINODExStructure() With {
                             .ID = CurrentNID,
-                            .HID = ku(i5),
-                            .VID1 = kr(i7),
-                            .VID2 = kt(i6),
+                            .HID = zAxisIds(i5),
+                            .VID1 = xAxisIds(i7),
+                            .VID2 = yAxisIds(i6),
                             .GroupID = 0,
                             .PosiX = Xst(i7),
                             .PosiY = Yst(i6),
@@ -618,7 +618,7 @@ ExitSub:
     Private Shared Function kxp(ByVal KoujinData As Boolean) As Integer
         Dim retCode As Integer
 
-        Dim db As New DB(ki, "")
+        Dim db As New DB(selectedJob, "")
         retCode = db.ReadKEI002(JobData.KEI002)
 
         If retCode <> 0 Or
@@ -667,12 +667,12 @@ ExitSub:
         Zst(JobData.Nspz + 2) = Zst(JobData.Nspz + 1) + JikuAki
 
         ' Refresh the bounds for the crossing helpers, as kxo does.
-        kj = Xst(0)
-        kk = Xst(JobData.Nspx + 2)
-        kl = Yst(0)
-        km = Yst(JobData.Nspy + 2)
-        kn = Zst(0)
-        ko = Zst(JobData.Nspz + 2)
+        outerMinX = Xst(0)
+        outerMaxX = Xst(JobData.Nspx + 2)
+        outerMinY = Yst(0)
+        outerMaxY = Yst(JobData.Nspy + 2)
+        outerMinZ = Zst(0)
+        outerMaxZ = Zst(JobData.Nspz + 2)
 
         Dim iy As Integer
         Dim iz As Integer
