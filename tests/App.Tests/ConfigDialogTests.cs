@@ -51,12 +51,12 @@ namespace App.Tests
 
             var s = AppState.Settings;
             Assert.Equal("/jobs/a.job", s.Name);
-            Assert.Equal((1, 3), s.HeightRange);
-            Assert.Equal((2, 4), s.SpanRange);
+            Assert.Equal((1, 3), s.XAxisRange);
+            Assert.Equal((2, 4), s.YAxisRange);
             Assert.Equal((1500.0, -300.0, 0.0), (s.Offset.X, s.Offset.Y, s.Offset.Z));
             Assert.Equal((true, false, false, false, false, false, true, false, true),
                 (s.IncludeColumn, s.IncludeMidColumn, s.IncludeFootingColumn, s.IncludeGirder, s.IncludeSmallBeam, s.IncludeWall, s.IncludeBrace, s.IncludeSlab, s.IncludeFootingBase));
-            Assert.Equal((2, 3), s.DepthRange);
+            Assert.Equal((2, 3), s.LevelRange);
             // The conversion's placement test reads the same ranges.
             Assert.True(FoundationBuilder.IsCellTupleAllowed((3, 4, 2)));
             Assert.False(FoundationBuilder.IsCellTupleAllowed((4, 4, 2)));

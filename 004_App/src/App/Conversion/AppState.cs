@@ -25,9 +25,9 @@ namespace App.Conversion
             internal bool IsEnabled;
             internal bool IncludeFoundation;
             // 1-based (low, high) axis numbers: X axes, Y axes and levels.
-            internal (int, int) HeightRange;
-            internal (int, int) SpanRange;
-            internal (int, int) DepthRange;
+            internal (int, int) XAxisRange;
+            internal (int, int) YAxisRange;
+            internal (int, int) LevelRange;
             internal bool IncludeColumn;
             internal bool IncludeMidColumn;
             internal bool IncludeFootingColumn;

@@ -452,7 +452,7 @@ namespace App.Conversion
         internal static bool IsCellAllowed(int level, bool allowLevelBelow = false)
         {
             // Checks only the lower corner of the selected X and Y range at the given level.
-            return IsCellInBounds(AppState.Settings.HeightRange.Item1, AppState.Settings.SpanRange.Item1, level, allowLevelBelow);
+            return IsCellInBounds(AppState.Settings.XAxisRange.Item1, AppState.Settings.YAxisRange.Item1, level, allowLevelBelow);
         }
         internal static bool IsCellTupleAllowed((int, int, int) item, bool allowLevelBelow = false)
         {
@@ -470,17 +470,17 @@ namespace App.Conversion
 
             if (!allowLevelBelow)
             {
-                if (AppState.Settings.HeightRange.Item1 <= xValue && xValue <= AppState.Settings.HeightRange.Item2
-                 && AppState.Settings.SpanRange.Item1 <= yValue && yValue <= AppState.Settings.SpanRange.Item2
-                 && AppState.Settings.DepthRange.Item1 <= level && level <= AppState.Settings.DepthRange.Item2)
+                if (AppState.Settings.XAxisRange.Item1 <= xValue && xValue <= AppState.Settings.XAxisRange.Item2
+                 && AppState.Settings.YAxisRange.Item1 <= yValue && yValue <= AppState.Settings.YAxisRange.Item2
+                 && AppState.Settings.LevelRange.Item1 <= level && level <= AppState.Settings.LevelRange.Item2)
                     return true;
             }
             else
             {
-                if (AppState.Settings.HeightRange.Item1 <= xValue && xValue <= AppState.Settings.HeightRange.Item2
-                 && AppState.Settings.SpanRange.Item1 <= yValue && yValue <= AppState.Settings.SpanRange.Item2)
+                if (AppState.Settings.XAxisRange.Item1 <= xValue && xValue <= AppState.Settings.XAxisRange.Item2
+                 && AppState.Settings.YAxisRange.Item1 <= yValue && yValue <= AppState.Settings.YAxisRange.Item2)
                 {
-                    if (AppState.Settings.IncludeSameLevel && AppState.Settings.DepthRange.Item1 <= level && level <= AppState.Settings.DepthRange.Item2) //指定の構造階
+                    if (AppState.Settings.IncludeSameLevel && AppState.Settings.LevelRange.Item1 <= level && level <= AppState.Settings.LevelRange.Item2) //指定の構造階
                         return true;
 
                     else
@@ -488,7 +488,7 @@ namespace App.Conversion
                         // A member is also accepted when the storey below it is in range. level
                         // >= 1 stops this from reaching below 0; for example, level 3 passes
                         // when the level range covers 2.
-                        if (level >= 1 && AppState.Settings.DepthRange.Item1 <= level - 1 && level - 1 <= AppState.Settings.DepthRange.Item2) // 下端の構造階
+                        if (level >= 1 && AppState.Settings.LevelRange.Item1 <= level - 1 && level - 1 <= AppState.Settings.LevelRange.Item2) // 下端の構造階
                             return true;
                     }
                 }

@@ -675,8 +675,8 @@ namespace App.Conversion
                 return true;
             }
 
-            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.HeightRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.SpanRange.Item1 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.DepthRange.Item1 - 1].Item2);
-            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.HeightRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.SpanRange.Item2 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.DepthRange.Item2 - 1].Item2);
+            var min = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XAxisRange.Item1 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YAxisRange.Item1 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.LevelRange.Item1 - 1].Item2);
+            var max = new XYZ(FrameBuilder.Grid.XAxes[AppState.Settings.XAxisRange.Item2 - 1].Item2, FrameBuilder.Grid.YAxes[AppState.Settings.YAxisRange.Item2 - 1].Item2, FrameBuilder.Grid.ZLevels[AppState.Settings.LevelRange.Item2 - 1].Item2);
 
             foreach (var point in points)
             {
