@@ -196,7 +196,7 @@ namespace DalraVik
         /// </summary>
         /// <param name="family"></param>
         /// <returns></returns>
-        public static EnumMappingBuzai GetMappintBuzai(this EnumFamily family, bool beamFlg = false)
+        public static EnumMappingBuzai GetMappingBuzai(this EnumFamily family, bool beamFlg = false)
         {
             // beamFlg only matters for beam families. When false, beams map to the main beam
             // category, and when true they map to the matching 小梁 category. Column, brace,
@@ -344,7 +344,7 @@ namespace DalraVik
                 case EnumFamily.RC梁右跳出梁:
                 case EnumFamily.RC梁左跳出梁:
                     // RC columns and beams both give RC; the member category is decided separately
-                    // in GetMappintBuzai.
+                    // in GetMappingBuzai.
                     return EnumKind.RC;
                 //SRC 柱 梁
                 case EnumFamily.SRC角柱H形鋼:

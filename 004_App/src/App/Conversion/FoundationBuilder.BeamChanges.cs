@@ -21,7 +21,7 @@ namespace App.Conversion
     internal static List<ParamEntry> CollectBeamParameters(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, string guid, double startShift, double endShift, double length, int startJoint, int endJoint, (int 継手1区分, double 継手1偏心量, int 継手2区分, double 継手2偏心量) joints, GGGSTAxStructure beam, DalraVik.EnumFamily family, EnumOCI oci, bool isSmallBeam, bool isSecondary, double rotation, double offset)
     {
       List<ParamEntry> entries = new List<ParamEntry>();
-      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappintBuzai(isSmallBeam))];
+      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappingBuzai(isSmallBeam))];
 
       const EnumKind kind = EnumKind.S;
 

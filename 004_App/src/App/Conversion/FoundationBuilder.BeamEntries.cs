@@ -245,7 +245,7 @@ internal partial class FoundationBuilder
 		// The lookup key combines the family and a mapping category: the haunched SRC family uses
 		// the SRC category, the others the family's girder or (isBeam) small-beam category. A
 		// missing key throws.
-		MappingTable.MappingEntry entry = MappingTable.MappingsByFamily[(paramSet.Family, (paramSet.Family == EnumFamily.ハンチ付きSRC梁) ? EnumMappingBuzai.SRC梁 : paramSet.Family.GetMappintBuzai(isBeam))];
+		MappingTable.MappingEntry entry = MappingTable.MappingsByFamily[(paramSet.Family, (paramSet.Family == EnumFamily.ハンチ付きSRC梁) ? EnumMappingBuzai.SRC梁 : paramSet.Family.GetMappingBuzai(isBeam))];
 		FamilySymbol symbol = RevitModelHelper.GetFirstFamilySymbol(RevitModelHelper.FindFamilyByName(entry.GetFamilyName(buzai)));
 		DiffCommon.EnumParamType selectParamType = DiffCommon.EnumParamType.no;
 		EnumKind pKind = EnumKind.RC;

@@ -340,7 +340,7 @@ namespace App.Conversion
             var label = BuildLabel(fugo, level, ignoreLevel, oci);
             // The indexer throws KeyNotFoundException if the table has no entry for this family
             // and mapping kind pair.
-            var mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isBeam))];
+            var mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappingBuzai(isBeam))];
             var revitFamily = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(revitFamily, label);
             if (familySymbol == null)
@@ -515,7 +515,7 @@ namespace App.Conversion
         {
             var fugo = girder.Fugo.Trim();
             var label = BuildLabel(fugo, level, ignoreLevel, oci);
-            var mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappintBuzai(isBeam))];
+            var mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(family, family.GetMappingBuzai(isBeam))];
             var revitFamily = RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai));
             var familySymbol = RevitModelHelper.FindFamilySymbolByName(revitFamily, label);
             if (familySymbol == null)
@@ -589,7 +589,7 @@ namespace App.Conversion
                         // The three radius parameters are forced to 0 only when the placed type
                         // really belongs to this BH family's mapped family. This overrides the
                         // GetRR values written above.
-                        if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(bhFamily, bhFamily.GetMappintBuzai(isBeam))].FamilyName == familySymbol.FamilyName)
+                        if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(bhFamily, bhFamily.GetMappingBuzai(isBeam))].FamilyName == familySymbol.FamilyName)
                         {
                             SetMappedParameters(familySymbol, mapping, StringTable.Е(), 0, true, false, false);
                             SetMappedParameters(familySymbol, mapping, StringTable.LookupText340(), 0, true, false, false);

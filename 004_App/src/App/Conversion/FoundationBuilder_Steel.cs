@@ -27,7 +27,7 @@ namespace App.Conversion
             // lookup indexes the dictionary directly, so a missing (family, buzai) pair throws
             // instead of falling back.
             MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(result.Family, result.Family == EnumFamily.ハンチ付きSRC梁
-                ? EnumMappingBuzai.SRC梁 : result.Family.GetMappintBuzai())];
+                ? EnumMappingBuzai.SRC梁 : result.Family.GetMappingBuzai())];
             // The symbol is taken from the family whose name the mapping gives for this buzai. It
             // is used only for the family name comparison in the no-fillet check.
             FamilySymbol symbol = RevitModelHelper.GetFirstFamilySymbol(RevitModelHelper.FindFamilyByName(mapping.GetFamilyName(buzai)));
@@ -70,7 +70,7 @@ namespace App.Conversion
                 // If the loaded symbol belongs to the family mapped for this BH variant and build
                 // mode, the fillet radius fields below are written as 0.0 instead of the shape's
                 // radius.
-                if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(mappedFamily, mappedFamily.GetMappintBuzai())].FamilyName == symbol.FamilyName)
+                if (MappingTable.MappingsByFamily[new ValueTuple<EnumFamily, EnumMappingBuzai>(mappedFamily, mappedFamily.GetMappingBuzai())].FamilyName == symbol.FamilyName)
                 {
                     noFillet = true;
                 }

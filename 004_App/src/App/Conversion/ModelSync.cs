@@ -93,7 +93,7 @@ namespace App.Conversion
                         foreach (var parameterSet in record.Families)
                         {
                             var familyKind = parameterSet.Family;
-                            var mappingBuzai = familyKind.GetMappintBuzai(record.BuzaiType.IsBeam());
+                            var mappingBuzai = familyKind.GetMappingBuzai(record.BuzaiType.IsBeam());
                             // This throws when a family has no mapping, and the error is caught
                             // per record below, so that record is skipped.
                             var map = MappingTable.MappingsByFamily[(familyKind, mappingBuzai)];
@@ -196,7 +196,7 @@ namespace App.Conversion
                         var parameterSet = record.Families[0];
                         Element existingType = null;
 
-                        var mappingBuzai = parameterSet.Family.GetMappintBuzai(false);
+                        var mappingBuzai = parameterSet.Family.GetMappingBuzai(false);
                         var buzaiType = EnumBuzaiType.柱;
 
                         var mapping = MappingTable.MappingsByFamily[(parameterSet.Family, mappingBuzai)];
@@ -1497,7 +1497,7 @@ namespace App.Conversion
 
             foreach (EnumFamily family in Enum.GetValues(typeof(EnumFamily)))
             {
-                if (family.GetMappintBuzai(beamFlag) == mappingBuzai && MappingTable.MappingsByFamily.ContainsKey((family, mappingBuzai)))
+                if (family.GetMappingBuzai(beamFlag) == mappingBuzai && MappingTable.MappingsByFamily.ContainsKey((family, mappingBuzai)))
                 {
                     var entry = MappingTable.MappingsByFamily[(family, mappingBuzai)];
 
@@ -1820,7 +1820,7 @@ namespace App.Conversion
                         {
                             var familyKind = parameterSet.Family;
 
-                            var mapping = MappingTable.MappingsByFamily[(familyKind, familyKind.GetMappintBuzai(record.ExtraInfo.BuzaiType.IsBeam()))];
+                            var mapping = MappingTable.MappingsByFamily[(familyKind, familyKind.GetMappingBuzai(record.ExtraInfo.BuzaiType.IsBeam()))];
 
                             string code = record.ExtraInfo.Code;
 

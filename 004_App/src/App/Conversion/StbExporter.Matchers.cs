@@ -376,7 +376,7 @@ namespace App.Conversion
 			/// </summary>
 			internal void CollectParams(RevitModelHelper.MemberRecord f)
 			{
-				secParamList.AddRange(FoundationBuilder.GetElementParts(((FamilyInstance)f.Element).Symbol, ExtEnum.GetMappintBuzai(mapping.families[0], mapping.option.Value == 1), f.Family));
+				secParamList.AddRange(FoundationBuilder.GetElementParts(((FamilyInstance)f.Element).Symbol, ExtEnum.GetMappingBuzai(mapping.families[0], mapping.option.Value == 1), f.Family));
 			}
 		}
 

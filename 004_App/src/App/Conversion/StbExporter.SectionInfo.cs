@@ -445,7 +445,7 @@ namespace App.Conversion
                 Families = families;
                 TypeName = typeName;
                 // The mapping uses only the first family, so an empty family array throws here.
-                enumMappingBuzai = DalraVik.ExtEnum.GetMappintBuzai(Families[0], isBeam);
+                enumMappingBuzai = DalraVik.ExtEnum.GetMappingBuzai(Families[0], isBeam);
                 SecParamList 	= paramList == null ? new List<FoundationBuilder.ParamEntry>() : paramList;
                 EnumBuzai 		= buzai;
                 SecElements		= elements;
