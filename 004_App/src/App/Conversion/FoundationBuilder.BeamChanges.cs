@@ -126,7 +126,7 @@ namespace App.Conversion
     /// Applies a recorded member change to the existing Revit instance and type. Pass 0 handles the
     /// instance parameters and pass 1 the type parameters.
     /// </summary>
-    internal static void PlaceSecondaryBeams(MemberRegistry.MemberChange change)
+    internal static void ApplyBeamChange(MemberRegistry.MemberChange change)
     {
       bool isSmallBeam = change.BuzaiType == EnumBuzaiType.小梁;
 

@@ -162,7 +162,7 @@ namespace App.Conversion
         /// Writes the edited values of one change record back to the column and the stud it refers
         /// to, rebuilding an instance when it cannot be moved.
         /// </summary>
-        internal static void SyncFrameMembers(MemberRegistry.MemberChange change)
+        internal static void ApplyColumnChange(MemberRegistry.MemberChange change)
         {
             // Pass 0 handles the column (c == 0) and pass 1 the stud, each looking up its own
             // instance and its own parameter kind from the same change record.

@@ -82,7 +82,7 @@ namespace App.Conversion
         }
         #endregion
         #region 通常部材
-        internal static void UpdateFamilyInstance(MemberChange change)
+        internal static void ApplyBraceChange(MemberChange change)
         {
             BuildState state = new BuildState();
             // An empty element list means there is nothing to update.

@@ -1984,14 +1984,14 @@ namespace App.Conversion
                             switch (change.BuzaiType)
                             {
                                 case EnumBuzaiType.柱:
-                                    FoundationBuilder.SyncFrameMembers(change);
+                                    FoundationBuilder.ApplyColumnChange(change);
                                     break;
                                 case EnumBuzaiType.梁:
                                 case EnumBuzaiType.小梁:
-                                    FoundationBuilder.PlaceSecondaryBeams(change);
+                                    FoundationBuilder.ApplyBeamChange(change);
                                     break;
                                 case EnumBuzaiType.ブレース:
-                                    FoundationBuilder.UpdateFamilyInstance(change);
+                                    FoundationBuilder.ApplyBraceChange(change);
                                     break;
                                 case EnumBuzaiType.壁:
                                     FoundationBuilder.ApplyWallData(change);
