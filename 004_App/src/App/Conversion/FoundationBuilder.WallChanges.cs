@@ -436,7 +436,7 @@ namespace App.Conversion
 
         #region GetList
         //直線上の点を除く
-        internal static List<XYZ> DistinctNodeIds(List<XYZ> xyzs)
+        internal static List<XYZ> RemoveCollinearPoints(List<XYZ> xyzs)
         {
             var result = new List<XYZ>();
 

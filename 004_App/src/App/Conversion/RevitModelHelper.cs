@@ -1651,8 +1651,8 @@ namespace App.Conversion
                 List<XYZ> panelOutline = GetPanelOutlinePoints(floor.Id);
                 if (AppState.IsTalsator)
                 {
-                    outline = FoundationBuilder.DistinctNodeIds(outline);
-                    panelOutline = FoundationBuilder.DistinctNodeIds(panelOutline);
+                    outline = FoundationBuilder.RemoveCollinearPoints(outline);
+                    panelOutline = FoundationBuilder.RemoveCollinearPoints(panelOutline);
                 }
                 // The analytical panel contour is preferred for node indices. The sketch outline
                 // is used only when the floor has no associated panel.
