@@ -21,7 +21,7 @@ namespace App.Conversion
     internal static List<ParamEntry> CollectBeamParameters(FrameBuilder.MemberEnd start, FrameBuilder.MemberEnd end, string guid, double startShift, double endShift, double length, int startJoint, int endJoint, (int 継手1区分, double 継手1偏心量, int 継手2区分, double 継手2偏心量) joints, GGGSTAxStructure beam, DalraVik.EnumFamily family, EnumOCI oci, bool isSmallBeam, bool isSecondary, double rotation, double offset)
     {
       List<ParamEntry> entries = new List<ParamEntry>();
-      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappintBuzai(isSmallBeam))];
+      MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(family, family.GetMappingBuzai(isSmallBeam))];
 
       const EnumKind kind = EnumKind.S;
 
@@ -126,7 +126,7 @@ namespace App.Conversion
     /// Applies a recorded member change to the existing Revit instance and type. Pass 0 handles the
     /// instance parameters and pass 1 the type parameters.
     /// </summary>
-    internal static void PlaceSecondaryBeams(MemberRegistry.MemberChange change)
+    internal static void ApplyBeamChange(MemberRegistry.MemberChange change)
     {
       bool isSmallBeam = change.BuzaiType == EnumBuzaiType.小梁;
 
