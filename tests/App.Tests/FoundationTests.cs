@@ -29,9 +29,9 @@ namespace App.Tests
             {
                 template.Start();
                 wallType = new WallType(document, "W200");
-                wallType.SetCompoundStructure(CompoundStructure.CreateSingleLayerCompoundStructure(MaterialFunctionAssignment.Structure, 200 / 304.8, ElementId.InvalidElementId));
+                wallType.SetCompoundStructure(CompoundStructure.CreateSingleLayerCompoundStructure(MaterialFunctionAssignment.Structure, 200 / RevitModelHelper.MmPerFoot, ElementId.InvalidElementId));
                 floorType = new FloorType(document, "S150", false);
-                floorType.SetCompoundStructure(CompoundStructure.CreateSingleLayerCompoundStructure(MaterialFunctionAssignment.Structure, 150 / 304.8, ElementId.InvalidElementId));
+                floorType.SetCompoundStructure(CompoundStructure.CreateSingleLayerCompoundStructure(MaterialFunctionAssignment.Structure, 150 / RevitModelHelper.MmPerFoot, ElementId.InvalidElementId));
                 template.Commit();
             }
 
