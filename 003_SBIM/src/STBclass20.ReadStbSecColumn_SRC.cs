@@ -417,9 +417,6 @@ public partial class STBclass20
                         crntNode.StbSecSteelFigureColumn_SRC.joint_id_bottom = getNodeAttributeInt(Node, "joint_id_bottom");
                         crntNode.StbSecSteelFigureColumn_SRC.length_embedded = getNodeAttributeDouble(Node, "length_embedded");
 
-                        // The Same container is created for every steel figure, even when the file
-                        // supplies only NotSame or ThreeTypes children.
-                        crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass();
                         Nodes1 = Node.ChildNodes;
                         for (int iNodes = 0; iNodes < Nodes1.Count; iNodes++)
                         {
@@ -452,6 +449,12 @@ public partial class STBclass20
                             if (flg_3_1)
                             {
                                 #region 種別：同
+                                // The Same container is created once per figure, and only when the file
+                                // has a Same child, so a NotSame or ThreeTypes layout stays the one read.
+                                if (crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same == null)
+                                {
+                                    crntNode.StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same = new STBclass20.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecSteelFigureColumn_SRCClass.StbSecSteelColumn_SRC_SameClass();
+                                }
                                 // Each shape kind has its own field, so the five kinds can coexist
                                 // under Same, but a repeated kind keeps only its last occurrence.
                                 Nodes2 = Nodes1[iNodes].ChildNodes;

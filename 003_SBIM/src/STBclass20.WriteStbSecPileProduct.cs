@@ -5,7 +5,7 @@ using System.Xml;
 public partial class STBclass20
 {
     /// <summary>
-    /// Writes one StbSecPile_Product element under parent for each entry in
+    /// Writes one StbSecPileProduct element under parent for each entry in
     /// StbModel.StbSections.StbSecPilesProduct, in list order. Progress goes to pGauge with the label
     /// in elmName and a percentage from 0 to 100. When the list is null or empty, nothing is appended
     /// and only the 0 report is sent.
@@ -14,7 +14,7 @@ public partial class STBclass20
     {
         // elmName is kept in a field, so every pGauge call in this method shows the same section label with
         // the write suffix.
-        elmName = "既製コンクリート杭断面(StbSecPile_Product)";
+        elmName = "既製コンクリート杭断面(StbSecPileProduct)";
         // Report 0 before the null and count check so the label appears even when there is nothing
         // to write.
         pGauge(elmName + " 書き込み", 0);
@@ -30,7 +30,7 @@ public partial class STBclass20
                 // truncates. With Count 3, items give 33, 66 and 100; with Count 1 the only report
                 // is 100.
                 pGauge(elmName + " 書き込み", (int)(((double)(i + 1) / (double)StbModel.StbSections.StbSecPilesProduct.Count) * 100));
-                XmlElement pileElement = doc.CreateElement("StbSecPile_Product");
+                XmlElement pileElement = doc.CreateElement("StbSecPileProduct");
 
                 // id is always written, even when it is zero.
                 pileElement.SetAttribute("id", StbModel.StbSections.StbSecPilesProduct[i].id.ToString());
@@ -59,7 +59,7 @@ public partial class STBclass20
                     {
                         // A fresh element replaces partElement here, so each block appends its own
                         // node rather than reusing a previous one.
-                        partElement = doc.CreateElement("StbSecFigurePileProduct_PHC");
+                        partElement = doc.CreateElement("StbSecPileProduct_PHC");
                         // Every shape attribute on the segment node is written even when its value
                         // is zero; only the optional fields further down are filtered.
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.id_order.ToString());
@@ -112,7 +112,7 @@ public partial class STBclass20
                     // single D and t used for PHC.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProduct_ST");
+                        partElement = doc.CreateElement("StbSecPileProduct_ST");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.kind.ToString());
@@ -157,7 +157,7 @@ public partial class STBclass20
                     // fields have strength_pipe in place of the PC strand fields.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProduct_SC");
+                        partElement = doc.CreateElement("StbSecPileProduct_SC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.kind.ToString());
@@ -193,7 +193,7 @@ public partial class STBclass20
                     // the PC strand fields.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProduct_PRC");
+                        partElement = doc.CreateElement("StbSecPileProduct_PRC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.kind.ToString());
@@ -249,7 +249,7 @@ public partial class STBclass20
                     // name.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProduct_CPRC");
+                        partElement = doc.CreateElement("StbSecPileProduct_CPRC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.kind.ToString());
@@ -303,7 +303,7 @@ public partial class STBclass20
                     // PHC's D and t.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProductNodular_PHC");
+                        partElement = doc.CreateElement("StbSecPileProductNodular_PHC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.kind.ToString());
@@ -347,7 +347,7 @@ public partial class STBclass20
                     // field set.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProductNodular_PRC");
+                        partElement = doc.CreateElement("StbSecPileProductNodular_PRC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.kind.ToString());
@@ -403,7 +403,7 @@ public partial class STBclass20
                     // under its own element name.
                     if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC != null)
                     {
-                        partElement = doc.CreateElement("StbSecFigurePileProductNodular_CPRC");
+                        partElement = doc.CreateElement("StbSecPileProductNodular_CPRC");
                         partElement.SetAttribute("id_order", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.id_order.ToString());
                         partElement.SetAttribute("length_pile", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.length_pile.ToString());
                         partElement.SetAttribute("kind", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.kind.ToString());

@@ -130,6 +130,7 @@ public class STBclass20Tests : IDisposable
       <StbSecPile_S id=""900"" name=""SP"">
         <StbSecFigurePile_S><StbSecPile_S_Straight id_order=""1"" length_pile=""9000"" D=""600"" t=""12"" strength=""SKK490""/></StbSecFigurePile_S>
       </StbSecPile_S>
+      <StbSecPileProduct id=""950"" name=""PP""><StbSecFigurePileProduct><StbSecPileProduct_PHC id_order=""1"" length_pile=""10000"" kind=""B"" D=""600"" t=""90""/></StbSecFigurePileProduct></StbSecPileProduct>
       <StbSecSteel>";
 
     [Fact]
@@ -137,8 +138,6 @@ public class STBclass20Tests : IDisposable
     {
         var stb = new STBclass20();
         Assert.Equal("", stb.ReadFile(Save("in.stb", Sample.Replace("<StbSecSteel>", Parts))));
-        // The reader always adds an empty uniform layout, which the writer would take first.
-        stb.StbModel.StbSections.StbSecColumns_SRC[0].StbSecSteelFigureColumn_SRC.StbSecSteelColumn_SRC_Same = null;
         string outFile = Path.Combine(dir, "out.stb");
         Assert.Equal("", stb.WriteFile(outFile));
 
@@ -164,6 +163,7 @@ public class STBclass20Tests : IDisposable
         Assert.Equal("SN400B", cb.StbSecBaseConventional_CFT_RibPlate.strength);
         Assert.Equal(600.0, Assert.Single(m.StbSecParapets_RC).StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H);
         Assert.Equal(9000.0, Assert.Single(m.StbSecPiles_S).StbSecFigurePile_S.StbSecPile_S_Straight.length_pile);
+        Assert.Equal("B", Assert.Single(m.StbSecPilesProduct).StbSecFigurePileProduct.StbSecPileProduct_PHC.kind);
     }
 
     [Fact]
