@@ -68,39 +68,37 @@ public partial class STBclass20
                         partElement.SetAttribute("D", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.D.ToString());
                         partElement.SetAttribute("t", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.t.ToString());
 
-                        // The maker, code and strength fields are set on pileElement, not on the
-                        // segment node. SetAttribute replaces an existing value of the same name,
-                        // so when several segments are present the last block that passes its
-                        // check supplies the value.
+                        // The maker, code and strength fields are set on the segment node, where
+                        // the reader looks for them, so each segment keeps its own values.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.product_code);
                         }
                         // An empty strength_concrete string is left out instead of being written
                         // as an empty attribute.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_concrete);
                         }
                         // A value of zero is the signal for "not given" here, so a real zero is
                         // never written for D_PC or N_PC.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.N_PC.ToString());
                         }
                         // strength_PC is compared through its string form, so it is written
                         // whenever ToString yields anything other than an empty string.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PHC.strength_PC.ToString());
                         }
 
                         // The segment is attached only after all its own attributes are set, so
@@ -122,32 +120,31 @@ public partial class STBclass20
                         partElement.SetAttribute("t1", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.t1.ToString());
                         partElement.SetAttribute("t2", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.t2.ToString());
 
-                        // Like the PHC block, these optional fields land on pileElement and
-                        // overwrite any value an earlier block set.
+                        // Like the PHC block, these optional fields land on the segment node.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_concrete);
                         }
                         // A zero D_PC or N_PC is skipped, the same rule as in the other blocks.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_ST.strength_PC.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -168,22 +165,21 @@ public partial class STBclass20
 
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.product_code);
                         }
-                        // A non-empty strength_concrete from this block overwrites one set by an
-                        // earlier block.
+                        // A non-empty strength_concrete is written on this segment node.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_concrete);
                         }
                         // strength_pipe is filtered on its string form, not on a zero value.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_pipe.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_pipe", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_pipe.ToString());
+                            partElement.SetAttribute("strength_pipe", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_SC.strength_pipe.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -203,43 +199,43 @@ public partial class STBclass20
 
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_concrete);
                         }
                         // As before, zero means "not given" for D_PC, N_PC, D_bar and N_bar.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_PC.ToString());
                         }
                         // D_bar and N_bar use the same zero-means-absent rule as the strand
                         // fields.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_bar != 0)
                         {
-                            pileElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_bar.ToString());
+                            partElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.D_bar.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_bar != 0)
                         {
-                            pileElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_bar.ToString());
+                            partElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.N_bar.ToString());
                         }
                         // strength_bar is filtered on its string form, like strength_PC.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_bar.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_bar.ToString());
+                            partElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_PRC.strength_bar.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -259,41 +255,41 @@ public partial class STBclass20
 
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_concrete);
                         }
                         // Zero-valued D_PC and N_PC are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_PC.ToString());
                         }
                         // Zero-valued D_bar and N_bar are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_bar != 0)
                         {
-                            pileElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_bar.ToString());
+                            partElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.D_bar.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_bar != 0)
                         {
-                            pileElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_bar.ToString());
+                            partElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.N_bar.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_bar.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_bar.ToString());
+                            partElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProduct_CPRC.strength_bar.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -312,32 +308,31 @@ public partial class STBclass20
                         partElement.SetAttribute("D2", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.D2.ToString());
                         partElement.SetAttribute("t", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.t.ToString());
 
-                        // Optional fields go to pileElement and overwrite any earlier value of the
-                        // same name.
+                        // Optional fields go to the segment node.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_concrete);
                         }
                         // Zero-valued D_PC and N_PC are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PHC.strength_PC.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -358,42 +353,42 @@ public partial class STBclass20
 
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_concrete);
                         }
                         // Zero-valued strand and bar counts and diameters are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_PC.ToString());
                         }
                         // Zero-valued D_bar is skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_bar != 0)
                         {
-                            pileElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_bar.ToString());
+                            partElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.D_bar.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_bar != 0)
                         {
-                            pileElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_bar.ToString());
+                            partElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.N_bar.ToString());
                         }
                         // strength_bar is filtered on its string form.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_bar.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_bar.ToString());
+                            partElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_PRC.strength_bar.ToString());
                         }
 
                         figureElement.AppendChild(partElement);
@@ -414,42 +409,42 @@ public partial class STBclass20
 
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_company != "")
                         {
-                            pileElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_company);
+                            partElement.SetAttribute("product_company", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_company);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_code != "")
                         {
-                            pileElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_code);
+                            partElement.SetAttribute("product_code", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.product_code);
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_concrete != "")
                         {
-                            pileElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_concrete);
+                            partElement.SetAttribute("strength_concrete", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_concrete);
                         }
                         // Zero-valued D_PC and N_PC are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_PC != 0)
                         {
-                            pileElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_PC.ToString());
+                            partElement.SetAttribute("D_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_PC != 0)
                         {
-                            pileElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_PC.ToString());
+                            partElement.SetAttribute("N_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_PC.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_PC.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_PC.ToString());
+                            partElement.SetAttribute("strength_PC", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_PC.ToString());
                         }
                         // Zero-valued D_bar and N_bar are skipped.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_bar != 0)
                         {
-                            pileElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_bar.ToString());
+                            partElement.SetAttribute("D_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.D_bar.ToString());
                         }
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_bar != 0)
                         {
-                            pileElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_bar.ToString());
+                            partElement.SetAttribute("N_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.N_bar.ToString());
                         }
                         // strength_bar is filtered on its string form.
                         if (StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_bar.ToString() != "")
                         {
-                            pileElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_bar.ToString());
+                            partElement.SetAttribute("strength_bar", StbModel.StbSections.StbSecPilesProduct[i].StbSecFigurePileProduct.StbSecPileProductNodular_CPRC.strength_bar.ToString());
                         }
 
                         figureElement.AppendChild(partElement);

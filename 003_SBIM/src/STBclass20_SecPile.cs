@@ -396,14 +396,13 @@ public partial class STBclass20
                         XL5.SetAttribute("strength", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.strength.ToString());
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_company != "")
                         {
-                            // product_company and product_code are set on the section element XL4,
-                            // not on the segment. SetAttribute replaces an existing value, so when
-                            // several segments carry them, the last segment written wins.
-                            XL4.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_company);
+                            // product_company and product_code are set on the segment element XL5,
+                            // where the reader looks for them, so each segment keeps its own.
+                            XL5.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_company);
                         }
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_code != "")
                         {
-                            XL4.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_code);
+                            XL5.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Straight.product_code);
                         }
                         XLn.AppendChild(XL5);
                     }
@@ -420,11 +419,11 @@ public partial class STBclass20
                         XL5.SetAttribute("strength", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.strength.ToString());
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_company != "")
                         {
-                            XL4.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_company);
+                            XL5.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_company);
                         }
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_code != "")
                         {
-                            XL4.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_code);
+                            XL5.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Rotational.product_code);
                         }
                         XLn.AppendChild(XL5);
                     }
@@ -439,11 +438,11 @@ public partial class STBclass20
                         XL5.SetAttribute("strength", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.strength.ToString());
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_company != "")
                         {
-                            XL4.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_company);
+                            XL5.SetAttribute("product_company", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_company);
                         }
                         if (this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_code != "")
                         {
-                            XL4.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_code);
+                            XL5.SetAttribute("product_code", this.StbModel.StbSections.StbSecPiles_S[i].StbSecFigurePile_S.StbSecPile_S_Taper.product_code);
                         }
                         XLn.AppendChild(XL5);
                     }

@@ -128,9 +128,9 @@ public class STBclass20Tests : IDisposable
         <StbSecFigureParapet_RC><StbSecParapet_RC_TypeI t_T=""150"" depth_H=""600""/></StbSecFigureParapet_RC>
       </StbSecParapet_RC>
       <StbSecPile_S id=""900"" name=""SP"">
-        <StbSecFigurePile_S><StbSecPile_S_Straight id_order=""1"" length_pile=""9000"" D=""600"" t=""12"" strength=""SKK490""/></StbSecFigurePile_S>
+        <StbSecFigurePile_S><StbSecPile_S_Straight id_order=""1"" length_pile=""9000"" D=""600"" t=""12"" strength=""SKK490"" product_code=""SP-9""/></StbSecFigurePile_S>
       </StbSecPile_S>
-      <StbSecPileProduct id=""950"" name=""PP""><StbSecFigurePileProduct><StbSecPileProduct_PHC id_order=""1"" length_pile=""10000"" kind=""B"" D=""600"" t=""90""/></StbSecFigurePileProduct></StbSecPileProduct>
+      <StbSecPileProduct id=""950"" name=""PP""><StbSecFigurePileProduct><StbSecPileProduct_PHC id_order=""1"" length_pile=""10000"" kind=""B"" D=""600"" t=""90"" product_company=""M1""/></StbSecFigurePileProduct></StbSecPileProduct>
       <StbSecSteel>";
 
     [Fact]
@@ -162,8 +162,11 @@ public class STBclass20Tests : IDisposable
         Assert.Equal(4, cb.StbSecBaseConventional_CFT_AnchorBolt.N_Y);
         Assert.Equal("SN400B", cb.StbSecBaseConventional_CFT_RibPlate.strength);
         Assert.Equal(600.0, Assert.Single(m.StbSecParapets_RC).StbSecFigureParapet_RC.StbSecParapet_RC_TypeI.depth_H);
-        Assert.Equal(9000.0, Assert.Single(m.StbSecPiles_S).StbSecFigurePile_S.StbSecPile_S_Straight.length_pile);
-        Assert.Equal("B", Assert.Single(m.StbSecPilesProduct).StbSecFigurePileProduct.StbSecPileProduct_PHC.kind);
+        var sp = Assert.Single(m.StbSecPiles_S).StbSecFigurePile_S.StbSecPile_S_Straight;
+        Assert.Equal(9000.0, sp.length_pile);
+        Assert.Equal("SP-9", sp.product_code);
+        var phc = Assert.Single(m.StbSecPilesProduct).StbSecFigurePileProduct.StbSecPileProduct_PHC;
+        Assert.Equal(new[] { "B", "M1" }, new[] { phc.kind, phc.product_company });
     }
 
     [Fact]
