@@ -644,11 +644,12 @@ Public Class BasicTool
     ''' </summary>
     Private Shared Function GetXmlInfo() As DataInfo
         Dim xmls As New XmlSerializer(GetType(DataInfo))
-        Dim sr As New FileStream(XmlFilePath, FileMode.Open)
-        Dim ret As DataInfo = CType(xmls.Deserialize(sr), DataInfo)
-        XmlInfo = ret
-        sr.Close()
-        Return ret
+        Using sr As New FileStream(XmlFilePath, FileMode.Open)
+            Dim ret As DataInfo = CType(xmls.Deserialize(sr), DataInfo)
+            XmlInfo = ret
+            sr.Close()
+            Return ret
+        End Using
     End Function
     ''' <summary>
     ''' GetXmlInfo opens the file with FileMode.Open, which throws if the file is missing. That is
@@ -666,9 +667,10 @@ Public Class BasicTool
     Private Shared Sub SetXmlInfo(i As DataInfo)
         Dim xmls As New XmlSerializer(GetType(DataInfo))
         ' FileMode.Create truncates the file, so the whole DataInfo is written each time.
-        Dim sw As New FileStream(XmlFilePath, FileMode.Create)
-        xmls.Serialize(sw, i)
-        sw.Close()
+        Using sw As New FileStream(XmlFilePath, FileMode.Create)
+            xmls.Serialize(sw, i)
+            sw.Close()
+        End Using
     End Sub
 #End Region
 End Class
