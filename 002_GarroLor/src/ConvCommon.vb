@@ -29,6 +29,7 @@ Public Class ConvCommon
 			Dim frm As New GarroLor.ConvLogForm(OwnerForm, Title, File & My.Resources._Common("1029"), Msg, Log, Icon)
 			frm.TopMost = True
 			frm.ShowDialog()
+			frm.Dispose()
 		Else
 			' Log なし
 			If (ResultFlag) Then
