@@ -8,7 +8,7 @@ Partial Public Class DB
     Public Function ReadSHsteel(ByRef SHsteeldata() As FileFormat.SHsteelxStructure) As Integer
         Dim i, j As Integer
         Dim sql As String
-        Dim CustomerData As SQLiteDataReader
+        Dim CustomerData As SQLiteDataReader = Nothing
         Dim err As Integer = 0
 
         ' The caller gets a valid one-slot array even when the table is empty. Steel sections have
@@ -83,6 +83,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             err = 10000
+        Finally
+            If CustomerData IsNot Nothing AndAlso Not CustomerData.IsClosed Then CustomerData.Close()
         End Try
 
         ' _succeeded is only ever cleared here. A successful call leaves it unchanged.
@@ -157,7 +159,7 @@ Partial Public Class DB
     Public Overloads Function ReadEstMojiAll(ByRef EstMojiCtrl() As FileFormat.EstMojiCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim rv, i, CNT As Integer
         Dim sql As String
-        Dim MojiData As SQLiteDataReader
+        Dim MojiData As SQLiteDataReader = Nothing
         Dim def() As FileFormat.EstMojiCtrlxStructure = DefaultDataSet.SetDefaultEstMoji()
         Dim TBN As String
 
@@ -239,6 +241,7 @@ Partial Public Class DB
                 For i = 1 To CNT
                     'サブテーブルの推定文字制御文字を取得する
                     rv = ReadMojiRecord(EstMojiCtrl(i).TblID, EstMojiCtrl(i).Moji, SystemFlag)
+                    If rv <> 0 Then Exit For
                 Next i
             End If
 
@@ -247,6 +250,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rv = 10000
+        Finally
+            If MojiData IsNot Nothing AndAlso Not MojiData.IsClosed Then MojiData.Close()
         End Try
 
         ' On any failure the whole array is swapped for the defaults, so the caller never sees
@@ -264,7 +269,7 @@ Partial Public Class DB
     Public Overloads Function ReadEstMoji(ByRef EstMoji As FileFormat.EstMojiCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim rv, CNT As Integer
         Dim sql As String
-        Dim CustomerData As SQLiteDataReader
+        Dim CustomerData As SQLiteDataReader = Nothing
         Dim err As Integer = 0
         Dim ReadFlag As Boolean = False
         Dim def() As FileFormat.EstMojiCtrlxStructure = DefaultDataSet.SetDefaultEstMoji()
@@ -323,6 +328,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             err = 10000
+        Finally
+            If CustomerData IsNot Nothing AndAlso Not CustomerData.IsClosed Then CustomerData.Close()
         End Try
 
         If err <> 0 Then
@@ -388,6 +395,7 @@ Partial Public Class DB
                     rv = 0
                 End If
                 rv = WriteMojiRecord(i, EstMojiCtrl(i).Moji, SystemFlag)
+                If rv <> 0 Then Exit For
             Next i
 
         Catch seEx As SQLiteException
@@ -471,7 +479,7 @@ Partial Public Class DB
     Private Function ReadMojiRecord(ByVal TBN As Integer, ByRef Moji As FileFormat.EstMojixStructure, ByVal SystemFlag As Boolean) As Integer
         Dim rv As Integer = 0
         Dim sql As String
-        Dim MojiData As SQLiteDataReader
+        Dim MojiData As SQLiteDataReader = Nothing
         Dim CNT As Integer
         Dim ReadFlag As Boolean = False
         Dim TBN1 As String
@@ -538,6 +546,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rv = 10000
+        Finally
+            If MojiData IsNot Nothing AndAlso Not MojiData.IsClosed Then MojiData.Close()
         End Try
 
         Return rv
@@ -607,7 +617,7 @@ Partial Public Class DB
     Public Overloads Function ReadEstTmarkAll(ByRef EstTmarkCtrl() As FileFormat.EstTmarkCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim rv, i, CNT As Integer
         Dim sql As String
-        Dim TmarkData As SQLiteDataReader
+        Dim TmarkData As SQLiteDataReader = Nothing
         Dim def() As FileFormat.EstTmarkCtrlxStructure = DefaultDataSet.SetDefaultEstTmark()
         Dim TBN As String
 
@@ -683,6 +693,7 @@ Partial Public Class DB
                 For i = 1 To CNT
                     'サブテーブルの径データを取得する
                     rv = LoadDiameters(EstTmarkCtrl(i).TblID, EstTmarkCtrl(i).Diameter, SystemFlag)
+                    If rv <> 0 Then Exit For
                 Next i
             End If
 
@@ -691,6 +702,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rv = 10000
+        Finally
+            If TmarkData IsNot Nothing AndAlso Not TmarkData.IsClosed Then TmarkData.Close()
         End Try
 
         ' On any failure the whole array is replaced by the defaults.
