@@ -9,7 +9,7 @@ Partial Public Class DB
     Public Function ReadEstTmark(ByRef EstTmark As FileFormat.EstTmarkCtrlxStructure, Optional SystemFlag As Boolean = False) As Integer
         Dim result As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim tblId As Integer = 0
         Dim tableVersion As Integer = 0
@@ -101,6 +101,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         ' Partly loaded data is discarded in favour of the default copy, and _succeeded is
@@ -173,11 +177,12 @@ Partial Public Class DB
                 _command.CommandText = sql
                 ret = _command.ExecuteNonQuery()
                 ' The insert's row count is discarded and ret then takes SaveDiameters' result.
-                ' After the loop it reflects only the last set unless an exception occurred.
+                ' The loop stops at the first set whose diameters fail to save.
                 If ret > 0 Then
                     ret = 0
                 End If
                 ret = SaveDiameters(i, EstTmarkCtrl(i).Diameter, SystemFlag)
+                If ret <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ret = ex.ErrorCode
@@ -214,7 +219,7 @@ Partial Public Class DB
         Dim version As Integer
         Dim exists As Boolean
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         If systemFlag Then
             idx += 1
@@ -306,6 +311,10 @@ Partial Public Class DB
             reader.Close()
         Catch ex As Exception
             version = 0
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         If Not exists Then
@@ -347,7 +356,7 @@ Partial Public Class DB
         Dim ret As Integer = 0
         diameters = New FileFormat.EstTmarkxStructure(0) {}
         Dim sql, condition As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
 
         If systemFlag Then
@@ -407,11 +416,12 @@ Partial Public Class DB
             Else
                 ' Shapes are looked up by the row's position i, which SaveDiameters wrote as the
                 ' diameter number. This matches only while rows come back in the order they were
-                ' saved. The results of LoadLines and LoadCircles are not kept, so their failures
-                ' leave ret unchanged.
+                ' saved. The first failing result of LoadLines or LoadCircles becomes ret and
+                ' ends the loop.
                 For i As Integer = 1 To count
-                    LoadLines(tblId, i, diameters(i).Line, systemFlag)
-                    LoadCircles(tblId, i, diameters(i).Circle, systemFlag)
+                    ret = LoadLines(tblId, i, diameters(i).Line, systemFlag)
+                    If ret = 0 Then ret = LoadCircles(tblId, i, diameters(i).Circle, systemFlag)
+                    If ret <> 0 Then Exit For
                 Next
             End If
         Catch ex As SQLiteException
@@ -419,6 +429,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return ret
@@ -432,7 +446,7 @@ Partial Public Class DB
         Dim ret As Integer = 0
         lines = New FileFormat.EstTmarkLinexStructure(0) {}
         Dim sql, condition As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
 
         If systemFlag Then
@@ -489,6 +503,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return ret
@@ -502,7 +520,7 @@ Partial Public Class DB
         Dim ret As Integer = 0
         circles = New FileFormat.EstTmarkCirclexStructure(0) {}
         Dim sql, condition As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
 
         If systemFlag Then
@@ -561,6 +579,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return ret
@@ -611,13 +633,14 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.Ξψ(), DbType.Int16).Value = diameters(i).CornerRemove
                 _command.CommandText = sql
                 ret = _command.ExecuteNonQuery()
-                ' ret is overwritten by the two shape saves. The value returned is
-                ' SaveCircleEntities' result for the last diameter unless an exception occurred.
+                ' ret is overwritten by the two shape saves. The first failing result of
+                ' SaveLineEntities or SaveCircleEntities is returned and ends the loop.
                 If ret > 0 Then
                     ret = 0
                 End If
                 ret = SaveLineEntities(tblId, i, diameters(i).Line, systemFlag)
-                ret = SaveCircleEntities(tblId, i, diameters(i).Circle, systemFlag)
+                If ret = 0 Then ret = SaveCircleEntities(tblId, i, diameters(i).Circle, systemFlag)
+                If ret <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ret = ex.ErrorCode
