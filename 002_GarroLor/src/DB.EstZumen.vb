@@ -142,7 +142,7 @@ Partial Public Class DB
 
         Dim defaults As FileFormat.EstZumenCtrlxStructure() = DefaultDataSet.SetDefaultEstZumen()
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim targetTable As String
 
         ' Starts empty so the caller never keeps stale entries if the load stops early.
@@ -228,19 +228,19 @@ Partial Public Class DB
 
                     ' Child lists are looked up by the TblID read from the row, not by array
                     ' position.
-                    ReadEstZumenAll = LoadZumenCommon(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).Common, SystemFlag)
-                    ReadEstZumenAll = LoadHariPosName(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).HariPosName, SystemFlag)
-                    ReadEstZumenAll = LoadZumenRow(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListFFF, SystemFlag)
-                    ReadEstZumenAll = ReadZumenRow(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListKUI, SystemFlag)
-                    ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListCCC, SystemFlag)
-                    ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListGGG, SystemFlag)
-                    ReadEstZumenAll = ReadBrZumenRecord(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListBRA, SystemFlag)
-                    ReadEstZumenAll = ReadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListWW2, SystemFlag)
-                    ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListBWW, SystemFlag)
-                    ReadEstZumenAll = LoadZumenRecord(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListCJJ, SystemFlag)
-                    ReadEstZumenAll = ReadGjjxZumen(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListGJJ, SystemFlag)
-                    ReadEstZumenAll = ReadSssxZumen(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListSSS, SystemFlag)
-                    ReadEstZumenAll = LoadTekkinName(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).TekName, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenCommon(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).Common, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadHariPosName(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).HariPosName, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenRow(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListFFF, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = ReadZumenRow(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListKUI, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListCCC, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListGGG, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = ReadBrZumenRecord(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListBRA, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = ReadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListWW2, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenStructure(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListBWW, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadZumenRecord(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListCJJ, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = ReadGjjxZumen(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListGJJ, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = ReadSssxZumen(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).ListSSS, SystemFlag)
+                    If ReadEstZumenAll = 0 Then ReadEstZumenAll = LoadTekkinName(EstZumenCtrl(Index1).TblID, EstZumenCtrl(Index1).TekName, SystemFlag)
 
                 Next Index1
             End If
@@ -250,6 +250,8 @@ Partial Public Class DB
         Catch ex As System.Exception
             _lastErrorMessage = ex.Message
             ReadEstZumenAll = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' On failure the caller gets the defaults instead of a partly filled array.
@@ -268,7 +270,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadEstZumen(ByRef EstZumen As FileFormat.EstZumenCtrlxStructure, Optional SystemFlag As Boolean = False) As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim targetTable As String
         Dim tblId As Integer = 0
         Dim tableVersion As Integer = 0
@@ -324,18 +326,18 @@ Partial Public Class DB
                 ReadEstZumen = 10000
             Else
                 ReadEstZumen = LoadZumenCommon(tblId, EstZumen.Common, SystemFlag)
-                ReadEstZumen = LoadHariPosName(tblId, EstZumen.HariPosName, SystemFlag)
-                ReadEstZumen = LoadZumenRow(tblId, EstZumen.ListFFF, SystemFlag)
-                ReadEstZumen = ReadZumenRow(tblId, EstZumen.ListKUI, SystemFlag)
-                ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListCCC, SystemFlag)
-                ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListGGG, SystemFlag)
-                ReadEstZumen = ReadBrZumenRecord(tblId, EstZumen.ListBRA, SystemFlag)
-                ReadEstZumen = ReadZumenStructure(tblId, EstZumen.ListWW2, SystemFlag)
-                ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListBWW, SystemFlag)
-                ReadEstZumen = LoadZumenRecord(tblId, EstZumen.ListCJJ, SystemFlag)
-                ReadEstZumen = ReadGjjxZumen(tblId, EstZumen.ListGJJ, SystemFlag)
-                ReadEstZumen = ReadSssxZumen(tblId, EstZumen.ListSSS, SystemFlag)
-                ReadEstZumen = LoadTekkinName(tblId, EstZumen.TekName, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadHariPosName(tblId, EstZumen.HariPosName, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadZumenRow(tblId, EstZumen.ListFFF, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = ReadZumenRow(tblId, EstZumen.ListKUI, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListCCC, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListGGG, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = ReadBrZumenRecord(tblId, EstZumen.ListBRA, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = ReadZumenStructure(tblId, EstZumen.ListWW2, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadZumenStructure(tblId, EstZumen.ListBWW, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadZumenRecord(tblId, EstZumen.ListCJJ, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = ReadGjjxZumen(tblId, EstZumen.ListGJJ, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = ReadSssxZumen(tblId, EstZumen.ListSSS, SystemFlag)
+                If ReadEstZumen = 0 Then ReadEstZumen = LoadTekkinName(tblId, EstZumen.TekName, SystemFlag)
             End If
 
         Catch ex As SQLiteException
@@ -343,6 +345,8 @@ Partial Public Class DB
         Catch ex As System.Exception
             _lastErrorMessage = ex.Message
             ReadEstZumen = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If ReadEstZumen <> 0 Then
@@ -412,19 +416,20 @@ Partial Public Class DB
                 result = _command.ExecuteNonQuery
                 If result > 0 Then result = 0
 
-                result = SaveCommon(Index1, EstZumenCtrl(Index1).Common, SystemFlag)
-                result = SaveHariPosNamex(Index1, EstZumenCtrl(Index1).HariPosName, SystemFlag)
-                result = SaveListFff(Index1, EstZumenCtrl(Index1).ListFFF, SystemFlag)
-                result = SaveEstimateItem(Index1, EstZumenCtrl(Index1).ListKUI, SystemFlag)
-                result = InsertStructure(Index1, EstZumenCtrl(Index1).ListCCC, SystemFlag)
-                result = SaveZumenList(Index1, EstZumenCtrl(Index1).ListGGG, SystemFlag)
-                result = SaveZumenList(Index1, EstZumenCtrl(Index1).ListBRA, SystemFlag)
-                result = SaveWw2Entry(Index1, EstZumenCtrl(Index1).ListWW2, SystemFlag)
-                result = SaveBwwEntry(Index1, EstZumenCtrl(Index1).ListBWW, SystemFlag)
-                result = InsertRecord(Index1, EstZumenCtrl(Index1).ListCJJ, SystemFlag)
-                result = InsertRecord(Index1, EstZumenCtrl(Index1).ListGJJ, SystemFlag)
-                result = InsertRecord(Index1, EstZumenCtrl(Index1).ListSSS, SystemFlag)
-                result = InsertRecord(Index1, EstZumenCtrl(Index1).TekName, SystemFlag)
+                If result = 0 Then result = SaveCommon(Index1, EstZumenCtrl(Index1).Common, SystemFlag)
+                If result = 0 Then result = SaveHariPosNamex(Index1, EstZumenCtrl(Index1).HariPosName, SystemFlag)
+                If result = 0 Then result = SaveListFff(Index1, EstZumenCtrl(Index1).ListFFF, SystemFlag)
+                If result = 0 Then result = SaveEstimateItem(Index1, EstZumenCtrl(Index1).ListKUI, SystemFlag)
+                If result = 0 Then result = InsertStructure(Index1, EstZumenCtrl(Index1).ListCCC, SystemFlag)
+                If result = 0 Then result = SaveZumenList(Index1, EstZumenCtrl(Index1).ListGGG, SystemFlag)
+                If result = 0 Then result = SaveZumenList(Index1, EstZumenCtrl(Index1).ListBRA, SystemFlag)
+                If result = 0 Then result = SaveWw2Entry(Index1, EstZumenCtrl(Index1).ListWW2, SystemFlag)
+                If result = 0 Then result = SaveBwwEntry(Index1, EstZumenCtrl(Index1).ListBWW, SystemFlag)
+                If result = 0 Then result = InsertRecord(Index1, EstZumenCtrl(Index1).ListCJJ, SystemFlag)
+                If result = 0 Then result = InsertRecord(Index1, EstZumenCtrl(Index1).ListGJJ, SystemFlag)
+                If result = 0 Then result = InsertRecord(Index1, EstZumenCtrl(Index1).ListSSS, SystemFlag)
+                If result = 0 Then result = InsertRecord(Index1, EstZumenCtrl(Index1).TekName, SystemFlag)
+                If result <> 0 Then Exit For
 
             Next Index1
 
