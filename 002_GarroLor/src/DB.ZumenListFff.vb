@@ -20,7 +20,7 @@ Partial Public Class DB
         '追加テーブル名
         Dim sqlAtTblEST_ZUM_N As String
 
-        Dim sr As SQLiteDataReader
+        Dim sr As SQLiteDataReader = Nothing
 
         ' Stays False unless the query returned at least one row.
         Dim found As Boolean = False
@@ -229,6 +229,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If sr IsNot Nothing AndAlso Not sr.IsClosed Then
+                sr.Close()
+            End If
         End Try
 
         ' 0 means the record was found and every non-NULL column was copied.
