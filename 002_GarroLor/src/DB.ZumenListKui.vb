@@ -11,7 +11,7 @@ Partial Public Class DB
         Dim errorcode As Integer = 0
         Dim sql As String
         Dim selectStrZumen As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim chkret As Boolean = False
 
         ' The record is replaced before anything can fail. A caller never sees values left over
@@ -231,6 +231,10 @@ Partial Public Class DB
             ' that records a message.
             _lastErrorMessage = ex.Message
             errorcode = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return errorcode
