@@ -16,7 +16,7 @@ Partial Public Class DB
         ' the SQLite error code.
         Dim retc As Integer = 0
         Dim sql As String, sTable As String
-        Dim rd As SQLiteDataReader
+        Dim rd As SQLiteDataReader = Nothing
         Dim flgData As Boolean = False
         Dim NowCCCType As String
 
@@ -287,6 +287,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             retc = 10000
             Return retc
+        Finally
+            If rd IsNot Nothing AndAlso Not rd.IsClosed Then rd.Close()
         End Try
 
         ' 0 means a row was found and every non-NULL column converted without error.
