@@ -13,7 +13,7 @@ Partial Public Class DB
         Dim cmdText As String
         Dim strWhere As String
         Dim tblName As String
-        Dim cmb As SQLiteDataReader
+        Dim cmb As SQLiteDataReader = Nothing
         Dim flag As Boolean = False
         Dim strFieldName As String
         ' A new instance is created first, so every field that is missing or NULL in the row
@@ -285,6 +285,8 @@ Partial Public Class DB
             ' 10000.
             _lastErrorMessage = ex.Message
             iRet = 10000
+        Finally
+            If cmb IsNot Nothing AndAlso Not cmb.IsClosed Then cmb.Close()
         End Try
         Return iRet
     End Function
