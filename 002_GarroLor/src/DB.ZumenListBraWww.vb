@@ -20,7 +20,7 @@ Partial Public Class DB
         Dim result As Integer = 0
         Dim whereClause As String
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
 
@@ -186,6 +186,10 @@ Partial Public Class DB
             ' Kept so the caller can show why a 10000 result was not a missing row.
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         ' 0 means the row was found and every non-NULL known column was copied into data.
@@ -207,7 +211,7 @@ Partial Public Class DB
         Dim result As Integer = 0
         Dim whereClause As String
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
 
@@ -373,6 +377,10 @@ Partial Public Class DB
 
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return result
