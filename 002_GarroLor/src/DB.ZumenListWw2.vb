@@ -14,7 +14,7 @@ Partial Public Class DB
 
         Dim rtn As Integer = 0
         Dim sql As String, nsql As String
-        Dim cr As SQLiteDataReader
+        Dim cr As SQLiteDataReader = Nothing
         Dim name As String
         Dim b_Select As Boolean = False
         Dim table As String
@@ -183,6 +183,10 @@ Partial Public Class DB
             ' which must already hold an open connection before this method is called.
             _lastErrorMessage = ex.Message
             rtn = 10000
+        Finally
+            If cr IsNot Nothing AndAlso Not cr.IsClosed Then
+                cr.Close()
+            End If
         End Try
 
         Return rtn
