@@ -17,7 +17,7 @@ Partial Public Class DB
         Dim Sql As String
         Dim Where As String
         Dim wheresql As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim Table As String
         Dim fName As String
         Dim fCnt As Integer
@@ -216,6 +216,10 @@ Partial Public Class DB
             ' them apart by the code alone. This includes a failed CDbl, CInt or CStr conversion,
             ' or an unset _command.
             iRet = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                dr.Close()
+            End If
         End Try
 
         LoadZumenStructure = iRet
