@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim result As Integer = 0
         Dim sql As String
         Dim whereClause As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim columnName As String
         Dim tableName As String
@@ -190,6 +190,12 @@ Partial Public Class DB
             ' Any other exception, such as a failed CDbl or CInt conversion, also returns 10000.
             ' aj may then hold the fields read before the failure.
             result = 10000
+
+        Finally
+
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
 
         End Try
 
