@@ -24,7 +24,7 @@ Partial Public Class DB
         Dim result = 0
         Dim sql As String
         Dim whereClause As String
-        Dim reader As SQLite.SQLiteDataReader
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
         ' The structure is replaced before the query, so on no match or an error the caller gets
@@ -160,6 +160,8 @@ Partial Public Class DB
             ' them apart.
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return result
@@ -181,7 +183,7 @@ Partial Public Class DB
         Dim result = 0
         Dim sql As String
         Dim whereClause As String
-        Dim reader As SQLite.SQLiteDataReader
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
         ' The structure is replaced before the query, so on no match or an error the caller gets
@@ -265,6 +267,8 @@ Partial Public Class DB
             ' tells them apart.
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return result
