@@ -13,7 +13,7 @@ Partial Public Class DB
         '検索してみる
         Dim sql As String
         Dim whereClause As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
 
@@ -90,6 +90,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         LoadTekkinName = result
