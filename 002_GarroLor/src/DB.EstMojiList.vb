@@ -20,7 +20,7 @@ Partial Public Class DB
         Dim tbl_name As String
         Dim fild_name As String
         Dim sql_wh As String
-        Dim kRec As SQLiteDataReader
+        Dim kRec As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim j As Integer
         Dim fild As String
@@ -161,6 +161,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             err_code = 10000
+        Finally
+            If kRec IsNot Nothing AndAlso Not kRec.IsClosed Then kRec.Close()
         End Try
 
         ' _succeeded is only ever set to False in these methods and never back to True.
@@ -186,7 +188,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadEstMojiListAll(ByRef EstMojiListCtrl() As FileFormat.EstMojiListCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql_text As String
-        Dim dsReader As SQLiteDataReader
+        Dim dsReader As SQLiteDataReader = Nothing
         Dim err_code As Integer
         Dim count As Integer
         Dim i As Integer, j As Integer
@@ -262,19 +264,19 @@ Partial Public Class DB
                 For list = 1 To count
 
                     ' Each sub-list is looked up by the TblID read from its control row.
-                    err_code = ReadCommonxRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).Common, SystemFlag)
-                    err_code = ReadHariPosNameRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).HariPosName, SystemFlag)
-                    err_code = ReadTekkinNameRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).TekName, SystemFlag)
-                    err_code = ReadCCCxRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListCCC, SystemFlag)
-                    err_code = ReadGggxLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListGGG, SystemFlag)
-                    err_code = ReadBraxLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListBRA, SystemFlag)
-                    err_code = ReadWwwLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListWWW, SystemFlag)
-                    err_code = ReadBwwLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListBWW, SystemFlag)
-                    err_code = LoadSssxFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListSSS, SystemFlag)
-                    err_code = LoadKuixFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListKUI, SystemFlag)
-                    err_code = LoadKusFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListKUS, SystemFlag)
-                    err_code = LoadCjjFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListCJJ, SystemFlag)
-                    err_code = LoadGjjFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListGJJ, SystemFlag)
+                    If err_code = 0 Then err_code = ReadCommonxRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).Common, SystemFlag)
+                    If err_code = 0 Then err_code = ReadHariPosNameRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).HariPosName, SystemFlag)
+                    If err_code = 0 Then err_code = ReadTekkinNameRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).TekName, SystemFlag)
+                    If err_code = 0 Then err_code = ReadCCCxRow(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListCCC, SystemFlag)
+                    If err_code = 0 Then err_code = ReadGggxLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListGGG, SystemFlag)
+                    If err_code = 0 Then err_code = ReadBraxLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListBRA, SystemFlag)
+                    If err_code = 0 Then err_code = ReadWwwLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListWWW, SystemFlag)
+                    If err_code = 0 Then err_code = ReadBwwLayout(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListBWW, SystemFlag)
+                    If err_code = 0 Then err_code = LoadSssxFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListSSS, SystemFlag)
+                    If err_code = 0 Then err_code = LoadKuixFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListKUI, SystemFlag)
+                    If err_code = 0 Then err_code = LoadKusFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListKUS, SystemFlag)
+                    If err_code = 0 Then err_code = LoadCjjFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListCJJ, SystemFlag)
+                    If err_code = 0 Then err_code = LoadGjjFrame(EstMojiListCtrl(list).TblID, EstMojiListCtrl(list).ListGJJ, SystemFlag)
                 Next
             End If
 
@@ -287,6 +289,8 @@ Partial Public Class DB
 
             _lastErrorMessage = ex.Message
             err_code = 10000
+        Finally
+            If dsReader IsNot Nothing AndAlso Not dsReader.IsClosed Then dsReader.Close()
         End Try
 
         ' On any nonzero code the whole array is replaced by the defaults, including lists that
@@ -308,7 +312,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadEstMojiList(ByRef EstMojiList As FileFormat.EstMojiListCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql_text As String
-        Dim dsReader As SQLiteDataReader
+        Dim dsReader As SQLiteDataReader = Nothing
         Dim err_code As Integer
         Dim j As Integer
         Dim tbl_name As String
@@ -370,18 +374,18 @@ Partial Public Class DB
             Else
 
                 err_code = ReadCommonxRow(ListId, EstMojiList.Common, SystemFlag)
-                err_code = ReadHariPosNameRow(ListId, EstMojiList.HariPosName, SystemFlag)
-                err_code = ReadTekkinNameRow(ListId, EstMojiList.TekName, SystemFlag)
-                err_code = ReadCCCxRow(ListId, EstMojiList.ListCCC, SystemFlag)
-                err_code = ReadGggxLayout(ListId, EstMojiList.ListGGG, SystemFlag)
-                err_code = ReadBraxLayout(ListId, EstMojiList.ListBRA, SystemFlag)
-                err_code = ReadWwwLayout(ListId, EstMojiList.ListWWW, SystemFlag)
-                err_code = ReadBwwLayout(ListId, EstMojiList.ListBWW, SystemFlag)
-                err_code = LoadSssxFrame(ListId, EstMojiList.ListSSS, SystemFlag)
-                err_code = LoadKuixFrame(ListId, EstMojiList.ListKUI, SystemFlag)
-                err_code = LoadKusFrame(ListId, EstMojiList.ListKUS, SystemFlag)
-                err_code = LoadCjjFrame(ListId, EstMojiList.ListCJJ, SystemFlag)
-                err_code = LoadGjjFrame(ListId, EstMojiList.ListGJJ, SystemFlag)
+                If err_code = 0 Then err_code = ReadHariPosNameRow(ListId, EstMojiList.HariPosName, SystemFlag)
+                If err_code = 0 Then err_code = ReadTekkinNameRow(ListId, EstMojiList.TekName, SystemFlag)
+                If err_code = 0 Then err_code = ReadCCCxRow(ListId, EstMojiList.ListCCC, SystemFlag)
+                If err_code = 0 Then err_code = ReadGggxLayout(ListId, EstMojiList.ListGGG, SystemFlag)
+                If err_code = 0 Then err_code = ReadBraxLayout(ListId, EstMojiList.ListBRA, SystemFlag)
+                If err_code = 0 Then err_code = ReadWwwLayout(ListId, EstMojiList.ListWWW, SystemFlag)
+                If err_code = 0 Then err_code = ReadBwwLayout(ListId, EstMojiList.ListBWW, SystemFlag)
+                If err_code = 0 Then err_code = LoadSssxFrame(ListId, EstMojiList.ListSSS, SystemFlag)
+                If err_code = 0 Then err_code = LoadKuixFrame(ListId, EstMojiList.ListKUI, SystemFlag)
+                If err_code = 0 Then err_code = LoadKusFrame(ListId, EstMojiList.ListKUS, SystemFlag)
+                If err_code = 0 Then err_code = LoadCjjFrame(ListId, EstMojiList.ListCJJ, SystemFlag)
+                If err_code = 0 Then err_code = LoadGjjFrame(ListId, EstMojiList.ListGJJ, SystemFlag)
             End If
 
         Catch ex As SQLiteException
@@ -392,6 +396,8 @@ Partial Public Class DB
 
             _lastErrorMessage = ex.Message
             err_code = 10000
+        Finally
+            If dsReader IsNot Nothing AndAlso Not dsReader.IsClosed Then dsReader.Close()
         End Try
 
         If err_code <> 0 Then
@@ -472,19 +478,20 @@ Partial Public Class DB
                 If cnt > 0 Then
                     cnt = 0
                 End If
-                cnt = SaveCommonLayout(j, EstMojiListCtrl(j).Common, SystemFlag)
-                cnt = SaveHariPosNames(j, EstMojiListCtrl(j).HariPosName, SystemFlag)
-                cnt = SaveTekkinNames(j, EstMojiListCtrl(j).TekName, SystemFlag)
-                cnt = SaveCccLayout(j, EstMojiListCtrl(j).ListCCC, SystemFlag)
-                cnt = SaveGggLayout(j, EstMojiListCtrl(j).ListGGG, SystemFlag)
-                cnt = SaveBraLayout(j, EstMojiListCtrl(j).ListBRA, SystemFlag)
-                cnt = SaveWwwLayout(j, EstMojiListCtrl(j).ListWWW, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListBWW, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListSSS, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListKUI, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListKUS, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListCJJ, SystemFlag)
-                cnt = SaveMojiList(j, EstMojiListCtrl(j).ListGJJ, SystemFlag)
+                If cnt = 0 Then cnt = SaveCommonLayout(j, EstMojiListCtrl(j).Common, SystemFlag)
+                If cnt = 0 Then cnt = SaveHariPosNames(j, EstMojiListCtrl(j).HariPosName, SystemFlag)
+                If cnt = 0 Then cnt = SaveTekkinNames(j, EstMojiListCtrl(j).TekName, SystemFlag)
+                If cnt = 0 Then cnt = SaveCccLayout(j, EstMojiListCtrl(j).ListCCC, SystemFlag)
+                If cnt = 0 Then cnt = SaveGggLayout(j, EstMojiListCtrl(j).ListGGG, SystemFlag)
+                If cnt = 0 Then cnt = SaveBraLayout(j, EstMojiListCtrl(j).ListBRA, SystemFlag)
+                If cnt = 0 Then cnt = SaveWwwLayout(j, EstMojiListCtrl(j).ListWWW, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListBWW, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListSSS, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListKUI, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListKUS, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListCJJ, SystemFlag)
+                If cnt = 0 Then cnt = SaveMojiList(j, EstMojiListCtrl(j).ListGJJ, SystemFlag)
+                If cnt <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
 
