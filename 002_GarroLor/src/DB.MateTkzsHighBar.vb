@@ -375,11 +375,16 @@ Partial Public Class DB
 
         ' The table is cleared before the empty-input check, so a call with no data leaves the
         ' material table empty rather than unchanged.
-        Me.ClearMateTable()
+        If Not Me.ClearMateTable() Then
+            Me._succeeded = False
+            If Me.AutoAccess = True Then Me.Close()
+            WriteMATETKZS = 10000
+            Exit Function
+        End If
 
-        ' An array whose first dimension only has index 0 counts as empty here. The inserts are
-        ' skipped only when both wdata and Basedata are empty.
-        If (wdata Is Nothing OrElse UBound(wdata, 1) < 1) And _
+        ' A wdata with no rows, or a Basedata whose first dimension only has index 0, counts as
+        ' empty here. The inserts are skipped only when both wdata and Basedata are empty.
+        If (wdata Is Nothing OrElse UBound(wdata, 1) < 0) And _
            (Basedata Is Nothing OrElse UBound(Basedata, 1) < 1) Then
             If Me.AutoAccess = True Then Me.Close()
             WriteMATETKZS = ectr
@@ -407,12 +412,18 @@ Partial Public Class DB
         ' Every ExecuteCommandSet call below gets the same statement text in wcom.
         Try
 
-            ' x2, the second-dimension length of wdata, also bounds the Basedata loop, so Basedata
+            ' x2, the second-dimension length of wdata (or the length of Basedata when wdata is
+            ' Nothing), also bounds the Basedata loop, so Basedata
             ' needs at least x2 elements or the IndexOutOfRangeException ends in 10000. For
             ' example, wdata(3, 5) gives x1 = 4 and x2 = 6: rows 0 to 3, columns 1 to 5, and
             ' Basedata(1) to Basedata(5).
-            x1 = wdata.GetLongLength(0)
-            x2 = wdata.GetLongLength(1)
+            If wdata Is Nothing Then
+                x1 = 0
+                x2 = Basedata.Length
+            Else
+                x1 = wdata.GetLongLength(0)
+                x2 = wdata.GetLongLength(1)
+            End If
 
             ' Rows start at 0 and columns at 1, so column 0 of every row is never written. j goes
             ' along as the row argument.
@@ -672,7 +683,12 @@ Partial Public Class DB
         If Me.AutoAccess = True Then Me.Open()
         ' Cleared before the empty check, so an empty or Nothing wdata leaves the high-strength
         ' bar table empty rather than unchanged.
-        Me.ClearHighbarTable()
+        If Not Me.ClearHighbarTable() Then
+            Me._succeeded = False
+            If Me.AutoAccess = True Then Me.Close()
+            WriteHIGHBAR = 10000
+            Exit Function
+        End If
         If wdata Is Nothing OrElse UBound(wdata, 1) < 1 Then
             If Me.AutoAccess = True Then Me.Close()
             WriteHIGHBAR = ectr
@@ -713,15 +729,15 @@ Partial Public Class DB
                 _command.CommandText = wcom
 
                 ' The affected-row count is mapped: more than 0 becomes 0, exactly 0 becomes
-                ' 10000, and a negative count is kept as is. The loop goes on after a 10000, and
-                ' the next row's result replaces it, so only the last row decides the return
-                ' value.
-                ectr = _command.ExecuteNonQuery()
-                If ectr > 0 Then
-                    ectr = 0
-                ElseIf ectr = 0 Then '失敗
-                    ectr = 10000
+                ' 10000, and a negative count is kept as is. The loop goes on after a failure,
+                ' but the first nonzero result is kept as the return value.
+                Dim rc As Integer = _command.ExecuteNonQuery()
+                If rc > 0 Then
+                    rc = 0
+                ElseIf rc = 0 Then '失敗
+                    rc = 10000
                 End If
+                If ectr = 0 Then ectr = rc
 
             Next i
 
@@ -763,7 +779,7 @@ Partial Public Class DB
         Dim rcnt As Integer = 0
         Dim wstr As String
 
-        Dim wdr As SQLiteDataReader
+        Dim wdr As SQLiteDataReader = Nothing
         Dim tbData(57) As FileFormat.HIGHBARxStructure
         ReDim rdata(0)
 
@@ -841,6 +857,8 @@ Partial Public Class DB
         Catch ex As Exception
             Me._lastErrorMessage = ex.Message
             ectr = 10000
+        Finally
+            If wdr IsNot Nothing AndAlso Not wdr.IsClosed Then wdr.Close()
         End Try
 
         '更新
