@@ -19,7 +19,7 @@ Partial Public Class DB
         Dim r As Integer = 0
         Dim SQLstr As String
         Dim SQLend As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim ExecFlg As Boolean
         Dim ColumnsName As String
 
@@ -120,6 +120,8 @@ Partial Public Class DB
             ' This shares the no-row code, so callers can tell the two cases apart only by
             ' checking _lastErrorMessage.
             r = 10000
+        Finally
+            If DR IsNot Nothing Then DR.Close()
         End Try
 
         Return r
@@ -136,7 +138,7 @@ Partial Public Class DB
         Dim r As Integer = 0
         Dim SQLstr As String
         Dim SQLend As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim ExecFlg As Boolean
         Dim ColumnsName As String
 
@@ -193,6 +195,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             r = 10000
+        Finally
+            If DR IsNot Nothing Then DR.Close()
         End Try
 
         Return r
@@ -205,7 +209,7 @@ Partial Public Class DB
         Dim r As Integer = 0
         Dim SQLstr As String
         Dim SQLend As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim ExecFlg As Boolean
         Dim ColumnsName As String
 
@@ -288,6 +292,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             r = 10000
+        Finally
+            If DR IsNot Nothing Then DR.Close()
         End Try
 
         Return r
@@ -304,7 +310,7 @@ Partial Public Class DB
         Dim r As Integer = 0
         Dim SQLstr As String
         Dim SQLend As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim ExecFlg As Boolean
         Dim ColumnsName As String
 
@@ -373,6 +379,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             r = 10000
+        Finally
+            If DR IsNot Nothing Then DR.Close()
         End Try
 
         Return r
