@@ -23,7 +23,7 @@ Partial Public Class DB
 
         Dim selQUERY As String              'SQL文字列
         Dim selTABLE As String              'SQLテーブル指定
-        Dim dr As SQLiteDataReader          'SQLデータリーダ
+        Dim dr As SQLiteDataReader = Nothing 'SQLデータリーダ
         Dim TableBname As String
         Dim bGET As Boolean = False
 
@@ -119,6 +119,8 @@ Partial Public Class DB
             ' failure apart from a missing row.
             _lastErrorMessage = ex.Message
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         Return ErrCode
     End Function
@@ -140,7 +142,7 @@ Partial Public Class DB
 
         Dim selQUERY As String              'SQL文字列
         Dim selTABLE As String              'SQLテーブル指定
-        Dim dr As SQLiteDataReader          'SQLデータリーダ
+        Dim dr As SQLiteDataReader = Nothing 'SQLデータリーダ
         Dim TableBname As String
         Dim bGET As Boolean = False
 
@@ -212,6 +214,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         Return ErrCode
     End Function
@@ -233,7 +237,7 @@ Partial Public Class DB
 
         Dim selQUERY As String              'SQL文字列
         Dim selTABLE As String              'SQLテーブル指定
-        Dim dr As SQLiteDataReader          'SQLデータリーダ
+        Dim dr As SQLiteDataReader = Nothing 'SQLデータリーダ
         Dim TableBname As String
         Dim bGET As Boolean = False
 
@@ -301,6 +305,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         Return ErrCode
     End Function
@@ -322,7 +328,7 @@ Partial Public Class DB
 
         Dim selQUERY As String              'SQL文字列
         Dim selTABLE As String              'SQLテーブル指定
-        Dim dr As SQLiteDataReader          'SQLデータリーダ
+        Dim dr As SQLiteDataReader = Nothing 'SQLデータリーダ
         Dim TableBname As String
         Dim bGET As Boolean = False
 
@@ -390,6 +396,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         Return ErrCode
     End Function
@@ -411,7 +419,7 @@ Partial Public Class DB
 
         Dim selQUERY As String              'SQL文字列
         Dim selTABLE As String              'SQLテーブル指定
-        Dim dr As SQLiteDataReader          'SQLデータリーダ
+        Dim dr As SQLiteDataReader = Nothing 'SQLデータリーダ
         Dim TableBname As String
         Dim bGET As Boolean = False
 
@@ -477,6 +485,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         Return ErrCode
     End Function
