@@ -32,7 +32,7 @@ Partial Public Class DB
         Try
             _command.CommandText = CommandText
 
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            Using dr As SQLiteDataReader = _command.ExecuteReader()
             ' Only the first row is read, so if several rows match this layer, the rest are
             ' ignored.
             dr.Read()
@@ -86,6 +86,7 @@ Partial Public Class DB
                 rm = True
             End If
             dr.Close()
+            End Using
 
             If rm = False Then
                 ' 10000 here means no row for this layer; unlike the general handler, it leaves
