@@ -60,12 +60,13 @@ Partial Public Class DB
 
         Dim ErrorCode As Integer = 0
 
+        Dim myData As SQLiteDataReader = Nothing
 
         Try
             Dim RecordNum As Integer
             With _command
                 .CommandText = strExec
-                Dim myData As SQLiteDataReader = .ExecuteReader
+                myData = .ExecuteReader
                 RecordNum = 0
                 ' The loop ends only when HasRows reads False after a Read; the return value of
                 ' Read is not checked.
@@ -446,6 +447,10 @@ Partial Public Class DB
             ' as 10000 with its message saved.
             _lastErrorMessage = ex.Message
             ErrorCode = 10000
+        Finally
+            If myData IsNot Nothing AndAlso Not myData.IsClosed Then
+                myData.Close()
+            End If
         End Try
         ' 0 means success; otherwise the value is an SQLite error code or 10000.
         LoadDxfLayers = ErrorCode
