@@ -191,7 +191,7 @@ Partial Public Class DB
         Dim recordCount As Integer
         Dim i As Integer
         Dim com As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim wkTableName As String
         ' The defaults are built before anything else so that every failure path can return them.
         Dim def() As FileFormat.EstOutDraCtrlxStructure = DefaultDataSet.SetDefaultEstOutDra()
@@ -276,10 +276,11 @@ Partial Public Class DB
                 Result = 10000
             Else
                 Result = 0
-                ' Each call overwrites Result, so only the status of the last TblID reaches the
-                ' caller, and an earlier failure can be hidden by a later success.
+                ' The loop stops at the first TblID that fails, so its status reaches the
+                ' caller and is not hidden by a later success.
                 For i = 1 To recordCount
                     Result = LoadEstOutDraValues(EstOutDraCtrl(i).TblID, EstOutDraCtrl(i).OutDra, SystemFlag)
+                    If Result <> 0 Then Exit For
                 Next
             End If
 
@@ -288,6 +289,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             Result = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '正常終了でない場合は0件取得と同等に初期化する
@@ -314,7 +317,7 @@ Partial Public Class DB
     Public Function ReadEstOutDra(ByRef EstOutDra As FileFormat.EstOutDraCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim Result As Integer
         Dim com As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim wkTableName As String
         Dim TblID As Integer = 0
         Dim found As Boolean = False
@@ -377,6 +380,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             Result = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '正常終了でない場合は0件取得と同等に初期化する
@@ -404,7 +409,7 @@ Partial Public Class DB
         Dim Result As Integer
         Dim com As String
         Dim strID As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim wkTableName As String
         Dim found As Boolean = False
 
@@ -521,6 +526,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             Result = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         LoadEstOutDraValues = Result
