@@ -17,7 +17,7 @@ Partial Public Class DB
         Dim SQLCmd_String1 As String
         Dim dbTableName As String
         Dim ColNo As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         Dim DefEstPrtLayerx() As FileFormat.EstOutDraCtrlxStructure
 
@@ -606,6 +606,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RetCode = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
         ReadLayers = RetCode
 
