@@ -81,9 +81,10 @@ Partial Public Class DB
                     Meg = 0
                 End If
                 ' The insert's row count is dropped here; the status kept for this TableID is the
-                ' result of writing its detail row and layers. A nonzero status does not stop the
-                ' loop, so the returned code reflects only the last TableID written.
+                ' result of writing its detail row and layers. A nonzero status stops the loop and
+                ' is the returned code.
                 Meg = WriteEstOutDra(TableID, EstOutDraCtrl(TableID).OutDra, SystemFlag)
+                If Meg <> 0 Then Exit For
 
             Next TableID
 
@@ -453,7 +454,7 @@ Partial Public Class DB
         Dim TblCnt As Integer
         Dim sql As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader
+        Dim dt As SQLiteDataReader = Nothing
         Dim TableName As String
         ' The caller's array is discarded at once, even when the read later falls back to the
         ' defaults.
@@ -532,10 +533,10 @@ Partial Public Class DB
             Else
                 Meg = 0
                 For Idx As Integer = 1 To TblCnt
-                    ' Details are looked up by the stored TblID, not by array position. Only the
-                    ' last detail read decides Meg; an earlier failure is overwritten by a later
-                    ' success.
+                    ' Details are looked up by the stored TblID, not by array position. The first
+                    ' failing detail read ends the loop and decides Meg.
                     Meg = ReadEstOutJwcDetail(EstOutJwcCtrl(Idx).TblID, EstOutJwcCtrl(Idx).OutJwc, SystemFlag)
+                    If Meg <> 0 Then Exit For
                 Next
             End If
 
@@ -544,6 +545,8 @@ Partial Public Class DB
         Catch e As Exception
             _lastErrorMessage = e.Message
             Meg = 10000
+        Finally
+            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
         End Try
 
         If Not Meg = 0 Then
@@ -573,7 +576,7 @@ Partial Public Class DB
         Dim Rec As Boolean = False
         Dim sql As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader
+        Dim dt As SQLiteDataReader = Nothing
         Dim TableName As String
         Dim DefaultData() = DefaultDataSet.SetDefaultEstOutjwc
 
@@ -628,6 +631,8 @@ Partial Public Class DB
         Catch e As Exception
             _lastErrorMessage = e.Message
             Meg = 10000
+        Finally
+            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
         End Try
 
         If Not Meg = 0 Then
@@ -654,7 +659,7 @@ Partial Public Class DB
 
         Dim sqlinsert As String, sqlvalue As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader
+        Dim dt As SQLiteDataReader = Nothing
         Dim TableName As String
         Dim Rec As Boolean = False
 
@@ -725,6 +730,8 @@ Partial Public Class DB
         Catch e As Exception
             _lastErrorMessage = e.Message
             Meg = 10000
+        Finally
+            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
         End Try
 
         Return Meg
