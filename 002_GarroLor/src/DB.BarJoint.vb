@@ -194,7 +194,7 @@ Partial Public Class DB
         ' does not matter.
         SQLstr = "SELECT * FROM " & TabaleName.BARJOINT & " ;"
 
-        Dim w_reader As SQLiteDataReader
+        Dim w_reader As SQLiteDataReader = Nothing
         Try
             Dim DTL_PART As Integer
             Dim DTL_WAY As Integer
@@ -283,6 +283,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReadBARJOINT = &H2710
+        Finally
+            If w_reader IsNot Nothing AndAlso Not w_reader.IsClosed Then w_reader.Close()
         End Try
 
 ' The empty-table jump also lands here, so closing and flag handling are shared by every path.
@@ -314,11 +316,9 @@ ExitFunction:
         Try
 
             _command.CommandText = SQLcmd
-            ' Rows are deleted only when a negative count is reported. Otherwise existing rows
-            ' stay, and the writes add to them or replace them.
-            If _command.ExecuteNonQuery() < 0 Then
-                Call DeleteFrom(TabaleName.BARJOINT)
-            End If
+            ' Existing rows are deleted, so the writes that follow replace the whole table.
+            _command.ExecuteNonQuery()
+            Call DeleteFrom(TabaleName.BARJOINT)
 
         Catch ex As Exception
 
@@ -520,7 +520,7 @@ ExitFunction:
         Dim SQLstr As String
         SQLstr = "SELECT * FROM " & TabaleName.GBTMANC & " ;"
 
-        Dim w_reader As SQLiteDataReader
+        Dim w_reader As SQLiteDataReader = Nothing
         Try
             Dim DNF As Integer
             Dim Wert As Integer
@@ -583,6 +583,8 @@ ExitFunction:
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReadGBTMANC = &H2710
+        Finally
+            If w_reader IsNot Nothing AndAlso Not w_reader.IsClosed Then w_reader.Close()
         End Try
 
 ExitFunction:
@@ -612,10 +614,9 @@ ExitFunction:
 
             'テーブルを作成します。
             _command.CommandText = SQLstr
-            ' Rows are deleted only on a negative count. Otherwise existing rows stay.
-            If _command.ExecuteNonQuery() < 0 Then
-                Call DeleteFrom(TabaleName.GBTMANC)
-            End If
+            ' Existing rows are deleted, so the writes that follow replace the whole table.
+            _command.ExecuteNonQuery()
+            Call DeleteFrom(TabaleName.GBTMANC)
 
         Catch ex As Exception
 
