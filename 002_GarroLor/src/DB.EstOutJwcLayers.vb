@@ -65,11 +65,12 @@ Partial Public Class DB
         DefSetDefaultEstOutjwc = DefaultDataSet.SetDefaultEstOutjwc
 
 
+        Dim SQLDbDataReader As SQLiteDataReader = Nothing
+
         Try
             'SQL文の設定
             _command.CommandText = SQL
 
-            Dim SQLDbDataReader As SQLiteDataReader
 
             'Layerデータ読込
             SQLDbDataReader = _command.ExecuteReader()
@@ -521,6 +522,10 @@ Partial Public Class DB
             ' list.
             _lastErrorMessage = ex.Message
             RetValue = 10000
+        Finally
+            If SQLDbDataReader IsNot Nothing AndAlso Not SQLDbDataReader.IsClosed Then
+                SQLDbDataReader.Close()
+            End If
         End Try
 
         Return RetValue
