@@ -62,12 +62,14 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.UseFlagParam, DbType.String).Value = EstOutJwcCtrl(lc).UseFlag
 
                 _command.CommandText = sql
-                err = _command.ExecuteNonQuery()
+                Dim rowErr As Integer = _command.ExecuteNonQuery()
                 ' ExecuteNonQuery returns the number of affected rows, so any positive count means
                 ' success and is turned into 0.
-                If err > 0 Then err = 0
+                If rowErr > 0 Then rowErr = 0
+                If err = 0 Then err = rowErr
 
-                err = WriteEstOutJwcRecord(lc, EstOutJwcCtrl(lc).OutJwc, SystemFlag)
+                rowErr = WriteEstOutJwcRecord(lc, EstOutJwcCtrl(lc).OutJwc, SystemFlag)
+                If err = 0 Then err = rowErr
             Next lc
         Catch ex As SQLiteException
             err = ex.ErrorCode
@@ -299,7 +301,7 @@ Partial Public Class DB
     Function ReadEstDrawBaseKozoAll(ByRef EstDrawBaseKozo() As FileFormat.EstDrawBaseKozoCtrlxStructure,
          Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql As String
-        Dim rd As SQLiteDataReader
+        Dim rd As SQLiteDataReader = Nothing
         Dim err As Integer
         Dim recn As Integer
 
@@ -388,9 +390,9 @@ Partial Public Class DB
                 For lp As Integer = 1 To recn
                     ' Sub-structures are looked up by the TblID stored in the row, not by the
                     ' array position.
-                    err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoFuse, SqlQueryText.TablefestDrawBaseKozoCtrlFuse, SystemFlag)
-                    err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
-                    err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
+                    If err = 0 Then err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoFuse, SqlQueryText.TablefestDrawBaseKozoCtrlFuse, SystemFlag)
+                    If err = 0 Then err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
+                    If err = 0 Then err = Me.LoadStructure(EstDrawBaseKozo(lp).TblID, EstDrawBaseKozo(lp).DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
                 Next lp
             End If
         Catch ex As SQLiteException
@@ -398,6 +400,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             err = 10000
+        Finally
+            If rd IsNot Nothing AndAlso Not rd.IsClosed Then rd.Close()
         End Try
 
         If err <> 0 Then
@@ -422,7 +426,7 @@ Partial Public Class DB
     Function ReadEstDrawBaseKozo(ByRef EstDrawBaseKozo As FileFormat.EstDrawBaseKozoCtrlxStructure,
          Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql As String
-        Dim rd As SQLiteDataReader
+        Dim rd As SQLiteDataReader = Nothing
         Dim err As Integer
         Dim TblID As Integer = 0
         Dim recex As Boolean = False
@@ -474,14 +478,16 @@ Partial Public Class DB
                 err = 10000
             Else
                 err = Me.LoadStructure(TblID, EstDrawBaseKozo.DrawBaseKozoFuse, SqlQueryText.TablefestDrawBaseKozoCtrlFuse, SystemFlag)
-                err = Me.LoadStructure(TblID, EstDrawBaseKozo.DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
-                err = Me.LoadStructure(TblID, EstDrawBaseKozo.DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
+                If err = 0 Then err = Me.LoadStructure(TblID, EstDrawBaseKozo.DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
+                If err = 0 Then err = Me.LoadStructure(TblID, EstDrawBaseKozo.DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
             End If
         Catch ex As SQLiteException
             err = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             err = 10000
+        Finally
+            If rd IsNot Nothing AndAlso Not rd.IsClosed Then rd.Close()
         End Try
         If err <> 0 Then
             ' The defaults array is 1-based, so entry 1 is the first default structure.
@@ -553,14 +559,18 @@ Partial Public Class DB
                 _command.Parameters.Add(SqlQueryText.SystemFlagParam, DbType.Int16).Value = 1
 
                 _command.CommandText = sql
-                err = _command.ExecuteNonQuery()
-                If err > 0 Then err = 0
+                Dim rowErr As Integer = _command.ExecuteNonQuery()
+                If rowErr > 0 Then rowErr = 0
+                If err = 0 Then err = rowErr
 
                 ' Sub-structures are saved under the position number lc, which is also the TblID
                 ' written for this row just above.
-                err = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoFuse, SqlQueryText.TablefestDrawBaseKozoCtrlFuse, SystemFlag)
-                err = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
-                err = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
+                rowErr = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoFuse, SqlQueryText.TablefestDrawBaseKozoCtrlFuse, SystemFlag)
+                If err = 0 Then err = rowErr
+                rowErr = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoJiku, SqlQueryText.TablefestDrawBaseKozoCtrlJiku, SystemFlag)
+                If err = 0 Then err = rowErr
+                rowErr = Me.SaveStructure(lc, EstDrawBaseKozo(lc).DrawBaseKozoShosai, SqlQueryText.TablefestDrawBaseKozoCtrlShosai, SystemFlag)
+                If err = 0 Then err = rowErr
             Next lc
         Catch ex As SQLiteException
             err = ex.ErrorCode
