@@ -125,13 +125,14 @@ Partial Public Class DB
         'テーブル有無のチェック
         Dim ColumnVersion As Integer = 1  'Table構成 0=旧図面枠 1=新図面枠
         Dim ExistTable As Boolean = False
+        Dim cRead As SQLiteDataReader = Nothing
         Try
             ' Only the first table in ColName is probed. Its version decides whether the upgrades
             ' below run for every table in the list.
             Sql = ColumnNames.fsf & ColName(1)
             Sql = Sql & ColumnNames.ΈΘ
             _command.CommandText = Sql
-            Dim cRead As SQLiteDataReader = _command.ExecuteReader()
+            cRead = _command.ExecuteReader()
 
             Dim pOrdinal As Integer
             Dim ColumnName As String
@@ -160,6 +161,7 @@ Partial Public Class DB
 
         Catch ex As Exception
             ColumnVersion = 0
+            If cRead IsNot Nothing Then cRead.Close()
 
         End Try
         ' Any failure while checking leaves ExistTable False, and so forces ColumnVersion to 1.
@@ -220,7 +222,7 @@ Partial Public Class DB
         Dim rtnCode As Integer = 0
         Dim Sql As String
         Dim ExistFlg As Boolean = False
-        Dim cs_reader As SQLiteDataReader
+        Dim cs_reader As SQLiteDataReader = Nothing
         Dim ColName As String 'OrdinalName
 
         ' A fresh structure replaces the caller's, keeping only ZumenBaseKind. Any column that is
@@ -336,6 +338,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             rtnCode = 10000    'error コード未設定
 
+        Finally
+            If cs_reader IsNot Nothing Then cs_reader.Close()
         End Try
 
         Return rtnCode
