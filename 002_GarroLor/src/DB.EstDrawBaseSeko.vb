@@ -19,7 +19,7 @@ Partial Public Class DB
         Dim result As Integer
         Dim dbResult As Integer
         Dim SqlText As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim TableName As String
 
         Dim EstDrawBaseSekoDefault() As FileFormat.EstDrawBaseSekoCtrlxStructure
@@ -107,8 +107,8 @@ Partial Public Class DB
                 dbResult = 0
 
                 For i As Integer = 1 To lcRecordNum
-                    dbResult = LoadStructure(EstDrawBaseSeko(i).TblID, EstDrawBaseSeko(i).DrawBaseSekoFuse, BasicTool.EstDrawFuse, SystemFlag)
-                    dbResult = LoadStructure(EstDrawBaseSeko(i).TblID, EstDrawBaseSeko(i).DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
+                    If dbResult = 0 Then dbResult = LoadStructure(EstDrawBaseSeko(i).TblID, EstDrawBaseSeko(i).DrawBaseSekoFuse, BasicTool.EstDrawFuse, SystemFlag)
+                    If dbResult = 0 Then dbResult = LoadStructure(EstDrawBaseSeko(i).TblID, EstDrawBaseSeko(i).DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
                 Next
 
             End If
@@ -120,6 +120,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             dbResult = 10000
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
 
         ' Any nonzero result replaces the whole array with the defaults, so rows already read are
@@ -140,7 +142,7 @@ Partial Public Class DB
                                         Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim result As Integer
         Dim SqlText As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim dbResult As Integer
         Dim TableName As String
 
@@ -196,7 +198,7 @@ Partial Public Class DB
             Else
                 'テーブル操作
                 dbResult = LoadStructure(tblID, EstDrawBaseSeko.DrawBaseSekoFuse, BasicTool.EstDrawFuse, SystemFlag)
-                dbResult = LoadStructure(tblID, EstDrawBaseSeko.DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
+                If dbResult = 0 Then dbResult = LoadStructure(tblID, EstDrawBaseSeko.DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
             End If
 
         Catch ex As SQLiteException
@@ -204,6 +206,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             dbResult = 10000
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
 
         If dbResult <> 0 Then
@@ -302,8 +306,9 @@ Partial Public Class DB
                     dbResult = 0
                 End If
 
-                dbResult = SaveStructure(keyDB, EstDrawBaseSeko(keyDB).DrawBaseSekoFuse, BasicTool.EstDrawFuse, SystemFlag)
-                dbResult = SaveStructure(keyDB, EstDrawBaseSeko(keyDB).DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
+                If dbResult = 0 Then dbResult = SaveStructure(keyDB, EstDrawBaseSeko(keyDB).DrawBaseSekoFuse, BasicTool.EstDrawFuse, SystemFlag)
+                If dbResult = 0 Then dbResult = SaveStructure(keyDB, EstDrawBaseSeko(keyDB).DrawBaseSekoDanmen, BasicTool.EstDrawDanmen, SystemFlag)
+                If dbResult <> 0 Then Exit For
 
             Next
 
@@ -343,7 +348,7 @@ Partial Public Class DB
         Dim result As Integer
         Dim dbResult As Integer
         Dim SqlText As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim TableName As String
 
         Dim EstSekoTagDefault() As FileFormat.EstSekoTagCtrlxStructure
@@ -424,12 +429,12 @@ Partial Public Class DB
                     ' Set numbers 1 to 6 pick the tag set and must stay paired with the same
                     ' fields in ReadEstSekoTagOne, WriteEstSekoTagAll and the table order in
                     ' CreateTables2.
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagKiso, 1, SystemFlag)
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagRcHari, 2, SystemFlag)
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagSHari, 3, SystemFlag)
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagSlab, 4, SystemFlag)
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagTeiban, 5, SystemFlag)
-                    dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagKaiko, 6, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagKiso, 1, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagRcHari, 2, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagSHari, 3, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagSlab, 4, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagTeiban, 5, SystemFlag)
+                    If dbResult = 0 Then dbResult = ReadEstSekoTagSet(EstSekoTagCtrl(i).TblID, EstSekoTagCtrl(i).TagKaiko, 6, SystemFlag)
                 Next
 
             End If
@@ -439,6 +444,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             dbResult = 10000
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
 
         ' Any nonzero result replaces the whole tag array with the defaults.
@@ -458,7 +465,7 @@ Partial Public Class DB
                                         Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim result As Integer
         Dim SqlText As String
-        Dim DR As SQLiteDataReader
+        Dim DR As SQLiteDataReader = Nothing
         Dim dbResult As Integer
         Dim TableName As String
 
@@ -512,11 +519,11 @@ Partial Public Class DB
 
             Else
                 dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagKiso, 1, SystemFlag)
-                dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagRcHari, 2, SystemFlag)
-                dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagSHari, 3, SystemFlag)
-                dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagSlab, 4, SystemFlag)
-                dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagTeiban, 5, SystemFlag)
-                dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagKaiko, 6, SystemFlag)
+                If dbResult = 0 Then dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagRcHari, 2, SystemFlag)
+                If dbResult = 0 Then dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagSHari, 3, SystemFlag)
+                If dbResult = 0 Then dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagSlab, 4, SystemFlag)
+                If dbResult = 0 Then dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagTeiban, 5, SystemFlag)
+                If dbResult = 0 Then dbResult = ReadEstSekoTagSet(tblID, EstSekoTag.TagKaiko, 6, SystemFlag)
             End If
 
         Catch ex As SQLiteException
@@ -524,6 +531,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             dbResult = 10000
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
 
         If dbResult <> 0 Then
@@ -571,11 +580,14 @@ Partial Public Class DB
         End If
 
         '全テーブルクリア
-        Call CreateTables2(SystemFlag)
+        If Not CreateTables2(SystemFlag) Then
+            dbResult = 10000
+            _succeeded = False
+        End If
 
 
         ' Reached only after the tables have been cleared, so an empty array leaves them empty.
-        If EstSekoTagCtrl Is Nothing OrElse EstSekoTagCtrl.Length < 2 Then
+        If dbResult <> 0 OrElse EstSekoTagCtrl Is Nothing OrElse EstSekoTagCtrl.Length < 2 Then
             If AutoAccess = True Then
                 Close()
             End If
@@ -615,12 +627,13 @@ Partial Public Class DB
                     dbResult = 0
                 End If
 
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagKiso, 1, SystemFlag)
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagRcHari, 2, SystemFlag)
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagSHari, 3, SystemFlag)
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagSlab, 4, SystemFlag)
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagTeiban, 5, SystemFlag)
-                dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagKaiko, 6, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagKiso, 1, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagRcHari, 2, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagSHari, 3, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagSlab, 4, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagTeiban, 5, SystemFlag)
+                If dbResult = 0 Then dbResult = WriteEstSekoTagSet(keyDB, EstSekoTagCtrl(keyDB).TagKaiko, 6, SystemFlag)
+                If dbResult <> 0 Then Exit For
             Next
 
         Catch ex As SQLiteException
