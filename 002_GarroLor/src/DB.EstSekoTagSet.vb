@@ -23,7 +23,7 @@ Partial Public Class DB
         Dim result As Integer = 0
         Dim sql As String
         Dim whereClause As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim found As Boolean = False
         Dim tableSuffix As String = ""
@@ -125,6 +125,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
         Return result
     End Function
