@@ -22,7 +22,7 @@ Partial Public Class DB
         Dim n As Integer
         Dim i As Integer
 
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
 
         Dim DB_EST_DRAW_EST_DRAW_PIPE_JYOINT As String = SqlQueryText.DB_EST_DRAW_EST_DRAW_INSERT_FUSE_JIKUX
 
@@ -254,6 +254,9 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
 
         End Try
 
