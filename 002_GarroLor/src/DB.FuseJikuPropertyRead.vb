@@ -11,7 +11,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadFuseJikuProperty(ByRef ZumenProp() As FileFormat.FuseJikuPropertyxStructure) As Integer
         Dim recordCount As Integer, result As Integer = 0
-        Dim sql As String, reader As SQLiteDataReader
+        Dim sql As String, reader As SQLiteDataReader = Nothing
         Dim tableName As String = SqlQueryText.ΑР()
 
         ' Gives the caller a one-element array even when the method returns early on an empty
@@ -133,10 +133,11 @@ Partial Public Class DB
                 result = 10000
             Else
                 result = 0
-                ' Each call overwrites result, so the returned code reflects only the last
-                ' record's draw data read.
+                ' The loop stops at the first failing draw data read, so its code is the one
+                ' returned.
                 For i As Integer = 1 To recordCount
                     result = ReadFuseJikuPropDrawData(i, ZumenProp(i).DrawData)
+                    If result <> 0 Then Exit For
                 Next
             End If
         Catch oraex As SQLiteException
@@ -146,6 +147,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' Any nonzero result discards all records read so far, so the caller never receives a
