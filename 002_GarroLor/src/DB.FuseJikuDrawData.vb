@@ -14,7 +14,7 @@ Partial Public Class DB
         ' intRet stays 0 only when every table and every tag block's items load without error.
         Dim intRet As Integer = 0
         Dim strSQL As String
-        Dim adoRs As SQLiteDataReader
+        Dim adoRs As SQLiteDataReader = Nothing
 
         ' DrawData is replaced before any query runs, so whatever the caller passed in is never
         ' returned, even when every query fails.
@@ -85,6 +85,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             intRet = intRet Or 10000
+        Finally
+            If adoRs IsNot Nothing AndAlso Not adoRs.IsClosed Then
+                adoRs.Close()
+            End If
         End Try
 
 
@@ -148,6 +152,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             intRet = intRet Or 10000
+        Finally
+            If adoRs IsNot Nothing AndAlso Not adoRs.IsClosed Then
+                adoRs.Close()
+            End If
         End Try
 
         Try
@@ -204,6 +212,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             intRet = intRet Or 10000
+        Finally
+            If adoRs IsNot Nothing AndAlso Not adoRs.IsClosed Then
+                adoRs.Close()
+            End If
         End Try
 
         Try
@@ -283,6 +295,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             intRet = intRet Or 10000
+        Finally
+            If adoRs IsNot Nothing AndAlso Not adoRs.IsClosed Then
+                adoRs.Close()
+            End If
         End Try
 
         Try
@@ -362,6 +378,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             intRet = intRet Or 10000
+        Finally
+            If adoRs IsNot Nothing AndAlso Not adoRs.IsClosed Then
+                adoRs.Close()
+            End If
         End Try
 
         ' Any nonzero code throws away everything loaded, including tables that were read without
