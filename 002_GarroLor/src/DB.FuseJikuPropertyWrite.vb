@@ -15,7 +15,7 @@ Partial Public Class DB
         Dim sql As String
         Dim whereClause As String = ""
         Dim count As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim itemIndex As Integer
         Dim fieldIndex As Integer
 
@@ -90,6 +90,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errorCode = errorCode Or 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' On any failure the whole block is emptied, so a caller never sees a partly filled
@@ -116,6 +118,7 @@ Partial Public Class DB
 
         Dim index As Integer
         Dim status As Integer = 0
+        Dim rowStatus As Integer
         Dim sql As String = ""
         Dim tableName As String = Queries.SqlQueryText.ΑР()
 
@@ -313,24 +316,25 @@ Partial Public Class DB
 
                 _command.CommandText = sql
 
-                status = _command.ExecuteNonQuery()
+                rowStatus = _command.ExecuteNonQuery()
 
                 ' A row counts as written only if at least one row was affected. Zero affected
                 ' rows maps to 10000.
-                If status > 0 Then
-                    status = 0
+                If rowStatus > 0 Then
+                    rowStatus = 0
                 Else
-                    status = 10000
+                    rowStatus = 10000
                 End If
+                status = status Or rowStatus
 
                 ' Child items are keyed by the array position index, not by
                 ' ZumenProp(index).ID. Reordering the array therefore changes which drawing
                 ' they attach to.
-                status = WriteFuseJikuPropLine(index, ZumenProp(index).DrawData.LineItem)
-                status = WriteFuseJikuPropCircle(index, ZumenProp(index).DrawData.CircleItem)
-                status = WriteFuseJikuPropText(index, ZumenProp(index).DrawData.TextItem)
-                status = WriteFuseJikuPropSunpo(index, ZumenProp(index).DrawData.SunpoItem)
-                status = WriteFuseJikuPropSekoTag(index, ZumenProp(index).DrawData.SekoTagBlock)
+                status = status Or WriteFuseJikuPropLine(index, ZumenProp(index).DrawData.LineItem)
+                status = status Or WriteFuseJikuPropCircle(index, ZumenProp(index).DrawData.CircleItem)
+                status = status Or WriteFuseJikuPropText(index, ZumenProp(index).DrawData.TextItem)
+                status = status Or WriteFuseJikuPropSunpo(index, ZumenProp(index).DrawData.SunpoItem)
+                status = status Or WriteFuseJikuPropSekoTag(index, ZumenProp(index).DrawData.SekoTagBlock)
 
             Next index
 
