@@ -194,9 +194,10 @@ Partial Public Class DB
                 rc = _command.ExecuteNonQuery
                 If rc > 0 Then rc = 0
                 ' Item rows are keyed by this tag's 1-based row number (cnt), not by any ID held
-                ' in the tag itself. The item write's result replaces rc and the loop goes on
-                ' either way, so the value returned is the last tag's item result.
+                ' in the tag itself. The loop stops at the first failing item write, so its
+                ' code is the one returned.
                 rc = WriteFuseJikuPropSekoTagItem(PropID, cnt, curarr.Item)
+                If rc <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             rc = ex.ErrorCode
@@ -263,7 +264,7 @@ Partial Public Class DB
     Public Function ReadSakuzuTableMgr(ByRef SakuzuTableMgr() As FileFormat.SakuzuTableMgrxStructure, _
                                        Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim rc As Integer = 0
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim tn As String                                        '対象テーブル名称
         ' The defaults are loaded first so they can stand in for the result when the table is
         ' empty or reading fails.
@@ -370,6 +371,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         ' Any failure replaces partly filled data with the defaults and clears _succeeded. Success
