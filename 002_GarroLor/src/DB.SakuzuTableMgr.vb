@@ -97,15 +97,16 @@ Partial Public Class DB
 
                 '登録実行
                 _command.CommandText = SQL
-                ' Each row overwrites the result, so only the last row's outcome survives unless
-                ' an exception ends the loop. One inserted row (1) maps to 0, zero rows map to
-                ' 10000, and a negative count is returned unchanged.
+                ' The loop stops at the first row that fails, so its result is returned. One
+                ' inserted row (1) maps to 0, zero rows map to 10000, and a negative count is
+                ' returned unchanged.
                 WriteSakuzuTableMgr = _command.ExecuteNonQuery
                 If WriteSakuzuTableMgr > 0 Then
                     WriteSakuzuTableMgr = 0
                 ElseIf WriteSakuzuTableMgr = 0 Then
                     WriteSakuzuTableMgr = 10000
                 End If
+                If WriteSakuzuTableMgr <> 0 Then Exit For
             Next
 
         Catch ex As SQLiteException
@@ -147,7 +148,7 @@ Partial Public Class DB
 
         ' This column list must stay in step with the insert in WriteSakuzuTableMgr. A column
         ' missing here makes every insert fail.
-        SQL = LanguageTools.Create.Create & LanguageTools.Create.TblIf & TableName & LanguageTools.OpenClosedBracket
+        SQL = LanguageTools.Create.Create & LanguageTools.Create.TblIf & TableName & LanguageTools.InsertFrom.OpenBracket
         SQL = SQL & LanguageTools.SakuzuTableMgr.ID & " INTEGER" & LanguageTools.Tools.Comma
         SQL = SQL & LanguageTools.SakuzuTableMgr.DataVar & LanguageTools.SQLiteDatatype.Integer & LanguageTools.Tools.Comma
 
@@ -169,7 +170,7 @@ Partial Public Class DB
         SQL = SQL & LanguageTools.SakuzuTableMgr.UseNameEstOutJwcad & LanguageTools.SQLiteDatatype.Text & LanguageTools.Tools.Comma
 
         SQL = SQL & LanguageTools.SakuzuTableMgr.UseNameScadSakuzuTable & LanguageTools.SQLiteDatatype.Text
-        SQL = SQL & LanguageTools.OpenClosedBracket
+        SQL = SQL & LanguageTools.InsertFrom.CloseBracket
 
         Try
             _command.CommandText = SQL
@@ -191,8 +192,8 @@ Partial Public Class DB
     Public Function Table_SerchID(ByVal Table As String, _
                                   ByVal Name As String) As Integer
 
+        Dim sr As SQLiteDataReader = Nothing
         Try
-            Dim sr As SQLiteDataReader
             ' Doubling single quotes keeps the name inside one quoted literal, for example ab'c
             ' becomes ab''c. The value is still concatenated into the SQL text, not bound as a
             ' parameter.
@@ -227,6 +228,8 @@ Partial Public Class DB
             ' Any failure returns 0, including a bad table name or SQL. Callers cannot tell an
             ' error from "not found" and treat both as nothing to delete.
             Table_SerchID = 0
+        Finally
+            If sr IsNot Nothing AndAlso Not sr.IsClosed Then sr.Close()
         End Try
 
     End Function
@@ -250,7 +253,10 @@ Partial Public Class DB
         ' the related table.
         Dim ID As Integer = Table_SerchID(TableName, Name)
         ' A name that is not found returns True, so "nothing to delete" counts as success.
-        If ID = 0 Then Exit Function
+        If ID = 0 Then
+            If AutoAccess = True Then Close()
+            Exit Function
+        End If
 
         Try
             ' The ID is appended as a number, so for ID 7 the condition ends with the ID field,
@@ -263,6 +269,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstMoji = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -283,7 +291,10 @@ Partial Public Class DB
         If AutoAccess = True Then Open()
 
         Dim ID As Integer = Table_SerchID(TableName(1), Name)
-        If ID = 0 Then Exit Function
+        If ID = 0 Then
+            If AutoAccess = True Then Close()
+            Exit Function
+        End If
 
         Try
             Dim Wherestring As String = LanguageTools.Serch.Where & LanguageTools.FieldName.ID & LanguageTools.Tools.Equal & ID
@@ -295,6 +306,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstTmark = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -321,6 +334,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -336,6 +350,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstZumen = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -375,6 +391,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -388,6 +405,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstMojiList = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -409,16 +428,16 @@ Partial Public Class DB
             ' ReDim gives indices 0 to MaxNo. Each i = i + 1 fills the next slot, so a branch must
             ' fill exactly MaxNo slots for the delete loop below.
             ReDim TableName(MaxNo)
-            i = i + 1 : TableName(i) = ""
             i = i + 1 : TableName(i) = LanguageTools.TableName.TA_Kanri_DrawBaseKozoSeko
             i = i + 1 : TableName(i) = LanguageTools.TableName.TB_Kanri_DrawBaseKozoSeko
+            i = i + 1 : TableName(i) = ""
             i = i + 1 : TableName(i) = ""
         Else
             MaxNo = 3
             ReDim TableName(MaxNo)
-            i = i + 1 : TableName(i) = ""
             i = i + 1 : TableName(i) = LanguageTools.TableName.TA_Kanri_DrawBaseKozoSeko
             i = i + 1 : TableName(i) = LanguageTools.TableName.TC_Kanri_DrawBaseKozoSeko
+            i = i + 1 : TableName(i) = ""
         End If
 
         If DBname = "" Or DBname.Contains(LanguageTools.DatabaseName.DB_System) = False Then DBname = BasicTool.TableFile
@@ -428,6 +447,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -441,6 +461,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_Kanri_DrawBaseKozoSeko = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -470,6 +492,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -483,6 +506,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstSekoTag = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -508,6 +533,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -521,6 +547,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstOutDxf = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -546,6 +574,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -559,6 +588,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstOutDracad = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -584,6 +615,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -597,6 +629,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriEstOutJwcad = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
@@ -645,6 +679,7 @@ Partial Public Class DB
 
         If ID = 0 Then
             '削除するデータがない
+            If AutoAccess = True Then Close()
             Exit Function
         End If
 
@@ -658,6 +693,8 @@ Partial Public Class DB
         Catch ex As Exception
             RemoveTable_KanriScadSakuzu = False
         End Try
+
+        If AutoAccess = True Then Close()
 
     End Function
 
