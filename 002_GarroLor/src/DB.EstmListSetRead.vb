@@ -43,11 +43,11 @@ Partial Public Class DB
         End If
 
         Dim SqlText As String = Queries.SqlQueryText.fsf() & TableName
+        Dim sdr As System.Data.SQLite.SQLiteDataReader = Nothing
         Try
             '実行
             Me._command.CommandText = SqlText
             'DataReaderオブジェクト作成
-            Dim sdr As System.Data.SQLite.SQLiteDataReader
             sdr = Me._command.ExecuteReader()
             rc = 0
             Do
@@ -197,6 +197,8 @@ Partial Public Class DB
             result = 10000
             Me._succeeded = False
 
+        Finally
+            If sdr IsNot Nothing Then sdr.Close()
         End Try
         ' Closes on every path before the defaults are applied, including after a caught
         ' exception.
