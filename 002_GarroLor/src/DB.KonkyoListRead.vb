@@ -8,7 +8,7 @@ Partial Public Class DB
         ' fails, and 10000 for any other failure.
         Dim Rtn As Integer = 0
         Dim sql As String
-        Dim dbReader As System.Data.SQLite.SQLiteDataReader
+        Dim dbReader As System.Data.SQLite.SQLiteDataReader = Nothing
         Dim i As Integer
         Dim cou As Integer
         Dim tablename As String = FileFormat.KonkyoListSetxStructure.TBLNAME
@@ -157,6 +157,7 @@ Partial Public Class DB
             Rtn = 10000
             _succeeded = False
         Finally
+            If dbReader IsNot Nothing AndAlso dbReader.IsClosed = False Then dbReader.Close()
             If (AutoAccess = True) Then Close()
         End Try
 
@@ -298,13 +299,14 @@ Partial Public Class DB
                     _command.CommandText = sql
                     rtn = _command.ExecuteNonQuery()
                     ' Maps the affected-row count to 0 for one or more rows and 10000 for none. A
-                    ' negative count is kept as is. The value is replaced on every inserted row,
-                    ' so after the loop it reflects the last inserted row.
+                    ' negative count is kept as is. The loop stops at the first row that fails,
+                    ' so its code is the one returned.
                     If rtn > 0 Then
                         rtn = 0
                     ElseIf rtn = 0 Then
                         rtn = 10000
                     End If
+                    If rtn <> 0 Then Exit For
                 End If
             Next
 
@@ -382,13 +384,14 @@ Partial Public Class DB
                     _command.Parameters.Add(cDUPFFFLENG, System.Data.DbType.Double).Value = rdata(i).DupFFFLeng
                     _command.CommandText = sql
                     rtn = _command.ExecuteNonQuery()
-                    ' Rows affected greater than 0 map to 0, and 0 maps to 10000. Only the last
-                    ' inserted row's result survives the loop.
+                    ' Rows affected greater than 0 map to 0, and 0 maps to 10000. The loop stops
+                    ' at the first row that fails.
                     If rtn > 0 Then
                         rtn = 0
                     ElseIf rtn = 0 Then
                         rtn = 10000
                     End If
+                    If rtn <> 0 Then Exit For
                 End If
             Next
 
