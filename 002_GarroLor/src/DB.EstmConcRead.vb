@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim SQLCmd As String
         Dim iSQLrec As Integer
         Dim i As Integer, RecordNumber As Integer
-        Dim bcs As SQLiteDataReader
+        Dim bcs As SQLiteDataReader = Nothing
         Dim tableName As String = SBIMapList.EstmConc
 
         ' An empty result is a one-element array whose only slot, index 0, is unused.
@@ -24,7 +24,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Me.Open()
         ' The count covers the whole table, not just the rows whereinfo selects, so the array can
-        ' hold more slots than rows read. Unread slots keep their freshly constructed defaults.
+        ' hold more slots than rows read. It is trimmed to the rows actually read once reading ends.
         RecordNumber = GetRecordNumber(tableName, "")
 
         If RecordNumber < 1 Then
@@ -112,6 +112,8 @@ Partial Public Class DB
                 End If
             Loop
 
+            ReDim Preserve rdatas(iSQLrec - 1)
+
             ' The reader is closed before the per-record reads below, because they reuse the same
             ' _command.
             bcs.Close()
@@ -138,6 +140,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message()
             Temp = 10000
+        Finally
+            If bcs IsNot Nothing AndAlso Not bcs.IsClosed Then bcs.Close()
         End Try
 
         ' _succeeded is only ever cleared here, never set back to True.
@@ -159,7 +163,7 @@ Partial Public Class DB
         Dim SQLCmd As String
         Dim iSQLrec As Integer
         Dim i As Integer, RecordNumber As Integer
-        Dim bcs As SQLiteDataReader
+        Dim bcs As SQLiteDataReader = Nothing
         Dim tableName As String = SBIMapList.EstmConcOpen
 
         ReDim rdatas(0)
@@ -225,6 +229,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message()
             Temp = 10000
             ReDim rdatas(0)
+        Finally
+            If bcs IsNot Nothing AndAlso Not bcs.IsClosed Then bcs.Close()
         End Try
 
         ReadEstmConcOpen = Temp
