@@ -15,7 +15,7 @@ Partial Public Class DB
 		Dim i, icnt As Integer
 		' Callers get a one-element array even when the table is empty.
 		ReDim rdatas(0)
-		Dim dr As SQLiteDataReader
+		Dim dr As SQLiteDataReader = Nothing
 		Dim wstr As String
 
 		If AutoAccess Then Open()
@@ -97,6 +97,8 @@ Partial Public Class DB
 		Catch ex As Exception
 			_lastErrorMessage = ex.Message
 			s = 10000
+		Finally
+			If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
 		End Try
 		' _succeeded is only cleared here and is never set back to True.
 		If s <> 0 Then _succeeded = False
