@@ -37,9 +37,9 @@ Partial Public Class DB
         'SELECT文の作成
         sql = CreateSelectStatement(TableName.DEFKEY)
 
+        Dim reader As System.Data.SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As System.Data.SQLite.SQLiteDataReader
 
             reader = _command.ExecuteReader()
 
@@ -53,9 +53,11 @@ Partial Public Class DB
                     Exit Do
                 End If
 
-                ' The three work values are not reset for each row. A NULL column keeps the
-                ' previous row's value, so a row with a NULL comment takes the comment of the row
-                ' before it.
+                ' The three work values are reset for each row, so a NULL column is read as an
+                ' empty string.
+                w1 = String.Empty
+                w2 = String.Empty
+                w3 = String.Empty
                 For i = 0 To reader.FieldCount - 1
 
                     If reader.IsDBNull(i) = True Then
@@ -171,6 +173,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrNumber = 10000
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         If ErrNumber <> 0 Then
@@ -302,7 +308,7 @@ Partial Public Class DB
 
                 _command.CommandText = sql
                 ' The affected-row count is turned into a status. A positive count becomes 0 and
-                ' zero rows becomes 10000.
+                ' zero rows becomes 10000; the loop stops at the first row that fails.
                 ErrNumber = _command.ExecuteNonQuery()
 
                 If ErrNumber > 0 Then
@@ -310,6 +316,7 @@ Partial Public Class DB
                 ElseIf ErrNumber = 0 Then
                     ErrNumber = 10000
                 End If
+                If ErrNumber <> 0 Then Exit For
 
             Next
 
