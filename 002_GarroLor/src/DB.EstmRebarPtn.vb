@@ -196,6 +196,7 @@ Partial Public Class DB
                     RetV = 0
                 Else
                     RetV = 10000
+                    Exit For
                 End If
             Next i
         Catch ex As SQLiteException
@@ -228,7 +229,7 @@ Partial Public Class DB
         Dim TableName As String
         Dim sqlc As String
         Dim i, RecNum As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim key As String
         '
         TableName = SqlQueryText.RebarPtnTableName
@@ -321,6 +322,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RetV = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         '
         If RetV <> 0 Then _succeeded = False
@@ -382,7 +385,7 @@ Partial Public Class DB
         Dim TableName As String
         Dim sqlc As String
         Dim i, RecNum As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim key As String
         ' The defaults are built before any access so that both the empty-table path and the
         ' failure path can hand them back.
@@ -503,6 +506,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RetV = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         '
         If RetV <> 0 Then
