@@ -23,7 +23,7 @@ Partial Public Class DB
         Dim SQL_txt As String = ""
         Dim SQL_txt_o As String = ""
         Dim SQL_txt_WHERE As String = ""
-        Dim sqr As SQLiteDataReader
+        Dim sqr As SQLiteDataReader = Nothing
         Dim HasRows As Boolean = False
 
         ' The flag only chooses the table. The WHERE clause and the column mapping below are the
@@ -400,6 +400,10 @@ Partial Public Class DB
             ' distinguish a conversion failure, a missing command or a missing row.
             _lastErrorMessage = ex.Message
             r = 10000
+
+        Finally
+
+            If sqr IsNot Nothing AndAlso Not sqr.IsClosed Then sqr.Close()
 
         End Try
 
