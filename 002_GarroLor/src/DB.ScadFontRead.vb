@@ -21,7 +21,7 @@ Partial Public Class DB
         Dim strWorkTableName As String = ""
         Dim strID As String = ""
         Dim strSQLSELECT As String = ""
-        Dim R As SQLiteDataReader
+        Dim R As SQLiteDataReader = Nothing
         Dim blnFoundFlag As Boolean = False
 
         ' Both tables are read by the same column loop below. Any column one table has and the
@@ -334,7 +334,7 @@ Partial Public Class DB
                 blnFoundFlag = True
             End If
 
-            ' The reader is closed here only on the path where no exception is raised. It must be
+            ' The reader is closed here on the normal path and in Finally otherwise. It must be
             ' closed before _command is used for another statement.
             R.Close()
             ' The found flag is set only when HasRows was true. A record whose columns are all
@@ -356,6 +356,10 @@ Partial Public Class DB
             ' as when no row is found. The caller can tell the two apart only through
             ' _lastErrorMessage.
             intRet = 10000
+        Finally
+            If R IsNot Nothing AndAlso Not R.IsClosed Then
+                R.Close()
+            End If
         End Try
 
         ' There is a single exit point, so every path returns the code set above.
