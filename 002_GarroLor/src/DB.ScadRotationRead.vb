@@ -20,7 +20,7 @@ Partial Public Class DB
         Dim tableName As String = ""
         Dim sql As String = ""
         Dim whereClause As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim found As Boolean = False
 
         If useAltTable Then
@@ -132,6 +132,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         Return result
@@ -151,7 +155,7 @@ Partial Public Class DB
         Dim tableName As String = ""
         Dim sql As String = ""
         Dim whereClause As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim found As Boolean = False
 
         If useAltTable Then
@@ -209,6 +213,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         Return result
@@ -227,7 +235,7 @@ Partial Public Class DB
         Dim tableName As String = ""
         Dim sql As String = ""
         Dim whereClause As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim found As Boolean = False
 
         If useAltTable Then
@@ -278,6 +286,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         Return result
@@ -323,7 +335,7 @@ Partial Public Class DB
             areas(index) = New ScadDwMrotAreaxStructure
         Next index
 
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         Try
             _command.CommandText = sql
@@ -373,6 +385,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000  'ﾚｺｰﾄﾞ読込失敗
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         Return result
