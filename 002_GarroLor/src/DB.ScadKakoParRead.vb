@@ -19,7 +19,7 @@ Partial Public Class DB
         Dim tableName As String = ""
         Dim sql As String = ""
         Dim whereClause As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim found As Boolean = False
         If isGroup Then
             tableName = FW.TBL_KAKO_PARX_GRP
@@ -172,6 +172,10 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ReadScadKakoParxStructure = 10000
             Return ReadScadKakoParxStructure
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
     End Function
 
