@@ -13,7 +13,7 @@ Partial Public Class DB
         Dim strSelect As String = ""
         Dim strFrom As String = ""
         Dim sql As String = ""
-        Dim myDataReader As SQLiteDataReader
+        Dim myDataReader As SQLiteDataReader = Nothing
         ' Set only after a row was found, so it decides between status 0 and 10000 once the reader
         ' is closed.
         Dim blnDataFound As Boolean = False
@@ -365,6 +365,8 @@ Partial Public Class DB
             ' The message is stored here because status 10000 alone does not carry the cause.
             _lastErrorMessage = ex.Message
             lngReturn = 10000
+        Finally
+            If myDataReader IsNot Nothing AndAlso Not myDataReader.IsClosed Then myDataReader.Close()
         End Try
 
         ' A status of 0 means at least one row existed, not that every field was filled; NULL or
