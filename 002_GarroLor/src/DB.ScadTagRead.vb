@@ -16,7 +16,7 @@ Partial Public Class DB
 		Dim wsqlstr2 As String = ""
 		Dim wsqlstr3 As String = ""
 		Dim wstr As String
-        Dim sdr As SQLiteDataReader
+        Dim sdr As SQLiteDataReader = Nothing
         Dim wflg As Boolean = False
 
         ' mcode only switches the source constant; the key clause built below is the same for
@@ -130,6 +130,10 @@ Partial Public Class DB
 			_lastErrorMessage = ex.Message
 			ReadTagStructure = 10000
 			Exit Function
+		Finally
+			If sdr IsNot Nothing AndAlso Not sdr.IsClosed Then
+				sdr.Close()
+			End If
 		End Try
 
 	End Function
@@ -147,7 +151,7 @@ Partial Public Class DB
 		Dim wsqlstr2 As String = ""
 		Dim wsqlstr3 As String = ""
         Dim rcdcnt As Integer
-        Dim sdr As SQLiteDataReader
+        Dim sdr As SQLiteDataReader = Nothing
 
 		ReadParamCsv = 0
 
@@ -218,6 +222,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If sdr IsNot Nothing AndAlso Not sdr.IsClosed Then
+                sdr.Close()
+            End If
         End Try
 
         Return ret
