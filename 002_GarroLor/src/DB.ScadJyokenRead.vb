@@ -411,6 +411,10 @@ Partial Public Class DB
             ' message and reported as 10000. Records read before the failure stay in the array.
             _lastErrorMessage = ex.Message
             nErrCode = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then
+                r.Close()
+            End If
         End Try
         ' 0 means at least one row was read, or that no rows were counted at all. Any other value
         ' is either a SQLite error code or 10000.
