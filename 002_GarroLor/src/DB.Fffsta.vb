@@ -44,7 +44,7 @@ Partial Public Class DB
 
         cmdSQL = SqlQueryText.fffstasql
 
-        Dim SQLDR As SQLiteDataReader
+        Dim SQLDR As SQLiteDataReader = Nothing
 
         Try
             _command.CommandText = cmdSQL
@@ -171,6 +171,8 @@ Partial Public Class DB
             '一般的な例外が発生しました
             _lastErrorMessage = ex.Message
             retn = 10000
+        Finally
+            If SQLDR IsNot Nothing AndAlso SQLDR.IsClosed = False Then SQLDR.Close()
         End Try
 
         ' _succeeded is only ever cleared here, never set back to True.
@@ -385,6 +387,7 @@ Partial Public Class DB
                 ElseIf retn = 0 Then
                     retn = 10000
                 End If
+                If retn <> 0 Then Exit For
 
             Next
 
