@@ -12,13 +12,13 @@ Partial Public Class DB
     Private Function LoadTableTree(tblID As Integer, ByRef recinfo() As ScadTekkinCtrlxStructure, Optional bSeigyoOnly As Boolean = False) As Integer
         ' Returns 0 when the table has no matching control rows. Returns 10000 when the count was
         ' positive but no row was read. Returns the SQLite error code if SQLite throws. Otherwise
-        ' returns the code of the last LoadDetailRecord call.
+        ' returns the first nonzero LoadDetailRecord code, or 0.
         Dim lResult As Integer
         Dim errCode As Integer = 0
         Dim tblname As String = ""
         Dim sqlExec As String = ""
         Dim sqlWhere As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim intRow As Integer
         Dim numRecords As Integer
 
@@ -90,13 +90,13 @@ Partial Public Class DB
                 If numRecords = 0 Then
                     errCode = 10000
                 Else
-                    ' Each call overwrites errCode, so only the code for the last record reaches
-                    ' the caller.
+                    ' The first nonzero LoadDetailRecord code is kept and returned.
                     For intRow = 1 To numRecords
                         ' The detail row is found by the TblID and TableNo just read from the
                         ' control row. bSeigyoOnly is passed on so the detail table matches the
                         ' control table that was read.
-                        errCode = LoadDetailRecord(recinfo(intRow).TblID, recinfo(intRow).TableNo, recinfo(intRow), bSeigyoOnly)
+                        Dim detailCode As Integer = LoadDetailRecord(recinfo(intRow).TblID, recinfo(intRow).TableNo, recinfo(intRow), bSeigyoOnly)
+                        If errCode = 0 Then errCode = detailCode
                     Next
                 End If
 
@@ -109,6 +109,8 @@ Partial Public Class DB
                 ' 10000.
                 _lastErrorMessage = ex.Message                              ' エラーメッセージ
                 errCode = 10000                                             ' エラーコード
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
 
             lResult = errCode
@@ -129,7 +131,7 @@ Partial Public Class DB
         Dim tblname As String = ""
         Dim sqlExec As String = ""
         Dim sqlWhere As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         If bSeigyoOnly Then
             tblname = clsSCD_CTRLX.TBL_SCTKNN_SEIGYO_DETAIL
@@ -289,6 +291,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message                              ' エラーメッセージ
             errCode = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         lResult = errCode
