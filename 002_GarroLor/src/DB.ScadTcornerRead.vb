@@ -15,7 +15,7 @@ Partial Public Class DB
         Dim tableName As String = ""
         Dim sql As String = ""
         Dim whereClause As String = ""
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim found As Boolean = False
 
         ' The relative flag picks the table, and the same flag is used for the layer tables.
@@ -159,6 +159,8 @@ Partial Public Class DB
             ' Non-SQLite failures keep their message here for the caller and return 10000.
             _lastErrorMessage = ex.Message()
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return result
     End Function
@@ -198,9 +200,10 @@ Partial Public Class DB
                 data(i) = New FileFormat.ScadLayerCtrlxStructure
             Next
 
+            Dim reader As SQLiteDataReader = Nothing
             Try
                 _command.CommandText = sql
-                Dim reader As SQLiteDataReader = _command.ExecuteReader
+                reader = _command.ExecuteReader
                 ' count is reused here as the index of the row being filled.
                 count = 0
                 Do While True
@@ -233,12 +236,12 @@ Partial Public Class DB
                 If count = 0 Then
                     status = 10000
                 Else
-                    ' Each call overwrites status, so the returned value is that of the last
-                    ' LoadLayers call only.
+                    ' The first non-zero LoadLayers status is kept and returned.
                     For icnt As Integer = 1 To count
                         ' The layers are loaded after the reader is closed, because LoadLayers may
                         ' run its own query.
-                        status = LoadLayers(data(icnt).TblID, data(icnt).TableNo, data(icnt).Layer, relative)
+                        Dim layerStatus As Integer = LoadLayers(data(icnt).TblID, data(icnt).TableNo, data(icnt).Layer, relative)
+                        If status = 0 Then status = layerStatus
                     Next icnt
                 End If
 
@@ -247,6 +250,8 @@ Partial Public Class DB
             Catch ex As Exception
                 _lastErrorMessage = ex.Message()
                 status = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = status
         End If
