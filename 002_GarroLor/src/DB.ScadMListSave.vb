@@ -579,15 +579,22 @@ Partial Public Class DB
                 If 0 < _stat Then
                     _stat = 0 'ゼロにしておく
                 End If
+                If _stat <> 0 Then Return _stat
                 'タグ情報
                 _stat = SaveScadTagStx(mCodeNo, _ii, 1, mDimx(_ii).TagKiso, _nowData)
-                ' Each call replaces _stat, so after the loop it holds the result of entry N's
-                ' TagKaiko call. The control row's own result is replaced before it is read.
+                ' Each call's status is checked at once, so a nonzero result from the control row
+                ' or any tag group is returned before a later call can replace it.
+                If _stat <> 0 Then Return _stat
                 _stat = SaveScadTagStx(mCodeNo, _ii, 2, mDimx(_ii).TagRChari, _nowData)
+                If _stat <> 0 Then Return _stat
                 _stat = SaveScadTagStx(mCodeNo, _ii, 3, mDimx(_ii).TagShari, _nowData)
+                If _stat <> 0 Then Return _stat
                 _stat = SaveScadTagStx(mCodeNo, _ii, 4, mDimx(_ii).TagSlab, _nowData)
+                If _stat <> 0 Then Return _stat
                 _stat = SaveScadTagStx(mCodeNo, _ii, 5, mDimx(_ii).TagTeiban, _nowData)
+                If _stat <> 0 Then Return _stat
                 _stat = SaveScadTagStx(mCodeNo, _ii, 6, mDimx(_ii).TagKaiko, _nowData)
+                If _stat <> 0 Then Return _stat
             Next
         Catch ex As SQLite.SQLiteException
             ' An SQLite failure in this loop, or one that reaches here from SaveScadTagStx, stops
