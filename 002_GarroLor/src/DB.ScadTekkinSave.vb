@@ -75,6 +75,7 @@ Partial Public Class DB
                 ' The detail row is written only after its control row has been executed. This
                 ' call replaces the status from the line above.
                 status = SaveCtrlxStructure(parentId, index, items(index), isPrimary)
+                If status <> 0 Then Exit For
             Next
 
         Catch e As System.Data.SQLite.SQLiteException
