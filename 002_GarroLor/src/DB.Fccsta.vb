@@ -18,7 +18,7 @@ Partial Public Class DB
 
         Dim errflag As Integer
 
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
 
         Dim colstr As String
 
@@ -311,6 +311,10 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
 
             errflag = 10000
+
+        Finally
+
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
 
         End Try
 
