@@ -216,6 +216,7 @@ Partial Public Class DB
 
 
 		Dim result As Integer = 0
+		Dim layerResult As Integer = 0
 		Dim tableName As String = ""
 		Dim sql As String = ""
 
@@ -263,12 +264,14 @@ Partial Public Class DB
 				If result > 0 Then result = 0
 
 				' This overwrites the 0 from the insert above. A nonzero code from SaveLayers does
-				' not stop the loop, and the value returned is the one from the last control
-				' table's layers.
+				' not stop the loop, and the value returned is the first nonzero code from any
+				' control table's layers.
 				result = SaveLayers(dataId, i, data(i).Layer, useTableA)
+				If layerResult = 0 Then layerResult = result
 
 
 			Next i
+			result = layerResult
 
 		Catch ex As SQLiteException
 			' An exception ends the loop. Control rows and layers inserted before it are not
