@@ -1578,7 +1578,7 @@ Partial Public Class DB
 
             '■左コンクリート形状記号（前）
             If Not oldData.TXShape.KEI = ReggData.TXShape.KEI Then
-                ' TXShape.KEI is compared exactly, unlike the numeric members of TXShape that
+                ' TXShape.KEI is compared exactly, unlike HH, BB, TW, TF and RR of TXShape that
                 ' follow, which use a more-than-1 tolerance.
                 ReDim Preserve History(Rn)
                 History(Rn) = New FileFormat.HISTORYINFOxStructure
@@ -1727,10 +1727,9 @@ Partial Public Class DB
             End If
 
             '■左コンクリート形状寸法（前）mm
-            If Math.Abs(oldData.TXShape.MM - ReggData.TXShape.MM) > 1 Then
-                ' TXShape.MM uses the same more-than-1 tolerance as the other TXShape dimensions.
-                ' The MM checks of TYShape, BXShape and BYShape further down compare exactly, so a
-                ' difference of 1 is skipped here but recorded there.
+            If Not oldData.TXShape.MM = ReggData.TXShape.MM Then
+                ' TXShape.MM is compared exactly, like the MM checks of TYShape, BXShape and
+                ' BYShape further down.
                 ReDim Preserve History(Rn)
                 History(Rn) = New FileFormat.HISTORYINFOxStructure
                 History(Rn).GID = GID
@@ -1903,7 +1902,7 @@ Partial Public Class DB
 
             '■左コンクリート形状寸法（後）mm
             If Not oldData.TYShape.MM = ReggData.TYShape.MM Then
-                ' TYShape.MM is compared exactly, unlike TXShape.MM and the other TYShape
+                ' TYShape.MM is compared exactly, like TXShape.MM and unlike the other TYShape
                 ' dimensions, which ignore differences of 1 or less. Any difference here, however
                 ' small, appends an entry.
                 ReDim Preserve History(Rn)
@@ -2304,8 +2303,7 @@ Partial Public Class DB
 
             '■右コンクリート形状寸法（後）mm
             If Not oldData.BYShape.MM = ReggData.BYShape.MM Then
-                ' BYShape.MM is compared exactly, like TYShape.MM and BXShape.MM. Only TXShape.MM
-                ' uses the more-than-1 tolerance.
+                ' BYShape.MM is compared exactly, like TXShape.MM, TYShape.MM and BXShape.MM.
                 ReDim Preserve History(Rn)
                 History(Rn) = New FileFormat.HISTORYINFOxStructure
                 History(Rn).GID = GID
