@@ -24,7 +24,7 @@ Partial Public Class DB
             Open()
         End If
         Dim FieldCount As Integer
-        Dim DataReader As SQLiteDataReader
+        Dim DataReader As SQLiteDataReader = Nothing
         ' Only the exact text of the base query followed by aFilter takes the counted path. Any
         ' other query, even an equivalent one, gets a single slot.
         If sqlstr = ab.SqlQueryText.CCCSTAx + aFilter Then
@@ -333,6 +333,10 @@ Partial Public Class DB
             ' message and map to 10000.
             _lastErrorMessage = ex.Message
             ErrorNum = 10000
+        Finally
+            If DataReader IsNot Nothing AndAlso Not DataReader.IsClosed Then
+                DataReader.Close()
+            End If
         End Try
         ' _succeeded is only ever cleared here, never set back to True. A caller has to reset it
         ' before relying on it after this call.
