@@ -40,10 +40,11 @@ Partial Public Class DB
         Next
 
         sql = DBCommand.SelBPLSTA()
+        Dim dr As SQLiteDataReader = Nothing
 
         Try
             _command.CommandText() = sql
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            dr = _command.ExecuteReader()
 
             Dim retc As Integer
             retc = 1
@@ -128,6 +129,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '正常終了でない場合
@@ -286,6 +289,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
 
             Next
 
