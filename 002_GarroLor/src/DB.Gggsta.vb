@@ -20,7 +20,7 @@ Partial Public Class DB
         If AutoAccess Then Open()
         Dim a As Integer
         Dim I As Integer
-        Dim Reader As SQLite.SQLiteDataReader
+        Dim Reader As SQLite.SQLiteDataReader = Nothing
         ' The array is sized from this count before the query runs. The count and the SELECT must
         ' describe the same table.
         Dim Nrec As Integer = GetRecordNumber(CBPSTAx.NameOf_DB, "")
@@ -93,6 +93,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             a = 10000
+        Finally
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then Reader.Close()
         End Try
         If a <> 0 Then _succeeded = False
         If AutoAccess Then Close()
