@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim MtJTable As String   'マスターテーブル名
 
         '対象データのクエリー==============
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim ColName As String
         Dim iret As Integer
         ' This starting value is overwritten in every handled Mode. It survives only for an
@@ -441,6 +441,10 @@ Partial Public Class DB
             ' into 10000, and only its message is kept.
             _lastErrorMessage = ex.Message
             iret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         ' _succeeded is only ever lowered here and never reset to True, so a caller must reset it
