@@ -121,6 +121,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ' An SQLite failure returns the library's error code and leaves _lastErrorMessage
@@ -268,6 +269,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ret <> 0 Then
             _succeeded = False
@@ -404,6 +407,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ret = ex.ErrorCode
@@ -510,6 +514,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ret <> 0 Then
             _succeeded = False
