@@ -61,9 +61,10 @@ Partial Public Class DB
         ' part2 is empty for Flag 0, so the select reads the whole table, matching the unfiltered
         ' count.
         sql = sqlBase & part2
+        Dim r As System.Data.SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim r As System.Data.SQLite.SQLiteDataReader = _command.ExecuteReader
+            r = _command.ExecuteReader
             ' datCnt is reused from here on as the write index, so the first row goes to rdata(1).
             datCnt = 1
             Do
@@ -382,6 +383,8 @@ Partial Public Class DB
             ' The same code is used when the select stores no row, so the return value alone does
             ' not tell the two cases apart.
             ercd = 10000
+        Finally
+            If r IsNot Nothing AndAlso r.IsClosed = False Then r.Close()
         End Try
 
 
