@@ -101,14 +101,14 @@ L_ENDINSERT:
 
                     _command.CommandText = sql
                     result = _command.ExecuteNonQuery
-                    ' Any affected-row count other than a positive one becomes code 10000. Each
-                    ' row's result replaces the previous one, so the return value reflects the
-                    ' last row. _succeeded stays False once any row has failed.
+                    ' Any affected-row count other than a positive one becomes code 10000, and
+                    ' that row ends the loop, so a later row cannot replace its code.
                     If result > 0 Then
                         result = 0
                     Else
                         _succeeded = False
                         result = 10000
+                        Exit For
                     End If
                 Next I
             End With
@@ -264,6 +264,11 @@ L_ENDDATA:
             result = 10000
             _succeeded = False
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
+
         End Try
 
 
@@ -323,6 +328,7 @@ L_ENDINSERT:
                 Else
                     _succeeded = False
                     result = 10000
+                    Exit For
                 End If
             Next I
 
@@ -440,6 +446,11 @@ L_ENDDATA:
             _lastErrorMessage = ex.Message
             result = 10000
             _succeeded = False
+
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
 
         End Try
 
@@ -709,6 +720,7 @@ L_ENDINSERT:
                     Else
                         _succeeded = False
                         result = 10000
+                        Exit For
                     End If
                 Next I
             End With
