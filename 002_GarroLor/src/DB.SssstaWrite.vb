@@ -341,8 +341,8 @@ Partial Public Class DB
                 ' between rows.
                 _command.CommandText = sqlstr
 
-                ' enc is overwritten for each row, so after the loop it holds the result of
-                ' the last row executed. A negative count passes through unchanged.
+                ' enc is set for each row. A row with zero changes ends the loop, so its code
+                ' is kept. A negative count passes through unchanged.
                 enc = _command.ExecuteNonQuery()
                 ' Any positive change count counts as success, whatever the number. Zero
                 ' changes is reported as 10000.
@@ -350,6 +350,7 @@ Partial Public Class DB
                     enc = 0
                 ElseIf enc = 0 Then
                     enc = 10000
+                    Exit For
                 End If
 
             Next
