@@ -274,6 +274,7 @@ Partial Public Class DB
 				ElseIf myret = 0 Then
 					myret = 10000
 				End If
+				If myret <> 0 Then Exit For
 			Next
 
 		Catch Exp As SQLiteException
