@@ -236,6 +236,10 @@ Partial Public Class DB
             ' message; the SQLiteException path keeps just the code.
             _lastErrorMessage = ex.Message
             err = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                dr.Close()
+            End If
         End Try
 
         If err <> 0 Then
