@@ -211,16 +211,20 @@ Partial Public Class DB
                     rc = 0
                 Else
                     rc = 10000
+                    Exit For
                 End If
 
                 If 0 < wdata(i).MainPartCount Then
                     rc = WriteParts(ab.SqlQueryText.νё(), wdata(i).Fugo, wdata(i).MABAH)
+                    If rc <> 0 Then Exit For
                 End If
                 If 0 < wdata(i).BeamPartCount Then
                     rc = WriteParts(ab.SqlQueryText.νђ(), wdata(i).Fugo, wdata(i).BeamParts)
+                    If rc <> 0 Then Exit For
                 End If
                 If 0 < wdata(i).NBRA Then
                     rc = WriteParts(ab.SqlQueryText.ΞΜ(), wdata(i).Fugo, wdata(i).BraceParts)
+                    If rc <> 0 Then Exit For
                 End If
             Next
         Catch ex2 As SQLiteException
@@ -454,6 +458,8 @@ gt:
             _lastErrorMessage = ex2.Message
             rc = 10000
             GoTo gt
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
 gt:
         If rc <> 0 Then
@@ -561,6 +567,8 @@ gt:
             _lastErrorMessage = ex3.Message
             rc = 10000
             GoTo gt
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
 gt:
         ReadParts = rc
