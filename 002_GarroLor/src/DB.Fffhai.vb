@@ -68,7 +68,7 @@ Partial Public Class DB
         Dim result As Integer = Nothing
         Dim icount As Integer = Nothing
         Dim tempstr As String = Nothing
-        Dim Reader As SQLiteDataReader
+        Dim Reader As SQLiteDataReader = Nothing
 
         If AutoAccess = True Then
             Open()
@@ -78,11 +78,12 @@ Partial Public Class DB
         If icount < 1 Then
             rdata = 0
             ' AutoAccess is switched off so that WriteHAIGID reuses the connection opened above
-            ' instead of opening and closing its own. After the write, the flag is set back to
-            ' True and the connection is closed here.
+            ' instead of opening and closing its own. After the write, the flag is restored to
+            ' its earlier value and the connection is closed here if it was on.
+            Dim savedAutoAccess As Boolean = AutoAccess
             AutoAccess = False
             Call WriteHAIGID(rdata)
-            AutoAccess = True
+            AutoAccess = savedAutoAccess
             If AutoAccess = True Then
                 Close()
             End If
@@ -125,6 +126,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then
+                Reader.Close()
+            End If
         End Try
         If result <> 0 Then
             _succeeded = False
@@ -242,6 +247,7 @@ Partial Public Class DB
                     result = 0
                 ElseIf result = 0 Then
                     result = 10000
+                    Exit For
                 End If
             Next
         Catch s As SQLiteException
@@ -271,7 +277,7 @@ Partial Public Class DB
 
         Dim result As Integer = Nothing
         Dim tempstr As String = Nothing
-        Dim Reader As SQLiteDataReader
+        Dim Reader As SQLiteDataReader = Nothing
         Dim icount As Integer = Nothing
         Dim idx As Integer = Nothing
         ' The array is reset first, so an early return hands back an array holding only the unused
@@ -424,6 +430,10 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then
+                Reader.Close()
+            End If
         End Try
 
         If result <> 0 Then
