@@ -169,7 +169,7 @@ Partial Public Class DB
               Optional whereinfo As String = "SELECT * FROM NNNHAI") As Integer
 
         Dim MySelectCMD As String
-        Dim SelectDATA As SQLiteDataReader
+        Dim SelectDATA As SQLiteDataReader = Nothing
         Dim Ret As Integer = 0
 
         ' Callers always get at least the unused slot 0, even on an early return.
@@ -302,6 +302,8 @@ Partial Public Class DB
             ' That case is reported as 10000, unlike an empty table, which returns 0.
             If MaxID < 2 Then
                 Ret = 10000
+            Else
+                ReDim Preserve rdatas(MaxID - 1)
             End If
 
         Catch ex As SQLiteException
@@ -309,6 +311,8 @@ Partial Public Class DB
         Catch ex As Exception
             Me._lastErrorMessage = ex.Message
             Ret = 10000
+        Finally
+            If SelectDATA IsNot Nothing AndAlso Not SelectDATA.IsClosed Then SelectDATA.Close()
         End Try
         If Ret <> 0 Then Me._succeeded = False
         If (Me.AutoAccess = True) Then Me.Close()
