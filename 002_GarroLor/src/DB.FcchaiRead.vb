@@ -275,6 +275,10 @@ Partial Public Class DB
             ' type, keeps its message and is reported as 10000.
             _lastErrorMessage = ex.Message
             ret = 10000 'ｼｽﾃﾑｴﾗｰ
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then
+                myReader.Close()
+            End If
         End Try
         If ret <> 0 Then
             ' This method only clears _succeeded and never sets it back to True.
