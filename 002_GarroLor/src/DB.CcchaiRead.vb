@@ -11,7 +11,7 @@ Partial Public Class DB
   Public Function ReadCCCHAI(ByRef rdata() As FileFormat.CCCHAIxStructure, Optional whereinfo As String = "SELECT * FROM CCCHAI") As Integer
     Dim err As Integer = 0
     Dim rc As Integer
-    Dim dt As System.Data.SQLite.SQLiteDataReader
+    Dim dt As System.Data.SQLite.SQLiteDataReader = Nothing
     Dim sqlstr As String
     ' An empty table leaves the caller with the single unused slot 0.
     ReDim rdata(0)
@@ -258,7 +258,11 @@ Partial Public Class DB
       Loop
       ' When the table has records but the query returns none, loopI stays 1 and this counts as
       ' error 10000, not as an empty success.
-      If loopI < 2 Then err = 10000
+      If loopI < 2 Then
+        err = 10000
+      Else
+        ReDim Preserve rdata(loopI - 1)
+      End If
       dt.Close()
 
     Catch ex As SQLiteException
@@ -268,6 +272,8 @@ Partial Public Class DB
     Catch ex As Exception
       _lastErrorMessage = ex.Message
       err = 10000
+    Finally
+      If dt IsNot Nothing Then dt.Close()
     End Try
 
     ' _succeeded is only ever cleared here, never set back to True.
