@@ -200,7 +200,7 @@ Partial Public Class DB
         ' statement, not as a condition added to a query.
         Dim J As Integer = 0
         Dim sx As String
-        Dim cr As SQLiteDataReader
+        Dim cr As SQLiteDataReader = Nothing
         Dim ir As Integer
         Dim jr As Integer
         Dim cf As String
@@ -340,6 +340,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             J = 10000
+        Finally
+            If cr IsNot Nothing Then cr.Close()
         End Try
 
         'データベースクローズ要求エラー
