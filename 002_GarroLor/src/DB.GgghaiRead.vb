@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim selesql As String
 
         '[WGf
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         '[^̓ǂݍǰ
         ErrCode = 0
 
@@ -29,8 +29,8 @@ Partial Public Class DB
 
         'S¥R[hݒ肷
         Dim rwcnt, cnt As Integer
-        ' The array is sized from a count over the whole table, not from whereinfo. A
-        ' filtering query leaves the unread slots as freshly constructed records. A query
+        ' The array is sized from a count over the whole table, not from whereinfo. After a
+        ' filtering query it is cut back to the rows read. A query
         ' yielding more rows than this count would index past the array, and the general catch
         ' turns that into 10000.
         rwcnt = GetRecordNumber(TABLE_GGGHAI_T, "")
@@ -344,7 +344,11 @@ Partial Public Class DB
 
             ' A non-empty table whose query returns no rows gives 10000. An empty table takes
             ' the early exit above and returns 0 instead.
-            If rwcnt < 2 Then ErrCode = 10000
+            If rwcnt < 2 Then
+                ErrCode = 10000
+            Else
+                ReDim Preserve rdatas(rwcnt - 1)
+            End If
 
         Catch SQLex As SQLiteException
             ' The SQLite error code is returned unchanged. _lastErrorMessage is set only by
@@ -355,6 +359,8 @@ Partial Public Class DB
             ' Any non-SQLite failure, including conversion errors and array overrun, collapses
             ' to the single code 10000.
             ErrCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         'G[
