@@ -64,7 +64,7 @@ Partial Public Class DB
                 historyCount += 1
 
                 '符号変更前の断面リスト
-                Dim condition As String = SqlQueryText.jhh() & oldData.Fugo.Replace(SqlQueryText.ΐШ(), SqlQueryText.ibg()) & SqlQueryText.jhi() & CStr(startZ) & SqlQueryText.jhj() & CStr(startZ) & SqlQueryText.jhk() & CStr(endZ) & SqlQueryText.jhj() & CStr(endZ)
+                Dim condition As String = SqlQueryText.jhh() & If(oldData.Fugo, "").Replace(SqlQueryText.ΐШ(), SqlQueryText.ibg()) & SqlQueryText.jhi() & CStr(startZ) & SqlQueryText.jhj() & CStr(startZ) & SqlQueryText.jhk() & CStr(endZ) & SqlQueryText.jhj() & CStr(endZ)
                 ' Only index 1 of this two-element array is used afterwards; it is the side passed
                 ' to AppendChangeHistory.
                 Dim oldStas(1) As FileFormat.GGGSTAxStructure
@@ -79,11 +79,11 @@ Partial Public Class DB
                 End If
 
                 '符号変更後の断面リスト
-                condition = SqlQueryText.jhh() & newData.Fugo.Replace(SqlQueryText.ΐШ(), SqlQueryText.ibg()) & SqlQueryText.jhi() & CStr(startZ) & SqlQueryText.jhj() & CStr(startZ) & SqlQueryText.jhk() & CStr(endZ) & SqlQueryText.jhj() & CStr(endZ)
+                condition = SqlQueryText.jhh() & If(newData.Fugo, "").Replace(SqlQueryText.ΐШ(), SqlQueryText.ibg()) & SqlQueryText.jhi() & CStr(startZ) & SqlQueryText.jhj() & CStr(startZ) & SqlQueryText.jhk() & CStr(endZ) & SqlQueryText.jhj() & CStr(endZ)
                 ' This array is separate from oldStas, so a row read for the old symbol cannot
                 ' carry over into the new side.
                 Dim newStas(1) As FileFormat.GGGSTAxStructure
-                result = ReadGGGSTA(0, newStas, condition)
+                If result = 0 Or result = 10000 Then result = ReadGGGSTA(0, newStas, condition)
                 If result = 10000 Then
                     newStas(1) = Nothing
                 End If
@@ -91,9 +91,8 @@ Partial Public Class DB
                     newStas(1) = Nothing
                 End If
 
-                ' Only the new-symbol read decides whether the section lists are compared, because
-                ' it overwrites the result of the old-symbol read. A failed old read with a
-                ' successful new read still goes ahead, comparing whatever oldStas(1) then holds.
+                ' The new-symbol read runs only after a successful old-symbol read, so a failed old
+                ' read keeps its result and the section lists are not compared.
                 If result = 0 Or result = 10000 Then
                     ' It receives the same histories and historyCount as the direct entries, so
                     ' its entries follow the symbol entry. Its return value replaces result.
