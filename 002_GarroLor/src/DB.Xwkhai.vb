@@ -181,7 +181,7 @@ Partial Public Class DB
         Dim fieldIndex As Integer = 0
         Dim i As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim fieldName As String
         Dim row As Integer
 
@@ -284,6 +284,10 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             result = 10000
             ReDim records(0)
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
         End Try
 
         Return result
