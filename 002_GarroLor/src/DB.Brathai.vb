@@ -39,7 +39,7 @@ Partial Public Class DB
         Dim sqlw As String = whereinfo
         Try
             _command.CommandText = sqlw
-            Dim dr As SQLiteDataReader = _command.ExecuteReader
+            Using dr As SQLiteDataReader = _command.ExecuteReader
             cntR = 1
             Do
                 dr.Read()
@@ -137,9 +137,11 @@ Partial Public Class DB
                 rdatas(cntR).Level.E = rdatas(cntR).Offset.EZ  'Ver1.10
                 cntR += 1
             Loop
+            ReDim Preserve rdatas(cntR - 1)
             ' The code is 10000 when the count was at least 1 but the reader gave no rows.
             If cntR < 2 Then sc = 10000
             dr.Close()
+            End Using
         Catch ex As SQLiteException
             ' A SQLite failure returns its error code and leaves _lastErrorMessage unchanged.
             sc = ex.ErrorCode
