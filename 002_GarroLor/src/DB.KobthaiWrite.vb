@@ -215,6 +215,7 @@ Partial Public Class DB
                 Else
                     '失敗
                     lret = 10000
+                    Exit For
                 End If
             Next n
         Catch ex As SQLiteException
