@@ -14,7 +14,7 @@ Partial Public Class DB
         Dim reccount As Integer
         Dim sql_str As String
         Dim rtn As Integer = 0
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         ' Leaves the caller with a single unused slot when nothing is read or an early return
         ' happens.
         ReDim rdata(0)
@@ -90,6 +90,8 @@ Partial Public Class DB
         Catch ex1 As Exception
             _lastErrorMessage = ex1.Message
             rtn = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         ' _succeeded is only ever cleared here, never set back to True.
         If rtn <> 0 Then
@@ -142,7 +144,11 @@ Partial Public Class DB
 
         ' The table is recreated before the input is checked, so passing Nothing or a single-slot
         ' array clears the stored arcs and still returns 0.
-        PrepareKeienkoTable()
+        If Not PrepareKeienkoTable() Then
+            _succeeded = False
+            If AutoAccess = True Then Close()
+            Return 10000
+        End If
 
         ' Both early returns skip UpdateJobInfo and WritePolygonAndDetailArrays.
         If wdata Is Nothing Then
@@ -234,7 +240,7 @@ Partial Public Class DB
         Dim reccount As Integer
         Dim sql_str As String
         Dim rtn As Integer = 0
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         ReDim rdata(0)
 
         If AutoAccess = True Then Open()
@@ -306,6 +312,8 @@ Partial Public Class DB
             _lastErrorMessage = ex1.Message
             rtn = 10000
             _succeeded = False
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If AutoAccess = True Then Close()
         Return rtn
