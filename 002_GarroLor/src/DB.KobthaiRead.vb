@@ -36,8 +36,8 @@ Partial Public Class DB
 
         ' The array is sized from the row count of the whole KOBTHAI table, not of whereinfo's
         ' result, and is 1-based with slot 0 left empty. A query returning more rows than the
-        ' table holds would run past the end; fewer rows leave the trailing slots as freshly
-        ' constructed structures.
+        ' table holds would run past the end; after reading, the array is trimmed to the rows
+        ' actually read.
         ReDim rdatas(siyoukensuu)
         Dim cnt1 As Integer
         For cnt1 = 1 To siyoukensuu
@@ -49,11 +49,11 @@ Partial Public Class DB
         sqlstr = whereinfo
 
         'DBからデータを読む
+        Dim selectreader As SQLiteDataReader = Nothing
         Try
             ' whereinfo becomes the entire command text, so callers pass a complete SELECT
             ' statement as the default does, not just a WHERE clause.
             _command.CommandText = sqlstr
-            Dim selectreader As SQLiteDataReader
             selectreader = _command.ExecuteReader()
 
             '1件目から最後までを読み込む
@@ -191,6 +191,7 @@ RDR_CLOSE:
             If siyoukensuu < 2 Then
                 retc = 10000 'レコードが存在しない
             End If
+            ReDim Preserve rdatas(siyoukensuu - 1)
             selectreader.Close()
 
         Catch ex2 As SQLiteException
@@ -200,6 +201,10 @@ RDR_CLOSE:
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             retc = 10000
+        Finally
+            If selectreader IsNot Nothing AndAlso Not selectreader.IsClosed Then
+                selectreader.Close()
+            End If
         End Try
 
         ' Any nonzero result, including 10000 for no rows, counts as a failure here.
