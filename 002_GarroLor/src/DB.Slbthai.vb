@@ -130,17 +130,19 @@ Partial Public Class DB
                 _command.CommandText = sql
                 ' ExecuteNonQuery gives the affected row count. A positive count is turned into 0
                 ' and anything else into 10000.
-                WriteSLBTHAI = _command.ExecuteNonQuery()
+                Dim rc As Integer = _command.ExecuteNonQuery()
 
-                If WriteSLBTHAI > 0 Then
-                    WriteSLBTHAI = 0
+                If rc > 0 Then
+                    rc = 0
                 Else
-                    WriteSLBTHAI = 10000
+                    rc = 10000
                 End If
+                If WriteSLBTHAI = 0 Then WriteSLBTHAI = rc
 
                 ' The point rows are keyed by this slab's GID, so the slab's GID must be set
                 ' before its points are written.
-                WriteSLBTHAI = Me.WritePoints(wdata(i).GID, wdata(i).Point)
+                rc = Me.WritePoints(wdata(i).GID, wdata(i).Point)
+                If WriteSLBTHAI = 0 Then WriteSLBTHAI = rc
 
             Next
         Catch ex As SQLite.SQLiteException
@@ -250,7 +252,7 @@ Partial Public Class DB
         Dim i, j As Integer
 
         Dim sql As String
-        Dim dr As SQLite.SQLiteDataReader
+        Dim dr As SQLite.SQLiteDataReader = Nothing
 
         ReadSLBTHAI = 0
 
@@ -391,6 +393,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReadSLBTHAI = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If ReadSLBTHAI <> 0 Then
@@ -409,7 +413,7 @@ Partial Public Class DB
 
         Dim i, j As Integer
         Dim sql As String
-        Dim dr As SQLite.SQLiteDataReader
+        Dim dr As SQLite.SQLiteDataReader = Nothing
 
         ReadPoints = 0
 
@@ -480,6 +484,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReadPoints = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
     End Function
