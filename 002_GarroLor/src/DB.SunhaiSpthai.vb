@@ -206,6 +206,7 @@ Partial Public Class DB
         For i = 1 To c
             rdata(i) = New FileFormat.SUNHAIxStructure
         Next
+        dr = Nothing
 
         Try
 
@@ -253,6 +254,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             r = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If r <> 0 Then _succeeded = False
@@ -401,6 +404,7 @@ Partial Public Class DB
         Next
 
         sql = Queries.SqlQueryText.jer
+        dr = Nothing
 
         Try
 
@@ -435,6 +439,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             r = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If r <> 0 Then _succeeded = False
