@@ -227,7 +227,7 @@ Partial Public Class DB
         Try
 
             _command.CommandText = sqlstr
-            Dim sqldr As SQLiteDataReader = _command.ExecuteReader()
+            Using sqldr As SQLiteDataReader = _command.ExecuteReader()
             ' Rows fill slots from 1 in query order; recno is not read back.
             ptr = 1
             Do
@@ -318,6 +318,7 @@ Partial Public Class DB
             End If
 
             sqldr.Close()
+            End Using
 
 
         Catch SQex As SQLiteException
