@@ -60,7 +60,7 @@ Partial Public Class DB
                 _command.CommandText = sqlstring
 
                 ' The reader runs on the shared _command, so its CommandText is replaced here.
-                Dim datareader As SQLiteDataReader = _command.ExecuteReader()    'SQL実行
+                Using datareader As SQLiteDataReader = _command.ExecuteReader()    'SQL実行
                 ' The row counter starts at 1 to match the 1-based array. It ends up one past the
                 ' last slot filled.
                 Dim wCount As Integer = 1
@@ -222,6 +222,7 @@ Partial Public Class DB
                 End If
                 'リーダーを閉じる
                 datareader.Close()
+                End Using
 			Catch ex As SQLiteException
 				' An SQLite failure returns the library's own error code. _lastErrorMessage is not
 				' updated on this path.
