@@ -19,7 +19,7 @@ Partial Public Class DB
         ' 0 means success, including the case of an empty table.
         Dim rtn As Integer = 0
         Dim SelectSql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim numOfMaxRecord As Integer
         Dim cn As Integer
 
@@ -416,6 +416,8 @@ Partial Public Class DB
             ' Only this path records a message. A SQLiteException returns its ErrorCode and leaves
             ' _lastErrorMessage unchanged.
             rtn = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' This only ever clears _succeeded; nothing here sets it back to True.
