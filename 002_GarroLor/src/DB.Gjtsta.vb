@@ -51,8 +51,9 @@ Partial Public Class DB
             _command.CommandText = sql
             If (_command.ExecuteNonQuery() < 0) Then Call DeleteFrom(Queries.SqlQueryText.GjtstaTableName())
         Catch ex As Exception
-            ' Any exception during the create ends up here, so the caller sees only False and not
-            ' the cause.
+            ' Any exception during the create ends up here. The result is False and the cause is
+            ' kept in _lastErrorMessage.
+            _lastErrorMessage = ex.Message
             CreateGjtstaTable = False
         End Try
     End Function
@@ -229,7 +230,7 @@ Partial Public Class DB
     Public Function ReadGJTSTA(ByRef GJTSTAdata() As FileFormat.GJTSTAxStructure) As Integer
         Dim rtn As Integer = 0
         Dim sql As String
-        Dim Reader As SQLiteDataReader
+        Dim Reader As SQLiteDataReader = Nothing
         ' The output array is reset first, so the caller never keeps old data, even on the early
         ' return.
         ReDim GJTSTAdata(0)
@@ -356,6 +357,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rtn = 10000
+        Finally
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then Reader.Close()
         End Try
 
         If rtn <> 0 Then _succeeded = False
@@ -408,6 +411,7 @@ Partial Public Class DB
             ret = _command.ExecuteNonQuery
             If 0 > ret Then Call DeleteFrom(Queries.SqlQueryText.BsigstaTableName)
         Catch ex As Exception
+            _lastErrorMessage = ex.Message
             CreateTable_BSIGSTA = False
         End Try
     End Function
