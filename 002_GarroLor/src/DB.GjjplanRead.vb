@@ -55,12 +55,12 @@ Partial Public Class DB
         Dim sql As String = SQLSELECT_GJJPLAN
 
         ' Errors from the query or from a column conversion both land in the Catch blocks below.
+        Dim reader As SQLiteDataReader = Nothing
         Try
 
             _command.CommandText = sql
 
             '読込
-            Dim reader As SQLiteDataReader
             reader = _command.ExecuteReader()
 
             ' rcnt now serves as the write index, starting at 1. Rows fill elements 1..n and
@@ -250,6 +250,8 @@ Partial Public Class DB
             ' Other exceptions record their message and share the 10000 code used for the no-rows
             ' case.
             ret = 10000
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
 
 
