@@ -292,7 +292,7 @@ Partial Public Class DB
         ' On failure the array keeps whatever rows were filled before the error.
         Dim kk As Integer = 0
         Dim sqlstr As String
-        Dim myDR As SQLiteDataReader
+        Dim myDR As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim key As String
         Dim j As Integer
@@ -436,6 +436,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message   'エラーメッセージ保存
             kk = 10000
+        Finally
+            If myDR IsNot Nothing AndAlso Not myDR.IsClosed Then myDR.Close()
         End Try
 
         If kk <> 0 Then
