@@ -128,6 +128,7 @@ Partial Public Class DB
             _command.CommandText = stb
 
             adpR = _command.ExecuteReader
+            Using adpR
 
             ' Rows are stored from index 1, matching the 1-based layout that WriteKOBOLTST
             ' expects.
@@ -174,6 +175,7 @@ Partial Public Class DB
             End If
 
             adpR.Close()
+            End Using
 
         Catch ex As System.Data.SQLite.SQLiteException
             rn = ex.ErrorCode
@@ -326,6 +328,7 @@ Partial Public Class DB
             _command.CommandText = stb
 
             adpR = _command.ExecuteReader
+            Using adpR
 
             ' i counts rows read. It starts at 0 because no array index is involved.
             i = 0
@@ -382,6 +385,7 @@ Partial Public Class DB
             Else
                 rn = 0
             End If
+            End Using
 
         Catch ex As System.Data.SQLite.SQLiteException
             rn = ex.ErrorCode
@@ -561,6 +565,7 @@ Partial Public Class DB
             _command.CommandText = stb
 
             adpR = _command.ExecuteReader
+            Using adpR
 
             ' Starting at 1 keeps element 0 unused, as WriteSCCSIGP skips it.
             i = 1
@@ -610,6 +615,7 @@ Partial Public Class DB
             End If
 
             adpR.Close()
+            End Using
 
         Catch ex As System.Data.SQLite.SQLiteException
             rn = ex.ErrorCode
