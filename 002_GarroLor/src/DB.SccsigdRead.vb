@@ -13,7 +13,7 @@ Partial Public Class DB
         ' Returns 0 on success, an SQLite error code, or 10000 on a general failure or when no row
         ' was read. Records land at indices 1 through N.
         Dim msg As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         ReadSCCSIGD = 0
         ' Sized to a single slot first so the caller gets an array even on the early return below.
         ReDim SCCSIGDdata(0)
@@ -153,6 +153,8 @@ Partial Public Class DB
             ' message kept.
             _lastErrorMessage = ex.Message
             ReadSCCSIGD = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         ' Only failure touches this flag. A zero result never sets it back to True.
         If ReadSCCSIGD <> 0 Then _succeeded = False
