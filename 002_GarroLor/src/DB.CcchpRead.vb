@@ -38,10 +38,11 @@ Partial Public Class DB
 
 		'データを取り出す
 		Dim sql As String = css.GetCCCHPxTableData
+		Dim dr As System.Data.SQLite.SQLiteDataReader = Nothing
 
 		Try
 			_command.CommandText = sql
-			Dim dr As System.Data.SQLite.SQLiteDataReader = _command.ExecuteReader
+			dr = _command.ExecuteReader
 
 			' RowNumber is reused as the write index, starting at 1 because slot 0 of the array is
 			' never filled.
@@ -247,6 +248,8 @@ Partial Public Class DB
 		Catch ex As System.Exception
 			_lastErrorMessage = ex.Message
 			myErrorCode = 10000
+		Finally
+			If dr IsNot Nothing Then dr.Close()
 		End Try
 
 		' Any nonzero code clears the success flag, and the connection is closed in both cases
