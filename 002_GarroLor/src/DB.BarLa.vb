@@ -83,7 +83,7 @@ Partial Public Class DB
         Dim returnValue As Integer = 0
         Dim sqlstring As String
         Dim i As Integer
-        Dim SQLREAD As SQLiteDataReader
+        Dim SQLREAD As SQLiteDataReader = Nothing
         Dim count As Integer
         Dim fieldname As String
         Dim readcount As Integer
@@ -158,6 +158,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             returnValue = 10000
+        Finally
+            If SQLREAD IsNot Nothing AndAlso Not SQLREAD.IsClosed Then SQLREAD.Close()
         End Try
         If returnValue Then _succeeded = False
         If AutoAccess Then Close()
@@ -266,7 +268,7 @@ Partial Public Class DB
         Dim returnValue As Integer = 0
         Dim sqlstring As String
         Dim i As Integer
-        Dim SQLREAD As SQLiteDataReader
+        Dim SQLREAD As SQLiteDataReader = Nothing
         Dim count As Integer
         Dim fieldname As String
         Dim readcount As Integer
@@ -330,6 +332,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             returnValue = 10000
+        Finally
+            If SQLREAD IsNot Nothing AndAlso Not SQLREAD.IsClosed Then SQLREAD.Close()
         End Try
         If returnValue Then _succeeded = False
         If AutoAccess Then Close()
@@ -419,7 +423,7 @@ Partial Public Class DB
         Dim returnValue As Integer = 0
         Dim sqlstring As String
         Dim i As Integer
-        Dim SQLREAD As SQLiteDataReader
+        Dim SQLREAD As SQLiteDataReader = Nothing
         Dim count As Integer
         Dim fieldname As String
         Dim readcount As Integer
@@ -481,6 +485,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             returnValue = 10000
+        Finally
+            If SQLREAD IsNot Nothing AndAlso Not SQLREAD.IsClosed Then SQLREAD.Close()
         End Try
         If returnValue Then _succeeded = False
         If AutoAccess Then Close()
