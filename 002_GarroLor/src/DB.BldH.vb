@@ -12,7 +12,7 @@ Partial Public Class DB
         Dim sql As String
         Dim whereText As String
         Dim err As Integer = 0
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Dim i As Integer
 
         '配列初期化
@@ -81,6 +81,8 @@ Partial Public Class DB
         Catch ed As Exception
             _lastErrorMessage = ed.Message
             err = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
         ReadTblBldHDetail = err
     End Function
@@ -93,7 +95,7 @@ Partial Public Class DB
         Dim sql As String
         Dim whereText As String
         Dim err As Integer = 0
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Dim i As Integer
 
         '配列初期化
@@ -153,6 +155,8 @@ Partial Public Class DB
         Catch ed As Exception
             _lastErrorMessage = ed.Message
             err = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
         ReadBldHDetail = err
     End Function
@@ -198,9 +202,9 @@ Partial Public Class DB
                 ret = _command.ExecuteNonQuery()
                 If ret > 0 Then ret = 0
                 ' The control insert's row count is replaced by the InsertBldHxRecords result, and
-                ' the loop does not stop on a nonzero value. Unless an exception is caught, ret
-                ' after the loop is the last table's result.
+                ' the loop stops at the first table whose records fail.
                 ret = InsertBldHxRecords(i, TblBldHCtrlData(i).TblBldH)
+                If ret <> 0 Then Exit For
             Next
         Catch em As SQLiteException
             'エラーコードを返す
@@ -252,7 +256,7 @@ Partial Public Class DB
 
         '読み込みSQL作成
         sql = Queries.SqlQueryText.Ρύ()
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
             rst = _command.ExecuteReader
@@ -282,9 +286,9 @@ Partial Public Class DB
             Else
                 ret = 0
                 For i = 1 To rno - 1
-                    ' ret is overwritten on each pass, so the returned value is the result of
-                    ' loading the last table.
+                    ' The loop stops at the first table that fails to load.
                     ret = LoadBldHxRecords(TblBldHCtrlData(i).TblID, TblBldHCtrlData(i).TblBldH)
+                    If ret <> 0 Then Exit For
                 Next
             End If
         Catch em As SQLiteException
@@ -292,6 +296,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
         'エラーがあればトランザクションをキャンセル
         If ret <> 0 Then _succeeded = False
@@ -336,7 +342,7 @@ Partial Public Class DB
 
         '読み込みSQL作成
         sql = Queries.SqlQueryText.Ρύ()
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
             rst = _command.ExecuteReader
@@ -379,6 +385,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
         'エラーがあればトランザクションをキャンセル
         If ret <> 0 Then _succeeded = False
@@ -425,9 +433,9 @@ Partial Public Class DB
                 ret = _command.ExecuteNonQuery()
                 If ret > 0 Then ret = 0
                 ' ret is replaced by the ReplaceBldHxRecords result on each pass, and the loop
-                ' does not stop on a nonzero value. Unless an exception is caught, the last
-                ' table's result is what is returned.
+                ' stops at the first table whose records fail.
                 ret = ReplaceBldHxRecords(i, BldHCtrlData(i).TblBldH)
+                If ret <> 0 Then Exit For
             Next
         Catch em As SQLiteException
             'エラーコードを返す
@@ -486,7 +494,7 @@ Partial Public Class DB
 
         '読み込みSQL作成
         sql = Queries.SqlQueryText.Ρϋ()
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
             rst = _command.ExecuteReader
@@ -515,9 +523,9 @@ Partial Public Class DB
             Else
                 ret = 0
                 For i = 1 To rno - 1
-                    ' ret is overwritten on each pass, so the returned value is the result of
-                    ' loading the last table.
+                    ' The loop stops at the first table that fails to load.
                     ret = LoadBldHxBackupRecords(BldHCtrlData(i).TblID, BldHCtrlData(i).TblBldH)
+                    If ret <> 0 Then Exit For
                 Next
             End If
         Catch em As SQLiteException
@@ -525,6 +533,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
 
         'エラーがあればトランザクションをキャンセル
@@ -569,7 +579,7 @@ Partial Public Class DB
 
         '読み込みSQL作成
         sql = Queries.SqlQueryText.Ρϋ()
-        Dim rst As SQLiteDataReader
+        Dim rst As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
             rst = _command.ExecuteReader
@@ -612,6 +622,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
         End Try
         'エラーがあればトランザクションをキャンセル
         If ret <> 0 Then _succeeded = False
