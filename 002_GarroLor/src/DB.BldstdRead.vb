@@ -22,7 +22,7 @@ Partial Public Class DB
     Function ReadBLDSTD(ByRef rdata As BLDSTDxStructure) As Integer
 
         Dim wErr As Integer = 0
-        Dim csr As SQLiteDataReader
+        Dim csr As SQLiteDataReader = Nothing
         Dim wcol As Integer
         ' These are declared outside the row loop, so a NULL column keeps the previous row's
         ' value, and that value goes to SetFieldByKey for the current row.
@@ -98,6 +98,8 @@ Partial Public Class DB
             wErr = 10000
             _succeeded = False
 
+        Finally
+            If csr IsNot Nothing AndAlso Not csr.IsClosed Then csr.Close()
         End Try
 
         If Me.AutoAccess = True Then Me.Close()
