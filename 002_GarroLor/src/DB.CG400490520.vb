@@ -145,7 +145,7 @@ Partial Public Class DB
     Public Function ReadCG400490520(ByRef rdata() As FileFormat.CG400490520xStructure, ByVal TblName As String) As Integer
         Dim res As Integer = 0
         Dim sq As String
-        Dim crs As SQLiteDataReader
+        Dim crs As SQLiteDataReader = Nothing
         Dim rno, i As Integer
         ' The caller always gets an array back. With no rows it holds only index 0, which is never
         ' filled, and the result is 0.
@@ -243,6 +243,8 @@ Partial Public Class DB
         Catch ex As Exception               'その他の例外が発生
             _lastErrorMessage = ex.Message
             res = 10000
+        Finally
+            If crs IsNot Nothing AndAlso Not crs.IsClosed Then crs.Close()
         End Try
         If res <> 0 Then _succeeded = False
 
@@ -428,7 +430,7 @@ Partial Public Class DB
         ' codes are the same as in ReadCG400490520.
         Dim res As Integer = 0
         Dim sq As String
-        Dim cr As SQLiteDataReader
+        Dim cr As SQLiteDataReader = Nothing
         Dim rno, i As Integer
         Dim dat() As FileFormat.KOBOLTSTxStructure
         ReDim dat(6)
@@ -494,6 +496,8 @@ Partial Public Class DB
         Catch ex As Exception               'その他の例外が発生
             _lastErrorMessage = ex.Message
             res = 10000
+        Finally
+            If cr IsNot Nothing AndAlso Not cr.IsClosed Then cr.Close()
         End Try
         If res <> 0 Then _succeeded = False
 
