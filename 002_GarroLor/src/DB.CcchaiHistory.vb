@@ -114,7 +114,7 @@ Partial Public Class DB
                 historyCount = historyCount + 1
 
                 '符号部品
-                Dim wkBuhin As String = ab.SqlQueryText.ken() & oldData.Fugo.Replace(ab.SqlQueryText.ΐШ(), ab.SqlQueryText.ibg()) & ab.SqlQueryText.jhi() & startZ & ab.SqlQueryText.jhj() & startZ & ab.SqlQueryText.jhk() & endZ & ab.SqlQueryText.jhj() & endZ
+                Dim wkBuhin As String = ab.SqlQueryText.ken() & If(oldData.Fugo, "").Replace(ab.SqlQueryText.ΐШ(), ab.SqlQueryText.ibg()) & ab.SqlQueryText.jhi() & startZ & ab.SqlQueryText.jhj() & startZ & ab.SqlQueryText.jhk() & endZ & ab.SqlQueryText.jhj() & endZ
                 Dim tmpCCCSTA(0) As FileFormat.CCCSTAxStructure
                 ' Only slot 1 of the filled array is used afterwards, as the old-mark side of the
                 ' part comparison. Slot 0 is never read here.
@@ -128,17 +128,16 @@ Partial Public Class DB
 
                 ' This key uses the same pieces and the same Z values as the old-mark key. The two
                 ' lookups therefore differ only in the mark text.
-                wkBuhin = ab.SqlQueryText.ken() & newData.Fugo.Replace(ab.SqlQueryText.ΐШ(), ab.SqlQueryText.ibg()) & ab.SqlQueryText.jhi() & startZ & ab.SqlQueryText.jhj() & startZ & ab.SqlQueryText.jhk() & endZ & ab.SqlQueryText.jhj() & endZ
+                wkBuhin = ab.SqlQueryText.ken() & If(newData.Fugo, "").Replace(ab.SqlQueryText.ΐШ(), ab.SqlQueryText.ibg()) & ab.SqlQueryText.jhi() & startZ & ab.SqlQueryText.jhj() & startZ & ab.SqlQueryText.jhk() & endZ & ab.SqlQueryText.jhj() & endZ
                 Dim tmpCCCSTB(0) As FileFormat.CCCSTAxStructure
-                ' The status of this second read overwrites the status of the first one. Only the
-                ' lookup for the new mark decides, in the check below, whether part differences
-                ' are appended. A failure while reading the old mark's parts is not kept anywhere.
-                result = ReadCCCSTA(tmpCCCSTB, wkBuhin)
+                ' The new mark's parts are read only after a successful old-mark read, so a failed
+                ' old read keeps its status and the part differences are not appended.
+                If result = 0 Or result = 10000 Then result = ReadCCCSTA(tmpCCCSTB, wkBuhin)
                 If result = 10000 Then
                     tmpCCCSTB(1) = Nothing
                 End If
 
-                ' Part differences are appended only when the new-mark lookup returned 0 or 10000.
+                ' Part differences are appended only when both lookups returned 0 or 10000.
                 ' Any other status stays in result and the part comparison is skipped. The mark
                 ' entry added above stays in the array either way, so an entry can exist while
                 ' result is not 0.
