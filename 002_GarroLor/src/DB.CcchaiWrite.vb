@@ -446,13 +446,14 @@ Partial Public Class DB
                     .Parameters.Add(SqlQueryText.μч, DbType.Int16).Value = wdata(i).AutoFlagB
                     .CommandText = str
                     d = .ExecuteNonQuery()
-                    ' d is overwritten for each row, so only the latest row's outcome reaches the
-                    ' return value unless an exception ends the loop.
+                    ' The loop stops at the first row that inserts nothing, so its 10000 reaches
+                    ' the return value.
                     If d > 0 Then
                         d = 0
                     Else
                         d = 10000
                     End If
+                    If d <> 0 Then Exit For
                 Next i
             Catch ex As SQLite.SQLiteException
                 ' The SQLite error code is returned as is, and its message is not stored.
