@@ -579,9 +579,8 @@ Partial Public Class DB
                 ' between iterations.
                 _command.CommandText = ss
                 ' ExecuteNonQuery returns the number of rows affected. The code maps more than
-                ' zero to 0 and exactly zero to 10000, and leaves any negative value as it is. j
-                ' is overwritten on every row, so after the loop it holds the result of the last
-                ' row only.
+                ' zero to 0 and exactly zero to 10000, and leaves any negative value as it is. The
+                ' loop stops at the first row whose result is not 0.
                 j = _command.ExecuteNonQuery()
 
                 If j > 0 Then
@@ -589,6 +588,7 @@ Partial Public Class DB
                 ElseIf j = 0 Then
                     j = 10000
                 End If
+                If j <> 0 Then Exit For
 
             Next
 
@@ -616,7 +616,7 @@ Partial Public Class DB
             Call Close()
         End If
 
-        ' Returns 0 for success or empty input, 10000 when the last row affected nothing or a
+        ' Returns 0 for success or empty input, 10000 when a row affected nothing or a
         ' non-SQLite error occurred, or the SQLite error code.
         SaveStructures = j
 
