@@ -55,9 +55,10 @@ Partial Public Class DB
         '	レコード読み込み
         '-------------------------------------------------------------------------
         Dim SQL As String = SqlQueryText.T_CJJPLAN_SELECT()
+        Dim dataReader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = SQL
-            Dim dataReader As SQLiteDataReader = _command.ExecuteReader()
+            dataReader = _command.ExecuteReader()
 
             ' From here cn is reused as the 1-based slot being written, not the row count. If the
             ' SELECT returns more rows than GetRecordNumber counted, the write past the last slot
@@ -357,6 +358,8 @@ Partial Public Class DB
             ' reported as the generic 10000. The message is kept for the caller.
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dataReader IsNot Nothing AndAlso Not dataReader.IsClosed Then dataReader.Close()
         End Try
 
 
