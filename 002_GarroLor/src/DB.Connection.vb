@@ -549,9 +549,10 @@ Partial Public Class DB
     Private Function RecordExists(ByVal tableName As String, ByVal value As String) As Boolean
         Dim found As Boolean = False
         Dim sqlString As String = My.Resources.CommandSelectFrom + tableName + My.Resources.CommandSelectSuffix
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sqlString
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             ' A row matches only when the column named ColumnKeyName is non-null and its text
             ' equals value. Any exception leaves found False.
             Do
@@ -571,6 +572,8 @@ Partial Public Class DB
             Loop
             reader.Close()
         Catch ex As Exception
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return found
     End Function
