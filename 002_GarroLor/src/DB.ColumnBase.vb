@@ -173,9 +173,9 @@ Partial Public Class DB
 
         '-----------------------------------------------------------------------------
         lSQL = Queries.SqlQueryText.FromTblColumnBase
+        Dim reader As SQLiteDataReader = Nothing
         Try
             '-----------------------------------------------------------------------------
-            Dim reader As SQLiteDataReader
             _command.CommandText = lSQL
             reader = _command.ExecuteReader()
             Index = 1
@@ -249,6 +249,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             lResult = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         '-----------------------------------------------------------------------------
         If lResult <> 0 Then
