@@ -21,7 +21,7 @@ Partial Public Class DB
 
         Dim i, Rcount As Integer
 
-        Dim cr As SQLiteDataReader
+        Dim cr As SQLiteDataReader = Nothing
 
         Dim s As String
 
@@ -193,6 +193,8 @@ ReadLast:
             Result = 10000
             GoTo ReadExit
 
+        Finally
+            If cr IsNot Nothing AndAlso Not cr.IsClosed Then cr.Close()
         End Try
 
 
