@@ -13,14 +13,14 @@ Partial Public Class DB
     ''' <summary>
     ''' Loads the pile blocks under one parent line and point, then each block's points. Results sit
     ''' at indexes 1 to n and index 0 is left unused. Returns 0 when no rows match, a SQLite error
-    ''' code on a database error, 10000 on any other failure, or the last LoadPoints result.
+    ''' code on a database error, 10000 on any other failure, or the first LoadPoints failure.
     ''' </summary>
     Private Function LoadKisoKuiBlocks(ByVal OyaLineID As Integer, ByVal OyaPointNum As Integer, ByVal OyaPointID As Integer, ByRef KisokuList() As FileFormat.Detail3DKisoKuiSubxStructure.Detail3DKisoKuiSubxBlock) As Integer
         Dim RecordKensu As Integer
         Dim i As Integer
         Dim CommandText As String
         Dim Condition As String
-        Dim SQLRdr As SQLiteDataReader
+        Dim SQLRdr As SQLiteDataReader = Nothing
         Dim ColumnNum As Integer
         Dim ColumnName As String
         Dim LinkID() As Integer
@@ -107,13 +107,14 @@ Partial Public Class DB
             ' The reader is closed before the child loads because LoadPoints reuses the same
             ' _command.
             SQLRdr.Close()
-            ' Each LoadPoints call overwrites RtnCode. Only the last block's point result is
-            ' returned, which can also replace the 10000 set above.
+            ' The loop stops at the first block whose points fail to load, and that result is
+            ' returned.
             For i = 1 To RecordKensu - 1
                 If KisokuList(i).PointNum > 0 Then
                     ' The parent table name passed down is the base pile table. LoadSolids and
                     ' LoadPlates instead pass their parent table name with a suffix.
                     RtnCode = LoadPoints(OyaLineID, SqlQueryText.Ψΰ, OyaPointNum, OyaPointID, LinkID(i), KisokuList(i).Points)
+                    If RtnCode <> 0 Then Exit For
                 End If
             Next i
         Catch se As SQLiteException
@@ -121,6 +122,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RtnCode = 10000
+        Finally
+            If SQLRdr IsNot Nothing AndAlso Not SQLRdr.IsClosed Then SQLRdr.Close()
         End Try
         LoadKisoKuiBlocks = RtnCode
     End Function
@@ -133,7 +136,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim CommandText As String
         Dim Condition As String
-        Dim SQLRdr As SQLiteDataReader
+        Dim SQLRdr As SQLiteDataReader = Nothing
         Dim ColumnNum As Integer
         Dim ColumnName As String
         Dim LinkID() As Integer
@@ -193,6 +196,7 @@ Partial Public Class DB
                     ' The suffixed table name identifies solids as the parent table of these
                     ' points.
                     RtnCode = LoadPoints(OyaLineID, OyaTableName & SqlQueryText.Ψά, OyaPointNum, OyaBzLinkID, LinkID(i), KisokuList(i).Points)
+                    If RtnCode <> 0 Then Exit For
                 End If
             Next i
         Catch se As SQLiteException
@@ -200,6 +204,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RtnCode = 10000
+        Finally
+            If SQLRdr IsNot Nothing AndAlso Not SQLRdr.IsClosed Then SQLRdr.Close()
         End Try
         LoadSolids = RtnCode
     End Function
@@ -212,7 +218,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim CommandText As String
         Dim Condition As String
-        Dim SQLRdr As SQLiteDataReader
+        Dim SQLRdr As SQLiteDataReader = Nothing
         Dim ColumnNum As Integer
         Dim ColumnName As String
         Dim LinkID() As Integer
@@ -273,12 +279,15 @@ Partial Public Class DB
             ' plate with no point rows gets a single unused slot.
             For i = 1 To RecordKensu - 1
                 RtnCode = LoadPoints(OyaLineID, OyaTableName & SqlQueryText.ΨΥ, OyaPointNum, OyaBzLinkID, LinkID(i), KisokuList(i).Points)
+                If RtnCode <> 0 Then Exit For
             Next i
         Catch se As SQLiteException
             RtnCode = se.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RtnCode = 10000
+        Finally
+            If SQLRdr IsNot Nothing AndAlso Not SQLRdr.IsClosed Then SQLRdr.Close()
         End Try
         LoadPlates = RtnCode
     End Function
@@ -293,7 +302,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim CommandText As String
         Dim Condition As String
-        Dim SQLRdr As SQLiteDataReader
+        Dim SQLRdr As SQLiteDataReader = Nothing
         Dim ColumnNum As Integer
         Dim ColumnName As String
         Dim RtnCode As Integer
@@ -347,6 +356,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RtnCode = 10000
+        Finally
+            If SQLRdr IsNot Nothing AndAlso Not SQLRdr.IsClosed Then SQLRdr.Close()
         End Try
         LoadPoints = RtnCode
     End Function
