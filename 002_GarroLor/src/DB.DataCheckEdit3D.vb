@@ -86,7 +86,7 @@ End Function
         Dim cs1 As String
         Dim rc As Integer
         '  New Data and clear 
-        Dim drReader As SQLiteDataReader
+        Dim drReader As SQLiteDataReader = Nothing
         rc = 0
         ' The caller's structure is replaced first, so on an empty table or an error it holds
         ' defaults, never its earlier values.
@@ -147,6 +147,8 @@ End Function
         Catch e As Exception
             _lastErrorMessage = e.Message
             rc = 10000
+        Finally
+            If drReader IsNot Nothing AndAlso Not drReader.IsClosed Then drReader.Close()
         End Try
         If rc <> 0 Then
             _succeeded = False
@@ -321,7 +323,7 @@ End Function
         End If
         '   command text setup
         cs1 = SqlQueryText.ΫЫ()
-        Dim drReader As SQLiteDataReader
+        Dim drReader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = cs1
             ' execute
@@ -388,6 +390,8 @@ End Function
         Catch e As Exception
             _lastErrorMessage = e.Message
             rc = 10000
+        Finally
+            If drReader IsNot Nothing AndAlso Not drReader.IsClosed Then drReader.Close()
         End Try
         If rc <> 0 Then
             _succeeded = False
