@@ -28,7 +28,7 @@ Partial Public Class DB
             ' ids runs parallel to records and keeps each row's key, which the child loads below
             ' use to find that row's points, solids and plates.
             Dim ids(count) As Integer
-            Dim reader As SQLiteDataReader
+            Dim reader As SQLiteDataReader = Nothing
             For i = 1 To count
                 ' Every slot is created before reading, so columns that are NULL or absent keep
                 ' the structure's defaults.
@@ -101,21 +101,26 @@ Partial Public Class DB
                 ' row's count or flag says child data exists.
                 For i = 1 To count - 1
                     If records(i).MainPointNum > 0 Then
-                        ' Each child load replaces status, so the value returned is the code of
-                        ' the last child load that ran.
+                        ' The loop stops at the first child load that fails, and its code is
+                        ' returned.
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψϊ(), itemNo, ids(i), 1, records(i).MainPoints)
+                        If status <> 0 Then Exit For
                     End If
                     If records(i).TeiBlock1N > 0 Then
                         status = LoadSolids(ownerNo, ab.SqlQueryText.ΨЏ(), itemNo, ids(i), records(i).TeiSolid1)
+                        If status <> 0 Then Exit For
                     End If
                     If records(i).TeiBlock2N > 0 Then
                         status = LoadSolids(ownerNo, ab.SqlQueryText.ΨА(), itemNo, ids(i), records(i).TeiSolid2)
+                        If status <> 0 Then Exit For
                     End If
                     If records(i).PlateFlg1 = 1 Then
                         status = LoadPlates(ownerNo, ab.SqlQueryText.ΨБ(), itemNo, ids(i), records(i).Plate1)
+                        If status <> 0 Then Exit For
                     End If
                     If records(i).PlateFlg2 = 1 Then
                         status = LoadPlates(ownerNo, ab.SqlQueryText.ΨВ(), itemNo, ids(i), records(i).Plate2)
+                        If status <> 0 Then Exit For
                     End If
                 Next
             Catch ex As SQLiteException
@@ -125,6 +130,8 @@ Partial Public Class DB
                 ' alone.
                 _lastErrorMessage = exx.Message
                 status = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = status
         End If
@@ -149,7 +156,7 @@ Partial Public Class DB
         Else
             ReDim records(count)
             Dim ids(count) As Integer
-            Dim reader As SQLiteDataReader
+            Dim reader As SQLiteDataReader = Nothing
             For i = 1 To count
                 records(i) = New FileFormat.Detail3DSubHoopStpxStructure
             Next
@@ -189,13 +196,19 @@ Partial Public Class DB
                         ' The three loads for a set share the row key, and only the first
                         ' argument, which picks the table, changes between them.
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψτ(), itemNo, ids(i), 1, records(i).StartPoints1)
+                        If status <> 0 Then Exit For
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψυ(), itemNo, ids(i), 1, records(i).EndPoints1)
+                        If status <> 0 Then Exit For
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψφ(), itemNo, ids(i), 1, records(i).Info_XYZ1)
+                        If status <> 0 Then Exit For
                     End If
                     If records(i).Num2 > 0 Then
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψχ(), itemNo, ids(i), 1, records(i).StartPoints2)
+                        If status <> 0 Then Exit For
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψψ(), itemNo, ids(i), 1, records(i).EndPoints2)
+                        If status <> 0 Then Exit For
                         status = LoadPoints(ownerNo, ab.SqlQueryText.Ψω(), itemNo, ids(i), 1, records(i).Info_XYZ2)
+                        If status <> 0 Then Exit For
                     End If
                 Next
             Catch ex As SQLiteException
@@ -203,6 +216,8 @@ Partial Public Class DB
             Catch exx As Exception
                 _lastErrorMessage = exx.Message
                 status = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = status
         End If
@@ -227,7 +242,7 @@ Partial Public Class DB
         Else
             ReDim records(count)
             Dim ids(count) As Integer
-            Dim reader As SQLiteDataReader
+            Dim reader As SQLiteDataReader = Nothing
             For i = 1 To count
                 records(i) = New FileFormat.Detail3DKisoKuiSubxStructure
             Next
@@ -267,6 +282,7 @@ Partial Public Class DB
                     ' as the new structure left it.
                     If records(i).BlockN > 0 Then
                         status = LoadKisoKuiBlocks(ownerNo, itemNo, ids(i), records(i).Blocks)
+                        If status <> 0 Then Exit For
                     End If
                 Next
             Catch ex As SQLiteException
@@ -274,6 +290,8 @@ Partial Public Class DB
             Catch exx As Exception
                 _lastErrorMessage = exx.Message
                 status = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = status
         End If
