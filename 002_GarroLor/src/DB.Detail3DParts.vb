@@ -74,6 +74,7 @@ Partial Public Class DB
                     ' through the same InsertPoints call with the same base key. Passing i as
                     ' PlateNum ties each point row back to this solid's record counter.
                     InsertSolids = InsertPoints(UseLKind, DString & SqlQueryText.SolidxKeySuffix(), DetailNo, Ssb, i, SStpPointx(i).Points)
+                    If InsertSolids <> 0 Then Exit For
                 End If
 
             Next
@@ -161,6 +162,7 @@ Partial Public Class DB
                     ' points. The record counter i is passed as PlateNum to link each point to
                     ' this plate.
                     InsertPlates = InsertPoints(UseLKind, DString & SqlQueryText.PlatexKeySuffix(), DetailNo, Ssb, i, SStpKaiten(i).Points)
+                    If InsertPlates <> 0 Then Exit For
                 End If
 
             Next
@@ -298,7 +300,7 @@ Partial Public Class DB
         ' AryHoopCount stores each row's hoop counter at the same index as SStpHoop. It is later
         ' passed to LoadSolids as the parent record number.
         Dim AryHoopCount(stdNum) As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         For i = 1 To stdNum
             SStpHoop(i) = New FileFormat.Detail3DHoopStpxStructure
         Next
@@ -414,9 +416,10 @@ Partial Public Class DB
             For i = 1 To stdNum - 1
                 'Solidデータの読込
                 If SStpHoop(i).Num > 0 Then
-                    ' Each call overwrites LoadHoopStops, so after the loop the return value
-                    ' reflects the last LoadSolids call made.
+                    ' The loop stops at the first LoadSolids call that fails, and its code is
+                    ' returned.
                     LoadHoopStops = LoadSolids(UseLKind, DString, DetailNo, AryHoopCount(i), SStpHoop(i).Solids)
+                    If LoadHoopStops <> 0 Then Exit For
                 End If
             Next
 
@@ -425,6 +428,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             LoadHoopStops = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
     End Function
 
