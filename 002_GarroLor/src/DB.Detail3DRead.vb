@@ -19,7 +19,7 @@ Partial Public Class DB
 
         Dim kflg As String
         Dim sqlstr As String
-        Dim dReader As SQLite.SQLiteDataReader
+        Dim dReader As SQLite.SQLiteDataReader = Nothing
         Dim ret As Integer = DB_ACCESS_OK
         Dim rcn As Integer
         Dim ptrn As Integer
@@ -295,6 +295,8 @@ Partial Public Class DB
         Catch ex1 As Exception
             _lastErrorMessage = ex1.Message
             ret = 10000
+        Finally
+            If dReader IsNot Nothing AndAlso Not dReader.IsClosed Then dReader.Close()
         End Try
 
         ' _succeeded is only ever cleared here, never set back to True.
