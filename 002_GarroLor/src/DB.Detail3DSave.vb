@@ -322,6 +322,7 @@ Partial Public Class DB
                     ' Solids are passed pKasyoMark, pGetuId and the hoop number k, which ties them
                     ' to the hoop row just inserted.
                     SaveHoopStructures = InsertSolids(pHaikinId, pKasyoMark, pGetuId, k, gs(k).Solids)
+                    If SaveHoopStructures <> 0 Then Exit For
                 End If
             Next
         Catch sle As SQLiteException
@@ -426,23 +427,28 @@ Partial Public Class DB
                 If shukin(k).MainPoints IsNot Nothing Then
                     ' Main points go in with a fixed sub-index of 1 under MainPointsTableKey.
                     SaveShukinStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.MainPointsTableKey(), pGetuId, k, 1, shukin(k).MainPoints)
+                    If SaveShukinStructures <> 0 Then Exit For
                 End If
 
                 ''明細帯筋I
                 If shukin(k).TeiSolid1 IsNot Nothing Then
                     SaveShukinStructures = InsertSolids(pHaikinId, Queries.SqlQueryText.TeiSolid1TableKey(), pGetuId, k, shukin(k).TeiSolid1)
+                    If SaveShukinStructures <> 0 Then Exit For
                 End If
                 ''明細帯筋II
                 If shukin(k).TeiSolid2 IsNot Nothing Then
                     SaveShukinStructures = InsertSolids(pHaikinId, Queries.SqlQueryText.TeiSolid2TableKey(), pGetuId, k, shukin(k).TeiSolid2)
+                    If SaveShukinStructures <> 0 Then Exit For
                 End If
                 ''はし止め1
                 If shukin(k).Plate1 IsNot Nothing Then
                     SaveShukinStructures = InsertPlates(pHaikinId, Queries.SqlQueryText.Plate1TableKey(), pGetuId, k, shukin(k).Plate1)
+                    If SaveShukinStructures <> 0 Then Exit For
                 End If
                 ''はし止め2
                 If shukin(k).Plate2 IsNot Nothing Then
                     SaveShukinStructures = InsertPlates(pHaikinId, Queries.SqlQueryText.Plate2TableKey(), pGetuId, k, shukin(k).Plate2)
+                    If SaveShukinStructures <> 0 Then Exit For
                 End If
             Next
         Catch sle As SQLiteException
@@ -506,24 +512,30 @@ Partial Public Class DB
 
                 ' Each list is stored under its own table key with sub-index 1. The table key is
                 ' the only thing that tells the start, end and info points of set 1 apart from
-                ' those of set 2. Only the last insert that runs sets the returned value.
+                ' those of set 2. The loop stops at the first insert that fails.
                 If pPots(k).StartPoints1 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.StartPoints1TableKey(), pGetuId, k, 1, pPots(k).StartPoints1)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
                 If pPots(k).EndPoints1 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.EndPoints1TableKey(), pGetuId, k, 1, pPots(k).EndPoints1)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
                 If pPots(k).Info_XYZ1 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.InfoPoints1TableKey(), pGetuId, k, 1, pPots(k).Info_XYZ1)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
                 If pPots(k).StartPoints2 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.StartPoints2TableKey(), pGetuId, k, 1, pPots(k).StartPoints2)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
                 If pPots(k).EndPoints2 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.EndPoints2TableKey(), pGetuId, k, 1, pPots(k).EndPoints2)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
                 If pPots(k).Info_XYZ2 IsNot Nothing Then
                     SaveSubHoopStructures = InsertPoints(pHaikinId, Queries.SqlQueryText.InfoPoints2TableKey(), pGetuId, k, 1, pPots(k).Info_XYZ2)
+                    If SaveSubHoopStructures <> 0 Then Exit For
                 End If
 
             Next
@@ -584,10 +596,11 @@ Partial Public Class DB
                 End If
 
                 ' Blocks are written right after their pile row. SaveKisoKuiBlocks catches its own
-                ' exceptions and returns a code, so an error there does not stop this loop.
-                ' Instead, the code replaces this method's result and the next pile is processed.
+                ' exceptions and returns a code; a nonzero code becomes this method's result and
+                ' ends the loop.
                 If kb(n).Blocks IsNot Nothing Then
                     SaveKisoKuiSubs = SaveKisoKuiBlocks(pHaikinId, n, kb(n).Blocks)
+                    If SaveKisoKuiSubs <> 0 Then Exit For
                 End If
             Next
         Catch sle As SQLiteException
@@ -691,6 +704,7 @@ Partial Public Class DB
                     ' number and the sub-index elsewhere. Keep this order so the block points stay
                     ' linked to their block row.
                     SaveKisoKuiBlocks = InsertPoints(pPrimaryKey(m).BzType, Queries.SqlQueryText.SetHaikinTableKey(), pHaikinId, pKisoKui, m, pPrimaryKey(m).Points)
+                    If SaveKisoKuiBlocks <> 0 Then Exit For
                 End If
             Next
         Catch sle As SQLiteException
