@@ -103,7 +103,7 @@ Partial Public Class DB
     Private Function LoadConnects(ByVal DetailKey As Integer, ByRef Teks() As FileFormat.Polygon3DArrayxStructure.Polygon3DConnect) As Integer
 
         Dim cmdtext As String
-        Dim myReader As SQLiteDataReader
+        Dim myReader As SQLiteDataReader = Nothing
         Dim i As Integer, j As Integer
         Dim retc As Integer
 
@@ -186,6 +186,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             retc = 10000
 
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
         End Try
 
         LoadConnects = retc
@@ -202,7 +204,7 @@ Partial Public Class DB
     Private Function LoadSolids(ByVal DetailKey As Integer, ByRef Polygonss() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid) As Integer
 
         Dim cmdtext As String
-        Dim myReader As SQLiteDataReader
+        Dim myReader As SQLiteDataReader = Nothing
         Dim i As Integer, j As Integer
         Dim retc As Integer
 
@@ -282,6 +284,7 @@ Partial Public Class DB
                     ' A solid's points are keyed by DetailKey and its 1-based position i in this
                     ' array.
                     retc = LoadPoints(DetailKey, i, Polygonss(i).Points)
+                    If retc <> 0 Then Exit For
                 End If
             Next
 
@@ -294,6 +297,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             retc = 10000
 
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
         End Try
 
         LoadSolids = retc
@@ -313,7 +318,7 @@ Partial Public Class DB
                                 ByRef Polygonss() As FileFormat.Polygon3DArrayxStructure.Polygon3DPoint) As Integer
 
         Dim cmdtext As String
-        Dim myReader As SQLiteDataReader
+        Dim myReader As SQLiteDataReader = Nothing
         Dim i As Integer, j As Integer
         Dim retc As Integer
 
@@ -380,6 +385,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             retc = 10000
 
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
         End Try
 
         LoadPoints = retc
@@ -605,22 +612,27 @@ Partial Public Class DB
                     ' Hoop and panel records share one save routine and are told apart by the kind
                     ' constant; each child record is keyed by BzType and the parent index i.
                     retc = SaveHoopStructures(Detail3Ddata(i).BzType, i, SqlQueryText.KindHoopStp, Detail3Ddata(i).HoopStps)
+                    If retc <> 0 Then Exit For
                 End If
                 '主鉄筋レコード書き込み
                 If Detail3Ddata(i).Shukins IsNot Nothing Then
                     retc = SaveShukinStructures(Detail3Ddata(i).BzType, i, Detail3Ddata(i).Shukins)
+                    If retc <> 0 Then Exit For
                 End If
                 '副帯筋レコード書き込み
                 If Detail3Ddata(i).SubHoopStp IsNot Nothing Then
                     retc = SaveSubHoopStructures(Detail3Ddata(i).BzType, i, Detail3Ddata(i).SubHoopStp)
+                    If retc <> 0 Then Exit For
                 End If
                 '補強プレート配置レコード書き込み
                 If Detail3Ddata(i).Panels IsNot Nothing Then
                     retc = SaveHoopStructures(Detail3Ddata(i).BzType, i, SqlQueryText.KindPanel, Detail3Ddata(i).Panels)
+                    If retc <> 0 Then Exit For
                 End If
                 '端子レコード書き込み
                 If Detail3Ddata(i).Teks IsNot Nothing Then
                     retc = SaveKisoKuiSubs(i, Detail3Ddata(i).Teks)
+                    If retc <> 0 Then Exit For
                 End If
 
             Next
