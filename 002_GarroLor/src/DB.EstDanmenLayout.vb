@@ -106,14 +106,14 @@ Partial Public Class DB
                 '         10000    = 例外処理エラー
                 errcode = _command.ExecuteNonQuery()
                 ' A positive count maps to 0 and a count of 0 maps to 10000. A negative count is
-                ' returned unchanged and is also non-zero. Each row overwrites errcode, so after
-                ' the loop it holds only the last row's result, while an exception stops the loop
-                ' at the failing row.
+                ' returned unchanged and is also non-zero. The loop stops at the first row whose
+                ' result is non-zero, and an exception stops it at the failing row.
                 If (errcode > 0) Then
                     errcode = 0
                 ElseIf (errcode = 0) Then
                     errcode = 10000     ' 例外処理エラー
                 End If
+                If (errcode <> 0) Then Exit For
             Next
         Catch ex As SQLiteException
             ' A SQLiteException returns its ErrorCode without setting _lastErrorMessage. Only the
@@ -201,7 +201,7 @@ Partial Public Class DB
         Dim mtblname As String
         Dim wherestr As String = ""
         Dim stblname As String = Queries.SqlQueryText.ESTTBL_EST_DAN_LAY_WIDCX()
-        Dim dbr As SQLiteDataReader
+        Dim dbr As SQLiteDataReader = Nothing
         Dim KIND As String = ""
         Dim int_jobno As Integer
         Dim i As Integer
@@ -318,6 +318,8 @@ Partial Public Class DB
         Catch ex2 As Exception
             _lastErrorMessage = ex2.Message
             errcode = 10000     ' 例外処理エラー
+        Finally
+            If dbr IsNot Nothing AndAlso Not dbr.IsClosed Then dbr.Close()
         End Try
 
         If (errcode <> 0) Then
@@ -433,6 +435,7 @@ Partial Public Class DB
                 ElseIf (errcode = 0) Then
                     errcode = 10000     ' 例外処理エラー
                 End If
+                If (errcode <> 0) Then Exit For
             Next
         Catch ex As SQLiteException
             errcode = ex.ErrorCode
@@ -508,7 +511,7 @@ Partial Public Class DB
         Dim mtblname As String
         Dim wherestr As String = ""
         Dim stblname As String = Queries.SqlQueryText.ESTTBL_EST_DAN_LAY_WIDGX()
-        Dim dbr As SQLiteDataReader
+        Dim dbr As SQLiteDataReader = Nothing
         Dim KIND As String = ""
         Dim int_jobno As Integer
         Dim i As Integer
@@ -620,6 +623,8 @@ Partial Public Class DB
         Catch ex2 As Exception
             _lastErrorMessage = ex2.Message
             errcode = 10000     ' 例外処理エラー
+        Finally
+            If dbr IsNot Nothing AndAlso Not dbr.IsClosed Then dbr.Close()
         End Try
 
         If (errcode <> 0) Then
@@ -778,6 +783,7 @@ Partial Public Class DB
                 ElseIf (errcode = 0) Then
                     errcode = 10000     ' 例外処理エラー
                 End If
+                If (errcode <> 0) Then Exit For
             Next
         Catch ex As SQLiteException
             errcode = ex.ErrorCode
