@@ -294,10 +294,11 @@ Partial Public Class DB
         SqlStr2 = SqlStr2 + Queries.SqlQueryText.PropertySelectSql2() + BaseKind.ToString() + Queries.SqlQueryText.PropertySelectSql3()
         _command.CommandText = SqlStr2
         Dim OK As Boolean = False
+        Dim ds As SQLiteDataReader = Nothing
 
         Try
 
-            Dim ds As SQLiteDataReader = _command.ExecuteReader()
+            ds = _command.ExecuteReader()
             ' Eno is set to 0 once the reader opens, so a row whose version column is absent or
             ' null counts as the oldest layout.
             Eno = 0
@@ -323,6 +324,8 @@ Partial Public Class DB
 
         Catch ex As Exception
             Eno = 0
+        Finally
+            If ds IsNot Nothing AndAlso Not ds.IsClosed Then ds.Close()
         End Try
 
         ' If no row was found or the read failed, Eno ends at 2 and every upgrade is skipped. It
