@@ -317,7 +317,7 @@ Partial Public Class DB
 
         Dim W_SELECT_SQL As String
         Dim IsComp As Boolean
-        Dim rs As SQLiteDataReader
+        Dim rs As SQLiteDataReader = Nothing
         Dim fCnt As Integer
         Dim ig As Integer
         Dim fldNM As String
@@ -370,6 +370,8 @@ Partial Public Class DB
             ' This value is kept only if the failure came after IsComp was set. Any earlier
             ' failure is replaced by 2 on the next line.
             Ver_SCN = 0
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
 
         ' If no row could be read, no columns are added for older versions. For example, an
