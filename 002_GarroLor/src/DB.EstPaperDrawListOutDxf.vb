@@ -157,7 +157,7 @@ Partial Public Class DB
         Dim ReturnCode As Integer
 
         Dim sql As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim TableName As String = Kouji.estDrawlist()       '対象テーブル
         ' Defaults are built up front, so every empty or failed path hands them back instead of a
         ' partly filled array.
@@ -235,6 +235,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ReturnCode <> 0 Then
             DrawSelect = DrawSelect_NULL
@@ -336,12 +338,13 @@ Partial Public Class DB
         'テーブルバージョン取得
         Dim TableVersion As Integer = 1
         Dim datafound As Boolean = False
+        Dim dr As SQLiteDataReader = Nothing
         Try
             Dim selectSql As String = Const_select & TableName
             _command.CommandText = selectSql
             ' A missing table makes this throw. The catch leaves datafound False, so the version
             ' becomes 1 below.
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            dr = _command.ExecuteReader()
             TableVersion = 0
             dr.Read()
             If dr.HasRows Then
@@ -361,6 +364,8 @@ Partial Public Class DB
             dr.Close()  'リーダーを閉じる
         Catch ex As Exception
             TableVersion = 0
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         ' TableVersion ends at 1 when the table has no rows or cannot be read. It is 0 only when a
         ' row exists whose version column is NULL or 0, and only that case triggers the column
@@ -397,7 +402,7 @@ Partial Public Class DB
     Public Function ReadEstOutDxfAll(ByRef EstOutDxfCtrl() As EstOutDxfCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim ReturnCode As Integer   '関数の戻り値
         Dim sql As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim TableName As String       '対象テーブル
         Dim EstOutDxfCtrl_NULL() As EstOutDxfCtrlxStructure = DefaultDataSet.SetDefaultEstOutDxf()
 
@@ -466,6 +471,7 @@ Partial Public Class DB
                 For ii As Integer = 1 To kensu
                     '搬入　DxfDataを要求された情報を設定する
                     ReturnCode = ReadTextStyle(EstOutDxfCtrl(ii).TableId, EstOutDxfCtrl(ii).DxfOutput, SystemFlag)
+                    If ReturnCode <> 0 Then Exit For
                 Next
             End If
 
@@ -474,6 +480,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ReturnCode <> 0 Then
             EstOutDxfCtrl = EstOutDxfCtrl_NULL
@@ -493,7 +501,7 @@ Partial Public Class DB
 
         Dim ReturnCode As Integer   '関数の戻り値
         Dim sql As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim TableName As String       '対象テーブル
         Dim TblID As Integer = 0
         Dim datafound As Boolean = False
@@ -552,6 +560,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ReturnCode <> 0 Then
             ' On failure the whole structure is replaced by element 1 of the defaults, discarding
@@ -624,6 +634,7 @@ Partial Public Class DB
                 ' InsertDxfEntity gets the same index, so the detail rows it writes carry the
                 ' renumbered id used in the header row.
                 ReturnCode = InsertDxfEntity(TblID, EstOutDxfCtrl(TblID).DxfOutput, SystemFlag)
+                If ReturnCode <> 0 Then Exit For
 
             Next
 
