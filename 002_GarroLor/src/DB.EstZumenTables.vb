@@ -739,7 +739,7 @@ Partial Public Class DB
         Dim version As Integer
         Dim found As Boolean
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim fieldIndex As Integer
         Dim fieldName As String
         Dim tableIndex As Integer
@@ -798,6 +798,8 @@ Partial Public Class DB
             ' the check below replaces this 0 with 10. The 0 survives only when the throw comes
             ' after found is set, from Close.
             version = 0
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         ' 10 is the highest threshold in the loop below, so this value means no upgrade step runs.
         ' For example, a stored 7 runs steps 8, 9 and 10, and a stored 0 runs all ten. No row, or
