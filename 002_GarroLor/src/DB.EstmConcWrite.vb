@@ -195,6 +195,7 @@ Partial Public Class DB
                 Else
                     result = 10000  'STR_ERR_No_10000 = "その他エラー"
                 End If
+                If result <> 0 Then Exit For
 
             Next
 
