@@ -12,7 +12,7 @@ Partial Public Class DB
     ''' <returns>0:正常　10000:異常</returns>
     Public Function WriteEstmSteel(wdata() As FileFormat.EstmSteelxStructure) As Integer
 
-        ' After the loop this holds the result of the last row executed, or the error code from a
+        ' After the loop this holds 0 or the first failing row's result, or the error code from a
         ' catch. Callers should treat any nonzero value as failure, because the SQLite catch below
         ' can return codes other than 10000.
         Dim ret As Integer = 0
@@ -294,6 +294,7 @@ Partial Public Class DB
                 Else
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
             Next i
         Catch ex As SQLiteException
             ' The first exception ends the loop, so rows after the failing one are not attempted.
