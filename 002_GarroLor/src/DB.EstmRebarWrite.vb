@@ -14,7 +14,7 @@ Partial Public Class DB
         Dim sql As String
         Dim rec As Integer
 
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim TN As String = Queries.SqlQueryText.ΊΖ
         'データ読み込み用配列初期化
         ReDim rdata(0)
@@ -92,6 +92,8 @@ Partial Public Class DB
                 _lastErrorMessage = ex.Message
                 rtn = 10000
                 ReDim rdata(0)
+            Finally
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             End Try
         End If
 
@@ -386,6 +388,7 @@ Partial Public Class DB
                 Else
                     rtn = 10000
                 End If
+                If rtn <> 0 Then Exit For
             Next
 
         Catch ex As SQLiteException
