@@ -14,7 +14,7 @@ Partial Public Class DB
         Dim rtn As Integer = 0
 
         Dim SQL1 As String
-        Dim r As SQLite.SQLiteDataReader
+        Dim r As SQLite.SQLiteDataReader = Nothing
         Dim j, RecordNumber As Integer
         Dim TableName As String
         Dim KeyWrodDat As New FileFormat.EstmSetxStructure
@@ -232,6 +232,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             rtn = 10000
             _succeeded = False
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
 
         '後処理
