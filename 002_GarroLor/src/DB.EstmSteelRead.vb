@@ -8,7 +8,7 @@ Partial Public Class DB
     Public Function ReadEstmSteel(ByRef rdatas() As FileFormat.EstmSteelxStructure, Optional ByVal whereinfo As String = "SELECT * FROM EstmSteel") As Integer
         Dim ret As Integer = 0
         Dim i, cnt As Integer
-        Dim q As SQLite.SQLiteDataReader
+        Dim q As SQLite.SQLiteDataReader = Nothing
         Dim colmn As String
         Dim sqls As String
 
@@ -155,6 +155,8 @@ Partial Public Class DB
             Me._lastErrorMessage = ex.Message
             ' Any other failure is reported as 10000, and its message is kept for the caller.
             ret = 10000
+        Finally
+            If q IsNot Nothing AndAlso Not q.IsClosed Then q.Close()
         End Try
         ' This only ever clears _succeeded and never sets it back to True.
         If ret <> 0 Then Me._succeeded = False
