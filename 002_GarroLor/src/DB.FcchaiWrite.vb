@@ -290,6 +290,7 @@ Partial Public Class DB
                         Res = 10000
                     End If
                 End If
+                If Res <> 0 Then Exit For
             Next
 
         Catch ex As SQLiteException
@@ -302,8 +303,8 @@ Partial Public Class DB
             Res = 10000
         End Try
 
-        ' Res here holds the result of the last record executed, or the error that stopped the
-        ' loop.
+        ' Res here holds 0, the result of the first record that failed, or the error that
+        ' stopped the loop.
         If Res <> 0 Then
             'DBへの書込み時にエラーが発生しました。処理中止
             _succeeded = False
