@@ -487,6 +487,7 @@ Partial Public Class DB
                     Else
                         act3 = 10000
                     End If
+                    If act3 <> 0 Then Exit For
                 Next i
 
             Catch ex As SQLiteException
