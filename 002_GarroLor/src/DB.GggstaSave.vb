@@ -60,7 +60,7 @@ Partial Public Class DB
 
     ''' <summary>
     ''' Writes the structures into tableName, limited to one kind when kindIndex is above 0. Returns
-    ''' 0 on success and 10000 when the last row affected nothing or a non-SQLite error occurred;
+    ''' 0 on success and 10000 when a row affected nothing or a non-SQLite error occurred;
     ''' otherwise it returns the SQLite error code.
     ''' </summary>
     Private Function InsertStructures(kindIndex As Integer,
@@ -511,14 +511,15 @@ Partial Public Class DB
                 End If
                 _command.CommandText = sql
                 result = _command.ExecuteNonQuery
-                ' Each row overwrites result, so after the loop it holds the outcome of the last
-                ' row executed. A row that affected nothing, followed by a successful row, ends as
-                ' 0. A negative count is left unchanged and counts as a failure below.
+                ' The loop stops at the first row whose outcome is not 0, so a row that affected
+                ' nothing ends as 10000. A negative count is left unchanged and counts as a
+                ' failure below.
                 If (result > 0) Then
                     result = 0
                 ElseIf (result = 0) Then
                     result = 10000
                 End If
+                If (result <> 0) Then Exit For
             Next
         Catch SQLErr As SQLite.SQLiteException
             ' Rows executed before the exception stay written as far as this code goes, since
