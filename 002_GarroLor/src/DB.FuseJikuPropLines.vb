@@ -211,8 +211,9 @@ Partial Public Class DB
         sql = SqlQueryText.StructureVersionQuery
         _command.CommandText = sql
         Dim rc As Boolean = False
+        Dim sdr As SQLiteDataReader = Nothing
         Try
-            Dim sdr As SQLiteDataReader = _command.ExecuteReader
+            sdr = _command.ExecuteReader
             ' Zero is the starting point for a returned row, so a row without a usable value
             ' column is handled like the oldest structure.
             version = 0
@@ -235,6 +236,8 @@ Partial Public Class DB
             ' This zero does not last: rc is still False here, so the check below resets version
             ' to 2.
             version = 0
+        Finally
+            If sdr IsNot Nothing AndAlso Not sdr.IsClosed Then sdr.Close()
         End Try
         ' A version is taken from the query only when it returns a row. A failed query or an empty
         ' result leaves rc False, so the version becomes 2 and no default-restore block below
