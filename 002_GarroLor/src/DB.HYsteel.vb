@@ -143,7 +143,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim count As Integer
         Dim cs_command As String
-        Dim dr As SQLiteDataReader   'データリーダー
+        Dim dr As SQLiteDataReader = Nothing   'データリーダー
 
         ' The array is reset first, so every early return gives back a one-slot array with no
         ' records instead of the caller's old data.
@@ -214,6 +214,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             bRet = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If (bRet <> 0) Then
             _succeeded = False
@@ -313,7 +315,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim count As Integer
         Dim cs_command As String
-        Dim dr As SQLiteDataReader   'データリーダー
+        Dim dr As SQLiteDataReader = Nothing   'データリーダー
 
         ReDim HYsteeldata(0)
         If (AutoAccess = True) Then
@@ -371,6 +373,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             bRet = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If (bRet <> 0) Then
             _succeeded = False
@@ -528,7 +532,7 @@ Partial Public Class DB
         Dim i As Integer
         Dim count As Integer
         Dim cs_command As String
-        Dim dr As SQLiteDataReader   'データリーダー
+        Dim dr As SQLiteDataReader = Nothing   'データリーダー
 
         ReDim TblSHsteeldata(0)
         If (DBname = "") Or (DBname.Contains(Queries.SqlQueryText.TableFileKeyword()) = False) Then
@@ -591,6 +595,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             bRet = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If (bRet <> 0) Then
             _succeeded = False
