@@ -281,9 +281,10 @@ Partial Public Class DB
 
         condition = SqlQueryText.fse() & Howkx
         sql = SqlQueryText.img() & condition
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             rowNo = 1
             Do
@@ -379,6 +380,8 @@ Partial Public Class DB
             _lastErrorMessage = most.Message
             Rval = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         LoadHarakinRows = Rval
