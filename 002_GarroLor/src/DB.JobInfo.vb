@@ -45,9 +45,10 @@ Partial Public Class DB
 
         strsQL = DbTables.Jobs.CreateReadQuery()
         '' ■Dataにセット
+        Dim dr As SQLiteDataReader = Nothing
         Try
             _command.CommandText = strsQL
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            dr = _command.ExecuteReader()
             ' Only the first row is used; the Jobs table is treated as a single-record table.
             dr.Read() '１レコード読み込み   
             If (dr.HasRows) Then
@@ -108,6 +109,8 @@ Partial Public Class DB
             result = 10000
             _succeeded = False
 
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If AutoAccess = True Then Call Close()          'データベースをクローズ
 
@@ -408,8 +411,7 @@ Partial Public Class DB
                 _command.Parameters.Add(DbTables.MenuOnoff.ParamEntered, DbType.Int16).Value = wdata(I).Entered
                 'レコードの追加
                 _command.CommandText = strSQL
-                ' The loop continues after a failed row, so result reflects only the last row
-                ' written.
+                ' The loop stops at the first failed row, so its result is the one returned.
                 result = _command.ExecuteNonQuery()
                 If result > 0 Then
                     result = 0
@@ -417,6 +419,7 @@ Partial Public Class DB
                     _succeeded = False
                     result = 10000                  ' 更新されたレコードが1レコードでないのはおかしい
                 End If
+                If result <> 0 Then Exit For
             Next
 
 
@@ -433,7 +436,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Call Close()          'データベースをクローズ
 
-        ' The header is refreshed only when the last row succeeded. With AutoAccess set, the
+        ' The header is refreshed only when every row succeeded. With AutoAccess set, the
         ' connection is already closed here and UpdateJobInfo's read reopens it.
         If result = 0 Then Call UpdateJobInfo()         ' 管理情報の更新
         WriteMENUONOFF = result
@@ -515,10 +518,11 @@ Partial Public Class DB
             strsQL = DbTables.MenuOnoff.CreateReadAllQuery()        ' 全読込み
         End If
 
+        Dim dr As SQLiteDataReader = Nothing
         Try
             ' メニュー情報の取得
             _command.CommandText = strsQL
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            dr = _command.ExecuteReader()
             ' Counter starts at 1 to match the 1-based array.
             Counter = 1                                ' 読込みレコード数
             Do
@@ -550,6 +554,8 @@ Partial Public Class DB
             result = 10000
             _succeeded = False
 
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If AutoAccess = True Then Call Close()          'データベースをクローズ
