@@ -24,7 +24,7 @@ Partial Public Class DB
 
         Dim JJ() As KOZAIxStructure = New KOZAIxStructure(58) {}
 
-        Dim dbR As SQLiteDataReader
+        Dim dbR As SQLiteDataReader = Nothing
         Dim status As Boolean = False
 
         If AutoAccess Then Open()
@@ -186,6 +186,8 @@ Lp1:
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             Ec = 10000
+        Finally
+            If dbR IsNot Nothing AndAlso Not dbR.IsClosed Then dbR.Close()
         End Try
 
         If Ec <> 0 Then _succeeded = False      ' DB開放中
