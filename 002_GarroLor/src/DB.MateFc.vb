@@ -60,9 +60,10 @@ Partial Public Class DB
                 sRet = _command.ExecuteNonQuery
                 If sRet > 0 Then sRet = SQLITE_OK
 
-                ' This result overwrites the control-row insert status, so the caller sees only
-                ' the detail status of the last table in the array.
+                ' This result overwrites the control-row insert status, and the loop stops at the
+                ' first table whose detail rows fail.
                 sRet = WriteMateFcRecords(i, TblMateFcCtrlData(i).MateFC)
+                If sRet <> SQLITE_OK Then Exit For
             Next i
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
@@ -108,9 +109,10 @@ Partial Public Class DB
         ' Rows are read in TableID order. Since the write stores array position as TableID, a
         ' write followed by a read keeps the array order.
         sSql = Sql_SELECT_From & Sql_TblMateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             ' sRecordNumber is reused as the 1-based fill index. After the loop it is one past the
@@ -147,9 +149,10 @@ Partial Public Class DB
             Else
                 sRet = SQLITE_OK
                 For i = 1 To sRecordNumber - 1
-                    ' sRet is overwritten each pass, so only the last table's ReadTblStdSections
-                    ' status is returned.
+                    ' The loop stops at the first table whose ReadTblStdSections status is not
+                    ' SQLITE_OK, and that status is returned.
                     sRet = ReadTblStdSections(TblMateFcCtrlData(i).TblID, TblMateFcCtrlData(i).MateFC)
+                    If sRet <> SQLITE_OK Then Exit For
                 Next i
             End If
 
@@ -158,6 +161,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -191,9 +196,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_TblMateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -239,6 +245,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -285,9 +293,10 @@ Partial Public Class DB
                 sRet = _command.ExecuteNonQuery
                 If sRet > 0 Then sRet = SQLITE_OK
 
-                ' This result overwrites the control-row insert status, so only the last table's
-                ' WriteStdSections status is returned.
+                ' This result overwrites the control-row insert status, and the loop stops at the
+                ' first table whose WriteStdSections status is not SQLITE_OK.
                 sRet = WriteStdSections(i, MateFcCtrlData(i).MateFC)
+                If sRet <> SQLITE_OK Then Exit For
             Next i
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
@@ -325,9 +334,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_MateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -357,9 +367,10 @@ Partial Public Class DB
             Else
                 sRet = SQLITE_OK
                 For i = 1 To sRecordNumber - 1
-                    ' sRet is overwritten each pass, so only the last table's ReadStdSections
-                    ' status is returned.
+                    ' The loop stops at the first table whose ReadStdSections status is not
+                    ' SQLITE_OK, and that status is returned.
                     sRet = ReadStdSections(MateFcCtrlData(i).TblID, MateFcCtrlData(i).MateFC)
+                    If sRet <> SQLITE_OK Then Exit For
                 Next i
             End If
 
@@ -368,6 +379,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -400,9 +413,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_MateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -446,6 +460,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
