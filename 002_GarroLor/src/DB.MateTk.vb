@@ -91,9 +91,10 @@ Partial Public Class DB
             result = 0
         Else
             sql = Queries.SqlQueryText.ΡΌ & whereText
+            Dim reader As SQLite.SQLiteDataReader = Nothing
             Try
                 _command.CommandText = sql
-                Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+                reader = _command.ExecuteReader
                 ' count restarts at 1 and advances once per row read. If it is still 1 after the
                 ' loop, the count query found rows but the reader returned none, and this is
                 ' reported as 10000.
@@ -124,6 +125,8 @@ Partial Public Class DB
                 ret = ex.ErrorCode
             Catch ex As Exception
                 _lastErrorMessage = ex.Message : ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = ret
         End If
@@ -149,9 +152,10 @@ Partial Public Class DB
             result = 0
         Else
             sql = Queries.SqlQueryText.ΡΈ & whereText
+            Dim reader As SQLite.SQLiteDataReader = Nothing
             Try
                 _command.CommandText = sql
-                Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+                reader = _command.ExecuteReader
                 count = 1
                 Do
                     reader.Read()
@@ -175,6 +179,8 @@ Partial Public Class DB
                 ret = ex.ErrorCode
             Catch ex As Exception
                 _lastErrorMessage = ex.Message : ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = ret
         End If
@@ -223,6 +229,7 @@ Partial Public Class DB
                     ' then replaces it with the status of the section write.
                     If ret > 0 Then ret = 0
                     ret = SaveStructures(i, TblMateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
 
             Catch ex As SQLiteException
@@ -268,9 +275,10 @@ Partial Public Class DB
             TblMateTkCtrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijl
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -294,10 +302,11 @@ Partial Public Class DB
                 ret = 10000
             Else
                 ret = 0
-                ' Sections are read for each loaded entry by its stored TblID. Only the status of
-                ' the last entry survives in ret.
+                ' Sections are read for each loaded entry by its stored TblID. The loop stops at
+                ' the first entry whose status is not 0.
                 For i = 1 To count - 1
                     ret = LoadStructures(TblMateTkCtrlData(i).TblID, TblMateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -305,6 +314,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -338,9 +349,10 @@ Partial Public Class DB
             ctrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijl
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -363,6 +375,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructures(ctrlData(i).TblID, TblMateTkData)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -370,6 +383,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -416,6 +431,7 @@ Partial Public Class DB
                     ret = _command.ExecuteNonQuery()
                     If ret > 0 Then ret = 0
                     ret = SaveStructuresByKey(i, MateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
 
             Catch ex As SQLiteException
@@ -455,9 +471,10 @@ Partial Public Class DB
             MateTkCtrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijj
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -480,6 +497,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructuresIndexed(MateTkCtrlData(i).TblID, MateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -487,6 +505,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -518,9 +538,10 @@ Partial Public Class DB
             ctrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijj
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -543,6 +564,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructuresIndexed(ctrlData(i).TblID, MateTkData)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -550,6 +572,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
