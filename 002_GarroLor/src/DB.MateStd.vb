@@ -11,8 +11,12 @@ Partial Public Class DB
         If AutoAccess Then Open()
 
         ' The table is cleared before the Nothing check, so passing Nothing empties it and still
-        ' returns 0.
-        ClearMatestdTables()
+        ' returns 0. A failed clear returns 10000 before any insert.
+        If Not ClearMatestdTables() Then
+            Me._succeeded = False
+            If AutoAccess Then Close()
+            Return 10000
+        End If
 
         Dim wSQL As String
         If wdata Is Nothing Then
@@ -158,9 +162,10 @@ Partial Public Class DB
         Dim wHinmoku As String = String.Empty
         Dim wHinmokuData As Double
 
+        Dim cSR As SQLiteDataReader = Nothing
         Try
             _command.CommandText = wSQL
-            Dim cSR As SQLiteDataReader = _command.ExecuteReader()
+            cSR = _command.ExecuteReader()
 
             Dim iRw As Integer = 1
             Do
@@ -208,6 +213,8 @@ Partial Public Class DB
 
             Me._lastErrorMessage = ex.Message
             DbCtrlErrCode = 10000
+        Finally
+            If cSR IsNot Nothing AndAlso Not cSR.IsClosed Then cSR.Close()
         End Try
 
         If DbCtrlErrCode <> 0 Then
@@ -352,7 +359,11 @@ Partial Public Class DB
         Dim wMAteErr As String = String.Empty
         If AutoAccess Then Open()
 
-        ClearMateZsTables()
+        If Not ClearMateZsTables() Then
+            Me._succeeded = False
+            If AutoAccess Then Close()
+            Return 10000
+        End If
 
         Dim wSQL As String
         ' Returns early only when there is no base and the floor list is Nothing or has a single
@@ -380,64 +391,64 @@ Partial Public Class DB
                 For ll As Integer = 0 To UBound(wdata)
 
                     If wdata(ll).FFF IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, wdata(ll).FFF.FcShu, wdata(ll).FFF.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, wdata(ll).FFF.FcShu, wdata(ll).FFF.Fc)
                     End If
                     If wdata(ll).KUI IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, wdata(ll).KUI.FcShu, wdata(ll).KUI.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, wdata(ll).KUI.FcShu, wdata(ll).KUI.Fc)
                     End If
                     If wdata(ll).NNN IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, wdata(ll).NNN.FcShu, wdata(ll).NNN.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, wdata(ll).NNN.FcShu, wdata(ll).NNN.Fc)
                     End If
                     If wdata(ll).CCC IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, wdata(ll).CCC.FcShu, wdata(ll).CCC.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, wdata(ll).CCC.FcShu, wdata(ll).CCC.Fc)
                     End If
                     If wdata(ll).CFT IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, wdata(ll).CFT.FcShu, wdata(ll).CFT.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, wdata(ll).CFT.FcShu, wdata(ll).CFT.Fc)
                     End If
                     If wdata(ll).FCC IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, wdata(ll).FCC.FcShu, wdata(ll).FCC.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, wdata(ll).FCC.FcShu, wdata(ll).FCC.Fc)
                     End If
                     If wdata(ll).PPP IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, wdata(ll).PPP.FcShu, wdata(ll).PPP.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, wdata(ll).PPP.FcShu, wdata(ll).PPP.Fc)
                     End If
                     If wdata(ll).FGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).FGG.FcShu, wdata(ll).FGG.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, wdata(ll).FGG.FcShu, wdata(ll).FGG.Fc)
                     End If
                     If wdata(ll).CFG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).CFG.FcShu, wdata(ll).CFG.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, wdata(ll).CFG.FcShu, wdata(ll).CFG.Fc)
                     End If
                     If wdata(ll).GGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).GGG.FcShu, wdata(ll).GGG.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, wdata(ll).GGG.FcShu, wdata(ll).GGG.Fc)
                     End If
                     If wdata(ll).CGG IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).CGG.FcShu, wdata(ll).CGG.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, wdata(ll).CGG.FcShu, wdata(ll).CGG.Fc)
                     End If
                     If wdata(ll).FBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).FBB.FcShu, wdata(ll).FBB.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, wdata(ll).FBB.FcShu, wdata(ll).FBB.Fc)
                     End If
                     If wdata(ll).CFB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).CFB.FcShu, wdata(ll).CFB.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, wdata(ll).CFB.FcShu, wdata(ll).CFB.Fc)
                     End If
                     If wdata(ll).BBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).BBB.FcShu, wdata(ll).BBB.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, wdata(ll).BBB.FcShu, wdata(ll).BBB.Fc)
                     End If
                     If wdata(ll).CBB IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).CBB.FcShu, wdata(ll).CBB.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, wdata(ll).CBB.FcShu, wdata(ll).CBB.Fc)
                     End If
                     If wdata(ll).WWW IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, wdata(ll).WWW.FcShu, wdata(ll).WWW.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, wdata(ll).WWW.FcShu, wdata(ll).WWW.Fc)
                     End If
                     If wdata(ll).BWW IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, wdata(ll).BWW.FcShu, wdata(ll).BWW.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, wdata(ll).BWW.FcShu, wdata(ll).BWW.Fc)
                     End If
                     If wdata(ll).SSS IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, wdata(ll).SSS.FcShu, wdata(ll).SSS.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, wdata(ll).SSS.FcShu, wdata(ll).SSS.Fc)
                     End If
                     If wdata(ll).SSF IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, wdata(ll).SSF.FcShu, wdata(ll).SSF.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, wdata(ll).SSF.FcShu, wdata(ll).SSF.Fc)
                     End If
                     If wdata(ll).VOID IsNot Nothing Then
-                        DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, wdata(ll).VOID.FcShu, wdata(ll).VOID.Fc)
+                        If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, wdata(ll).VOID.FcShu, wdata(ll).VOID.Fc)
                     End If
                 Next
             End If
@@ -448,64 +459,64 @@ Partial Public Class DB
                 Dim ll As Integer = -1
 
                 If Basedata.FFF IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, Basedata.FFF.FcShu, Basedata.FFF.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 1, Basedata.FFF.FcShu, Basedata.FFF.Fc)
                 End If
                 If Basedata.KUI IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, Basedata.KUI.FcShu, Basedata.KUI.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 2, Basedata.KUI.FcShu, Basedata.KUI.Fc)
                 End If
                 If Basedata.NNN IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, Basedata.NNN.FcShu, Basedata.NNN.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 3, Basedata.NNN.FcShu, Basedata.NNN.Fc)
                 End If
                 If Basedata.CCC IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, Basedata.CCC.FcShu, Basedata.CCC.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 4, Basedata.CCC.FcShu, Basedata.CCC.Fc)
                 End If
                 If Basedata.CFT IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, Basedata.CFT.FcShu, Basedata.CFT.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 5, Basedata.CFT.FcShu, Basedata.CFT.Fc)
                 End If
                 If Basedata.FCC IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, Basedata.FCC.FcShu, Basedata.FCC.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 6, Basedata.FCC.FcShu, Basedata.FCC.Fc)
                 End If
                 If Basedata.PPP IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, Basedata.PPP.FcShu, Basedata.PPP.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 7, Basedata.PPP.FcShu, Basedata.PPP.Fc)
                 End If
                 If Basedata.FGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.FGG.FcShu, Basedata.FGG.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 8, Basedata.FGG.FcShu, Basedata.FGG.Fc)
                 End If
                 If Basedata.CFG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.CFG.FcShu, Basedata.CFG.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 9, Basedata.CFG.FcShu, Basedata.CFG.Fc)
                 End If
                 If Basedata.GGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.GGG.FcShu, Basedata.GGG.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 10, Basedata.GGG.FcShu, Basedata.GGG.Fc)
                 End If
                 If Basedata.CGG IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.CGG.FcShu, Basedata.CGG.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 11, Basedata.CGG.FcShu, Basedata.CGG.Fc)
                 End If
                 If Basedata.FBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.FBB.FcShu, Basedata.FBB.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 12, Basedata.FBB.FcShu, Basedata.FBB.Fc)
                 End If
                 If Basedata.CFB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.CFB.FcShu, Basedata.CFB.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 13, Basedata.CFB.FcShu, Basedata.CFB.Fc)
                 End If
                 If Basedata.BBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.BBB.FcShu, Basedata.BBB.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 14, Basedata.BBB.FcShu, Basedata.BBB.Fc)
                 End If
                 If Basedata.CBB IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.CBB.FcShu, Basedata.CBB.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 15, Basedata.CBB.FcShu, Basedata.CBB.Fc)
                 End If
                 If Basedata.WWW IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, Basedata.WWW.FcShu, Basedata.WWW.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 16, Basedata.WWW.FcShu, Basedata.WWW.Fc)
                 End If
                 If Basedata.BWW IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, Basedata.BWW.FcShu, Basedata.BWW.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 17, Basedata.BWW.FcShu, Basedata.BWW.Fc)
                 End If
                 If Basedata.SSS IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, Basedata.SSS.FcShu, Basedata.SSS.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 18, Basedata.SSS.FcShu, Basedata.SSS.Fc)
                 End If
                 If Basedata.SSF IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, Basedata.SSF.FcShu, Basedata.SSF.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 19, Basedata.SSF.FcShu, Basedata.SSF.Fc)
                 End If
                 If Basedata.VOID IsNot Nothing Then
-                    DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, Basedata.VOID.FcShu, Basedata.VOID.Fc)
+                    If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMateZsRow(wSQL, ll, 20, Basedata.VOID.FcShu, Basedata.VOID.Fc)
                 End If
             End If
 
@@ -608,9 +619,10 @@ Partial Public Class DB
         Dim wHinmoku As String = String.Empty
         Dim wHinmokuData As Double
 
+        Dim cSR As SQLiteDataReader = Nothing
         Try
             _command.CommandText = wSQL
-            Dim cSR As SQLiteDataReader = _command.ExecuteReader()
+            cSR = _command.ExecuteReader()
 
             Dim iRw As Integer = 1
             Do
@@ -666,6 +678,8 @@ Partial Public Class DB
 
             Me._lastErrorMessage = ex.Message
             DbCtrlErrCode = 10000
+        Finally
+            If cSR IsNot Nothing AndAlso Not cSR.IsClosed Then cSR.Close()
         End Try
 
         If DbCtrlErrCode <> 0 Then
