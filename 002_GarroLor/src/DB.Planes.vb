@@ -5,7 +5,7 @@ Partial Public Class DB
     ''' 10000 for a general failure, or the SQLite error code.
     ''' </summary>
     Private Function LoadNodeRecords(tableName As String, ByRef records() As FileFormat.KEINODExStructure, Optional whereClause As String = "") As Integer
-        Dim reader As SQLite.SQLiteDataReader
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Dim sql As String
         Dim result As Integer = 0
         Dim index As Integer
@@ -117,6 +117,8 @@ Partial Public Class DB
             result = sqlEx.ErrorCode : _succeeded = False
         Catch ex As Exception
             _lastErrorMessage = ex.Message : result = 10000 : _succeeded = False
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If AutoAccess Then Close()
@@ -161,8 +163,7 @@ Partial Public Class DB
 
 
         Try
-            ' result is overwritten on each row, so the value after the loop is that of the last
-            ' row attempted.
+            ' The loop stops at the first row that fails, so its code is the value after the loop.
             For index = 1 To UBound(wdata)
                 ' _command is shared across rows, so earlier parameters must be removed before
                 ' adding this row's set.
@@ -181,6 +182,7 @@ Partial Public Class DB
                 Else
                     result = 10000
                 End If
+                If result <> 0 Then Exit For
             Next
         Catch sqlEx As SQLite.SQLiteException
             ' Neither catch sets _succeeded. The check after the block covers both.
@@ -206,7 +208,7 @@ Partial Public Class DB
     Public Function ReadVerticalPlane(ByRef rdata() As FileFormat.VerticalPlanexStructure, Optional whereinfo As String = "") As Integer
         Dim sql As String
         Dim result As Integer = 0
-        Dim reader As System.Data.SQLite.SQLiteDataReader
+        Dim reader As System.Data.SQLite.SQLiteDataReader = Nothing
         Dim index As Integer
         Dim count As Integer
 
@@ -279,6 +281,8 @@ Partial Public Class DB
             result = sqlEx.ErrorCode : _succeeded = False
         Catch ex As Exception
             _lastErrorMessage = ex.Message : result = 10000 : _succeeded = False
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If AutoAccess Then Close()
@@ -363,6 +367,7 @@ Partial Public Class DB
                     _succeeded = False
                     result = 10000
                 End If
+                If result <> 0 Then Exit For
             Next
         Catch sqlEx As SQLite.SQLiteException
             result = sqlEx.ErrorCode : _succeeded = False
@@ -381,7 +386,7 @@ Partial Public Class DB
     Public Function ReadHorizontalPlane(ByRef rdata() As FileFormat.HorizontalPlanexStructure, Optional whereinfo As String = "") As Integer
         Dim sql As String
         Dim result As Integer = 0
-        Dim reader As System.Data.SQLite.SQLiteDataReader
+        Dim reader As System.Data.SQLite.SQLiteDataReader = Nothing
         Dim index As Integer
         Dim count As Integer
 
@@ -448,6 +453,8 @@ Partial Public Class DB
             result = sqlEx.ErrorCode : _succeeded = False
         Catch ex As Exception
             _lastErrorMessage = ex.Message : result = 10000 : _succeeded = False
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If AutoAccess Then Close()
@@ -487,7 +494,11 @@ Partial Public Class DB
         If AutoAccess Then Open()
 
         ' This runs before the empty check, so it happens even when no rows follow.
-        PrepareKtsptlTable()
+        If Not PrepareKtsptlTable() Then
+            _succeeded = False
+            If AutoAccess Then Close()
+            Return 10000
+        End If
 
         If wdata Is Nothing OrElse UBound(wdata) < 1 Then
             If AutoAccess Then Close()
@@ -537,6 +548,7 @@ Partial Public Class DB
                 ElseIf result = 0 Then
                     result = 10000
                 End If
+                If result <> 0 Then Exit For
             Next
         Catch sqlEx As SQLite.SQLiteException
             ' Neither catch sets _succeeded. The check after the block covers both.
