@@ -91,12 +91,14 @@ Partial Public Class DB
 
                     ' 3Dポリゴンソリッドテーブル
                     lRet = SaveSolids(i, .Solids)
+                    If lRet <> 0 Then Exit For
                     ' 3Dポリゴン点情報テーブル
                     '       Polygon3DSolidから「接続する配置形状」も登録するので
                     '       SaveSolids() 内部で実施
                     '2019.10.07 W.OFFSET対応 START
                     ' 3Dポリゴン接続テーブル
                     lRet = SaveConnects(i, .Connect)
+                    If lRet <> 0 Then Exit For
                     '2019.10.07 W.OFFSET対応 END
                 End With
             Next i
@@ -109,8 +111,8 @@ Partial Public Class DB
             ' Any other failure returns 10000 and keeps the message in _lastErrorMessage.
             lRet = 10000
         End Try
-        ' lRet is overwritten by each SaveSolids and SaveConnects call, so the returned code is
-        ' the one from the last call made.
+        ' The loop stops at the first SaveSolids or SaveConnects call that fails, so its code is
+        ' returned.
         If lRet <> 0 Then _succeeded = False
 
         '2021.09.04 「DB_Polygon3Darray.vb」では共通アクセスを利用していたので
@@ -174,11 +176,12 @@ Partial Public Class DB
         ' 選択クエリー
         Dim sqlStr As String = Polygon3D_TBL_SELECT_SQL
 
+        Dim dbReader As SQLiteDataReader = Nothing
         Try
             'SQL設定
             _command.CommandText = sqlStr
             'SQL実行(読込)
-            Dim dbReader As SQLiteDataReader = _command.ExecuteReader()
+            dbReader = _command.ExecuteReader()
 
             ' recs now counts rows as they are read. After the loop it is rows read + 1; for
             ' example, 3 rows leave recs = 4 and the later loop runs 1..3.
@@ -250,8 +253,8 @@ Partial Public Class DB
 
             dbReader.Close()
 
-            ' lRet is overwritten by each LoadSolids and LoadConnects call, so the returned code
-            ' comes from the last call.
+            ' The loop stops at the first LoadSolids or LoadConnects call that fails, so its code
+            ' is returned.
             For i As Integer = 1 To recs - 1
                 If Polygon3Ddata(i).SolidNum > 0 Then
                     ' The Solids array is 1-based with SolidNum entries. Each entry is created
@@ -262,11 +265,13 @@ Partial Public Class DB
                     Next nn
                     ' ソリッドレコードを読み込む
                     lRet = LoadSolids(saties(i), Polygon3Ddata(i).Solids)
+                    If lRet <> 0 Then Exit For
                 End If
 
                 '2019.10.07 W.OFFSET対応
                 ' 接続レコードを読み込む
                 lRet = LoadConnects(i, Polygon3Ddata(i).Connect)
+                If lRet <> 0 Then Exit For
             Next i
 
         Catch ex As SQLiteException
@@ -274,6 +279,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             lRet = 10000
+        Finally
+            If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
         End Try
         If lRet <> 0 Then _succeeded = False
 
@@ -475,6 +482,7 @@ Partial Public Class DB
 
                 ' 3Dポリゴン点情報テーブル
                 lRet = InsertPolygonPoints(polygonIndex, i, solids(i).Points)
+                If lRet <> 0 Then Exit For
             Next i
 
         Catch ex As SQLiteException
