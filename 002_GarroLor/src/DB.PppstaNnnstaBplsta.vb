@@ -47,7 +47,7 @@ Partial Public Class DB
     ''' <returns>DMDファイル書き込み関数と同じ</returns>
     Public Function WriteNNNSTA(ByVal wdata() As FileFormat.NNNSTAxStructure, Optional ByVal HistoryFlag As Boolean = False) As Integer
         ' Writes wdata(1..UBound) as one execution of the same statement per element. Returns 0 on
-        ' success, 10000 when the last row changes nothing or a non-SQLite error occurs, otherwise
+        ' success, 10000 when a row changes nothing or a non-SQLite error occurs, otherwise
         ' the SQLite error code.
         Dim errcode As Integer = 0
 
@@ -161,15 +161,15 @@ Partial Public Class DB
                 _command.CommandText = SQLstr
                 '実行
                 errcode = _command.ExecuteNonQuery()
-                ' errcode is overwritten on every row, so only the last row's count decides the
-                ' result. If row 2 of 3 changes nothing (10000) and row 3 changes one row, the
-                ' method still returns 0. A negative count passes through unchanged as the error
-                ' code, and only an exception ends the loop early.
+                ' The loop stops at the first row whose count is not positive, so if row 2 of 3
+                ' changes nothing the method returns 10000. A negative count passes through
+                ' unchanged as the error code.
                 If errcode > 0 Then
                     errcode = 0
                 ElseIf errcode = 0 Then
                     errcode = 10000    '該当するデータなし
                 End If
+                If errcode <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ' A SQLite error returns the library's error code without storing the message. Any
@@ -210,7 +210,7 @@ Partial Public Class DB
         ' count was positive but no row was read, otherwise a SQLite error code.
         Dim errcode As Integer = 0
         Dim SQLstr As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         ' rdata is reset first, so an empty table leaves the caller a one-element array holding
         ' only the unused index 0.
         rdata = New FileFormat.NNNSTAxStructure(0) {}
@@ -319,6 +319,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errcode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If errcode <> 0 Then _succeeded = False
         If AutoAccess Then Call Close()
@@ -474,13 +476,13 @@ Partial Public Class DB
                 _command.CommandText = SQLstr
                 '実行
                 errcode = _command.ExecuteNonQuery()
-                ' As in WriteNNNSTA, only the last row's count decides errcode unless an exception
-                ' ends the loop first.
+                ' As in WriteNNNSTA, the loop stops at the first row that fails.
                 If errcode > 0 Then
                     errcode = 0
                 ElseIf errcode = 0 Then
                     errcode = 10000    '該当するデータなし
                 End If
+                If errcode <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             errcode = ex.ErrorCode
