@@ -35,7 +35,7 @@ Partial Public Class DB
         ' select that returns more rows than were counted raises an index error, which ends in the
         ' general catch.
         ReDim records(row)
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         For i = 1 To row
             records(i) = New FileFormat.RebarL1L2xStructure
@@ -134,6 +134,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errorCode = Interop.errno_err10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         LoadRebarRecords = errorCode
@@ -209,8 +211,8 @@ Partial Public Class DB
 
         Try
             With _command
-                ' Index 0 of wdata is never written; entries run from 1 to UBound. After the loop,
-                ' errcode holds the value returned by the last detail insert.
+                ' Index 0 of wdata is never written; entries run from 1 to UBound. The loop stops
+                ' at the first detail insert that fails, and errcode holds its value.
                 For Lcnt As Integer = 1 To UBound(wdata)
                     '***** パラメータ削除・設定 *****
                     .Parameters.Clear()
@@ -235,6 +237,7 @@ Partial Public Class DB
 
                     '*****　詳細データ挿入　*****
                     errcode = InsertRebarRecords(Lcnt, wdata(Lcnt).TblRebarL1L2)
+                    If errcode <> 0 Then Exit For
                 Next
             End With
 
@@ -290,7 +293,7 @@ Partial Public Class DB
         Dim Lcnt As Integer
         Dim un As Integer
         Dim ilist As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         '構造体テーブル
         Dim tblstcData As New FileFormat.RebarL1L2CtrlxStructure
         Call DefaultDataSet.Init(tblstcData)
@@ -382,9 +385,10 @@ Partial Public Class DB
                     '***** 詳細テーブルの読込み *****
                     errcode = 0
                     ' Each control row loads its own detail set through the TblID read from the
-                    ' table. The returned code is that of the last load.
+                    ' table. The loop stops at the first load that fails and returns its code.
                     For Lcnt = 1 To un - 1
                         errcode = LoadRebarRecords2(rdata(Lcnt).TblID, rdata(Lcnt).TblRebarL1L2)
+                        If errcode <> 0 Then Exit For
                     Next
                 End If
             End With
@@ -395,6 +399,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errcode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '***** エラー検出(主にSQL文エラー) *****
@@ -439,7 +445,7 @@ Partial Public Class DB
         Dim Lcnt As Integer
         Dim un As Integer
         Dim ilist As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         '構造体テーブル
         ReDim TblRebarL1L2Data(0)
 
@@ -532,6 +538,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errcode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '***** エラー検出(主にSQL文エラー) *****
@@ -617,6 +625,7 @@ Partial Public Class DB
 
                     '*****　詳細データ挿入　*****
                     errcode = UpdateRebarRecords(Lcnt, wdata(Lcnt).TblRebarL1L2)
+                    If errcode <> 0 Then Exit For
 
                 Next
             End With
@@ -672,7 +681,7 @@ Partial Public Class DB
         Dim Lcnt As Integer
         Dim un As Integer
         Dim ilist As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         '構造体テーブル
         Dim tblstcData As New FileFormat.RebarL1L2CtrlxStructure
         Call DefaultDataSet.Init(tblstcData)
@@ -752,6 +761,7 @@ Partial Public Class DB
                     errcode = 0
                     For Lcnt = 1 To un - 1
                         errcode = LoadRebarRecords(rdata(Lcnt).TblID, rdata(Lcnt).TblRebarL1L2)
+                        If errcode <> 0 Then Exit For
                     Next
                 End If
             End With
@@ -762,6 +772,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errcode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '***** エラー検出(主にSQL文エラー) *****
@@ -800,7 +812,7 @@ Partial Public Class DB
         Dim Lcnt As Integer
         Dim un As Integer
         Dim ilist As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         '構造体テーブル
         ReDim RebarL1L2Data(0)
         '*****　レコード数取得　*****
@@ -888,6 +900,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             errcode = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         '***** エラー検出(主にSQL文エラー) *****
