@@ -196,7 +196,7 @@ Partial Public Class DB
 
         Next
 
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         sql = SqlQueryText.RebarSelectSqlHead & whereClause
 
@@ -299,6 +299,8 @@ Partial Public Class DB
 
             _lastErrorMessage = tExc.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return result
