@@ -124,8 +124,8 @@ Partial Public Class DB
             values(i) = 0
         Next
         sqlstring = SqlQueryText.SelectIntSeriesWhereId() & index
+        Dim reader As SQLiteDataReader = Nothing
         Try
-            Dim reader As SQLiteDataReader
             _command.CommandText = sqlstring
             reader = _command.ExecuteReader
             ' count is reused from here on as the 1-based slot being filled.
@@ -156,6 +156,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             _error_number = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return _error_number
     End Function
@@ -178,8 +180,8 @@ Partial Public Class DB
             values(i) = ""
         Next
         sqlstring = SqlQueryText.SelectStringSeriesWhereId() & index
+        Dim reader As SQLiteDataReader = Nothing
         Try
-            Dim reader As SQLiteDataReader
             _command.CommandText = sqlstring
             reader = _command.ExecuteReader
             count = 1
@@ -205,6 +207,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             _error_number = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return _error_number
     End Function
@@ -261,10 +265,13 @@ Partial Public Class DB
                 Else
                     _error_number = 10000
                 End If
+                If _error_number <> 0 Then Exit For
                 ' Series rows share id i with the layout row, which is how the read side joins
                 ' them back.
                 _error_number = WriteViewIntSeries(i, wdata(i).ViewRefID)
+                If _error_number <> 0 Then Exit For
                 _error_number = WriteViewStringSeries(i, wdata(i).ViewLayer)
+                If _error_number <> 0 Then Exit For
             Next
         Catch Sqlex As SQLiteException
             _error_number = Sqlex.ErrorCode
@@ -310,8 +317,8 @@ Partial Public Class DB
         Next
 
         sqlstring = whereinfo
+        Dim reader As SQLiteDataReader = Nothing
         Try
-            Dim reader As SQLiteDataReader
             _command.CommandText = sqlstring
             reader = _command.ExecuteReader()
             use_index = 1
@@ -359,6 +366,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             _error_number = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If _error_number <> 0 Then _succeeded = False
         If AutoAccess = True Then Close()
@@ -537,8 +546,8 @@ Partial Public Class DB
             values(i) = 0
         Next
         sqlstring = SqlQueryText.SelectViewRefWhereId() & index
+        Dim reader As SQLiteDataReader = Nothing
         Try
-            Dim reader As SQLiteDataReader
             _command.CommandText = sqlstring
             reader = _command.ExecuteReader
             count = 1
@@ -564,6 +573,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             _error_number = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return _error_number
     End Function
@@ -586,8 +597,8 @@ Partial Public Class DB
             values(i) = ""
         Next
         sqlstring = SqlQueryText.SelectViewLayerWhereId() & index
+        Dim reader As SQLiteDataReader = Nothing
         Try
-            Dim reader As SQLiteDataReader
             _command.CommandText = sqlstring
             reader = _command.ExecuteReader
             count = 1
@@ -613,6 +624,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             _error_number = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return _error_number
     End Function
