@@ -101,7 +101,7 @@ Partial Public Class DB
         Dim sql As String
         Dim status As Integer
         Dim index As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         ' The output is reset to a single unused slot first, so the caller never gets Nothing,
         ' even on an early return or an exception.
@@ -181,6 +181,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return status
@@ -199,7 +201,7 @@ Partial Public Class DB
         Dim sql As String
         Dim status As Integer = 0
         Dim index As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim count As Integer
 
         ReDim lines(0)
@@ -255,6 +257,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return status
@@ -273,7 +277,7 @@ Partial Public Class DB
         Dim sql As String
         Dim status As Integer = 0
         Dim index As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim count As Integer
 
         ReDim circles(0)
@@ -327,6 +331,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return status
@@ -345,7 +351,7 @@ Partial Public Class DB
         Dim sql As String
         Dim status As Integer = 0
         Dim index As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim count As Integer
 
         ReDim points(0)
@@ -393,6 +399,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return status
@@ -410,7 +418,7 @@ Partial Public Class DB
         Dim sql As String
         Dim status As Integer = 0
         Dim index As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim count As Integer
 
         ReDim texts(0)
@@ -466,6 +474,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return status
@@ -528,6 +538,7 @@ Partial Public Class DB
                 Else
                     status = 10000
                 End If
+                If status <> 0 Then Exit For
 
                 '------------------
                 '他テーブル書き込み
@@ -535,9 +546,11 @@ Partial Public Class DB
 
                 'REFERENCE_VIEW_TABLE
                 status = WriteIntSeries(index, wdata(index).ViewRefID)
+                If status <> 0 Then Exit For
 
                 'REFERENCE_LAYER_TABLE
                 status = WriteViewStringSeries(index, wdata(index).ViewLayer)
+                If status <> 0 Then Exit For
 
             Next
 
@@ -571,7 +584,7 @@ Partial Public Class DB
 
         Dim index As Integer
         Dim status As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim count As Integer
         Dim viewIndex As Integer
         Dim sql As String
@@ -669,6 +682,8 @@ Partial Public Class DB
         Catch ep As Exception
             _lastErrorMessage = ep.Message
             status = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If status <> 0 Then _succeeded = False
