@@ -37,7 +37,7 @@ Partial Public Class DB
 
         SQL = SqlQueryText.ViewSetSelectByCategory() & Category
 
-        Dim dtrd As SQLite.SQLiteDataReader
+        Dim dtrd As SQLite.SQLiteDataReader = Nothing
 
         Try
             _command.CommandText = SQL
@@ -93,6 +93,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If dtrd IsNot Nothing AndAlso Not dtrd.IsClosed Then dtrd.Close()
         End Try
 
         ' A failure clears _succeeded, while a success leaves it as it was.
@@ -184,8 +186,10 @@ Partial Public Class DB
                 _command.CommandText = SQL
                 result = _command.ExecuteNonQuery()
                 If result > 0 Then result = 0 Else result = 10000
+                If result <> 0 Then Exit For
 
                 result = SaveLayers(wdata(i).RefID, wdata(i).Layer)
+                If result <> 0 Then Exit For
 
             Next
 
@@ -243,7 +247,7 @@ Partial Public Class DB
         ' RefID, Title and FrameKind column names for values to be copied.
         SQL = whereinfo
 
-        Dim dtrd As SQLite.SQLiteDataReader
+        Dim dtrd As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = SQL
             dtrd = _command.ExecuteReader()
@@ -289,6 +293,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If dtrd IsNot Nothing AndAlso Not dtrd.IsClosed Then dtrd.Close()
         End Try
 
         If result <> 0 Then
@@ -540,9 +546,13 @@ Partial Public Class DB
                 If result > 0 Then result = 0
 
                 result = SaveLines(RefID, j, LayerdataX(j).Line)
+                If result <> 0 Then Exit For
                 result = SaveCircles(RefID, j, LayerdataX(j).Circle)
+                If result <> 0 Then Exit For
                 result = SavePoints(RefID, j, LayerdataX(j).Point)
+                If result <> 0 Then Exit For
                 result = SaveTexts(RefID, j, LayerdataX(j).Text)
+                If result <> 0 Then Exit For
 
             Next
 
