@@ -232,7 +232,7 @@ Partial Public Class DB
     End Function
     Private Function LoadBldHxRecords(ByVal tableId As Integer, ByRef records() As BldHxStructure) As Integer
         'BldHデータの読出
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim i, row As Integer
         Dim condition As String
@@ -302,6 +302,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return result
 
@@ -311,7 +313,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadBldHxBackupRecords(ByVal tableId As Integer, ByRef records() As BldHxStructure) As Integer
         'BldHデータの読出
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim i, row As Integer
         Dim condition As String
@@ -374,6 +376,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return result
 
@@ -384,7 +388,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadRolCCtrl(ByRef RolCCtrl() As RolCCtrlxStructure, ByVal SystemFlag As Boolean) As Integer
         'データベース　制御テーブル(RolCCtrl)の読込
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim count, i As Integer
         Dim DefaultData() As RolCCtrlxStructure
@@ -457,9 +461,10 @@ Partial Public Class DB
             Else
                 result = 0
                 For i = 1 To count
-                    ' Each call overwrites result, so only the last table's load status is
+                    ' The loop stops at the first table whose load fails, and its status is
                     ' returned.
                     result = LoadRolCxRecords(RolCCtrl(i).TblID, RolCCtrl(i).TblRolC, SystemFlag)
+                    If result <> 0 Then Exit For
                 Next
             End If
         Catch ex As SQLiteException
@@ -467,6 +472,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If result <> 0 Then    'エラー発生なら
             ' On any failure the caller gets the full default set from SetDefaultRolC, which is
@@ -480,7 +487,7 @@ Partial Public Class DB
     End Function
     ''' <summary>
     ''' Creates the tables if needed, then writes each control row followed by its section list.
-    ''' Returns the last section save's status, or an error code.
+    ''' Returns the first failing section save's status, 0, or an error code.
     ''' </summary>
     Public Function WriteRolCCtrl(ByRef RolCCtrl() As RolCCtrlxStructure, ByVal SystemFlag As Boolean) As Integer
         'データベース　制御テーブル(RolCCtrl)の書込
@@ -537,9 +544,10 @@ Partial Public Class DB
                     result = 0
                 End If
                 ' This overwrites the status of the control-row insert. For each record only the
-                ' section save's status is kept, and after the loop only the last record's status
-                ' is returned.
+                ' section save's status is kept, and the loop stops at the first record whose
+                ' section save fails.
                 result = Me.SaveRolCxRecords(recordNo, RolCCtrl(recordNo).TblRolC, SystemFlag)
+                If result <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             result = ex.ErrorCode
@@ -561,7 +569,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadTblRolC(ByRef TblRolCData() As RolCxStructure, ByVal SystemFlag As Boolean) As Integer
         'データベース テーブル(RolC)の読込
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim row As Integer
         Dim ctrlData() As RolCCtrlxStructure
@@ -644,6 +652,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         ' Unlike ReadRolCCtrl, an error here does not substitute defaults, so TblRolCData may be
         ' left partly filled.
