@@ -117,6 +117,7 @@ Partial Public Class DB
                 If rc1 > 0 Then rc1 = 0
                 'このテーブルのRolH鉄骨情報を書き込む
                 rc1 = InsertTblRolH(i, TblRolHCtrlData(i).TblRolH)
+                If rc1 <> 0 Then Exit For
             Next
 
         Catch sx As System.Data.SQLite.SQLiteException
@@ -158,7 +159,7 @@ Partial Public Class DB
         '---------------------------------------------------------------------------------------
         Dim rc0 As Integer            '処理結果
         Dim rc1 As Integer            '処理結果
-        Dim r As SQLiteDataReader
+        Dim r As SQLiteDataReader = Nothing
         Dim sqlstr As String           '制御文字列
         Dim recN As Integer             'レコード数カウンタ
         Dim fldC As Integer             'フィールド数カウンタ
@@ -227,10 +228,11 @@ Partial Public Class DB
                 rc1 = 0
 
                 ' Each table's part list is loaded by the TblID read back, which the writers set
-                ' to the row's position. rc1 is overwritten on every pass, so only the last
-                ' table's result is returned.
+                ' to the row's position. The loop stops at the first table whose load fails, and
+                ' its result is returned.
                 For i As Integer = 1 To recN - 1
                     rc1 = ReadTblBldHDetail(TblRolHCtrlData(i).TblID, TblRolHCtrlData(i).TblRolH)
+                    If rc1 <> 0 Then Exit For
                 Next
 
             End If
@@ -240,6 +242,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc1 = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
         If rc1 <> 0 Then _succeeded = False
 
@@ -268,7 +272,7 @@ Partial Public Class DB
         '---------------------------------------------------------------------------------------
         Dim rc0 As Integer            '処理結果
         Dim rc1 As Integer            '処理結果
-        Dim r As SQLiteDataReader
+        Dim r As SQLiteDataReader = Nothing
         Dim sqlstr As String           '制御文字列
         Dim recN As Integer             'レコード数カウンタ
         Dim fldC As Integer             'フィールド数カウンタ
@@ -347,6 +351,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc1 = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
         If rc1 <> 0 Then _succeeded = False
 
@@ -421,6 +427,7 @@ Partial Public Class DB
                 If rc1 > 0 Then rc1 = 0
                 'このテーブルのRolH鉄骨情報を書き込む
                 rc1 = InsertRolH(i, RolHCtrlData(i).TblRolH)
+                If rc1 <> 0 Then Exit For
             Next
 
         Catch sx As System.Data.SQLite.SQLiteException
@@ -471,7 +478,7 @@ Partial Public Class DB
         '---------------------------------------------------------------------------------------
         Dim rc0 As Integer            '処理結果
         Dim rc1 As Integer            '処理結果
-        Dim r As SQLiteDataReader
+        Dim r As SQLiteDataReader = Nothing
         Dim sqlstr As String           '制御文字列
         Dim recN As Integer             'レコード数カウンタ
         Dim fldC As Integer             'フィールド数カウンタ
@@ -534,6 +541,7 @@ Partial Public Class DB
 
                 For i As Integer = 1 To recN - 1
                     rc1 = ReadBldHDetail(RolHCtrlData(i).TblID, RolHCtrlData(i).TblRolH)
+                    If rc1 <> 0 Then Exit For
                 Next
 
             End If
@@ -544,6 +552,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc1 = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
         If rc1 <> 0 Then _succeeded = False
 
@@ -576,7 +586,7 @@ Partial Public Class DB
         '---------------------------------------------------------------------------------------
         Dim rc0 As Integer            '処理結果
         Dim rc1 As Integer            '処理結果
-        Dim r As SQLiteDataReader      'リーダーオブジェクト
+        Dim r As SQLiteDataReader = Nothing 'リーダーオブジェクト
         Dim sqlstr As String           '制御文字列
         Dim recN As Integer             'レコード数カウンタ
         Dim fldC As Integer             'フィールド数カウンタ
@@ -655,6 +665,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc1 = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
         If rc1 <> 0 Then _succeeded = False
 
