@@ -99,7 +99,7 @@ Partial Public Class DB
         Dim index As Integer
         Dim sql As String
         Dim columnName As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim column As Integer
         Dim condition As String
         Dim tableName As String
@@ -179,6 +179,8 @@ Partial Public Class DB
             Catch ex As Exception
                 _lastErrorMessage = ex.Message
                 ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
 
             result = ret
@@ -195,7 +197,7 @@ Partial Public Class DB
         Dim result As Integer
         Dim ret As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String
         Dim recordCount As Integer
         Dim column As Integer
@@ -276,6 +278,7 @@ Partial Public Class DB
                     ' TblRolL.
                     For index = 1 To recordCount
                         ret = LoadRolLxRecords(RolLCtrl(index).TblID, RolLCtrl(index).TblRolL, SystemFlag)
+                        If ret <> 0 Then Exit For
                     Next index
                 End If
 
@@ -284,6 +287,8 @@ Partial Public Class DB
             Catch ex As Exception
                 _lastErrorMessage = ex.Message
                 ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
 
             ' Any nonzero code replaces the whole result with the defaults and clears _succeeded.
@@ -357,6 +362,7 @@ Partial Public Class DB
                     ' Section rows are saved under the same index used as the control ID, which is
                     ' the key LoadRolLxRecords later selects by.
                     ret = SaveRolLxRecords(index, RolLCtrl(index).TblRolL, SystemFlag)
+                    If ret <> 0 Then Exit For
                 Next index
 
             Catch ex As SQLiteException
@@ -387,7 +393,7 @@ Partial Public Class DB
     Public Function ReadTblRolL(ByRef TblRolLData() As FileFormat.RolLxStructure, SystemFlag As Boolean) As Integer
         Dim result As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim ret As Integer
         Dim index As Integer
         Dim recordCount As Integer
@@ -472,6 +478,8 @@ Partial Public Class DB
             Catch ex As Exception
                 _lastErrorMessage = ex.Message
                 ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
 
             If ret <> 0 Then _succeeded = False
@@ -641,7 +649,7 @@ Partial Public Class DB
         Dim index As Integer
         Dim sql As String
         Dim columnName As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim column As Integer
         Dim condition As String
         Dim tableName As String
@@ -709,6 +717,8 @@ Partial Public Class DB
             Catch ex As Exception
                 _lastErrorMessage = ex.Message
                 ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
 
             result = ret
