@@ -12,7 +12,7 @@ Partial Public Class DB
         ReadScadSakuzuCtrl = 0
         Dim sql As String
         Dim TableName As String
-        Dim rs As System.Data.SQLite.SQLiteDataReader
+        Dim rs As System.Data.SQLite.SQLiteDataReader = Nothing
         Dim FindFlag As Boolean = False
         Dim TblID As Integer = 0
 
@@ -123,6 +123,8 @@ Partial Public Class DB
         Catch ex As System.Exception
             _lastErrorMessage = ex.Message
             ReadScadSakuzuCtrl = 10000
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
 
         ' Partial data is discarded on failure, so callers never see a mix of loaded and
@@ -226,28 +228,48 @@ Partial Public Class DB
                 Else
                     WriteScadSakuzuCtrl = 10000
                 End If
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
 
 
                 WriteScadSakuzuCtrl = SaveMapData(i, ScadSakuzuCtrl(i).DwMsize, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveFontRecord(i, ScadSakuzuCtrl(i).DwMfont, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveGridRecord(i, ScadSakuzuCtrl(i).DwMichi, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveSlitRecord(i, ScadSakuzuCtrl(i).MarkSlitSettings, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveRotationRecord(i, ScadSakuzuCtrl(i).DwMrot, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveKakoParxStructure(i, ScadSakuzuCtrl(i).HistoryParameters, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveMListWx(i, ScadSakuzuCtrl(i).MListW, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveZuDimx(i, ScadSakuzuCtrl(i).DrawingDimensions, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
 
                 WriteScadSakuzuCtrl = SaveTagStCtrlx(i, ScadSakuzuCtrl(i).TagStCtrl, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveScadTagDefx(i, ScadSakuzuCtrl(i).TagDef, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = InsertRecords(i, ScadSakuzuCtrl(i).MarkConditions, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveCtrlxStructures(i, ScadSakuzuCtrl(i).TekkinCtrl, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveNamexStructure(i, ScadSakuzuCtrl(i).TekName, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveKouzaiStructures(i, ScadSakuzuCtrl(i).SteelMembers, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveTcorner(i, ScadSakuzuCtrl(i).Tcorner, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveLayerCtrls(i, ScadSakuzuCtrl(i).LayerCtrl, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveLayerAttributes(i, ScadSakuzuCtrl(i).LayerAttributes, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveLineKind(i, ScadSakuzuCtrl(i).LineKind, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
                 WriteScadSakuzuCtrl = SaveDrawingEdits(i, ScadSakuzuCtrl(i).SakuzuEdit, SystemFlag)
+                If WriteScadSakuzuCtrl <> 0 Then Exit For
 
             Next i
 
