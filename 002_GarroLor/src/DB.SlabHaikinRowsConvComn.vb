@@ -11,7 +11,7 @@ Partial Public Class DB
         Dim sqlstr As String 'SQL string
         Dim IData As Integer
         Dim RecNum As Integer
-        Dim r01 As SQLiteDataReader
+        Dim r01 As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim fld As Integer
         Dim fldname As String
@@ -158,6 +158,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If r01 IsNot Nothing AndAlso Not r01.IsClosed Then r01.Close()
         End Try
         LoadSlabHaikin = ret
     End Function
@@ -206,10 +208,11 @@ Partial Public Class DB
                 _command.Parameters.Add(My.Resources.useflg_highpramname, System.Data.DbType.String).Value = TblConvComnCtrlData(i).UseFlag
                 _command.CommandText = sqlstr
                 ret = _command.ExecuteNonQuery()
-                ' The insert's row count is turned into 0. The next line then overwrites ret, so
-                ' the method returns the SaveHarakinRows result for the last entry.
+                ' The insert's row count is turned into 0. The next line then overwrites ret, and
+                ' the loop stops at the first entry whose SaveHarakinRows fails.
                 If ret > 0 Then ret = 0
                 ret = SaveHarakinRows(i, TblConvComnCtrlData(i).TblConvComn)
+                If ret <> 0 Then Exit For
             Next
             '#8928 対応
         Catch ex As SQLiteException
@@ -231,7 +234,7 @@ Partial Public Class DB
     Public Function ReadTblConvComnAll(ByRef TblConvComnCtrlData() As FileFormat.TblConvComnCtrlxStructure) As Integer
         Dim ret As Integer  'Return Value
         Dim sqlstr As String 'SQL string
-        Dim r01 As SQLiteDataReader
+        Dim r01 As SQLiteDataReader = Nothing
         Dim RecNum As Integer
         Dim i As Integer
         Dim fld As Integer
@@ -297,10 +300,11 @@ Partial Public Class DB
                 ret = 10000
             Else
                 ret = 0
-                ' Each table's rows are keyed by the TblID read from the database. ret keeps only
-                ' the result for the last table.
+                ' Each table's rows are keyed by the TblID read from the database. The loop stops
+                ' at the first table whose load fails.
                 For i = 1 To RecNum - 1
                     ret = LoadHarakinRows(TblConvComnCtrlData(i).TblID, TblConvComnCtrlData(i).TblConvComn)
+                    If ret <> 0 Then Exit For
                 Next
             End If
         Catch e As SQLiteException
@@ -308,6 +312,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If r01 IsNot Nothing AndAlso Not r01.IsClosed Then r01.Close()
         End Try
         If ret <> 0 Then _succeeded = False
         If AutoAccess Then
