@@ -56,6 +56,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
             Next I
         Catch ex As SQLiteException
             ' A SQLite error stops the loop and returns its error code. Other exceptions return
@@ -76,7 +77,7 @@ Partial Public Class DB
 
     Public Function ReadTblHighBar(ByRef rdata() As FileFormat.HIGHBARxStructure) As Integer
         Dim sqlstr As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim ret As Integer = 0
         Dim I As Integer, J As Integer
         Dim cprmr(57) As FileFormat.HIGHBARxStructure
@@ -140,6 +141,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ret Then
             _succeeded = False
@@ -254,6 +257,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit For
             Next I
         Catch ex As SQLiteException
             ret = ex.ErrorCode
@@ -272,7 +276,7 @@ Partial Public Class DB
         Dim ret As Integer = 0
         Dim I As Integer, J As Integer
         Dim cprmr(58) As FileFormat.KOZAIxStructure
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim writeflag As Boolean = False
         If DBname = "" Or DBname.Contains(Queries.SqlQueryText.sufBackup) = False Then DBname = BasicTool.TableFile
         If AutoAccess Then Open()
@@ -386,6 +390,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         If ret Then
             _succeeded = False
