@@ -13,7 +13,7 @@ Partial Public Class DB
 
     ''' <summary>
     ''' Replaces all stored Tbl plate tables with wdata(1..n), ignoring slot 0. Returns the code of
-    ''' the last step.
+    ''' the first failing step, or of the last step.
     ''' </summary>
     Public Function WriteTblTkPlateAll(ByVal wdata() As FileFormat.TkPlateCtrlxStructure) As Integer
 
@@ -68,12 +68,13 @@ Partial Public Class DB
                     '◆18'10'04
                     .CommandText = sql
                     result = .ExecuteNonQuery() '成功した場合0を返す仕様
-                    ' The insert count is overwritten on the next step by InsertStructures. Only
-                    ' the last table's InsertStructures result reaches the caller.
+                    ' The insert count is overwritten on the next step by InsertStructures. The
+                    ' loop stops at the first table whose InsertStructures fails.
                     If result > 0 Then result = Interop.errno_succeed '失敗した場合、1以上(2147942485)を返す場合があるため
                     '◆18'10'04
 
                     result = InsertStructures(index, wdata(index).TblTkPlate)
+                    If result <> 0 Then Exit For
                 Next
             End With
         Catch sqlEx As SQLiteException
@@ -98,7 +99,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Open()
         Dim result As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim i As Integer
         Dim row As Integer = GetRecordNumber(Queries.SqlQueryText.TblTkPlateCtrlTable(), "")
@@ -159,9 +160,10 @@ Partial Public Class DB
             Else
                 result = Interop.errno_succeed
                 ' Each table's plates are looked up by the TblID stored in its row, not by
-                ' position. result keeps only the last table's outcome.
+                ' position. The loop stops at the first table whose read fails.
                 For i = 1 To row - 1
                     result = ReadStructures(rdata(i).TblID, rdata(i).TblTkPlate)
+                    If result <> 0 Then Exit For
                 Next
             End If
         Catch sqlEx As SQLiteException
@@ -169,6 +171,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = Interop.errno_err10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If result <> 0 Then _succeeded = False
         If AutoAccess = True Then Close()
@@ -227,6 +231,7 @@ Partial Public Class DB
                     '◆18'10'04
 
                     result = SaveStructures(index, wdata(index).TblTkPlate)
+                    If result <> 0 Then Exit For
                 Next
             End With
         Catch sqlEx As SQLiteException
@@ -256,7 +261,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Open()
         Dim result As Integer
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim sql As String
         Dim i As Integer
         Dim row As Integer = GetRecordNumber(Queries.SqlQueryText.TkPlateCtrlTable(), "")
@@ -313,10 +318,11 @@ Partial Public Class DB
                 result = Interop.errno_err10000
             Else
                 result = Interop.errno_succeed
-                ' As in ReadTblTkPlateAll, lookup is by stored TblID and only the last
-                ' FetchStructures result is kept.
+                ' As in ReadTblTkPlateAll, lookup is by stored TblID and the loop stops at the
+                ' first FetchStructures that fails.
                 For i = 1 To row - 1
                     result = FetchStructures(rdata(i).TblID, rdata(i).TblTkPlate)
+                    If result <> 0 Then Exit For
                 Next
             End If
         Catch sqlEx As SQLiteException
@@ -324,6 +330,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = Interop.errno_err10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If result <> 0 Then _succeeded = False
         If AutoAccess = True Then Close()
