@@ -81,7 +81,7 @@ Partial Public Class DB
         Dim sqlstr2 As String
         Dim I As Integer
         Dim i2 As Integer
-        Dim drSQLite As SQLiteDataReader
+        Dim drSQLite As SQLiteDataReader = Nothing
         Dim defopenvou As TkPlatexStructure() = New TkPlatexStructure(9) {}
         '初期化
 
@@ -167,6 +167,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If drSQLite IsNot Nothing AndAlso Not drSQLite.IsClosed Then drSQLite.Close()
         End Try
 
         ' A failed read is never reported to the caller: the defaults replace the table and the
@@ -252,7 +254,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function FetchStructures(ByVal record As Integer, ByRef PlatexVB As TkPlatexStructure()) As Integer
         Dim result As Integer = 0
-        Dim drSQLite As SQLiteDataReader
+        Dim drSQLite As SQLiteDataReader = Nothing
         Dim i, i2 As Integer
         Dim sqlstr1 As String
         Dim sqlstr2 As String
@@ -331,6 +333,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If drSQLite IsNot Nothing AndAlso Not drSQLite.IsClosed Then drSQLite.Close()
         End Try
 
         ' Any failure replaces the partly filled array with the defaults and still returns 0.
