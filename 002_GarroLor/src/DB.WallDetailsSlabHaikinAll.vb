@@ -192,7 +192,7 @@ Partial Public Class DB
         Dim commandText As String
         Dim num As Integer      'レコードセットの個数
         Dim where As String
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim cnt As Integer
         Dim i As Integer
 
@@ -299,6 +299,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         Return ret
@@ -354,10 +356,11 @@ Partial Public Class DB
 
                 If ret > 0 Then ret = 0
 
-                ' SaveSlabHaikin handles its own exceptions and returns a code, so a failing entry
-                ' does not stop the loop. ret ends as the last entry's detail result, and the
-                ' control-row count above is discarded.
+                ' SaveSlabHaikin handles its own exceptions and returns a code. The loop stops at
+                ' the first entry whose detail save fails, and the control-row count above is
+                ' discarded.
                 ret = SaveSlabHaikin(i, TblSlabHaikinCtrlData(i).TblSlabHaikin)
+                If ret <> 0 Then Exit For
             Next
         Catch ex As SQLiteException
             ret = ex.ErrorCode
@@ -383,7 +386,7 @@ Partial Public Class DB
         Dim ret As Integer = 0
         Dim commandText As String
         Dim num As Integer      'レコードセットの個数
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
         Dim cnt As Integer
         Dim i As Integer
         Dim work(1) As FileFormat.TblSlabHaikinCtrlxStructure
@@ -457,10 +460,11 @@ Partial Public Class DB
 
                 For i = 1 To cnt - 1
                     ' The key passed on is the TblID stored in the control row.
-                    ' WriteTblSlabHaikinAll stores each entry's 1-based position as that ID. Each
-                    ' call overwrites ret, so only the last entry's result reaches the
+                    ' WriteTblSlabHaikinAll stores each entry's 1-based position as that ID. The
+                    ' loop stops at the first entry whose load fails, and its result reaches the
                     ' default-data check below.
                     ret = LoadSlabHaikin(TblSlabHaikinCtrlData(i).TblID, TblSlabHaikinCtrlData(i).TblSlabHaikin)
+                    If ret <> 0 Then Exit For
                 Next
 
             End If
@@ -469,6 +473,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If ret <> 0 Then _succeeded = False
