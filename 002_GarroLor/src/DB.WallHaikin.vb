@@ -41,9 +41,10 @@ Partial Public Class DB
         '取り込んだデータ数分DBから取り込む
         sqlstr = SQL.TblAccess
 
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sqlstr
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             RecNum = 1
 
@@ -100,6 +101,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         ' Nothing in these methods sets _succeeded back to True after a failure.
         If (ReturnCode <> 0) Then
@@ -293,9 +296,10 @@ Partial Public Class DB
         '検索用SQL文の設定
         sqlstr = SQL.TblViewSet & Category
 
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sqlstr
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             RecNum = 1
 
@@ -349,6 +353,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If (ReturnCode <> 0) Then
             _succeeded = False
@@ -460,10 +466,10 @@ Partial Public Class DB
                     ReturnCode = 0
                 End If
 
-                ' The detail insert's result replaces the control insert's result, and each pass
-                ' overwrites ReturnCode. Unless an exception ends the loop, the code returned is
-                ' the one from the last table's details.
+                ' The detail insert's result replaces the control insert's result. The loop stops
+                ' at the first table whose details fail, and that code is returned.
                 ReturnCode = InsertDetails(RecNum, TblWallHaikinCtrlData(RecNum).TblWallHaikin)
+                If (ReturnCode <> 0) Then Exit For
             Next
 
         Catch ex As SQLiteException
@@ -535,10 +541,11 @@ Partial Public Class DB
         '検索用SQL文の設定
         sqlstr = SQL.TblWallHaikinCtrl
 
+        Dim reader As SQLiteDataReader = Nothing
         Try
             '読み込み
             _command.CommandText = sqlstr
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             ctrlRecNum = 1
 
@@ -570,10 +577,11 @@ Partial Public Class DB
                 ReturnCode = 10000
             Else
                 ReturnCode = 0
-                ' Each LoadDetails call overwrites ReturnCode, so the code returned is the one
-                ' from the last table.
+                ' The loop stops at the first table whose LoadDetails fails, and that code is
+                ' returned.
                 For RecNum = 1 To ctrlRecNum - 1
                     ReturnCode = LoadDetails(TblWallHaikinCtrlData(RecNum).TblID, TblWallHaikinCtrlData(RecNum).TblWallHaikin)
+                    If (ReturnCode <> 0) Then Exit For
                 Next
             End If
 
@@ -584,6 +592,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If (ReturnCode <> 0) Then
             _succeeded = False
@@ -668,10 +678,11 @@ Partial Public Class DB
         '検索用SQL文の設定
         sqlstr = SQL.TblWallHaikinCtrl
 
+        Dim reader As SQLiteDataReader = Nothing
         Try
             '読み込み
             _command.CommandText = sqlstr
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             ctrlRecNum = 1
 
@@ -720,6 +731,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ReturnCode = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If (ReturnCode <> 0) Then
             _succeeded = False
