@@ -11,7 +11,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadNodePoints(ByVal WallID As Integer, ByRef ANODE() As FileFormat.WWWHAIxStructure.WWWPOINTxStructure) As Integer
         Dim stSQL As String
-        Dim rc As SQLiteDataReader
+        Dim rc As SQLiteDataReader = Nothing
         Dim lngRtn As Integer = 0
         Dim lngNMAX As Integer
         Dim lngN As Integer
@@ -71,6 +71,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             lngRtn = &H2710
+        Finally
+            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
         End Try
         Return lngRtn
     End Function
@@ -288,6 +290,7 @@ Partial Public Class DB
                     ElseIf lngRtn = 0 Then
                         lngRtn = &H2710
                     End If
+                    If lngRtn <> 0 Then Exit For
                 End If
             Next
         Catch ex1 As SQLiteException
@@ -311,7 +314,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadRecords(ByRef OPN() As FileFormat.WWKHAIxStructure, Optional ByVal strSQL As String = "Select * FROM WWKHAI") As Integer
         Dim stSQL As String
-        Dim rc As SQLiteDataReader
+        Dim rc As SQLiteDataReader = Nothing
         Dim lngRtn As Integer = 0
         Dim lngNMAX As Integer
         Dim lngN As Integer
@@ -401,6 +404,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             lngRtn = &H2710
             ReDim OPN(0)
+        Finally
+            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
         End Try
         Return lngRtn
     End Function
