@@ -97,8 +97,10 @@ Partial Public Class DB
                 _command.CommandText = udata
                 ans = _command.ExecuteNonQuery
                 If ans > 0 Then ans = 0 Else ans = 10000
+                If ans <> 0 Then Exit For
                 ' The wall's points are inserted right after its row, keyed by the same GID.
                 ans = WritePoints(wdata(i).GID, wdata(i).Point)
+                If ans <> 0 Then Exit For
             Next
         Catch ex1 As SQLiteException
             ans = ex1.ErrorCode
@@ -177,7 +179,7 @@ Partial Public Class DB
     Public Overloads Function ReadWWWHAI(ByRef rdatas() As FileFormat.WWWHAIxStructure, Optional ByVal whereinfo As String = "SELECT * FROM WWWHAI") As Integer
         ' Fills rdatas (1-based, slot 0 unused) from the whereinfo query, then loads points and
         ' openings for each row. Returns 0, an SQLite error code, or 10000.
-        Dim bdr As SQLiteDataReader
+        Dim bdr As SQLiteDataReader = Nothing
         Dim Sval As String
         Dim colName As String
         Dim bi As Integer = 0
@@ -324,6 +326,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             bi = 10000
+        Finally
+            If bdr IsNot Nothing AndAlso Not bdr.IsClosed Then bdr.Close()
         End Try
         ' As in writing, the flag is only cleared here.
         If bi <> 0 Then _succeeded = False 'Flagをクリア
