@@ -387,8 +387,8 @@ Partial Public Class DB
                         ' The SQL text is the same for every row, and only the bound values
                         ' change.
                         _command.CommandText = SQL
-                        ' ret holds the result of the most recent row only. An exception ends the
-                        ' loop early, and the rows after it are not attempted.
+                        ' The loop stops at the first row that fails or throws, and the rows after
+                        ' it are not attempted.
                         ret = _command.ExecuteNonQuery()
                         ' A positive affected-row count maps to 0, and zero rows affected maps to
                         ' 10000. Any other value is left as returned.
@@ -397,6 +397,7 @@ Partial Public Class DB
                         ElseIf (ret = 0) Then
                             ret = 10000
                         End If
+                        If ret <> 0 Then Exit For
                     End If
                 Next idx
             Catch ex2 As SQLite.SQLiteException
