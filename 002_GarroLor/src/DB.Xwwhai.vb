@@ -134,8 +134,10 @@ Partial Public Class DB
                 Else
                     retnum = 10000
                 End If
+                If retnum <> 0 Then Exit For
                 ' Node points are written right after their wall, keyed by the same GID.
                 retnum = WriteNodePoints(wdata(i).GID, wdata(i).Point)
+                If retnum <> 0 Then Exit For
 
             Next
         Catch ex As SQLiteException
@@ -251,7 +253,7 @@ Partial Public Class DB
     Public Function ReadXWWHAI(ByRef rdatas() As FileFormat.XWTHAIxStructure, Optional ByVal whereinfo As String = "Select * FROM XWWHAI") As Integer
 
         Dim s As String
-        Dim rs As SQLiteDataReader
+        Dim rs As SQLiteDataReader = Nothing
         Dim i, j, cnt As Integer
         Dim rtn As Integer
         rtn = 0
@@ -385,6 +387,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rtn = 10000
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
         If rtn <> 0 Then _succeeded = False
         If Me.AutoAccess Then Me.Close()
@@ -401,7 +405,7 @@ Partial Public Class DB
     Private Function ReadNodePoints(ByVal iGID As Integer, ByRef ipdata() As FileFormat.XWTHAIxStructure.XWWPOINTxStructure) As Integer
 
         Dim s As String
-        Dim rs As SQLiteDataReader
+        Dim rs As SQLiteDataReader = Nothing
         Dim j, cnt As Integer
         Dim rtn As Integer
         rtn = 0
@@ -458,6 +462,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rtn = 10000
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         End Try
 
         Return rtn
