@@ -235,7 +235,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadStructures(keyNo As Integer, ByRef structures() As FileFormat.MATETKSTDxStructure) As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim result = 0
         Dim classNo, count As Integer
         Dim rowKeyNo As Integer = 0
@@ -416,6 +416,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         '対象データなしの時
@@ -437,7 +439,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadStructuresIndexed(keyNo As Integer, ByRef structures() As FileFormat.MATETKSTDxStructure) As Integer
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim result = 0
         Dim count, classNo As Integer
         Dim rowKeyNo As Integer = 0
@@ -610,6 +612,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         '対象データなしの時
