@@ -153,7 +153,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Open()
 
-        Dim rc As SQLiteDataReader
+        Dim rc As SQLiteDataReader = Nothing
 
         XBarNo = GetRecordNumber(Queries.SqlQueryText.MateTkStdTableName(), "")
 
@@ -220,6 +220,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             RetVal = 10000
+        Finally
+            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
         End Try
 
         ' On any failure rdata is set back to the InitData array and _succeeded is cleared.
