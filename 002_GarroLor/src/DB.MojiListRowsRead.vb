@@ -17,7 +17,7 @@ Partial Public Class DB
         Dim sql As String
         Dim strTitleTableName As String
         Dim strTitleID As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim bDataFlag As Boolean = False
 
         '5.20 Ver1.8.0
@@ -123,6 +123,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Result = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return Result
@@ -142,7 +144,7 @@ Partial Public Class DB
         Dim sql As String
         Dim strTitleTableName As String
         Dim strTitleID As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim bDataFlag As Boolean = False
 
         '5.20 Ver1.8.0
@@ -232,6 +234,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Result = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return Result
@@ -251,7 +255,7 @@ Partial Public Class DB
         Dim sql As String
         Dim strTitleTableName As String
         Dim strTitleID As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim bDataFlag As Boolean = False
 
         '5.20 Ver1.8.0
@@ -328,6 +332,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Result = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return Result
@@ -346,7 +352,7 @@ Partial Public Class DB
         Dim sql As String
         Dim strTitleTableName As String
         Dim strTitleID As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
         Dim bDataFlag As Boolean = False
 
         '5.20 Ver1.8.0
@@ -430,6 +436,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Result = 10000
 
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return Result
