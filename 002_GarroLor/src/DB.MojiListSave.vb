@@ -429,7 +429,7 @@ Partial Public Class DB
         Dim ret As Integer                                              '戻り値
 
         Dim sql As String                                               'SQL文格納用
-        Dim reader As SQLiteDataReader                                  'SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing                       'SQLiteDataReader
 
         Dim tableName As String                                         '文字列操作用
         Dim defaultPaper As FileFormat.EstPaperxStructure               '構造体
@@ -550,6 +550,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message()
             ret = 10000  '原因不明のエラー
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If ret <> 0 Then
