@@ -135,7 +135,7 @@ Partial Public Class DB
 
         Dim ErrorCode As Integer = 0
         Dim SqlString As String
-        Dim dts As Data.SQLite.SQLiteDataReader
+        Dim dts As Data.SQLite.SQLiteDataReader = Nothing
         Dim i, j As Integer
         Dim RecordMax As Integer
 
@@ -262,6 +262,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ErrorCode = 10000
+        Finally
+            If dts IsNot Nothing AndAlso Not dts.IsClosed Then dts.Close()
         End Try
         If ErrorCode <> 0 Then
             _succeeded = False
