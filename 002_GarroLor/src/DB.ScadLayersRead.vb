@@ -18,7 +18,7 @@ Partial Public Class DB
 		' Layer1 is filled as a 1-based array: slot 0 stays unset and rows go into 1..count. For 3
 		' matching rows the array gets 4 elements.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader
+		Dim DbSL As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -102,6 +102,8 @@ Partial Public Class DB
 			' ends up here and is reported as ERR_NODATA.
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
+		Finally
+			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -114,7 +116,7 @@ Partial Public Class DB
 		' Uses the same 1-based layout and empty-result rule as LoadLayers, but filters on the
 		' table ID alone.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader
+		Dim DbSL As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -180,6 +182,8 @@ Partial Public Class DB
 		Catch ex As Exception
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
+		Finally
+			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -191,7 +195,7 @@ Partial Public Class DB
 
 		' Reads at most one row, the first one returned. With no row, LineKind keeps its incoming
 		' values and ERR_NODATA is returned.
-		Dim DbSL As SQLiteDataReader
+		Dim DbSL As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -239,6 +243,8 @@ Partial Public Class DB
 		Catch ex As Exception
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
+		Finally
+			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -251,7 +257,7 @@ Partial Public Class DB
 		' Uses the same 1-based layout and empty-result rule as LoadLayers. UfWinTblID is matched
 		' against the same table-ID column as the layer loaders.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader
+		Dim DbSL As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -321,6 +327,8 @@ Partial Public Class DB
 		Catch ex As Exception
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
+		Finally
+			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
