@@ -21,7 +21,7 @@ Partial Public Class DB
         Dim SQLFrom As String = ""
         Dim SQLWhere As String = ""
         Dim sqlWhereBase As String = ""
-        Dim rs_get As SQ.SQLiteDataReader
+        Dim rs_get As SQ.SQLiteDataReader = Nothing
         Dim lpTBL As String
         Dim DataFind As Boolean = False
 
@@ -118,6 +118,7 @@ Partial Public Class DB
             ' apart only through _lastErrorMessage.
             ReadNamexRecord = 10000  'データなし
         Finally
+            If rs_get IsNot Nothing AndAlso Not rs_get.IsClosed Then rs_get.Close()
         End Try
 
     End Function
@@ -140,7 +141,7 @@ Partial Public Class DB
         Dim SQLSelect As String = ""
         Dim sqlWhereBase As String = ""
         Dim lpTABLE As String
-        Dim rs_get As SQ.SQLiteDataReader
+        Dim rs_get As SQ.SQLiteDataReader = Nothing
 
         If first_base = True Then
             lpTABLE = MainDataBase.tSCADTEK_SYMBOLREL_B
@@ -244,6 +245,7 @@ Partial Public Class DB
             ' _lastErrorMessage.
             ReadSKouzaixRecords = 10000 'データなし
         Finally
+            If rs_get IsNot Nothing AndAlso Not rs_get.IsClosed Then rs_get.Close()
         End Try
 
     End Function
