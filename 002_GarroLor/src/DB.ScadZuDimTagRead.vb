@@ -33,7 +33,7 @@ Partial Public Class DB
         whereClause = Queries.SqlQueryText.WhereTblId() & CStr(tblId)
         sql = Queries.SqlQueryText.SelectAllFrom() & tableName & whereClause
 
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         ' The array is sized by this separate count query before the select runs, using the same
         ' table and where clause.
@@ -141,6 +141,8 @@ Partial Public Class DB
         Catch exx As Exception
             _lastErrorMessage = exx.Message
             ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return ret
     End Function
@@ -165,7 +167,7 @@ Partial Public Class DB
         whereClause = Queries.SqlQueryText.WhereTblId() & CStr(tblId)
         sql = Queries.SqlQueryText.SelectAllFrom() & tableName & whereClause
 
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         Dim count As Integer = GetRecordNumber(tableName, whereClause)
         ' This follows the same empty-result rule as LoadDimensions, returning 0 with a one-slot
@@ -235,6 +237,8 @@ Partial Public Class DB
         Catch exx As Exception
             _lastErrorMessage = exx.Message
             ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return ret
     End Function
