@@ -20,7 +20,7 @@ Partial Public Class DB
 
         Dim FieldCount As Integer
         Dim FieldName As String
-        Dim r As SQLiteDataReader
+        Dim r As SQLiteDataReader = Nothing
 
         Dim TblSlabHaikinCtrl() As FileFormat.TblSlabHaikinCtrlxStructure
         Dim TblSlabHaikinCtrlXalt() As FileFormat.TblSlabHaikinCtrlxStructure
@@ -139,6 +139,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ReadRCd = 10000
+        Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
         End Try
         ' This method only ever clears _succeeded; it never sets it back to True.
         If ReadRCd <> 0 Then
