@@ -13,7 +13,7 @@ Partial Public Class DB
 
         Dim i As Integer
         Dim SQLComm As String
-        Dim Rd_SQLite As SQLiteDataReader
+        Dim Rd_SQLite As SQLiteDataReader = Nothing
         Dim TempErr As Integer = 0
 
         ' An empty table still hands the caller a one-slot array, never Nothing.
@@ -196,6 +196,8 @@ Partial Public Class DB
             ' _lastErrorMessage unchanged.
             _lastErrorMessage = ex.Message
             TempErr = 10000
+        Finally
+            If Rd_SQLite IsNot Nothing AndAlso Not Rd_SQLite.IsClosed Then Rd_SQLite.Close()
         End Try
 
         If TempErr <> 0 Then
