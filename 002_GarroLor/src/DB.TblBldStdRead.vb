@@ -39,9 +39,9 @@ Partial Public Class DB
 
         sql = _DT.SQLRead
 
+        Dim dr As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim dr As SQLiteDataReader
             dr = _command.ExecuteReader
 
             ' Every row overwrites rdata, so the last row read wins. bn and dn are not reset
@@ -78,6 +78,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             er = 10000
             _succeeded = False
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         ' This runs after either catch, so an error still closes the connection.
