@@ -359,9 +359,10 @@ Partial Public Class DB
             Return ret
         End If
         sqlstr = RDB.SQLtblDefKeyAll
+        Dim dr As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sqlstr
-            Dim dr As SQLiteDataReader = _command.ExecuteReader
+            dr = _command.ExecuteReader
             '値の取得
             n = 1
             ' n now counts rows read, starting from 1. After three rows it is 4, and it stays 1
@@ -374,9 +375,12 @@ Partial Public Class DB
                 End If
                 ' Columns are matched by name, so their order in RDB.SQLtblDefKeyAll does not
                 ' matter and other columns are ignored.
+                ' ik, bk and cm are reset for each row, so a NULL column is read as an empty
+                ' string.
+                ik = String.Empty
+                bk = String.Empty
+                cm = String.Empty
                 For i = 0 To dr.FieldCount - 1
-                    ' ik, bk and cm are not cleared between rows, so a NULL column keeps the value
-                    ' read from the previous row.
                     If dr.IsDBNull(i) = False Then
                         Select Case dr.GetName(i)
                             Case RDB.SQLtblDefKeyColItem
@@ -481,6 +485,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ret = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
         ' Uses the same result codes as WriteTblDefKey, and _succeeded is cleared on any nonzero
         ' result.
