@@ -29,7 +29,7 @@ Partial Public Class DB
             Open()
         End If
         Dim cc As Integer
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
 
         If BuzaiType <> "" Then
             ' The same Replace is applied to the query below, so the count and the selected rows
@@ -142,6 +142,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         ' This method only ever clears _succeeded. Setting it back to True is left to the caller.
@@ -383,10 +385,11 @@ Partial Public Class DB
         ' This must select the same table that was counted above. More rows than cc would end in
         ' the general Catch with 10000.
         com2 = "OfnzfSsnd" + TblName
+        Dim dr As SQLiteDataReader = Nothing
         Try
             'SELECTコマンドを実行する
             _command.CommandText = com2
-            Dim dr As SQLiteDataReader = _command.ExecuteReader()
+            dr = _command.ExecuteReader()
 
             cc = 1
 
@@ -474,6 +477,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             rc = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If rc <> 0 Then
