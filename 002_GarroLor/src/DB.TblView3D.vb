@@ -44,7 +44,7 @@ Partial Public Class DB
 
         SQLcom = Queries.SqlQueryText.View3DSelectSql()
 
-        Dim dr As SQLiteDataReader
+        Dim dr As SQLiteDataReader = Nothing
 
         Try
 
@@ -150,6 +150,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ast = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If ast <> 0 Then
@@ -330,7 +332,7 @@ Partial Public Class DB
 
         SQLcom = Queries.SqlQueryText.DataCheckSelectSql()                  'TblDataCheckデータをＤＢから取得
 
-        Dim dr As SQLiteDataReader          'データリーダー
+        Dim dr As SQLiteDataReader = Nothing 'データリーダー
 
         Try
 
@@ -376,6 +378,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             ast = 10000
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
         If ast <> 0 Then
