@@ -264,7 +264,7 @@ Partial Public Class DB
     Public Function ReadVIEW3D(ByRef VIEW3Ddata As FileFormat.VIEW3DxStructure) As Integer
         Dim result As Integer = 0
         Dim sql As String
-        Dim reader As SQLiteDataReader
+        Dim reader As SQLiteDataReader = Nothing
 
         If AutoAccess = True Then Open()
         ' The ByRef argument is always replaced with a new structure, even on an empty table or on
@@ -353,6 +353,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             result = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If result <> 0 Then _succeeded = False
