@@ -16,7 +16,7 @@ Partial Public Class DB
     Private Function LoadZumenCommon(piID As Integer, ByRef prBOXData As FileFormat.EstZumenCommonxStructure, ByVal piUseTmpTable As Boolean) As Integer
         Dim iRet As Integer = 0
         Dim sSQL, sID As String
-        Dim cSQ As SQLiteDataReader
+        Dim cSQ As SQLiteDataReader = Nothing
         Dim sTable As String
         Dim bFlg As Boolean = False
 
@@ -151,6 +151,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Return 10000
 
+        Finally
+            If cSQ IsNot Nothing AndAlso Not cSQ.IsClosed Then cSQ.Close()
         End Try
 
         Return iRet
@@ -165,7 +167,7 @@ Partial Public Class DB
     Private Function LoadHariPosName(ByVal piID As Integer, ByRef prBOXData As FileFormat.EstZumenHariPosNamexStructure, ByVal pbUseTmpTable As Boolean) As Integer
         Dim iRet As Integer = 0
         Dim sSQL, sID As String
-        Dim cSQ As SQLiteDataReader
+        Dim cSQ As SQLiteDataReader = Nothing
         Dim sTable As String
         Dim bFlg As Boolean = False
 
@@ -284,6 +286,8 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             Return 10000
 
+        Finally
+            If cSQ IsNot Nothing AndAlso Not cSQ.IsClosed Then cSQ.Close()
         End Try
 
         Return iRet
