@@ -66,14 +66,15 @@ Public Class ConvLogForm
 		If (dlg.ShowDialog = Windows.Forms.DialogResult.OK) Then
 			' Overwrites the chosen file with a timestamped header line, a blank line, then one
 			' line per log entry.
-			Dim sw As New System.IO.StreamWriter(dlg.FileName, False, System.Text.Encoding.GetEncoding(My.Resources._Common("1032")))
-			' Log書込み
-			sw.WriteLine(My.Resources._Common("533") & Now.ToString(My.Resources._Common("528")))
-			sw.WriteLine("")
-			For Each s As String In pLog
-				sw.WriteLine(s)
-			Next
-			sw.Close()
+			Using sw As New System.IO.StreamWriter(dlg.FileName, False, System.Text.Encoding.GetEncoding(My.Resources._Common("1032")))
+				' Log書込み
+				sw.WriteLine(My.Resources._Common("533") & Now.ToString(My.Resources._Common("528")))
+				sw.WriteLine("")
+				For Each s As String In pLog
+					sw.WriteLine(s)
+				Next
+				sw.Close()
+			End Using
 			pLoged = True
 			Ret = True
 		End If
