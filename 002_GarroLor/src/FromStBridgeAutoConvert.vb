@@ -50,6 +50,7 @@ Public Class FromStBridgeAutoConvert
         ' This blocks until the dialog closes, so the log and result below reflect the finished
         ' conversion.
         convForm.ShowDialog()
+        convForm.Dispose()
         ' Log entries start at index 1, and index 0 is always Nothing. With no log, a one-element
         ' array is returned.
         ConvertLog = New String(0) {}
