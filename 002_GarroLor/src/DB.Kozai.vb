@@ -311,9 +311,9 @@ Lp1:
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FFF.BuzaiKey
             _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FFF.Comment
             _command.CommandText = Sql
-            ' Ec is overwritten by each category's statement, so the value returned reflects the
-            ' last statement that ran. An exception stops the sequence, and later categories are
-            ' not written.
+            ' Each later category's statement runs only while Ec is 0, so the value returned is
+            ' that of the first statement that failed. A failure or an exception stops the
+            ' sequence, and later categories are not written.
             Ec = _command.ExecuteNonQuery()
             ' A positive row count becomes 0 and zero rows become 10000. A negative count is
             ' passed through unchanged.
@@ -323,6 +323,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alg()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FCC.BuzaiKey
@@ -335,6 +336,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ali()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.NNN.BuzaiKey
@@ -347,6 +349,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alj()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CCC.BuzaiKey
@@ -359,6 +362,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.all()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.PPP.BuzaiKey
@@ -371,6 +375,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aln()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FGG.BuzaiKey
@@ -383,6 +388,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alp()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFG.BuzaiKey
@@ -395,6 +401,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alq()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.GGG.BuzaiKey
@@ -407,6 +414,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.als()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CGG.BuzaiKey
@@ -419,6 +427,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alu()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FBB.BuzaiKey
@@ -431,6 +440,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alw()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFB.BuzaiKey
@@ -443,6 +453,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aly()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BBB.BuzaiKey
@@ -455,6 +466,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.jyv()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CBB.BuzaiKey
@@ -467,6 +479,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amb()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.WWW.BuzaiKey
@@ -479,6 +492,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amd()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BWW.BuzaiKey
@@ -491,6 +505,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amf()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KKK.BuzaiKey
@@ -503,6 +518,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amh()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BRAC.BuzaiKey
@@ -515,6 +531,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amj()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.SSS.BuzaiKey
@@ -527,6 +544,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aml()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VOID.BuzaiKey
@@ -539,6 +557,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amm()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.YUKAG.BuzaiKey
@@ -551,6 +570,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amo()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KABEG.BuzaiKey
@@ -563,6 +583,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amq()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VBRA.BuzaiKey
@@ -575,6 +596,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ams()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JCC.BuzaiKey
@@ -587,6 +609,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amu()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JGG.BuzaiKey
@@ -599,6 +622,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amw()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JBB.BuzaiKey
