@@ -648,28 +648,28 @@ Partial Public Class DB
         ' An exception stops the remaining members of this table only. The caller's loop goes on
         ' to the next table.
         Try
-            ' Members that are Nothing are skipped, so a table can have gaps in RecordNameID. sRet
-            ' keeps only the last inserted member's status.
+            ' Members that are Nothing are skipped, so a table can have gaps in RecordNameID. The
+            ' members after the first failing insert are not written, and sRet keeps its status.
             If TblMateFc.FFF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 1, TblMateFc.FFF.FcShu, TblMateFc.FFF.Fc)
-            If TblMateFc.KUI IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.KUI.FcShu, TblMateFc.KUI.Fc)
-            If TblMateFc.NNN IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.NNN.FcShu, TblMateFc.NNN.Fc)
-            If TblMateFc.CCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.CCC.FcShu, TblMateFc.CCC.Fc)
-            If TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
-            If TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
-            If TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
-            If TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
-            If TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
-            If TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
-            If TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
-            If TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
-            If TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
-            If TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
-            If TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
-            If TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
-            If TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
-            If TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)
-            If TblMateFc.SSF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.SSF.FcShu, TblMateFc.SSF.Fc)
-            If TblMateFc.VOID IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 20, TblMateFc.VOID.FcShu, TblMateFc.VOID.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.KUI IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.KUI.FcShu, TblMateFc.KUI.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.NNN IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.NNN.FcShu, TblMateFc.NNN.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.CCC.FcShu, TblMateFc.CCC.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.SSF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.SSF.FcShu, TblMateFc.SSF.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.VOID IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 20, TblMateFc.VOID.FcShu, TblMateFc.VOID.Fc)
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
         Catch ex As Exception
