@@ -43,61 +43,61 @@ Partial Public Class DB
                 DbCtrlErrCode = InsertMatestdRow(wSQL, 1, wdata.FFF.FcShu, wdata.FFF.Fc)
             End If
             If wdata.KUI IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 2, wdata.KUI.FcShu, wdata.KUI.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 2, wdata.KUI.FcShu, wdata.KUI.Fc)
             End If
             If wdata.NNN IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 3, wdata.NNN.FcShu, wdata.NNN.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 3, wdata.NNN.FcShu, wdata.NNN.Fc)
             End If
             If wdata.CCC IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 4, wdata.CCC.FcShu, wdata.CCC.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 4, wdata.CCC.FcShu, wdata.CCC.Fc)
             End If
             If wdata.CFT IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 5, wdata.CFT.FcShu, wdata.CFT.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 5, wdata.CFT.FcShu, wdata.CFT.Fc)
             End If
             If wdata.FCC IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 6, wdata.FCC.FcShu, wdata.FCC.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 6, wdata.FCC.FcShu, wdata.FCC.Fc)
             End If
             If wdata.PPP IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 7, wdata.PPP.FcShu, wdata.PPP.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 7, wdata.PPP.FcShu, wdata.PPP.Fc)
             End If
             If wdata.FGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.FGG.FcShu, wdata.FGG.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 8, wdata.FGG.FcShu, wdata.FGG.Fc)
             End If
             If wdata.CFG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.CFG.FcShu, wdata.CFG.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 9, wdata.CFG.FcShu, wdata.CFG.Fc)
             End If
             If wdata.GGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.GGG.FcShu, wdata.GGG.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 10, wdata.GGG.FcShu, wdata.GGG.Fc)
             End If
             If wdata.CGG IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.CGG.FcShu, wdata.CGG.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 11, wdata.CGG.FcShu, wdata.CGG.Fc)
             End If
             If wdata.FBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.FBB.FcShu, wdata.FBB.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 12, wdata.FBB.FcShu, wdata.FBB.Fc)
             End If
             If wdata.CFB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.CFB.FcShu, wdata.CFB.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 13, wdata.CFB.FcShu, wdata.CFB.Fc)
             End If
             If wdata.BBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.BBB.FcShu, wdata.BBB.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 14, wdata.BBB.FcShu, wdata.BBB.Fc)
             End If
             If wdata.CBB IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.CBB.FcShu, wdata.CBB.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 15, wdata.CBB.FcShu, wdata.CBB.Fc)
             End If
             If wdata.WWW IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 16, wdata.WWW.FcShu, wdata.WWW.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 16, wdata.WWW.FcShu, wdata.WWW.Fc)
             End If
             If wdata.BWW IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 17, wdata.BWW.FcShu, wdata.BWW.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 17, wdata.BWW.FcShu, wdata.BWW.Fc)
             End If
             If wdata.SSS IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 18, wdata.SSS.FcShu, wdata.SSS.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 18, wdata.SSS.FcShu, wdata.SSS.Fc)
             End If
             If wdata.SSF IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 19, wdata.SSF.FcShu, wdata.SSF.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 19, wdata.SSF.FcShu, wdata.SSF.Fc)
             End If
             If wdata.VOID IsNot Nothing Then
-                DbCtrlErrCode = InsertMatestdRow(wSQL, 20, wdata.VOID.FcShu, wdata.VOID.Fc)
+                If DbCtrlErrCode = 0 Then DbCtrlErrCode = InsertMatestdRow(wSQL, 20, wdata.VOID.FcShu, wdata.VOID.Fc)
             End If
         Catch ex As SQLiteException
 
