@@ -9,7 +9,7 @@ Partial Public Class DB
     ' table defkey の追加
     Function WriteTblDefKey(ByVal wdata As FileFormat.DEFKEYxStructure) As Integer
         ' Writes every element key from wdata as one row each. Returns 0 on success, 10000 when
-        ' the last statement reports no row changed or a non-SQLite exception occurs, and the
+        ' a statement reports no row changed or a non-SQLite exception occurs, and the
         ' SQLite error code on a database error.
         Dim ret As Integer = 0
         Dim sqlstr As String
@@ -44,13 +44,14 @@ Partial Public Class DB
             _command.CommandText = sqlstr
             ret = _command.ExecuteNonQuery()
             ' A positive count becomes 0 and zero becomes 10000. A negative count is kept and
-            ' still counts as a failure at the end. ret is overwritten by each following insert,
-            ' so the value returned comes from the last statement executed.
+            ' still counts as a failure at the end. Each following insert runs only while ret is
+            ' 0, so the value returned comes from the first statement that failed.
             If ret > 0 Then
                 ret = 0
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFCC
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FCC.BuzaiKey
@@ -62,6 +63,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyNNN
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.NNN.BuzaiKey
@@ -73,6 +75,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCCC
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CCC.BuzaiKey
@@ -84,6 +87,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyPPP
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.PPP.BuzaiKey
@@ -95,6 +99,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFGG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FGG.BuzaiKey
@@ -106,6 +111,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCFG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CFG.BuzaiKey
@@ -117,6 +123,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyGGG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.GGG.BuzaiKey
@@ -128,6 +135,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCGG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CGG.BuzaiKey
@@ -139,6 +147,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyFBB
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.FBB.BuzaiKey
@@ -150,6 +159,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCFB
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CFB.BuzaiKey
@@ -161,6 +171,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyBBB
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BBB.BuzaiKey
@@ -172,6 +183,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyCBB
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.CBB.BuzaiKey
@@ -183,6 +195,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyWWW
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.WWW.BuzaiKey
@@ -194,6 +207,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyBWW
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BWW.BuzaiKey
@@ -205,6 +219,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyKKK
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.KKK.BuzaiKey
@@ -216,6 +231,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyBRAC
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.BRAC.BuzaiKey
@@ -227,6 +243,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeySSS
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.SSS.BuzaiKey
@@ -238,6 +255,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyVOID
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.VOID.BuzaiKey
@@ -249,6 +267,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyYUKAG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.YUKAG.BuzaiKey
@@ -260,6 +279,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyKABEG
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.KABEG.BuzaiKey
@@ -271,6 +291,7 @@ Partial Public Class DB
             ElseIf ret = 0 Then
                 ret = 10000
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyVBRA
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.VBRA.BuzaiKey
@@ -286,6 +307,7 @@ Partial Public Class DB
             ' beam joint row below is always written. ReadTblDefKey accepts all three rows
             ' regardless of the flag.
             If BasicTool.DevelopmentFlag.ColGirJointSTA Then
+                If ret <> 0 Then Exit Try
                 _command.Parameters.Clear()
                 _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJCC
                 _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JCC.BuzaiKey
@@ -297,6 +319,7 @@ Partial Public Class DB
                 ElseIf ret = 0 Then
                     ret = 10000
                 End If
+                If ret <> 0 Then Exit Try
                 _command.Parameters.Clear()
                 _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJGG
                 _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JGG.BuzaiKey
@@ -309,6 +332,7 @@ Partial Public Class DB
                     ret = 10000
                 End If
             End If
+            If ret <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(RDB.SQLtblDefKeyItem, DbType.String).Value = RDB.DefKeyJBB
             _command.Parameters.Add(RDB.SQLParam1, DbType.String).Value = wdata.JBB.BuzaiKey
