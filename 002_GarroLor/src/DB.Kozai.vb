@@ -24,7 +24,7 @@ Partial Public Class DB
 
         Dim JJ() As KOZAIxStructure = New KOZAIxStructure(58) {}
 
-        Dim dbR As SQLiteDataReader
+        Dim dbR As SQLiteDataReader = Nothing
         Dim status As Boolean = False
 
         If AutoAccess Then Open()
@@ -186,6 +186,8 @@ Lp1:
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             Ec = 10000
+        Finally
+            If dbR IsNot Nothing AndAlso Not dbR.IsClosed Then dbR.Close()
         End Try
 
         If Ec <> 0 Then _succeeded = False      ' DB開放中
@@ -309,9 +311,9 @@ Lp1:
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FFF.BuzaiKey
             _command.Parameters.Add(SqlQueryText.ΐќ(), DbType.String).Value = wdata.FFF.Comment
             _command.CommandText = Sql
-            ' Ec is overwritten by each category's statement, so the value returned reflects the
-            ' last statement that ran. An exception stops the sequence, and later categories are
-            ' not written.
+            ' Each later category's statement runs only while Ec is 0, so the value returned is
+            ' that of the first statement that failed. A failure or an exception stops the
+            ' sequence, and later categories are not written.
             Ec = _command.ExecuteNonQuery()
             ' A positive row count becomes 0 and zero rows become 10000. A negative count is
             ' passed through unchanged.
@@ -321,6 +323,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alg()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FCC.BuzaiKey
@@ -333,6 +336,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ali()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.NNN.BuzaiKey
@@ -345,6 +349,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alj()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CCC.BuzaiKey
@@ -357,6 +362,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.all()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.PPP.BuzaiKey
@@ -369,6 +375,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aln()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FGG.BuzaiKey
@@ -381,6 +388,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alp()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFG.BuzaiKey
@@ -393,6 +401,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alq()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.GGG.BuzaiKey
@@ -405,6 +414,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.als()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CGG.BuzaiKey
@@ -417,6 +427,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alu()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.FBB.BuzaiKey
@@ -429,6 +440,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.alw()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CFB.BuzaiKey
@@ -441,6 +453,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aly()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BBB.BuzaiKey
@@ -453,6 +466,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.jyv()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.CBB.BuzaiKey
@@ -465,6 +479,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amb()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.WWW.BuzaiKey
@@ -477,6 +492,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amd()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BWW.BuzaiKey
@@ -489,6 +505,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amf()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KKK.BuzaiKey
@@ -501,6 +518,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amh()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.BRAC.BuzaiKey
@@ -513,6 +531,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amj()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.SSS.BuzaiKey
@@ -525,6 +544,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.aml()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VOID.BuzaiKey
@@ -537,6 +557,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amm()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.YUKAG.BuzaiKey
@@ -549,6 +570,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amo()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.KABEG.BuzaiKey
@@ -561,6 +583,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amq()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.VBRA.BuzaiKey
@@ -573,6 +596,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.ams()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JCC.BuzaiKey
@@ -585,6 +609,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amu()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JGG.BuzaiKey
@@ -597,6 +622,7 @@ Lp1:
                 Ec = 10000
             End If
 
+            If Ec <> 0 Then Exit Try
             _command.Parameters.Clear()
             _command.Parameters.Add(SqlQueryText.ΡС(), DbType.String).Value = SqlQueryText.amw()
             _command.Parameters.Add(SqlQueryText.ΡТ(), DbType.String).Value = wdata.JBB.BuzaiKey

@@ -60,9 +60,10 @@ Partial Public Class DB
                 sRet = _command.ExecuteNonQuery
                 If sRet > 0 Then sRet = SQLITE_OK
 
-                ' This result overwrites the control-row insert status, so the caller sees only
-                ' the detail status of the last table in the array.
+                ' This result overwrites the control-row insert status, and the loop stops at the
+                ' first table whose detail rows fail.
                 sRet = WriteMateFcRecords(i, TblMateFcCtrlData(i).MateFC)
+                If sRet <> SQLITE_OK Then Exit For
             Next i
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
@@ -108,9 +109,10 @@ Partial Public Class DB
         ' Rows are read in TableID order. Since the write stores array position as TableID, a
         ' write followed by a read keeps the array order.
         sSql = Sql_SELECT_From & Sql_TblMateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             ' sRecordNumber is reused as the 1-based fill index. After the loop it is one past the
@@ -147,9 +149,10 @@ Partial Public Class DB
             Else
                 sRet = SQLITE_OK
                 For i = 1 To sRecordNumber - 1
-                    ' sRet is overwritten each pass, so only the last table's ReadTblStdSections
-                    ' status is returned.
+                    ' The loop stops at the first table whose ReadTblStdSections status is not
+                    ' SQLITE_OK, and that status is returned.
                     sRet = ReadTblStdSections(TblMateFcCtrlData(i).TblID, TblMateFcCtrlData(i).MateFC)
+                    If sRet <> SQLITE_OK Then Exit For
                 Next i
             End If
 
@@ -158,6 +161,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -191,9 +196,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_TblMateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -239,6 +245,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -285,9 +293,10 @@ Partial Public Class DB
                 sRet = _command.ExecuteNonQuery
                 If sRet > 0 Then sRet = SQLITE_OK
 
-                ' This result overwrites the control-row insert status, so only the last table's
-                ' WriteStdSections status is returned.
+                ' This result overwrites the control-row insert status, and the loop stops at the
+                ' first table whose WriteStdSections status is not SQLITE_OK.
                 sRet = WriteStdSections(i, MateFcCtrlData(i).MateFC)
+                If sRet <> SQLITE_OK Then Exit For
             Next i
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
@@ -325,9 +334,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_MateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -357,9 +367,10 @@ Partial Public Class DB
             Else
                 sRet = SQLITE_OK
                 For i = 1 To sRecordNumber - 1
-                    ' sRet is overwritten each pass, so only the last table's ReadStdSections
-                    ' status is returned.
+                    ' The loop stops at the first table whose ReadStdSections status is not
+                    ' SQLITE_OK, and that status is returned.
                     sRet = ReadStdSections(MateFcCtrlData(i).TblID, MateFcCtrlData(i).MateFC)
+                    If sRet <> SQLITE_OK Then Exit For
                 Next i
             End If
 
@@ -368,6 +379,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -400,9 +413,10 @@ Partial Public Class DB
         Next i
 
         sSql = Sql_SELECT_From & Sql_MateFcAll & " ORDER BY TableID ASC" '按ID升序读取数据文件，未排序的数据
+        Dim reader As SQLiteDataReader = Nothing
         Try
             _command.CommandText = sSql
-            Dim reader As SQLiteDataReader = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             Dim iCount As Integer
 
             sRecordNumber = 1   '记录数计数
@@ -446,6 +460,8 @@ Partial Public Class DB
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             sRet = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If (sRet <> SQLITE_OK) Then _succeeded = False
@@ -632,28 +648,28 @@ Partial Public Class DB
         ' An exception stops the remaining members of this table only. The caller's loop goes on
         ' to the next table.
         Try
-            ' Members that are Nothing are skipped, so a table can have gaps in RecordNameID. sRet
-            ' keeps only the last inserted member's status.
+            ' Members that are Nothing are skipped, so a table can have gaps in RecordNameID. The
+            ' members after the first failing insert are not written, and sRet keeps its status.
             If TblMateFc.FFF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 1, TblMateFc.FFF.FcShu, TblMateFc.FFF.Fc)
-            If TblMateFc.KUI IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.KUI.FcShu, TblMateFc.KUI.Fc)
-            If TblMateFc.NNN IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.NNN.FcShu, TblMateFc.NNN.Fc)
-            If TblMateFc.CCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.CCC.FcShu, TblMateFc.CCC.Fc)
-            If TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
-            If TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
-            If TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
-            If TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
-            If TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
-            If TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
-            If TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
-            If TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
-            If TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
-            If TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
-            If TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
-            If TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
-            If TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
-            If TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)
-            If TblMateFc.SSF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.SSF.FcShu, TblMateFc.SSF.Fc)
-            If TblMateFc.VOID IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 20, TblMateFc.VOID.FcShu, TblMateFc.VOID.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.KUI IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 2, TblMateFc.KUI.FcShu, TblMateFc.KUI.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.NNN IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 3, TblMateFc.NNN.FcShu, TblMateFc.NNN.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 4, TblMateFc.CCC.FcShu, TblMateFc.CCC.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFT IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 5, TblMateFc.CFT.FcShu, TblMateFc.CFT.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FCC IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 6, TblMateFc.FCC.FcShu, TblMateFc.FCC.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.PPP IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 7, TblMateFc.PPP.FcShu, TblMateFc.PPP.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 8, TblMateFc.FGG.FcShu, TblMateFc.FGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 9, TblMateFc.CFG.FcShu, TblMateFc.CFG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.GGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 10, TblMateFc.GGG.FcShu, TblMateFc.GGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CGG IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 11, TblMateFc.CGG.FcShu, TblMateFc.CGG.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.FBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 12, TblMateFc.FBB.FcShu, TblMateFc.FBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CFB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 13, TblMateFc.CFB.FcShu, TblMateFc.CFB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.BBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 14, TblMateFc.BBB.FcShu, TblMateFc.BBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.CBB IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 15, TblMateFc.CBB.FcShu, TblMateFc.CBB.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.WWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 16, TblMateFc.WWW.FcShu, TblMateFc.WWW.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.BWW IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 17, TblMateFc.BWW.FcShu, TblMateFc.BWW.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.SSS IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 18, TblMateFc.SSS.FcShu, TblMateFc.SSS.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.SSF IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 19, TblMateFc.SSF.FcShu, TblMateFc.SSF.Fc)
+            If sRet = SQLITE_OK AndAlso TblMateFc.VOID IsNot Nothing Then sRet = InsertMateFcRow(sSql, sTblID, 20, TblMateFc.VOID.FcShu, TblMateFc.VOID.Fc)
         Catch SQLex As SQLiteException
             sRet = SQLex.ErrorCode
         Catch ex As Exception

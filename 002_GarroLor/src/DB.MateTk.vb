@@ -36,26 +36,26 @@ Partial Public Class DB
                 ' FFF to SSF are stored as slot numbers 1 to 19. Slots
                 ' that are Nothing get no row, so the stored numbers can have gaps.
                 If stdData.FFF IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 1, stdData.FFF.FcShu, stdData.FFF.Fc)
-                If stdData.KUI IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 2, stdData.KUI.FcShu, stdData.KUI.Fc)
-                If stdData.NNN IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 3, stdData.NNN.FcShu, stdData.NNN.Fc)
-                If stdData.CCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 4, stdData.CCC.FcShu, stdData.CCC.Fc)
-                If stdData.CFT IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 5, stdData.CFT.FcShu, stdData.CFT.Fc)
-                If stdData.FCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 6, stdData.FCC.FcShu, stdData.FCC.Fc)
-                If stdData.PPP IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 7, stdData.PPP.FcShu, stdData.PPP.Fc)
-                If stdData.FGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 8, stdData.FGG.FcShu, stdData.FGG.Fc)
-                If stdData.CFG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 9, stdData.CFG.FcShu, stdData.CFG.Fc)
-                If stdData.GGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 10, stdData.GGG.FcShu, stdData.GGG.Fc)
-                If stdData.CGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 11, stdData.CGG.FcShu, stdData.CGG.Fc)
-                If stdData.FBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 12, stdData.FBB.FcShu, stdData.FBB.Fc)
-                If stdData.CFB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 13, stdData.CFB.FcShu, stdData.CFB.Fc)
-                If stdData.BBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 14, stdData.BBB.FcShu, stdData.BBB.Fc)
-                If stdData.CBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 15, stdData.CBB.FcShu, stdData.CBB.Fc)
-                If stdData.WWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 16, stdData.WWW.FcShu, stdData.WWW.Fc)
-                If stdData.BWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 17, stdData.BWW.FcShu, stdData.BWW.Fc)
-                If stdData.SSS IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 18, stdData.SSS.FcShu, stdData.SSS.Fc)
-                If stdData.SSF IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 19, stdData.SSF.FcShu, stdData.SSF.Fc)
+                If ret = 0 AndAlso stdData.KUI IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 2, stdData.KUI.FcShu, stdData.KUI.Fc)
+                If ret = 0 AndAlso stdData.NNN IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 3, stdData.NNN.FcShu, stdData.NNN.Fc)
+                If ret = 0 AndAlso stdData.CCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 4, stdData.CCC.FcShu, stdData.CCC.Fc)
+                If ret = 0 AndAlso stdData.CFT IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 5, stdData.CFT.FcShu, stdData.CFT.Fc)
+                If ret = 0 AndAlso stdData.FCC IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 6, stdData.FCC.FcShu, stdData.FCC.Fc)
+                If ret = 0 AndAlso stdData.PPP IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 7, stdData.PPP.FcShu, stdData.PPP.Fc)
+                If ret = 0 AndAlso stdData.FGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 8, stdData.FGG.FcShu, stdData.FGG.Fc)
+                If ret = 0 AndAlso stdData.CFG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 9, stdData.CFG.FcShu, stdData.CFG.Fc)
+                If ret = 0 AndAlso stdData.GGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 10, stdData.GGG.FcShu, stdData.GGG.Fc)
+                If ret = 0 AndAlso stdData.CGG IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 11, stdData.CGG.FcShu, stdData.CGG.Fc)
+                If ret = 0 AndAlso stdData.FBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 12, stdData.FBB.FcShu, stdData.FBB.Fc)
+                If ret = 0 AndAlso stdData.CFB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 13, stdData.CFB.FcShu, stdData.CFB.Fc)
+                If ret = 0 AndAlso stdData.BBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 14, stdData.BBB.FcShu, stdData.BBB.Fc)
+                If ret = 0 AndAlso stdData.CBB IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 15, stdData.CBB.FcShu, stdData.CBB.Fc)
+                If ret = 0 AndAlso stdData.WWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 16, stdData.WWW.FcShu, stdData.WWW.Fc)
+                If ret = 0 AndAlso stdData.BWW IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 17, stdData.BWW.FcShu, stdData.BWW.Fc)
+                If ret = 0 AndAlso stdData.SSS IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 18, stdData.SSS.FcShu, stdData.SSS.Fc)
+                If ret = 0 AndAlso stdData.SSF IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 19, stdData.SSF.FcShu, stdData.SSF.Fc)
                 ' VOID is stored as slot 20, after the numbered classes.
-                If stdData.VOID IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 20, stdData.VOID.FcShu, stdData.VOID.Fc)
+                If ret = 0 AndAlso stdData.VOID IsNot Nothing Then ret = InsertMateFcRow(sql, tblId, 20, stdData.VOID.FcShu, stdData.VOID.Fc)
 
             Catch ex As SQLiteException
                 ' SQLite failures return the library error code and leave _lastErrorMessage
@@ -91,9 +91,10 @@ Partial Public Class DB
             result = 0
         Else
             sql = Queries.SqlQueryText.ΡΌ & whereText
+            Dim reader As SQLite.SQLiteDataReader = Nothing
             Try
                 _command.CommandText = sql
-                Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+                reader = _command.ExecuteReader
                 ' count restarts at 1 and advances once per row read. If it is still 1 after the
                 ' loop, the count query found rows but the reader returned none, and this is
                 ' reported as 10000.
@@ -124,6 +125,8 @@ Partial Public Class DB
                 ret = ex.ErrorCode
             Catch ex As Exception
                 _lastErrorMessage = ex.Message : ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = ret
         End If
@@ -149,9 +152,10 @@ Partial Public Class DB
             result = 0
         Else
             sql = Queries.SqlQueryText.ΡΈ & whereText
+            Dim reader As SQLite.SQLiteDataReader = Nothing
             Try
                 _command.CommandText = sql
-                Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+                reader = _command.ExecuteReader
                 count = 1
                 Do
                     reader.Read()
@@ -175,6 +179,8 @@ Partial Public Class DB
                 ret = ex.ErrorCode
             Catch ex As Exception
                 _lastErrorMessage = ex.Message : ret = 10000
+            Finally
+                If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             End Try
             result = ret
         End If
@@ -223,6 +229,7 @@ Partial Public Class DB
                     ' then replaces it with the status of the section write.
                     If ret > 0 Then ret = 0
                     ret = SaveStructures(i, TblMateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
 
             Catch ex As SQLiteException
@@ -268,9 +275,10 @@ Partial Public Class DB
             TblMateTkCtrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijl
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -294,10 +302,11 @@ Partial Public Class DB
                 ret = 10000
             Else
                 ret = 0
-                ' Sections are read for each loaded entry by its stored TblID. Only the status of
-                ' the last entry survives in ret.
+                ' Sections are read for each loaded entry by its stored TblID. The loop stops at
+                ' the first entry whose status is not 0.
                 For i = 1 To count - 1
                     ret = LoadStructures(TblMateTkCtrlData(i).TblID, TblMateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -305,6 +314,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -338,9 +349,10 @@ Partial Public Class DB
             ctrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijl
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -363,6 +375,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructures(ctrlData(i).TblID, TblMateTkData)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -370,6 +383,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -416,6 +431,7 @@ Partial Public Class DB
                     ret = _command.ExecuteNonQuery()
                     If ret > 0 Then ret = 0
                     ret = SaveStructuresByKey(i, MateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
 
             Catch ex As SQLiteException
@@ -455,9 +471,10 @@ Partial Public Class DB
             MateTkCtrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijj
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -480,6 +497,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructuresIndexed(MateTkCtrlData(i).TblID, MateTkCtrlData(i).MateTKStd)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -487,6 +505,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
@@ -518,9 +538,10 @@ Partial Public Class DB
             ctrlData(i) = New MateTkCtrlxStructure
         Next i
         sql = Queries.SqlQueryText.ijj
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Try
             _command.CommandText = sql
-            Dim reader As SQLite.SQLiteDataReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
             count = 1
             Do
                 reader.Read()
@@ -543,6 +564,7 @@ Partial Public Class DB
                 ret = 0
                 For i = 1 To count - 1
                     ret = LoadStructuresIndexed(ctrlData(i).TblID, MateTkData)
+                    If ret <> 0 Then Exit For
                 Next i
             End If
 
@@ -550,6 +572,8 @@ Partial Public Class DB
             ret = ex.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message : ret = 10000
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret = 0 Then
         Else
