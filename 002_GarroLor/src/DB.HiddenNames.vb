@@ -1016,7 +1016,6 @@ Shared ReadOnly Property Insert$ = B
 Shared ReadOnly Property OpenBracket$ = B
 Shared ReadOnly Property Values$ = B
 End Class
-Shared ReadOnly Property OpenClosedBracket$ = B
 NotInheritable Class SakuzuTableMgr
 Inherits Global.Queries.HiddenTable
 Shared ReadOnly Property Comment$ = B
