@@ -19,6 +19,7 @@ Partial Public Class DB
 
     '修正履歴のデータベース用
     Private HistoryFileName As String
+    Private HistoryDBNameGiven As String
     Private HistoryConnectionString As String
 
     Private HistoryConnection As SQLite.SQLiteConnection 'SQLite接続先を保持'
@@ -33,6 +34,7 @@ Partial Public Class DB
 
     Public Sub New(Optional ByVal DBfileName As String = "", Optional ByVal HistoryDBFilename As String = "")
         DBname = DBfileName
+        HistoryDBNameGiven = HistoryDBFilename
         If DBname = "" Then
             ' With no file name given, the current job file is used.
             DBname = BasicTool.JobFile
@@ -134,9 +136,14 @@ Partial Public Class DB
         Dim retValue As Integer = 0
 
         Try
-            ' If DBname has 6 characters or fewer, HistoryFileName keeps its earlier value
-            ' (Nothing on the first call), and the connection string is built from that.
-            SetHistoryFileName()
+            ' With no history file name given, if DBname has 6 characters or fewer,
+            ' HistoryFileName keeps its earlier value (Nothing on the first call), and the
+            ' connection string is built from that.
+            If HistoryDBNameGiven <> "" Then
+                HistoryFileName = HistoryDBNameGiven
+            Else
+                SetHistoryFileName()
+            End If
             HistoryConnectionString = String.Format(ConnectionFormat, HistoryFileName, Password)
 
             HistoryConnection = New SQLite.SQLiteConnection(HistoryConnectionString)
