@@ -216,17 +216,17 @@ Partial Public Class DB
             If count = 0 Then
                 ret = 10000
             Else
-                ' Each call overwrites ret, so the function returns only the result of group 6 for
-                ' the last row, and a failure in an earlier group or row is not reported.
+                ' Reading stops at the first group that returns a nonzero code, and that code is
+                ' what the function returns.
                 For i As Integer = 1 To count
                     ' Groups 1 to 6 are keyed by each row's TableId and TableNo and are read from
                     ' the same overwrite or add side as the parent rows.
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 1, items(i).TagKiso, over)
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 2, items(i).TagRChari, over)
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 3, items(i).TagShari, over)
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 4, items(i).TagSlab, over)
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 5, items(i).TagTeiban, over)
-                    ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 6, items(i).TagKaiko, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 1, items(i).TagKiso, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 2, items(i).TagRChari, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 3, items(i).TagShari, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 4, items(i).TagSlab, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 5, items(i).TagTeiban, over)
+                    If ret = 0 Then ret = ReadTagStructure(items(i).TableId, items(i).TableNo, 6, items(i).TagKaiko, over)
                 Next
             End If
 
