@@ -31,7 +31,7 @@ Optional SystemFlag As Boolean = False
         End If
 
         '★データベースファイルをオープンする
-        If SystemFlag And DBname = "" Or (Not DBname.Contains(Queries.SqlQueryText.SystemTableFileName)) Then
+        If SystemFlag AndAlso (DBname = "" OrElse (Not DBname.Contains(Queries.SqlQueryText.SystemTableFileName))) Then
             DBname = BasicTool.TableFile
         End If
         ' Opening happens before the Nothing check, so a call with no record still opens and
