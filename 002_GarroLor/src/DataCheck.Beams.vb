@@ -16,8 +16,9 @@ Partial Public Class DataCheck
 
         'チェック戻り値
         ResMessage = New ReturnMessage
-        ' ErrorNo is indexed by row number, so it must already span every index up to
-        ' UBound(BBBSta). Rows with no finding keep whatever ErrorNo already holds.
+        ' ErrorNo is indexed by row number, so a passed array must already span every index up
+        ' to UBound(BBBSta). Rows with no finding keep whatever ErrorNo already holds.
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(BBBSta))
         Dim RES_CHK_FLAG As Integer
 
         Dim db As New DB(BasicTool.JobFile, "")
@@ -420,13 +421,13 @@ Partial Public Class DataCheck
                         End If
                     ElseIf I = 2 Then
                         'VALUE.確定
-                        If Not NomalSymmetry.Contains(BBBSta(RowNo).LShape.KEI) Then
+                        If Not NomalSymmetry.Contains(BBBSta(RowNo).CShape.KEI) Then
                             ResMessage.AddError(di.Јм & RowNo & di.Љя & WarnMsg & di.Љё)
                             ErrorFlg = True
                         End If
                     Else
                         'VALUE.確定
-                        If Not CirclesymmetryFW.Contains(BBBSta(RowNo).LShape.KEI) Then
+                        If Not CirclesymmetryFW.Contains(If(I = 3, BBBSta(RowNo).RShape.KEI, BBBSta(RowNo).LShape.KEI)) Then
                             ResMessage.AddError(di.Јм & RowNo & di.Љя & WarnMsg & di.Љё)
                             ErrorFlg = True
                         End If
