@@ -556,7 +556,7 @@ Partial Public Class DataCheck
 
         '同一厚さがある場合はエラー
 
-        If AtuCheck = False Then
+        If AtuCheck = False And RefFlag = False Then
             Dim AtuListSame As New List(Of Double)()
             For j1 As Integer = 0 To AtuList.Count - 2
                 For j2 As Integer = j1 + 1 To AtuList.Count - 1
