@@ -105,17 +105,17 @@ Partial Public Class DataCheck
             ' A zero VBBB is tolerated only when VPAT is StrALL.
             If VOIDSta(i).VBBB = 0 And VOIDSta(i).VPAT <> StrALL Then
                 ResMessage.AddError(StrKENKM & i & StrKENKU)
-                bWarning = True
+                bError = True
             End If
 
             If VOIDSta(i).VDDD = 0 Then
                 ResMessage.AddError(StrKENKM & i & StrKENKV)
-                bWarning = True
+                bError = True
             End If
             '#6144#帯鉄筋間隔チェック
             If VOIDSta(i).VPIT = 0 Then
                 ResMessage.AddError(StrKENKM & i & StrKENKW)
-                bWarning = True
+                bError = True
             End If
 
             ' Each group's message label is a prefix plus a side part chosen by section type. For
@@ -833,9 +833,10 @@ Partial Public Class DataCheck
             Next
         End If
 
-        ' This duplicate pass runs only when AtuCheck is False, which is when the zero-HATU check
-        ' above is skipped. HATU values are Double and are compared for exact equality.
-        If AtuCheck = False Then
+        ' This duplicate pass runs only when AtuCheck and RefFlag are both False, which is when the
+        ' zero-HATU check above is skipped and marks are recorded. HATU values are Double and are
+        ' compared for exact equality.
+        If AtuCheck = False And RefFlag = False Then
             Dim HATUTemp As New List(Of Double)        'ATUリスト
             For i As Integer = 0 To HATU.Count - 2
                 For j As Integer = i + 1 To HATU.Count - 1
