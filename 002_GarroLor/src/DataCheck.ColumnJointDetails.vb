@@ -8,10 +8,11 @@ Partial Public Class DataCheck
                     Optional RefFlag As Boolean = False) As Integer
         ' Checks rows 1 to UBound(CJJSta) of the column-base joint table; element 0 is never read.
         ' Errors and warnings go into a new ReturnMessage, so anything passed in through
-        ' ResMessage is discarded. ErrorNo is written at the row index, so it must have room for
-        ' index UBound(CJJSta). Returns 0 when nothing was found, 1 for warnings only, 2 for
-        ' errors only and 3 for both.
+        ' ResMessage is discarded. ErrorNo is written at the row index, so a passed array must
+        ' have room for index UBound(CJJSta). Returns 0 when nothing was found, 1 for warnings
+        ' only, 2 for errors only and 3 for both.
         ResMessage = New DataCheck.ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(CJJSta))
         Dim ret As Integer
         Dim dbAccess As DB = New DB(BasicTool.JobFile, "")
 
@@ -206,7 +207,7 @@ Partial Public Class DataCheck
                 ' HH and TW, and C_H and AW do not check RR. Any other symbol, including an empty
                 ' one, gets no dimension check.
                 Select Case XGrade
-                    Case di.RCDJ.C, di.RCDJ.A, di.RCDJ.G, di.RCDJ.H
+                    Case di.RCDJ.C, di.RCDJ.A, di.RCDJ.G, di.RCDJ.H, di.RCDJ.D
                         '正規断面
                         '形状寸法
                         If Xa1 = 0.0 Then
@@ -260,8 +261,7 @@ Partial Public Class DataCheck
 
                 End Select
 
-                ' The Y side follows the same rules as X, except that D is also in the first
-                ' group.
+                ' The Y side follows the same rules as X.
                 Select Case YGrade
                     Case di.RCDJ.C, di.RCDJ.A, di.RCDJ.G, di.RCDJ.H, di.RCDJ.D
                         '正規断面
