@@ -767,6 +767,7 @@ Partial Public Class DataCheck
             ' levels 2, 3 and 4, and equal levels check none.
             For k As Integer = sBSZ To sTSZ - 1
                 Dim Ms1_S As String = ab.di.fpy() & SetDataClass.GetHorizontalPlane(k).Zname & ab.di.fvp()
+                Chk = False
 
                 For j As Integer = 1 To UBound(STA)
                     If CCCHAI(i).Fugo = STA(j).Fugo And k >= STA(j).Bkai And k <= STA(j).Tkai Then
@@ -879,6 +880,7 @@ Partial Public Class DataCheck
             ' Levels run from the bottom node up to one below the top node, as for walls.
             For k As Integer = sBSZ To sTSZ - 1
                 Dim Ms1_S As String = ab.di.fpy() & SetDataClass.GetHorizontalPlane(k).Zname & ab.di.fvp()
+                Chk = False
 
                 For j As Integer = 1 To UBound(STA)
                     If PPPHAI(i).Fugo = STA(j).Fugo And k >= STA(j).Bkai And k <= STA(j).Tkai Then
