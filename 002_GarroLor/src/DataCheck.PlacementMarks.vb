@@ -149,6 +149,7 @@ Partial Public Class DataCheck
                     ' Every level between the two ends is checked, inclusive, so a pile from level
                     ' 1 to level 3 is tested at 1, 2 and 3.
                     For z As Integer = z1num To z2num
+                        FgFlag = False
                         ' errplace is rebuilt for each level so the warning names the level at
                         ' which the symbol was missing.
                         Dim errplace As String = LanguageTool.fpy() & SetDataClass.GetHorizontalPlane(z).Zname & LanguageTool.fvp()
