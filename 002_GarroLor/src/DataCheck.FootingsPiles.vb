@@ -15,6 +15,7 @@ Partial Public Class DataCheck
         ' Any ReturnMessage passed in by the caller is replaced, so earlier messages are never
         ' kept.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(FFFSTA))
         Dim returnValue As Integer
         Dim KSDB As New DB(JobFile, "")
 
@@ -264,13 +265,13 @@ Partial Public Class DataCheck
             End If
 
             'X座標
-            If Val(FFFSTA(i).CX) < 1 And Val(FFFSTA(i).CX) > 999999 Then
+            If Val(FFFSTA(i).CX) < 1 Or Val(FFFSTA(i).CX) > 999999 Then
                 ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0338)
                 CheckWarningFlag = True
             End If
 
             'Y座標
-            If Val(FFFSTA(i).CY) < 1 And Val(FFFSTA(i).CY) > 99999 Then
+            If Val(FFFSTA(i).CY) < 1 Or Val(FFFSTA(i).CY) > 99999 Then
                 ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0339)
                 CheckWarningFlag = True
             End If
