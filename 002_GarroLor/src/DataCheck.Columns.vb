@@ -76,6 +76,7 @@ Partial Public Class DataCheck
                     hasError = True
                 ElseIf CCCSta(row).Bkai > JobData.Nspz + 1 Or CCCSta(row).Tkai > JobData.Nspz + 1 Then
                     ResMessage.AddError(ab.di.Јм() & row & ab.di.Љј() & (JobData.Nspz + 1) & ab.di.Љљ())
+                    hasError = True
                 End If
                 If CCCSta(row).Fugo = "" Then
                     ResMessage.AddError(ab.di.Јм() & row & ab.di.Јн())
@@ -520,14 +521,14 @@ Partial Public Class DataCheck
                                 End If
                         End Select
 
-                        ' Required dimensions depend on the X shape name. Θ, asq, ψ and ω need
+                        ' Required dimensions depend on the X shape name. Θ, asq, ψ, ω and ait need
                         ' nonzero HH, BB, TW and TF and a non-negative RR. aih needs HH and
                         ' TW. χ and awa need HH, BB, TW and TF. Other names get no dimension
                         ' check.
                         xMissing = ""
                         yMissing = ""
                         Select Case xKei
-                            Case ab.di.Θ(), ab.di.asq(), ab.di.ψ(), ab.di.ω()
+                            Case ab.di.Θ(), ab.di.asq(), ab.di.ψ(), ab.di.ω(), ab.di.ait()
                                 If xHH = 0 Then
                                     xMissing &= ab.di.Јѕ()
                                 End If
@@ -565,8 +566,7 @@ Partial Public Class DataCheck
                                 End If
                         End Select
 
-                        ' The Y list matches the X list except that ait is also in the first
-                        ' group here.
+                        ' The Y list matches the X list.
                         Select Case yKei
                             Case ab.di.Θ(), ab.di.asq(), ab.di.ψ(), ab.di.ω(), ab.di.ait()
                                 If yHH = 0 Then
