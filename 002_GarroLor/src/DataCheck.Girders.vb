@@ -16,6 +16,7 @@ Partial Public Class DataCheck
         '-----------------------------------------------------------------------
 
         Dim i As Integer
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(GGGSta))
         Dim DB As New DB(BasicTool.JobFile, "")
 
         ' Two separate calls give two arrays, so extending RebarclassHIGHBAR leaves RebarClassRC
@@ -443,12 +444,12 @@ Partial Public Class DataCheck
                         End If
                     Else
                         If (ristno = 2) Then
-                            If (Not GirderShapePSet.Contains(GGGSta(i).LShape.KEI)) Then
+                            If (Not GirderShapePSet.Contains(GGGSta(i).CShape.KEI)) Then
                                 ResMessage.AddError(ab.di.Јм() & i & ab.di.Љя() & WarnStrS & ab.di.Љё)
                                 bError = True
                             End If
                         Else
-                            If (Not GirderShapeCSet.Contains(GGGSta(i).LShape.KEI)) Then
+                            If (Not GirderShapeCSet.Contains(If(ristno = 3, GGGSta(i).RShape.KEI, GGGSta(i).LShape.KEI))) Then
                                 ResMessage.AddError(ab.di.Јм() & i & ab.di.Љя() & WarnStrS & ab.di.Љё)
                                 bError = True
                             End If
