@@ -312,6 +312,7 @@ Partial Public Class DataCheck
 
         ' Index 0 of FFFSTA is never checked; rows start at 1, and row numbers in messages are
         ' these indices.
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(FFFSTA))
         For si = 1 To UBound(FFFSTA)
             Dim e As Boolean = False  'エラー発生を示すフラグ
             Dim w As Boolean = False  '警告発生を示すフラグ
@@ -367,7 +368,7 @@ Partial Public Class DataCheck
                 End If
 
                 ' 耐力(の片側)
-                If FFFSTA(si).KUIT >= 20 Then
+                If FFFSTA(si).Type >= 20 Then
                     If Not FFFSTA(si).PIT > 0 Then
                         ResMessage.AddError(msgJ0625 & CStr(si) & msgJ0652)    '杭伏図データの{0}行目の長期引っ張り耐力が入力されていません
                         e = True
@@ -393,8 +394,8 @@ Partial Public Class DataCheck
                 End If
 
                 '杭方向
-                Select Case FFFSTA(si).KUIT
-                    ' For these KUIT values only msgNo is accepted. Any other value must be msgNo
+                Select Case FFFSTA(si).Type
+                    ' For these Type values only msgNo is accepted. Any other value must be msgNo
                     ' or msgYes.
                     Case 11, 12, 21, 31 To 33
                         If FFFSTA(si).DXY <> msgNo Then
@@ -516,8 +517,8 @@ Partial Public Class DataCheck
             End If
 
             If w Then
-                ' ErrorNo is indexed by row number, so the caller must pass an array whose bounds
-                ' cover every index of FFFSTA.
+                ' ErrorNo is indexed by row number, so its bounds must cover every index of
+                ' FFFSTA; when omitted, such an array is created.
                 ErrorNo(si) = 1
             End If
 
