@@ -1068,7 +1068,7 @@ Partial Public Class FileFormat
                     Param037 = Queries.SqlQueryText.Value01()
                     Param038 = Queries.SqlQueryText.Value01()
                     Param039 = Queries.SqlQueryText.Value01()
-                    Param040 = Queries.SqlQueryText.Value01()
+                    Param040 = ""
                 ' Kind 811 fills 40 slots. Value02 is at Param013 and across Param033-038, which
                 ' is the same run kind 101 has.
                 Case 811
