@@ -483,7 +483,7 @@ Partial Public Class FileFormat
         Public YoriRC As New YORIxStructure
         <Serializable()>
         Class YORIxStructure
-            Public T As String = vbEmpty
+            Public T As String = ""
             Public S As Double = 0
         End Class
         Public SUIHEIRC As New SUIHEIxStructure
