@@ -14,7 +14,7 @@ Friend NotInheritable Class Fnv1aHasher
 
                 ' xor the hash value with the next character code,
                 ' then multiply that result by the 32-bit FNV prime
-                hash = (CUInt(AscW(value.Chars(index))) Xor hash) * &H1000193UI
+                hash = CUInt((CULng(CUInt(AscW(value.Chars(index))) Xor hash) * &H1000193UL) And &HFFFFFFFFUL)
 
             Next index
         End If
