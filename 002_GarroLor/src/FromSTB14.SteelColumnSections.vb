@@ -276,21 +276,30 @@ Partial Public Module FromSTB14
             floorLabel = bottomFloor & ab.di.ϊ() & topFloor
         End If
 
+        ' The scan starts at 1 because slot 0 of columnJointIds is unused.
+        If BasicTool.DevelopmentFlag.ColGirJointSTA AndAlso jointNo > 0 AndAlso UBound(columnJointIds) > 0 Then
+            For i = 1 To UBound(columnJointIds)
+                If jointNo = columnJointIds(i) Then
+                    section.JCFugo = JobData.CJTSTA(i).Fugo
+                    Exit For
+                End If
+            Next i
+        End If
+
         Dim sameFound As Boolean = False
+        Dim suffixIndex As Integer = 0
 
         ' Each floor is checked against existing sections with the same symbol that cover that
         ' floor. sameFound is reset on every floor, so only the result for topFloor decides below
         ' whether a new section is added.
         For floorNo = bottomFloor To topFloor
 
-            Dim suffixIndex As Integer = 0
-
             '断面性状置換ため追加 2022/08/04
             sameFound = False
             For secNo = 1 To sectionCount
                 ' After a rename, later entries are compared against the suffixed symbol. So a
-                ' further conflict moves to the next letter, and suffixIndex restarts at "a" for
-                ' each floor.
+                ' further conflict moves to the next letter, and suffixIndex carries over from
+                ' floor to floor.
                 If sections(secNo).Fugo = section.Fugo And (sections(secNo).Bkai <= floorNo And floorNo <= sections(secNo).Tkai) Then
                     If sections(secNo).ST = section.ST AndAlso _
                         sections(secNo).TypeS = section.TypeS AndAlso _
@@ -387,19 +396,7 @@ Partial Public Module FromSTB14
             sections(sectionCount).BXShape = section.BXShape
             sections(sectionCount).BYShape = section.BYShape
 
-            If BasicTool.DevelopmentFlag.ColGirJointSTA Then
-                If jointNo > 0 Then
-                    ' The scan starts at 1 because slot 0 of columnJointIds is unused.
-                    If UBound(columnJointIds) > 0 Then
-                        For i = 1 To UBound(columnJointIds)
-                            If jointNo = columnJointIds(i) Then
-                                sections(sectionCount).JCFugo = JobData.CJTSTA(i).Fugo
-                                Exit For
-                            End If
-                        Next i
-                    End If
-                End If
-            End If
+            sections(sectionCount).JCFugo = section.JCFugo
 
             For i = 1 To memberCount
                 placements(i).DefSectionNo = sectionCount
