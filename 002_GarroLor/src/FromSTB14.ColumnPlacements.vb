@@ -229,7 +229,7 @@ Partial Public Module FromSTB14
                     gakai0 = JikuTool.INDNODE(MnX0, MnY0, sgt_GaiZ(v))     'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
                     gakai1 = JikuTool.INDNODE(MnX1, MnY1, sgt_FinZ(v))    'ソースの節点のメモリ位置(格子インデックスに対する位置)を求める。
                     ' The lower segment of a split takes no bottom Z offset.
-                    If sgt_Cnt = 2 And v = 1 Then gdz0 = 0
+                    If sgt_Cnt = 2 And v = 1 Then gdz0 = 0 Else gdz0 = Format(mgCordZ - JobData.KeiNode(gakai0).PosiZ, ab.b.aan)
                     'ここから建物データの作成
                     If ConvData.gGirPos(m).DefFugo = "" Then                           '符号がないーーーーーエラー処理
                         ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.bcb()                       '資材の断面形状に符号がないエラー
@@ -362,6 +362,7 @@ Partial Public Module FromSTB14
                                         ElseIf stbDt_direction_type = ab.di.ayt() Then
                                             If ix > 0 Then c2.AngleS.Y = 180       'CCCHAIxでは仮定とする
                                         End If
+                                        ix = ix + 1
                                     End If
                                 End If
                             Next
