@@ -122,7 +122,7 @@ Partial Public Module FromSTB14
         ReDim CCsort(0 To p14.StbModel.StbSections.StbSecColumns_RC.Count)
 
         j = 0
-        For i = 1 To p14.StbModel.StbSections.StbSecColumns_RC.Count
+        For i = 1 To p14.StbModel.StbSections.StbSecColumns_RC.Count + 1
             CCsort(i - 1) = -1
         Next i
 
