@@ -575,6 +575,7 @@ Partial Public Module FromSTB14
                                 .Fugo = haichi.Fugo
 
                                 .AngleRC = haichi.AngleRC
+                                .AngleS = haichi.AngleS
 
                                 .OffsetRC = New FileFormat.PPTHAIxStructure.OFFSETxStructure()
                                 .OffsetRC.TX = haichi.OffsetRC.TX
