@@ -100,8 +100,8 @@ Partial Public Module FromSTB14
         yi = JobData.Nspx + 1 + 2
         tate = JobData.Nspy + 1 + 2
         subtext = ""
-        ' Starts at 0, so it makes Nspz+2 lines, one more than the X and Y passes.
-        For iz = 0 To tategosa
+        ' Starts at 1, so it makes Nspz+1 lines, one per storey.
+        For iz = 1 To tategosa
             linetext = ""
             For ix = 1 To JobData.Nspy + 1
                 If stb.StbModel.StbAxes.StbY_Axis(ix - 1).isdummy = False Then
@@ -670,10 +670,9 @@ Partial Public Module FromSTB14
                             End If
                         Next iy
 
-                        ' The exit tests the distance from the last inner step, not the best one
-                        ' kept. The scan over X lines stops once that last step was within 100,
-                        ' even if a closer point lies on a later line.
-                        If kyori <= 100.0 Then
+                        ' The exit tests the best distance kept. The scan over X lines stops once
+                        ' a point within 10 has been found.
+                        If across <= 10.0 Then
                             Exit For
                         End If
 
