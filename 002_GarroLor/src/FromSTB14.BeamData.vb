@@ -451,7 +451,7 @@ Partial Public Module FromSTB14
 					' the next matching girder sets it again. When the start node is of the marked
 					' kind and ContainsJT2 is set, the end node's Z is used instead.
 					If F = 0 Then
-						If STB14Instance.StbModel.StbNodes(IND1).kind = Msg.NodeKindKey() And ContainsJT2 Then
+						If IND1 <> -1 AndAlso STB14Instance.StbModel.StbNodes(IND1).kind = Msg.NodeKindKey() And ContainsJT2 Then
 							If ZE > 0 Then
 								F = ZE
 							End If
@@ -463,7 +463,7 @@ Partial Public Module FromSTB14
 					End If
 
 					If L = 0 Then
-						If STB14Instance.StbModel.StbNodes(IND2).kind = Msg.NodeKindKey() And ContainsJT2 Then
+						If IND2 <> -1 AndAlso STB14Instance.StbModel.StbNodes(IND2).kind = Msg.NodeKindKey() And ContainsJT2 Then
 							If ZS > 0 Then
 								L = ZS
 							End If
