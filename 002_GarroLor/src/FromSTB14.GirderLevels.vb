@@ -29,9 +29,9 @@ Partial Public Module FromSTB14
                                         Else
                                             levels(i, j, k0) = -k
                                         End If
-                                        ' Marking the girder used stops it filling a second bay or
-                                        ' the other direction.
-                                        fl(n) = 1
+                                        ' Marking the girder used at its last bay stops it filling
+                                        ' further bays or the other direction.
+                                        If j >= girders(n).ENY - (Nspx + 1) - 1 Then fl(n) = 1
                                         ' Jumping here leaves both the level and girder loops, so
                                         ' a bay keeps the lowest matching level and takes at most
                                         ' one girder.
@@ -44,7 +44,7 @@ Partial Public Module FromSTB14
                                         Else
                                             levels(i, j, k0) = -k
                                         End If
-                                        fl(n) = 1
+                                        If i >= girders(n).ENX - 1 Then fl(n) = 1
                                         GoTo hfor1
                                     End If
                                 End If
