@@ -717,7 +717,7 @@ Partial Public Module FromSTB14
 							For iz2 = 1 To JobData.Nspz + 1
 								Select Case iz2
 									Case 1
-										cx2 = (KeiPoint(iz, iy, iz2 + 1).z - KeiPoint(iz, iy, iz2).z) / 2
+										cx2 = KeiPoint(iz, iy, iz2).z + (KeiPoint(iz, iy, iz2 + 1).z - KeiPoint(iz, iy, iz2).z) / 2
 									Case JobData.Nspz + 1
 										cx2 = 10000000000.0
 
