@@ -881,7 +881,7 @@ Partial Public Module FromSTB14
                                 ConvCommon.ConvLog.AddSecLog(0)
                             End If
 
-                            If NumSugi = 0 AndAlso (dash.KEI > 0.0 And dash.Type >= 10) Then
+                            If NumSugi = 0 AndAlso (dash.KEI > 0.0 And dash.Type = 2) Then
                                 NumSugi = 0
                                 For N3 As Integer = 1 To AxSum
                                     If AxKeisu(N3) = dash.KEI Then
