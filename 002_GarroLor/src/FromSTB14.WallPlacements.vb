@@ -449,10 +449,10 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            dbx.WallDatas.stbidnum = UBound(buzAll(i - 1).id)
-            ReDim dbx.WallDatas.stbIdNo(UBound(buzAll(i - 1).id))
+            dbx.WallDatas.stbidnum = buzAll(i - 1).id.Count()
+            ReDim dbx.WallDatas.stbIdNo(buzAll(i - 1).id.Count())
 
-            For n As Integer = 1 To UBound(buzAll(i - 1).id)
+            For n As Integer = 1 To buzAll(i - 1).id.Count()
                 dbx.WallDatas.stbIdNo(n) = buzAll(i - 1).id(n - 1)
                 dbx.WallDatas.Wx(n - 1) = WT_MinX_OffSet(n - 1)
                 dbx.WallDatas.Wy(n - 1) = WT_MinY_OffSet(n - 1)
