@@ -81,8 +81,6 @@ Partial Public Module FromSTB14
             Next j
         End If
 
-        sw_kiso = False
-        sw_koyou = True
         '柱脚階情報設定
         Call Trim(stb.StbModel.StbSections.StbSecBeams_S(i - 1).floor)
         Call hantei(ConvStr.StrGirderFloorName(), FantleBKaibyTime, FantleTKaibyTime, Sec_BKai, Sec_TKai)
@@ -140,7 +138,7 @@ Partial Public Module FromSTB14
             GGGSTOp.RLLS = GGGSTOp.LLLS
             GGGSTOp.RKbr.e2 = GGGSTOp.LKbr.e2
             Dim sKey1 As String = ConvStr.StrCantiMsgHead()
-            If GGGSTOp.TypeRC = ConvStr.StrTypeSame() Then
+            If GGGSTOp.TypeS = ConvStr.StrTypeSame() Then
                 ConvCommon.ConvLog.SecLog.SecErrorMes = sKey1 & ConvStr.StrCantiMsgSame()
                 Call ConvCommon.ConvLog.AddSecLog(0)
             Else
