@@ -97,7 +97,7 @@ Partial Public Module FromSTB14
             startX, startY,
             startX + 1000.0, startY,
             startX, startY, endX, endY)
-        If Math.Abs(angle) > 45.0 Then direction = 1
+        If Math.Abs(angle) > 45.0 And Math.Abs(angle) < 135.0 Then direction = 1
 
         Return direction
     End Function
@@ -305,10 +305,10 @@ Partial Public Module FromSTB14
             End If
         End If
 
-        ' The flags are reset so that apw ends marked during the column pass are now resolved
-        ' against the member named in id_member.
-        startFound = False
-        endFound = False
+        ' The flags of apw ends marked during the column pass are reset so that those ends are now
+        ' resolved against the member named in id_member.
+        If startIdx > -1 AndAlso StbDocument.StbModel.StbNodes(startIdx).kind = ab.di.apw() AndAlso beamId <> StbDocument.StbModel.StbNodes(startIdx).id_member Then startFound = False
+        If endIdx > -1 AndAlso StbDocument.StbModel.StbNodes(endIdx).kind = ab.di.apw() AndAlso beamId <> StbDocument.StbModel.StbNodes(endIdx).id_member Then endFound = False
         If startIdx > -1 And endIdx > -1 Then
             If StbDocument.StbModel.StbNodes(startIdx).kind = ab.di.apw() Then
                 If beamId <> StbDocument.StbModel.StbNodes(startIdx).id_member Then
