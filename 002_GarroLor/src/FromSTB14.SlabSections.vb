@@ -200,7 +200,7 @@ Partial Public Module FromSTB14
                         Dim dH As Double = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).StbSecFigure.StbSecHaunch.depth_base
 
                         SSSSTAx.HN1LNG = StbModel.StbSections.StbSecSlabs_RC(ISLAB - 1).StbSecFigure.StbSecHaunch.length_haunch
-                        SSSSTAx.HN2ATU = SSSSTAx.HN1ATU
+                        SSSSTAx.HN2ATU = dH
                         SSSSTAx.HN2LNG = SSSSTAx.HN1LNG
 
                         '取り合いを含めて指定の場合は考慮する
