@@ -268,18 +268,20 @@ Partial Public Module FromSTB14
             断面情報を作成 = 0
             ' A directly written section is the marker, one more character and then four
             ' CMBSTR_SPACE separated numbers (height, width, web, flange), and it is always stored
-            ' as BOX. Fewer than four fields throws IndexOutOfRangeException. Val gives 0 for a
-            ' field that does not start with a number.
+            ' as BOX. Fewer than four fields keep the placeholder and the unknown-shape message.
+            ' Val gives 0 for a field that does not start with a number.
             If Left$(断面リスト名, 1) = GGUT14.constCls.CMBSTR_DESSIGN Then
                 Dim ss_name() As String = Split(Mid(断面リスト名, 3), GGUT14.constCls.CMBSTR_SPACE, -1, CompareMethod.Text)
-                SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_BOX, _
-                                           .HH = Val(ss_name(0)), _
-                                           .BB = Val(ss_name(1)), _
-                                           .TW = Val(ss_name(2)), _
-                                           .TF = Val(ss_name(3))}
-                SS_KEI = SS.KEI
-                ' A successful direct parse clears the unknown-shape message set just above.
-                ErrMSG = ""
+                If UBound(ss_name) >= 3 Then
+                    SS = New FileFormat.GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = GGUT14.constCls.SHAPE_BOX, _
+                                               .HH = Val(ss_name(0)), _
+                                               .BB = Val(ss_name(1)), _
+                                               .TW = Val(ss_name(2)), _
+                                               .TF = Val(ss_name(3))}
+                    SS_KEI = SS.KEI
+                    ' A successful direct parse clears the unknown-shape message set just above.
+                    ErrMSG = ""
+                End If
             End If
             Exit Function
         End If
