@@ -275,15 +275,17 @@ I_End:
             ' path also reaches here with Error_flag at -1.
             If Left(Section定義, 1) = cSym.Hyphen Then
                 ' The first two characters are dropped and the rest is split on
-                ' cSym.Dquotation. At least four parts are needed, or sP(3) is out of range,
+                ' cSym.Dquotation. At least four parts are needed, or the placeholder is kept,
                 ' and parts past the fourth are ignored. Example: if the rest is 300, 200, 9
                 ' and 12 joined by that separator, HH=300, BB=200, TW=9, TF=12.
                 Dim sP() As String = Split(Mid(Section定義, 3), cSym.Dquotation, -1, CompareMethod.Text)
                 ' Val reads only a leading number, so a part with no leading digits becomes 0
                 ' and is not rejected here.
-                Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = Val(sP(0)), .BB = Val(sP(1)), .TW = Val(sP(2)), .TF = Val(sP(3))} 'RR:ない
-                Section置換 = cSym.角パイプ
-                エラー内容 = ""
+                If sP.Length >= 4 Then
+                    Steel = New GGGSTAxStructure.SGGSTAxSHAPE With {.KEI = cSym.角パイプ, .HH = Val(sP(0)), .BB = Val(sP(1)), .TW = Val(sP(2)), .TF = Val(sP(3))} 'RR:ない
+                    Section置換 = cSym.角パイプ
+                    エラー内容 = ""
+                End If
             End If
             Error_flag = 0
         End If
