@@ -165,9 +165,8 @@ Partial Public Module FromSTB14
                             tw = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t1
                             tf = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_C(i).t2
 
-                            ' Only the two channel types below are handled. Any other type leaves
-                            ' sh as the caller passed it and tp at gEleTypeStee, yet ndx is still
-                            ' set to 0, so no placeholder and no note are produced.
+                            ' Only the two channel types below are handled. Any other type goes
+                            ' to the undefined-section fallback at OK_LINE with ndx still -1.
                             Select Case s_type.ToUpper
                                 ''[
                                 Case gEleTypeSteeC
@@ -205,6 +204,8 @@ Partial Public Module FromSTB14
                                         sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = Hh, .BB = Bb, .TW = tw, .TF = tf, .RR = 0}
                                         tp = gEleTypeSteelH
                                     End If
+                                Case Else
+                                    GoTo OK_LINE
                             End Select
                             ndx = 0
                             GoTo OK_LINE
@@ -304,12 +305,14 @@ OK_LINE:
             If Microsoft.VisualBasic.Left(sec_name, 1) = gSecTypeNoDefST Then
                 Dim aa2() As String
                 aa2 = Split(Mid(sec_name, 3), gStrAux, -1, CompareMethod.Text)
-                sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = Val(aa2(0)), .BB = Val(aa2(1)), .TW = Val(aa2(2)), .TF = Val(aa2(3))}
-                tp = gEleTypeSteelH
-                ' A name that carries its own dimensions is no longer reported as undefined, so
-                ' the note from the fallback above is cleared. Only names missing from every list
-                ' reach this parse.
-                err_name = ""
+                If UBound(aa2) >= 3 Then
+                    sh = New CCCSTAxStructure.SCCSTAxSHAPE With {.KEI = gEleTypeSteelH, .HH = Val(aa2(0)), .BB = Val(aa2(1)), .TW = Val(aa2(2)), .TF = Val(aa2(3))}
+                    tp = gEleTypeSteelH
+                    ' A name that carries its own dimensions is no longer reported as undefined, so
+                    ' the note from the fallback above is cleared. Only names missing from every list
+                    ' reach this parse.
+                    err_name = ""
+                End If
             End If
             ndx = 0
         End If
