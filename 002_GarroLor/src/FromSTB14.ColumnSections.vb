@@ -253,6 +253,9 @@ Partial Public Module FromSTB14
             Else
                 If CBPSTAcnt > 0 Then
                     writeRet = jobDb.WriteCBPSTA(CBPSTA, False)
+                    If writeRet <> 0 Then
+                        ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(writeRet))
+                    End If
                 End If
                 ' Entries are added only when at least one row exists past the placeholder
                 ' slot 0.
@@ -264,7 +267,7 @@ Partial Public Module FromSTB14
                             AddMENUONOFF(1323, 1)
                     End Select
                 End If
-                If CBPSTAcnt > 0 Then
+                If CBPSTAcnt > 0 AndAlso writeRet = 0 Then
                     AddMENUONOFF(1326, 1)
                 End If
                 If UBound(CCCSTA) > 0 Then
