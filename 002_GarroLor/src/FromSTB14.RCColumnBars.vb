@@ -525,7 +525,7 @@ Partial Public Module FromSTB14
             And (column.BSIN.xfuto = column.TSIN.xfuto) And (column.BSIN.yfuto = column.TSIN.yfuto) _
             And (column.BSIN.xhoso = column.TSIN.xhoso) And (column.BSIN.yhoso = column.TSIN.yhoso) _
             And (column.BSIN.Dsx = column.TSIN.Dsx) And (column.BSIN.Dsy = column.TSIN.Dsy) _
-            And (column.BHOOP.PIT = column.THOOP.PIT) And (column.BHOOP.XNUM = column.THOOP.XNUM) And (column.BHOOP.YNUM = column.THOOP.YNUM) _
+            And (column.BHOOP.PIT = column.THOOP.PIT) And (column.BHOOP.XNUM = column.THOOP.XNUM) And (column.BHOOP.YNUM = column.THOOP.YNUM) And (column.BHOOP.TYPS = column.THOOP.TYPS) _
             And (column.BHABA.PIT = column.THABA.PIT) Then
             column.TypeRC = ab.di.apj() 'ꊴꊳ(Same shape)
         End If
