@@ -92,7 +92,7 @@ Partial Public Class DataCheck
             End If
 
             ' Types 0 and 1 skip every check in this block. Type 2 enters it but is exempt
-            ' from the KUIT, PIT and Aki checks through the "<> 2" conditions.
+            ' from the KUIT, PIT and Aki checks.
             If CInt(FFFSTA(i).Type) >= 2 Then
 
                 '工法種類
@@ -120,8 +120,8 @@ Partial Public Class DataCheck
                     End If
                 End If
 
-                ' The pitch is only required when KUIT is 20 or more and Type is not 2.
-                If CInt(FFFSTA(i).KUIT) >= 20 AndAlso CInt(FFFSTA(i).Type) <> 2 Then
+                ' The pitch is only required when Type is 20 or more (two piles or more).
+                If CInt(FFFSTA(i).Type) >= 20 Then
                     '水平ピッチ（杭の中心ピッチ）
                     If FFFSTA(i).PIT <= 0 Then
                         ResMessage.AddError(msg.Msg0303 & i & msg.Msg0316)
@@ -148,9 +148,9 @@ Partial Public Class DataCheck
                 End If
 
                 '水平ピッチ（杭の外面-外面ピッチ）
-                Select Case CInt(FFFSTA(i).KUIT)
+                Select Case CInt(FFFSTA(i).Type)
                     Case 11, 12, 21, 31, 32, 33 '杭の外面-外面ピッチの場合は空白（杭の中心ピッチはXrefする）
-                        ' DXY is compared as text, so only exactly "0" matches. For these KUIT
+                        ' DXY is compared as text, so only exactly "0" matches. For these Type
                         ' codes the field must be "0". All other codes accept "0" or "1", so
                         ' values like "00" or " 1" fail.
                         If FFFSTA(i).DXY <> CStr(DXYList(0)) Then
