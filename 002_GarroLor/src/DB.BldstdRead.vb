@@ -24,8 +24,8 @@ Partial Public Class DB
         Dim wErr As Integer = 0
         Dim csr As SQLiteDataReader = Nothing
         Dim wcol As Integer
-        ' These are declared outside the row loop, so a NULL column keeps the previous row's
-        ' value, and that value goes to SetFieldByKey for the current row.
+        ' These are declared outside the row loop and cleared at the start of each row, so a NULL
+        ' column goes to SetFieldByKey as an empty string for the current row.
         Dim wWND As String = ""
         Dim wSYM As String = ""
         Dim wTIT As String = ""
@@ -61,6 +61,9 @@ Partial Public Class DB
                 If Not csr.Read() Then
                     Exit Do
                 End If
+                wWND = ""
+                wSYM = ""
+                wTIT = ""
 
                 ' Columns are matched by name, so column order does not matter and columns with
                 ' other names are ignored.
