@@ -347,14 +347,16 @@ Partial Public Class DB
                 ' WriteRefViewArrange only when the SELECT returns rows in id order. For example,
                 ' slot 2 reads the series stored under id 2.
                 For i = 1 To use_index - 1
-                    ' A view saved with no reference IDs or no layers has no series rows, so this
-                    ' read returns 10000 and the whole call reports failure.
+                    ' A view saved with no reference IDs or no layers has no series rows; that
+                    ' read leaves only slot 0 and is not treated as a failure.
                     _error_number = ReadViewIntSeries(i, rdatas(i).ViewRefID)
+                    If _error_number <> 0 AndAlso UBound(rdatas(i).ViewRefID) < 1 Then _error_number = 0
                     If _error_number <> 0 Then
                         _error_number = 10000
                         Exit For
                     End If
                     _error_number = ReadViewStringSeries(i, rdatas(i).ViewLayer)
+                    If _error_number <> 0 AndAlso UBound(rdatas(i).ViewLayer) < 1 Then _error_number = 0
                     If _error_number <> 0 Then
                         _error_number = 10000
                         Exit For
