@@ -588,10 +588,11 @@ Partial Public Class DB
 
         If AutoAccess Then Open()
 
-        ' Assumes every stored set holds 20 rows, one per category, and that one set is the base
-        ' written with index -1. The rest are floors. Example: 100 rows gives 100/20 - 1 = 4
-        ' floors, indices 0 to 3. CInt rounds halves to even, so 10 rows gives -0.5, which becomes
-        ' 0, and 9 rows gives -0.55, which becomes -1.
+        ' First guess at the floor count, taking 20 rows per set and one base set under index -1.
+        ' Example: 100 rows gives 100/20 - 1 = 4 floors, indices 0 to 3. Without a base set or
+        ' with categories missing the guess is too low, and the read below grows rdata to the
+        ' highest stored floor index. CInt rounds halves to even, so 10 rows gives -0.5, which
+        ' becomes 0, and 9 rows gives -0.55, which becomes -1.
         Dim reccount = CInt((GetRecordNumber(Queries.SqlQueryText.MateZsTableName(), "") / 20) - 1)
 
         ' Below 10 rows the table counts as empty, so rdata and Basedata keep the defaults built
@@ -653,11 +654,18 @@ Partial Public Class DB
 
 
                 ' Index -1 marks the shared base setting written by WriteMATEZS. Any other index
-                ' must lie below reccount, or the array access throws and is reported as 10000.
+                ' past the end of rdata grows the array with fresh entries.
                 If wIndexNo = -1 Then
                     DbCtrlErrCode = FillMatestdRow(Basedata, wHinmokuInNo, wHinmoku, wHinmokuData)
 
                 Else
+                    If wIndexNo > UBound(rdata) Then
+                        Dim wFrom As Integer = UBound(rdata) + 1
+                        ReDim Preserve rdata(wIndexNo)
+                        For ii = wFrom To wIndexNo
+                            rdata(ii) = New MATESTDxStructure
+                        Next
+                    End If
                     DbCtrlErrCode = FillMatestdRow(rdata(wIndexNo), wHinmokuInNo, wHinmoku, wHinmokuData)
                 End If
 
