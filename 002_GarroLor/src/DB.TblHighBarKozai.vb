@@ -382,6 +382,7 @@ Partial Public Class DB
                             rdata(cnt1).MM = cnt1
                         End If
                     Next J
+                    writeflag = True
                 End If
             End If
             dr.Close()
