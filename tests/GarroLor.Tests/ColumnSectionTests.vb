@@ -91,4 +91,24 @@ Public Class ColumnSectionTests
         Assert.Equal({"3 SS400"}, Steel())
     End Sub
 
+    <Fact>
+    Public Sub ASteelSectionRenamedOnItsFirstFloorTakesTheNextLetterWhenItsNewMarkClashesOnALaterFloor()
+        ' SC1 (section 102, 300 square) stands on floors 1 and 2 (column 45 runs from 1FL to RFL);
+        ' section 103, also SC1 but 350, on floor 2 (column 47) and section 104, SC1 at 400, on floors
+        ' 1 and 2 (column 48).
+        Load("id=""45"" name=""SC1"" idNode_bottom=""5""", "id=""45"" name=""SC1"" idNode_bottom=""1""",
+             "idNode_top=""11"" rotate=""0"" id_section=""102""", "idNode_top=""11"" rotate=""0"" id_section=""103""",
+             "idNode_bottom=""8"" idNode_top=""12"" rotate=""0"" id_section=""102""", "idNode_bottom=""4"" idNode_top=""12"" rotate=""0"" id_section=""104""",
+             "</StbSecColumn_S>",
+             "</StbSecColumn_S><StbSecColumn_S id=""103"" name=""SC1"" floor=""2"" kind_column=""COLUMN""><StbSecSteelColumn pos=""ALL"" shape=""BCR295-350x350x12"" strength_main=""BCR295"" /></StbSecColumn_S>" &
+             "<StbSecColumn_S id=""104"" name=""SC1"" floor=""1"" kind_column=""COLUMN""><StbSecSteelColumn pos=""ALL"" shape=""BCR295-400x400x12"" strength_main=""BCR295"" /></StbSecColumn_S>",
+             "</StbSecSteel>",
+             "<StbSecRoll-BOX name=""BCR295-350x350x12"" type=""BCR"" A=""350"" B=""350"" t=""12"" r=""30"" /><StbSecRoll-BOX name=""BCR295-400x400x12"" type=""BCR"" A=""400"" B=""400"" t=""12"" r=""30"" /></StbSecSteel>")
+        Run("ConvertColumnSection", 0)
+
+        ' 103 clashes with SC1 on floor 2 and becomes SC1a. 104 clashes with SC1 on floor 1 and
+        ' becomes SC1a, which clashes with 103 on floor 2: it goes on to SC1b, not back to SC1a.
+        Assert.Equal({"C1/1/1", "C1/1/1", "C1/1/1", "C1/1/1", "SC1/2/2", "SC1/2/2", "SC1a/2/3", "SC1b/2/4"}, Members())
+    End Sub
+
 End Class
