@@ -44,12 +44,15 @@ Partial Public Class DB
             _command.CommandText = sql
             dr = _command.ExecuteReader
 
-            ' Every row overwrites rdata, so the last row read wins. bn and dn are not reset
-            ' between rows, so a null field keeps the previous row's value.
+            ' Every row overwrites rdata, so the last row read wins. bn, dn and ver are cleared
+            ' at the start of each row, so a null field goes to SetFieldByKey as an empty string.
             Do
                 If Not dr.Read() Then
                     Exit Do
                 Else
+                    bn = ""
+                    dn = ""
+                    ver = ""
                     For i = 0 To dr.FieldCount - 1
                         If Not dr.IsDBNull(i) Then
                             Select Case dr.GetName(i)
