@@ -511,12 +511,25 @@ Partial Public Module FromSTB14
             ff = CStr(Bkai) & "～" & CStr(Tkai)
         End If
 
+        ' columnJointIds and CJTSTA are read with the same index from 1, and the first columnJointIds value
+        ' equal to ZikanGentyo supplies the joint code.
+        If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(columnJointIds) > 0 Then
+            '自動生成の柱梁継手符号がある場合追加
+            For i As Integer = 1 To UBound(columnJointIds)
+                If ZikanGentyo = columnJointIds(i) Then
+                    cstax.JCFugo = CJTSTA(i).Fugo
+                    Exit For
+                End If
+            Next
+
+        End If
+
         'cccstaxの内枠②のデータが同じ場合,CSubMasterKEYが見つかっても新しく出力
         Dim Kaisatu As Boolean
         Kaisatu = False
+        Dim c0 As Integer = 0
         '内枠②のデータが同じかチェック
         For kai = Bkai To Tkai
-            Dim c0 As Integer = 0
             Kaisatu = False
             ' Only entries whose code matches the current cstax.Fugo and whose Bkai..Tkai range
             ' covers this story are compared. After a rename, later entries are compared against
@@ -591,9 +604,9 @@ Partial Public Module FromSTB14
                     End If
                     ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn & ff & kihonfugo & ab.di.apl & ff & kihonfugo & Chr(97 + c0)
                     ' The suffix is Chr(97 + c0), so c0 from 0 to 25 gives a to z. A 27th
-                    ' differing entry gives Chr(123), which is not a letter. c0 restarts at 0 for
-                    ' each story, but cstax.Fugo keeps the last rename, so the next story compares
-                    ' with the renamed code and renames again from kihonfugo with "a".
+                    ' differing entry gives Chr(123), which is not a letter. c0 carries over from
+                    ' story to story, as cstax.Fugo keeps the last rename, so a conflict on a later
+                    ' story moves on to the next letter.
                     cstax.Fugo = kihonfugo & Chr(97 + c0)
                     For j As Integer = 1 To mem
                         defsec(j).DefFugo = cstax.Fugo
@@ -618,25 +631,12 @@ KaiNext:
             ' When the array is full it grows with 10 spare slots. For example, UBound 10 and BANC
             ' 11 give UBound 21. CCCSTAX is not trimmed afterwards.
             If UBound(CCCSTAX) < BANC Then ReDim Preserve CCCSTAX(BANC + 10) '再定義
-            ' JCFugo is not in this initializer; it is set only by the lookup below.
             CCCSTAX(BANC) = New FileFormat.CCCSTAxStructure With {.Bkai = Bkai, .Tkai = Tkai, .Fugo = cstax.Fugo, .ST = cstax.ST, .KEIJYO = cstax.KEIJYO,
             .DX = cstax.DX, .DY = cstax.DY, .TypeRC = cstax.TypeRC, .TKIN = cstax.TKIN, .BKIN = cstax.BKIN,
             .THOOP = cstax.THOOP, .BHOOP = cstax.BHOOP, .TSIN = cstax.TSIN, .BSIN = cstax.BSIN, .THABA = cstax.THABA,
             .BHABA = cstax.BHABA, .TypeS = cstax.TypeS, .TPat = cstax.TPat, .TXShape = cstax.TXShape, .TYShape = cstax.TYShape,
             .TKbr = cstax.TKbr, .TCFT = cstax.TCFT, .BPat = cstax.BPat, .BXShape = cstax.BXShape, .BYShape = cstax.BYShape,
-            .BKbr = cstax.BKbr, .BCFT = cstax.BCFT, .TOSI = cstax.TOSI}
-            ' columnJointIds and CJTSTA are read with the same index from 1, and the first columnJointIds value
-            ' equal to ZikanGentyo supplies the joint code.
-            If DevelopmentFlag.ColGirJointSTA AndAlso ZikanGentyo > 0 AndAlso UBound(columnJointIds) > 0 Then
-                '自動生成の柱梁継手符号がある場合追加
-                For i As Integer = 1 To UBound(columnJointIds)
-                    If ZikanGentyo = columnJointIds(i) Then
-                        CCCSTAX(BANC).JCFugo = CJTSTA(i).Fugo
-                        Exit For
-                    End If
-                Next
-
-            End If
+            .BKbr = cstax.BKbr, .BCFT = cstax.BCFT, .TOSI = cstax.TOSI, .JCFugo = cstax.JCFugo}
             For j As Integer = 1 To mem
                 defsec(j).DefSectionNo = BANC
             Next
