@@ -308,13 +308,13 @@ Partial Public Module FromSTB14
             ElseIf yuki1 = 90 Or yuki1 = 270 Then
                 Haperp = 1
             Else
-                ' For other angles, fold into the range 0 to 90 and treat anything over 45 as Y.
-                ' For example, 250 becomes 160 and then 70, giving 1. 120 becomes 30, giving 0. An
-                ' angle of exactly 135 folds to 45 and stays 0.
-                Do While yuki1 > 90
-                    yuki1 = yuki1 - 90
+                ' For other angles, fold into the range 0 to 180 and treat 45 to 135 as Y.
+                ' For example, 250 becomes 70, giving 1. 120 gives 1 and 160 gives 0. An angle of
+                ' exactly 45 or 135 stays 0.
+                Do While yuki1 > 180
+                    yuki1 = yuki1 - 180
                 Loop
-                If yuki1 > 45 Then Haperp = 1
+                If yuki1 > 45 And yuki1 < 135 Then Haperp = 1
             End If
 
             Dim ggh As Integer = ConvData.gGirPos(gnum).DefST
