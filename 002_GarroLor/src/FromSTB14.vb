@@ -547,6 +547,9 @@ Partial Public Module FromSTB14
                 Dim polyArray() As Poly3D.PolyNodeClass = Nothing
                 Poly3D.MakePolygon(Nothing, "", True, Nothing, polyArray, False)
                 ret = jdb.WritePolygon3DArray(JobData.PolygonArray)
+                If ret <> DB_ERR_OK Then
+                    g_strErrMsg.Add(jdb.GetErrorMsg(ret))
+                End If
                 ' Set only once the polygon array has been written; it stays False on every
                 ' earlier exit.
                 RealJobFile_HAIGID = True
