@@ -355,11 +355,11 @@ Partial Public Module FromSTB14
 				End If
 
 				' 各行部材[][]の内容をコピーする
-				ConvCommon.ConvLog.MemberRec.stbidnum = UBound(SBIM2SLBTHAI2(IdxSlab - 1).id)
+				ConvCommon.ConvLog.MemberRec.stbidnum = SBIM2SLBTHAI2(IdxSlab - 1).id.Count()
 				' RData is filled after reordering, so it holds the final corner order and the
 				' positions that include offsets.
-				ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(UBound(SBIM2SLBTHAI2(IdxSlab - 1).id))
-				For iNo = 1 To UBound(SBIM2SLBTHAI2(IdxSlab - 1).id)
+				ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(SBIM2SLBTHAI2(IdxSlab - 1).id.Count())
+				For iNo = 1 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count()
 					ConvCommon.ConvLog.MemberRec.stbIdNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo - 1)
 					ConvCommon.ConvLog.MemberRec.Wx(iNo - 1) = nodeKx2(iNo - 1)
 					ConvCommon.ConvLog.MemberRec.Wy(iNo - 1) = nodeKy2(iNo - 1)
