@@ -307,26 +307,31 @@ Partial Public Module FromSTB14
             If ret = -1 Then
                 If Left(sname, 3) = ab.di.skwave Then
                     ' The text after the three-character prefix must give at least two pieces
-                    ' split on kakko1, or w(1) is out of range. Val gives 0 for text that is not
-                    ' numeric.
+                    ' split on kakko1, or the placeholder below is kept. Val gives 0 for text
+                    ' that is not numeric.
                     Dim w() As String = Split(Mid(sname, 4), ab.di.kakko1, -1, CompareMethod.Text)
-                    s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
-                    .KEI = ab.di.shapeFB,
-                    .P1 = Val(w(0)),
-                    .P2 = Val(w(1))
-                    }
-                    warn = ""
-                    ret = 0
+                    If UBound(w) >= 1 Then
+                        s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
+                        .KEI = ab.di.shapeFB,
+                        .P1 = Val(w(0)),
+                        .P2 = Val(w(1))
+                        }
+                        warn = ""
+                        ret = 0
+                    End If
                 ElseIf Left(sname, 3) = ab.di.Lbar Then
                     ' Only the piece after the first shape12 is used, and it becomes the bar size
-                    ' P1. The warning quotes both the name and that piece.
+                    ' P1. The warning quotes both the name and that piece. Without that piece the
+                    ' placeholder below is kept.
                     Dim w() As String = Split(Mid(sname, 4), ab.di.shape12, -1, CompareMethod.Text)
-                    s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
-                    .KEI = ab.di.shape13,
-                    .P1 = Val(w(1))
-                    }
-                    warn = ab.di.warn2 & sname & ab.di.warn2a & w(1) & ab.di.warn2b
-                    ret = 0
+                    If UBound(w) >= 1 Then
+                        s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
+                        .KEI = ab.di.shape13,
+                        .P1 = Val(w(1))
+                        }
+                        warn = ab.di.warn2 & sname & ab.di.warn2a & w(1) & ab.di.warn2b
+                        ret = 0
+                    End If
                 End If
             End If
         End If
@@ -340,16 +345,19 @@ Partial Public Module FromSTB14
             warn = ab.di.warn1
             If Left(sname, 1) = ab.di.kakko2 Then
                 ' The text from the third character must split on kakko1 into at least four
-                ' pieces, which become box P1 to P4. The warning is then cleared.
+                ' pieces, which become box P1 to P4. The warning is then cleared. With fewer
+                ' pieces the placeholder and warn1 stay.
                 Dim w() As String = Split(Mid(sname, 3), ab.di.kakko1, -1, CompareMethod.Text)
-                s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
-                    .KEI = ab.di.shape03,
-                    .P1 = Val(w(0)),
-                    .P2 = Val(w(1)),
-                    .P3 = Val(w(2)),
-                    .P4 = Val(w(3))
-                    }
-                warn = ""
+                If UBound(w) >= 3 Then
+                    s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
+                        .KEI = ab.di.shape03,
+                        .P1 = Val(w(0)),
+                        .P2 = Val(w(1)),
+                        .P3 = Val(w(2)),
+                        .P4 = Val(w(3))
+                        }
+                    warn = ""
+                End If
             End If
             ret = 0
         End If
