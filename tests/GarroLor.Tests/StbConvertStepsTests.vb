@@ -103,4 +103,38 @@ Public Class StbConvertStepsTests
         Assert.Equal(2, messages.Count)
     End Sub
 
+    <Fact>
+    Public Sub AnSrcColumnSectionRenamedOnItsFirstFloorTakesTheNextLetterWhenItsNewMarkClashesOnALaterFloor()
+        ' The steel columns become SRC: SC1 (section 102, 600 square) on floors 1 and 2 (column 45
+        ' runs from 1FL to RFL), section 103, also SC1 but 700, on floor 2 (column 47) and section
+        ' 104, SC1 at 800, on floors 1 and 2 (column 48).
+        Dim section = Function(id As Integer, floor As Integer, size As Integer) _
+            "<StbSecColumn_SRC id=""" & id & """ name=""SC1"" floor=""" & floor & """ kind_column=""COLUMN"" D_reinforcement_main=""D25"" D_reinforcement_band=""D10"" strength_concrete=""FC24"">" &
+            "<StbSecFigure><StbSecRect DX=""" & size & """ DY=""" & size & """ /></StbSecFigure>" &
+            "<StbSecBar_Arrangement><StbSecRect_Column_Same count_main_X_1st=""4"" count_main_Y_1st=""4"" count_band_dir_X=""2"" count_band_dir_Y=""2"" pitch_band=""100"" /></StbSecBar_Arrangement>" &
+            "<StbSecSteelColumn_SRC pos=""ALL"" shape=""H-500x200x10x16"" strength_main=""SN400B"" /></StbSecColumn_SRC>"
+        Dim text As String = File.ReadAllText(Frame)
+        For Each pair As String() In {
+            New String() {"idNode_bottom=""5"" idNode_top=""9"" rotate=""0"" id_section=""102"" kind_structure=""S""", "idNode_bottom=""1"" idNode_top=""9"" rotate=""0"" id_section=""102"" kind_structure=""SRC"""},
+            New String() {"idNode_top=""10"" rotate=""0"" id_section=""102"" kind_structure=""S""", "idNode_top=""10"" rotate=""0"" id_section=""102"" kind_structure=""SRC"""},
+            New String() {"idNode_top=""11"" rotate=""0"" id_section=""102"" kind_structure=""S""", "idNode_top=""11"" rotate=""0"" id_section=""103"" kind_structure=""SRC"""},
+            New String() {"idNode_bottom=""8"" idNode_top=""12"" rotate=""0"" id_section=""102"" kind_structure=""S""", "idNode_bottom=""4"" idNode_top=""12"" rotate=""0"" id_section=""104"" kind_structure=""SRC"""}}
+            Assert.Contains(pair(0), text)
+            text = text.Replace(pair(0), pair(1))
+        Next
+        Dim steel As Integer = text.IndexOf("<StbSecColumn_S ")
+        text = text.Substring(0, steel) & section(102, 2, 600) & section(103, 2, 700) & section(104, 1, 800) &
+            text.Substring(text.IndexOf("</StbSecColumn_S>") + "</StbSecColumn_S>".Length)
+        File.WriteAllText(work & "Src14.stb", text)
+        OpenImport(work & "Src14.stb", work)
+        RunToMemberSteps()
+
+        Run("ConvertColumnSection", 0)
+
+        ' 103 clashes with SC1 on floor 2 and becomes SC1a. 104 clashes with SC1 on floor 1 and
+        ' becomes SC1a, which clashes with 103 on floor 2: it goes on to SC1b, not back to SC1a.
+        Assert.Equal({"C1/1/1", "C1/1/1", "C1/1/1", "C1/1/1", "SC1/3/2", "SC1/3/2", "SC1a/3/3", "SC1b/3/4"},
+                     StbConvert.ConvData.gGirPos.Skip(1).Select(Function(g) g.DefFugo & "/" & g.DefST & "/" & g.DefSectionNo).ToArray())
+    End Sub
+
 End Class
