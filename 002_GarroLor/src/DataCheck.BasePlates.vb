@@ -16,6 +16,7 @@ Partial Public Class DataCheck
 
         '初期化
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(NNNSTA))
         Dim JobDb As New DB(JobFile)
 
         Dim RebarDiaListA() As String
@@ -180,6 +181,7 @@ Partial Public Class DataCheck
 
         '初期化
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(BPLSTA))
         Dim JobDb As New DB(JobFile)
 
         'ReturnValue:0 エラー・警告なし
