@@ -17,6 +17,7 @@ Partial Public Class DataCheck
 
         ' A new instance replaces whatever the caller passed, so earlier messages are dropped.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(CJTSta))
         db = New DB(BasicTool.JobFile, "")
         WorkFugoCheck = New List(Of String)
         WorkFugoCheck.Add(di.Θ)
