@@ -10,6 +10,7 @@ Partial Public Class DataCheck
     Public Shared Function CheckFBBSta(FBBSTA() As GGGSTAxStructure, Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing, Optional ByVal RefFlag As Boolean = False) As Integer
         ' Any message object passed in by the caller is replaced, so earlier messages are lost.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(FBBSTA))
         Dim db As New DB(JobFile)
         ' RebarDiameter holds only the list entries and is used for the main bar, sub bar and
         ' extra bar checks.
@@ -370,8 +371,8 @@ Partial Public Class DataCheck
                 Next
             End If
 
-            ' ErrorNo must be sized to at least UBound(FBBSTA) whenever a row can be flagged. Rows
-            ' with no findings keep whatever value the caller passed in.
+            ' A passed ErrorNo must be sized to at least UBound(FBBSTA) whenever a row can be
+            ' flagged. Rows with no findings keep whatever value the caller passed in.
             If WarningF = True Then '警告
                 ErrorNo(n) = 1
             End If
