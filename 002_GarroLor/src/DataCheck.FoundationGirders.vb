@@ -22,6 +22,8 @@ Partial Public Class DataCheck
         ' ResMessage is always replaced, so any messages the caller passed in are dropped.
         ResMessage = New ReturnMessage()
 
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(FGGSTA))
+
         Dim db As New DB(BasicTool.JobFile, "")
 
         'パンチング配筋径
