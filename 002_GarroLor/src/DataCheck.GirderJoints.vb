@@ -15,6 +15,7 @@ Partial Public Class DataCheck
         ' A new ReturnMessage is always created here, so messages from an earlier call are not
         ' carried over. The result code counts only the messages added in this call.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(GJTSta))
 
         Dim retflag As Integer
 
