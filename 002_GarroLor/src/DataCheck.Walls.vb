@@ -21,6 +21,7 @@ Partial Public Class DataCheck
         ' ResMessage is always replaced with a new object. Any messages the caller passed in are
         ' discarded, and the counts behind the return code cover only this call.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(WWWSta))
 
         Dim rebarDList() As String = BasicTool.RebarDiameterList(False).ToArray
         Dim SYULst As New List(Of String) From {MsgText.SyuName1, MsgText.SyuName2, MsgText.SyuName3}
