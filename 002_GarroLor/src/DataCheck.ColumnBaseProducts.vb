@@ -16,6 +16,7 @@ Partial Public Class DataCheck
         ' Any messages the caller passed in are dropped, so the return level reflects this check
         ' alone.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(CBPSTA))
 
         Dim db1 As New DB(BasicTool.JobFile, "")
 
