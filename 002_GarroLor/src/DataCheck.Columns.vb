@@ -8,6 +8,7 @@ Partial Public Class DataCheck
     ''' </summary>
     Public Shared Function CheckCCCSta(CCCSta As FileFormat.CCCSTAxStructure(), Optional ByRef ErrorNo As Integer() = Nothing, Optional ByRef ResMessage As DataCheck.ReturnMessage = Nothing, Optional RefFlag As Boolean = False) As Integer
         ResMessage = New DataCheck.ReturnMessage()
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(CCCSta))
         Dim result As Integer
         Dim jobDb As New DB(BasicTool.JobFile, "")
         Dim rebarList As String() = BasicTool.RebarDiameterList(False).ToArray()
