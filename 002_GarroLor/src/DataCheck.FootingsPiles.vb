@@ -329,6 +329,7 @@ Partial Public Class DataCheck
     Public Shared Function CheckKUISta(KUISTA() As FileFormat.KUISTAxStructure, Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing, Optional RefFlag As Boolean = False) As Integer
 
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(KUISTA))
         Dim returnValue As Integer
         Dim KSDB As New DB(JobFile, "")
 
