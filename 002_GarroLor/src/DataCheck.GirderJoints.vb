@@ -286,6 +286,7 @@ Partial Public Class DataCheck
     Public Shared Function CheckGJJSta(ByVal GJJSta() As FileFormat.GJJSTAxStructure, Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing, Optional ByVal RefFlag As Boolean = False) As Integer
 
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(GJJSta))
 
         Dim retflag As Integer
 
@@ -710,6 +711,7 @@ Partial Public Class DataCheck
     ''' <remarks></remarks>
     Public Shared Function CheckBSIGSta(ByVal BSIGSta() As FileFormat.BSIGSTAxStructure, Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing, Optional ByVal RefFlag As Boolean = False) As Integer
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(BSIGSta))
 
         Dim retflag As Integer
 
@@ -943,6 +945,7 @@ Partial Public Class DataCheck
     Public Shared Function CheckKozaiMate(ByVal Dat() As FileFormat.KOZAIxStructure, Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing) As Integer
 
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(Dat))
         Dim flag As Integer
 
         Dim strList As New List(Of String)
