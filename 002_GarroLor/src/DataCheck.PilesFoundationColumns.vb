@@ -9,6 +9,7 @@ Partial Public Class DataCheck
         ' indexed by row number, so once any row is flagged it must be non-null with at least
         ' UBound(KUISTA) + 1 slots.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(KUISTA))
 
         Dim PDB As New DB(BasicTool.JobFile, "")
         Dim RebarDiaList() As String = BasicTool.RebarDiameterList(False).ToArray
@@ -264,6 +265,7 @@ Partial Public Class DataCheck
         ' ResMessage is always replaced. ErrorNo must hold at least UBound(FCCSTA) + 1 slots once
         ' any row is flagged.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(FCCSTA))
         Dim PDB As New DB(BasicTool.JobFile, "")
         Dim RebarDia As String() = BasicTool.RebarDiameterList(False).ToArray
         Dim RebarDiaList() As String = BasicTool.RebarDiameterList(False).ToArray
