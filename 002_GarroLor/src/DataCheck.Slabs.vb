@@ -18,6 +18,7 @@ Partial Public Class DataCheck
 
         ' Any message object passed in is replaced, so its earlier messages are discarded.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(SSSSta))
 
         Dim RET As Integer
 
