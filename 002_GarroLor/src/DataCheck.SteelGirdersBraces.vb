@@ -21,6 +21,7 @@ Optional ByVal RefFlag As Boolean = False
         ' Any object the caller passed in is replaced, so results reach the caller only through
         ' this ByRef argument.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(SBBSGSTA))
 
         Dim ResFlag As Integer '返り値フラグ
         Dim JobDb As New DB(BasicTool.JobFile, "")
@@ -242,6 +243,7 @@ Optional ByVal RefFlag As Boolean = False
 ) As Integer
 
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(BRACSta))
 
         Dim ResFlag As Integer '返り値フラグ
         Dim JobDb As New DB(BasicTool.JobFile, "")
