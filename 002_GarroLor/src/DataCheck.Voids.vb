@@ -20,6 +20,7 @@ Partial Public Class DataCheck
         ' Any ReturnMessage passed in is replaced, so earlier messages are dropped. The return
         ' value reflects only the messages from this call.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(VOIDSta))
         ' Diameters are matched as exact strings against this list. A value that is not spelled as
         ' a list entry counts as unknown.
         Dim strKEI() As String = BasicTool.RebarDiameterList(False).ToArray
