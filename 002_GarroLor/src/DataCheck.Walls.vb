@@ -317,6 +317,7 @@ Partial Public Class DataCheck
                                        Optional ByRef ErrorNo() As Integer = Nothing, Optional ByRef ResMessage As ReturnMessage = Nothing, Optional ByVal RefFlag As Boolean = False) As Integer
         ' As above, any incoming messages are replaced.
         ResMessage = New ReturnMessage
+        If ErrorNo Is Nothing Then ReDim ErrorNo(UBound(OWWSta))
 
         Dim rebarDList() As String = BasicTool.RebarDiameterList(False).ToArray
         Dim SYULst As New List(Of String) From {MsgText.SyuName4, MsgText.SyuName3}
