@@ -300,9 +300,8 @@ Partial Public Module FromSTB14
         ' For every storey in the range, each existing entry with the same code that covers that
         ' storey is compared field by field. An identical entry absorbs this section and the
         ' search jumps to the next storey. A differing entry forces a letter suffix onto the code.
+        Dim iSub As Integer = 0
         For j As Integer = BKai To TKai
-
-            Dim iSub As Integer = 0
 
             For m As Integer = 1 To SecCnt
                 ' After a rename, TmpSec.Fugo is the suffixed code, so later entries in this scan
@@ -384,7 +383,7 @@ Partial Public Module FromSTB14
                         Next
 
 
-                        ' iSub restarts at 0 for each storey. 0 gives "a" and 1 gives "b".
+                        ' iSub carries over from storey to storey. 0 gives "a" and 1 gives "b".
                         iSub += 1
 
                     End If
