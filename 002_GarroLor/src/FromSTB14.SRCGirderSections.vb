@@ -773,10 +773,10 @@ Partial Public Module FromSTB14
         ' girders are linked to that record and the loop moves to the next storey. If any field
         ' differs, this section is renamed with a letter suffix and the scan goes on, so later
         ' records in the table are compared under the new name.
+        ' dimarkk carries over from storey to storey, as GAXstr.Fugo keeps the last rename.
+        ' Chr(97 + dimarkk) gives "a" for 0, "b" for 1, and so on.
+        Dim dimarkk As Integer = 0
         For JtemInd = AnchorApndx To EndApndx
-            ' dimarkk restarts at zero for every storey, so suffixes start again at "a" on each
-            ' storey. Chr(97 + dimarkk) gives "a" for 0, "b" for 1, and so on.
-            Dim dimarkk As Integer = 0
             For Itemp1 = 1 To BKaiSou
                 ' The name test uses the current GAXstr.Fugo, which changes inside this loop after
                 ' a mismatch. Example: a record with Bkai 2 and Tkai 4 is a candidate only for
@@ -1042,8 +1042,8 @@ esame1:
             ' This uses the same storey-by-storey matching as the first pass, but a match links
             ' only mirrored girders. The field comparison already includes FKEI and HKEI on all
             ' three ends.
+            dimarkk = 0
             For JtemInd = AnchorApndx To EndApndx
-                Dim dimarkk As Integer = 0
                 For Itemp1 = 1 To BKaiSou
                     If GAXArray(Itemp1).Fugo = GAXstr.Fugo And (GAXArray(Itemp1).Bkai <= JtemInd And JtemInd <= GAXArray(Itemp1).Tkai) Then
                         Boolnowsame = False
@@ -1163,7 +1163,7 @@ esame1:
                             GoTo esame1_2
                         End If
                         AppCommon.StbData.ErrorInfo.SecErrorMes = AppCommon.FixedStr.DefKaisouMes() & FUGOMar & FUGOTempName & AppCommon.FixedStr.SeparatorOfBeamAndColumnFugo() & FUGOMar & FUGOTempName & Chr(97 + dimarkk)
-                        ' Letters follow the mirrored name and restart at "a" for each storey.
+                        ' Letters follow the mirrored name and carry over from storey to storey.
                         GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
                             If xf = False Then
