@@ -181,9 +181,9 @@ Partial Public Module FromSTB14
 
 
         cvf = False
+        Dim id As Integer = 0
         For i As Integer = Bkai To Tkai
 
-            Dim id As Integer = 0
             For ij As Integer = 1 To b
 
                 ' Candidates must share the name and cover floor i; a(0) is never read.
@@ -235,7 +235,7 @@ Partial Public Module FromSTB14
 
                         ConvCommon.ConvLog.SecLog.SecErrorMes = ab.di.apn() + FN11 + Cn + "の断面２" + FN11 + Cn + Chr(97 + id) '実間の符号
                         ' When an entry with the same name differs on this floor, the section
-                        ' is renamed with a letter suffix. The count restarts at 'a' on each
+                        ' is renamed with a letter suffix. The count carries over from floor to
                         ' floor: with Cn "G1", the first clash gives "G1a" and the second
                         ' "G1b". Later entries in this scan are compared under the new name.
                         ssss.Fugo = Cn + Chr(97 + id)
@@ -342,9 +342,9 @@ Lp1:
             Call CoordTool.SwapValue(ssss.LLLS, ssss.RLLS)
 
             cvf = False
+            id = 0
             For i As Integer = Bkai To Tkai
 
-                Dim id As Integer = 0
                 For ij As Integer = 1 To b
                     If a(ij).Fugo = ssss.Fugo And (a(ij).Bkai <= i And i <= a(ij).Tkai) Then
 
