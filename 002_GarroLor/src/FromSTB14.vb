@@ -529,7 +529,10 @@ Partial Public Module FromSTB14
 
                 '---MENUONOFFにお伺いを追加
                 jdb = New DB(JobFile, "")
-                jdb.WriteMENUONOFF(CsCnst.MENUONOFF_JOB_CREATE, topFloor)
+                ret = jdb.WriteMENUONOFF(CsCnst.MENUONOFF_JOB_CREATE, topFloor)
+                If ret <> DB_ERR_OK Then
+                    g_strErrMsg.Add(jdb.GetErrorMsg(ret))
+                End If
                 ' haigidNo starts at 0 for each import.
                 ret = jdb.WriteHAIGID(haigidNo)
 
