@@ -154,6 +154,33 @@ Public Class GirderStepTests
     End Sub
 
     <Fact>
+    Public Sub ASteelSectionRenamedOnItsFirstFloorTakesTheNextLetterWhenItsNewMarkClashesOnALaterFloor()
+        ' SG1 (section 202, no haunch) on floors 1 and 2 (girders 55 on 1FL and 53 on RFL); section
+        ' 203, also SG1 but with 500 haunches, on floor 2 (girder 56); section 204, SG1 with 700
+        ' haunches, on floors 1 and 2 (girders 57 on 1FL and 54 on RFL).
+        Dim text As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "Data", "TwoStoryFrame14.stb"))
+        For Each pair As String() In {
+            New String() {"idNode_start=""11"" idNode_end=""12"" id_section=""202""", "idNode_start=""11"" idNode_end=""12"" haunch_start=""700"" haunch_end=""700"" id_section=""204"""},
+            New String() {"</StbGirders>", "<StbGirder id=""55"" name=""SG1"" idNode_start=""1"" idNode_end=""2"" id_section=""202"" kind_structure=""S"" />" &
+                "<StbGirder id=""56"" name=""SG1"" idNode_start=""5"" idNode_end=""7"" haunch_start=""500"" haunch_end=""500"" id_section=""203"" kind_structure=""S"" />" &
+                "<StbGirder id=""57"" name=""SG1"" idNode_start=""3"" idNode_end=""4"" haunch_start=""700"" haunch_end=""700"" id_section=""204"" kind_structure=""S"" /></StbGirders>"},
+            New String() {"<StbSecSteel>", "<StbSecBeam_S id=""203"" name=""SG1"" floor=""2"" kind_beam=""GIRDER""><StbSecSteelBeam pos=""ALL"" shape=""H-500x200x10x16"" strength_main=""SN400B"" /></StbSecBeam_S>" &
+                "<StbSecBeam_S id=""204"" name=""SG1"" floor=""R"" kind_beam=""GIRDER""><StbSecSteelBeam pos=""ALL"" shape=""H-500x200x10x16"" strength_main=""SN400B"" /></StbSecBeam_S><StbSecSteel>"}}
+            Assert.Contains(pair(0), text)
+            text = text.Replace(pair(0), pair(1))
+        Next
+        Directory.CreateDirectory(work)
+        File.WriteAllText(work & "SteelGirders14.stb", text)
+        SetUp(work & "SteelGirders14.stb")
+        Run("SetBeams")
+
+        ' 203 clashes with SG1 on floor 2 and becomes SG1a. 204 clashes with SG1 on floor 1 and
+        ' becomes SG1a, which clashes with 203 on floor 2: it goes on to SG1b, not back to SG1a.
+        Assert.Equal({"G1:1", "G1:1", "SG1:2", "SG1b:4", "SG1:2", "SG1a:3", "SG1b:4"},
+                     StbConvert.ConvData.gGirPos.Skip(1).Select(Function(g) g.DefFugo & ":" & g.DefSectionNo).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub TheFoundationSectionStepGivesEachFootingItsRowAndLettersASecondSectionOfOneMark()
         ' Footings 61 and 62 on section 301 (F1, 2000 x 2400), 63 on section 302, also F1 but 2500
         ' square and with no direction given. As OnStb14Clicked's foundation step (ReadFoundations).
