@@ -113,10 +113,9 @@ Partial Public Module FromSTB14
         If DefTopFlangeHoso <> DefTopFlange Then txtColFloor = CStr(DefTopFlange) & "～" & CStr(DefTopFlangeHoso)
 
         ChkDef = False
+        ' The suffix count carries over from floor to floor, as the section keeps its last rename.
+        Dim RepetNum As Integer = 0
         For Z = DefTopFlange To DefTopFlangeHoso
-            ' The suffix count restarts on every floor, so each floor's renaming begins again at
-            ' "a".
-            Dim RepetNum As Integer = 0
             ChkDef = False
             For Kzi = 1 To setCccstStAxStructureArrayEndIndex
                 ' An earlier entry is a candidate only if it has the same Fugo and its Bkai..Tkai
