@@ -584,10 +584,10 @@ Partial Module FromSTB14
 
 		bNOLG = False
 		Dim i As Integer, j As Integer
+		' oyaku counts renames and carries over from story to story, as GG.Fugo keeps the last
+		' rename.
+		Dim oyaku As Integer = 0
 		For i = Bkai To Tkai
-			' oyaku counts renames within one story and starts again at 0 for the next story,
-			' while GG.Fugo keeps the last rename.
-			Dim oyaku As Integer = 0
 			For j = 1 To sectionCount
 				' And binds tighter than Or, so the test reads: same mark, and either (kind ο or
 				' avg whose stored story range covers i) or (kind avh or ail on any story). For
@@ -794,8 +794,8 @@ NextKai:
 			' check, the rename message always includes the story text, and GirKIND is set on
 			' every girder of the section, mirrored or not.
 			bNOLG = False
+			oyaku = 0
 			For i = Bkai To Tkai
-				Dim oyaku As Integer = 0
 				For j = 1 To sectionCount
 					If (sections(j).Fugo = GG.Fugo And ((GG.KIND = ab.di.ο Or GG.KIND = ab.di.avg) And (sections(j).Bkai <= i And i <= sections(j).Tkai) Or (GG.KIND = ab.di.avh Or GG.KIND = ab.di.ail))) Then
 						bNOLG = False
