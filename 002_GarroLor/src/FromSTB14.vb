@@ -529,7 +529,10 @@ Partial Public Module FromSTB14
 
                 '---MENUONOFFにお伺いを追加
                 jdb = New DB(JobFile, "")
-                jdb.WriteMENUONOFF(CsCnst.MENUONOFF_JOB_CREATE, topFloor)
+                ret = jdb.WriteMENUONOFF(CsCnst.MENUONOFF_JOB_CREATE, topFloor)
+                If ret <> DB_ERR_OK Then
+                    g_strErrMsg.Add(jdb.GetErrorMsg(ret))
+                End If
                 ' haigidNo starts at 0 for each import.
                 ret = jdb.WriteHAIGID(haigidNo)
 
@@ -547,6 +550,9 @@ Partial Public Module FromSTB14
                 Dim polyArray() As Poly3D.PolyNodeClass = Nothing
                 Poly3D.MakePolygon(Nothing, "", True, Nothing, polyArray, False)
                 ret = jdb.WritePolygon3DArray(JobData.PolygonArray)
+                If ret <> DB_ERR_OK Then
+                    g_strErrMsg.Add(jdb.GetErrorMsg(ret))
+                End If
                 ' Set only once the polygon array has been written; it stays False on every
                 ' earlier exit.
                 RealJobFile_HAIGID = True
