@@ -105,7 +105,8 @@ Partial Public Class DB
 
     ''' <summary>
     ''' Fills values(1..n) with the int series stored under index, in the order the SELECT returns
-    ''' them. Returns 10000 when no row exists, leaving values with only slot 0.
+    ''' them. Returns 0 when no row exists (a view saved with an empty list), leaving values with
+    ''' only slot 0.
     ''' </summary>
     Private Function ReadIntSeries(ByVal index As Integer, ByRef values() As Integer) As Integer
         Dim _error_number As Integer = 0
@@ -115,7 +116,7 @@ Partial Public Class DB
         ' index is an Integer, so the appended text is only digits and an optional minus sign.
         Dim count As Integer = GetRecordNumber(SqlQueryText.IntSeriesTable(), SqlQueryText.WhereIdEquals() & index)
         If count < 1 Then
-            ReadIntSeries = 10000
+            ReadIntSeries = 0
             Exit Function
         End If
         ' The preset defaults stay in any slot whose column is NULL.
@@ -172,7 +173,7 @@ Partial Public Class DB
         ReDim values(0)
         Dim count As Integer = GetRecordNumber(SqlQueryText.StringSeriesTable(), SqlQueryText.WhereIdEquals() & index)
         If count < 1 Then
-            ReadStringSeries = 10000
+            ReadStringSeries = 0
             Exit Function
         End If
         ReDim values(count)
@@ -348,15 +349,13 @@ Partial Public Class DB
                 ' slot 2 reads the series stored under id 2.
                 For i = 1 To use_index - 1
                     ' A view saved with no reference IDs or no layers has no series rows; that
-                    ' read leaves only slot 0 and is not treated as a failure.
+                    ' read leaves only slot 0 and is not a failure.
                     _error_number = ReadViewIntSeries(i, rdatas(i).ViewRefID)
-                    If _error_number <> 0 AndAlso UBound(rdatas(i).ViewRefID) < 1 Then _error_number = 0
                     If _error_number <> 0 Then
                         _error_number = 10000
                         Exit For
                     End If
                     _error_number = ReadViewStringSeries(i, rdatas(i).ViewLayer)
-                    If _error_number <> 0 AndAlso UBound(rdatas(i).ViewLayer) < 1 Then _error_number = 0
                     If _error_number <> 0 Then
                         _error_number = 10000
                         Exit For
@@ -530,8 +529,8 @@ Partial Public Class DB
     End Function
 
     ''' <summary>
-    ''' Reads one view's reference IDs into values(1..n); returns 10000 when the view has none
-    ''' stored.
+    ''' Reads one view's reference IDs into values(1..n); returns 0 with only slot 0 when the view
+    ''' has none stored.
     ''' </summary>
     Private Function ReadViewIntSeries(ByVal index As Integer, ByRef values() As Integer) As Integer
         Dim _error_number As Integer = 0
@@ -540,7 +539,7 @@ Partial Public Class DB
         ReDim values(0)
         Dim count As Integer = GetRecordNumber(SqlQueryText.ViewRefTable(), SqlQueryText.WhereIdEquals() & index)
         If count < 1 Then
-            ReadViewIntSeries = 10000
+            ReadViewIntSeries = 0
             Exit Function
         End If
         ReDim values(count)
@@ -582,7 +581,8 @@ Partial Public Class DB
     End Function
 
     ''' <summary>
-    ''' Reads one view's layer names into values(1..n); returns 10000 when the view has none stored.
+    ''' Reads one view's layer names into values(1..n); returns 0 with only slot 0 when the view
+    ''' has none stored.
     ''' </summary>
     Private Function ReadViewStringSeries(ByVal index As Integer, ByRef values() As String) As Integer
         Dim _error_number As Integer = 0
@@ -591,7 +591,7 @@ Partial Public Class DB
         ReDim values(0)
         Dim count As Integer = GetRecordNumber(SqlQueryText.ViewLayerTable(), SqlQueryText.WhereIdEquals() & index)
         If count < 1 Then
-            ReadViewStringSeries = 10000
+            ReadViewStringSeries = 0
             Exit Function
         End If
         ReDim values(count)

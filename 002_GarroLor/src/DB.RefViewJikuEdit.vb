@@ -659,7 +659,6 @@ Partial Public Class DB
 
                     'REFERENCE_VIEW_TABLE
                     status = ReadIntSeries(viewIndex, rdatas(viewIndex).ViewRefID)
-                    If status <> 0 AndAlso UBound(rdatas(viewIndex).ViewRefID) < 1 Then status = 0
                     ' A view saved with no reference IDs or no layers has no series rows; that read
                     ' leaves only slot 0 and is not a failure. Reading stops at the first view
                     ' whose reference IDs or layers fail. Later views keep only their frame kind
@@ -671,7 +670,6 @@ Partial Public Class DB
 
                     'REFERENCE_LAYER_TABLE
                     status = ReadViewStringSeries(viewIndex, rdatas(viewIndex).ViewLayer)
-                    If status <> 0 AndAlso UBound(rdatas(viewIndex).ViewLayer) < 1 Then status = 0
                     If status <> 0 Then
                         status = 10000
                         Exit For
