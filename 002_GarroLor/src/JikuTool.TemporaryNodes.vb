@@ -168,14 +168,14 @@ Partial Public Class JikuTool
                     KeiNode(OYA).PosiX = KeiNode(ID).PosiX
                     KeiNode(OYA).PosiY = KeiNode(ID).PosiY - JikuAki
                     KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
-                    KC = NSPY + 2
-                    If ANAOK(0, JC, KC, HC) = False Then
-                        OYA = INDNODE(JC, KC, HC)
-                        ID = INDNODE(JC, KC - 1, HC)
-                        KeiNode(OYA).PosiX = KeiNode(ID).PosiX
-                        KeiNode(OYA).PosiY = KeiNode(ID).PosiY + JikuAki
-                        KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
-                    End If
+                End If
+                KC = NSPY + 2
+                If ANAOK(0, JC, KC, HC) = False Then
+                    OYA = INDNODE(JC, KC, HC)
+                    ID = INDNODE(JC, KC - 1, HC)
+                    KeiNode(OYA).PosiX = KeiNode(ID).PosiX
+                    KeiNode(OYA).PosiY = KeiNode(ID).PosiY + JikuAki
+                    KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
                 End If
             Next
             For KC = 1 To NSPY + 1
@@ -186,14 +186,14 @@ Partial Public Class JikuTool
                     KeiNode(OYA).PosiY = KeiNode(ID).PosiY
                     KeiNode(OYA).PosiX = KeiNode(ID).PosiX - JikuAki
                     KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
-                    JC = NSPX + 2
-                    If ANAOK(0, JC, KC, HC) = False Then
-                        OYA = INDNODE(JC, KC, HC)
-                        ID = INDNODE(JC - 1, KC, HC)
-                        KeiNode(OYA).PosiY = KeiNode(ID).PosiY
-                        KeiNode(OYA).PosiX = KeiNode(ID).PosiX + JikuAki
-                        KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
-                    End If
+                End If
+                JC = NSPX + 2
+                If ANAOK(0, JC, KC, HC) = False Then
+                    OYA = INDNODE(JC, KC, HC)
+                    ID = INDNODE(JC - 1, KC, HC)
+                    KeiNode(OYA).PosiY = KeiNode(ID).PosiY
+                    KeiNode(OYA).PosiX = KeiNode(ID).PosiX + JikuAki
+                    KeiNode(OYA).PosiZ = KeiNode(ID).PosiZ
                 End If
             Next
             '201501
@@ -276,14 +276,14 @@ Partial Public Class JikuTool
                     KeiTori(OYA).PosiX = KeiTori(ID).PosiX
                     KeiTori(OYA).PosiY = KeiTori(ID).PosiY - JikuAki
                     KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
-                    KC = NSPY + 2
-                    If ANAOK(1, JC, KC, HC) = False Then
-                        OYA = INDNODE(JC, KC, HC)
-                        ID = INDNODE(JC, KC - 1, HC)
-                        KeiTori(OYA).PosiX = KeiTori(ID).PosiX
-                        KeiTori(OYA).PosiY = KeiTori(ID).PosiY + JikuAki
-                        KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
-                    End If
+                End If
+                KC = NSPY + 2
+                If ANAOK(1, JC, KC, HC) = False Then
+                    OYA = INDNODE(JC, KC, HC)
+                    ID = INDNODE(JC, KC - 1, HC)
+                    KeiTori(OYA).PosiX = KeiTori(ID).PosiX
+                    KeiTori(OYA).PosiY = KeiTori(ID).PosiY + JikuAki
+                    KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
                 End If
             Next
             For KC = 1 To NSPY + 1
@@ -294,14 +294,14 @@ Partial Public Class JikuTool
                     KeiTori(OYA).PosiY = KeiTori(ID).PosiY
                     KeiTori(OYA).PosiX = KeiTori(ID).PosiX - JikuAki
                     KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
-                    JC = NSPX + 2
-                    If ANAOK(1, JC, KC, HC) = False Then
-                        OYA = INDNODE(JC, KC, HC)
-                        ID = INDNODE(JC - 1, KC, HC)
-                        KeiTori(OYA).PosiY = KeiTori(ID).PosiY
-                        KeiTori(OYA).PosiX = KeiTori(ID).PosiX + JikuAki
-                        KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
-                    End If
+                End If
+                JC = NSPX + 2
+                If ANAOK(1, JC, KC, HC) = False Then
+                    OYA = INDNODE(JC, KC, HC)
+                    ID = INDNODE(JC - 1, KC, HC)
+                    KeiTori(OYA).PosiY = KeiTori(ID).PosiY
+                    KeiTori(OYA).PosiX = KeiTori(ID).PosiX + JikuAki
+                    KeiTori(OYA).PosiZ = KeiTori(ID).PosiZ
                 End If
             Next
             '201501
