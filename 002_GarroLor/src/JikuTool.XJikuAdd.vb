@@ -319,7 +319,7 @@ Partial Public Class JikuTool
         '開口補強筋の変更追加
         NV = UBound(JobClone.KEI402)
         For ND = 1 To NV
-            If Xno = JobClone.KEI402(ND).Sx Or (Xno = JobClone.KEI402(ND).Sx And OffsetX < 0) Then
+            If Xno < JobClone.KEI402(ND).Sx Or (Xno = JobClone.KEI402(ND).Sx And OffsetX < 0) Then
                 JobClone.KEI402(ND).Sx += 1
                 JobClone.KEI402(ND).Ex += 1
             ElseIf (Xno = JobClone.KEI402(ND).Sx And OffsetX > 0) Or
@@ -343,7 +343,7 @@ Partial Public Class JikuTool
                 If Xno < JobClone.KeiToolLine(ND).Frm1 Or (Xno = JobClone.KeiToolLine(ND).Frm1 And OffsetX < 0) Then
                     JobClone.KeiToolLine(ND).Frm1 += 1
                     JobClone.KeiToolLine(ND).Frm2 += 1
-                ElseIf (Xno = JobClone.KeiToolLine(ND).Frm2 And OffsetX > 0) Or
+                ElseIf (Xno = JobClone.KeiToolLine(ND).Frm1 And OffsetX > 0) Or
                     (Xno = JobClone.KeiToolLine(ND).Frm2 And OffsetX < 0) Or
                     (Xno > JobClone.KeiToolLine(ND).Frm1 And Xno < JobClone.KeiToolLine(ND).Frm2) Then
                     JobClone.KeiToolLine(ND).Frm2 += 1
