@@ -322,7 +322,7 @@ Partial Public Class JikuTool
         If JobClone.KeiEnko IsNot Nothing AndAlso UBound(JobClone.KeiEnko) <> 0 Then
             Cnt3 = UBound(JobClone.KeiEnko)
             For i = 1 To Cnt3
-                If VID < JobClone.KeiEnko(i).VID Then
+                If VID = JobClone.KeiEnko(i).VID Then
                     For cnt = i To Cnt3 - 1
 
                         JobClone.KeiEnko(cnt).ActiveFlag = JobClone.KeiEnko(cnt + 1).ActiveFlag
@@ -336,10 +336,12 @@ Partial Public Class JikuTool
                         JobClone.KeiEnko(cnt).EAngle = JobClone.KeiEnko(cnt + 1).EAngle
 
                     Next
-                    ReDim Preserve JobClone.KeiEnko(Cnt3 - 1)
-                    Exit For
+                    Cnt3 = Cnt3 - 1
+                    i = i - 1
+                    If i >= Cnt3 Then Exit For
                 End If
             Next
+            ReDim Preserve JobClone.KeiEnko(Cnt3)
         End If
 
         ' The 3D view range follows the same shifting rule as the tool lines.
