@@ -350,9 +350,9 @@ Partial Public Class JikuTool
         '円要素のKeiEnkoコマンド要素
         If JobClone.KeiEnko IsNot Nothing AndAlso UBound(JobClone.KeiEnko) <> 0 Then
             sn = UBound(JobClone.KeiEnko)
-            For i9 = 1 To sn
-                ' Only the first arc whose VID is above YnoB is shifted out. The loop then exits.
-                If YnoB < JobClone.KeiEnko(i9).VID Then
+            For i9 = sn To 1 Step -1
+                ' Every arc on line YnoB is shifted out, working back from the end.
+                If YnoB = JobClone.KeiEnko(i9).VID Then
                     For j9 = i9 To sn - 1
                         JobClone.KeiEnko(j9).ActiveFlag = JobClone.KeiEnko(j9 + 1).ActiveFlag
                         JobClone.KeiEnko(j9).Kai1 = JobClone.KeiEnko(j9 + 1).Kai1
@@ -367,7 +367,7 @@ Partial Public Class JikuTool
 
                     Next
                     ReDim Preserve JobClone.KeiEnko(sn - 1)
-                    Exit For
+                    sn = sn - 1
                 End If
             Next
         End If
