@@ -415,13 +415,13 @@ Jump25:
 
         UpperTiMaxNo = UBound(JobClone.KeiToolLine)
         For I = 1 To UpperTiMaxNo
-            ' Only lines with XYZ = 0 carry level numbers in Frm1..Frm2. At the top, Zno = Frm2
-            ' extends the range for either direction.
+            ' Only lines with XYZ = 0 carry level numbers in Frm1..Frm2. An upward insert at Frm1
+            ' or a downward insert at Frm2 extends the range.
             If JobClone.KeiToolLine(I).XYZ = 0 Then
                 If Zno < JobClone.KeiToolLine(I).Frm1 Or (Zno = JobClone.KeiToolLine(I).Frm1 And OffsetZ < 0) Then
                     JobClone.KeiToolLine(I).Frm1 = JobClone.KeiToolLine(I).Frm1 + 1
                     JobClone.KeiToolLine(I).Frm2 = JobClone.KeiToolLine(I).Frm2 + 1
-                ElseIf Zno = JobClone.KeiToolLine(I).Frm2 And OffsetZ > 0 Or
+                ElseIf Zno = JobClone.KeiToolLine(I).Frm1 And OffsetZ > 0 Or
                 Zno = JobClone.KeiToolLine(I).Frm2 And OffsetZ < 0 Or
                 Zno > JobClone.KeiToolLine(I).Frm1 And Zno < JobClone.KeiToolLine(I).Frm2 Then
                     JobClone.KeiToolLine(I).Frm2 = JobClone.KeiToolLine(I).Frm2 + 1
@@ -447,8 +447,8 @@ Jump28:
         'SCSIGD
         Stack = UBound(JobClone.SCSIGD)
         For I = 1 To Stack
-            ' Only downward inserts renumber these, for Z at or above Zno.
-            If Zno <= JobClone.SCSIGD(I).Z And OffsetZ < 0 Then
+            ' Entries above the inserted level are renumbered.
+            If Zno < JobClone.SCSIGD(I).Z Or (Zno = JobClone.SCSIGD(I).Z And OffsetZ < 0) Then
                 JobClone.SCSIGD(I).Z = JobClone.SCSIGD(I).Z + 1
             End If
         Next
