@@ -36,8 +36,7 @@ Partial Public Class JikuTool
         NumY = JobData.Nspy + 1
         NumZ = JobData.Nspz + 1
 
-        ' NodeMax counts every slot of the padded grid, so the node loop below expects KeiNode to
-        ' hold at least that many entries. With Nspx=Nspy=Nspz=1, NumX=NumY=NumZ=2 and
+        ' NodeMax counts every slot of the padded grid. With Nspx=Nspy=Nspz=1, NumX=NumY=NumZ=2 and
         ' NodeMax=4*4*4=64.
         Dim NodeMax = (NumX + 2) * (NumY + 2) * (NumZ + 2)
 
@@ -109,9 +108,9 @@ Partial Public Class JikuTool
         If JobData.KeiNode IsNot Nothing AndAlso UBound(JobData.KeiNode) <> 0 Then
             ' This builds NodeIndex, so MakeNodeIndex will not rebuild it until it is cleared.
             ReDim NodeIndex(NumX + 1, NumY + 1, NumZ + 1)    'X,Y,Z座標インデックス->節点No
-            ReDim NodeXYZ(NodeMax)
+            ReDim NodeXYZ(UBound(JobData.KeiNode))
 
-            For i = 1 To NodeMax
+            For i = 1 To UBound(JobData.KeiNode)
                 ' Each node's VID1, VID2 and HID must already appear in VIDIndex and HIDIndex, or
                 ' Tno is read from a missing entry.
                 n1 = VIDIndex(JobData.KeiNode(i).VID1).Tno
@@ -408,6 +407,10 @@ Partial Public Class JikuTool
     Public Shared Sub XJikuAdd(ByVal Xno As Integer, ByVal OffsetX As Double, Optional ByVal NewName As String = Nothing, Optional ByVal GaugeFlag As Boolean = True, Optional ByVal IOjob As String = "")
 
         If UBound(JobData.KeiNode) >= 1 Then
+            '　ジョブ名が指定された時に，変更する
+            If IOjob <> "" Then
+                JikuTool.selectedJob = IOjob
+            End If
             Dim GaugeTxt(2) As String
             GaugeTxt(1) = ab.di.bna()
             GaugeTxt(2) = ab.di.bmu()
