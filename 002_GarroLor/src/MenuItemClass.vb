@@ -54,14 +54,15 @@ Public Class MenuItemClass
         Public SmallImage As Image
         Public ToolTipText As String
         ''' <summary>
-        ''' This Initialize resets ID, Text and SmallImage but leaves ToolTipText as it was. A
-        ''' ModeButtonStructure that is reused after Initialize keeps its previous tooltip. Every
-        ''' other structure in this region clears ToolTipText to "".
+        ''' This Initialize resets ID, Text, SmallImage and ToolTipText. A
+        ''' ModeButtonStructure that is reused after Initialize starts with an empty tooltip. Every
+        ''' other structure in this region also clears ToolTipText to "".
         ''' </summary>
         Sub Initialize()
             ID = 0
             Text = ""
             SmallImage = Nothing
+            ToolTipText = ""
         End Sub
     End Structure
     Structure OrbMenuItemStructure
