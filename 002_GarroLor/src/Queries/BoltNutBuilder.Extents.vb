@@ -632,7 +632,7 @@ Partial Friend Class BoltNutBuilder
                 segX(segCount, cornerA + offset) = ptX(baseRow, cornerA + offset)
                 segY(segCount, cornerA + offset) = ptY(baseRow, cornerA + offset)
                 segZ(segCount, cornerA + offset) = ptZ(baseRow, cornerA + offset)
-                If CoordTool.CalcCrossLinePlane(ptX(otherRow, otherA), ptY(otherRow, otherA), ptZ(otherRow, otherA), ptX(otherRow, otherC), ptY(otherRow, otherC), ptZ(otherRow, otherC), planeA, planeB, planeC, planeD, crossX, crossY, crossZ) <> -1 Then
+                If CoordTool.CalcCrossLinePlane(ptX(otherRow, otherA + offset), ptY(otherRow, otherA + offset), ptZ(otherRow, otherA + offset), ptX(otherRow, otherC + offset), ptY(otherRow, otherC + offset), ptZ(otherRow, otherC + offset), planeA, planeB, planeC, planeD, crossX, crossY, crossZ) <> -1 Then
                     segX(segCount, cornerB + offset) = crossX
                     segY(segCount, cornerB + offset) = crossY
                     segZ(segCount, cornerB + offset) = crossZ
@@ -657,7 +657,7 @@ Partial Friend Class BoltNutBuilder
                 segX(segCount, cornerD + offset) = ptX(baseRow, cornerD + offset)
                 segY(segCount, cornerD + offset) = ptY(baseRow, cornerD + offset)
                 segZ(segCount, cornerD + offset) = ptZ(baseRow, cornerD + offset)
-                If CoordTool.CalcCrossLinePlane(ptX(otherRow, otherB), ptY(otherRow, otherB), ptZ(otherRow, otherB), ptX(otherRow, otherD), ptY(otherRow, otherD), ptZ(otherRow, otherD), planeA, planeB, planeC, planeD, crossX, crossY, crossZ) <> -1 Then
+                If CoordTool.CalcCrossLinePlane(ptX(otherRow, otherB + offset), ptY(otherRow, otherB + offset), ptZ(otherRow, otherB + offset), ptX(otherRow, otherD + offset), ptY(otherRow, otherD + offset), ptZ(otherRow, otherD + offset), planeA, planeB, planeC, planeD, crossX, crossY, crossZ) <> -1 Then
                     segX(segCount, cornerA + offset) = crossX
                     segY(segCount, cornerA + offset) = crossY
                     segZ(segCount, cornerA + offset) = crossZ
