@@ -332,9 +332,13 @@ Partial Friend Class BoltNutBuilder
                           ByVal ptX(,) As Double, ByVal ptY(,) As Double, ByVal ptZ(,) As Double,
                           ByVal edgeFrom As Integer, ByVal edgeTo As Integer, ByVal edgeDist As Double,
                           ByVal pitch As Double, ByVal thickness As Double, ByVal boltLength As Double, ByVal tailLength As Double, ByVal boltSize As Double)
-        ' Capacity is tested once, before any point is added. A full array makes this call add no
-        ' bolts.
-        If rowCount + 1 > UBound(rowX, 1) Then Exit Sub
+        ' Capacity is tested once, before any point is added. An array without room for every
+        ' point of both halves makes this call add no bolts.
+        Dim needed As Integer = 0
+        For k As Integer = 0 To colCount
+            If skipFlags(k) = 0 Then needed = needed + 2
+        Next k
+        If rowCount + needed > UBound(rowX, 1) Then Exit Sub
 
         ' Only records from firstRow on were added by this call, and only those get the head/tail
         ' pass below.
