@@ -146,6 +146,7 @@ Namespace Global.Queries
 				' Segment 1 then starts at the anchor cut, and this overrides the joint end set on
 				' segment 2 above.
 				If FileFormat.BasePlateStaticData.ANKSB > 0.0 Then
+					jointznzmin = nds.z + FileFormat.BasePlateStaticData.ANKSB
 					Dim jplane As New CoordTool.Plane3D(0, 0, jointznzmin, 1000, 0, jointznzmin, 0, 1000, jointznzmin)
 					Dim jp As New CoordTool.Point3D
 					If CoordTool.CalcCrossLinePlane(nds, ene, jplane, jp) <> -1 Then
