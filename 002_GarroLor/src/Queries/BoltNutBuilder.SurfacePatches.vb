@@ -13,6 +13,7 @@ Partial Friend Class BoltNutBuilder
         Dim nSize As Integer
         Dim nYMax As Integer
         Dim nPos As Integer
+        Dim nLast As Integer
         Dim nCnt As Integer
         Dim nRow As Integer
         Dim strPat As String
@@ -95,8 +96,8 @@ Partial Friend Class BoltNutBuilder
         strShape2 = ""
 
         ' Exits when ptX has no row beyond 0 and leaves outX, outY and outZ as the caller passed
-        ' them. It also guarantees that slot 0 never takes the step-back branch below, which would
-        ' read nLn(-1).
+        ' them. It also guarantees that slot 0 never takes the step-back branch below, which has
+        ' no earlier slot to step back by.
         If UBound(ptX, 1) = 0 Then Exit Sub
 
         ReDim nLn(2)
@@ -121,8 +122,8 @@ Partial Friend Class BoltNutBuilder
                     strPat = SCLib4.NoSpc(GarroLor.FileFormat.ColumnStaticData.BPat)
                     nInd(nshap) = 1
                     ' The joint slot is used only when the joint flag is set and the joint
-                    ' position is above ANKSB.
-                    If GarroLor.FileFormat.ColumnHaiData.Joint.Flag = 0 OrElse GarroLor.FileFormat.ColumnHaiData.Joint.Pos <= GarroLor.FileFormat.BasePlateStaticData.ANKSB Then
+                    ' position is above ANKSB, or there is no base-plate data.
+                    If GarroLor.FileFormat.ColumnHaiData.Joint.Flag = 0 OrElse (GarroLor.FileFormat.BasePlateStaticData IsNot Nothing AndAlso GarroLor.FileFormat.ColumnHaiData.Joint.Pos <= GarroLor.FileFormat.BasePlateStaticData.ANKSB) Then
                         Continue For
                     End If
                 Case 2
@@ -179,11 +180,11 @@ Partial Friend Class BoltNutBuilder
             nXCnts = nXCnts + 1
 
             ' If the previous block ended on the last row of ptX, this slot steps back by the
-            ' previous slot's length and reuses its rows. For example, with a single 4-row top
+            ' last used slot's length and reuses its rows. For example, with a single 4-row top
             ' block and an upper bound of 4, nPos is 4 after the top, so the bottom slot reads
             ' rows 1 to 4 again.
             If nPos >= ptX.GetUpperBound(0) Then
-                nPos = nPos - nLn(nshap - 1)
+                nPos = nPos - nLast
             End If
 
             ' Column 0 of a block's first row holds the slot's column count, where -1 stands for
@@ -194,6 +195,7 @@ Partial Friend Class BoltNutBuilder
             If nYMax < nCnt Then nYMax = nCnt
 
             nPos = nPos + nLn(nshap)
+            nLast = nLn(nshap)
 
         Next nshap
 
@@ -205,6 +207,7 @@ Partial Friend Class BoltNutBuilder
 
         nbase = 0
         nPos = 0
+        nLast = 0
 
         For nshap = 0 To 2
 
@@ -228,7 +231,7 @@ Partial Friend Class BoltNutBuilder
                 ' This must apply the same step-back as the first pass. If it differs, the rows
                 ' read here no longer match the counts used to size the outputs.
                 If nPos >= ptX.GetUpperBound(0) Then
-                    nPos = nPos - nLn(nshap - 1)
+                    nPos = nPos - nLast
                 End If
 
                 outX(nbase, 0) = ptX(nPos + 1, 0)
@@ -367,11 +370,11 @@ Partial Friend Class BoltNutBuilder
                                     nSrc = 2
                                 End If
 
-                                outX(nbase, nCol + 4 * nLoop) = ptX(nSrc, nCol + 4 * nLoop)
+                                outX(nbase, nCol + 4 * nLoop) = ptX(nSrc + nPos, nCol + 4 * nLoop)
 
-                                outY(nbase, nCol + 4 * nLoop) = ptY(nSrc, nCol + 4 * nLoop)
+                                outY(nbase, nCol + 4 * nLoop) = ptY(nSrc + nPos, nCol + 4 * nLoop)
 
-                                outZ(nbase, nCol + 4 * nLoop) = ptZ(nSrc, nCol + 4 * nLoop)
+                                outZ(nbase, nCol + 4 * nLoop) = ptZ(nSrc + nPos, nCol + 4 * nLoop)
 
                             Next nCol
 
@@ -743,6 +746,7 @@ Partial Friend Class BoltNutBuilder
                 End Select
                 ' Only used slots advance nPos, matching the first pass.
                 nPos = nPos + nLn(nshap)
+                nLast = nLn(nshap)
             End If
         Next nshap
     End Sub
