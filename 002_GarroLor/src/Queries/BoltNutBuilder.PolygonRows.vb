@@ -362,15 +362,15 @@ Partial Friend Class BoltNutBuilder
                                 ' of PMDNo.
                                 Call CollectSegmentPairs(JNo, PMDNo, Pol1P, Pol2P, Pol3P, PbCut, Pba1, Pba2, Pba3, Pbb1, Pbb2, Pbb3)
 
-                                ' This loop passes mycnt + 1 as the fifth argument, where the
-                                ' other opening loops pass Pbb1(mycnt). When PbCut is 0 the loop
+                                ' This loop passes Pbb1(mycnt) as the fifth argument, like the
+                                ' other opening loops. When PbCut is 0 the loop
                                 ' body does not run.
                                 For mycnt = 1 To PbCut
                                     ''パネル用のSet
                                     Call BuildBoltNutPoints(JNo, mycnt, Pba1, Pba2, Pba3, _
                                              PbNo1, Wall1P, Wall2P, Wall3P, _
                                              PbNo2, Pbx, Pby, Pbz, _
-                                             PStr1, mycnt + 1, Pbb2(mycnt), Pbb3(mycnt), True)
+                                             PStr1, Pbb1(mycnt), Pbb2(mycnt), Pbb3(mycnt), True)
 
                                 Next
 
