@@ -234,7 +234,7 @@ Partial Class PolygonBuilder
         wallData.SinEz = endPoint.z
         '記録データのための出力
         '実データの個数を読み込む
-        wallData.SolidNum = UBound(wallX)
+        wallData.SolidNum = wallCount
         ReDim wallData.Solids(wallData.SolidNum)
         For i As Integer = 1 To wallData.SolidNum
             wallData.Solids(i) = New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = wallX(i, 0)}
@@ -479,14 +479,14 @@ Partial Class PolygonBuilder
                     '左面
                     If dirFlag = 0 Then
                         For k As Integer = 1 To half
-                            CoordTool.CalcMove3D(outX(row, k + half), outY(row, k + half), outZ(row, k + half), outX(row, k), outY(row, k), outZ(row, k), outX(row, k + half), outY(row, k + half), outZ(row, k + half), leftMove, movedX, movedY, movedZ)
+                            CoordTool.CalcMove3D(outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), outX(outCount, k), outY(outCount, k), outZ(outCount, k), outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), leftMove, movedX, movedY, movedZ)
                             outX(outCount, k + half) = movedX
                             outY(outCount, k + half) = movedY
                             outZ(outCount, k + half) = movedZ
                         Next
                     Else
                         For k As Integer = 1 To half
-                            CoordTool.CalcMove3D(outX(row, k), outY(row, k), outZ(row, k), outX(row, k + half), outY(row, k + half), outZ(row, k + half), outX(row, k), outY(row, k), outZ(row, k), leftMove, movedX, movedY, movedZ)
+                            CoordTool.CalcMove3D(outX(outCount, k), outY(outCount, k), outZ(outCount, k), outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), outX(outCount, k), outY(outCount, k), outZ(outCount, k), leftMove, movedX, movedY, movedZ)
                             outX(outCount, k) = movedX
                             outY(outCount, k) = movedY
                             outZ(outCount, k) = movedZ
@@ -497,14 +497,14 @@ Partial Class PolygonBuilder
                     '右面
                     If dirFlag = 0 Then
                         For k As Integer = 1 To half
-                            CoordTool.CalcMove3D(outX(row, k), outY(row, k), outZ(row, k), outX(row, k + half), outY(row, k + half), outZ(row, k + half), outX(row, k), outY(row, k), outZ(row, k), rightMove, movedX, movedY, movedZ)
+                            CoordTool.CalcMove3D(outX(outCount, k), outY(outCount, k), outZ(outCount, k), outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), outX(outCount, k), outY(outCount, k), outZ(outCount, k), rightMove, movedX, movedY, movedZ)
                             outX(outCount, k) = movedX
                             outY(outCount, k) = movedY
                             outZ(outCount, k) = movedZ
                         Next
                     Else
                         For k As Integer = 1 To half
-                            CoordTool.CalcMove3D(outX(row, k + half), outY(row, k + half), outZ(row, k + half), outX(row, k), outY(row, k), outZ(row, k), outX(row, k + half), outY(row, k + half), outZ(row, k + half), rightMove, movedX, movedY, movedZ)
+                            CoordTool.CalcMove3D(outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), outX(outCount, k), outY(outCount, k), outZ(outCount, k), outX(outCount, k + half), outY(outCount, k + half), outZ(outCount, k + half), rightMove, movedX, movedY, movedZ)
                             outX(outCount, k + half) = movedX
                             outY(outCount, k + half) = movedY
                             outZ(outCount, k + half) = movedZ
