@@ -117,6 +117,7 @@ Partial Friend Class PolygonBuilder
                                             TBox1 = New CoordTool.Point3D(TBox(t3d0)) '3D回転移動後の平面座標
                                             '3D回転移動
                                             CoordTool.AxisRotate(TBox(t3d0), LP0, LP1, tcenteleveldegree, TBox1)
+                                            TBox(t3d0) = TBox1
                                         Next
                                     Else
                                         '指定があるとき
