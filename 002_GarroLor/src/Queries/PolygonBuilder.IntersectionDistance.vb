@@ -146,6 +146,7 @@ Partial Friend Class PolygonBuilder
                                         For cornerNo As Integer = 1 To 8
                                             Dim rotated As New GarroLor.CoordTool.Point3D(corners(cornerNo))
                                             GarroLor.CoordTool.AxisRotate(corners(cornerNo), axisStart, axisEnd, lineAngle, rotated)
+                                            corners(cornerNo) = rotated
                                         Next
                                     Else
                                         ' Stored solids must list eight corners in the same order
