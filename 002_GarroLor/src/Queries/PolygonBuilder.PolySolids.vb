@@ -264,7 +264,7 @@ NEXTNO:
             SFG2.SinEx = CP2.x
             SFG2.SinEy = CP2.y
             SFG2.SinEz = CP2.z
-            SFG2.SolidNum = UBound(ZP1, 1)
+            SFG2.SolidNum = ZKIDN
             ReDim SFG2.Solids(SFG2.SolidNum)
             For I = 1 To SFG2.SolidNum
                 SFG2.Solids(I) = New Polygon3DArrayxStructure.Polygon3DSolid With {.PointNum = CInt(ZP1(I, 0)), .PointFlag = 0, .PointNot = False}
