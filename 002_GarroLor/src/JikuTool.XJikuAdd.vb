@@ -395,6 +395,10 @@ Partial Public Class JikuTool
 
         '
         If UBound(JobData.KeiNode) < 1 Then Exit Sub
+        '　ジョブ名が指定された時に，変更する
+        If IOjob <> "" Then
+            selectedJob = IOjob
+        End If
         ' Past this point KeiNode has entries, since arrays are used from index 1 and a UBound
         ' below 1 exits before any gauge is shown.
         GaugeTxt(1) = branerexPMenu.Ksosys.ccr
