@@ -384,6 +384,10 @@ Partial Public Class JikuTool
         ' Nodes start at index 1, so an upper bound below 1 means there are no nodes and nothing
         ' is done.
         If UBound(JobData.KeiNode) < 1 Then Exit Sub
+        '　ジョブ名が指定された時に，変更する
+        If IOjob <> "" Then
+            selectedJob = IOjob
+        End If
 
         Dim Gtxt(2) As String
 
