@@ -351,6 +351,10 @@ Partial Public Class JikuTool
     ''' </summary>
     Public Shared Sub YJikuDelete(ByVal Yno As Integer, Optional ByVal GaugeFlag As Boolean = True, Optional IOjob As String = "")
         If UBound(JobData.KeiNode) < 1 Then Exit Sub
+        '　ジョブ名が指定された時に，変更する
+        If IOjob <> "" Then
+            selectedJob = IOjob
+        End If
         Dim GaugeTxt(2) As String, GaugePer(2) As Integer
         GaugeTxt(1) = LTT.GetText("StaticText231") 'データ配列作成中・・・
         GaugeTxt(2) = LTT.GetText("StaticText186") '画面描画中・・・
