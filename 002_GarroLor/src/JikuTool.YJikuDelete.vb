@@ -407,6 +407,10 @@ Partial Public Class JikuTool
         ' Arrays here are used from index 1, so an upper bound below 1 means there are no nodes to
         ' place a line among.
         If UBound(JobData.KeiNode) < 1 Then Return
+        '　ジョブ名が指定された時に，変更する
+        If IOjob <> "" Then
+            selectedJob = IOjob
+        End If
         ' Index 0 of these gauge arrays is not used. Row 1 is the main step and row 2 the sub
         ' step.
         Dim GaugeTxt(2) As String
