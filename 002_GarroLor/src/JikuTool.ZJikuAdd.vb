@@ -498,6 +498,10 @@ Jump28:
         If UBound(JobData.KeiNode) < 1 Then
             Exit Sub
         End If
+        '　ジョブ名が指定された時に，変更する
+        If IOjob <> "" Then
+            selectedJob = IOjob
+        End If
 
         Dim GaugeTxt(2) As String
         GaugeTxt(1) = JikuStringListray.JikuT0009
