@@ -111,4 +111,38 @@ Public Class JikuToolTests
         Assert.Equal(3, UBound(JobData.KeiNode)) : Assert.Equal(3, JobData.Nspx)
     End Sub
 
+    ''' <summary>The grid of SetUpSpans with its planes (VID 1-3 X1-X3, 4-5 Y1-Y2, 6-9 outer; HID 1-2 levels, 3-4 outer) and two nodes at Y1.</summary>
+    Private Shared Sub SetUpGrid()
+        SetUpSpans()
+        JobData.Nspx = 2 : JobData.Nspy = 1 : JobData.Nspz = 1
+        JobData.KEI001.MaxVID = 9 : JobData.KEI001.MaxHID = 4 : JobData.KEI001.MaxNID = 2
+        JobData.SpanTX = {0, 6000, 7000} : JobData.SpanTY = {0, 5000} : JobData.SpanTZ = {0, 3500}
+        JobData.JikuName.Xname = {"", "X1", "X2", "X3"} : JobData.JikuName.Yname = {"", "Y1", "Y2"} : JobData.JikuName.Zname = {"", "1F", "2F"}
+        Dim tno() As Integer = {0, 1, 2, 3, 1, 2, -1, -2, -1, -2}
+        ReDim JobData.VerticalPlane(9)
+        JobData.VerticalPlane(0) = New FileFormat.VerticalPlanexStructure
+        For i As Integer = 1 To 9
+            JobData.VerticalPlane(i) = New FileFormat.VerticalPlanexStructure With {.VID = i, .Syu = If(i <= 3 OrElse i = 6 OrElse i = 7, 1, 2), .Tno = tno(i), .Kai1 = 1, .Kai2 = 2}
+        Next
+        JobData.HorizontalPlane = {New FileFormat.HorizontalPlanexStructure,
+            New FileFormat.HorizontalPlanexStructure With {.HID = 1, .Syu = 1, .Zno = 1}, New FileFormat.HorizontalPlanexStructure With {.HID = 2, .Syu = 1, .Zno = 2},
+            New FileFormat.HorizontalPlanexStructure With {.HID = 3, .Syu = 1, .Zno = -1}, New FileFormat.HorizontalPlanexStructure With {.HID = 4, .Syu = 1, .Zno = -2}}
+        JobData.KeiNode = {New FileFormat.KEINODExStructure,
+            New FileFormat.KEINODExStructure With {.ID = 1, .VID1 = 1, .VID2 = 4, .HID = 1, .PosiX = 0, .PosiY = 0, .PosiZ = 0},
+            New FileFormat.KEINODExStructure With {.ID = 2, .VID1 = 2, .VID2 = 4, .HID = 1, .PosiX = 6000, .PosiY = 0, .PosiZ = 0}}
+        JobData.KeiTori = {New FileFormat.KEINODExStructure}
+    End Sub
+
+    <Fact>
+    Public Sub CalcJikuAllIndexesAJobWhoseNodesDoNotFillThePaddedGrid()
+        SetUpGrid()
+        Dim job As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".db")
+        Try
+            JikuTool.CalcJikuAll(False, job, False)
+        Finally
+            If System.IO.File.Exists(job) Then System.IO.File.Delete(job)
+        End Try
+        Assert.Equal(1, JikuTool.INDNODE(1, 1, 1)) : Assert.Equal(2, JikuTool.INDNODE(2, 1, 1))
+    End Sub
+
 End Class
