@@ -145,4 +145,27 @@ Public Class JikuToolTests
         Assert.Equal(1, JikuTool.INDNODE(1, 1, 1)) : Assert.Equal(2, JikuTool.INDNODE(2, 1, 1))
     End Sub
 
+    <Fact>
+    Public Sub AddingAnAxisShiftsTheRangesBeyondItAndWidensTheRangesItFallsIn()
+        ' X: an opening record on X2 only and an X tool line over X1-X3; a new axis after X1.
+        SetUpGrid()
+        JobData.KEI402 = {New FileFormat.KEI401xStructure, New FileFormat.KEI401xStructure With {.Sx = 2, .Ex = 2, .Sy = 1, .Ey = 1, .Kai1 = 1, .Kai2 = 1}}
+        JobData.KeiToolLine = {New FileFormat.KTSPTLxStructure, New FileFormat.KTSPTLxStructure With {.XYZ = 2, .Frm1 = 1, .Frm2 = 3}}
+        Dim clone As New JobData.StockData
+        clone.CopyFromJobData()
+        JikuTool.XJikuAddData(clone, 1, 2000, "XN", False, False)
+        Assert.Equal({3, 3}, {clone.KEI402(1).Sx, clone.KEI402(1).Ex})
+        Assert.Equal({1, 4}, {clone.KeiToolLine(1).Frm1, clone.KeiToolLine(1).Frm2})
+
+        ' Z: a level tool line over levels 1-2 and a section record on level 2; a new level above level 1.
+        SetUpGrid()
+        JobData.KeiToolLine = {New FileFormat.KTSPTLxStructure, New FileFormat.KTSPTLxStructure With {.XYZ = 0, .Frm1 = 1, .Frm2 = 2}}
+        JobData.SCSIGD = {New FileFormat.SCCSIGDxStructure, New FileFormat.SCCSIGDxStructure With {.Z = 2}}
+        clone = New JobData.StockData
+        clone.CopyFromJobData()
+        JikuTool.ZJikuAddData(clone, 1, 1000, "ZN", False, False)
+        Assert.Equal({1, 3}, {clone.KeiToolLine(1).Frm1, clone.KeiToolLine(1).Frm2})
+        Assert.Equal(3, clone.SCSIGD(1).Z)
+    End Sub
+
 End Class
