@@ -168,4 +168,23 @@ Public Class JikuToolTests
         Assert.Equal(3, clone.SCSIGD(1).Z)
     End Sub
 
+    <Fact>
+    Public Sub DeletingAnAxisRemovesTheArcsOnItsLineOnly()
+        ' Arcs on X2 (VID 2), X3 (VID 3) and Y1 (VID 4).
+        For Each axis As String In {"X", "Y"}
+            SetUpGrid()
+            JobData.KeiEnko = {New FileFormat.KEIENKOxStructure, New FileFormat.KEIENKOxStructure With {.VID = 2},
+                New FileFormat.KEIENKOxStructure With {.VID = 3}, New FileFormat.KEIENKOxStructure With {.VID = 4}}
+            Dim clone As New JobData.StockData
+            clone.CopyFromJobData()
+            If axis = "X" Then
+                JikuTool.XJikuDeleteData(clone, 2, False, False)
+                Assert.Equal({3, 4}, clone.KeiEnko.Skip(1).Select(Function(e) e.VID).ToArray())
+            Else
+                JikuTool.YJikuDeleteData(clone, 1, False, False)
+                Assert.Equal({2, 3}, clone.KeiEnko.Skip(1).Select(Function(e) e.VID).ToArray())
+            End If
+        Next
+    End Sub
+
 End Class
