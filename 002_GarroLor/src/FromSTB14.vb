@@ -162,7 +162,7 @@ Partial Public Module FromSTB14
 
                         ReDim Preserve girderNo(columnNo(kk) + 100)
 
-                        For ldx As Integer = oldSize + 1 To oldSize + 100
+                        For ldx As Integer = oldSize + 1 To UBound(girderNo)
                             Dim newval As Integer
 
                             newval = girderNo(ldx)
@@ -552,6 +552,7 @@ Partial Public Module FromSTB14
                 ret = jdb.WritePolygon3DArray(JobData.PolygonArray)
                 If ret <> DB_ERR_OK Then
                     g_strErrMsg.Add(jdb.GetErrorMsg(ret))
+                    GoTo ENDSIGN
                 End If
                 ' Set only once the polygon array has been written; it stays False on every
                 ' earlier exit.
