@@ -184,6 +184,22 @@ Public Class JobDataPolyTests
     End Sub
 
     ''' <summary>
+    ''' C1 as a steel column (ST 2) on a base plate whose anchor reaches 500 up: its slope polygon
+    ''' holds the whole column and an anchor part from the foot to 500 above it.
+    ''' </summary>
+    <Fact>
+    Public Sub SteelColumnAnchorPartEndsTheAnchorLengthAboveTheFoot()
+        SetUpJob()
+        JobData.CCCSTA(1).ST = 2
+        JobData.BPLSTA = {New FileFormat.BPLSTAxStructure, New FileFormat.BPLSTAxStructure With {.Fugo = "C1", .Kai = 1, .ANKSB = 500}}
+        ' The base-plate kind names are blank in this build, so the concrete plate is read too.
+        FileFormat.ConcreteBasePlateData = New FileFormat.CBPSTAxStructure
+        Dim slope = Built().First(Function(p) p IsNot Nothing AndAlso p.LineID = 3002)
+        Dim tops = slope.Solids.Skip(1).Select(Function(s) s.Points(5).Z).Distinct().OrderBy(Function(z) z)
+        Assert.Equal({500.0, 3000.0}, tops)
+    End Sub
+
+    ''' <summary>
     ''' Slab S1 on 2FL over nodes 2, 3, 5, 6 (X1-X2, Y1-Y2): one solid with its corners in order,
     ''' each corner joined to the members standing at it.
     ''' </summary>
