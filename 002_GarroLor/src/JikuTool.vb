@@ -36,10 +36,6 @@ Partial Public Class JikuTool
         NumY = JobData.Nspy + 1
         NumZ = JobData.Nspz + 1
 
-        ' NodeMax counts every slot of the padded grid. With Nspx=Nspy=Nspz=1, NumX=NumY=NumZ=2 and
-        ' NodeMax=4*4*4=64.
-        Dim NodeMax = (NumX + 2) * (NumY + 2) * (NumZ + 2)
-
         ' Each axis has slots 0 to Num+1. Tno -1 maps to slot 0 and -2 to the last slot, so Nspx=3
         ' gives X slots 0 to 5.
         ReDim xAxisIds(NumX + 1)    'X軸道通り番号(座標インデックス)
