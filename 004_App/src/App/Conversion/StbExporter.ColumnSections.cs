@@ -357,15 +357,15 @@ namespace App.Conversion
                         {
                             column.StbSecFigure.StbSecRect = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecRectClass();
 
-                            column.StbSecFigure.StbSecRect.DX = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnDX, 0);
-                            column.StbSecFigure.StbSecRect.DY = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnDY, 0);
+                            column.StbSecFigure.StbSecRect.DX = GetDoubleParam(typeParams, FoundationBuilder.ColumnParamNames.ColumnDX, 0);
+                            column.StbSecFigure.StbSecRect.DY = GetDoubleParam(typeParams, FoundationBuilder.ColumnParamNames.ColumnDY, 0);
                         }
                         else
                         {
                             column.StbSecFigure.StbSecCircle = new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_RC.StbSecFigureClass.StbSecCircleClass();
                             // For a circular RC column the ColumnR value is written as the
                             // diameter D.
-                            column.StbSecFigure.StbSecCircle.D = GetDoubleParam(typeParams, FoundationBuilder.Cn.ColumnR, 0);
+                            column.StbSecFigure.StbSecCircle.D = GetDoubleParam(typeParams, FoundationBuilder.ColumnParamNames.ColumnR, 0);
                         }
 
                         StbData.StbModel.StbSections.StbSecColumns_RC.Add(column);
@@ -399,7 +399,7 @@ namespace App.Conversion
                                 context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8078Length8(), 0);
                                 context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt7998Length10(), 0);
                                 context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt7988Length10(), 0);
-                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.ColumnParamNames.ColumnHR_Rot, 0);
                                 context.param.SectionCode = "";
                                 // The fallback runs after all parameters are read and before the
                                 // shape is built, and it takes the context by ref so it can
@@ -419,7 +419,7 @@ namespace App.Conversion
                                 context.param.DepthValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8298Length8(), 0);
                                 context.param.FlangeValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8288Length10(), 0);
                                 context.param.WebValue = GetDoubleParam(context.secRvtParam, StringTable.ReadTextAt8224Length10(), 0);
-                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.Cn.ColumnHR_Rot, 0);
+                                context.param.LengthValue = GetDoubleParam(context.secRvtParam, FoundationBuilder.ColumnParamNames.ColumnHR_Rot, 0);
                                 context.param.SectionCode = "";
                                 // The X families read a different set of parameter names from the
                                 // Y families but build the shape by the same rule.
@@ -586,15 +586,15 @@ namespace App.Conversion
                                 column.StbSecFigure.StbSecRect =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecRectClass();
 
-                                column.StbSecFigure.StbSecRect.DX = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDX, 0);
-                                column.StbSecFigure.StbSecRect.DY = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnDY, 0);
+                                column.StbSecFigure.StbSecRect.DX = GetDoubleParam(rcArgs, FoundationBuilder.ColumnParamNames.ColumnDX, 0);
+                                column.StbSecFigure.StbSecRect.DY = GetDoubleParam(rcArgs, FoundationBuilder.ColumnParamNames.ColumnDY, 0);
                             }
                             else
                             {
                                 column.StbSecFigure.StbSecCircle =
                                     new STBclass14.StbModelClass.StbSectionsClass.StbSecColumn_SRC.StbSecFigureClass.StbSecCircleClass();
 
-                                column.StbSecFigure.StbSecCircle.D = GetDoubleParam(rcArgs, FoundationBuilder.Cn.ColumnR, 0);
+                                column.StbSecFigure.StbSecCircle.D = GetDoubleParam(rcArgs, FoundationBuilder.ColumnParamNames.ColumnR, 0);
                             }
 
                             column.StbSecBar_Arrangement =
@@ -628,7 +628,7 @@ namespace App.Conversion
                                         DepthValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8298Length8(), 0),
                                         FlangeValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8288Length10(), 0),
                                         WebValue = GetDoubleParam(steelArgs, StringTable.ReadTextAt8224Length10(), 0),
-                                        LengthValue = GetDoubleParam(steelArgs, FoundationBuilder.Cn.ColumnHR_Rot, 0),
+                                        LengthValue = GetDoubleParam(steelArgs, FoundationBuilder.ColumnParamNames.ColumnHR_Rot, 0),
                                         SectionCode = "",
                                     };
 

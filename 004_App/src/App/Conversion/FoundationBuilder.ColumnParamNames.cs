@@ -5,7 +5,7 @@ namespace App.Conversion
         /// <summary>
         /// 柱断面パラメータ名：AddColumnEntries・BuildColumnEntry が書く名前で読み返す
         /// </summary>
-        internal static class Cn
+        internal static class ColumnParamNames
         {
             /// <summary>RC柱の幅（DX）</summary>
             internal static string ColumnDX => StringTable.В();
