@@ -459,12 +459,12 @@ internal class ConfigFormHandler
 
         // Width and joint checks depend on either the girder or the beam condition, and the
         // fixture check on the beam condition alone.
-        var enable1 = form.grpGirderChecks.Enabled && (form.chkCheckColumn.Checked || form.chkCheckBrace.Checked);
-        var enable2 = form.grpBeamChecks.Enabled && (form.chkCheckFoundation.Checked || form.chkCheckSlab.Checked);
+        var girderCondition = form.grpGirderChecks.Enabled && (form.chkCheckColumn.Checked || form.chkCheckBrace.Checked);
+        var beamCondition = form.grpBeamChecks.Enabled && (form.chkCheckFoundation.Checked || form.chkCheckSlab.Checked);
 
-        form.chkCheckWidth.Enabled = enable1 || enable2;
-        form.chkCheckJoint.Enabled = enable1 || enable2;
-        form.chkCheckFixture.Enabled = enable2;
+        form.chkCheckWidth.Enabled = girderCondition || beamCondition;
+        form.chkCheckJoint.Enabled = girderCondition || beamCondition;
+        form.chkCheckFixture.Enabled = beamCondition;
     }
 
     internal static bool ValidateSelection(FrmConfInitial form)
