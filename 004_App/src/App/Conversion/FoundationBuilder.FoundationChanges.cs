@@ -149,7 +149,7 @@ namespace App.Conversion
 
             List<MemberRegistry.ParamValue> footingValues = change.Params.Where(a => a.Kind == DiffCommon.EnumParamKind.基礎).ToList();
 
-            EnumFamily footingFamily = FindFamilyByMapping(((ElementType)footingInstance.Symbol).FamilyName, EnumMappingBuzai.基礎杭);
+            EnumFamily footingFamily = FindFamilyByMapping(footingInstance.Symbol.FamilyName, EnumMappingBuzai.基礎杭);
             MappingTable.MappingEntry mapping = MappingTable.MappingsByFamily[(footingFamily, EnumMappingBuzai.基礎杭)];
 
             //
@@ -171,7 +171,7 @@ namespace App.Conversion
                 // Once the type changes, the family can change too, so the mapping is looked up
                 // again for the new symbol.
                 footingInstance.ChangeTypeId(newSymbol.Id);
-                footingFamily = FindFamilyByMapping(((ElementType)footingInstance.Symbol).FamilyName, EnumMappingBuzai.基礎杭);
+                footingFamily = FindFamilyByMapping(footingInstance.Symbol.FamilyName, EnumMappingBuzai.基礎杭);
                 mapping = MappingTable.MappingsByFamily[(footingFamily, EnumMappingBuzai.基礎杭)];
             }
             // Regenerates so that type changes take effect before the move and parameter steps

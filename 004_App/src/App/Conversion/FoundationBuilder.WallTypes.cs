@@ -316,7 +316,7 @@ namespace App.Conversion
                 // structural material.
                 structure.StructuralMaterialIndex = 0;
 
-                ((HostObjAttributes)wallType).SetCompoundStructure(structure);
+                wallType.SetCompoundStructure(structure);
             }
         }
     }

@@ -717,7 +717,7 @@ namespace App.Conversion
                     if (AppState.CurrentTransType == EnumTransType.差分変換 || AppState.IsAzs)
                     {
                         var isBgir = enumBuzai == EnumBuzai.基礎小梁 || enumBuzai == EnumBuzai.片持基礎小梁;
-                        FoundationBuilder.ResolveFamilyPair(bm, (GGGHAIxStructure)null, out EnumFamily ft, out EnumFamily ftS, out EnumOCI oci);
+                        FoundationBuilder.ResolveFamilyPair(bm, null, out EnumFamily ft, out EnumFamily ftS, out EnumOCI oci);
                         if (kind == EnumKind.RC)
                         {
                             (double U, double D, double R, double L) tk = (40, 40, 40, 40);
