@@ -205,7 +205,6 @@ namespace App.Conversion
 								}
 								catch
 								{
-									tolerance += 0.0;
 								}
 							}
 							else

@@ -163,7 +163,6 @@ namespace App.Project
                 }
                 catch
                 {
-                    this.memberIndex = this.memberIndex;
                 }
             }
 
