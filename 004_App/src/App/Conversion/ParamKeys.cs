@@ -10,8 +10,5 @@ namespace App.Conversion
 
         /// <summary>床の外形（解析パネルの座標）</summary>
         internal static string OutlineKey() => StringTable.Η();
-
-        /// <summary>開口の座標（壁と同じ名前）</summary>
-        internal static string OpeningKey() => StringTable.OpeningCoordinatesKey();
     }
 }

@@ -243,7 +243,7 @@ namespace App.Conversion
                     List<XYZ> outline = (List<XYZ>)slab.Parameters.Find(y => y.OriginalName == ParamKeys.OutlineKey()).Values[0];
 
                     //床開口情報
-                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.Parameters.Find(z => z.OriginalName == ParamKeys.OpeningKey()).Values[0]).Select(a => a.ToXYZ()).ToList();
+                    List<XYZ> openings = ((List<DiffCommon.Vector3D>)slab.Parameters.Find(z => z.OriginalName == StringTable.OpeningCoordinatesKey()).Values[0]).Select(a => a.ToXYZ()).ToList();
 
                     // Find returns null when no section has this slab's name, and the next line
                     // would then throw. The catch below stops the remaining slabs too, since the
