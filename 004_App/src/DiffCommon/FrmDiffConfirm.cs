@@ -113,9 +113,9 @@ namespace DiffCommon
             LevelComparer.SetupSpread(BottomSpread, true, true);
             LevelComparer.SetupSpread(MiddleSpread, true, true);
 
-            LevelComparer.SetupTopSheet(TopSheet);
-            LevelComparer.SetupMiddleSheet(MiddleSheet);
-            LevelComparer.SetupBottomSheet(BottomSheet);
+            LevelComparer.ClearSheet(TopSheet);
+            LevelComparer.ClearSheet(MiddleSheet);
+            LevelComparer.ClearSheet(BottomSheet);
             TopSheet.Protect = true;
             MiddleSheet.Protect = true;
             BottomSheet.Protect = true;

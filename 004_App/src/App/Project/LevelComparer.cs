@@ -118,13 +118,7 @@ namespace App.Project
             spread.ActiveSheet.Protect = protect;
         }
 
-        internal static void SetupTopSheet(SheetView sheet) => ClearSheet(sheet);
-
-        internal static void SetupMiddleSheet(SheetView sheet) => ClearSheet(sheet);
-
-        internal static void SetupBottomSheet(SheetView sheet) => ClearSheet(sheet);
-
-        private static void ClearSheet(SheetView sheet)
+        internal static void ClearSheet(SheetView sheet)
         {
             sheet.RowCount = 0;
         }
