@@ -292,8 +292,8 @@ Partial Public Class DB
                     _command.Parameters.Add(cID_FKEY, System.Data.DbType.Int32).Value = rdata(i).ConcID
                     _command.Parameters.Add(cID, System.Data.DbType.Int32).Value = rdata(i).ID
                     _command.Parameters.Add(cFUGO, System.Data.DbType.String).Value = rdata(i).Fugo
-                    _command.Parameters.Add(cL, System.Data.DbType.Double).Value = CDbl(rdata(i).L)
-                    _command.Parameters.Add(cH_, System.Data.DbType.Double).Value = CDbl(rdata(i).H)
+                    _command.Parameters.Add(cL, System.Data.DbType.Double).Value = rdata(i).L
+                    _command.Parameters.Add(cH_, System.Data.DbType.Double).Value = rdata(i).H
                     _command.Parameters.Add(cDELAREAFLAG, System.Data.DbType.Int16).Value = rdata(i).DelAreaFlag
                     _command.Parameters.Add(cDELVOLFLAG, System.Data.DbType.Int16).Value = rdata(i).DelVolFlag
                     _command.CommandText = sql

@@ -265,22 +265,22 @@ Partial Public Class DB
                     _command.Parameters.Add(Queries.SqlQueryText.FugoParam(), DbType.String).Value = OPN(lngN).Fugo
                     _command.Parameters.Add(Queries.SqlQueryText.CategoryParam(), DbType.String).Value = OPN(lngN).SYU
                     _command.Parameters.Add(Queries.SqlQueryText.TypeCodeParam(), DbType.Int16).Value = OPN(lngN).KTYP
-                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftXParam(), DbType.Double).Value = CDbl(OPN(lngN).XLL)
-                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftYParam(), DbType.Double).Value = CDbl(OPN(lngN).YLL)
+                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftXParam(), DbType.Double).Value = OPN(lngN).XLL
+                    _command.Parameters.Add(Queries.SqlQueryText.LowerLeftYParam(), DbType.Double).Value = OPN(lngN).YLL
                     _command.Parameters.Add(Queries.SqlQueryText.XLabelParam(), DbType.String).Value = OPN(lngN).XIT
                     _command.Parameters.Add(Queries.SqlQueryText.YLabelParam(), DbType.String).Value = OPN(lngN).YIT
-                    _command.Parameters.Add(Queries.SqlQueryText.WidthParam(), DbType.Double).Value = CDbl(OPN(lngN).WWW)
-                    _command.Parameters.Add(Queries.SqlQueryText.HeightParam(), DbType.Double).Value = CDbl(OPN(lngN).HHH)
+                    _command.Parameters.Add(Queries.SqlQueryText.WidthParam(), DbType.Double).Value = OPN(lngN).WWW
+                    _command.Parameters.Add(Queries.SqlQueryText.HeightParam(), DbType.Double).Value = OPN(lngN).HHH
                     _command.Parameters.Add(Queries.SqlQueryText.GuidParam(), DbType.String).Value = OPN(lngN).GUID
                     _command.Parameters.Add(Queries.SqlQueryText.OpenTTekNumParam(), DbType.Int16).Value = OPN(lngN).OpenTTEK.NUM
                     _command.Parameters.Add(Queries.SqlQueryText.OpenTTekKeiParam(), DbType.String).Value = OPN(lngN).OpenTTEK.KEI
-                    _command.Parameters.Add(Queries.SqlQueryText.OpenTTekLengthParam(), DbType.Double).Value = CDbl(OPN(lngN).OpenTTEK.Length)
+                    _command.Parameters.Add(Queries.SqlQueryText.OpenTTekLengthParam(), DbType.Double).Value = OPN(lngN).OpenTTEK.Length
                     _command.Parameters.Add(Queries.SqlQueryText.OpenYTekNumParam(), DbType.Int16).Value = OPN(lngN).OpenYTEK.NUM
                     _command.Parameters.Add(Queries.SqlQueryText.OpenYTekKeiParam(), DbType.String).Value = OPN(lngN).OpenYTEK.KEI
-                    _command.Parameters.Add(Queries.SqlQueryText.OpenYTekLengthParam(), DbType.Double).Value = CDbl(OPN(lngN).OpenYTEK.Length)
+                    _command.Parameters.Add(Queries.SqlQueryText.OpenYTekLengthParam(), DbType.Double).Value = OPN(lngN).OpenYTEK.Length
                     _command.Parameters.Add(Queries.SqlQueryText.OpenNTekNumParam(), DbType.Int16).Value = OPN(lngN).OpenNTEK.NUM
                     _command.Parameters.Add(Queries.SqlQueryText.OpenNTekKeiParam(), DbType.String).Value = OPN(lngN).OpenNTEK.KEI
-                    _command.Parameters.Add(Queries.SqlQueryText.OpenNTekLengthParam(), DbType.Double).Value = CDbl(OPN(lngN).OpenNTEK.Length)
+                    _command.Parameters.Add(Queries.SqlQueryText.OpenNTekLengthParam(), DbType.Double).Value = OPN(lngN).OpenNTEK.Length
                     _command.CommandText = stSQL
                     ' One or more rows affected counts as success and zero rows as &H2710. A
                     ' negative count is returned unchanged.

@@ -122,22 +122,22 @@ Partial Public Class DB
                 _command.Parameters.Add(ColumnNames.ΈЖ(), DbType.String).Value = records(i).Fugo
                 _command.Parameters.Add(ColumnNames.Υү(), DbType.String).Value = records(i).SYU
                 _command.Parameters.Add(ColumnNames.kei(), DbType.Int16).Value = records(i).KTYP
-                _command.Parameters.Add(ColumnNames.κШ(), DbType.Double).Value = CDbl(records(i).XLL)
-                _command.Parameters.Add(ColumnNames.κЩ(), DbType.Double).Value = CDbl(records(i).YLL)
+                _command.Parameters.Add(ColumnNames.κШ(), DbType.Double).Value = records(i).XLL
+                _command.Parameters.Add(ColumnNames.κЩ(), DbType.Double).Value = records(i).YLL
                 _command.Parameters.Add(ColumnNames.κЪ(), DbType.String).Value = records(i).XIT
                 _command.Parameters.Add(ColumnNames.κЫ(), DbType.String).Value = records(i).YIT
-                _command.Parameters.Add(ColumnNames.κЬ(), DbType.Double).Value = CDbl(records(i).WWW)
-                _command.Parameters.Add(ColumnNames.κЭ(), DbType.Double).Value = CDbl(records(i).HHH)
+                _command.Parameters.Add(ColumnNames.κЬ(), DbType.Double).Value = records(i).WWW
+                _command.Parameters.Add(ColumnNames.κЭ(), DbType.Double).Value = records(i).HHH
                 _command.Parameters.Add(ColumnNames.ΫЌ(), DbType.String).Value = records(i).GUID
                 _command.Parameters.Add(ColumnNames.Φо(), DbType.Int16).Value = records(i).OpenTTEK.NUM
                 _command.Parameters.Add(ColumnNames.Φп(), DbType.String).Value = records(i).OpenTTEK.KEI
-                _command.Parameters.Add(ColumnNames.κЮ(), DbType.Double).Value = CDbl(records(i).OpenTTEK.Length)
+                _command.Parameters.Add(ColumnNames.κЮ(), DbType.Double).Value = records(i).OpenTTEK.Length
                 _command.Parameters.Add(ColumnNames.Φр(), DbType.Int16).Value = records(i).OpenYTEK.NUM
                 _command.Parameters.Add(ColumnNames.Φс(), DbType.String).Value = records(i).OpenYTEK.KEI
-                _command.Parameters.Add(ColumnNames.κЯ(), DbType.Double).Value = CDbl(records(i).OpenYTEK.Length)
+                _command.Parameters.Add(ColumnNames.κЯ(), DbType.Double).Value = records(i).OpenYTEK.Length
                 _command.Parameters.Add(ColumnNames.Φт(), DbType.Int16).Value = records(i).OpenNTEK.NUM
                 _command.Parameters.Add(ColumnNames.Φу(), DbType.String).Value = records(i).OpenNTEK.KEI
-                _command.Parameters.Add(ColumnNames.κа(), DbType.Double).Value = CDbl(records(i).OpenNTEK.Length)
+                _command.Parameters.Add(ColumnNames.κа(), DbType.Double).Value = records(i).OpenNTEK.Length
                 _command.CommandText = sql
                 ' Inserting a row maps to 0 and zero affected rows maps to 10000. Any other count
                 ' passes through unchanged.
