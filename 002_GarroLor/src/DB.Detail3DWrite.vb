@@ -552,7 +552,7 @@ Partial Public Class DB
             For i = 1 To UBound(Detail3Ddata)
                 ' Flag 0 writes every element; a positive Flag writes only elements whose BzType
                 ' equals it. Skipped elements leave gaps in the keys.
-                If Flag > 0 And Flag <> CInt(Detail3Ddata(i).BzType) Then
+                If Flag > 0 And Flag <> Detail3Ddata(i).BzType Then
                     Continue For
                 End If
                 _command.Parameters.Clear()

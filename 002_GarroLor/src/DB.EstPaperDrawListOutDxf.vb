@@ -623,9 +623,8 @@ Partial Public Class DB
                 ' are renumbered 1..n on write. An array with entries at 1..3 is saved with ids 1,
                 ' 2 and 3, whatever TableId they held when read.
                 _command.Parameters.Add(Col_TblID, DbType.Int16).Value = TblID
-                ' Both name and flag are converted with CStr and bound as strings.
-                _command.Parameters.Add(Col_TableName, DbType.String).Value = CStr(EstOutDxfCtrl(TblID).TableName)
-                _command.Parameters.Add(Col_UseFlag, DbType.String).Value = CStr(EstOutDxfCtrl(TblID).UseFlag)
+                _command.Parameters.Add(Col_TableName, DbType.String).Value = EstOutDxfCtrl(TblID).TableName
+                _command.Parameters.Add(Col_UseFlag, DbType.String).Value = EstOutDxfCtrl(TblID).UseFlag
 
                 _command.CommandText = sql                            'SQL文を設定
                 ReturnCode = _command.ExecuteNonQuery()               'SQLの発行

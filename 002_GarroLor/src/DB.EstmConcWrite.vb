@@ -203,7 +203,7 @@ Partial Public Class DB
 
             ' The SQLite error code itself becomes the return value. The message is stored only in
             ' the general exception branch.
-            result = CType(ex, SQLiteException).ErrorCode
+            result = ex.ErrorCode
 
         Catch ex As Exception
 

@@ -378,7 +378,7 @@ Partial Public Class DB
                         If sflag(J) = 0 Then '標準セットを追加する必要がある項目
                             cnt1 += 1
                             ReDim Preserve rdata(cnt1)
-                            rdata(cnt1) = DirectCast(cprmr(J).Clone(), FileFormat.KOZAIxStructure)
+                            rdata(cnt1) = cprmr(J).Clone()
                             rdata(cnt1).MM = cnt1
                         End If
                     Next J
