@@ -44,8 +44,7 @@ Partial Public Class FileFormat
                 ' ReadObject would find nothing to read.
                 ms.Position = 0
 
-                Dim obj As EstOutDraLayerxStructure = DirectCast(serializer.ReadObject(ms), EstOutDraLayerxStructure)
-                Return obj
+                Return DirectCast(serializer.ReadObject(ms), EstOutDraLayerxStructure)
             End Using
         End Function
     End Class
@@ -84,8 +83,7 @@ Partial Public Class FileFormat
                 serializer.WriteObject(ms, Me)
                 ms.Position = 0
 
-                Dim obj As EstOutJwcCtrlxStructure = DirectCast(serializer.ReadObject(ms), EstOutJwcCtrlxStructure)
-                Return obj
+                Return DirectCast(serializer.ReadObject(ms), EstOutJwcCtrlxStructure)
             End Using
         End Function
     End Class
