@@ -8,7 +8,7 @@ Partial Public Class DB
     Public Function ReadEstmSteel(ByRef rdatas() As FileFormat.EstmSteelxStructure, Optional ByVal whereinfo As String = "SELECT * FROM EstmSteel") As Integer
         Dim ret As Integer = 0
         Dim i, cnt As Integer
-        Dim q As SQLite.SQLiteDataReader = Nothing
+        Dim reader As SQLite.SQLiteDataReader = Nothing
         Dim colmn As String
         Dim sqls As String
 
@@ -41,101 +41,101 @@ Partial Public Class DB
         sqls = whereinfo
         Try
             Me._command.CommandText = sqls
-            q = Me._command.ExecuteReader
+            reader = Me._command.ExecuteReader
             ' cnt now serves as the 1-based index of the record being filled.
             cnt = 1
             Do
-                q.Read()
-                If q.HasRows = False Then Exit Do
-                For i = 0 To q.FieldCount - 1
+                reader.Read()
+                If reader.HasRows = False Then Exit Do
+                For i = 0 To reader.FieldCount - 1
                     ' NULL columns are skipped, so the record keeps its constructed value for that
                     ' field.
-                    If q.IsDBNull(i) Then Continue For
-                    colmn = q.GetName(i)
+                    If reader.IsDBNull(i) Then Continue For
+                    colmn = reader.GetName(i)
                     ' Columns are matched by name, so their order in the table does not matter,
                     ' and columns with no matching Case are ignored.
                     Select Case colmn
                         ' Each value is assigned to a typed field by implicit conversion. If a
                         ' stored value cannot convert, it falls into the general Catch and gives
                         ' 10000.
-                        Case CommonConst.ID : rdatas(cnt).ID = q(CommonConst.ID)
-                        Case CommonConst.BuzaiType : rdatas(cnt).BuzaiType = q(CommonConst.BuzaiType)
+                        Case CommonConst.ID : rdatas(cnt).ID = reader(CommonConst.ID)
+                        Case CommonConst.BuzaiType : rdatas(cnt).BuzaiType = reader(CommonConst.BuzaiType)
 
-                        Case CommonConst.Fugo : rdatas(cnt).Fugo = q(CommonConst.Fugo)
-                        Case CommonConst.Kai : rdatas(cnt).Kai = q(CommonConst.Kai)
-                        Case CommonConst.X1 : rdatas(cnt).X1 = q(CommonConst.X1)
-                        Case CommonConst.Y1 : rdatas(cnt).Y1 = q(CommonConst.Y1)
-                        Case CommonConst.X2 : rdatas(cnt).X2 = q(CommonConst.X2)
-                        Case CommonConst.Y2 : rdatas(cnt).Y2 = q(CommonConst.Y2)
-                        Case CommonConst.Offset.X1 : rdatas(cnt).Offset.X1 = q(CommonConst.Offset.X1)
-                        Case CommonConst.Offset.Y1 : rdatas(cnt).Offset.Y1 = q(CommonConst.Offset.Y1)
-                        Case CommonConst.Offset.X2 : rdatas(cnt).Offset.X2 = q(CommonConst.Offset.X2)
-                        Case CommonConst.Offset.Y2 : rdatas(cnt).Offset.Y2 = q(CommonConst.Offset.Y2)
-                        Case CommonConst.Danmen_Keijyo : rdatas(cnt).Danmen_Keijyo = q(CommonConst.Danmen_Keijyo)
-                        Case CommonConst.Danmen_Sunpo : rdatas(cnt).Danmen_Sunpo = q(CommonConst.Danmen_Sunpo)
-                        Case CommonConst.Danmen_Area : rdatas(cnt).Danmen_Area = q(CommonConst.Danmen_Area)
-                        Case CommonConst.Mate : rdatas(cnt).Mate = q(CommonConst.Mate)
-                        Case CommonConst.Leng : rdatas(cnt).Leng = q(CommonConst.Leng)
+                        Case CommonConst.Fugo : rdatas(cnt).Fugo = reader(CommonConst.Fugo)
+                        Case CommonConst.Kai : rdatas(cnt).Kai = reader(CommonConst.Kai)
+                        Case CommonConst.X1 : rdatas(cnt).X1 = reader(CommonConst.X1)
+                        Case CommonConst.Y1 : rdatas(cnt).Y1 = reader(CommonConst.Y1)
+                        Case CommonConst.X2 : rdatas(cnt).X2 = reader(CommonConst.X2)
+                        Case CommonConst.Y2 : rdatas(cnt).Y2 = reader(CommonConst.Y2)
+                        Case CommonConst.Offset.X1 : rdatas(cnt).Offset.X1 = reader(CommonConst.Offset.X1)
+                        Case CommonConst.Offset.Y1 : rdatas(cnt).Offset.Y1 = reader(CommonConst.Offset.Y1)
+                        Case CommonConst.Offset.X2 : rdatas(cnt).Offset.X2 = reader(CommonConst.Offset.X2)
+                        Case CommonConst.Offset.Y2 : rdatas(cnt).Offset.Y2 = reader(CommonConst.Offset.Y2)
+                        Case CommonConst.Danmen_Keijyo : rdatas(cnt).Danmen_Keijyo = reader(CommonConst.Danmen_Keijyo)
+                        Case CommonConst.Danmen_Sunpo : rdatas(cnt).Danmen_Sunpo = reader(CommonConst.Danmen_Sunpo)
+                        Case CommonConst.Danmen_Area : rdatas(cnt).Danmen_Area = reader(CommonConst.Danmen_Area)
+                        Case CommonConst.Mate : rdatas(cnt).Mate = reader(CommonConst.Mate)
+                        Case CommonConst.Leng : rdatas(cnt).Leng = reader(CommonConst.Leng)
 
-                        Case CommonConst.LLFlag : rdatas(cnt).LLFlag = q(CommonConst.LLFlag)
-                        Case CommonConst.NN : rdatas(cnt).NN = q(CommonConst.NN)
-                        Case CommonConst.WeightUnit : rdatas(cnt).WeightUnit = q(CommonConst.WeightUnit)
-                        Case CommonConst.WeightHon : rdatas(cnt).WeightHon = q(CommonConst.WeightHon)
-                        Case CommonConst.Weight : rdatas(cnt).Weight = q(CommonConst.Weight)
-                        Case CommonConst.Sigu.S : rdatas(cnt).Sigu.S = q(CommonConst.Sigu.S)
-                        Case CommonConst.Sigu.E : rdatas(cnt).Sigu.E = q(CommonConst.Sigu.E)
-                        Case CommonConst.TugiteBozai.Hoko : rdatas(cnt).TugiteBozai.Hoko = q(CommonConst.TugiteBozai.Hoko)
-                        Case CommonConst.TugiteBozai.Sunpo : rdatas(cnt).TugiteBozai.Sunpo = q(CommonConst.TugiteBozai.Sunpo)
-                        Case CommonConst.TugiteBozai.h3 : rdatas(cnt).TugiteBozai.h3 = q(CommonConst.TugiteBozai.h3)
-                        Case CommonConst.TugiteBozai.h4 : rdatas(cnt).TugiteBozai.h4 = q(CommonConst.TugiteBozai.h4)
-                        Case CommonConst.TugiteBozai.Mate : rdatas(cnt).TugiteBozai.Mate = q(CommonConst.TugiteBozai.Mate)
-                        Case CommonConst.TugitePlate.FlanOut.Sunpo : rdatas(cnt).TugitePlate.FlanOut.Sunpo = q(CommonConst.TugitePlate.FlanOut.Sunpo)
-                        Case CommonConst.TugitePlate.FlanOut.t : rdatas(cnt).TugitePlate.FlanOut.t = q(CommonConst.TugitePlate.FlanOut.t)
-                        Case CommonConst.TugitePlate.FlanOut.Mate : rdatas(cnt).TugitePlate.FlanOut.Mate = q(CommonConst.TugitePlate.FlanOut.Mate)
-                        Case CommonConst.TugitePlate.FlanOut.WeiPlate : rdatas(cnt).TugitePlate.FlanOut.WeiPlate = q(CommonConst.TugitePlate.FlanOut.WeiPlate)
-                        Case CommonConst.TugitePlate.FlanOut.NN : rdatas(cnt).TugitePlate.FlanOut.NN = q(CommonConst.TugitePlate.FlanOut.NN)
-                        Case CommonConst.TugitePlate.FlanOut.Weight : rdatas(cnt).TugitePlate.FlanOut.Weight = q(CommonConst.TugitePlate.FlanOut.Weight)
+                        Case CommonConst.LLFlag : rdatas(cnt).LLFlag = reader(CommonConst.LLFlag)
+                        Case CommonConst.NN : rdatas(cnt).NN = reader(CommonConst.NN)
+                        Case CommonConst.WeightUnit : rdatas(cnt).WeightUnit = reader(CommonConst.WeightUnit)
+                        Case CommonConst.WeightHon : rdatas(cnt).WeightHon = reader(CommonConst.WeightHon)
+                        Case CommonConst.Weight : rdatas(cnt).Weight = reader(CommonConst.Weight)
+                        Case CommonConst.Sigu.S : rdatas(cnt).Sigu.S = reader(CommonConst.Sigu.S)
+                        Case CommonConst.Sigu.E : rdatas(cnt).Sigu.E = reader(CommonConst.Sigu.E)
+                        Case CommonConst.TugiteBozai.Hoko : rdatas(cnt).TugiteBozai.Hoko = reader(CommonConst.TugiteBozai.Hoko)
+                        Case CommonConst.TugiteBozai.Sunpo : rdatas(cnt).TugiteBozai.Sunpo = reader(CommonConst.TugiteBozai.Sunpo)
+                        Case CommonConst.TugiteBozai.h3 : rdatas(cnt).TugiteBozai.h3 = reader(CommonConst.TugiteBozai.h3)
+                        Case CommonConst.TugiteBozai.h4 : rdatas(cnt).TugiteBozai.h4 = reader(CommonConst.TugiteBozai.h4)
+                        Case CommonConst.TugiteBozai.Mate : rdatas(cnt).TugiteBozai.Mate = reader(CommonConst.TugiteBozai.Mate)
+                        Case CommonConst.TugitePlate.FlanOut.Sunpo : rdatas(cnt).TugitePlate.FlanOut.Sunpo = reader(CommonConst.TugitePlate.FlanOut.Sunpo)
+                        Case CommonConst.TugitePlate.FlanOut.t : rdatas(cnt).TugitePlate.FlanOut.t = reader(CommonConst.TugitePlate.FlanOut.t)
+                        Case CommonConst.TugitePlate.FlanOut.Mate : rdatas(cnt).TugitePlate.FlanOut.Mate = reader(CommonConst.TugitePlate.FlanOut.Mate)
+                        Case CommonConst.TugitePlate.FlanOut.WeiPlate : rdatas(cnt).TugitePlate.FlanOut.WeiPlate = reader(CommonConst.TugitePlate.FlanOut.WeiPlate)
+                        Case CommonConst.TugitePlate.FlanOut.NN : rdatas(cnt).TugitePlate.FlanOut.NN = reader(CommonConst.TugitePlate.FlanOut.NN)
+                        Case CommonConst.TugitePlate.FlanOut.Weight : rdatas(cnt).TugitePlate.FlanOut.Weight = reader(CommonConst.TugitePlate.FlanOut.Weight)
 
-                        Case CommonConst.TugitePlate.FlanIn.Sunpo : rdatas(cnt).TugitePlate.FlanIn.Sunpo = q(CommonConst.TugitePlate.FlanIn.Sunpo)
-                        Case CommonConst.TugitePlate.FlanIn.t : rdatas(cnt).TugitePlate.FlanIn.t = q(CommonConst.TugitePlate.FlanIn.t)
-                        Case CommonConst.TugitePlate.FlanIn.Mate : rdatas(cnt).TugitePlate.FlanIn.Mate = q(CommonConst.TugitePlate.FlanIn.Mate)
-                        Case CommonConst.TugitePlate.FlanIn.WeiPlate : rdatas(cnt).TugitePlate.FlanIn.WeiPlate = q(CommonConst.TugitePlate.FlanIn.WeiPlate)
-                        Case CommonConst.TugitePlate.FlanIn.NN : rdatas(cnt).TugitePlate.FlanIn.NN = q(CommonConst.TugitePlate.FlanIn.NN)
-                        Case CommonConst.TugitePlate.FlanIn.Weight : rdatas(cnt).TugitePlate.FlanIn.Weight = q(CommonConst.TugitePlate.FlanIn.Weight)
+                        Case CommonConst.TugitePlate.FlanIn.Sunpo : rdatas(cnt).TugitePlate.FlanIn.Sunpo = reader(CommonConst.TugitePlate.FlanIn.Sunpo)
+                        Case CommonConst.TugitePlate.FlanIn.t : rdatas(cnt).TugitePlate.FlanIn.t = reader(CommonConst.TugitePlate.FlanIn.t)
+                        Case CommonConst.TugitePlate.FlanIn.Mate : rdatas(cnt).TugitePlate.FlanIn.Mate = reader(CommonConst.TugitePlate.FlanIn.Mate)
+                        Case CommonConst.TugitePlate.FlanIn.WeiPlate : rdatas(cnt).TugitePlate.FlanIn.WeiPlate = reader(CommonConst.TugitePlate.FlanIn.WeiPlate)
+                        Case CommonConst.TugitePlate.FlanIn.NN : rdatas(cnt).TugitePlate.FlanIn.NN = reader(CommonConst.TugitePlate.FlanIn.NN)
+                        Case CommonConst.TugitePlate.FlanIn.Weight : rdatas(cnt).TugitePlate.FlanIn.Weight = reader(CommonConst.TugitePlate.FlanIn.Weight)
 
-                        Case CommonConst.TugitePlate.web.Sunpo : rdatas(cnt).TugitePlate.web.Sunpo = q(CommonConst.TugitePlate.web.Sunpo)
-                        Case CommonConst.TugitePlate.web.t : rdatas(cnt).TugitePlate.web.t = q(CommonConst.TugitePlate.web.t)
-                        Case CommonConst.TugitePlate.web.Mate : rdatas(cnt).TugitePlate.web.Mate = q(CommonConst.TugitePlate.web.Mate)
-                        Case CommonConst.TugitePlate.web.WeiPlate : rdatas(cnt).TugitePlate.web.WeiPlate = q(CommonConst.TugitePlate.web.WeiPlate)
-                        Case CommonConst.TugitePlate.web.NN : rdatas(cnt).TugitePlate.web.NN = q(CommonConst.TugitePlate.web.NN)
-                        Case CommonConst.TugitePlate.web.Weight : rdatas(cnt).TugitePlate.web.Weight = q(CommonConst.TugitePlate.web.Weight)
+                        Case CommonConst.TugitePlate.web.Sunpo : rdatas(cnt).TugitePlate.web.Sunpo = reader(CommonConst.TugitePlate.web.Sunpo)
+                        Case CommonConst.TugitePlate.web.t : rdatas(cnt).TugitePlate.web.t = reader(CommonConst.TugitePlate.web.t)
+                        Case CommonConst.TugitePlate.web.Mate : rdatas(cnt).TugitePlate.web.Mate = reader(CommonConst.TugitePlate.web.Mate)
+                        Case CommonConst.TugitePlate.web.WeiPlate : rdatas(cnt).TugitePlate.web.WeiPlate = reader(CommonConst.TugitePlate.web.WeiPlate)
+                        Case CommonConst.TugitePlate.web.NN : rdatas(cnt).TugitePlate.web.NN = reader(CommonConst.TugitePlate.web.NN)
+                        Case CommonConst.TugitePlate.web.Weight : rdatas(cnt).TugitePlate.web.Weight = reader(CommonConst.TugitePlate.web.Weight)
 
-                        Case CommonConst.TugitePlate.webH4.Sunpo : rdatas(cnt).TugitePlate.webH4.Sunpo = q(CommonConst.TugitePlate.webH4.Sunpo)
-                        Case CommonConst.TugitePlate.webH4.t : rdatas(cnt).TugitePlate.webH4.t = q(CommonConst.TugitePlate.webH4.t)
-                        Case CommonConst.TugitePlate.webH4.Mate : rdatas(cnt).TugitePlate.webH4.Mate = q(CommonConst.TugitePlate.webH4.Mate)
-                        Case CommonConst.TugitePlate.webH4.WeiPlate : rdatas(cnt).TugitePlate.webH4.WeiPlate = q(CommonConst.TugitePlate.webH4.WeiPlate)
-                        Case CommonConst.TugitePlate.webH4.NN : rdatas(cnt).TugitePlate.webH4.NN = q(CommonConst.TugitePlate.webH4.NN)
-                        Case CommonConst.TugitePlate.webH4.Weight : rdatas(cnt).TugitePlate.webH4.Weight = q(CommonConst.TugitePlate.webH4.Weight)
-                        Case CommonConst.TugitePlate.OneSetWeight : rdatas(cnt).TugitePlate.OneSetWeight = q(CommonConst.TugitePlate.OneSetWeight)
+                        Case CommonConst.TugitePlate.webH4.Sunpo : rdatas(cnt).TugitePlate.webH4.Sunpo = reader(CommonConst.TugitePlate.webH4.Sunpo)
+                        Case CommonConst.TugitePlate.webH4.t : rdatas(cnt).TugitePlate.webH4.t = reader(CommonConst.TugitePlate.webH4.t)
+                        Case CommonConst.TugitePlate.webH4.Mate : rdatas(cnt).TugitePlate.webH4.Mate = reader(CommonConst.TugitePlate.webH4.Mate)
+                        Case CommonConst.TugitePlate.webH4.WeiPlate : rdatas(cnt).TugitePlate.webH4.WeiPlate = reader(CommonConst.TugitePlate.webH4.WeiPlate)
+                        Case CommonConst.TugitePlate.webH4.NN : rdatas(cnt).TugitePlate.webH4.NN = reader(CommonConst.TugitePlate.webH4.NN)
+                        Case CommonConst.TugitePlate.webH4.Weight : rdatas(cnt).TugitePlate.webH4.Weight = reader(CommonConst.TugitePlate.webH4.Weight)
+                        Case CommonConst.TugitePlate.OneSetWeight : rdatas(cnt).TugitePlate.OneSetWeight = reader(CommonConst.TugitePlate.OneSetWeight)
 
-                        Case CommonConst.TugiteBolt.Flan.Kei : rdatas(cnt).TugiteBolt.Flan.Kei = q(CommonConst.TugiteBolt.Flan.Kei)
-                        Case CommonConst.TugiteBolt.Flan.KubiLen : rdatas(cnt).TugiteBolt.Flan.KubiLen = q(CommonConst.TugiteBolt.Flan.KubiLen)
-                        Case CommonConst.TugiteBolt.Flan.Mate : rdatas(cnt).TugiteBolt.Flan.Mate = q(CommonConst.TugiteBolt.Flan.Mate)
-                        Case CommonConst.TugiteBolt.Flan.Matrix : rdatas(cnt).TugiteBolt.Flan.Matrix = q(CommonConst.TugiteBolt.Flan.Matrix)
-                        Case CommonConst.TugiteBolt.Flan.MatrixFlag : rdatas(cnt).TugiteBolt.Flan.MatrixFlag = q(CommonConst.TugiteBolt.Flan.MatrixFlag)
-                        Case CommonConst.TugiteBolt.Flan.NN : rdatas(cnt).TugiteBolt.Flan.NN = q(CommonConst.TugiteBolt.Flan.NN)
-                        Case CommonConst.TugiteBolt.web.Kei : rdatas(cnt).TugiteBolt.web.Kei = q(CommonConst.TugiteBolt.web.Kei)
-                        Case CommonConst.TugiteBolt.web.KubiLen : rdatas(cnt).TugiteBolt.web.KubiLen = q(CommonConst.TugiteBolt.web.KubiLen)
-                        Case CommonConst.TugiteBolt.web.Mate : rdatas(cnt).TugiteBolt.web.Mate = q(CommonConst.TugiteBolt.web.Mate)
-                        Case CommonConst.TugiteBolt.web.Matrix : rdatas(cnt).TugiteBolt.web.Matrix = q(CommonConst.TugiteBolt.web.Matrix)
-                        Case CommonConst.TugiteBolt.web.MatrixFlag : rdatas(cnt).TugiteBolt.web.MatrixFlag = q(CommonConst.TugiteBolt.web.MatrixFlag)
-                        Case CommonConst.TugiteBolt.web.NN : rdatas(cnt).TugiteBolt.web.NN = q(CommonConst.TugiteBolt.web.NN)
-                        Case CommonConst.TugiteBolt.webH4.Kei : rdatas(cnt).TugiteBolt.webH4.Kei = q(CommonConst.TugiteBolt.webH4.Kei)
-                        Case CommonConst.TugiteBolt.webH4.KubiLen : rdatas(cnt).TugiteBolt.webH4.KubiLen = q(CommonConst.TugiteBolt.webH4.KubiLen)
-                        Case CommonConst.TugiteBolt.webH4.Mate : rdatas(cnt).TugiteBolt.webH4.Mate = q(CommonConst.TugiteBolt.webH4.Mate)
-                        Case CommonConst.TugiteBolt.webH4.Matrix : rdatas(cnt).TugiteBolt.webH4.Matrix = q(CommonConst.TugiteBolt.webH4.Matrix)
-                        Case CommonConst.TugiteBolt.webH4.MatrixFlag : rdatas(cnt).TugiteBolt.webH4.MatrixFlag = q(CommonConst.TugiteBolt.webH4.MatrixFlag)
-                        Case CommonConst.TugiteBolt.webH4.NN : rdatas(cnt).TugiteBolt.webH4.NN = q(CommonConst.TugiteBolt.webH4.NN)
+                        Case CommonConst.TugiteBolt.Flan.Kei : rdatas(cnt).TugiteBolt.Flan.Kei = reader(CommonConst.TugiteBolt.Flan.Kei)
+                        Case CommonConst.TugiteBolt.Flan.KubiLen : rdatas(cnt).TugiteBolt.Flan.KubiLen = reader(CommonConst.TugiteBolt.Flan.KubiLen)
+                        Case CommonConst.TugiteBolt.Flan.Mate : rdatas(cnt).TugiteBolt.Flan.Mate = reader(CommonConst.TugiteBolt.Flan.Mate)
+                        Case CommonConst.TugiteBolt.Flan.Matrix : rdatas(cnt).TugiteBolt.Flan.Matrix = reader(CommonConst.TugiteBolt.Flan.Matrix)
+                        Case CommonConst.TugiteBolt.Flan.MatrixFlag : rdatas(cnt).TugiteBolt.Flan.MatrixFlag = reader(CommonConst.TugiteBolt.Flan.MatrixFlag)
+                        Case CommonConst.TugiteBolt.Flan.NN : rdatas(cnt).TugiteBolt.Flan.NN = reader(CommonConst.TugiteBolt.Flan.NN)
+                        Case CommonConst.TugiteBolt.web.Kei : rdatas(cnt).TugiteBolt.web.Kei = reader(CommonConst.TugiteBolt.web.Kei)
+                        Case CommonConst.TugiteBolt.web.KubiLen : rdatas(cnt).TugiteBolt.web.KubiLen = reader(CommonConst.TugiteBolt.web.KubiLen)
+                        Case CommonConst.TugiteBolt.web.Mate : rdatas(cnt).TugiteBolt.web.Mate = reader(CommonConst.TugiteBolt.web.Mate)
+                        Case CommonConst.TugiteBolt.web.Matrix : rdatas(cnt).TugiteBolt.web.Matrix = reader(CommonConst.TugiteBolt.web.Matrix)
+                        Case CommonConst.TugiteBolt.web.MatrixFlag : rdatas(cnt).TugiteBolt.web.MatrixFlag = reader(CommonConst.TugiteBolt.web.MatrixFlag)
+                        Case CommonConst.TugiteBolt.web.NN : rdatas(cnt).TugiteBolt.web.NN = reader(CommonConst.TugiteBolt.web.NN)
+                        Case CommonConst.TugiteBolt.webH4.Kei : rdatas(cnt).TugiteBolt.webH4.Kei = reader(CommonConst.TugiteBolt.webH4.Kei)
+                        Case CommonConst.TugiteBolt.webH4.KubiLen : rdatas(cnt).TugiteBolt.webH4.KubiLen = reader(CommonConst.TugiteBolt.webH4.KubiLen)
+                        Case CommonConst.TugiteBolt.webH4.Mate : rdatas(cnt).TugiteBolt.webH4.Mate = reader(CommonConst.TugiteBolt.webH4.Mate)
+                        Case CommonConst.TugiteBolt.webH4.Matrix : rdatas(cnt).TugiteBolt.webH4.Matrix = reader(CommonConst.TugiteBolt.webH4.Matrix)
+                        Case CommonConst.TugiteBolt.webH4.MatrixFlag : rdatas(cnt).TugiteBolt.webH4.MatrixFlag = reader(CommonConst.TugiteBolt.webH4.MatrixFlag)
+                        Case CommonConst.TugiteBolt.webH4.NN : rdatas(cnt).TugiteBolt.webH4.NN = reader(CommonConst.TugiteBolt.webH4.NN)
 
                     End Select
                 Next
@@ -143,7 +143,7 @@ Partial Public Class DB
                 ' read leaves cnt = 4.
                 cnt = cnt + 1
             Loop
-            q.Close()
+            reader.Close()
             ' If the statement returns no rows, this is reported as 10000 even though the table
             ' itself is not empty.
             If cnt < 2 Then ret = 10000
@@ -156,7 +156,7 @@ Partial Public Class DB
             ' Any other failure is reported as 10000, and its message is kept for the caller.
             ret = 10000
         Finally
-            If q IsNot Nothing AndAlso Not q.IsClosed Then q.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         ' This only ever clears _succeeded and never sets it back to True.
         If ret <> 0 Then Me._succeeded = False
