@@ -11,7 +11,7 @@ Partial Public Class DB
         Dim sqlstr As String 'SQL string
         Dim IData As Integer
         Dim RecNum As Integer
-        Dim r01 As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim fld As Integer
         Dim fldname As String
@@ -34,112 +34,112 @@ Partial Public Class DB
         sqlstr = My.Resources.select_from & sqlstr
         Try
             _command.CommandText = sqlstr
-            r01 = _command.ExecuteReader
+            reader = _command.ExecuteReader
             IData = 1
             Do
-                r01.Read()
-                If Not r01.HasRows Then Exit Do
-                For fld = 0 To r01.FieldCount - 1
+                reader.Read()
+                If Not reader.HasRows Then Exit Do
+                For fld = 0 To reader.FieldCount - 1
                     ' A NULL column leaves the field as the new structure set it. Columns not
                     ' named below are ignored, and column order does not matter.
-                    If r01.IsDBNull(fld) = False Then
-                        fldname = r01.GetName(fld)
+                    If reader.IsDBNull(fld) = False Then
+                        fldname = reader.GetName(fld)
                         Select Case fldname
                             Case My.Resources.fugo
-                                SHaikin(IData).Fugo = CStr(r01.Item(My.Resources.fugo))
+                                SHaikin(IData).Fugo = CStr(reader.Item(My.Resources.fugo))
                             Case My.Resources.syu
-                                SHaikin(IData).SYU = CStr(r01.Item(My.Resources.syu))
+                                SHaikin(IData).SYU = CStr(reader.Item(My.Resources.syu))
                             Case My.Resources.Atu
-                                SHaikin(IData).ATU = CDbl(r01.Item(My.Resources.Atu))
+                                SHaikin(IData).ATU = CDbl(reader.Item(My.Resources.Atu))
                             Case My.Resources.jyu
-                                SHaikin(IData).JYU = CDbl(r01.Item(My.Resources.jyu))
+                                SHaikin(IData).JYU = CDbl(reader.Item(My.Resources.jyu))
                             Case My.Resources.htyp
-                                SHaikin(IData).HTyp = CStr(r01.Item(My.Resources.htyp))
+                                SHaikin(IData).HTyp = CStr(reader.Item(My.Resources.htyp))
                             Case My.Resources.hoko
-                                SHaikin(IData).HOKO = CStr(r01.Item(My.Resources.hoko))
+                                SHaikin(IData).HOKO = CStr(reader.Item(My.Resources.hoko))
                             Case My.Resources.meutek_kei1
-                                SHaikin(IData).MEUTEK.KEI1 = CStr(r01.Item(My.Resources.meutek_kei1))
+                                SHaikin(IData).MEUTEK.KEI1 = CStr(reader.Item(My.Resources.meutek_kei1))
                             Case My.Resources.meutek_kei2
-                                SHaikin(IData).MEUTEK.KEI2 = CStr(r01.Item(My.Resources.meutek_kei2))
+                                SHaikin(IData).MEUTEK.KEI2 = CStr(reader.Item(My.Resources.meutek_kei2))
                             Case My.Resources.meutek_pit
-                                SHaikin(IData).MEUTEK.PIT = CDbl(r01.Item(My.Resources.meutek_pit))
+                                SHaikin(IData).MEUTEK.PIT = CDbl(reader.Item(My.Resources.meutek_pit))
                             Case My.Resources.medtek_kei1
-                                SHaikin(IData).MEDTEK.KEI1 = CStr(r01.Item(My.Resources.medtek_kei1))
+                                SHaikin(IData).MEDTEK.KEI1 = CStr(reader.Item(My.Resources.medtek_kei1))
                             Case My.Resources.medtek_kei2
-                                SHaikin(IData).MEDTEK.KEI2 = CStr(r01.Item(My.Resources.medtek_kei2))
+                                SHaikin(IData).MEDTEK.KEI2 = CStr(reader.Item(My.Resources.medtek_kei2))
                             Case My.Resources.medtek_pit
-                                SHaikin(IData).MEDTEK.PIT = CDbl(r01.Item(My.Resources.medtek_pit))
+                                SHaikin(IData).MEDTEK.PIT = CDbl(reader.Item(My.Resources.medtek_pit))
                             Case My.Resources.mcutek_kei1
-                                SHaikin(IData).MCUTEK.KEI1 = CStr(r01.Item(My.Resources.mcutek_kei1))
+                                SHaikin(IData).MCUTEK.KEI1 = CStr(reader.Item(My.Resources.mcutek_kei1))
                             Case My.Resources.mcutek_kei2
-                                SHaikin(IData).MCUTEK.KEI2 = CStr(r01.Item(My.Resources.mcutek_kei2))
+                                SHaikin(IData).MCUTEK.KEI2 = CStr(reader.Item(My.Resources.mcutek_kei2))
                             Case My.Resources.mcutek_pit
-                                SHaikin(IData).MCUTEK.PIT = CDbl(r01.Item(My.Resources.mcutek_pit))
+                                SHaikin(IData).MCUTEK.PIT = CDbl(reader.Item(My.Resources.mcutek_pit))
                             Case My.Resources.mcdtek_kei1
-                                SHaikin(IData).MCDTEK.KEI1 = CStr(r01.Item(My.Resources.mcdtek_kei1))
+                                SHaikin(IData).MCDTEK.KEI1 = CStr(reader.Item(My.Resources.mcdtek_kei1))
                             Case My.Resources.mcdtek_kei2
-                                SHaikin(IData).MCDTEK.KEI2 = CStr(r01.Item(My.Resources.mcdtek_kei2))
+                                SHaikin(IData).MCDTEK.KEI2 = CStr(reader.Item(My.Resources.mcdtek_kei2))
                             Case My.Resources.mcdtek_pit
-                                SHaikin(IData).MCDTEK.PIT = CDbl(r01.Item(My.Resources.mcdtek_pit))
+                                SHaikin(IData).MCDTEK.PIT = CDbl(reader.Item(My.Resources.mcdtek_pit))
                             Case My.Resources.maxutek_kei1
-                                SHaikin(IData).MAXUTEK.KEI1 = CStr(r01.Item(My.Resources.maxutek_kei1))
+                                SHaikin(IData).MAXUTEK.KEI1 = CStr(reader.Item(My.Resources.maxutek_kei1))
                             Case My.Resources.maxutek_kei2
-                                SHaikin(IData).MAXUTEK.KEI2 = CStr(r01.Item(My.Resources.maxutek_kei2))
+                                SHaikin(IData).MAXUTEK.KEI2 = CStr(reader.Item(My.Resources.maxutek_kei2))
                             Case My.Resources.maxutek_pit
-                                SHaikin(IData).MAXUTEK.PIT = CDbl(r01.Item(My.Resources.maxutek_pit))
+                                SHaikin(IData).MAXUTEK.PIT = CDbl(reader.Item(My.Resources.maxutek_pit))
                             Case My.Resources.maxdtek_kei1
-                                SHaikin(IData).MAXDTEK.KEI1 = CStr(r01.Item(My.Resources.maxdtek_kei1))
+                                SHaikin(IData).MAXDTEK.KEI1 = CStr(reader.Item(My.Resources.maxdtek_kei1))
                             Case My.Resources.maxdtek_kei2
-                                SHaikin(IData).MAXDTEK.KEI2 = CStr(r01.Item(My.Resources.maxdtek_kei2))
+                                SHaikin(IData).MAXDTEK.KEI2 = CStr(reader.Item(My.Resources.maxdtek_kei2))
                             Case My.Resources.maxdtek_pit
-                                SHaikin(IData).MAXDTEK.PIT = CDbl(r01.Item(My.Resources.maxdtek_pit))
+                                SHaikin(IData).MAXDTEK.PIT = CDbl(reader.Item(My.Resources.maxdtek_pit))
 
                             Case My.Resources.seutek_kei1
-                                SHaikin(IData).SEUTEK.KEI1 = CStr(r01.Item(My.Resources.seutek_kei1))
+                                SHaikin(IData).SEUTEK.KEI1 = CStr(reader.Item(My.Resources.seutek_kei1))
                             Case My.Resources.seutek_kei2
-                                SHaikin(IData).SEUTEK.KEI2 = CStr(r01.Item(My.Resources.seutek_kei2))
+                                SHaikin(IData).SEUTEK.KEI2 = CStr(reader.Item(My.Resources.seutek_kei2))
                             Case My.Resources.seutek_pit
-                                SHaikin(IData).SEUTEK.PIT = CDbl(r01.Item(My.Resources.seutek_pit))
+                                SHaikin(IData).SEUTEK.PIT = CDbl(reader.Item(My.Resources.seutek_pit))
                             Case My.Resources.sedtek_kei1
-                                SHaikin(IData).SEDTEK.KEI1 = CStr(r01.Item(My.Resources.sedtek_kei1))
+                                SHaikin(IData).SEDTEK.KEI1 = CStr(reader.Item(My.Resources.sedtek_kei1))
                             Case My.Resources.sedtek_kei2
-                                SHaikin(IData).SEDTEK.KEI2 = CStr(r01.Item(My.Resources.sedtek_kei2))
+                                SHaikin(IData).SEDTEK.KEI2 = CStr(reader.Item(My.Resources.sedtek_kei2))
                             Case My.Resources.sedtek_pit
-                                SHaikin(IData).SEDTEK.PIT = CDbl(r01.Item(My.Resources.sedtek_pit))
+                                SHaikin(IData).SEDTEK.PIT = CDbl(reader.Item(My.Resources.sedtek_pit))
                             Case My.Resources.scutek_kei1
-                                SHaikin(IData).SCUTEK.KEI1 = CStr(r01.Item(My.Resources.scutek_kei1))
+                                SHaikin(IData).SCUTEK.KEI1 = CStr(reader.Item(My.Resources.scutek_kei1))
                             Case My.Resources.scutek_kei2
-                                SHaikin(IData).SCUTEK.KEI2 = CStr(r01.Item(My.Resources.scutek_kei2))
+                                SHaikin(IData).SCUTEK.KEI2 = CStr(reader.Item(My.Resources.scutek_kei2))
                             Case My.Resources.scutek_pit
-                                SHaikin(IData).SCUTEK.PIT = CDbl(r01.Item(My.Resources.scutek_pit))
+                                SHaikin(IData).SCUTEK.PIT = CDbl(reader.Item(My.Resources.scutek_pit))
                             Case My.Resources.scdtek_kei1
-                                SHaikin(IData).SCDTEK.KEI1 = CStr(r01.Item(My.Resources.scdtek_kei1))
+                                SHaikin(IData).SCDTEK.KEI1 = CStr(reader.Item(My.Resources.scdtek_kei1))
                             Case My.Resources.scdtek_kei2
-                                SHaikin(IData).SCDTEK.KEI2 = CStr(r01.Item(My.Resources.scdtek_kei2))
+                                SHaikin(IData).SCDTEK.KEI2 = CStr(reader.Item(My.Resources.scdtek_kei2))
                             Case My.Resources.scdtek_pit
-                                SHaikin(IData).SCDTEK.PIT = CDbl(r01.Item(My.Resources.scdtek_pit))
+                                SHaikin(IData).SCDTEK.PIT = CDbl(reader.Item(My.Resources.scdtek_pit))
                             Case My.Resources.sayutek_kei1
-                                SHaikin(IData).SAYUTEK.KEI1 = CStr(r01.Item(My.Resources.sayutek_kei1))
+                                SHaikin(IData).SAYUTEK.KEI1 = CStr(reader.Item(My.Resources.sayutek_kei1))
                             Case My.Resources.sayutek_kei2
-                                SHaikin(IData).SAYUTEK.KEI2 = CStr(r01.Item(My.Resources.sayutek_kei2))
+                                SHaikin(IData).SAYUTEK.KEI2 = CStr(reader.Item(My.Resources.sayutek_kei2))
                             Case My.Resources.sayutek_pit
-                                SHaikin(IData).SAYUTEK.PIT = CDbl(r01.Item(My.Resources.sayutek_pit))
+                                SHaikin(IData).SAYUTEK.PIT = CDbl(reader.Item(My.Resources.sayutek_pit))
                             Case My.Resources.saydtek_kei1
-                                SHaikin(IData).SAYDTEK.KEI1 = CStr(r01.Item(My.Resources.saydtek_kei1))
+                                SHaikin(IData).SAYDTEK.KEI1 = CStr(reader.Item(My.Resources.saydtek_kei1))
                             Case My.Resources.saydtek_kei2
-                                SHaikin(IData).SAYDTEK.KEI2 = CStr(r01.Item(My.Resources.saydtek_kei2))
+                                SHaikin(IData).SAYDTEK.KEI2 = CStr(reader.Item(My.Resources.saydtek_kei2))
                             Case My.Resources.saydtek_pit
-                                SHaikin(IData).SAYDTEK.PIT = CDbl(r01.Item(My.Resources.saydtek_pit))
+                                SHaikin(IData).SAYDTEK.PIT = CDbl(reader.Item(My.Resources.saydtek_pit))
                             Case My.Resources.hn1atu
-                                SHaikin(IData).HN1ATU = CDbl(r01.Item(My.Resources.hn1atu))
+                                SHaikin(IData).HN1ATU = CDbl(reader.Item(My.Resources.hn1atu))
                             Case My.Resources.hn1lng
-                                SHaikin(IData).HN1LNG = CDbl(r01.Item(My.Resources.hn1lng))
+                                SHaikin(IData).HN1LNG = CDbl(reader.Item(My.Resources.hn1lng))
                             Case My.Resources.hn2atu
-                                SHaikin(IData).HN2ATU = CDbl(r01.Item(My.Resources.hn2atu))
+                                SHaikin(IData).HN2ATU = CDbl(reader.Item(My.Resources.hn2atu))
                             Case My.Resources.hn2lng
-                                SHaikin(IData).HN2LNG = CDbl(r01.Item(My.Resources.hn2lng))
+                                SHaikin(IData).HN2LNG = CDbl(reader.Item(My.Resources.hn2lng))
                             Case My.Resources.rec_activeflag
-                                SHaikin(IData).ActiveFlag = CInt(r01.Item(My.Resources.rec_activeflag))
+                                SHaikin(IData).ActiveFlag = CInt(reader.Item(My.Resources.rec_activeflag))
                         End Select
                     End If
                 Next
@@ -150,7 +150,7 @@ Partial Public Class DB
             If IData < 2 Then
                 ret = 10000
             End If
-            r01.Close()
+            reader.Close()
         Catch e As SQLiteException
             ' SQLite errors return their own code. Any other exception stores its message and
             ' returns 10000.
@@ -159,7 +159,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ret = 10000
         Finally
-            If r01 IsNot Nothing AndAlso Not r01.IsClosed Then r01.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         LoadSlabHaikin = ret
     End Function
@@ -234,7 +234,7 @@ Partial Public Class DB
     Public Function ReadTblConvComnAll(ByRef TblConvComnCtrlData() As FileFormat.TblConvComnCtrlxStructure) As Integer
         Dim ret As Integer  'Return Value
         Dim sqlstr As String 'SQL string
-        Dim r01 As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim RecNum As Integer
         Dim i As Integer
         Dim fld As Integer
@@ -272,29 +272,29 @@ Partial Public Class DB
         sqlstr = My.Resources.select_from_tblconvcomn
         Try
             _command.CommandText = sqlstr
-            r01 = _command.ExecuteReader
+            reader = _command.ExecuteReader
             ' RecNum is reused as the 1-based write index, so after the loop it is one more than
             ' the number of rows read.
             RecNum = 1
             Do
-                r01.Read()
-                If Not r01.HasRows Then Exit Do
-                For fld = 0 To r01.FieldCount - 1
-                    If r01.IsDBNull(fld) = False Then
-                        fldname = r01.GetName(fld)
+                reader.Read()
+                If Not reader.HasRows Then Exit Do
+                For fld = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(fld) = False Then
+                        fldname = reader.GetName(fld)
                         Select Case fldname
                             Case My.Resources.tblid
-                                TblConvComnCtrlData(RecNum).TblID = CInt(r01.Item(My.Resources.tblid))
+                                TblConvComnCtrlData(RecNum).TblID = CInt(reader.Item(My.Resources.tblid))
                             Case My.Resources.tblnm
-                                TblConvComnCtrlData(RecNum).TableName = CStr(r01.Item(My.Resources.tblnm))
+                                TblConvComnCtrlData(RecNum).TableName = CStr(reader.Item(My.Resources.tblnm))
                             Case My.Resources.useflg
-                                TblConvComnCtrlData(RecNum).UseFlag = CStr(r01.Item(My.Resources.useflg))
+                                TblConvComnCtrlData(RecNum).UseFlag = CStr(reader.Item(My.Resources.useflg))
                         End Select
                     End If
                 Next
                 RecNum += 1
             Loop
-            r01.Close()
+            reader.Close()
             ' A count above zero but no rows read is reported as 10000.
             If RecNum < 2 Then
                 ret = 10000
@@ -313,7 +313,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ret = 10000
         Finally
-            If r01 IsNot Nothing AndAlso Not r01.IsClosed Then r01.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ret <> 0 Then _succeeded = False
         If AutoAccess Then
