@@ -16,7 +16,7 @@ Partial Public Class DB
         Dim SQLCmd As String
         Dim iSQLrec As Integer
         Dim i As Integer, RecordNumber As Integer
-        Dim bcs As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String = SBIMapList.EstmConc
 
         ' An empty result is a one-element array whose only slot, index 0, is unused.
@@ -43,63 +43,63 @@ Partial Public Class DB
 
         Try
             _command.CommandText = SQLCmd
-            bcs = _command.ExecuteReader
+            reader = _command.ExecuteReader
             iSQLrec = 1
 
             Do
-                bcs.Read()
-                If bcs.HasRows = True Then
-                    For i = 0 To bcs.FieldCount - 1
-                        If bcs.IsDBNull(i) = False Then
+                reader.Read()
+                If reader.HasRows = True Then
+                    For i = 0 To reader.FieldCount - 1
+                        If reader.IsDBNull(i) = False Then
                             ' Matching is by column name, so column order doesn't matter and
                             ' unknown columns are skipped. A column that is missing or NULL leaves
                             ' the field at its default.
-                            Select Case bcs.GetName(i)
-                                Case SBIMapList.ID : rdatas(iSQLrec).ID = bcs(SBIMapList.ID)
-                                Case SBIMapList.BuzaiType : rdatas(iSQLrec).BuzaiType = bcs(SBIMapList.BuzaiType)
-                                Case SBIMapList.Fugo : rdatas(iSQLrec).Fugo = bcs(SBIMapList.Fugo)
-                                Case SBIMapList.Kai : rdatas(iSQLrec).Floor = bcs(SBIMapList.Kai)
-                                Case SBIMapList.EstmConcX1 : rdatas(iSQLrec).X1 = bcs(SBIMapList.EstmConcX1)
-                                Case SBIMapList.EstmConcY1 : rdatas(iSQLrec).Y1 = bcs(SBIMapList.EstmConcY1)
-                                Case SBIMapList.EstmConcX2 : rdatas(iSQLrec).X2 = bcs(SBIMapList.EstmConcX2)
-                                Case SBIMapList.EstmConcY2 : rdatas(iSQLrec).Y2 = bcs(SBIMapList.EstmConcY2)
-                                Case SBIMapList.EstmConcOffsetX1 : rdatas(iSQLrec).Offset.X1 = bcs(SBIMapList.EstmConcOffsetX1)
-                                Case SBIMapList.EstmConcOffsetY1 : rdatas(iSQLrec).Offset.Y1 = bcs(SBIMapList.EstmConcOffsetY1)
-                                Case SBIMapList.EstmConcOffsetX2 : rdatas(iSQLrec).Offset.X2 = bcs(SBIMapList.EstmConcOffsetX2)
-                                Case SBIMapList.EstmConcOffsetY2 : rdatas(iSQLrec).Offset.Y2 = bcs(SBIMapList.EstmConcOffsetY2)
+                            Select Case reader.GetName(i)
+                                Case SBIMapList.ID : rdatas(iSQLrec).ID = reader(SBIMapList.ID)
+                                Case SBIMapList.BuzaiType : rdatas(iSQLrec).BuzaiType = reader(SBIMapList.BuzaiType)
+                                Case SBIMapList.Fugo : rdatas(iSQLrec).Fugo = reader(SBIMapList.Fugo)
+                                Case SBIMapList.Kai : rdatas(iSQLrec).Floor = reader(SBIMapList.Kai)
+                                Case SBIMapList.EstmConcX1 : rdatas(iSQLrec).X1 = reader(SBIMapList.EstmConcX1)
+                                Case SBIMapList.EstmConcY1 : rdatas(iSQLrec).Y1 = reader(SBIMapList.EstmConcY1)
+                                Case SBIMapList.EstmConcX2 : rdatas(iSQLrec).X2 = reader(SBIMapList.EstmConcX2)
+                                Case SBIMapList.EstmConcY2 : rdatas(iSQLrec).Y2 = reader(SBIMapList.EstmConcY2)
+                                Case SBIMapList.EstmConcOffsetX1 : rdatas(iSQLrec).Offset.X1 = reader(SBIMapList.EstmConcOffsetX1)
+                                Case SBIMapList.EstmConcOffsetY1 : rdatas(iSQLrec).Offset.Y1 = reader(SBIMapList.EstmConcOffsetY1)
+                                Case SBIMapList.EstmConcOffsetX2 : rdatas(iSQLrec).Offset.X2 = reader(SBIMapList.EstmConcOffsetX2)
+                                Case SBIMapList.EstmConcOffsetY2 : rdatas(iSQLrec).Offset.Y2 = reader(SBIMapList.EstmConcOffsetY2)
 
-                                Case SBIMapList.EstmConcBB : rdatas(iSQLrec).Width5 = bcs(SBIMapList.EstmConcBB)
-                                Case SBIMapList.EstmConcDD : rdatas(iSQLrec).Depth = bcs(SBIMapList.EstmConcDD)
-                                Case SBIMapList.EstmConcHH1 : rdatas(iSQLrec).Height1 = bcs(SBIMapList.EstmConcHH1)
-                                Case SBIMapList.EstmConcHH2 : rdatas(iSQLrec).Height2 = bcs(SBIMapList.EstmConcHH2)
-                                Case SBIMapList.EstmConcLeng : rdatas(iSQLrec).Leng = bcs(SBIMapList.EstmConcLeng)
-                                Case SBIMapList.EstmConcLengHan : rdatas(iSQLrec).LengHan = bcs(SBIMapList.EstmConcLengHan)
-                                Case SBIMapList.EstmConcLengDeltGGG : rdatas(iSQLrec).LengDeltGGG = bcs(SBIMapList.EstmConcLengDeltGGG)
-                                Case SBIMapList.EstmConcAREA : rdatas(iSQLrec).AREA = bcs(SBIMapList.EstmConcAREA)
-                                Case SBIMapList.EstmConcVol_Fks : rdatas(iSQLrec).Volume_.Fks = bcs(SBIMapList.EstmConcVol_Fks)
-                                Case SBIMapList.EstmConcVol_Han : rdatas(iSQLrec).Volume_.Han = bcs(SBIMapList.EstmConcVol_Han)
-                                Case SBIMapList.EstmConcVol_DeltCFT : rdatas(iSQLrec).Volume_.DeltCFT = bcs(SBIMapList.EstmConcVol_DeltCFT)
-                                Case SBIMapList.EstmConcVol_DupFFFNum : rdatas(iSQLrec).Volume_.DupFFFNum = bcs(SBIMapList.EstmConcVol_DupFFFNum)
-                                Case SBIMapList.EstmConcVol_DeltFGG : rdatas(iSQLrec).Volume_.DeltFGG = bcs(SBIMapList.EstmConcVol_DeltFGG)
+                                Case SBIMapList.EstmConcBB : rdatas(iSQLrec).Width5 = reader(SBIMapList.EstmConcBB)
+                                Case SBIMapList.EstmConcDD : rdatas(iSQLrec).Depth = reader(SBIMapList.EstmConcDD)
+                                Case SBIMapList.EstmConcHH1 : rdatas(iSQLrec).Height1 = reader(SBIMapList.EstmConcHH1)
+                                Case SBIMapList.EstmConcHH2 : rdatas(iSQLrec).Height2 = reader(SBIMapList.EstmConcHH2)
+                                Case SBIMapList.EstmConcLeng : rdatas(iSQLrec).Leng = reader(SBIMapList.EstmConcLeng)
+                                Case SBIMapList.EstmConcLengHan : rdatas(iSQLrec).LengHan = reader(SBIMapList.EstmConcLengHan)
+                                Case SBIMapList.EstmConcLengDeltGGG : rdatas(iSQLrec).LengDeltGGG = reader(SBIMapList.EstmConcLengDeltGGG)
+                                Case SBIMapList.EstmConcAREA : rdatas(iSQLrec).AREA = reader(SBIMapList.EstmConcAREA)
+                                Case SBIMapList.EstmConcVol_Fks : rdatas(iSQLrec).Volume_.Fks = reader(SBIMapList.EstmConcVol_Fks)
+                                Case SBIMapList.EstmConcVol_Han : rdatas(iSQLrec).Volume_.Han = reader(SBIMapList.EstmConcVol_Han)
+                                Case SBIMapList.EstmConcVol_DeltCFT : rdatas(iSQLrec).Volume_.DeltCFT = reader(SBIMapList.EstmConcVol_DeltCFT)
+                                Case SBIMapList.EstmConcVol_DupFFFNum : rdatas(iSQLrec).Volume_.DupFFFNum = reader(SBIMapList.EstmConcVol_DupFFFNum)
+                                Case SBIMapList.EstmConcVol_DeltFGG : rdatas(iSQLrec).Volume_.DeltFGG = reader(SBIMapList.EstmConcVol_DeltFGG)
 
-                                Case SBIMapList.EstmConcOpenArea : rdatas(iSQLrec).OpenArea = bcs(SBIMapList.EstmConcOpenArea)
-                                Case SBIMapList.EstmConcOpenNum : rdatas(iSQLrec).OpenNum = bcs(SBIMapList.EstmConcOpenNum)
+                                Case SBIMapList.EstmConcOpenArea : rdatas(iSQLrec).OpenArea = reader(SBIMapList.EstmConcOpenArea)
+                                Case SBIMapList.EstmConcOpenNum : rdatas(iSQLrec).OpenNum = reader(SBIMapList.EstmConcOpenNum)
 
-                                Case SBIMapList.EstmConcVolume : rdatas(iSQLrec).Volume = bcs(SBIMapList.EstmConcVolume)
+                                Case SBIMapList.EstmConcVolume : rdatas(iSQLrec).Volume = reader(SBIMapList.EstmConcVolume)
 
-                                Case SBIMapList.EstmConcKatawaku_L : rdatas(iSQLrec).Katawaku.L = bcs(SBIMapList.EstmConcKatawaku_L)
-                                Case SBIMapList.EstmConcKatawaku_H : rdatas(iSQLrec).Katawaku.H = bcs(SBIMapList.EstmConcKatawaku_H)
-                                Case SBIMapList.EstmConcKatawaku_DeltFFFG : rdatas(iSQLrec).Katawaku.DeltFFFG = bcs(SBIMapList.EstmConcKatawaku_DeltFFFG)
-                                Case SBIMapList.EstmConcKatawaku_DeltCCC : rdatas(iSQLrec).Katawaku.DeltCCC = bcs(SBIMapList.EstmConcKatawaku_DeltCCC)
-                                Case SBIMapList.EstmConcKatawaku_GGGt1 : rdatas(iSQLrec).Katawaku.GGGt1 = bcs(SBIMapList.EstmConcKatawaku_GGGt1)
-                                Case SBIMapList.EstmConcKatawaku_GGGt2 : rdatas(iSQLrec).Katawaku.GGGt2 = bcs(SBIMapList.EstmConcKatawaku_GGGt2)
-                                Case SBIMapList.EstmConcKatawaku_DeltGGG : rdatas(iSQLrec).Katawaku.DeltGGG = bcs(SBIMapList.EstmConcKatawaku_DeltGGG)
-                                Case SBIMapList.EstmConcKatawaku_GGGLD : rdatas(iSQLrec).Katawaku.GGGLD = bcs(SBIMapList.EstmConcKatawaku_GGGLD)
-                                Case SBIMapList.EstmConcKatawaku_GGGLB : rdatas(iSQLrec).Katawaku.GGGLB = bcs(SBIMapList.EstmConcKatawaku_GGGLB)
-                                Case SBIMapList.EstmConcKatawaku_Han : rdatas(iSQLrec).Katawaku.Han = bcs(SBIMapList.EstmConcKatawaku_Han)
+                                Case SBIMapList.EstmConcKatawaku_L : rdatas(iSQLrec).Katawaku.L = reader(SBIMapList.EstmConcKatawaku_L)
+                                Case SBIMapList.EstmConcKatawaku_H : rdatas(iSQLrec).Katawaku.H = reader(SBIMapList.EstmConcKatawaku_H)
+                                Case SBIMapList.EstmConcKatawaku_DeltFFFG : rdatas(iSQLrec).Katawaku.DeltFFFG = reader(SBIMapList.EstmConcKatawaku_DeltFFFG)
+                                Case SBIMapList.EstmConcKatawaku_DeltCCC : rdatas(iSQLrec).Katawaku.DeltCCC = reader(SBIMapList.EstmConcKatawaku_DeltCCC)
+                                Case SBIMapList.EstmConcKatawaku_GGGt1 : rdatas(iSQLrec).Katawaku.GGGt1 = reader(SBIMapList.EstmConcKatawaku_GGGt1)
+                                Case SBIMapList.EstmConcKatawaku_GGGt2 : rdatas(iSQLrec).Katawaku.GGGt2 = reader(SBIMapList.EstmConcKatawaku_GGGt2)
+                                Case SBIMapList.EstmConcKatawaku_DeltGGG : rdatas(iSQLrec).Katawaku.DeltGGG = reader(SBIMapList.EstmConcKatawaku_DeltGGG)
+                                Case SBIMapList.EstmConcKatawaku_GGGLD : rdatas(iSQLrec).Katawaku.GGGLD = reader(SBIMapList.EstmConcKatawaku_GGGLD)
+                                Case SBIMapList.EstmConcKatawaku_GGGLB : rdatas(iSQLrec).Katawaku.GGGLB = reader(SBIMapList.EstmConcKatawaku_GGGLB)
+                                Case SBIMapList.EstmConcKatawaku_Han : rdatas(iSQLrec).Katawaku.Han = reader(SBIMapList.EstmConcKatawaku_Han)
 
-                                Case SBIMapList.EstmConcKatawakuArea : rdatas(iSQLrec).KatawakuArea = bcs(SBIMapList.EstmConcKatawakuArea)
-                                Case SBIMapList.EstmConcFc : rdatas(iSQLrec).ConcreteStrength = bcs(SBIMapList.EstmConcFc)
+                                Case SBIMapList.EstmConcKatawakuArea : rdatas(iSQLrec).KatawakuArea = reader(SBIMapList.EstmConcKatawakuArea)
+                                Case SBIMapList.EstmConcFc : rdatas(iSQLrec).ConcreteStrength = reader(SBIMapList.EstmConcFc)
 
                             End Select
                         End If
@@ -116,7 +116,7 @@ Partial Public Class DB
 
             ' The reader is closed before the per-record reads below, because they reuse the same
             ' _command.
-            bcs.Close()
+            reader.Close()
 
             ' The table has rows, but this query matched none.
             If iSQLrec < 2 Then
@@ -141,7 +141,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message()
             Temp = 10000
         Finally
-            If bcs IsNot Nothing AndAlso Not bcs.IsClosed Then bcs.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' _succeeded is only ever cleared here, never set back to True.
@@ -163,7 +163,7 @@ Partial Public Class DB
         Dim SQLCmd As String
         Dim iSQLrec As Integer
         Dim i As Integer, RecordNumber As Integer
-        Dim bcs As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim tableName As String = SBIMapList.EstmConcOpen
 
         ReDim rdatas(0)
@@ -184,22 +184,22 @@ Partial Public Class DB
 
         Try
             _command.CommandText = SQLCmd
-            bcs = _command.ExecuteReader
+            reader = _command.ExecuteReader
             iSQLrec = 1
 
             Do
-                bcs.Read()
-                If bcs.HasRows = True Then
-                    For i = 0 To bcs.FieldCount - 1
-                        If bcs.IsDBNull(i) = False Then
-                            Select Case bcs.GetName(i)
-                                Case SBIMapList.ConcID : rdatas(iSQLrec).ConcID = bcs(SBIMapList.ConcID)
-                                Case SBIMapList.ID : rdatas(iSQLrec).ID = bcs(SBIMapList.ID)
-                                Case SBIMapList.Fugo : rdatas(iSQLrec).Fugo = bcs(SBIMapList.Fugo)
-                                Case SBIMapList.L : rdatas(iSQLrec).L = bcs(SBIMapList.L)
-                                Case SBIMapList.H : rdatas(iSQLrec).H = bcs(SBIMapList.H)
-                                Case SBIMapList.DelAreaFlag : rdatas(iSQLrec).DelAreaFlag = bcs(SBIMapList.DelAreaFlag)
-                                Case SBIMapList.DelVolFlag : rdatas(iSQLrec).DelVolFlag = bcs(SBIMapList.DelVolFlag)
+                reader.Read()
+                If reader.HasRows = True Then
+                    For i = 0 To reader.FieldCount - 1
+                        If reader.IsDBNull(i) = False Then
+                            Select Case reader.GetName(i)
+                                Case SBIMapList.ConcID : rdatas(iSQLrec).ConcID = reader(SBIMapList.ConcID)
+                                Case SBIMapList.ID : rdatas(iSQLrec).ID = reader(SBIMapList.ID)
+                                Case SBIMapList.Fugo : rdatas(iSQLrec).Fugo = reader(SBIMapList.Fugo)
+                                Case SBIMapList.L : rdatas(iSQLrec).L = reader(SBIMapList.L)
+                                Case SBIMapList.H : rdatas(iSQLrec).H = reader(SBIMapList.H)
+                                Case SBIMapList.DelAreaFlag : rdatas(iSQLrec).DelAreaFlag = reader(SBIMapList.DelAreaFlag)
+                                Case SBIMapList.DelVolFlag : rdatas(iSQLrec).DelVolFlag = reader(SBIMapList.DelVolFlag)
                             End Select
                         End If
                     Next
@@ -213,7 +213,7 @@ Partial Public Class DB
             ' and indexes 0..3.
             ReDim Preserve rdatas(iSQLrec - 1)
 
-            bcs.Close()
+            reader.Close()
 
             ' With no matching rows, the array is back to the single unused slot and 10000 is
             ' returned.
@@ -230,7 +230,7 @@ Partial Public Class DB
             Temp = 10000
             ReDim rdatas(0)
         Finally
-            If bcs IsNot Nothing AndAlso Not bcs.IsClosed Then bcs.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ReadEstmConcOpen = Temp
