@@ -18,7 +18,7 @@ Partial Public Class DB
 		' Layer1 is filled as a 1-based array: slot 0 stays unset and rows go into 1..count. For 3
 		' matching rows the array gets 4 elements.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader = Nothing
+		Dim reader As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -54,36 +54,36 @@ Partial Public Class DB
 			' Each loader overwrites CommandText on the shared command, so the command only holds
 			' the most recent query.
 			_command.CommandText = strSQL
-			DbSL = _command.ExecuteReader()
+			reader = _command.ExecuteReader()
 			lngNum = 0
 			Do
-				DbSL.Read()
-				If Not DbSL.HasRows Then Exit Do
+				reader.Read()
+				If Not reader.HasRows Then Exit Do
 				lngNum += 1
 
 				' Columns are matched by name, so their order does not matter and unknown columns
 				' are ignored. NULL columns leave the member at its constructed default.
-				For i As Integer = 0 To DbSL.FieldCount - 1
-					If Not DbSL.IsDBNull(i) Then
-						Select Case DbSL.GetName(i)
+				For i As Integer = 0 To reader.FieldCount - 1
+					If Not reader.IsDBNull(i) Then
+						Select Case reader.GetName(i)
 							Case cSQLSTR_KeyID
-								Layer1(lngNum).TblID = DbSL.Item(cSQLSTR_KeyID)
+								Layer1(lngNum).TblID = reader.Item(cSQLSTR_KeyID)
 							Case cSQLSTR_TABLENOCol
-								Layer1(lngNum).TableNo = DbSL.Item(cSQLSTR_TABLENOCol)
+								Layer1(lngNum).TableNo = reader.Item(cSQLSTR_TABLENOCol)
 							Case cSQLSTR_LAYER
-								Layer1(lngNum).LayID = DbSL.Item(cSQLSTR_LAYER)
+								Layer1(lngNum).LayID = reader.Item(cSQLSTR_LAYER)
 							Case cSQLSTR_LayerBui
-								Layer1(lngNum).LayBui = DbSL.Item(cSQLSTR_LayerBui)
+								Layer1(lngNum).LayBui = reader.Item(cSQLSTR_LayerBui)
 							Case cSQLSTR_LayerKind
-								Layer1(lngNum).LayKind = DbSL.Item(cSQLSTR_LayerKind)
+								Layer1(lngNum).LayKind = reader.Item(cSQLSTR_LayerKind)
 							Case cSQLSTR_LayerAttrib
-								Layer1(lngNum).LayAttrib = DbSL.Item(cSQLSTR_LayerAttrib)
+								Layer1(lngNum).LayAttrib = reader.Item(cSQLSTR_LayerAttrib)
 							Case cSQLSTR_LayerName
-								Layer1(lngNum).LayName = DbSL.Item(cSQLSTR_LayerName)
+								Layer1(lngNum).LayName = reader.Item(cSQLSTR_LayerName)
 							Case cSQLSTR_LayerRange
-								Layer1(lngNum).LayLineKind = DbSL.Item(cSQLSTR_LayerRange)
+								Layer1(lngNum).LayLineKind = reader.Item(cSQLSTR_LayerRange)
 							Case cSQLSTR_ColorNo
-								Layer1(lngNum).LayColorNo = DbSL.Item(cSQLSTR_ColorNo)
+								Layer1(lngNum).LayColorNo = reader.Item(cSQLSTR_ColorNo)
 							Case Else
 
 						End Select
@@ -91,7 +91,7 @@ Partial Public Class DB
 				Next
 
 			Loop
-			DbSL.Close()
+			reader.Close()
 
 			If lngNum = 0 Then Return enumErr.ERR_NODATA
 
@@ -103,7 +103,7 @@ Partial Public Class DB
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
 		Finally
-			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
+			If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -116,7 +116,7 @@ Partial Public Class DB
 		' Uses the same 1-based layout and empty-result rule as LoadLayers, but filters on the
 		' table ID alone.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader = Nothing
+		Dim reader As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -146,26 +146,26 @@ Partial Public Class DB
 		'読み込みレコードセット
 		Try
 			_command.CommandText = strSQL
-			DbSL = _command.ExecuteReader()
+			reader = _command.ExecuteReader()
 			lngNum = 0
 			Do
-				DbSL.Read()
-				If Not DbSL.HasRows Then Exit Do
+				reader.Read()
+				If Not reader.HasRows Then Exit Do
 				lngNum += 1
 
-				For i As Integer = 0 To DbSL.FieldCount - 1
-					If Not DbSL.IsDBNull(i) Then
-						Select Case DbSL.GetName(i)
+				For i As Integer = 0 To reader.FieldCount - 1
+					If Not reader.IsDBNull(i) Then
+						Select Case reader.GetName(i)
 							Case cSQLSTR_KeyID
-								LayerZokux(lngNum).TblID = DbSL.Item(cSQLSTR_KeyID)
+								LayerZokux(lngNum).TblID = reader.Item(cSQLSTR_KeyID)
 							Case cSQLSTR_LayerNo
-								LayerZokux(lngNum).LayNo = DbSL.Item(cSQLSTR_LayerNo)
+								LayerZokux(lngNum).LayNo = reader.Item(cSQLSTR_LayerNo)
 							Case cSQLSTR_LayerName
-								LayerZokux(lngNum).LayName = DbSL.Item(cSQLSTR_LayerName)
+								LayerZokux(lngNum).LayName = reader.Item(cSQLSTR_LayerName)
 							Case cSQLSTR_LayerRange
-								LayerZokux(lngNum).LayLineKind = DbSL.Item(cSQLSTR_LayerRange)
+								LayerZokux(lngNum).LayLineKind = reader.Item(cSQLSTR_LayerRange)
 							Case cSQLSTR_ColorNo
-								LayerZokux(lngNum).LayColorNo = DbSL.Item(cSQLSTR_ColorNo)
+								LayerZokux(lngNum).LayColorNo = reader.Item(cSQLSTR_ColorNo)
 							Case Else
 
 						End Select
@@ -173,7 +173,7 @@ Partial Public Class DB
 				Next
 
 			Loop
-			DbSL.Close()
+			reader.Close()
 
 			If lngNum = 0 Then Return enumErr.ERR_NODATA
 
@@ -183,7 +183,7 @@ Partial Public Class DB
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
 		Finally
-			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
+			If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -195,7 +195,7 @@ Partial Public Class DB
 
 		' Reads at most one row, the first one returned. With no row, LineKind keeps its incoming
 		' values and ERR_NODATA is returned.
-		Dim DbSL As SQLiteDataReader = Nothing
+		Dim reader As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -213,20 +213,20 @@ Partial Public Class DB
 		'読み込みレコードセット
 		Try
 			_command.CommandText = strSQL
-			DbSL = _command.ExecuteReader()
-			DbSL.Read()
-			If DbSL.HasRows Then
-				For i As Integer = 0 To DbSL.FieldCount - 1
-					If Not DbSL.IsDBNull(i) Then
-						Select Case DbSL.GetName(i)
+			reader = _command.ExecuteReader()
+			reader.Read()
+			If reader.HasRows Then
+				For i As Integer = 0 To reader.FieldCount - 1
+					If Not reader.IsDBNull(i) Then
+						Select Case reader.GetName(i)
 							Case cSQLSTR_KeyID
-								LineKind.TblID = DbSL.Item(cSQLSTR_KeyID)
+								LineKind.TblID = reader.Item(cSQLSTR_KeyID)
 							Case cSQLSTR_SenHoso
-								LineKind.LineHoso = DbSL.Item(cSQLSTR_SenHoso)
+								LineKind.LineHoso = reader.Item(cSQLSTR_SenHoso)
 							Case cSQLSTR_SenRegular
-								LineKind.LineRegular = DbSL.Item(cSQLSTR_SenRegular)
+								LineKind.LineRegular = reader.Item(cSQLSTR_SenRegular)
 							Case cSQLSTR_SenFuto
-								LineKind.LineFuto = DbSL.Item(cSQLSTR_SenFuto)
+								LineKind.LineFuto = reader.Item(cSQLSTR_SenFuto)
 							Case Else
 
 						End Select
@@ -234,7 +234,7 @@ Partial Public Class DB
 				Next
 				boo = True
 			End If
-			DbSL.Close()
+			reader.Close()
 
 			If boo = False Then Return enumErr.ERR_NODATA
 
@@ -244,7 +244,7 @@ Partial Public Class DB
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
 		Finally
-			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
+			If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
@@ -257,7 +257,7 @@ Partial Public Class DB
 		' Uses the same 1-based layout and empty-result rule as LoadLayers. UfWinTblID is matched
 		' against the same table-ID column as the layer loaders.
 		Dim lngNum As Integer = 0
-		Dim DbSL As SQLiteDataReader = Nothing
+		Dim reader As SQLiteDataReader = Nothing
 		Dim sqTableType As String = ""
 		Dim strSQL As String = ""
 		Dim strValue As String = ""
@@ -289,28 +289,28 @@ Partial Public Class DB
 		'読み込みレコードセット
 		Try
 			_command.CommandText = strSQL
-			DbSL = _command.ExecuteReader()
+			reader = _command.ExecuteReader()
 			lngNum = 0
 			Do
-				DbSL.Read()
-				If Not DbSL.HasRows Then Exit Do
+				reader.Read()
+				If Not reader.HasRows Then Exit Do
 				lngNum += 1
 
-				For i As Integer = 0 To DbSL.FieldCount - 1
-					If Not DbSL.IsDBNull(i) Then
-						Select Case DbSL.GetName(i)
+				For i As Integer = 0 To reader.FieldCount - 1
+					If Not reader.IsDBNull(i) Then
+						Select Case reader.GetName(i)
 							Case cSQLSTR_KeyID
-								SakuzuEditxInfo(lngNum).TblID = DbSL.Item(cSQLSTR_KeyID)
+								SakuzuEditxInfo(lngNum).TblID = reader.Item(cSQLSTR_KeyID)
 							Case cSQLSTR_SEMETID
-								SakuzuEditxInfo(lngNum).ID = DbSL.Item(cSQLSTR_SEMETID)
+								SakuzuEditxInfo(lngNum).ID = reader.Item(cSQLSTR_SEMETID)
 							Case cSQLSTR_SEMEBUN
-								SakuzuEditxInfo(lngNum).Bunrui = DbSL.Item(cSQLSTR_SEMEBUN)
+								SakuzuEditxInfo(lngNum).Bunrui = reader.Item(cSQLSTR_SEMEBUN)
 							Case cSQLSTR_SFILETITLE
-								SakuzuEditxInfo(lngNum).FileTitle = DbSL.Item(cSQLSTR_SFILETITLE)
+								SakuzuEditxInfo(lngNum).FileTitle = reader.Item(cSQLSTR_SFILETITLE)
 							Case cSQLSTR_SINDEX
-								SakuzuEditxInfo(lngNum).IndexNo = DbSL.Item(cSQLSTR_SINDEX)
+								SakuzuEditxInfo(lngNum).IndexNo = reader.Item(cSQLSTR_SINDEX)
 							Case cSQLSTR_SVALUETEXT
-								SakuzuEditxInfo(lngNum).ValueText = DbSL.Item(cSQLSTR_SVALUETEXT)
+								SakuzuEditxInfo(lngNum).ValueText = reader.Item(cSQLSTR_SVALUETEXT)
 							Case Else
 
 						End Select
@@ -318,7 +318,7 @@ Partial Public Class DB
 				Next
 
 			Loop
-			DbSL.Close()
+			reader.Close()
 
 			If lngNum = 0 Then Return enumErr.ERR_NODATA
 
@@ -328,7 +328,7 @@ Partial Public Class DB
 			_lastErrorMessage = ex.Message
 			Return enumErr.ERR_NODATA
 		Finally
-			If DbSL IsNot Nothing AndAlso Not DbSL.IsClosed Then DbSL.Close()
+			If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
 		End Try
 
 		Return enumErr.ERR_NORMAL
