@@ -16,7 +16,7 @@ Partial Public Class DB
     Private Function LoadZumenCommon(piID As Integer, ByRef prBOXData As FileFormat.EstZumenCommonxStructure, ByVal piUseTmpTable As Boolean) As Integer
         Dim iRet As Integer = 0
         Dim sSQL, sID As String
-        Dim cSQ As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim sTable As String
         Dim bFlg As Boolean = False
 
@@ -41,23 +41,23 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sSQL
-            cSQ = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             ' Only the first row is read. If the same ID matches more than one row, the rest are
             ' ignored.
-            cSQ.Read()
+            reader.Read()
 
-            If cSQ.HasRows = True Then
+            If reader.HasRows = True Then
 
                 'すべてのカラムを舐めます
-                For i As Integer = 0 To cSQ.FieldCount - 1
+                For i As Integer = 0 To reader.FieldCount - 1
 
                     ' NULL columns are skipped, so their fields keep the values of the freshly
                     ' created structure rather than failing the conversion.
-                    If cSQ.IsDBNull(i) = False Then
+                    If reader.IsDBNull(i) = False Then
 
                         Dim sLabel As String
-                        sLabel = cSQ.GetName(i)
+                        sLabel = reader.GetName(i)
 
                         ' Fields are matched by column name, not position, so columns can be added
                         ' or reordered in the table. Columns without a Case here are ignored.
@@ -68,55 +68,55 @@ Partial Public Class DB
                                 ' a stored value cannot be converted, the conversion throws, the
                                 ' general handler returns 10000, and fields filled before it stay
                                 ' set.
-                                prBOXData.TitleOnOff = cSQ(SqlQueryText.TitleOnOffColumn)
+                                prBOXData.TitleOnOff = reader(SqlQueryText.TitleOnOffColumn)
 
                             Case SqlQueryText.TitleHeightColumn
-                                prBOXData.TitleHeight = cSQ(SqlQueryText.TitleHeightColumn)
+                                prBOXData.TitleHeight = reader(SqlQueryText.TitleHeightColumn)
 
                             Case SqlQueryText.TitleAkiColumn
-                                prBOXData.TitleAki = cSQ(SqlQueryText.TitleAkiColumn)
+                                prBOXData.TitleAki = reader(SqlQueryText.TitleAkiColumn)
 
                             Case SqlQueryText.TitleScaleAkiColumn
-                                prBOXData.TitleScaleAki = cSQ(SqlQueryText.TitleScaleAkiColumn)
+                                prBOXData.TitleScaleAki = reader(SqlQueryText.TitleScaleAkiColumn)
 
                             Case SqlQueryText.SunpoAkiColumn
-                                prBOXData.SunpoAki = cSQ(SqlQueryText.SunpoAkiColumn)
+                                prBOXData.SunpoAki = reader(SqlQueryText.SunpoAkiColumn)
 
                             Case SqlQueryText.SunpoLengthColumn
-                                prBOXData.SunpoLength = cSQ(SqlQueryText.SunpoLengthColumn)
+                                prBOXData.SunpoLength = reader(SqlQueryText.SunpoLengthColumn)
 
                             Case SqlQueryText.SunpoSpaceColumn
-                                prBOXData.SunpoSpace = cSQ(SqlQueryText.SunpoSpaceColumn)
+                                prBOXData.SunpoSpace = reader(SqlQueryText.SunpoSpaceColumn)
 
                             Case SqlQueryText.TumeOnOffColumn
-                                prBOXData.TumeOnOff = cSQ(SqlQueryText.TumeOnOffColumn)
+                                prBOXData.TumeOnOff = reader(SqlQueryText.TumeOnOffColumn)
 
                             Case SqlQueryText.ListFormHoopColumn
-                                prBOXData.ListFormHOOP = cSQ(SqlQueryText.ListFormHoopColumn)
+                                prBOXData.ListFormHOOP = reader(SqlQueryText.ListFormHoopColumn)
 
                             Case SqlQueryText.ListFormStpColumn
-                                prBOXData.ListFormSTP = cSQ(SqlQueryText.ListFormStpColumn)
+                                prBOXData.ListFormSTP = reader(SqlQueryText.ListFormStpColumn)
 
                             Case SqlQueryText.BDsepOnOffColumn
-                                prBOXData.BDsepOnOff = cSQ(SqlQueryText.BDsepOnOffColumn)
+                                prBOXData.BDsepOnOff = reader(SqlQueryText.BDsepOnOffColumn)
 
                             Case SqlQueryText.KozaiMark1Column
-                                prBOXData.KozaiMark1 = cSQ(SqlQueryText.KozaiMark1Column)
+                                prBOXData.KozaiMark1 = reader(SqlQueryText.KozaiMark1Column)
 
                             Case SqlQueryText.KozaiMark2Column
-                                prBOXData.KozaiMark2 = cSQ(SqlQueryText.KozaiMark2Column)
+                                prBOXData.KozaiMark2 = reader(SqlQueryText.KozaiMark2Column)
 
                             Case SqlQueryText.KozaiMark3Column
-                                prBOXData.KozaiMark3 = cSQ(SqlQueryText.KozaiMark3Column)
+                                prBOXData.KozaiMark3 = reader(SqlQueryText.KozaiMark3Column)
 
                             Case SqlQueryText.KozaiMark4Column
-                                prBOXData.KozaiMark4 = cSQ(SqlQueryText.KozaiMark4Column)
+                                prBOXData.KozaiMark4 = reader(SqlQueryText.KozaiMark4Column)
 
                             Case SqlQueryText.KozaiMark5Column
-                                prBOXData.KozaiMark5 = cSQ(SqlQueryText.KozaiMark5Column)
+                                prBOXData.KozaiMark5 = reader(SqlQueryText.KozaiMark5Column)
 
                             Case SqlQueryText.KozaiMark6Column
-                                prBOXData.KozaiMark6 = cSQ(SqlQueryText.KozaiMark6Column)
+                                prBOXData.KozaiMark6 = reader(SqlQueryText.KozaiMark6Column)
 
                         End Select
                     End If
@@ -128,7 +128,7 @@ Partial Public Class DB
 
             ' The reader is closed before the missing-row check, so the shared command can run its
             ' next query.
-            cSQ.Close()
+            reader.Close()
 
             ' A missing row is reported with the same 10000 code as a general failure.
             If bFlg = False Then
@@ -152,7 +152,7 @@ Partial Public Class DB
             Return 10000
 
         Finally
-            If cSQ IsNot Nothing AndAlso Not cSQ.IsClosed Then cSQ.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return iRet
@@ -167,7 +167,7 @@ Partial Public Class DB
     Private Function LoadHariPosName(ByVal piID As Integer, ByRef prBOXData As FileFormat.EstZumenHariPosNamexStructure, ByVal pbUseTmpTable As Boolean) As Integer
         Dim iRet As Integer = 0
         Dim sSQL, sID As String
-        Dim cSQ As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim sTable As String
         Dim bFlg As Boolean = False
 
@@ -191,71 +191,71 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sSQL
-            cSQ = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
-            cSQ.Read()
+            reader.Read()
 
-            If cSQ.HasRows = True Then
+            If reader.HasRows = True Then
 
                 'すべてのカラムを舐めます
-                For i As Integer = 0 To cSQ.FieldCount - 1
+                For i As Integer = 0 To reader.FieldCount - 1
 
                     ' As in LoadZumenCommon, NULL columns leave the field at the new structure's
                     ' default.
-                    If cSQ.IsDBNull(i) = False Then
+                    If reader.IsDBNull(i) = False Then
 
                         Dim sLabel As String
-                        sLabel = cSQ.GetName(i)
+                        sLabel = reader.GetName(i)
 
                         Select Case sLabel
 
                             Case SqlQueryText.PositionAColumn
-                                prBOXData.PositionA = cSQ(SqlQueryText.PositionAColumn)
+                                prBOXData.PositionA = reader(SqlQueryText.PositionAColumn)
 
                             Case SqlQueryText.PositionE2Column
-                                prBOXData.PositionE2 = cSQ(SqlQueryText.PositionE2Column)
+                                prBOXData.PositionE2 = reader(SqlQueryText.PositionE2Column)
 
                             Case SqlQueryText.PositionC2Column
-                                prBOXData.PositionC2 = cSQ(SqlQueryText.PositionC2Column)
+                                prBOXData.PositionC2 = reader(SqlQueryText.PositionC2Column)
 
                             Case SqlQueryText.PositionLLColumn
-                                prBOXData.PositionLL = cSQ(SqlQueryText.PositionLLColumn)
+                                prBOXData.PositionLL = reader(SqlQueryText.PositionLLColumn)
 
                             Case SqlQueryText.PositionCRColumn
-                                prBOXData.PositionCR = cSQ(SqlQueryText.PositionCRColumn)
+                                prBOXData.PositionCR = reader(SqlQueryText.PositionCRColumn)
 
                             Case SqlQueryText.PositionLCColumn
-                                prBOXData.PositionLC = cSQ(SqlQueryText.PositionLCColumn)
+                                prBOXData.PositionLC = reader(SqlQueryText.PositionLCColumn)
 
                             Case SqlQueryText.PositionRRColumn
-                                prBOXData.PositionRR = cSQ(SqlQueryText.PositionRRColumn)
+                                prBOXData.PositionRR = reader(SqlQueryText.PositionRRColumn)
 
                             Case SqlQueryText.CantiBaseColumn
-                                prBOXData.CantiBase = cSQ(SqlQueryText.CantiBaseColumn)
+                                prBOXData.CantiBase = reader(SqlQueryText.CantiBaseColumn)
 
                             Case SqlQueryText.CantiTipColumn
-                                prBOXData.CantiTip = cSQ(SqlQueryText.CantiTipColumn)
+                                prBOXData.CantiTip = reader(SqlQueryText.CantiTipColumn)
 
                             Case SqlQueryText.PositionL3Column
-                                prBOXData.PositionL3 = cSQ(SqlQueryText.PositionL3Column)
+                                prBOXData.PositionL3 = reader(SqlQueryText.PositionL3Column)
 
                             Case SqlQueryText.PositionC3Column
-                                prBOXData.PositionC3 = cSQ(SqlQueryText.PositionC3Column)
+                                prBOXData.PositionC3 = reader(SqlQueryText.PositionC3Column)
 
                             Case SqlQueryText.PositionR3Column
-                                prBOXData.PositionR3 = cSQ(SqlQueryText.PositionR3Column)
+                                prBOXData.PositionR3 = reader(SqlQueryText.PositionR3Column)
 
                             Case SqlQueryText.OciOuterNameColumn
-                                prBOXData.OciOuterName = cSQ(SqlQueryText.OciOuterNameColumn)
+                                prBOXData.OciOuterName = reader(SqlQueryText.OciOuterNameColumn)
 
                             Case SqlQueryText.OciCenterNameColumn
-                                prBOXData.OciCenterName = cSQ(SqlQueryText.OciCenterNameColumn)
+                                prBOXData.OciCenterName = reader(SqlQueryText.OciCenterNameColumn)
 
                             Case SqlQueryText.OciInnerNameColumn
-                                prBOXData.OciInnerName = cSQ(SqlQueryText.OciInnerNameColumn)
+                                prBOXData.OciInnerName = reader(SqlQueryText.OciInnerNameColumn)
 
                             Case SqlQueryText.Dan3TanbuTypeColumn
-                                prBOXData.Dan3TanbuType = cSQ(SqlQueryText.Dan3TanbuTypeColumn)
+                                prBOXData.Dan3TanbuType = reader(SqlQueryText.Dan3TanbuTypeColumn)
 
                         End Select
 
@@ -267,7 +267,7 @@ Partial Public Class DB
 
             End If
 
-            cSQ.Close()
+            reader.Close()
 
             If bFlg = False Then
 
@@ -287,7 +287,7 @@ Partial Public Class DB
             Return 10000
 
         Finally
-            If cSQ IsNot Nothing AndAlso Not cSQ.IsClosed Then cSQ.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return iRet
