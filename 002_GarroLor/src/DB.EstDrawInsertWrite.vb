@@ -294,25 +294,25 @@ Partial Public Class DB
         SqlStr2 = SqlStr2 + Queries.SqlQueryText.PropertySelectSql2() + BaseKind.ToString() + Queries.SqlQueryText.PropertySelectSql3()
         _command.CommandText = SqlStr2
         Dim OK As Boolean = False
-        Dim ds As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
 
         Try
 
-            ds = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             ' Eno is set to 0 once the reader opens, so a row whose version column is absent or
             ' null counts as the oldest layout.
             Eno = 0
-            ds.Read()
+            reader.Read()
 
-            If ds.HasRows Then
+            If reader.HasRows Then
                 Dim Cno As Integer
                 ' The loop takes the first non-null column whose name matches the version field
                 ' and stops there. A null version column leaves Eno at 0.
-                For Cno = 0 To ds.FieldCount - 1
-                    If ds.IsDBNull(Cno) = False Then
-                        Dim sName As String = ds.GetName(Cno)
+                For Cno = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(Cno) = False Then
+                        Dim sName As String = reader.GetName(Cno)
                         If sName = Queries.SqlQueryText.VersionField() Then
-                            Eno = ds(Queries.SqlQueryText.VersionField())
+                            Eno = reader(Queries.SqlQueryText.VersionField())
                             Exit For
                         End If
                     End If
@@ -320,12 +320,12 @@ Partial Public Class DB
                 OK = True
             End If
 
-            ds.Close()
+            reader.Close()
 
         Catch ex As Exception
             Eno = 0
         Finally
-            If ds IsNot Nothing AndAlso Not ds.IsClosed Then ds.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' If no row was found or the read failed, Eno ends at 2 and every upgrade is skipped. It
