@@ -135,7 +135,7 @@ Partial Public Class DB
 
         Dim ErrorCode As Integer = 0
         Dim SqlString As String
-        Dim dts As Data.SQLite.SQLiteDataReader = Nothing
+        Dim reader As Data.SQLite.SQLiteDataReader = Nothing
         Dim i, j As Integer
         Dim RecordMax As Integer
 
@@ -169,80 +169,80 @@ Partial Public Class DB
         'レコード読み込み
         Try
             _command.CommandText = SqlString
-            dts = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             i = 1
             Do
-                dts.Read()
-                If dts.HasRows = False Then
+                reader.Read()
+                If reader.HasRows = False Then
                     '全レコード読み込み完了
                     Exit Do
                 End If
 
                 'フィールドループ
-                For j = 0 To dts.FieldCount - 1
+                For j = 0 To reader.FieldCount - 1
                     ' A NULL column is skipped, so that field keeps the value of a new structure.
-                    If dts.IsDBNull(j) = False Then
-                        Dim FieldName As String = dts.GetName(j)
+                    If reader.IsDBNull(j) = False Then
+                        Dim FieldName As String = reader.GetName(j)
                         ' Columns are matched by name, so their order in the select does not
                         ' matter. Columns not listed here, including dataID, are ignored. Rows are
                         ' stored in reader order.
                         Select Case FieldName
                             'ヘッダ
                             Case ColumnName.fugo
-                                BSIGSTAdata(i).Fugo = dts(ColumnName.fugo)
+                                BSIGSTAdata(i).Fugo = reader(ColumnName.fugo)
                                 'ガセットセクション
                             Case ColumnName.Gusset_connectiontype
-                                BSIGSTAdata(i).Gusset.connectiontype = dts(ColumnName.Gusset_connectiontype)
+                                BSIGSTAdata(i).Gusset.connectiontype = reader(ColumnName.Gusset_connectiontype)
                             Case ColumnName.Gusset_flangetype
-                                BSIGSTAdata(i).Gusset.flangetype = dts(ColumnName.Gusset_flangetype)
+                                BSIGSTAdata(i).Gusset.flangetype = reader(ColumnName.Gusset_flangetype)
                             Case ColumnName.Gusset_strengthplate
-                                BSIGSTAdata(i).Gusset.strengthplate = dts(ColumnName.Gusset_strengthplate)
+                                BSIGSTAdata(i).Gusset.strengthplate = reader(ColumnName.Gusset_strengthplate)
                             Case ColumnName.Gusset_thickness
-                                BSIGSTAdata(i).Gusset.thickness = dts(ColumnName.Gusset_thickness)
+                                BSIGSTAdata(i).Gusset.thickness = reader(ColumnName.Gusset_thickness)
                             Case ColumnName.Gusset_Bolt_name
-                                BSIGSTAdata(i).Gusset.Bolt.name = dts(ColumnName.Gusset_Bolt_name)
+                                BSIGSTAdata(i).Gusset.Bolt.name = reader(ColumnName.Gusset_Bolt_name)
                             Case ColumnName.Gusset_Bolt_strength
-                                BSIGSTAdata(i).Gusset.Bolt.strength = dts(ColumnName.Gusset_Bolt_strength)
+                                BSIGSTAdata(i).Gusset.Bolt.strength = reader(ColumnName.Gusset_Bolt_strength)
                             Case ColumnName.Gusset_Bolt_m
-                                BSIGSTAdata(i).Gusset.Bolt.m = dts(ColumnName.Gusset_Bolt_m)
+                                BSIGSTAdata(i).Gusset.Bolt.m = reader(ColumnName.Gusset_Bolt_m)
                             Case ColumnName.Gusset_Bolt_pC
-                                BSIGSTAdata(i).Gusset.Bolt.pC = dts(ColumnName.Gusset_Bolt_pC)
+                                BSIGSTAdata(i).Gusset.Bolt.pC = reader(ColumnName.Gusset_Bolt_pC)
                             Case ColumnName.Gusset_Bolt_n
-                                BSIGSTAdata(i).Gusset.Bolt.n = dts(ColumnName.Gusset_Bolt_n)
+                                BSIGSTAdata(i).Gusset.Bolt.n = reader(ColumnName.Gusset_Bolt_n)
                             Case ColumnName.Gusset_Bolt_pL
-                                BSIGSTAdata(i).Gusset.Bolt.pL = dts(ColumnName.Gusset_Bolt_pL)
+                                BSIGSTAdata(i).Gusset.Bolt.pL = reader(ColumnName.Gusset_Bolt_pL)
                             Case ColumnName.Gusset_Bolt_KubiL
-                                BSIGSTAdata(i).Gusset.Bolt.KubiL = dts(ColumnName.Gusset_Bolt_KubiL)
+                                BSIGSTAdata(i).Gusset.Bolt.KubiL = reader(ColumnName.Gusset_Bolt_KubiL)
                             Case ColumnName.Gusset_Clearance
-                                BSIGSTAdata(i).Gusset.Clearance = dts(ColumnName.Gusset_Clearance)
+                                BSIGSTAdata(i).Gusset.Clearance = reader(ColumnName.Gusset_Clearance)
                             Case ColumnName.Gusset_flangecut
-                                BSIGSTAdata(i).Gusset.flangecut = dts(ColumnName.Gusset_flangecut)
+                                BSIGSTAdata(i).Gusset.flangecut = reader(ColumnName.Gusset_flangecut)
                             Case ColumnName.Gusset_e1
-                                BSIGSTAdata(i).Gusset.e1 = dts(ColumnName.Gusset_e1)
+                                BSIGSTAdata(i).Gusset.e1 = reader(ColumnName.Gusset_e1)
                             Case ColumnName.Gusset_e2
-                                BSIGSTAdata(i).Gusset.e2 = dts(ColumnName.Gusset_e2)
+                                BSIGSTAdata(i).Gusset.e2 = reader(ColumnName.Gusset_e2)
                             Case ColumnName.Gusset_e3
-                                BSIGSTAdata(i).Gusset.e3 = dts(ColumnName.Gusset_e3)
+                                BSIGSTAdata(i).Gusset.e3 = reader(ColumnName.Gusset_e3)
                             Case ColumnName.Gusset_e4
-                                BSIGSTAdata(i).Gusset.e4 = dts(ColumnName.Gusset_e4)
+                                BSIGSTAdata(i).Gusset.e4 = reader(ColumnName.Gusset_e4)
                             Case ColumnName.Gusset_h1
-                                BSIGSTAdata(i).Gusset.h1 = dts(ColumnName.Gusset_h1)
+                                BSIGSTAdata(i).Gusset.h1 = reader(ColumnName.Gusset_h1)
                             Case ColumnName.Gusset_h2
-                                BSIGSTAdata(i).Gusset.h2 = dts(ColumnName.Gusset_h2)
+                                BSIGSTAdata(i).Gusset.h2 = reader(ColumnName.Gusset_h2)
                             Case ColumnName.Gusset_ey
-                                BSIGSTAdata(i).Gusset.ey = dts(ColumnName.Gusset_ey)
+                                BSIGSTAdata(i).Gusset.ey = reader(ColumnName.Gusset_ey)
                             Case ColumnName.Gusset_ez
-                                BSIGSTAdata(i).Gusset.ez = dts(ColumnName.Gusset_ez)
+                                BSIGSTAdata(i).Gusset.ez = reader(ColumnName.Gusset_ez)
                             Case ColumnName.Gusset_R
-                                BSIGSTAdata(i).Gusset.R = dts(ColumnName.Gusset_R)
+                                BSIGSTAdata(i).Gusset.R = reader(ColumnName.Gusset_R)
                                 'リブセクション
                             Case ColumnName.Rib_strengthplate
-                                BSIGSTAdata(i).Rib.strengthplate = dts(ColumnName.Rib_strengthplate)
+                                BSIGSTAdata(i).Rib.strengthplate = reader(ColumnName.Rib_strengthplate)
                             Case ColumnName.Rib_thickness
-                                BSIGSTAdata(i).Rib.thickness = dts(ColumnName.Rib_thickness)
+                                BSIGSTAdata(i).Rib.thickness = reader(ColumnName.Rib_thickness)
                                 'その他
                             Case ColumnName.activeFlag
-                                BSIGSTAdata(i).ActiveFlag = dts(ColumnName.activeFlag)
+                                BSIGSTAdata(i).ActiveFlag = reader(ColumnName.activeFlag)
                         End Select
                     End If
                 Next j
@@ -255,7 +255,7 @@ Partial Public Class DB
                 ErrorCode = 10000
             End If
 
-            dts.Close()
+            reader.Close()
 
         Catch ex As Data.SQLite.SQLiteException
             ErrorCode = ex.ErrorCode
@@ -263,7 +263,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             ErrorCode = 10000
         Finally
-            If dts IsNot Nothing AndAlso Not dts.IsClosed Then dts.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         If ErrorCode <> 0 Then
             _succeeded = False
