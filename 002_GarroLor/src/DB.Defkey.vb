@@ -203,7 +203,7 @@ Partial Public Class DB
 
         ' This removes every DEFKEY row. It returns False only when an exception is thrown, not
         ' when nothing was deleted.
-        sql = Utility.StringFormatter(CmDeleteData, TableName.DEFKEY)
+        sql = String.Format(CmDeleteData, TableName.DEFKEY)
 
         Try
             _command.CommandText = sql
@@ -385,10 +385,4 @@ Partial Public Class DB
                "(" & String.Join(",", columns.Select(Function(c) "@" & c)) & ")"
     End Function
 
-    Private NotInheritable Class Utility
-        ''' <summary>The format text with its {0}, {1}... filled in.</summary>
-        Shared Function StringFormatter(ByVal format As String, ParamArray args() As Object) As String
-            Return String.Format(format, args)
-        End Function
-    End Class
 End Class
