@@ -314,9 +314,6 @@ namespace Autodesk.Revit.DB
         public FloorType FloorType => Document.GetElement(TypeId) as FloorType;
         public ElementId SketchId => Sketch.Of(this);
 
-        public static Floor Create(Document document, IList<CurveLoop> profile, ElementId floorTypeId, ElementId levelId) =>
-            Create(document, profile, floorTypeId, levelId, true, null, 0);
-
         // With a slope arrow the top rises by slope (a tangent) along the arrow, from the level at
         // its start.
         public static Floor Create(Document document, IList<CurveLoop> profile, ElementId floorTypeId, ElementId levelId, bool isStructural, Line slopeArrow, double slope)
