@@ -585,16 +585,15 @@ namespace Autodesk.Revit.DB
     {
         internal abstract bool Passes(Element element);
     }
-    public abstract class ElementQuickFilter : ElementFilter { }
 
-    public class ElementCategoryFilter : ElementQuickFilter
+    public class ElementCategoryFilter : ElementFilter
     {
         private readonly ElementId categoryId;
         public ElementCategoryFilter(BuiltInCategory category) { categoryId = new ElementId((long)category); }
         internal override bool Passes(Element element) => element.Category?.Id == categoryId;
     }
 
-    public class ElementClassFilter : ElementQuickFilter
+    public class ElementClassFilter : ElementFilter
     {
         private readonly Type type;
         public ElementClassFilter(Type type) { this.type = type; }

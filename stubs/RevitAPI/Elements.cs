@@ -84,12 +84,7 @@ namespace Autodesk.Revit.DB
         public ViewFamily ViewFamily { get; }
     }
 
-    public class View : Element
-    {
-        internal View(Document document) : base(document) { }
-    }
-
-    public class ViewPlan : View
+    public class ViewPlan : Element
     {
         private ViewPlan(Document document) : base(document) { }
         internal ElementId GenLevelId { get; private set; }
@@ -270,8 +265,7 @@ namespace Autodesk.Revit.DB
         }
     }
 
-    public class ModelCurve : CurveElement { internal ModelCurve(Document d, Curve c, int loop) : base(d, c, loop) { } }
-    public class ModelLine : ModelCurve { internal ModelLine(Document d, Curve c, int loop) : base(d, c, loop) { } }
+    public class ModelLine : CurveElement { internal ModelLine(Document d, Curve c, int loop) : base(d, c, loop) { } }
 
     public class Wall : Element
     {
@@ -533,12 +527,7 @@ namespace Autodesk.Revit.DB.Structure
     public enum ZJustification { Bottom, Center, Top }
     public enum AnalyticalStructuralRole { }
 
-    public class AnalyticalElement : Element
-    {
-        internal AnalyticalElement(Document document) : base(document) { }
-    }
-
-    public class AnalyticalMember : AnalyticalElement
+    public class AnalyticalMember : Element
     {
         private Curve curve;
         private AnalyticalMember(Document document) : base(document) { }
@@ -559,7 +548,7 @@ namespace Autodesk.Revit.DB.Structure
         internal override void Move(XYZ offset) => SetCurve(curve.Mapped(p => p + offset));
     }
 
-    public class AnalyticalPanel : AnalyticalElement
+    public class AnalyticalPanel : Element
     {
         private CurveLoop contour;
         private AnalyticalPanel(Document document) : base(document) { }

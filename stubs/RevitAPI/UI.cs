@@ -26,11 +26,10 @@ namespace Autodesk.Revit.Attributes
 
 namespace Autodesk.Revit.Exceptions
 {
-    public class ApplicationException : System.ApplicationException { public ApplicationException(string message) : base(message) { } }
-    public class InvalidOperationException : ApplicationException { public InvalidOperationException(string message) : base(message) { } }
-    public class ArgumentsInconsistentException : ApplicationException { public ArgumentsInconsistentException(string message) : base(message) { } }
+    public class InvalidOperationException : System.ApplicationException { public InvalidOperationException(string message) : base(message) { } }
+    public class ArgumentsInconsistentException : System.ApplicationException { public ArgumentsInconsistentException(string message) : base(message) { } }
     // What a pick throws when the user cancels it.
-    public class OperationCanceledException : ApplicationException { public OperationCanceledException(string message) : base(message) { } }
+    public class OperationCanceledException : System.ApplicationException { public OperationCanceledException(string message) : base(message) { } }
 }
 
 // Namespaces the add-in imports but takes nothing from.
