@@ -624,8 +624,7 @@ namespace Autodesk.Revit.DB
     {
         public static void MoveElement(Document document, ElementId elementId, XYZ translation)
         {
-            Element element = document.GetElement(elementId);
-            element.Move(translation);
+            document.GetElement(elementId).Move(translation);
             foreach (Element owned in document.Owned(elementId)) MoveElement(document, owned.Id, translation);
         }
 

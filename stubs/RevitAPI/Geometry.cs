@@ -59,8 +59,7 @@ namespace Autodesk.Revit.DB
         internal XYZ Rotated(XYZ origin, XYZ direction, double angle)
         {
             XYZ k = direction.Normalize(), v = this - origin;
-            XYZ r = v * Math.Cos(angle) + k.CrossProduct(v) * Math.Sin(angle) + k * (k.DotProduct(v) * (1 - Math.Cos(angle)));
-            return origin + r;
+            return origin + (v * Math.Cos(angle) + k.CrossProduct(v) * Math.Sin(angle) + k * (k.DotProduct(v) * (1 - Math.Cos(angle))));
         }
 
         public override string ToString() => $"({X:0.###}, {Y:0.###}, {Z:0.###})";
