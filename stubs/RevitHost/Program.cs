@@ -43,10 +43,10 @@ internal static class Program
         if (addinPath != null)
             AppDomain.CurrentDomain.AssemblyResolve += (sender, e) =>
             {
-                string file = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(addinPath)), new AssemblyName(e.Name).Name + ".dll");
+                string file = Path.Combine(Path.GetDirectoryName(addinPath), new AssemblyName(e.Name).Name + ".dll");
                 return File.Exists(file) ? Assembly.LoadFrom(file) : null;
             };
-        Assembly addin = addinPath != null ? Assembly.LoadFrom(Path.GetFullPath(addinPath)) : FindAddin();
+        Assembly addin = addinPath != null ? Assembly.LoadFrom(addinPath) : FindAddin();
         Type applicationType = addin == null ? null : LoadableTypes(addin).FirstOrDefault(t => typeof(IExternalApplication).IsAssignableFrom(t) && !t.IsAbstract);
         if (applicationType == null)
         {
