@@ -198,15 +198,15 @@ namespace FarPoint.Win.Spread
             var g = e.Graphics;
             var cols = ColumnLayout(sheet);
             var rows = RowLayout(sheet);
-            var headerRows = Enumerable.Range(0, sheet.ColumnHeader.Visible ? sheet.ColumnHeaderRowCount : 0).Select(i => (i, i * HeaderRowHeight, HeaderRowHeight)).ToList();
+            var headerRows = Enumerable.Range(0, sheet.ColumnHeader.Visible ? sheet.ColumnHeaderRowCount : 0).Select(i => (Index: i, Start: i * HeaderRowHeight, Size: HeaderRowHeight)).ToList();
 
             // Column header: its cells, and a column's label where its last header row holds none.
             foreach (var hr in headerRows)
             {
                 foreach (var c in cols)
                 {
-                    g.FillRectangle(SystemBrushes.Control, c.Start, hr.Item2, c.Size, HeaderRowHeight);
-                    g.DrawRectangle(SystemPens.ControlDark, c.Start, hr.Item2, c.Size, HeaderRowHeight);
+                    g.FillRectangle(SystemBrushes.Control, c.Start, hr.Start, c.Size, HeaderRowHeight);
+                    g.DrawRectangle(SystemPens.ControlDark, c.Start, hr.Start, c.Size, HeaderRowHeight);
                 }
             }
 
@@ -214,10 +214,10 @@ namespace FarPoint.Win.Spread
             {
                 foreach (var c in cols)
                 {
-                    sheet.ColumnHeader.Cells.TryFind(hr.Item1, c.Index, out var cell);
+                    sheet.ColumnHeader.Cells.TryFind(hr.Index, c.Index, out var cell);
                     var text = cell?.Text ?? "";
-                    if (text.Length == 0 && hr.Item1 == headerRows.Count - 1) { text = sheet.Columns[c.Index].Label ?? ""; }
-                    var bounds = SpanBounds(cols, headerRows, c.Index, hr.Item1, cell?.ColumnSpan ?? 1, cell?.RowSpan ?? 1);
+                    if (text.Length == 0 && hr.Index == headerRows.Count - 1) { text = sheet.Columns[c.Index].Label ?? ""; }
+                    var bounds = SpanBounds(cols, headerRows, c.Index, hr.Index, cell?.ColumnSpan ?? 1, cell?.RowSpan ?? 1);
                     DrawText(g, cell?.Font ?? Font, text, bounds, CellHorizontalAlignment.Center);
                 }
             }

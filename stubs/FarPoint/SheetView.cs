@@ -98,7 +98,7 @@ namespace FarPoint.Win.Spread
 
     public class Cells
     {
-        readonly Dictionary<(int, int), Cell> cells = new Dictionary<(int, int), Cell>();
+        readonly Dictionary<(int Row, int Column), Cell> cells = new Dictionary<(int, int), Cell>();
         internal readonly SheetView Sheet;
         internal readonly Rows Rows;
         internal readonly Columns Columns;
@@ -127,7 +127,7 @@ namespace FarPoint.Win.Spread
         // Drops the cells beyond the given counts, as a sheet does when it loses rows or columns.
         internal void Trim(int rowCount, int columnCount)
         {
-            foreach (var key in cells.Keys.Where(k => k.Item1 >= rowCount || k.Item2 >= columnCount).ToList()) { cells.Remove(key); }
+            foreach (var key in cells.Keys.Where(k => k.Row >= rowCount || k.Column >= columnCount).ToList()) { cells.Remove(key); }
         }
     }
 
