@@ -270,7 +270,6 @@ Partial Public Module FromSTB14
     Private Class NewKabe
     End Class
 
-    ' Moved here from FromSTB14.ColumnSections so that the steps of every file can record their table writes.
     Private GaugeCnt As Integer
 
 #Region "変更履歴の追加"
