@@ -498,13 +498,13 @@ Partial Public Module FromSTB14
                 iyp1 = NodeAxes.Ypos(jsNode)
                 izp1 = NodeAxes.Zpos(jsNode)
 
-                ' zv turns the grid indices into a KeiNode index, which later supplies the grid
+                ' JikuTool.INDNODE turns the grid indices into a KeiNode index, which later supplies the grid
                 ' lines and level for the record.
                 jsZahyoSN = JikuTool.INDNODE(ixp1, iyp1, izp1)
                 Dim js_x1 As Double = StbDocument.StbModel.StbNodes(jsNode).x + dxp1
                 Dim js_y1 As Double = StbDocument.StbModel.StbNodes(jsNode).y + dyp1
                 Dim js_z1 As Double = StbDocument.StbModel.StbNodes(jsNode).z + dzp1
-                ' The stored offset is relative to the grid node (zv), not the STB node. The point
+                ' The stored offset is relative to the grid node (JikuTool.INDNODE), not the STB node. The point
                 ' is the STB node plus its raw offset, and the grid position is taken away from
                 ' it. Example: node x 6000, offset 50, grid node at 5900, stored value 150. This
                 ' line must run after js_x1 is built, because it overwrites the raw offset.

@@ -460,7 +460,7 @@ Partial Public Module FromSTB14
                             ' text without leading digits gives 0.
                             If mgBar <> "" Then                                                                    '鉄筋種類データがある場合転記
                                 bari = g_aryRebar(Val(mgBar.Substring(1)))     '鉄筋種類配列No.取得 与えられたStbバー径を先頭文字(D or E or S...)を取り除いて数字のみとしてSBD配列の対応(番目)を返す
-                                ' Only a positive array number from aak is written.
+                                ' Only a positive array number from g_aryRebar is written.
                                 If bari > 0 Then
                                     For k2 As Integer = c2.Bkai To c2.Tkai - 1                                     '指定スパンの指定開始階から指定終了階まで
                                         JobData.MateRebarZs(k2, bari).CCC.Main.BarMate = mgBsz                   '主筋

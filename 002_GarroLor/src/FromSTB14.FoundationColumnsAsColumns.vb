@@ -283,7 +283,7 @@ Partial Public Module FromSTB14
             bc2 = StbDocument.StbModel.StbSections.StbSecColumns_RC(aran1).strength_reinforcement_main
             If bc1 <> "" Then
                 ' The first character is dropped and Val reads the leading number. For example,
-                ' "D25" gives 25. A result of 0 or less from aak leaves the materials unchanged.
+                ' "D25" gives 25. A result of 0 or less from g_aryRebar leaves the materials unchanged.
                 gugun = g_aryRebar(CInt(Val(bc1.Substring(1))))
                 If gugun > 0 Then
                     JobData.MateRebarZs(fi, gugun).CCC.Main.BarMate = bc2

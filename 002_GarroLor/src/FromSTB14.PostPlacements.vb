@@ -224,7 +224,7 @@ Partial Public Module FromSTB14
                     Dim bottomWY As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).y + offsetBY
                     Dim bottomWZ As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).z + offsetBZ
 
-                    ' The offset is measured from the grid node chosen by ab.b.zv, not from the
+                    ' The offset is measured from the grid node chosen by JikuTool.INDNODE, not from the
                     ' file node: world position minus grid position. For example, a node at x 6025
                     ' with offset 50 on a grid node at 6000 stores 75. The value passes through
                     ' the format ab.b.aan as text and is converted back to Double, so it keeps
@@ -384,7 +384,7 @@ Partial Public Module FromSTB14
                                     barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_main
                                     If barDia <> "" Then
                                         ' The first character of the diameter is dropped and the
-                                        ' rest is read with Val, so "D25" gives 25. ab.b.aak turns
+                                        ' rest is read with Val, so "D25" gives 25. g_aryRebar turns
                                         ' that into an index, and an index not above 0 writes
                                         ' nothing. Main, second-layer and axial bars write Main;
                                         ' band and spacing bars below write both Hokyo and Other.

@@ -249,7 +249,7 @@ Partial Public Module FromSTB14
                     If c2 = "" Then Continue For
 
                     ' The size is read after the first character, so "D13" gives 13 before
-                    ' ab.b.aak maps it. A result of 0 or less means no table slot.
+                    ' g_aryRebar maps it. A result of 0 or less means no table slot.
                     Dim temp As Integer = g_aryRebar(CInt(Val(c2.Substring(1))))
                     If temp <= 0 Then Continue For
 

@@ -141,7 +141,7 @@ Partial Public Module FromSTB14
                     Else
                         SSz = SSz + CInt(Fix((IchiZ(node3) - IchiZ(IDX)) * (j - IchiX(IDX)) / (IchiX(node3) - IchiX(IDX))))
                     End If
-                    ' Inserted entries take the value from ab.b.zv, while original entries keep
+                    ' Inserted entries take the value from JikuTool.INDNODE, while original entries keep
                     ' their key from inpL.id.
                     OpenMembarLoop(JikuTool.INDNODE(j, SSy, SSz), outcount, outL, inpL)
                 Next
