@@ -2,7 +2,7 @@ Partial Public Module FromSTB14
     Dim result As Integer
     Dim elev As Double
     Dim nodenum() As Integer
-    Dim rimanNodeid() As Integer
+    Dim NodeIndexById() As Integer
 
     ''' <summary>
     ''' For each direction, builds per grid line a string of marks: Kara for real and Dummy for
@@ -135,7 +135,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Places each model node on the grid, shifts and corrects the grid in ab.b.node, and saves
     ''' moved points as correction records. stb, elev and GaugeMsg, with at least four entries, must be
-    ''' set first. wori, nodenum and rimanNodeid are left filled.
+    ''' set first. wori, nodenum and NodeIndexById are left filled.
     ''' </summary>
     Private Sub FromSTB14_Nodes()
 
@@ -871,18 +871,18 @@ Partial Public Module FromSTB14
         For Each nd As STBclass14.StbModelClass.StbNode In stb.StbModel.StbNodes
             maxNodeId = Math.Max(maxNodeId, nd.id)
         Next
-        ReDim rimanNodeid(maxNodeId)
+        ReDim NodeIndexById(maxNodeId)
         For i = 0 To maxNodeId
-            rimanNodeid(i) = -1
+            NodeIndexById(i) = -1
         Next
 
 
         For i = 0 To stb.StbModel.StbNodes.Count - 1 Step 1
-            If UBound(rimanNodeid) < stb.StbModel.StbNodes(i).id Then
-                ReDim Preserve rimanNodeid(stb.StbModel.StbNodes(i).id)
+            If UBound(NodeIndexById) < stb.StbModel.StbNodes(i).id Then
+                ReDim Preserve NodeIndexById(stb.StbModel.StbNodes(i).id)
             End If
 
-            rimanNodeid(stb.StbModel.StbNodes(i).id) = i
+            NodeIndexById(stb.StbModel.StbNodes(i).id) = i
 
         Next
 

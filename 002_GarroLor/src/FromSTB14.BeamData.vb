@@ -435,8 +435,8 @@ Partial Public Module FromSTB14
 					INDNODE1 = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).idNode_start
 					INDNODE2 = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).idNode_end
 
-					Dim IND1 As Integer = NodeIndexTable(INDNODE1)
-					Dim IND2 As Integer = NodeIndexTable(INDNODE2)
+					Dim IND1 As Integer = NodeIndexById(INDNODE1)
+					Dim IND2 As Integer = NodeIndexById(INDNODE2)
 
 					' A node id mapped to -1 keeps ZS from the previous matching girder, since ZS
 					' and ZE are declared outside the loop.

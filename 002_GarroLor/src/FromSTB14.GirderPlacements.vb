@@ -192,7 +192,7 @@ Partial Public Module FromSTB14
             Dim sheikyuE As Boolean = False
 
             'ファイルのスタート･エンド節点ID取得
-            sIDNO = NodeIndexTable(sNodeID)
+            sIDNO = NodeIndexById(sNodeID)
             ' An unresolved node marks this girder as unplaced in ConvData.gGirPos. It is then skipped, so it
             ' gets no record.
             If sIDNO = -1 Then
@@ -206,7 +206,7 @@ Partial Public Module FromSTB14
             Jy1 = NodeAxes.Ypos(sIDNO)
             Js = NodeAxes.Zpos(sIDNO)
 
-            eIDNO = NodeIndexTable(eNodeID)
+            eIDNO = NodeIndexById(eNodeID)
             If eIDNO = -1 Then
                 ConvData.gGirPos(gnum).STBHaichiInd = -1
                 ConvData.gGirPos(gnum).STBSectionID = -1

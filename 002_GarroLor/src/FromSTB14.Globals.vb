@@ -75,19 +75,6 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
-    ' The node id to StbNodes index map that FromSTB14_Nodes fills (rimanNodeid), under the names the
-    ' other files read it by.
-    Private ReadOnly Property NodeIndexTable As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
-    Private ReadOnly Property NodeIndexById As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
-
     ''' <summary>
     ''' Joint numbers whose index i lines up with JobData.CJTSTA(i) (filled by CheckColJoGs). Slot 0
     ''' is unused.

@@ -522,9 +522,9 @@ Partial Public Module FromSTB14
                             Dim nodeJ As Integer = StbData.StbModel.StbMembers.StbStrip_Footings(De).idNode_end
                             Dim nodeI As Integer = StbData.StbModel.StbMembers.StbStrip_Footings(De).idNode_start
 
-                            Dim nJ As Integer = NodeIndexTable(nodeJ)
-                            Dim nI As Integer = NodeIndexTable(nodeI)
-                            ' NodeIndexTable returns -1 for an unknown node. That placement is
+                            Dim nJ As Integer = NodeIndexById(nodeJ)
+                            Dim nI As Integer = NodeIndexById(nodeI)
+                            ' NodeIndexById returns -1 for an unknown node. That placement is
                             ' skipped and its length stays 0.
                             If nI <> -1 AndAlso
                                 nJ <> -1 Then

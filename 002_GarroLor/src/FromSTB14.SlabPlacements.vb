@@ -195,11 +195,11 @@ Partial Public Module FromSTB14
 						SBIM2SLBTHAI2(IdxSlab - 1).offset_z(i - 1) = height
 					Next
 				End If
-				' Every corner node id must resolve through NodeIndex. The first id that returns
+				' Every corner node id must resolve through NodeIndexById. The first id that returns
 				' -1 marks the slab absent, is logged with that id and ends the slab.
 				For i = 0 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1
 					Dim nodeIndex As Integer = SBIM2SLBTHAI2(IdxSlab - 1).id(i)
-					If FromSTB14.NodeIndex(nodeIndex) = -1 Then
+					If FromSTB14.NodeIndexById(nodeIndex) = -1 Then
 						ab.b.TData(IdxSlab).STBHaichiInd = -1
 						ab.b.TData(IdxSlab).STBSectionID = -1
 						ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw() & nodeIndex & ab.di.anx()
@@ -244,7 +244,7 @@ Partial Public Module FromSTB14
 				' 50.
 				For i = 0 To maxNode
 					NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(i)
-					NodeXn(i) = FromSTB14.NodeIndex(NodeNo(i))
+					NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
 					NodeJx(i) = NodePos.Xpos(NodeXn(i))
 					NodeJy(i) = NodePos.Ypos(NodeXn(i))
 					NodeJz(i) = NodePos.Zpos(NodeXn(i))
@@ -328,7 +328,7 @@ Partial Public Module FromSTB14
 							' NodeSortID is the original corner position that now sits at position
 							' i.
 							NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(NodeSortID)
-							NodeXn(i) = FromSTB14.NodeIndex(NodeNo(i))
+							NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
 							NodeJx(i) = NodePos.Xpos(NodeXn(i))
 							NodeJy(i) = NodePos.Ypos(NodeXn(i))
 							NodeJz(i) = NodePos.Zpos(NodeXn(i))
@@ -446,7 +446,7 @@ Partial Public Module FromSTB14
 							If IsS = True Then
 								For iNo = 0 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1
 									NodeNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo)
-									NodeXn(iNo) = FromSTB14.NodeIndex(NodeNo(iNo))
+									NodeXn(iNo) = FromSTB14.NodeIndexById(NodeNo(iNo))
 									NodeJx(iNo) = NodePos.Xpos(NodeXn(iNo))
 									NodeJy(iNo) = NodePos.Ypos(NodeXn(iNo))
 									' The grid Z index is fixed at 1, so the base node is looked

@@ -961,14 +961,14 @@ Pass1:
 			End If
 		Next
 		'*******************
-		rimanNodeid = New Integer(stb.StbModel.StbNodes.Count) {}
-		' rimanNodeid maps node id to node index and grows to the largest id. Ids must be
+		NodeIndexById = New Integer(stb.StbModel.StbNodes.Count) {}
+		' NodeIndexById maps node id to node index and grows to the largest id. Ids must be
 		' non-negative. Ids not in the model stay 0, which is also the index of the first node.
 		For i = 0 To stb.StbModel.StbNodes.Count - 1
-			If UBound(rimanNodeid) < stb.StbModel.StbNodes(i).id Then
-				ReDim Preserve rimanNodeid(stb.StbModel.StbNodes(i).id)
+			If UBound(NodeIndexById) < stb.StbModel.StbNodes(i).id Then
+				ReDim Preserve NodeIndexById(stb.StbModel.StbNodes(i).id)
 			End If
-			rimanNodeid(stb.StbModel.StbNodes(i).id) = i
+			NodeIndexById(stb.StbModel.StbNodes(i).id) = i
 		Next
 
 		If kai401no > 0 Then

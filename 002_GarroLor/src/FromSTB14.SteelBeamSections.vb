@@ -6,14 +6,6 @@ Partial Public Module FromSTB14
 
 #Region "フィールド"
     Private xAllFloor() As FileFormat.TblConvComnCtrlxStructure
-    'STB節点ID ==> 通芯IDの変換テーブル
-    ' The node map of the file (rimanNodeid: a node id to its StbNodes index, -1 for none), under
-    ' this file's name.
-    Private ReadOnly Property tuusinID As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
     Private sw_miraw_yoso As Boolean
 #End Region
 
@@ -622,11 +614,11 @@ NextNexti:
                         sw_koyou = True
                     End If
 
-                    ' tuusinID is indexed directly by node ID and holds -1 for an id the file has no
+                    ' NodeIndexById is indexed directly by node ID and holds -1 for an id the file has no
                     ' node of. In that case the previous beam's floor value is kept, or 0 for the
                     ' first beam.
-                    Dim Smin As Integer = tuusinID(idNode_start)
-                    Dim Emin As Integer = tuusinID(idNode_end)
+                    Dim Smin As Integer = NodeIndexById(idNode_start)
+                    Dim Emin As Integer = NodeIndexById(idNode_end)
                     If Smin <> -1 Then
                         BoKaiTime = ufil.Zpos(Smin)
                     End If

@@ -38,16 +38,16 @@ Partial Public Module FromSTB14
         ' of the nearest base-kind node on the same level. 0 means neither was found, so a
         ' node id of 0 cannot be told apart from an empty cell.
         Dim mdinfo(Nspx + 1, Nspy + 1, Nspz + 1) As Integer
-        ' GetInd maps a node id to its index in StbNodes, and this scan inverts it by finding
+        ' NodeIndexById maps a node id to its index in StbNodes, and this scan inverts it by finding
         ' the id whose entry is n. The id is recorded only for base-kind nodes, and the first
         ' matching id wins.
         For n = 0 To UBound(xc.Xpos)
             Dim pni As Integer = xc.Xpos(n)
             Dim pnj As Integer = xc.Ypos(n)
             Dim pnk As Integer = xc.Zpos(n)
-            For i = 0 To UBound(GetInd)
-                If GetInd(i) = n Then
-                    Dim nodeNo = GetInd(i)
+            For i = 0 To UBound(NodeIndexById)
+                If NodeIndexById(i) = n Then
+                    Dim nodeNo = NodeIndexById(i)
                     If StbDocument.StbModel.StbNodes(nodeNo).kind = sty.Stb_NODE_KIND_KBASE Then
                         mdinfo(pni, pnj, pnk) = i
                         Exit For
@@ -74,8 +74,8 @@ Partial Public Module FromSTB14
                                     ' back into the node id it borrowed, so it yields the same
                                     ' node as its source.
                                     Dim tno As Integer = Math.Abs(mdinfo(ti, tj, k))
-                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).x - KeiNode(zv(i, j, k)).PosiX
-                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).y - KeiNode(zv(i, j, k)).PosiY
+                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).x - KeiNode(zv(i, j, k)).PosiX
+                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).y - KeiNode(zv(i, j, k)).PosiY
                                     If tmin > Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2) Then
                                         tmin = Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2)
                                         tminInd = tno
@@ -216,7 +216,7 @@ Partial Public Module FromSTB14
                     Next j
                 End If
 
-                ' A negative id, or a GetInd result of -1, means the node has been deleted.
+                ' A negative id, or a NodeIndexById result of -1, means the node has been deleted.
                 ' The wall loses its placement and section, an error naming the node is
                 ' written, and the rest of this wall is skipped. Its thisWall entry keeps the
                 ' ids and offsets already filled in.
@@ -226,7 +226,7 @@ Partial Public Module FromSTB14
                     If tj < 0 Then
                         getInd1 = -1
                     Else
-                        getInd1 = GetInd(tj)
+                        getInd1 = NodeIndexById(tj)
                     End If
                     If getInd1 = -1 Then '-1は節点削除済み
                         comm.WfugoData(nn).STBHaichiInd = -1
@@ -263,7 +263,7 @@ Partial Public Module FromSTB14
                 ' offX = 150.
                 For iii = 0 To thisWall(nn - 1).id.Count - 1
                     nodeIds(iii) = thisWall(nn - 1).id(iii)
-                    nodeInds(iii) = GetInd(nodeIds(iii))
+                    nodeInds(iii) = NodeIndexById(nodeIds(iii))
                     posX(iii) = xc.Xpos(nodeInds(iii))
                     posY(iii) = xc.Ypos(nodeInds(iii))
                     posZ(iii) = xc.Zpos(nodeInds(iii))
@@ -371,8 +371,8 @@ Partial Public Module FromSTB14
                                     For j = 0 To StbDocument.StbModel.StbMembers.StbGirders.Count - 1
                                         Dim iitmi = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_start
                                         Dim iitmj = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_end
-                                        Dim tmi = GetInd(iitmi)
-                                        Dim tmj = GetInd(iitmj)
+                                        Dim tmi = NodeIndexById(iitmi)
+                                        Dim tmj = NodeIndexById(iitmj)
                                         Dim startX = xc.Xpos(tmi)
                                         Dim startY = xc.Ypos(tmi)
                                         Dim startZ = xc.Zpos(tmi)
@@ -437,8 +437,8 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
@@ -468,8 +468,8 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
@@ -553,8 +553,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -584,8 +584,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -615,8 +615,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -646,8 +646,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -759,7 +759,7 @@ no_fx:
                 Dim hasOffset As Boolean = False
                 For k = 0 To thisWall(liy - 1).id.Count - 1
                     nodeIds(k) = thisWall(liy - 1).id(k)
-                    nodeInds(k) = GetInd(nodeIds(k))
+                    nodeInds(k) = NodeIndexById(nodeIds(k))
                     posX(k) = xc.Xpos(nodeInds(k))
                     posY(k) = xc.Ypos(nodeInds(k))
                     posZ(k) = xc.Zpos(nodeInds(k))

@@ -273,14 +273,9 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
-    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: GetInd is the node
-    ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
-    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (placementGid).
-    Private ReadOnly Property GetInd As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
+    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: xc the grid
+    ' numbers of each node (wori), zv the grid node of a grid position (JikuTool.INDNODE), GIDcount the
+    ' running GID (placementGid).
     Private ReadOnly Property xc As ConvData.NodeAxisInfo
         Get
             Return wori
@@ -405,16 +400,10 @@ Partial Public Module FromSTB14
 
 
     ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle), the
-    ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
-    ' running GID (placementGid).
+    ' grid numbers of each node (wori) and the running GID (placementGid).
     Private ReadOnly Property WriteTitle As String()
         Get
             Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property NodeIndex As Integer()
-        Get
-            Return rimanNodeid
         End Get
     End Property
     Private ReadOnly Property NodePos As ConvData.NodeAxisInfo

@@ -63,7 +63,7 @@ Public Class StbConvertStepsTests
         Assert.Equal({1, 2, 1, 2, 1, 2, 1, 2, 1, 2, 1, 2}, grid.Xpos)
         Assert.Equal({1, 1, 2, 2, 1, 1, 2, 2, 1, 1, 2, 2}, grid.Ypos)
         Assert.Equal({1, 1, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3}, grid.Zpos)
-        Dim index As Integer() = CType(Field("rimanNodeid").GetValue(Nothing), Integer())
+        Dim index As Integer() = CType(Field("NodeIndexById").GetValue(Nothing), Integer())
         Assert.Equal(11, index(12))
         Assert.Equal(4, index(5))
         ' Every node stands on its grid point: nothing moved, no node correction to write, and the
