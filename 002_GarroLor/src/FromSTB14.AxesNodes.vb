@@ -135,7 +135,7 @@ Partial Public Module FromSTB14
     ''' <summary>
     ''' Places each model node on the grid, shifts and corrects the grid in ab.b.node, and saves
     ''' moved points as correction records. stb, elev and GaugeMsg, with at least four entries, must be
-    ''' set first. wori, nodenum and NodeIndexById are left filled.
+    ''' set first. NodeAxes, nodenum and NodeIndexById are left filled.
     ''' </summary>
     Private Sub FromSTB14_Nodes()
 
@@ -200,13 +200,13 @@ Partial Public Module FromSTB14
             stb.StbModel.StbNodes(p).z += elev
         Next p
 
-        wori = New ConvData.NodeAxisInfo
+        NodeAxes = New ConvData.NodeAxisInfo
         ' 0 in Xpos, Ypos or Zpos means the node lies on no axis or storey; matched nodes hold the
         ' 1-based index.
-        wori.Xpos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
-        wori.Ypos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
-        wori.Zpos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
-        wori.Kind = New Integer(stb.StbModel.StbNodes.Count - 1) {}
+        NodeAxes.Xpos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
+        NodeAxes.Ypos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
+        NodeAxes.Zpos = New Integer(stb.StbModel.StbNodes.Count - 1) {}
+        NodeAxes.Kind = New Integer(stb.StbModel.StbNodes.Count - 1) {}
 
         nodenum = New Integer(stb.StbModel.StbNodes.Count - 1) {}
 
@@ -223,8 +223,8 @@ Partial Public Module FromSTB14
                         If stb.StbModel.StbNodes(p).kind <> BasicTool.Kara Then
                             Exit For
                         End If
-                        wori.Xpos(p) = q + 1
-                        wori.Kind(p) = 1
+                        NodeAxes.Xpos(p) = q + 1
+                        NodeAxes.Kind(p) = 1
                         Exit For
                     End If
                 Next p
@@ -245,9 +245,9 @@ Partial Public Module FromSTB14
                             Exit For
                         End If
 
-                        wori.Ypos(p) = q + 1
+                        NodeAxes.Ypos(p) = q + 1
 
-                        wori.Kind(p) = 1
+                        NodeAxes.Kind(p) = 1
                         Exit For
                     End If
                 Next p
@@ -269,16 +269,16 @@ Partial Public Module FromSTB14
                         ' Kara nodes always get the storey. Other kinds get it only when ab.b.zq
                         ' is set or app_name equals BasicTool.Titleee.
                         If stb.StbModel.StbNodes(p).kind = BasicTool.Kara Then
-                            wori.Zpos(p) = q + 1
-                            wori.Kind(p) = 1
+                            NodeAxes.Zpos(p) = q + 1
+                            NodeAxes.Kind(p) = 1
 
                             Exit For
                         End If
 
                         If ab.b.zq Or stb.StbCommon.app_name = BasicTool.Titleee Then
 
-                            wori.Zpos(p) = q + 1
-                            wori.Kind(p) = 1
+                            NodeAxes.Zpos(p) = q + 1
+                            NodeAxes.Kind(p) = 1
 
                             Exit For
                         End If
@@ -310,9 +310,9 @@ Partial Public Module FromSTB14
                 cntNode += 1
                 BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
-                p_before = wori.Xpos(p)
-                q_before = wori.Ypos(p)
-                r_before = wori.Zpos(p)
+                p_before = NodeAxes.Xpos(p)
+                q_before = NodeAxes.Ypos(p)
+                r_before = NodeAxes.Zpos(p)
 
                 nodenum(p) = stb.StbModel.StbNodes(p).id
 
@@ -404,9 +404,9 @@ Partial Public Module FromSTB14
             cntNode += 1
             BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
-            p_before = wori.Xpos(p)
-            q_before = wori.Ypos(p)
-            r_before = wori.Zpos(p)
+            p_before = NodeAxes.Xpos(p)
+            q_before = NodeAxes.Ypos(p)
+            r_before = NodeAxes.Zpos(p)
 
             nodenum(p) = stb.StbModel.StbNodes(p).id
 
@@ -517,9 +517,9 @@ Partial Public Module FromSTB14
             cntNode += 1
             BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
-            p_before = wori.Xpos(p)
-            q_before = wori.Ypos(p)
-            r_before = wori.Zpos(p)
+            p_before = NodeAxes.Xpos(p)
+            q_before = NodeAxes.Ypos(p)
+            r_before = NodeAxes.Zpos(p)
 
             nodenum(p) = stb.StbModel.StbNodes(p).id
 
@@ -585,9 +585,9 @@ Partial Public Module FromSTB14
                     End If
                 End If
 
-                wori.Xpos(p) = p_before
-                wori.Ypos(p) = q_before
-                wori.Zpos(p) = r_before
+                NodeAxes.Xpos(p) = p_before
+                NodeAxes.Ypos(p) = q_before
+                NodeAxes.Zpos(p) = r_before
 
             End If
         Next p
@@ -601,9 +601,9 @@ Partial Public Module FromSTB14
             BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
 
-            p_before = wori.Xpos(p)
-            q_before = wori.Ypos(p)
-            r_before = wori.Zpos(p)
+            p_before = NodeAxes.Xpos(p)
+            q_before = NodeAxes.Ypos(p)
+            r_before = NodeAxes.Zpos(p)
 
             nodenum(p) = stb.StbModel.StbNodes(p).id
 
@@ -622,7 +622,7 @@ Partial Public Module FromSTB14
                         Ydif = wky - ab.b.node(ix, q_before, r_before).y
                         kyori = Math.Sqrt(Xdif ^ 2 + Ydif ^ 2)
                         If kyori <= 100.0 Then
-                            wori.Xpos(p) = ix
+                            NodeAxes.Xpos(p) = ix
                             Exit For
                         End If
                     Next ix
@@ -638,7 +638,7 @@ Partial Public Module FromSTB14
                         Ydif = wky - ab.b.node(p_before, iy, r_before).y
                         kyori = Math.Sqrt(Xdif ^ 2 + Ydif ^ 2)
                         If kyori <= 100.0 Then
-                            wori.Ypos(p) = iy
+                            NodeAxes.Ypos(p) = iy
                             Exit For
                         End If
                     Next iy
@@ -660,8 +660,8 @@ Partial Public Module FromSTB14
                             kyori = Math.Sqrt(Xdif ^ 2 + Ydif ^ 2)
                             If kyori <= 100.0 And kyori < across Then
 
-                                wori.Xpos(p) = ix
-                                wori.Ypos(p) = iy
+                                NodeAxes.Xpos(p) = ix
+                                NodeAxes.Ypos(p) = iy
                                 across = kyori
 
                                 If across <= 10.0 Then
@@ -694,9 +694,9 @@ Partial Public Module FromSTB14
             cntNode += 1
             BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
 
-            p_before = wori.Xpos(p)
-            q_before = wori.Ypos(p)
-            r_before = wori.Zpos(p)
+            p_before = NodeAxes.Xpos(p)
+            q_before = NodeAxes.Ypos(p)
+            r_before = NodeAxes.Zpos(p)
 
             nodenum(p) = stb.StbModel.StbNodes(p).id
 
@@ -719,7 +719,7 @@ Partial Public Module FromSTB14
                         p_before = JobData.Nspx + 1
                     End If
 
-                    wori.Xpos(p) = p_before
+                    NodeAxes.Xpos(p) = p_before
 
                 ElseIf (q_before = 0 Or q_before = JobData.Nspy + 1 + 1) And
                    (p_before > 0 And p_before < JobData.Nspx + 1 + 1) Then
@@ -731,7 +731,7 @@ Partial Public Module FromSTB14
                         q_before = JobData.Nspy + 1
                     End If
 
-                    wori.Ypos(p) = q_before
+                    NodeAxes.Ypos(p) = q_before
                 Else
                     ' Any other node takes the nearest grid point on its storey, with no distance
                     ' limit.
@@ -749,8 +749,8 @@ Partial Public Module FromSTB14
                             kyori = Math.Sqrt(Xdif ^ 2 + Ydif ^ 2)
                             If kyori < across Then
 
-                                wori.Xpos(p) = ix
-                                wori.Ypos(p) = iy
+                                NodeAxes.Xpos(p) = ix
+                                NodeAxes.Ypos(p) = iy
                                 across = kyori
                             End If
 

@@ -15,16 +15,6 @@ Partial Public Module FromSTB14
     Dim p14Fw() As String
 
     ''' <summary>
-    ''' 軸情報クラス
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private ReadOnly Property p14axiss As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-
-    ''' <summary>
     ''' 節点IDソート用配列
     ''' </summary>
     ''' <remarks></remarks>
@@ -201,9 +191,9 @@ Partial Public Module FromSTB14
                 Continue For
             End If
 
-            JiriX1 = p14axiss.Xpos(NodeId2)
-            JiriY1 = p14axiss.Ypos(NodeId2)
-            JiriZ1 = p14axiss.Zpos(NodeId2)
+            JiriX1 = NodeAxes.Xpos(NodeId2)
+            JiriY1 = NodeAxes.Ypos(NodeId2)
+            JiriZ1 = NodeAxes.Zpos(NodeId2)
             IndNode = JikuTool.INDNODE(JiriX1, JiriY1, JiriZ1)
 
             Ix1 = p14.StbModel.StbNodes(NodeId2).x + tKisoX
@@ -220,9 +210,9 @@ Partial Public Module FromSTB14
             ' This looks up the same node id again, so IndBuzai is the same grid node as IndNode.
             ' The bottom end differs only by tKisoZb.
             NodeId2 = p14nodeid(NodeNo1)
-            JiriX2 = p14axiss.Xpos(NodeId2)
-            JiriY2 = p14axiss.Ypos(NodeId2)
-            JiriZ2 = p14axiss.Zpos(NodeId2)
+            JiriX2 = NodeAxes.Xpos(NodeId2)
+            JiriY2 = NodeAxes.Ypos(NodeId2)
+            JiriZ2 = NodeAxes.Zpos(NodeId2)
             IndBuzai = JikuTool.INDNODE(JiriX2, JiriY2, JiriZ2)
 
             Ix2 = p14.StbModel.StbNodes(NodeId2).x + Ex

@@ -51,23 +51,8 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
-    ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
-    Private wori As ConvData.NodeAxisInfo
-    Private ReadOnly Property NodeAxes As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private ReadOnly Property SSGdata As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private ReadOnly Property ufil As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
+    ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes.</summary>
+    Private NodeAxes As ConvData.NodeAxisInfo
     ''' <summary>The grid points (ab.b.node) under the name StbToKeiNode gives them.</summary>
     Private ReadOnly Property KeiPoint As ab.b.cf(,,)
         Get

@@ -245,9 +245,9 @@ Partial Public Module FromSTB14
 				For i = 0 To maxNode
 					NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(i)
 					NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
-					NodeJx(i) = NodePos.Xpos(NodeXn(i))
-					NodeJy(i) = NodePos.Ypos(NodeXn(i))
-					NodeJz(i) = NodePos.Zpos(NodeXn(i))
+					NodeJx(i) = NodeAxes.Xpos(NodeXn(i))
+					NodeJy(i) = NodeAxes.Ypos(NodeXn(i))
+					NodeJz(i) = NodeAxes.Zpos(NodeXn(i))
 					NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 					NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 					NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
@@ -329,9 +329,9 @@ Partial Public Module FromSTB14
 							' i.
 							NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(NodeSortID)
 							NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
-							NodeJx(i) = NodePos.Xpos(NodeXn(i))
-							NodeJy(i) = NodePos.Ypos(NodeXn(i))
-							NodeJz(i) = NodePos.Zpos(NodeXn(i))
+							NodeJx(i) = NodeAxes.Xpos(NodeXn(i))
+							NodeJy(i) = NodeAxes.Ypos(NodeXn(i))
+							NodeJz(i) = NodeAxes.Zpos(NodeXn(i))
 							NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 							NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 							NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
@@ -447,8 +447,8 @@ Partial Public Module FromSTB14
 								For iNo = 0 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1
 									NodeNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo)
 									NodeXn(iNo) = FromSTB14.NodeIndexById(NodeNo(iNo))
-									NodeJx(iNo) = NodePos.Xpos(NodeXn(iNo))
-									NodeJy(iNo) = NodePos.Ypos(NodeXn(iNo))
+									NodeJx(iNo) = NodeAxes.Xpos(NodeXn(iNo))
+									NodeJy(iNo) = NodeAxes.Ypos(NodeXn(iNo))
 									' The grid Z index is fixed at 1, so the base node is looked
 									' up at that level whatever the corner's own Z index is.
 									NodeJz(iNo) = 1

@@ -40,10 +40,10 @@ Partial Public Module FromSTB14
 			stb.StbModel.StbNodes(i).z = stb.StbModel.StbNodes(i).z + elev
 		Next
 
-		wori = New ConvData.NodeAxisInfo
+		NodeAxes = New ConvData.NodeAxisInfo
 		' Xpos, Ypos and Zpos hold 1-based axis and story numbers, and 0 means not yet placed. Pos
 		' 0 and Nsp+2 are the edge lines outside the grid.
-		ReDim wori.Xpos(stb.StbModel.StbNodes.Count - 1), wori.Ypos(stb.StbModel.StbNodes.Count - 1), wori.Zpos(stb.StbModel.StbNodes.Count - 1), wori.Kind(stb.StbModel.StbNodes.Count - 1)
+		ReDim NodeAxes.Xpos(stb.StbModel.StbNodes.Count - 1), NodeAxes.Ypos(stb.StbModel.StbNodes.Count - 1), NodeAxes.Zpos(stb.StbModel.StbNodes.Count - 1), NodeAxes.Kind(stb.StbModel.StbNodes.Count - 1)
 		nodenum = New Integer(stb.StbModel.StbNodes.Count - 1) {}
 
 		' Xゾーン
@@ -62,8 +62,8 @@ Partial Public Module FromSTB14
 						If stb.StbModel.StbNodes(i).kind <> BasicTool.Kara Then
 							Exit For
 						End If
-						wori.Xpos(i) = ix + 1
-						wori.Kind(i) = 1
+						NodeAxes.Xpos(i) = ix + 1
+						NodeAxes.Kind(i) = 1
 						Exit For
 					End If
 				Next
@@ -82,8 +82,8 @@ Partial Public Module FromSTB14
 						If stb.StbModel.StbNodes(i).kind <> BasicTool.Kara Then
 							Exit For
 						End If
-						wori.Ypos(i) = ix + 1
-						wori.Kind(i) = 1
+						NodeAxes.Ypos(i) = ix + 1
+						NodeAxes.Kind(i) = 1
 						Exit For
 					End If
 				Next
@@ -100,11 +100,11 @@ Partial Public Module FromSTB14
 				For i = 0 To stb.StbModel.StbNodes.Count - 1
 					If wkid = stb.StbModel.StbNodes(i).id Then
 						If stb.StbModel.StbNodes(i).kind = BasicTool.Kara Then
-							wori.Zpos(i) = iz + 1
-							wori.Kind(i) = 1
+							NodeAxes.Zpos(i) = iz + 1
+							NodeAxes.Kind(i) = 1
 						ElseIf ab.b.zq Or stb.StbCommon.app_name = BasicTool.Titleee Then
-							wori.Zpos(i) = iz + 1
-							wori.Kind(i) = 1
+							NodeAxes.Zpos(i) = iz + 1
+							NodeAxes.Kind(i) = 1
 						End If
 						Exit For
 					End If
@@ -128,9 +128,9 @@ Partial Public Module FromSTB14
 				BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 
 				Dim lx, ly, lz As Integer
-				lx = wori.Xpos(i)
-				ly = wori.Ypos(i)
-				lz = wori.Zpos(i)
+				lx = NodeAxes.Xpos(i)
+				ly = NodeAxes.Ypos(i)
+				lz = NodeAxes.Zpos(i)
 
 				nodenum(i) = stb.StbModel.StbNodes(i).id
 				If lx > 0 And lz = wk_z And stb.StbModel.StbNodes(i).kind = BasicTool.Kara Then
@@ -233,9 +233,9 @@ Partial Public Module FromSTB14
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim ix, iy, lz As Integer
-			ix = wori.Xpos(iz)
-			iy = wori.Ypos(iz)
-			lz = wori.Zpos(iz)
+			ix = NodeAxes.Xpos(iz)
+			iy = NodeAxes.Ypos(iz)
+			lz = NodeAxes.Zpos(iz)
 			nodenum(iz) = stb.StbModel.StbNodes(iz).id
 			' Only target-kind nodes with all three indices set are compared with their grid point
 			' here. All others wait for the later passes.
@@ -646,9 +646,9 @@ Partial Public Module FromSTB14
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wori.Xpos(i2)
-			ly = wori.Ypos(i2)
-			lz = wori.Zpos(i2)
+			lx = NodeAxes.Xpos(i2)
+			ly = NodeAxes.Ypos(i2)
+			lz = NodeAxes.Zpos(i2)
 			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 			If lx > 0 And ly > 0 And lz > 0 Then
 			Else
@@ -794,9 +794,9 @@ come1:
 				Else
 
 				End If
-				wori.Xpos(i2) = lx
-				wori.Ypos(i2) = ly
-				wori.Zpos(i2) = lz
+				NodeAxes.Xpos(i2) = lx
+				NodeAxes.Ypos(i2) = ly
+				NodeAxes.Zpos(i2) = lz
 			End If
 		Next
 		' Kein
@@ -806,9 +806,9 @@ come1:
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wori.Xpos(i2)
-			ly = wori.Ypos(i2)
-			lz = wori.Zpos(i2)
+			lx = NodeAxes.Xpos(i2)
+			ly = NodeAxes.Ypos(i2)
+			lz = NodeAxes.Zpos(i2)
 			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 
 			If lx > 0 And ly > 0 And lz > 0 Then
@@ -831,11 +831,11 @@ come1:
 						wky = work_y - KeiPoint(ix, ly, lz).y
 						wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 						If wk < wkdist Then
-							wori.Xpos(i2) = ix
+							NodeAxes.Xpos(i2) = ix
 							wkdist = wk
 						End If
 						If wk <= 100.0 Then
-							wori.Xpos(i2) = ix
+							NodeAxes.Xpos(i2) = ix
 							Exit For
 						End If
 					Next
@@ -856,11 +856,11 @@ come1:
 						wky = work_y - KeiPoint(lx, iy, lz).y
 						wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 						If wk < wkdist Then
-							wori.Ypos(i2) = iy
+							NodeAxes.Ypos(i2) = iy
 							wkdist = wk
 						End If
 						If wk <= 100.0 Then
-							wori.Ypos(i2) = iy
+							NodeAxes.Ypos(i2) = iy
 							Exit For
 						End If
 					Next
@@ -882,13 +882,13 @@ come1:
 							wky = work_y - KeiPoint(ix, iy, lz).y
 							wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 							If wk < wkdist Then
-								wori.Xpos(i2) = ix
-								wori.Ypos(i2) = iy
+								NodeAxes.Xpos(i2) = ix
+								NodeAxes.Ypos(i2) = iy
 								wkdist = wk
 							End If
 							If wk <= 100.0 Then
-								wori.Xpos(i2) = ix
-								wori.Ypos(i2) = iy
+								NodeAxes.Xpos(i2) = ix
+								NodeAxes.Ypos(i2) = iy
 								GoTo Pass1
 							End If
 						Next
@@ -905,9 +905,9 @@ Pass1:
 			Work = Work + 1
 			BasicTool.GaugeProgress.GaugePercent(Work / Liner * 100, GaugeTitle(3))
 			Dim lx, ly, lz As Integer
-			lx = wori.Xpos(i2)
-			ly = wori.Ypos(i2)
-			lz = wori.Zpos(i2)
+			lx = NodeAxes.Xpos(i2)
+			ly = NodeAxes.Ypos(i2)
+			lz = NodeAxes.Zpos(i2)
 			nodenum(i2) = stb.StbModel.StbNodes(i2).id
 			If lx > 0 And ly > 0 And lz > 0 Then
 			Else
@@ -928,7 +928,7 @@ Pass1:
 					If work_x > KeiPoint(JobData.Nspx + 1, ly, lz).x Then
 						lx = JobData.Nspx + 1
 					End If
-					wori.Xpos(i2) = lx
+					NodeAxes.Xpos(i2) = lx
 				ElseIf (ly = 0 Or ly = JobData.Nspy + 1 + 1) And (lx > 0 And lx < JobData.Nspx + 1 + 1) Then
 					If work_y < KeiPoint(lx, 1, lz).y Then
 						ly = 1
@@ -936,7 +936,7 @@ Pass1:
 					If work_y > KeiPoint(lx, JobData.Nspy + 1, lz).y Then
 						ly = JobData.Nspy + 1
 					End If
-					wori.Ypos(i2) = ly
+					NodeAxes.Ypos(i2) = ly
 
 				Else
 
@@ -951,8 +951,8 @@ Pass1:
 							wky = work_y - KeiPoint(ix, iy, lz).y
 							wk = Math.Sqrt(wkx ^ 2 + wky ^ 2)
 							If wk < wkdist Then
-								wori.Xpos(i2) = ix
-								wori.Ypos(i2) = iy
+								NodeAxes.Xpos(i2) = ix
+								NodeAxes.Ypos(i2) = iy
 								wkdist = wk
 							End If
 						Next

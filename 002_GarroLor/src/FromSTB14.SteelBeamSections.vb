@@ -620,10 +620,10 @@ NextNexti:
                     Dim Smin As Integer = NodeIndexById(idNode_start)
                     Dim Emin As Integer = NodeIndexById(idNode_end)
                     If Smin <> -1 Then
-                        BoKaiTime = ufil.Zpos(Smin)
+                        BoKaiTime = NodeAxes.Zpos(Smin)
                     End If
                     If Emin <> -1 Then
-                        ToKaiTime = ufil.Zpos(Emin)
+                        ToKaiTime = NodeAxes.Zpos(Emin)
                     End If
 
                     ' Zero means not yet set. BKai takes the lowest start-node floor and TKai the

@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
     Private Sub SearchBrace(ByRef inpL As bq)
         ' Replaces inpL with the brace's closed node loop, where each segment is followed by the
         ' grid nodes it crosses. ArrayNodeKey must map every key in inpL.id to a node index valid
-        ' in both SSGdata and StbDocument.StbModel.StbNodes.
+        ' in both NodeAxes and StbDocument.StbModel.StbNodes.
         Dim KeyNo(inpL.id.Count - 1) As Integer
         Dim NodeNo(inpL.id.Count - 1) As Integer
         Dim SSxyz(inpL.id.Count - 1) As Integer
@@ -43,9 +43,9 @@ Partial Public Module FromSTB14
             KeyNo(i) = inpL.id(i)
             NodeNo(i) = ArrayNodeKey(KeyNo(i))
 
-            IchiX(i) = SSGdata.Xpos(NodeNo(i))
-            IchiY(i) = SSGdata.Ypos(NodeNo(i))
-            IchiZ(i) = SSGdata.Zpos(NodeNo(i))
+            IchiX(i) = NodeAxes.Xpos(NodeNo(i))
+            IchiY(i) = NodeAxes.Ypos(NodeNo(i))
+            IchiZ(i) = NodeAxes.Zpos(NodeNo(i))
 
             SSxyz(i) = JikuTool.INDNODE(IchiX(i), IchiY(i), IchiZ(i))
             NotSS(i) = StbDocument.StbModel.StbNodes(NodeNo(i)).x + inpL.offset_x(i)

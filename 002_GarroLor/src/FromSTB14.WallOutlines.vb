@@ -41,10 +41,10 @@ Partial Public Module FromSTB14
         ' NodeIndexById maps a node id to its index in StbNodes, and this scan inverts it by finding
         ' the id whose entry is n. The id is recorded only for base-kind nodes, and the first
         ' matching id wins.
-        For n = 0 To UBound(xc.Xpos)
-            Dim pni As Integer = xc.Xpos(n)
-            Dim pnj As Integer = xc.Ypos(n)
-            Dim pnk As Integer = xc.Zpos(n)
+        For n = 0 To UBound(NodeAxes.Xpos)
+            Dim pni As Integer = NodeAxes.Xpos(n)
+            Dim pnj As Integer = NodeAxes.Ypos(n)
+            Dim pnk As Integer = NodeAxes.Zpos(n)
             For i = 0 To UBound(NodeIndexById)
                 If NodeIndexById(i) = n Then
                     Dim nodeNo = NodeIndexById(i)
@@ -264,9 +264,9 @@ Partial Public Module FromSTB14
                 For iii = 0 To thisWall(nn - 1).id.Count - 1
                     nodeIds(iii) = thisWall(nn - 1).id(iii)
                     nodeInds(iii) = NodeIndexById(nodeIds(iii))
-                    posX(iii) = xc.Xpos(nodeInds(iii))
-                    posY(iii) = xc.Ypos(nodeInds(iii))
-                    posZ(iii) = xc.Zpos(nodeInds(iii))
+                    posX(iii) = NodeAxes.Xpos(nodeInds(iii))
+                    posY(iii) = NodeAxes.Ypos(nodeInds(iii))
+                    posZ(iii) = NodeAxes.Zpos(nodeInds(iii))
                     keiNo(iii) = zv(posX(iii), posY(iii), posZ(iii))
                     nodeKind(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).kind
                     offX(iii) = 0.0
@@ -373,12 +373,12 @@ Partial Public Module FromSTB14
                                         Dim iitmj = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_end
                                         Dim tmi = NodeIndexById(iitmi)
                                         Dim tmj = NodeIndexById(iitmj)
-                                        Dim startX = xc.Xpos(tmi)
-                                        Dim startY = xc.Ypos(tmi)
-                                        Dim startZ = xc.Zpos(tmi)
-                                        Dim endX = xc.Xpos(tmj)
-                                        Dim endY = xc.Ypos(tmj)
-                                        Dim endZ = xc.Zpos(tmj)
+                                        Dim startX = NodeAxes.Xpos(tmi)
+                                        Dim startY = NodeAxes.Ypos(tmi)
+                                        Dim startZ = NodeAxes.Zpos(tmi)
+                                        Dim endX = NodeAxes.Xpos(tmj)
+                                        Dim endY = NodeAxes.Ypos(tmj)
+                                        Dim endZ = NodeAxes.Zpos(tmj)
                                         ' Girders whose two ends fall on the same grid point
                                         ' are ignored. Only the girder start's level is
                                         ' compared with the wall's base level.
@@ -760,9 +760,9 @@ no_fx:
                 For k = 0 To thisWall(liy - 1).id.Count - 1
                     nodeIds(k) = thisWall(liy - 1).id(k)
                     nodeInds(k) = NodeIndexById(nodeIds(k))
-                    posX(k) = xc.Xpos(nodeInds(k))
-                    posY(k) = xc.Ypos(nodeInds(k))
-                    posZ(k) = xc.Zpos(nodeInds(k))
+                    posX(k) = NodeAxes.Xpos(nodeInds(k))
+                    posY(k) = NodeAxes.Ypos(nodeInds(k))
+                    posZ(k) = NodeAxes.Zpos(nodeInds(k))
                     keiNo(k) = zv(posX(k), posY(k), posZ(k))
                     nodeKind(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).kind
                     offX(k) = thisWall(liy - 1).offset_x(k)

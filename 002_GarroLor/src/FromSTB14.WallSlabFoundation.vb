@@ -273,14 +273,8 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
-    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: xc the grid
-    ' numbers of each node (wori), zv the grid node of a grid position (JikuTool.INDNODE), GIDcount the
-    ' running GID (placementGid).
-    Private ReadOnly Property xc As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
+    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: zv the grid
+    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (placementGid).
     Private Function zv(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
         Return JikuTool.INDNODE(x, y, z)
     End Function
@@ -399,16 +393,11 @@ Partial Public Module FromSTB14
     End Function
 
 
-    ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle), the
-    ' grid numbers of each node (wori) and the running GID (placementGid).
+    ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle) and
+    ' the running GID (placementGid).
     Private ReadOnly Property WriteTitle As String()
         Get
             Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property NodePos As ConvData.NodeAxisInfo
-        Get
-            Return wori
         End Get
     End Property
     Private Property sbiCount As Integer

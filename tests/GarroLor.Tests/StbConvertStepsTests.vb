@@ -59,7 +59,7 @@ Public Class StbConvertStepsTests
         Run("SetJikuConvert")
 
         ' Nodes 1-4 on the first story, 5-8 on the second, 9-12 on the roof, X then Y in each.
-        Dim grid As StbConvert.ConvData.NodeAxisInfo = CType(Field("wori").GetValue(Nothing), StbConvert.ConvData.NodeAxisInfo)
+        Dim grid As StbConvert.ConvData.NodeAxisInfo = CType(Field("NodeAxes").GetValue(Nothing), StbConvert.ConvData.NodeAxisInfo)
         Assert.Equal({1, 2, 1, 2, 1, 2, 1, 2, 1, 2, 1, 2}, grid.Xpos)
         Assert.Equal({1, 1, 2, 2, 1, 1, 2, 2, 1, 1, 2, 2}, grid.Ypos)
         Assert.Equal({1, 1, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3}, grid.Zpos)
