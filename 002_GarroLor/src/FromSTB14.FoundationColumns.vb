@@ -15,16 +15,6 @@ Partial Public Module FromSTB14
     Dim p14Fw() As String
 
     ''' <summary>
-    ''' 節点IDソート用配列
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private ReadOnly Property p14nodeid As Integer()
-        Get
-            Return NodeIndexById
-        End Get
-    End Property
-
-    ''' <summary>
     ''' 節点カウンタ（階）
     ''' </summary>
     ''' <remarks></remarks>
@@ -181,9 +171,9 @@ Partial Public Module FromSTB14
 
             NodeId1 = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
             NodeNo1 = NodeId1
-            ' p14nodeid maps the file's node id to the axis index, and -1 means the node was not
+            ' NodeIndexById maps the file's node id to the axis index, and -1 means the node was not
             ' registered.
-            NodeId2 = p14nodeid(NodeId1)
+            NodeId2 = NodeIndexById(NodeId1)
             If NodeId2 = -1 Then
                 'オフセット節点対応
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention13 & NodeId1 & di.StbAttention14
@@ -209,7 +199,7 @@ Partial Public Module FromSTB14
 
             ' This looks up the same node id again, so IndBuzai is the same grid node as IndNode.
             ' The bottom end differs only by tKisoZb.
-            NodeId2 = p14nodeid(NodeNo1)
+            NodeId2 = NodeIndexById(NodeNo1)
             JiriX2 = NodeAxes.Xpos(NodeId2)
             JiriY2 = NodeAxes.Ypos(NodeId2)
             JiriZ2 = NodeAxes.Zpos(NodeId2)
