@@ -107,7 +107,7 @@ Public Class CalcSub
     ''' Member axes from start to end: VecZ along the member; for an upright member VecX and VecY
     ''' are the plan X and Y, otherwise VecX is level and VecY = VecZ x VecX points up.
     ''' </summary>
-    Public Shared Sub Translato(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
+    Public Shared Sub MemberAxes(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
         Dim zx, zy, zz, xx, xy, xz As Double
         KeiVec(sPoint.x, sPoint.y, sPoint.z, ePoint.x, ePoint.y, ePoint.z, zx, zy, zz)
         If Math.Abs(zx) < 0.000001 AndAlso Math.Abs(zy) < 0.000001 Then
@@ -122,32 +122,12 @@ Public Class CalcSub
         VecY = New Vector3D(zy * xz - zz * xy, zz * xx - zx * xz, zx * xy - zy * xx)
     End Sub
 
-    Public Shared Sub CalcAxesX(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub CalcAxesY(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub qr(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        CalcAxesX(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub qs(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        CalcAxesY(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub MemberAxes(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
     ''' <summary>Member axes as numbers: X, Y and Z axis of the member from start to end.</summary>
     Public Shared Sub MemberAxes(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double,
                          ByRef xx As Double, ByRef xy As Double, ByRef xz As Double, ByRef yx As Double, ByRef yy As Double, ByRef yz As Double,
                          ByRef zx As Double, ByRef zy As Double, ByRef zz As Double)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
-        Translato(New Point3D(sx, sy, sz), New Point3D(ex, ey, ez), vx, vy, vz)
+        MemberAxes(New Point3D(sx, sy, sz), New Point3D(ex, ey, ez), vx, vy, vz)
         xx = vx.x : xy = vx.y : xz = vx.z
         yx = vy.x : yy = vy.y : yz = vy.z
         zx = vz.x : zy = vz.y : zz = vz.z
@@ -206,7 +186,7 @@ Public Class CalcSub
     ''' </summary>
     Friend Shared Sub CoordBox3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal du() As Double, ByVal dv() As Double, ByRef p() As Point3D)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
-        Translato(p1, p2, vx, vy, vz)
+        MemberAxes(p1, p2, vx, vy, vz)
         If p Is Nothing OrElse UBound(p) < 8 Then ReDim Preserve p(8)
         For side As Integer = 0 To 1
             Dim b As Point3D = If(side = 0, p1, p2)

@@ -34,7 +34,7 @@ Public Class Detail3D
             d.StPos.X = p.SinSx : d.StPos.Y = p.SinSy : d.StPos.Z = p.SinSz
             d.EdPos.X = p.SinEx : d.EdPos.Y = p.SinEy : d.EdPos.Z = p.SinEz
             Dim vx As CoordTool.Vector3D = Nothing, vy As CoordTool.Vector3D = Nothing, vz As CoordTool.Vector3D = Nothing
-            CalcSub.Translato(New CoordTool.Point3D(p.SinSx, p.SinSy, p.SinSz), New CoordTool.Point3D(p.SinEx, p.SinEy, p.SinEz), vx, vy, vz)
+            CalcSub.MemberAxes(New CoordTool.Point3D(p.SinSx, p.SinSy, p.SinSz), New CoordTool.Point3D(p.SinEx, p.SinEy, p.SinEz), vx, vy, vz)
             d.XVec.X = vx.x : d.XVec.Y = vx.y : d.XVec.Z = vx.z
             d.YVec.X = vy.x : d.YVec.Y = vy.y : d.YVec.Z = vy.z
             d.Danm(1).BB = p.Buzai1

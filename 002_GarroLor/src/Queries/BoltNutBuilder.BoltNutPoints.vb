@@ -400,7 +400,7 @@ Partial Friend Class BoltNutBuilder
             ' Y, neither branch runs: slot 0 stays unset, and slots 1 and 2 keep the plate-surface
             ' points.
             If headPt.x <> tailPt.x Then
-                CalcSub.qr(headPt, tailPt, axisX, axisY, axisZ)
+                CalcSub.MemberAxes(headPt, tailPt, axisX, axisY, axisZ)
                 ' Slot 0 marks a bolt record, with X = -1 and Y = radius. Slots 3 and 4 both get
                 ' the same axis vector.
                 rowX(rowIdx, 0) = -1
@@ -410,7 +410,7 @@ Partial Friend Class BoltNutBuilder
                 rowX(rowIdx, 3) = axisX.x : rowY(rowIdx, 3) = axisX.y : rowZ(rowIdx, 3) = axisX.z
                 rowX(rowIdx, 4) = axisX.x : rowY(rowIdx, 4) = axisX.y : rowZ(rowIdx, 4) = axisX.z
             ElseIf headPt.y <> tailPt.y Then
-                CalcSub.qs(headPt, tailPt, axisX, axisY, axisZ)
+                CalcSub.MemberAxes(headPt, tailPt, axisX, axisY, axisZ)
                 rowX(rowIdx, 0) = -1
                 rowY(rowIdx, 0) = boltSize / 2
                 rowX(rowIdx, 1) = headPt.x : rowY(rowIdx, 1) = headPt.y : rowZ(rowIdx, 1) = headPt.z

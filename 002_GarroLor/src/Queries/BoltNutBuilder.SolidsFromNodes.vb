@@ -275,7 +275,7 @@ Partial Friend Class BoltNutBuilder
                 Dim VecX As New CoordTool.Vector3D
                 Dim VecY As New CoordTool.Vector3D
                 Dim VecZ As New CoordTool.Vector3D
-                CalcSub.Translato(sKijyun, eKijyun, VecX, VecY, VecZ)
+                CalcSub.MemberAxes(sKijyun, eKijyun, VecX, VecY, VecZ)
                 '4点取得
                 Dim p(0 To 8) As CoordTool.Point3D
                 For i As Integer = 0 To 8

@@ -357,7 +357,7 @@ Partial Class PolygonBuilder
         Dim axisN As New CoordTool.Vector3D
         Dim axisU As New CoordTool.Vector3D
         Dim axisV As New CoordTool.Vector3D
-        CalcSub.CalcAxesX(startPoint, endPoint, axisN, axisU, axisV)
+        CalcSub.MemberAxes(startPoint, endPoint, axisN, axisU, axisV)
         ' ends 0 and 1 are the segment ends. ends 2 and 3 start as copies of them and are then
         ' replaced by the transformed line cut at both ends.
         Dim ends(3) As CoordTool.Point3D
@@ -404,7 +404,7 @@ Partial Class PolygonBuilder
         Dim axisU As New CoordTool.Vector3D
         Dim axisV As New CoordTool.Vector3D
         ' This uses axisN where the X variant uses axisU.
-        CalcSub.CalcAxesY(startPoint, endPoint, axisN, axisU, axisV)
+        CalcSub.MemberAxes(startPoint, endPoint, axisN, axisU, axisV)
         Dim ends(3) As CoordTool.Point3D
         For i As Integer = 0 To 1
             If i = 0 Then ends(i) = New CoordTool.Point3D(startPoint)
