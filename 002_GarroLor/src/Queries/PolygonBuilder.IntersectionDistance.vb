@@ -49,7 +49,7 @@ Partial Friend Class PolygonBuilder
             secondPoint = New GarroLor.CoordTool.Point3D(polygonPoints(1))
             ' Example: lineStart (0,0,0) and lineEnd (100,200,0) give midPoint (50,100,0).
             midPoint = New GarroLor.CoordTool.Point3D(((lineStart.x + lineEnd.x) / 2), ((lineStart.y + lineEnd.y) / 2), ((lineStart.z + lineEnd.z) / 2))
-            ' polygon1 is a 1-based copy for qr, with slot 0 left empty. Four points in
+            ' polygon1 is a 1-based copy for OutwardPoint, with slot 0 left empty. Four points in
             ' polygonPoints(0..3) fill polygon1(1..4).
             Dim polygon1(UBound(polygonPoints) + 2 - 1) As GarroLor.CoordTool.Point3D 'ライン集合ポイントデータ格納用ポリゴン変換用
             For igyou As Integer = 1 To UBound(polygonPoints) + 1

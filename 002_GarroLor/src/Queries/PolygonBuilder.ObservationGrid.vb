@@ -47,7 +47,7 @@ Partial Friend Class PolygonBuilder
         ' With four or fewer points, the single group from above is kept.
         If points.Count <= 4 Then 'http://www.ioi.ad.jp/gw/jsnm2015/Paper/H4_4.pdf
         Else
-            ' Index 0 stays unused so positions match the 1-based indices that qr returns.
+            ' Index 0 stays unused so positions match the 1-based indices that Triangulate returns.
             Dim observed(points.Count) As GarroLor.CoordTool.Point3D
             For i As Integer = 1 To points.Count '配列の再定義 0,0はゼロで初期化(Matlab仕様) 2016.10.9
                 Dim x As Double

@@ -72,7 +72,7 @@ Partial Friend Class PolygonBuilder
                         For j = 1 To UBound(pointx)
                             Dim vs(8) As Point3D
                             ' A -1 in column 0 marks a record given by two points and an angle in
-                            ' pointy(j, 0); qr builds its 8 corners from these and width.
+                            ' pointy(j, 0); AxisSolidCorners builds its 8 corners from these and width.
                             ' Otherwise the 8 corners are stored directly.
                             If pointx(j, 0) = -1 Then
                                 Dim th As Double = pointy(j, 0)
