@@ -92,12 +92,12 @@ Public Class CalcSub
     End Function
 
     ''' <summary>The girder record whose GID is HaiRec.</summary>
-    Public Shared Function jym(ByVal HaiRec As Integer) As FileFormat.GGGHAIxStructure
+    Public Shared Function GetGGGHaiRecord(ByVal HaiRec As Integer) As FileFormat.GGGHAIxStructure
         Return ByGID(JobData.GGhai, HaiRec, Function(r) r.GID)
     End Function
 
     ''' <summary>The beam record whose GID is HaiRec.</summary>
-    Public Shared Function jyn(ByVal HaiRec As Integer) As FileFormat.KOBTHAIxStructure
+    Public Shared Function GetKOBTHaiRecord(ByVal HaiRec As Integer) As FileFormat.KOBTHAIxStructure
         Return ByGID(JobData.KOBAhai, HaiRec, Function(r) r.GID)
     End Function
 #End Region

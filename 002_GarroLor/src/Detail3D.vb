@@ -25,7 +25,7 @@ Public Class Detail3D
                 Dim c As FileFormat.CCCHAIxStructure = CalcSub.GetCCCHaiRecord(p.HaiRec)
                 sNode = c.BNodeID : eNode = c.TNodeID
             Else
-                Dim g As FileFormat.GGGHAIxStructure = CalcSub.jym(p.HaiRec)
+                Dim g As FileFormat.GGGHAIxStructure = CalcSub.GetGGGHaiRecord(p.HaiRec)
                 sNode = g.SNodeID : eNode = g.ENodeID
             End If
             Dim d As New FileFormat.Detail3DArrayxStructure With {.BzType = kind, .Fugo = p.FgoName, .HaiRec = p.HaiRec, .ShapeCode = p.ShapeType}

@@ -260,12 +260,12 @@ Partial Friend Class PolygonBuilder
                                     ' neither case, offsetLength stays 0.
                                     Select Case (GarroLor.Poly3D.rt.PolygonArray(polyIndex).HaiFile)
                                         Case AxisConstants.Β()
-                                            GarroLor.FileFormat.GirderHaiData = GarroLor.CalcSub.jym(GarroLor.Poly3D.rt.PolygonArray(polyIndex).HaiRec)
+                                            GarroLor.FileFormat.GirderHaiData = GarroLor.CalcSub.GetGGGHaiRecord(GarroLor.Poly3D.rt.PolygonArray(polyIndex).HaiRec)
                                             offsetX = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SX + GarroLor.FileFormat.GirderHaiData.OffsetRC.EX) / 2
                                             offsetY = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SY + GarroLor.FileFormat.GirderHaiData.OffsetRC.EY) / 2
                                             offsetZ = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SZ + GarroLor.FileFormat.GirderHaiData.OffsetRC.EZ) / 2
                                         Case AxisConstants.ano()
-                                            GarroLor.FileFormat.KobHaiData = GarroLor.CalcSub.jyn(GarroLor.Poly3D.rt.PolygonArray(polyIndex).HaiRec)
+                                            GarroLor.FileFormat.KobHaiData = GarroLor.CalcSub.GetKOBTHaiRecord(GarroLor.Poly3D.rt.PolygonArray(polyIndex).HaiRec)
                                             offsetX = (GarroLor.FileFormat.KobHaiData.OffsetRC.SX + GarroLor.FileFormat.KobHaiData.OffsetRC.EX) / 2
                                             offsetY = (GarroLor.FileFormat.KobHaiData.OffsetRC.SY + GarroLor.FileFormat.KobHaiData.OffsetRC.EY) / 2
                                             offsetZ = (GarroLor.FileFormat.KobHaiData.OffsetRC.SZ + GarroLor.FileFormat.KobHaiData.OffsetRC.EZ) / 2

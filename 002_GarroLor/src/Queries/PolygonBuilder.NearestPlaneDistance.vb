@@ -202,13 +202,13 @@ Partial Friend Class PolygonBuilder
                                     Select Case Poly3D.rt.PolygonArray(tpolygonpoint).HaiFile
                                         Case ColumnNames.Β()
                                             '躯体の場合
-                                            FileFormat.GirderHaiData = CalcSub.jym(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
+                                            FileFormat.GirderHaiData = CalcSub.GetGGGHaiRecord(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
                                             tkBuOutD = (FileFormat.GirderHaiData.OffsetRC.SZ + FileFormat.GirderHaiData.OffsetRC.EZ) / 2
                                         Case ColumnNames.ano()
                                             '躯体の場合
-                                            FileFormat.KobHaiData = CalcSub.jyn(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
+                                            FileFormat.KobHaiData = CalcSub.GetKOBTHaiRecord(Poly3D.rt.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
                                             tkBuOutD = (FileFormat.KobHaiData.OffsetRC.SZ + FileFormat.KobHaiData.OffsetRC.EZ) / 2
