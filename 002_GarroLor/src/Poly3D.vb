@@ -91,14 +91,14 @@ Public Class Poly3D
     ''' <summary>Which kinds MakePolygon builds, and the progress labels of each.</summary>
     Public Class BuildSettings
         '柱脚, 柱, 杭, 壁, 雑壁
-        Public ug As Boolean = True
-        Public ui As Boolean = True
-        Public uj As Boolean = True
+        Public OutColumnBaseDATA As Boolean = True
+        Public OutColumnDATA As Boolean = True
+        Public OutPileDATA As Boolean = True
         Public OutTHSDATA As Boolean = True
         Public OutXTHSDATA As Boolean = True
-        Public ReadOnly ut As Integer = 1
-        Public ReadOnly uv As Integer = 2
-        Public ReadOnly uw As Integer = 3
+        Public ReadOnly FCCHAI3D As Integer = 1
+        Public ReadOnly CCCHAI3D As Integer = 2
+        Public ReadOnly PPTHAI3D As Integer = 3
         Public ReadOnly WWWHAI3D As Integer = 4
         Public ReadOnly XWHAI3D As Integer = 5
         Public ReadOnly GaugeDispStr(5) As String
@@ -108,63 +108,18 @@ Public Class Poly3D
                 GaugeDispStr(i) = ""
             Next
         End Sub
-
-        Public Function uq(ByVal Index As Integer) As String
-            Return GaugeDispStr(Index)
-        End Function
     End Class
 
-    Public Shared ReadOnly rq As New JobView
+    Public Shared ReadOnly Source As New JobView
     Public Shared ReadOnly Settings As New BuildSettings
-
-    Public Shared ReadOnly Property rt As JobView
-        Get
-            Return rq
-        End Get
-    End Property
-    Public Shared ReadOnly Property DGA As JobView
-        Get
-            Return rq
-        End Get
-    End Property
-    Public Shared ReadOnly Property PolygonStore As JobView
-        Get
-            Return rq
-        End Get
-    End Property
-    Public Shared ReadOnly Property Source As JobView
-        Get
-            Return rq
-        End Get
-    End Property
-    Public Shared ReadOnly Property SqRAt As JobView
-        Get
-            Return rq
-        End Get
-    End Property
-    Public Shared ReadOnly Property rv As BuildSettings
-        Get
-            Return Settings
-        End Get
-    End Property
 
     ''' <summary>True while MakePolygon shows its progress.</summary>
     Public Shared GaugePercent As Boolean
-    Public Shared ReadOnly Property ru As Boolean
-        Get
-            Return GaugePercent
-        End Get
-    End Property
 
     ''' <summary>The number of polygons built so far.</summary>
-    Public Shared ReadOnly Property DGANum As Integer
-        Get
-            Return UBound(JobData.PolygonArray)
-        End Get
-    End Property
     Public Shared ReadOnly Property PolygonMax As Integer
         Get
-            Return DGANum
+            Return UBound(JobData.PolygonArray)
         End Get
     End Property
 
@@ -178,10 +133,6 @@ Public Class Poly3D
         For i As Integer = 1 To UBound(Polygons)
             Polygons(i) = sorted(i - 1)
         Next
-    End Sub
-
-    Public Shared Sub se(ByRef Polygons() As FileFormat.Polygon3DArrayxStructure)
-        SortSeq(Polygons)
     End Sub
 
     ''' <summary>

@@ -21,11 +21,11 @@ Namespace Global.Queries
 
             ' FChai is read here, before the flag check, so it must already be assigned even when
             ' this build is turned off.
-            vMaxProgress = GarroLor.Poly3D.rq.FChai.Length - 1
-            With GarroLor.Poly3D.rv
+            vMaxProgress = GarroLor.Poly3D.Source.FChai.Length - 1
+            With GarroLor.Poly3D.Settings
                 ' When flag ug is off, the method returns Nothing at once. No progress is shown
                 ' and the data is not handed to se.
-                If Not .ug Then Return v3DData
+                If Not .OutColumnBaseDATA Then Return v3DData
             End With
 
             ' ReDim to 1000 gives 1001 slots, indexes 0 to 1000.
@@ -35,17 +35,17 @@ Namespace Global.Queries
             Dim vCHNo As Integer
             ' Index 0 of FChai is skipped. With only one element the loop body never runs, so the
             ' zero divisor in the progress step is never reached.
-            For vCHNo = 1 To GarroLor.Poly3D.rq.FChai.Length - 1
+            For vCHNo = 1 To GarroLor.Poly3D.Source.FChai.Length - 1
 
                 'プログレスバーの更新
-                If GarroLor.Poly3D.ru = True Then
+                If GarroLor.Poly3D.GaugePercent = True Then
                     ' Percent is item number over the last index. For example, item 50 of indexes
                     ' 1..200 gives 25. CInt rounds to the nearest integer.
-                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.ut))
+                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.FCCHAI3D))
                 End If
 
                 'フェーダー情報の取得
-                GarroLor.FileFormat.FcHaiData = GarroLor.SetDataClass.SetFCChai(GarroLor.Poly3D.rq.FChai(vCHNo))
+                GarroLor.FileFormat.FcHaiData = GarroLor.SetDataClass.SetFCChai(GarroLor.Poly3D.Source.FChai(vCHNo))
 
                 'FCHにつながるＣＣＨ起点終点座標の取得
                 Dim vStartNode As GarroLor.FileFormat.KEINODExStructure = GarroLor.CalcSub.GetPolyNode(GarroLor.FileFormat.FcHaiData.NodeID)
@@ -166,11 +166,11 @@ Namespace Global.Queries
             '終了処理
             ReDim Preserve v3DData(j)
             ' se receives the trimmed array, with slot 0 unset.
-            Call GarroLor.Poly3D.se(v3DData)
+            Call GarroLor.Poly3D.SortSeq(v3DData)
             ' The final 100 percent is also shown when the loop ran zero times.
-            If GarroLor.Poly3D.ru = True Then
+            If GarroLor.Poly3D.GaugePercent = True Then
                 'プログレスバーの更新
-                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.ut))
+                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.FCCHAI3D))
             End If
             ' The result holds entries 1 to j. When no solids were built, it is a single unset
             ' slot at index 0.
@@ -189,26 +189,26 @@ Namespace Global.Queries
 
             ' CChai must be assigned before this call, because its length is read before the flag
             ' check.
-            vMaxProgress = GarroLor.Poly3D.rq.CChai.Length - 1
-            With GarroLor.Poly3D.rv
-                If Not .ui Then Return v3DData
+            vMaxProgress = GarroLor.Poly3D.Source.CChai.Length - 1
+            With GarroLor.Poly3D.Settings
+                If Not .OutColumnDATA Then Return v3DData
             End With
 
             ReDim v3DData(vMaxHai)
 
             Dim vCHNo As Integer
             ' Index 0 of CChai is skipped, the same as in the feeder pass.
-            For vCHNo = 1 To GarroLor.Poly3D.rq.CChai.Length - 1
+            For vCHNo = 1 To GarroLor.Poly3D.Source.CChai.Length - 1
 
                 'プログレスバーの更新
-                If GarroLor.Poly3D.ru = True Then
+                If GarroLor.Poly3D.GaugePercent = True Then
                     ' This uses the uv label. The percent is calculated the same way as in the
                     ' feeder pass.
-                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.uv))
+                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.CCCHAI3D))
                 End If
 
                 'コネクター情報の取得
-                GarroLor.FileFormat.ColumnHaiData = GarroLor.SetDataClass.SetCCChai(GarroLor.Poly3D.rq.CChai(vCHNo))
+                GarroLor.FileFormat.ColumnHaiData = GarroLor.SetDataClass.SetCCChai(GarroLor.Poly3D.Source.CChai(vCHNo))
 
                 'コネクターにつながるＣＣＨ起点終点座標の取得
                 Dim vStartNode As GarroLor.FileFormat.KEINODExStructure = GarroLor.CalcSub.GetPolyNode(GarroLor.FileFormat.ColumnHaiData.BNodeID)
@@ -455,10 +455,10 @@ Namespace Global.Queries
 
             '終了処理
             ReDim Preserve v3DData(j)
-            GarroLor.Poly3D.se(v3DData)
-            If GarroLor.Poly3D.ru = True Then
+            GarroLor.Poly3D.SortSeq(v3DData)
+            If GarroLor.Poly3D.GaugePercent = True Then
                 'プログレスバーの更新
-                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.uv))
+                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.CCCHAI3D))
             End If
             ' The result holds entries 1 to j, as in the feeder pass.
             Return v3DData
@@ -478,25 +478,25 @@ Namespace Global.Queries
             Dim vMaxProgress As Integer
             ' PPhai must be assigned before this call, because its length is read before the flag
             ' check.
-            vMaxProgress = GarroLor.Poly3D.rq.PPhai.Length - 1
+            vMaxProgress = GarroLor.Poly3D.Source.PPhai.Length - 1
 
-            With GarroLor.Poly3D.rv
-                If Not .uj Then Return v3DData
+            With GarroLor.Poly3D.Settings
+                If Not .OutPileDATA Then Return v3DData
             End With
 
             ReDim v3DData(vMaxHai)
 
             Dim vCHNo As Integer
             'ＰＰフェーダー情報の設定
-            For vCHNo = 1 To GarroLor.Poly3D.rq.PPhai.Length - 1
+            For vCHNo = 1 To GarroLor.Poly3D.Source.PPhai.Length - 1
                 'プログレスバーの更新
-                If GarroLor.Poly3D.ru = True Then
+                If GarroLor.Poly3D.GaugePercent = True Then
                     'プログレスバーの更新
-                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.uw))
+                    GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(vCHNo / vMaxProgress * 100), GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.PPTHAI3D))
                 End If
 
                 'フェーダー情報の取得
-                GarroLor.FileFormat.PileHaiData = GarroLor.SetDataClass.SetPPPhai(GarroLor.Poly3D.rq.PPhai(vCHNo))
+                GarroLor.FileFormat.PileHaiData = GarroLor.SetDataClass.SetPPPhai(GarroLor.Poly3D.Source.PPhai(vCHNo))
 
                 '構造物（ポリゴン）データの設定
                 'フェーダーにつながるＣＣＨ起点終点ノード
@@ -632,9 +632,9 @@ Namespace Global.Queries
 
             '終了処理
             ReDim Preserve v3DData(j)
-            GarroLor.Poly3D.se(v3DData)
-            If GarroLor.Poly3D.ru = True Then
-                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.rv.uq(GarroLor.Poly3D.rv.uw))
+            GarroLor.Poly3D.SortSeq(v3DData)
+            If GarroLor.Poly3D.GaugePercent = True Then
+                GarroLor.BasicTool.GaugeProgress.GaugePercent(100, GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.PPTHAI3D))
             End If
             ' The result holds entries 1 to j, as in the other passes.
             Return v3DData

@@ -6,7 +6,7 @@ Partial Friend Class PolygonBuilder
     ''' <summary>The polygons built so far, under the name the surface correction reads them by.</summary>
     Private Shared ReadOnly Property Poly3DRec As Poly3D.JobView
         Get
-            Return Poly3D.rt
+            Return Poly3D.Source
         End Get
     End Property
 

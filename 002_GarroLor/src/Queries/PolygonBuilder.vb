@@ -58,7 +58,7 @@ Partial Friend Class PolygonBuilder
                     ' z1 starts one above Nspz so the first node's Z always replaces it, and z2
                     ' starts at 0 and rises to the highest Z. Node floors 3, 5 and 4 give z1 = 3
                     ' and z2 = 5.
-                    Dim z1 As Integer = GarroLor.Poly3D.SqRAt.Nspz + 1
+                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
@@ -314,7 +314,7 @@ EXITROOP:
                     ReDim NODExArray2(0 To xNODExArray1.Count() - 1)
                     ' z1 starts one above Nspz and falls to the lowest node Z, and z2 rises from 0
                     ' to the highest.
-                    Dim z1 As Integer = GarroLor.Poly3D.SqRAt.Nspz + 1
+                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
