@@ -3,23 +3,6 @@ Imports GarroLor.CoordTool
 Namespace Global.Queries
 Partial Friend Class PolygonBuilder
 
-    ''' <summary>The polygons built so far, under the name the surface correction reads them by.</summary>
-    Private Shared ReadOnly Property Poly3DRec As Poly3D.JobView
-        Get
-            Return Poly3D.Source
-        End Get
-    End Property
-
-    Private Shared ReadOnly Property Poly3DRecLimit As Integer
-        Get
-            Return Poly3D.PolygonMax
-        End Get
-    End Property
-
-    Private Shared Sub SetPolygonPoint(ByVal Polygon As FileFormat.Polygon3DArrayxStructure, ByRef X(,) As Double, ByRef Y(,) As Double, ByRef Z(,) As Double)
-        SetDataClass.SetPolygonPoint(Polygon, X, Y, Z)
-    End Sub
-
     ''' <summary>The eight corners of an axis-form solid from p0 to p1 with half width th (width is the wall's, not the solid's).</summary>
     Private Shared Sub AxisSolidCorners(ByVal p0 As Point3D, ByVal p1 As Point3D, ByVal th As Double, ByVal width As Double, ByRef corners() As Point3D)
         CalcSub.CoordWidth3D(p0, p1, th, corners)
