@@ -242,10 +242,10 @@ Partial Module FromSTB14
 				
 				Dim FlagS As Boolean
 				FlagS = False
-				' Mirrored beams are reversed unless xf is True. The start and end then swap in
+				' Mirrored beams are reversed unless isMirrorUse is True. The start and end then swap in
 				' the node ids, the grid ids, the offsets and, further down, the end conditions. Z
 				' is read from whichever node becomes the start.
-				If xf = False And StbDocument.StbModel.StbMembers.StbBeams(i - 1).isMirror Then
+				If isMirrorUse = False And StbDocument.StbModel.StbMembers.StbBeams(i - 1).isMirror Then
 					FlagS = True
 				End If
 				

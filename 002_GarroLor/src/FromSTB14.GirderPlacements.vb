@@ -320,8 +320,8 @@ Partial Public Module FromSTB14
             Dim ggh As Integer = ConvData.gGirPos(gnum).DefST
             '梁モデルの始点側が対象側かどうかのフラグ設定
             Dim MirrorFlag As Boolean = False
-            ' Mirroring applies only while xf is False.
-            If xf = False And StbData.StbModel.StbMembers.StbGirders(gnum - 1).isMirror Then MirrorFlag = True
+            ' Mirroring applies only while isMirrorUse is False.
+            If isMirrorUse = False And StbData.StbModel.StbMembers.StbGirders(gnum - 1).isMirror Then MirrorFlag = True
 
             Dim scid As String
             ' A girder of kind H or S with a CNode end is oriented so the CNode end is the

@@ -74,12 +74,7 @@ Partial Public Module FromSTB14
     ''' When False, every placed beam takes the first-pass result and the mirror pass is
     ''' skipped. No file sets it.
     ''' </summary>
-    Private xf As Boolean
-    Private ReadOnly Property isMirrorUse As Boolean
-        Get
-            Return xf
-        End Get
-    End Property
+    Private isMirrorUse As Boolean
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
     Private placementGid As Integer
 

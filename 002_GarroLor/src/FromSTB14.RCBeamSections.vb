@@ -118,9 +118,9 @@ Partial Public Module FromSTB14
         sec.Fugo = chizu4(StbModel.StbSections.StbSecBeams_RC(beamNo - 1).name, bottomFloor)
 
         Dim hasMirror As Boolean = False
-        ' Mirrored placements matter only when xf is set. One mirrored link is enough to build a
+        ' Mirrored placements matter only when isMirrorUse is set. One mirrored link is enough to build a
         ' reversed copy after the main section.
-        If xf Then
+        If isMirrorUse Then
             'カットバック仕様の時
             For linkNo As Integer = 1 To linkCount
                 ' STBHaichiInd indexes StbBeams from 0.
@@ -714,13 +714,13 @@ Partial Public Module FromSTB14
                         End If
                     End If
                 End If
-                ' On a match nothing is appended. Under xf, mirrored links get no section number
+                ' On a match nothing is appended. Under isMirrorUse, mirrored links get no section number
                 ' from this pass; they get theirs from the reversed copy. GirKIND is set on every
                 ' link either way.
                 If matched Then
                     '符号 　もデータも一致した場合　ここでおしまい
                     For linkNo As Integer = 1 To linkCount
-                        If xf = False Then
+                        If isMirrorUse = False Then
                             beamLinks(linkNo).DefSectionNo = secNo
                         Else
                             If StbModel.StbMembers.StbBeams(beamLinks(linkNo).STBHaichiInd).isMirror = False Then
@@ -738,7 +738,7 @@ Partial Public Module FromSTB14
                     ' any suffix, so letters never pile up.
                     sec.Fugo = baseFugo & Chr(97 + suffixNo)
                     For linkNo As Integer = 1 To linkCount
-                        If xf = False Then
+                        If isMirrorUse = False Then
                             beamLinks(linkNo).DefFugo = sec.Fugo
                         Else
                             If StbModel.StbMembers.StbBeams(beamLinks(linkNo).STBHaichiInd).isMirror = False Then
@@ -853,9 +853,9 @@ Partial Public Module FromSTB14
                 }
         }
 
-        ' Under xf, mirrored links are skipped here and receive the reversed entry later.
+        ' Under isMirrorUse, mirrored links are skipped here and receive the reversed entry later.
         For linkNo As Integer = 1 To linkCount
-            If xf = False Then
+            If isMirrorUse = False Then
                 beamLinks(linkNo).DefSectionNo = sectionCount
                 beamLinks(linkNo).GirKIND = sec.KIND
             Else
@@ -866,11 +866,11 @@ Partial Public Module FromSTB14
             End If
         Next
 
-' Reached both after an append and after a match, so the reversed copy is always built when xf and
+' Reached both after an append and after a match, so the reversed copy is always built when isMirrorUse and
 ' hasMirror are set. It starts from the final name in sec.Fugo, suffix included.
 SectionDone:
         'これが終わってから　逆方向の処理をする
-        If xf = True Then
+        If isMirrorUse = True Then
             If hasMirror Then
                 'カットバックの場面
 

@@ -65,9 +65,9 @@ Partial Module FromSTB14
 		GG.Fugo = StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name
 		GG.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_RC(secNo - 1).name, Bkai)								'階段の時は階を付加 0n10/02-04追加
 		Dim MirrorFG As Boolean = False
-		If xf Then
+		If isMirrorUse Then
 			' One mirrored girder is enough to need the mirrored variant, so the scan stops at the
-			' first one. When xf is False, MirrorFG stays False and no variant is built.
+			' first one. When isMirrorUse is False, MirrorFG stays False and no variant is built.
 			For m As Integer = 1 To IBARU
 				If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(m).STBHaichiInd).isMirror Then
 					MirrorFG = True
@@ -563,7 +563,7 @@ Partial Module FromSTB14
 		'Fugo変更
 		GG.Fugo = ab.b.aat(GG.Fugo)
 		' Every girder of this section gets the mark first. Renames below may replace it, for
-		' non-mirrored girders only when xf is set.
+		' non-mirrored girders only when isMirrorUse is set.
 		For i_du As Integer = 1 To IBARU
 			InfBeams(i_du).DefFugo = GG.Fugo
 		Next
@@ -647,9 +647,9 @@ Partial Module FromSTB14
 					' later story flushes it.
 					If bNOLG Then
 						For k As Integer = 1 To IBARU
-							If Not xf Then InfBeams(k).DefSectionNo = j
+							If Not isMirrorUse Then InfBeams(k).DefSectionNo = j
 							'MirrorFGTrueの時
-							If xf Then
+							If isMirrorUse Then
 								If Not StbDocument.StbModel.StbMembers.StbGirders(
 									InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefSectionNo = j
@@ -673,9 +673,9 @@ Partial Module FromSTB14
 						End If
 						GG.Fugo = fugostr & CStr(Chr(Asc("a") + oyaku))
 						For k As Integer = 1 To IBARU
-							If Not xf Then InfBeams(k).DefFugo = GG.Fugo
+							If Not isMirrorUse Then InfBeams(k).DefFugo = GG.Fugo
 							'MirrorFGTrueの時
-							If xf Then
+							If isMirrorUse Then
 								If Not StbDocument.StbModel.StbMembers.StbGirders(
 									InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefFugo = GG.Fugo
@@ -751,10 +751,10 @@ NextKai:
 
 			For k As Integer = 1 To IBARU
 				' On a single-line If, both statements after Then, joined by the colon, run only
-				' when xf is False.
-				If Not xf Then InfBeams(k).DefSectionNo = sectionCount : InfBeams(k).GirKIND = GG.KIND
+				' when isMirrorUse is False.
+				If Not isMirrorUse Then InfBeams(k).DefSectionNo = sectionCount : InfBeams(k).GirKIND = GG.KIND
 				'MirrorFGTrueの時
-				If xf Then
+				If isMirrorUse Then
 					If Not StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 						InfBeams(k).DefSectionNo = sectionCount
 						InfBeams(k).GirKIND = GG.KIND
@@ -764,7 +764,7 @@ NextKai:
 		End If
 
 		'鏡の部材がある場合にそれに対応した断面形状を作る "_M"を符号に付加して新規に追加
-		If xf And MirrorFG Then
+		If isMirrorUse And MirrorFG Then
 			' The mirrored variant gets the ab.di.bck suffix and left and right swapped, including
 			' the diameters when ab.b.zq is set. This undoes any swap made for ISECOND 2.
 			GG.Fugo = GG.Fugo & ab.di.bck

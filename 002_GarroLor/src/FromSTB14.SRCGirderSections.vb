@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
     ''' beam record with left, centre and right data. The record is merged into GAXArray (entries
     ''' 1..BKaiSou) or appended to it, which raises BKaiSou. j is stored as ST and is one of the
     ''' merge keys. Placed girders that use the section are linked to the resulting record number
-    ''' and name, both in GirderSecposArray and in AppCommon.StbData.StbGirderSecpos. When xf
+    ''' and name, both in GirderSecposArray and in AppCommon.StbData.StbGirderSecpos. When isMirrorUse
     ''' is set and mirrored girders exist, a second record with left and right exchanged is handled
     ''' the same way.
     ''' </summary>
@@ -80,9 +80,9 @@ Partial Public Module FromSTB14
         GAXstr.Fugo = chizu4(StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).name, AnchorApndx)
 
         Boolmirror = False
-        ' Boolmirror is raised only with xf and only when at least one linked girder is
+        ' Boolmirror is raised only with isMirrorUse and only when at least one linked girder is
         ' mirrored. It is the sole trigger for the mirrored record built after the merge.
-        If xf Then
+        If isMirrorUse Then
             For MirrorInd = 1 To Anchor_Girder_V
                 ' STBHaichiInd is a 0-based index into StbGirders.
                 If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(MirrorInd).STBHaichiInd).isMirror Then
@@ -903,12 +903,12 @@ Partial Public Module FromSTB14
                         End If
                     End If
                     If Boolnowsame = True Then
-                        ' Without xf, every girder of this section is linked to the matched
+                        ' Without isMirrorUse, every girder of this section is linked to the matched
                         ' record. With it, mirrored girders are left for the mirrored pass, which
                         ' links them to the swapped record. GirKIND is set for all girders either
                         ' way.
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  Record is found.
-                            If xf = False Then
+                            If isMirrorUse = False Then
                                 GirderSecposArray(ijijij).DefSectionNo = Itemp1
                             Else
                                 If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -928,10 +928,10 @@ Partial Public Module FromSTB14
                     ' FUGOTempName keeps the name without a suffix, so successive mismatches give
                     ' G1a, G1b rather than G1ab.
                     GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
-                    ' The girders take the new name. With xf set, mirrored girders keep
+                    ' The girders take the new name. With isMirrorUse set, mirrored girders keep
                     ' their current name here.
                     For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
-                        If xf = False Then
+                        If isMirrorUse = False Then
                             GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                         Else
                             If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -986,7 +986,7 @@ esame1:
             ' The new record uses the same linking rule as a match. DefFugo was already set,
             ' either from the converted name or from the last rename.
             For ijijij = 1 To Anchor_Girder_V      'is case of new input.  Record is added.
-                If xf = False Then
+                If isMirrorUse = False Then
                     GirderSecposArray(ijijij).DefSectionNo = BKaiSou
                     GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
                 ElseIf StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
@@ -1000,7 +1000,7 @@ esame1:
         ' the end of the name, and every left-end value is exchanged with its right-end
         ' counterpart. GAXstr still holds any letter suffix from the first pass, so a section
         ' renamed G1a gets the text appended after G1a.
-        If xf = True And Boolmirror = True Then
+        If isMirrorUse = True And Boolmirror = True Then
             GAXstr.Fugo = GAXstr.Fugo & AppCommon.FixedStr.PrefixOfWestern()
             ' FUGOTempName moves to the mirrored name, so letter suffixes in this pass follow that
             ' name.
@@ -1166,7 +1166,7 @@ esame1:
                         ' Letters follow the mirrored name and carry over from storey to storey.
                         GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
-                            If xf = False Then
+                            If isMirrorUse = False Then
                                 GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                             Else
                                 If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then

@@ -74,7 +74,7 @@ Partial Public Module FromSTB14
 
 
         Dim isMirror As Boolean = False
-        If xf Then
+        If isMirrorUse Then
             For u As Integer = 1 To Dn
                 ' One mirrored placed beam is enough to run the whole mirror pass below.
                 If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
@@ -209,9 +209,9 @@ Partial Public Module FromSTB14
 
                         '同じものが見つかった
                         For u As Integer = 1 To Dn
-                            ' With xf off, every placed beam takes this entry; with it on,
+                            ' With isMirrorUse off, every placed beam takes this entry; with it on,
                             ' mirrored beams are left for the mirror pass.
-                            If xf = False Then
+                            If isMirrorUse = False Then
                                 BArray(u).DefSectionNo = ij
                             Else
                                 If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
@@ -240,7 +240,7 @@ Partial Public Module FromSTB14
                         ' "G1b". Later entries in this scan are compared under the new name.
                         ssss.Fugo = Cn + Chr(97 + id)
                         For u As Integer = 1 To Dn
-                            If xf = False Then
+                            If isMirrorUse = False Then
                                 BArray(u).DefFugo = ssss.Fugo
                             Else
                                 If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror = False Then
@@ -302,7 +302,7 @@ Lp1:
 
             '２つめ以降(新規追加して，部材符号をつける．)()
             For u As Integer = 1 To Dn
-                If xf = False Then
+                If isMirrorUse = False Then
                     BArray(u).DefSectionNo = b
                     BArray(u).GirKIND = ssss.KIND
                 Else
@@ -320,7 +320,7 @@ Lp1:
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If xf And isMirror Then
+        If isMirrorUse And isMirror Then
 
             '反対があれば記号を変えて処理していく（対象物を変更するため）
             ssss.Fugo = ssss.Fugo + "A"
