@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
 
 		gc = slabCount
 
-		GaugeProgress.GaugePercent(GCnt, WriteTitle(20))
+		GaugeProgress.GaugePercent(GCnt, GaugeTitle(20))
 
 		' With no slabs, no records are built and the database is not opened.
 		If gc <> 0 Then
@@ -121,7 +121,7 @@ Partial Public Module FromSTB14
 				GCnt = GCnt + 1
 				' Progress is the share of slabs visited so far; for 3 of 8 slabs CInt(37.5) gives
 				' 38, because CInt rounds halves to the even integer.
-				GaugeProgress.GaugePercent(CInt(GCnt / gc * 100), WriteTitle(20))
+				GaugeProgress.GaugePercent(CInt(GCnt / gc * 100), GaugeTitle(20))
 				' 工区番号と節点ＩＤを
 				' 内部データとして格納する
 				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
@@ -892,16 +892,16 @@ NextK_Precast3:
 					.Corner = sbi_wc.Corner,
 					.Point = sbi_wc.Point,
 					.Fks = sbi_wc.Fks}
-				' sbiCount is not reset in this routine, so the GIDs continue from its current
+				' placementGid is not reset in this routine, so the GIDs continue from its current
 				' value.
-				sbiCount = sbiCount + 1
+				placementGid = placementGid + 1
 				' A fresh GUID, with a character removed by Replace, is used only when the slab
 				' has no guid of its own.
 				Dim GUID As String = System.Guid.NewGuid().ToString().Replace(ab.di.ϊ(), "")
 				If StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).guid <> "" Then
 					GUID = StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).guid
 				End If
-				SBIM2SLBTHAI(cnt).GID = sbiCount
+				SBIM2SLBTHAI(cnt).GID = placementGid
 				SBIM2SLBTHAI(cnt).GUID = GUID
 				' DefFugo is cleared once the slab is saved.
 				ab.b.TData(IdxSlab).DefFugo = ""

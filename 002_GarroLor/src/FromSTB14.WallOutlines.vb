@@ -74,8 +74,8 @@ Partial Public Module FromSTB14
                                     ' back into the node id it borrowed, so it yields the same
                                     ' node as its source.
                                     Dim tno As Integer = Math.Abs(mdinfo(ti, tj, k))
-                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).x - KeiNode(zv(i, j, k)).PosiX
-                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).y - KeiNode(zv(i, j, k)).PosiY
+                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).x - KeiNode(JikuTool.INDNODE(i, j, k)).PosiX
+                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).y - KeiNode(JikuTool.INDNODE(i, j, k)).PosiY
                                     If tmin > Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2) Then
                                         tmin = Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2)
                                         tminInd = tno
@@ -267,7 +267,7 @@ Partial Public Module FromSTB14
                     posX(iii) = NodeAxes.Xpos(nodeInds(iii))
                     posY(iii) = NodeAxes.Ypos(nodeInds(iii))
                     posZ(iii) = NodeAxes.Zpos(nodeInds(iii))
-                    keiNo(iii) = zv(posX(iii), posY(iii), posZ(iii))
+                    keiNo(iii) = JikuTool.INDNODE(posX(iii), posY(iii), posZ(iii))
                     nodeKind(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).kind
                     offX(iii) = 0.0
                     offY(iii) = 0.0
@@ -763,7 +763,7 @@ no_fx:
                     posX(k) = NodeAxes.Xpos(nodeInds(k))
                     posY(k) = NodeAxes.Ypos(nodeInds(k))
                     posZ(k) = NodeAxes.Zpos(nodeInds(k))
-                    keiNo(k) = zv(posX(k), posY(k), posZ(k))
+                    keiNo(k) = JikuTool.INDNODE(posX(k), posY(k), posZ(k))
                     nodeKind(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).kind
                     offX(k) = thisWall(liy - 1).offset_x(k)
                     offY(k) = thisWall(liy - 1).offset_y(k)
@@ -923,11 +923,11 @@ no_fx:
                 Dim minHid As Integer = 9999
                 Dim maxHid As Integer = -9999
                 For k = 1 To thisWall(liy - 1).id.Count
-                    If KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID < minHid Then
-                        minHid = KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
+                    If KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID < minHid Then
+                        minHid = KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
                     End If
-                    If KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID > maxHid Then
-                        maxHid = KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
+                    If KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID > maxHid Then
+                        maxHid = KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
                     End If
                 Next k
                 wwwItem.BHID = minHid
@@ -1005,16 +1005,16 @@ no_fx:
                 ReDim wwwHai(wwwCount).Open(0)
                 wwwHai(wwwCount).Open(0) = New FileFormat.WWKHAIxStructure()
 
-                ' GIDcount is shared state and grows by one for each written wall. The GUID
+                ' placementGid is shared state and grows by one for each written wall. The GUID
                 ' comes from the model wall when it has one; otherwise a new GUID is made with
                 ' the sty.HIphunkigo characters removed.
-                GIDcount = GIDcount + 1
+                placementGid = placementGid + 1
                 Dim wallGuid As Guid = Guid.NewGuid()
                 Dim guidText As String = wallGuid.ToString().Replace(sty.HIphunkigo, "")
                 If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid <> "" Then
                     guidText = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid
                 End If
-                wwwHai(wwwCount).GID = GIDcount
+                wwwHai(wwwCount).GID = placementGid
                 wwwHai(wwwCount).GUID = guidText
                 ' Clearing the symbol means the test at the top of this loop rejects this
                 ' entry from now on.
@@ -1030,7 +1030,7 @@ no_fx:
                 If posX(0) = posX(1) And posY(0) > posY(1) Then
                     direction = -1
                 End If
-                Call StandardWHAI(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), GIDcount)
+                Call StandardWHAI(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), placementGid)
             End If
 next_wall:
         Next liy

@@ -273,20 +273,6 @@ Partial Public Module FromSTB14
         End Property
     End Class
 
-    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: zv the grid
-    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (placementGid).
-    Private Function zv(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-        Return JikuTool.INDNODE(x, y, z)
-    End Function
-    Private Property GIDcount As Integer
-        Get
-            Return placementGid
-        End Get
-        Set(value As Integer)
-            placementGid = value
-        End Set
-    End Property
-
     ''' <summary>The queries the wall step (FromSTB14.WallOutlines) reads the job's placement and section tables with (hidden SQL, blank).</summary>
     Private NotInheritable Class FileType
         Inherits Global.Queries.HiddenTable
@@ -391,24 +377,6 @@ Partial Public Module FromSTB14
         If n = 0 Then Return 0
         Return (a * x + b * y + c * z + d) / n
     End Function
-
-
-    ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle) and
-    ' the running GID (placementGid).
-    Private ReadOnly Property WriteTitle As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private Property sbiCount As Integer
-        Get
-            Return placementGid
-        End Get
-        Set(value As Integer)
-            placementGid = value
-        End Set
-    End Property
-
 
     ' The wall and parapet section step (FromSTB14.WallSections): the pos/pos2 values of StbSecWall_RC's
     ' StbSecBar_Arrangement that each branch takes. Their names do not state which ST-Bridge value
