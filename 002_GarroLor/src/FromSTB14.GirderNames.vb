@@ -8,35 +8,16 @@ Partial Public Module FromSTB14
     ''' <summary>The head of the S girder messages (FromSTB14.SteelGirderSections): hidden text.</summary>
     Private ReadOnly Property msgERR$ = HiddenBlank
     ''' <summary>
-    ''' The girder section conversion's settings, log and words under the names FromSTB14.SRCGirderSections (the SRC
+    ''' The girder section conversion's switch and words under the names FromSTB14.SRCGirderSections (the SRC
     ''' girders) gives them, the names of another version of what .RCGirderSections (the RC girders) reads: the
-    ''' options, the full-data switch ab.b.zq, the section log, the girders' placements
-    ''' (ConvData.gGirPos), and the kinds, types, bar positions and messages .RCGirderSections takes from ab.di at
+    ''' full-data switch ab.b.zq, and the kinds, types, bar positions and messages .RCGirderSections takes from ab.di at
     ''' the same places (hidden texts). Only the kind_beam value of a beam is the file's own.
     ''' </summary>
     Private NotInheritable Class AppCommon
         NotInheritable Class StbData
-            Shared ReadOnly Property ImportOption As StbConvert.ConvOption
-                Get
-                    Return ConvData.ConvSettings
-                End Get
-            End Property
             Shared ReadOnly Property ReadFullData As Boolean
                 Get
                     Return ab.b.zq
-                End Get
-            End Property
-            Shared ReadOnly Property ErrorInfo As ConvCommon.ConvLog.SecLogStructure
-                Get
-                    Return ConvCommon.ConvLog.SecLog
-                End Get
-            End Property
-            Shared Sub AddExpLine(ByVal kind As Integer)
-                ConvCommon.ConvLog.AddSecLog(kind)
-            End Sub
-            Shared ReadOnly Property StbGirderSecpos As ConvData.GirPosInfo()
-                Get
-                    Return ConvData.gGirPos
                 End Get
             End Property
             ''' <summary>The mark of a bar of this strength before its diameter (ab.b.aau).</summary>

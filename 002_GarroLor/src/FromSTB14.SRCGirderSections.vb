@@ -10,7 +10,7 @@ Partial Public Module FromSTB14
     ''' beam record with left, centre and right data. The record is merged into GAXArray (entries
     ''' 1..BKaiSou) or appended to it, which raises BKaiSou. j is stored as ST and is one of the
     ''' merge keys. Placed girders that use the section are linked to the resulting record number
-    ''' and name, both in GirderSecposArray and in AppCommon.StbData.StbGirderSecpos. When isMirrorUse
+    ''' and name, both in GirderSecposArray and in ConvData.gGirPos. When isMirrorUse
     ''' is set and mirrored girders exist, a second record with left and right exchanged is handled
     ''' the same way.
     ''' </summary>
@@ -96,7 +96,7 @@ Partial Public Module FromSTB14
         IsW = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).isCanti
 
         '基礎柱、地中梁チェック
-        If AppCommon.StbData.ImportOption.Kisokai_Flag = 1 Then
+        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
             If InStr(GAXstr.Fugo, AppCommon.FixedStr.FndBeamMark()) = 1 Then IsF = True
             If InStr(GAXstr.Fugo, AppCommon.FixedStr.FndBeamStr()) = 1 Then IsF = True
         End If
@@ -731,11 +731,11 @@ Partial Public Module FromSTB14
                     End If
                     ' The logged text says uniform for substitute2 and variable otherwise.
                     If GAXstr.TypeRC = AppCommon.FixedStr.Substitute2TypeStr() Then
-                        AppCommon.StbData.ErrorInfo.SecErrorMes = CantiMes + AppCommon.FixedStr.UniformSectionMes()
-                        AppCommon.StbData.AddExpLine(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = CantiMes + AppCommon.FixedStr.UniformSectionMes()
+                        ConvCommon.ConvLog.AddSecLog(0)
                     Else
-                        AppCommon.StbData.ErrorInfo.SecErrorMes = CantiMes + AppCommon.FixedStr.VariableSectionMes()
-                        AppCommon.StbData.AddExpLine(0)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = CantiMes + AppCommon.FixedStr.VariableSectionMes()
+                        ConvCommon.ConvLog.AddSecLog(0)
                     End If
                 End If
 
@@ -758,7 +758,7 @@ Partial Public Module FromSTB14
         FUGOTempName = GAXstr.Fugo
         ' This is cleared so the per-storey check below posts only rename messages, not the
         ' cantilever message already added above.
-        AppCommon.StbData.ErrorInfo.SecErrorMes = ""
+        ConvCommon.ConvLog.SecLog.SecErrorMes = ""
         ' This is the storey range text used in rename messages. Example: AnchorApndx 3 and
         ' EndApndx 3 give "3"; AnchorApndx 3 and EndApndx 5 give "3", the separator, then "5".
         FUGOMar = CStr(AnchorApndx)
@@ -924,7 +924,7 @@ Partial Public Module FromSTB14
                     End If
                     ' The message is DefKaisouMes, the storey range and old name, the separator,
                     ' then the range and new name.
-                    AppCommon.StbData.ErrorInfo.SecErrorMes = AppCommon.FixedStr.DefKaisouMes() & FUGOMar & FUGOTempName & AppCommon.FixedStr.SeparatorOfBeamAndColumnFugo() & FUGOMar & FUGOTempName & Chr(97 + dimarkk)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = AppCommon.FixedStr.DefKaisouMes() & FUGOMar & FUGOTempName & AppCommon.FixedStr.SeparatorOfBeamAndColumnFugo() & FUGOMar & FUGOTempName & Chr(97 + dimarkk)
                     ' FUGOTempName keeps the name without a suffix, so successive mismatches give
                     ' G1a, G1b rather than G1ab.
                     GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
@@ -945,9 +945,9 @@ Partial Public Module FromSTB14
             ' SecErrorMes is overwritten by each rename, so one explanation line is added per
             ' storey and it carries the last rename. Clearing it stops the next storey from
             ' repeating it.
-            If AppCommon.StbData.ErrorInfo.SecErrorMes <> "" Then
-                AppCommon.StbData.AddExpLine(0)
-                AppCommon.StbData.ErrorInfo.SecErrorMes = ""
+            If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                ConvCommon.ConvLog.AddSecLog(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
             End If
 esame1:
         Next
@@ -1162,7 +1162,7 @@ esame1:
                             ' still checked.
                             GoTo esame1_2
                         End If
-                        AppCommon.StbData.ErrorInfo.SecErrorMes = AppCommon.FixedStr.DefKaisouMes() & FUGOMar & FUGOTempName & AppCommon.FixedStr.SeparatorOfBeamAndColumnFugo() & FUGOMar & FUGOTempName & Chr(97 + dimarkk)
+                        ConvCommon.ConvLog.SecLog.SecErrorMes = AppCommon.FixedStr.DefKaisouMes() & FUGOMar & FUGOTempName & AppCommon.FixedStr.SeparatorOfBeamAndColumnFugo() & FUGOMar & FUGOTempName & Chr(97 + dimarkk)
                         ' Letters follow the mirrored name and carry over from storey to storey.
                         GAXstr.Fugo = FUGOTempName & Chr(97 + dimarkk)
                         For ijijij = 1 To Anchor_Girder_V      'is case of new input.  No Record is found.
@@ -1177,9 +1177,9 @@ esame1:
                         dimarkk = dimarkk + 1
                     End If
                 Next Itemp1
-                If AppCommon.StbData.ErrorInfo.SecErrorMes <> "" Then
-                    AppCommon.StbData.AddExpLine(0)
-                    AppCommon.StbData.ErrorInfo.SecErrorMes = ""
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then
+                    ConvCommon.ConvLog.AddSecLog(0)
+                    ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                 End If
 esame1_2:
             Next
@@ -1232,20 +1232,20 @@ esame1_2:
             Next
         End If
 
-        ' This copies the links into the shared StbGirderSecpos table, which is 1-based, while
+        ' This copies the links into the shared ConvData.gGirPos table, which is 1-based, while
         ' STBHaichiInd is 0-based. Example: the girder at STBHaichiInd 4 is written to
-        ' StbGirderSecpos(5). Girders not placed with this section are left untouched, and DefST
+        ' ConvData.gGirPos(5). Girders not placed with this section are left untouched, and DefST
         ' is set to 3 for every girder linked here.
         If StbDocument.StbModel.StbMembers.StbGirders IsNot Nothing Then
             For GirderInd = 1 To StbDocument.StbModel.StbMembers.StbGirders.Count
                 For ijijij = 1 To Anchor_Girder_V
                     If GirderInd - 1 = GirderSecposArray(ijijij).STBHaichiInd Then
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).STBHaichiInd = GirderSecposArray(ijijij).STBHaichiInd
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).STBSectionID = GirderSecposArray(ijijij).STBSectionID
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).DefFugo = GirderSecposArray(ijijij).DefFugo
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).DefSectionNo = GirderSecposArray(ijijij).DefSectionNo
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).DefST = 3
-                        AppCommon.StbData.StbGirderSecpos(GirderInd).GirKIND = GirderSecposArray(ijijij).GirKIND
+                        ConvData.gGirPos(GirderInd).STBHaichiInd = GirderSecposArray(ijijij).STBHaichiInd
+                        ConvData.gGirPos(GirderInd).STBSectionID = GirderSecposArray(ijijij).STBSectionID
+                        ConvData.gGirPos(GirderInd).DefFugo = GirderSecposArray(ijijij).DefFugo
+                        ConvData.gGirPos(GirderInd).DefSectionNo = GirderSecposArray(ijijij).DefSectionNo
+                        ConvData.gGirPos(GirderInd).DefST = 3
+                        ConvData.gGirPos(GirderInd).GirKIND = GirderSecposArray(ijijij).GirKIND
                     End If
                 Next
             Next
