@@ -97,21 +97,11 @@ Partial Public Module FromSTB14
     End Property
 
     ''' <summary>
-    ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the options
-    ''' (gDgKind), the steps' error list (ErrMsgList), the rebar grades the job accepts (hidden data).
+    ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the rebar
+    ''' grades the job accepts (hidden data).
     ''' </summary>
     Private NotInheritable Class modDefine
         Inherits Global.Queries.HiddenTable
-        Shared ReadOnly Property gDgKind As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
-        Shared ReadOnly Property ErrMsgList As List(Of String)
-            Get
-                Return ConvCommon.ConvLog.ErrorList
-            End Get
-        End Property
         ''' <summary>Set once a rebar grade of the file is taken; nothing reads it.</summary>
         Friend Shared MAXflag As Boolean
         Friend Shared ReadOnly rebar_strs1 As String() = {B}

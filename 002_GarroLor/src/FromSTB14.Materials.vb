@@ -112,7 +112,7 @@ Partial Public Module FromSTB14
         ' successful write.
         malc = jobDb.WriteMATETKSTD(JobData.MateRebarStd)
         If malc <> 0 Then
-            modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+            ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
         Else
             Call AddMENUONOFF(1022, 1)
         End If
@@ -163,7 +163,7 @@ Partial Public Module FromSTB14
         Call ConvertFcCode(fcshu, fc, StbDocument.StbCommon.concrete_strength, fcshu, fc)
         If errmsg <> "" Then
             'fc出力エラー
-            modDefine.ErrMsgList.Add(errmsg)
+            ConvCommon.ConvLog.ErrorList.Add(errmsg)
         End If
         JobData.MateFcStd = New FileFormat.MATESTDxStructure With
         {
@@ -227,7 +227,7 @@ Partial Public Module FromSTB14
 
             ' With Kisokai_Flag = 1, story 0 takes a copy of story 1 and the loop stops. Story 0's
             ' own concrete_strength is then never read, and its progress step is skipped.
-            If modDefine.gDgKind.Kisokai_Flag = 1 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                 If s = 1 Then '一般階のFC反映
                     JobData.MateFcZs(0) = JobData.MateFcZs(s).Clone
                     Exit For
@@ -267,7 +267,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc, fcshu, fc)
                         JobData.MateFcZs(s).CCC.FcShu = storyfcshu
                         JobData.MateFcZs(s).CCC.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).CCC.FcShu = storyfcshu
                                 JobData.MateFcZs(0).CCC.Fc = storyfc
@@ -281,7 +281,7 @@ Partial Public Module FromSTB14
                         JobData.MateFcZs(s).GGG.Fc = storyfc
                         JobData.MateFcZs(s).FGG.FcShu = storyfcshu
                         JobData.MateFcZs(s).FGG.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).GGG.FcShu = storyfcshu
                                 JobData.MateFcZs(0).GGG.Fc = storyfc
@@ -296,7 +296,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).WallFc, fcshu, fc)
                         JobData.MateFcZs(s).WWW.FcShu = storyfcshu
                         JobData.MateFcZs(s).WWW.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).WWW.FcShu = storyfcshu
                                 JobData.MateFcZs(0).WWW.Fc = storyfc
@@ -308,7 +308,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).SlabFc, fcshu, fc)
                         JobData.MateFcZs(s).SSS.FcShu = storyfcshu
                         JobData.MateFcZs(s).SSS.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).SSS.FcShu = storyfcshu
                                 JobData.MateFcZs(0).SSS.Fc = storyfc
@@ -320,7 +320,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).BeamFc, fcshu, fc)
                         JobData.MateFcZs(s).BBB.FcShu = storyfcshu
                         JobData.MateFcZs(s).BBB.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).BBB.FcShu = storyfcshu
                                 JobData.MateFcZs(0).BBB.Fc = storyfc
@@ -336,7 +336,7 @@ Partial Public Module FromSTB14
                         JobData.MateFcZs(s).CGG.Fc = storyfc
                         JobData.MateFcZs(s).CFG.FcShu = storyfcshu
                         JobData.MateFcZs(s).CFG.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).CGG.FcShu = storyfcshu
                                 JobData.MateFcZs(0).CGG.Fc = storyfc
@@ -358,7 +358,7 @@ Partial Public Module FromSTB14
         ' Only the model-wide record is written here; the per-story arrays stay in JobData.
         malc = jobDb.WriteMATESTD(JobData.MateFcStd)
         If malc <> 0 Then
-            modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+            ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
         Else
             Call AddMENUONOFF(1021, 1)
         End If
@@ -430,7 +430,7 @@ Partial Public Module FromSTB14
 
                 malc = jobDb.WriteRolHAll(tRolH)
                 If malc <> 0 Then
-                    modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
                 End If
             End If
             '-----------------------------------------------------------------------
@@ -463,7 +463,7 @@ Partial Public Module FromSTB14
                 ' processed.
                 malc = jobDb.WriteBldHAll(tBldH)
                 If malc <> 0 Then
-                    modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
                 End If
             End If
             '-----------------------------------------------------------------------
