@@ -134,7 +134,7 @@ Partial Public Module FromSTB14
 
     ''' <summary>
     ''' Places each model node on the grid, shifts and corrects the grid in ab.b.node, and saves
-    ''' moved points as correction records. stb, elev and GaugeMsg, with at least four entries, must be
+    ''' moved points as correction records. stb, elev and GaugeTitle, with at least four entries, must be
     ''' set first. NodeAxes, nodenum and NodeIndexById are left filled.
     ''' </summary>
     Private Sub FromSTB14_Nodes()
@@ -168,7 +168,7 @@ Partial Public Module FromSTB14
 
         cntNode = 0
 
-        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeMsg(3))
+        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeTitle(3))
 
         cntAll = stb.StbModel.StbAxes.StbX_Axis.Count + stb.StbModel.StbAxes.StbY_Axis.Count + stb.StbModel.StbStories.StbStory.Count
 
@@ -212,7 +212,7 @@ Partial Public Module FromSTB14
 
         For q = 0 To stb.StbModel.StbAxes.StbX_Axis.Count - 1
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             For r = 0 To stb.StbModel.StbAxes.StbX_Axis(q).StbNodeid_List.Count - 1
                 id = stb.StbModel.StbAxes.StbX_Axis(q).StbNodeid_List(r).id
@@ -233,7 +233,7 @@ Partial Public Module FromSTB14
         For q = 0 To stb.StbModel.StbAxes.StbY_Axis.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             For r = 0 To stb.StbModel.StbAxes.StbY_Axis(q).StbNodeid_List.Count - 1
 
@@ -257,7 +257,7 @@ Partial Public Module FromSTB14
         For q = 0 To stb.StbModel.StbStories.StbStory.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             For r = 0 To stb.StbModel.StbStories.StbStory(q).StbNodeid_List.Count - 1
 
@@ -308,7 +308,7 @@ Partial Public Module FromSTB14
             For p = 0 To stb.StbModel.StbNodes.Count - 1
 
                 cntNode += 1
-                BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+                BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
                 p_before = NodeAxes.Xpos(p)
                 q_before = NodeAxes.Ypos(p)
@@ -402,7 +402,7 @@ Partial Public Module FromSTB14
 
         For p = 0 To stb.StbModel.StbNodes.Count - 1 Step 1
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             p_before = NodeAxes.Xpos(p)
             q_before = NodeAxes.Ypos(p)
@@ -515,7 +515,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             p_before = NodeAxes.Xpos(p)
             q_before = NodeAxes.Ypos(p)
@@ -598,7 +598,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
 
             p_before = NodeAxes.Xpos(p)
@@ -692,7 +692,7 @@ Partial Public Module FromSTB14
         For p = 0 To stb.StbModel.StbNodes.Count - 1
 
             cntNode += 1
-            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeMsg(3))
+            BasicTool.GaugeProgress.GaugePercent(cntNode / cntAll * 100, GaugeTitle(3))
 
             p_before = NodeAxes.Xpos(p)
             q_before = NodeAxes.Ypos(p)
@@ -914,7 +914,7 @@ Partial Public Module FromSTB14
         JobData.KeiTori = Nothing
 
         cntNode = 100
-        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeMsg(3))
+        BasicTool.GaugeProgress.GaugePercent(cntNode, GaugeTitle(3))
 
     End Sub
 

@@ -26,7 +26,7 @@ Partial Module FromSTB14
 			Dim intCnt As Integer = 0
 			intI = 0
 			intCnt = StbDocument.StbModel.StbMembers.StbBeams.Count
-			BasicTool.GaugeProgress.GaugePercent(intI, GaugeCaptions(18))
+			BasicTool.GaugeProgress.GaugePercent(intI, GaugeTitle(18))
 			Dim intSecBeamBN(0) As Integer
 			Dim intSecBeamTS(0) As Integer
 			Dim intSecBeamS(0) As Integer
@@ -93,12 +93,12 @@ Partial Module FromSTB14
 			ReDim SB(StbDocument.StbModel.StbMembers.StbBeams.Count)
 			
 			intI = 0
-			BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(18))
+			BasicTool.GaugeProgress.GaugePercent(0, GaugeTitle(18))
 			For i = 1 To StbDocument.StbModel.StbMembers.StbBeams.Count
 				intI = intI + 1
 				' Example: beam 3 of 8 gives 37.5, which CInt rounds to 38. intCnt cannot be 0
 				' here because the loop runs only when Count is at least 1.
-				BasicTool.GaugeProgress.GaugePercent(CInt(intI / intCnt * 100), GaugeCaptions(18))
+				BasicTool.GaugeProgress.GaugePercent(CInt(intI / intCnt * 100), GaugeTitle(18))
 				
 				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
 					.stbBuzai = ab.di.apy(),
@@ -573,7 +573,7 @@ Partial Module FromSTB14
 			' skipped beams. If none passed, only slot 0 remains.
 			ReDim Preserve SB(cy)
 			
-			BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(18))
+			BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(18))
 			
 			BasicTool.GaugeProgress.GaugePercent(100, ab.di.aqe())
 			

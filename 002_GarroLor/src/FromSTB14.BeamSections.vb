@@ -274,7 +274,7 @@ Partial Public Module FromSTB14
         Dim cnt2 As Integer
         Dim cnt3 As Integer
         Dim cnt4 As Integer
-        BasicTool.GaugeProgress.GaugePercent(progress, GaugeCaptions(17))
+        BasicTool.GaugeProgress.GaugePercent(progress, GaugeTitle(17))
         If StbDocument.StbModel.StbSections.StbSecBeams_RC IsNot Nothing Then
             total = StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
             rcCount = StbDocument.StbModel.StbSections.StbSecBeams_RC.Count
@@ -305,7 +305,7 @@ Partial Public Module FromSTB14
         Else
             For i = 1 To rcCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeTitle(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).id,
                     .SecName = StbDocument.StbModel.StbSections.StbSecBeams_RC(i - 1).name,
@@ -315,7 +315,7 @@ Partial Public Module FromSTB14
             Next
             For i = 1 To sCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeTitle(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).id,
                     .SecName = StbDocument.StbModel.StbSections.StbSecBeams_S(i - 1).name,
@@ -325,7 +325,7 @@ Partial Public Module FromSTB14
             Next
             For i = 1 To srcCount
                 progress += 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeCaptions(17))
+                BasicTool.GaugeProgress.GaugePercent(CInt(progress / total * 100), GaugeTitle(17))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                     .SecID = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).id,
                     .SecName = StbDocument.StbModel.StbSections.StbSecBeams_SRC(i - 1).name,
@@ -374,7 +374,7 @@ Partial Public Module FromSTB14
                     Case Else
                 End Select
             Next
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(17))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(17))
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.aqq())
             Dim jobDb As DB = New DB(BasicTool.JobFile, "")
             Dim result As Integer = 0

@@ -432,7 +432,7 @@ Partial Public Module FromSTB14
             Dim ixe As Integer = 0
             ix = 0
             ixe = StbDocument.StbModel.StbMembers.StbBraces.Count
-            BasicTool.GaugeProgress.GaugePercent(ix, GaugeCaptions(9))
+            BasicTool.GaugeProgress.GaugePercent(ix, GaugeTitle(9))
             Dim sss(0) As Integer   '   断面のポインタ
             Dim maxSSid As Integer = 0
             Dim wSSid As Integer = 0
@@ -453,12 +453,12 @@ Partial Public Module FromSTB14
 
             ReDim XY_Hcodea(StbDocument.StbModel.StbMembers.StbBraces.Count)
             ix = 0
-            BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(12))
+            BasicTool.GaugeProgress.GaugePercent(0, GaugeTitle(12))
             For i As Integer = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
                 ix += 1
                 ' CInt rounds the share done, so 1 of 3 braces shows 33. The loop runs only when
                 ' Count is at least 1, so ixe is never 0 here.
-                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), GaugeCaptions(12))
+                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), GaugeTitle(12))
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                     .stbBuzai = ab.di.brace08,
                     .stbId = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id,
@@ -630,7 +630,7 @@ nextSB:
 
             ReDim Preserve XY_Hcodea(jsZahyo)
 
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(12))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(12))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.label14)
             Dim BraDB As New DB(BasicTool.JobFile, "")

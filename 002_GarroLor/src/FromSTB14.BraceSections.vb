@@ -23,7 +23,7 @@ Partial Public Module FromSTB14
         Dim w_STBIchiMax As Integer
         Dim w_STBSameIti As Integer
 
-        GaugeProgress.GaugePercent(pGaugeCnt, GaugeCaptions(11))
+        GaugeProgress.GaugePercent(pGaugeCnt, GaugeTitle(11))
 
         Dim j As Integer
         Dim w_JanleTableEnd As Boolean
@@ -67,7 +67,7 @@ Partial Public Module FromSTB14
                 w_TableSet = New FileFormat.BRACSTAxStructure
                 pGaugeCnt += 1
                 ' For example, section 3 of 12 shows 25 percent.
-                GaugeProgress.GaugePercent(CInt(pGaugeCnt / GaugeMaxValue * 100), GaugeCaptions(11))
+                GaugeProgress.GaugePercent(CInt(pGaugeCnt / GaugeMaxValue * 100), GaugeTitle(11))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure()
                 ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).id 'id
                 ConvCommon.ConvLog.SecLog.SecName = StbDocument.StbModel.StbSections.StbSecBraces_S.Item(i - 1).name 'name
@@ -381,7 +381,7 @@ Partial Public Module FromSTB14
             ReDim Preserve w_ST(ii_ST)
             'Kaku compleat
             Append(w_ST)
-            GaugeProgress.GaugePercent(100, GaugeCaptions(11))
+            GaugeProgress.GaugePercent(100, GaugeTitle(11))
             GaugeProgress.GaugePercent(100, "")
             w_db = New DB(JobFile, "")
             w_ret = 0

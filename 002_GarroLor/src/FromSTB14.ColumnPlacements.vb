@@ -39,7 +39,7 @@ Partial Public Module FromSTB14
             Dim i1CNT As Integer = 0
             i0CNT = 0
             i1CNT = StbDocument.StbModel.StbMembers.StbColumns.Count      '柱データの数
-            BasicTool.GaugeProgress.GaugePercent(i0CNT, GaugeCaptions(3))
+            BasicTool.GaugeProgress.GaugePercent(i0CNT, GaugeTitle(3))
             ' These maps stay {0} when a section list is missing, so for that type only section id
             ' 0 can be looked up.
             Dim sec_type_columns_RC() As Integer = New Integer() {0}           'RC柱のセクション配列番号を設定
@@ -99,7 +99,7 @@ Partial Public Module FromSTB14
                 i0CNT = i0CNT + 1
                 ' i1CNT is at least 1 inside this loop. VB / is floating division, so column 1 of
                 ' 4 gives 25.
-                BasicTool.GaugeProgress.GaugePercent(i0CNT / i1CNT * 100, GaugeCaptions(3))
+                BasicTool.GaugeProgress.GaugePercent(i0CNT / i1CNT * 100, GaugeTitle(3))
                 ' aas is rebuilt for each column before any error branch, because those branches
                 ' write stbErrorMes into it. aao is indexed from 1, so aao(m) pairs with
                 ' StbColumns(m - 1).
@@ -694,7 +694,7 @@ Partial Public Module FromSTB14
                     End If
                 Next
             End If
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(3))          '進捗状況
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(3))          '進捗状況
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axt())          '進捗状況
             ' All records are written in one call. A nonzero result is reported through ConvCommon.ConvLog.ErrorList
             ' and does not stop the method.

@@ -117,7 +117,7 @@ Partial Public Module FromSTB14
 
         prog = 0
         ' The message slot depends on ColKind: index 2 for columns and index 5 for posts.
-        BasicTool.GaugeProgress.GaugePercent(prog, GaugeMes(2 + ColKind * 3))
+        BasicTool.GaugeProgress.GaugePercent(prog, GaugeTitle(2 + ColKind * 3))
 
         If stb.StbModel.StbSections.StbSecColumns_RC IsNot Nothing Then
             ' The total is the sum of all four section lists and is only used to drive the
@@ -172,7 +172,7 @@ Partial Public Module FromSTB14
             '//RC
             For i = 1 To cntRC
                 prog = prog + 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeMes(2 + ColKind * 3))
+                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeTitle(2 + ColKind * 3))
                 ' The loop index i is 1-based for get_AxStiffenersST, so the list is read at i - 1.
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).id, .SecName = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_RC(i - 1).floor}
                 If ColKind = 0 Then
@@ -185,7 +185,7 @@ Partial Public Module FromSTB14
             '//SRC
             For i = 1 To cntSRC
                 prog = prog + 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeMes(2 + ColKind * 3))
+                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeTitle(2 + ColKind * 3))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_SRC(i - 1).id, .SecName = stb.StbModel.StbSections.StbSecColumns_SRC(i - 1).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_SRC(i - 1).floor}
                 If ColKind = 0 Then
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
@@ -202,7 +202,7 @@ Partial Public Module FromSTB14
             '//S
             For i = 1 To cntS
                 prog = prog + 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeMes(2 + ColKind * 3))
+                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeTitle(2 + ColKind * 3))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_S(i - 1).id, .SecName = stb.StbModel.StbSections.StbSecColumns_S(i - 1).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_S(i - 1).floor}
                 If ColKind = 0 Then
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
@@ -214,7 +214,7 @@ Partial Public Module FromSTB14
             '//CFT
             For i = 1 To cntCFT
                 prog = prog + 1
-                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeMes(2 + ColKind * 3))
+                BasicTool.GaugeProgress.GaugePercent(CInt(prog / total * 100), GaugeTitle(2 + ColKind * 3))
                 ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {.SecID = stb.StbModel.StbSections.StbSecColumns_CFT(i - 1).id, .SecName = stb.StbModel.StbSections.StbSecColumns_CFT(i - 1).name, .SecFloor = stb.StbModel.StbSections.StbSecColumns_CFT(i - 1).floor}
                 If ColKind = 0 Then
                     ConvCommon.ConvLog.SecLog.SecBuzai = ""
@@ -232,7 +232,7 @@ Partial Public Module FromSTB14
             ' see the same order.
             SortCCCSTA(CCCSTA, 2)
             ConvCommon.ConvLog.AddSecLog(CCCSTA)
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeMes(2 + ColKind * 3))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(2 + ColKind * 3))
             ConvCommon.ConvLog.CheckSecLog(CCCSTA)
 
             jobDb = New DB(BasicTool.JobFile, "")

@@ -43,7 +43,7 @@ Partial Public Module FromSTB14
         If StbDocument.StbModel.StbMembers.StbStrip_Footings IsNot Nothing Then
             rAll = rAll + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
         End If
-        BasicTool.GaugeProgress.GaugePercent(j, GaugeCaptions(10))
+        BasicTool.GaugeProgress.GaugePercent(j, GaugeTitle(10))
         Dim IDsectionNo(0) As Integer
         Dim ID As Integer = 0
         Dim maxid As Integer = 0
@@ -69,11 +69,11 @@ Partial Public Module FromSTB14
         ' One slot per footing plus slot 0. It is trimmed to haiCount at the end.
         ReDim haiData(StbDocument.StbModel.StbMembers.StbFootings.Count)
         j = 0
-        BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(10))
+        BasicTool.GaugeProgress.GaugePercent(0, GaugeTitle(10))
         For i = 1 To StbDocument.StbModel.StbMembers.StbFootings.Count
             j = j + 1
             ' "/" is floating division, so 3 of 12 gives 25.
-            BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, GaugeCaptions(10))
+            BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, GaugeTitle(10))
             '略符号が配置されていない
             If GlobalModule.Fig_DefST(i).DefFugo = "" Then
                 ' Fig_DefST is indexed by the 1-based footing number i.

@@ -60,7 +60,7 @@ Partial Public Module FromSTB14
 
         Dim ix_start As Integer = 0
         Dim ix_end As Integer = StbDocument.StbModel.StbMembers.StbFoundationColumns.Count
-        BasicTool.GaugeProgress.GaugePercent(ix_start, GaugeCaptions(4))
+        BasicTool.GaugeProgress.GaugePercent(ix_start, GaugeTitle(4))
         Dim ixCount As Integer = 0
         Dim secNo As Integer
 
@@ -96,7 +96,7 @@ Partial Public Module FromSTB14
             ixCount += 1
             ' For example, member 3 of 12 shows 25 percent. ix_end is at least 1 whenever the loop
             ' runs.
-            BasicTool.GaugeProgress.GaugePercent(CInt(ixCount / ix_end * 100.0), GaugeCaptions(4))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ixCount / ix_end * 100.0), GaugeTitle(4))
 
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                 .stbBuzai = ab.di.axo,
@@ -385,7 +385,7 @@ Partial Public Module FromSTB14
         Next n
         ReDim Preserve dat(icol)
         ReDim Preserve sdat(st)
-        BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(4))
+        BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(4))
         BasicTool.GaugeProgress.GaugePercent(100, ab.di.axr)
         ' Write errors are collected in ConvCommon.ConvLog.ErrorList instead of stopping, so sdat is written even if
         ' dat fails.

@@ -198,7 +198,7 @@ NEXT_GGG:
         Dim no As Integer = 0
         Dim nMAX As Integer = 0
 
-        BasicTool.GaugeProgress.GaugePercent(no, GaugeMsg(7))
+        BasicTool.GaugeProgress.GaugePercent(no, GaugeTitle(7))
 
         If STB.StbModel.StbSections.StbSecBeams_RC IsNot Nothing Then
             nMAX = STB.StbModel.StbSections.StbSecBeams_RC.Count
@@ -232,7 +232,7 @@ NEXT_GGG:
         For i = 1 To nRC
             no = no + 1
             ' / is floating division, so with nMAX = 8 the third section reports 37.5.
-            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
+            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeTitle(7))
 
             ' The section collections are zero-based while i counts from 1, hence Item(i - 1).
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
@@ -250,7 +250,7 @@ NEXT_GGG:
 
         For i = 1 To nS
             no = no + 1
-            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
+            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeTitle(7))
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                 .SecID = STB.StbModel.StbSections.StbSecBeams_S.Item(i - 1).id,
                 .SecName = STB.StbModel.StbSections.StbSecBeams_S.Item(i - 1).name,
@@ -262,7 +262,7 @@ NEXT_GGG:
 
         For i = 1 To nSRC
             no = no + 1
-            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeMsg(7))
+            BasicTool.GaugeProgress.GaugePercent(no / nMAX * 100, GaugeTitle(7))
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                 .SecID = STB.StbModel.StbSections.StbSecBeams_SRC.Item(i - 1).id,
                 .SecName = STB.StbModel.StbSections.StbSecBeams_SRC.Item(i - 1).name,
@@ -319,7 +319,7 @@ NEXT_GGG:
 
         Next k
 
-        BasicTool.GaugeProgress.GaugePercent(100, GaugeMsg(7))
+        BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(7))
         BasicTool.GaugeProgress.GaugePercent(100, "")
 
         Dim newDB As New DB(BasicTool.JobFile, "")

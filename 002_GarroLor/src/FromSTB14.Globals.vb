@@ -78,24 +78,6 @@ Partial Public Module FromSTB14
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
     Private placementGid As Integer
 
-    ' The gauge captions of the step running (GaugeTitle, set by OnStb14Clicked), under the names
-    ' the other files give them. GaugeCaptions(1) is the gauge caption, so GaugeCaptions needs at least two entries.
-    Private ReadOnly Property GaugeCaptions As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property GaugeMes As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property GaugeMsg As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-
     ''' <summary>
     ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the rebar
     ''' grades the job accepts (hidden data).

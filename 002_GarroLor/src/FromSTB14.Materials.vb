@@ -41,7 +41,7 @@ Partial Public Module FromSTB14
         Next
 
         BasicTool.GaugeProgress.GaugePercent(0,
-            (GaugeCaptions(1)))
+            (GaugeTitle(1)))
 
         ' Total step count across the rebar, story and steel phases, so the gauge keeps rising
         ' through all three subs. For example, 10 grades, Nspz = 4, 20 rolled and 5 built-up
@@ -66,7 +66,7 @@ Partial Public Module FromSTB14
             ' "/" is floating division, so the ratio is fractional before CInt rounds the
             ' percentage.
             BasicTool.GaugeProgress.GaugePercent(CInt(i / prog * 100),
-                (GaugeCaptions(1)))
+                (GaugeTitle(1)))
             ' Upper-cased because the match against bars is an exact, case-sensitive comparison.
             rebardiastr = UCase(StbDocument.StbCommon.StbReinforcement_Strength_List(i).D)
             rebarstrs = StbDocument.StbCommon.StbReinforcement_Strength_List(i).SD
@@ -118,7 +118,7 @@ Partial Public Module FromSTB14
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(StbDocument.StbCommon.StbReinforcement_Strength_List.Count / prog * 100),
-               (GaugeCaptions(1)))
+               (GaugeTitle(1)))
     End Sub
     'MATEFC
     Private Sub ReadConcreteStrength()
@@ -156,7 +156,7 @@ Partial Public Module FromSTB14
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                   (GaugeCaptions(1)))
+                   (GaugeTitle(1)))
 
         ' ConvertFcCode records no parse error, so errmsg stays empty. fcshu and fc are used as
         ' returned, and every member type below gets the same model-wide value.
@@ -192,7 +192,7 @@ Partial Public Module FromSTB14
         For s = JobData.Nspz To 0 Step -1
             prog += 1
             BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-               (GaugeCaptions(1)))
+               (GaugeTitle(1)))
 
             Dim storyfcshu As String = fcshu
             Dim storyfc As Double = fc
@@ -366,7 +366,7 @@ Partial Public Module FromSTB14
         ' Sets the gauge to the end of this step even when Kisokai_Flag cut the story loop short.
         prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-              (GaugeCaptions(1)))
+              (GaugeTitle(1)))
     End Sub
     'SYZS
     Private Sub ReadSyzs()
@@ -413,7 +413,7 @@ Partial Public Module FromSTB14
                 For ij = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
                     prog += 1
                     BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (GaugeCaptions(1)))
+                        (GaugeTitle(1)))
                     tRolH(1).TblRolH(ij + 1) = New FileFormat.RolHxStructure With {
                    .KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).type,
                    .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).A,
@@ -440,7 +440,7 @@ Partial Public Module FromSTB14
                 ' gauge is forced to 100 at the end.
                 prog += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (GaugeCaptions(1)))
+                        (GaugeTitle(1)))
                 Dim tBldH(1) As FileFormat.BldHCtrlxStructure
                 tBldH(0) = New FileFormat.BldHCtrlxStructure
                 tBldH(1) = New FileFormat.BldHCtrlxStructure With {
@@ -501,7 +501,7 @@ Partial Public Module FromSTB14
             End If
             prog = 100
             BasicTool.GaugeProgress.GaugePercent(prog,
-        (GaugeCaptions(1)))
+        (GaugeTitle(1)))
         End If
     End Sub
 

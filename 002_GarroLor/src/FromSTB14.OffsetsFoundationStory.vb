@@ -336,7 +336,7 @@ Partial Public Module FromSTB14
         Dim message As DataCheck.ReturnMessage
 
 
-        BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(1))
+        BasicTool.GaugeProgress.GaugePercent(0, GaugeTitle(1))
         'ストーリー構成
         '  ＳＴＢでは上をプラス
         '  ＫＥＩでは下をマイナス

@@ -65,7 +65,7 @@ Partial Public Module FromSTB14
         Dim progressValue As Integer, progressMax As Integer
         progressValue = 0 : progressMax = 0
         progressValue = 0 : progressMax = parapetCount
-        GaugeProgress.GaugePercent(progressValue, GaugeCaptions(16))
+        GaugeProgress.GaugePercent(progressValue, GaugeTitle(16))
         ' Room for every parapet up front; the final ReDim trims to the records actually written.
         ReDim Preserve wallData(wallCount + parapetCount)
 
@@ -74,7 +74,7 @@ Partial Public Module FromSTB14
             progressValue = progressValue + 1
             ' progressMax is nonzero here because the loop only runs when parapetCount is at least
             ' 1. Example: 3 of 8 gives 37.5, which CInt rounds to 38.
-            GaugeProgress.GaugePercent(CInt(progressValue / progressMax * 100), GaugeCaptions(16))
+            GaugeProgress.GaugePercent(CInt(progressValue / progressMax * 100), GaugeTitle(16))
 
             ' Filled before any check so each error branch below reports this parapet's id, name
             ' and end nodes.

@@ -69,7 +69,7 @@ Partial Public Module FromSTB14
             Dim postNo As Integer = 0, postCount As Integer
             postNo = 0
             postCount = StbDocument.StbModel.StbMembers.StbPosts.Count()
-            BasicTool.GaugeProgress.GaugePercent(postNo, GaugeCaptions(6))
+            BasicTool.GaugeProgress.GaugePercent(postNo, GaugeTitle(6))
 
             Dim rcIndex(0) As Integer
             Dim srcIndex(0) As Integer
@@ -160,7 +160,7 @@ Partial Public Module FromSTB14
 
                 postNo += 1
                 ' postNo / postCount gives a Double in VB, so the third of twelve posts shows 25.
-                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, GaugeCaptions(6))
+                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, GaugeTitle(6))
 
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
                 With ConvCommon.ConvLog.MemberRec
@@ -618,7 +618,7 @@ Partial Public Module FromSTB14
             ' slot 0.
             ReDim Preserve haichiList(haichiCount)
 
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(6))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(6))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axn())
 

@@ -18,7 +18,7 @@ Partial Public Module FromSTB14
 
         Dim ProgCnt As Integer = 0
         Dim ProgMax As Integer = 0
-        BasicTool.GaugeProgress.GaugePercent(ProgCnt, GaugeCaptions(9))
+        BasicTool.GaugeProgress.GaugePercent(ProgCnt, GaugeTitle(9))
         Dim StKousen(0) As ConvData.GirPosInfo
         StKousen(0) = New ConvData.GirPosInfo
         Dim staxCnt As Integer = 0
@@ -65,7 +65,7 @@ Partial Public Module FromSTB14
             ProgCnt = ProgCnt + 1
             ' ProgMax is at least 1 inside this loop. CInt rounds halves to even, so 3 of 8
             ' sections is 37.5 and shows 38.
-            BasicTool.GaugeProgress.GaugePercent(CInt(ProgCnt / ProgMax * 100), GaugeCaptions(9))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ProgCnt / ProgMax * 100), GaugeTitle(9))
 
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
             ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecFoundations_RC(IndexStrip - 1).id
@@ -885,7 +885,7 @@ NextSection:
 
         ConvCommon.ConvLog.AddSecLog(staxStruct)
 
-        BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(9))
+        BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(9))
         BasicTool.GaugeProgress.GaugePercent(100, DefAddProgressBarCaption & p_Val2MOJI)
 
         Dim dbSTA As DB

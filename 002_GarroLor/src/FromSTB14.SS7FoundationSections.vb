@@ -12,7 +12,7 @@ Partial Public Module FromSTB14
         Dim A As Integer = 0
         Dim SecCount As Integer = 0
 
-        BasicTool.GaugeProgress.GaugePercent(A, GaugeCaptions(9))
+        BasicTool.GaugeProgress.GaugePercent(A, GaugeTitle(9))
 
         Dim MemberCount As Integer = 0
         Dim StbHaichiID(0) As ConvData.GirPosInfo
@@ -73,7 +73,7 @@ Partial Public Module FromSTB14
                     dash = New FFFSTAxStructure
                     A += 1
                     ' Progress runs over the sections. For example, section 3 of 4 shows 75.
-                    BasicTool.GaugeProgress.GaugePercent(CInt(A / SecCount * 100), GaugeCaptions(9))
+                    BasicTool.GaugeProgress.GaugePercent(CInt(A / SecCount * 100), GaugeTitle(9))
 
                     ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure With {
                         .SecID = StbData.StbModel.StbSections.StbSecFoundations_RC(N1 - 1).id,
@@ -1027,7 +1027,7 @@ dddd:
 
                 ConvCommon.ConvLog.AddSecLog(KouzaiKei)
 
-                BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(9))
+                BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(9))
                 BasicTool.GaugeProgress.GaugePercent(100, (DefAddProgressBarCaption & p_Val2MOJI))
 
                 Dim dbAccess As DB = New DB(BasicTool.JobFile, "")

@@ -41,7 +41,7 @@ Partial Public Module FromSTB14
         ' ct1 is 0 when both lists are empty, so the percentage has no valid value.
         ct1 = gaug + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
 
-        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
+        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeTitle(10))
 
         ' Builds a lookup from foundation section id to its position in StbSecFoundations_RC. For
         ' ids 5 and 12 in that order, slot 5 holds 0 and slot 12 holds 1.
@@ -68,11 +68,11 @@ Partial Public Module FromSTB14
         ' trimmed again at the end.
         lastIndex = UBound(haiData, 1)
         ReDim Preserve haiData(lastIndex + StbDocument.StbModel.StbMembers.StbStrip_Footings.Count)
-        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
+        BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeTitle(10))
 
         For footNo As Integer = 1 To StbDocument.StbModel.StbMembers.StbStrip_Footings.Count
             ct = ct + 1
-            BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeCaptions(10))
+            BasicTool.GaugeProgress.GaugePercent(CInt(ct / ct1 * 100), GaugeTitle(10))
             ' ConvData.gGirPos is indexed 1-based, footings first, so strip footing footNo sits at gaug +
             ' footNo.
             If ConvData.gGirPos(gaug + footNo).DefFugo = "" Then Continue For

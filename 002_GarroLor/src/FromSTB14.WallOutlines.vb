@@ -27,7 +27,7 @@ Partial Public Module FromSTB14
         ' step in the first loop and one in the writing loop. Split pieces add steps only in
         ' the writing loop.
         NumMaltipleStbCheckList = nb * 3
-        GaugeProgress.GaugePercent(njcnt, GaugeCaptions(14))
+        GaugeProgress.GaugePercent(njcnt, GaugeTitle(14))
 
         ' With no walls the sub returns before the job file is opened, and thisWall is left as
         ' passed.
@@ -157,7 +157,7 @@ Partial Public Module FromSTB14
         ' visited here. The writing loop reads nb again and does cover them.
         For nn = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
             ' sectionCS is rebuilt for each wall so that every error message below names this
             ' wall.
             comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
@@ -718,7 +718,7 @@ no_fx:
         wwwCount = 0
         For liy = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
             comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
 
             ' Only walls that still have a symbol, a section and a placement index, and are of

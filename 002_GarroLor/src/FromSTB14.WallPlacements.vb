@@ -240,7 +240,7 @@ Partial Public Module FromSTB14
         LL = 0
         WT_cnt = WallData_Count
 
-        BasicTool.GaugeProgress.GaugePercent(LL, GaugeCaptions(14))
+        BasicTool.GaugeProgress.GaugePercent(LL, GaugeTitle(14))
 
         If (WT_cnt = 0) Then
             Exit Sub
@@ -290,7 +290,7 @@ Partial Public Module FromSTB14
 
             LL = LL + 1
             ' For example, wall 3 of 8 gives 37.5, which CInt rounds to 38.
-            BasicTool.GaugeProgress.GaugePercent(CInt(LL / WT_cnt * 100), GaugeCaptions(15))
+            BasicTool.GaugeProgress.GaugePercent(CInt(LL / WT_cnt * 100), GaugeTitle(15))
 
             ' The record is reset before the skip checks so an error listed at 328 describes
             ' this wall only.

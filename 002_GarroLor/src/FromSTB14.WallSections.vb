@@ -33,7 +33,7 @@ Partial Public Module FromSTB14
         Dim j As Integer
         Dim AddFlag As Boolean = False
         ' The gauge starts at 0 because z_SEC is still 0.
-        Call BasicTool.GaugeProgress.GaugePercent(z_SEC, GaugeMsg(13))
+        Call BasicTool.GaugeProgress.GaugePercent(z_SEC, GaugeTitle(13))
 
         Dim Buf_HaichiData(0) As ConvData.GirPosInfo
         Buf_HaichiData(0) = New ConvData.GirPosInfo
@@ -126,7 +126,7 @@ Partial Public Module FromSTB14
             ' The conversion pass shows progress only when there are wall sections, so z_All is at
             ' least 1 there and the division cannot be by zero. Example: 3 of 8 sections done
             ' gives 37.5, shown as 38.
-            Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeMsg(13))
+            Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeTitle(13))
 
             ' A fresh Err_Mes per section makes every warning logged in this iteration carry this
             ' section's id and name.
@@ -1258,7 +1258,7 @@ KK10:
         Dim wt1 As Integer = ad
         For W_z = 1 To z_tyu_P
             z_SEC = z_SEC + 1
-            Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeMsg(13))
+            Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeTitle(13))
 
             SCsimai.Sims.Err_Mes = New SCsimai.Sims.ClsErrMes
             SCsimai.Sims.Err_Mes.SecID = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id
@@ -1562,7 +1562,7 @@ KK20:
         ReDim Preserve WallS14(ad)
         ' Checks the table after trimming, so only real entries, 1 to ad, are seen.
         Call CheckWWWSTA(WallS14)
-        Call BasicTool.GaugeProgress.GaugePercent(100, GaugeMsg(13))
+        Call BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(13))
         Call BasicTool.GaugeProgress.GaugePercent(100, ksZUMEN)
 
         Dim DBJOB As New DB(BasicTool.JobFile, "")
