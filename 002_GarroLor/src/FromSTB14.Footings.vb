@@ -75,18 +75,18 @@ Partial Public Module FromSTB14
             ' "/" is floating division, so 3 of 12 gives 25.
             BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, GaugeTitle(10))
             '略符号が配置されていない
-            If GlobalModule.Fig_DefST(i).DefFugo = "" Then
+            If ConvData.gGirPos(i).DefFugo = "" Then
                 ' Fig_DefST is indexed by the 1-based footing number i.
                 Continue For
             End If
 
-            GlobalModule.TateBuzai = New GlobalModule.BuzaiInfo
-            GlobalModule.TateBuzai.stbBuzai = ab.di.ath()
-            GlobalModule.TateBuzai.stbId = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id '部材ID
-            GlobalModule.TateBuzai.stbName = StbDocument.StbModel.StbMembers.StbFootings(i - 1).name '部材名
-            GlobalModule.TateBuzai.stbIdsec = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id_section '断面ID
-            GlobalModule.TateBuzai.stbidnum = 1  ' バイアスクラスのコレクション数 ＝ 1
-            GlobalModule.TateBuzai.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbFootings(i - 1).idNode '節点ID
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
+            ConvCommon.ConvLog.MemberRec.stbBuzai = ab.di.ath()
+            ConvCommon.ConvLog.MemberRec.stbId = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id '部材ID
+            ConvCommon.ConvLog.MemberRec.stbName = StbDocument.StbModel.StbMembers.StbFootings(i - 1).name '部材名
+            ConvCommon.ConvLog.MemberRec.stbIdsec = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id_section '断面ID
+            ConvCommon.ConvLog.MemberRec.stbidnum = 1  ' バイアスクラスのコレクション数 ＝ 1
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = StbDocument.StbModel.StbMembers.StbFootings(i - 1).idNode '節点ID
 
             '梁中心位置
             ST_X = StbDocument.StbModel.StbMembers.StbFootings(i - 1).offset_X
@@ -98,27 +98,27 @@ Partial Public Module FromSTB14
             ' footing. The message always carries -1.
             r = NodeIndexById(idN)
             If r = -1 Then
-                GlobalModule.Fig_DefST(i).STBHaichiInd = -1
-                GlobalModule.Fig_DefST(i).STBSectionID = -1
-                GlobalModule.TateBuzai.stbErrorMes = ab.di.anw() & r & ab.di.anx()
-                GlobalModule.TateBuzaiAdd()
+                ConvData.gGirPos(i).STBHaichiInd = -1
+                ConvData.gGirPos(i).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw() & r & ab.di.anx()
+                ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
             LX = NodeAxes.Xpos(r)
             LY = NodeAxes.Ypos(r)
             LZ = NodeAxes.Zpos(r)
             ' With this flag set, every footing is placed on level 1 whatever the node's Z is.
-            If GlobalModule.KisoKanriFlag.Kisokai_Flag = 1 Then LZ = 1
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then LZ = 1
             ' KIndex is the grid node. The next three lines turn the node's absolute coordinate
             ' plus the member offset into an offset from that grid node, round it with PosFormat
             ' and convert it back to Double. For example, node x 6150, offset 50 and grid PosiX
             ' 6000 give 200.
-            KIndex = GlobalModule.KiSNum(LX, LY, LZ)
+            KIndex = JikuTool.INDNODE(LX, LY, LZ)
 
             '座標基点が絶対SBIM図の節点No０の場合
-            ST_X = Format(StbDocument.StbModel.StbNodes(r).x + ST_X - JobData.KeiNode(KIndex).PosiX, GlobalModule.PosFormat)
-            ST_Y = Format(StbDocument.StbModel.StbNodes(r).y + ST_Y - JobData.KeiNode(KIndex).PosiY, GlobalModule.PosFormat)
-            ST_Level = Format(StbDocument.StbModel.StbNodes(r).z + ST_Level - JobData.KeiNode(KIndex).PosiZ, GlobalModule.PosFormat)
+            ST_X = Format(StbDocument.StbModel.StbNodes(r).x + ST_X - JobData.KeiNode(KIndex).PosiX, ab.b.aan)
+            ST_Y = Format(StbDocument.StbModel.StbNodes(r).y + ST_Y - JobData.KeiNode(KIndex).PosiY, ab.b.aan)
+            ST_Level = Format(StbDocument.StbModel.StbNodes(r).z + ST_Level - JobData.KeiNode(KIndex).PosiZ, ab.b.aan)
 
             'IDsectionNo
             ID = StbDocument.StbModel.StbMembers.StbFootings(i - 1).id_section
@@ -129,7 +129,7 @@ Partial Public Module FromSTB14
             Dim PS As Double = 0.0R
             Dim PE As Double = 0.0R
             ' When this block is skipped, Rot stays as read and PS and PE stay 0.
-            If (BasicTool.DevelopmentFlag.FFFstaSS7typeAdded And GlobalModule.kaiteki_flg And GlobalModule.KisoKanriFlag.KuiKisoInputType = 0) <> True Then
+            If (BasicTool.DevelopmentFlag.FFFstaSS7typeAdded And GlobalModule.kaiteki_flg And ConvData.ConvSettings.KuiKisoInputType = 0) <> True Then
                 BZ_Type = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType
                 ' Types 3 and 9 turn by -90, type 10 keeps the file angle, and every other type
                 ' adds the symbol's own Rot.
@@ -142,7 +142,7 @@ Partial Public Module FromSTB14
                         Rot = Rot - 90 '終り 
                     Case 10 '　多角形
                     Case Else
-                        Rot = Rot + GlobalModule.Fig_DefST(i).Rot
+                        Rot = Rot + ConvData.gGirPos(i).Rot
                 End Select
                 Dim DefF As Integer = 0
                 ' For DefST 32, directions 4 to 7 replace Rot outright and discard the turn made
@@ -150,7 +150,7 @@ Partial Public Module FromSTB14
                 ' 0 to 3, and DefST 71 always adds 90. The sum is not reduced to 0 to 360, so 350
                 ' + 270 stays 620.
                 If GlobalModule.kaiteki_flg = True Then
-                    If GlobalModule.Fig_DefST(i).DefST = 32 Then '上下フーチング  4,5,6,7
+                    If ConvData.gGirPos(i).DefST = 32 Then '上下フーチング  4,5,6,7
                         DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 4 'X+
@@ -170,7 +170,7 @@ Partial Public Module FromSTB14
                             Case 3
                                 Rot = Rot + 90
                         End Select
-                    ElseIf GlobalModule.Fig_DefST(i).DefST = 33 Then '上下フーチング  0,1,2,3
+                    ElseIf ConvData.gGirPos(i).DefST = 33 Then '上下フーチング  0,1,2,3
                         DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 4 'X-
@@ -183,9 +183,9 @@ Partial Public Module FromSTB14
                                 Rot = Rot + 180
                         End Select
 
-                    ElseIf GlobalModule.Fig_DefST(i).DefST = 71 Then '斜めフーチング  
+                    ElseIf ConvData.gGirPos(i).DefST = 71 Then '斜めフーチング  
                         Rot = Rot + 90
-                    ElseIf GlobalModule.Fig_DefST(i).DefST = 34 Then '壁フーチング  0,1,2,3
+                    ElseIf ConvData.gGirPos(i).DefST = 34 Then '壁フーチング  0,1,2,3
                         DefF = StbDocument.StbModel.StbMembers.StbFootings(i - 1).direction
                         Select Case DefF
                             Case 0 'X+
@@ -204,7 +204,7 @@ Partial Public Module FromSTB14
                 ' Type 31 gets the shift, and FileFormat.FFS is left holding that entry either
                 ' way. Index 0 is not searched.
                 If StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecFigure.StbSecFigureType = 4 Then
-                    Dim Fugo As String = GlobalModule.Fig_DefST(i).DefFugo
+                    Dim Fugo As String = ConvData.gGirPos(i).DefFugo
                     For c As Integer = 1 To UBound(JobData.FFFSTA)
                         If JobData.FFFSTA(c).Fugo = Fugo Then
                             FileFormat.FFS = JobData.FFFSTA(c)
@@ -227,7 +227,7 @@ Partial Public Module FromSTB14
                 End If
             End If
             hh = New FileFormat.FFFHAIxStructure
-            hh.Fugo = GlobalModule.Fig_DefST(i).DefFugo '略符号
+            hh.Fugo = ConvData.gGirPos(i).DefFugo '略符号
             hh.NodeID = KIndex '場所コード
             hh.X = JobData.KeiNode(KIndex).VID1 'X検索キー
             hh.Y = JobData.KeiNode(KIndex).VID2 'Y検索キー
@@ -295,7 +295,7 @@ Partial Public Module FromSTB14
                             ' reinforcing and other bars all receive the same diameter and grade,
                             ' and later bars on the same level and diameter overwrite earlier
                             ' ones.
-                            ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
+                            ii = g_aryRebar(Val(D2.Substring(1)))
                             If ii > 0 Then
                                 JobData.MateRebarZs(i_Kno, ii).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                                         .BarKei = D2, .BarMate = Strength2}
@@ -315,7 +315,7 @@ Partial Public Module FromSTB14
                             D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).D
                             Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecTriangle(k - 1).strength
                             If D2 = "" Then Continue For
-                            ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
+                            ii = g_aryRebar(Val(D2.Substring(1)))
                             If ii > 0 Then
                                 JobData.MateRebarZs(i_Kno, ii).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                                     .BarKei = D2, .BarMate = Strength2}
@@ -335,7 +335,7 @@ Partial Public Module FromSTB14
                             D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).D
                             Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecThreeWay(k - 1).strength
                             If D2 = "" Then Continue For
-                            ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
+                            ii = g_aryRebar(Val(D2.Substring(1)))
                             If ii > 0 Then
                                 JobData.MateRebarZs(i_Kno, ii).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                                     .BarKei = D2, .BarMate = Strength2}
@@ -355,7 +355,7 @@ Partial Public Module FromSTB14
                             D2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).D
                             Strength2 = StbDocument.StbModel.StbSections.StbSecFoundations_RC(sectionInd).StbSecBar_Arrangement.StbSecSirType(k - 1).strength
                             If D2 = "" Then Continue For
-                            ii = GlobalModule.Kiselemn(Val(D2.Substring(1)))
+                            ii = g_aryRebar(Val(D2.Substring(1)))
                             If ii > 0 Then
                                 JobData.MateRebarZs(i_Kno, ii).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                                     .BarKei = D2, .BarMate = Strength2}

@@ -7,53 +7,10 @@ Option Explicit On
 ' those files give it (ConvData, ConvLog, JikuTool, the steps' globals), or a hidden text (blank).
 Partial Public Module FromSTB14
 
-    ''' <summary>The conversion state FromSTB14.Footings reads, under its older names.</summary>
+    ''' <summary>The switch FromSTB14.Footings reads under the name it gives it.</summary>
     Private NotInheritable Class GlobalModule
-        ''' <summary>The placed members of the kind being converted (the footings): ConvData.gGirPos.</summary>
-        Shared ReadOnly Property Fig_DefST As ConvData.GirPosInfo()
-            Get
-                Return ConvData.gGirPos
-            End Get
-        End Property
-        ''' <summary>The member being read: ConvLog.MemberRec.</summary>
-        Shared Property TateBuzai As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        ''' <summary>Records the member being read with its message: ConvLog.AddMemberLog.</summary>
-        Shared Sub TateBuzaiAdd()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        ''' <summary>The one member record type: ConvLog.MemberLogStructure.</summary>
-        Class BuzaiInfo
-            Inherits ConvCommon.ConvLog.MemberLogStructure
-        End Class
-        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
-        Shared Function KiSNum(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-            Return JikuTool.INDNODE(x, y, z)
-        End Function
-        ''' <summary>A bar diameter's 1-based position in the job's bar list (g_aryRebar).</summary>
-        Shared Function Kiselemn(ByVal diameter As Integer) As Integer
-            Return g_aryRebar(diameter)
-        End Function
-        ''' <summary>The number format of offsets written to the placement tables (ab.b.aan).</summary>
-        Shared ReadOnly Property PosFormat As String
-            Get
-                Return ab.b.aan
-            End Get
-        End Property
         ''' <summary>The footing-direction switch the routines test; no file sets it (False, as it starts).</summary>
         Friend Shared kaiteki_flg As Boolean
-        ''' <summary>The foundation options of this import (ConvData.ConvSettings).</summary>
-        Shared ReadOnly Property KisoKanriFlag As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
     End Class
 
     ''' <summary>The words FromSTB14.FloorRangeMarks matches story, axis and application names against (hidden texts, blank).</summary>
