@@ -36,12 +36,12 @@ Partial Public Module FromSTB14
 
                 ' Only the wall's first two corners are used, and they are the same for every
                 ' opening.
-                x0 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiX
-                y0 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiY
-                z0 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiZ
-                x1 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiX
-                y1 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiY
-                z1 = JobData.KeiNode(dbx.DxWTbl1(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiZ
+                x0 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiX
+                y0 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiY
+                z0 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(0), WT_MinY(0), WT_MinZ(0))).PosiZ
+                x1 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiX
+                y1 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiY
+                z1 = JobData.KeiNode(JikuTool.INDNODE(WT_MinX(1), WT_MinY(1), WT_MinZ(1))).PosiZ
 
                 Dim DfLength As Double
                 Dim CrossProduct As Double
@@ -125,7 +125,7 @@ Partial Public Module FromSTB14
                 xwtho.Open(j).OpenYTEK = New FileFormat.XWKHAIxStructure.XWWHAIxOPENTEK
                 xwtho.Open(j).OpenNTEK = New FileFormat.XWKHAIxStructure.XWWHAIxOPENTEK
 
-                If (dbx.dbox1.MadoKaiko_Flag = 1) Then
+                If (ConvData.ConvSettings.MadoKaiko_Flag = 1) Then
                     xwtho.Open(j).SYU = ab.di.aqs()
                 End If
 
@@ -294,7 +294,7 @@ Partial Public Module FromSTB14
 
             ' The record is reset before the skip checks so an error listed at 328 describes
             ' this wall only.
-            dbx.WallDatas = New dbx.WallDataStruct With
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With
         {
         .stbBuzai = ab.di.aqz(),
         .stbId = StbDocument.StbModel.StbMembers.StbWalls(i - 1).id,
@@ -304,15 +304,15 @@ Partial Public Module FromSTB14
         }
 
             ' Walls skipped here get no entry in xwtho, so n_xwtho and i drift apart.
-            If (dbx.WallBuzai(i).DefFugo = "" And dbx.WallBuzai(i).STBSectionID <> -1) Then
+            If (SCsimai.Sims.aW_Haichi(i).DefFugo = "" And SCsimai.Sims.aW_Haichi(i).STBSectionID <> -1) Then
                 Continue For
             End If
 
-            If (dbx.WallBuzai(i).STBSectionID = -1) Then
+            If (SCsimai.Sims.aW_Haichi(i).STBSectionID = -1) Then
                 Continue For
             End If
 
-            If (dbx.WallBuzai(i).STBHaichiInd = -1) Then
+            If (SCsimai.Sims.aW_Haichi(i).STBHaichiInd = -1) Then
                 Continue For
             End If
 
@@ -357,10 +357,10 @@ Partial Public Module FromSTB14
                 WT_GnumXWT(n - 1) = NodeIndexById(WT_GnumStb(n - 1))
 
                 If (WT_GnumXWT(n - 1) = -1) Then
-                    dbx.WallBuzai(i).STBHaichiInd = -1
-                    dbx.WallBuzai(i).STBSectionID = -1
-                    dbx.WallDatas.stbErrorMes = "jdjd" & WT_GnumStb(n - 1) & "sdsd"
-                    dbx.WallDatasList()
+                    SCsimai.Sims.aW_Haichi(i).STBHaichiInd = -1
+                    SCsimai.Sims.aW_Haichi(i).STBSectionID = -1
+                    ConvCommon.ConvLog.MemberRec.stbErrorMes = "jdjd" & WT_GnumStb(n - 1) & "sdsd"
+                    ConvCommon.ConvLog.AddMemberLog()
                     GoTo mm1
                 End If
 
@@ -368,7 +368,7 @@ Partial Public Module FromSTB14
                 WT_minY(n - 1) = NodeAxes.Ypos(WT_GnumXWT(n - 1))
                 WT_minZ(n - 1) = NodeAxes.Zpos(WT_GnumXWT(n - 1))
 
-                WT_GnumX(n - 1) = dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))
+                WT_GnumX(n - 1) = JikuTool.INDNODE(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))
 
                 NodeName(n - 1) = StbDocument.StbModel.StbNodes(WT_GnumXWT(n - 1)).kind
 
@@ -449,17 +449,17 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            dbx.WallDatas.stbidnum = buzAll(i - 1).id.Count()
-            ReDim dbx.WallDatas.stbIdNo(buzAll(i - 1).id.Count())
+            ConvCommon.ConvLog.MemberRec.stbidnum = buzAll(i - 1).id.Count()
+            ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(buzAll(i - 1).id.Count())
 
             For n As Integer = 1 To buzAll(i - 1).id.Count()
-                dbx.WallDatas.stbIdNo(n) = buzAll(i - 1).id(n - 1)
-                dbx.WallDatas.Wx(n - 1) = WT_MinX_OffSet(n - 1)
-                dbx.WallDatas.Wy(n - 1) = WT_MinY_OffSet(n - 1)
-                dbx.WallDatas.Wz(n - 1) = WT_MinZ_OffSet(n - 1)
-                dbx.WallDatas.Jx(n - 1) = WT_minX(n - 1)
-                dbx.WallDatas.Jy(n - 1) = WT_minY(n - 1)
-                dbx.WallDatas.Jz(n - 1) = WT_minZ(n - 1)
+                ConvCommon.ConvLog.MemberRec.stbIdNo(n) = buzAll(i - 1).id(n - 1)
+                ConvCommon.ConvLog.MemberRec.Wx(n - 1) = WT_MinX_OffSet(n - 1)
+                ConvCommon.ConvLog.MemberRec.Wy(n - 1) = WT_MinY_OffSet(n - 1)
+                ConvCommon.ConvLog.MemberRec.Wz(n - 1) = WT_MinZ_OffSet(n - 1)
+                ConvCommon.ConvLog.MemberRec.Jx(n - 1) = WT_minX(n - 1)
+                ConvCommon.ConvLog.MemberRec.Jy(n - 1) = WT_minY(n - 1)
+                ConvCommon.ConvLog.MemberRec.Jz(n - 1) = WT_minZ(n - 1)
             Next
 
             Dim dbPoint As Integer = buzAll(i - 1).id.Count()
@@ -469,18 +469,18 @@ Partial Public Module FromSTB14
             HIDmin = 9999
             HIDmax = -9999
             For n As Integer = 1 To dbPoint
-                If (JobData.KeiNode(dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID < HIDmin) Then
-                    HIDmin = JobData.KeiNode(dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID
+                If (JobData.KeiNode(JikuTool.INDNODE(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID < HIDmin) Then
+                    HIDmin = JobData.KeiNode(JikuTool.INDNODE(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID
                 End If
 
-                If (JobData.KeiNode(dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID > HIDmax) Then
-                    HIDmax = JobData.KeiNode(dbx.DxWTbl1(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID
+                If (JobData.KeiNode(JikuTool.INDNODE(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID > HIDmax) Then
+                    HIDmax = JobData.KeiNode(JikuTool.INDNODE(WT_minX(n - 1), WT_minY(n - 1), WT_minZ(n - 1))).HID
                 End If
             Next
 
             WTdf = New FileFormat.XWTHAIxStructure
 
-            WTdf.WFugo = dbx.WallBuzai(i).DefFugo
+            WTdf.WFugo = SCsimai.Sims.aW_Haichi(i).DefFugo
             WTdf.BHID = HIDmin
             WTdf.THID = HIDmax
             WTdf.Corner = dbPoint
@@ -494,7 +494,7 @@ Partial Public Module FromSTB14
 
             ' The side is read from the wall at STBHaichiInd, which need not be the wall at i
             ' - 1.
-            xxb_num = StbDocument.StbModel.StbMembers.StbWalls(dbx.WallBuzai(i).STBHaichiInd).sb_kind_bui
+            xxb_num = StbDocument.StbModel.StbMembers.StbWalls(SCsimai.Sims.aW_Haichi(i).STBHaichiInd).sb_kind_bui
 
             WTdf.Bui = xxb_num
 
@@ -523,10 +523,10 @@ Partial Public Module FromSTB14
                     End If
                 End If
 
-                Dim Kaku1x As Integer = dbx.DxWTbl1(WT_minX(0), WT_minY(0), WT_minZ(0))
-                Dim Kaku1y As Integer = dbx.DxWTbl1(WT_minX(1), WT_minY(1), WT_minZ(1))
-                Dim Kaku2x As Integer = dbx.DxWTbl1(WT_minX(3), WT_minY(3), WT_minZ(3))
-                Dim Kaku2y As Integer = dbx.DxWTbl1(WT_minX(2), WT_minY(2), WT_minZ(2))
+                Dim Kaku1x As Integer = JikuTool.INDNODE(WT_minX(0), WT_minY(0), WT_minZ(0))
+                Dim Kaku1y As Integer = JikuTool.INDNODE(WT_minX(1), WT_minY(1), WT_minZ(1))
+                Dim Kaku2x As Integer = JikuTool.INDNODE(WT_minX(3), WT_minY(3), WT_minZ(3))
+                Dim Kaku2y As Integer = JikuTool.INDNODE(WT_minX(2), WT_minY(2), WT_minZ(2))
 
                 ' Kaku1x and Kaku2x are corners 0 and 3, and Kaku1y and Kaku2y are corners 1
                 ' and 2. Equal pairs mean both edges fall on the same grid nodes, so the Z
@@ -608,7 +608,7 @@ jj:
             xwtho(n_xwtho).GUID = WT_guid
 
             ''2016_0408 139 start
-            dbx.WallBuzai(i).DefFugo = ""
+            SCsimai.Sims.aW_Haichi(i).DefFugo = ""
 
             Dim SC_KK As Integer = 1
             Call KanrenWallOpen(i, buzAll, WT_minX, WT_minY, WT_minZ, SC_KK, xwtho(n_xwtho), placementGid)

@@ -183,12 +183,8 @@ Partial Public Module FromSTB14
         ConvCommon.ConvLog.AddSecLog(kind)
     End Sub
 
-    ''' <summary>The wall step's state (FromSTB14.WallPlacements) under its older names.</summary>
+    ''' <summary>The wall openings the wall step (FromSTB14.WallPlacements) converts, under its names for them.</summary>
     Private NotInheritable Class dbx
-        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
-        Shared Function DxWTbl1(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-            Return JikuTool.INDNODE(x, y, z)
-        End Function
         ''' <summary>The wall openings converted so far: ab.b.aaq.</summary>
         Shared Property Door As ab.b.ci()
             Get
@@ -201,33 +197,6 @@ Partial Public Module FromSTB14
         Class DoorData
             Inherits ab.b.ci
         End Class
-        ''' <summary>The options of this import (ConvData.ConvSettings).</summary>
-        Shared ReadOnly Property dbox1 As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
-        ''' <summary>The wall being read: ConvLog.MemberRec.</summary>
-        Shared Property WallDatas As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        Class WallDataStruct
-            Inherits ConvCommon.ConvLog.MemberLogStructure
-        End Class
-        Shared Sub WallDatasList()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        ''' <summary>The placements the wall section step gave each wall (SCsimai.Sims.aW_Haichi).</summary>
-        Shared ReadOnly Property WallBuzai As ConvData.GirPosInfo()
-            Get
-                Return SCsimai.Sims.aW_Haichi
-            End Get
-        End Property
     End Class
 
     ''' <summary>The queries the wall step (FromSTB14.WallOutlines) reads the job's placement and section tables with (hidden SQL, blank).</summary>
