@@ -122,35 +122,35 @@ Partial Public Module FromSTB14
         Dim zGGGHAI(0) As FileFormat.GGGHAIxStructure
         ret = db1.ReadGGGHAI(zGGGHAI, FileType.GGGHAI)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zCCCHAI(0) As FileFormat.CCCHAIxStructure
         ret = db1.ReadCCCHAI(zCCCHAI, FileType.CCCHAI)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zGGGSTA2(0) As FileFormat.GGGSTAxStructure
         ret = db1.ReadGGGSTA(1, zGGGSTA2, FileType.GGGSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zGGGSTA4(0) As FileFormat.GGGSTAxStructure
         ret = db1.ReadGGGSTA(3, zGGGSTA4, FileType.GGGSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zCCCSTA(0) As FileFormat.CCCSTAxStructure
         ret = db1.ReadCCCSTA(zCCCSTA, FileType.CCCSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
 
-        ' thisWall holds nb+1 slots (0..nb), and wall nn lives at nn-1. comm.WfugoData is
+        ' thisWall holds nb+1 slots (0..nb), and wall nn lives at nn-1. SCsimai.Sims.aW_Haichi is
         ' one-based and is indexed by nn.
         ReDim thisWall(nb)
         ' The bound nb is fixed when the loop starts, so pieces appended by a split are not
@@ -160,25 +160,25 @@ Partial Public Module FromSTB14
             GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
             ' sectionCS is rebuilt for each wall so that every error message below names this
             ' wall.
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
 
             ' A wall that has a section but no assigned symbol is reported as an error. A wall
             ' whose section is already -1 falls to the next branch and is dropped without a
             ' message. This keeps anchorage holes from being reported.
-            If comm.WfugoData(nn).DefFugo = "" And comm.WfugoData(nn).STBSectionID <> -1 Then
+            If SCsimai.Sims.aW_Haichi(nn).DefFugo = "" And SCsimai.Sims.aW_Haichi(nn).STBSectionID <> -1 Then
                 '記号が割り当てられなかった場合、但し、定着の孔はエラーにしない
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
-                comm.sectionCS.stbErrorMes = sty.Stb_message_kigouerror
-                comm.CheckSection()  'エラーメッセージ書き込み
-            ElseIf comm.WfugoData(nn).STBSectionID = -1 Then
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = sty.Stb_message_kigouerror
+                ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
+            ElseIf SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1 Then
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
             ElseIf StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List Is Nothing Then
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
-                comm.sectionCS.stbErrorMes = "STB壁節点要素がありません。"
-                comm.CheckSection()  'エラーメッセージ書き込み
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = "STB壁節点要素がありません。"
+                ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
             Else
                 thisWall(nn - 1) = New bq()
                 ReDim thisWall(nn - 1).id(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
@@ -229,10 +229,10 @@ Partial Public Module FromSTB14
                         getInd1 = NodeIndexById(tj)
                     End If
                     If getInd1 = -1 Then '-1は節点削除済み
-                        comm.WfugoData(nn).STBHaichiInd = -1
-                        comm.WfugoData(nn).STBSectionID = -1
-                        comm.sectionCS.stbErrorMes = "節点" & tj & "が削除されています。対象の梁・柱・壁を削除してください。"
-                        comm.CheckSection()  'エラーメッセージ書き込み
+                        SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                        SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = "節点" & tj & "が削除されています。対象の梁・柱・壁を削除してください。"
+                        ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
                         GoTo no_fx
                     End If
                 Next
@@ -677,16 +677,16 @@ Partial Public Module FromSTB14
                             ' the placement index.
                             nb = nb + 1
                             StbDocument.StbModel.StbMembers.StbWalls.Add(thisDa1)
-                            ReDim Preserve comm.WfugoData(nb)
-                            comm.WfugoData(nb) = New ConvData.GirPosInfo With {
-                                .DefFugo = comm.WfugoData(nn).DefFugo,
-                                .DefSectionNo = comm.WfugoData(nn).DefSectionNo,
-                                .DefST = comm.WfugoData(nn).DefST,
-                                .GirKIND = comm.WfugoData(nn).GirKIND,
-                                .Rot = comm.WfugoData(nn).Rot,
-                                .STBHaichiInd = comm.WfugoData(nn).STBHaichiInd,
-                                .STBKaikoNo = comm.WfugoData(nn).STBKaikoNo,
-                                .STBSectionID = comm.WfugoData(nn).STBSectionID
+                            ReDim Preserve SCsimai.Sims.aW_Haichi(nb)
+                            SCsimai.Sims.aW_Haichi(nb) = New ConvData.GirPosInfo With {
+                                .DefFugo = SCsimai.Sims.aW_Haichi(nn).DefFugo,
+                                .DefSectionNo = SCsimai.Sims.aW_Haichi(nn).DefSectionNo,
+                                .DefST = SCsimai.Sims.aW_Haichi(nn).DefST,
+                                .GirKIND = SCsimai.Sims.aW_Haichi(nn).GirKIND,
+                                .Rot = SCsimai.Sims.aW_Haichi(nn).Rot,
+                                .STBHaichiInd = SCsimai.Sims.aW_Haichi(nn).STBHaichiInd,
+                                .STBKaikoNo = SCsimai.Sims.aW_Haichi(nn).STBKaikoNo,
+                                .STBSectionID = SCsimai.Sims.aW_Haichi(nn).STBSectionID
                             }
 
                             ReDim Preserve thisWall(nb - 1)
@@ -719,11 +719,11 @@ no_fx:
         For liy = 1 To nb
             njcnt = njcnt + 1
             GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
 
             ' Only walls that still have a symbol, a section and a placement index, and are of
             ' shear layout, are written.
-            If comm.WfugoData(liy).DefFugo <> "" AndAlso comm.WfugoData(liy).STBSectionID <> -1 AndAlso comm.WfugoData(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
+            If SCsimai.Sims.aW_Haichi(liy).DefFugo <> "" AndAlso SCsimai.Sims.aW_Haichi(liy).STBSectionID <> -1 AndAlso SCsimai.Sims.aW_Haichi(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
                 If thisWall(liy - 1).id.Count = 3 Then
                     ReDim Preserve thisWall(liy - 1).id(4)
                     ReDim Preserve thisWall(liy - 1).offset_x(4)
@@ -853,25 +853,25 @@ no_fx:
                 End If
 
                 ' The check record is one-based, to match the arrays it feeds.
-                comm.sectionCS.stbidnum = thisWall(liy - 1).id.Count
-                ReDim comm.sectionCS.stbIdNo(thisWall(liy - 1).id.Count)
+                ConvCommon.ConvLog.MemberRec.stbidnum = thisWall(liy - 1).id.Count
+                ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(thisWall(liy - 1).id.Count)
                 For k = 1 To thisWall(liy - 1).id.Count
-                    comm.sectionCS.stbIdNo(k) = thisWall(liy - 1).id(k - 1)
-                    comm.sectionCS.Wx(k) = wallX(k - 1)
-                    comm.sectionCS.Wy(k) = wallY(k - 1)
-                    comm.sectionCS.Wz(k) = wallZ(k - 1)
-                    comm.sectionCS.Jx(k) = posX(k - 1)
-                    comm.sectionCS.Jy(k) = posY(k - 1)
-                    comm.sectionCS.Jz(k) = posZ(k - 1)
+                    ConvCommon.ConvLog.MemberRec.stbIdNo(k) = thisWall(liy - 1).id(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wx(k) = wallX(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wy(k) = wallY(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wz(k) = wallZ(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jx(k) = posX(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jy(k) = posY(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jz(k) = posZ(k - 1)
                 Next k
 
                 '平面でない壁はエラー
                 CoordTool.CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), pa, pb, pc, pd)
                 For k = 3 To thisWall(liy - 1).id.Count - 1
                     If Not (Math.Abs(PlanePointDist(pa, pb, pc, pd, wallX(k), wallY(k), wallZ(k))) < 0.01) Then
-                        comm.sectionCS.stbErrorMes = sty.Stb_message_wallplane
-                        comm.CheckSection()  'エラーメッセージ書き込み
-                        comm.WfugoData(liy).DefFugo = ""
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = sty.Stb_message_wallplane
+                        ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
+                        SCsimai.Sims.aW_Haichi(liy).DefFugo = ""
                         GoTo next_wall
                     End If
                 Next k
@@ -901,13 +901,13 @@ no_fx:
                 Next k
 
                 wwwItem = New FileFormat.WWWHAIxStructure With {
-                    .WFugo = comm.WfugoData(liy).DefFugo,
+                    .WFugo = SCsimai.Sims.aW_Haichi(liy).DefFugo,
                     .Slit = New FileFormat.WWWHAIxStructure.SLITxStructure()
                 }
                 ' The kind is read from the wall at the placement index, not from wall liy -
                 ' 1. For a four-corner wall, kind 1 clears the flag of edge 2 (corners 2 to
                 ' 3), and kind 2 clears edge 0 (corners 0 to 1).
-                Dim buiKind As Integer = StbDocument.StbModel.StbMembers.StbWalls(comm.WfugoData(liy).STBHaichiInd).sb_kind_bui
+                Dim buiKind As Integer = StbDocument.StbModel.StbMembers.StbWalls(SCsimai.Sims.aW_Haichi(liy).STBHaichiInd).sb_kind_bui
                 wwwItem.Bui = buiKind
                 If thisWall(liy - 1).id.Count = 4 AndAlso buiKind > 0 Then
                     If buiKind = 1 Then
@@ -1018,7 +1018,7 @@ no_fx:
                 wwwHai(wwwCount).GUID = guidText
                 ' Clearing the symbol means the test at the top of this loop rejects this
                 ' entry from now on.
-                comm.WfugoData(liy).DefFugo = ""
+                SCsimai.Sims.aW_Haichi(liy).DefFugo = ""
 
                 ' direction is -1 when the first edge runs toward lower grid X along one Y
                 ' line, or toward lower grid Y along one X line. Every other edge, including
@@ -1042,7 +1042,7 @@ next_wall:
             GaugeProgress.GaugePercent(100, sty.Gauge_WriteWall)
             ret = db1.WriteWWWHAI(wwwHai, False)
             If ret <> 0 Then
-                comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+                ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             End If
         End If
 

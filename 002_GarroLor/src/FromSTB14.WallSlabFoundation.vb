@@ -222,33 +222,7 @@ Partial Public Module FromSTB14
         Shared ReadOnly Property DeveloperUse_SCTOOL$ = B
     End Class
 
-    ''' <summary>The member being checked (sectionCS: ConvLog.MemberRec) and its log, and the wall placements (aW_Haichi).</summary>
     Private NotInheritable Class comm
-        Shared Property sectionCS As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        Shared Sub CheckSection()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        Shared ReadOnly Property ErrorMsgList As List(Of String)
-            Get
-                Return ConvCommon.ConvLog.ErrorList
-            End Get
-        End Property
-        Shared Property WfugoData As ConvData.GirPosInfo()
-            Get
-                Return SCsimai.Sims.aW_Haichi
-            End Get
-            Set(value As ConvData.GirPosInfo())
-                SCsimai.Sims.aW_Haichi = value
-            End Set
-        End Property
-
         ''' <summary>
         ''' Whether the wall edge from corner k to corner k2 (grid numbers px, py, pz) stands on a
         ''' member of the job: mode 1 a girder placed between the same two grid points on the
