@@ -89,7 +89,7 @@ Partial Public Module FromSTB14
         ' A read failure records the message and leaves before any section is processed or
         ' written.
         If ret <> 0 Then
-            SCsimai.Sims.Err_List.Add(DBTBL.GetErrorMsg(ret)) : Exit Sub
+            ConvCommon.ConvLog.ErrorList.Add(DBTBL.GetErrorMsg(ret)) : Exit Sub
         End If
         ' Slot 0 of WallS is not searched. The first row with UseFlag equal to ksSImai is used,
         ' and j stays -1 when none matches.
@@ -130,10 +130,10 @@ Partial Public Module FromSTB14
 
             ' A fresh Err_Mes per section makes every warning logged in this iteration carry this
             ' section's id and name.
-            SCsimai.Sims.Err_Mes = New SCsimai.Sims.ClsErrMes
-            SCsimai.Sims.Err_Mes.SecID = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id
-            SCsimai.Sims.Err_Mes.SecName = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name
-            SCsimai.Sims.Err_Mes.SecBuzai = ksKABE
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
+            ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id
+            ConvCommon.ConvLog.SecLog.SecName = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).name
+            ConvCommon.ConvLog.SecLog.SecBuzai = ksKABE
 
             Dim isKai As Boolean = False
             ' After this call the code reads z_Haichi_W as the number of placements for this
@@ -150,7 +150,7 @@ Partial Public Module FromSTB14
             ' NonConvert_Watu. Every placement of the section gets STBSectionID = -1 and the jump
             ' to KK10 still records the placements, but no table entry is made. Both sides of And
             ' are evaluated, which is harmless here.
-            If SCsimai.Sims.ConvSetting.NonConvert_Watu_Flag = 1 And dep <= SCsimai.Sims.ConvSetting.NonConvert_Watu Then
+            If ConvData.ConvSettings.NonConvert_Watu_Flag = 1 And dep <= ConvData.ConvSettings.NonConvert_Watu Then
                 For k = 1 To z_Haichi_W
                     Buf_HaichiData(k).STBSectionID = -1
                 Next
@@ -159,8 +159,8 @@ Partial Public Module FromSTB14
 
             ' A zero depth only raises a warning. The section is still converted with ATU 0.
             If dep = 0 Then
-                SCsimai.Sims.Err_Mes.SecErrorMes = ksATUZERO
-                SimaiErrorMessage(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ksATUZERO
+                ConvCommon.ConvLog.AddSecLog(0)
             End If
             Tcl = ksGENERAL
             Tbz = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).wall_attributes
@@ -899,8 +899,8 @@ Partial Public Module FromSTB14
                                             .HTyp = ksInOutAV ' “àŠO“Ê
                                             ss = ksInsideOutSideAV
                                     End Select
-                                    SCsimai.Sims.Err_Mes.SecErrorMes = ksJYOUKENNO & ss1 & ksHUHEIWA & ss2 & ksKISOKU10 & ss & ksHEN
-                                    Call SimaiErrorMessage(0)
+                                    ConvCommon.ConvLog.SecLog.SecErrorMes = ksJYOUKENNO & ss1 & ksHUHEIWA & ss2 & ksKISOKU10 & ss & ksHEN
+                                    Call ConvCommon.ConvLog.AddSecLog(0)
                                 End If
                             End If
                             ' Cross-sectional-area entries are not turned into bar fields. They
@@ -918,8 +918,8 @@ Partial Public Module FromSTB14
                                         ty = ksKAIMENSEKI & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).A & ksDOT5 & StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecCross_Sectional_Area(kk - 1).pitch & ksMMTO5
                                     End If
                                 Next kk
-                                SCsimai.Sims.Err_Mes.SecErrorMes = ksCrossArea & tx & ksHUHEIWA & ty
-                                Call SimaiErrorMessage(0)
+                                ConvCommon.ConvLog.SecLog.SecErrorMes = ksCrossArea & tx & ksHUHEIWA & ty
+                                Call ConvCommon.ConvLog.AddSecLog(0)
                                 AddFlag = False
                             End If
                             ' Opening reinforcement given on the wall section itself is stored by
@@ -1031,7 +1031,7 @@ KKK:
                 Dim adkakunin_flag As Boolean = False
                 Dim wfugo As String = .Fugo
 
-                SCsimai.Sims.Err_Mes.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                 ' This scan checks the new section against every entry added so far, from 1 to ad.
                 ' A full match on KIND, OIB, ATU, HTyp and the bar fields reuses the existing
                 ' entry. Any difference renames this section by adding a letter to wfugo, and the
@@ -1119,7 +1119,7 @@ KKK:
                         Else
                             ' Each rename overwrites SecErrorMes, so after several renames only
                             ' the text of the last one is logged, once, when the scan ends.
-                            SCsimai.Sims.Err_Mes.SecErrorMes = ksDOUMEI & wfugo & ksJOUKEN_WILL & wfugo & Chr(Asc("a") + ch)      'à‚½‚·‚­ƒGƒ‰[‚ÌŒx‚ª‚¤‚¿‚Ì–¼ÌA‘¼‚ÍAƒAƒ‹ƒtƒ@ƒx[ƒg‚Ì‚‚É
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = ksDOUMEI & wfugo & ksJOUKEN_WILL & wfugo & Chr(Asc("a") + ch)      'à‚½‚·‚­ƒGƒ‰[‚ÌŒx‚ª‚¤‚¿‚Ì–¼ÌA‘¼‚ÍAƒAƒ‹ƒtƒ@ƒx[ƒg‚Ì‚‚É
                             ' The suffix is always built from wfugo, the name before any rename,
                             ' plus a letter that advances with ch. A section renamed twice
                             ' therefore ends up as W1b, not W1ab.
@@ -1133,7 +1133,7 @@ KKK:
                         End If
                     End If
                 Next W_ban
-                If SCsimai.Sims.Err_Mes.SecErrorMes <> "" Then Call SimaiErrorMessage(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then Call ConvCommon.ConvLog.AddSecLog(0)
                 ' The table grows in steps with ten spare slots and is trimmed to exactly ad
                 ' before it is written. Example: ad reaching 1 with UBound 0 redims to 11.
                 ad = ad + 1
@@ -1260,10 +1260,10 @@ KK10:
             z_SEC = z_SEC + 1
             Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeTitle(13))
 
-            SCsimai.Sims.Err_Mes = New SCsimai.Sims.ClsErrMes
-            SCsimai.Sims.Err_Mes.SecID = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id
-            SCsimai.Sims.Err_Mes.SecName = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
-            SCsimai.Sims.Err_Mes.SecBuzai = ksHANKANKABE
+            ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
+            ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).id
+            ConvCommon.ConvLog.SecLog.SecName = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).name
+            ConvCommon.ConvLog.SecLog.SecBuzai = ksHANKANKABE
 
 
             ' Parapet placements never take the isKai path, so no numbered-row layout is read for
@@ -1278,18 +1278,18 @@ KK10:
             dep = StbDocument.StbModel.StbSections.StbSecParapets_RC(W_z - 1).depth_T   ''‚Ø‚´@
             ' The parapet skip follows the same rule as for walls. It also logs a message naming
             ' the threshold before jumping to KK20.
-            If SCsimai.Sims.ConvSetting.NonConvert_Watu_Flag = 1 And dep <= SCsimai.Sims.ConvSetting.NonConvert_Watu Then
+            If ConvData.ConvSettings.NonConvert_Watu_Flag = 1 And dep <= ConvData.ConvSettings.NonConvert_Watu Then
                 For k = 1 To z_Haichi_W
                     Buf_HaichiData(k).STBSectionID = -1
                 Next
-                SCsimai.Sims.Err_Mes.SecErrorMes = ksDepthNoneConvert & SCsimai.Sims.ConvSetting.NonConvert_Watu & ksNoConvertEnd
-                Call SimaiErrorMessage(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ksDepthNoneConvert & ConvData.ConvSettings.NonConvert_Watu & ksNoConvertEnd
+                Call ConvCommon.ConvLog.AddSecLog(0)
                 GoTo KK20
             End If
 
             If dep = 0 Then
-                SCsimai.Sims.Err_Mes.SecErrorMes = ksATUZERO
-                SimaiErrorMessage(0)
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ksATUZERO
+                ConvCommon.ConvLog.AddSecLog(0)
             End If
 
             WallC = New FileFormat.WWWSTAxStructure()
@@ -1450,7 +1450,7 @@ KK10:
                 Dim adkakunin_flag As Boolean = False
                 Dim wfugo As String = .Fugo
 
-                SCsimai.Sims.Err_Mes.SecErrorMes = ""
+                ConvCommon.ConvLog.SecLog.SecErrorMes = ""
                 ' Only earlier parapet entries are compared here. The parapet comparison always
                 ' uses the T/Y and opening fields, since parapets never take the isKai path.
                 For W_ban As Integer = wt1 + 1 To ad         ' ”»’f
@@ -1485,7 +1485,7 @@ KK10:
                             Next k
                             GoTo KK20
                         Else
-                            SCsimai.Sims.Err_Mes.SecErrorMes = ksDOUMEI & wfugo & ksJOUKEN_WILL & wfugo & Chr(Asc("a") + ch)      'à‚½‚·‚­ƒGƒ‰[‚ÌŒx‚ª‚¤‚¿‚Ì–¼ÌA‘¼‚ÍAƒAƒ‹ƒtƒ@ƒx[ƒg‚Ì‚‚É
+                            ConvCommon.ConvLog.SecLog.SecErrorMes = ksDOUMEI & wfugo & ksJOUKEN_WILL & wfugo & Chr(Asc("a") + ch)      'à‚½‚·‚­ƒGƒ‰[‚ÌŒx‚ª‚¤‚¿‚Ì–¼ÌA‘¼‚ÍAƒAƒ‹ƒtƒ@ƒx[ƒg‚Ì‚‚É
                             .Fugo = wfugo & Chr(Asc("a") + ch)
                             For k = 1 To z_Haichi_W
                                 Buf_HaichiData(k).DefFugo = .Fugo
@@ -1494,7 +1494,7 @@ KK10:
                         End If
                     End If
                 Next W_ban
-                If SCsimai.Sims.Err_Mes.SecErrorMes <> "" Then Call SimaiErrorMessage(0)
+                If ConvCommon.ConvLog.SecLog.SecErrorMes <> "" Then Call ConvCommon.ConvLog.AddSecLog(0)
 
                 ' wSYU is set only for a parapet that is actually added; the reuse path jumps past
                 ' this line. Parapets are always written in mode 1.
@@ -1573,14 +1573,14 @@ KK20:
         If wSYU Then
             kkk = DBJOB.WriteWWWSTA(1, WallS14)
             If kkk <> 0 Then
-                SCsimai.Sims.Err_List.Add(DBJOB.GetErrorMsg(kkk))
+                ConvCommon.ConvLog.ErrorList.Add(DBJOB.GetErrorMsg(kkk))
                 Exit Sub
             End If
         End If
         If wt16 Then
             kkk = DBJOB.WriteWWWSTA(2, WallS14)
             If kkk <> 0 Then
-                SCsimai.Sims.Err_List.Add(DBJOB.GetErrorMsg(kkk))
+                ConvCommon.ConvLog.ErrorList.Add(DBJOB.GetErrorMsg(kkk))
                 Exit Sub
             End If
         End If

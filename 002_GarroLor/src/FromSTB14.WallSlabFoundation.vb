@@ -135,35 +135,11 @@ Partial Public Module FromSTB14
     End Class
 
     ''' <summary>
-    ''' The wall and parapet section step's state (FromSTB14.WallSections) under its older names: the section
-    ''' being converted and its log (ConvLog.SecLog, AddSecLog), the error list (ConvLog.ErrorList),
-    ''' the options (ConvData.ConvSettings), and the placements it gives each wall (aW_Haichi, read
-    ''' back by the wall step as dbx.WallBuzai) and each parapet (ab.b.aap).
+    ''' The wall and parapet section step's placements (FromSTB14.WallSections): the placements it gives
+    ''' each wall (aW_Haichi, read back by the wall steps) and each parapet (ab.b.aap).
     ''' </summary>
     Private NotInheritable Class SCsimai
         NotInheritable Class Sims
-            ''' <summary>The section record type of the log: ConvLog.SecLogStructure.</summary>
-            Class ClsErrMes
-                Inherits ConvCommon.ConvLog.SecLogStructure
-            End Class
-            Shared Property Err_Mes As ConvCommon.ConvLog.SecLogStructure
-                Get
-                    Return ConvCommon.ConvLog.SecLog
-                End Get
-                Set(value As ConvCommon.ConvLog.SecLogStructure)
-                    ConvCommon.ConvLog.SecLog = value
-                End Set
-            End Property
-            Shared ReadOnly Property Err_List As List(Of String)
-                Get
-                    Return ConvCommon.ConvLog.ErrorList
-                End Get
-            End Property
-            Shared ReadOnly Property ConvSetting As StbConvert.ConvOption
-                Get
-                    Return StbConvert.ConvData.ConvSettings
-                End Get
-            End Property
             ''' <summary>Each wall of the file (1-based, in StbWalls order): its section, mark and section row.</summary>
             Friend Shared aW_Haichi() As ConvData.GirPosInfo
             ''' <summary>Each parapet of the file (1-based): ab.b.aap, which the parapet step reads.</summary>
@@ -177,11 +153,6 @@ Partial Public Module FromSTB14
             End Property
         End Class
     End Class
-
-    ''' <summary>Records the section being converted (SecLog) with its message: ConvLog.AddSecLog.</summary>
-    Private Sub SimaiErrorMessage(ByVal kind As Integer)
-        ConvCommon.ConvLog.AddSecLog(kind)
-    End Sub
 
     ''' <summary>The wall openings the wall step (FromSTB14.WallPlacements) converts, under its names for them.</summary>
     Private NotInheritable Class dbx
