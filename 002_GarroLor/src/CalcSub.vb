@@ -218,16 +218,12 @@ Public Class CalcSub
     ''' each along its edge to where the edge meets the plane. An edge parallel to the plane keeps
     ''' its corner.
     ''' </summary>
-    Public Shared Sub CoordMoveRotate3D(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
+    Public Shared Sub CutBoxEnd(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
         For k As Integer = 1 To 4
             Dim cp As Point3D = Nothing
             If CalcCrossLinePlane(p(k), p(k + 4), Plane, cp) = -1 Then Continue For
             If Side = 0 Then p(k) = cp Else p(k + 4) = cp
         Next
-    End Sub
-
-    Public Shared Sub CutBoxEnd(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
-        CoordMoveRotate3D(p, Plane, Side)
     End Sub
 
     ''' <summary>Adds the corners 1 to 8 as a new solid at the end of Solids, tagged with Index.</summary>

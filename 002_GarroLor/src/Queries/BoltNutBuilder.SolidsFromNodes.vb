@@ -95,8 +95,8 @@ Partial Friend Class BoltNutBuilder
                         CalcSub.CoordWidth3D(p1, p2, w, p)
                         ' The two ends are cut by horizontal planes at the height of p1 and p2.
                         ' The last argument picks the end, 0 for the start and 1 for the end.
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
                         CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Simple, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
@@ -116,8 +116,8 @@ Partial Friend Class BoltNutBuilder
                         Dim w As Double = polyY(i, 0)
                         '従来形状
                         CalcSub.CoordWidth3D(p1, p2, w, p)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
                         CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
@@ -173,8 +173,8 @@ Partial Friend Class BoltNutBuilder
             CoordTool.KeiVec(p1.x, p1.y, p1.z, p2.x, p2.y, p2.z, AXx, AXy, AXz)
             ' Both end cuts use the p1-to-p2 direction as the plane normal, so here the ends are
             ' square to the member axis, not horizontal.
-            CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(p1.x, p1.y, p1.z, AXx, AXy, AXz), 0)
-            CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(p2.x, p2.y, p2.z, AXx, AXy, AXz), 1)
+            CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p1.x, p1.y, p1.z, AXx, AXy, AXz), 0)
+            CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p2.x, p2.y, p2.z, AXx, AXy, AXz), 1)
             '配列に格納
             CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Simple, False)
             CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Detail, False)
@@ -315,8 +315,8 @@ Partial Friend Class BoltNutBuilder
                     p(i).y = p1.y
                     p(i).z = p1.z
                 Next
-                CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
-                CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
+                CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
+                CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
                 CalcSub.CoordToCollisionData(p, SapoData, 0)
                 '基礎の処理
                 If FileFormat.ColumnHaiData.Fks.LW > 0 Or FileFormat.ColumnHaiData.Fks.DW > 0 Or FileFormat.ColumnHaiData.Fks.RW > 0 Or FileFormat.ColumnHaiData.Fks.UW > 0 Then
@@ -358,8 +358,8 @@ Partial Friend Class BoltNutBuilder
                     End If
                     ' The footing ends are cut again after the widening, at the same two end
                     ' heights as the column.
-                    CalcSub.CoordMoveRotate3D(pBase, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
-                    CalcSub.CoordMoveRotate3D(pBase, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
+                    CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
+                    CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
                     CalcSub.CoordToCollisionData(pBase, SapoData2, 0)
                 End If
         End Select
