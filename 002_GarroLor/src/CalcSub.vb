@@ -227,7 +227,7 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>Adds the corners 1 to 8 as a new solid at the end of Solids, tagged with Index.</summary>
-    Public Shared Sub CoordToCollisionData(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
+    Public Shared Sub AddSolid(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
         Dim n As Integer = UBound(p)
         Dim sol As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(n) With {.PointFlag = Index}
         For i As Integer = 1 To n
@@ -237,9 +237,6 @@ Public Class CalcSub
         Solids(UBound(Solids)) = sol
     End Sub
 
-    Public Shared Sub AddSolid(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
-        CoordToCollisionData(p, Solids, Index)
-    End Sub
 #End Region
 
 #Region "作図"
@@ -262,8 +259,8 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>The twelve edges of the box p (corners 1 to 8) drawn on the view plane.</summary>
-    Public Shared Sub CoordToCollisionData(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
-                                           ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
+    Public Shared Sub DrawBoxEdges(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
+                                   ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
         If Solid IsNot Nothing AndAlso Solid.PointNot AndAlso Not Hidden Then Exit Sub
         For k As Integer = 0 To BoxEdges.GetUpperBound(0)
             Dim a As Point3D = p(BoxEdges(k, 0)), b As Point3D = p(BoxEdges(k, 1))
@@ -274,16 +271,11 @@ Public Class CalcSub
         Next
     End Sub
 
-    Public Shared Sub DrawBoxEdges(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
-                         ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
-        CoordToCollisionData(sCode, Plane, LineID, Solid, p, Lines, Hidden)
-    End Sub
-
     ''' <summary>
     ''' The outline of a solid in plan: an eight-point solid as a box, any other as the ring of its
     ''' points 1 to PointNum.
     ''' </summary>
-    Public Shared Sub SolidToLineBy2dimension(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
+    Public Shared Sub DrawSolidOutline(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
         If Solid Is Nothing OrElse Solid.PointNum < 2 Then Exit Sub
         Dim pts() As FileFormat.Polygon3DArrayxStructure.Polygon3DPoint = Solid.Points
         If Solid.PointNum = 8 Then
@@ -296,18 +288,6 @@ Public Class CalcSub
                 AddEdge(Lines, pts(i).X, pts(i).Y, pts(j).X, pts(j).Y)
             Next
         End If
-    End Sub
-
-    Public Shared Sub CoordToCollisionData(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(sCode, Solid, Lines)
-    End Sub
-
-    Public Shared Sub DrawSolidOutline(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(sCode, Solid, Lines)
-    End Sub
-
-    Public Shared Sub KAI1SinglePolygon(ByVal Kai1 As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(Kai1, Solid, Lines)
     End Sub
 #End Region
 

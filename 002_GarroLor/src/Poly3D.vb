@@ -267,7 +267,7 @@ Public Class Poly3D
                 Dim p() As Point3D = Nothing
                 CalcSub.CoordBox3D(s, e, {-w, w, w, -w}, {-d, -d, d, d}, p)
                 CalcSub.RotateCorners(hai.Angle, s, e, p)
-                CalcSub.CoordToCollisionData(p, solids, 0)
+                CalcSub.AddSolid(p, solids, 0)
             End If
             ret.Add(New FileFormat.Polygon3DArrayxStructure With {
                 .LineID = 3302, .MarkID = 3301, .HaiRec = hai.GID, .StaRec = staRec, .FgoName = fugo, .GUID = hai.GUID,
@@ -303,7 +303,7 @@ Public Class Poly3D
             CalcSub.CoordBox3D(b, t, {-w, w, w, -w}, {-d, -d, d, d}, p)
             CalcSub.RotateCorners(hai.Angle, b, t, p)
             Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
-            CalcSub.CoordToCollisionData(p, solids, 0)
+            CalcSub.AddSolid(p, solids, 0)
             ret.Add(New FileFormat.Polygon3DArrayxStructure With {
                 .LineID = 2002, .MarkID = 2001, .HaiRec = hai.GID, .StaRec = staRec, .FgoName = fugo, .GUID = hai.GUID,
                 .Buzai1 = sta.BB1, .Buzai2 = sta.BB2, .FloorStart = z, .FloorEnd = z,
@@ -368,7 +368,7 @@ Public Class Poly3D
         Dim p() As Point3D = Nothing
         CalcSub.CoordBox3D(s, e, {-w, w, w, -w}, {-d, -d, 0, 0}, p)
         Dim solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid = {New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid}
-        CalcSub.CoordToCollisionData(p, solids, 0)
+        CalcSub.AddSolid(p, solids, 0)
         Return New FileFormat.Polygon3DArrayxStructure With {
             .Buzai1 = sta.CBB,
             .Buzai2 = sta.CDD,

@@ -97,7 +97,7 @@ Partial Friend Class BoltNutBuilder
                         ' The last argument picks the end, 0 for the start and 1 for the end.
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
-                        CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Simple, False)
+                        CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Simple, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
@@ -105,7 +105,7 @@ Partial Friend Class BoltNutBuilder
                             ply.Points(ii).y = Sy(i, ii)
                             ply.Points(ii).z = Sz(i, ii)
                         Next
-                        CalcSub.CoordToCollisionData(sCode, ply, retData.Simple)
+                        CalcSub.DrawSolidOutline(sCode, ply, retData.Simple)
                     End If
                 Next
                 For i As Integer = 1 To UBound(polyX)
@@ -118,7 +118,7 @@ Partial Friend Class BoltNutBuilder
                         CalcSub.CoordWidth3D(p1, p2, w, p)
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
-                        CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
+                        CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
@@ -126,7 +126,7 @@ Partial Friend Class BoltNutBuilder
                             ply.Points(ii).y = polyY(i, ii)
                             ply.Points(ii).z = polyZ(i, ii)
                         Next
-                        CalcSub.CoordToCollisionData(sCode, ply, retData.Detail)
+                        CalcSub.DrawSolidOutline(sCode, ply, retData.Detail)
                     End If
                 Next
             End If
@@ -145,8 +145,8 @@ Partial Friend Class BoltNutBuilder
         ' SolidNum must not exceed the upper bound of Solids, and 0 gives an empty result.
         Dim retData As New Poly3D.PolyDataArrangeDraw
         For cnt As Integer = 1 To plyData.SolidNum
-            CalcSub.CoordToCollisionData(sCode, plyData.Solids(cnt), retData.Simple)
-            CalcSub.CoordToCollisionData(sCode, plyData.Solids(cnt), retData.Detail)
+            CalcSub.DrawSolidOutline(sCode, plyData.Solids(cnt), retData.Simple)
+            CalcSub.DrawSolidOutline(sCode, plyData.Solids(cnt), retData.Detail)
         Next
         Return retData
     End Function
@@ -176,8 +176,8 @@ Partial Friend Class BoltNutBuilder
             CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p1.x, p1.y, p1.z, AXx, AXy, AXz), 0)
             CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p2.x, p2.y, p2.z, AXx, AXy, AXz), 1)
             '配列に格納
-            CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Simple, False)
-            CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Detail, False)
+            CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Simple, False)
+            CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Detail, False)
         Next
         Return retData
     End Function
@@ -317,7 +317,7 @@ Partial Friend Class BoltNutBuilder
                 Next
                 CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
                 CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
-                CalcSub.CoordToCollisionData(p, SapoData, 0)
+                CalcSub.AddSolid(p, SapoData, 0)
                 '基礎の処理
                 If FileFormat.ColumnHaiData.Fks.LW > 0 Or FileFormat.ColumnHaiData.Fks.DW > 0 Or FileFormat.ColumnHaiData.Fks.RW > 0 Or FileFormat.ColumnHaiData.Fks.UW > 0 Then
                     ' pBase gets new Point3D copies of p, so moving pBase leaves the column
@@ -360,7 +360,7 @@ Partial Friend Class BoltNutBuilder
                     ' heights as the column.
                     CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
                     CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
-                    CalcSub.CoordToCollisionData(pBase, SapoData2, 0)
+                    CalcSub.AddSolid(pBase, SapoData2, 0)
                 End If
         End Select
         '配列に格納

@@ -21,8 +21,8 @@ Namespace Global.Queries
                         ' PointNot marks the section outlines and slit frames that BuildPolySolids
                         ' appends, so they are left out of the side view.
                         If ArrayX.Solids(I).PointNot = True Then GoTo NEXTNO
-                        CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Simple)
-                        CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Detail)
+                        CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Simple)
+                        CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Detail)
 NEXTNO:
                     Next
                 Case Else
@@ -31,11 +31,11 @@ NEXTNO:
                         ' such as 45 degrees, matches neither view and falls to the outline
                         ' branch.
                         If Kai1 = AxisConstants.正面図名() And Abs(ArrayX.Solids(I).Points(1).y - ArrayX.Solids(I).Points(2).y) < Abs(ArrayX.Solids(I).Points(1).x - ArrayX.Solids(I).Points(2).x) Then
-                            CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Simple)
-                            CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Detail)
+                            CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Simple)
+                            CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Detail)
                         ElseIf Kai1 = AxisConstants.平面図名() And Abs(ArrayX.Solids(I).Points(1).y - ArrayX.Solids(I).Points(2).y) > Abs(ArrayX.Solids(I).Points(1).x - ArrayX.Solids(I).Points(2).x) Then
-                            CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Simple)
-                            CalcSub.KAI1SinglePolygon(Kai1, ArrayX.Solids(I), r.Detail)
+                            CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Simple)
+                            CalcSub.DrawSolidOutline(Kai1, ArrayX.Solids(I), r.Detail)
                         Else
                             I = ArrayX.SolidNum
                             ' Only the first half of the points forms the outline, closed back to

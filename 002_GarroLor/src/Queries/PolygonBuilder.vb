@@ -494,8 +494,8 @@ EXITROOP:
                 ' Detail.
                 For i1 = 1 To SBIMpolygonArray.SolidNum
                     If SBIMpolygonArray.Solids(i1).PointNot = False Then
-                        GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i1), retval.Simple)
-                        GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i1), retval.Detail)
+                        GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i1), retval.Simple)
+                        GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i1), retval.Detail)
                     End If
                 Next
             Case Else
@@ -521,13 +521,13 @@ EXITROOP:
                     ' equal X and Y change falls to the outline branch in both views.
                     If Dspstr = AxisConstants.ViewYZ() And Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).y - SBIMpolygonArray.Solids(i2).Points(2).y) < Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).x - SBIMpolygonArray.Solids(i2).Points(2).x) Then
                         If SBIMpolygonArray.Solids(i2).PointNum > 4 Then
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
                         End If
                     ElseIf Dspstr = AxisConstants.ViewXZ() And Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).y - SBIMpolygonArray.Solids(i2).Points(2).y) > Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).x - SBIMpolygonArray.Solids(i2).Points(2).x) Then
                         If SBIMpolygonArray.Solids(i2).PointNum > 4 Then
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
                         End If
                     Else
                         i = SBIMpolygonArray.SolidNum
