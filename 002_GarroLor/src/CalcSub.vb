@@ -176,7 +176,7 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>The eight corners (1 to 8) of a square member of half width w from p1 to p2.</summary>
-    Public Shared Sub CoordWidth3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
+    Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
         CoordBox3D(p1, p2, {-w, w, w, -w}, {-w, -w, w, w}, p)
     End Sub
 
@@ -197,10 +197,6 @@ Public Class CalcSub
             Next
         Next
         If p(0) Is Nothing Then p(0) = New Point3D
-    End Sub
-
-    Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
-        CoordWidth3D(p1, p2, w, p)
     End Sub
 
     ''' <summary>Turns the eight corners by deg degrees about the member axis from s to e.</summary>

@@ -84,7 +84,7 @@ Partial Friend Class BoltNutBuilder
                 For i As Integer = 1 To UBound(Sx)
                     ' A row whose column 0 is -1 holds a solid in axis form. Points 1 and 2 are
                     ' its two ends, and column 0 of the Y array carries PointFlag as the width for
-                    ' CoordWidth3D. BuildSolidsFromNodes writes Sapo members this way, for example
+                    ' SquareBoxCorners. BuildSolidsFromNodes writes Sapo members this way, for example
                     ' DY = 600 gives PointFlag 300.
                     If Sx(i, 0) = -1 Then
                         Dim p(0 To 8) As CoordTool.Point3D
@@ -92,7 +92,7 @@ Partial Friend Class BoltNutBuilder
                         Dim p2 As New CoordTool.Point3D(Sx(i, 2), Sy(i, 2), Sz(i, 2))
                         Dim w As Double = Sy(i, 0)
                         '従来形状
-                        CalcSub.CoordWidth3D(p1, p2, w, p)
+                        CalcSub.SquareBoxCorners(p1, p2, w, p)
                         ' The two ends are cut by horizontal planes at the height of p1 and p2.
                         ' The last argument picks the end, 0 for the start and 1 for the end.
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
@@ -115,7 +115,7 @@ Partial Friend Class BoltNutBuilder
                         Dim p2 As New CoordTool.Point3D(polyX(i, 2), polyY(i, 2), polyZ(i, 2))
                         Dim w As Double = polyY(i, 0)
                         '従来形状
-                        CalcSub.CoordWidth3D(p1, p2, w, p)
+                        CalcSub.SquareBoxCorners(p1, p2, w, p)
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
                         CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
                         CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
@@ -167,7 +167,7 @@ Partial Friend Class BoltNutBuilder
             Dim p2 As New CoordTool.Point3D(plyData.Solids(cnt).Points(2).x, plyData.Solids(cnt).Points(2).y, plyData.Solids(cnt).Points(2).z)
             Dim w As Double = plyData.Solids(cnt).PointFlag
             '従来形状
-            CalcSub.CoordWidth3D(p1, p2, w, p)
+            CalcSub.SquareBoxCorners(p1, p2, w, p)
             '移動回転
             Dim AXx, AXy, AXz As Double
             CoordTool.KeiVec(p1.x, p1.y, p1.z, p2.x, p2.y, p2.z, AXx, AXy, AXz)

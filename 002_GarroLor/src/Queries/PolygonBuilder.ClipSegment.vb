@@ -5,7 +5,7 @@ Partial Friend Class PolygonBuilder
 
     ''' <summary>The eight corners of an axis-form solid from p0 to p1 with half width th (width is the wall's, not the solid's).</summary>
     Private Shared Sub AxisSolidCorners(ByVal p0 As Point3D, ByVal p1 As Point3D, ByVal th As Double, ByVal width As Double, ByRef corners() As Point3D)
-        CalcSub.CoordWidth3D(p0, p1, th, corners)
+        CalcSub.SquareBoxCorners(p0, p1, th, corners)
     End Sub
 
     ''' <summary>
