@@ -3,11 +3,6 @@ Imports GarroLor.CoordTool
 Namespace Global.Queries
 Partial Friend Class PolygonBuilder
 
-    ''' <summary>The eight corners of an axis-form solid from p0 to p1 with half width th (width is the wall's, not the solid's).</summary>
-    Private Shared Sub AxisSolidCorners(ByVal p0 As Point3D, ByVal p1 As Point3D, ByVal th As Double, ByVal width As Double, ByRef corners() As Point3D)
-        CalcSub.SquareBoxCorners(p0, p1, th, corners)
-    End Sub
-
     ''' <summary>
     ''' Appends to pieces (after its current upper bound) the parts of the segment that lie on a
     ''' layer, seen in the view of observeMatrix: each layer is the face of its corners 1 to 4.

@@ -72,13 +72,13 @@ Partial Friend Class PolygonBuilder
                         For j = 1 To UBound(pointx)
                             Dim vs(8) As Point3D
                             ' A -1 in column 0 marks a record given by two points and an angle in
-                            ' pointy(j, 0); AxisSolidCorners builds its 8 corners from these and width.
+                            ' pointy(j, 0); SquareBoxCorners builds its 8 corners from these.
                             ' Otherwise the 8 corners are stored directly.
                             If pointx(j, 0) = -1 Then
                                 Dim th As Double = pointy(j, 0)
                                 Dim p0 As New Point3D(pointx(j, 1), pointy(j, 1), pointz(j, 1))
                                 Dim p1 As New Point3D(pointx(j, 2), pointy(j, 2), pointz(j, 2))
-                                Call AxisSolidCorners(p0, p1, th, width, vs)
+                                Call CalcSub.SquareBoxCorners(p0, p1, th, vs)
 
                             Else
 
