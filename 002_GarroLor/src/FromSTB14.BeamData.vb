@@ -418,11 +418,11 @@ Partial Public Module FromSTB14
 		Dim ZS As Integer
 		Dim ZE As Integer
 
-		If STB14Instance.StbModel.StbMembers.StbGirders IsNot Nothing Then
+		If stb14.StbModel.StbMembers.StbGirders IsNot Nothing Then
 
-			For N = 1 To STB14Instance.StbModel.StbMembers.StbGirders.Count
+			For N = 1 To stb14.StbModel.StbMembers.StbGirders.Count
 
-				GirderSecID = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).id_section
+				GirderSecID = stb14.StbModel.StbMembers.StbGirders(N - 1).id_section
 
 				If GirderSecID = SecID Then
 					Num = Num + 1
@@ -432,8 +432,8 @@ Partial Public Module FromSTB14
 					Duar(Num).STBHaichiInd = N - 1
 					Duar(Num).STBSectionID = GirderSecID
 
-					INDNODE1 = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).idNode_start
-					INDNODE2 = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).idNode_end
+					INDNODE1 = stb14.StbModel.StbMembers.StbGirders(N - 1).idNode_start
+					INDNODE2 = stb14.StbModel.StbMembers.StbGirders(N - 1).idNode_end
 
 					Dim IND1 As Integer = NodeIndexById(INDNODE1)
 					Dim IND2 As Integer = NodeIndexById(INDNODE2)
@@ -451,7 +451,7 @@ Partial Public Module FromSTB14
 					' the next matching girder sets it again. When the start node is of the marked
 					' kind and ContainsJT2 is set, the end node's Z is used instead.
 					If F = 0 Then
-						If IND1 <> -1 AndAlso STB14Instance.StbModel.StbNodes(IND1).kind = Msg.NodeKindKey() And ContainsJT2 Then
+						If IND1 <> -1 AndAlso stb14.StbModel.StbNodes(IND1).kind = Msg.NodeKindKey() And ContainsJT2 Then
 							If ZE > 0 Then
 								F = ZE
 							End If
@@ -463,7 +463,7 @@ Partial Public Module FromSTB14
 					End If
 
 					If L = 0 Then
-						If IND2 <> -1 AndAlso STB14Instance.StbModel.StbNodes(IND2).kind = Msg.NodeKindKey() And ContainsJT2 Then
+						If IND2 <> -1 AndAlso stb14.StbModel.StbNodes(IND2).kind = Msg.NodeKindKey() And ContainsJT2 Then
 							If ZS > 0 Then
 								L = ZS
 							End If
@@ -477,10 +477,10 @@ Partial Public Module FromSTB14
 					' Takes the first positive joint id, start before end, from the first matching
 					' girder that has one.
 					If JT2ID = 0 Then
-						If STB14Instance.StbModel.StbMembers.StbGirders(N - 1).joint_id_start > 0 Then
-							JT2ID = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).joint_id_start
-						ElseIf STB14Instance.StbModel.StbMembers.StbGirders(N - 1).joint_id_end > 0 Then
-							JT2ID = STB14Instance.StbModel.StbMembers.StbGirders(N - 1).joint_id_end
+						If stb14.StbModel.StbMembers.StbGirders(N - 1).joint_id_start > 0 Then
+							JT2ID = stb14.StbModel.StbMembers.StbGirders(N - 1).joint_id_start
+						ElseIf stb14.StbModel.StbMembers.StbGirders(N - 1).joint_id_end > 0 Then
+							JT2ID = stb14.StbModel.StbMembers.StbGirders(N - 1).joint_id_end
 						End If
 					End If
 				End If

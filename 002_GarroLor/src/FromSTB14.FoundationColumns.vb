@@ -83,10 +83,10 @@ Partial Public Module FromSTB14
         ReDim CccXX(0 To 0)
         CccXX(0) = New FileFormat.CCCSTAxStructure
 
-        If p14.StbModel.StbMembers.StbFoundationColumns Is Nothing = True Then
+        If stb14.StbModel.StbMembers.StbFoundationColumns Is Nothing = True Then
             Exit Sub
         End If
-        If p14.StbModel.StbSections.StbSecColumns_RC Is Nothing = True Then
+        If stb14.StbModel.StbSections.StbSecColumns_RC Is Nothing = True Then
             Exit Sub
         End If
 
@@ -94,20 +94,20 @@ Partial Public Module FromSTB14
         Dim tTotal As Integer
 
         tCount = 0
-        tTotal = p14.StbModel.StbMembers.StbFoundationColumns.Count
+        tTotal = stb14.StbModel.StbMembers.StbFoundationColumns.Count
         GaugeProgress.GaugePercent(tCount, p14Fw(4))
 
         Dim CCsort() As Integer
         ' CCsort maps an RC section id to its index in StbSecColumns_RC, and unused ids hold -1.
-        ReDim CCsort(0 To p14.StbModel.StbSections.StbSecColumns_RC.Count)
+        ReDim CCsort(0 To stb14.StbModel.StbSections.StbSecColumns_RC.Count)
 
         j = 0
-        For i = 1 To p14.StbModel.StbSections.StbSecColumns_RC.Count + 1
+        For i = 1 To stb14.StbModel.StbSections.StbSecColumns_RC.Count + 1
             CCsort(i - 1) = -1
         Next i
 
-        For i = 1 To p14.StbModel.StbSections.StbSecColumns_RC.Count
-            k = p14.StbModel.StbSections.StbSecColumns_RC.Item(i - 1).id
+        For i = 1 To stb14.StbModel.StbSections.StbSecColumns_RC.Count
+            k = stb14.StbModel.StbSections.StbSecColumns_RC.Item(i - 1).id
             ' A section id past the current bound grows the array to id+100 and fills the new
             ' slots with -1, so ids need not be dense or ordered.
             If UBound(CCsort, 1) < k Then
@@ -129,47 +129,47 @@ Partial Public Module FromSTB14
 
         Dim sIndsec As Integer
 
-        ReDim FccXX(0 To p14.StbModel.StbMembers.StbFoundationColumns.Count)
-        ReDim CccXX(0 To p14.StbModel.StbSections.StbSecColumns_RC.Count)
-        ReDim CccI(0 To p14.StbModel.StbSections.StbSecColumns_RC.Count)
-        For i = 1 To p14.StbModel.StbSections.StbSecColumns_RC.Count
+        ReDim FccXX(0 To stb14.StbModel.StbMembers.StbFoundationColumns.Count)
+        ReDim CccXX(0 To stb14.StbModel.StbSections.StbSecColumns_RC.Count)
+        ReDim CccI(0 To stb14.StbModel.StbSections.StbSecColumns_RC.Count)
+        For i = 1 To stb14.StbModel.StbSections.StbSecColumns_RC.Count
             CccI(i - 1) = -1
         Next i
 
         tCount = 0
 
-        For i = 1 To p14.StbModel.StbMembers.StbFoundationColumns.Count
+        For i = 1 To stb14.StbModel.StbMembers.StbFoundationColumns.Count
 
             tCount += 1
             ' Percent progress, for example 3 of 12 columns gives 25. The loop runs only when
             ' tTotal is at least 1, so there is no division by zero.
             GaugeProgress.GaugePercent(CInt(tCount / tTotal * 100), p14Fw(4))
 
-            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.axo, .stbId = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id, .stbName = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).name, .stbIdsec = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section, .stbidnum = 1}
-            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = ab.di.axo, .stbId = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).id, .stbName = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).name, .stbIdsec = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section, .stbidnum = 1}
+            ConvCommon.ConvLog.MemberRec.stbIdNo(1) = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
 
             ' A section id above the largest known id is rejected here. An id inside the range
             ' with no section yields -1 and is rejected later, once the coordinates are in the
             ' error buffer.
-            If p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section > UBound(CCsort, 1) Then
+            If stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section > UBound(CCsort, 1) Then
                 sIndsec = -1
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention17
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             Else
-                sIndsec = CCsort(p14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section)
+                sIndsec = CCsort(stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).id_section)
             End If
 
-            tKisoX = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_X
-            tKisoY = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_Y
-            tKisoZp = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_Z
+            tKisoX = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_X
+            tKisoY = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_Y
+            tKisoZp = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).offset_Z
             Ex = tKisoX
             Ey = tKisoY
             ' The bottom end lies one column length below the node, for example length 1500 gives
             ' -1500.
-            tKisoZb = -p14.StbModel.StbMembers.StbFoundationColumns(i - 1).length
+            tKisoZb = -stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).length
 
-            NodeId1 = p14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
+            NodeId1 = stb14.StbModel.StbMembers.StbFoundationColumns(i - 1).idNode
             NodeNo1 = NodeId1
             ' NodeIndexById maps the file's node id to the axis index, and -1 means the node was not
             ' registered.
@@ -186,9 +186,9 @@ Partial Public Module FromSTB14
             JiriZ1 = NodeAxes.Zpos(NodeId2)
             IndNode = JikuTool.INDNODE(JiriX1, JiriY1, JiriZ1)
 
-            Ix1 = p14.StbModel.StbNodes(NodeId2).x + tKisoX
-            Iy1 = p14.StbModel.StbNodes(NodeId2).y + tKisoY
-            Iz1 = p14.StbModel.StbNodes(NodeId2).z + tKisoZp
+            Ix1 = stb14.StbModel.StbNodes(NodeId2).x + tKisoX
+            Iy1 = stb14.StbModel.StbNodes(NodeId2).y + tKisoY
+            Iz1 = stb14.StbModel.StbNodes(NodeId2).z + tKisoZp
 
             ' The offsets are measured from the job grid node at the axis intersection and rounded
             ' with ab.b.aan. For example, node x 5000 plus offset 100, against a grid node at 5000,
@@ -205,9 +205,9 @@ Partial Public Module FromSTB14
             JiriZ2 = NodeAxes.Zpos(NodeId2)
             IndBuzai = JikuTool.INDNODE(JiriX2, JiriY2, JiriZ2)
 
-            Ix2 = p14.StbModel.StbNodes(NodeId2).x + Ex
-            Iy2 = p14.StbModel.StbNodes(NodeId2).y + Ey
-            Iz2 = p14.StbModel.StbNodes(NodeId2).z + tKisoZb
+            Ix2 = stb14.StbModel.StbNodes(NodeId2).x + Ex
+            Iy2 = stb14.StbModel.StbNodes(NodeId2).y + Ey
+            Iz2 = stb14.StbModel.StbNodes(NodeId2).z + tKisoZb
 
             Ex = CDbl(Format(Ix2 - JobData.KeiNode(IndBuzai).PosiX, ab.b.aan))
             Ey = CDbl(Format(Iy2 - JobData.KeiNode(IndBuzai).PosiY, ab.b.aan))
@@ -227,21 +227,21 @@ Partial Public Module FromSTB14
             End If
 
             ' A column no longer than 1.0 in either direction is rejected.
-            If Math.Abs(p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).length) <= 1.0# Then
+            If Math.Abs(stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).length) <= 1.0# Then
                 'error
                 ConvCommon.ConvLog.MemberRec.stbErrorMes = di.StbAttention18
                 ConvCommon.ConvLog.AddMemberLog()
                 Continue For
             End If
 
-            Ksymbol = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).name
+            Ksymbol = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).name
 
             Cc = New FileFormat.FCCHAIxStructure
             Cc.ST = 1
             Cc.NodeID = IndBuzai
             Cc.Fugo = Ksymbol
 
-            Cc.Angle = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).rotate
+            Cc.Angle = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).rotate
 
             Cc.X = JobData.KeiNode(IndNode).VID1
             Cc.Y = JobData.KeiNode(IndNode).VID2
@@ -263,11 +263,11 @@ Partial Public Module FromSTB14
             End If
 
             With Cc.Fks
-                .LW = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_X
-                .RW = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_end_X
-                .DW = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_Y
-                .UW = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_end_Y
-                .MW = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_X       'モデルの取得次第で
+                .LW = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_X
+                .RW = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_end_X
+                .DW = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_Y
+                .UW = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_end_Y
+                .MW = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).thickness_ex_start_X       'モデルの取得次第で
             End With
 
             With Cc.Kbr
@@ -292,7 +292,7 @@ Partial Public Module FromSTB14
             Cc.Fugo = CccXX(CccI(sIndsec)).Fugo
 
             'コンクリート強度
-            rstrengthconcrete = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_concrete
+            rstrengthconcrete = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_concrete
 
             tstrengthconcrete = "": tX = 0.0#
             ConvertFcCode(tstrengthconcrete, tX, rstrengthconcrete, "", 0.0#)
@@ -310,8 +310,8 @@ Partial Public Module FromSTB14
             End If
 
             'FCCが1層のみなので
-            zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_main
-            Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_main
+            zaijiryocode = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_main
+            Kstrength = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_main
             If zaijiryocode <> "" Then
                 ' The first character of the bar code is dropped and the rest is read as a number,
                 ' for example "D25" gives 25. Val returns 0 for a non-numeric rest. Only a
@@ -322,8 +322,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_2nd_main
-            Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_2nd_main
+            zaijiryocode = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_2nd_main
+            Kstrength = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_2nd_main
             If zaijiryocode <> "" Then
                 Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
@@ -331,8 +331,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_band
-            Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_band
+            zaijiryocode = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_band
+            Kstrength = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_band
             If zaijiryocode <> "" Then
                 ' Band bars are recorded only when the code starts with di.Toku3.
                 If Mid(zaijiryocode, 1, 1) = di.Toku3 Then
@@ -344,8 +344,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_bar_spacing
-            Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_bar_spacing
+            zaijiryocode = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_bar_spacing
+            Kstrength = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_bar_spacing
             If zaijiryocode <> "" Then
                 Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
@@ -354,8 +354,8 @@ Partial Public Module FromSTB14
                 End If
             End If
 
-            zaijiryocode = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_axial
-            Kstrength = p14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_axial
+            zaijiryocode = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).D_reinforcement_axial
+            Kstrength = stb14.StbModel.StbSections.StbSecColumns_RC.Item(sIndsec).strength_reinforcement_axial
             If zaijiryocode <> "" Then
                 Fnum = g_aryRebar(CInt(Val(zaijiryocode.Substring(1))))
                 If Fnum > 0 Then
@@ -417,8 +417,8 @@ Partial Public Module FromSTB14
             p14CNTnode += 1
             ' A new GUID is used only when the file gives none.
             tGAUGE = System.Guid.NewGuid.ToString().Replace(di.Dai, "")
-            If p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).guid <> "" Then
-                tGAUGE = p14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).guid
+            If stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).guid <> "" Then
+                tGAUGE = stb14.StbModel.StbMembers.StbFoundationColumns.Item(i - 1).guid
             End If
             FccXX(FccCount).GID = p14CNTnode
             FccXX(FccCount).GUID = tGAUGE

@@ -25,16 +25,6 @@ Partial Public Module FromSTB14
             Return stb14
         End Get
     End Property
-    Private ReadOnly Property p14 As STBclass14
-        Get
-            Return stb14
-        End Get
-    End Property
-    Private ReadOnly Property STB14Instance As STBclass14
-        Get
-            Return stb14
-        End Get
-    End Property
     Private ReadOnly Property StbData As STBclass14
         Get
             Return stb14
