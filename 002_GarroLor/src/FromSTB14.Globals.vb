@@ -7,13 +7,6 @@ Imports GarroLor.FileFormat
 ' give the conversion's options.
 Partial Public Module FromSTB14
 
-    ''' <summary>The options of this import: the ones Convert handed the dialog (ConvData.ConvSettings).</summary>
-    Private ReadOnly Property g_ImportParam As StbConvert.ConvOption
-        Get
-            Return StbConvert.ConvData.ConvSettings
-        End Get
-    End Property
-
     ' The model OnStb14Clicked reads (stb14), under the names the other files give it.
     Private ReadOnly Property StbDocument As STBclass14
         Get

@@ -38,7 +38,7 @@ Partial Public Module FromSTB14
         stb14 = New STBclass14
 
         Dim strErrMsg As String
-        strErrMsg = stb14.ReadFile(g_ImportParam.InputFile, f)
+        strErrMsg = stb14.ReadFile(ConvData.ConvSettings.InputFile, f)
 
 
         If strErrMsg <> "" Then
@@ -66,11 +66,11 @@ Partial Public Module FromSTB14
         End If
         '2014.08.21
 
-        JobName = g_ImportParam.JobName
+        JobName = ConvData.ConvSettings.JobName
         ' All table writes go to this file in MyWork. RealJobFile and RealHistoryFile point at the
         ' chosen job folder only after every write has succeeded.
-        JobFile = MyWork & g_ImportParam.JobName & Const_Job
-        HistoryFile = MyWork & g_ImportParam.JobName & Const_DB
+        JobFile = MyWork & ConvData.ConvSettings.JobName & Const_Job
+        HistoryFile = MyWork & ConvData.ConvSettings.JobName & Const_DB
 
         RealJobFile_HAIGID = False
 
@@ -136,7 +136,7 @@ Partial Public Module FromSTB14
             End If
 
             ' OrElse means CheckKisokai is consulted only when Kisokai_Flag is 1.
-            If g_ImportParam.Kisokai_Flag <> 1 OrElse CheckKisokai(xo()) Then
+            If ConvData.ConvSettings.Kisokai_Flag <> 1 OrElse CheckKisokai(xo()) Then
                 Call ReadEtTblcolumnbase()
                 Call InitConvertData()
                 Call SetJikuConvert()
@@ -279,10 +279,10 @@ Partial Public Module FromSTB14
                 ReDim ColCnt(0)
                 ReDim ColCnt2(0)
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Column) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Column) <> 0 Then
 
                     If BasicTool.DevelopmentFlag.ColGirJointSTA = True Then
-                        If g_ImportParam.cnvFromSTB(eJoints_STA.Column_Girder) <> 0 Then
+                        If ConvData.ConvSettings.cnvFromSTB(eJoints_STA.Column_Girder) <> 0 Then
                             CheckColJoGs()
 
                             '-----------------------------------------------------------------------
@@ -313,10 +313,10 @@ Partial Public Module FromSTB14
 
                 End If
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Girder) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Girder) <> 0 Then
 
                     If BasicTool.DevelopmentFlag.ColGirJointSTA = True Then
-                        If g_ImportParam.cnvFromSTB(eJoints_STA.Column_Girder) <> 0 Then
+                        If ConvData.ConvSettings.cnvFromSTB(eJoints_STA.Column_Girder) <> 0 Then
 
                             CheckGirderJoints()
 
@@ -343,7 +343,7 @@ Partial Public Module FromSTB14
 
                 End If
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Foundation) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Foundation) <> 0 Then
                     Dim cnt As Integer = 0
                     Dim rec(0) As FileFormat.FFFHAIxStructure
                     Dim output As Boolean
@@ -354,7 +354,7 @@ Partial Public Module FromSTB14
 
                     If output = EotHndl Then
 
-                        If g_ImportParam.KuiKisoInputType = 0 Then
+                        If ConvData.ConvSettings.KuiKisoInputType = 0 Then
                             Call pFoundationsSectionsRC()
 
                         Else
@@ -390,14 +390,14 @@ Partial Public Module FromSTB14
 
                 End If
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Wall_Foundation) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Wall_Foundation) <> 0 Then
 
                     Call ImportBeamSections()
                     Call StbBeamElements()
 
                 End If
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Shear_Wall) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Shear_Wall) <> 0 Then
 
                     Call Make_WWWSTA_Wall()
 
@@ -432,7 +432,7 @@ Partial Public Module FromSTB14
                 End If
 
                 '--- 壁柱 ---
-                If g_ImportParam.cnvFromSTB(eMatePrior.Wall) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Wall) <> 0 Then
 
                     Call GETSSSSTA()
                     Call ExportSlabs()
@@ -442,7 +442,7 @@ Partial Public Module FromSTB14
 
                 'ブレース情報設定
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.BRACE) <> 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.BRACE) <> 0 Then
 
                     Call mistb2bracstax()
                     Call BraceList()
@@ -452,8 +452,8 @@ Partial Public Module FromSTB14
 
                 '接合部ランク情報を追加
 
-                If g_ImportParam.cnvFromSTB(eMatePrior.Column) <> 0 Then
-                    If g_ImportParam.ColumnIpponBuzai_Flag = 0 Then
+                If ConvData.ConvSettings.cnvFromSTB(eMatePrior.Column) <> 0 Then
+                    If ConvData.ConvSettings.ColumnIpponBuzai_Flag = 0 Then
                         '-----------------------------------------------------------------------
                         ' 接合部ランク情報を追加(add1015↓)
                         '-----------------------------------------------------------------------
@@ -514,8 +514,8 @@ Partial Public Module FromSTB14
 
                 End If
 
-                If g_ImportParam.Kisokai_Flag = 1 Then
-                    If g_ImportParam.Kisokai_NGmsg = True Then
+                If ConvData.ConvSettings.Kisokai_Flag = 1 Then
+                    If ConvData.ConvSettings.Kisokai_NGmsg = True Then
                         Dim MsgKioka As String
                         MsgKioka = EC002
 
@@ -560,15 +560,15 @@ Partial Public Module FromSTB14
 
 
                 Dim dirx As String
-                dirx = g_ImportParam.JobPath
+                dirx = ConvData.ConvSettings.JobPath
                 ' Makes sure the folder ends in a separator before the job name is appended.
                 If dirx.EndsWith(Const_DirectorySeparator) = False Then
                     dirx = dirx & Const_DirectorySeparator
                 End If
 
                 DataPath = dirx
-                RealJobFile = DataPath & g_ImportParam.JobName & Const_Job
-                RealHistoryFile = DataPath & g_ImportParam.JobName & Const_DB
+                RealJobFile = DataPath & ConvData.ConvSettings.JobName & Const_Job
+                RealHistoryFile = DataPath & ConvData.ConvSettings.JobName & Const_DB
 
                 ' JoinCheck is always True at this point, since this block runs only after it was
                 ' set.
@@ -586,11 +586,11 @@ Partial Public Module FromSTB14
 
                     Dim pAll As New List(Of String)
 
-                    If g_ImportParam.GroupingBraceV = 1 Then
+                    If ConvData.ConvSettings.GroupingBraceV = 1 Then
                         Call RyodangBraceVee(f, "", pAll)
                     End If
 
-                    If g_ImportParam.GroupingBraceH = 1 Then
+                    If ConvData.ConvSettings.GroupingBraceH = 1 Then
                         Call RyodanBraceH2(f, "", pAll)
                     End If
 
