@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using System.Xml;
 
 /// <summary>
-/// 各ファイルが呼ぶ補助名を STBclass20.cs / STBclass20.ReadJointsCrossExtensionsWriteFile.cs / STBclass20.Model.cs の補助処理に結び付ける
+/// 各ファイルが呼ぶ補助名を STBclass20.cs / STBclass20.ReadJointsCrossExtensionsWriteFile.cs / STBclass20.ModelWriteExtensionsGauge.cs の補助処理に結び付ける
 /// </summary>
 public partial class STBclass20
 {
