@@ -1117,24 +1117,24 @@ public partial class STBclass20
 			height = gaugeHeight;
 		}
 
-		PictureBox pictureBox1 = new PictureBox
+		PictureBox gaugeBox = new PictureBox
 		{
 			Name = "Gauge",
 			Width = width,
 			Height = height,
 			Visible = false
 		};
-		pb.Controls.Add(pictureBox1);
-		pictureBox1.Visible = false;
-		pictureBox1.BringToFront();
-		pictureBox1.Left = left;
-		pictureBox1.Top = top;
-		pictureBox1.BorderStyle = BorderStyle.Fixed3D;
-		pictureBox1.BackColor = System.Drawing.Color.White;
+		pb.Controls.Add(gaugeBox);
+		gaugeBox.Visible = false;
+		gaugeBox.BringToFront();
+		gaugeBox.Left = left;
+		gaugeBox.Top = top;
+		gaugeBox.BorderStyle = BorderStyle.Fixed3D;
+		gaugeBox.BackColor = System.Drawing.Color.White;
 		pb.ResumeLayout(true);
 		// The box is shown only after layout resumes, so it appears once at its final position.
 		// DoEvents lets it paint before work starts.
-		pictureBox1.Visible = true;
+		gaugeBox.Visible = true;
 		System.Windows.Forms.Application.DoEvents();
 		// Resets the redraw state used by pGauge: the last text, the last value and the last value
 		// at which DoEvents ran.
@@ -1164,14 +1164,14 @@ public partial class STBclass20
 		if (pb == null) { return; }
 		Control[] ctrl = pb.Controls.Find("Gauge", false);
 		if (ctrl.Length == 0) { return; }
-		PictureBox pictureBox1 = (PictureBox)ctrl[0];
+		PictureBox gaugeBox = (PictureBox)ctrl[0];
 		// A bitmap sized to the client area is created on the first call and assigned to Image.
 		// The graphics object is disposed at the end.
-		if (pictureBox1.Image == null) { pictureBox1.Image = new System.Drawing.Bitmap(pictureBox1.ClientRectangle.Width, pictureBox1.ClientRectangle.Height); }
+		if (gaugeBox.Image == null) { gaugeBox.Image = new System.Drawing.Bitmap(gaugeBox.ClientRectangle.Width, gaugeBox.ClientRectangle.Height); }
 		System.Drawing.Brush brushb = System.Drawing.Brushes.White;
 		System.Drawing.Brush brush = System.Drawing.Brushes.DeepSkyBlue;  // メインカラー
 		System.Drawing.Brush brushs = System.Drawing.Brushes.DarkOliveGreen;
-		System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(pictureBox1.Image);
+		System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(gaugeBox.Image);
 		System.Drawing.Font font_s = new System.Drawing.Font(System.Windows.Forms.SystemInformation.MenuFont, System.Drawing.FontStyle.Regular);
 		System.Drawing.StringFormat format = System.Drawing.StringFormat.GenericDefault;
 		// A new message resets the remembered text and sets the last value to -1, so the first
@@ -1207,12 +1207,12 @@ public partial class STBclass20
 			System.Drawing.SizeF strSize = g.MeasureString(s, font_s, 1000, format);
 			mw = strSize.Width;
 			mh = strSize.Height;
-			float ltx = (pictureBox1.Width - mw) / 2;
-			float lty = (pictureBox1.Height - mh) / 2;
+			float ltx = (gaugeBox.Width - mw) / 2;
+			float lty = (gaugeBox.Height - mh) / 2;
 			rectx = 0;
 			recty = 0;
-			rectw = pictureBox1.Width;
-			recth = pictureBox1.Height;
+			rectw = gaugeBox.Width;
+			recth = gaugeBox.Height;
 			g.FillRectangle(brushb, rectx, recty, rectw - rectx, recth - recty);
 			g.DrawString(s, font_s, brushs, ltx, lty);
 			// pgcnt has already been clamped to 0..100 at this point, so this branch always runs
@@ -1222,13 +1222,13 @@ public partial class STBclass20
 				rectx = 0;
 				recty = 0;
 				// Bar width is proportional, e.g. a 300 px box at count 50 gives 150 px.
-				rectw = pictureBox1.Width * count / 100;
-				recth = pictureBox1.Height;
+				rectw = gaugeBox.Width * count / 100;
+				recth = gaugeBox.Height;
 				g.FillRectangle(brush, rectx, recty, rectw, recth);
 				// The text is drawn again so it stays visible on top of the filled bar.
 				g.DrawString(s, font_s, brushs, ltx, lty);
 			}
-			pictureBox1.Refresh();
+			gaugeBox.Refresh();
 			gaugeText = s;
 			gaugeValue = count;
 			// The message loop is pumped only after the value has moved more than 5 points since
