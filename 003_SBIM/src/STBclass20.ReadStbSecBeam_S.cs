@@ -66,7 +66,7 @@ public partial class STBclass20
                     XmlNode buf_xmlnode_w = null;
                     XmlNodeList buf_xmlnodelist_w = null;
                     string strpos = "";
-                    int tmp = 0;
+                    int slot = 0;
                     bool Flg = false;
                     
                     if (xmlList[i].ChildNodes[j].Name == "StbSecSteelFigureBeam_S"){Flg = true;}
@@ -138,16 +138,16 @@ public partial class STBclass20
                                 // Starting at -1 means a taper child whose pos is neither START
                                 // nor END is skipped, because of the check below. Without it, such
                                 // a child would index out of the two-slot array.
-                                tmp = -1;
-                                if (strpos == "START") { tmp = 0; }
-                                if (strpos == "END") { tmp = 1; }
+                                slot = -1;
+                                if (strpos == "START") { slot = 0; }
+                                if (strpos == "END") { slot = 1; }
                                 
                                 if (!ReadUpLow){
-                                    if (strpos.ToUpper() == "START") { tmp = 0; }
-                                    if (strpos.ToUpper() == "END") { tmp = 1; }
+                                    if (strpos.ToUpper() == "START") { slot = 0; }
+                                    if (strpos.ToUpper() == "END") { slot = 1; }
                                 }
-                                if (tmp > -1){
-                                    buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Taper[tmp] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_TaperClass
+                                if (slot > -1){
+                                    buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Taper[slot] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_TaperClass
                                     {
                                         pos = strpos,
                                         pos_name = funcGetStr(buf_xmlnodelist_w[k], "pos_name"),
@@ -164,19 +164,19 @@ public partial class STBclass20
                                     buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Joint = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_JointClass[3];
                                 }
                                 strpos = funcGetStr(buf_xmlnodelist_w[k], "pos");
-                                if (strpos == "START") { tmp = 0; }
-                                if (strpos == "CENTER") { tmp = 1; }
-                                if (strpos == "END") { tmp = 2; }
+                                if (strpos == "START") { slot = 0; }
+                                if (strpos == "CENTER") { slot = 1; }
+                                if (strpos == "END") { slot = 2; }
                                 
                                 if (!ReadUpLow){
-                                    if (strpos.ToUpper() == "START"){ tmp = 0; }
-                                    if (strpos.ToUpper() == "CENTER"){ tmp = 1; }
-                                    if (strpos.ToUpper() == "END") { tmp = 2; }
+                                    if (strpos.ToUpper() == "START"){ slot = 0; }
+                                    if (strpos.ToUpper() == "CENTER"){ slot = 1; }
+                                    if (strpos.ToUpper() == "END") { slot = 2; }
                                 }
                                 // When two children share a pos, the later one overwrites the
                                 // earlier slot. The pos text is stored as written, so its case may
                                 // differ from the name used to pick the slot.
-                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Joint[tmp] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_JointClass
+                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Joint[slot] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_JointClass
                                 {
                                     pos = strpos,
                                     pos_name = funcGetStr(buf_xmlnodelist_w[k], "pos_name"),
@@ -190,16 +190,16 @@ public partial class STBclass20
                                     buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Haunch = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_HaunchClass[3];
                                 }
                                 strpos = funcGetStr(buf_xmlnodelist_w[k], "pos");
-                                if (strpos == "START") { tmp = 0; }
-                                if (strpos == "CENTER") { tmp = 1; }
-                                if (strpos == "END") { tmp = 2; }
+                                if (strpos == "START") { slot = 0; }
+                                if (strpos == "CENTER") { slot = 1; }
+                                if (strpos == "END") { slot = 2; }
                                 
                                 if (!ReadUpLow){
-                                    if (strpos.ToUpper() == "START") { tmp = 0; }
-                                    if (strpos.ToUpper() == "CENTER") { tmp = 1; }
-                                    if (strpos.ToUpper() == "END") { tmp = 2; }
+                                    if (strpos.ToUpper() == "START") { slot = 0; }
+                                    if (strpos.ToUpper() == "CENTER") { slot = 1; }
+                                    if (strpos.ToUpper() == "END") { slot = 2; }
                                 }
-                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Haunch[tmp] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_HaunchClass
+                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_Haunch[slot] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_HaunchClass
                                 {
                                     pos = strpos,
                                     pos_name = funcGetStr(buf_xmlnodelist_w[k], "pos_name"),
@@ -216,23 +216,23 @@ public partial class STBclass20
                                     buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_FiveTypes = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_FiveTypesClass[5];
                                 }
                                 strpos = funcGetStr(buf_xmlnodelist_w[k], "pos");
-                                if (strpos == "START") { tmp = 0; }
-                                if (strpos == "CENTER") { tmp = 1; }
-                                if (strpos == "END") { tmp = 2; }
-                                if (strpos == "HAUNCH_S") { tmp = 3; }
-                                if (strpos == "HAUNCH_E") { tmp = 4; }
+                                if (strpos == "START") { slot = 0; }
+                                if (strpos == "CENTER") { slot = 1; }
+                                if (strpos == "END") { slot = 2; }
+                                if (strpos == "HAUNCH_S") { slot = 3; }
+                                if (strpos == "HAUNCH_E") { slot = 4; }
 
                                 if (!ReadUpLow)
                                 {
-                                    if (strpos.ToUpper() == "START") { tmp = 0; }
-                                    if (strpos.ToUpper() == "CENTER") { tmp = 1; }
-                                    if (strpos.ToUpper() == "END") { tmp = 2; }
+                                    if (strpos.ToUpper() == "START") { slot = 0; }
+                                    if (strpos.ToUpper() == "CENTER") { slot = 1; }
+                                    if (strpos.ToUpper() == "END") { slot = 2; }
                                     // In this mode the haunch positions are compared in exact case
                                     // only. START, CENTER and END accept any case.
-                                    if (strpos == "HAUNCH_S") { tmp = 3; }
-                                    if (strpos == "HAUNCH_E") { tmp = 4; }
+                                    if (strpos == "HAUNCH_S") { slot = 3; }
+                                    if (strpos == "HAUNCH_E") { slot = 4; }
                                 }
-                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_FiveTypes[tmp] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_FiveTypesClass
+                                buf.StbSecSteelFigureBeam_S.StbSecSteelBeam_S_FiveTypes[slot] = new StbModelClass.StbSectionsClass.StbSecBeam_S.StbSecSteelFigureBeam_SClass.StbSecSteelBeam_S_FiveTypesClass
                                 {
                                     pos = strpos,
                                     pos_name = funcGetStr(buf_xmlnodelist_w[k], "pos_name"),
