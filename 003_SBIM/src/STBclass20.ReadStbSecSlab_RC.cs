@@ -138,8 +138,8 @@ public partial class STBclass20
                 {
                     XmlNodeList articles = null;
 
-                    string temp = "";
-                    int a = 0;
+                    string strpos = "";
+                    int slot = 0;
 
 
                     // ----------------------------------------
@@ -249,25 +249,25 @@ public partial class STBclass20
 
                                 // pos must be read before the slot is chosen, because the slot
                                 // depends on it and the same value is stored.
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
                                 // BASE goes to slot 0. Any other pos, including an empty or
                                 // unknown one, goes to slot 1. Two articles with the same pos
                                 // overwrite each other.
-                                int a2 = 1;
-                                if (temp == "BASE")
+                                int taperSlot = 1;
+                                if (strpos == "BASE")
                                 {
-                                    a2 = 0;
+                                    taperSlot = 0;
                                 }
                                 // When ReadUpLow is false, "base" in any case also selects slot 0.
                                 // The stored pos keeps the spelling from the file.
-                                if (ReadUpLow == false && temp.ToUpper() == "BASE")
+                                if (ReadUpLow == false && strpos.ToUpper() == "BASE")
                                 {
-                                    a2 = 0;
+                                    taperSlot = 0;
                                 }
 
-                                instStbSecSlab_RC.StbSecFigureSlab_RC.StbSecSlab_RC_Taper[a2] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecFigureSlab_RCClass.StbSecSlab_RC_TaperClass()
+                                instStbSecSlab_RC.StbSecFigureSlab_RC.StbSecSlab_RC_Taper[taperSlot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecFigureSlab_RCClass.StbSecSlab_RC_TaperClass()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     depth = this.GetValue_Double(articles[k], "depth")
                                 };
                             }
@@ -283,35 +283,35 @@ public partial class STBclass20
 
                                 // pos is read first because it both selects the slot and is
                                 // stored.
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
                                 // BASE goes to slot 0 and CENTER to slot 1. Anything else, empty
                                 // or unknown included, falls to slot 2.
-                                int a2 = 2;
-                                if (temp == "BASE")
+                                int haunchSlot = 2;
+                                if (strpos == "BASE")
                                 {
-                                    a2 = 0;
+                                    haunchSlot = 0;
                                 }
-                                if (temp == "CENTER")
+                                if (strpos == "CENTER")
                                 {
-                                    a2 = 1;
+                                    haunchSlot = 1;
                                 }
                                 // Case-insensitive matches of BASE and CENTER are accepted only
                                 // when ReadUpLow is false.
                                 if (ReadUpLow == false)
                                 {
-                                    if (temp.ToUpper() == "BASE")
+                                    if (strpos.ToUpper() == "BASE")
                                     {
-                                        a2 = 0;
+                                        haunchSlot = 0;
                                     }
-                                    if (temp.ToUpper() == "CENTER")
+                                    if (strpos.ToUpper() == "CENTER")
                                     {
-                                        a2 = 1;
+                                        haunchSlot = 1;
                                     }
                                 }
 
-                                instStbSecSlab_RC.StbSecFigureSlab_RC.StbSecSlab_RC_Haunch[a2] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecFigureSlab_RCClass.StbSecSlab_RC_HaunchClass()
+                                instStbSecSlab_RC.StbSecFigureSlab_RC.StbSecSlab_RC_Haunch[haunchSlot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecFigureSlab_RCClass.StbSecSlab_RC_HaunchClass()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     depth = this.GetValue_Double(articles[k], "depth")
                                 };
                             }
@@ -415,120 +415,120 @@ public partial class STBclass20
                             {
                                 // pos is read first because it chooses the slot and is also
                                 // stored.
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
                                 // An unknown or empty pos falls to slot 0, the same slot as
                                 // SHORT_TOP_COLUMN.
-                                a = 0;
+                                slot = 0;
                                 // The slots run short direction first, then long. Each direction
                                 // lists top then bottom, and each of those lists COLUMN, MID_END,
                                 // MID_CENTER. For example, LONG_BOTTOM_MID_END is 6 + 3 + 1 = 10.
-                                if (temp == "SHORT_TOP_COLUMN")
+                                if (strpos == "SHORT_TOP_COLUMN")
                                 {
-                                    a = 0;
+                                    slot = 0;
                                 }
-                                if (temp == "SHORT_TOP_MID_END")
+                                if (strpos == "SHORT_TOP_MID_END")
                                 {
-                                    a = 1;
+                                    slot = 1;
                                 }
-                                if (temp == "SHORT_TOP_MID_CENTER")
+                                if (strpos == "SHORT_TOP_MID_CENTER")
                                 {
-                                    a = 2;
+                                    slot = 2;
                                 }
-                                if (temp == "SHORT_BOTTOM_COLUMN")
+                                if (strpos == "SHORT_BOTTOM_COLUMN")
                                 {
-                                    a = 3;
+                                    slot = 3;
                                 }
-                                if (temp == "SHORT_BOTTOM_MID_END")
+                                if (strpos == "SHORT_BOTTOM_MID_END")
                                 {
-                                    a = 4;
+                                    slot = 4;
                                 }
-                                if (temp == "SHORT_BOTTOM_MID_CENTER")
+                                if (strpos == "SHORT_BOTTOM_MID_CENTER")
                                 {
-                                    a = 5;
+                                    slot = 5;
                                 }
-                                if (temp == "LONG_TOP_COLUMN")
+                                if (strpos == "LONG_TOP_COLUMN")
                                 {
-                                    a = 6;
+                                    slot = 6;
                                 }
-                                if (temp == "LONG_TOP_MID_END")
+                                if (strpos == "LONG_TOP_MID_END")
                                 {
-                                    a = 7;
+                                    slot = 7;
                                 }
-                                if (temp == "LONG_TOP_MID_CENTER")
+                                if (strpos == "LONG_TOP_MID_CENTER")
                                 {
-                                    a = 8;
+                                    slot = 8;
                                 }
-                                if (temp == "LONG_BOTTOM_COLUMN")
+                                if (strpos == "LONG_BOTTOM_COLUMN")
                                 {
-                                    a = 9;
+                                    slot = 9;
                                 }
-                                if (temp == "LONG_BOTTOM_MID_END")
+                                if (strpos == "LONG_BOTTOM_MID_END")
                                 {
-                                    a = 10;
+                                    slot = 10;
                                 }
-                                if (temp == "LONG_BOTTOM_MID_CENTER")
+                                if (strpos == "LONG_BOTTOM_MID_CENTER")
                                 {
-                                    a = 11;
+                                    slot = 11;
                                 }
                                 // Case-insensitive pos matches are allowed only when ReadUpLow is
                                 // false. The stored pos keeps the spelling from the file.
                                 if (ReadUpLow == false)
                                 {
-                                    if (temp.ToUpper() == "SHORT_TOP_COLUMN")
+                                    if (strpos.ToUpper() == "SHORT_TOP_COLUMN")
                                     {
-                                        a = 0;
+                                        slot = 0;
                                     }
-                                    if (temp.ToUpper() == "SHORT_TOP_MID_END")
+                                    if (strpos.ToUpper() == "SHORT_TOP_MID_END")
                                     {
-                                        a = 1;
+                                        slot = 1;
                                     }
-                                    if (temp.ToUpper() == "SHORT_TOP_MID_CENTER")
+                                    if (strpos.ToUpper() == "SHORT_TOP_MID_CENTER")
                                     {
-                                        a = 2;
+                                        slot = 2;
                                     }
-                                    if (temp.ToUpper() == "SHORT_BOTTOM_COLUMN")
+                                    if (strpos.ToUpper() == "SHORT_BOTTOM_COLUMN")
                                     {
-                                        a = 3;
+                                        slot = 3;
                                     }
-                                    if (temp.ToUpper() == "SHORT_BOTTOM_MID_END")
+                                    if (strpos.ToUpper() == "SHORT_BOTTOM_MID_END")
                                     {
-                                        a = 4;
+                                        slot = 4;
                                     }
-                                    if (temp.ToUpper() == "SHORT_BOTTOM_MID_CENTER")
+                                    if (strpos.ToUpper() == "SHORT_BOTTOM_MID_CENTER")
                                     {
-                                        a = 5;
+                                        slot = 5;
                                     }
-                                    if (temp.ToUpper() == "LONG_TOP_COLUMN")
+                                    if (strpos.ToUpper() == "LONG_TOP_COLUMN")
                                     {
-                                        a = 6;
+                                        slot = 6;
                                     }
-                                    if (temp.ToUpper() == "LONG_TOP_MID_END")
+                                    if (strpos.ToUpper() == "LONG_TOP_MID_END")
                                     {
-                                        a = 7;
+                                        slot = 7;
                                     }
-                                    if (temp.ToUpper() == "LONG_TOP_MID_CENTER")
+                                    if (strpos.ToUpper() == "LONG_TOP_MID_CENTER")
                                     {
-                                        a = 8;
+                                        slot = 8;
                                     }
-                                    if (temp.ToUpper() == "LONG_BOTTOM_COLUMN")
+                                    if (strpos.ToUpper() == "LONG_BOTTOM_COLUMN")
                                     {
-                                        a = 9;
+                                        slot = 9;
                                     }
-                                    if (temp.ToUpper() == "LONG_BOTTOM_MID_END")
+                                    if (strpos.ToUpper() == "LONG_BOTTOM_MID_END")
                                     {
-                                        a = 10;
+                                        slot = 10;
                                     }
-                                    if (temp.ToUpper() == "LONG_BOTTOM_MID_CENTER")
+                                    if (strpos.ToUpper() == "LONG_BOTTOM_MID_CENTER")
                                     {
-                                        a = 11;
+                                        slot = 11;
                                     }
                                 }
 
                                 // A Standard article keeps its strength, D and pitch. Two articles
                                 // with the same pos overwrite each other.
-                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_Standard[a] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_StandardClass()
+                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_Standard[slot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_StandardClass()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     strength = this.GetValue_String(articles[k], "strength"),
                                     D = this.GetValue_String(articles[k], "D"),
                                     pitch = this.GetValue_Double(articles[k], "pitch")
@@ -536,52 +536,52 @@ public partial class STBclass20
                             }
                             else if (way2 == true)
                             {
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
 
                                 // For 2Way, an unknown or empty pos falls to slot 0, the same slot
                                 // as SHORT_TOP.
-                                a = 0;
+                                slot = 0;
                                 // The slot order is short top, short bottom, long top, long
                                 // bottom.
-                                if (temp == "SHORT_TOP")
+                                if (strpos == "SHORT_TOP")
                                 {
-                                    a = 0;
+                                    slot = 0;
                                 }
-                                if (temp == "SHORT_BOTTOM")
+                                if (strpos == "SHORT_BOTTOM")
                                 {
-                                    a = 1;
+                                    slot = 1;
                                 }
-                                if (temp == "LONG_TOP")
+                                if (strpos == "LONG_TOP")
                                 {
-                                    a = 2;
+                                    slot = 2;
                                 }
-                                if (temp == "LONG_BOTTOM")
+                                if (strpos == "LONG_BOTTOM")
                                 {
-                                    a = 3;
+                                    slot = 3;
                                 }
                                 if (ReadUpLow == false)
                                 {
-                                    if (temp.ToUpper() == "SHORT_TOP")
+                                    if (strpos.ToUpper() == "SHORT_TOP")
                                     {
-                                        a = 0;
+                                        slot = 0;
                                     }
-                                    if (temp.ToUpper() == "SHORT_BOTTOM")
+                                    if (strpos.ToUpper() == "SHORT_BOTTOM")
                                     {
-                                        a = 1;
+                                        slot = 1;
                                     }
-                                    if (temp.ToUpper() == "LONG_TOP")
+                                    if (strpos.ToUpper() == "LONG_TOP")
                                     {
-                                        a = 2;
+                                        slot = 2;
                                     }
-                                    if (temp.ToUpper() == "LONG_BOTTOM")
+                                    if (strpos.ToUpper() == "LONG_BOTTOM")
                                     {
-                                        a = 3;
+                                        slot = 3;
                                     }
                                 }
 
-                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_2Way[a] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_2WayClass()
+                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_2Way[slot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_2WayClass()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     strength = this.GetValue_String(articles[k], "strength"),
                                     D = this.GetValue_String(articles[k], "D"),
                                     pitch = this.GetValue_Double(articles[k], "pitch")
@@ -589,82 +589,82 @@ public partial class STBclass20
                             }
                             else if (way1_1 == true)
                             {
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
 
                                 // For 1Way1, an unknown or empty pos falls to slot 0, the same
                                 // slot as MAIN_TOP.
-                                a = 0;
-                                if (temp == "MAIN_TOP")
+                                slot = 0;
+                                if (strpos == "MAIN_TOP")
                                 {
-                                    a = 0;
+                                    slot = 0;
                                 }
-                                if (temp == "MAIN_BOTTOM")
+                                if (strpos == "MAIN_BOTTOM")
                                 {
-                                    a = 1;
+                                    slot = 1;
                                 }
-                                if (temp == "TRANSVERSE_TOP")
+                                if (strpos == "TRANSVERSE_TOP")
                                 {
-                                    a = 2;
+                                    slot = 2;
                                 }
-                                if (temp == "TRANSVERSE_BOTTOM")
+                                if (strpos == "TRANSVERSE_BOTTOM")
                                 {
-                                    a = 3;
+                                    slot = 3;
                                 }
 
                                 // The spelling without the final E is accepted as the same
                                 // position. It is rewritten to the full spelling so the model only
                                 // ever holds the TRANSVERSE_ form.
-                                if (temp == "TRANSVERS_TOP")    // 大文字小文字で区別あり
+                                if (strpos == "TRANSVERS_TOP")    // 大文字小文字で区別あり
                                 {
-                                    a = 2;
-                                    temp = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
+                                    slot = 2;
+                                    strpos = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
                                 }
-                                if (temp == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
+                                if (strpos == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
                                 {
-                                    a = 3;
-                                    temp = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
+                                    slot = 3;
+                                    strpos = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
                                 }
 
                                 // The case-insensitive checks run after the rewrite above, so a
                                 // rewritten pos already matches TRANSVERSE_ here.
                                 if (ReadUpLow == false)
                                 {
-                                    if (temp.ToUpper() == "MAIN_TOP")
+                                    if (strpos.ToUpper() == "MAIN_TOP")
                                     {
-                                        a = 0;
+                                        slot = 0;
                                     }
-                                    if (temp.ToUpper() == "MAIN_BOTTOM")
+                                    if (strpos.ToUpper() == "MAIN_BOTTOM")
                                     {
-                                        a = 1;
+                                        slot = 1;
                                     }
-                                    if (temp.ToUpper() == "TRANSVERSE_TOP")
+                                    if (strpos.ToUpper() == "TRANSVERSE_TOP")
                                     {
-                                        a = 2;
+                                        slot = 2;
                                     }
-                                    if (temp.ToUpper() == "TRANSVERSE_BOTTOM")
+                                    if (strpos.ToUpper() == "TRANSVERSE_BOTTOM")
                                     {
-                                        a = 3;
+                                        slot = 3;
                                     }
 
                                     // A lower-case spelling without the final E is also mapped and
                                     // rewritten, but only when ReadUpLow is false.
-                                    if (temp.ToUpper() == "TRANSVERS_TOP")    // 大文字小文字で区別あり
+                                    if (strpos.ToUpper() == "TRANSVERS_TOP")    // 大文字小文字で区別あり
                                     {
-                                        a = 2;
-                                        temp = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
+                                        slot = 2;
+                                        strpos = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
                                     }
-                                    if (temp.ToUpper() == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
+                                    if (strpos.ToUpper() == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
                                     {
-                                        a = 3;
-                                        temp = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
+                                        slot = 3;
+                                        strpos = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
                                     }
                                 }
 
                                 // The stored pos is the rewritten value, not the one read from the
                                 // file.
-                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_1Way1[a] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_1Way1Class()
+                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_1Way1[slot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_1Way1Class()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     strength = this.GetValue_String(articles[k], "strength"),
                                     D = this.GetValue_String(articles[k], "D"),
                                     pitch = this.GetValue_Double(articles[k], "pitch")
@@ -672,95 +672,95 @@ public partial class STBclass20
                             }
                             else if (way1_2 == true)
                             {
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
 
                                 // For 1Way2, an unknown or empty pos falls to slot 0, the same
                                 // slot as MAIN_BASE_TOP.
-                                a = 0;
+                                slot = 0;
                                 // The slot order is main base top and bottom (0, 1), main tip top
                                 // and bottom (2, 3), then transverse top and bottom (4, 5).
-                                if (temp == "MAIN_BASE_TOP")
+                                if (strpos == "MAIN_BASE_TOP")
                                 {
-                                    a = 0;
+                                    slot = 0;
                                 }
-                                if (temp == "MAIN_BASE_BOTTOM")
+                                if (strpos == "MAIN_BASE_BOTTOM")
                                 {
-                                    a = 1;
+                                    slot = 1;
                                 }
-                                if (temp == "MAIN_TIP_TOP")
+                                if (strpos == "MAIN_TIP_TOP")
                                 {
-                                    a = 2;
+                                    slot = 2;
                                 }
-                                if (temp == "MAIN_TIP_BOTTOM")
+                                if (strpos == "MAIN_TIP_BOTTOM")
                                 {
-                                    a = 3;
+                                    slot = 3;
                                 }
-                                if (temp == "TRANSVERSE_TOP")
+                                if (strpos == "TRANSVERSE_TOP")
                                 {
-                                    a = 4;
+                                    slot = 4;
                                 }
-                                if (temp == "TRANSVERSE_BOTTOM")
+                                if (strpos == "TRANSVERSE_BOTTOM")
                                 {
-                                    a = 5;
+                                    slot = 5;
                                 }
 
                                 // As in 1Way1, the spelling without the final E maps to the
                                 // transverse slots and is stored in its full spelling.
-                                if (temp == "TRANSVERS_TOP")    // 大文字小文字で区別あり
+                                if (strpos == "TRANSVERS_TOP")    // 大文字小文字で区別あり
                                 {
-                                    a = 4;
-                                    temp = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
+                                    slot = 4;
+                                    strpos = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
                                 }
-                                if (temp == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
+                                if (strpos == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
                                 {
-                                    a = 5;
-                                    temp = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
+                                    slot = 5;
+                                    strpos = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
                                 }
 
                                 if (ReadUpLow == false)
                                 {
-                                    if (temp.ToUpper() == "MAIN_BASE_TOP")
+                                    if (strpos.ToUpper() == "MAIN_BASE_TOP")
                                     {
-                                        a = 0;
+                                        slot = 0;
                                     }
-                                    if (temp.ToUpper() == "MAIN_BASE_BOTTOM")
+                                    if (strpos.ToUpper() == "MAIN_BASE_BOTTOM")
                                     {
-                                        a = 1;
+                                        slot = 1;
                                     }
-                                    if (temp.ToUpper() == "MAIN_TIP_TOP")
+                                    if (strpos.ToUpper() == "MAIN_TIP_TOP")
                                     {
-                                        a = 2;
+                                        slot = 2;
                                     }
-                                    if (temp.ToUpper() == "MAIN_TIP_BOTTOM")
+                                    if (strpos.ToUpper() == "MAIN_TIP_BOTTOM")
                                     {
-                                        a = 3;
+                                        slot = 3;
                                     }
-                                    if (temp.ToUpper() == "TRANSVERSE_TOP")
+                                    if (strpos.ToUpper() == "TRANSVERSE_TOP")
                                     {
-                                        a = 4;
+                                        slot = 4;
                                     }
-                                    if (temp.ToUpper() == "TRANSVERSE_BOTTOM")
+                                    if (strpos.ToUpper() == "TRANSVERSE_BOTTOM")
                                     {
-                                        a = 5;
+                                        slot = 5;
                                     }
 
                                     // With ReadUpLow false, any case of the spelling without the
                                     // final E is also mapped and rewritten.
-                                    if (temp.ToUpper() == "TRANSVERS_TOP")    // 大文字小文字で区別あり
+                                    if (strpos.ToUpper() == "TRANSVERS_TOP")    // 大文字小文字で区別あり
                                     {
-                                        a = 4;
-                                        temp = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
+                                        slot = 4;
+                                        strpos = "TRANSVERSE_TOP";    // 読み込んだものは書き込む
                                     }
-                                    if (temp.ToUpper() == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
+                                    if (strpos.ToUpper() == "TRANSVERS_BOTTOM")    // 大文字小文字で区別あり
                                     {
-                                        a = 5;
-                                        temp = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
+                                        slot = 5;
+                                        strpos = "TRANSVERSE_BOTTOM";    // 読み込んだものは書き込む
                                     }
                                 }
 
-                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_1Way2[a] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_1Way2Class()
+                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_1Way2[slot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_1Way2Class()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     strength = this.GetValue_String(articles[k], "strength"),
                                     D = this.GetValue_String(articles[k], "D"),
                                     pitch = this.GetValue_Double(articles[k], "pitch")
@@ -769,66 +769,66 @@ public partial class STBclass20
                             else if (open == true)
                             {
                                 // pos is read first because it chooses the slot and is stored.
-                                temp = GetValue_String(articles[k], "pos");    // 代入が先
+                                strpos = GetValue_String(articles[k], "pos");    // 代入が先
 
                                 // The slot order is X, Y, then diagonal, each with top before
                                 // bottom. For example, Y_BOTTOM is 3.
-                                if (temp == "X_TOP")
+                                if (strpos == "X_TOP")
                                 {
-                                    a = 0;
+                                    slot = 0;
                                 }
-                                if (temp == "X_BOTTOM")
+                                if (strpos == "X_BOTTOM")
                                 {
-                                    a = 1;
+                                    slot = 1;
                                 }
-                                if (temp == "Y_TOP")
+                                if (strpos == "Y_TOP")
                                 {
-                                    a = 2;
+                                    slot = 2;
                                 }
-                                if (temp == "Y_BOTTOM")
+                                if (strpos == "Y_BOTTOM")
                                 {
-                                    a = 3;
+                                    slot = 3;
                                 }
-                                if (temp == "DIAGONAL_TOP")
+                                if (strpos == "DIAGONAL_TOP")
                                 {
-                                    a = 4;
+                                    slot = 4;
                                 }
-                                if (temp == "DIAGONAL_BOTTOM")
+                                if (strpos == "DIAGONAL_BOTTOM")
                                 {
-                                    a = 5;
+                                    slot = 5;
                                 }
                                 if (ReadUpLow == false)
                                 {
                                     // With ReadUpLow false, any case of these names selects the
                                     // same slot.
-                                    switch (temp.ToUpper())
+                                    switch (strpos.ToUpper())
                                     {
                                         case "X_TOP":
-                                            a = 0;
+                                            slot = 0;
                                             break;
                                         case "X_BOTTOM":
-                                            a = 1;
+                                            slot = 1;
                                             break;
                                         case "Y_TOP":
-                                            a = 2;
+                                            slot = 2;
                                             break;
                                         case "Y_BOTTOM":
-                                            a = 3;
+                                            slot = 3;
                                             break;
                                         case "DIAGONAL_TOP":
-                                            a = 4;
+                                            slot = 4;
                                             break;
                                         case "DIAGONAL_BOTTOM":
-                                            a = 5;
+                                            slot = 5;
                                             break;
                                     }
                                 }
 
                                 // Open reinforcement keeps a bar count N and a length instead of a
                                 // pitch.
-                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_Open[a] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_OpenClass()
+                                instStbSecSlab_RC.StbSecBarArrangementSlab_RC.StbSecBarSlab_RC_Open[slot] = new StbModelClass.StbSectionsClass.StbSecSlab_RC.StbSecBarArrangementSlab_RCClass.StbSecBarSlab_RC_OpenClass()
                                 {
-                                    pos = temp,
+                                    pos = strpos,
                                     strength = this.GetValue_String(articles[k], "strength"),
                                     D = this.GetValue_String(articles[k], "D"),
                                     N = this.GetValue_Int(articles[k], "N"),
