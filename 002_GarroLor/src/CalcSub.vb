@@ -92,12 +92,12 @@ Public Class CalcSub
     End Function
 
     ''' <summary>The girder record whose GID is HaiRec.</summary>
-    Public Shared Function jym(ByVal HaiRec As Integer) As FileFormat.GGGHAIxStructure
+    Public Shared Function GetGGGHaiRecord(ByVal HaiRec As Integer) As FileFormat.GGGHAIxStructure
         Return ByGID(JobData.GGhai, HaiRec, Function(r) r.GID)
     End Function
 
     ''' <summary>The beam record whose GID is HaiRec.</summary>
-    Public Shared Function jyn(ByVal HaiRec As Integer) As FileFormat.KOBTHAIxStructure
+    Public Shared Function GetKOBTHaiRecord(ByVal HaiRec As Integer) As FileFormat.KOBTHAIxStructure
         Return ByGID(JobData.KOBAhai, HaiRec, Function(r) r.GID)
     End Function
 #End Region
@@ -107,7 +107,7 @@ Public Class CalcSub
     ''' Member axes from start to end: VecZ along the member; for an upright member VecX and VecY
     ''' are the plan X and Y, otherwise VecX is level and VecY = VecZ x VecX points up.
     ''' </summary>
-    Public Shared Sub Translato(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
+    Public Shared Sub MemberAxes(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
         Dim zx, zy, zz, xx, xy, xz As Double
         KeiVec(sPoint.x, sPoint.y, sPoint.z, ePoint.x, ePoint.y, ePoint.z, zx, zy, zz)
         If Math.Abs(zx) < 0.000001 AndAlso Math.Abs(zy) < 0.000001 Then
@@ -122,32 +122,12 @@ Public Class CalcSub
         VecY = New Vector3D(zy * xz - zz * xy, zz * xx - zx * xz, zx * xy - zy * xx)
     End Sub
 
-    Public Shared Sub CalcAxesX(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub CalcAxesY(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub qr(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        CalcAxesX(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub qs(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        CalcAxesY(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
-    Public Shared Sub MemberAxes(ByVal sPoint As Point3D, ByVal ePoint As Point3D, ByRef VecX As Vector3D, ByRef VecY As Vector3D, ByRef VecZ As Vector3D)
-        Translato(sPoint, ePoint, VecX, VecY, VecZ)
-    End Sub
-
     ''' <summary>Member axes as numbers: X, Y and Z axis of the member from start to end.</summary>
     Public Shared Sub MemberAxes(ByVal sx As Double, ByVal sy As Double, ByVal sz As Double, ByVal ex As Double, ByVal ey As Double, ByVal ez As Double,
                          ByRef xx As Double, ByRef xy As Double, ByRef xz As Double, ByRef yx As Double, ByRef yy As Double, ByRef yz As Double,
                          ByRef zx As Double, ByRef zy As Double, ByRef zz As Double)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
-        Translato(New Point3D(sx, sy, sz), New Point3D(ex, ey, ez), vx, vy, vz)
+        MemberAxes(New Point3D(sx, sy, sz), New Point3D(ex, ey, ez), vx, vy, vz)
         xx = vx.x : xy = vx.y : xz = vx.z
         yx = vy.x : yy = vy.y : yz = vy.z
         zx = vz.x : zy = vz.y : zz = vz.z
@@ -196,7 +176,7 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>The eight corners (1 to 8) of a square member of half width w from p1 to p2.</summary>
-    Public Shared Sub CoordWidth3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
+    Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
         CoordBox3D(p1, p2, {-w, w, w, -w}, {-w, -w, w, w}, p)
     End Sub
 
@@ -206,7 +186,7 @@ Public Class CalcSub
     ''' </summary>
     Friend Shared Sub CoordBox3D(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal du() As Double, ByVal dv() As Double, ByRef p() As Point3D)
         Dim vx As Vector3D = Nothing, vy As Vector3D = Nothing, vz As Vector3D = Nothing
-        Translato(p1, p2, vx, vy, vz)
+        MemberAxes(p1, p2, vx, vy, vz)
         If p Is Nothing OrElse UBound(p) < 8 Then ReDim Preserve p(8)
         For side As Integer = 0 To 1
             Dim b As Point3D = If(side = 0, p1, p2)
@@ -217,10 +197,6 @@ Public Class CalcSub
             Next
         Next
         If p(0) Is Nothing Then p(0) = New Point3D
-    End Sub
-
-    Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
-        CoordWidth3D(p1, p2, w, p)
     End Sub
 
     ''' <summary>Turns the eight corners by deg degrees about the member axis from s to e.</summary>
@@ -238,7 +214,7 @@ Public Class CalcSub
     ''' each along its edge to where the edge meets the plane. An edge parallel to the plane keeps
     ''' its corner.
     ''' </summary>
-    Public Shared Sub CoordMoveRotate3D(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
+    Public Shared Sub CutBoxEnd(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
         For k As Integer = 1 To 4
             Dim cp As Point3D = Nothing
             If CalcCrossLinePlane(p(k), p(k + 4), Plane, cp) = -1 Then Continue For
@@ -246,12 +222,8 @@ Public Class CalcSub
         Next
     End Sub
 
-    Public Shared Sub CutBoxEnd(ByRef p() As Point3D, ByVal Plane As Plane3D, ByVal Side As Integer)
-        CoordMoveRotate3D(p, Plane, Side)
-    End Sub
-
     ''' <summary>Adds the corners 1 to 8 as a new solid at the end of Solids, tagged with Index.</summary>
-    Public Shared Sub CoordToCollisionData(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
+    Public Shared Sub AddSolid(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
         Dim n As Integer = UBound(p)
         Dim sol As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(n) With {.PointFlag = Index}
         For i As Integer = 1 To n
@@ -261,9 +233,6 @@ Public Class CalcSub
         Solids(UBound(Solids)) = sol
     End Sub
 
-    Public Shared Sub AddSolid(ByVal p() As Point3D, ByRef Solids() As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Index As Integer)
-        CoordToCollisionData(p, Solids, Index)
-    End Sub
 #End Region
 
 #Region "作図"
@@ -286,8 +255,8 @@ Public Class CalcSub
     End Sub
 
     ''' <summary>The twelve edges of the box p (corners 1 to 8) drawn on the view plane.</summary>
-    Public Shared Sub CoordToCollisionData(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
-                                           ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
+    Public Shared Sub DrawBoxEdges(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
+                                   ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
         If Solid IsNot Nothing AndAlso Solid.PointNot AndAlso Not Hidden Then Exit Sub
         For k As Integer = 0 To BoxEdges.GetUpperBound(0)
             Dim a As Point3D = p(BoxEdges(k, 0)), b As Point3D = p(BoxEdges(k, 1))
@@ -298,16 +267,11 @@ Public Class CalcSub
         Next
     End Sub
 
-    Public Shared Sub DrawBoxEdges(ByVal sCode As String, ByVal Plane As Plane3D, ByVal LineID As Integer, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid,
-                         ByVal p() As Point3D, ByVal Lines As Poly3D.ArrangeLines, ByVal Hidden As Boolean)
-        CoordToCollisionData(sCode, Plane, LineID, Solid, p, Lines, Hidden)
-    End Sub
-
     ''' <summary>
     ''' The outline of a solid in plan: an eight-point solid as a box, any other as the ring of its
     ''' points 1 to PointNum.
     ''' </summary>
-    Public Shared Sub SolidToLineBy2dimension(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
+    Public Shared Sub DrawSolidOutline(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
         If Solid Is Nothing OrElse Solid.PointNum < 2 Then Exit Sub
         Dim pts() As FileFormat.Polygon3DArrayxStructure.Polygon3DPoint = Solid.Points
         If Solid.PointNum = 8 Then
@@ -320,18 +284,6 @@ Public Class CalcSub
                 AddEdge(Lines, pts(i).X, pts(i).Y, pts(j).X, pts(j).Y)
             Next
         End If
-    End Sub
-
-    Public Shared Sub CoordToCollisionData(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(sCode, Solid, Lines)
-    End Sub
-
-    Public Shared Sub DrawSolidOutline(ByVal sCode As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(sCode, Solid, Lines)
-    End Sub
-
-    Public Shared Sub KAI1SinglePolygon(ByVal Kai1 As String, ByVal Solid As FileFormat.Polygon3DArrayxStructure.Polygon3DSolid, ByVal Lines As Poly3D.ArrangeLines)
-        SolidToLineBy2dimension(Kai1, Solid, Lines)
     End Sub
 #End Region
 

@@ -432,7 +432,7 @@ Partial Public Module FromSTB14
             Dim ixe As Integer = 0
             ix = 0
             ixe = StbDocument.StbModel.StbMembers.StbBraces.Count
-            BasicTool.GaugeProgress.GaugePercent(ix, GaugeCaptions(9))
+            BasicTool.GaugeProgress.GaugePercent(ix, GaugeTitle(9))
             Dim sss(0) As Integer   '   断面のポインタ
             Dim maxSSid As Integer = 0
             Dim wSSid As Integer = 0
@@ -453,12 +453,12 @@ Partial Public Module FromSTB14
 
             ReDim XY_Hcodea(StbDocument.StbModel.StbMembers.StbBraces.Count)
             ix = 0
-            BasicTool.GaugeProgress.GaugePercent(0, GaugeCaptions(12))
+            BasicTool.GaugeProgress.GaugePercent(0, GaugeTitle(12))
             For i As Integer = 1 To StbDocument.StbModel.StbMembers.StbBraces.Count
                 ix += 1
                 ' CInt rounds the share done, so 1 of 3 braces shows 33. The loop runs only when
                 ' Count is at least 1, so ixe is never 0 here.
-                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), GaugeCaptions(12))
+                BasicTool.GaugeProgress.GaugePercent(CInt(ix / ixe * 100), GaugeTitle(12))
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {
                     .stbBuzai = ab.di.brace08,
                     .stbId = StbDocument.StbModel.StbMembers.StbBraces(i - 1).id,
@@ -498,13 +498,13 @@ Partial Public Module FromSTB14
                 iyp1 = NodeAxes.Ypos(jsNode)
                 izp1 = NodeAxes.Zpos(jsNode)
 
-                ' zv turns the grid indices into a KeiNode index, which later supplies the grid
+                ' JikuTool.INDNODE turns the grid indices into a KeiNode index, which later supplies the grid
                 ' lines and level for the record.
                 jsZahyoSN = JikuTool.INDNODE(ixp1, iyp1, izp1)
                 Dim js_x1 As Double = StbDocument.StbModel.StbNodes(jsNode).x + dxp1
                 Dim js_y1 As Double = StbDocument.StbModel.StbNodes(jsNode).y + dyp1
                 Dim js_z1 As Double = StbDocument.StbModel.StbNodes(jsNode).z + dzp1
-                ' The stored offset is relative to the grid node (zv), not the STB node. The point
+                ' The stored offset is relative to the grid node (JikuTool.INDNODE), not the STB node. The point
                 ' is the STB node plus its raw offset, and the grid position is taken away from
                 ' it. Example: node x 6000, offset 50, grid node at 5900, stored value 150. This
                 ' line must run after js_x1 is built, because it overwrites the raw offset.
@@ -630,7 +630,7 @@ nextSB:
 
             ReDim Preserve XY_Hcodea(jsZahyo)
 
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(12))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(12))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.label14)
             Dim BraDB As New DB(BasicTool.JobFile, "")

@@ -7,13 +7,6 @@ Imports GarroLor.FileFormat
 ' give the conversion's options.
 Partial Public Module FromSTB14
 
-    ''' <summary>The options of this import: the ones Convert handed the dialog (ConvData.ConvSettings).</summary>
-    Private ReadOnly Property g_ImportParam As StbConvert.ConvOption
-        Get
-            Return StbConvert.ConvData.ConvSettings
-        End Get
-    End Property
-
     ' The model OnStb14Clicked reads (stb14), under the names the other files give it.
     Private ReadOnly Property StbDocument As STBclass14
         Get
@@ -21,16 +14,6 @@ Partial Public Module FromSTB14
         End Get
     End Property
     Private ReadOnly Property stb As STBclass14
-        Get
-            Return stb14
-        End Get
-    End Property
-    Private ReadOnly Property p14 As STBclass14
-        Get
-            Return stb14
-        End Get
-    End Property
-    Private ReadOnly Property STB14Instance As STBclass14
         Get
             Return stb14
         End Get
@@ -51,40 +34,12 @@ Partial Public Module FromSTB14
         End Get
     End Property
 
-    ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes (wori) and read under the other names.</summary>
-    Private wori As ConvData.NodeAxisInfo
-    Private ReadOnly Property NodeAxes As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private ReadOnly Property SSGdata As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private ReadOnly Property ufil As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
+    ''' <summary>Grid numbers of each ST-Bridge node, set by FromSTB14_Nodes.</summary>
+    Private NodeAxes As ConvData.NodeAxisInfo
     ''' <summary>The grid points (ab.b.node) under the name StbToKeiNode gives them.</summary>
     Private ReadOnly Property KeiPoint As ab.b.cf(,,)
         Get
             Return ab.b.node
-        End Get
-    End Property
-
-    ' The node id to StbNodes index map that FromSTB14_Nodes fills (rimanNodeid), under the names the
-    ' other files read it by.
-    Private ReadOnly Property NodeIndexTable As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
-    Private ReadOnly Property NodeIndexById As Integer()
-        Get
-            Return rimanNodeid
         End Get
     End Property
 
@@ -102,49 +57,16 @@ Partial Public Module FromSTB14
     ''' When False, every placed beam takes the first-pass result and the mirror pass is
     ''' skipped. No file sets it.
     ''' </summary>
-    Private xf As Boolean
-    Private ReadOnly Property isMirrorUse As Boolean
-        Get
-            Return xf
-        End Get
-    End Property
+    Private isMirrorUse As Boolean
     ''' <summary>The running GID of the placement records, counted across every member kind.</summary>
     Private placementGid As Integer
 
-    ' The gauge captions of the step running (GaugeTitle, set by OnStb14Clicked), under the names
-    ' the other files give them. GaugeCaptions(1) is the gauge caption, so GaugeCaptions needs at least two entries.
-    Private ReadOnly Property GaugeCaptions As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property GaugeMes As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property GaugeMsg As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-
     ''' <summary>
-    ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the options
-    ''' (gDgKind), the steps' error list (ErrMsgList), the rebar grades the job accepts (hidden data).
+    ''' The conversion's switches and lists under the names FromSTB14.Materials gives them: the rebar
+    ''' grades the job accepts (hidden data).
     ''' </summary>
     Private NotInheritable Class modDefine
         Inherits Global.Queries.HiddenTable
-        Shared ReadOnly Property gDgKind As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
-        Shared ReadOnly Property ErrMsgList As List(Of String)
-            Get
-                Return ConvCommon.ConvLog.ErrorList
-            End Get
-        End Property
         ''' <summary>Set once a rebar grade of the file is taken; nothing reads it.</summary>
         Friend Shared MAXflag As Boolean
         Friend Shared ReadOnly rebar_strs1 As String() = {B}
@@ -270,7 +192,6 @@ Partial Public Module FromSTB14
     Private Class NewKabe
     End Class
 
-    ' Moved here from FromSTB14.ColumnSections so that the steps of every file can record their table writes.
     Private GaugeCnt As Integer
 
 #Region "変更履歴の追加"

@@ -41,7 +41,7 @@ Partial Public Module FromSTB14
         Next
 
         BasicTool.GaugeProgress.GaugePercent(0,
-            (GaugeCaptions(1)))
+            (GaugeTitle(1)))
 
         ' Total step count across the rebar, story and steel phases, so the gauge keeps rising
         ' through all three subs. For example, 10 grades, Nspz = 4, 20 rolled and 5 built-up
@@ -66,7 +66,7 @@ Partial Public Module FromSTB14
             ' "/" is floating division, so the ratio is fractional before CInt rounds the
             ' percentage.
             BasicTool.GaugeProgress.GaugePercent(CInt(i / prog * 100),
-                (GaugeCaptions(1)))
+                (GaugeTitle(1)))
             ' Upper-cased because the match against bars is an exact, case-sensitive comparison.
             rebardiastr = UCase(StbDocument.StbCommon.StbReinforcement_Strength_List(i).D)
             rebarstrs = StbDocument.StbCommon.StbReinforcement_Strength_List(i).SD
@@ -112,13 +112,13 @@ Partial Public Module FromSTB14
         ' successful write.
         malc = jobDb.WriteMATETKSTD(JobData.MateRebarStd)
         If malc <> 0 Then
-            modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+            ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
         Else
             Call AddMENUONOFF(1022, 1)
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(StbDocument.StbCommon.StbReinforcement_Strength_List.Count / prog * 100),
-               (GaugeCaptions(1)))
+               (GaugeTitle(1)))
     End Sub
     'MATEFC
     Private Sub ReadConcreteStrength()
@@ -156,14 +156,14 @@ Partial Public Module FromSTB14
         End If
 
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                   (GaugeCaptions(1)))
+                   (GaugeTitle(1)))
 
         ' ConvertFcCode records no parse error, so errmsg stays empty. fcshu and fc are used as
         ' returned, and every member type below gets the same model-wide value.
         Call ConvertFcCode(fcshu, fc, StbDocument.StbCommon.concrete_strength, fcshu, fc)
         If errmsg <> "" Then
             'fc出力エラー
-            modDefine.ErrMsgList.Add(errmsg)
+            ConvCommon.ConvLog.ErrorList.Add(errmsg)
         End If
         JobData.MateFcStd = New FileFormat.MATESTDxStructure With
         {
@@ -192,7 +192,7 @@ Partial Public Module FromSTB14
         For s = JobData.Nspz To 0 Step -1
             prog += 1
             BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-               (GaugeCaptions(1)))
+               (GaugeTitle(1)))
 
             Dim storyfcshu As String = fcshu
             Dim storyfc As Double = fc
@@ -227,7 +227,7 @@ Partial Public Module FromSTB14
 
             ' With Kisokai_Flag = 1, story 0 takes a copy of story 1 and the loop stops. Story 0's
             ' own concrete_strength is then never read, and its progress step is skipped.
-            If modDefine.gDgKind.Kisokai_Flag = 1 Then
+            If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                 If s = 1 Then '一般階のFC反映
                     JobData.MateFcZs(0) = JobData.MateFcZs(s).Clone
                     Exit For
@@ -267,7 +267,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).ColumnFc, fcshu, fc)
                         JobData.MateFcZs(s).CCC.FcShu = storyfcshu
                         JobData.MateFcZs(s).CCC.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).CCC.FcShu = storyfcshu
                                 JobData.MateFcZs(0).CCC.Fc = storyfc
@@ -281,7 +281,7 @@ Partial Public Module FromSTB14
                         JobData.MateFcZs(s).GGG.Fc = storyfc
                         JobData.MateFcZs(s).FGG.FcShu = storyfcshu
                         JobData.MateFcZs(s).FGG.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).GGG.FcShu = storyfcshu
                                 JobData.MateFcZs(0).GGG.Fc = storyfc
@@ -296,7 +296,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).WallFc, fcshu, fc)
                         JobData.MateFcZs(s).WWW.FcShu = storyfcshu
                         JobData.MateFcZs(s).WWW.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).WWW.FcShu = storyfcshu
                                 JobData.MateFcZs(0).WWW.Fc = storyfc
@@ -308,7 +308,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).SlabFc, fcshu, fc)
                         JobData.MateFcZs(s).SSS.FcShu = storyfcshu
                         JobData.MateFcZs(s).SSS.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).SSS.FcShu = storyfcshu
                                 JobData.MateFcZs(0).SSS.Fc = storyfc
@@ -320,7 +320,7 @@ Partial Public Module FromSTB14
                                StbDocument.StbModel.StbStories.StbConcrete_strength(hj).BeamFc, fcshu, fc)
                         JobData.MateFcZs(s).BBB.FcShu = storyfcshu
                         JobData.MateFcZs(s).BBB.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).BBB.FcShu = storyfcshu
                                 JobData.MateFcZs(0).BBB.Fc = storyfc
@@ -336,7 +336,7 @@ Partial Public Module FromSTB14
                         JobData.MateFcZs(s).CGG.Fc = storyfc
                         JobData.MateFcZs(s).CFG.FcShu = storyfcshu
                         JobData.MateFcZs(s).CFG.Fc = storyfc
-                        If modDefine.gDgKind.Kisokai_Flag = 1 Then
+                        If ConvData.ConvSettings.Kisokai_Flag = 1 Then
                             If s = 1 Then '一般階のFC反映
                                 JobData.MateFcZs(0).CGG.FcShu = storyfcshu
                                 JobData.MateFcZs(0).CGG.Fc = storyfc
@@ -358,7 +358,7 @@ Partial Public Module FromSTB14
         ' Only the model-wide record is written here; the per-story arrays stay in JobData.
         malc = jobDb.WriteMATESTD(JobData.MateFcStd)
         If malc <> 0 Then
-            modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+            ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
         Else
             Call AddMENUONOFF(1021, 1)
         End If
@@ -366,7 +366,7 @@ Partial Public Module FromSTB14
         ' Sets the gauge to the end of this step even when Kisokai_Flag cut the story loop short.
         prog = StbDocument.StbCommon.StbReinforcement_Strength_List.Count + JobData.Nspz + 1
         BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-              (GaugeCaptions(1)))
+              (GaugeTitle(1)))
     End Sub
     'SYZS
     Private Sub ReadSyzs()
@@ -413,7 +413,7 @@ Partial Public Module FromSTB14
                 For ij = 0 To StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H.Count - 1
                     prog += 1
                     BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (GaugeCaptions(1)))
+                        (GaugeTitle(1)))
                     tRolH(1).TblRolH(ij + 1) = New FileFormat.RolHxStructure With {
                    .KEI = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).type,
                    .HH = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(ij).A,
@@ -430,7 +430,7 @@ Partial Public Module FromSTB14
 
                 malc = jobDb.WriteRolHAll(tRolH)
                 If malc <> 0 Then
-                    modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
                 End If
             End If
             '-----------------------------------------------------------------------
@@ -440,7 +440,7 @@ Partial Public Module FromSTB14
                 ' gauge is forced to 100 at the end.
                 prog += 1
                 BasicTool.GaugeProgress.GaugePercent(CInt(prog / prog_all * 100),
-                        (GaugeCaptions(1)))
+                        (GaugeTitle(1)))
                 Dim tBldH(1) As FileFormat.BldHCtrlxStructure
                 tBldH(0) = New FileFormat.BldHCtrlxStructure
                 tBldH(1) = New FileFormat.BldHCtrlxStructure With {
@@ -463,7 +463,7 @@ Partial Public Module FromSTB14
                 ' processed.
                 malc = jobDb.WriteBldHAll(tBldH)
                 If malc <> 0 Then
-                    modDefine.ErrMsgList.Add(jobDb.GetErrorMsg(malc))
+                    ConvCommon.ConvLog.ErrorList.Add(jobDb.GetErrorMsg(malc))
                 End If
             End If
             '-----------------------------------------------------------------------
@@ -501,7 +501,7 @@ Partial Public Module FromSTB14
             End If
             prog = 100
             BasicTool.GaugeProgress.GaugePercent(prog,
-        (GaugeCaptions(1)))
+        (GaugeTitle(1)))
         End If
     End Sub
 

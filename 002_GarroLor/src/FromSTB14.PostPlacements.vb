@@ -69,7 +69,7 @@ Partial Public Module FromSTB14
             Dim postNo As Integer = 0, postCount As Integer
             postNo = 0
             postCount = StbDocument.StbModel.StbMembers.StbPosts.Count()
-            BasicTool.GaugeProgress.GaugePercent(postNo, GaugeCaptions(6))
+            BasicTool.GaugeProgress.GaugePercent(postNo, GaugeTitle(6))
 
             Dim rcIndex(0) As Integer
             Dim srcIndex(0) As Integer
@@ -160,7 +160,7 @@ Partial Public Module FromSTB14
 
                 postNo += 1
                 ' postNo / postCount gives a Double in VB, so the third of twelve posts shows 25.
-                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, GaugeCaptions(6))
+                BasicTool.GaugeProgress.GaugePercent(postNo / postCount * 100, GaugeTitle(6))
 
                 ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure
                 With ConvCommon.ConvLog.MemberRec
@@ -224,7 +224,7 @@ Partial Public Module FromSTB14
                     Dim bottomWY As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).y + offsetBY
                     Dim bottomWZ As Double = StbDocument.StbModel.StbNodes(bottomNodeIndex).z + offsetBZ
 
-                    ' The offset is measured from the grid node chosen by ab.b.zv, not from the
+                    ' The offset is measured from the grid node chosen by JikuTool.INDNODE, not from the
                     ' file node: world position minus grid position. For example, a node at x 6025
                     ' with offset 50 on a grid node at 6000 stores 75. The value passes through
                     ' the format ab.b.aan as text and is converted back to Double, so it keeps
@@ -384,7 +384,7 @@ Partial Public Module FromSTB14
                                     barMate = StbDocument.StbModel.StbSections.StbSecColumns_RC(idx).strength_reinforcement_main
                                     If barDia <> "" Then
                                         ' The first character of the diameter is dropped and the
-                                        ' rest is read with Val, so "D25" gives 25. ab.b.aak turns
+                                        ' rest is read with Val, so "D25" gives 25. g_aryRebar turns
                                         ' that into an index, and an index not above 0 writes
                                         ' nothing. Main, second-layer and axial bars write Main;
                                         ' band and spacing bars below write both Hokyo and Other.
@@ -618,7 +618,7 @@ Partial Public Module FromSTB14
             ' slot 0.
             ReDim Preserve haichiList(haichiCount)
 
-            BasicTool.GaugeProgress.GaugePercent(100, GaugeCaptions(6))
+            BasicTool.GaugeProgress.GaugePercent(100, GaugeTitle(6))
 
             BasicTool.GaugeProgress.GaugePercent(100, ab.di.axn())
 

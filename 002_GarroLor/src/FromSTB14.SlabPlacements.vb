@@ -53,7 +53,7 @@ Partial Public Module FromSTB14
 
 		gc = slabCount
 
-		GaugeProgress.GaugePercent(GCnt, WriteTitle(20))
+		GaugeProgress.GaugePercent(GCnt, GaugeTitle(20))
 
 		' With no slabs, no records are built and the database is not opened.
 		If gc <> 0 Then
@@ -121,7 +121,7 @@ Partial Public Module FromSTB14
 				GCnt = GCnt + 1
 				' Progress is the share of slabs visited so far; for 3 of 8 slabs CInt(37.5) gives
 				' 38, because CInt rounds halves to the even integer.
-				GaugeProgress.GaugePercent(CInt(GCnt / gc * 100), WriteTitle(20))
+				GaugeProgress.GaugePercent(CInt(GCnt / gc * 100), GaugeTitle(20))
 				' 工区番号と節点ＩＤを
 				' 内部データとして格納する
 				ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure() With {
@@ -195,11 +195,11 @@ Partial Public Module FromSTB14
 						SBIM2SLBTHAI2(IdxSlab - 1).offset_z(i - 1) = height
 					Next
 				End If
-				' Every corner node id must resolve through NodeIndex. The first id that returns
+				' Every corner node id must resolve through NodeIndexById. The first id that returns
 				' -1 marks the slab absent, is logged with that id and ends the slab.
 				For i = 0 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1
 					Dim nodeIndex As Integer = SBIM2SLBTHAI2(IdxSlab - 1).id(i)
-					If FromSTB14.NodeIndex(nodeIndex) = -1 Then
+					If FromSTB14.NodeIndexById(nodeIndex) = -1 Then
 						ab.b.TData(IdxSlab).STBHaichiInd = -1
 						ab.b.TData(IdxSlab).STBSectionID = -1
 						ConvCommon.ConvLog.MemberRec.stbErrorMes = ab.di.anw() & nodeIndex & ab.di.anx()
@@ -244,10 +244,10 @@ Partial Public Module FromSTB14
 				' 50.
 				For i = 0 To maxNode
 					NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(i)
-					NodeXn(i) = FromSTB14.NodeIndex(NodeNo(i))
-					NodeJx(i) = NodePos.Xpos(NodeXn(i))
-					NodeJy(i) = NodePos.Ypos(NodeXn(i))
-					NodeJz(i) = NodePos.Zpos(NodeXn(i))
+					NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
+					NodeJx(i) = NodeAxes.Xpos(NodeXn(i))
+					NodeJy(i) = NodeAxes.Ypos(NodeXn(i))
+					NodeJz(i) = NodeAxes.Zpos(NodeXn(i))
 					NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 					NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 					NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
@@ -328,10 +328,10 @@ Partial Public Module FromSTB14
 							' NodeSortID is the original corner position that now sits at position
 							' i.
 							NodeNo(i) = SBIM2SLBTHAI2(IdxSlab - 1).id(NodeSortID)
-							NodeXn(i) = FromSTB14.NodeIndex(NodeNo(i))
-							NodeJx(i) = NodePos.Xpos(NodeXn(i))
-							NodeJy(i) = NodePos.Ypos(NodeXn(i))
-							NodeJz(i) = NodePos.Zpos(NodeXn(i))
+							NodeXn(i) = FromSTB14.NodeIndexById(NodeNo(i))
+							NodeJx(i) = NodeAxes.Xpos(NodeXn(i))
+							NodeJy(i) = NodeAxes.Ypos(NodeXn(i))
+							NodeJz(i) = NodeAxes.Zpos(NodeXn(i))
 							NodeKi(i) = JikuTool.INDNODE(NodeJx(i), NodeJy(i), NodeJz(i))
 							NodeWx(i) = StbData.StbModel.StbNodes(NodeXn(i)).x
 							NodeWy(i) = StbData.StbModel.StbNodes(NodeXn(i)).y
@@ -446,9 +446,9 @@ Partial Public Module FromSTB14
 							If IsS = True Then
 								For iNo = 0 To SBIM2SLBTHAI2(IdxSlab - 1).id.Count() - 1
 									NodeNo(iNo) = SBIM2SLBTHAI2(IdxSlab - 1).id(iNo)
-									NodeXn(iNo) = FromSTB14.NodeIndex(NodeNo(iNo))
-									NodeJx(iNo) = NodePos.Xpos(NodeXn(iNo))
-									NodeJy(iNo) = NodePos.Ypos(NodeXn(iNo))
+									NodeXn(iNo) = FromSTB14.NodeIndexById(NodeNo(iNo))
+									NodeJx(iNo) = NodeAxes.Xpos(NodeXn(iNo))
+									NodeJy(iNo) = NodeAxes.Ypos(NodeXn(iNo))
 									' The grid Z index is fixed at 1, so the base node is looked
 									' up at that level whatever the corner's own Z index is.
 									NodeJz(iNo) = 1
@@ -892,16 +892,16 @@ NextK_Precast3:
 					.Corner = sbi_wc.Corner,
 					.Point = sbi_wc.Point,
 					.Fks = sbi_wc.Fks}
-				' sbiCount is not reset in this routine, so the GIDs continue from its current
+				' placementGid is not reset in this routine, so the GIDs continue from its current
 				' value.
-				sbiCount = sbiCount + 1
+				placementGid = placementGid + 1
 				' A fresh GUID, with a character removed by Replace, is used only when the slab
 				' has no guid of its own.
 				Dim GUID As String = System.Guid.NewGuid().ToString().Replace(ab.di.ϊ(), "")
 				If StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).guid <> "" Then
 					GUID = StbData.StbModel.StbMembers.StbSlabs(IdxSlab - 1).guid
 				End If
-				SBIM2SLBTHAI(cnt).GID = sbiCount
+				SBIM2SLBTHAI(cnt).GID = placementGid
 				SBIM2SLBTHAI(cnt).GUID = GUID
 				' DefFugo is cleared once the slab is saved.
 				ab.b.TData(IdxSlab).DefFugo = ""

@@ -27,7 +27,7 @@ Partial Public Module FromSTB14
         ' step in the first loop and one in the writing loop. Split pieces add steps only in
         ' the writing loop.
         NumMaltipleStbCheckList = nb * 3
-        GaugeProgress.GaugePercent(njcnt, GaugeCaptions(14))
+        GaugeProgress.GaugePercent(njcnt, GaugeTitle(14))
 
         ' With no walls the sub returns before the job file is opened, and thisWall is left as
         ' passed.
@@ -38,16 +38,16 @@ Partial Public Module FromSTB14
         ' of the nearest base-kind node on the same level. 0 means neither was found, so a
         ' node id of 0 cannot be told apart from an empty cell.
         Dim mdinfo(Nspx + 1, Nspy + 1, Nspz + 1) As Integer
-        ' GetInd maps a node id to its index in StbNodes, and this scan inverts it by finding
+        ' NodeIndexById maps a node id to its index in StbNodes, and this scan inverts it by finding
         ' the id whose entry is n. The id is recorded only for base-kind nodes, and the first
         ' matching id wins.
-        For n = 0 To UBound(xc.Xpos)
-            Dim pni As Integer = xc.Xpos(n)
-            Dim pnj As Integer = xc.Ypos(n)
-            Dim pnk As Integer = xc.Zpos(n)
-            For i = 0 To UBound(GetInd)
-                If GetInd(i) = n Then
-                    Dim nodeNo = GetInd(i)
+        For n = 0 To UBound(NodeAxes.Xpos)
+            Dim pni As Integer = NodeAxes.Xpos(n)
+            Dim pnj As Integer = NodeAxes.Ypos(n)
+            Dim pnk As Integer = NodeAxes.Zpos(n)
+            For i = 0 To UBound(NodeIndexById)
+                If NodeIndexById(i) = n Then
+                    Dim nodeNo = NodeIndexById(i)
                     If StbDocument.StbModel.StbNodes(nodeNo).kind = sty.Stb_NODE_KIND_KBASE Then
                         mdinfo(pni, pnj, pnk) = i
                         Exit For
@@ -74,8 +74,8 @@ Partial Public Module FromSTB14
                                     ' back into the node id it borrowed, so it yields the same
                                     ' node as its source.
                                     Dim tno As Integer = Math.Abs(mdinfo(ti, tj, k))
-                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).x - KeiNode(zv(i, j, k)).PosiX
-                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(GetInd(tno)).y - KeiNode(zv(i, j, k)).PosiY
+                                    Dim tnoBA As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).x - KeiNode(JikuTool.INDNODE(i, j, k)).PosiX
+                                    Dim tnoBB As Double = StbDocument.StbModel.StbNodes(NodeIndexById(tno)).y - KeiNode(JikuTool.INDNODE(i, j, k)).PosiY
                                     If tmin > Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2) Then
                                         tmin = Math.Sqrt(tnoBA ^ 2 + tnoBB ^ 2)
                                         tminInd = tno
@@ -122,63 +122,63 @@ Partial Public Module FromSTB14
         Dim zGGGHAI(0) As FileFormat.GGGHAIxStructure
         ret = db1.ReadGGGHAI(zGGGHAI, FileType.GGGHAI)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zCCCHAI(0) As FileFormat.CCCHAIxStructure
         ret = db1.ReadCCCHAI(zCCCHAI, FileType.CCCHAI)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zGGGSTA2(0) As FileFormat.GGGSTAxStructure
         ret = db1.ReadGGGSTA(1, zGGGSTA2, FileType.GGGSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zGGGSTA4(0) As FileFormat.GGGSTAxStructure
         ret = db1.ReadGGGSTA(3, zGGGSTA4, FileType.GGGSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
         Dim zCCCSTA(0) As FileFormat.CCCSTAxStructure
         ret = db1.ReadCCCSTA(zCCCSTA, FileType.CCCSTA)
         If ret <> 0 Then
-            comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+            ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             Exit Sub
         End If
 
-        ' thisWall holds nb+1 slots (0..nb), and wall nn lives at nn-1. comm.WfugoData is
+        ' thisWall holds nb+1 slots (0..nb), and wall nn lives at nn-1. SCsimai.Sims.aW_Haichi is
         ' one-based and is indexed by nn.
         ReDim thisWall(nb)
         ' The bound nb is fixed when the loop starts, so pieces appended by a split are not
         ' visited here. The writing loop reads nb again and does cover them.
         For nn = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
             ' sectionCS is rebuilt for each wall so that every error message below names this
             ' wall.
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
 
             ' A wall that has a section but no assigned symbol is reported as an error. A wall
             ' whose section is already -1 falls to the next branch and is dropped without a
             ' message. This keeps anchorage holes from being reported.
-            If comm.WfugoData(nn).DefFugo = "" And comm.WfugoData(nn).STBSectionID <> -1 Then
+            If SCsimai.Sims.aW_Haichi(nn).DefFugo = "" And SCsimai.Sims.aW_Haichi(nn).STBSectionID <> -1 Then
                 '記号が割り当てられなかった場合、但し、定着の孔はエラーにしない
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
-                comm.sectionCS.stbErrorMes = sty.Stb_message_kigouerror
-                comm.CheckSection()  'エラーメッセージ書き込み
-            ElseIf comm.WfugoData(nn).STBSectionID = -1 Then
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = sty.Stb_message_kigouerror
+                ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
+            ElseIf SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1 Then
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
             ElseIf StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List Is Nothing Then
-                comm.WfugoData(nn).STBHaichiInd = -1
-                comm.WfugoData(nn).STBSectionID = -1
-                comm.sectionCS.stbErrorMes = "STB壁節点要素がありません。"
-                comm.CheckSection()  'エラーメッセージ書き込み
+                SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                ConvCommon.ConvLog.MemberRec.stbErrorMes = "STB壁節点要素がありません。"
+                ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
             Else
                 thisWall(nn - 1) = New bq()
                 ReDim thisWall(nn - 1).id(StbDocument.StbModel.StbMembers.StbWalls(nn - 1).StbNodeid_List.Count - 1)
@@ -216,7 +216,7 @@ Partial Public Module FromSTB14
                     Next j
                 End If
 
-                ' A negative id, or a GetInd result of -1, means the node has been deleted.
+                ' A negative id, or a NodeIndexById result of -1, means the node has been deleted.
                 ' The wall loses its placement and section, an error naming the node is
                 ' written, and the rest of this wall is skipped. Its thisWall entry keeps the
                 ' ids and offsets already filled in.
@@ -226,13 +226,13 @@ Partial Public Module FromSTB14
                     If tj < 0 Then
                         getInd1 = -1
                     Else
-                        getInd1 = GetInd(tj)
+                        getInd1 = NodeIndexById(tj)
                     End If
                     If getInd1 = -1 Then '-1は節点削除済み
-                        comm.WfugoData(nn).STBHaichiInd = -1
-                        comm.WfugoData(nn).STBSectionID = -1
-                        comm.sectionCS.stbErrorMes = "節点" & tj & "が削除されています。対象の梁・柱・壁を削除してください。"
-                        comm.CheckSection()  'エラーメッセージ書き込み
+                        SCsimai.Sims.aW_Haichi(nn).STBHaichiInd = -1
+                        SCsimai.Sims.aW_Haichi(nn).STBSectionID = -1
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = "節点" & tj & "が削除されています。対象の梁・柱・壁を削除してください。"
+                        ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
                         GoTo no_fx
                     End If
                 Next
@@ -263,11 +263,11 @@ Partial Public Module FromSTB14
                 ' offX = 150.
                 For iii = 0 To thisWall(nn - 1).id.Count - 1
                     nodeIds(iii) = thisWall(nn - 1).id(iii)
-                    nodeInds(iii) = GetInd(nodeIds(iii))
-                    posX(iii) = xc.Xpos(nodeInds(iii))
-                    posY(iii) = xc.Ypos(nodeInds(iii))
-                    posZ(iii) = xc.Zpos(nodeInds(iii))
-                    keiNo(iii) = zv(posX(iii), posY(iii), posZ(iii))
+                    nodeInds(iii) = NodeIndexById(nodeIds(iii))
+                    posX(iii) = NodeAxes.Xpos(nodeInds(iii))
+                    posY(iii) = NodeAxes.Ypos(nodeInds(iii))
+                    posZ(iii) = NodeAxes.Zpos(nodeInds(iii))
+                    keiNo(iii) = JikuTool.INDNODE(posX(iii), posY(iii), posZ(iii))
                     nodeKind(iii) = StbDocument.StbModel.StbNodes(nodeInds(iii)).kind
                     offX(iii) = 0.0
                     offY(iii) = 0.0
@@ -371,14 +371,14 @@ Partial Public Module FromSTB14
                                     For j = 0 To StbDocument.StbModel.StbMembers.StbGirders.Count - 1
                                         Dim iitmi = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_start
                                         Dim iitmj = StbDocument.StbModel.StbMembers.StbGirders(j).idNode_end
-                                        Dim tmi = GetInd(iitmi)
-                                        Dim tmj = GetInd(iitmj)
-                                        Dim startX = xc.Xpos(tmi)
-                                        Dim startY = xc.Ypos(tmi)
-                                        Dim startZ = xc.Zpos(tmi)
-                                        Dim endX = xc.Xpos(tmj)
-                                        Dim endY = xc.Ypos(tmj)
-                                        Dim endZ = xc.Zpos(tmj)
+                                        Dim tmi = NodeIndexById(iitmi)
+                                        Dim tmj = NodeIndexById(iitmj)
+                                        Dim startX = NodeAxes.Xpos(tmi)
+                                        Dim startY = NodeAxes.Ypos(tmi)
+                                        Dim startZ = NodeAxes.Zpos(tmi)
+                                        Dim endX = NodeAxes.Xpos(tmj)
+                                        Dim endY = NodeAxes.Ypos(tmj)
+                                        Dim endZ = NodeAxes.Zpos(tmj)
                                         ' Girders whose two ends fall on the same grid point
                                         ' are ignored. Only the girder start's level is
                                         ' compared with the wall's base level.
@@ -437,8 +437,8 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
@@ -468,8 +468,8 @@ Partial Public Module FromSTB14
                         If mdinfo(gx, gy, gz) < 0 Then
                             '基線上の点でなかったので近い節点から距離を計算する
                             Dim inf = -mdinfo(gx, gy, gz)
-                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                            Dim dsx = baseX(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                            Dim dsy = baseY(splitIdx(1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                             Dim dsz = 0.0
                             wn = New STBclass14.StbNodeid With {
                                 .id = inf
@@ -553,8 +553,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -584,8 +584,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -615,8 +615,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m + 1)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -646,8 +646,8 @@ Partial Public Module FromSTB14
                             If mdinfo(gx, gy, gz) < 0 Then
                                 '基線上の点でなかったので近い節点から距離を計算する
                                 Dim inf = -mdinfo(gx, gy, gz)
-                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).x
-                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(GetInd(inf)).y
+                                Dim dsx = baseX(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).x
+                                Dim dsy = baseY(splitIdx(m)) - StbDocument.StbModel.StbNodes(NodeIndexById(inf)).y
                                 Dim dsz = 0.0
                                 wn = New STBclass14.StbNodeid With {
                                     .id = inf
@@ -677,16 +677,16 @@ Partial Public Module FromSTB14
                             ' the placement index.
                             nb = nb + 1
                             StbDocument.StbModel.StbMembers.StbWalls.Add(thisDa1)
-                            ReDim Preserve comm.WfugoData(nb)
-                            comm.WfugoData(nb) = New ConvData.GirPosInfo With {
-                                .DefFugo = comm.WfugoData(nn).DefFugo,
-                                .DefSectionNo = comm.WfugoData(nn).DefSectionNo,
-                                .DefST = comm.WfugoData(nn).DefST,
-                                .GirKIND = comm.WfugoData(nn).GirKIND,
-                                .Rot = comm.WfugoData(nn).Rot,
-                                .STBHaichiInd = comm.WfugoData(nn).STBHaichiInd,
-                                .STBKaikoNo = comm.WfugoData(nn).STBKaikoNo,
-                                .STBSectionID = comm.WfugoData(nn).STBSectionID
+                            ReDim Preserve SCsimai.Sims.aW_Haichi(nb)
+                            SCsimai.Sims.aW_Haichi(nb) = New ConvData.GirPosInfo With {
+                                .DefFugo = SCsimai.Sims.aW_Haichi(nn).DefFugo,
+                                .DefSectionNo = SCsimai.Sims.aW_Haichi(nn).DefSectionNo,
+                                .DefST = SCsimai.Sims.aW_Haichi(nn).DefST,
+                                .GirKIND = SCsimai.Sims.aW_Haichi(nn).GirKIND,
+                                .Rot = SCsimai.Sims.aW_Haichi(nn).Rot,
+                                .STBHaichiInd = SCsimai.Sims.aW_Haichi(nn).STBHaichiInd,
+                                .STBKaikoNo = SCsimai.Sims.aW_Haichi(nn).STBKaikoNo,
+                                .STBSectionID = SCsimai.Sims.aW_Haichi(nn).STBSectionID
                             }
 
                             ReDim Preserve thisWall(nb - 1)
@@ -718,12 +718,12 @@ no_fx:
         wwwCount = 0
         For liy = 1 To nb
             njcnt = njcnt + 1
-            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeCaptions(14))
-            comm.sectionCS = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
+            GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
+            ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).id_section, .stbidnum = 0}
 
             ' Only walls that still have a symbol, a section and a placement index, and are of
             ' shear layout, are written.
-            If comm.WfugoData(liy).DefFugo <> "" AndAlso comm.WfugoData(liy).STBSectionID <> -1 AndAlso comm.WfugoData(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
+            If SCsimai.Sims.aW_Haichi(liy).DefFugo <> "" AndAlso SCsimai.Sims.aW_Haichi(liy).STBSectionID <> -1 AndAlso SCsimai.Sims.aW_Haichi(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
                 If thisWall(liy - 1).id.Count = 3 Then
                     ReDim Preserve thisWall(liy - 1).id(4)
                     ReDim Preserve thisWall(liy - 1).offset_x(4)
@@ -759,11 +759,11 @@ no_fx:
                 Dim hasOffset As Boolean = False
                 For k = 0 To thisWall(liy - 1).id.Count - 1
                     nodeIds(k) = thisWall(liy - 1).id(k)
-                    nodeInds(k) = GetInd(nodeIds(k))
-                    posX(k) = xc.Xpos(nodeInds(k))
-                    posY(k) = xc.Ypos(nodeInds(k))
-                    posZ(k) = xc.Zpos(nodeInds(k))
-                    keiNo(k) = zv(posX(k), posY(k), posZ(k))
+                    nodeInds(k) = NodeIndexById(nodeIds(k))
+                    posX(k) = NodeAxes.Xpos(nodeInds(k))
+                    posY(k) = NodeAxes.Ypos(nodeInds(k))
+                    posZ(k) = NodeAxes.Zpos(nodeInds(k))
+                    keiNo(k) = JikuTool.INDNODE(posX(k), posY(k), posZ(k))
                     nodeKind(k) = StbDocument.StbModel.StbNodes(nodeInds(k)).kind
                     offX(k) = thisWall(liy - 1).offset_x(k)
                     offY(k) = thisWall(liy - 1).offset_y(k)
@@ -853,25 +853,25 @@ no_fx:
                 End If
 
                 ' The check record is one-based, to match the arrays it feeds.
-                comm.sectionCS.stbidnum = thisWall(liy - 1).id.Count
-                ReDim comm.sectionCS.stbIdNo(thisWall(liy - 1).id.Count)
+                ConvCommon.ConvLog.MemberRec.stbidnum = thisWall(liy - 1).id.Count
+                ReDim ConvCommon.ConvLog.MemberRec.stbIdNo(thisWall(liy - 1).id.Count)
                 For k = 1 To thisWall(liy - 1).id.Count
-                    comm.sectionCS.stbIdNo(k) = thisWall(liy - 1).id(k - 1)
-                    comm.sectionCS.Wx(k) = wallX(k - 1)
-                    comm.sectionCS.Wy(k) = wallY(k - 1)
-                    comm.sectionCS.Wz(k) = wallZ(k - 1)
-                    comm.sectionCS.Jx(k) = posX(k - 1)
-                    comm.sectionCS.Jy(k) = posY(k - 1)
-                    comm.sectionCS.Jz(k) = posZ(k - 1)
+                    ConvCommon.ConvLog.MemberRec.stbIdNo(k) = thisWall(liy - 1).id(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wx(k) = wallX(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wy(k) = wallY(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Wz(k) = wallZ(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jx(k) = posX(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jy(k) = posY(k - 1)
+                    ConvCommon.ConvLog.MemberRec.Jz(k) = posZ(k - 1)
                 Next k
 
                 '平面でない壁はエラー
                 CoordTool.CalcMartinNewell(wallX(0), wallY(0), wallZ(0), wallX(1), wallY(1), wallZ(1), wallX(2), wallY(2), wallZ(2), pa, pb, pc, pd)
                 For k = 3 To thisWall(liy - 1).id.Count - 1
                     If Not (Math.Abs(PlanePointDist(pa, pb, pc, pd, wallX(k), wallY(k), wallZ(k))) < 0.01) Then
-                        comm.sectionCS.stbErrorMes = sty.Stb_message_wallplane
-                        comm.CheckSection()  'エラーメッセージ書き込み
-                        comm.WfugoData(liy).DefFugo = ""
+                        ConvCommon.ConvLog.MemberRec.stbErrorMes = sty.Stb_message_wallplane
+                        ConvCommon.ConvLog.AddMemberLog()  'エラーメッセージ書き込み
+                        SCsimai.Sims.aW_Haichi(liy).DefFugo = ""
                         GoTo next_wall
                     End If
                 Next k
@@ -901,13 +901,13 @@ no_fx:
                 Next k
 
                 wwwItem = New FileFormat.WWWHAIxStructure With {
-                    .WFugo = comm.WfugoData(liy).DefFugo,
+                    .WFugo = SCsimai.Sims.aW_Haichi(liy).DefFugo,
                     .Slit = New FileFormat.WWWHAIxStructure.SLITxStructure()
                 }
                 ' The kind is read from the wall at the placement index, not from wall liy -
                 ' 1. For a four-corner wall, kind 1 clears the flag of edge 2 (corners 2 to
                 ' 3), and kind 2 clears edge 0 (corners 0 to 1).
-                Dim buiKind As Integer = StbDocument.StbModel.StbMembers.StbWalls(comm.WfugoData(liy).STBHaichiInd).sb_kind_bui
+                Dim buiKind As Integer = StbDocument.StbModel.StbMembers.StbWalls(SCsimai.Sims.aW_Haichi(liy).STBHaichiInd).sb_kind_bui
                 wwwItem.Bui = buiKind
                 If thisWall(liy - 1).id.Count = 4 AndAlso buiKind > 0 Then
                     If buiKind = 1 Then
@@ -923,11 +923,11 @@ no_fx:
                 Dim minHid As Integer = 9999
                 Dim maxHid As Integer = -9999
                 For k = 1 To thisWall(liy - 1).id.Count
-                    If KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID < minHid Then
-                        minHid = KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
+                    If KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID < minHid Then
+                        minHid = KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
                     End If
-                    If KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID > maxHid Then
-                        maxHid = KeiNode(zv(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
+                    If KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID > maxHid Then
+                        maxHid = KeiNode(JikuTool.INDNODE(posX(k - 1), posY(k - 1), posZ(k - 1))).HID
                     End If
                 Next k
                 wwwItem.BHID = minHid
@@ -1005,20 +1005,20 @@ no_fx:
                 ReDim wwwHai(wwwCount).Open(0)
                 wwwHai(wwwCount).Open(0) = New FileFormat.WWKHAIxStructure()
 
-                ' GIDcount is shared state and grows by one for each written wall. The GUID
+                ' placementGid is shared state and grows by one for each written wall. The GUID
                 ' comes from the model wall when it has one; otherwise a new GUID is made with
                 ' the sty.HIphunkigo characters removed.
-                GIDcount = GIDcount + 1
+                placementGid = placementGid + 1
                 Dim wallGuid As Guid = Guid.NewGuid()
                 Dim guidText As String = wallGuid.ToString().Replace(sty.HIphunkigo, "")
                 If StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid <> "" Then
                     guidText = StbDocument.StbModel.StbMembers.StbWalls(liy - 1).guid
                 End If
-                wwwHai(wwwCount).GID = GIDcount
+                wwwHai(wwwCount).GID = placementGid
                 wwwHai(wwwCount).GUID = guidText
                 ' Clearing the symbol means the test at the top of this loop rejects this
                 ' entry from now on.
-                comm.WfugoData(liy).DefFugo = ""
+                SCsimai.Sims.aW_Haichi(liy).DefFugo = ""
 
                 ' direction is -1 when the first edge runs toward lower grid X along one Y
                 ' line, or toward lower grid Y along one X line. Every other edge, including
@@ -1030,7 +1030,7 @@ no_fx:
                 If posX(0) = posX(1) And posY(0) > posY(1) Then
                     direction = -1
                 End If
-                Call StandardWHAI(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), GIDcount)
+                Call StandardWHAI(liy, thisWall, posX, posY, posZ, direction, wwwHai(wwwCount), placementGid)
             End If
 next_wall:
         Next liy
@@ -1042,7 +1042,7 @@ next_wall:
             GaugeProgress.GaugePercent(100, sty.Gauge_WriteWall)
             ret = db1.WriteWWWHAI(wwwHai, False)
             If ret <> 0 Then
-                comm.ErrorMsgList.Add(db1.GetErrorMsg(ret))
+                ConvCommon.ConvLog.ErrorList.Add(db1.GetErrorMsg(ret))
             End If
         End If
 

@@ -7,53 +7,10 @@ Option Explicit On
 ' those files give it (ConvData, ConvLog, JikuTool, the steps' globals), or a hidden text (blank).
 Partial Public Module FromSTB14
 
-    ''' <summary>The conversion state FromSTB14.Footings reads, under its older names.</summary>
+    ''' <summary>The switch FromSTB14.Footings reads under the name it gives it.</summary>
     Private NotInheritable Class GlobalModule
-        ''' <summary>The placed members of the kind being converted (the footings): ConvData.gGirPos.</summary>
-        Shared ReadOnly Property Fig_DefST As ConvData.GirPosInfo()
-            Get
-                Return ConvData.gGirPos
-            End Get
-        End Property
-        ''' <summary>The member being read: ConvLog.MemberRec.</summary>
-        Shared Property TateBuzai As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        ''' <summary>Records the member being read with its message: ConvLog.AddMemberLog.</summary>
-        Shared Sub TateBuzaiAdd()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        ''' <summary>The one member record type: ConvLog.MemberLogStructure.</summary>
-        Class BuzaiInfo
-            Inherits ConvCommon.ConvLog.MemberLogStructure
-        End Class
-        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
-        Shared Function KiSNum(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-            Return JikuTool.INDNODE(x, y, z)
-        End Function
-        ''' <summary>A bar diameter's 1-based position in the job's bar list (g_aryRebar).</summary>
-        Shared Function Kiselemn(ByVal diameter As Integer) As Integer
-            Return g_aryRebar(diameter)
-        End Function
-        ''' <summary>The number format of offsets written to the placement tables (ab.b.aan).</summary>
-        Shared ReadOnly Property PosFormat As String
-            Get
-                Return ab.b.aan
-            End Get
-        End Property
         ''' <summary>The footing-direction switch the routines test; no file sets it (False, as it starts).</summary>
         Friend Shared kaiteki_flg As Boolean
-        ''' <summary>The foundation options of this import (ConvData.ConvSettings).</summary>
-        Shared ReadOnly Property KisoKanriFlag As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
     End Class
 
     ''' <summary>The words FromSTB14.FloorRangeMarks matches story, axis and application names against (hidden texts, blank).</summary>
@@ -178,35 +135,11 @@ Partial Public Module FromSTB14
     End Class
 
     ''' <summary>
-    ''' The wall and parapet section step's state (FromSTB14.WallSections) under its older names: the section
-    ''' being converted and its log (ConvLog.SecLog, AddSecLog), the error list (ConvLog.ErrorList),
-    ''' the options (ConvData.ConvSettings), and the placements it gives each wall (aW_Haichi, read
-    ''' back by the wall step as dbx.WallBuzai) and each parapet (ab.b.aap).
+    ''' The wall and parapet section step's placements (FromSTB14.WallSections): the placements it gives
+    ''' each wall (aW_Haichi, read back by the wall steps) and each parapet (ab.b.aap).
     ''' </summary>
     Private NotInheritable Class SCsimai
         NotInheritable Class Sims
-            ''' <summary>The section record type of the log: ConvLog.SecLogStructure.</summary>
-            Class ClsErrMes
-                Inherits ConvCommon.ConvLog.SecLogStructure
-            End Class
-            Shared Property Err_Mes As ConvCommon.ConvLog.SecLogStructure
-                Get
-                    Return ConvCommon.ConvLog.SecLog
-                End Get
-                Set(value As ConvCommon.ConvLog.SecLogStructure)
-                    ConvCommon.ConvLog.SecLog = value
-                End Set
-            End Property
-            Shared ReadOnly Property Err_List As List(Of String)
-                Get
-                    Return ConvCommon.ConvLog.ErrorList
-                End Get
-            End Property
-            Shared ReadOnly Property ConvSetting As StbConvert.ConvOption
-                Get
-                    Return StbConvert.ConvData.ConvSettings
-                End Get
-            End Property
             ''' <summary>Each wall of the file (1-based, in StbWalls order): its section, mark and section row.</summary>
             Friend Shared aW_Haichi() As ConvData.GirPosInfo
             ''' <summary>Each parapet of the file (1-based): ab.b.aap, which the parapet step reads.</summary>
@@ -221,17 +154,8 @@ Partial Public Module FromSTB14
         End Class
     End Class
 
-    ''' <summary>Records the section being converted (SecLog) with its message: ConvLog.AddSecLog.</summary>
-    Private Sub SimaiErrorMessage(ByVal kind As Integer)
-        ConvCommon.ConvLog.AddSecLog(kind)
-    End Sub
-
-    ''' <summary>The wall step's state (FromSTB14.WallPlacements) under its older names.</summary>
+    ''' <summary>The wall openings the wall step (FromSTB14.WallPlacements) converts, under its names for them.</summary>
     Private NotInheritable Class dbx
-        ''' <summary>The grid node (KeiNode index) of an X, Y and story grid number: JikuTool.INDNODE.</summary>
-        Shared Function DxWTbl1(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-            Return JikuTool.INDNODE(x, y, z)
-        End Function
         ''' <summary>The wall openings converted so far: ab.b.aaq.</summary>
         Shared Property Door As ab.b.ci()
             Get
@@ -244,59 +168,7 @@ Partial Public Module FromSTB14
         Class DoorData
             Inherits ab.b.ci
         End Class
-        ''' <summary>The options of this import (ConvData.ConvSettings).</summary>
-        Shared ReadOnly Property dbox1 As StbConvert.ConvOption
-            Get
-                Return StbConvert.ConvData.ConvSettings
-            End Get
-        End Property
-        ''' <summary>The wall being read: ConvLog.MemberRec.</summary>
-        Shared Property WallDatas As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        Class WallDataStruct
-            Inherits ConvCommon.ConvLog.MemberLogStructure
-        End Class
-        Shared Sub WallDatasList()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        ''' <summary>The placements the wall section step gave each wall (SCsimai.Sims.aW_Haichi).</summary>
-        Shared ReadOnly Property WallBuzai As ConvData.GirPosInfo()
-            Get
-                Return SCsimai.Sims.aW_Haichi
-            End Get
-        End Property
     End Class
-
-    ' The wall step's (FromSTB14.WallOutlines) names for the node maps the node step fills: GetInd is the node
-    ' id to StbNodes index map (rimanNodeid), xc the grid numbers of each node (wori), zv the grid
-    ' node of a grid position (JikuTool.INDNODE), GIDcount the running GID (placementGid).
-    Private ReadOnly Property GetInd As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
-    Private ReadOnly Property xc As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private Function zv(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
-        Return JikuTool.INDNODE(x, y, z)
-    End Function
-    Private Property GIDcount As Integer
-        Get
-            Return placementGid
-        End Get
-        Set(value As Integer)
-            placementGid = value
-        End Set
-    End Property
 
     ''' <summary>The queries the wall step (FromSTB14.WallOutlines) reads the job's placement and section tables with (hidden SQL, blank).</summary>
     Private NotInheritable Class FileType
@@ -321,33 +193,7 @@ Partial Public Module FromSTB14
         Shared ReadOnly Property DeveloperUse_SCTOOL$ = B
     End Class
 
-    ''' <summary>The member being checked (sectionCS: ConvLog.MemberRec) and its log, and the wall placements (aW_Haichi).</summary>
     Private NotInheritable Class comm
-        Shared Property sectionCS As ConvCommon.ConvLog.MemberLogStructure
-            Get
-                Return ConvCommon.ConvLog.MemberRec
-            End Get
-            Set(value As ConvCommon.ConvLog.MemberLogStructure)
-                ConvCommon.ConvLog.MemberRec = value
-            End Set
-        End Property
-        Shared Sub CheckSection()
-            ConvCommon.ConvLog.AddMemberLog()
-        End Sub
-        Shared ReadOnly Property ErrorMsgList As List(Of String)
-            Get
-                Return ConvCommon.ConvLog.ErrorList
-            End Get
-        End Property
-        Shared Property WfugoData As ConvData.GirPosInfo()
-            Get
-                Return SCsimai.Sims.aW_Haichi
-            End Get
-            Set(value As ConvData.GirPosInfo())
-                SCsimai.Sims.aW_Haichi = value
-            End Set
-        End Property
-
         ''' <summary>
         ''' Whether the wall edge from corner k to corner k2 (grid numbers px, py, pz) stands on a
         ''' member of the job: mode 1 a girder placed between the same two grid points on the
@@ -402,35 +248,6 @@ Partial Public Module FromSTB14
         If n = 0 Then Return 0
         Return (a * x + b * y + c * z + d) / n
     End Function
-
-
-    ' The slab step's (FromSTB14.SlabPlacements) names for the same state: the gauge captions (GaugeTitle), the
-    ' node id to StbNodes index map (rimanNodeid), the grid numbers of each node (wori) and the
-    ' running GID (placementGid).
-    Private ReadOnly Property WriteTitle As String()
-        Get
-            Return GaugeTitle
-        End Get
-    End Property
-    Private ReadOnly Property NodeIndex As Integer()
-        Get
-            Return rimanNodeid
-        End Get
-    End Property
-    Private ReadOnly Property NodePos As ConvData.NodeAxisInfo
-        Get
-            Return wori
-        End Get
-    End Property
-    Private Property sbiCount As Integer
-        Get
-            Return placementGid
-        End Get
-        Set(value As Integer)
-            placementGid = value
-        End Set
-    End Property
-
 
     ' The wall and parapet section step (FromSTB14.WallSections): the pos/pos2 values of StbSecWall_RC's
     ' StbSecBar_Arrangement that each branch takes. Their names do not state which ST-Bridge value

@@ -585,16 +585,15 @@ namespace Autodesk.Revit.DB
     {
         internal abstract bool Passes(Element element);
     }
-    public abstract class ElementQuickFilter : ElementFilter { }
 
-    public class ElementCategoryFilter : ElementQuickFilter
+    public class ElementCategoryFilter : ElementFilter
     {
         private readonly ElementId categoryId;
         public ElementCategoryFilter(BuiltInCategory category) { categoryId = new ElementId((long)category); }
         internal override bool Passes(Element element) => element.Category?.Id == categoryId;
     }
 
-    public class ElementClassFilter : ElementQuickFilter
+    public class ElementClassFilter : ElementFilter
     {
         private readonly Type type;
         public ElementClassFilter(Type type) { this.type = type; }
@@ -625,8 +624,7 @@ namespace Autodesk.Revit.DB
     {
         public static void MoveElement(Document document, ElementId elementId, XYZ translation)
         {
-            Element element = document.GetElement(elementId);
-            element.Move(translation);
+            document.GetElement(elementId).Move(translation);
             foreach (Element owned in document.Owned(elementId)) MoveElement(document, owned.Id, translation);
         }
 

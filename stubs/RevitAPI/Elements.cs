@@ -84,12 +84,7 @@ namespace Autodesk.Revit.DB
         public ViewFamily ViewFamily { get; }
     }
 
-    public class View : Element
-    {
-        internal View(Document document) : base(document) { }
-    }
-
-    public class ViewPlan : View
+    public class ViewPlan : Element
     {
         private ViewPlan(Document document) : base(document) { }
         internal ElementId GenLevelId { get; private set; }
@@ -270,8 +265,7 @@ namespace Autodesk.Revit.DB
         }
     }
 
-    public class ModelCurve : CurveElement { internal ModelCurve(Document d, Curve c, int loop) : base(d, c, loop) { } }
-    public class ModelLine : ModelCurve { internal ModelLine(Document d, Curve c, int loop) : base(d, c, loop) { } }
+    public class ModelLine : CurveElement { internal ModelLine(Document d, Curve c, int loop) : base(d, c, loop) { } }
 
     public class Wall : Element
     {
@@ -313,9 +307,6 @@ namespace Autodesk.Revit.DB
         public override Category Category => Document.Settings.Categories.get_Item(BuiltInCategory.OST_Floors);
         public FloorType FloorType => Document.GetElement(TypeId) as FloorType;
         public ElementId SketchId => Sketch.Of(this);
-
-        public static Floor Create(Document document, IList<CurveLoop> profile, ElementId floorTypeId, ElementId levelId) =>
-            Create(document, profile, floorTypeId, levelId, true, null, 0);
 
         // With a slope arrow the top rises by slope (a tangent) along the arrow, from the level at
         // its start.
@@ -536,12 +527,7 @@ namespace Autodesk.Revit.DB.Structure
     public enum ZJustification { Bottom, Center, Top }
     public enum AnalyticalStructuralRole { }
 
-    public class AnalyticalElement : Element
-    {
-        internal AnalyticalElement(Document document) : base(document) { }
-    }
-
-    public class AnalyticalMember : AnalyticalElement
+    public class AnalyticalMember : Element
     {
         private Curve curve;
         private AnalyticalMember(Document document) : base(document) { }
@@ -562,7 +548,7 @@ namespace Autodesk.Revit.DB.Structure
         internal override void Move(XYZ offset) => SetCurve(curve.Mapped(p => p + offset));
     }
 
-    public class AnalyticalPanel : AnalyticalElement
+    public class AnalyticalPanel : Element
     {
         private CurveLoop contour;
         private AnalyticalPanel(Document document) : base(document) { }

@@ -16,7 +16,6 @@ namespace Autodesk.Revit.DB
         public double X { get; }
         public double Y { get; }
         public double Z { get; }
-        public double this[int index] => index == 0 ? X : index == 1 ? Y : index == 2 ? Z : throw new ArgumentOutOfRangeException(nameof(index));
 
         public static XYZ Zero => new XYZ(0, 0, 0);
         public static XYZ BasisX => new XYZ(1, 0, 0);
@@ -60,8 +59,7 @@ namespace Autodesk.Revit.DB
         internal XYZ Rotated(XYZ origin, XYZ direction, double angle)
         {
             XYZ k = direction.Normalize(), v = this - origin;
-            XYZ r = v * Math.Cos(angle) + k.CrossProduct(v) * Math.Sin(angle) + k * (k.DotProduct(v) * (1 - Math.Cos(angle)));
-            return origin + r;
+            return origin + (v * Math.Cos(angle) + k.CrossProduct(v) * Math.Sin(angle) + k * (k.DotProduct(v) * (1 - Math.Cos(angle))));
         }
 
         public override string ToString() => $"({X:0.###}, {Y:0.###}, {Z:0.###})";

@@ -84,7 +84,7 @@ Partial Friend Class BoltNutBuilder
                 For i As Integer = 1 To UBound(Sx)
                     ' A row whose column 0 is -1 holds a solid in axis form. Points 1 and 2 are
                     ' its two ends, and column 0 of the Y array carries PointFlag as the width for
-                    ' CoordWidth3D. BuildSolidsFromNodes writes Sapo members this way, for example
+                    ' SquareBoxCorners. BuildSolidsFromNodes writes Sapo members this way, for example
                     ' DY = 600 gives PointFlag 300.
                     If Sx(i, 0) = -1 Then
                         Dim p(0 To 8) As CoordTool.Point3D
@@ -92,12 +92,12 @@ Partial Friend Class BoltNutBuilder
                         Dim p2 As New CoordTool.Point3D(Sx(i, 2), Sy(i, 2), Sz(i, 2))
                         Dim w As Double = Sy(i, 0)
                         '従来形状
-                        CalcSub.CoordWidth3D(p1, p2, w, p)
+                        CalcSub.SquareBoxCorners(p1, p2, w, p)
                         ' The two ends are cut by horizontal planes at the height of p1 and p2.
                         ' The last argument picks the end, 0 for the start and 1 for the end.
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
-                        CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Simple, False)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
+                        CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Simple, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
@@ -105,7 +105,7 @@ Partial Friend Class BoltNutBuilder
                             ply.Points(ii).y = Sy(i, ii)
                             ply.Points(ii).z = Sz(i, ii)
                         Next
-                        CalcSub.CoordToCollisionData(sCode, ply, retData.Simple)
+                        CalcSub.DrawSolidOutline(sCode, ply, retData.Simple)
                     End If
                 Next
                 For i As Integer = 1 To UBound(polyX)
@@ -115,10 +115,10 @@ Partial Friend Class BoltNutBuilder
                         Dim p2 As New CoordTool.Point3D(polyX(i, 2), polyY(i, 2), polyZ(i, 2))
                         Dim w As Double = polyY(i, 0)
                         '従来形状
-                        CalcSub.CoordWidth3D(p1, p2, w, p)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
-                        CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
-                        CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
+                        CalcSub.SquareBoxCorners(p1, p2, w, p)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p1.z), 0)
+                        CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -p2.z), 1)
+                        CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(i), p, retData.Detail, False)
                     Else
                         Dim ply As New FileFormat.Polygon3DArrayxStructure.Polygon3DSolid(8)
                         For ii As Integer = 1 To 8
@@ -126,7 +126,7 @@ Partial Friend Class BoltNutBuilder
                             ply.Points(ii).y = polyY(i, ii)
                             ply.Points(ii).z = polyZ(i, ii)
                         Next
-                        CalcSub.CoordToCollisionData(sCode, ply, retData.Detail)
+                        CalcSub.DrawSolidOutline(sCode, ply, retData.Detail)
                     End If
                 Next
             End If
@@ -145,8 +145,8 @@ Partial Friend Class BoltNutBuilder
         ' SolidNum must not exceed the upper bound of Solids, and 0 gives an empty result.
         Dim retData As New Poly3D.PolyDataArrangeDraw
         For cnt As Integer = 1 To plyData.SolidNum
-            CalcSub.CoordToCollisionData(sCode, plyData.Solids(cnt), retData.Simple)
-            CalcSub.CoordToCollisionData(sCode, plyData.Solids(cnt), retData.Detail)
+            CalcSub.DrawSolidOutline(sCode, plyData.Solids(cnt), retData.Simple)
+            CalcSub.DrawSolidOutline(sCode, plyData.Solids(cnt), retData.Detail)
         Next
         Return retData
     End Function
@@ -167,17 +167,17 @@ Partial Friend Class BoltNutBuilder
             Dim p2 As New CoordTool.Point3D(plyData.Solids(cnt).Points(2).x, plyData.Solids(cnt).Points(2).y, plyData.Solids(cnt).Points(2).z)
             Dim w As Double = plyData.Solids(cnt).PointFlag
             '従来形状
-            CalcSub.CoordWidth3D(p1, p2, w, p)
+            CalcSub.SquareBoxCorners(p1, p2, w, p)
             '移動回転
             Dim AXx, AXy, AXz As Double
             CoordTool.KeiVec(p1.x, p1.y, p1.z, p2.x, p2.y, p2.z, AXx, AXy, AXz)
             ' Both end cuts use the p1-to-p2 direction as the plane normal, so here the ends are
             ' square to the member axis, not horizontal.
-            CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(p1.x, p1.y, p1.z, AXx, AXy, AXz), 0)
-            CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(p2.x, p2.y, p2.z, AXx, AXy, AXz), 1)
+            CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p1.x, p1.y, p1.z, AXx, AXy, AXz), 0)
+            CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(p2.x, p2.y, p2.z, AXx, AXy, AXz), 1)
             '配列に格納
-            CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Simple, False)
-            CalcSub.CoordToCollisionData(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Detail, False)
+            CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Simple, False)
+            CalcSub.DrawBoxEdges(sCode, drawPlane, plyData.LineID, plyData.Solids(cnt), p, retData.Detail, False)
         Next
         Return retData
     End Function
@@ -275,7 +275,7 @@ Partial Friend Class BoltNutBuilder
                 Dim VecX As New CoordTool.Vector3D
                 Dim VecY As New CoordTool.Vector3D
                 Dim VecZ As New CoordTool.Vector3D
-                CalcSub.Translato(sKijyun, eKijyun, VecX, VecY, VecZ)
+                CalcSub.MemberAxes(sKijyun, eKijyun, VecX, VecY, VecZ)
                 '4点取得
                 Dim p(0 To 8) As CoordTool.Point3D
                 For i As Integer = 0 To 8
@@ -315,9 +315,9 @@ Partial Friend Class BoltNutBuilder
                     p(i).y = p1.y
                     p(i).z = p1.z
                 Next
-                CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
-                CalcSub.CoordMoveRotate3D(p, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
-                CalcSub.CoordToCollisionData(p, SapoData, 0)
+                CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
+                CalcSub.CutBoxEnd(p, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
+                CalcSub.AddSolid(p, SapoData, 0)
                 '基礎の処理
                 If FileFormat.ColumnHaiData.Fks.LW > 0 Or FileFormat.ColumnHaiData.Fks.DW > 0 Or FileFormat.ColumnHaiData.Fks.RW > 0 Or FileFormat.ColumnHaiData.Fks.UW > 0 Then
                     ' pBase gets new Point3D copies of p, so moving pBase leaves the column
@@ -358,9 +358,9 @@ Partial Friend Class BoltNutBuilder
                     End If
                     ' The footing ends are cut again after the widening, at the same two end
                     ' heights as the column.
-                    CalcSub.CoordMoveRotate3D(pBase, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
-                    CalcSub.CoordMoveRotate3D(pBase, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
-                    CalcSub.CoordToCollisionData(pBase, SapoData2, 0)
+                    CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -sKijyun.z), 0)
+                    CalcSub.CutBoxEnd(pBase, New CoordTool.Plane3D(0, 0, 1, -eKijyun.z), 1)
+                    CalcSub.AddSolid(pBase, SapoData2, 0)
                 End If
         End Select
         '配列に格納

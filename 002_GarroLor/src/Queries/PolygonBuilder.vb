@@ -58,7 +58,7 @@ Partial Friend Class PolygonBuilder
                     ' z1 starts one above Nspz so the first node's Z always replaces it, and z2
                     ' starts at 0 and rises to the highest Z. Node floors 3, 5 and 4 give z1 = 3
                     ' and z2 = 5.
-                    Dim z1 As Integer = GarroLor.Poly3D.SqRAt.Nspz + 1
+                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
@@ -314,7 +314,7 @@ EXITROOP:
                     ReDim NODExArray2(0 To xNODExArray1.Count() - 1)
                     ' z1 starts one above Nspz and falls to the lowest node Z, and z2 rises from 0
                     ' to the highest.
-                    Dim z1 As Integer = GarroLor.Poly3D.SqRAt.Nspz + 1
+                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
@@ -494,8 +494,8 @@ EXITROOP:
                 ' Detail.
                 For i1 = 1 To SBIMpolygonArray.SolidNum
                     If SBIMpolygonArray.Solids(i1).PointNot = False Then
-                        GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i1), retval.Simple)
-                        GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i1), retval.Detail)
+                        GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i1), retval.Simple)
+                        GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i1), retval.Detail)
                     End If
                 Next
             Case Else
@@ -521,13 +521,13 @@ EXITROOP:
                     ' equal X and Y change falls to the outline branch in both views.
                     If Dspstr = AxisConstants.ViewYZ() And Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).y - SBIMpolygonArray.Solids(i2).Points(2).y) < Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).x - SBIMpolygonArray.Solids(i2).Points(2).x) Then
                         If SBIMpolygonArray.Solids(i2).PointNum > 4 Then
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
                         End If
                     ElseIf Dspstr = AxisConstants.ViewXZ() And Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).y - SBIMpolygonArray.Solids(i2).Points(2).y) > Math.Abs(SBIMpolygonArray.Solids(i2).Points(1).x - SBIMpolygonArray.Solids(i2).Points(2).x) Then
                         If SBIMpolygonArray.Solids(i2).PointNum > 4 Then
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
-                            GarroLor.CalcSub.SolidToLineBy2dimension(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Simple)
+                            GarroLor.CalcSub.DrawSolidOutline(Dspstr, SBIMpolygonArray.Solids(i2), retval.Detail)
                         End If
                     Else
                         i = SBIMpolygonArray.SolidNum
