@@ -213,56 +213,56 @@ namespace App.Project
         /// <summary>
         /// XYZ座標変換(回転＋移動)
         /// </summary>
-        /// <param name="sou">入力座標データ</param>
+        /// <param name="point">入力座標データ</param>
         /// <param name="tmat">座標変換行列(回転＋移動)</param>
-        internal static Vector3D TransformPoint(Vector3D sou, double[,] tmat) => new Vector3D(
-                        sou.x * tmat[1, 1] + sou.y * tmat[1, 2] + sou.z * tmat[1, 3] + tmat[1, 4],
-                        sou.x * tmat[2, 1] + sou.y * tmat[2, 2] + sou.z * tmat[2, 3] + tmat[2, 4],
-                        sou.x * tmat[3, 1] + sou.y * tmat[3, 2] + sou.z * tmat[3, 3] + tmat[3, 4]);
+        internal static Vector3D TransformPoint(Vector3D point, double[,] tmat) => new Vector3D(
+                        point.x * tmat[1, 1] + point.y * tmat[1, 2] + point.z * tmat[1, 3] + tmat[1, 4],
+                        point.x * tmat[2, 1] + point.y * tmat[2, 2] + point.z * tmat[2, 3] + tmat[2, 4],
+                        point.x * tmat[3, 1] + point.y * tmat[3, 2] + point.z * tmat[3, 3] + tmat[3, 4]);
 
         /// <summary>
         /// XYZ座標変換(回転＋移動 + 描画)
         /// </summary>
-        /// <param name="sou">入力座標データ</param>
+        /// <param name="point">入力座標データ</param>
         /// <param name="tmat">座標変換行列(回転＋移動)</param>
-        /// <param name="bas">視点基本座標</param>
-        internal static Vector3D TransformToScreen(Vector3D sou, double[,] tmat, ViewBounds bas)
+        /// <param name="bounds">視点基本座標</param>
+        internal static Vector3D TransformToScreen(Vector3D point, double[,] tmat, ViewBounds bounds)
         {
             //割付点座標
-            var v = TransformPoint(sou, tmat);
+            var v = TransformPoint(point, tmat);
 
             // Depth (v.z) is dropped. The drawing is an orthographic projection onto the view
             // plane.
-            return new Vector3D(ToModelX(v.x, bas), ToModelY(v.y, bas), 0.0d);
+            return new Vector3D(ToModelX(v.x, bounds), ToModelY(v.y, bounds), 0.0d);
         }
 
         /// <summary>
         /// ｘ座標点NUM を画面座標に変換
         /// </summary>
         /// <returns>スクリーン座標ｘ点</returns>
-        internal static double ToModelX(double num, ViewBounds bas) => (num - bas.MinX) / bas.Scale;
+        internal static double ToModelX(double num, ViewBounds bounds) => (num - bounds.MinX) / bounds.Scale;
 
         /// <summary>
         /// ｙ座標点NUM を画面座標に変換(上下反転注意)
         /// </summary>
         /// <returns>スクリーン座標ｙ点</returns>
-        internal static double ToModelY(double num, ViewBounds bas) => (bas.MaxY - num) / bas.Scale;
+        internal static double ToModelY(double num, ViewBounds bounds) => (bounds.MaxY - num) / bounds.Scale;
 
         /// <summary>
         /// ニュートン座標系からスクリーン座標系に変換
         /// </summary>
-        internal static Vector3D ToModelPoint(Vector3D sou, ViewBounds bas) => new Vector3D(ToModelX(sou.x, bas), ToModelY(sou.y, bas), 0.0d);
+        internal static Vector3D ToModelPoint(Vector3D point, ViewBounds bounds) => new Vector3D(ToModelX(point.x, bounds), ToModelY(point.y, bounds), 0.0d);
 
         /// <summary>
         /// スクリーン座標系からニュートン座標系のｘ成分に変換
         /// </summary>
-        internal static double FromModelX(double num, ViewBounds bas) => bas.MinX + (num * bas.Scale);
+        internal static double FromModelX(double num, ViewBounds bounds) => bounds.MinX + (num * bounds.Scale);
 
         /// <summary>
         /// スクリーン座標系からニュートン座標系のｙ成分に変換
         /// </summary>
         /// <param name="num">ｙ成分</param>
-        internal static double FromModelY(double num, ViewBounds bas) => bas.MaxY - (num * bas.Scale);
+        internal static double FromModelY(double num, ViewBounds bounds) => bounds.MaxY - (num * bounds.Scale);
         #endregion
 
         #region 対象物と点の距離計算
@@ -528,9 +528,9 @@ namespace App.Project
         /// <summary>
         /// 最大・最小座標から描画原点と表示範囲を求める
         /// </summary>
-        internal static void AdjustViewBounds(Vector3D max, Vector3D min, ref double centerX, ref double centerY, ref double width, ref double height, int screenWidth, int screenHeight, bool needsRedraw, ref ViewBounds bas)
+        internal static void AdjustViewBounds(Vector3D max, Vector3D min, ref double centerX, ref double centerY, ref double width, ref double height, int screenWidth, int screenHeight, bool needsRedraw, ref ViewBounds bounds)
         {
-            // When no refit is requested, the pan and zoom held in bas are kept as they are.
+            // When no refit is requested, the pan and zoom held in bounds are kept as they are.
             if (!needsRedraw)
             {
                 return;
@@ -565,18 +565,18 @@ namespace App.Project
             width = sizeX / screenWidth;
             height = sizeY / screenHeight;
 
-            bas.Scale = Math.Max(width, height);
-            bas.Scale += bas.Scale / 10;
+            bounds.Scale = Math.Max(width, height);
+            bounds.Scale += bounds.Scale / 10;
 
-            width = bas.Scale * screenWidth;
-            height = bas.Scale * screenHeight;
+            width = bounds.Scale * screenWidth;
+            height = bounds.Scale * screenHeight;
 
             // The window is centred on the model. Its width and height follow the picture's aspect
             // ratio, so nothing is stretched.
-            bas.MinX = centerX - width / 2;
-            bas.MaxX = centerX + width / 2;
-            bas.MinY = centerY - height / 2;
-            bas.MaxY = centerY + height / 2;
+            bounds.MinX = centerX - width / 2;
+            bounds.MaxX = centerX + width / 2;
+            bounds.MinY = centerY - height / 2;
+            bounds.MaxY = centerY + height / 2;
         }
         #endregion
 
@@ -585,7 +585,7 @@ namespace App.Project
         /// walls and slabs. A point or line within tolerance always wins over a surface behind it.
         /// The point is in picture pixels.
         /// </summary>
-        internal static bool FindNearestMember(Vector3D point, List<StructMember> members, out StructMember clicked, DrawEnum selFrmXYZ, string name2, double[,] qmat, ViewBounds bas)
+        internal static bool FindNearestMember(Vector3D point, List<StructMember> members, out StructMember clicked, DrawEnum selFrmXYZ, string name2, double[,] qmat, ViewBounds bounds)
         {
             clicked = null;
 
@@ -596,7 +596,7 @@ namespace App.Project
             {
                 // Only the first point of a foundation is tested, the same point DrawPointMember
                 // draws.
-                if (IsNearPoint(n.GetTransformedPoints(qmat, bas)[0], point, out var kyori))
+                if (IsNearPoint(n.GetTransformedPoints(qmat, bounds)[0], point, out var kyori))
                 {
                     if (kyori < dist)
                     {
@@ -615,7 +615,7 @@ namespace App.Project
             dist = double.MaxValue;
             foreach (var n in linearMembers)
             {
-                var points = n.GetTransformedPoints(qmat, bas);
+                var points = n.GetTransformedPoints(qmat, bounds);
                 if (IsNearLine(points[0], points[1], point, out var kyori))
                 {
                     if (kyori < dist)
@@ -636,7 +636,7 @@ namespace App.Project
             foreach (var n in planarMembers)
             {
                 // The first containing surface in list order is returned, not the nearest one.
-                if (IsInsidePolygon(n.GetTransformedPoints(qmat, bas).ToArray(), point))
+                if (IsInsidePolygon(n.GetTransformedPoints(qmat, bounds).ToArray(), point))
                 {
                     clicked = n;
                     return true;
@@ -682,7 +682,7 @@ namespace App.Project
         /// <summary>
         /// 座標軸の矢印を描画する
         /// </summary>
-        internal static void DrawAxisArrows(Graphics g, ViewBounds bas, double[,] qmat, double[,] invMat, int width)
+        internal static void DrawAxisArrows(Graphics g, ViewBounds bounds, double[,] qmat, double[,] invMat, int width)
         {
             // 基準点
             double baseX;
@@ -721,7 +721,7 @@ namespace App.Project
             // ***** Ｘ基準点 *****
 
             // ニュートン座標系での基準座標系で、見たい方向から見て左上の座標
-            var origin = TransformPoint(new Vector3D(bas.MinX + 40 * bas.Scale, bas.MinY + 40 * bas.Scale, 0), invMat);
+            var origin = TransformPoint(new Vector3D(bounds.MinX + 40 * bounds.Scale, bounds.MinY + 40 * bounds.Scale, 0), invMat);
 
             // ニュートン座標系でのｘ, ｙ, ｚ成分
             baseX = origin.x;
@@ -734,16 +734,16 @@ namespace App.Project
             var tip = origin;
 
             // ニュートン座標系での矢印の先端の座標
-            var tail = tip + bas.Scale * arrowLength * new Vector3D(1, 0, 0);/*x=1*/
+            var tail = tip + bounds.Scale * arrowLength * new Vector3D(1, 0, 0);/*x=1*/
             // ニュートン座標系で回転した座標
             var rotated1 = TransformPoint(tip, qmat);
             //スクリーン座標系に変換
-            screenX1 = ToModelX(rotated1.x, bas);
-            screenY1 = ToModelY(rotated1.y, bas);
+            screenX1 = ToModelX(rotated1.x, bounds);
+            screenY1 = ToModelY(rotated1.y, bounds);
             var rotated2 = TransformPoint(tail, qmat);
             //スクリーン座標系に変換
-            screenX2 = ToModelX(rotated2.x, bas);
-            screenY2 = ToModelY(rotated2.y, bas);
+            screenX2 = ToModelX(rotated2.x, bounds);
+            screenY2 = ToModelY(rotated2.y, bounds);
             // 格納
             polygon[0].X = (int)screenX1;
             polygon[0].Y = (int)screenY1;
@@ -752,24 +752,24 @@ namespace App.Project
 
             // ***** Ｙ基準点 *****
 
-            cornerX = baseX + bas.Scale * arrowLength;
-            cornerY = baseY + bas.Scale * arrowLength;
+            cornerX = baseX + bounds.Scale * arrowLength;
+            cornerY = baseY + bounds.Scale * arrowLength;
             cornerZ = baseZ;
             otherX = baseX;
-            otherY = baseY + bas.Scale * arrowLength;
+            otherY = baseY + bounds.Scale * arrowLength;
             otherZ = baseZ;
 
             // ニュートン座標系で回転した座標
             var rotated3 = TransformPoint(new Vector3D(cornerX, cornerY, cornerZ), qmat);
             //スクリーン座標系に変換
-            screenX1 = ToModelX(rotated3.x, bas);
-            screenY1 = ToModelY(rotated3.y, bas);
+            screenX1 = ToModelX(rotated3.x, bounds);
+            screenY1 = ToModelY(rotated3.y, bounds);
 
             // ニュートン座標系で回転した座標
             var rotated4 = TransformPoint(new Vector3D(otherX, otherY, otherZ), qmat);
             //スクリーン座標系に変換
-            screenX2 = ToModelX(rotated4.x, bas);
-            screenY2 = ToModelY(rotated4.y, bas);
+            screenX2 = ToModelX(rotated4.x, bounds);
+            screenY2 = ToModelY(rotated4.y, bounds);
             // 格納
             polygon[2].X = (int)screenX1;
             polygon[2].Y = (int)screenY1;
@@ -787,12 +787,12 @@ namespace App.Project
             // 格子を描画(Ｘ)
             arrowLength = width / 30;
 
-            tip = new Vector3D(baseX + bas.Scale * arrowLength, baseY, baseZ);
+            tip = new Vector3D(baseX + bounds.Scale * arrowLength, baseY, baseZ);
 
             tail = new Vector3D(baseX, baseY, baseZ);
             //ニュートン座標系で回転した座標
-            var screenTip = TransformToScreen(tip, qmat, bas);
-            var screenTail = TransformToScreen(tail, qmat, bas);
+            var screenTip = TransformToScreen(tip, qmat, bounds);
+            var screenTail = TransformToScreen(tail, qmat, bounds);
 
             // An axis that faces the viewer projects to almost a point, so it is skipped to avoid
             // drawing stray heads and labels.
@@ -804,12 +804,12 @@ namespace App.Project
                 g.DrawString(StringTable.п(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
-                head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(-bounds.Scale * arrowHead, -bounds.Scale * arrowHead, 0), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
-                head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, +bas.Scale * arrowHead, 0), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(-bounds.Scale * arrowHead, +bounds.Scale * arrowHead, 0), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
@@ -817,12 +817,12 @@ namespace App.Project
 
             // 格子を描画(Ｙ)
 
-            tip = new Vector3D(baseX, baseY + bas.Scale * arrowLength, baseZ);
+            tip = new Vector3D(baseX, baseY + bounds.Scale * arrowLength, baseZ);
 
             tail = new Vector3D(baseX, baseY, baseZ);
             //ニュートン座標系で回転した座標
-            screenTip = TransformToScreen(tip, qmat, bas);
-            screenTail = TransformToScreen(tail, qmat, bas);
+            screenTip = TransformToScreen(tip, qmat, bounds);
+            screenTail = TransformToScreen(tail, qmat, bounds);
             if ((screenTail - screenTip).Length() > 0.01)
             {
                 //線を描く
@@ -831,12 +831,12 @@ namespace App.Project
                 g.DrawString(StringTable.о(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
-                head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(-bounds.Scale * arrowHead, -bounds.Scale * arrowHead, 0), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
-                head = TransformToScreen(tip + new Vector3D(+bas.Scale * arrowHead, -bas.Scale * arrowHead, 0), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(+bounds.Scale * arrowHead, -bounds.Scale * arrowHead, 0), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
@@ -846,11 +846,11 @@ namespace App.Project
             //原点
             tail = new Vector3D(baseX, baseY, baseZ);
             //z = m
-            tip = tail + new Vector3D(0, 0, bas.Scale * arrowLength);
+            tip = tail + new Vector3D(0, 0, bounds.Scale * arrowLength);
 
             //ニュートン座標系で回転した座標
-            screenTip = TransformToScreen(tip, qmat, bas);
-            screenTail = TransformToScreen(tail, qmat, bas);
+            screenTip = TransformToScreen(tip, qmat, bounds);
+            screenTail = TransformToScreen(tail, qmat, bounds);
             if ((screenTail - screenTip).Length() > 0.01)
             {
                 //線を描く
@@ -859,12 +859,12 @@ namespace App.Project
                 g.DrawString(StringTable.л(), font, brush, screenTip.ToPoint());
 
                 // 矢印の先端1
-                head = TransformToScreen(tip + new Vector3D(-bas.Scale * arrowHead, 0, -bas.Scale * arrowHead), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(-bounds.Scale * arrowHead, 0, -bounds.Scale * arrowHead), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
 
                 // 矢印の先端2
-                head = TransformToScreen(tip + new Vector3D(bas.Scale * arrowHead, 0, -bas.Scale * arrowHead), qmat, bas);
+                head = TransformToScreen(tip + new Vector3D(bounds.Scale * arrowHead, 0, -bounds.Scale * arrowHead), qmat, bounds);
                 //線を描く
                 g.DrawLine(pen, screenTip.ToPoint(), head.ToPoint());
             }
@@ -929,17 +929,17 @@ namespace App.Project
         /// <summary>
         /// 見えてる方向に事前処理
         /// </summary>
-        internal static void OnResetView(object sender, EventArgs e, PictureBox picture, ViewState view, ref ViewBounds bas)
+        internal static void OnResetView(object sender, EventArgs e, PictureBox picture, ViewState view, ref ViewBounds bounds)
         {
             // 視点方向を求める
             ResetViewState(view.Scope, ref view.Angle, out view.Elevation, out view.NeedsRedraw, out view.CenterX, out view.CenterY, picture);
 
-            // The first Refresh paints with NeedsRedraw set, which refits bas. It then zooms out
+            // The first Refresh paints with NeedsRedraw set, which refits bounds. It then zooms out
             // by 1% and paints again without refitting.
             picture.Refresh();
 
             //視点を図全体がみえるようにズームアウトしておく
-            bas.Scale = bas.Scale + (bas.Scale / 100);
+            bounds.Scale = bounds.Scale + (bounds.Scale / 100);
 
             view.NeedsRedraw = false;
 
@@ -949,7 +949,7 @@ namespace App.Project
         /// <summary>
         /// 図形をクリックした際に、一覧の該当行を選択
         /// </summary>
-        internal static void OnMouseDownSelect(object sender, MouseEventArgs e, PictureBox picture1, PictureBox picture2, ViewState view, ViewBounds bas, List<StructMember> sirMembers, List<StructMember> otherMembers, bool clickSirFlg, bool isRecordList, FrmDiffConfirm form)
+        internal static void OnMouseDownSelect(object sender, MouseEventArgs e, PictureBox picture1, PictureBox picture2, ViewState view, ViewBounds bounds, List<StructMember> sirMembers, List<StructMember> otherMembers, bool clickSirFlg, bool isRecordList, FrmDiffConfirm form)
         {
             // 左クリックのみ、かつ、Ｃｔｒｌキーが押されていない場合
             if (e.Button != MouseButtons.Left || Control.ModifierKeys == Keys.Control) { return; }
@@ -959,7 +959,7 @@ namespace App.Project
             var members = clickSirFlg ? sirMembers : otherMembers;
             // ViewMatrix must have been set by a previous paint in RenderModelTo; before the first
             // paint it is null.
-            if (!FindNearestMember(clickPoint, members, out var clicked, view.Scope, view.SelectedName, view.ViewMatrix, bas)) { return; }
+            if (!FindNearestMember(clickPoint, members, out var clicked, view.Scope, view.SelectedName, view.ViewMatrix, bounds)) { return; }
             // The member's position is found by geometry within 0.1 units and not by reference,
             // and the first match wins.
             var clickPtIndex = members.FindIndex(p => p.IsSameGeometry(clicked));
@@ -995,62 +995,62 @@ namespace App.Project
         /// <summary>
         /// 拡大縮小処理
         /// </summary>
-        internal static void OnMouseWheelZoom(object sender, MouseEventArgs e, ViewState view, MouseState mouse, PictureBox picture, ref ViewBounds bas)
+        internal static void OnMouseWheelZoom(object sender, MouseEventArgs e, ViewState view, MouseState mouse, PictureBox picture, ref ViewBounds bounds)
         {
             // 拡大率を変える前のカメラ位置を求める
-            var x = (view.CenterX - bas.MinX) / bas.Scale;
+            var x = (view.CenterX - bounds.MinX) / bounds.Scale;
             // This converts the centre to a pixel on a flipped y axis, in the same way as
             // ToModelX/ToModelY.
-            var y = -(view.CenterY - bas.MaxY) / bas.Scale;
+            var y = -(view.CenterY - bounds.MaxY) / bounds.Scale;
 
             // 拡大率を変える前のマウスの位置を求める
             double x1 = mouse.CursorX - x;
             double y1 = mouse.CursorY - y;
 
             // 図形の大きさを変更
-            var oldScale = bas.Scale;
+            var oldScale = bounds.Scale;
             // Scrolling down (negative Delta) enlarges Scale, which zooms out, and scrolling up
             // shrinks it by 10%. Repeated zoom-in never reaches zero.
             if (e.Delta < 0)
             {
-                bas.Scale = bas.Scale + (bas.Scale / 10);
+                bounds.Scale = bounds.Scale + (bounds.Scale / 10);
             }
             else if (e.Delta >= 0)
             {
-                bas.Scale = bas.Scale - (bas.Scale / 10);
+                bounds.Scale = bounds.Scale - (bounds.Scale / 10);
             }
 
             // スクリーン座標系でも更新
-            view.ViewWidth = bas.Scale * picture.ClientSize.Width;
-            view.ViewHeight = bas.Scale * picture.ClientSize.Height;
+            view.ViewWidth = bounds.Scale * picture.ClientSize.Width;
+            view.ViewHeight = bounds.Scale * picture.ClientSize.Height;
 
             // 拡大縮小区間を求める
-            var midX = (bas.MinX + bas.MaxX) / 2;
-            var midY = (bas.MinY + bas.MaxY) / 2;
+            var midX = (bounds.MinX + bounds.MaxX) / 2;
+            var midY = (bounds.MinY + bounds.MaxY) / 2;
 
-            bas.MinX = midX - view.ViewWidth / 2;
-            bas.MaxX = midX + view.ViewWidth / 2;
-            bas.MinY = midY - view.ViewHeight / 2;
-            bas.MaxY = midY + view.ViewHeight / 2;
+            bounds.MinX = midX - view.ViewWidth / 2;
+            bounds.MaxX = midX + view.ViewWidth / 2;
+            bounds.MinY = midY - view.ViewHeight / 2;
+            bounds.MaxY = midY + view.ViewHeight / 2;
 
             if (e.Delta >= 0)
             {
-                bas.MinX = bas.MinX + x1 * oldScale / 10;
-                bas.MinY = bas.MinY - y1 * oldScale / 10;
-                bas.MaxX = bas.MaxX + x1 * oldScale / 10;
-                bas.MaxY = bas.MaxY - y1 * oldScale / 10;
+                bounds.MinX = bounds.MinX + x1 * oldScale / 10;
+                bounds.MinY = bounds.MinY - y1 * oldScale / 10;
+                bounds.MaxX = bounds.MaxX + x1 * oldScale / 10;
+                bounds.MaxY = bounds.MaxY - y1 * oldScale / 10;
             }
             else if (e.Delta < 0)
             {
-                bas.MinX = bas.MinX - x1 * oldScale / 10;
-                bas.MinY = bas.MinY + y1 * oldScale / 10;
-                bas.MaxX = bas.MaxX - x1 * oldScale / 10;
-                bas.MaxY = bas.MaxY + y1 * oldScale / 10;
+                bounds.MinX = bounds.MinX - x1 * oldScale / 10;
+                bounds.MinY = bounds.MinY + y1 * oldScale / 10;
+                bounds.MaxX = bounds.MaxX - x1 * oldScale / 10;
+                bounds.MaxY = bounds.MaxY + y1 * oldScale / 10;
             }
 
             // カメラ位置を変える
-            view.CenterX = (bas.MinX + bas.MaxX) / 2;
-            view.CenterY = (bas.MinY + bas.MaxY) / 2;
+            view.CenterX = (bounds.MinX + bounds.MaxX) / 2;
+            view.CenterY = (bounds.MinY + bounds.MaxY) / 2;
 
             // False keeps AdjustViewBounds from undoing the zoom on the next paint.
             view.NeedsRedraw = false;
@@ -1086,7 +1086,7 @@ namespace App.Project
         /// <summary>
         /// ビューの回転・移動 (移動中)
         /// </summary>
-        internal static void OnMouseMovePan(object sender, MouseEventArgs e, ViewState view, MouseState mouse, PictureBox picture, ref ViewBounds bas)
+        internal static void OnMouseMovePan(object sender, MouseEventArgs e, ViewState view, MouseState mouse, PictureBox picture, ref ViewBounds bounds)
         {
             double moveX;
             double moveY;
@@ -1108,18 +1108,18 @@ namespace App.Project
 
                     //マウスのドラッグ量だけ、視点を移動させる。
                     //スクリーン座標系での移動
-                    moveX = dragX * bas.Scale;
-                    moveY = dragY * bas.Scale;
+                    moveX = dragX * bounds.Scale;
+                    moveY = dragY * bounds.Scale;
 
                     //ニュートン座標系での移動
-                    bas.MinX = bas.MinX + moveX;// '左上端の座標さえニュートン座標系になおしておけば座標変換行列を弄る必要がない。
-                    bas.MinY = bas.MinY + moveY;
-                    bas.MaxX = bas.MaxX + moveX;
-                    bas.MaxY = bas.MaxY + moveY;
+                    bounds.MinX = bounds.MinX + moveX;// '左上端の座標さえニュートン座標系になおしておけば座標変換行列を弄る必要がない。
+                    bounds.MinY = bounds.MinY + moveY;
+                    bounds.MaxX = bounds.MaxX + moveX;
+                    bounds.MaxY = bounds.MaxY + moveY;
 
                     // カメラ位置を変える
-                    view.CenterX = (bas.MinX + bas.MaxX) / 2;
-                    view.CenterY = (bas.MinY + bas.MaxY) / 2;
+                    view.CenterX = (bounds.MinX + bounds.MaxX) / 2;
+                    view.CenterY = (bounds.MinY + bounds.MaxY) / 2;
 
                     view.NeedsRedraw = false;
 
@@ -1175,7 +1175,7 @@ namespace App.Project
         #endregion
 
         #region xPlが利用
-        internal static void RenderModel(Graphics g, ViewState view, List<StructMember> members, PictureBox picture, ref ViewBounds bas, EnumDrawType drawType)
+        internal static void RenderModel(Graphics g, ViewState view, List<StructMember> members, PictureBox picture, ref ViewBounds bounds, EnumDrawType drawType)
         {
             g.PageUnit = GraphicsUnit.Pixel;
             view.CachedGraphics = g;
@@ -1183,7 +1183,7 @@ namespace App.Project
             // painting, and a partly drawn image may remain.
             try
             {
-                RenderModelTo(picture, view, members, ref bas, drawType, null);
+                RenderModelTo(picture, view, members, ref bounds, drawType, null);
             }
             catch
             {
@@ -1195,7 +1195,7 @@ namespace App.Project
         /// <summary>
         /// xPlが利用
         /// </summary>
-        internal static void RenderModelTo(PictureBox picture, ViewState view, List<StructMember> members, ref ViewBounds bas, EnumDrawType drawType, Graphics g = null, int width = 0, int height = 0)
+        internal static void RenderModelTo(PictureBox picture, ViewState view, List<StructMember> members, ref ViewBounds bounds, EnumDrawType drawType, Graphics g = null, int width = 0, int height = 0)
         {
             // With no Graphics passed in, it draws to the Graphics cached by RenderModel. The
             // caller must have set CachedGraphics first.
@@ -1229,10 +1229,10 @@ namespace App.Project
             GetTransformedBounds(members, out min, out max, qmat);
 
             // 最大・最小座標　⇒　描画原点・最大点と変換
-            AdjustViewBounds(max, min, ref view.CenterX, ref view.CenterY, ref view.ViewWidth, ref view.ViewHeight, width, height, view.NeedsRedraw, ref bas);
+            AdjustViewBounds(max, min, ref view.CenterX, ref view.CenterY, ref view.ViewWidth, ref view.ViewHeight, width, height, view.NeedsRedraw, ref bounds);
 
             // 格子を描く
-            DrawAxisArrows(g, bas, qmat, invMat, width);
+            DrawAxisArrows(g, bounds, qmat, invMat, width);
 
             // ******* 見てる方向を描く *******
             // 描画
@@ -1240,7 +1240,7 @@ namespace App.Project
 
             // ******* 図形を描く *******
             // 描画
-            DrawAllMembers(g, view, qmat, bas, members);
+            DrawAllMembers(g, view, qmat, bounds, members);
 
             // ******* 枠付け *******
             // スクリーン座標系でのペンとフォント
@@ -1356,35 +1356,35 @@ namespace App.Project
         /// <param name="g">描画に使用するオブジェクト</param>
         /// <param name="view">表示状態</param>
         /// <param name="qmat">座標変換行列</param>
-        /// <param name="bas">表示座標系の原点と最大点</param>
+        /// <param name="bounds">表示座標系の原点と最大点</param>
         /// <param name="members">描画対象物</param>
-        internal static void DrawAllMembers(Graphics g, ViewState view, double[,] qmat, ViewBounds bas, List<StructMember> members)
+        internal static void DrawAllMembers(Graphics g, ViewState view, double[,] qmat, ViewBounds bounds, List<StructMember> members)
         {
             // 図形を描く
 
             // 面状部材
             foreach (var member in members.Where(p => p.IsPlanar))
             {
-                DrawFilledMember(member, g, bas, view.Scope, view.SelectedName, qmat);
+                DrawFilledMember(member, g, bounds, view.Scope, view.SelectedName, qmat);
             }
 
             // 線状部材
             foreach (var member in members.Where(p => p.IsLinear))
             {
-                DrawLineMember(member, g, bas, view.Scope, view.SelectedName, qmat);
+                DrawLineMember(member, g, bounds, view.Scope, view.SelectedName, qmat);
             }
 
             // 点状部材
             foreach (var member in members.Where(p => p.IsFoundation))
             {
-                DrawPointMember(member, g, bas, view.Scope, view.SelectedName, qmat);
+                DrawPointMember(member, g, bounds, view.Scope, view.SelectedName, qmat);
             }
         }
 
         /// <summary>
         /// 線状構造体を描画
         /// </summary>
-        internal static void DrawLineMember(StructMember member, Graphics g, ViewBounds bas, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawLineMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
         {
             if (!IsVisibleInScope(member, selFrmXYZ, name2))
             {
@@ -1407,7 +1407,7 @@ namespace App.Project
             }
 
             // ****** 線を描画 ******
-            var points = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToList();
+            var points = member.GetTransformedPoints(qmat, bounds).Select(p => p.ToPoint()).ToList();
             // Only the first two points are drawn, so a linear member must have at least two.
             g.DrawLine(pen, points[0], points[1]);
         }
@@ -1415,7 +1415,7 @@ namespace App.Project
         /// <summary>
         /// 面状構造体を描画
         /// </summary>
-        internal static void DrawFilledMember(StructMember member, Graphics g, ViewBounds bas, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawFilledMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
         {
             if (!IsVisibleInScope(member, selFrmXYZ, name2))
             {
@@ -1425,7 +1425,7 @@ namespace App.Project
             var brush = new SolidBrush(Color.FromArgb(51, member.Color));
 
             // 四角形の座標を求める
-            var points = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).ToArray();
+            var points = member.GetTransformedPoints(qmat, bounds).Select(p => p.ToPoint()).ToArray();
 
             // 影付き
             g.FillPolygon(brush, points);
@@ -1449,7 +1449,7 @@ namespace App.Project
         /// <summary>
         /// 描画対象物の端部点を描画
         /// </summary>
-        internal static void DrawPointMember(StructMember member, Graphics g, ViewBounds bas, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawPointMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
         {
             if (!IsVisibleInScope(member, selFrmXYZ, name2))
             {
@@ -1459,7 +1459,7 @@ namespace App.Project
             var brush = new SolidBrush(member.IsHighlighted ? Color.Red : member.Color);
 
             // 四角形の座標を求める
-            var point = member.GetTransformedPoints(qmat, bas).Select(p => p.ToPoint()).First();
+            var point = member.GetTransformedPoints(qmat, bounds).Select(p => p.ToPoint()).First();
 
             // The dot is 8 px wide, or 16 px when highlighted, centred on the first point.
             int size = member.IsHighlighted ? 16 : 8;
