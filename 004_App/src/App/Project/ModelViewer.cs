@@ -322,12 +322,12 @@ namespace App.Project
         /// 表示範囲内の描画対象物の中心座標を求める
         /// </summary>
         /// <returns>描画対象物の中心座標</returns>
-        internal static Vector3D GetMembersCenter(List<StructMember> members, DrawEnum selFrmXYZ, string name2)
+        internal static Vector3D GetMembersCenter(List<StructMember> members, DrawEnum selFrmXYZ, string selectedName)
         {
             // Max/Min over an empty list throw, so the current scope must hold at least one member
             // that has points. The scope filter here ignores IsVisible, so hidden members still
             // set the centre.
-            var targets = members.Where(p => IsMemberSelected(p, selFrmXYZ, name2)).ToList();
+            var targets = members.Where(p => IsMemberSelected(p, selFrmXYZ, selectedName)).ToList();
 
             var max = new Vector3D(targets.Max(p => p.Points.Max(q => q.x)),
                                    targets.Max(p => p.Points.Max(q => q.y)),
@@ -348,9 +348,9 @@ namespace App.Project
         /// </summary>
         /// <param name="member">描画対象物</param>
         /// <param name="selFrmXYZ">表示範囲の種類</param>
-        /// <param name="name2">階名 or X軸名 or Y軸名</param>
+        /// <param name="selectedName">階名 or X軸名 or Y軸名</param>
         /// <returns>表示範囲に含まれる場合True</returns>
-        internal static bool IsMemberSelected(StructMember member, DrawEnum selFrmXYZ, string name2)
+        internal static bool IsMemberSelected(StructMember member, DrawEnum selFrmXYZ, string selectedName)
         {
             // Floor matches on FloorName2 equality, and the frame scopes match on membership in
             // the member's frame lists. A member can sit on several frame lines.
@@ -365,15 +365,15 @@ namespace App.Project
                 // ******* 階・軸表示時は、該当するもののみ対象 *******
                 case DrawEnum.Floor: // 3:Ｚ
                     {
-                        return member.FloorName2 == name2;
+                        return member.FloorName2 == selectedName;
                     }
                 case DrawEnum.FrameX: // 1:Ｘ
                     {
-                        return member.XFrames.Contains(name2);
+                        return member.XFrames.Contains(selectedName);
                     }
                 case DrawEnum.FrameY: // 2:Ｙ
                     {
-                        return member.YFrames.Contains(name2);
+                        return member.YFrames.Contains(selectedName);
                     }
             }
 
@@ -414,10 +414,10 @@ namespace App.Project
         /// <param name="elevation">仰角</param>
         /// <param name="qmat">座標変換行列</param>
         /// <param name="invMat">逆変換行列</param>
-        internal static void ComputeViewMatrices(double angle, int elevation, out double[,] qmat, out double[,] invMat, List<StructMember> members, DrawEnum selFrmXYZ, string name2)
+        internal static void ComputeViewMatrices(double angle, int elevation, out double[,] qmat, out double[,] invMat, List<StructMember> members, DrawEnum selFrmXYZ, string selectedName)
         {
             // 注視点（描画対象物の中心）
-            var center = GetMembersCenter(members, selFrmXYZ, name2);
+            var center = GetMembersCenter(members, selFrmXYZ, selectedName);
 
             // 視線ベクトル
             var eye = new Vector3D(0, 0, 0);
@@ -585,12 +585,12 @@ namespace App.Project
         /// walls and slabs. A point or line within tolerance always wins over a surface behind it.
         /// The point is in picture pixels.
         /// </summary>
-        internal static bool FindNearestMember(Vector3D point, List<StructMember> members, out StructMember clicked, DrawEnum selFrmXYZ, string name2, double[,] qmat, ViewBounds bounds)
+        internal static bool FindNearestMember(Vector3D point, List<StructMember> members, out StructMember clicked, DrawEnum selFrmXYZ, string selectedName, double[,] qmat, ViewBounds bounds)
         {
             clicked = null;
 
             // ******* 端部点がクリックしたかを判断 *******
-            var foundations = members.Where(p => p.IsFoundation && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var foundations = members.Where(p => p.IsFoundation && IsVisibleInScope(p, selFrmXYZ, selectedName)).ToList();
             var dist = double.MaxValue;
             foreach (var n in foundations)
             {
@@ -611,7 +611,7 @@ namespace App.Project
             }
 
             // ******* 線状物がクリックしたかを判断 *******
-            var linearMembers = members.Where(p => p.IsLinear && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var linearMembers = members.Where(p => p.IsLinear && IsVisibleInScope(p, selFrmXYZ, selectedName)).ToList();
             dist = double.MaxValue;
             foreach (var n in linearMembers)
             {
@@ -631,7 +631,7 @@ namespace App.Project
             }
 
             // ******* 面状物がクリックしたかを判断 *******
-            var planarMembers = members.Where(p => p.IsPlanar && IsVisibleInScope(p, selFrmXYZ, name2)).ToList();
+            var planarMembers = members.Where(p => p.IsPlanar && IsVisibleInScope(p, selFrmXYZ, selectedName)).ToList();
 
             foreach (var n in planarMembers)
             {
@@ -876,7 +876,7 @@ namespace App.Project
         /// <summary>
         /// 見てる方向
         /// </summary>
-        internal static void DrawLabel(Graphics g, DrawEnum selFrmXYZ, string name2, EnumDrawType drawType)
+        internal static void DrawLabel(Graphics g, DrawEnum selFrmXYZ, string selectedName, EnumDrawType drawType)
         {
             var label = "";
             switch (selFrmXYZ)
@@ -889,17 +889,17 @@ namespace App.Project
                     }
                 case DrawEnum.FrameX:
                     {
-                        label = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
+                        label = StringTable.ReadText1008Len10() + selectedName + StringTable.ReadText13156Len6();
                         break;
                     }
                 case DrawEnum.FrameY:
                     {
-                        label = StringTable.ReadText1008Len10() + name2 + StringTable.ReadText13156Len6();
+                        label = StringTable.ReadText1008Len10() + selectedName + StringTable.ReadText13156Len6();
                         break;
                     }
                 case DrawEnum.Floor:
                     {
-                        label = StringTable.ReadText932Len8() + name2 + StringTable.ReadText13154Len8();
+                        label = StringTable.ReadText932Len8() + selectedName + StringTable.ReadText13154Len8();
                         break;
                     }
             }
@@ -1258,7 +1258,7 @@ namespace App.Project
         /// <summary>
         /// 初期状態で描画
         /// </summary>
-        internal static bool IsVisibleInScope(StructMember member, DrawEnum selFrmXYZ, string name2)
+        internal static bool IsVisibleInScope(StructMember member, DrawEnum selFrmXYZ, string selectedName)
         {
             // ******* 図形が廃棄されていれば（描画なし)、スキップ *******
             if (!member.IsVisible)
@@ -1273,15 +1273,15 @@ namespace App.Project
                     }
                 case DrawEnum.Floor:
                     {
-                        return member.FloorName2 == name2;
+                        return member.FloorName2 == selectedName;
                     }
                 case DrawEnum.FrameX:
                     {
-                        return member.XFrames.Contains(name2);
+                        return member.XFrames.Contains(selectedName);
                     }
                 case DrawEnum.FrameY:
                     {
-                        return member.YFrames.Contains(name2);
+                        return member.YFrames.Contains(selectedName);
                     }
             }
 
@@ -1384,9 +1384,9 @@ namespace App.Project
         /// <summary>
         /// 線状構造体を描画
         /// </summary>
-        internal static void DrawLineMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawLineMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string selectedName, double[,] qmat)
         {
-            if (!IsVisibleInScope(member, selFrmXYZ, name2))
+            if (!IsVisibleInScope(member, selFrmXYZ, selectedName))
             {
                 return;
             }
@@ -1415,9 +1415,9 @@ namespace App.Project
         /// <summary>
         /// 面状構造体を描画
         /// </summary>
-        internal static void DrawFilledMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawFilledMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string selectedName, double[,] qmat)
         {
-            if (!IsVisibleInScope(member, selFrmXYZ, name2))
+            if (!IsVisibleInScope(member, selFrmXYZ, selectedName))
             {
                 return;
             }
@@ -1449,9 +1449,9 @@ namespace App.Project
         /// <summary>
         /// 描画対象物の端部点を描画
         /// </summary>
-        internal static void DrawPointMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string name2, double[,] qmat)
+        internal static void DrawPointMember(StructMember member, Graphics g, ViewBounds bounds, DrawEnum selFrmXYZ, string selectedName, double[,] qmat)
         {
-            if (!IsVisibleInScope(member, selFrmXYZ, name2))
+            if (!IsVisibleInScope(member, selFrmXYZ, selectedName))
             {
                 return;
             }
