@@ -406,8 +406,8 @@ namespace App.Conversion
             if ((isTop ? column.TCFT : column.BCFT) == StringTable.ReadTextAt312Length2())
             {
                 // The value 6 goes to GetMateFC together with floor.
-                int ft = 6;
-                string concreteFc = GarroLor.JobData.GetMateFC(floor, ft);
+                int buzaiCode = 6;
+                string concreteFc = GarroLor.JobData.GetMateFC(floor, buzaiCode);
 
                 FoundationBuilder.AddMappedEntry(set.Parameters, mapping, StringTable.ReadText5678Len20(), concreteFc, paramType, kind, false, true, true);
             }

@@ -371,8 +371,8 @@ namespace App.Conversion
 
             //コンクリート強度
             {
-                int fty = 1;
-                string fc = JobData.GetMateFC(gridZ, fty);
+                int buzaiCode = 1;
+                string fc = JobData.GetMateFC(gridZ, buzaiCode);
                 RevitModelHelper.SetParameterValue(footing.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), fc, true, true, false);
             }
 
@@ -444,8 +444,8 @@ namespace App.Conversion
                 SetMappedParameters(pile, mapping, StringTable.Ҹ(), fffsta.KUIL, true, false, false);
 
                 //コンクリート強度
-                var ty = 2;
-                string fc = JobData.GetMateFC(gridZ, ty);
+                var buzaiCode = 2;
+                string fc = JobData.GetMateFC(gridZ, buzaiCode);
                 RevitModelHelper.SetParameterValue(pile.get_Parameter(BuiltInParameter.STRUCTURAL_MATERIAL_PARAM), fc, true, true, false);
 
                 piles.Add(pile);

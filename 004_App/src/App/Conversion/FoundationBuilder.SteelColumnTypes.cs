@@ -265,8 +265,8 @@ internal partial class FoundationBuilder
             // GetMateFC receives the floor index and the fixed index 6.
             if((isTop ? item.TCFT:item.BCFT) == StringTable.ReadTextAt312Length2()) 
             {
-                var si = 6;
-                var concreteFc = GarroLor.JobData.GetMateFC(i, si);
+                var buzaiCode = 6;
+                var concreteFc = GarroLor.JobData.GetMateFC(i, buzaiCode);
                 SetMappedParameters(symbol, mapping, StringTable.ReadText5678Len20(), concreteFc, true, true, false);
             }
 
