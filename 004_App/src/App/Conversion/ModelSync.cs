@@ -1351,16 +1351,16 @@ namespace App.Conversion
 
             if (isNew)
             {
-                foreach (var ss in parameters)
+                foreach (var entry in parameters)
                 {
-                    ret.Add(new MemberRegistry.ParamValue(ss.paramNameText, null, ss.Entries.First().Item2, ss.ParamType, !ss.IncludeInExport, ss.Kind.ToDiffEnum()));
+                    ret.Add(new MemberRegistry.ParamValue(entry.paramNameText, null, entry.Entries.First().Item2, entry.ParamType, !entry.IncludeInExport, entry.Kind.ToDiffEnum()));
                 }
             }
             else
             {
-                foreach (var ss in parameters)
+                foreach (var entry in parameters)
                 {
-                    ret.Add(new MemberRegistry.ParamValue(ss.paramNameText, ss.Values, null, ss.ParamType, !ss.IncludeInExport, ss.Kind.ToDiffEnum()));
+                    ret.Add(new MemberRegistry.ParamValue(entry.paramNameText, entry.Values, null, entry.ParamType, !entry.IncludeInExport, entry.Kind.ToDiffEnum()));
                 }
             }
 
