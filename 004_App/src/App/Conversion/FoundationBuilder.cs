@@ -381,10 +381,10 @@ namespace App.Conversion
                 List<(string Key, object Value)> parametersVals = new();
                 foreach (var item in mapping.ComponentLists[key].Item1)
                 {
-                    var pm = el.LookupParameter(item);
-                    if (pm != null && !pm.IsReadOnly)
+                    var parameter = el.LookupParameter(item);
+                    if (parameter != null && !parameter.IsReadOnly)
                     {
-                        if (pm.StorageType != StorageType.String)
+                        if (parameter.StorageType != StorageType.String)
                         {
                             parametersVals.Add((item, RevitModelHelper.GetParameterNumberByName(el, item, false)));
                         }
