@@ -627,9 +627,9 @@ namespace DalraVik
                 var head = sta.GetFamily();
                 var tail = sta.GetFamily(false);
                 GetClmCenters(poly, ExtEnum.GetShape(head), out out_S, out out_E, true);
-                // Only out_S is replaced here, taken from the last hh solids (isTopFlg=false)
-                // using the end-side family; out_E keeps the value from the head-side call above,
-                // so the two calls must stay in this order.
+                // Only out_S is replaced here, taken from the last solidCount solids
+                // (isTopFlg=false) using the end-side family; out_E keeps the value from the
+                // head-side call above, so the two calls must stay in this order.
                 GetClmCenters(poly, ExtEnum.GetShape(tail), out out_S, out _, false);
             }
 
@@ -652,21 +652,22 @@ namespace DalraVik
             // Number of solids that make up one member outline for each shape; any shape not
             // listed keeps 0, which makes the loops below run zero times and Average throw on an
             // empty list.
-            int hh = 0;//何面でポリゴン一体としているか
+            int solidCount = 0;//何面でポリゴン一体としているか
             out_S = new XYZ();
             out_E = new XYZ();
             switch (shape)
             {
-                case EnumShapeClmS.H: hh = 3; break;
-                case EnumShapeClmS.B: hh = 4; break;
-                case EnumShapeClmS.T: hh = 5; break;
-                case EnumShapeClmS.C: hh = 7; break;
-                case EnumShapeClmS.P: hh = 2; break;
+                case EnumShapeClmS.H: solidCount = 3; break;
+                case EnumShapeClmS.B: solidCount = 4; break;
+                case EnumShapeClmS.T: solidCount = 5; break;
+                case EnumShapeClmS.C: solidCount = 7; break;
+                case EnumShapeClmS.P: solidCount = 2; break;
             }
-            // With isTopFlg the first hh solids (1..hh) are used, otherwise the last hh
-            // (SolidNum-hh+1..SolidNum); for B with SolidNum 8 that is solids 5..8.
-            int startNum = isTopFlg ? 1 : poly.SolidNum - hh + 1;
-            int endNum = isTopFlg ? hh : poly.SolidNum;
+            // With isTopFlg the first solidCount solids (1..solidCount) are used, otherwise the
+            // last solidCount (SolidNum-solidCount+1..SolidNum); for B with SolidNum 8 that is
+            // solids 5..8.
+            int startNum = isTopFlg ? 1 : poly.SolidNum - solidCount + 1;
+            int endNum = isTopFlg ? solidCount : poly.SolidNum;
             #endregion
 
             #region 座標情報
@@ -703,7 +704,7 @@ namespace DalraVik
                         var startMember = new System.Collections.Generic.List<XYZ>();
                         var endMember = new System.Collections.Generic.List<XYZ>();
                         // The last two solids of the range are left out of the average, so for T
-                        // (hh=5) only the first three solids set the centre.
+                        // (solidCount=5) only the first three solids set the centre.
                         for (int i = startNum; i <= endNum - 2; i += 1)
                         {
                             startMember = startMember.Concat(poly.Solids[i].Points.
