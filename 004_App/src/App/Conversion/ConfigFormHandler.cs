@@ -670,8 +670,8 @@ internal class ConfigFormHandler
         // The first character is dropped and the digits up to the separator are parsed. Text that
         // doesn't parse gives 0.
         string text = comboName.Remove(0, 1);
-        int num = text.IndexOf(StringTable.ReadTextAt592Length2());
-        int.TryParse(text.Remove(num), out int result);
+        int separatorIndex = text.IndexOf(StringTable.ReadTextAt592Length2());
+        int.TryParse(text.Remove(separatorIndex), out int result);
         return result;
     }
 
