@@ -310,13 +310,13 @@ namespace App.Conversion
             // records actually processed.
             List<BRACSTAxStructure> bracsta
                 = GarroLor.JobData.BRACSTA.Remove0().ToList();
-            int num = bracsta.Count;
-            progress.progressBar.Maximum = num;
+            int braceCount = bracsta.Count;
+            progress.progressBar.Maximum = braceCount;
             foreach ((BRACSTAxStructure brace, int index) in bracsta
                          .Select<BRACSTAxStructure, (BRACSTAxStructure, int)>((item, position) => (item, position)))
             {
-                // Progress is shown one-based: the first brace appears as 1 of num.
-                progress.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(EnumBuzai.ブレース, false) + StringTable.LookupText332(), brace.Fugo, index + 1, num), "", "");
+                // Progress is shown one-based: the first brace appears as 1 of braceCount.
+                progress.AdvanceProgress(index + 1, BuildProgressText(DiffCommon.ExtEnumText.ToText(EnumBuzai.ブレース, false) + StringTable.LookupText332(), brace.Fugo, index + 1, braceCount), "", "");
                 ReadBraceFlags(brace, out var isL, out var is2G);
 
                 string fugo = brace.Fugo.Trim();
