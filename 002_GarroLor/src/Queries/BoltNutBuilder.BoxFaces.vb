@@ -22,10 +22,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         ' Each box gets cut1, then cut2, then the caps. All eight corners are rewritten for every
         ' box before this point, so reusing the corners array carries nothing over from the box
@@ -46,10 +46,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
         CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
@@ -64,10 +64,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, innerWidth / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -innerWidth / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
         CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
@@ -94,10 +94,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, -height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         ' Only one cut is applied here, against two in AddCappedBoxFaces and AddSlantedBoxFaces.
         CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
@@ -112,10 +112,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height / 2, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
         If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
@@ -129,10 +129,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2 + webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2 + webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2 + webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2 + webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
         If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
@@ -146,10 +146,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2 - webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2 - webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2 - webThickness, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, -height / 2 + thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2 - webThickness, height / 2 - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut, startPoint, endPoint, corners)
         If (capFlags And 1) = 1 Then CalcSub.CutBoxEnd(corners, New CoordTool.Plane3D(0, 0, 1, -lowerPoint.z), 0)
@@ -217,10 +217,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -width / 2, height, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
         CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
@@ -238,10 +238,10 @@ Partial Friend Class BoltNutBuilder
                 Case 1
                     px = endPoint.x : py = endPoint.y : pz = endPoint.z
             End Select
-            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
-            CalcSub.MoveAlongAxes(px, py, pz, -innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(1 + side * 4).x, corners(1 + side * 4).y, corners(1 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, innerWidth / 2, offset, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(2 + side * 4).x, corners(2 + side * 4).y, corners(2 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(3 + side * 4).x, corners(3 + side * 4).y, corners(3 + side * 4).z)
+            CalcSub.CalcMove3D(px, py, pz, -innerWidth / 2, height - thickness, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(4 + side * 4).x, corners(4 + side * 4).y, corners(4 + side * 4).z)
         Next
         CalcSub.RotateCorners(cut1, startPoint, endPoint, corners)
         CalcSub.RotateCorners(cut2, startPoint, endPoint, corners)
