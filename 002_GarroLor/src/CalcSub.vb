@@ -157,18 +157,6 @@ Public Class CalcSub
         oz = z + a * uz + b * vz
     End Sub
 
-    Public Shared Sub TransformPointX(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal a As Double, ByVal b As Double,
-                                     ByVal ux As Double, ByVal uy As Double, ByVal uz As Double, ByVal vx As Double, ByVal vy As Double, ByVal vz As Double,
-                                     ByRef ox As Double, ByRef oy As Double, ByRef oz As Double)
-        CalcMove3D(x, y, z, a, b, ux, uy, uz, vx, vy, vz, ox, oy, oz)
-    End Sub
-
-    Public Shared Sub TransformPointY(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal a As Double, ByVal b As Double,
-                                     ByVal ux As Double, ByVal uy As Double, ByVal uz As Double, ByVal vx As Double, ByVal vy As Double, ByVal vz As Double,
-                                     ByRef ox As Double, ByRef oy As Double, ByRef oz As Double)
-        CalcMove3D(x, y, z, a, b, ux, uy, uz, vx, vy, vz, ox, oy, oz)
-    End Sub
-
     ''' <summary>The eight corners (1 to 8) of a square member of half width w from p1 to p2.</summary>
     Public Shared Sub SquareBoxCorners(ByVal p1 As Point3D, ByVal p2 As Point3D, ByVal w As Double, ByRef p() As Point3D)
         CoordBox3D(p1, p2, {-w, w, w, -w}, {-w, -w, w, w}, p)

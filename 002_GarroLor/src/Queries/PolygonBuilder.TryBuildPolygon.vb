@@ -366,8 +366,8 @@ Partial Class PolygonBuilder
             If i = 1 Then ends(i) = New CoordTool.Point3D(endPoint)
             ends(i + 2) = New CoordTool.Point3D(ends(i))
         Next
-        CalcSub.TransformPointX(startPoint.x, startPoint.y, startPoint.z, 0, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, ends(2).x, ends(2).y, ends(2).z)
-        CalcSub.TransformPointX(endPoint.x, endPoint.y, endPoint.z, 0, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, ends(3).x, ends(3).y, ends(3).z)
+        CalcSub.CalcMove3D(startPoint.x, startPoint.y, startPoint.z, 0, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, ends(2).x, ends(2).y, ends(2).z)
+        CalcSub.CalcMove3D(endPoint.x, endPoint.y, endPoint.z, 0, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, ends(3).x, ends(3).y, ends(3).z)
         Dim crossX1 As Double
         Dim crossY1 As Double
         Dim crossZ1 As Double
@@ -391,8 +391,8 @@ Partial Class PolygonBuilder
         secondIdx = col + CInt(grid(row, 0).x) - 1
         ' The grid point is offset by -leftWidth into the left half and by +rightWidth into the
         ' right half of corners.
-        CalcSub.TransformPointX(grid(row, col).x, grid(row, col).y, grid(row, col).z, -leftWidth, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(firstIdx).x, corners(firstIdx).y, corners(firstIdx).z)
-        CalcSub.TransformPointX(grid(row, col).x, grid(row, col).y, grid(row, col).z, rightWidth, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(secondIdx).x, corners(secondIdx).y, corners(secondIdx).z)
+        CalcSub.CalcMove3D(grid(row, col).x, grid(row, col).y, grid(row, col).z, -leftWidth, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(firstIdx).x, corners(firstIdx).y, corners(firstIdx).z)
+        CalcSub.CalcMove3D(grid(row, col).x, grid(row, col).y, grid(row, col).z, rightWidth, 0, axisU.x, axisU.y, axisU.z, axisV.x, axisV.y, axisV.z, corners(secondIdx).x, corners(secondIdx).y, corners(secondIdx).z)
     End Sub
     '奥行・剣先
     Private Shared Sub OffsetPointsAlongY(ByVal row As Integer, ByVal col As Integer, ByVal grid(,) As CoordTool.Point3D, ByVal leftWidth As Double, ByVal rightWidth As Double, ByVal startPoint As CoordTool.Point3D, ByVal endPoint As CoordTool.Point3D, ByRef corners() As CoordTool.Point3D)
@@ -411,8 +411,8 @@ Partial Class PolygonBuilder
             If i = 1 Then ends(i) = New CoordTool.Point3D(endPoint)
             ends(i + 2) = New CoordTool.Point3D(ends(i))
         Next
-        CalcSub.TransformPointY(startPoint.x, startPoint.y, startPoint.z, 0, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, ends(2).x, ends(2).y, ends(2).z)
-        CalcSub.TransformPointY(endPoint.x, endPoint.y, endPoint.z, 0, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, ends(3).x, ends(3).y, ends(3).z)
+        CalcSub.CalcMove3D(startPoint.x, startPoint.y, startPoint.z, 0, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, ends(2).x, ends(2).y, ends(2).z)
+        CalcSub.CalcMove3D(endPoint.x, endPoint.y, endPoint.z, 0, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, ends(3).x, ends(3).y, ends(3).z)
         Dim crossX1 As Double
         Dim crossY1 As Double
         Dim crossZ1 As Double
@@ -433,8 +433,8 @@ Partial Class PolygonBuilder
         Dim secondIdx As Integer
         firstIdx = col - 1
         secondIdx = col + CInt(grid(row, 0).x) - 1
-        CalcSub.TransformPointY(grid(row, col).x, grid(row, col).y, grid(row, col).z, -leftWidth, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, corners(firstIdx).x, corners(firstIdx).y, corners(firstIdx).z)
-        CalcSub.TransformPointY(grid(row, col).x, grid(row, col).y, grid(row, col).z, rightWidth, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, corners(secondIdx).x, corners(secondIdx).y, corners(secondIdx).z)
+        CalcSub.CalcMove3D(grid(row, col).x, grid(row, col).y, grid(row, col).z, -leftWidth, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, corners(firstIdx).x, corners(firstIdx).y, corners(firstIdx).z)
+        CalcSub.CalcMove3D(grid(row, col).x, grid(row, col).y, grid(row, col).z, rightWidth, 0, axisN.x, axisN.y, axisN.z, axisV.x, axisV.y, axisV.z, corners(secondIdx).x, corners(secondIdx).y, corners(secondIdx).z)
     End Sub
     ''' <summary>
     ''' Copies each section layer that has a positive point count and shifts one half of its points
