@@ -44,45 +44,45 @@ Partial Public Class DataCheck
 
             '符号チェック
             If RefFlag = False Then
-                If DirectCast(FFFSTA(i).Fugo, String) = "" Then
+                If FFFSTA(i).Fugo = "" Then
                     ResMessage.AddError(msg.Msg0303 & i & msg.Msg0302)
                     CheckErrorFlag = True
                 End If
-                FuguoList.Add(DirectCast(FFFSTA(i).Fugo, String))
+                FuguoList.Add(FFFSTA(i).Fugo)
                 FuguoIndex.Add(i)
             End If
 
             ' 32 characters is the limit. An empty label can only raise the empty-label error
             ' above, not this one.
-            If DirectCast(FFFSTA(i).Fugo, String).Length > 32 Then
+            If FFFSTA(i).Fugo.Length > 32 Then
                 ResMessage.AddError(msg.Msg0303 & i & msg.Msg0304 & 32 & msg.Msg0308)
                 CheckErrorFlag = True
             End If
 
             '区間タイプチェック
-            If TypeList.Contains(CInt(FFFSTA(i).Type)) = False Then
+            If TypeList.Contains(FFFSTA(i).Type) = False Then
                 ResMessage.AddError(msg.Msg0303 & i & msg.Msg0305)   '２次杭
                 CheckErrorFlag = True
             End If
 
             '杭種・杭数種
-            If CInt(FFFSTA(i).Type) = 2 Then
-                If PileCntList.Contains(CInt(FFFSTA(i).SS7PileCnt)) = False Then
+            If FFFSTA(i).Type = 2 Then
+                If PileCntList.Contains(FFFSTA(i).SS7PileCnt) = False Then
                     ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0306) '杭
                     CheckWarningFlag = True
                 End If
-                If CInt(FFFSTA(i).SS7PileCnt) >= 2 Then
-                    If PosTypeList.Contains(CInt(FFFSTA(i).SS7PosType)) = False Then
+                If FFFSTA(i).SS7PileCnt >= 2 Then
+                    If PosTypeList.Contains(FFFSTA(i).SS7PosType) = False Then
                         ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0307)   '２次杭
                         CheckWarningFlag = True
                     End If
                 End If
 
-                Select Case CInt(FFFSTA(i).SS7PileCnt)
+                Select Case FFFSTA(i).SS7PileCnt
                     Case 1
 
                     Case 2
-                        Select Case CInt(FFFSTA(i).SS7PosType)   'Ichi
+                        Select Case FFFSTA(i).SS7PosType   'Ichi
                             Case 1, 2, 3
                         End Select
 
@@ -93,10 +93,10 @@ Partial Public Class DataCheck
 
             ' Types 0 and 1 skip every check in this block. Type 2 enters it but is exempt
             ' from the KUIT, PIT and Aki checks.
-            If CInt(FFFSTA(i).Type) >= 2 Then
+            If FFFSTA(i).Type >= 2 Then
 
                 '工法種類
-                If KuitList.Contains(CInt(FFFSTA(i).KUIT)) = False AndAlso CInt(FFFSTA(i).Type) <> 2 Then
+                If KuitList.Contains(FFFSTA(i).KUIT) = False AndAlso FFFSTA(i).Type <> 2 Then
                     ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0312)   '工種
                     CheckWarningFlag = True
                 End If
@@ -109,7 +109,7 @@ Partial Public Class DataCheck
 
                 ' KEI2 and KEI3 are only required for KUIT 2, and a missing one is a warning,
                 ' while a missing KEI is an error.
-                If CInt(FFFSTA(i).KUIT) = 2 Then
+                If FFFSTA(i).KUIT = 2 Then
                     If FFFSTA(i).KEI2 <= 0 Then
                         ResMessage.AddWarning(msg.Msg0303 & i & msg.Msg0313)
                         CheckWarningFlag = True
@@ -121,7 +121,7 @@ Partial Public Class DataCheck
                 End If
 
                 ' The pitch is only required when Type is 20 or more (two piles or more).
-                If CInt(FFFSTA(i).Type) >= 20 Then
+                If FFFSTA(i).Type >= 20 Then
                     '水平ピッチ（杭の中心ピッチ）
                     If FFFSTA(i).PIT <= 0 Then
                         ResMessage.AddError(msg.Msg0303 & i & msg.Msg0316)
@@ -129,7 +129,7 @@ Partial Public Class DataCheck
                     End If
                 End If
 
-                If FFFSTA(i).Aki <= 0 AndAlso CInt(FFFSTA(i).Type) <> 2 Then
+                If FFFSTA(i).Aki <= 0 AndAlso FFFSTA(i).Type <> 2 Then
                     '杭心から躯体
                     ResMessage.AddError(msg.Msg0303 & i & msg.Msg0315)
                     CheckErrorFlag = True
@@ -148,7 +148,7 @@ Partial Public Class DataCheck
                 End If
 
                 '水平ピッチ（杭の外面-外面ピッチ）
-                Select Case CInt(FFFSTA(i).Type)
+                Select Case FFFSTA(i).Type
                     Case 11, 12, 21, 31, 32, 33 '杭の外面-外面ピッチの場合は空白（杭の中心ピッチはXrefする）
                         ' DXY is compared as text, so only exactly "0" matches. For these Type
                         ' codes the field must be "0". All other codes accept "0" or "1", so
@@ -167,13 +167,13 @@ Partial Public Class DataCheck
             End If
 
             '梁幅1
-            If FFFSTA(i).BB1 <= 0 AndAlso CInt(FFFSTA(i).Type) <> 2 Then
+            If FFFSTA(i).BB1 <= 0 AndAlso FFFSTA(i).Type <> 2 Then
                 ResMessage.AddError(msg.Msg0303 & i & msg.Msg0318)
                 CheckErrorFlag = True
             End If
 
             '梁幅2
-            If FFFSTA(i).BB2 <= 0 AndAlso CInt(FFFSTA(i).Type) <> 2 Then
+            If FFFSTA(i).BB2 <= 0 AndAlso FFFSTA(i).Type <> 2 Then
                 ResMessage.AddError(msg.Msg0303 & i & msg.Msg0319)
                 CheckErrorFlag = True
             End If
@@ -349,11 +349,11 @@ Partial Public Class DataCheck
 
             '符号チェック
             If RefFlag = False Then
-                If DirectCast(KUISTA(i).Fugo, String) = "" Then
+                If KUISTA(i).Fugo = "" Then
                     ResMessage.AddError(msg.Msg0303 & i & msg.Msg0302)
                     CheckErrorFlag = True
                 End If
-                FuguoList.Add(DirectCast(KUISTA(i).Fugo, String))
+                FuguoList.Add(KUISTA(i).Fugo)
                 FuguoIndex.Add(i)
             End If
 
