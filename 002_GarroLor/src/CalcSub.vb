@@ -338,10 +338,6 @@ Public Class CalcSub
     Private Shared Function Inside(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal mn As Point3D, ByVal mx As Point3D) As Boolean
         Return x >= mn.x - Tolerance AndAlso x <= mx.x + Tolerance AndAlso y >= mn.y - Tolerance AndAlso y <= mx.y + Tolerance AndAlso z >= mn.z - Tolerance AndAlso z <= mx.z + Tolerance
     End Function
-
-    Public Shared Function KAI1SingleArrangeB(ByVal FromIndex As Integer, ByVal Polygon As FileFormat.Polygon3DArrayxStructure, ByVal Mode As Integer) As FileFormat.Polygon3DArrayxStructure.Polygon3DConnect()
-        Return GetPolygonConnects(FromIndex, Polygon, Mode)
-    End Function
 #End Region
 
 #Region "接続梁"

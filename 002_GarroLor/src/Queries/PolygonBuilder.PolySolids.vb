@@ -180,7 +180,7 @@ NEXTNO:
             For I = 1 To SFG2R.Solids(1).PointNum
                 SFG2R.Solids(1).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint(ONode(I - 1).x, ONode(I - 1).y, ONode(I - 1).z)
             Next
-            CDIV = CalcSub.KAI1SingleArrangeB(KEINUM, SFG2R, 0)
+            CDIV = CalcSub.GetPolygonConnects(KEINUM, SFG2R, 0)
             For I = 0 To ONode.Count() - 1
                 Dim C1, C2 As Integer
                 C1 = I
