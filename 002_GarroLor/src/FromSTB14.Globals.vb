@@ -72,7 +72,7 @@ Partial Public Module FromSTB14
         Friend Shared ReadOnly rebar_strs1 As String() = {B}
     End Class
 
-    ''' <summary>The defaults and table names the material steps use (hidden texts; the use flag is the one DefaultDataSet sets).</summary>
+    ''' <summary>The defaults and table names the material steps use (hidden texts).</summary>
     Private NotInheritable Class BaseSettingData
         NotInheritable Class Calc
             Inherits Global.Queries.HiddenTable
@@ -84,11 +84,6 @@ Partial Public Module FromSTB14
             Shared ReadOnly Property SteelSectionRolledH$ = B
             Shared ReadOnly Property SteelSectionBuildHLib$ = B
             Shared ReadOnly Property SteelStiffnessOption$ = B
-            Shared ReadOnly Property UseFlagDefault As String
-                Get
-                    Return Global.Queries.SqlQueryText.UseFlagOn
-                End Get
-            End Property
         End Class
     End Class
 

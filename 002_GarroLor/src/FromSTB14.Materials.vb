@@ -404,7 +404,7 @@ Partial Public Module FromSTB14
                 tRolH(1) = New FileFormat.RolHCtrlxStructure With {
                     .TblID = 1,
                     .TableName = BaseSettingData.Calc.SteelSectionRolledH,
-                    .UseFlag = BaseSettingData.Calc.UseFlagDefault
+                    .UseFlag = SqlQueryText.UseFlagOn
                     }
                 ' The table is one-based: slot 0 is a blank entry and section ij goes to ij + 1.
                 ' Likewise only index 1 of tRolH carries data.
@@ -446,7 +446,7 @@ Partial Public Module FromSTB14
                 tBldH(1) = New FileFormat.BldHCtrlxStructure With {
                     .TblID = 1,
                     .TableName = BaseSettingData.Calc.SteelSectionRolledH,
-                    .UseFlag = BaseSettingData.Calc.UseFlagDefault
+                    .UseFlag = SqlQueryText.UseFlagOn
                     }
                 ReDim tBldH(1).TblBldH(StbDocument.StbModel.StbSections.StbSecSteel.StbSecBuild_H.Count)
                 tBldH(1).TblBldH(0) = New FileFormat.BldHxStructure

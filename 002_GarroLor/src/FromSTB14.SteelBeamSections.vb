@@ -479,7 +479,7 @@ NextNexti:
         If UBound(xAllFloor) > 0 Then
             For hair = 1 To UBound(xAllFloor)
                 With xAllFloor(hair)
-                    If .UseFlag = ConvStr.StrUseFlagOn() Then
+                    If .UseFlag = SqlQueryText.UseFlagOn Then
                         Select Case GGGSTAxStruct.KIND
                             Case ConvStr.StrKindGirder1(), ConvStr.StrKindGirder2()
                                 '梁主筋区分

@@ -91,10 +91,10 @@ Partial Public Module FromSTB14
         If ret <> 0 Then
             ConvCommon.ConvLog.ErrorList.Add(DBTBL.GetErrorMsg(ret)) : Exit Sub
         End If
-        ' Slot 0 of WallS is not searched. The first row with UseFlag equal to ksSImai is used,
+        ' Slot 0 of WallS is not searched. The first row with UseFlag equal to SqlQueryText.UseFlagOn is used,
         ' and j stays -1 when none matches.
         For i = 1 To UBound(WallS, 1)
-            If WallS(i).UseFlag = ksSImai Then ''SIMAId Ö—ˆ—p
+            If WallS(i).UseFlag = SqlQueryText.UseFlagOn Then ''SIMAId Ö—ˆ—p
                 j = i
                 Exit For
             End If
@@ -999,7 +999,7 @@ KKK:
                                 ' A complete layout goes with True only when none of the three
                                 ' opening fields holds both a diameter and a count. A complete
                                 ' layout with opening data makes no call. j is the WallS row whose
-                                ' UseFlag equals ksSImai, or -1 when there is none.
+                                ' UseFlag equals SqlQueryText.UseFlagOn, or -1 when there is none.
                                 Call BANG_CHK_AX_ADD(j, WallS, WallC, False) ' šX
                             Else
                                 If (.OpenTTEK.KEI = "" Or .OpenTTEK.NUM = 0) And _

@@ -62,10 +62,6 @@ Partial Public Module FromSTB14
         Shared Function StrKindBeamTarget() As String
             Return B
         End Function
-        ''' <summary>The job's use flag of a table row in force.</summary>
-        Shared Function StrUseFlagOn() As String
-            Return Global.Queries.SqlQueryText.UseFlagOn
-        End Function
         Shared Function StrCantiMsgDiff() As String
             Return B
         End Function
@@ -298,12 +294,6 @@ Partial Public Module FromSTB14
     Private ReadOnly Property ksDepthNoneConvert$ = HiddenBlank
     Private ReadOnly Property ksNoConvertEnd$ = HiddenBlank
     Private ReadOnly Property ksZUMEN$ = HiddenBlank
-    ''' <summary>The use flag of the wall bar table row in force.</summary>
-    Private ReadOnly Property ksSImai As String
-        Get
-            Return Global.Queries.SqlQueryText.UseFlagOn
-        End Get
-    End Property
 
     ''' <summary>
     ''' A wall mark whose number ends in one capital letter (W11A) takes that letter in lower case
