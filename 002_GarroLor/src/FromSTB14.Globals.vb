@@ -127,12 +127,6 @@ Partial Public Module FromSTB14
     Private RealJobFile As String = ""
     Private RealHistoryFile As String = ""
     Private RealJobFile_HAIGID As Boolean
-    Private Const Const_Job As String = BasicTool.JobExtension
-    Private ReadOnly Property Const_DB As String
-        Get
-            Return My.Resources.HistoryDBName
-        End Get
-    End Property
     Private ReadOnly Const_DirectorySeparator As String = IO.Path.DirectorySeparatorChar
 
     ''' <summary>The DB readers' and writers' success code.</summary>

@@ -69,8 +69,8 @@ Partial Public Module FromSTB14
         JobName = ConvData.ConvSettings.JobName
         ' All table writes go to this file in MyWork. RealJobFile and RealHistoryFile point at the
         ' chosen job folder only after every write has succeeded.
-        JobFile = MyWork & ConvData.ConvSettings.JobName & Const_Job
-        HistoryFile = MyWork & ConvData.ConvSettings.JobName & Const_DB
+        JobFile = MyWork & ConvData.ConvSettings.JobName & BasicTool.JobExtension
+        HistoryFile = MyWork & ConvData.ConvSettings.JobName & My.Resources.HistoryDBName
 
         RealJobFile_HAIGID = False
 
@@ -567,8 +567,8 @@ Partial Public Module FromSTB14
                 End If
 
                 DataPath = dirx
-                RealJobFile = DataPath & ConvData.ConvSettings.JobName & Const_Job
-                RealHistoryFile = DataPath & ConvData.ConvSettings.JobName & Const_DB
+                RealJobFile = DataPath & ConvData.ConvSettings.JobName & BasicTool.JobExtension
+                RealHistoryFile = DataPath & ConvData.ConvSettings.JobName & My.Resources.HistoryDBName
 
                 ' JoinCheck is always True at this point, since this block runs only after it was
                 ' set.
