@@ -123,10 +123,6 @@ Partial Public Class SetDataClass
         Return Sta.Clone
     End Function
 
-    Public Shared Function SetPPPsta(ByVal Sta As FileFormat.CCCSTAxStructure) As FileFormat.CCCSTAxStructure
-        Return SetCCCsta(Sta)
-    End Function
-
     Public Shared Function SetCJJsta(ByVal Sta As FileFormat.CJJSTAxStructure) As FileFormat.CJJSTAxStructure
         If Sta Is Nothing Then Return New FileFormat.CJJSTAxStructure
         Return Sta.Clone

@@ -20,7 +20,7 @@ Partial Friend Class BoltNutBuilder
             FileFormat.ColumnStaticData = SetDataClass.SetCCCsta(JobData.CCCSTA(plyData.StaRec))
         ElseIf plyData.HaiFile = ColumnNames.PPPName() Then
             FileFormat.PileHaiData = SetDataClass.SetPPPhai(CalcSub.GetPPPHaiRecord(plyData.HaiRec))
-            FileFormat.ColumnStaticData = SetDataClass.SetPPPsta(JobData.PPPSTA(plyData.StaRec))
+            FileFormat.ColumnStaticData = SetDataClass.SetCCCsta(JobData.PPPSTA(plyData.StaRec))
             ' Only the node IDs and Fugo are copied into ColumnHaiData for a pile. Its other
             ' fields keep whatever they held before.
             FileFormat.ColumnHaiData.BNodeID = FileFormat.PileHaiData.BNodeID
