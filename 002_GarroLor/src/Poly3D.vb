@@ -47,45 +47,10 @@ Public Class Poly3D
         Public Detail As New ArrangeLines
     End Class
 
-    ''' <summary>The job's records the builders read, under the names they read them by.</summary>
+    ''' <summary>What the wall builders do with the job's records.</summary>
     Public Class JobView
         ''' <summary>With records that gave no polygon, write the rest back to the job (walls).</summary>
         Public OutAppliedDATA As Boolean
-        Public ReadOnly Property CChai As FileFormat.CCCHAIxStructure()
-            Get
-                Return JobData.CChai
-            End Get
-        End Property
-        Public ReadOnly Property FChai As FileFormat.FCCHAIxStructure()
-            Get
-                Return JobData.FChai
-            End Get
-        End Property
-        Public ReadOnly Property PPhai As FileFormat.PPTHAIxStructure()
-            Get
-                Return JobData.PPhai
-            End Get
-        End Property
-        Public ReadOnly Property WWhai As FileFormat.WWWHAIxStructure()
-            Get
-                Return JobData.WWhai
-            End Get
-        End Property
-        Public ReadOnly Property XWhai As FileFormat.XWTHAIxStructure()
-            Get
-                Return JobData.XWhai
-            End Get
-        End Property
-        Public ReadOnly Property PolygonArray As FileFormat.Polygon3DArrayxStructure()
-            Get
-                Return JobData.PolygonArray
-            End Get
-        End Property
-        Public ReadOnly Property Nspz As Integer
-            Get
-                Return JobData.Nspz
-            End Get
-        End Property
     End Class
 
     ''' <summary>Which kinds MakePolygon builds, and the progress labels of each.</summary>

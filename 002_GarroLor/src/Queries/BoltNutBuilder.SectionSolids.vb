@@ -402,8 +402,8 @@ padjpouttaku:
 				Dim bps(,) As Double
 				Dim tpz1z2(,) As Double
 				'ハンチ算出用のデータを作成
-				For i As Integer = 1 To UBound(Poly3D.Source.CChai)
-					If FileFormat.ColumnHaiData.BNodeID = Poly3D.Source.CChai(i).TNodeID Then
+				For i As Integer = 1 To UBound(JobData.CChai)
+					If FileFormat.ColumnHaiData.BNodeID = JobData.CChai(i).TNodeID Then
 						Exit Sub '変換された部材があった場合は表面の登録をしない 11/07/14
 					End If
 				Next

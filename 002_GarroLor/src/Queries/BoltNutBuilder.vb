@@ -21,7 +21,7 @@ Namespace Global.Queries
 
             ' FChai is read here, before the flag check, so it must already be assigned even when
             ' this build is turned off.
-            vMaxProgress = GarroLor.Poly3D.Source.FChai.Length - 1
+            vMaxProgress = GarroLor.JobData.FChai.Length - 1
             With GarroLor.Poly3D.Settings
                 ' When flag ug is off, the method returns Nothing at once. No progress is shown
                 ' and the data is not handed to se.
@@ -35,7 +35,7 @@ Namespace Global.Queries
             Dim vCHNo As Integer
             ' Index 0 of FChai is skipped. With only one element the loop body never runs, so the
             ' zero divisor in the progress step is never reached.
-            For vCHNo = 1 To GarroLor.Poly3D.Source.FChai.Length - 1
+            For vCHNo = 1 To GarroLor.JobData.FChai.Length - 1
 
                 'プログレスバーの更新
                 If GarroLor.Poly3D.GaugePercent = True Then
@@ -45,7 +45,7 @@ Namespace Global.Queries
                 End If
 
                 'フェーダー情報の取得
-                GarroLor.FileFormat.FcHaiData = GarroLor.SetDataClass.SetFCChai(GarroLor.Poly3D.Source.FChai(vCHNo))
+                GarroLor.FileFormat.FcHaiData = GarroLor.SetDataClass.SetFCChai(GarroLor.JobData.FChai(vCHNo))
 
                 'FCHにつながるＣＣＨ起点終点座標の取得
                 Dim vStartNode As GarroLor.FileFormat.KEINODExStructure = GarroLor.CalcSub.GetPolyNode(GarroLor.FileFormat.FcHaiData.NodeID)
@@ -189,7 +189,7 @@ Namespace Global.Queries
 
             ' CChai must be assigned before this call, because its length is read before the flag
             ' check.
-            vMaxProgress = GarroLor.Poly3D.Source.CChai.Length - 1
+            vMaxProgress = GarroLor.JobData.CChai.Length - 1
             With GarroLor.Poly3D.Settings
                 If Not .OutColumnDATA Then Return v3DData
             End With
@@ -198,7 +198,7 @@ Namespace Global.Queries
 
             Dim vCHNo As Integer
             ' Index 0 of CChai is skipped, the same as in the feeder pass.
-            For vCHNo = 1 To GarroLor.Poly3D.Source.CChai.Length - 1
+            For vCHNo = 1 To GarroLor.JobData.CChai.Length - 1
 
                 'プログレスバーの更新
                 If GarroLor.Poly3D.GaugePercent = True Then
@@ -208,7 +208,7 @@ Namespace Global.Queries
                 End If
 
                 'コネクター情報の取得
-                GarroLor.FileFormat.ColumnHaiData = GarroLor.SetDataClass.SetCCChai(GarroLor.Poly3D.Source.CChai(vCHNo))
+                GarroLor.FileFormat.ColumnHaiData = GarroLor.SetDataClass.SetCCChai(GarroLor.JobData.CChai(vCHNo))
 
                 'コネクターにつながるＣＣＨ起点終点座標の取得
                 Dim vStartNode As GarroLor.FileFormat.KEINODExStructure = GarroLor.CalcSub.GetPolyNode(GarroLor.FileFormat.ColumnHaiData.BNodeID)
@@ -478,7 +478,7 @@ Namespace Global.Queries
             Dim vMaxProgress As Integer
             ' PPhai must be assigned before this call, because its length is read before the flag
             ' check.
-            vMaxProgress = GarroLor.Poly3D.Source.PPhai.Length - 1
+            vMaxProgress = GarroLor.JobData.PPhai.Length - 1
 
             With GarroLor.Poly3D.Settings
                 If Not .OutPileDATA Then Return v3DData
@@ -488,7 +488,7 @@ Namespace Global.Queries
 
             Dim vCHNo As Integer
             'ＰＰフェーダー情報の設定
-            For vCHNo = 1 To GarroLor.Poly3D.Source.PPhai.Length - 1
+            For vCHNo = 1 To GarroLor.JobData.PPhai.Length - 1
                 'プログレスバーの更新
                 If GarroLor.Poly3D.GaugePercent = True Then
                     'プログレスバーの更新
@@ -496,7 +496,7 @@ Namespace Global.Queries
                 End If
 
                 'フェーダー情報の取得
-                GarroLor.FileFormat.PileHaiData = GarroLor.SetDataClass.SetPPPhai(GarroLor.Poly3D.Source.PPhai(vCHNo))
+                GarroLor.FileFormat.PileHaiData = GarroLor.SetDataClass.SetPPPhai(GarroLor.JobData.PPhai(vCHNo))
 
                 '構造物（ポリゴン）データの設定
                 'フェーダーにつながるＣＣＨ起点終点ノード

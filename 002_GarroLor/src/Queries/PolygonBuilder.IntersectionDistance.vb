@@ -65,7 +65,7 @@ Partial Friend Class PolygonBuilder
             For intZoko = 1 To UBound(connections)
                 If (connections(intZoko).PartIndex = pointIndex) Then
                     ReDim Preserve intHaiRec1(UBound(intHaiRec1) + 1)
-                    intHaiRec1(UBound(intHaiRec1)) = GarroLor.Poly3D.Source.PolygonArray(connections(intZoko).ConnectHaiRec).HaiRec       ' 造部材のハイレコード格納
+                    intHaiRec1(UBound(intHaiRec1)) = GarroLor.JobData.PolygonArray(connections(intZoko).ConnectHaiRec).HaiRec       ' 造部材のハイレコード格納
                 End If
             Next
 
@@ -93,35 +93,35 @@ Partial Friend Class PolygonBuilder
                 ReDim depths(0)
                 For recNo = 1 To UBound(intHaiRec1)
 
-                    Dim polyIndex As Integer = GarroLor.SetDataClass.SearchPolyData(New Integer() {0, 2302, 2602, 2402, 2502, 2702}, intHaiRec1(recNo), GarroLor.Poly3D.Source.PolygonArray)
+                    Dim polyIndex As Integer = GarroLor.SetDataClass.SearchPolyData(New Integer() {0, 2302, 2602, 2402, 2502, 2702}, intHaiRec1(recNo), GarroLor.JobData.PolygonArray)
 
                     ' This guards the lookahead at polyIndex + 1. When a 2402 entry is directly
                     ' followed by a 2405 entry with the same HaiRec, or a 2502 by a 2505, the
                     ' later entry's solids are used instead.
-                    If polyIndex + 1 <= UBound(GarroLor.Poly3D.Source.PolygonArray) Then
-                        Select Case (GarroLor.Poly3D.Source.PolygonArray(polyIndex).LineID)
+                    If polyIndex + 1 <= UBound(GarroLor.JobData.PolygonArray) Then
+                        Select Case (GarroLor.JobData.PolygonArray(polyIndex).LineID)
                             Case 2402
-                                Select Case GarroLor.Poly3D.Source.PolygonArray(polyIndex + 1).LineID
+                                Select Case GarroLor.JobData.PolygonArray(polyIndex + 1).LineID
                                     Case 2405
-                                        If (GarroLor.Poly3D.Source.PolygonArray(polyIndex + 1).HaiRec = GarroLor.Poly3D.Source.PolygonArray(polyIndex).HaiRec) Then
+                                        If (GarroLor.JobData.PolygonArray(polyIndex + 1).HaiRec = GarroLor.JobData.PolygonArray(polyIndex).HaiRec) Then
                                             polyIndex = polyIndex + 1
                                         End If
                                 End Select
                             Case 2502
-                                Select Case GarroLor.Poly3D.Source.PolygonArray(polyIndex + 1).LineID
+                                Select Case GarroLor.JobData.PolygonArray(polyIndex + 1).LineID
                                     Case 2505
-                                        If (GarroLor.Poly3D.Source.PolygonArray(polyIndex + 1).HaiRec = GarroLor.Poly3D.Source.PolygonArray(polyIndex).HaiRec) Then
+                                        If (GarroLor.JobData.PolygonArray(polyIndex + 1).HaiRec = GarroLor.JobData.PolygonArray(polyIndex).HaiRec) Then
                                             polyIndex = polyIndex + 1
                                         End If
                                 End Select
                         End Select
                     End If
 
-                    For seq1 As Integer = 1 To GarroLor.Poly3D.Source.PolygonArray(polyIndex).SolidNum
+                    For seq1 As Integer = 1 To GarroLor.JobData.PolygonArray(polyIndex).SolidNum
 
                         ' Solids with PointNot set add no faces.
-                        If (GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNot = False) Then
-                            Dim lineId As Integer = GarroLor.Poly3D.Source.PolygonArray(polyIndex).LineID
+                        If (GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNot = False) Then
+                            Dim lineId As Integer = GarroLor.JobData.PolygonArray(polyIndex).LineID
                             Select Case (lineId)
                                 Case 2302
                                     Dim corners(8) As GarroLor.CoordTool.Point3D
@@ -130,10 +130,10 @@ Partial Friend Class PolygonBuilder
                                     ' to Points(2), with its half width in PointFlag. The eight
                                     ' corners are built around it: 1 to 4 at the start and 5 to 8
                                     ' at the end, offset in x and y only.
-                                    If (GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum = -1) Then
-                                        halfWidth = GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointFlag
-                                        Dim axisStart As New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).z)
-                                        Dim axisEnd As New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).z)
+                                    If (GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum = -1) Then
+                                        halfWidth = GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointFlag
+                                        Dim axisStart As New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).z)
+                                        Dim axisEnd As New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).z)
 
                                         corners(1) = New GarroLor.CoordTool.Point3D(axisStart.x - halfWidth, axisStart.y - halfWidth, axisStart.z)
                                         corners(2) = New GarroLor.CoordTool.Point3D(axisStart.x + halfWidth, axisStart.y - halfWidth, axisStart.z)
@@ -152,7 +152,7 @@ Partial Friend Class PolygonBuilder
                                         ' Stored solids must list eight corners in the same order
                                         ' as the built ones.
                                         For cornerNo As Integer = 1 To 8
-                                            corners(cornerNo) = New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).z)
+                                            corners(cornerNo) = New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(cornerNo).z)
                                         Next
                                     End If
                                     Dim faceNo As Integer
@@ -258,35 +258,35 @@ Partial Friend Class PolygonBuilder
                                     ' offsetLength 20. These calls overwrite the shared
                                     ' GirderHaiData or KobHaiData field. If HaiFile matches
                                     ' neither case, offsetLength stays 0.
-                                    Select Case (GarroLor.Poly3D.Source.PolygonArray(polyIndex).HaiFile)
+                                    Select Case (GarroLor.JobData.PolygonArray(polyIndex).HaiFile)
                                         Case AxisConstants.Β()
-                                            GarroLor.FileFormat.GirderHaiData = GarroLor.CalcSub.GetGGGHaiRecord(GarroLor.Poly3D.Source.PolygonArray(polyIndex).HaiRec)
+                                            GarroLor.FileFormat.GirderHaiData = GarroLor.CalcSub.GetGGGHaiRecord(GarroLor.JobData.PolygonArray(polyIndex).HaiRec)
                                             offsetX = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SX + GarroLor.FileFormat.GirderHaiData.OffsetRC.EX) / 2
                                             offsetY = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SY + GarroLor.FileFormat.GirderHaiData.OffsetRC.EY) / 2
                                             offsetZ = (GarroLor.FileFormat.GirderHaiData.OffsetRC.SZ + GarroLor.FileFormat.GirderHaiData.OffsetRC.EZ) / 2
                                         Case AxisConstants.ano()
-                                            GarroLor.FileFormat.KobHaiData = GarroLor.CalcSub.GetKOBTHaiRecord(GarroLor.Poly3D.Source.PolygonArray(polyIndex).HaiRec)
+                                            GarroLor.FileFormat.KobHaiData = GarroLor.CalcSub.GetKOBTHaiRecord(GarroLor.JobData.PolygonArray(polyIndex).HaiRec)
                                             offsetX = (GarroLor.FileFormat.KobHaiData.OffsetRC.SX + GarroLor.FileFormat.KobHaiData.OffsetRC.EX) / 2
                                             offsetY = (GarroLor.FileFormat.KobHaiData.OffsetRC.SY + GarroLor.FileFormat.KobHaiData.OffsetRC.EY) / 2
                                             offsetZ = (GarroLor.FileFormat.KobHaiData.OffsetRC.SZ + GarroLor.FileFormat.KobHaiData.OffsetRC.EZ) / 2
                                     End Select
                                     offsetLength = GarroLor.CoordTool.PointPointDist3D(0, 0, 0, offsetX, offsetY, offsetZ)
                                     Dim solidPoints() As GarroLor.CoordTool.Point3D
-                                    If (GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum = -1) Then
+                                    If (GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum = -1) Then
 
                                         ReDim solidPoints(8)
                                         Dim halfWidth As Double
-                                        halfWidth = GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointFlag
-                                        Dim axisStart As New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(1).z)
-                                        Dim axisEnd As New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(2).z)
+                                        halfWidth = GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointFlag
+                                        Dim axisStart As New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(1).z)
+                                        Dim axisEnd As New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(2).z)
 
                                         ' The face tables below index solidPoints up to 8, so this
                                         ' form must yield eight points.
                                         GarroLor.CalcSub.SquareBoxCorners(axisStart, axisEnd, halfWidth, solidPoints)
                                     Else
-                                        ReDim solidPoints(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum)
-                                        For ptNo As Integer = 1 To GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum
-                                            solidPoints(ptNo) = New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).z)
+                                        ReDim solidPoints(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum)
+                                        For ptNo As Integer = 1 To GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum
+                                            solidPoints(ptNo) = New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).z)
                                         Next
                                     End If
                                     Dim faceNo As Integer
@@ -339,9 +339,9 @@ Partial Friend Class PolygonBuilder
                                     Next faceNo
 
                                 Case 2602, 2702
-                                    Dim solidPoints(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum) As GarroLor.CoordTool.Point3D
-                                    For ptNo As Integer = 1 To GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum
-                                        solidPoints(ptNo) = New GarroLor.CoordTool.Point3D(GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).x, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).y, GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).z)
+                                    Dim solidPoints(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum) As GarroLor.CoordTool.Point3D
+                                    For ptNo As Integer = 1 To GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum
+                                        solidPoints(ptNo) = New GarroLor.CoordTool.Point3D(GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).x, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).y, GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).Points(ptNo).z)
                                     Next
                                     For sideNo As Integer = 1 To 2
 
@@ -350,7 +350,7 @@ Partial Friend Class PolygonBuilder
                                         ' PointNum 8 sets face 1..4 against 5..8. An odd count
                                         ' drops the last point from both faces. Each half needs at
                                         ' least three points for the plane.
-                                        Dim halfCount As Integer = (GarroLor.Poly3D.Source.PolygonArray(polyIndex).Solids(seq1).PointNum) \ 2
+                                        Dim halfCount As Integer = (GarroLor.JobData.PolygonArray(polyIndex).Solids(seq1).PointNum) \ 2
                                         Dim faceIdx(halfCount) As Integer
                                         Dim backIdx(halfCount) As Integer
                                         Dim idx As Integer

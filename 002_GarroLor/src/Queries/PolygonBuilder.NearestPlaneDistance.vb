@@ -39,7 +39,7 @@ Partial Friend Class PolygonBuilder
                 '面の数だけループ
                 If connects(tpolygon3d).PartIndex = pointIndex Then
                     ReDim Preserve tHHAI(UBound(tHHAI) + 1)
-                    tHHAI(UBound(tHHAI)) = Poly3D.Source.PolygonArray(connects(tpolygon3d).ConnectHaiRec).HaiRec
+                    tHHAI(UBound(tHHAI)) = JobData.PolygonArray(connects(tpolygon3d).ConnectHaiRec).HaiRec
                 End If
             Next
             If UBound(tHHAI) > 0 Then
@@ -68,29 +68,29 @@ Partial Friend Class PolygonBuilder
                 ReDim tchamferwidettharray(0)
                 For thai As Integer = 1 To UBound(tHHAI)
                     '壁芯の鉛直線を含む面を調べる--
-                    Dim tpolygonpoint As Integer = SetDataClass.SearchPolyData(New Integer() {0, 2302, 2602, 2402, 2502, 2702}, tHHAI(thai), Poly3D.Source.PolygonArray)
-                    If tpolygonpoint + 1 <= UBound(Poly3D.Source.PolygonArray) Then
-                        Select Case Poly3D.Source.PolygonArray(tpolygonpoint).LineID
+                    Dim tpolygonpoint As Integer = SetDataClass.SearchPolyData(New Integer() {0, 2302, 2602, 2402, 2502, 2702}, tHHAI(thai), JobData.PolygonArray)
+                    If tpolygonpoint + 1 <= UBound(JobData.PolygonArray) Then
+                        Select Case JobData.PolygonArray(tpolygonpoint).LineID
                             Case 2402
                                 ' When the next entry is the 2405 of the same HaiRec, that entry
                                 ' is used instead of the 2402 entry. The read of tpolygonpoint + 1
                                 ' is guarded by the bounds check above.
-                                If Poly3D.Source.PolygonArray(tpolygonpoint + 1).LineID = 2405 AndAlso _
-                                Poly3D.Source.PolygonArray(tpolygonpoint + 1).HaiRec = Poly3D.Source.PolygonArray(tpolygonpoint).HaiRec Then
+                                If JobData.PolygonArray(tpolygonpoint + 1).LineID = 2405 AndAlso _
+                                JobData.PolygonArray(tpolygonpoint + 1).HaiRec = JobData.PolygonArray(tpolygonpoint).HaiRec Then
                                     tpolygonpoint += 1
                                 End If
                             Case 2502
-                                If Poly3D.Source.PolygonArray(tpolygonpoint + 1).LineID = 2505 AndAlso _
-                                Poly3D.Source.PolygonArray(tpolygonpoint + 1).HaiRec = Poly3D.Source.PolygonArray(tpolygonpoint).HaiRec Then
+                                If JobData.PolygonArray(tpolygonpoint + 1).LineID = 2505 AndAlso _
+                                JobData.PolygonArray(tpolygonpoint + 1).HaiRec = JobData.PolygonArray(tpolygonpoint).HaiRec Then
                                     tpolygonpoint += 1
                                 End If
                         End Select
                     End If
                     'バウンディングボックスを求める--
-                    For tsolid As Integer = 1 To Poly3D.Source.PolygonArray(tpolygonpoint).SolidNum
+                    For tsolid As Integer = 1 To JobData.PolygonArray(tpolygonpoint).SolidNum
                         ' Only solids whose PointNot is False produce candidate faces.
-                        If Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNot = False Then
-                            Select Case Poly3D.Source.PolygonArray(tpolygonpoint).LineID
+                        If JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNot = False Then
+                            Select Case JobData.PolygonArray(tpolygonpoint).LineID
                                 Case 2302
                                     '円柱
                                     Dim TBox(8) As CoordTool.Point3D '3D図面の立方体(真上向きから見て左下から時計回り)
@@ -99,11 +99,11 @@ Partial Friend Class PolygonBuilder
                                     ' (0,0,0) and Y2 = 50, TBox(1) is (-50,-50,0) and TBox(3) is
                                     ' (50,50,0), so an axis-aligned face has a chamfer width of
                                     ' 100.
-                                    If Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum = -1 Then
+                                    If JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum = -1 Then
                                         'ポイント数の指定がないとき 3Dのバウンディングボックスを求める
-                                        Dim Y2 As Double = Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointFlag
-                                        Dim LP0 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Z) '始点X,Y,Z
-                                        Dim LP1 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Z) '終点X,Y,Z
+                                        Dim Y2 As Double = JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointFlag
+                                        Dim LP0 As CoordTool.Point3D = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Z) '始点X,Y,Z
+                                        Dim LP1 As CoordTool.Point3D = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Z) '終点X,Y,Z
                                         TBox(1) = New CoordTool.Point3D(LP0.X - Y2, LP0.Y - Y2, LP0.Z)
                                         TBox(2) = New CoordTool.Point3D(LP0.X + Y2, LP0.Y - Y2, LP0.Z)
                                         TBox(3) = New CoordTool.Point3D(LP0.X + Y2, LP0.Y + Y2, LP0.Z)
@@ -122,7 +122,7 @@ Partial Friend Class PolygonBuilder
                                     Else
                                         '指定があるとき
                                         For t3d0 As Integer = 1 To 8
-                                            TBox(t3d0) = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
+                                            TBox(t3d0) = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
                                         Next
                                     End If
                                     '3Dバウンディングボックスを求める
@@ -199,16 +199,16 @@ Partial Friend Class PolygonBuilder
                                     Dim tkBuOut As Double = 0
                                     Dim tkBuInD As Double = 0
                                     Dim tkBuOutD As Double = 0
-                                    Select Case Poly3D.Source.PolygonArray(tpolygonpoint).HaiFile
+                                    Select Case JobData.PolygonArray(tpolygonpoint).HaiFile
                                         Case ColumnNames.Β()
                                             '躯体の場合
-                                            FileFormat.GirderHaiData = CalcSub.GetGGGHaiRecord(Poly3D.Source.PolygonArray(tpolygonpoint).HaiRec)
+                                            FileFormat.GirderHaiData = CalcSub.GetGGGHaiRecord(JobData.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
                                             tkBuOutD = (FileFormat.GirderHaiData.OffsetRC.SZ + FileFormat.GirderHaiData.OffsetRC.EZ) / 2
                                         Case ColumnNames.ano()
                                             '躯体の場合
-                                            FileFormat.KobHaiData = CalcSub.GetKOBTHaiRecord(Poly3D.Source.PolygonArray(tpolygonpoint).HaiRec)
+                                            FileFormat.KobHaiData = CalcSub.GetKOBTHaiRecord(JobData.PolygonArray(tpolygonpoint).HaiRec)
                                             tkBuIn = 0 '分散度(外側--)
                                             tkBuOut = 0 '分散度(内側|)
                                             tkBuOutD = (FileFormat.KobHaiData.OffsetRC.SZ + FileFormat.KobHaiData.OffsetRC.EZ) / 2
@@ -221,18 +221,18 @@ Partial Friend Class PolygonBuilder
                                     toffset = CoordTool.PointPointDist3D(0, 0, 0, tkBuIn, tkBuOut, tkBuOutD)
                                     'ダクトの始点終点を求める
                                     Dim TBox() As CoordTool.Point3D '3D図面の立方体(真上向きから見て左下から時計回り)
-                                    If Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum = -1 Then
+                                    If JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum = -1 Then
                                         'ポイント数の指定がないとき
                                         ReDim TBox(8)
-                                        Dim Y2 As Double = Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointFlag
-                                        Dim LP0 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Z) '始点X,Y,Z
-                                        Dim LP1 As CoordTool.Point3D = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Z) '終点X,Y,Z
+                                        Dim Y2 As Double = JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointFlag
+                                        Dim LP0 As CoordTool.Point3D = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(1).Z) '始点X,Y,Z
+                                        Dim LP1 As CoordTool.Point3D = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(2).Z) '終点X,Y,Z
                                         CalcSub.SquareBoxCorners(LP0, LP1, Y2, TBox)
                                     Else
                                         'ポイント数の指定があるとき
-                                        ReDim TBox(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum)
-                                        For t3d0 As Integer = 1 To Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum
-                                            TBox(t3d0) = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
+                                        ReDim TBox(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum)
+                                        For t3d0 As Integer = 1 To JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum
+                                            TBox(t3d0) = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
                                         Next
                                     End If '始点終点を求める
                                     '３Dバウンディングボックスを求める
@@ -289,9 +289,9 @@ Partial Friend Class PolygonBuilder
                                 Case 2602, 2702
                                     'トロイダル ドーナツ
                                     Dim TBox() As CoordTool.Point3D
-                                    ReDim TBox(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum)
-                                    For t3d0 As Integer = 1 To Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum
-                                        TBox(t3d0) = New CoordTool.Point3D(Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
+                                    ReDim TBox(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum)
+                                    For t3d0 As Integer = 1 To JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum
+                                        TBox(t3d0) = New CoordTool.Point3D(JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).X, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Y, JobData.PolygonArray(tpolygonpoint).Solids(tsolid).Points(t3d0).Z)
                                     Next
                                     '３Dバウンディングボックスを求める
                                     For t2d0 As Integer = 1 To 2
@@ -300,7 +300,7 @@ Partial Friend Class PolygonBuilder
                                         ' 10, point 3 pairs with point 8. An odd count leaves the
                                         ' last point out. The plane needs three points per half,
                                         ' so PointNum must be at least 6.
-                                        Dim thalfnum As Integer = Poly3D.Source.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum \ 2
+                                        Dim thalfnum As Integer = JobData.PolygonArray(tpolygonpoint).Solids(tsolid).PointNum \ 2
                                         Dim t2dp() As Integer
                                         ReDim t2dp(thalfnum)
                                         Dim t2dm() As Integer

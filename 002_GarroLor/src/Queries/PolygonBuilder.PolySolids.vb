@@ -166,7 +166,7 @@ NEXTNO:
             ' KEINUM is the first polygon index in the matching group. It stays 0 when no polygon
             ' matches.
             For I = 1 To Poly3D.PolygonMax
-                If Poly3D.Source.PolygonArray(I).HaiRec = WebHaiData.GID Then
+                If JobData.PolygonArray(I).HaiRec = WebHaiData.GID Then
                     KEINUM = I
                     Exit For
                 End If
@@ -196,8 +196,8 @@ NEXTNO:
                     SPOINTS(I) = New Point3D(AWDPoints(I))
                 Next
 
-                SPOINTS(0).z = Poly3D.Source.PolygonArray(CDIV2(1).ConnectHaiRec).SinSz
-                SPOINTS(1).z = Poly3D.Source.PolygonArray(CDIV2(1).ConnectHaiRec).SinEz
+                SPOINTS(0).z = JobData.PolygonArray(CDIV2(1).ConnectHaiRec).SinSz
+                SPOINTS(1).z = JobData.PolygonArray(CDIV2(1).ConnectHaiRec).SinEz
                 BuildSectionOutlines(SPOINTS, NX, MX, IMX, NF, NR)
             End If
             ' Half the thickness goes to each side of the reference plane. For example, ATU 200

@@ -57,18 +57,18 @@ Partial Friend Class PolygonBuilder
             ' Only the first polygon with this HaiRec is used; if none is found the record is
             ' skipped.
             For j = 1 To Poly3D.PolygonMax
-                If Poly3D.Source.PolygonArray(j).HaiRec = haiRecs(i) Then
+                If JobData.PolygonArray(j).HaiRec = haiRecs(i) Then
                     jj = j
                     Exit For
                 End If
             Next
             If jj > 0 Then
-                Select Case Poly3D.Source.PolygonArray(jj).LineID
+                Select Case JobData.PolygonArray(jj).LineID
                     Case 2302
                         Dim pointx(0, 0) As Double
                         Dim pointy(0, 0) As Double
                         Dim pointz(0, 0) As Double
-                        SetDataClass.SetPolygonPoint(Poly3D.Source.PolygonArray(jj), pointx, pointy, pointz)
+                        SetDataClass.SetPolygonPoint(JobData.PolygonArray(jj), pointx, pointy, pointz)
                         For j = 1 To UBound(pointx)
                             Dim vs(8) As Point3D
                             ' A -1 in column 0 marks a record given by two points and an angle in

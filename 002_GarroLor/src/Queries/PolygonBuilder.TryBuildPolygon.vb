@@ -129,7 +129,7 @@ Partial Class PolygonBuilder
         Dim polyIndex As Integer = 0
         ' The search starts at 1 and takes the first match. If nothing matches, polyIndex stays 0.
         For idx As Integer = 1 To Poly3D.PolygonMax
-            If Poly3D.Source.PolygonArray(idx).HaiRec = FileFormat.CrossWebHaiData.GID Then
+            If JobData.PolygonArray(idx).HaiRec = FileFormat.CrossWebHaiData.GID Then
                 polyIndex = idx
                 Exit For
             End If

@@ -16,7 +16,7 @@ Partial Friend Class PolygonBuilder
         Dim cnt As Integer = 0
         Dim MaxI As Integer
 
-        MaxI = GarroLor.Poly3D.Source.WWhai.Length - 1
+        MaxI = GarroLor.JobData.WWhai.Length - 1
 
         If GarroLor.Poly3D.Settings.OutTHSDATA = True Then
             ReDim RetArray(buf)
@@ -25,14 +25,14 @@ Partial Friend Class PolygonBuilder
             ' the failures of its own run.
             ReDim _failedIndices(0)
             Dim i1 As Integer
-            For i1 = 1 To GarroLor.Poly3D.Source.WWhai.Length - 1
+            For i1 = 1 To GarroLor.JobData.WWhai.Length - 1
                 If GarroLor.Poly3D.GaugePercent = True Then
                     ' MaxI is the number of records, so record 50 of 200 shows 25. A source with
                     ' only slot 0 never enters the loop, so the zero divisor is never used.
                     Call GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(i1 / MaxI * 100), GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.WWWHAI3D))
                 End If
 
-                GarroLor.FileFormat.WebHaiData = GarroLor.SetDataClass.SetWWWhai(GarroLor.Poly3D.Source.WWhai(i1))
+                GarroLor.FileFormat.WebHaiData = GarroLor.SetDataClass.SetWWWhai(GarroLor.JobData.WWhai(i1))
                 Dim EndFlag As Boolean = False
 
                 ' Point(0) is skipped, so Point.Count() - 1 nodes are stored from index 0, with
@@ -58,7 +58,7 @@ Partial Friend Class PolygonBuilder
                     ' z1 starts one above Nspz so the first node's Z always replaces it, and z2
                     ' starts at 0 and rises to the highest Z. Node floors 3, 5 and 4 give z1 = 3
                     ' and z2 = 5.
-                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
+                    Dim z1 As Integer = GarroLor.JobData.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
@@ -243,10 +243,10 @@ Partial Friend Class PolygonBuilder
                 ' Sizes the copy to one slot per kept record, with index 0 unused. Ten records
                 ' (UBound 10) and two failed indices give w(0 To 8), filled from w(1). The count
                 ' holds only while each failed index appears once and names a real record.
-                ReDim w(UBound(GarroLor.Poly3D.Source.WWhai) - UBound(_failedIndices))
+                ReDim w(UBound(GarroLor.JobData.WWhai) - UBound(_failedIndices))
                 Dim j As Integer = 0
                 Dim i As Integer
-                For i = 1 To GarroLor.Poly3D.Source.WWhai.Length - 1
+                For i = 1 To GarroLor.JobData.WWhai.Length - 1
                     Dim z As Integer
                     For z = 1 To UBound(_failedIndices)
                         If i = _failedIndices(z) Then
@@ -256,7 +256,7 @@ Partial Friend Class PolygonBuilder
                         End If
                     Next
                     j += 1
-                    w(j) = GarroLor.Poly3D.Source.WWhai(i).Clone
+                    w(j) = GarroLor.JobData.WWhai(i).Clone
 EXITROOP:
                 Next
                 Dim writer As New GarroLor.DB("", "")
@@ -278,18 +278,18 @@ EXITROOP:
         Dim cnt As Integer = 0
         Dim MaxI As Integer
 
-        MaxI = GarroLor.Poly3D.Source.XWhai.Length - 1
+        MaxI = GarroLor.JobData.XWhai.Length - 1
 
         If GarroLor.Poly3D.Settings.OutXTHSDATA = True Then
             ReDim RetArray(buf)
             ' Reset to one unused slot at index 0, for the same reason as in BuildWwhPolygons.
             ReDim _failedIndices(0)
             Dim i1 As Integer
-            For i1 = 1 To GarroLor.Poly3D.Source.XWhai.Length - 1
+            For i1 = 1 To GarroLor.JobData.XWhai.Length - 1
                 If GarroLor.Poly3D.GaugePercent = True Then
                     Call GarroLor.BasicTool.GaugeProgress.GaugePercent(CInt(i1 / MaxI * 100), GarroLor.Poly3D.Settings.GaugeDispStr(GarroLor.Poly3D.Settings.XWHAI3D))
                 End If
-                GarroLor.FileFormat.CrossWebHaiData = GarroLor.SetDataClass.SetXWWhai(GarroLor.Poly3D.Source.XWhai(i1))
+                GarroLor.FileFormat.CrossWebHaiData = GarroLor.SetDataClass.SetXWWhai(GarroLor.JobData.XWhai(i1))
                 Dim EndFlag As Boolean = False
 
                 ' Point(0) is skipped, and Point(i2) goes to slot i2 - 1.
@@ -314,7 +314,7 @@ EXITROOP:
                     ReDim NODExArray2(0 To xNODExArray1.Count() - 1)
                     ' z1 starts one above Nspz and falls to the lowest node Z, and z2 rises from 0
                     ' to the highest.
-                    Dim z1 As Integer = GarroLor.Poly3D.Source.Nspz + 1
+                    Dim z1 As Integer = GarroLor.JobData.Nspz + 1
                     Dim z2 As Integer = 0
                     Dim i3 As Integer
                     For i3 = 0 To xNODExArray1.Count() - 1
@@ -459,10 +459,10 @@ EXITROOP:
                 Dim w() As GarroLor.FileFormat.XWTHAIxStructure
                 ' One slot per kept record, index 0 unused, on the same condition that each failed
                 ' index appears once.
-                ReDim w(UBound(GarroLor.Poly3D.Source.XWhai) - UBound(_failedIndices))
+                ReDim w(UBound(GarroLor.JobData.XWhai) - UBound(_failedIndices))
                 Dim j As Integer = 0
                 Dim i As Integer
-                For i = 1 To GarroLor.Poly3D.Source.XWhai.Length - 1
+                For i = 1 To GarroLor.JobData.XWhai.Length - 1
                     Dim z As Integer
                     For z = 1 To UBound(_failedIndices)
                         If i = _failedIndices(z) Then
@@ -470,7 +470,7 @@ EXITROOP:
                         End If
                     Next
                     j += 1
-                    w(j) = GarroLor.Poly3D.Source.XWhai(i).Clone
+                    w(j) = GarroLor.JobData.XWhai(i).Clone
 EXITROOP:
                 Next
                 Dim writer As New GarroLor.DB("", "")
