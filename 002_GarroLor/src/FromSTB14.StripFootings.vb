@@ -250,22 +250,22 @@ Partial Public Module FromSTB14
 
                     ' The size is read after the first character, so "D13" gives 13 before
                     ' g_aryRebar maps it. A result of 0 or less means no table slot.
-                    Dim temp As Integer = g_aryRebar(CInt(Val(c2.Substring(1))))
-                    If temp <= 0 Then Continue For
+                    Dim rebarSlot As Integer = g_aryRebar(CInt(Val(c2.Substring(1))))
+                    If rebarSlot <= 0 Then Continue For
 
                     ' Main, Hokyo and Other all get the same size and grade. A later bar of the
                     ' same size overwrites an earlier one.
-                    JobData.MateRebarZs(zIndex - 1, temp).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
+                    JobData.MateRebarZs(zIndex - 1, rebarSlot).FFF.Main = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                         .BarKei = c2,
                         .BarMate = c3
                     }
 
-                    JobData.MateRebarZs(zIndex - 1, temp).FFF.Hokyo = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
+                    JobData.MateRebarZs(zIndex - 1, rebarSlot).FFF.Hokyo = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                         .BarKei = c2,
                         .BarMate = c3
                     }
 
-                    JobData.MateRebarZs(zIndex - 1, temp).FFF.Other = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
+                    JobData.MateRebarZs(zIndex - 1, rebarSlot).FFF.Other = New FileFormat.MATETKSTDxStructure.MATETKSTDxKEIMATE With {
                         .BarKei = c2,
                         .BarMate = c3
                     }
