@@ -282,7 +282,7 @@ Partial Public Class DB
 
         ' In system mode, an empty name or one not containing the shared database name is replaced
         ' with the table file. The change stays in DBname for later calls on this instance.
-        If SystemFlag AndAlso (DBname = "" Or DBname.Contains(DB.SharedDBName) = False) Then DBname = BasicTool.TableFile
+        If SystemFlag AndAlso (DBname = "" Or DBname.Contains(TableFileName) = False) Then DBname = BasicTool.TableFile
         ' Open and Close happen here only when AutoAccess is set. Otherwise the caller owns the
         ' connection.
         If AutoAccess Then Open()

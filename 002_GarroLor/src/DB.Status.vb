@@ -19,9 +19,6 @@ Partial Public Class DB
         Public Const errno_err10000 As Integer = enumErr.ERR_NODATA
     End Class
 
-    ' The shared system database: the table file.
-    Friend Const SharedDBName As String = TableFileName
-
     ' The "in use" flag of a control table, as DefaultDataSet sets it.
     Private Shared ReadOnly Property ColumnUse As String = Global.Queries.SqlQueryText.UseFlagOn
     Private Shared ReadOnly Property DefaultUseFlag As String = Global.Queries.SqlQueryText.UseFlagOn
