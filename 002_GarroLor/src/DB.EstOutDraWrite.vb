@@ -454,7 +454,7 @@ Partial Public Class DB
         Dim TblCnt As Integer
         Dim sql As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim TableName As String
         ' The caller's array is discarded at once, even when the read later falls back to the
         ' defaults.
@@ -497,35 +497,35 @@ Partial Public Class DB
         Try
 
             _command.CommandText = sql
-            dt = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
             TblCnt = 0
             Do
-                dt.Read()
+                reader.Read()
 
                 ' The return value of Read is ignored; the loop relies on HasRows alone to stop.
-                If dt.HasRows = False Then Exit Do
+                If reader.HasRows = False Then Exit Do
 
                 TblCnt += 1
-                For Fld As Integer = 0 To dt.FieldCount - 1
-                    If dt.IsDBNull(Fld) Then Continue For
+                For Fld As Integer = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(Fld) Then Continue For
 
-                    Select Case dt.GetName(Fld)
+                    Select Case reader.GetName(Fld)
                         Case Queries.SqlQueryText.TblIdField
-                            EstOutJwcCtrl(TblCnt).TblID = CType(dt.Item(Queries.SqlQueryText.TblIdField), Integer)
+                            EstOutJwcCtrl(TblCnt).TblID = CType(reader.Item(Queries.SqlQueryText.TblIdField), Integer)
 
                         Case Queries.SqlQueryText.TableNameField
-                            EstOutJwcCtrl(TblCnt).TableName = CType(dt.Item(Queries.SqlQueryText.TableNameField), String)
+                            EstOutJwcCtrl(TblCnt).TableName = CType(reader.Item(Queries.SqlQueryText.TableNameField), String)
 
                         Case Queries.SqlQueryText.UseFlagField
-                            EstOutJwcCtrl(TblCnt).UseFlag = CType(dt.Item(Queries.SqlQueryText.UseFlagField), String)
+                            EstOutJwcCtrl(TblCnt).UseFlag = CType(reader.Item(Queries.SqlQueryText.UseFlagField), String)
 
                     End Select
                 Next Fld
 
             Loop While (True)
 
-            dt.Close()
+            reader.Close()
 
             ' The count reported rows but none were read; this is treated as a major error.
             If TblCnt = 0 Then
@@ -546,7 +546,7 @@ Partial Public Class DB
             _lastErrorMessage = e.Message
             Meg = 10000
         Finally
-            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If Not Meg = 0 Then
@@ -576,7 +576,7 @@ Partial Public Class DB
         Dim Rec As Boolean = False
         Dim sql As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim TableName As String
         Dim DefaultData() = DefaultDataSet.SetDefaultEstOutjwc
 
@@ -601,20 +601,20 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sql
-            dt = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
-            dt.Read()
-            If dt.HasRows = True Then
-                For Fld As Integer = 0 To dt.FieldCount - 1
-                    If dt.IsDBNull(Fld) Then Continue For
-                    If dt.GetName(Fld) = Queries.SqlQueryText.TblIdField Then
-                        TblID = CType(dt.Item(Queries.SqlQueryText.TblIdField), Integer)
+            reader.Read()
+            If reader.HasRows = True Then
+                For Fld As Integer = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(Fld) Then Continue For
+                    If reader.GetName(Fld) = Queries.SqlQueryText.TblIdField Then
+                        TblID = CType(reader.Item(Queries.SqlQueryText.TblIdField), Integer)
                         Exit For
                     End If
                 Next Fld
                 Rec = True
             End If
-            dt.Close()
+            reader.Close()
 
             ' A NULL or zero TblID counts as no record. WriteEstOutDraAll starts numbering at 1,
             ' so it never writes 0.
@@ -632,7 +632,7 @@ Partial Public Class DB
             _lastErrorMessage = e.Message
             Meg = 10000
         Finally
-            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If Not Meg = 0 Then
@@ -659,7 +659,7 @@ Partial Public Class DB
 
         Dim sqlinsert As String, sqlvalue As String
         Dim Meg As Integer
-        Dim dt As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim TableName As String
         Dim Rec As Boolean = False
 
@@ -681,31 +681,31 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sqlinsert
-            dt = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
 
-            dt.Read()
+            reader.Read()
             ' Only the first matching row is used; further rows with the same TblID are ignored.
-            If dt.HasRows = True Then
-                For Fld As Integer = 0 To dt.FieldCount - 1
-                    If dt.IsDBNull(Fld) Then Continue For
-                    Select Case dt.GetName(Fld)
+            If reader.HasRows = True Then
+                For Fld As Integer = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(Fld) Then Continue For
+                    Select Case reader.GetName(Fld)
                         Case Queries.SqlQueryText.JwcParam1Field
-                            EstOutJwc.PARAM1 = CType(dt.Item(Queries.SqlQueryText.JwcParam1Field), Double)
+                            EstOutJwc.PARAM1 = CType(reader.Item(Queries.SqlQueryText.JwcParam1Field), Double)
 
                         Case Queries.SqlQueryText.JwcParam2Field
-                            EstOutJwc.PARAM2 = CType(dt.Item(Queries.SqlQueryText.JwcParam2Field), Double)
+                            EstOutJwc.PARAM2 = CType(reader.Item(Queries.SqlQueryText.JwcParam2Field), Double)
 
                         Case Queries.SqlQueryText.JwcParam3Field
-                            EstOutJwc.PARAM3 = CType(dt.Item(Queries.SqlQueryText.JwcParam3Field), Double)
+                            EstOutJwc.PARAM3 = CType(reader.Item(Queries.SqlQueryText.JwcParam3Field), Double)
 
                         Case Queries.SqlQueryText.JwcParam4Field
-                            EstOutJwc.PARAM4 = CType(dt.Item(Queries.SqlQueryText.JwcParam4Field), Integer)
+                            EstOutJwc.PARAM4 = CType(reader.Item(Queries.SqlQueryText.JwcParam4Field), Integer)
 
                         Case Queries.SqlQueryText.JwcParam5Field
-                            EstOutJwc.PARAM5 = CType(dt.Item(Queries.SqlQueryText.JwcParam5Field), Integer)
+                            EstOutJwc.PARAM5 = CType(reader.Item(Queries.SqlQueryText.JwcParam5Field), Integer)
 
                         Case Queries.SqlQueryText.JwcParam6Field
-                            EstOutJwc.PARAM6 = CType(dt.Item(Queries.SqlQueryText.JwcParam6Field), Integer)
+                            EstOutJwc.PARAM6 = CType(reader.Item(Queries.SqlQueryText.JwcParam6Field), Integer)
 
                     End Select
                 Next Fld
@@ -713,7 +713,7 @@ Partial Public Class DB
                 Rec = True
             End If
 
-            dt.Close()
+            reader.Close()
 
             ' Without a detail row the layers are not loaded and 10000 is returned.
             If Rec = False Then
@@ -731,7 +731,7 @@ Partial Public Class DB
             _lastErrorMessage = e.Message
             Meg = 10000
         Finally
-            If dt IsNot Nothing AndAlso Not dt.IsClosed Then dt.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return Meg
