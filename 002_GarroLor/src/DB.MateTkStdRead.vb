@@ -153,7 +153,7 @@ Partial Public Class DB
 
         If AutoAccess = True Then Open()
 
-        Dim rc As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
 
         XBarNo = GetRecordNumber(Queries.SqlQueryText.MateTkStdTableName(), "")
 
@@ -169,31 +169,31 @@ Partial Public Class DB
         Try
 
             _command.CommandText = SbiMaterialKeyCode
-            rc = _command.ExecuteReader
+            reader = _command.ExecuteReader
             ' XBarNo is reused here as the slot counter, so the first group lands in slot 1.
             XBarNo = 0
 
             Do While True
-                rc.Read()
-                If Not rc.HasRows() Then
+                reader.Read()
+                If Not reader.HasRows() Then
                     Exit Do
                 End If
 
-                For i = 0 To rc.FieldCount - 1
+                For i = 0 To reader.FieldCount - 1
                     ' A NULL column is skipped, so the variable keeps the value from an earlier
                     ' row.
-                    If rc.IsDBNull(i) = False Then
-                        Select Case rc.GetName(i)
+                    If reader.IsDBNull(i) = False Then
+                        Select Case reader.GetName(i)
                             Case Queries.SqlQueryText.ColDiaNumber()
-                                ReadDiaNumber = rc.Item(Queries.SqlQueryText.ColDiaNumber())
+                                ReadDiaNumber = reader.Item(Queries.SqlQueryText.ColDiaNumber())
                             Case Queries.SqlQueryText.ColNameStart()
-                                HintiSiteiNameStart = rc.Item(Queries.SqlQueryText.ColNameStart())
+                                HintiSiteiNameStart = reader.Item(Queries.SqlQueryText.ColNameStart())
                             Case Queries.SqlQueryText.ColSiteiId()
-                                HintiSiteiID = rc.Item(Queries.SqlQueryText.ColSiteiId())
+                                HintiSiteiID = reader.Item(Queries.SqlQueryText.ColSiteiId())
                             Case Queries.SqlQueryText.ColNameEnd()
-                                HintiSiteiNameEnd = rc.Item(Queries.SqlQueryText.ColNameEnd())
+                                HintiSiteiNameEnd = reader.Item(Queries.SqlQueryText.ColNameEnd())
                             Case Queries.SqlQueryText.ColBukkenNo()
-                                BukkenNo = rc.Item(Queries.SqlQueryText.ColBukkenNo())
+                                BukkenNo = reader.Item(Queries.SqlQueryText.ColBukkenNo())
                         End Select
                     End If
                 Next
@@ -213,7 +213,7 @@ Partial Public Class DB
 
             ' Rows were read but none started a group.
             If XBarNo < 1 Then RetVal = 10000
-            rc.Close()
+            reader.Close()
 
         Catch ex1 As SQLiteException
             RetVal = ex1.ErrorCode
@@ -221,7 +221,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             RetVal = 10000
         Finally
-            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' On any failure rdata is set back to the InitData array and _succeeded is cleared.
