@@ -22,7 +22,7 @@ Partial Public Class DB
         Dim ReadDiaNumber As Integer
         Dim RetVal As Integer = 0
         Dim i As Integer
-        Dim SbiMaterialKeyCode As String
+        Dim sql As String
 
         Dim HintiSiteiID As String = ""
 
@@ -164,11 +164,11 @@ Partial Public Class DB
             Return 0
         End If
 
-        SbiMaterialKeyCode = Queries.SqlQueryText.SelectMateTkStdSql()
+        sql = Queries.SqlQueryText.SelectMateTkStdSql()
 
         Try
 
-            _command.CommandText = SbiMaterialKeyCode
+            _command.CommandText = sql
             reader = _command.ExecuteReader
             ' XBarNo is reused here as the slot counter, so the first group lands in slot 1.
             XBarNo = 0
