@@ -11,7 +11,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadNodePoints(ByVal WallID As Integer, ByRef ANODE() As FileFormat.WWWHAIxStructure.WWWPOINTxStructure) As Integer
         Dim stSQL As String
-        Dim rc As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim lngRtn As Integer = 0
         Dim lngNMAX As Integer
         Dim lngN As Integer
@@ -34,29 +34,29 @@ Partial Public Class DB
         stSQL = Queries.SqlQueryText.SelectWallAddNodes() & WallID
         Try
             _command.CommandText = stSQL
-            rc = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             lngN = 1
             Do
                 ' Read's return value is not checked. The loop ends when HasRows turns false after
                 ' Read passes the last row.
-                rc.Read()
-                If Not rc.HasRows Then Exit Do
+                reader.Read()
+                If Not reader.HasRows Then Exit Do
 
-                For i = 0 To rc.FieldCount - 1
-                    If rc.IsDBNull(i) Then Continue For
+                For i = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(i) Then Continue For
                     ' Columns are matched by name, so column order in the query does not matter
                     ' and unknown columns are ignored.
-                    Select Case rc.GetName(i)
+                    Select Case reader.GetName(i)
                         Case Queries.SqlQueryText.NodeIdColumn()
-                            ANODE(lngN).NodeID = CType(rc.Item(Queries.SqlQueryText.NodeIdColumn()), Integer)
+                            ANODE(lngN).NodeID = CType(reader.Item(Queries.SqlQueryText.NodeIdColumn()), Integer)
                         Case Queries.SqlQueryText.OffsetXColumn()
-                            ANODE(lngN).Offset.X = CType(rc.Item(Queries.SqlQueryText.OffsetXColumn()), Double)
+                            ANODE(lngN).Offset.X = CType(reader.Item(Queries.SqlQueryText.OffsetXColumn()), Double)
                         Case Queries.SqlQueryText.OffsetYColumn()
-                            ANODE(lngN).Offset.Y = CType(rc.Item(Queries.SqlQueryText.OffsetYColumn()), Double)
+                            ANODE(lngN).Offset.Y = CType(reader.Item(Queries.SqlQueryText.OffsetYColumn()), Double)
                         Case Queries.SqlQueryText.OffsetZColumn()
-                            ANODE(lngN).Offset.Z = CType(rc.Item(Queries.SqlQueryText.OffsetZColumn()), Double)
+                            ANODE(lngN).Offset.Z = CType(reader.Item(Queries.SqlQueryText.OffsetZColumn()), Double)
                         Case Queries.SqlQueryText.AutoFlagColumn()
-                            ANODE(lngN).AutoFlag = CType(rc.Item(Queries.SqlQueryText.AutoFlagColumn()), Integer)
+                            ANODE(lngN).AutoFlag = CType(reader.Item(Queries.SqlQueryText.AutoFlagColumn()), Integer)
                     End Select
                 Next
                 lngN += 1
@@ -65,14 +65,14 @@ Partial Public Class DB
             ' When no row was read, the blank entries created above are still returned, together
             ' with &H2710.
             If lngN < 2 Then lngRtn = &H2710
-            rc.Close()
+            reader.Close()
         Catch ex1 As SQLiteException
             lngRtn = ex1.ErrorCode
         Catch ex As Exception
             _lastErrorMessage = ex.Message
             lngRtn = &H2710
         Finally
-            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return lngRtn
     End Function
@@ -314,7 +314,7 @@ Partial Public Class DB
     ''' </summary>
     Private Function LoadRecords(ByRef OPN() As FileFormat.WWKHAIxStructure, Optional ByVal strSQL As String = "Select * FROM WWKHAI") As Integer
         Dim stSQL As String
-        Dim rc As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim lngRtn As Integer = 0
         Dim lngNMAX As Integer
         Dim lngN As Integer
@@ -333,58 +333,58 @@ Partial Public Class DB
         stSQL = strSQL
         Try
             _command.CommandText = stSQL
-            rc = _command.ExecuteReader()
+            reader = _command.ExecuteReader()
             lngN = 1
             Do
-                rc.Read()
-                If Not rc.HasRows Then Exit Do
+                reader.Read()
+                If Not reader.HasRows Then Exit Do
 
-                For i = 0 To rc.FieldCount - 1
+                For i = 0 To reader.FieldCount - 1
                     ' A NULL column leaves the value set by New.
-                    If rc.IsDBNull(i) Then Continue For
-                    Select Case rc.GetName(i)
+                    If reader.IsDBNull(i) Then Continue For
+                    Select Case reader.GetName(i)
                         Case Queries.SqlQueryText.GidColumn()
-                            OPN(lngN).GID = CType(rc.Item(Queries.SqlQueryText.GidColumn()), Integer)
+                            OPN(lngN).GID = CType(reader.Item(Queries.SqlQueryText.GidColumn()), Integer)
                         Case Queries.SqlQueryText.WallIdColumn()
-                            OPN(lngN).WallID = CType(rc.Item(Queries.SqlQueryText.WallIdColumn()), Integer)
+                            OPN(lngN).WallID = CType(reader.Item(Queries.SqlQueryText.WallIdColumn()), Integer)
                         Case Queries.SqlQueryText.FugoColumn()
-                            OPN(lngN).Fugo = CType(rc.Item(Queries.SqlQueryText.FugoColumn()), String)
+                            OPN(lngN).Fugo = CType(reader.Item(Queries.SqlQueryText.FugoColumn()), String)
                         Case Queries.SqlQueryText.CategoryColumn()
-                            OPN(lngN).SYU = CType(rc.Item(Queries.SqlQueryText.CategoryColumn()), String)
+                            OPN(lngN).SYU = CType(reader.Item(Queries.SqlQueryText.CategoryColumn()), String)
                         Case Queries.SqlQueryText.TypeCodeColumn()
-                            OPN(lngN).KTYP = CType(rc.Item(Queries.SqlQueryText.TypeCodeColumn()), Integer)
+                            OPN(lngN).KTYP = CType(reader.Item(Queries.SqlQueryText.TypeCodeColumn()), Integer)
                         Case Queries.SqlQueryText.LowerLeftXColumn()
-                            OPN(lngN).XLL = CType(rc.Item(Queries.SqlQueryText.LowerLeftXColumn()), Double)
+                            OPN(lngN).XLL = CType(reader.Item(Queries.SqlQueryText.LowerLeftXColumn()), Double)
                         Case Queries.SqlQueryText.LowerLeftYColumn()
-                            OPN(lngN).YLL = CType(rc.Item(Queries.SqlQueryText.LowerLeftYColumn()), Double)
+                            OPN(lngN).YLL = CType(reader.Item(Queries.SqlQueryText.LowerLeftYColumn()), Double)
                         Case Queries.SqlQueryText.XLabelColumn()
-                            OPN(lngN).XIT = CType(rc.Item(Queries.SqlQueryText.XLabelColumn()), String)
+                            OPN(lngN).XIT = CType(reader.Item(Queries.SqlQueryText.XLabelColumn()), String)
                         Case Queries.SqlQueryText.YLabelColumn()
-                            OPN(lngN).YIT = CType(rc.Item(Queries.SqlQueryText.YLabelColumn()), String)
+                            OPN(lngN).YIT = CType(reader.Item(Queries.SqlQueryText.YLabelColumn()), String)
                         Case Queries.SqlQueryText.WidthColumn()
-                            OPN(lngN).WWW = CType(rc.Item(Queries.SqlQueryText.WidthColumn()), Double)
+                            OPN(lngN).WWW = CType(reader.Item(Queries.SqlQueryText.WidthColumn()), Double)
                         Case Queries.SqlQueryText.HeightColumn()
-                            OPN(lngN).HHH = CType(rc.Item(Queries.SqlQueryText.HeightColumn()), Double)
+                            OPN(lngN).HHH = CType(reader.Item(Queries.SqlQueryText.HeightColumn()), Double)
                         Case Queries.SqlQueryText.GuidColumn()
-                            OPN(lngN).GUID = CType(rc.Item(Queries.SqlQueryText.GuidColumn()), String)
+                            OPN(lngN).GUID = CType(reader.Item(Queries.SqlQueryText.GuidColumn()), String)
                         Case Queries.SqlQueryText.OpenTTekNumColumn()
-                            OPN(lngN).OpenTTEK.NUM = CType(rc.Item(Queries.SqlQueryText.OpenTTekNumColumn()), Integer)
+                            OPN(lngN).OpenTTEK.NUM = CType(reader.Item(Queries.SqlQueryText.OpenTTekNumColumn()), Integer)
                         Case Queries.SqlQueryText.OpenTTekKeiColumn()
-                            OPN(lngN).OpenTTEK.KEI = CType(rc.Item(Queries.SqlQueryText.OpenTTekKeiColumn()), String)
+                            OPN(lngN).OpenTTEK.KEI = CType(reader.Item(Queries.SqlQueryText.OpenTTekKeiColumn()), String)
                         Case Queries.SqlQueryText.OpenTTekLengthColumn()
-                            OPN(lngN).OpenTTEK.Length = CType(rc.Item(Queries.SqlQueryText.OpenTTekLengthColumn()), Double)
+                            OPN(lngN).OpenTTEK.Length = CType(reader.Item(Queries.SqlQueryText.OpenTTekLengthColumn()), Double)
                         Case Queries.SqlQueryText.OpenYTekNumColumn()
-                            OPN(lngN).OpenYTEK.NUM = CType(rc.Item(Queries.SqlQueryText.OpenYTekNumColumn()), Integer)
+                            OPN(lngN).OpenYTEK.NUM = CType(reader.Item(Queries.SqlQueryText.OpenYTekNumColumn()), Integer)
                         Case Queries.SqlQueryText.OpenYTekKeiColumn()
-                            OPN(lngN).OpenYTEK.KEI = CType(rc.Item(Queries.SqlQueryText.OpenYTekKeiColumn()), String)
+                            OPN(lngN).OpenYTEK.KEI = CType(reader.Item(Queries.SqlQueryText.OpenYTekKeiColumn()), String)
                         Case Queries.SqlQueryText.OpenYTekLengthColumn()
-                            OPN(lngN).OpenYTEK.Length = CType(rc.Item(Queries.SqlQueryText.OpenYTekLengthColumn()), Double)
+                            OPN(lngN).OpenYTEK.Length = CType(reader.Item(Queries.SqlQueryText.OpenYTekLengthColumn()), Double)
                         Case Queries.SqlQueryText.OpenNTekNumColumn()
-                            OPN(lngN).OpenNTEK.NUM = CType(rc.Item(Queries.SqlQueryText.OpenNTekNumColumn()), Integer)
+                            OPN(lngN).OpenNTEK.NUM = CType(reader.Item(Queries.SqlQueryText.OpenNTekNumColumn()), Integer)
                         Case Queries.SqlQueryText.OpenNTekKeiColumn()
-                            OPN(lngN).OpenNTEK.KEI = CType(rc.Item(Queries.SqlQueryText.OpenNTekKeiColumn()), String)
+                            OPN(lngN).OpenNTEK.KEI = CType(reader.Item(Queries.SqlQueryText.OpenNTekKeiColumn()), String)
                         Case Queries.SqlQueryText.OpenNTekLengthColumn()
-                            OPN(lngN).OpenNTEK.Length = CType(rc.Item(Queries.SqlQueryText.OpenNTekLengthColumn()), Double)
+                            OPN(lngN).OpenNTEK.Length = CType(reader.Item(Queries.SqlQueryText.OpenNTekLengthColumn()), Double)
                     End Select
                 Next
                 lngN += 1
@@ -394,7 +394,7 @@ Partial Public Class DB
             ' it is trimmed here to the rows actually read. Example: a table of 10 rows and a
             ' query matching 3 gives OPN(10), then OPN(3) with slots 1 to 3 filled.
             ReDim Preserve OPN(lngN - 1)
-            rc.Close()
+            reader.Close()
             If lngN < 2 Then lngRtn = &H2710
         Catch ex1 As SQLiteException
             ' Any failure leaves OPN with only slot 0, so callers never get a partly filled array.
@@ -405,7 +405,7 @@ Partial Public Class DB
             lngRtn = &H2710
             ReDim OPN(0)
         Finally
-            If rc IsNot Nothing AndAlso Not rc.IsClosed Then rc.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
         Return lngRtn
     End Function
