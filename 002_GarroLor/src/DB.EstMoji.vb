@@ -8,7 +8,7 @@ Partial Public Class DB
     Public Function ReadSHsteel(ByRef SHsteeldata() As FileFormat.SHsteelxStructure) As Integer
         Dim i, j As Integer
         Dim sql As String
-        Dim CustomerData As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim err As Integer = 0
 
         ' The caller gets a valid one-slot array even when the table is empty. Steel sections have
@@ -38,32 +38,32 @@ Partial Public Class DB
         Try
             _command.CommandText = sql
             'データリーダー作成
-            CustomerData = _command.ExecuteReader
+            reader = _command.ExecuteReader
             j = 1
             Do
-                CustomerData.Read()
-                If CustomerData.HasRows = False Then
+                reader.Read()
+                If reader.HasRows = False Then
                     Exit Do
                 End If
 
                 'フィールド数分処理
-                For i = 0 To CustomerData.FieldCount - 1
-                    If CustomerData.IsDBNull(i) = False Then
+                For i = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(i) = False Then
                         ' Columns are matched by name, so the column order in the table does not
                         ' matter.
-                        Select Case CustomerData.GetName(i)
+                        Select Case reader.GetName(i)
                             Case C_DB_KH
-                                SHsteeldata(j).Designation = CStr(CustomerData.Item(C_DB_KH))
+                                SHsteeldata(j).Designation = CStr(reader.Item(C_DB_KH))
                             Case C_DB_H
-                                SHsteeldata(j).Height13 = CDbl(CustomerData.Item(C_DB_H))
+                                SHsteeldata(j).Height13 = CDbl(reader.Item(C_DB_H))
                             Case C_DB_B
-                                SHsteeldata(j).Width13 = CDbl(CustomerData.Item(C_DB_B))
+                                SHsteeldata(j).Width13 = CDbl(reader.Item(C_DB_B))
                             Case C_DB_tw
-                                SHsteeldata(j).WallThickness = CDbl(CustomerData.Item(C_DB_tw))
+                                SHsteeldata(j).WallThickness = CDbl(reader.Item(C_DB_tw))
                             Case C_DB_tf
-                                SHsteeldata(j).FlangeThickness = CDbl(CustomerData.Item(C_DB_tf))
+                                SHsteeldata(j).FlangeThickness = CDbl(reader.Item(C_DB_tf))
                             Case C_DB_r
-                                SHsteeldata(j).CornerRadius = CDbl(CustomerData.Item(C_DB_r))
+                                SHsteeldata(j).CornerRadius = CDbl(reader.Item(C_DB_r))
                         End Select
                     End If
                 Next i
@@ -74,7 +74,7 @@ Partial Public Class DB
                 err = 10000
             End If
 
-            CustomerData.Close()
+            reader.Close()
 
         Catch seEx As SQLiteException
             ' SQLite failures return the provider's error code. Any other exception returns 10000
@@ -84,7 +84,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             err = 10000
         Finally
-            If CustomerData IsNot Nothing AndAlso Not CustomerData.IsClosed Then CustomerData.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' _succeeded is only ever cleared here. A successful call leaves it unchanged.
@@ -269,7 +269,7 @@ Partial Public Class DB
     Public Overloads Function ReadEstMoji(ByRef EstMoji As FileFormat.EstMojiCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim rv, CNT As Integer
         Dim sql As String
-        Dim CustomerData As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim err As Integer = 0
         Dim ReadFlag As Boolean = False
         Dim def() As FileFormat.EstMojiCtrlxStructure = DefaultDataSet.SetDefaultEstMoji()
@@ -293,16 +293,16 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sql
-            CustomerData = _command.ExecuteReader
-            CustomerData.Read()
+            reader = _command.ExecuteReader
+            reader.Read()
 
-            If CustomerData.HasRows = True Then
+            If reader.HasRows = True Then
                 'フィールド数分処理
-                For CNT = 0 To CustomerData.FieldCount - 1
-                    If CustomerData.IsDBNull(CNT) = False Then
-                        Select Case CustomerData.GetName(CNT)
+                For CNT = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(CNT) = False Then
+                        Select Case reader.GetName(CNT)
                             Case C_DB_ID
-                                rv = CInt(CustomerData.Item(C_DB_ID))
+                                rv = CInt(reader.Item(C_DB_ID))
                                 ' Only the ID is needed here, so the other columns are skipped
                                 ' once it is found.
                                 Exit For
@@ -312,7 +312,7 @@ Partial Public Class DB
                 ReadFlag = True
             End If
 
-            CustomerData.Close()
+            reader.Close()
 
             ' No row, or an ID of 0, counts as not found. The caller then gets def(1), the first
             ' entry of the 1-based defaults.
@@ -329,7 +329,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             err = 10000
         Finally
-            If CustomerData IsNot Nothing AndAlso Not CustomerData.IsClosed Then CustomerData.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If err <> 0 Then
