@@ -511,11 +511,11 @@ Partial Public Class DB
 
         Try
             _command.CommandText = s
-            Dim rs As Integer = _command.ExecuteNonQuery()
+            Dim count As Integer = _command.ExecuteNonQuery()
             ' A negative count from the create statement triggers adding the Bui and side-type
             ' columns and then passing the wall table to DeleteFrom. WriteXWWHAI calls this before
             ' its inserts, so that happens before any wall row is written.
-            If rs < 0 Then
+            If count < 0 Then
                 Dim TableName As String = AccessStrings.SDTables.WallPartsTable
                 ' Each column add is wrapped so that one failure does not stop the rest. A failure
                 ' on SideTypeL does skip SideTypeR.
