@@ -30,7 +30,7 @@ Partial Public Class DB
             ' With AutoAccess set, this method opens and closes the connection itself; otherwise
             ' the caller must have it open.
             If AutoAccess Then Open()
-            Call DeleteAll()
+            Call DeleteFrom(ITEM11.TableName)
             If AutoAccess Then Close()
             ret = 0
 
@@ -140,7 +140,7 @@ Partial Public Class DB
             ' The stored rows are read for the history comparison above, so this delete must stay
             ' after that block; if it ran earlier, every record would be compared with an empty
             ' table.
-            Call DeleteAll()
+            Call DeleteFrom(ITEM11.TableName)
 
             ' The insert text is built once and reused for every row. Each parameter added in the
             ' loop must have a matching placeholder in it.
@@ -517,10 +517,5 @@ Partial Public Class DB
 
     End Function
 #End Region
-
-    ''' <summary>Empties the girder placement table, the one whose rows WriteGGGHAI counts.</summary>
-    Private Function DeleteAll() As Boolean
-        Return DeleteFrom(ITEM11.TableName)
-    End Function
 
 End Class
