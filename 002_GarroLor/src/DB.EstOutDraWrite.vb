@@ -573,7 +573,7 @@ Partial Public Class DB
                                 Optional ByVal SystemFlag As Boolean = False) As Integer
 
         Dim TblID As Integer = 0
-        Dim Rec As Boolean = False
+        Dim found As Boolean = False
         Dim sql As String
         Dim Meg As Integer
         Dim reader As SQLiteDataReader = Nothing
@@ -612,13 +612,13 @@ Partial Public Class DB
                         Exit For
                     End If
                 Next Fld
-                Rec = True
+                found = True
             End If
             reader.Close()
 
             ' A NULL or zero TblID counts as no record. WriteEstOutDraAll starts numbering at 1,
             ' so it never writes 0.
-            If Not Rec = True Or TblID = 0 Then
+            If Not found = True Or TblID = 0 Then
                 Meg = 10000
             Else
                 ' On success only OutJwc is refreshed; the other members of EstOutJwc keep the
@@ -661,7 +661,7 @@ Partial Public Class DB
         Dim Meg As Integer
         Dim reader As SQLiteDataReader = Nothing
         Dim TableName As String
-        Dim Rec As Boolean = False
+        Dim found As Boolean = False
 
 
         ' The target is replaced before the query runs, so on any failure the caller gets an empty
@@ -710,13 +710,13 @@ Partial Public Class DB
                     End Select
                 Next Fld
 
-                Rec = True
+                found = True
             End If
 
             reader.Close()
 
             ' Without a detail row the layers are not loaded and 10000 is returned.
-            If Rec = False Then
+            If found = False Then
                 Meg = 10000
             Else
 
