@@ -166,7 +166,7 @@ Partial Public Class DB
         ' The create statement is built by joining 36 fragments in order with no separator. Each
         ' fragment must therefore carry its own spacing and punctuation.
         Dim sqlw As String
-        Dim bi As Boolean = True
+        Dim result As Boolean = True
         sqlw = Queries.SqlQueryText.CreateBrathai01
         sqlw += Queries.SqlQueryText.CreateBrathai02
         sqlw += Queries.SqlQueryText.CreateBrathai03
@@ -230,9 +230,9 @@ Partial Public Class DB
         Catch ex As Exception
             ' Only an exception from the create statement itself, or from DeleteFrom, makes the
             ' result False.
-            bi = False
+            result = False
         End Try
-        Return bi
+        Return result
     End Function
 #End Region
 

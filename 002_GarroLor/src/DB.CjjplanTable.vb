@@ -10,7 +10,7 @@ Partial Public Class DB
     Private Function ExecuteBatch() As Boolean
 
         Dim sql As String
-        Dim rc As Boolean = True
+        Dim result As Boolean = True
 
         ' Fragments are joined in this fixed order with nothing added between them, so each one
         ' must carry whatever separates it from the next. Moving a line changes the order in which
@@ -164,11 +164,11 @@ Partial Public Class DB
         Catch ex As Exception
             ' Exception details are discarded. Callers see only False and cannot tell a batch
             ' failure from a DeleteFrom failure.
-            rc = False
+            result = False
 
         End Try
 
-        Return rc
+        Return result
 
     End Function
 End Class

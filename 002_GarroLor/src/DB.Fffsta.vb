@@ -190,7 +190,7 @@ Partial Public Class DB
     Private Function CreateTables7() As Boolean
         Dim cmdSQL As String
         Dim retn As Integer
-        Dim h As Boolean = True
+        Dim result As Boolean = True
 
         ' The 42 fragments are concatenated into a single statement and run with one
         ' ExecuteNonQuery.
@@ -255,10 +255,10 @@ Partial Public Class DB
             End If
 
         Catch ex As Exception
-            h = False
+            result = False
         End Try
 
-        CreateTables7 = h
+        CreateTables7 = result
     End Function
     ''' <summary>
     ''' Table計測所情報更新

@@ -18,8 +18,8 @@ Partial Public Class DB
     '-------------------------------------------------------------------------------
     Private Function ClearKobolTable() As Boolean
         Dim txt As String
-        Dim rn As Boolean
-        rn = True
+        Dim result As Boolean
+        result = True
         txt = SqlQueryText.ήі
         txt += SqlQueryText.ΊΘ
         txt += SqlQueryText.ΈΥ
@@ -66,10 +66,10 @@ Partial Public Class DB
                 DeleteFrom(SqlQueryText.Γ)
             End If
         Catch ex As Exception
-            rn = False
+            result = False
         End Try
 
-        Return rn
+        Return result
 
     End Function
 

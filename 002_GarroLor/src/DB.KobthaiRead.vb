@@ -226,7 +226,7 @@ RDR_CLOSE:
     ''' </summary>
     ''' <returns></returns>
     Private Function CreateKobthaiTable() As Boolean
-        Dim rc As Boolean = True
+        Dim result As Boolean = True
 
         ' 作成SQL文を作成するための文字列作成処理
         Dim sqlstr As String
@@ -292,7 +292,7 @@ RDR_CLOSE:
                 ' テーブルに必要なカラムを追加
                 Dim tbl As String = BDC.KOBTHAI
                 ' Each group has its own Try, so a failure skips the rest of that group but not
-                ' the later groups. These failures never change rc.
+                ' the later groups. These failures never change result.
                 Try
                     ' かぶり
                     Call UpdateFieldWhere(tbl, BDC.KBRL, BDC.DoubleType)
@@ -338,10 +338,10 @@ RDR_CLOSE:
         Catch ex As Exception
             ' Only errors from executing sqlstr or from DeleteFrom reach this point and make the
             ' method return False.
-            rc = False
+            result = False
         End Try
 
-        Return rc
+        Return result
     End Function
 #End Region
 

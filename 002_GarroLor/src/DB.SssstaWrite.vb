@@ -17,7 +17,7 @@ Partial Public Class DB
         Dim sqlstr As String
         ' Starts True, so any run that does not throw returns True, including one that
         ' triggers the delete.
-        Dim df As Boolean = True
+        Dim result As Boolean = True
 
         ' The fragments are joined with no separator, so each one must end with its own
         ' statement terminator or spacing for the next to parse.
@@ -112,11 +112,11 @@ Partial Public Class DB
         Catch ex As Exception
             ' The exception is neither stored in _lastErrorMessage nor rethrown, so the caller
             ' only sees False.
-            df = False
+            result = False
 
         End Try
 
-        Return (df)
+        Return (result)
 
     End Function
 

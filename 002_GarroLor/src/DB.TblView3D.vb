@@ -170,7 +170,7 @@ Partial Public Class DB
     ''' in sequence.
     ''' </summary>
     Private Function CreateTable3() As Boolean
-        Dim Re As Boolean = True
+        Dim result As Boolean = True
         Dim SQLcom As String
         Dim tw As Integer
         SQLcom = Queries.SqlQueryText.View3DCreateSql01()
@@ -216,10 +216,10 @@ Partial Public Class DB
             End If
 
         Catch ex As Exception
-            Re = False
+            result = False
         End Try
 
-        Return Re
+        Return result
     End Function
 
     ''' <summary>
@@ -398,7 +398,7 @@ Partial Public Class DB
     ''' swallowed and returned as False.
     ''' </summary>
     Private Function CreateDataCheckTable2() As Boolean
-        Dim Re As Boolean = True
+        Dim result As Boolean = True
         Dim SQLcom As String
         Dim tw As Integer
         SQLcom = Queries.SqlQueryText.DataCheckCreateSql1()
@@ -416,9 +416,9 @@ Partial Public Class DB
             End If
 
         Catch ex As Exception
-            Re = False
+            result = False
         End Try
 
-        Return Re
+        Return result
     End Function
 End Class
