@@ -13,7 +13,7 @@ Partial Public Class DB
     ''' <param name="IsFff"></param>
     ''' <returns></returns>
     Private Function ReadTextStyle(ByVal Layer As Integer, ByRef LayerData As FileFormat.EstOutDxfxStructure, ByVal IsFff As Boolean) As Integer
-        Dim rm As Boolean = False
+        Dim found As Boolean = False
 
         ' LayerData is replaced before the query, so even on failure the caller gets a fresh
         ' structure, not its old data.
@@ -83,12 +83,12 @@ Partial Public Class DB
                     End If
                 Next
 
-                rm = True
+                found = True
             End If
             dr.Close()
             End Using
 
-            If rm = False Then
+            If found = False Then
                 ' 10000 here means no row for this layer; unlike the general handler, it leaves
                 ' _lastErrorMessage unchanged.
                 Return 10000
