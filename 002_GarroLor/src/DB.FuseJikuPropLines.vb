@@ -210,7 +210,7 @@ Partial Public Class DB
         Dim sql As String
         sql = SqlQueryText.StructureVersionQuery
         _command.CommandText = sql
-        Dim rc As Boolean = False
+        Dim found As Boolean = False
         Dim sdr As SQLiteDataReader = Nothing
         Try
             sdr = _command.ExecuteReader
@@ -229,21 +229,21 @@ Partial Public Class DB
                         End If
                     End If
                 Next i
-                rc = True
+                found = True
             End If
             sdr.Close()
         Catch ex As Exception
-            ' This zero does not last: rc is still False here, so the check below resets version
+            ' This zero does not last: found is still False here, so the check below resets version
             ' to 2.
             version = 0
         Finally
             If sdr IsNot Nothing AndAlso Not sdr.IsClosed Then sdr.Close()
         End Try
         ' A version is taken from the query only when it returns a row. A failed query or an empty
-        ' result leaves rc False, so the version becomes 2 and no default-restore block below
+        ' result leaves found False, so the version becomes 2 and no default-restore block below
         ' runs. A row whose value column is null or absent keeps version 0, so every default is
         ' restored.
-        If rc = False Then
+        If found = False Then
             version = 2
         End If
 
