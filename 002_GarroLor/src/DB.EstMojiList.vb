@@ -188,7 +188,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadEstMojiListAll(ByRef EstMojiListCtrl() As FileFormat.EstMojiListCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql_text As String
-        Dim dsReader As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim err_code As Integer
         Dim count As Integer
         Dim i As Integer, j As Integer
@@ -228,34 +228,34 @@ Partial Public Class DB
         Try
             'execute query
             _command.CommandText = sql_text
-            dsReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
 
             ' count is reused here as the 1-based row index while reading.
             count = 0
             Do
-                dsReader.Read()
-                If dsReader.HasRows = False Then
+                reader.Read()
+                If reader.HasRows = False Then
                     Exit Do
                 Else
                     count = count + 1
-                    For j = 0 To dsReader.FieldCount - 1
-                        If dsReader.IsDBNull(j) = False Then
-                            Select Case dsReader.GetName(j)
+                    For j = 0 To reader.FieldCount - 1
+                        If reader.IsDBNull(j) = False Then
+                            Select Case reader.GetName(j)
                                 Case BasicTool.DBString.CommonTblID
-                                    EstMojiListCtrl(count).TblID = dsReader(BasicTool.DBString.CommonTblID)
+                                    EstMojiListCtrl(count).TblID = reader(BasicTool.DBString.CommonTblID)
                                 Case BasicTool.DBString.CommonTableName
-                                    EstMojiListCtrl(count).TableName = dsReader(BasicTool.DBString.CommonTableName)
+                                    EstMojiListCtrl(count).TableName = reader(BasicTool.DBString.CommonTableName)
                                 Case BasicTool.DBString.CommonUseFlag
-                                    EstMojiListCtrl(count).UseFlag = dsReader(BasicTool.DBString.CommonUseFlag)
+                                    EstMojiListCtrl(count).UseFlag = reader(BasicTool.DBString.CommonUseFlag)
                                 Case BasicTool.DBString.CommonVer
-                                    EstMojiListCtrl(count).TableVersion = dsReader(BasicTool.DBString.CommonVer)
+                                    EstMojiListCtrl(count).TableVersion = reader(BasicTool.DBString.CommonVer)
                             End Select
                         End If
                     Next j
                 End If
             Loop
 
-            dsReader.Close()
+            reader.Close()
 
             If count = 0 Then
                 err_code = 10000
@@ -290,7 +290,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             err_code = 10000
         Finally
-            If dsReader IsNot Nothing AndAlso Not dsReader.IsClosed Then dsReader.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' On any nonzero code the whole array is replaced by the defaults, including lists that
@@ -312,7 +312,7 @@ Partial Public Class DB
     ''' </summary>
     Public Function ReadEstMojiList(ByRef EstMojiList As FileFormat.EstMojiListCtrlxStructure, Optional ByVal SystemFlag As Boolean = False) As Integer
         Dim sql_text As String
-        Dim dsReader As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim err_code As Integer
         Dim j As Integer
         Dim tbl_name As String
@@ -345,19 +345,19 @@ Partial Public Class DB
         Try
             'execute query
             _command.CommandText = sql_text
-            dsReader = _command.ExecuteReader
+            reader = _command.ExecuteReader
 
             ' Read is called only once, so any rows after the first are ignored.
-            dsReader.Read()
+            reader.Read()
 
-            If dsReader.HasRows = True Then
-                For j = 0 To dsReader.FieldCount - 1
-                    If dsReader.IsDBNull(j) = False Then
-                        Select Case dsReader.GetName(j)
+            If reader.HasRows = True Then
+                For j = 0 To reader.FieldCount - 1
+                    If reader.IsDBNull(j) = False Then
+                        Select Case reader.GetName(j)
                             Case BasicTool.DBString.CommonTblID
-                                ListId = dsReader(BasicTool.DBString.CommonTblID)
+                                ListId = reader(BasicTool.DBString.CommonTblID)
                             Case BasicTool.DBString.CommonVer
-                                ListVer = dsReader(BasicTool.DBString.CommonVer)
+                                ListVer = reader(BasicTool.DBString.CommonVer)
                         End Select
                     End If
                 Next j
@@ -366,7 +366,7 @@ Partial Public Class DB
                 OK = True
             End If
 
-            dsReader.Close()
+            reader.Close()
             ' A TblID of 0, or a NULL TblID that leaves ListId at 0, counts as no list and returns
             ' 10000 without reading sub-lists.
             If Not OK Or ListId = 0 Then
@@ -397,7 +397,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             err_code = 10000
         Finally
-            If dsReader IsNot Nothing AndAlso Not dsReader.IsClosed Then dsReader.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         If err_code <> 0 Then
