@@ -20,7 +20,7 @@ Partial Public Class DB
         Dim tbl_name As String
         Dim fild_name As String
         Dim sql_wh As String
-        Dim kRec As SQLiteDataReader = Nothing
+        Dim reader As SQLiteDataReader = Nothing
         Dim i As Integer
         Dim j As Integer
         Dim fild As String
@@ -90,57 +90,57 @@ Partial Public Class DB
 
             'execute query
             _command.CommandText = sql_text
-            kRec = _command.ExecuteReader
+            reader = _command.ExecuteReader
 
             ' Stored rows start at index 1, to match the 1-based array.
             db_reccount = 1
 
             Do
-                kRec.Read()
-                If kRec.HasRows = False Then
+                reader.Read()
+                If reader.HasRows = False Then
                     Exit Do
                 Else
-                    For j = 0 To kRec.FieldCount - 1
+                    For j = 0 To reader.FieldCount - 1
 
                         ' NULL columns are skipped, so the field keeps the value set when the
                         ' element was created.
-                        If kRec.IsDBNull(j) = False Then
-                            fild = kRec.GetName(j)
+                        If reader.IsDBNull(j) = False Then
+                            fild = reader.GetName(j)
                             ' Columns are matched by name, so column order in the table does not
                             ' matter and unlisted columns are ignored.
                             Select Case fild
                                 Case BasicTool.DBString.EstDanGListSlab_KIND
-                                    rdata(db_reccount).KIND = kRec(BasicTool.DBString.EstDanGListSlab_KIND)
+                                    rdata(db_reccount).KIND = reader(BasicTool.DBString.EstDanGListSlab_KIND)
                                 Case BasicTool.DBString.EstDanGListSlab_OrderNo
-                                    rdata(db_reccount).OrderNo = kRec(BasicTool.DBString.EstDanGListSlab_OrderNo)
+                                    rdata(db_reccount).OrderNo = reader(BasicTool.DBString.EstDanGListSlab_OrderNo)
                                 Case BasicTool.DBString.EstDanGListSlab_Fugo
-                                    rdata(db_reccount).Fugo = kRec(BasicTool.DBString.EstDanGListSlab_Fugo)
+                                    rdata(db_reccount).Fugo = reader(BasicTool.DBString.EstDanGListSlab_Fugo)
                                 Case BasicTool.DBString.EstDanGListSlab_Kai
-                                    rdata(db_reccount).Kai = kRec(BasicTool.DBString.EstDanGListSlab_Kai)
+                                    rdata(db_reccount).Kai = reader(BasicTool.DBString.EstDanGListSlab_Kai)
                                 Case BasicTool.DBString.EstDanGListSlab_SlabAtuL
-                                    rdata(db_reccount).SlabAtuL = kRec(BasicTool.DBString.EstDanGListSlab_SlabAtuL)
+                                    rdata(db_reccount).SlabAtuL = reader(BasicTool.DBString.EstDanGListSlab_SlabAtuL)
                                 Case BasicTool.DBString.EstDanGListSlab_SlabAtuR
-                                    rdata(db_reccount).SlabAtuR = kRec(BasicTool.DBString.EstDanGListSlab_SlabAtuR)
+                                    rdata(db_reccount).SlabAtuR = reader(BasicTool.DBString.EstDanGListSlab_SlabAtuR)
                                 Case BasicTool.DBString.EstDanGListSlab_SlabLevelL
-                                    rdata(db_reccount).SlabLevelL = kRec(BasicTool.DBString.EstDanGListSlab_SlabLevelL)
+                                    rdata(db_reccount).SlabLevelL = reader(BasicTool.DBString.EstDanGListSlab_SlabLevelL)
                                 Case BasicTool.DBString.EstDanGListSlab_SlabLevelR
-                                    rdata(db_reccount).SlabLevelR = kRec(BasicTool.DBString.EstDanGListSlab_SlabLevelR)
+                                    rdata(db_reccount).SlabLevelR = reader(BasicTool.DBString.EstDanGListSlab_SlabLevelR)
                                 Case BasicTool.DBString.EstDanGListSlab_TeibanAtuL
-                                    rdata(db_reccount).TeibanAtuL = kRec(BasicTool.DBString.EstDanGListSlab_TeibanAtuL)
+                                    rdata(db_reccount).TeibanAtuL = reader(BasicTool.DBString.EstDanGListSlab_TeibanAtuL)
                                 Case BasicTool.DBString.EstDanGListSlab_TeibanAtuR
-                                    rdata(db_reccount).TeibanAtuR = kRec(BasicTool.DBString.EstDanGListSlab_TeibanAtuR)
+                                    rdata(db_reccount).TeibanAtuR = reader(BasicTool.DBString.EstDanGListSlab_TeibanAtuR)
                                 Case BasicTool.DBString.EstDanGListSlab_TeibanLevelL
-                                    rdata(db_reccount).TeibanLevelL = kRec(BasicTool.DBString.EstDanGListSlab_TeibanLevelL)
+                                    rdata(db_reccount).TeibanLevelL = reader(BasicTool.DBString.EstDanGListSlab_TeibanLevelL)
                                 Case BasicTool.DBString.EstDanGListSlab_TeibanLevelR
-                                    rdata(db_reccount).TeibanLevelR = kRec(BasicTool.DBString.EstDanGListSlab_TeibanLevelR)
+                                    rdata(db_reccount).TeibanLevelR = reader(BasicTool.DBString.EstDanGListSlab_TeibanLevelR)
                                 Case BasicTool.DBString.EstDanGListSlab_StpKaburiU
-                                    rdata(db_reccount).StpKaburiU = kRec(BasicTool.DBString.EstDanGListSlab_StpKaburiU)
+                                    rdata(db_reccount).StpKaburiU = reader(BasicTool.DBString.EstDanGListSlab_StpKaburiU)
                                 Case BasicTool.DBString.EstDanGListSlab_StpKaburiD
-                                    rdata(db_reccount).StpKaburiD = kRec(BasicTool.DBString.EstDanGListSlab_StpKaburiD)
+                                    rdata(db_reccount).StpKaburiD = reader(BasicTool.DBString.EstDanGListSlab_StpKaburiD)
                                 Case BasicTool.DBString.EstDanGListSlab_StpKaburiL
-                                    rdata(db_reccount).StpKaburiL = kRec(BasicTool.DBString.EstDanGListSlab_StpKaburiL)
+                                    rdata(db_reccount).StpKaburiL = reader(BasicTool.DBString.EstDanGListSlab_StpKaburiL)
                                 Case BasicTool.DBString.EstDanGListSlab_StpKaburiR
-                                    rdata(db_reccount).StpKaburiR = kRec(BasicTool.DBString.EstDanGListSlab_StpKaburiR)
+                                    rdata(db_reccount).StpKaburiR = reader(BasicTool.DBString.EstDanGListSlab_StpKaburiR)
                             End Select
                         End If
                     Next j
@@ -153,7 +153,7 @@ Partial Public Class DB
                 err_code = 10000
             End If
 
-            kRec.Close()
+            reader.Close()
 
         Catch ex As SQLiteException
             ' SQLite errors return the library's code, and _lastErrorMessage is left unchanged.
@@ -162,7 +162,7 @@ Partial Public Class DB
             _lastErrorMessage = ex.Message
             err_code = 10000
         Finally
-            If kRec IsNot Nothing AndAlso Not kRec.IsClosed Then kRec.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         ' _succeeded is only ever set to False in these methods and never back to True.
