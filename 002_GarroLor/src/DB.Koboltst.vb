@@ -124,46 +124,46 @@ Partial Public Class DB
         stb = SqlQueryText.ήє
         Try
             'ﾃﾞｰﾀ読み込み
-            Dim adpR As System.Data.SQLite.SQLiteDataReader
+            Dim reader As System.Data.SQLite.SQLiteDataReader
             _command.CommandText = stb
 
-            adpR = _command.ExecuteReader
-            Using adpR
+            reader = _command.ExecuteReader
+            Using reader
 
             ' Rows are stored from index 1, matching the 1-based layout that WriteKOBOLTST
             ' expects.
             i = 1
             Do
-                adpR.Read()
+                reader.Read()
 
-                If (adpR.HasRows = False) Then
+                If (reader.HasRows = False) Then
                     Exit Do
                 End If
 
                 '読込構造体にデータ格納
-                For stidx As Integer = 0 To (adpR.FieldCount - 1)
+                For stidx As Integer = 0 To (reader.FieldCount - 1)
 
                     Dim keyStr As String
 
-                    If (adpR.IsDBNull(stidx) = True) Then
+                    If (reader.IsDBNull(stidx) = True) Then
                         Continue For
                     End If
 
-                    keyStr = adpR.GetName(stidx)
+                    keyStr = reader.GetName(stidx)
 
                     Select Case keyStr
                         Case SqlQueryText.Οξ
-                            KOBOLTSTdata(i).BoltMaterial = CType(adpR.Item(SqlQueryText.Οξ), String)
+                            KOBOLTSTdata(i).BoltMaterial = CType(reader.Item(SqlQueryText.Οξ), String)
                         Case SqlQueryText.Οο
-                            KOBOLTSTdata(i).AllowableTension = CType(adpR.Item(SqlQueryText.Οο), Double)
+                            KOBOLTSTdata(i).AllowableTension = CType(reader.Item(SqlQueryText.Οο), Double)
                         Case SqlQueryText.Οπ
-                            KOBOLTSTdata(i).AllowableShear = CType(adpR.Item(SqlQueryText.Οπ), Double)
+                            KOBOLTSTdata(i).AllowableShear = CType(reader.Item(SqlQueryText.Οπ), Double)
                         Case SqlQueryText.alh
-                            KOBOLTSTdata(i).Number = CType(adpR.Item(SqlQueryText.alh), Double)
+                            KOBOLTSTdata(i).Number = CType(reader.Item(SqlQueryText.alh), Double)
                         Case SqlQueryText.Ξύ
-                            KOBOLTSTdata(i).YieldStrength = CType(adpR.Item(SqlQueryText.Ξύ), Double)
+                            KOBOLTSTdata(i).YieldStrength = CType(reader.Item(SqlQueryText.Ξύ), Double)
                         Case SqlQueryText.ΐҝ
-                            KOBOLTSTdata(i).Comment = CType(adpR.Item(SqlQueryText.ΐҝ), String)
+                            KOBOLTSTdata(i).Comment = CType(reader.Item(SqlQueryText.ΐҝ), String)
                     End Select
                 Next
                 i += 1
@@ -174,7 +174,7 @@ Partial Public Class DB
                 rn = 10000
             End If
 
-            adpR.Close()
+            reader.Close()
             End Using
 
         Catch ex As System.Data.SQLite.SQLiteException
@@ -324,60 +324,60 @@ Partial Public Class DB
         stb = SqlQueryText.ήЯ
         Try
             'ﾃﾞｰﾀ読み込み
-            Dim adpR As System.Data.SQLite.SQLiteDataReader
+            Dim reader As System.Data.SQLite.SQLiteDataReader
             _command.CommandText = stb
 
-            adpR = _command.ExecuteReader
-            Using adpR
+            reader = _command.ExecuteReader
+            Using reader
 
             ' i counts rows read. It starts at 0 because no array index is involved.
             i = 0
             Do
-                adpR.Read()
+                reader.Read()
 
-                If (adpR.HasRows = False) Then
+                If (reader.HasRows = False) Then
                     Exit Do
                 End If
 
                 i += 1
 
                 '読込構造体にデータ格納
-                For stidx As Integer = 0 To (adpR.FieldCount - 1)
+                For stidx As Integer = 0 To (reader.FieldCount - 1)
 
                     Dim keyStr As String
 
-                    If (adpR.IsDBNull(stidx) = True) Then
+                    If (reader.IsDBNull(stidx) = True) Then
                         Continue For
                     End If
 
-                    keyStr = adpR.GetName(stidx)
+                    keyStr = reader.GetName(stidx)
 
                     ' There is only one target structure. If the table ever held several rows,
                     ' later non-NULL columns would overwrite earlier ones.
                     Select Case keyStr
                         Case SqlQueryText.ήа
-                            SiguHoopdata.Rate = CType(adpR.Item(SqlQueryText.ήа), Double)
+                            SiguHoopdata.Rate = CType(reader.Item(SqlQueryText.ήа), Double)
                         Case SqlQueryText.ήб
-                            SiguHoopdata.Multiplier = CType(adpR.Item(SqlQueryText.ήб), Double)
+                            SiguHoopdata.Multiplier = CType(reader.Item(SqlQueryText.ήб), Double)
                         Case SqlQueryText.ήв
-                            SiguHoopdata.Pitch9 = CType(adpR.Item(SqlQueryText.ήв), Double)
+                            SiguHoopdata.Pitch9 = CType(reader.Item(SqlQueryText.ήв), Double)
                         Case SqlQueryText.ήг
-                            SiguHoopdata.KeiFlag = CType(adpR.Item(SqlQueryText.ήг), Integer)
+                            SiguHoopdata.KeiFlag = CType(reader.Item(SqlQueryText.ήг), Integer)
                         Case SqlQueryText.ΠΟ
-                            SiguHoopdata.Grade = CType(adpR.Item(SqlQueryText.ΠΟ), String)
+                            SiguHoopdata.Grade = CType(reader.Item(SqlQueryText.ΠΟ), String)
                         Case SqlQueryText.ήд
-                            SiguHoopdata.NumX = CType(adpR.Item(SqlQueryText.ήд), Integer)
+                            SiguHoopdata.NumX = CType(reader.Item(SqlQueryText.ήд), Integer)
                         Case SqlQueryText.ήе
-                            SiguHoopdata.NumY = CType(adpR.Item(SqlQueryText.ήе), Integer)
+                            SiguHoopdata.NumY = CType(reader.Item(SqlQueryText.ήе), Integer)
                         Case SqlQueryText.ήж
-                            SiguHoopdata.ThreeFlag = CType(adpR.Item(SqlQueryText.ήж), Integer)
+                            SiguHoopdata.ThreeFlag = CType(reader.Item(SqlQueryText.ήж), Integer)
                         Case SqlQueryText.ήз
-                            SiguHoopdata.ThreePit = CType(adpR.Item(SqlQueryText.ήз), Double)
+                            SiguHoopdata.ThreePit = CType(reader.Item(SqlQueryText.ήз), Double)
                     End Select
                 Next
             Loop
 
-            adpR.Close()
+            reader.Close()
 
             ' Zero rows read after a positive count is reported as 10000.
             If 0 = i Then
@@ -561,49 +561,49 @@ Partial Public Class DB
         stb = SqlQueryText.ήТ
         Try
             'ﾃﾞｰﾀ読み込み
-            Dim adpR As System.Data.SQLite.SQLiteDataReader
+            Dim reader As System.Data.SQLite.SQLiteDataReader
             _command.CommandText = stb
 
-            adpR = _command.ExecuteReader
-            Using adpR
+            reader = _command.ExecuteReader
+            Using reader
 
             ' Starting at 1 keeps element 0 unused, as WriteSCCSIGP skips it.
             i = 1
             Do
-                adpR.Read()
+                reader.Read()
 
-                If (adpR.HasRows = False) Then
+                If (reader.HasRows = False) Then
                     Exit Do
                 End If
 
                 '読込構造体にデータ格納
-                For stidx As Integer = 0 To (adpR.FieldCount - 1)
+                For stidx As Integer = 0 To (reader.FieldCount - 1)
 
                     Dim keyStr As String
 
-                    If (adpR.IsDBNull(stidx) = True) Then
+                    If (reader.IsDBNull(stidx) = True) Then
                         Continue For
                     End If
 
-                    keyStr = adpR.GetName(stidx)
+                    keyStr = reader.GetName(stidx)
 
                     ' Stored as Int16 but read into Integer fields, so every stored value converts
                     ' without loss.
                     Select Case keyStr
                         Case SqlQueryText.Ήє
-                            SCCSIGPdata(i).Pat = CType(adpR.Item(SqlQueryText.Ήє), String)
+                            SCCSIGPdata(i).Pat = CType(reader.Item(SqlQueryText.Ήє), String)
                         Case SqlQueryText.ΟΛ
-                            SCCSIGPdata(i).TOSI = CType(adpR.Item(SqlQueryText.ΟΛ), Integer)
+                            SCCSIGPdata(i).TOSI = CType(reader.Item(SqlQueryText.ΟΛ), Integer)
                         Case SqlQueryText.ΟΜ
-                            SCCSIGPdata(i).Ghou = CType(adpR.Item(SqlQueryText.ΟΜ), Integer)
+                            SCCSIGPdata(i).Ghou = CType(reader.Item(SqlQueryText.ΟΜ), Integer)
                         Case SqlQueryText.ΟΞ
-                            SCCSIGPdata(i).SJIN = CType(adpR.Item(SqlQueryText.ΟΞ), Integer)
+                            SCCSIGPdata(i).SJIN = CType(reader.Item(SqlQueryText.ΟΞ), Integer)
                         Case SqlQueryText.ΟΟ
-                            SCCSIGPdata(i).SFE = CType(adpR.Item(SqlQueryText.ΟΟ), Integer)
+                            SCCSIGPdata(i).SFE = CType(reader.Item(SqlQueryText.ΟΟ), Integer)
                         Case SqlQueryText.ΟΠ
-                            SCCSIGPdata(i).SFTp = CType(adpR.Item(SqlQueryText.ΟΠ), Integer)
+                            SCCSIGPdata(i).SFTp = CType(reader.Item(SqlQueryText.ΟΠ), Integer)
                         Case SqlQueryText.ΟΡ
-                            SCCSIGPdata(i).TPTp = CType(adpR.Item(SqlQueryText.ΟΡ), Integer)
+                            SCCSIGPdata(i).TPTp = CType(reader.Item(SqlQueryText.ΟΡ), Integer)
                     End Select
                 Next
                 i += 1
@@ -614,7 +614,7 @@ Partial Public Class DB
                 rn = 10000
             End If
 
-            adpR.Close()
+            reader.Close()
             End Using
 
         Catch ex As System.Data.SQLite.SQLiteException
