@@ -317,8 +317,7 @@ Partial Public Class DB
                     End If
                     ' Openings are looked up for every record, whatever its Corner, by its
                     ' GID.
-                    Dim searchString As String = Queries.SqlQueryText.WhereWgidFrom & rdatas(ii).GID
-                    LoadRecords(rdatas(ii).Open, searchString)
+                    LoadRecords(rdatas(ii).Open, Queries.SqlQueryText.WhereWgidFrom & rdatas(ii).GID)
                 Next
             End If
         Catch ex1 As SQLiteException

@@ -372,8 +372,7 @@ Partial Public Class DB
                             Exit For
                         End If
                     End If
-                    Dim sk2 As String = AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GID)
-                    Me.LoadXwkhaiRecords(rdatas(j).Open, sk2)
+                    Me.LoadXwkhaiRecords(rdatas(j).Open, AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GID))
 
 
                 Next
