@@ -209,16 +209,16 @@ Partial Public Class FileFormat
         ''' the key entries at once.
         ''' </summary>
         Public Function Clone() As DEFKEYxStructure
-            Dim clccls As DEFKEYxStructure
+            Dim copy As DEFKEYxStructure
             Using msData As New System.IO.MemoryStream()
-                Dim cls As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-                cls.Serialize(msData, Me)
+                Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                bf.Serialize(msData, Me)
                 msData.Position = 0
                 ' Both strings of every DEFKEYxVALUE come back in new objects, so edits on the
                 ' clone leave the source untouched.
-                clccls = DirectCast(cls.Deserialize(msData), DEFKEYxStructure)
+                copy = DirectCast(bf.Deserialize(msData), DEFKEYxStructure)
             End Using
-            Return clccls
+            Return copy
         End Function
 
         ''' <summary>
