@@ -151,14 +151,14 @@ Partial Public Class DB
 
         ' The default set is loaded before the count so that the empty-table path and the error
         ' path can both hand it back.
-        lTmpTable = DefaultDataSet.ColBase
+        lTmpTable = DefaultDataSet.GetColumnBaseDefaultDataSet()
         Dim lRecordNumber As Integer = GetRecordNumber(Queries.SqlQueryText.TblColumnBase, "")
         ' An empty table is not an error: the caller gets the default set and _succeeded is left
         ' unchanged.
         If lRecordNumber < 1 Then
             If AutoAccess Then Close()
             ReDim rdata(1345)
-            ' rdata receives the array returned by DefaultDataSet.ColBase. Its size, not the 1345
+            ' rdata receives the array returned by DefaultDataSet.GetColumnBaseDefaultDataSet(). Its size, not the 1345
             ' of the ReDim, decides UBound(rdata).
             rdata = lTmpTable
             Return 0

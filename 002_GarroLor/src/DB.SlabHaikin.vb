@@ -39,7 +39,7 @@ Partial Public Class DB
         End If
 
         ' The defaults are fetched up front because both fallback paths copy from them.
-        TblSlabHaikinCtrlXalt = DefaultDataSet.GetTblSlabHaikinCtrlStructure()
+        TblSlabHaikinCtrlXalt = DefaultDataSet.TblSlabHaikinCtrlxStructure()
 
         RecordCount = GetRecordNumber(SlabHaikinCtrlTable, "")
 

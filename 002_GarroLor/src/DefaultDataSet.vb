@@ -110,10 +110,6 @@ Public Class DefaultDataSet
         Return {New FileFormat.TblSlabHaikinCtrlxStructure, New FileFormat.TblSlabHaikinCtrlxStructure With {.TblID = 1, .TableName = DefName, .UseFlag = UseOn}}
     End Function
 
-    Public Shared Function GetTblSlabHaikinCtrlStructure() As FileFormat.TblSlabHaikinCtrlxStructure()
-        Return TblSlabHaikinCtrlxStructure()
-    End Function
-
     Public Shared Function DefRecSakuzuTableMgr() As FileFormat.SakuzuTableMgrxStructure()
         Return {New FileFormat.SakuzuTableMgrxStructure, New FileFormat.SakuzuTableMgrxStructure With {.ID = 1, .MgrTableName = DefName, .UseFlag = UseOn}}
     End Function
@@ -163,17 +159,12 @@ Public Class DefaultDataSet
 
     ''' <summary>
     ''' The column bases known without a table: none (the catalogue is held by no file), so only
-    ''' the placeholder slot. ColBase is the same set.
+    ''' the placeholder slot.
     ''' </summary>
     Public Shared Function GetColumnBaseDefaultDataSet() As FileFormat.ColumnBasexStructure()
         Return {New FileFormat.ColumnBasexStructure}
     End Function
 
-    Public Shared ReadOnly Property ColBase As FileFormat.ColumnBasexStructure()
-        Get
-            Return GetColumnBaseDefaultDataSet()
-        End Get
-    End Property
 #End Region
 
 End Class
