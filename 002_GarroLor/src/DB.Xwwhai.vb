@@ -372,8 +372,7 @@ Partial Public Class DB
                             Exit For
                         End If
                     End If
-                    Dim sk2 As String = AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GID)
-                    Me.LoadXwkhaiRecords(rdatas(j).Open, sk2)
+                    Me.LoadXwkhaiRecords(rdatas(j).Open, AccessStrings.Xwwjhai.SelectByGID & CStr(rdatas(j).GID))
 
 
                 Next
@@ -511,11 +510,11 @@ Partial Public Class DB
 
         Try
             _command.CommandText = s
-            Dim rs As Integer = _command.ExecuteNonQuery()
+            Dim count As Integer = _command.ExecuteNonQuery()
             ' A negative count from the create statement triggers adding the Bui and side-type
             ' columns and then passing the wall table to DeleteFrom. WriteXWWHAI calls this before
             ' its inserts, so that happens before any wall row is written.
-            If rs < 0 Then
+            If count < 0 Then
                 Dim TableName As String = AccessStrings.SDTables.WallPartsTable
                 ' Each column add is wrapped so that one failure does not stop the rest. A failure
                 ' on SideTypeL does skip SideTypeR.

@@ -166,7 +166,7 @@ NEXTNO:
             ' KEINUM is the first polygon index in the matching group. It stays 0 when no polygon
             ' matches.
             For I = 1 To Poly3D.PolygonMax
-                If Poly3D.Source.PolygonArray(I).HaiRec = WebHaiData.GID Then
+                If JobData.PolygonArray(I).HaiRec = WebHaiData.GID Then
                     KEINUM = I
                     Exit For
                 End If
@@ -180,7 +180,7 @@ NEXTNO:
             For I = 1 To SFG2R.Solids(1).PointNum
                 SFG2R.Solids(1).Points(I) = New Polygon3DArrayxStructure.Polygon3DPoint(ONode(I - 1).x, ONode(I - 1).y, ONode(I - 1).z)
             Next
-            CDIV = CalcSub.KAI1SingleArrangeB(KEINUM, SFG2R, 0)
+            CDIV = CalcSub.GetPolygonConnects(KEINUM, SFG2R, 0)
             For I = 0 To ONode.Count() - 1
                 Dim C1, C2 As Integer
                 C1 = I
@@ -196,8 +196,8 @@ NEXTNO:
                     SPOINTS(I) = New Point3D(AWDPoints(I))
                 Next
 
-                SPOINTS(0).z = Poly3D.Source.PolygonArray(CDIV2(1).ConnectHaiRec).SinSz
-                SPOINTS(1).z = Poly3D.Source.PolygonArray(CDIV2(1).ConnectHaiRec).SinEz
+                SPOINTS(0).z = JobData.PolygonArray(CDIV2(1).ConnectHaiRec).SinSz
+                SPOINTS(1).z = JobData.PolygonArray(CDIV2(1).ConnectHaiRec).SinEz
                 BuildSectionOutlines(SPOINTS, NX, MX, IMX, NF, NR)
             End If
             ' Half the thickness goes to each side of the reference plane. For example, ATU 200
