@@ -76,7 +76,7 @@ Partial Public Module FromSTB14
             BasicTool.GaugeProgress.GaugePercent(j / rAll * 100, GaugeTitle(10))
             '略符号が配置されていない
             If ConvData.gGirPos(i).DefFugo = "" Then
-                ' Fig_DefST is indexed by the 1-based footing number i.
+                ' ConvData.gGirPos is indexed by the 1-based footing number i.
                 Continue For
             End If
 
@@ -110,7 +110,7 @@ Partial Public Module FromSTB14
             ' With this flag set, every footing is placed on level 1 whatever the node's Z is.
             If ConvData.ConvSettings.Kisokai_Flag = 1 Then LZ = 1
             ' KIndex is the grid node. The next three lines turn the node's absolute coordinate
-            ' plus the member offset into an offset from that grid node, round it with PosFormat
+            ' plus the member offset into an offset from that grid node, round it with ab.b.aan
             ' and convert it back to Double. For example, node x 6150, offset 50 and grid PosiX
             ' 6000 give 200.
             KIndex = JikuTool.INDNODE(LX, LY, LZ)

@@ -158,7 +158,7 @@ Partial Public Module FromSTB14
         For nn = 1 To nb
             njcnt = njcnt + 1
             GaugeProgress.GaugePercent(CInt(njcnt / NumMaltipleStbCheckList * 100), GaugeTitle(14))
-            ' sectionCS is rebuilt for each wall so that every error message below names this
+            ' MemberRec is rebuilt for each wall so that every error message below names this
             ' wall.
             ConvCommon.ConvLog.MemberRec = New ConvCommon.ConvLog.MemberLogStructure With {.stbBuzai = sty.Stb_GIRDER_KIND_WALL, .stbId = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id, .stbName = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).name, .stbIdsec = StbDocument.StbModel.StbMembers.StbWalls(nn - 1).id_section, .stbidnum = 0}
 

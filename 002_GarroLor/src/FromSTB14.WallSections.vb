@@ -128,7 +128,7 @@ Partial Public Module FromSTB14
             ' gives 37.5, shown as 38.
             Call BasicTool.GaugeProgress.GaugePercent(CInt(z_SEC / z_All * 100), GaugeTitle(13))
 
-            ' A fresh Err_Mes per section makes every warning logged in this iteration carry this
+            ' A fresh SecLog per section makes every warning logged in this iteration carry this
             ' section's id and name.
             ConvCommon.ConvLog.SecLog = New ConvCommon.ConvLog.SecLogStructure
             ConvCommon.ConvLog.SecLog.SecID = StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).id

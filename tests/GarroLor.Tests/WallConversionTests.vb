@@ -36,7 +36,7 @@ Public Class WallConversionTests
         Directory.Delete(work, True)
     End Sub
 
-    ''' <summary>The placements the wall section step gives the walls (SCsimai.Sims.aW_Haichi, read back as dbx.WallBuzai).</summary>
+    ''' <summary>The placements the wall section step gives the walls (SCsimai.Sims.aW_Haichi).</summary>
     Private Shared Function WallPlacements() As StbConvert.ConvData.GirPosInfo()
         Dim sims As Type = GetType(FromSTB14).GetNestedType("SCsimai", BindingFlags.NonPublic).GetNestedType("Sims", BindingFlags.NonPublic Or BindingFlags.Public)
         Return CType(sims.GetField("aW_Haichi", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), StbConvert.ConvData.GirPosInfo())
