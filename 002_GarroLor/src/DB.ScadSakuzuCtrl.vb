@@ -180,13 +180,8 @@ Partial Public Class DB
 
         sql = "INSERT INTO " & TableName & vbCrLf
 
-        sql = sql & "(ID, ·" & sccSt3Title & ", ·" & sccSt3Comment & ", ·" & sccSt3FileName & ", ·" & sccMgrTableName & vbCrLf
-        sql = sql & ", ·" & sccMgrTableComment & ", ·" & sccSakuzuTableMgrID & ", ·" & sccMSize & ", ·" & sccMFont & vbCrLf
-        sql = sql & ", ·" & sccMichi & ", ·" & sccMslt & ", ·" & sccMrot & ", ·" & sccKakoPar & ", ·" & sccMListW & ", ·" & sccZuDim & vbCrLf
-
-        sql = sql & ", ·" & sccTagStCtrl & "," & sccTagDef & ", ·" & sccDwJyoken & ", ·" & sccTekkinCtrl & vbCrLf
-        sql = sql & ", ·" & sccTekName & ", ·" & sccSKouzai & ", ·" & sccTcorner & ", ·" & sccLayCtrl & vbCrLf
-        sql = sql & ", ·" & sccLayZoku & ", ·" & sccLineKind & ", ·" & sccSakuzuEdit & ") "
+        sql = sql & "(ID, " & sccSt3Title & ", " & sccSt3Comment & ", " & sccSt3FileName & ", " & sccMgrTableName & vbCrLf
+        sql = sql & ", " & sccMgrTableComment & ", " & sccSakuzuTableMgrID & ", " & sccUseFlag & ") "
 
         sql = sql & "VALUES ("
         sql = sql & "@ID"
