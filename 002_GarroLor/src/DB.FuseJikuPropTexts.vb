@@ -125,7 +125,7 @@ Partial Public Class DB
                 _command.Parameters.Add(SCLibConst.FOffset, DbType.Double).Value = curfr.Offset
                 _command.Parameters.Add(SCLibConst.FMojiHeight, DbType.Double).Value = curfr.MojiHeight
                 _command.Parameters.Add(SCLibConst.FTxt, DbType.String).Value = curfr.Txt
-                _command.Parameters.Add(SCLibConst.FScale, DbType.Int32).Value = curfr.Scale
+                _command.Parameters.Add(SCLibConst.FScale, DbType.Double).Value = curfr.Scale
                 _command.CommandText = stxt
                 rc = _command.ExecuteNonQuery
                 If rc > 0 Then rc = 0
@@ -187,7 +187,7 @@ Partial Public Class DB
                 _command.Parameters.Add(SCLibConst.FRecrye, DbType.Int32).Value = curarr.RecCircleE
                 _command.Parameters.Add(SCLibConst.FRecytl, DbType.Int32).Value = curarr.RecTextS
                 _command.Parameters.Add(SCLibConst.FRecyte, DbType.Int32).Value = curarr.RecTextE
-                _command.Parameters.Add(SCLibConst.FScale, DbType.Int32).Value = curarr.Scale
+                _command.Parameters.Add(SCLibConst.FScale, DbType.Double).Value = curarr.Scale
                 ' CommandText is set again on every pass because the nested item write at the end
                 ' of the previous pass leaves its own statement on the shared command.
                 _command.CommandText = stxt
