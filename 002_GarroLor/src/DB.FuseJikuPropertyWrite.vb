@@ -39,7 +39,6 @@ Partial Public Class DB
             If errorCode <> 0 Then
                 _succeeded = False
             End If
-            If AutoAccess Then Close()
             Return 0
         End If
 
