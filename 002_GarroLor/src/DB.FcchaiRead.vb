@@ -208,15 +208,15 @@ Partial Public Class DB
                                 rdatas(cy).Teichaku.Btm.R2 = CInt(myReader(CHAI.Teichaku.Btm.R2))
 
                             Case CHAI.Kbr.L
-                                rdatas(cy).Kbr.L = CInt(myReader(CHAI.Kbr.L))
+                                rdatas(cy).Kbr.L = CDbl(myReader(CHAI.Kbr.L))
                             Case CHAI.Kbr.D
-                                rdatas(cy).Kbr.D = CInt(myReader(CHAI.Kbr.D))
+                                rdatas(cy).Kbr.D = CDbl(myReader(CHAI.Kbr.D))
                             Case CHAI.Kbr.R
-                                rdatas(cy).Kbr.R = CInt(myReader(CHAI.Kbr.R))
+                                rdatas(cy).Kbr.R = CDbl(myReader(CHAI.Kbr.R))
                             Case CHAI.Kbr.U
-                                rdatas(cy).Kbr.U = CInt(myReader(CHAI.Kbr.U))
+                                rdatas(cy).Kbr.U = CDbl(myReader(CHAI.Kbr.U))
                             Case CHAI.Kbr.M
-                                rdatas(cy).Kbr.M = CInt(myReader(CHAI.Kbr.M))
+                                rdatas(cy).Kbr.M = CDbl(myReader(CHAI.Kbr.M))
 
                             Case CHAI.FugoPos.FuseU.Flag
                                 rdatas(cy).FugoPos.FuseU.Flag = CStr(myReader(CHAI.FugoPos.FuseU.Flag))
