@@ -3602,7 +3602,6 @@ Shared ReadOnly Property TblViewSetCreat4$ = B
 Shared ReadOnly Property TblViewSetCreat8$ = B
 Shared ReadOnly Property TblViewSetCreat9$ = B
 Shared ReadOnly Property TblViewSetCreatA$ = B
-Shared ReadOnly Property TblViewSetDel$ = B
 Shared ReadOnly Property TblViewSetInst$ = B
 Shared ReadOnly Property TblViewSetInst0$ = B
 Shared ReadOnly Property TblViewSetInst1$ = B

@@ -167,8 +167,8 @@ Partial Public Class DB
             Open()
         End If
 
-        ' This runs before the empty check, so Nothing or an array with only slot 0 still executes
-        ' the delete-and-create script and then writes no rows.
+        ' This runs before the empty check, so Nothing or an array with only slot 0 still creates
+        ' the table and deletes the category's rows, and then writes no rows.
         Call DeleteViewSetRows(Category)
 
         ' Arrays are 1-based with slot 0 unused, so a UBound below 1 means there are no rows.
@@ -378,10 +378,8 @@ Partial Public Class DB
         Dim sqlstr As String
         Dim rtn As Boolean = True
 
-        '全テーブル削除
-        sqlstr = SQL.TblViewSetDel
         'テーブル作成
-        sqlstr &= SQL.TblViewSetCreat
+        sqlstr = SQL.TblViewSetCreat
         sqlstr &= SQL.TblViewSetCreat8
         sqlstr &= SQL.TblViewSetCreat0
         sqlstr &= SQL.TblViewSetCreat1
@@ -394,6 +392,17 @@ Partial Public Class DB
 
         Try
             _command.CommandText = sqlstr
+            _command.ExecuteNonQuery()
+        Catch ex As Exception
+            rtn = False
+        End Try
+
+        ' Only this category's rows are deleted, with the same category filter as ReadViewSetTable,
+        ' so the buttons of the other categories stay.
+        Try
+            _command.Parameters.Clear()
+            _command.Parameters.Add(PN.Category, DbType.Int16).Value = category
+            _command.CommandText = My.Resources.CommandDeleteFrom & TN.TblViewSet & SQL.Category & PN.Category
             _command.ExecuteNonQuery()
         Catch ex As Exception
             rtn = False

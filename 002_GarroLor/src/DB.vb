@@ -237,9 +237,7 @@ Partial Public Class DB
             Select Case ArrangeFrame
                 Case Queries.SqlQueryText.Њ()
                     If fxy = 1 Then
-                        If EVID1 = ArrangeFrameNo Then
-                            IsActiveRecord2N = True
-                        ElseIf ArrangeLook = 0 Then
+                        If ArrangeLook = 0 Then
                             If EVID1 = ArrangeFrameNo And (OSX >= 0 Or OEX >= 0) Then
                                 IsActiveRecord2N = True
                             End If
