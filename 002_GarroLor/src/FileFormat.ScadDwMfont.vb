@@ -410,12 +410,12 @@ Public Partial Class FileFormat
             JikuDetail.W.Tate = 2.3             ' 軸詳細表示 - 割付表示（高）
         End Sub
 
-        Public Function Clone() As ScadDwMichixItemxStructure
+        Public Function Clone() As ScadDwMichixStructure
             Using memStream As MemoryStream = New MemoryStream()
                 Dim binaryFormatter As BinaryFormatter = New BinaryFormatter()
                 binaryFormatter.Serialize(memStream, Me)
                 memStream.Position = 0
-                Return CType(binaryFormatter.Deserialize(memStream), ScadDwMichixItemxStructure)
+                Return CType(binaryFormatter.Deserialize(memStream), ScadDwMichixStructure)
             End Using
         End Function
     End Class

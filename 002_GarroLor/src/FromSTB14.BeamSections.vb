@@ -192,8 +192,8 @@ Partial Public Module FromSTB14
         Dim v1X As Double
         Dim v1Y As Double
         Dim v1Z As Double
-        ' An open polygon is closed with a copy of its first vertex, so the corner at the start
-        ' can be tested too. After the append UBound equals the old count, which is below
+        ' An open polygon is closed with a copy of its first vertex, so the corner at the last
+        ' vertex can be tested too. After the append UBound equals the old count, which is below
         ' pointCount, so the arrays always grow by one.
         If ids(pointCount - 1) <> ids(0) Then
             ids(pointCount) = ids(0)
@@ -210,7 +210,7 @@ Partial Public Module FromSTB14
         End If
         ids(pointCount) = 0
         pos = 0
-        While pos <= pointCount - 2
+        While pos <= pointCount - 3
             idxA = NodeIndexById(ids(pos))
             idxB = NodeIndexById(ids(pos + 1))
             idxC = NodeIndexById(ids(pos + 2))

@@ -159,11 +159,11 @@ Partial Public Module FromSTB14
                             If StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).name = sname Then
                                 s = New FileFormat.BRACSTAxStructure.BRACSTAxSHAPE With {
                                   .KEI = ab.di.shape15,
-                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).A,
-                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).B,
-                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t1,
-                                  .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).t2,
-                                  .P5 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_H(j).r
+                                  .P1 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).A,
+                                  .P2 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).B,
+                                  .P3 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).t1,
+                                  .P4 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).t2,
+                                  .P5 = StbDocument.StbModel.StbSections.StbSecSteel.StbSecRoll_T(j).r
                               }
                                 ret = 0
                                 Exit For

@@ -68,14 +68,15 @@ Partial Public Module FromSTB14
         ' has that id.
         ReDim aran(StbDocument.StbModel.StbSections.StbSecColumns_RC.Count)
         aran1 = 0
-        For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
+        For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count + 1
             aran(i - 1) = -1
         Next i
         For i = 1 To StbDocument.StbModel.StbSections.StbSecColumns_RC.Count
             newid = StbDocument.StbModel.StbSections.StbSecColumns_RC(i - 1).id
             If UBound(aran) < newid Then
+                Dim aranOld As Integer = UBound(aran)
                 ReDim Preserve aran(newid + 100)
-                For j As Integer = newid + 1 To 100
+                For j As Integer = aranOld + 1 To newid + 100
                     aran(j) = -1
                 Next j
             End If

@@ -11,7 +11,7 @@ Partial Public Module FromSTB14
         ' filled, so SKAZU always equals the number of real records.
         Dim KUISTA(0) As FileFormat.KUISTAxStructure
         KUISTA(0) = New FileFormat.KUISTAxStructure
-        ' kst is one working instance filled for every match. Only the fields the current section
+        ' kst is the working instance, made anew for every match. Only the fields the current section
         ' supplies are assigned on each pass.
         Dim kst As FileFormat.KUISTAxStructure = New FileFormat.KUISTAxStructure
 
@@ -51,8 +51,8 @@ Partial Public Module FromSTB14
                         ' uniqueness check below.
                         If ConvData.gGirPos(iii).DefFugo = "" Then Continue For
 
-                        kst.Fugo = ConvData.gGirPos(iii).DefFugo
-                        ' An empty section name leaves KuiFugo unchanged rather than clearing it.
+                        kst = New FileFormat.KUISTAxStructure With {.Fugo = ConvData.gGirPos(iii).DefFugo}
+                        ' An empty section name leaves KuiFugo empty.
                         If StbDocument.StbModel.StbSections.StbSecPiles_RC(ii - 1).name <> "" Then
                             kst.KuiFugo = StbDocument.StbModel.StbSections.StbSecPiles_RC(ii - 1).name
                         End If

@@ -956,6 +956,7 @@ SectionDone:
                             For linkNo As Integer = 1 To linkCount
                                 If StbModel.StbMembers.StbBeams(beamLinks(linkNo).STBHaichiInd).isMirror = True Then
                                     beamLinks(linkNo).DefSectionNo = secNo
+                                    beamLinks(linkNo).DefFugo = sec.Fugo
                                 End If
                                 beamLinks(linkNo).GirKIND = sec.KIND
                             Next

@@ -834,6 +834,7 @@ NextKai:
 								'鏡BeamならBeam断面番号セット
 								If StbDocument.StbModel.StbMembers.StbGirders(InfBeams(k).STBHaichiInd).isMirror Then
 									InfBeams(k).DefSectionNo = j
+									InfBeams(k).DefFugo = GG.Fugo
 								End If
 								InfBeams(k).GirKIND = GG.KIND
 							Next

@@ -1034,6 +1034,7 @@ BeamTypeF:
                             If StbDocument.StbModel.StbMembers.StbBeams(DT_LR(I).STBHaichiInd).isMirror = True Then
                                 '一致したsectionNoをindxに入れる
                                 DT_LR(I).DefSectionNo = w
+                                DT_LR(I).DefFugo = dt.Fugo
                             End If
 
                             DT_LR(I).GirKIND = dt.KIND

@@ -1155,6 +1155,7 @@ esame1:
                             For ijijij = 1 To Anchor_Girder_V        'is case of left/right mirror input. Record is found.
                                 If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
                                     GirderSecposArray(ijijij).DefSectionNo = Itemp1
+                                    GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                                 End If
                                 GirderSecposArray(ijijij).GirKIND = GAXstr.KIND
                             Next
@@ -1169,7 +1170,7 @@ esame1:
                             If isMirrorUse = False Then
                                 GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                             Else
-                                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = False Then
+                                If StbDocument.StbModel.StbMembers.StbGirders(GirderSecposArray(ijijij).STBHaichiInd).isMirror = True Then
                                     GirderSecposArray(ijijij).DefFugo = GAXstr.Fugo
                                 End If
                             End If

@@ -163,12 +163,12 @@ Partial Public Module FromSTB14
                         _OffsetX1 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_XX
                     End If
 
-                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY = 0 Then
                         _OffsetY2 = 0
                     Else
                         _OffsetY2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY
                     End If
-                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YY = 0 Then
+                    If StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX = 0 Then
                         _OffsetX2 = 0
                     Else
                         _OffsetX2 = StbDocument.StbModel.StbSections.StbSecColumns_SRC(_SectionIDC - 1).StbSecSteelColumn_SRC(_SteelNum).StbSecColumn_SRC_ShapeCross.offset_YX

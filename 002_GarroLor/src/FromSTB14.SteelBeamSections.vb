@@ -359,6 +359,7 @@ NextjHairetuCheck:
                                     ' is set on all of them.
                                     If stb.StbModel.StbMembers.StbBeams(gfStbPos(l).STBHaichiInd).isMirror = True Then
                                         gfStbPos(l).DefSectionNo = j
+                                        gfStbPos(l).DefFugo = GGGSTOp.Fugo
                                     End If
                                 End If
                                 gfStbPos(l).GirKIND = GGGSTOp.KIND

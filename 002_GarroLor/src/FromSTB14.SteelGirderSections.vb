@@ -364,6 +364,7 @@ Lp1:
                             For u As Integer = 1 To Dn
                                 If StbDocument.StbModel.StbMembers.StbGirders(BArray(u).STBHaichiInd).isMirror Then
                                     BArray(u).DefSectionNo = ij
+                                    BArray(u).DefFugo = ssss.Fugo
                                 End If
 
                                 BArray(u).GirKIND = ssss.KIND

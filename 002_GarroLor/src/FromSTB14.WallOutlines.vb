@@ -725,14 +725,14 @@ no_fx:
             ' shear layout, are written.
             If SCsimai.Sims.aW_Haichi(liy).DefFugo <> "" AndAlso SCsimai.Sims.aW_Haichi(liy).STBSectionID <> -1 AndAlso SCsimai.Sims.aW_Haichi(liy).STBHaichiInd <> -1 AndAlso StbDocument.StbModel.StbMembers.StbWalls(liy - 1).kind_layout = sty.Stb_VECTOR_SHEAR Then
                 If thisWall(liy - 1).id.Count = 3 Then
-                    ReDim Preserve thisWall(liy - 1).id(4)
-                    ReDim Preserve thisWall(liy - 1).offset_x(4)
-                    ReDim Preserve thisWall(liy - 1).offset_y(4)
-                    ReDim Preserve thisWall(liy - 1).offset_z(4)
-                    thisWall(liy - 1).id(4) = thisWall(liy - 1).id(3)
-                    thisWall(liy - 1).offset_x(4) = thisWall(liy - 1).offset_x(3)
-                    thisWall(liy - 1).offset_y(4) = thisWall(liy - 1).offset_y(3)
-                    thisWall(liy - 1).offset_z(4) = thisWall(liy - 1).offset_z(3)
+                    ReDim Preserve thisWall(liy - 1).id(3)
+                    ReDim Preserve thisWall(liy - 1).offset_x(3)
+                    ReDim Preserve thisWall(liy - 1).offset_y(3)
+                    ReDim Preserve thisWall(liy - 1).offset_z(3)
+                    thisWall(liy - 1).id(3) = thisWall(liy - 1).id(2)
+                    thisWall(liy - 1).offset_x(3) = thisWall(liy - 1).offset_x(2)
+                    thisWall(liy - 1).offset_y(3) = thisWall(liy - 1).offset_y(2)
+                    thisWall(liy - 1).offset_z(3) = thisWall(liy - 1).offset_z(2)
                 End If
 
                 Dim nodeIds(thisWall(liy - 1).id.Count - 1) As Integer

@@ -308,13 +308,25 @@ Partial Public Module FromSTB14
                                         .Y3OTEK.PIT = .Y1OTEK.PIT
                                     End If
                                 Next kk
-                                .TITEK.KEI1 = .TOTEK.KEI1
-                                .TITEK.KEI2 = .TOTEK.KEI2
-                                .TITEK.PIT = .TOTEK.PIT
+                                .T1ITEK.KEI1 = .T1OTEK.KEI1
+                                .T1ITEK.KEI2 = .T1OTEK.KEI2
+                                .T1ITEK.PIT = .T1OTEK.PIT
+                                .T2ITEK.KEI1 = .T2OTEK.KEI1
+                                .T2ITEK.KEI2 = .T2OTEK.KEI2
+                                .T2ITEK.PIT = .T2OTEK.PIT
+                                .T3ITEK.KEI1 = .T3OTEK.KEI1
+                                .T3ITEK.KEI2 = .T3OTEK.KEI2
+                                .T3ITEK.PIT = .T3OTEK.PIT
 
-                                .YITEK.KEI1 = .YOTEK.KEI1
-                                .YITEK.KEI2 = .YOTEK.KEI2
-                                .YITEK.PIT = .YOTEK.PIT
+                                .Y1ITEK.KEI1 = .Y1OTEK.KEI1
+                                .Y1ITEK.KEI2 = .Y1OTEK.KEI2
+                                .Y1ITEK.PIT = .Y1OTEK.PIT
+                                .Y2ITEK.KEI1 = .Y2OTEK.KEI1
+                                .Y2ITEK.KEI2 = .Y2OTEK.KEI2
+                                .Y2ITEK.PIT = .Y2OTEK.PIT
+                                .Y3ITEK.KEI1 = .Y3OTEK.KEI1
+                                .Y3ITEK.KEI2 = .Y3OTEK.KEI2
+                                .Y3ITEK.PIT = .Y3OTEK.PIT
 
                             End If
                             If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecDouble_Net IsNot Nothing Then
@@ -362,13 +374,25 @@ Partial Public Module FromSTB14
                                         .Y3OTEK.PIT = .Y1OTEK.PIT
                                     End If
                                 Next kk
-                                .TITEK.KEI1 = .TOTEK.KEI1
-                                .TITEK.KEI2 = .TOTEK.KEI2
-                                .TITEK.PIT = .TOTEK.PIT
+                                .T1ITEK.KEI1 = .T1OTEK.KEI1
+                                .T1ITEK.KEI2 = .T1OTEK.KEI2
+                                .T1ITEK.PIT = .T1OTEK.PIT
+                                .T2ITEK.KEI1 = .T2OTEK.KEI1
+                                .T2ITEK.KEI2 = .T2OTEK.KEI2
+                                .T2ITEK.PIT = .T2OTEK.PIT
+                                .T3ITEK.KEI1 = .T3OTEK.KEI1
+                                .T3ITEK.KEI2 = .T3OTEK.KEI2
+                                .T3ITEK.PIT = .T3OTEK.PIT
 
-                                .YITEK.KEI1 = .YOTEK.KEI1
-                                .YITEK.KEI2 = .YOTEK.KEI2
-                                .YITEK.PIT = .YOTEK.PIT
+                                .Y1ITEK.KEI1 = .Y1OTEK.KEI1
+                                .Y1ITEK.KEI2 = .Y1OTEK.KEI2
+                                .Y1ITEK.PIT = .Y1OTEK.PIT
+                                .Y2ITEK.KEI1 = .Y2OTEK.KEI1
+                                .Y2ITEK.KEI2 = .Y2OTEK.KEI2
+                                .Y2ITEK.PIT = .Y2OTEK.PIT
+                                .Y3ITEK.KEI1 = .Y3OTEK.KEI1
+                                .Y3ITEK.KEI2 = .Y3OTEK.KEI2
+                                .Y3ITEK.PIT = .Y3OTEK.PIT
 
                             End If
                             If StbDocument.StbModel.StbSections.StbSecWalls_RC(W_z - 1).StbSecBar_Arrangement.StbSecInside_And_Outside IsNot Nothing Then

@@ -425,7 +425,7 @@ Partial Public Class JikuTool
             BasicTool.GaugeProgress.GaugePercent(GaugePer(1), GaugeTxt(1))
         End If
 
-        ' All edits go to a cleared clone, and JobData changes only at CopyToJobData.
+        ' All edits go to a copy of the job, and JobData changes only at CopyToJobData.
         Dim JobClone As New JobData.StockData
         CopyJobData(JobClone)
 

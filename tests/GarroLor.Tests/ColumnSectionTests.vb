@@ -21,6 +21,7 @@ Public Class ColumnSectionTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(work, True)
+        GetType(JikuTool).GetField("NodeIndex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -109,6 +110,18 @@ Public Class ColumnSectionTests
         ' 103 clashes with SC1 on floor 2 and becomes SC1a. 104 clashes with SC1 on floor 1 and
         ' becomes SC1a, which clashes with 103 on floor 2: it goes on to SC1b, not back to SC1a.
         Assert.Equal({"C1/1/1", "C1/1/1", "C1/1/1", "C1/1/1", "SC1/2/2", "SC1/2/2", "SC1a/2/3", "SC1b/2/4"}, Members())
+    End Sub
+
+    <Fact>
+    Public Sub AFoundationColumnNamingAnIdNoRcColumnSectionHasIsLoggedNotGivenTheFirstSection()
+        Load("</StbGirders>", "</StbGirders><StbFoundationColumns><StbFoundationColumn id=""62"" name=""FC1"" idNode=""2"" id_section=""102"" length=""1500"" /></StbFoundationColumns>",
+             "<StbSecColumn_S ", "<StbSecColumn_RC id=""105"" name=""FC1"" floor=""1"" kind_column=""COLUMN"" D_reinforcement_main=""D25"" D_reinforcement_band=""D10"" strength_concrete=""FC24""><StbSecFigure><StbSecRect DX=""800"" DY=""800"" /></StbSecFigure></StbSecColumn_RC><StbSecColumn_S ")
+        WallConversionTests.GridNodes()
+        FromSTB14.g_aryRebar = New Integer(100) {}
+        Run("ReadConcreteStrength")
+        ConvCommon.ConvLog.MemberLogList.Clear()
+        Run("CopyFoundationColumns")
+        Assert.Equal({62}, ConvCommon.ConvLog.MemberLogList.Select(Function(m) m.stbId).ToArray())
     End Sub
 
 End Class

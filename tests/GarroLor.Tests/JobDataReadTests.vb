@@ -17,4 +17,13 @@ Public Class JobDataReadTests
         Assert.Equal("C1", JobData.CChai(1).Fugo)
     End Sub
 
+    <Fact>
+    Public Sub TheGridDrawingSettingsCloneIntoASeparateCopy()
+        Dim settings As New FileFormat.ScadDwMichixStructure With {.TableId = 7}
+        Dim copy As FileFormat.ScadDwMichixStructure = Assert.IsType(Of FileFormat.ScadDwMichixStructure)(CObj(settings.Clone()))
+        Assert.Equal(7, copy.TableId)
+        Assert.Equal(2.5, copy.Fuse.F.Yoko)
+        Assert.NotSame(settings.Fuse, copy.Fuse)
+    End Sub
+
 End Class

@@ -137,4 +137,17 @@ Public Class StbConvertStepsTests
                      StbConvert.ConvData.gGirPos.Skip(1).Select(Function(g) g.DefFugo & "/" & g.DefST & "/" & g.DefSectionNo).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub ABraceOfARolledTSectionTakesTheTSectionsDimensions()
+        Dim h As String = "<StbSecRoll-H name=""H-500x200x10x16"" type=""H"" A=""500"" B=""200"" t1=""10"" t2=""16"" r=""20"" />"
+        Dim text As String = File.ReadAllText(Frame)
+        Assert.Contains(h, text)
+        File.WriteAllText(work & "T14.stb", text.Replace(h, h & "<StbSecRoll-T name=""CT-150x150x6.5x9"" type=""T"" A=""150"" B=""150"" t1=""6.5"" t2=""9"" r=""8"" />"))
+        OpenImport(work & "T14.stb", work)
+        Dim args As Object() = {Nothing, "CT-150x150x6.5x9", ""}
+        Assert.Equal(0, CInt(Run("sbSecFind", args)))
+        Dim s = DirectCast(args(0), FileFormat.BRACSTAxStructure.BRACSTAxSHAPE)
+        Assert.Equal({150.0, 150.0, 6.5, 9.0, 8.0}, {CDbl(s.P1), CDbl(s.P2), CDbl(s.P3), CDbl(s.P4), CDbl(s.P5)})
+    End Sub
+
 End Class

@@ -82,7 +82,7 @@ Public Class WallConversionTests
     ''' The job's grid nodes, X then Y then story (node 1 at X1 Y1 1FL ... 12 at X2 Y2 RFL), at the
     ''' axes' and stories' places, and JikuTool's grid-to-node map for them.
     ''' </summary>
-    Private Shared Sub GridNodes()
+    Friend Shared Sub GridNodes()
         Dim index(3, 3, 4) As Integer
         JobData.KeiNode = New FileFormat.KEINODExStructure(12) {}
         JobData.KeiNode(0) = New FileFormat.KEINODExStructure
@@ -132,6 +132,48 @@ Public Class WallConversionTests
         Dim p As StbConvert.ConvData.GirPosInfo() = WallPlacements()
         Assert.Equal({-1, -1}, {p(5).STBHaichiInd, p(5).STBSectionID})
         Assert.Contains(ConvCommon.ConvLog.MemberLogList, Function(m) m.stbId = 65 AndAlso m.stbErrorMes.Contains("15"))
+    End Sub
+
+    <Fact>
+    Public Sub APressWallsDoubleNetSectionTakesItsInnerRowsFromTheOuterOnes()
+        Dim model As STBclass14 = CType(Field("stb14").GetValue(Nothing), STBclass14)
+        For Each w In model.StbModel.StbMembers.StbWalls.Where(Function(x) x.id_section = 301 OrElse x.id_section = 304)
+            w.isPress = True
+        Next
+        Dim secs = model.StbModel.StbSections.StbSecWalls_RC
+        secs.First(Function(s) s.id = 301).StbSecBar_Arrangement.StbSecDouble_Net(0).pos = ""
+        Dim bars = secs.First(Function(s) s.id = 304).StbSecBar_Arrangement
+        bars.StbSecSingle = bars.StbSecDouble_Net.Select(Function(d, k) New STBclass14.StbModelClass.StbSectionsClass.StbSecWall_RC.StbSecBar_ArrangementClass.StbSecSingle_Class With {.pos = If(k = 0, "", d.pos), .D = d.D, .pitch = d.pitch, .strength = d.strength}).ToArray()
+        bars.StbSecDouble_Net = Nothing
+        Run("Make_WWWSTA_Wall")
+        Dim p = WallPlacements()
+        ' The single-net 304 differs from the double-net 301 only in its inner rows.
+        Assert.Equal({"W18", 1}, {p(1).DefFugo, p(1).DefSectionNo})
+        Assert.Equal({"W18a", 2}, {p(6).DefFugo, p(6).DefSectionNo})
+    End Sub
+
+    <Fact>
+    Public Sub AWallOutlineDropsItsStraightCorners()
+        Dim wall As New FromSTB14.bq With {.id = {1, 2, 6, 10, 9, 5}, .offset_x = New Double(5) {}, .offset_y = New Double(5) {}, .offset_z = New Double(5) {}}
+        Dim args As Object() = {1, New FromSTB14.bq() {wall}}
+        Run("xl", args)
+        Assert.Equal({1, 2, 10, 9}, CType(args(1), FromSTB14.bq())(0).id)
+    End Sub
+
+    <Fact>
+    Public Sub AThreeCornerWallRepeatsItsLastCorner()
+        Dim walls = CType(Field("stb14").GetValue(Nothing), STBclass14).StbModel.StbMembers.StbWalls
+        Dim w63 = walls.First(Function(w) w.id = 63)
+        w63.StbNodeid_List.RemoveAt(3)
+        walls.Remove(w63)
+        walls.Insert(0, w63)
+        Run("Make_WWWSTA_Wall")
+        GridNodes()
+        ' The record then stops at the hidden GUID text.
+        Assert.IsType(Of ArgumentException)(Record.Exception(Sub() Run("xk", New FromSTB14.bq(0) {}, 0)).GetBaseException())
+        Dim r = ConvCommon.ConvLog.MemberRec
+        Assert.Equal(63, r.stbId)
+        Assert.Equal({5, 6, 10, 10}, r.stbIdNo.Skip(1).Take(r.stbidnum).ToArray())
     End Sub
 
 End Class
